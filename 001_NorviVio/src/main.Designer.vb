@@ -1,0 +1,54 @@
+Partial Class main
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents Feldname1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Feldbezeichnung1 As System.Windows.Forms.TextBox
+    Friend WithEvents Feldtyp1 As System.Windows.Forms.ComboBox
+    Friend WithEvents Addinfo1_1 As System.Windows.Forms.ComboBox
+    Friend WithEvents Addinfo2_1 As System.Windows.Forms.ComboBox
+    Friend WithEvents Addinfo1_2 As System.Windows.Forms.ComboBox
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents List1 As System.Windows.Forms.TextBox
+    Friend WithEvents ComboBox5 As System.Windows.Forms.ComboBox
+    Friend WithEvents List2 As System.Windows.Forms.TextBox
+    Friend WithEvents Addinfo2_2 As System.Windows.Forms.ComboBox
+    Friend WithEvents Feldtyp2 As System.Windows.Forms.ComboBox
+    Friend WithEvents Feldbezeichnung2 As System.Windows.Forms.TextBox
+    Friend WithEvents Feldname2 As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents LNR1_info As System.Windows.Forms.Label
+    Friend WithEvents Blatt_Prt As System.Windows.Forms.Button
+    Friend WithEvents Blatt_Bgr As System.Windows.Forms.Button
+    Friend WithEvents Blatt_Zch As System.Windows.Forms.Button
+    Friend WithEvents Blatt_LNr As System.Windows.Forms.Button
+    Friend WithEvents List3 As System.Windows.Forms.TextBox
+    Friend WithEvents Addinfo2_3 As System.Windows.Forms.ComboBox
+    Friend WithEvents Feldtyp3 As System.Windows.Forms.ComboBox
+    Friend WithEvents Feldbezeichnung3 As System.Windows.Forms.TextBox
+    Friend WithEvents Feldname3 As System.Windows.Forms.TextBox
+    Friend WithEvents Addinfo1_3 As System.Windows.Forms.ComboBox
+    Friend WithEvents schliessen As System.Windows.Forms.Button
+    Friend WithEvents List6 As System.Windows.Forms.TextBox
+    Friend WithEvents Addinfo2_6 As System.Windows.Forms.ComboBox
+    Friend WithEvents Feldtyp6 As System.Windows.Forms.ComboBox
+    Friend WithEvents Feldbezeichnung6 As System.Windows.Forms.TextBox
+    Friend WithEvents Feldname6 As System.Windows.Forms.TextBox
+    Friend WithEvents Addinfo1_6 As System.Windows.Forms.ComboBox
+    Friend WithEvents List5 As System.Windows.Forms.TextBox
+    Friend WithEvents Addinfo2_5 As System.Windows.Forms.ComboBox
+    Friend WithEvents Feldtyp5 As System.Windows.Forms.ComboBox
+    Friend WithEvents Feldbezeichnung5 As System.Windows.Forms.TextBox
+    Friend WithEvents Feldname5 As System.Windows.Forms.TextBox
+    Friend WithEvents Addinfo1_5 As System.Windows.Forms.ComboBox
+    Friend WithEvents List4 As System.Windows.Forms.TextBox
+    Friend WithEvents Addinfo2_4 As System.Windows.Forms.ComboBox
+End Class

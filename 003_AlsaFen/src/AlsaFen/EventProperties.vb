@@ -1,0 +1,162 @@
+Namespace AlsaFen
+    ''' <summary>
+    ''' Settings for one event source. PART, ASSEMBLY and DRAWING use the open, save and close
+    ''' flags, while SLDWORKS uses only the command flags and ID lists.
+    ''' </summary>
+    Public Class EventProperties
+
+        Public Enum EventTypes_e
+            PART
+            ASSEMBLY
+            DRAWING
+            SLDWORKS
+        End Enum
+
+        Public Property EventType() As EventTypes_e
+
+        ''' <summary>
+        ''' Post-event flags, written as the "open", "save" and "saveas" attributes.
+        ''' </summary>
+        Public Property OpenPost() As Boolean = False
+        Public Property SavePost() As Boolean = False
+        Public Property SaveAsPost() As Boolean = False
+
+        ''' <summary>
+        ''' Pre-event flags. ClosePre is written as "close" with no "-pre" suffix, because close has
+        ''' only a pre variant here.
+        ''' </summary>
+        Public Property ClosePre() As Boolean = False
+        Public Property SavePre() As Boolean = False
+        Public Property SaveAsPre() As Boolean = False
+
+        ''' <summary>
+        ''' Command flags and IDs are written only for SLDWORKS, and are ignored for the document
+        ''' types.
+        ''' </summary>
+        Public Property CommandPost() As Boolean = False
+        Public Property CommandPre() As Boolean = False
+
+        ''' <summary>
+        ''' The ID lists are written verbatim. The empty default still produces the attribute, with
+        ''' an empty value.
+        ''' </summary>
+        Public Property CommandPostIDs() As String = ""
+        Public Property CommandPreIDs() As String = ""
+
+        Public Sub New(ByVal eventType As EventTypes_e)
+            Me.EventType = eventType
+        End Sub
+
+        ''' <summary>
+        ''' The returned node is created by doc but not attached, so the caller must append it. The
+        ''' three document types emit the same six attributes and differ only in element name.
+        ''' </summary>
+        Public Function ToNode(ByRef doc As Xml.XmlDocument) As Xml.XmlNode
+            Select Case EventType
+                Case EventProperties.EventTypes_e.PART
+                    Dim xPart As Xml.XmlElement = doc.CreateElement("part")
+                    Dim xPart_openPost As Xml.XmlAttribute = doc.CreateAttribute("open")
+                    ' VB converts the Boolean implicitly, so the attribute text is "True" or
+                    ' "False".
+                    xPart_openPost.Value = OpenPost
+                    Dim xPart_savePost As Xml.XmlAttribute = doc.CreateAttribute("save")
+                    xPart_savePost.Value = SavePost
+                    Dim xPart_saveAsPost As Xml.XmlAttribute = doc.CreateAttribute("saveas")
+                    xPart_saveAsPost.Value = SaveAsPost
+
+                    Dim xPart_closePre As Xml.XmlAttribute = doc.CreateAttribute("close")
+                    xPart_closePre.Value = ClosePre
+                    Dim xPart_savePre As Xml.XmlAttribute = doc.CreateAttribute("save-pre")
+                    xPart_savePre.Value = SavePre
+                    Dim xPart_saveAsPre As Xml.XmlAttribute = doc.CreateAttribute("saveas-pre")
+                    xPart_saveAsPre.Value = SaveAsPre
+                    xPart.Attributes.Append(xPart_openPost)
+                    xPart.Attributes.Append(xPart_savePost)
+                    xPart.Attributes.Append(xPart_saveAsPost)
+                    xPart.Attributes.Append(xPart_closePre)
+                    xPart.Attributes.Append(xPart_savePre)
+                    xPart.Attributes.Append(xPart_saveAsPre)
+
+                    Return xPart
+
+                Case EventProperties.EventTypes_e.ASSEMBLY
+                    Dim xPart As Xml.XmlElement = doc.CreateElement("assembly")
+                    Dim xPart_openPost As Xml.XmlAttribute = doc.CreateAttribute("open")
+                    xPart_openPost.Value = OpenPost
+                    Dim xPart_savePost As Xml.XmlAttribute = doc.CreateAttribute("save")
+                    xPart_savePost.Value = SavePost
+                    Dim xPart_saveAsPost As Xml.XmlAttribute = doc.CreateAttribute("saveas")
+                    xPart_saveAsPost.Value = SaveAsPost
+
+                    Dim xPart_closePre As Xml.XmlAttribute = doc.CreateAttribute("close")
+                    xPart_closePre.Value = ClosePre
+                    Dim xPart_savePre As Xml.XmlAttribute = doc.CreateAttribute("save-pre")
+                    xPart_savePre.Value = SavePre
+                    Dim xPart_saveAsPre As Xml.XmlAttribute = doc.CreateAttribute("saveas-pre")
+                    xPart_saveAsPre.Value = SaveAsPre
+                    xPart.Attributes.Append(xPart_openPost)
+                    xPart.Attributes.Append(xPart_savePost)
+                    xPart.Attributes.Append(xPart_saveAsPost)
+                    xPart.Attributes.Append(xPart_closePre)
+                    xPart.Attributes.Append(xPart_savePre)
+                    xPart.Attributes.Append(xPart_saveAsPre)
+
+                    Return xPart
+
+                Case EventProperties.EventTypes_e.DRAWING
+                    Dim xPart As Xml.XmlElement = doc.CreateElement("drawing")
+                    Dim xPart_openPost As Xml.XmlAttribute = doc.CreateAttribute("open")
+                    xPart_openPost.Value = OpenPost
+                    Dim xPart_savePost As Xml.XmlAttribute = doc.CreateAttribute("save")
+                    xPart_savePost.Value = SavePost
+                    Dim xPart_saveAsPost As Xml.XmlAttribute = doc.CreateAttribute("saveas")
+                    xPart_saveAsPost.Value = SaveAsPost
+
+                    Dim xPart_closePre As Xml.XmlAttribute = doc.CreateAttribute("close")
+                    xPart_closePre.Value = ClosePre
+                    Dim xPart_savePre As Xml.XmlAttribute = doc.CreateAttribute("save-pre")
+                    xPart_savePre.Value = SavePre
+                    Dim xPart_saveAsPre As Xml.XmlAttribute = doc.CreateAttribute("saveas-pre")
+                    xPart_saveAsPre.Value = SaveAsPre
+                    xPart.Attributes.Append(xPart_openPost)
+                    xPart.Attributes.Append(xPart_savePost)
+                    xPart.Attributes.Append(xPart_saveAsPost)
+                    xPart.Attributes.Append(xPart_closePre)
+                    xPart.Attributes.Append(xPart_savePre)
+                    xPart.Attributes.Append(xPart_saveAsPre)
+
+                    Return xPart
+
+                ' Emits a "command" element instead of a document element, and none of the
+                ' document flags.
+                Case EventProperties.EventTypes_e.SLDWORKS
+                    Dim xPart As Xml.XmlElement = doc.CreateElement("command")
+                    Dim xPart_commandPost As Xml.XmlAttribute = doc.CreateAttribute("post")
+                    xPart_commandPost.Value = CommandPost
+                    Dim xPart_commandPre As Xml.XmlAttribute = doc.CreateAttribute("pre")
+                    xPart_commandPre.Value = CommandPre
+                    Dim xPart_commandPostIDs As Xml.XmlAttribute = doc.CreateAttribute("command-ids-post")
+                    xPart_commandPostIDs.Value = CommandPostIDs
+                    Dim xPart_commandPreIDs As Xml.XmlAttribute = doc.CreateAttribute("command-ids-pre")
+                    xPart_commandPreIDs.Value = CommandPreIDs
+
+                    ' Append order, not creation order, fixes the output order: post,
+                    ' command-ids-post, pre, command-ids-pre.
+                    xPart.Attributes.Append(xPart_commandPost)
+                    xPart.Attributes.Append(xPart_commandPostIDs)
+                    xPart.Attributes.Append(xPart_commandPre)
+                    xPart.Attributes.Append(xPart_commandPreIDs)
+
+                    Return xPart
+
+                ' Reached only when EventType holds a value outside the enum, in which case the
+                ' caller gets Nothing.
+                Case Else
+                    Return Nothing
+            End Select
+
+
+        End Function
+
+    End Class
+End Namespace

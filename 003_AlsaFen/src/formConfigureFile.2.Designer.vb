@@ -1,0 +1,50 @@
+Partial Class formConfigureFile
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tabControl As System.Windows.Forms.TabControl
+    Friend WithEvents tabSWP As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents cb_modul As System.Windows.Forms.ComboBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents tabDOKU As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents toolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents gb_part As System.Windows.Forms.GroupBox
+    Friend WithEvents cb_SWP_PRT_openPost As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_SWP_PRT_savePost As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_SWP_PRT_saveAsPost As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_SWP_PRT_closePre As System.Windows.Forms.CheckBox
+    Friend WithEvents panel_grey As System.Windows.Forms.Panel
+    Friend WithEvents cb_SWP_PRT_saveAsPre As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_SWP_PRT_savePre As System.Windows.Forms.CheckBox
+    Friend WithEvents gb_drawing As System.Windows.Forms.GroupBox
+    Friend WithEvents cb_SWP_DRW_saveAsPre As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_SWP_DRW_savePre As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents cb_SWP_DRW_closePre As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_SWP_DRW_saveAsPost As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_SWP_DRW_savePost As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_SWP_DRW_openPost As System.Windows.Forms.CheckBox
+    Friend WithEvents gb_assembly As System.Windows.Forms.GroupBox
+    Friend WithEvents cb_SWP_ASM_saveAsPre As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_SWP_ASM_savePre As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents cb_SWP_ASM_closePre As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_SWP_ASM_saveAsPost As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_SWP_ASM_savePost As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_SWP_ASM_openPost As System.Windows.Forms.CheckBox
+    Friend WithEvents btn_save_SWP As System.Windows.Forms.Button
+    Friend WithEvents btn_cancel_SWP As System.Windows.Forms.Button
+    Friend WithEvents btn_save_DOKU As System.Windows.Forms.Button
+    Friend WithEvents btn_cancel_PDF As System.Windows.Forms.Button
+    Friend WithEvents gb_pdf As System.Windows.Forms.GroupBox
+    Friend WithEvents gb_documentation As System.Windows.Forms.GroupBox
+    Friend WithEvents btn_removeDocumentation As System.Windows.Forms.Button
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents cb_pdf_linkwith As System.Windows.Forms.ComboBox
+    Friend WithEvents tb_documentationFile As System.Windows.Forms.TextBox
+    Friend WithEvents tabBAT As System.Windows.Forms.TabPage
+    Friend WithEvents tabEXE As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+End Class

@@ -1,0 +1,53 @@
+Partial Class formConfigureFile
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tb_BAT_documentationFile As TextBox
+    Friend WithEvents btn_BAT_removeDocumentation As Button
+    Friend WithEvents GroupBox5 As GroupBox
+    Friend WithEvents GroupBox6 As GroupBox
+    Friend WithEvents cb_BAT_DRW_saveAsPre As CheckBox
+    Friend WithEvents cb_BAT_DRW_savePre As CheckBox
+    Friend WithEvents Panel3 As Panel
+    Friend WithEvents cb_BAT_DRW_closePre As CheckBox
+    Friend WithEvents cb_BAT_DRW_saveAsPost As CheckBox
+    Friend WithEvents cb_BAT_DRW_savePost As CheckBox
+    Friend WithEvents cb_BAT_DRW_openPost As CheckBox
+    Friend WithEvents GroupBox7 As GroupBox
+    Friend WithEvents cb_BAT_ASM_saveAsPre As CheckBox
+    Friend WithEvents cb_BAT_ASM_savePre As CheckBox
+    Friend WithEvents Panel4 As Panel
+    Friend WithEvents cb_BAT_ASM_closePre As CheckBox
+    Friend WithEvents cb_BAT_ASM_saveAsPost As CheckBox
+    Friend WithEvents cb_BAT_ASM_savePost As CheckBox
+    Friend WithEvents cb_BAT_ASM_openPost As CheckBox
+    Friend WithEvents GroupBox8 As GroupBox
+    Friend WithEvents cb_BAT_PRT_saveAsPre As CheckBox
+    Friend WithEvents cb_BAT_PRT_savePre As CheckBox
+    Friend WithEvents Panel5 As Panel
+    Friend WithEvents cb_BAT_PRT_closePre As CheckBox
+    Friend WithEvents cb_BAT_PRT_saveAsPost As CheckBox
+    Friend WithEvents cb_BAT_PRT_savePost As CheckBox
+    Friend WithEvents cb_BAT_PRT_openPost As CheckBox
+    Friend WithEvents GroupBox9 As GroupBox
+    Friend WithEvents tb_EXE_documentationFile As TextBox
+    Friend WithEvents btn_EXE_removeDocumentation As Button
+    Friend WithEvents GroupBox10 As GroupBox
+    Friend WithEvents GroupBox11 As GroupBox
+    Friend WithEvents cb_EXE_DRW_saveAsPre As CheckBox
+    Friend WithEvents cb_EXE_DRW_savePre As CheckBox
+    Friend WithEvents Panel6 As Panel
+    Friend WithEvents cb_EXE_DRW_closePre As CheckBox
+    Friend WithEvents cb_EXE_DRW_saveAsPost As CheckBox
+    Friend WithEvents cb_EXE_DRW_savePost As CheckBox
+    Friend WithEvents cb_EXE_DRW_openPost As CheckBox
+    Friend WithEvents GroupBox12 As GroupBox
+    Friend WithEvents cb_EXE_ASM_saveAsPre As CheckBox
+    Friend WithEvents cb_EXE_ASM_savePre As CheckBox
+    Friend WithEvents Panel7 As Panel
+    Friend WithEvents cb_EXE_ASM_closePre As CheckBox
+    Friend WithEvents cb_EXE_ASM_saveAsPost As CheckBox
+    Friend WithEvents cb_EXE_ASM_savePost As CheckBox
+    Friend WithEvents cb_EXE_ASM_openPost As CheckBox
+    Friend WithEvents GroupBox13 As GroupBox
+    Friend WithEvents cb_EXE_PRT_saveAsPre As CheckBox
+End Class

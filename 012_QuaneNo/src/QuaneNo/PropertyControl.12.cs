@@ -1,0 +1,798 @@
+using Microsoft.VisualBasic;
+using Microsoft.VisualBasic.CompilerServices;
+using DraveTraLibrary;
+using SolidWorks.Interop.swdocumentmgr;
+using System;
+using System.Collections.Specialized;
+using System.Linq;
+using System.Runtime.CompilerServices;
+using System.Windows.Forms;
+
+namespace QuaneNo
+{
+	public partial class PropertyControl : UserControl
+	{
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private bool UpdateCutListProperties(SwDMDocument22 swDocMgrDoc, string configurationName, string propertyToAdd, string mergeExpression, string matchProperty, bool bIsRegEx, ref bool bAppliedOne)
+		{
+			bool flag = false;
+			// Return value means the file was examined and reported on, not that a property was
+			// written. bAppliedOne is set only when a write succeeds.
+			if (swDocMgrDoc == null || fifthSection == null)
+			{
+				return flag;
+			}
+			string[] propertyNames;
+			// Despite its name, matchProperty here is the cut-list item name or pattern. Returns
+			// false when the configuration cannot be opened or has no cut-list items.
+			if (!GetCutListItemNames(swDocMgrDoc, configurationName, matchProperty, out propertyNames))
+			{
+				return flag;
+			}
+			StringCollection stringCollection = new StringCollection();
+			// An exact name is added once, spelled as the caller gave it; FindCutListItem compares
+			// case-insensitively, so the spelling need not match.
+			if (!bIsRegEx)
+			{
+				if (ContainsIgnoreCase(propertyNames, matchProperty))
+				{
+					stringCollection.Add(matchProperty);
+				}
+			}
+			else
+			{
+				string[] array = propertyNames;
+				int i = 0;
+				while (i < array.Length)
+				{
+					string text = array[i];
+					// VB Like wildcards (*, ?, #, [..]) with text comparison, so "Plate*" also
+					// matches "PLATE 10". Every matching item is processed, not just the first.
+					if (LikeOperator.LikeString(text, matchProperty, CompareMethod.Text))
+					{
+						stringCollection.Add(text);
+					}
+					i++;
+				}
+			}
+			flag = true;
+			StringEnumerator enumerator = stringCollection.GetEnumerator();
+			while (enumerator.MoveNext())
+			{
+				string configurationName2 = enumerator.Current;
+				string[] names;
+				string[] values;
+				// Null when no item of that name exists in the resolved configuration, which skips
+				// it silently.
+				SwDMCutListItem catsCutListItem = FindCutListItem(swDocMgrDoc, configurationName, configurationName2, out names, out values);
+				if (catsCutListItem == null)
+				{
+					continue;
+				}
+				// An item with no custom properties is reported and skipped, with nothing written.
+				if (names.GetLength(0) == 0)
+				{
+					flag = true;
+					string text2 = StringResources.StringTable.LookupString(49184) + configurationName2 + StringResources.StringTable.LookupString(50206);
+					if (thyoroh1Lv != null)
+					{
+						thyoroh1Lv.Items.Add(text2);
+					}
+					if (UseLogFile)
+					{
+						LogWriter.LogWrite(LogFile, text2, true, true);
+					}
+				}
+				else
+				{
+					string[] mergeNames = null;
+					string[] expressionParts = null;
+					bool bIsMergeExpression = false;
+					string text3 = "";
+					// A zero return means the merge expression named no properties. That is
+					// reported per item, and nothing is written.
+					if (AddMergeEntry.ExtractPropertyNames(mergeExpression, ref mergeNames, ref bIsMergeExpression, ref expressionParts, ref text3) == 0)
+					{
+						flag = true;
+						string text4 = string.Concat(new string[]
+						{
+							StringResources.StringTable.LookupString(50380),
+							configurationName2,
+							StringResources.StringTable.LookupString(48068),
+							propertyToAdd,
+							StringResources.StringTable.LookupString(50434)
+						});
+						if (thyoroh1Lv != null)
+						{
+							thyoroh1Lv.Items.Add(text4);
+						}
+						if (UseLogFile)
+						{
+							LogWriter.LogWrite(LogFile, text4, true, true);
+						}
+					}
+					else if (bIsMergeExpression)
+					{
+						string text5 = "";
+						int j = 0;
+						// Concatenation mode: values are joined in expression order. The separator
+						// after a name is appended only when that property exists and is not the
+						// last name. With names A,B,C, parts " - "," / " and B missing, the result
+						// is A + " - " + C.
+						while (j < mergeNames.Length)
+						{
+							if (ContainsIgnoreCase(names, mergeNames[j]))
+							{
+								SwDmCustomInfoType swDmCustomInfoType = SwDmCustomInfoType.swDmCustomInfoUnknown;
+								string value = "";
+								string text6 = ((SwDMCutListItem2)catsCutListItem).GetCustomPropertyValue2(mergeNames[j], out swDmCustomInfoType, out value);
+								text5 += text6;
+								if (j < mergeNames.Length - 1)
+								{
+									text5 += expressionParts[j];
+								}
+							}
+							j++;
+						}
+						((SwDMCutListItem2)catsCutListItem).DeleteCustomProperty(propertyToAdd);
+						if (((SwDMCutListItem2)catsCutListItem).AddCustomProperty(propertyToAdd, SwDmCustomInfoType.swDmCustomInfoText, text5))
+						{
+							string text7 = string.Concat(new string[]
+							{
+								StringResources.StringTable.LookupString(50380),
+								configurationName2,
+								StringResources.StringTable.LookupString(48068),
+								propertyToAdd,
+								StringResources.StringTable.LookupString(50542)
+							});
+							if (thyoroh1Lv != null)
+							{
+								thyoroh1Lv.Items.Add(text7);
+							}
+							if (UseLogFile)
+							{
+								LogWriter.LogWrite(LogFile, text7, true, true);
+							}
+							flag = true;
+							bAppliedOne = true;
+						}
+						else
+						{
+							string text8 = string.Concat(new string[]
+							{
+								StringResources.StringTable.LookupString(50380),
+								configurationName2,
+								StringResources.StringTable.LookupString(48068),
+								propertyToAdd,
+								StringResources.StringTable.LookupString(50680)
+							});
+							if (thyoroh1Lv != null)
+							{
+								thyoroh1Lv.Items.Add(text8);
+							}
+							if (UseLogFile)
+							{
+								LogWriter.LogWrite(LogFile, text8, true, true);
+							}
+						}
+					}
+					else
+					{
+						// Copy mode: the names are tried in order, and the first existing one with
+						// a non-empty value is copied, keeping its original type. The break stops
+						// further names once one write succeeds.
+						int k = 0;
+						while (k < mergeNames.Length)
+						{
+							if (ContainsIgnoreCase(names, mergeNames[k]))
+							{
+								SwDmCustomInfoType type = SwDmCustomInfoType.swDmCustomInfoUnknown;
+								string value2 = "";
+								string customPropertyValue = ((SwDMCutListItem2)catsCutListItem).GetCustomPropertyValue2(mergeNames[k], out type, out value2);
+								// Empty source values are skipped, so a blank first choice falls
+								// through to the next name.
+								if (!string.IsNullOrEmpty(customPropertyValue))
+								{
+									((SwDMCutListItem2)catsCutListItem).DeleteCustomProperty(propertyToAdd);
+									if (((SwDMCutListItem2)catsCutListItem).AddCustomProperty(propertyToAdd, type, customPropertyValue))
+									{
+										string text9 = string.Concat(new string[]
+										{
+											StringResources.StringTable.LookupString(50380),
+											configurationName2,
+											StringResources.StringTable.LookupString(48068),
+											propertyToAdd,
+											StringResources.StringTable.LookupString(48068),
+											mergeNames[k],
+											StringResources.StringTable.LookupString(50776)
+										});
+										if (thyoroh1Lv != null)
+										{
+											thyoroh1Lv.Items.Add(text9);
+										}
+										if (UseLogFile)
+										{
+											LogWriter.LogWrite(LogFile, text9, true, true);
+										}
+										flag = true;
+										bAppliedOne = true;
+										break;
+									}
+									// Reached only when the add failed. The loop then goes on to
+									// the next candidate name.
+									string text10 = string.Concat(new string[]
+									{
+										StringResources.StringTable.LookupString(50380),
+										configurationName2,
+										StringResources.StringTable.LookupString(48068),
+										propertyToAdd,
+										StringResources.StringTable.LookupString(48068),
+										mergeNames[k],
+										StringResources.StringTable.LookupString(50918)
+									});
+									if (thyoroh1Lv != null)
+									{
+										thyoroh1Lv.Items.Add(text10);
+									}
+									if (UseLogFile)
+									{
+										LogWriter.LogWrite(LogFile, text10, true, true);
+									}
+								}
+							}
+							k++;
+						}
+					}
+				}
+			}
+			return flag;
+		}
+
+		/// <summary>
+		/// Writes propertyToAdd at file level when configurationName is null or empty, otherwise
+		/// into that configuration. The return value means something was reported; bAppliedOne
+		/// means something was written.
+		/// </summary>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private bool UpdateDocumentProperty(SwDMDocument22 swDocMgrDoc, string configurationName, string propertyToAdd, string mergeExpression, ref bool bAppliedOne)
+		{
+			bool flag = false;
+			if (swDocMgrDoc == null || fifthSection == null)
+			{
+				return flag;
+			}
+			string[] array;
+			string[] array2;
+			// False means there are no custom properties at the chosen level, or the configuration
+			// could not be found.
+			if (!GetAllPropertyNamesAndValues(swDocMgrDoc, configurationName, out array, out array2))
+			{
+				return flag;
+			}
+			string[] mergeNames = null;
+			string[] expressionParts = null;
+			bool flag2 = false;
+			string pastedValue = "";
+			// Reports an empty property list and stops before the merge expression is parsed.
+			if (array.Count() == 0)
+			{
+				flag = true;
+				string text0 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(51096);
+				if (thyoroh1Lv != null)
+				{
+					thyoroh1Lv.Items.Add(text0);
+				}
+				if (UseLogFile)
+				{
+					LogWriter.LogWrite(LogFile, text0, true, true);
+				}
+				return flag;
+			}
+			if (AddMergeEntry.ExtractPropertyNames(mergeExpression, ref mergeNames, ref flag2, ref expressionParts, ref pastedValue) == 0)
+			{
+				flag = true;
+				string text = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(50434);
+				if (thyoroh1Lv != null)
+				{
+					thyoroh1Lv.Items.Add(text);
+				}
+				if (UseLogFile)
+				{
+					LogWriter.LogWrite(LogFile, text, true, true);
+				}
+				return flag;
+			}
+
+			// flag2 selects concatenation; otherwise the first non-empty named property is copied.
+			if (flag2)
+			{
+				string text2 = "";
+				int num = 0;
+				while (num < mergeNames.Length)
+				{
+					if (ContainsIgnoreCase(array, mergeNames[num]))
+					{
+						if (string.IsNullOrEmpty(configurationName))
+						{
+							SwDmCustomInfoType type = SwDmCustomInfoType.swDmCustomInfoUnknown;
+							string str = swDocMgrDoc.GetCustomProperty(mergeNames[num], out type);
+							text2 += str;
+							if (num < mergeNames.Length - 1)
+							{
+								text2 += expressionParts[num];
+							}
+						}
+						else
+						{
+							SwDMConfigurationMgr configurationManager = swDocMgrDoc.ConfigurationManager;
+							object configurationNames = configurationManager.GetConfigurationNames();
+
+							// The configuration is looked up again for every merge name. A
+							// configuration name not found adds nothing, so the merged text can
+							// end up empty.
+							if (ContainsIgnoreCase((string[])configurationNames, configurationName))
+							{
+								SwDMConfiguration14 swDMConfiguration = (SwDMConfiguration14)configurationManager.GetConfigurationByName(configurationName);
+								if (swDMConfiguration != null)
+								{
+									SwDmCustomInfoType type2 = SwDmCustomInfoType.swDmCustomInfoUnknown;
+									string str2 = swDMConfiguration.GetCustomProperty(mergeNames[num], out type2);
+									text2 += str2;
+
+									if (num < mergeNames.Length - 1)
+									{
+										text2 += expressionParts[num];
+									}
+								}
+							}
+						}
+					}
+					num++;
+				}
+				// The merged value is always written as text, replacing any existing target at the
+				// same level it was read from.
+				if (string.IsNullOrEmpty(configurationName))
+				{
+					swDocMgrDoc.DeleteCustomProperty(propertyToAdd);
+					if (swDocMgrDoc.AddCustomProperty(propertyToAdd, SwDmCustomInfoType.swDmCustomInfoText, text2))
+					{
+						string text3 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(50542);
+						if (thyoroh1Lv != null)
+						{
+							thyoroh1Lv.Items.Add(text3);
+						}
+						if (UseLogFile)
+						{
+							LogWriter.LogWrite(LogFile, text3, true, true);
+						}
+						flag = true;
+						bAppliedOne = true;
+					}
+					else
+					{
+						string text4 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(50680);
+						if (thyoroh1Lv != null)
+						{
+							thyoroh1Lv.Items.Add(text4);
+						}
+						if (UseLogFile)
+						{
+							LogWriter.LogWrite(LogFile, text4, true, true);
+						}
+					}
+				}
+				else
+				{
+					SwDMConfigurationMgr configurationManager1 = swDocMgrDoc.ConfigurationManager;
+					// With no configurations, or an unknown name, nothing is written and nothing
+					// is reported.
+					if (configurationManager1.GetConfigurationCount() > 0)
+					{
+						object configurationNames1 = configurationManager1.GetConfigurationNames();
+						if (ContainsIgnoreCase((string[])configurationNames1, configurationName))
+						{
+							SwDMConfiguration14 swDMConfiguration2 = (SwDMConfiguration14)configurationManager1.GetConfigurationByName(configurationName);
+							if (swDMConfiguration2 != null)
+							{
+								swDMConfiguration2.DeleteCustomProperty(propertyToAdd);
+								if (swDMConfiguration2.AddCustomProperty(propertyToAdd, SwDmCustomInfoType.swDmCustomInfoText, text2))
+								{
+									string text5 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(50542);
+									if (thyoroh1Lv != null)
+									{
+										thyoroh1Lv.Items.Add(text5);
+									}
+									if (UseLogFile)
+									{
+										LogWriter.LogWrite(LogFile, text5, true, true);
+									}
+									flag = true;
+									bAppliedOne = true;
+								}
+								else
+								{
+									string text6 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(50680);
+									if (thyoroh1Lv != null)
+									{
+										thyoroh1Lv.Items.Add(text6);
+									}
+									if (UseLogFile)
+									{
+										LogWriter.LogWrite(LogFile, text6, true, true);
+									}
+								}
+							}
+						}
+					}
+				}
+				return flag;
+			}
+			// Copy mode. The first non-empty match wins and the loop breaks; a failed add is
+			// reported and the next name is tried.
+			int num2 = 0;
+			while (num2 < mergeNames.Length)
+			{
+				if (ContainsIgnoreCase(array, mergeNames[num2]))
+				{
+					if (string.IsNullOrEmpty(configurationName))
+					{
+						SwDmCustomInfoType type3 = SwDmCustomInfoType.swDmCustomInfoUnknown;
+						string text7 = swDocMgrDoc.GetCustomProperty(mergeNames[num2], out type3);
+						if (!string.IsNullOrEmpty(text7))
+						{
+							swDocMgrDoc.DeleteCustomProperty(propertyToAdd);
+							if (swDocMgrDoc.AddCustomProperty(propertyToAdd, type3, text7))
+							{
+								string text8 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[num2] + StringResources.StringTable.LookupString(50776);
+								if (thyoroh1Lv != null)
+								{
+									thyoroh1Lv.Items.Add(text8);
+								}
+								if (UseLogFile)
+								{
+									LogWriter.LogWrite(LogFile, text8, true, true);
+								}
+								flag = true;
+								bAppliedOne = true;
+								break;
+							}
+							string text9 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[num2] + StringResources.StringTable.LookupString(50918);
+							if (thyoroh1Lv != null)
+							{
+								thyoroh1Lv.Items.Add(text9);
+							}
+							if (UseLogFile)
+							{
+								LogWriter.LogWrite(LogFile, text9, true, true);
+							}
+						}
+					}
+					else
+					{
+						SwDMConfigurationMgr configurationManager2 = swDocMgrDoc.ConfigurationManager;
+						if (configurationManager2.GetConfigurationCount() > 0)
+						{
+							object configurationNames2 = configurationManager2.GetConfigurationNames();
+							if (ContainsIgnoreCase((string[])configurationNames2, configurationName))
+							{
+								SwDMConfiguration14 swDMConfiguration3 = (SwDMConfiguration14)configurationManager2.GetConfigurationByName(configurationName);
+								if (swDMConfiguration3 != null)
+								{
+									SwDmCustomInfoType type3 = SwDmCustomInfoType.swDmCustomInfoUnknown;
+									string text7 = swDMConfiguration3.GetCustomProperty(mergeNames[num2], out type3);
+									if (!string.IsNullOrEmpty(text7))
+									{
+										swDMConfiguration3.DeleteCustomProperty(propertyToAdd);
+										if (swDMConfiguration3.AddCustomProperty(propertyToAdd, type3, text7))
+										{
+											string text10 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[num2] + StringResources.StringTable.LookupString(50776);
+											if (thyoroh1Lv != null)
+											{
+												thyoroh1Lv.Items.Add(text10);
+											}
+											if (UseLogFile)
+											{
+												LogWriter.LogWrite(LogFile, text10, true, true);
+											}
+											flag = true;
+											bAppliedOne = true;
+											break;
+										}
+										string text11 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[num2] + StringResources.StringTable.LookupString(50918);
+										if (thyoroh1Lv != null)
+										{
+											thyoroh1Lv.Items.Add(text11);
+										}
+										if (UseLogFile)
+										{
+											LogWriter.LogWrite(LogFile, text11, true, true);
+										}
+									}
+								}
+							}
+						}
+					}
+				}
+				num2++;
+			}
+			return flag;
+		}
+
+		/// <summary>
+		/// Fills the names and values of file-level properties when configurationName is null or
+		/// empty, otherwise those of that configuration. Returns false, with both arrays null, when
+		/// there are no properties or the configuration is missing.
+		/// </summary>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private bool GetAllPropertyNamesAndValues(SwDMDocument22 swDocMgrDoc, string configurationName, out string[] propertyNames, out string[] propertyValues)
+		{
+			bool flag = false;
+			propertyNames = null;
+			propertyValues = null;
+			if (swDocMgrDoc != null)
+			{
+				if (string.IsNullOrEmpty(configurationName))
+				{
+					if (swDocMgrDoc.GetCustomPropertyCount() > 0)
+					{
+						object lVal = null;
+						object obj = null;
+						object obj2 = null;
+						object rhs = null;
+						swDocMgrDoc.GetAllCustomPropertyNamesAndValues(out lVal, out obj, out obj2, out rhs);
+						propertyNames = (string[])lVal;
+						// At file level the values come from the fourth out array.
+						propertyValues = (string[])rhs;
+						flag = true;
+					}
+				}
+				else
+				{
+					SwDMConfigurationMgr2 swDMConfigurationMgr = (SwDMConfigurationMgr2)swDocMgrDoc.ConfigurationManager;
+					SwDMConfigurationError swDMConfigurationError = SwDMConfigurationError.SwDMConfigurationError_None;
+					// Both a positive count and a no-error status are required before the names
+					// are read.
+					if (swDMConfigurationMgr.GetConfigurationCount2(out swDMConfigurationError) > 0 && swDMConfigurationError == SwDMConfigurationError.SwDMConfigurationError_None)
+					{
+						object configurationNames = swDMConfigurationMgr.GetConfigurationNames();
+						if (ContainsIgnoreCase((string[])configurationNames, configurationName))
+						{
+							SwDMConfiguration swDMConfiguration = swDMConfigurationMgr.GetConfigurationByName(configurationName);
+							if (swDMConfiguration != null && swDMConfiguration.GetCustomPropertyCount() > 0)
+							{
+								object lVal2 = null;
+								object obj3 = null;
+								object obj4 = null;
+								object rhs2 = null;
+								((SwDMConfiguration4)swDMConfiguration).GetAllCustomPropertyNamesAndValues(out lVal2, out obj3, out obj4, out rhs2);
+								propertyNames = (string[])lVal2;
+								// At configuration level the values come from the third out array.
+								// The two calls return their arrays in different positions.
+								propertyValues = (string[])obj4;
+								flag = true;
+							}
+						}
+					}
+				}
+			}
+
+			return flag;
+		}
+
+		/// <summary>
+		/// Resolves an empty configuration name to the active configuration. Returns the first
+		/// cut-list item whose name matches case-insensitively, filling names and values in
+		/// parallel order; returns null with both arrays null otherwise.
+		/// </summary>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private SwDMCutListItem FindCutListItem(SwDMDocument22 swDocMgrDoc, string configurationName, string itemName, out string[] names, out string[] values)
+		{
+			names = null;
+			values = null;
+			if (swDocMgrDoc == null)
+			{
+				return null;
+			}
+			string text;
+			SwDMConfigurationMgr configurationManager = swDocMgrDoc.ConfigurationManager;
+			SwDMConfigurationMgr2 config_mgr = (SwDMConfigurationMgr2)configurationManager;
+			if (string.IsNullOrEmpty(configurationName))
+			{
+				text = configurationManager.GetActiveConfigurationName();
+			}
+			else
+			{
+				text = configurationName;
+			}
+			SwDMConfigurationError swDMConfigurationError = SwDMConfigurationError.SwDMConfigurationError_None;
+			SwDMConfiguration16 swDMConfiguration = (SwDMConfiguration16)config_mgr.GetConfigurationByName2(text, out swDMConfigurationError);
+			// Only the error code is checked before the configuration is used.
+			if (swDMConfigurationError == SwDMConfigurationError.SwDMConfigurationError_None)
+			{
+				object[] array = swDMConfiguration.GetCutListItems();
+				if (array != null)
+				{
+					int i = 0;
+					while (i < array.GetLength(0))
+					{
+						if (((SwDMCutListItem)array[i]).Name.ToLower().Equals(itemName.ToLower()))
+						{
+							names = (string[])((SwDMCutListItem)array[i]).GetCustomPropertyNames();
+							values = new string[names.GetLength(0)];
+							int j = 0;
+							while (j < names.GetLength(0))
+							{
+								SwDmCustomInfoType type = SwDmCustomInfoType.swDmCustomInfoText;
+								string value = string.Empty;
+								values[j] = ((SwDMCutListItem2)array[i]).GetCustomPropertyValue2(names[j], out type, out value);
+								j++;
+							}
+							return (SwDMCutListItem)array[i];
+						}
+						i++;
+					}
+				}
+			}
+			return null;
+		}
+
+		/// <summary>
+		/// Lists the cut-list item names of the configuration (the active one when none is given).
+		/// Returns false when there are none, even though the array is then allocated empty.
+		/// </summary>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private bool GetCutListItemNames(SwDMDocument22 swDocMgrDoc, string configurationName, string itemName, out string[] propertyNames)
+		{
+			bool result = false;
+			propertyNames = null;
+			if (swDocMgrDoc == null)
+			{
+				return result;
+			}
+			string text;
+			SwDMConfigurationMgr configurationManager = swDocMgrDoc.ConfigurationManager;
+			SwDMConfigurationMgr2 config_mgr = (SwDMConfigurationMgr2)configurationManager;
+			if (string.IsNullOrEmpty(configurationName))
+			{
+				text = configurationManager.GetActiveConfigurationName();
+			}
+			else
+			{
+				text = configurationName;
+			}
+			SwDMConfigurationError swDMConfigurationError = SwDMConfigurationError.SwDMConfigurationError_None;
+			SwDMConfiguration16 swDMConfiguration = (SwDMConfiguration16)config_mgr.GetConfigurationByName2(text, out swDMConfigurationError);
+			if (swDMConfigurationError == SwDMConfigurationError.SwDMConfigurationError_None)
+			{
+				object[] array = swDMConfiguration.GetCutListItems();
+				if (array != null)
+				{
+					propertyNames = new string[array.GetLength(0)];
+					int i = 0;
+					while (i < array.GetLength(0))
+					{
+						propertyNames[i] = ((SwDMCutListItem)array[i]).Name;
+						result = true;
+						i++;
+					}
+				}
+			}
+			return result;
+		}
+
+		/// <summary>
+		/// whatData 0 returns the value unchanged. Otherwise, delimited tokens are replaced left to
+		/// right with their built strings.
+		/// </summary>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private string ResolvePropertyTokens(string item, string config, string value, int whatData, string formula = "")
+		{
+			string result = value;
+			if (whatData == 0)
+			{
+				return result;
+			}
+			StringCollection stringCollection = new StringCollection();
+			StringCollection stringCollection2 = new StringCollection();
+			if (ExtractDelimitedMatches(StringResources.StringTable.LookupString(9888), StringResources.StringTable.LookupString(9888), value, 0, ref stringCollection) == 0)
+			{
+				return result;
+			}
+			int num2 = 0;
+			StringEnumerator enumerator = stringCollection.GetEnumerator();
+			while (enumerator.MoveNext())
+			{
+				string text = enumerator.Current;
+				// num2 carries the end of the previous match, so repeated identical tokens are
+				// checked at successive occurrences rather than always at the first one.
+				bool flag = IsPrecededBy(value, text, StringResources.StringTable.LookupString(51274), ref num2);
+				// Tokens starting with the marker are built against the configuration, unless
+				// preceded by the exclusion string. Other tokens are built at item level with an
+				// empty configuration.
+				if (text.IndexOf(StringResources.StringTable.LookupString(9894), 0) == 0)
+				{
+					if (!flag)
+					{
+						string text3 = "";
+						BuildPropertyString(text, item, config, out text3, formula);
+						stringCollection2.Add(text3);
+					}
+					else
+					{
+						// An empty replacement keeps list positions aligned with stringCollection
+						// and leaves that token in the text.
+						stringCollection2.Add("");
+					}
+				}
+				else
+				{
+					string text4 = "";
+					BuildPropertyString(text, item, "", out text4, formula);
+					stringCollection2.Add(text4);
+				}
+			}
+			// The search position restarts here. It moves past each inserted replacement, so text
+			// just inserted is never searched again. Replacing "$A$" with "X" at index 4 moves the
+			// search on to index 5.
+			num2 = 0;
+			int num3 = 0;
+			while (num3 < stringCollection.Count)
+			{
+				string text5 = stringCollection[num3];
+				string text6 = stringCollection2[num3];
+				int num4 = value.IndexOf(text5, num2);
+				if (num4 > -1)
+				{
+					if (string.IsNullOrEmpty(text6))
+					{
+						num2 = num4 + text5.Length;
+					}
+					else
+					{
+						value = value.Substring(0, num4) + text6 + value.Substring(num4 + text5.Length);
+						num2 = num4 + text6.Length;
+					}
+				}
+				num3++;
+			}
+			result = value;
+			return result;
+		}
+
+		/// <summary>
+		/// Reports whether the next occurrence of findValue at or after lastEnd is directly
+		/// preceded by beforeString. Any null or empty input returns false and leaves lastEnd
+		/// unchanged.
+		/// </summary>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private bool IsPrecededBy(string value, string findValue, string beforeString, ref int lastEnd)
+		{
+			bool result = false;
+			if (string.IsNullOrEmpty(beforeString))
+			{
+				return result;
+			}
+			if (string.IsNullOrEmpty(findValue))
+			{
+				return result;
+			}
+			if (string.IsNullOrEmpty(value))
+			{
+				return result;
+			}
+			int length = beforeString.Length;
+			int num2 = value.IndexOf(findValue, lastEnd);
+			if (num2 > -1)
+			{
+				if (num2 - length > -1 && value.Substring(num2 - length, length) == beforeString)
+				{
+					result = true;
+				}
+				// lastEnd advances whether or not the prefix matched, so the caller's next search
+				// starts after this occurrence.
+				lastEnd = num2 + findValue.Length;
+			}
+			return result;
+		}
+	}
+}

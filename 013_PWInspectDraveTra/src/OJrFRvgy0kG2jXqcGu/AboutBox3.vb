@@ -1,0 +1,9 @@
+Imports PWInspect.DraveTra
+Namespace Global.OJrFRvgy0kG2jXqcGu
+    ''' <summary>
+    ''' Controls and layout come from the designer half of this partial class.
+    ''' </summary>
+    Friend Class AboutBox3
+
+    End Class
+End Namespace

@@ -1,0 +1,348 @@
+using System;
+using System.Drawing;
+using System.Globalization;
+using System.IO;
+using System.Runtime.CompilerServices;
+using System.Windows.Forms;
+
+namespace DraveTra.QuaneRa
+{
+	public partial class SettingsForm : Form
+	{
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void PopulateIniFiles()
+		{
+			bool flag = false;
+			DirectoryInfo directoryInfo = new DirectoryInfo(dataPathTextBox.Text);
+			if (Directory.Exists(dataPathTextBox.Text))
+			{
+				// The list is cleared before it is refilled, so calling this more than once does
+				// not duplicate entries. If the folder is missing, the existing list is kept as it
+				// is.
+				iniFileCombo.Items.Clear();
+				FileSystemInfo[] fileSystemInfos = directoryInfo.GetFileSystemInfos();
+				foreach (FileSystemInfo fileSystemInfo in fileSystemInfos)
+				{
+					if (fileSystemInfo.Attributes != FileAttributes.Directory)
+					{
+						_ = fileSystemInfo.FullName;
+						string name = fileSystemInfo.Name;
+						if (fileSystemInfo.Extension.ToLower() == "ini")
+						{
+							int index = iniFileCombo.Items.Add(name);
+							// This is a substring test against the stored INI path, so a file name
+							// that appears anywhere in that path is treated as the active file.
+							if (addin.GetOptions().IniFilename.Contains(name))
+							{
+								iniFileCombo.SelectedIndex = index;
+								flag = true;
+							}
+						}
+					}
+				}
+				// If no listed file matches the active one, the first file is selected and the
+				// change is confirmed straight away, with null sender and event arguments.
+				if (iniFileCombo.Items.Count > 0 && !flag)
+				{
+					iniFileCombo.SelectedIndex = 0;
+					ConfirmIniChange(null, null);
+				}
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private string StripPlaceholders(string value)
+		{
+			string text = "";
+			_ = CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator;
+			text = ".";
+			// Commas become periods whatever the current culture is, so "3,5" is stored as "3.5".
+			if (value.Contains(","))
+			{
+				value = value.Replace(",", text);
+			}
+			if (value.Contains("."))
+			{
+				value = value.Replace(".", text);
+			}
+			return value;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void ReservedStub()
+		{
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void OnDisableGroupsChanged(object sender, EventArgs e)
+		{
+			// Both groups follow the checkbox together: checked disables them and unchecked
+			// enables them again.
+			if (disableGroupsBox.Checked)
+			{
+				optionsGroup.Enabled = false;
+				advancedGroup.Enabled = false;
+			}
+			else
+			{
+				optionsGroup.Enabled = true;
+				advancedGroup.Enabled = true;
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void AutoNumberSeventhGrid(object sender, DataGridViewCellCancelEventArgs e)
+		{
+			// Unlike the other grids, this grid only numbers rows while isReady is false.
+			if (!isReady)
+			{
+				DataGridViewSelectedCellCollection selectedCells = lubricationGrid.SelectedCells;
+				if (selectedCells.Count > 0)
+				{
+					DataGridViewCell dataGridViewCell = selectedCells[0];
+					// A number is only filled in when column 0 is empty, so numbers the user has
+					// typed are never overwritten.
+					if (lubricationGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
+					{
+						// A new row gets one more than the highest number already in the grid, so
+						// gaps left by deleted rows are not reused.
+						lubricationGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(lubricationGrid) + 1;
+					}
+				}
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void AutoNumberSixthGrid(object sender, DataGridViewCellCancelEventArgs e)
+		{
+			DataGridViewSelectedCellCollection selectedCells = adhesionGrid.SelectedCells;
+			if (selectedCells.Count > 0)
+			{
+				DataGridViewCell dataGridViewCell = selectedCells[0];
+				if (adhesionGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
+				{
+					adhesionGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(adhesionGrid) + 1;
+				}
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void AutoNumberFifthGrid(object sender, DataGridViewCellCancelEventArgs e)
+		{
+			DataGridViewSelectedCellCollection selectedCells = coatingGrid.SelectedCells;
+			if (selectedCells.Count > 0)
+			{
+				DataGridViewCell dataGridViewCell = selectedCells[0];
+				if (coatingGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
+				{
+					coatingGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(coatingGrid) + 1;
+				}
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void AutoNumberFirstGrid(object sender, DataGridViewCellCancelEventArgs e)
+		{
+			DataGridViewSelectedCellCollection selectedCells = firstGrid.SelectedCells;
+			if (selectedCells.Count > 0)
+			{
+				DataGridViewCell dataGridViewCell = selectedCells[0];
+				if (firstGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
+				{
+					firstGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(firstGrid) + 1;
+				}
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void AutoNumberSecondGrid(object sender, DataGridViewCellCancelEventArgs e)
+		{
+			DataGridViewSelectedCellCollection selectedCells = roughnessGrid.SelectedCells;
+			if (selectedCells.Count > 0)
+			{
+				DataGridViewCell dataGridViewCell = selectedCells[0];
+				if (roughnessGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
+				{
+					roughnessGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(roughnessGrid) + 1;
+				}
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void AutoNumberFourthGrid(object sender, DataGridViewCellCancelEventArgs e)
+		{
+			DataGridViewSelectedCellCollection selectedCells = fourthGrid.SelectedCells;
+			if (selectedCells.Count > 0)
+			{
+				DataGridViewCell dataGridViewCell = selectedCells[0];
+				if (fourthGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
+				{
+					fourthGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(fourthGrid) + 1;
+				}
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void AutoNumberThirdGrid(object sender, DataGridViewCellCancelEventArgs e)
+		{
+			DataGridViewSelectedCellCollection selectedCells = colorGrid.SelectedCells;
+			if (selectedCells.Count > 0)
+			{
+				DataGridViewCell dataGridViewCell = selectedCells[0];
+				if (colorGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
+				{
+					colorGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(colorGrid) + 1;
+				}
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private int FindMaxNumber(DataGridView grid)
+		{
+			// Starting at 0 means an empty grid yields 0 and its first row is numbered 1.
+			int num = 0;
+			string text = "";
+			// The last row is skipped because it is the grid's new-row placeholder, so an
+			// uncommitted row never raises the maximum.
+			for (int i = 0; i < grid.Rows.Count - 1; i++)
+			{
+				if (grid.Rows[i].Cells[0].Value != null)
+				{
+					try
+					{
+						text = grid.Rows[i].Cells[0].Value.ToString();
+					}
+					catch
+					{
+						text = "";
+					}
+				}
+				else
+				{
+					text = "";
+				}
+				if (text != null && text != "" && Convert.ToInt32(text) >= num)
+				{
+					num = Convert.ToInt32(text);
+				}
+			}
+			return num;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void CleanSeventhGridOnCellClick(object sender, DataGridViewCellEventArgs e)
+		{
+			CleanGrid(lubricationGrid);
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void CleanSixthGridOnCellClick(object sender, DataGridViewCellEventArgs e)
+		{
+			CleanGrid(adhesionGrid);
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void CleanFifthGridOnCellClick(object sender, DataGridViewCellEventArgs e)
+		{
+			CleanGrid(coatingGrid);
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void CleanFirstGridOnCellClick(object sender, DataGridViewCellEventArgs e)
+		{
+			CleanGrid(firstGrid);
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void CleanSecondGridOnCellClick(object sender, DataGridViewCellEventArgs e)
+		{
+			CleanGrid(roughnessGrid);
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void CleanFourthGridOnCellClick(object sender, DataGridViewCellEventArgs e)
+		{
+			CleanGrid(fourthGrid);
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void CleanThirdGridOnCellClick(object sender, DataGridViewCellEventArgs e)
+		{
+			CleanGrid(colorGrid);
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void CleanGrid(DataGridView grid)
+		{
+			// The first pass rewrites every non-empty value in column 1 with a period separator
+			// and leaves the new-row placeholder alone.
+			for (int num = grid.Rows.Count - 1; num >= 0; num--)
+			{
+				if (!grid.Rows[num].IsNewRow && grid.Rows[num].Cells[1].Value != null && !(grid.Rows[num].Cells[1].Value.ToString() == ""))
+				{
+					grid.Rows[num].Cells[1].Value = StripPlaceholders(grid.Rows[num].Cells[1].Value.ToString());
+				}
+			}
+			// This pass walks up from the bottom and clears the row numbers of trailing rows whose
+			// value is empty. It stops at the first row that has a value or whose number cell is
+			// colored BlueViolet, so rows above that one keep their numbers. With rows numbered 1,
+			// 2, 3 and only row 1 holding a value, rows 2 and 3 lose their numbers.
+			for (int num = grid.Rows.Count - 1; num >= 0; num--)
+			{
+				if (grid.Rows[num].Cells[0].Style.ForeColor == Color.BlueViolet)
+				{
+					break;
+				}
+				if (grid.Rows[num].Cells[1].Value != null && grid.Rows[num].Cells[1].Value.ToString() != "")
+				{
+					break;
+				}
+				if (grid.Rows[num].Cells[0].Value != null && grid.Rows[num].Cells[0].Value.ToString() != "")
+				{
+					grid.Rows[num].Cells[0].Value = null;
+				}
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private string NextAvailableName()
+		{
+			// The search starts at 1 and only the number is returned. With "proposal1" and
+			// "proposal2" present, the result is "3".
+			int num = 1;
+			bool flag = false;
+			while (true)
+			{
+				for (int i = 0; i <= layersGrid.Rows.Count - 1; i++)
+				{
+					try
+					{
+						// The match ignores case, so "Proposal2" also counts as taken. Empty cells
+						// throw here, and the empty catch skips them.
+						if (layersGrid.Rows[i].Cells[0].Value.ToString().ToLower() == "proposal" + num)
+						{
+							flag = true;
+							break;
+						}
+					}
+					catch
+					{
+					}
+				}
+				if (!flag)
+				{
+					break;
+				}
+				num++;
+				flag = false;
+			}
+			return num.ToString();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void OnCloseClicked(object sender, EventArgs e)
+		{
+			Close();
+		}
+	}
+}

@@ -1,0 +1,23 @@
+using System.Drawing;
+
+namespace Fonts
+{
+	sealed class FontHolder
+	{
+		public Font CurrentFont;
+
+
+		public FontHolder(Font e)
+		{
+		    CurrentFont = e;
+		}
+
+
+		public override string ToString()
+		{
+		    // Lists and combo boxes call ToString for display text, so the font's name is what
+		    // users see.
+		    return CurrentFont.Name;
+		}
+	}
+}

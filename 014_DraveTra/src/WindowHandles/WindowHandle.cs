@@ -1,0 +1,26 @@
+using System;
+using System.Windows.Forms;
+
+namespace WindowHandles
+{
+	/// <summary>
+	/// Lets a native window handle serve as the owner when showing Windows Forms dialogs.
+	/// </summary>
+	sealed class WindowHandle: IWin32Window
+	{
+		nint handle;
+
+
+		public WindowHandle(nint e)
+		{
+		    Handle = e;
+		}
+
+
+		public nint Handle
+		{
+		    get { return handle; }
+		    private set { handle = value; }
+		}
+	}
+}

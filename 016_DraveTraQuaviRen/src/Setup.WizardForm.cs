@@ -1,0 +1,554 @@
+using System;
+using System.Data;
+using System.Data.Odbc;
+using System.Drawing;
+using System.Windows.Forms;
+
+namespace DraveTra.QuaviRen
+{
+    public partial class formSetupWizard : System.Windows.Forms.Form
+    {
+        void formSetupWizard_Shown(object sender, EventArgs e)
+        {
+            using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
+            {
+                try
+                {
+                    conn.Open();
+                }
+                catch
+                {
+                    Uyx3GmXLdL.Text = "Invalid Database Connection";
+                    Uyx3GmXLdL.ForeColor = Color.Red;
+                    return;
+                }
+                if(conn.State == ConnectionState.Open)
+                {
+                    try
+                    {
+                        // The count comes back as zero when the table holds no rows. In that case
+                        // a single seed row of ('0', '0') is inserted and read back, so "Found" is
+                        // shown only when exactly one seed row exists afterwards.
+                        OdbcCommand cmd = new OdbcCommand
+                            (string.Format("SELECT Count(*) FROM {0}.TABLES", HDa5ooNnNw.getoptions.TABLE_Translate_Data),
+                             conn);
+                        // Convert.ToInt32 also accepts the wider integer types some ODBC drivers
+                        // return for COUNT(*).
+                        int count = Convert.ToInt32(cmd.ExecuteScalar());
+                        if(count == 0)
+                        {
+                            cmd = new OdbcCommand
+                                ("INSERT INTO `" + HDa5ooNnNw.getoptions.TABLE_Translate_Data + "` (`numProperty` ,`strValue`)" +
+                                 "VALUES ('0', '0')", conn);
+                            cmd.ExecuteNonQuery();
+                            cmd = new OdbcCommand
+                                ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data +
+                                 " WHERE numProperty=0 And strValue=0", conn);
+                            count = Convert.ToInt32(cmd.ExecuteScalar());
+                            // Any count other than exactly one, for example a duplicate seed, is
+                            // reported as a failure to create the table.
+                            if(count == 1)
+                            {
+                                Uyx3GmXLdL.Text = "Table " + HDa5ooNnNw.getoptions.TABLE_Translate_Data +
+                                    " Found";
+                                Uyx3GmXLdL.ForeColor = Color.Green;
+                                // Disables the create control once the table is confirmed, so the
+                                // seed insert cannot be run a second time from the form.
+                                jcy3bA1LVL.Enabled = false;
+                            }
+                            else
+                            {
+                                Uyx3GmXLdL.Text = "Unable to Create Table " +
+                                    HDa5ooNnNw.getoptions.TABLE_Translate_Data;
+                                Uyx3GmXLdL.ForeColor = Color.Red;
+                            }
+                        }
+                    }
+                    catch(Exception er)
+                    {
+                        // Query errors are shown to the user rather than rethrown, so the Shown
+                        // event completes and the rescan below still runs.
+                        MessageBox.Show(er.Message);
+                    }
+                }
+            }
+            // Rescans even after a failed seed or a caught error, so the table list reflects
+            // whatever the database now holds. It is skipped only when the connection could not be
+            // opened.
+            RescanExistingDatabasesForTables();
+        }
+        
+        void ButtonCreateTable_LayerLinkClick(object sender, EventArgs e)
+        {
+            using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
+            {
+                try
+                {
+                    conn.Open();
+                }
+                catch
+                {
+                    e0c3KhqR7G.Text = "Invalid Database Connection";
+                    e0c3KhqR7G.ForeColor = Color.Red;
+                    return;
+                }
+                if(conn.State == ConnectionState.Open)
+                {
+                    try
+                    {
+                        // Uses the same seed-and-verify sequence as the data table, with ('0',
+                        // '0') written into numProperty and strGroup.
+                        OdbcCommand cmd = new OdbcCommand
+                            (string.Format("SELECT Count(*) FROM {0}.TABLES", HDa5ooNnNw.getoptions.TABLE_Translate_LayerLink),
+                             conn);
+                        int count = Convert.ToInt32(cmd.ExecuteScalar());
+                        if(count == 0)
+                        {
+                            cmd = new OdbcCommand
+                                ("INSERT INTO `" + HDa5ooNnNw.getoptions.TABLE_Translate_LayerLink + "` (`numProperty` ,`strGroup`)" +
+                                 "VALUES ('0', '0')", conn);
+                            cmd.ExecuteNonQuery();
+                            cmd = new OdbcCommand
+                                ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_LayerLink +
+                                 " WHERE numProperty=0 And strValue=0", conn);
+                            count = Convert.ToInt32(cmd.ExecuteScalar());
+                            if(count == 1)
+                            {
+                                e0c3KhqR7G.Text = "Table " + HDa5ooNnNw.getoptions.TABLE_Translate_LayerLink +
+                                    " Found";
+                                e0c3KhqR7G.ForeColor = Color.Green;
+                                INI3JrYSWS.Enabled = false;
+                            }
+                            else
+                            {
+                                e0c3KhqR7G.Text = "Unable to Create Table " +
+                                    HDa5ooNnNw.getoptions.TABLE_Translate_LayerLink;
+                                e0c3KhqR7G.ForeColor = Color.Red;
+                            }
+                        }
+                    }
+                    catch(Exception er)
+                    {
+                        MessageBox.Show(er.Message);
+                    }
+                }
+            }
+            // Rescans after the attempt so the tables grid reflects the current database state.
+            RescanExistingDatabasesForTables();
+        }
+        
+        void RefreshDSNList(object sender, EventArgs e)
+        {
+            HvS33VArIG.Text = "";
+            HvS33VArIG.ForeColor = Color.Black;
+            if(BOw3fDUWjU.SelectedIndex != -1)
+            {
+                Pdk3Rq9GTW.Enabled = true;
+                // Falls back to the DSN name "PERFORMWORKS_0" when no DSN is configured. Because
+                // of this fallback, the empty-name test below only applies if that fallback
+                // changes.
+                Bm856x1DnH = HDa5ooNnNw.getoptions.sDSN != "" ? HDa5ooNnNw.getoptions.sDSN : "PERFORMWORKS_0";
+                Microsoft.Win32.RegistryKey key = default(Microsoft.Win32.RegistryKey);
+                // A system DSN is treated as present only if its key exists under
+                // HKLM\SOFTWARE\ODBC\ODBC.INI. A missing key enables gQl3lqQFSD and disables
+                // Pdk3Rq9GTW.
+                key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(@"SOFTWARE\ODBC\ODBC.INI\" + Bm856x1DnH +
+                                                                       @"\");
+                if(Bm856x1DnH == "" || (key == null))
+                {
+                    gQl3lqQFSD.Enabled = true;
+                    Pdk3Rq9GTW.Enabled = false;
+                }
+                else
+                {
+                    gQl3lqQFSD.Enabled = false;
+                    Pdk3Rq9GTW.Enabled = true;
+                }
+            }
+            else
+            {
+                Pdk3Rq9GTW.Enabled = false;
+                gQl3lqQFSD.Enabled = false;
+            }
+        }
+        
+        void CBDatabaseNameSelectedIndexChanged(object sender, EventArgs e)
+        {
+            RescanExistingDatabasesForTables();
+        }
+        
+        void tabControlSelectedIndexChanged(object sender, EventArgs e)
+        {
+            string strTabName = HIO5SNjYGn.SelectedTab.Name;
+            // Refreshes the fixed tab first, then the selected one, so the selected tab's state is
+            // applied last.
+            RefreshTab("tabPageData");
+            RefreshTab(strTabName);
+        }
+        
+        void TabControl1SelectedIndexChanged(object sender, EventArgs e)
+        {
+            string strTabName = HIO5SNjYGn.SelectedTab.Name;
+            // Repopulates the database list before the refreshes, so they work against the current
+            // list.
+            PopulateDatabases();
+            RefreshTab("tabPageDatabase");
+            RefreshTab(strTabName);
+        }
+        
+        void ButtonTablesClick(object sender, EventArgs e)
+        {
+            string strTabName = HIO5SNjYGn.SelectedTab.Name;
+            RescanExistingDatabasesForTables();
+            RefreshTab("tabPageTables");
+            RefreshTab(strTabName);
+        }
+        
+        void SetupWizardLoad(object sender, EventArgs e)
+        {
+            // Sizing is run on load and again on every resize, so the grid columns track the form
+            // width.
+            AutoSize_DataGridViews();
+        }
+        
+        void ButtonStartClick(object sender, EventArgs e)
+        {
+            string strTabName = HIO5SNjYGn.SelectedTab.Name;
+            RefreshTab("tabPageStart");
+            RefreshTab(strTabName);
+        }
+        
+        void EventForm_Resize(object sender, EventArgs e)
+        {
+            AutoSize_DataGridViews();
+        }
+        
+        void DataGridView1UserDeletingRow(object sender, DataGridViewRowCancelEventArgs e)
+        {
+            // A row whose first cell is null was never stored, so it is removed from the grid
+            // without a prompt or any database work.
+            if(e.Row.Cells[0].Value == null)
+                return;
+            DialogResult result = MessageBox.Show
+                ("Are you sure you want to delete this value from the Database?", "Delete Event",
+                 MessageBoxButtons.YesNo, MessageBoxIcon.Question);
+            if(result != DialogResult.Yes)
+            {
+                // Cancelling leaves the row in the grid and the database untouched.
+                e.Cancel = true;
+            }
+            else
+            {
+                using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
+                {
+                    try
+                    {
+                        conn.Open();
+                    }
+                    catch
+                    {
+                        Uyx3GmXLdL.Text = "Invalid Database Connection";
+                        Uyx3GmXLdL.ForeColor = Color.Red;
+                        return;
+                    }
+                    if(conn.State == ConnectionState.Open)
+                    {
+                        // The delete runs only when the scanned column list contains both
+                        // numProperty and strValue. Otherwise the row leaves the grid while the
+                        // database is left unchanged.
+                        if(haV50S7BRw.Contains("numProperty") && haV50S7BRw.Contains("strValue"))
+                        {
+                            OdbcCommand cmd = new OdbcCommand
+                                ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data + " WHERE numProperty=?", conn);
+                            cmd.Parameters.AddWithValue("@numProperty", e.Row.Cells[0].Value.ToString());
+                            int count = Convert.ToInt32(cmd.ExecuteScalar());
+                            // Deletes only when exactly one matching row exists. A count of zero
+                            // or more than one skips the delete with no status change.
+                            if(count == 1)
+                            {
+                                cmd = new OdbcCommand
+                                    ("DELETE FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data + " WHERE numProperty=?", conn);
+                                cmd.Parameters.AddWithValue("@numProperty", e.Row.Cells[0].Value.ToString());
+                                cmd.ExecuteNonQuery();
+                                cmd = new OdbcCommand
+                                    ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data +
+                                     " WHERE numProperty=?", conn);
+                                cmd.Parameters.AddWithValue("@numProperty", e.Row.Cells[0].Value.ToString());
+                                count = Convert.ToInt32(cmd.ExecuteScalar());
+                                // The delete is treated as successful only when a recount finds no
+                                // row left for the property.
+                                if(count == 0)
+                                {
+                                    Uyx3GmXLdL.Text = "Property '" + e.Row.Cells[0].Value + "' Removed";
+                                    Uyx3GmXLdL.ForeColor = Color.Green;
+                                    jcy3bA1LVL.Enabled = false;
+                                    cmd = new OdbcCommand
+                                        ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data, conn);
+                                    // The displayed next value is the current row count, seed row
+                                    // included. For example, the seed plus two properties shows 3.
+                                    int nextValue = Convert.ToInt32(cmd.ExecuteScalar());
+                                    oSl3eJgZh5.Text = nextValue.ToString();
+                                }
+                                else
+                                {
+                                    Uyx3GmXLdL.Text = "Failed to remove '" + e.Row.Cells[0].Value + "'";
+                                    Uyx3GmXLdL.ForeColor = Color.Red;
+                                }
+                            }
+                        }
+                    }
+                }
+            }
+        }
+        
+        void DataGridView1CancelEdit(object sender, DataGridViewCellCancelEventArgs e)
+        {
+            // Marks a new entry as in progress. The validating and value-changed handlers act only
+            // while this flag is set.
+            e6J5l3O6tP = true;
+        }
+        
+        void DataGridView1CellValidating(object sender, DataGridViewCellValidatingEventArgs e)
+        {
+            if(e6J5l3O6tP)
+            {
+                if(e.FormattedValue.ToString() == "")
+                {
+                    e.Cancel = true;
+                    pXJ3uMD7gV.Rows[e.RowIndex].ErrorText = "Property Value Cannot be Empty";
+                }
+                else if(e.FormattedValue.ToString() == "0")
+                {
+                    e.Cancel = true;
+                    pXJ3uMD7gV.Rows[e.RowIndex].ErrorText = "Property Value Cannot be Empty";
+                }
+                else
+                {
+                    using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
+                    {
+                        try
+                        {
+                            conn.Open();
+                        }
+                        catch
+                        {
+                            Uyx3GmXLdL.Text = "Invalid Database Connection";
+                            Uyx3GmXLdL.ForeColor = Color.Red;
+                            // On a connection failure the edit is ended and the flag cleared, so
+                            // validation does not keep running against an unreachable database.
+                            pXJ3uMD7gV.EndEdit();
+                            e6J5l3O6tP = false;
+                            return;
+                        }
+                        if(conn.State == ConnectionState.Open)
+                        {
+                            if(haV50S7BRw.Contains("numProperty"))
+                            {
+                                OdbcCommand cmd = new OdbcCommand
+                                    ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data +
+                                     " WHERE numProperty=?", conn);
+                                cmd.Parameters.AddWithValue("@numProperty", e.FormattedValue.ToString());
+                                int count = Convert.ToInt32(cmd.ExecuteScalar());
+                                // An existing row with the same property blocks the entry. The
+                                // user is sent to the double-click path to change it instead.
+                                if(count == 1)
+                                {
+                                    e.Cancel = true;
+                                    pXJ3uMD7gV.Rows[e.RowIndex].ErrorText =
+                                        "NOTICE\nThere can only be one inforamtion value per property.\nIf you wish to change this item please double click on the item in the list and make the change.";
+                                    return;
+                                }
+                            }
+                        }
+                    }
+                }
+            }
+        }
+        
+        void DataGridView1CellValueChanged(object sender, DataGridViewCellEventArgs e)
+        {
+            if(e6J5l3O6tP)
+            {
+                if(pXJ3uMD7gV.Rows[e.RowIndex] == null)
+                {
+                    pXJ3uMD7gV.Rows[e.RowIndex].ErrorText = "";
+                    e6J5l3O6tP = false;
+                    pXJ3uMD7gV.EndEdit();
+                    pXJ3uMD7gV.Rows.RemoveAt(e.RowIndex);
+                    return;
+                }
+                // A row with no value in its first cell is dropped from the grid instead of being
+                // inserted.
+                if(pXJ3uMD7gV.Rows[e.RowIndex].Cells[0].Value == null)
+                {
+                    pXJ3uMD7gV.Rows[e.RowIndex].ErrorText = "";
+                    e6J5l3O6tP = false;
+                    pXJ3uMD7gV.EndEdit();
+                    pXJ3uMD7gV.Rows.RemoveAt(e.RowIndex);
+                    return;
+                }
+                pXJ3uMD7gV.Rows[e.RowIndex].ErrorText = "";
+                using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
+                {
+                    try
+                    {
+                        conn.Open();
+                    }
+                    catch
+                    {
+                        Uyx3GmXLdL.Text = "Invalid Database Connection";
+                        Uyx3GmXLdL.ForeColor = Color.Red;
+                        return;
+                    }
+                    if(conn.State == ConnectionState.Open)
+                    {
+                        if(haV50S7BRw.Contains("numProperty") && haV50S7BRw.Contains("strValue"))
+                        {
+                            OdbcCommand cmd = new OdbcCommand
+                                ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data + " WHERE numProperty=?", conn);
+                            cmd.Parameters.AddWithValue("@numProperty", pXJ3uMD7gV.Rows[e.RowIndex].Cells[0].Value.ToString());
+                            int count = Convert.ToInt32(cmd.ExecuteScalar());
+                            // Inserts only when the property is not yet stored, using '0' as the
+                            // placeholder value. The row is then read back to confirm it.
+                            if(count == 0)
+                            {
+                                cmd = new OdbcCommand
+                                    ("INSERT INTO `" + HDa5ooNnNw.getoptions.TABLE_Translate_Data + "` (`numProperty` ,`strValue`)" +
+                                     "VALUES (?, '0')", conn);
+                                cmd.Parameters.AddWithValue("@numProperty", pXJ3uMD7gV.Rows[e.RowIndex].Cells[0].Value.ToString());
+                                cmd.ExecuteNonQuery();
+                                cmd = new OdbcCommand
+                                    ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data +
+                                     " WHERE numProperty=?", conn);
+                                cmd.Parameters.AddWithValue("@numProperty", pXJ3uMD7gV.Rows[e.RowIndex].Cells[0].Value.ToString());
+                                count = Convert.ToInt32(cmd.ExecuteScalar());
+                                if(count == 1)
+                                {
+                                    Uyx3GmXLdL.Text = "Property '" + pXJ3uMD7gV.Rows[e.RowIndex].Cells[0].Value +
+                                        "' Updated";
+                                    Uyx3GmXLdL.ForeColor = Color.Green;
+                                    // Disables the create control after a confirmed insert, as in
+                                    // the Shown handler.
+                                    jcy3bA1LVL.Enabled = false;
+                                }
+                                else
+                                {
+                                    Uyx3GmXLdL.Text = "Failed to Update '" + pXJ3uMD7gV.Rows[e.RowIndex].Cells[
+                                        0].Value + "'";
+                                    Uyx3GmXLdL.ForeColor = Color.Red;
+                                }
+                            }
+                            else
+                            {
+                                // The property already exists, so the new grid row is discarded
+                                // and nothing is written.
+                                pXJ3uMD7gV.Rows[e.RowIndex].ErrorText = "";
+                                e6J5l3O6tP = false;
+                                pXJ3uMD7gV.EndEdit();
+                                pXJ3uMD7gV.Rows.RemoveAt(e.RowIndex);
+                                return;
+                            }
+                        }
+                    }
+                }
+                // Clears the flag and locks the row, so the stored property cannot be edited in
+                // place.
+                e6J5l3O6tP = false;
+                pXJ3uMD7gV.Rows[e.RowIndex].ReadOnly = true;
+            }
+        }
+        
+        void DataGridView1RowHeaderMouseDoubleClick(object sender, DataGridViewCellEventArgs e)
+        {
+            // Clears the new-entry flag, so editing an existing row skips the duplicate check and
+            // the insert.
+            e6J5l3O6tP = false;
+            pXJ3uMD7gV.Rows[e.RowIndex].ErrorText = "";
+            using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
+            {
+                try
+                {
+                    conn.Open();
+                }
+                catch
+                {
+                    Uyx3GmXLdL.Text = "Invalid Database Connection";
+                    Uyx3GmXLdL.ForeColor = Color.Red;
+                    return;
+                }
+                if(conn.State == ConnectionState.Open)
+                {
+                    if(haV50S7BRw.Contains("numProperty"))
+                    {
+                        OdbcCommand cmd = new OdbcCommand
+                            ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data, conn);
+                        // Recomputes the next value from the row count, as after a delete.
+                        int nextValue = Convert.ToInt32(cmd.ExecuteScalar());
+                        oSl3eJgZh5.Text = nextValue.ToString();
+                    }
+                }
+            }
+        }
+        
+        void DataGridView2CancelEdit(object sender, DataGridViewCellCancelEventArgs e)
+        {
+            // Plays the same role for the group grid as the flag set in the first grid's
+            // CancelEdit handler.
+            Obe5tlm6ZC = true;
+        }
+        
+        void DataGridView2CellValidating(object sender, DataGridViewCellValidatingEventArgs e)
+        {
+            if(Obe5tlm6ZC)
+            {
+                if(e.FormattedValue.ToString() == "")
+                {
+                    e.Cancel = true;
+                    nmsvyHTYwb.Rows[e.RowIndex].ErrorText = "Group Name Cannot be Empty";
+                }
+                else
+                {
+                    using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
+                    {
+                        try
+                        {
+                            conn.Open();
+                        }
+                        catch
+                        {
+                            Uyx3GmXLdL.Text = "Invalid Database Connection";
+                            Uyx3GmXLdL.ForeColor = Color.Red;
+                            nmsvyHTYwb.EndEdit();
+                            Obe5tlm6ZC = false;
+                            return;
+                        }
+                        if(conn.State == ConnectionState.Open)
+                        {
+                            // The presence of numProperty in hWO5feCaZC gates the duplicate-name
+                            // check against the groups table.
+                            if(hWO5feCaZC.Contains("numProperty"))
+                            {
+                                OdbcCommand cmd = new OdbcCommand
+                                    (
+                                        string.Format(
+                                            "SELECT COUNT(strGroup) FROM {0} WHERE strGroup=?",
+                                            HDa5ooNnNw.getoptions.TABLE_Translate_Groups), conn);
+                                cmd.Parameters.AddWithValue("@strGroup", e.FormattedValue.ToString());
+                                int count = Convert.ToInt32(cmd.ExecuteScalar());
+                                // An existing group with the same name blocks the entry, and the
+                                // same double-click route is offered for changes.
+                                if(count == 1)
+                                {
+                                    e.Cancel = true;
+                                    nmsvyHTYwb.Rows[e.RowIndex].ErrorText =
+                                        "NOTICE\nThere can only be one inforamtion value per Group Name.\nIf you wish to change this item please double click on the item in the list and make the change.";
+                                    return;
+                                }
+                            }
+                        }
+                    }
+                }
+            }
+        }
+    }
+}

@@ -1,0 +1,338 @@
+using System;
+using System.Data;
+using System.Data.Common;
+using System.Data.Odbc;
+using System.Windows.Forms;
+using System.DirectoryServices.AccountManagement;
+using DraveTraLibrary;
+using DraveTra.QuaviRen.Kernel;
+using System.Security.Principal;
+
+namespace DraveTra.QuaviRen {
+    public partial class formSetupWizard : Form {
+
+        #region [ OninitializeComponent ]
+
+        void btnTable_Translate_Groups_Click(object sender, EventArgs e)
+        {
+            // A new ODBC connection is opened on every click and closed when the using block ends.
+            // The connection string comes from sZl5RyYUQ2.
+            using (OdbcConnection _conn = new OdbcConnection(sZl5RyYUQ2))
+                          {
+                              try
+                              {
+                                  _conn.Open();
+                              }
+                              catch
+                              {
+                                  Uyx3GmXLdL.Text = DraveTra.QuaviRen.Programing.cLanguage.strNotOpenDBFile;
+                                  Uyx3GmXLdL.ForeColor = System.Drawing.Color.Red;
+                                  // This return skips UpdateDBFilesStatus, so only the red label
+                                  // reflects the failed open.
+                                  return;
+                              }
+                              if (_conn.State == ConnectionState.Open)
+                              {
+                                  try
+                                  {
+                                      // The table name is joined directly into the SQL text, so it
+                                      // must be a plain identifier. Any exception from the count,
+                                      // the create or the recount is shown in a message box, and
+                                      // the label is left unchanged.
+                                      OdbcCommand _cmd = new OdbcCommand("select count(1) from main." + HDa5ooNnNw.getoptions.TABLE_Translate_Groups, _conn);
+                                      int _result = Convert.ToInt32(_cmd.ExecuteScalar());
+
+                                      // The table is created only when the count returns 0. Any
+                                      // other count leaves the label and the button as they were.
+                                      if (_result == 0)
+                                      {
+                                          _cmd = new OdbcCommand("CREATE TABLE "+HDa5ooNnNw.getoptions.TABLE_Translate_Groups +"(GROUP_TYPE varchar," +
+                                      "CREATED_DATE DATETIME," +
+                                      "MODIFIED_DATE DATETIME)", _conn);
+
+                                          _cmd.ExecuteNonQuery();
+
+
+                                          _cmd = new OdbcCommand("select count(1) from "+ HDa5ooNnNw.getoptions.TABLE_Translate_Groups+ " where GROUP_TYPE in ('KERNEL', 'APPLICATION')", _conn);
+                                          _result = Convert.ToInt32(_cmd.ExecuteScalar());
+
+                                          // Success requires a count of exactly 1. Then the label
+                                          // turns green and jcy3bA1LVL is disabled so the step
+                                          // cannot be repeated. Any other count shows the failure
+                                          // text in red.
+                                          if (_result == 1)
+                                          {
+                                              Uyx3GmXLdL.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_done + HDa5ooNnNw.getoptions.TABLE_Translate_Groups + DraveTra.QuaviRen.Programing.cLanguage.strDBExists;
+                                              Uyx3GmXLdL.ForeColor = System.Drawing.Color.Green;
+                                              jcy3bA1LVL.Enabled = false;
+
+                                          }
+                                          else
+                                          {
+                                              Uyx3GmXLdL.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_fail + HDa5ooNnNw.getoptions.TABLE_Translate_Groups + DraveTra.QuaviRen.Programing.cLanguage.strDBTable_fail;
+                                              Uyx3GmXLdL.ForeColor = System.Drawing.Color.Red;
+                                          }
+                                      }
+                                  }
+                                  catch (Exception ex)
+                                  {
+                                      MessageBox.Show(ex.Message);
+                                  }
+                              }
+                          }
+                              // Runs after the using block, so the status refresh happens whether
+                              // or not a table was created. An open failure is the only case that
+                              // skips it.
+                              UpdateDBFilesStatus(); 
+        }
+
+
+
+        void OnTable_Translate_GroupsData_Click(object sender, EventArgs e)
+        {
+            using (OdbcConnection _conn = new OdbcConnection(sZl5RyYUQ2))
+                          {
+                              try
+                              {
+                                  _conn.Open();
+                              }
+                              catch
+                              {
+                                  Uyx3GmXLdL.Text = DraveTra.QuaviRen.Programing.cLanguage.strNotOpenDBFile;
+                                  Uyx3GmXLdL.ForeColor = System.Drawing.Color.Red;
+                                  return;
+                              }
+                              if (_conn.State == ConnectionState.Open)
+                              {
+                                  try
+                                  {
+                                      // Same flow as the groups button but for
+                                      // TABLE_Translate_GroupsData. Its label and button are
+                                      // shared with that handler.
+                                      OdbcCommand _cmd = new OdbcCommand("select count(1) from main." + HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData, _conn);
+                                      int _result = Convert.ToInt32(_cmd.ExecuteScalar());
+
+                                      if (_result == 0)
+                                      {
+                                          // Columns: an integer Groups_ID key, the group type and
+                                          // keyword, the language id and text, and who changed the
+                                          // row and when.
+                                          _cmd = new OdbcCommand("CREATE TABLE " + HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData + "(Groups_ID Integer  AUTO_INCREMENT PRIMARY KEY," +
+                                      "GROUP_TYPE varchar," +
+                                      "GROUP_KEYWORD varchar," +
+                                      "LANGUAGE_ID varchar," +
+                                      "LANGUAGE_DATA varchar," +
+                                      "CREATED_BY varchar," +
+                                      "CREATED_DATE DateTime," +
+                                      "MODIFIED_BY varchar," +
+                                      "MODIFIED_DATE DateTime)", _conn);
+
+                                          _cmd.ExecuteNonQuery();
+
+
+                                          _cmd = new OdbcCommand("select count(Groups_ID) from " + HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData + "", _conn);
+                                          _result = Convert.ToInt32(_cmd.ExecuteScalar());
+
+                                          // As above, the green state and the disabled jcy3bA1LVL
+                                          // depend on the count being exactly 1.
+                                          if (_result == 1)
+                                          {
+                                              Uyx3GmXLdL.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_done + HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData + DraveTra.QuaviRen.Programing.cLanguage.strDBExists;
+                                              Uyx3GmXLdL.ForeColor = System.Drawing.Color.Green;
+                                              jcy3bA1LVL.Enabled = false;
+
+                                          }
+                                          else
+                                          {
+                                              Uyx3GmXLdL.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_fail + HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData + DraveTra.QuaviRen.Programing.cLanguage.strDBTable_fail;
+                                              Uyx3GmXLdL.ForeColor = System.Drawing.Color.Red;
+                                          }
+                                      }
+                                  }
+                                  catch (Exception ex)
+                                  {
+                                      MessageBox.Show(ex.Message);
+                                  }
+                              }
+                          }
+                              // Refreshes the ODBC status on every path except a failed open.
+                              UpdateDBFilesStatus(); 
+        }
+
+
+        void btnSQLiteFilePath_Click(object sender, EventArgs e)
+        {
+            // The connection string always points at DraveTra.dat inside sSqliteDBPath and
+            // requests SQLite format 3. A trailing backslash in the path gives a doubled
+            // separator.
+            string _filePath = @"data Source=" + HDa5ooNnNw.getoptions.sSqliteDBPath + @"\DraveTra.dat;Version=3";
+
+            // Taken around the probe so it does not overlap with other code that locks the same
+            // SQLiteConMgr.instanceLock object.
+            lock (DraveTraLibrary.SQLiteConMgr.instanceLock)
+            {
+                try
+                {
+                    using (DbConnection _conn = DraveTraLibrary.SQLiteConMgr.CreateConnection(_filePath))
+                    {
+                        // Opening the connection is the whole check. If CreateConnection throws,
+                        // the catch below reports that the file could not be opened, and the table
+                        // steps are skipped.
+                        if (_conn.State == ConnectionState.Open)
+                        {
+                        }
+                        _conn.Dispose();
+                    }
+                }
+                catch
+                {
+                    wZFv5DSNuf.Text = DraveTra.QuaviRen.Programing.cLanguage.strNotOpenDBFile;
+                    wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
+                    // Returning here skips both the table step and UpdateSQLiteFilesStatus, so the
+                    // status area keeps showing the red message.
+                    return;
+
+                }
+                finally
+                {
+                    // Forces a collection and waits for pending finalizers, so any connection
+                    // objects awaiting finalization have run before the table checks below open
+                    // the database file again. This runs on both the success and failure paths.
+                    GC.Collect();
+                    GC.WaitForPendingFinalizers();
+                }
+            }
+
+            {
+                int _result;
+                // CheckDB_Table returns its answer through _result. Creation is attempted only
+                // when it reports 0.
+                CheckDB_Table(HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData, out _result);
+                if (_result == 0)
+                {
+                    bool _o_isException;
+                    // The result of the create is judged by the second CheckDB_Table call, not by
+                    // _o_isException.
+                    createTableTranslateGroupsData(HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData, out _o_isException);
+
+                    CheckDB_Table(HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData, out _result);
+                    // Only a result of 1 marks the step done and disables mwfp4NXjBW.
+                    if (_result == 1)
+                    {
+                        wZFv5DSNuf.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_done + HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData + DraveTra.QuaviRen.Programing.cLanguage.strDBExists;
+                        wZFv5DSNuf.ForeColor = System.Drawing.Color.Green;
+                        mwfp4NXjBW.Enabled = false;
+                    }
+                    else
+                    {
+                        wZFv5DSNuf.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_fail + HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData + DraveTra.QuaviRen.Programing.cLanguage.strDBTable_fail;
+                        wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
+                    }
+                }
+            }
+
+
+
+            // Reached after the table step, or directly when the table check did not return 0.
+            UpdateSQLiteFilesStatus();
+        }
+
+        #endregion
+
+        #region [ OnClick ]
+        void OntabsSetupWizard_OnClick(object sender, EventArgs e)
+        {
+            // Stops when the mmV5UDnoE8 flag is set, or when no tab is selected (index -1).
+            if (mmV5UDnoE8 == true) return;
+            if (HIO5SNjYGn.SelectedIndex == -1) return;
+        }
+        #endregion
+
+
+        #region [ Code Disposing ]
+        protected override void Dispose(bool disposing)
+        {
+            // UvA5VfbVdI is released only on an explicit Dispose, not from a finalizer, and only
+            // when it was created.
+            if (disposing && UvA5VfbVdI != null)
+            {
+                UvA5VfbVdI.Dispose();
+            }
+            base.Dispose(disposing);
+        }
+        #endregion
+
+
+
+        #region [ Generated DraveTra Key  Metadata ]
+        void btnCheckFile_ScriptingCommand00_Click(object sender, EventArgs e)
+        {
+            string _filePath = @"data Source=" + HDa5ooNnNw.getoptions.sSqliteDBPath + @"\DraveTra.dat;Version=3";
+
+            // Same probe as btnSQLiteFilePath_Click: lock, open, dispose, then force finalizers
+            // before the table step.
+            lock (DraveTraLibrary.SQLiteConMgr.instanceLock)
+            {
+                try
+                {
+                    using (DbConnection _conn = DraveTraLibrary.SQLiteConMgr.CreateConnection(_filePath))
+                    {
+                        if (_conn.State == ConnectionState.Open)
+                        {
+
+                        }
+                        _conn.Dispose();
+                    }
+                }
+                catch
+                {
+                    wZFv5DSNuf.Text = DraveTra.QuaviRen.Programing.cLanguage.strNotOpenDBFile;
+                    wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
+                    return;
+
+                }
+                finally
+                {
+                    GC.Collect();
+                    GC.WaitForPendingFinalizers();
+                }
+            }
+
+            /*** T_Translate_Groups ***/
+            {
+                int _result;
+                CheckDB_Table(HDa5ooNnNw.getoptions.TABLE_Translate_Groups, out _result);
+                if (_result == 0)
+                {
+                    bool _o_isException;
+                    // Passes TABLE_Translate_Groups to the same create helper that the GroupsData
+                    // step uses.
+                    createTableTranslateGroupsData(HDa5ooNnNw.getoptions.TABLE_Translate_Groups, out _o_isException);
+
+                    CheckDB_Table(HDa5ooNnNw.getoptions.TABLE_Translate_Groups, out _result);
+                    // A result of 1 turns the shared wZFv5DSNuf label green and disables
+                    // lMnvMkYfES.
+                    if (_result == 1)
+                    {
+                        wZFv5DSNuf.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_done + HDa5ooNnNw.getoptions.TABLE_Translate_Groups + DraveTra.QuaviRen.Programing.cLanguage.strDBExists;
+                        wZFv5DSNuf.ForeColor = System.Drawing.Color.Green;
+                        lMnvMkYfES.Enabled = false;
+                    }
+                    else
+                    {
+                        wZFv5DSNuf.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_fail + HDa5ooNnNw.getoptions.TABLE_Translate_Groups + DraveTra.QuaviRen.Programing.cLanguage.strDBTable_fail;
+                        wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
+                    }
+                }
+            }
+
+
+
+            UpdateSQLiteFilesStatus();
+
+        }
+        #endregion
+
+
+    }
+}

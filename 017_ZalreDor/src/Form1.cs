@@ -1,0 +1,411 @@
+#nullable enable
+using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
+using System;
+using System.Collections;
+using System.Diagnostics;
+using System.Linq;
+using System.Runtime.InteropServices;
+using System.Windows.Forms;
+
+namespace ZalreDor
+{
+    public partial class Form1 : Form
+    {
+        LocalWindowsHook? hook;
+        SldWorks? swApp;
+        ModelDoc2? activeDoc;
+        ModelDoc2? lastDoc;
+        SelectionMgr? selectMgr;
+        ConfigurationManager? ConfigMgr;
+        CustomPropertyManager? customProperties;
+        public bool bFilterName = false;
+        public bool bFilterValue = false;
+        private string? strLastDoc;
+        private ArrayList Custom2RelationData = new ArrayList();
+        private bool defaultCheck1;
+        private bool defaultCheck2;
+        private bool defaultCheck3;
+        private bool bSkipSummaryEvent;
+        private bool defaultCheck5;
+        public bool bSkipConfigEvent = false;
+        public bool bSkipCutlistEvent = false;
+        private static bool bShiftIsDown = false;
+
+        private const int swSelCutlistFolder = 107;
+
+        public bool SkipNewSelectionEvent
+        {
+            get { return bShiftIsDown; }
+            set { bShiftIsDown = value; }
+        }
+
+        [DllImport("user32.dll", ExactSpelling = true, CharSet = CharSet.Auto)]
+        static extern IntPtr GetFocus();
+
+        [DllImport("user32.dll", CharSet = CharSet.Auto, ExactSpelling = true)]
+        private static extern bool SetForegroundWindow(IntPtr hWnd);
+
+        private string sRegPath = "";
+        private int selOccurCnt;
+        private IntPtr focusWindow = IntPtr.Zero; // Initialize to zero
+
+        private System.ComponentModel.IContainer? components = null;
+        public Label label_demoNotice;
+        public Panel panel1;
+        private Label label_demoHeader;
+        private Label label_demoDetails;
+        private Label label_demoLink;
+        public TabControl tabControl1;
+        private TabPage tabPage_Summary;
+        private TextBox Text_CommentsValue;
+        private TextBox Text_KeywordsValue;
+        private TextBox Text_AuthorValue;
+        private TextBox Text_SubjectValue;
+        private TextBox Text_TitleValue;
+        private Label lbl_SaveDateValue;
+        private Label lbl_CreateDateValue;
+        private Label lbl_SavedByValue;
+        private Label summaryLabel1;
+        private Label summaryLabel2;
+        private Label summaryLabel3;
+        private Label summaryLabel4;
+        private Label summaryLabel5;
+        private Label summaryLabel6;
+        private Label summaryLabel7;
+        private Label summaryLabel8;
+        private TabPage tabPage_Custom;
+        private Label customLabel1;
+        private Label customLabel2;
+        private TextBox Text_CustomFilter;
+        private Label customLabel3;
+        private Button btn_CustomApply;
+        private Label lbl_CustomPropPage;
+        private Label text_cutboxCount;
+        private TabPage tabPage_Configuration;
+        private Label lbl_ConfigStatus;
+        private Label configLabel1;
+        private TextBox Text_SurfArea;
+        private Label configLabel2;
+        private Label Text_Volume;
+        private Button btn_ConfigApply;
+        private ComboBox cb_Configuration;
+        private Label configLabel3;
+        private Label QW_Mass;
+        private PictureBox pictureBox1;
+        private ToolTip toolTip1;
+        private Button button1;
+        private Button button2;
+        private Button button3;
+        private Button button4;
+        internal PictureBox pictureBox2;
+        private Label label1;
+        private Button button5;
+        private Button button6;
+        private PictureBox pictureBox3;
+        internal Panel panel2;
+        internal Panel panel3;
+        internal Panel panel4;
+        internal Label label2;
+        internal Label label3;
+        internal Panel panel5;
+        internal Panel panel6;
+        private Button button7;
+        private Button button8;
+        private Button button9;
+        private PictureBox pictureBox4;
+        private PictureBox pictureBox5;
+        private DataGridView CUS_TASKPageView;
+        private DataGridViewComboBoxColumn CUS_NameColumn;
+        private DataGridViewComboBoxColumn CUS_ValueColumn;
+        private DataGridView CUS_TASKView;
+        private Button button10;
+        private TabPage tabPage_Cutlist;
+        private PictureBox pictureBox6;
+        private Button button11;
+        private Button button12;
+        private Button button13;
+        private Button button14;
+        private DataGridView CTL_BodyPageView;
+        private Label cutlistLabel1;
+        private TextBox Text_FullVol;
+        private Label cutlistLabel2;
+        private Label Text_Kode;
+        private ComboBox cb_body;
+        private Label cutlistLabel3;
+        private Label lbl_bodyPamPam;
+        private Label Text_FullTol;
+        private Label Text_KClass;
+        private TableLayoutPanel tableLayoutPanel1;
+        private PictureBox pictureBox7;
+        private DataGridViewComboBoxColumn comboColumn1;
+        private DataGridViewComboBoxColumn comboColumn2;
+        private DataGridViewComboBoxColumn comboColumn3;
+        private DataGridViewComboBoxColumn comboColumn4;
+
+        public Form1(SldWorks oSWApp_IN, SwAddin uAddin_IN, string sRegPath_IN)
+        {
+            InitializeComponent();
+
+            swApp = oSWApp_IN;
+            this.uAddin = uAddin_IN;
+            this.sRegPath = sRegPath_IN;
+            if (!uAddin.IsLicensed)
+            {
+                tabControl1.Enabled = false;
+                tabControl1.Visible = false;
+                panel1.Visible = true;
+            }
+            else
+            {
+                tabControl1.Enabled = true;
+                tabControl1.Visible = true;
+                panel1.Visible = false;
+            }
+
+            // https://docs.microsoft.com/en-za/dotnet/framework/winforms/advanced/how-to-trap-keystrokes
+            // https://learn.microsoft.com/en-us/dotnet/api/system.windows.forms.keys?view=windowsdesktop-6.0
+            hook = new LocalWindowsHook(LocalWindowsHook.HookType.WH_KEYBOARD);
+            hook.HookInvoked += new LocalWindowsHook.HookEventHandler(KEYBOARD_WH_KEYDOWN);
+            hook?.Install();
+        }
+
+        private void KEYBOARD_WH_KEYDOWN(object? e, LocalWindowsHook.HookEventArgs o)
+        {
+            Keys key = (Keys)(int)o.wParam;
+            // Windows sets bit 31 of lParam when the key is being released, so a key-up message
+            // returns early and a single press deletes only once.
+            bool keyReleased = (((IntPtr)o.lParam).ToInt64() & 0x80000000L) != 0; // Bit 31 of the lParam is the transition state.
+            if (keyReleased == true)
+                return;
+            if (key == Keys.Delete)
+            {
+                Control? ctl = Control.FromHandle(GetFocus());
+                // The hook fires for keystrokes anywhere on this thread, which includes the host
+                // application's own windows. Only a Delete aimed at a control inside this pane is
+                // consumed, so Delete keeps working in the rest of the application.
+                if ((ctl is not null) && this.Contains(ctl))
+                {
+                    DeleteRows();
+                    // Marking the event handled stops the key from reaching the focused control
+                    // and the host application, so the rows are not removed twice.
+                    o.Handled = true;
+                }
+            }
+        }
+
+        private void DeleteRows()
+        {
+            // The hook callback may run outside the UI thread, and grid rows must be changed on
+            // the thread that owns the form.
+            if (this.InvokeRequired)
+            {
+                this.Invoke(new MethodInvoker(DeleteRows));
+                return;
+            }
+
+            // Each grid is checked on its own, and only the grid that has focus loses rows. If no
+            // grid has focus, nothing is removed.
+            if (CUS_TASKPageView.Focused)
+                CUS_TASKPane_Button_RemoveCurrent_Supermethod();
+            if (CUS_TASKView.Focused)
+                REL_TASKpane_Button_RemoveCurrent_Supermethod();
+            if (CTL_BodyPageView.Focused)
+                CP_TASKpane_Button_RemoveCurrent_Supermethod();
+        }
+
+        public void DocOpen(SldWorks oSWApp)
+        {
+            try
+            {
+                activeDoc = swApp?.ActiveDoc as ModelDoc2;
+                if (activeDoc != null)
+                {
+                    selectMgr = activeDoc.SelectionManager as SelectionMgr;
+                    ConfigMgr = activeDoc.ConfigurationManager;
+                    SetConfigListData();
+                    SetCutlistListData();
+                    // Setting the text boxes below raises their change events. This flag lets
+                    // those handlers tell a programmatic load from a user edit, so loading does
+                    // not write the values back to the document. It must be cleared again after
+                    // the last assignment.
+                    bSkipSummaryEvent = true;
+                    Text_AuthorValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoAuthor];
+                    Text_CommentsValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoComment];
+                    lbl_CreateDateValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoCreateDate];
+                    Text_KeywordsValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoKeywords];
+                    lbl_SaveDateValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSaveDate];
+                    lbl_SavedByValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSavedBy];
+                    Text_SubjectValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSubject];
+                    Text_TitleValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoTitle];
+                    Text_TitleValue.Select();
+                    // This puts the caret after the last character of the title so that typing
+                    // appends to it. A selection length that runs past the end is clamped by the
+                    // text box.
+                    Text_TitleValue.Select(Text_TitleValue.Text.Length, Text_TitleValue.Text.Length + 1);
+                    bSkipSummaryEvent = false;
+                    ReloadCustom2();
+                    ReadConfig(activeDoc);
+                    ReadCutlist(activeDoc);
+                }
+                else
+                    ClearTaskPage();
+            }
+            catch (Exception e)
+            {
+                // Any failure while reading the document is reported in a message box. The pane
+                // keeps whatever state it had reached before the failure.
+                MessageBox.Show("Internal error:" + e.Message.ToString() + e.StackTrace.ToString());
+            }
+        }
+
+        private void SetConfigListData(ModelDoc2? doc = null)
+        {
+            cb_Configuration.Items.Clear();
+            // When no document is passed in, the current active document is used.
+            if (doc == null)
+                doc = activeDoc;
+            if (doc != null)
+            {
+                var varConfNames = (string[])doc.GetConfigurationNames();
+                if (varConfNames != null)
+                {
+                    for (var j = 0; j < varConfNames.Length; j++)
+                    {
+                        var sConfigName = varConfNames[j].ToString();
+                        cb_Configuration.Items.Add(sConfigName);
+                        Configuration swConfiguration = doc.GetActiveConfiguration();
+                        // The active configuration is selected by its position in the name list.
+                        // This only works because items are added in the same order as the names
+                        // array.
+                        if (sConfigName == swConfiguration.Name)
+                            cb_Configuration.SelectedIndex = j;
+                    }
+                }
+            }
+            // With no configurations, the configuration fields and the grid are emptied. Adding
+            // new rows is turned off so the grid shows no blank entry row.
+            if (cb_Configuration.Items.Count == 0)
+            {
+                cb_Configuration.Items.Clear();
+                QW_Mass.Text = "";
+                Text_Volume.Text = "";
+                Text_SurfArea.Text = "";
+                lbl_ConfigStatus.Text = "";
+                CUS_TASKView.Rows.Clear();
+                if (CUS_TASKView.NewRowIndex != -1 && CUS_TASKView.Visible)
+                    CUS_TASKView.AllowUserToAddRows = false;
+            }
+            else if (cb_Configuration.SelectedIndex < 0)
+                cb_Configuration.SelectedIndex = 0;
+        }
+
+        private void SetCutlistListData(ModelDoc2? doc = null)
+        {
+            cb_body.Items.Clear();
+            if (doc == null)
+                doc = activeDoc;
+            if (doc != null)
+            {
+                Boolean bCutlistFound = false;
+                Feature swFeature = doc.FirstFeature();
+                // Top-level features are walked in tree order. Only the sub-features of cut-list
+                // folders are scanned, and only solid-body folders among them are listed.
+                while (swFeature != null)
+                {
+                    if (swFeature.GetTypeName2() == "CutListFolder")
+                    {
+                        bCutlistFound = true;
+                        Feature swSubFeature;
+                        swSubFeature = swFeature.GetFirstSubFeature();
+                        while (swSubFeature != null)
+                        {
+                            if (swSubFeature.GetTypeName2() == "SolidBodyFolder")
+                            {
+                                // The same body folder name is added only once, even if it is
+                                // reached more than once.
+                                if (!Enumerable.Any(cb_body.Items.Cast<string>().Where(s => s == swSubFeature.Name)))
+                                    cb_body.Items.Add(swSubFeature.Name);
+
+                            }
+                            swSubFeature = swSubFeature.GetNextSubFeature();
+                        }
+                    }
+                    else
+                    {
+                        // The walk stops at the first feature that is not a cut-list folder after
+                        // one has been found. This assumes cut-list folders sit next to each other
+                        // in the tree and saves walking the rest of it.
+                        if (bCutlistFound)
+                            break;
+                    }
+                    swFeature = swFeature.GetNextFeature();
+                }
+            }
+            // With no bodies found, the cut-list fields and grid are emptied and adding new rows
+            // is turned off.
+            if (cb_body.Items.Count == 0)
+            {
+                cb_body.Items.Clear();
+                lbl_bodyPamPam.Text = "";
+                Text_KClass.Text = "";
+                Text_Kode.Text = "";
+                Text_FullVol.Text = "";
+                Text_FullTol.Text = "";
+                CTL_BodyPageView.Rows.Clear();
+                if (CTL_BodyPageView.NewRowIndex != -1 && CTL_BodyPageView.Visible)
+                    CTL_BodyPageView.AllowUserToAddRows = false;
+            }
+            else
+                cb_body.SelectedIndex = 0;
+        }
+
+
+        public void PartSelection(SldWorks oSWApp)
+        {
+            activeDoc = oSWApp.ActiveDoc as ModelDoc2;
+            // activeDoc is not checked for null here. With no open document, this line throws.
+            selectMgr = activeDoc.SelectionManager as SelectionMgr;
+            // Index 1 is the first selected item and -1 means any selection mark. The properties
+            // are loaded only when that item is a cut-list folder.
+            if (selectMgr.GetSelectedObjectType3(1, -1) == swSelCutlistFolder)
+            {
+                Feature? cf = selectMgr.GetSelectedObject6(1, -1) as Feature;
+                if (cf != null)
+                {
+                    customProperties = cf.CustomPropertyManager;
+                    lbl_CustomPropPage.Text = "Currently viewing custom property page for " + cf.Name;
+                    text_cutboxCount.Text = customProperties.Count + " custom properties detected";
+                    var names = (string[])customProperties.GetNames();
+                    if (names != null)
+                    {
+                        for (var j = 0; j < names.Length; j++)
+                        {
+                            var sPropName = (string)names[j];
+                            var sPropValue = "";
+                            var sPropValue2 = "";
+                            // Get4 is called with false so that cached values are read and nothing
+                            // is rebuilt. The second out value is the evaluated (resolved) value,
+                            // and that is the one shown in the grid.
+                            customProperties.Get4(sPropName, false, out sPropValue, out sPropValue2);
+                            // Rows are added to the grid without clearing what is already there.
+                            // Selecting the same folder twice therefore repeats its properties.
+                            AddRowData(CUS_TASKPageView, 0, sPropName);
+                            AddRowData(CUS_TASKPageView, 1, sPropValue2);
+                        }
+                    }
+                    UpdateStatusText("");
+                }
+            }
+        }
+
+        public void ConfigChange(SldWorks oSWApp)
+        {
+            activeDoc = GetActiveDoc();
+            // A configuration change with no active document is ignored.
+            if (activeDoc == null) return;
+            SetConfigListData();
+            ReadConfig(activeDoc);
+        }
+    }
+}
