@@ -380,11 +380,11 @@ Partial Class Form1
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.White
         Me.ClientSize = New System.Drawing.Size(609, 454)
+        Me.Controls.Add(Me.CheckBoxProxyLogin)
+        Me.Controls.Add(Me.ReturnLicenseLabel)
         Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.panel_foot)
         Me.Controls.Add(Me.panel_head)
-        Me.Controls.Add(Me.CheckBoxProxyLogin)
-        Me.Controls.Add(Me.ReturnLicenseLabel)
         Me.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)

@@ -391,7 +391,7 @@ Public Class Form1
         ReadUserLicensesToComboBox("")
     End Sub
 
-    Private Sub DeutschToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub DeutschToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DeutschToolStripMenuItem.Click
         bWithEnglishErrors = False
         ReturnLicenseLabel.Text = "Lizenz für Rückgabe auswählen"
         Me.Text = Reflection.Assembly.GetExecutingAssembly.GetName.Name & " " & Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString & " - Lizenzen zurückgeben"
@@ -409,7 +409,7 @@ Public Class Form1
         Init()
     End Sub
 
-    Private Sub EnglishToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub EnglishToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EnglishToolStripMenuItem.Click
         bWithEnglishErrors = True
         ReturnLicenseLabel.Text = "Select the license to return"
         ButtonClose.Text = "Close"
