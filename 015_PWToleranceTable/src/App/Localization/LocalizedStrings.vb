@@ -696,5 +696,47 @@ Friend Class LocalizedStrings
             Return ResourceManager.GetString(sVGoPdE40HxWTGkdot.StringDecoder.GetString(4604), resourceCulture)
         End Get
     End Property
+
+    Friend Shared ReadOnly Property CHOOSE_DIMENSION() As String
+        Get
+            Return ResourceManager.GetString("CHOOSE_DIMENSION", resourceCulture)
+        End Get
+    End Property
+
+    Friend Shared ReadOnly Property DELETETOLTAB() As String
+        Get
+            Return ResourceManager.GetString("DELETETOLTAB", resourceCulture)
+        End Get
+    End Property
+
+    Friend Shared ReadOnly Property DRAWING_VIEW() As String
+        Get
+            Return ResourceManager.GetString("DRAWING_VIEW", resourceCulture)
+        End Get
+    End Property
+
+    Friend Shared ReadOnly Property EXTDRW() As String
+        Get
+            Return ResourceManager.GetString("EXTDRW", resourceCulture)
+        End Get
+    End Property
+
+    Friend Shared ReadOnly Property MEASURE_RECTIFIED() As String
+        Get
+            Return ResourceManager.GetString("MEASURE_RECTIFIED", resourceCulture)
+        End Get
+    End Property
+
+    Friend Shared ReadOnly Property SELECT_DIMENSION() As String
+        Get
+            Return ResourceManager.GetString("SELECT_DIMENSION", resourceCulture)
+        End Get
+    End Property
+
+    Friend Shared ReadOnly Property SELECT_DRAWING() As String
+        Get
+            Return ResourceManager.GetString("SELECT_DRAWING", resourceCulture)
+        End Get
+    End Property
 End Class
 End Namespace

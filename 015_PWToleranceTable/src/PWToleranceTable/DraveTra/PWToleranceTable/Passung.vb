@@ -46,10 +46,10 @@ Public Class Passung
         Dim dumerr As Integer
         Dim dummes As New List(Of String)
 
-        mSwApp.gettoltab.CalculateDimTolerance(mSwApp.gettoltab.mess, mSwApp.gettoltab.Dimwert, (mSwApp.gettoltab.Dimwert * 1000).ToString, mSwApp.gettoltab.getoptions.OptDeleteDecimalZeroes, dumerr, dummes)
+        mSwApp.gettoltab.CalculateDimTolerance(mSwApp.gettoltab.Message, mSwApp.gettoltab.Dimwert, (mSwApp.gettoltab.Dimwert * 1000).ToString, mSwApp.gettoltab.getoptions.OptDeleteDecimalZeroes, dumerr, dummes)
 
         ' An empty fit text means no fit exists yet, so both deviation pairs stay blank.
-        If mSwApp.gettoltab.mess = "" Then
+        If mSwApp.gettoltab.Message = "" Then
             m_oben = ""
             m_unten = ""
 

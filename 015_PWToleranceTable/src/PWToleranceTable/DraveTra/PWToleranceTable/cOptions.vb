@@ -290,7 +290,7 @@ Namespace PWToleranceTable.DraveTra.PWToleranceTable
 
             ' All options live as named values under this one key. writeOptions uses the same path
             ' and value names, so renaming one here breaks the round trip.
-            Section = "Software\DraveTra\PWToleranceTable\Settings\"
+            Section = "HKEY_CURRENT_USER\Software\DraveTra\PWToleranceTable\Settings\"
 
             ' A missing value comes back as Nothing. The default is then written and read back, so
             ' the first run seeds the registry with every setting.
@@ -435,7 +435,7 @@ Namespace PWToleranceTable.DraveTra.PWToleranceTable
             Dim Section As String
             Dim Value As String
 
-            Base = "Software\DraveTra\PWToleranceTable\Settings\"
+            Base = "HKEY_CURRENT_USER\Software\DraveTra\PWToleranceTable\Settings\"
             Section = Base
 
             ' The implicit Integer-to-String conversion writes, for example, 2 as "2". The Try

@@ -1,0 +1,11 @@
+Namespace PWToleranceTable.DraveTra.PWToleranceTable.Kernel
+    ''' <summary>
+    ''' Stands in for the obfuscator's string accessor, whose table is not in the repository: it
+    ''' decodes nothing and returns a neutral placeholder made from its argument.
+    ''' </summary>
+    Friend NotInheritable Class StringDecoder
+        Friend Shared Function bB7HFnTS4x(ByVal id As Integer) As String
+            Return "#" & id
+        End Function
+    End Class
+End Namespace

@@ -1,0 +1,29 @@
+// Stand-in data: part of the plain XML form in which the SolidWorks stand-in keeps a document
+// (see README.md: stubs/SolidWorks). Read and written with XmlSerializer.
+using System.Collections.Generic;
+using System.Xml.Serialization;
+
+namespace SolidWorks.Interop.Impl.Data
+{
+    public class DimensionData
+    {
+        [XmlElement("Callout")]
+        public List<CalloutVariableData> Callouts { get; set; } = new List<CalloutVariableData>();
+        public bool Diametric { get; set; }
+        /// <summary>swDimensionType_e.</summary>
+        public int DimensionType { get; set; } = 2;
+        public string HoleFit { get; set; } = "";
+        public bool IsHoleCallout { get; set; }
+        [XmlAttribute]
+        public string Name { get; set; }
+        public int Precision { get; set; } = 2;
+        public string Prefix { get; set; } = "";
+        public string ShaftFit { get; set; } = "";
+        public double ToleranceMax { get; set; }
+        public double ToleranceMin { get; set; }
+        /// <summary>swTolType_e.</summary>
+        public int ToleranceType { get; set; }
+        /// <summary>In metres (angles in radians), as the system value.</summary>
+        public double Value { get; set; }
+    }
+}

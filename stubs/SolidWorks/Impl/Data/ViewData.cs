@@ -1,0 +1,19 @@
+// Stand-in data: part of the plain XML form in which the SolidWorks stand-in keeps a document
+// (see README.md: stubs/SolidWorks). Read and written with XmlSerializer.
+using System.Collections.Generic;
+using System.Xml.Serialization;
+
+namespace SolidWorks.Interop.Impl.Data
+{
+    public class ViewData
+    {
+        [XmlElement("Dimension")]
+        public List<DimensionData> Dimensions { get; set; } = new List<DimensionData>();
+        [XmlAttribute]
+        public string Name { get; set; }
+        [XmlAttribute]
+        public string ReferencedDocument { get; set; }
+        [XmlElement("Table")]
+        public List<TableData> Tables { get; set; } = new List<TableData>();
+    }
+}

@@ -1,0 +1,26 @@
+// Stand-in for a SolidWorks CommandTab of the command manager.
+using System.Collections.Generic;
+using SolidWorks.Interop.sldworks;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwCommandTab : CommandTab
+    {
+        public SwCommandTab(int docType, string name)
+        {
+            DocType = docType;
+            Name = name;
+        }
+
+        public List<SwCommandTabBox> Boxes { get; } = new List<SwCommandTabBox>();
+        public int DocType { get; }
+        public string Name { get; set; }
+
+        public ICommandTabBox AddCommandTabBox()
+        {
+            var box = new SwCommandTabBox();
+            Boxes.Add(box);
+            return box;
+        }
+    }
+}

@@ -1,0 +1,46 @@
+// Stand-in for a SolidWorks Feature; here the feature of a general table (name, selection,
+// deletion).
+using SolidWorks.Interop.Impl.Data;
+using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwFeature : Feature
+    {
+        private readonly SwDocument document;
+        private readonly ViewData view;
+        private readonly TableData table;
+
+        public SwFeature(SwDocument document, ViewData view, TableData table)
+        {
+            this.document = document;
+            this.view = view;
+            this.table = table;
+        }
+
+        public string Name
+        {
+            get { return table.Name; }
+            set { table.Name = value; document.Dirty = true; }
+        }
+
+        internal bool Delete()
+        {
+            bool removed = view.Tables.Remove(table);
+            document.Dirty |= removed;
+            return removed;
+        }
+
+        public string GetTypeName2() => "GeneralTableFeature";
+
+        public bool Select2(bool Append, int Mark)
+        {
+            var selection = (SwSelectionMgr)document.SelectionManager;
+            if (!Append)
+                selection.Clear();
+            selection.Select(this, (int)swSelectType_e.swSelNOTHING, Mark);
+            return true;
+        }
+    }
+}

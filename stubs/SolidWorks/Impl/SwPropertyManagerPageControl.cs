@@ -1,0 +1,89 @@
+// Stand-in for the controls of a SolidWorks PropertyManager page (text box, check box, option,
+// button, bitmap button, label, combo box, selection box, number box): their state. Setting a
+// value as the user does (Click, Type, Choose) calls the page handler as SolidWorks would.
+using System.Collections.Generic;
+using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
+using SolidWorks.Interop.swpublished;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwPropertyManagerPageControl : PropertyManagerPageTextbox, PropertyManagerPageCheckbox, PropertyManagerPageOption,
+        PropertyManagerPageButton, PropertyManagerPageBitmapButton, PropertyManagerPageLabel, PropertyManagerPageCombobox,
+        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox
+    {
+        private readonly SwPropertyManagerPage page;
+
+        public SwPropertyManagerPageControl(SwPropertyManagerPage page, int id, short controlType, string caption, string tip)
+        {
+            this.page = page;
+            Id = id;
+            ControlType = controlType;
+            Caption = caption;
+            Tip = tip;
+        }
+
+        public string Bitmap { get; private set; }
+        public string Caption { get; set; }
+        public bool Checked { get; set; }
+        public short ControlType { get; }
+        public short CurrentSelection { get; set; } = -1;
+        public bool Enabled { get; set; } = true;
+        public short Height { get; set; }
+        public int Id { get; }
+        public List<string> Items { get; } = new List<string>();
+        public string Text { get; set; } = "";
+        public string Tip { get; }
+        public double Value { get; set; }
+        public short Width { get; set; }
+
+        private IPropertyManagerPage2Handler8 Handler => page.Handler as IPropertyManagerPage2Handler8;
+
+        public void AddItems(object Texts) => Items.AddRange((string[])Texts);
+
+        /// <summary>The user chooses an item of a combo box.</summary>
+        public void Choose(int item)
+        {
+            CurrentSelection = (short)item;
+            Handler?.OnComboboxSelectionChanged(Id, item);
+        }
+
+        /// <summary>The user clicks the control: a check box toggles, an option is set, a button is pressed.</summary>
+        public void Click()
+        {
+            switch ((swPropertyManagerPageControlType_e)ControlType)
+            {
+                case swPropertyManagerPageControlType_e.swControlType_Checkbox:
+                    Checked = !Checked;
+                    Handler?.OnCheckboxCheck(Id, Checked);
+                    break;
+                case swPropertyManagerPageControlType_e.swControlType_Option:
+                    Checked = true;
+                    Handler?.OnOptionCheck(Id);
+                    break;
+                default:
+                    Handler?.OnButtonPress(Id);
+                    break;
+            }
+        }
+
+        public bool SetBitmapsByName2(string ColorBitmap, string MaskBitmap)
+        {
+            Bitmap = ColorBitmap;
+            return true;
+        }
+
+        public bool SetLineTypeColorsByName2(string Bitmap, string MaskBitmap)
+        {
+            this.Bitmap = Bitmap;
+            return true;
+        }
+
+        /// <summary>The user types into a text box.</summary>
+        public void Type(string text)
+        {
+            Text = text;
+            Handler?.OnTextboxChanged(Id, text);
+        }
+    }
+}

@@ -1,0 +1,21 @@
+// Stand-in for a SolidWorks drawing Sheet.
+using SolidWorks.Interop.Impl.Data;
+using SolidWorks.Interop.sldworks;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwSheet : Sheet
+    {
+        private readonly SwDocument document;
+
+        public SwSheet(SwDocument document, SheetData data)
+        {
+            this.document = document;
+            Data = data;
+        }
+
+        public SheetData Data { get; }
+
+        public string GetName() => Data.Name;
+    }
+}

@@ -1,0 +1,5 @@
+// Stand-in for the SolidWorks API interface DDrawingDocEvents_DestroyNotifyEventHandler (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public delegate int DDrawingDocEvents_DestroyNotifyEventHandler();
+}

@@ -1,0 +1,5 @@
+// Stand-in for the SolidWorks API interface DPartDocEvents_DestroyNotifyEventHandler (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public delegate int DPartDocEvents_DestroyNotifyEventHandler();
+}

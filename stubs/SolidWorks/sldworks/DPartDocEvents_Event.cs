@@ -1,0 +1,9 @@
+// Stand-in for the SolidWorks API interface DPartDocEvents_Event (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface DPartDocEvents_Event
+    {
+        event DPartDocEvents_DestroyNotifyEventHandler DestroyNotify;
+        event DPartDocEvents_NewSelectionNotifyEventHandler NewSelectionNotify;
+    }
+}

@@ -1,0 +1,9 @@
+// Stand-in for the SolidWorks API interface ICommandTab (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface ICommandTab
+    {
+        ICommandTabBox AddCommandTabBox();
+        string Name { get; set; }
+    }
+}

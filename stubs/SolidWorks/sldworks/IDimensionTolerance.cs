@@ -1,0 +1,9 @@
+// Stand-in for the SolidWorks API interface IDimensionTolerance (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IDimensionTolerance
+    {
+        bool SetFitValues(string HoleFit, string ShaftFit);
+        int Type { get; set; }
+    }
+}

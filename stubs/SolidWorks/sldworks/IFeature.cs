@@ -1,0 +1,10 @@
+// Stand-in for the SolidWorks API interface IFeature (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IFeature
+    {
+        string GetTypeName2();
+        string Name { get; set; }
+        bool Select2(bool Append, int Mark);
+    }
+}

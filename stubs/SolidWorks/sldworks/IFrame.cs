@@ -1,0 +1,8 @@
+// Stand-in for the SolidWorks API interface IFrame (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IFrame
+    {
+        int GetHWnd();
+    }
+}

@@ -1,0 +1,22 @@
+// Stand-in for the SolidWorks API interface IModelDoc2 (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IModelDoc2
+    {
+        void ClearSelection2(bool All);
+        bool DeleteSelection(bool Confirm);
+        bool EditRebuild3();
+        ModelDocExtension Extension { get; }
+        bool ForceRebuild3(bool TopOnly);
+        object GetNext();
+        string GetPathName();
+        string GetTitle();
+        int GetType();
+        int GetUserPreferenceIntegerValue(int UserPreferenceValue);
+        bool IsOpenedViewOnly();
+        bool Save3(int Options, ref int Errors, ref int Warnings);
+        bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
+        object SelectionManager { get; }
+        void SetSaveFlag();
+    }
+}

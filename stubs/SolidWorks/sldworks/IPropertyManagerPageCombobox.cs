@@ -1,0 +1,9 @@
+// Stand-in for the SolidWorks API interface IPropertyManagerPageCombobox (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IPropertyManagerPageCombobox
+    {
+        void AddItems(object Texts);
+        short CurrentSelection { get; set; }
+    }
+}

@@ -1,0 +1,11 @@
+// Stand-in for the SolidWorks API interface IPropertyManagerPageControl (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IPropertyManagerPageControl
+    {
+        bool Enabled { get; set; }
+        short Height { get; set; }
+        int Id { get; }
+        short Width { get; set; }
+    }
+}

@@ -1,0 +1,9 @@
+// Stand-in for the SolidWorks API interface IPropertyManagerPageLabel (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IPropertyManagerPageLabel
+    {
+        string Caption { get; set; }
+        bool SetLineTypeColorsByName2(string Bitmap, string MaskBitmap);
+    }
+}

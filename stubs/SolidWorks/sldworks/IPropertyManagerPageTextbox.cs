@@ -1,0 +1,8 @@
+// Stand-in for the SolidWorks API interface IPropertyManagerPageTextbox (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IPropertyManagerPageTextbox
+    {
+        string Text { get; set; }
+    }
+}

@@ -1,0 +1,12 @@
+// Stand-in for the SolidWorks API interface ISelectionMgr (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface ISelectionMgr
+    {
+        object GetSelectedObject6(int Index, int Mark);
+        int GetSelectedObjectCount2(int Mark);
+        View GetSelectedObjectsDrawingView2(int Index, int Mark);
+        int GetSelectedObjectType3(int Index, int Mark);
+        object GetSelectionPoint2(int Index, int Mark);
+    }
+}

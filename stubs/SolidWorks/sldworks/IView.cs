@@ -1,0 +1,12 @@
+// Stand-in for the SolidWorks API interface IView (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IView
+    {
+        object GetFirstDisplayDimension5();
+        TableAnnotation GetFirstTableAnnotation();
+        string GetName2();
+        object GetNextView();
+        ModelDoc2 ReferencedDocument { get; }
+    }
+}

@@ -1,0 +1,16 @@
+// Stand-in for the SolidWorks API enumeration swSelectType_e (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.swconst
+{
+    public enum swSelectType_e
+    {
+        swSelNOTHING = 0,
+        swSelGTOLS = 13,
+        swSelDIMENSIONS = 14,
+        swSelNOTES = 15,
+        swSelSHEETS = 19,
+        swSelSFSYMBOLS = 35,
+        swSelDATUMTAGS = 36,
+        swSelWELDS = 38,
+        swSelDTMTARGS = 40,
+    }
+}
