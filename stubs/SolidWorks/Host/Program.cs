@@ -1,6 +1,6 @@
 // SwHost: does the SolidWorks host's part for an add-in on the stand-in application
 // (stubs/SolidWorks): loads the add-in, connects it, opens documents, calls command callbacks by
-// name, closes an open PropertyManager page with OK, saves the documents the add-in changed,
+// name, closes an open PropertyManager page and the add-in's dialogs with OK (--ok), saves the documents the add-in changed,
 // prints what the add-in registered and changed, and disconnects it.
 //   SwHost <addin.dll> [--open <document>]... [--run <callback>]... [--ok] [--show]
 //   SwHost --register   (writes the keys an installation writes)
@@ -54,6 +54,8 @@ namespace SwHost
                 Console.Error.WriteLine("no COM-visible class implementing SwAddin in " + args[0]);
                 return 1;
             }
+            if (ok)
+                AnswerDialogs();
             var app = new SwApplication();
             var addin = (ISwAddin)Activator.CreateInstance(addinType);
             bool connected = addin.ConnectToSW(app, Cookie);
@@ -108,6 +110,25 @@ namespace SwHost
                 Console.WriteLine("DisconnectFromSW failed: " + (ex.InnerException ?? ex).Message);
             }
             return connected ? 0 : 1;
+        }
+
+        /// <summary>With --ok, a modal dialog that the add-in opens is answered with its OK (accept)
+        /// button, or closed where it has none, as the user would.</summary>
+        private static void AnswerDialogs()
+        {
+            var timer = new Timer { Interval = 200 };
+            timer.Tick += (sender, e) =>
+            {
+                foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList())
+                {
+                    Console.WriteLine("dialog " + form.Text + " answered with OK");
+                    if (form.AcceptButton != null)
+                        form.AcceptButton.PerformClick();
+                    else
+                        form.Close();
+                }
+            };
+            timer.Start();
         }
 
         private static void PrintDocument(SwDocument document)

@@ -45,6 +45,12 @@ namespace SolidWorks.Interop.Impl
 
         public List<SwPropertyManagerPage> Pages { get; } = new List<SwPropertyManagerPage>();
 
+        /// <summary>System options (swUserPreferenceStringValue_e): 46 decimal separator.</summary>
+        public Dictionary<int, string> UserPreferenceStrings { get; } = new Dictionary<int, string> { [46] = "." };
+
+        /// <summary>System options (swUserPreferenceToggle_e): 82 use the system's decimal separator.</summary>
+        public Dictionary<int, bool> UserPreferenceToggles { get; } = new Dictionary<int, bool> { [82] = true };
+
         /// <summary>Major release counted from 1992 (31 = 2023), as RevisionNumber reports it.</summary>
         public string Revision { get; set; } = "31.1.0";
 
@@ -107,9 +113,9 @@ namespace SolidWorks.Interop.Impl
             return "";
         }
 
-        public string GetUserPreferenceStringValue(int UserPreference) => "";
+        public string GetUserPreferenceStringValue(int UserPreference) => UserPreferenceStrings.TryGetValue(UserPreference, out string value) ? value : "";
 
-        public bool GetUserPreferenceToggle(int UserPreferenceValue) => false;
+        public bool GetUserPreferenceToggle(int UserPreferenceValue) => UserPreferenceToggles.TryGetValue(UserPreferenceValue, out bool value) && value;
 
         internal SwDocument NextDocument(SwDocument document)
         {

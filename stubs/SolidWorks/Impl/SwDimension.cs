@@ -27,12 +27,12 @@ namespace SolidWorks.Interop.Impl
 
         public double GetSystemValue2(string Config_name) => Data.Value;
 
-        /// <summary>The shaft fit and the hole fit as one text "shaft.hole"; "" without a fit.</summary>
+        /// <summary>The fits as one text "shaft/hole" (lower/upper); "" without a fit.</summary>
         public string GetToleranceFitValues()
         {
             if (string.IsNullOrEmpty(Data.HoleFit) && string.IsNullOrEmpty(Data.ShaftFit))
                 return "";
-            return Data.ShaftFit + "." + Data.HoleFit;
+            return Data.ShaftFit + "/" + Data.HoleFit;
         }
 
         public int GetToleranceType() => Data.ToleranceType;

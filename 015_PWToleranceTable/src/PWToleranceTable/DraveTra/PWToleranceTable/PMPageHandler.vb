@@ -222,7 +222,9 @@ Public Class PMPageHandler
     End Sub
 
     Public Sub OnTextboxChanged(ByVal id As Integer, ByVal text As String) Implements PropertyManagerPage2Handler8.OnTextboxChanged
-
+        If id = m_swAddin.getppage.templatepathID Then
+            m_swAddin.gettoltab.getoptions.OptTemplatePath = text
+        End If
     End Sub
 
     Public Sub AfterActivation() Implements PropertyManagerPage2Handler8.AfterActivation

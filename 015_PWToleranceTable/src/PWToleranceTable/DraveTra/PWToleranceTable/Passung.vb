@@ -242,11 +242,11 @@ Public Class Passung
         If Not mSwApp.gettoltab.upperisvalid Then mSwApp.gettoltab.obencs = ""
 
         'oldfitvalues
-        oldfitvalues.Replace("/", "")
+        oldfitvalues = oldfitvalues.Replace("/", "")
 
         'newfitvalues
         newfitvalues = mSwApp.gettoltab.untencs & "/" & mSwApp.gettoltab.obencs
-        newfitvalues.Replace("/", "")
+        newfitvalues = newfitvalues.Replace("/", "")
 
         Me.Close()
 

@@ -350,12 +350,12 @@ LoadAtStartup:=True)>
             DetachEventHandlers()
 
             ' Released only after RemoveCommandMgr, which still uses the command manager.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(MyTtbCmdMgr)
+            If System.Runtime.InteropServices.Marshal.IsComObject(MyTtbCmdMgr) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(MyTtbCmdMgr)
             MyTtbCmdMgr = Nothing
 
             ' Released after DetachEventHandlers, the last step that may use the application
             ' object.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(iSwApp)
+            If System.Runtime.InteropServices.Marshal.IsComObject(iSwApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(iSwApp)
             iSwApp = Nothing
 
             ' DetachEventHandlers normally empties the table through each handler; Clear drops

@@ -1183,7 +1183,7 @@ Public Class cTolTab
         Dim laenge_a1 As String = ""
         Dim laenge_a2 As String = ""
         Dim tmpstring As String = dimformatedstr
-        Dim lenWord As Integer = sToleranceFitValues.IndexOf(".")
+        Dim lenWord As Integer = sToleranceFitValues.IndexOf("/")
         Dim lenlength As String = sToleranceFitValues.Length
 
 
@@ -1371,7 +1371,7 @@ Public Class cTolTab
             precfmt = "n" & precision.ToString()
             ' swDim is released here, after its last use, so any further read of it must move
             ' above this line.
-            Marshal.ReleaseComObject(swDim)
+            If Marshal.IsComObject(swDim) Then Marshal.ReleaseComObject(swDim)
             swDim = Nothing
             Dim blnChangeTableperDim As Boolean = ddimobj.IsHoleCallout()
             holecalloutvars = Nothing
@@ -1747,7 +1747,7 @@ Public Class cTolTab
                         swDisplayDimension = swNext
                     End While
                     If (Not swDisplayDimension Is Nothing) Then
-                        Marshal.ReleaseComObject(swDisplayDimension)
+                        If Marshal.IsComObject(swDisplayDimension) Then Marshal.ReleaseComObject(swDisplayDimension)
                     End If
                     swDisplayDimension = Nothing
 
@@ -1757,11 +1757,11 @@ Public Class cTolTab
             End Try
             'Cleanup
             If (Not swNext Is Nothing) Then
-                Marshal.ReleaseComObject(swNext)
+                If Marshal.IsComObject(swNext) Then Marshal.ReleaseComObject(swNext)
             End If
             swNext = Nothing
             If (Not swDisplayDimension Is Nothing) Then
-                Marshal.ReleaseComObject(swDisplayDimension)
+                If Marshal.IsComObject(swDisplayDimension) Then Marshal.ReleaseComObject(swDisplayDimension)
             End If
 
             swDisplayDimension = Nothing
@@ -1787,9 +1787,6 @@ Public Class cTolTab
                     ' length, becomes ioffset_dez, the pad width of the code column.
                     swTableAnnotation = insertTableAnnotationD(swDrawing, Boffset, iBoffset_dez, i_Boffset_gro, cc, unterscheidungsliste)
                 End If
-            Else
-
-                Call DeleteTable(False)
             End If
 
             swDrawing = Nothing
@@ -2201,7 +2198,7 @@ Public Class cTolTab
                 ' No row is inserted after the last entry, so no empty row is left at the end.
                 If irow < Unterscheidungsliste.Count - 1 Then
                     If i_rowlaufr > 0 Then
-                        i_haupttabellenhandle.InsertRow(swTableItemInsertPosition_e.swTableItemInsertPosition_After, 0)
+                        i_haupttabellenhandle.InsertRow(swTableItemInsertPosition_e.swTableItemInsertPosition_After, irow + 1 + i_header)
                     Else
                         i_haupttabellenhandle.InsertRow(swTableItemInsertPosition_e.swTableItemInsertPosition_First, 0)
                     End If
@@ -2529,8 +2526,7 @@ Public Class cTolTab
 
             If bFound Then
                 ' bUpdateCheck makes insertTableAnnotation only build and sort the entries into
-                ' preCheckdimval and run DeleteTable(False) instead of inserting. It is reset
-                ' right after the call.
+                ' preCheckdimval instead of inserting. It is reset right after the call.
                 bUpdateCheck = True
                 _tAnndbl = insertTableAnnotation(position, iBoffset, preCheckdimval)
                 bUpdateCheck = False
