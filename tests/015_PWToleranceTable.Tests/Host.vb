@@ -17,6 +17,7 @@ Public Class Host
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "PWToleranceTable.Tests", Guid.NewGuid().ToString("N"))
     Private ReadOnly timer As New Timer With {.Interval = 100}
     Private dialogAction As Action(Of Form)
+    Private ReadOnly savedSettings As Dictionary(Of String, Object) = ReadSettings()
 
     ''' <summary>Options as the user left them; the licence server at 127.0.0.1 (it refuses).</summary>
     Public Sub New(Optional autoOpen As Boolean = False)
@@ -92,9 +93,21 @@ Public Class Host
         Return file
     End Function
 
+    ''' <summary>The user's options, put back after the test.</summary>
+    Private Shared Function ReadSettings() As Dictionary(Of String, Object)
+        Using key = Registry.CurrentUser.OpenSubKey("Software\DraveTra\PWToleranceTable\Settings")
+            If key Is Nothing Then Return New Dictionary(Of String, Object)
+            Return key.GetValueNames().ToDictionary(Function(name) name, Function(name) key.GetValue(name))
+        End Using
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         timer.Stop()
         Addin.DisconnectFromSW()
+        Registry.CurrentUser.DeleteSubKeyTree("Software\DraveTra\PWToleranceTable\Settings", False)
+        For Each pair In savedSettings
+            Registry.SetValue(Settings, pair.Key, pair.Value)
+        Next
         Directory.Delete(Folder, True)
     End Sub
 End Class
