@@ -257,13 +257,7 @@ namespace DraveTraLibrary.Interface
                 msg = EnglishErrors ? "Error: No license server set." : "Fehler: Kein Lizenzserver eingestellt.";
                 return false;
             }
-            string serial = "";
-            using (RegistryKey key = Registry.CurrentUser.OpenSubKey(REGISTRY_LICENSES + LicenseProduct))
-                if (key != null)
-                    serial = Convert.ToString(key.GetValue("Serial", ""));
-            string hash = Regex.Replace(Hash(serial + "RETURN_HASH_SALT_PLACEHOLDER" + LicenseProduct), "[^A-Za-z0-9]", "");
-            string answer = AskServer("http://" + serverIP + "/PWNetzwerklizenz/Activate.aspx?HASH=" + hash + "&SERIAL=" + serial + "&Product=" + LicenseProduct
-                + "&PRODUCTVERSION=" + Uri.EscapeDataString(version) + "&ISRETURN=0&EnglishErrors=" + EnglishErrors);
+            string answer = AskServer(ServerUrl(serverIP, false));
             string[] parts = answer.Split(';');
             if (parts.Length >= 2 && parts[1] == "true")
             {
@@ -275,15 +269,25 @@ namespace DraveTraLibrary.Interface
             return false;
         }
 
+        /// <summary>The licence server's address for taking (isReturn false) or giving back a
+        /// floating licence, with the serial and hash as the suite's licence tools send them.</summary>
+        private string ServerUrl(string serverIP, bool isReturn)
+        {
+            string serial = "";
+            using (RegistryKey key = Registry.CurrentUser.OpenSubKey(REGISTRY_LICENSES + LicenseProduct))
+                if (key != null)
+                    serial = Convert.ToString(key.GetValue("Serial", ""));
+            string hash = Regex.Replace(Hash(serial + "RETURN_HASH_SALT_PLACEHOLDER" + LicenseProduct), "[^A-Za-z0-9]", "");
+            return "http://" + serverIP + "/PWNetzwerklizenz/Activate.aspx?HASH=" + hash + "&SERIAL=" + serial + "&Product=" + LicenseProduct
+                + "&PRODUCTVERSION=" + Uri.EscapeDataString(version) + "&ISRETURN=" + (isReturn ? "1" : "0") + "&EnglishErrors=" + EnglishErrors;
+        }
+
         /// <summary>Gives a floating licence taken from the server back.</summary>
         public void ReturnFloatingLicense()
         {
             if (!floatingLicense)
                 return;
-            string serverIP = GetServerIP();
-            string hash = Regex.Replace(Hash("RETURN_HASH_SALT_PLACEHOLDER" + LicenseProduct), "[^A-Za-z0-9]", "");
-            AskServer("http://" + serverIP + "/PWNetzwerklizenz/Activate.aspx?HASH=" + hash + "&SERIAL=&Product=" + LicenseProduct
-                + "&PRODUCTVERSION=" + Uri.EscapeDataString(version) + "&ISRETURN=1&EnglishErrors=" + EnglishErrors);
+            AskServer(ServerUrl(GetServerIP(), true));
             floatingLicense = false;
         }
 

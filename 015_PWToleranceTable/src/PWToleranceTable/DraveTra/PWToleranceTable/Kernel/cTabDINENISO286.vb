@@ -3,8 +3,10 @@ Namespace PWToleranceTable.DraveTra.PWToleranceTable.Kernel
     ''' ISO 286-1 (DIN EN ISO 286-1) data for sizes up to 3150 mm.
     ''' grundtol(size range, grade): standard tolerance in 0.1 um, grades IT01, IT0, IT1 ... IT18
     ''' (index 0 ... 19), size ranges 0-3, 3-6, 6-10, 10-18, 18-30, 30-50, 50-80, 80-120, 120-180, 180-250, 250-315, 315-400, 400-500, 500-630, 630-800, 800-1000, 1000-1250, 1250-1600, 1600-2000, 2000-2500, 2500-3150 mm (index 0 ... 20); -1 = no value.
-    ''' grundabm (holes) and grundabmw (shafts): fundamental deviation in um by deviation type and
-    ''' size range; -1 = no value.
+    ''' grundabm (holes) and grundabmw (shafts): fundamental deviation in um by deviation type
+    ''' (typ 0 ... 107, as cTolTab numbers them) and fine size range (0 ... 40: 0-3, 3-6, 6-10,
+    ''' 10-14, 14-18, ... 2800-3150 mm); -1 = no value, which cTolTab reports as an invalid fit.
+    ''' The deviation values are not entered yet, so every fit is reported as invalid.
     ''' </summary>
     Friend NotInheritable Class cTabDINENISO286
         Friend Shared ReadOnly grundtol(,) As Double = {
@@ -31,9 +33,9 @@ Namespace PWToleranceTable.DraveTra.PWToleranceTable.Kernel
             {-1, -1, 260, 360, 500, 680, 960, 1350, 2100, 3300, 5400, 8600, 13500, 21000, 33000, 54000, 86000, 135000, 210000, 330000}
         }
 
-        Friend Shared ReadOnly grundabm(,) As Double = NoValues(70, 32)
+        Friend Shared ReadOnly grundabm(,) As Double = NoValues(108, 41)
 
-        Friend Shared ReadOnly grundabmw(,) As Double = NoValues(70, 32)
+        Friend Shared ReadOnly grundabmw(,) As Double = NoValues(108, 41)
 
         Friend Shared Function NoValues(ByVal types As Integer, ByVal ranges As Integer) As Double(,)
             Dim values(types - 1, ranges - 1) As Double
