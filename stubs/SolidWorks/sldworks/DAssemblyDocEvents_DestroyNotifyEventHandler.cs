@@ -1,4 +1,4 @@
-// Stand-in for the SolidWorks API interface DAssemblyDocEvents_DestroyNotifyEventHandler (see README.md: stubs/SolidWorks).
+// Stand-in for the SolidWorks API event delegate DAssemblyDocEvents_DestroyNotifyEventHandler (see README.md: stubs/SolidWorks).
 namespace SolidWorks.Interop.sldworks
 {
     public delegate int DAssemblyDocEvents_DestroyNotifyEventHandler();

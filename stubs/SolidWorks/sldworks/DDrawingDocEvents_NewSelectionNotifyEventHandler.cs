@@ -1,4 +1,4 @@
-// Stand-in for the SolidWorks API interface DDrawingDocEvents_NewSelectionNotifyEventHandler (see README.md: stubs/SolidWorks).
+// Stand-in for the SolidWorks API event delegate DDrawingDocEvents_NewSelectionNotifyEventHandler (see README.md: stubs/SolidWorks).
 namespace SolidWorks.Interop.sldworks
 {
     public delegate int DDrawingDocEvents_NewSelectionNotifyEventHandler();

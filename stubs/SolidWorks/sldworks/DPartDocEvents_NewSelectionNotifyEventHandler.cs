@@ -1,4 +1,4 @@
-// Stand-in for the SolidWorks API interface DPartDocEvents_NewSelectionNotifyEventHandler (see README.md: stubs/SolidWorks).
+// Stand-in for the SolidWorks API event delegate DPartDocEvents_NewSelectionNotifyEventHandler (see README.md: stubs/SolidWorks).
 namespace SolidWorks.Interop.sldworks
 {
     public delegate int DPartDocEvents_NewSelectionNotifyEventHandler();

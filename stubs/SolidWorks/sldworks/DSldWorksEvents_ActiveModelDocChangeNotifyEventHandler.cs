@@ -1,4 +1,4 @@
-// Stand-in for the SolidWorks API interface DSldWorksEvents_ActiveModelDocChangeNotifyEventHandler (see README.md: stubs/SolidWorks).
+// Stand-in for the SolidWorks API event delegate DSldWorksEvents_ActiveModelDocChangeNotifyEventHandler (see README.md: stubs/SolidWorks).
 namespace SolidWorks.Interop.sldworks
 {
     public delegate int DSldWorksEvents_ActiveModelDocChangeNotifyEventHandler();

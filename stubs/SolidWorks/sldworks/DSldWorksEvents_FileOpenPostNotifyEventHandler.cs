@@ -1,4 +1,4 @@
-// Stand-in for the SolidWorks API interface DSldWorksEvents_FileOpenPostNotifyEventHandler (see README.md: stubs/SolidWorks).
+// Stand-in for the SolidWorks API event delegate DSldWorksEvents_FileOpenPostNotifyEventHandler (see README.md: stubs/SolidWorks).
 namespace SolidWorks.Interop.sldworks
 {
     public delegate int DSldWorksEvents_FileOpenPostNotifyEventHandler(string FileName);
