@@ -1,6 +1,7 @@
 // Stand-in for a SolidWorks PropertyManagerPage2: records its groups and controls; Show does not
 // block, and Close(okay) ends it as the user's OK or Cancel does, calling the handler's OnClose
 // and AfterClose.
+using System;
 using System.Collections.Generic;
 using System.Linq;
 using SolidWorks.Interop.sldworks;
@@ -37,18 +38,26 @@ namespace SolidWorks.Interop.Impl
             if (!Shown)
                 return;
             Shown = false;
-            var handler = Handler as IPropertyManagerPage2Handler8;
             int reason = (int)(okay ? swPropertyManagerPageClose_e.swPropertyManagerPageClose_Okay : swPropertyManagerPageClose_e.swPropertyManagerPageClose_Cancel);
-            handler?.OnClose(reason);
-            handler?.AfterClose();
+            Raise(h => h.OnClose(reason), h => h.OnClose(reason));
+            Raise(h => h.AfterClose(), h => h.AfterClose());
         }
 
         public SwPropertyManagerPageControl Control(int id) => Controls.FirstOrDefault(c => c.Id == id);
 
+        /// <summary>Calls the page's handler through the handler interface it implements.</summary>
+        internal void Raise(Action<IPropertyManagerPage2Handler8> handler8, Action<IPropertyManagerPage2Handler9> handler9)
+        {
+            if (Handler is IPropertyManagerPage2Handler9 h9)
+                handler9(h9);
+            else if (Handler is IPropertyManagerPage2Handler8 h8)
+                handler8(h8);
+        }
+
         public int Show()
         {
             Shown = true;
-            (Handler as IPropertyManagerPage2Handler8)?.AfterActivation();
+            Raise(h => h.AfterActivation(), h => h.AfterActivation());
             return 0;
         }
     }

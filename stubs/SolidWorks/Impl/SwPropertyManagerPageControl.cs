@@ -37,15 +37,13 @@ namespace SolidWorks.Interop.Impl
         public double Value { get; set; }
         public short Width { get; set; }
 
-        private IPropertyManagerPage2Handler8 Handler => page.Handler as IPropertyManagerPage2Handler8;
-
         public void AddItems(object Texts) => Items.AddRange((string[])Texts);
 
         /// <summary>The user chooses an item of a combo box.</summary>
         public void Choose(int item)
         {
             CurrentSelection = (short)item;
-            Handler?.OnComboboxSelectionChanged(Id, item);
+            page.Raise(h => h.OnComboboxSelectionChanged(Id, item), h => h.OnComboboxSelectionChanged(Id, item));
         }
 
         /// <summary>The user clicks the control: a check box toggles, an option is set, a button is pressed.</summary>
@@ -55,14 +53,14 @@ namespace SolidWorks.Interop.Impl
             {
                 case swPropertyManagerPageControlType_e.swControlType_Checkbox:
                     Checked = !Checked;
-                    Handler?.OnCheckboxCheck(Id, Checked);
+                    page.Raise(h => h.OnCheckboxCheck(Id, Checked), h => h.OnCheckboxCheck(Id, Checked));
                     break;
                 case swPropertyManagerPageControlType_e.swControlType_Option:
                     Checked = true;
-                    Handler?.OnOptionCheck(Id);
+                    page.Raise(h => h.OnOptionCheck(Id), h => h.OnOptionCheck(Id));
                     break;
                 default:
-                    Handler?.OnButtonPress(Id);
+                    page.Raise(h => h.OnButtonPress(Id), h => h.OnButtonPress(Id));
                     break;
             }
         }
@@ -83,7 +81,7 @@ namespace SolidWorks.Interop.Impl
         public void Type(string text)
         {
             Text = text;
-            Handler?.OnTextboxChanged(Id, text);
+            page.Raise(h => h.OnTextboxChanged(Id, text), h => h.OnTextboxChanged(Id, text));
         }
     }
 }
