@@ -17,6 +17,7 @@ Public Class Host
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "PWToleranceTable.Tests", Guid.NewGuid().ToString("N"))
     Private ReadOnly timer As New Timer With {.Interval = 100}
     Private dialogAction As Action(Of Form)
+    Private ReadOnly dataFiles As New List(Of String)
     Private ReadOnly savedSettings As Dictionary(Of String, Object) = ReadSettings()
 
     ''' <summary>Options as the user left them; the licence server at 127.0.0.1 (it refuses).</summary>
@@ -93,6 +94,12 @@ Public Class Host
         Return file
     End Function
 
+    ''' <summary>A file in the add-in's data folder, removed after the test.</summary>
+    Public Sub WriteData(file As String, ParamArray lines As String())
+        IO.File.WriteAllLines(file, lines)
+        dataFiles.Add(file)
+    End Sub
+
     ''' <summary>The user's options, put back after the test.</summary>
     Private Shared Function ReadSettings() As Dictionary(Of String, Object)
         Using key = Registry.CurrentUser.OpenSubKey("Software\DraveTra\PWToleranceTable\Settings")
@@ -108,6 +115,7 @@ Public Class Host
         For Each pair In savedSettings
             Registry.SetValue(Settings, pair.Key, pair.Value)
         Next
+        dataFiles.ForEach(AddressOf IO.File.Delete)
         Directory.Delete(Folder, True)
     End Sub
 End Class

@@ -79,8 +79,8 @@ Public Class Jobs
     Public Sub EditFitWritesTheDialogsFitsOnOk()
         Using host As New Host()
             Dim dataFolder = host.Addin.gettoltab.getoptions.OptDataFolder
-            File.WriteAllLines(Path.Combine(dataFolder, "UpperIT.txt"), {"; upper", "7H", "8H"})
-            File.WriteAllLines(Path.Combine(dataFolder, "LowerIT.txt"), {"; lower", "6g", "7f"})
+            host.WriteData(Path.Combine(dataFolder, "UpperIT.txt"), "; upper", "7H", "8H")
+            host.WriteData(Path.Combine(dataFolder, "LowerIT.txt"), "; lower", "6g", "7f")
             Dim document = host.Open(Host.Drawing())
             Dim view = CType(document.GetFirstView(), SwView).GetNextView()
             Dim dimension = CType(view, SwView).GetFirstDisplayDimension5()
