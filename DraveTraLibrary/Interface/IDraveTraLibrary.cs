@@ -13,7 +13,7 @@ namespace DraveTraLibrary.Interface
         string GetINIFileEntryValue(string section, string key);
         int GetSWXVersion();
         bool IsBetaVersion(ref bool isBeta);
-        bool IsValidSWXVersion(ref object[] errors, string product, bool silent, int minimumMajor);
+        bool IsValidSWXVersion(ref object[] errors, string product, bool silent, int flags);
         bool LoadINIFile(string path);
         void PWAddinManagerMarkReload();
         void ReturnFloatingLicense();

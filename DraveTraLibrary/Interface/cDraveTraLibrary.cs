@@ -208,12 +208,13 @@ namespace DraveTraLibrary.Interface
             return true;
         }
 
-        /// <summary>False where the host's release is older than minimumMajor or outside the
-        /// releases the library supports; errors then holds the reason (also shown unless silent).</summary>
-        public bool IsValidSWXVersion(ref object[] errors, string product, bool silent, int minimumMajor)
+        /// <summary>False where the host's release is outside the releases the library supports;
+        /// errors then holds the reason (also shown unless silent). The callers pass 2 (or a
+        /// licence module) as flags; the check does not depend on it.</summary>
+        public bool IsValidSWXVersion(ref object[] errors, string product, bool silent, int flags)
         {
             int major = GetSWXMajor();
-            if (major >= Math.Max(minimumMajor, SWX_MAJOR_MIN) && major <= SWX_MAJOR_MAX)
+            if (major >= SWX_MAJOR_MIN && major <= SWX_MAJOR_MAX)
             {
                 errors = new object[0];
                 return true;
