@@ -175,4 +175,12 @@ Public Class Jobs
             Assert.Empty(document.Data.Sheets(0).Tables)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub DoesNotLoadInAnUnsupportedRelease()
+        Dim app As New SwApplication With {.Revision = "18.0.0"}
+        Assert.False(New SwAddin().ConnectToSW(app, 1))
+        Assert.Empty(CType(app.GetCommandManager(1), SwCommandManager).Groups)
+        Assert.Contains(app.Messages, Function(m) m.Contains("2010"))
+    End Sub
 End Class
