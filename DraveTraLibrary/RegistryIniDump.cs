@@ -22,7 +22,7 @@ namespace DraveTraLibrary
                         return false;
                     List<string> order = new List<string>();
                     Dictionary<string, List<KeyValuePair<string, string>>> sections = new Dictionary<string, List<KeyValuePair<string, string>>>(StringComparer.OrdinalIgnoreCase);
-                    Collect(root, order, sections);
+                    Collect(root, regPath.TrimEnd('\\').Substring(regPath.TrimEnd('\\').LastIndexOf('\\') + 1), order, sections);
 
                     StringBuilder text = new StringBuilder();
                     foreach (string section in order)
@@ -42,9 +42,8 @@ namespace DraveTraLibrary
             }
         }
 
-        private static void Collect(RegistryKey key, List<string> order, Dictionary<string, List<KeyValuePair<string, string>>> sections)
+        private static void Collect(RegistryKey key, string name, List<string> order, Dictionary<string, List<KeyValuePair<string, string>>> sections)
         {
-            string name = key.Name.Substring(key.Name.LastIndexOf('\\') + 1);
             List<KeyValuePair<string, string>> entries;
             if (!sections.TryGetValue(name, out entries))
             {
@@ -63,7 +62,7 @@ namespace DraveTraLibrary
                 using (RegistryKey subKey = key.OpenSubKey(subKeyName))
                 {
                     if (subKey != null)
-                        Collect(subKey, order, sections);
+                        Collect(subKey, subKeyName, order, sections);
                 }
             }
         }

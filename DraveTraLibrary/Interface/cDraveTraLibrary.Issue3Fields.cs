@@ -1,5 +1,10 @@
-// TEMPORARY, branch issue4 only: stands for the fields that issue3's cDraveTraLibrary.cs declares,
-// so that cDraveTraLibrary.Part2.cs compiles here. The lead drops this file at the merge.
+// TEMPORARY, branch issue4 only: stands for what issue3's cDraveTraLibrary.cs declares (its
+// fields, constructor, LoadINIFile and GetINIFileEntryValue, in issue3's form, LoadINIFile
+// reading case-insensitively), so that
+// cDraveTraLibrary.Part2.cs and its tests compile here. The lead drops this file at the merge.
+using System;
+using System.IO;
+using IniParser;
 using IniParser.Model;
 
 namespace DraveTraLibrary.Interface
@@ -8,5 +13,36 @@ namespace DraveTraLibrary.Interface
     {
         private IniData iniData;
         private readonly string productName;
+
+        public cDraveTraLibrary(object swApp, bool languageFlag, string appKey, string version, string productName, string folder, string extra)
+        {
+            this.productName = productName;
+        }
+
+        public bool LoadINIFile(string path)
+        {
+            if (string.IsNullOrEmpty(path) || !File.Exists(path))
+                return false;
+            try
+            {
+                // Sections and keys match in any letter case, as Windows reads INI files (and Mono
+                // keeps registry key names in lower case, so a dump's sections are lower case).
+                FileIniDataParser parser = new FileIniDataParser();
+                parser.Parser.Configuration.CaseInsensitive = true;
+                iniData = parser.ReadFile(path);
+                return true;
+            }
+            catch (Exception)
+            {
+                return false;
+            }
+        }
+
+        public string GetINIFileEntryValue(string section, string key)
+        {
+            if (iniData == null || !iniData.Sections.ContainsSection(section))
+                return "";
+            return iniData[section][key] ?? "";
+        }
     }
 }
