@@ -1,6 +1,6 @@
 // TEMPORARY, branch issue4 only: stands for what issue3's cDraveTraLibrary.cs declares (its
-// fields, constructor, LoadINIFile and GetINIFileEntryValue, in issue3's form, LoadINIFile
-// reading case-insensitively), so that
+// fields, constructor, GetDataPath, LoadINIFile and GetINIFileEntryValue, in issue3's form, with
+// GetDataPath taking a folder set by SetDataPath first and LoadINIFile reading case-insensitively), so that
 // cDraveTraLibrary.Part2.cs and its tests compile here. The lead drops this file at the merge.
 using System;
 using System.IO;
@@ -17,6 +17,15 @@ namespace DraveTraLibrary.Interface
         public cDraveTraLibrary(object swApp, bool languageFlag, string appKey, string version, string productName, string folder, string extra)
         {
             this.productName = productName;
+        }
+
+        public bool GetDataPath(string key, ref string path)
+        {
+            string setPath = DataPathSetting.Read(key);
+            string dataPath = setPath != "" ? setPath : Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "DraveTra", key);
+            Directory.CreateDirectory(dataPath);
+            path = dataPath;
+            return true;
         }
 
         public bool LoadINIFile(string path)

@@ -5,7 +5,7 @@ namespace DraveTraLibrary.Interface
 {
     /// <summary>The INI listing, registry dump, data-path setting and version texts of the
     /// library object (the rest of the class is in cDraveTraLibrary.cs).</summary>
-    public partial class cDraveTraLibrary
+    public partial class cDraveTraLibrary : IDraveTraLibrary
     {
         /// <summary>The loaded INI file's section names, null when no file is loaded.</summary>
         public ArrayList GetINISections()
@@ -39,6 +39,13 @@ namespace DraveTraLibrary.Interface
         public bool CreateINIFileFromRegistryPath(string regPath, string iniFile)
         {
             return RegistryIniDump.Write(regPath, iniFile);
+        }
+
+        /// <summary>The data folder of a kind: the folder named like the kind without its
+        /// leading "e" (eTemplate: "Template"), as GetDataPath hands it out for that key.</summary>
+        public bool GetDataPath(eDataPath kind, ref string path)
+        {
+            return GetDataPath(kind.ToString().Substring(1), ref path);
         }
 
         /// <summary>Moves the data folder of key to path; GetDataPath hands it out from then on.</summary>
