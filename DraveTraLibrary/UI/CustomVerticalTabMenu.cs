@@ -61,9 +61,24 @@ namespace DraveTraLibrary.UI
             usedTabControl.SizeMode = TabSizeMode.Fixed;
         }
 
+        protected override void OnLoad(EventArgs e)
+        {
+            base.OnLoad(e);
+            BuildButtons();
+        }
+
         private void UsedTabControl_PagesChanged(object sender, ControlEventArgs e)
         {
             BuildButtons();
+        }
+
+        private void Page_TextChanged(object sender, EventArgs e)
+        {
+            foreach (Control control in panel.Controls)
+            {
+                if (control.Tag == sender)
+                    control.Text = ((TabPage)sender).Text;
+            }
         }
 
         private void UsedTabControl_SelectedIndexChanged(object sender, EventArgs e)
@@ -78,6 +93,8 @@ namespace DraveTraLibrary.UI
                 return;
             foreach (TabPage page in usedTabControl.TabPages)
             {
+                page.TextChanged -= Page_TextChanged;
+                page.TextChanged += Page_TextChanged;
                 Button button = new Button { Text = page.Text, Tag = page, Width = Math.Max(panel.ClientSize.Width - 6, 60), Height = 30, FlatStyle = FlatStyle.Flat, TextAlign = ContentAlignment.MiddleLeft };
                 button.Click += MenuButton_Click;
                 panel.Controls.Add(button);
