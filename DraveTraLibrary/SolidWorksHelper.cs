@@ -21,7 +21,7 @@ namespace DraveTraLibrary
         /// Document Manager give it (5000 = 2012, 15000 = 2022). "" for numbers before 2000.</summary>
         public static string GetVersionYear(int version)
         {
-            if (version >= 8 && version < 1000)
+            if (version >= 8 && version < 100)
                 return (1992 + version).ToString(CultureInfo.InvariantCulture);
             if (version >= 6000)
                 return (2007 + version / 1000).ToString(CultureInfo.InvariantCulture);
