@@ -1,4 +1,5 @@
 using System;
+using System.Collections;
 using System.Globalization;
 using System.IO;
 using System.Net;
@@ -16,7 +17,7 @@ namespace DraveTraLibrary.Interface
     /// <summary>The shared library as one object per add-in: the licence of the product
     /// (registry layout and hashes of the suite, floating licence from the licence server), the
     /// host's version, the UI language, the data folder and INI settings.</summary>
-    public partial class cDraveTraLibrary : IDraveTraLibrary
+    public class cDraveTraLibrary : IDraveTraLibrary
     {
         public const string REGISTRY_LICENSES = @"Software\PWNetzlizenz\";
         /// <summary>Oldest and newest host release the library supports (major numbers, 1992 + n).</summary>
@@ -44,8 +45,9 @@ namespace DraveTraLibrary.Interface
             this.extra = extra ?? "";
         }
 
-        /// <summary>True where the messages are in English (the language flag asks for German).</summary>
-        public bool EnglishErrors => !languageFlag;
+        /// <summary>True where the messages are in English: the callers set the language flag
+        /// for every culture but German.</summary>
+        public bool EnglishErrors => languageFlag;
 
         /// <summary>The licence key name: "&lt;Product&gt;_&lt;Version&gt;".</summary>
         public string LicenseProduct => appKey.Replace(' ', '_');
@@ -74,7 +76,7 @@ namespace DraveTraLibrary.Interface
 
         public void ChangeCurrentLanguage()
         {
-            var culture = new CultureInfo(languageFlag ? "de-DE" : "en-US");
+            var culture = new CultureInfo(languageFlag ? "en-US" : "de-DE");
             Thread.CurrentThread.CurrentUICulture = culture;
         }
 
@@ -156,12 +158,29 @@ namespace DraveTraLibrary.Interface
             }
         }
 
-        /// <summary>The product's folder under CommonApplicationData, created on demand.</summary>
+        /// <summary>Dumps regPath (under HKEY_CURRENT_USER) with its subkeys into iniFile, in
+        /// sections that LoadINIFile and GetINIFileEntryValue read back.</summary>
+        public bool CreateINIFileFromRegistryPath(string regPath, string iniFile)
+        {
+            return RegistryIniDump.Write(regPath, iniFile);
+        }
+
+        /// <summary>The data folder of a kind: the folder named like the kind without its
+        /// leading "e" (eTemplate: "Template"), as GetDataPath hands it out for that key.</summary>
+        public bool GetDataPath(eDataPath kind, ref string path)
+        {
+            return GetDataPath(kind.ToString().Substring(1), ref path);
+        }
+
+        /// <summary>The folder set for key with SetDataPath, else the product's folder under
+        /// CommonApplicationData; created on demand.</summary>
         public bool GetDataPath(string key, ref string path)
         {
             try
             {
-                string dataPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "DraveTra", key.Replace('\\', Path.DirectorySeparatorChar));
+                string dataPath = DataPathSetting.Read(key);
+                if (dataPath == "")
+                    dataPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "DraveTra", key.Replace('\\', Path.DirectorySeparatorChar));
                 Directory.CreateDirectory(dataPath);
                 path = dataPath;
                 return true;
@@ -179,10 +198,53 @@ namespace DraveTraLibrary.Interface
             return iniData[section][key] ?? "";
         }
 
+        /// <summary>The loaded INI file's section names, null when no file is loaded.</summary>
+        public ArrayList GetINISections()
+        {
+            if (iniData == null)
+                return null;
+            ArrayList sections = new ArrayList();
+            foreach (SectionData section in iniData.Sections)
+                sections.Add(section.SectionName);
+            return sections;
+        }
+
+        /// <summary>Fills keys and values with the entries of section in the loaded INI file (in
+        /// file order, same index for key and value) and returns their count.</summary>
+        public int GetSectionKeysAndValues(string section, ref ArrayList keys, ref ArrayList values)
+        {
+            keys = new ArrayList();
+            values = new ArrayList();
+            if (iniData == null || !iniData.Sections.ContainsSection(section))
+                return 0;
+            foreach (KeyData entry in iniData.Sections.GetSectionData(section).Keys)
+            {
+                keys.Add(entry.KeyName);
+                values.Add(entry.Value ?? "");
+            }
+            return keys.Count;
+        }
+
         private static string GetServerIP()
         {
             using (RegistryKey key = Registry.CurrentUser.OpenSubKey(REGISTRY_LICENSES + "misc"))
                 return key == null ? "" : Convert.ToString(key.GetValue("serverip", ""));
+        }
+
+        public string GetServicePack2(int major, string sp)
+        {
+            return SolidWorksHelper.GetServicePack2(major, sp);
+        }
+
+        /// <summary>The host's viewport background (user preference, a COLORREF) as a Color;
+        /// null without a host.</summary>
+        public object GetSWXBackgroundColor()
+        {
+            if (swApp == null)
+                return null;
+            int colorRef = Convert.ToInt32(Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateCall(swApp, null, "GetUserPreferenceIntegerValue",
+                new object[] { (int)SolidWorks.Interop.swconst.swUserPreferenceIntegerValue_e.swSystemColorsViewportBackground }, null, null, null, false));
+            return System.Drawing.ColorTranslator.FromWin32(colorRef);
         }
 
         /// <summary>The host's release year (1992 + major of RevisionNumber), 0 without a host.</summary>
@@ -201,11 +263,22 @@ namespace DraveTraLibrary.Interface
             return int.TryParse(revision.Split('.')[0], out major) ? major : -1;
         }
 
+        public string GetVersionYear(int version)
+        {
+            return SolidWorksHelper.GetVersionYear(version);
+        }
+
         /// <summary>A version text with "beta" in it is a beta build.</summary>
         public bool IsBetaVersion(ref bool isBeta)
         {
             isBeta = (version + " " + productName).IndexOf("beta", StringComparison.OrdinalIgnoreCase) >= 0;
             return true;
+        }
+
+        /// <summary>True where the host is the release of that year.</summary>
+        public bool IsSWXVersion(int year)
+        {
+            return GetSWXVersion() == year;
         }
 
         /// <summary>False where the host's release is older than minimumMajor or outside the
@@ -233,13 +306,26 @@ namespace DraveTraLibrary.Interface
                 return false;
             try
             {
-                iniData = new FileIniDataParser().ReadFile(path);
+                // Case-insensitive: the registry dumps name their sections as Mono stores the
+                // key names (lower case); a key that comes twice keeps its last value.
+                var parser = new FileIniDataParser();
+                parser.Parser.Configuration.CaseInsensitive = true;
+                parser.Parser.Configuration.AllowDuplicateKeys = true;
+                parser.Parser.Configuration.OverrideDuplicateKeys = true;
+                parser.Parser.Configuration.AllowDuplicateSections = true;
+                iniData = parser.ReadFile(path, Encoding.UTF8);
                 return true;
             }
             catch (Exception)
             {
                 return false;
             }
+        }
+
+        /// <summary>The product's name and version text as the add-in handed it over.</summary>
+        public string ProductVersionString()
+        {
+            return productName;
         }
 
         /// <summary>Marks the add-in in the add-in manager's registry key so that it is reloaded.</summary>
@@ -285,6 +371,12 @@ namespace DraveTraLibrary.Interface
             AskServer("http://" + serverIP + "/PWNetzwerklizenz/Activate.aspx?HASH=" + hash + "&SERIAL=&Product=" + LicenseProduct
                 + "&PRODUCTVERSION=" + Uri.EscapeDataString(version) + "&ISRETURN=1&EnglishErrors=" + EnglishErrors);
             floatingLicense = false;
+        }
+
+        /// <summary>Moves the data folder of key to path; GetDataPath hands it out from then on.</summary>
+        public bool SetDataPath(string key, string path)
+        {
+            return DataPathSetting.Write(key, path);
         }
 
         /// <summary>The licence form: checks the licence (asking the licence server) and shows the

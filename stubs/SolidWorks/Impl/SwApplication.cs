@@ -107,6 +107,8 @@ namespace SolidWorks.Interop.Impl
             return "";
         }
 
+        public int GetUserPreferenceIntegerValue(int UserPreference) => UserPreferenceIntegers.TryGetValue(UserPreference, out int value) ? value : 0;
+
         public string GetUserPreferenceStringValue(int UserPreference) => "";
 
         public bool GetUserPreferenceToggle(int UserPreferenceValue) => false;
@@ -146,6 +148,10 @@ namespace SolidWorks.Interop.Impl
         }
 
         public string RevisionNumber() => Revision;
+
+        /// <summary>The user's integer preferences (swUserPreferenceIntegerValue_e) as set in
+        /// the options; a preference not set reads 0.</summary>
+        public Dictionary<int, int> UserPreferenceIntegers { get; } = new Dictionary<int, int>();
 
         public void SendMsgToUser(string Message) => SendMsgToUser2(Message, (int)swMessageBoxIcon_e.swMbInformation, (int)swMessageBoxBtn_e.swMbOk);
 

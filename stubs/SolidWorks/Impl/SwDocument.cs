@@ -2,6 +2,7 @@
 // document interface that callers cast it to. Its model is a DocumentData read from and written
 // to the document file as plain XML, whatever the extension.
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Xml.Serialization;
@@ -69,7 +70,21 @@ namespace SolidWorks.Interop.Impl
 
         public bool ForceRebuild3(bool TopOnly) => true;
 
+        public object GetActiveConfiguration()
+        {
+            ConfigurationData configuration = Data.Configurations.FirstOrDefault(c => c.Name == Data.ActiveConfiguration) ?? Data.Configurations.FirstOrDefault();
+            return configuration == null ? null : new SwConfiguration(this, configuration);
+        }
+
         public object GetCurrentSheet() => CurrentSheet == null ? null : new SwSheet(this, CurrentSheet);
+
+        /// <summary>The property of the configuration (the file's own where Configuration is ""),
+        /// "" when it has none.</summary>
+        public string GetCustomInfoValue(string Configuration, string FieldName)
+        {
+            List<PropertyData> properties = string.IsNullOrEmpty(Configuration) ? Data.Properties : Data.Configurations.FirstOrDefault(c => c.Name == Configuration)?.Properties;
+            return properties?.FirstOrDefault(p => string.Equals(p.Name, FieldName, StringComparison.OrdinalIgnoreCase))?.Value ?? "";
+        }
 
         public object GetFirstView() => CurrentSheet == null ? null : new SwView(this, CurrentSheet, CurrentSheet);
 

@@ -17,5 +17,13 @@ namespace SolidWorks.Interop.Impl
         public SheetData Data { get; }
 
         public string GetName() => Data.Name;
+
+        /// <summary>The sheet's width and height in metres; answers swDwgPapersUserDefined (12).</summary>
+        public int GetSize(ref double Width, ref double Height)
+        {
+            Width = Data.Width;
+            Height = Data.Height;
+            return 12;
+        }
     }
 }

@@ -41,5 +41,8 @@ namespace SolidWorks.Interop.Impl
             int index = Data == sheet ? 0 : sheet.Views.IndexOf((ViewData)Data) + 1;
             return index < sheet.Views.Count ? new SwView(document, sheet, sheet.Views[index]) : null;
         }
+
+        /// <summary>The view's box on the sheet; the sheet's own view covers the whole sheet.</summary>
+        public object GetOutline() => Data == sheet ? new[] { 0.0, 0.0, sheet.Width, sheet.Height } : Data.Outline ?? new double[4];
     }
 }

@@ -8,6 +8,8 @@ namespace SolidWorks.Interop.sldworks
         bool EditRebuild3();
         ModelDocExtension Extension { get; }
         bool ForceRebuild3(bool TopOnly);
+        object GetActiveConfiguration();
+        string GetCustomInfoValue(string Configuration, string FieldName);
         object GetNext();
         string GetPathName();
         string GetTitle();

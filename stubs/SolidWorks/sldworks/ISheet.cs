@@ -4,5 +4,6 @@ namespace SolidWorks.Interop.sldworks
     public interface ISheet
     {
         string GetName();
+        int GetSize(ref double Width, ref double Height);
     }
 }

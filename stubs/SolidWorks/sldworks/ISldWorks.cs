@@ -13,6 +13,7 @@ namespace SolidWorks.Interop.sldworks
         object GetFirstDocument();
         string GetLocalizedMenuName(int MenuId);
         string GetOpenFileName(string DialogTitle, string InitialFileName, string FileFilter, out int OpenOptions, out string ConfigName, out string DisplayName);
+        int GetUserPreferenceIntegerValue(int UserPreference);
         string GetUserPreferenceStringValue(int UserPreference);
         bool GetUserPreferenceToggle(int UserPreferenceValue);
         object OpenDoc6(string FileName, int Type, int Options, string Configuration, ref int Errors, ref int Warnings);

@@ -7,6 +7,7 @@ namespace SolidWorks.Interop.sldworks
         TableAnnotation GetFirstTableAnnotation();
         string GetName2();
         object GetNextView();
+        object GetOutline();
         ModelDoc2 ReferencedDocument { get; }
     }
 }

@@ -8,7 +8,13 @@ namespace SolidWorks.Interop.Impl.Data
     [XmlRoot("Document")]
     public class DocumentData
     {
+        public string ActiveConfiguration { get; set; }
         public string ActiveSheet { get; set; }
+        [XmlElement("Configuration")]
+        public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
+        /// <summary>The file's own custom properties.</summary>
+        [XmlElement("Property")]
+        public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
         [XmlElement("Sheet")]
         public List<SheetData> Sheets { get; set; } = new List<SheetData>();
         /// <summary>swDocumentTypes_e: 1 part, 2 assembly, 3 drawing.</summary>

@@ -1,0 +1,16 @@
+// Stand-in data: part of the plain XML form in which the SolidWorks stand-in keeps a document
+// (see README.md: stubs/SolidWorks). Read and written with XmlSerializer.
+using System.Collections.Generic;
+using System.Xml.Serialization;
+
+namespace SolidWorks.Interop.Impl.Data
+{
+    /// <summary>A configuration with its own custom properties.</summary>
+    public class ConfigurationData
+    {
+        [XmlAttribute]
+        public string Name { get; set; }
+        [XmlElement("Property")]
+        public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
+    }
+}

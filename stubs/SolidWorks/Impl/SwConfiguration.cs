@@ -1,0 +1,31 @@
+// Stand-in for a SolidWorks Configuration of a document.
+using SolidWorks.Interop.Impl.Data;
+using SolidWorks.Interop.sldworks;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwConfiguration : Configuration
+    {
+        private readonly SwDocument document;
+
+        public SwConfiguration(SwDocument document, ConfigurationData data)
+        {
+            this.document = document;
+            Data = data;
+        }
+
+        public ConfigurationData Data { get; }
+
+        public string Name
+        {
+            get => Data.Name;
+            set
+            {
+                if (document.Data.ActiveConfiguration == Data.Name)
+                    document.Data.ActiveConfiguration = value;
+                Data.Name = value;
+                document.Dirty = true;
+            }
+        }
+    }
+}

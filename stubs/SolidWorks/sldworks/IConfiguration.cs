@@ -1,0 +1,8 @@
+// Stand-in for the SolidWorks API interface IConfiguration (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IConfiguration
+    {
+        string Name { get; set; }
+    }
+}

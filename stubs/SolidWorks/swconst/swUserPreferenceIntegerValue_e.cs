@@ -1,0 +1,8 @@
+// Stand-in for the SolidWorks API enumeration swUserPreferenceIntegerValue_e (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.swconst
+{
+    public enum swUserPreferenceIntegerValue_e
+    {
+        swSystemColorsViewportBackground = 99,
+    }
+}
