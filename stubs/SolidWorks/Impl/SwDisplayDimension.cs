@@ -28,6 +28,8 @@ namespace SolidWorks.Interop.Impl
 
         public int Type2 => Data.DimensionType;
 
+        public Annotation GetAnnotation() => new SwAnnotation(new[] { Data.X, Data.Y, 0.0 });
+
         public object GetDimension() => new SwDimension(document, Data);
 
         public object GetHoleCalloutVariables()

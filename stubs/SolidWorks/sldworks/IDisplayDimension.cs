@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IDisplayDimension
     {
         bool Diametric { get; set; }
+        Annotation GetAnnotation();
         object GetDimension();
         object GetHoleCalloutVariables();
         DisplayDimension GetNext3();

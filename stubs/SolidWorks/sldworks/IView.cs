@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IView
     {
         object GetFirstDisplayDimension5();
+        object GetFirstNote();
         TableAnnotation GetFirstTableAnnotation();
         string GetName2();
         object GetNextView();

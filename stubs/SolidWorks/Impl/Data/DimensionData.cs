@@ -25,5 +25,8 @@ namespace SolidWorks.Interop.Impl.Data
         public int ToleranceType { get; set; }
         /// <summary>In metres (angles in radians), as the system value.</summary>
         public double Value { get; set; }
+        /// <summary>The dimension text's position on the sheet in metres.</summary>
+        public double X { get; set; }
+        public double Y { get; set; }
     }
 }

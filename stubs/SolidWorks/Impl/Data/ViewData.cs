@@ -11,6 +11,8 @@ namespace SolidWorks.Interop.Impl.Data
         public List<DimensionData> Dimensions { get; set; } = new List<DimensionData>();
         [XmlAttribute]
         public string Name { get; set; }
+        [XmlElement("Note")]
+        public List<NoteData> Notes { get; set; } = new List<NoteData>();
         /// <summary>The view's box on the sheet: xmin, ymin, xmax, ymax in metres.</summary>
         public double[] Outline { get; set; }
         [XmlAttribute]
