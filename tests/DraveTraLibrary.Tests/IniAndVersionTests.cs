@@ -2,7 +2,9 @@ using System;
 using System.Collections;
 using System.IO;
 using DraveTraLibrary.Interface;
+using System.Text;
 using Microsoft.Win32;
+using SolidWorks.Interop.Impl;
 using Xunit;
 
 namespace DraveTraLibrary.Tests
@@ -56,6 +58,40 @@ namespace DraveTraLibrary.Tests
             string iniFile = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".ini");
             Assert.False(NewLibrary().CreateINIFileFromRegistryPath(@"Software\DraveTraTests\" + Guid.NewGuid().ToString("N"), iniFile));
             Assert.False(File.Exists(iniFile));
+        }
+
+        [Fact]
+        public void IniFileIsReadCaseInsensitivelyInUtf8WithDuplicateKeys()
+        {
+            string iniFile = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".ini");
+            try
+            {
+                File.WriteAllText(iniFile, "[Options]\r\nPrefix=alt\r\nPrefix=Maß\r\n", new UTF8Encoding(false));
+                cDraveTraLibrary library = NewLibrary();
+                Assert.True(library.LoadINIFile(iniFile));
+                Assert.Equal("Maß", library.GetINIFileEntryValue("options", "PREFIX"));
+            }
+            finally
+            {
+                File.Delete(iniFile);
+            }
+        }
+
+        [Fact]
+        public void HostVersionChecksFollowRevisionNumber()
+        {
+            var host = new SwApplication { Revision = "31.1.0" };
+            cDraveTraLibrary library = new cDraveTraLibrary(host, true, "Tests_1", "1.0", "Tests 1.0", "", "");
+            object[] errors = null;
+            Assert.Equal(2023, library.GetSWXVersion());
+            Assert.True(library.IsSWXVersion(2023));
+            Assert.True(library.IsValidSWXVersion(ref errors, "Tests", false, 2));
+            Assert.False(library.IsValidSWXVersion(ref errors, "Tests", false, 32));
+
+            host.Revision = "18.0.0";
+            Assert.False(new DraveTra().IsValidSWXVersion(host, ref errors, "Tests", false, 2));
+            Assert.Contains("2010", (string)errors[0]);
+            Assert.Equal(errors[0], host.Messages[host.Messages.Count - 1]);
         }
 
         [Fact]
