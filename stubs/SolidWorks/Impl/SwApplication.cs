@@ -113,6 +113,8 @@ namespace SolidWorks.Interop.Impl
             return "";
         }
 
+        public int GetUserPreferenceIntegerValue(int UserPreference) => UserPreferenceIntegers.TryGetValue(UserPreference, out int value) ? value : 0;
+
         public string GetUserPreferenceStringValue(int UserPreference) => UserPreferenceStrings.TryGetValue(UserPreference, out string value) ? value : "";
 
         public bool GetUserPreferenceToggle(int UserPreferenceValue) => UserPreferenceToggles.TryGetValue(UserPreferenceValue, out bool value) && value;
@@ -152,6 +154,10 @@ namespace SolidWorks.Interop.Impl
         }
 
         public string RevisionNumber() => Revision;
+
+        /// <summary>The user's integer preferences (swUserPreferenceIntegerValue_e) as set in
+        /// the options; a preference not set reads 0.</summary>
+        public Dictionary<int, int> UserPreferenceIntegers { get; } = new Dictionary<int, int>();
 
         public void SendMsgToUser(string Message) => SendMsgToUser2(Message, (int)swMessageBoxIcon_e.swMbInformation, (int)swMessageBoxBtn_e.swMbOk);
 

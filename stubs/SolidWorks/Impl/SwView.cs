@@ -32,6 +32,8 @@ namespace SolidWorks.Interop.Impl
 
         public object GetFirstDisplayDimension5() => Data.Dimensions.Count == 0 ? null : new SwDisplayDimension(document, Data, Data.Dimensions[0]);
 
+        public object GetFirstNote() => Data.Notes.Count == 0 ? null : new SwNote(document, Data, Data.Notes[0]);
+
         public TableAnnotation GetFirstTableAnnotation() => Data.Tables.Count == 0 ? null : new SwTableAnnotation(document, Data, Data.Tables[0]);
 
         public string GetName2() => Data.Name;
@@ -41,5 +43,8 @@ namespace SolidWorks.Interop.Impl
             int index = Data == sheet ? 0 : sheet.Views.IndexOf((ViewData)Data) + 1;
             return index < sheet.Views.Count ? new SwView(document, sheet, sheet.Views[index]) : null;
         }
+
+        /// <summary>The view's box on the sheet; the sheet's own view covers the whole sheet.</summary>
+        public object GetOutline() => Data == sheet ? new[] { 0.0, 0.0, sheet.Width, sheet.Height } : Data.Outline ?? new double[4];
     }
 }

@@ -4,9 +4,11 @@ namespace SolidWorks.Interop.sldworks
     public interface IView
     {
         object GetFirstDisplayDimension5();
+        object GetFirstNote();
         TableAnnotation GetFirstTableAnnotation();
         string GetName2();
         object GetNextView();
+        object GetOutline();
         ModelDoc2 ReferencedDocument { get; }
     }
 }
