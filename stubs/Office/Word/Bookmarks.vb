@@ -1,0 +1,8 @@
+' Stand-in for Word (Microsoft.Office.Interop.Word): the bookmarks of a document.
+Namespace Microsoft.Office.Interop.Word
+    <ComImport, Guid("7C0E1B40-5A31-4D7E-9E2B-0A1E3F6B3003")>
+    Public Interface Bookmarks
+        Inherits IEnumerable
+        ReadOnly Property Count As Integer
+    End Interface
+End Namespace

@@ -1,0 +1,8 @@
+' Stand-in for Word (Microsoft.Office.Interop.Word): a table row.
+Namespace Microsoft.Office.Interop.Word
+    <ComImport, Guid("7C0E1B40-5A31-4D7E-9E2B-0A1E3F6B300C")>
+    Public Interface Row
+        ReadOnly Property Index As Integer
+        Sub [Select]()
+    End Interface
+End Namespace
