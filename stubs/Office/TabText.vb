@@ -83,13 +83,14 @@ Namespace OfficeStandIn
             Return text.ToString()
         End Function
 
-        Public Sub WriteSections(path As String, sections As List(Of KeyValuePair(Of String, List(Of String()))))
+        ' Empty fields at the end of a row are left out unless keepWidth (as for the rows of a table).
+        Public Sub WriteSections(path As String, sections As List(Of KeyValuePair(Of String, List(Of String()))), Optional keepWidth As Boolean = False)
             Dim text As New StringBuilder()
             For Each section In sections
                 text.Append("[").Append(section.Key).Append("]").Append(vbLf)
                 For Each row As String() In section.Value
                     Dim count As Integer = row.Length
-                    While count > 0 AndAlso row(count - 1) = ""
+                    While Not keepWidth AndAlso count > 0 AndAlso row(count - 1) = ""
                         count -= 1
                     End While
                     text.Append(String.Join(vbTab, row, 0, count)).Append(vbLf)

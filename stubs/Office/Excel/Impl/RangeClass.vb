@@ -111,6 +111,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Private Shared Function ColumnNumber(letters As String) As Integer
             Dim number As Integer = 0
+            If letters.Length > 3 Then Return 0
             For Each c As Char In letters.ToUpperInvariant()
                 If c < "A"c OrElse c > "Z"c Then Return 0
                 number = number * 26 + (AscW(c) - AscW("A"c) + 1)

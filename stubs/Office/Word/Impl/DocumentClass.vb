@@ -125,7 +125,7 @@ Namespace Microsoft.Office.Interop.Word
             sections.Add(section(":Bookmarks", BookmarkList.Select(Function(b) New String() {TabText.Escape(b.Name), CStr(b.Table), CStr(b.Row), CStr(b.Column)})))
             sections.Add(section(":Variables", VariableList.Select(Function(v) New String() {TabText.Escape(v.Name), TabText.Escape(v.Value)})))
             sections.Add(section(":Fields", FieldList.Select(Function(f) New String() {TabText.Escape(f.Code), TabText.Escape(f.ResultText)})))
-            TabText.WriteSections(path, sections)
+            TabText.WriteSections(path, sections, True)
         End Sub
 
     End Class
