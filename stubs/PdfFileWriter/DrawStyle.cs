@@ -1,0 +1,8 @@
+// Stand-in for the PdfFileWriter library: how text is drawn.
+namespace PdfFileWriter
+{
+    public enum DrawStyle
+    {
+        Normal,
+    }
+}
