@@ -1,4 +1,4 @@
-' Stand-in for Excel (Microsoft.Office.Interop.Excel): a range of cells. Value and Range take arguments as on the real interop.
+' Stand-in for Excel (Microsoft.Office.Interop.Excel): a range of cells. Value takes its argument as on the real interop; Range(...) goes through the default Item of the range from this range's top left cell.
 Namespace Microsoft.Office.Interop.Excel
     <ComImport, Guid("7C0E1B40-5A31-4D7E-9E2B-0A1E3F6B2008")>
     Public Interface Range
@@ -21,7 +21,7 @@ Namespace Microsoft.Office.Interop.Excel
         Property HorizontalAlignment As Object
         <Dynamic> Default Property Item(RowIndex As Object, <[Optional]> ColumnIndex As Object) As <Dynamic> Object
         ReadOnly Property MergeCells As Object
-        ReadOnly Property Range(Cell1 As Object, <[Optional]> Cell2 As Object) As Range
+        ReadOnly Property Range As Range
         ReadOnly Property Row As Integer
         ReadOnly Property Rows As Range
         Function [Select]() As Object

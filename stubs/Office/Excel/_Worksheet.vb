@@ -1,4 +1,4 @@
-' Stand-in for Excel (Microsoft.Office.Interop.Excel): the members of a worksheet. Range takes arguments as on the real interop.
+' Stand-in for Excel (Microsoft.Office.Interop.Excel): the members of a worksheet. Range(...) and Cells(...) go through the default Item of the whole-sheet range, so Range("A1"), Range(cell1, cell2) and Range["B:D"] work from VB and C# (also with dynamic arguments).
 Namespace Microsoft.Office.Interop.Excel
     <ComImport, Guid("7C0E1B40-5A31-4D7E-9E2B-0A1E3F6B2010")>
     Public Interface _Worksheet
@@ -11,7 +11,7 @@ Namespace Microsoft.Office.Interop.Excel
                          <[Optional]> IconFileName As Object, <[Optional]> IconIndex As Object, <[Optional]> IconLabel As Object,
                          <[Optional]> NoHTMLFormatting As Object)
         ReadOnly Property QueryTables As QueryTables
-        ReadOnly Property Range(Cell1 As Object, <[Optional]> Cell2 As Object) As Range
+        ReadOnly Property Range As Range
         ReadOnly Property Rows As Range
         ReadOnly Property UsedRange As Range
     End Interface

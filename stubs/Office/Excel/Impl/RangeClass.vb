@@ -256,7 +256,8 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property HorizontalAlignment As Object = 1 Implements Range.HorizontalAlignment
 
         ' Cells(row, column) relative to this range; with one argument the n-th cell, column (of
-        ' Columns) or row (of Rows), or a reference or name as Range(...) takes it.
+        ' Columns) or row (of Rows), or a reference or name; with two references or ranges, the
+        ' range that spans both, as Range(cell1, cell2) takes them.
         <Dynamic> Default Public Property Item(RowIndex As Object, <[Optional]> ColumnIndex As Object) As <Dynamic> Object Implements Range.Item
             Get
                 Return Resolve(RowIndex, ColumnIndex)
@@ -292,13 +293,10 @@ Namespace Microsoft.Office.Interop.Excel
             Return Tuple.Create(row, column)
         End Function
 
-        Public ReadOnly Property Range(Cell1 As Object, <[Optional]> Cell2 As Object) As Range Implements Range.Range
+        ' The sheet from this range's top left cell on, whose Item takes references relative to it.
+        Public ReadOnly Property Range As Range Implements Range.Range
             Get
-                Dim first As RangeClass = ToArea(Cell1)
-                If TabText.IsMissing(Cell2) Then Return first
-                Dim second As RangeClass = ToArea(Cell2)
-                Return New RangeClass(_sheet, Math.Min(first._top, second._top), Math.Min(first._left, second._left),
-                                      Math.Max(first._bottom, second._bottom), Math.Max(first._right, second._right))
+                Return New RangeClass(_sheet, _top, _left, RangeClass.MaxRows, RangeClass.MaxColumns)
             End Get
         End Property
 
@@ -322,6 +320,12 @@ Namespace Microsoft.Office.Interop.Excel
                 Dim row As Integer = _top + (index - 1) \ width
                 Dim column As Integer = _left + (index - 1) Mod width
                 Return New RangeClass(_sheet, row, column, row, column)
+            End If
+            If TypeOf RowIndex Is String OrElse TypeOf RowIndex Is RangeClass Then
+                Dim first As RangeClass = ToArea(RowIndex)
+                Dim second As RangeClass = ToArea(ColumnIndex)
+                Return New RangeClass(_sheet, Math.Min(first._top, second._top), Math.Min(first._left, second._left),
+                                      Math.Max(first._bottom, second._bottom), Math.Max(first._right, second._right))
             End If
             Dim columnOffset As Integer = If(TypeOf ColumnIndex Is String, ColumnNumber(CStr(ColumnIndex)), CInt(ColumnIndex))
             Dim cellRow As Integer = _top + CInt(RowIndex) - 1

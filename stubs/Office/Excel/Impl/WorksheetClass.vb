@@ -125,9 +125,9 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        Public ReadOnly Property Range(Cell1 As Object, <[Optional]> Cell2 As Object) As Range Implements _Worksheet.Range
+        Public ReadOnly Property Range As Range Implements _Worksheet.Range
             Get
-                Return WholeSheet.Range(Cell1, Cell2)
+                Return WholeSheet
             End Get
         End Property
 
