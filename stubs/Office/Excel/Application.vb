@@ -6,8 +6,8 @@ Namespace Microsoft.Office.Interop.Excel
         ReadOnly Property ActiveWindow As Window
         ReadOnly Property ActiveWorkbook As Workbook
         ReadOnly Property Application As Application
-        Property Calculation As XlCalculation
         Sub CalculateFull()
+        Property Calculation As XlCalculation
         Property DisplayAlerts As Boolean
         ReadOnly Property Hwnd As Integer
         Property IgnoreRemoteRequests As Boolean

@@ -5,18 +5,15 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class ValidationClass
         Implements Validation
 
-        Private _formula1 As Object
         Private _type As Object
 
         Public Sub Add(Type As XlDVType, <[Optional]> AlertStyle As Object, <[Optional]> [Operator] As Object, <[Optional]> Formula1 As Object, <[Optional]> Formula2 As Object) Implements Validation.Add
             If _type IsNot Nothing Then Throw TabText.ComError("Application-defined or object-defined error.")
             _type = Type
-            _formula1 = Formula1
         End Sub
 
         Public Sub Delete() Implements Validation.Delete
             _type = Nothing
-            _formula1 = Nothing
         End Sub
 
         Public Property ErrorMessage As String = "" Implements Validation.ErrorMessage

@@ -42,6 +42,8 @@ Namespace Microsoft.Office.Interop.Word
 
         Friend Property FullName As String = ""
 
+        Friend ReadOnly Property Host As ApplicationClass
+
         Friend Sub Load(path As String)
             For Each section In TabText.ReadSections(path)
                 Dim rows As List(Of String()) = section.Value
@@ -77,8 +79,6 @@ Namespace Microsoft.Office.Interop.Word
         Friend Function ParagraphRange(row As Integer) As Range
             Return New RangeClass(Function() Paragraphs(row - 1), Sub(text) Paragraphs(row - 1) = text, False)
         End Function
-
-        Friend ReadOnly Property Host As ApplicationClass
 
         Friend ReadOnly Property Paragraphs As New List(Of String)
 
