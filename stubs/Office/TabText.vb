@@ -28,6 +28,13 @@ Namespace OfficeStandIn
         End Function
 
         ' True for an argument left out: Nothing or Type.Missing.
+        ' The full path of a file name as the host programs take it: a backslash also separates
+        ' folders where the system's separator is the slash.
+        Public Function FullPath(fileName As String) As String
+            If IO.Path.DirectorySeparatorChar = "/"c Then fileName = fileName.Replace("\"c, "/"c)
+            Return IO.Path.GetFullPath(fileName)
+        End Function
+
         Public Function IsMissing(value As Object) As Boolean
             Return value Is Nothing OrElse TypeOf value Is Reflection.Missing
         End Function

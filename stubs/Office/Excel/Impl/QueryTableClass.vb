@@ -38,7 +38,7 @@ Namespace Microsoft.Office.Interop.Excel
             If Not _connection.StartsWith("TEXT;", StringComparison.OrdinalIgnoreCase) Then
                 Throw TabText.ComError("The stand-in imports text files only: " & _connection)
             End If
-            Dim path As String = _connection.Substring(5)
+            Dim path As String = TabText.FullPath(_connection.Substring(5))
             If Not File.Exists(path) Then Throw TabText.ComError("'" & path & "' could not be found.")
             Dim encoding As Encoding = Encoding.Default
             If TextFilePlatform > 3 Then encoding = Encoding.GetEncoding(TextFilePlatform)

@@ -94,7 +94,7 @@ Namespace Microsoft.Office.Interop.Excel
                           Optional AccessMode As XlSaveAsAccessMode = XlSaveAsAccessMode.xlNoChange, Optional ConflictResolution As Object = Nothing,
                           Optional AddToMru As Object = Nothing, Optional TextCodepage As Object = Nothing, Optional TextVisualLayout As Object = Nothing,
                           Optional Local As Object = Nothing) Implements _Workbook.SaveAs
-            Dim path As String = IO.Path.GetFullPath(CStr(Filename))
+            Dim path As String = TabText.FullPath(CStr(Filename))
             Write(path)
             FullName = path
             _name = IO.Path.GetFileName(path)

@@ -15,7 +15,7 @@ Namespace Microsoft.Office.Interop.Excel
         ' A new workbook, or a copy of the template file (plain text form) without its path.
         Public Function Add(<[Optional]> Template As Object) As Workbook Implements Workbooks.Add
             If TabText.IsMissing(Template) Then Return _application.NewWorkbook(_application.SheetsInNewWorkbook)
-            Dim path As String = IO.Path.GetFullPath(CStr(Template))
+            Dim path As String = TabText.FullPath(CStr(Template))
             If Not File.Exists(path) Then Throw TabText.ComError("'" & path & "' could not be found.")
             Dim workbook As WorkbookClass = _application.NewWorkbook(0, IO.Path.GetFileNameWithoutExtension(path))
             workbook.Load(path)
@@ -49,7 +49,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         ' Reads a workbook file in the plain text form; a workbook already open from it is returned.
         Public Function Open(Filename As String) As Workbook Implements Workbooks.Open
-            Dim path As String = IO.Path.GetFullPath(Filename)
+            Dim path As String = TabText.FullPath(Filename)
             Dim alreadyOpen As WorkbookClass = _application.WorkbookList.FirstOrDefault(Function(w) String.Equals(w.FullName, path, StringComparison.OrdinalIgnoreCase))
             If alreadyOpen IsNot Nothing Then Return alreadyOpen
             If Not File.Exists(path) Then Throw TabText.ComError("'" & path & "' could not be found.")

@@ -93,7 +93,7 @@ Namespace Microsoft.Office.Interop.Word
                           <[Optional]> EmbedTrueTypeFonts As Object, <[Optional]> SaveNativePictureFormat As Object, <[Optional]> SaveFormsData As Object,
                           <[Optional]> SaveAsAOCELetter As Object, <[Optional]> Encoding As Object, <[Optional]> InsertLineBreaks As Object,
                           <[Optional]> AllowSubstitutions As Object, <[Optional]> LineEnding As Object, <[Optional]> AddBiDiMarks As Object) Implements _Document.SaveAs
-            Dim path As String = IO.Path.GetFullPath(CStr(FileName))
+            Dim path As String = TabText.FullPath(CStr(FileName))
             Write(path)
             FullName = path
             _name = IO.Path.GetFileName(path)

@@ -16,7 +16,7 @@ Namespace Microsoft.Office.Interop.Word
         Public Function Add(<[Optional]> Template As Object, <[Optional]> NewTemplate As Object, <[Optional]> DocumentType As Object, <[Optional]> Visible As Object) As Document Implements Documents.Add
             Dim document As DocumentClass = _application.NewDocument("")
             If Not TabText.IsMissing(Template) AndAlso CStr(Template) <> "" Then
-                Dim path As String = IO.Path.GetFullPath(CStr(Template))
+                Dim path As String = TabText.FullPath(CStr(Template))
                 If Not File.Exists(path) Then
                     _application.CloseDocument(document)
                     Throw TabText.ComError("'" & path & "' could not be found.")
@@ -38,7 +38,7 @@ Namespace Microsoft.Office.Interop.Word
                              <[Optional]> WritePasswordDocument As Object, <[Optional]> WritePasswordTemplate As Object, <[Optional]> Format As Object,
                              <[Optional]> Encoding As Object, <[Optional]> Visible As Object, <[Optional]> OpenAndRepair As Object,
                              <[Optional]> DocumentDirection As Object, <[Optional]> NoEncodingDialog As Object, <[Optional]> XMLTransform As Object) As Document Implements Documents.Open
-            Dim path As String = IO.Path.GetFullPath(CStr(FileName))
+            Dim path As String = TabText.FullPath(CStr(FileName))
             If Not File.Exists(path) Then Throw TabText.ComError("'" & path & "' could not be found.")
             Dim document As DocumentClass = _application.NewDocument(IO.Path.GetFileName(path))
             document.Load(path)
