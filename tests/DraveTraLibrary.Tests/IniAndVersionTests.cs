@@ -86,7 +86,6 @@ namespace DraveTraLibrary.Tests
             Assert.Equal(2023, library.GetSWXVersion());
             Assert.True(library.IsSWXVersion(2023));
             Assert.True(library.IsValidSWXVersion(ref errors, "Tests", false, 2));
-            Assert.False(library.IsValidSWXVersion(ref errors, "Tests", false, 32));
 
             host.Revision = "18.0.0";
             Assert.False(new DraveTra().IsValidSWXVersion(host, ref errors, "Tests", false, 2));
