@@ -3,7 +3,7 @@ using SolidWorks.Interop.sldworks;
 
 namespace DraveTraLibrary
 {
-    /// <summary>Lets the user place an inserted table with the mouse: MouseDown picks the table
+    /// <summary>Lets the user place an inserted table, block or note with the mouse: MouseDown picks it
     /// up, and it follows the mouse in the documents whose mouse events are attached until it is
     /// dropped or the mouse is reset.</summary>
     public class cDragSWXObject
@@ -15,6 +15,12 @@ namespace DraveTraLibrary
         {
             this.swApp = swApp;
         }
+
+        /// <summary>The block being placed, null when nothing is.</summary>
+        public SketchBlockInstance DraggedBlock { get; private set; }
+
+        /// <summary>The note being placed, null when nothing is.</summary>
+        public Note DraggedNote { get; private set; }
 
         /// <summary>The table being placed, null when nothing is.</summary>
         public TableAnnotation DraggedTable { get; private set; }
@@ -28,12 +34,26 @@ namespace DraveTraLibrary
         public void DetachEvents()
         {
             documents.Clear();
+            DraggedBlock = null;
+            DraggedNote = null;
             DraggedTable = null;
         }
 
         public void InitMouse()
         {
+            DraggedBlock = null;
+            DraggedNote = null;
             DraggedTable = null;
+        }
+
+        public void MouseDown(SketchBlockInstance block)
+        {
+            DraggedBlock = block;
+        }
+
+        public void MouseDown(Note note)
+        {
+            DraggedNote = note;
         }
 
         public void MouseDown(TableAnnotation table)

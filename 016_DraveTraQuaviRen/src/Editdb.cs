@@ -1,4 +1,3 @@
-using DraveTra.Helper;
 using DraveTra.QuaviRen.Kernel;
 using DraveTra.QuaviRen.Properties;
 using SolidWorks.Interop.sldworks;
@@ -127,7 +126,7 @@ namespace DraveTra.QuaviRen
             if (chkSearch.Checked)
             {
                 dgvEntries.AllowUserToAddRows = false;
-                cbSearchValue.PWAutoCompleteAdd();
+                global::QuaviRen.NoteTextHelper.AddTextToItems(cbSearchValue);
                 if (!_quaviRen.ODBC.SearchAll(cbSearchValue.Text, ref _viewData))
                     return false;
             }
@@ -662,7 +661,7 @@ namespace DraveTra.QuaviRen
                 if (dgvEntries.Columns[i].HeaderText.ToLower() != "id")
                 {
                     dgvEntries.Columns[i].HeaderText =
-                        Strings.RemoveDbTag(dgvEntries.Columns[i].HeaderText);
+                        global::QuaviRen.NoteTextHelper.CheckPrefixedName(dgvEntries.Columns[i].HeaderText);
                     dgvEntries.Columns[i].DefaultCellStyle.WrapMode = DataGridViewTriState.True;
                     dgvEntries.Columns[i].Width = 300;
                 }

@@ -182,7 +182,7 @@ namespace DraveTra.QuaviRen
                         Note myNote = (Note)((object[])FailedTranslations[e.RowIndex])[1];
                         // ModifyNoteText takes the note by ref, so it may replace the local
                         // reference. The list entry still holds the original object.
-                        NoteTranslation.ModifyNoteText(ref myNote, dgv[2, e.RowIndex].Value.ToString());
+                        global::QuaviRen.NoteTextHelper.SetLinkedText(ref myNote, dgv[2, e.RowIndex].Value.ToString());
                         dgv[2, e.RowIndex].Value = "";
                     }
                     else if (((object[])FailedTranslations[e.RowIndex])[1] is TableAnnotation)

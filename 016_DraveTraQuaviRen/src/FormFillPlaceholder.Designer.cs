@@ -102,7 +102,7 @@ namespace DraveTra.QuaviRen
 			string result = text;
 			for (int i = 0; i < placeholdersValues.Length; i++)
 			{
-				result = StringUtils.ReplaceFirst(result, PlaceholderToken, placeholdersValues[i] == string.Empty ? PlaceholderToken : placeholdersValues[i]);
+				result = global::QuaviRen.NoteTextHelper.ReplaceFirst(result, PlaceholderToken, placeholdersValues[i] == string.Empty ? PlaceholderToken : placeholdersValues[i]);
 			}
 			return result;
 		}

@@ -149,22 +149,22 @@ namespace DraveTra.QuaviRen
             {
                 if (dgvList.Columns[c].HeaderText.ToLower() != "translate.id")
                 {
-                    if (dgvList.Columns[c].HeaderText.ToLower() != U4h9oQxBGBD9Af7Ac7.x8PFN0IguK6dwdttyV.IAryUsVTOP(mainLanguage).ToLower()
+                    if (dgvList.Columns[c].HeaderText.ToLower() != global::QuaviRen.NoteTextHelper.AddPrefix(mainLanguage).ToLower()
 
-                        && dgvList.Columns[c].HeaderText.ToLower() != U4h9oQxBGBD9Af7Ac7.x8PFN0IguK6dwdttyV.IAryUsVTOP(refLanguage).ToLower())
+                        && dgvList.Columns[c].HeaderText.ToLower() != global::QuaviRen.NoteTextHelper.AddPrefix(refLanguage).ToLower())
                     {
                         dgvList.Columns[c].Visible = false;
                     }
 
                     if (!showRefLanguage)
                     {
-                        if (dgvList.Columns[c].HeaderText.ToLower() == U4h9oQxBGBD9Af7Ac7.x8PFN0IguK6dwdttyV.IAryUsVTOP(refLanguage).ToLower())
+                        if (dgvList.Columns[c].HeaderText.ToLower() == global::QuaviRen.NoteTextHelper.AddPrefix(refLanguage).ToLower())
                         {
                             dgvList.Columns[c].Visible = false;
                         }
                     }
 
-                    dgvList.Columns[c].HeaderText = U4h9oQxBGBD9Af7Ac7.x8PFN0IguK6dwdttyV.P3dyNpWEOg(dgvList.Columns[c].HeaderText);
+                    dgvList.Columns[c].HeaderText = global::QuaviRen.NoteTextHelper.CheckPrefixedName(dgvList.Columns[c].HeaderText);
 
                     dgvList.Columns[c].DefaultCellStyle.WrapMode = DataGridViewTriState.True;
 
@@ -454,7 +454,7 @@ namespace DraveTra.QuaviRen
                     {
                         // The note is passed by reference and may be replaced by the helper. A
                         // false result stops the insert with a warning before the redraw.
-                        if (!U4h9oQxBGBD9Af7Ac7.x8PFN0IguK6dwdttyV.kZTyWGbJRI(ref n, text))
+                        if (!global::QuaviRen.NoteTextHelper.SetLinkedText(ref n, text))
                         {
                             MessageBox.Show(DraveTra.QuaviRen.Properties.Resources.InsertTextCtrl_Error3, fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(31400), MessageBoxButtons.OK, MessageBoxIcon.Warning);
 
@@ -504,7 +504,7 @@ namespace DraveTra.QuaviRen
                     // Empty text wird nicht gesetzt
                     if (!(text == "" || string.IsNullOrEmpty(text)))
                     {
-                        if (!U4h9oQxBGBD9Af7Ac7.x8PFN0IguK6dwdttyV.kZTyWGbJRI(ref n, text))
+                        if (!global::QuaviRen.NoteTextHelper.SetLinkedText(ref n, text))
                         {
                             MessageBox.Show(DraveTra.QuaviRen.Properties.Resources.InsertTextCtrl_Error3, fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(31400), MessageBoxButtons.OK, MessageBoxIcon.Warning);
 
@@ -636,10 +636,10 @@ namespace DraveTra.QuaviRen
 
                 if (showRefLanguage && refLanguage != string.Empty)
 
-                    columns = new string[] { fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(3702), U4h9oQxBGBD9Af7Ac7.x8PFN0IguK6dwdttyV.IAryUsVTOP(mainLanguage), U4h9oQxBGBD9Af7Ac7.x8PFN0IguK6dwdttyV.IAryUsVTOP(refLanguage) };
+                    columns = new string[] { fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(3702), global::QuaviRen.NoteTextHelper.AddPrefix(mainLanguage), global::QuaviRen.NoteTextHelper.AddPrefix(refLanguage) };
 
                 else
-                    columns = new string[] { fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(3702), U4h9oQxBGBD9Af7Ac7.x8PFN0IguK6dwdttyV.IAryUsVTOP(mainLanguage) };
+                    columns = new string[] { fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(3702), global::QuaviRen.NoteTextHelper.AddPrefix(mainLanguage) };
 
                 // Reduces the table to the id, main and optional reference columns in this order.
                 // InsertSelectedText relies on the main language being cell 1.
@@ -647,9 +647,9 @@ namespace DraveTra.QuaviRen
 
                 if (dataTable.Rows.Count > 0)
                 {
-                    if (mainLanguage != string.Empty && dataTable.Columns.Cast<DataColumn>().Where (c => c.ColumnName.ToLower() == U4h9oQxBGBD9Af7Ac7.x8PFN0IguK6dwdttyV.IAryUsVTOP(mainLanguage).ToLower()).Any())
+                    if (mainLanguage != string.Empty && dataTable.Columns.Cast<DataColumn>().Where (c => c.ColumnName.ToLower() == global::QuaviRen.NoteTextHelper.AddPrefix(mainLanguage).ToLower()).Any())
                     {
-                        int ordinal = dataTable.Columns.Cast<DataColumn>().First (c => c.ColumnName.ToLower() == U4h9oQxBGBD9Af7Ac7.x8PFN0IguK6dwdttyV.IAryUsVTOP(mainLanguage).ToLower()).Ordinal;
+                        int ordinal = dataTable.Columns.Cast<DataColumn>().First (c => c.ColumnName.ToLower() == global::QuaviRen.NoteTextHelper.AddPrefix(mainLanguage).ToLower()).Ordinal;
 
                         // CopyToDataTable throws on an empty sequence, so the existence check
                         // comes first. Clone keeps the empty schema when no row has main-language
@@ -667,7 +667,7 @@ namespace DraveTra.QuaviRen
 
             if (tBtn_Search.Checked)
             {
-                U4h9oQxBGBD9Af7Ac7.x8PFN0IguK6dwdttyV.nTByfJPUF1(tCbx_SearchPhrase);
+                global::QuaviRen.NoteTextHelper.AddTextToToolStripItems(tCbx_SearchPhrase);
 
                 if (showRefLanguage)
                 {

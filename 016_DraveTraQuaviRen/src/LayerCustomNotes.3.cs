@@ -1,4 +1,3 @@
-using DraveTra.Lib;
 using DraveTra.QuaviRen.Kernel;
 using DraveTra.QuaviRen.Properties;
 using SolidWorks.Interop.sldworks;

@@ -156,7 +156,7 @@ namespace DraveTra.QuaviRen
             var Name = "";
             TranslateItem item = null;
 
-            if (!cPWHelperMethods.getFirstEntityOfSelectionBox(MySelection, 1, out Name))
+            if (!global::QuaviRen.NoteTextHelper.TryGetSelectedNoteOwnerName(MySelection, 1, out Name))
             {
                 MessageBox.Show(Resources.PMPNote_Error1, Resources.Error, MessageBoxButtons.OK, MessageBoxIcon.Warning);
 
@@ -428,7 +428,7 @@ namespace DraveTra.QuaviRen
 
                     // An empty box, as after removing the note, stops here with the default still
                     // set.
-                    if (!cPWHelperMethods.getFirstEntityOfSelectionBox(MySelection, 1, out Name))
+                    if (!global::QuaviRen.NoteTextHelper.TryGetSelectedNoteOwnerName(MySelection, 1, out Name))
                         return;
                     if (!m_TranslateItemList.ContainsKey(Name))
                         return;
@@ -495,7 +495,7 @@ namespace DraveTra.QuaviRen
                 var Name = "";
                 TranslateItem item = null;
 
-                if (!cPWHelperMethods.getFirstEntityOfSelectionBox(MySelection, 1, out Name))
+                if (!global::QuaviRen.NoteTextHelper.TryGetSelectedNoteOwnerName(MySelection, 1, out Name))
                     return;
                 if (!m_TranslateItemList.ContainsKey(Name))
                     return;

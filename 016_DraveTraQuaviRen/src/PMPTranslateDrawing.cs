@@ -1598,8 +1598,8 @@ namespace DraveTra.QuaviRen
                                         m_attrSourceLanguage,
                                         m_attrTargetLanguage,
                                         (int)translatefilter,
-                                        m_bCheckbox_TranslateOnlyLayer ? cQuaviRen.cQuaviRenSettings.TranslateElements.ONLYLAYER : m_bCheckbox_TranslateViews ? cQuaviRen.cQuaviRenSettings.TranslateElements.ALLELEMENTS : cQuaviRen.cQuaviRenSettings.TranslateElements.SELECTEDELEMENTS,
-                                        m_bCheckbox_TranslateCopiedSheets ? cQuaviRen.cQuaviRenSettings.TranslateSheets.COPIED_SHEET : m_bCheckbox_TranslateActiveSheets ? cQuaviRen.cQuaviRenSettings.TranslateSheets.ACTIVE_SHEET : cQuaviRen.cQuaviRenSettings.TranslateSheets.ALL_SHEETS,
+                                        m_bCheckbox_TranslateOnlyLayer ? cQuaviRen.cQuaviRenSettings.TranslateElements.LAYER : m_bCheckbox_TranslateViews ? cQuaviRen.cQuaviRenSettings.TranslateElements.ALL : cQuaviRen.cQuaviRenSettings.TranslateElements.SELECTED,
+                                        m_bCheckbox_TranslateCopiedSheets ? cQuaviRen.cQuaviRenSettings.TranslateSheets.COPY : m_bCheckbox_TranslateActiveSheets ? cQuaviRen.cQuaviRenSettings.TranslateSheets.ACTIVE : cQuaviRen.cQuaviRenSettings.TranslateSheets.ALL,
                                         m_arrMarkedTables,
                                         m_attrCurrentLayer
                                         );

@@ -185,8 +185,8 @@ namespace DraveTra.QuaviRen
 
                 IQuaviRen = new Interface.icQuaviRen((SldWorks)m_SwApp, true);
 
-                object[] errmsg;
-                if (!QuaviRen.DraveTraLib.IsValidSWXVersion(out errmsg, "QuaviRen", false, (int)DraveTraLibrary.cDraveTra.LicenseModules.PT_USER))
+                object[] errmsg = null;
+                if (!QuaviRen.DraveTraLib.IsValidSWXVersion(ref errmsg, "QuaviRen", false, (int)DraveTraLibrary.cDraveTra.LicenseModules.PT_USER))
                     return false;
 
                 QuaviRen.Mode = Kernel.cQuaviRen.VisibilityMode.USERINTERFACE;
@@ -597,13 +597,17 @@ namespace DraveTra.QuaviRen
         /// Returns 1 when a task pane control exists, or is created and initialized here, and 0
         /// when creation yields no control. The warning is shown only in user-interface mode.
         /// </summary>
-        int AddTaskPaneView()
+        public int AddTaskPaneView()
         {
             #region "Create TaskPaneView"
 
             if (InsertTextCtrlControl == null)
             {
                 InsertTextCtrlControl = new InsertTextCtrl(QuaviRen);
+
+                if (m_BmpHandler == null)
+                    m_BmpHandler = new SolidWorksTools.File.BitmapHandler();
+                moTaskPaneView = m_SwApp.CreateTaskpaneView2(m_BmpHandler.CreateFileFromResourceBitmap("DraveTra.QuaviRen.Icons.Toolbar.20PXPT_Translate.bmp", Assembly.GetAssembly(this.GetType())), Properties.Resources.AddTaskPane_Title);
 
                 moTaskPaneView.DisplayWindowFromHandle(InsertTextCtrlControl.Handle.ToInt32());
 
@@ -1161,7 +1165,7 @@ namespace DraveTra.QuaviRen
                         Note txt = swSelMgr.GetSelectedObject6(1, -1);
                         if (txt.PropertyLinkedText != string.Empty)
                         {
-                            myLayerCustomNotes = new LayerCustomNotes(QuaviRen, ProvideMethods.GetValueFromLinkedNoteProperty(txt), useOptions);
+                            myLayerCustomNotes = new LayerCustomNotes(QuaviRen, global::QuaviRen.NoteTextHelper.GetLinkedText(txt), useOptions);
                             myLayerCustomNotes.ShowDialog();
 
                             useOptions = myLayerCustomNotes.useOptions;
@@ -1212,7 +1216,7 @@ namespace DraveTra.QuaviRen
 
                         if (txt.PropertyLinkedText != string.Empty)
                         {
-                            myLayerCustomNotes = new LayerCustomNotes(QuaviRen, ProvideMethods.GetValueFromLinkedNoteProperty(txt), useOptions);
+                            myLayerCustomNotes = new LayerCustomNotes(QuaviRen, global::QuaviRen.NoteTextHelper.GetLinkedText(txt), useOptions);
                             myLayerCustomNotes.ShowDialog();
 
                             useOptions = myLayerCustomNotes.useOptions;

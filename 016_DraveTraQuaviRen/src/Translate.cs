@@ -320,7 +320,7 @@ namespace DraveTra.QuaviRen
 
             if (res != null & res.Rows.Count > 0)
             {
-                TranslationsByLine.AddRange(res.Rows.Cast<DataRow>().Select(x => cQuaviRen.CnvrtString(x.Field<string>(TranslateHelper.ColumnName(quaviRen.ODBC.TranslationSettings.TargetLanguage)))));
+                TranslationsByLine.AddRange(res.Rows.Cast<DataRow>().Select(x => cQuaviRen.CnvrtString(x.Field<string>(global::QuaviRen.NoteTextHelper.AddPrefix(quaviRen.ODBC.TranslationSettings.TargetLanguage)))));
 
                 if (bQueryFullRow)
                 {
@@ -354,7 +354,7 @@ namespace DraveTra.QuaviRen
                     DataTable res = QueryTranslation(quaviRen, oConn, cODBC.ConvertText2Query(text, quaviRen), "", bQueryFullRow);
                     if (res != null & res.Rows.Count > 0)
                     {
-                        TranslationsByLine.AddRange(res.Rows.Cast<DataRow>().Select(x => cQuaviRen.CnvrtString(x.Field<string>(TranslateHelper.ColumnName(quaviRen.ODBC.TranslationSettings.TargetLanguage)))));
+                        TranslationsByLine.AddRange(res.Rows.Cast<DataRow>().Select(x => cQuaviRen.CnvrtString(x.Field<string>(global::QuaviRen.NoteTextHelper.AddPrefix(quaviRen.ODBC.TranslationSettings.TargetLanguage)))));
 
                         if (bQueryFullRow)
                         {
@@ -374,7 +374,7 @@ namespace DraveTra.QuaviRen
 
             if (bIsValid_PH)
             {
-                string phText = cQuaviRen.CnvrtString(row.Field<string>(TranslateHelper.ColumnName(quaviRen.ODBC.TranslationSettings.TargetLanguage)));
+                string phText = cQuaviRen.CnvrtString(row.Field<string>(global::QuaviRen.NoteTextHelper.AddPrefix(quaviRen.ODBC.TranslationSettings.TargetLanguage)));
 
                 if (phText.Contains(StringStore.Get(10072)))
                 {
@@ -382,7 +382,7 @@ namespace DraveTra.QuaviRen
                     {
                         for (int k = 0; k < matches.Length; k++)
                         {
-                            phText = TranslateHelper.ReplaceFirst(phText, StringStore.Get(10072), matches[k].ToString());
+                            phText = global::QuaviRen.NoteTextHelper.ReplaceFirst(phText, StringStore.Get(10072), matches[k].ToString());
                         }
 
                         if (matches.Length != 0)
@@ -420,24 +420,24 @@ namespace DraveTra.QuaviRen
                 if (sourceLng == string.Empty)
                     sourceLng = quaviRen.ODBC.TranslationSettings.SourceLanguage;
 
-                cmd = StringStore.Get(46600) + TranslateHelper.ColumnName(quaviRen.ODBC.TranslationSettings.TargetLanguage) +
+                cmd = StringStore.Get(46600) + global::QuaviRen.NoteTextHelper.AddPrefix(quaviRen.ODBC.TranslationSettings.TargetLanguage) +
                     StringStore.Get(36324) + quaviRen.getoptions.TABLE_Translate_Data +
-                    StringStore.Get(36912) + TranslateHelper.ColumnName(sourceLng) +
+                    StringStore.Get(36912) + global::QuaviRen.NoteTextHelper.AddPrefix(sourceLng) +
                     StringStore.Get(46618) + text + StringStore.Get(46636);
             }
             else
             {
                 if (bQueryFullRow)
-                    cmd = StringStore.Get(46600) + string.Join(StringStore.Get(2806), quaviRen.ODBC.Languages.Select(x => TranslateHelper.ColumnName(x)).ToArray()) + StringStore.Get(36324) + quaviRen.getoptions.TABLE_Translate_Data + StringStore.Get(36912);
+                    cmd = StringStore.Get(46600) + string.Join(StringStore.Get(2806), quaviRen.ODBC.Languages.Select(x => global::QuaviRen.NoteTextHelper.AddPrefix(x)).ToArray()) + StringStore.Get(36324) + quaviRen.getoptions.TABLE_Translate_Data + StringStore.Get(36912);
                 else
-                    cmd = StringStore.Get(46600) + TranslateHelper.ColumnName(quaviRen.ODBC.TranslationSettings.TargetLanguage) + StringStore.Get(36324) + quaviRen.getoptions.TABLE_Translate_Data + StringStore.Get(36912); for (int i = 0; i < quaviRen.ODBC.Languages.Length; i++)
+                    cmd = StringStore.Get(46600) + global::QuaviRen.NoteTextHelper.AddPrefix(quaviRen.ODBC.TranslationSettings.TargetLanguage) + StringStore.Get(36324) + quaviRen.getoptions.TABLE_Translate_Data + StringStore.Get(36912); for (int i = 0; i < quaviRen.ODBC.Languages.Length; i++)
                 {
                     string sLngDB = quaviRen.ODBC.Languages[i];
 
                     if (i == quaviRen.ODBC.Languages.Length - 1)
-                        cmd += TranslateHelper.ColumnName(sLngDB) + StringStore.Get(46618) + text + StringStore.Get(46636);
+                        cmd += global::QuaviRen.NoteTextHelper.AddPrefix(sLngDB) + StringStore.Get(46618) + text + StringStore.Get(46636);
                     else
-                        cmd += TranslateHelper.ColumnName(sLngDB) + StringStore.Get(46618) + text + StringStore.Get(46664);
+                        cmd += global::QuaviRen.NoteTextHelper.AddPrefix(sLngDB) + StringStore.Get(46618) + text + StringStore.Get(46664);
                 }
             }
 
@@ -463,13 +463,13 @@ namespace DraveTra.QuaviRen
 
             if (quaviRen.ODBC.TranslationSettings.SourceLanguage != "")
             {
-                cmd = StringStore.Get(46600) + string.Join(StringStore.Get(36180), quaviRen.ODBC.Languages.Select(x => TranslateHelper.ColumnName(x)).ToArray()) + StringStore.Get(36324) + quaviRen.getoptions.TABLE_Translate_Data + StringStore.Get(36912) + TranslateHelper.ColumnName(quaviRen.ODBC.TranslationSettings.SourceLanguage) + StringStore.Get(46700);
+                cmd = StringStore.Get(46600) + string.Join(StringStore.Get(36180), quaviRen.ODBC.Languages.Select(x => global::QuaviRen.NoteTextHelper.AddPrefix(x)).ToArray()) + StringStore.Get(36324) + quaviRen.getoptions.TABLE_Translate_Data + StringStore.Get(36912) + global::QuaviRen.NoteTextHelper.AddPrefix(quaviRen.ODBC.TranslationSettings.SourceLanguage) + StringStore.Get(46700);
             }
             else
             {
-                cmd = StringStore.Get(46600) + string.Join(StringStore.Get(36180), quaviRen.ODBC.Languages.Select(x => TranslateHelper.ColumnName(x)).ToArray()) + StringStore.Get(36324) + quaviRen.getoptions.TABLE_Translate_Data + StringStore.Get(36912);
+                cmd = StringStore.Get(46600) + string.Join(StringStore.Get(36180), quaviRen.ODBC.Languages.Select(x => global::QuaviRen.NoteTextHelper.AddPrefix(x)).ToArray()) + StringStore.Get(36324) + quaviRen.getoptions.TABLE_Translate_Data + StringStore.Get(36912);
 
-                cmd += string.Join(StringStore.Get(46734), quaviRen.ODBC.Languages.Select(x => TranslateHelper.ColumnName(x)).ToArray()) + StringStore.Get(46700);
+                cmd += string.Join(StringStore.Get(46734), quaviRen.ODBC.Languages.Select(x => global::QuaviRen.NoteTextHelper.AddPrefix(x)).ToArray()) + StringStore.Get(46700);
             }
 
             DataTable dt;
@@ -1240,7 +1240,7 @@ namespace DraveTra.QuaviRen
                 string text = item[1].ToString();
 
                 if (text == "")
-                    text = TranslateHelper.GetNoteText(note);
+                    text = global::QuaviRen.NoteTextHelper.GetLinkedText(note);
 
                 Annotation annotation = null;
                 annotation = (Annotation)note.GetAnnotation();
@@ -1304,7 +1304,7 @@ namespace DraveTra.QuaviRen
 
                 string newTranslatedText = "";
 
-                if (!TranslateHelper.PrepareNote(note, out newTranslatedText, this.drawingDoc))
+                if (!global::QuaviRen.NoteTextHelper.TryGetOwnerNameOnSheet(note, out newTranslatedText, this.drawingDoc))
                 {
                     return false;
                 }
@@ -1605,13 +1605,13 @@ namespace DraveTra.QuaviRen
                     string translatedText = String.Format(
                         StringStore.Get(47484),
 
-                        (filler != null ? TranslateHelper.JoinTexts(filler) + StringStore.Get(4436) : ""),
-                        TranslateHelper.JoinTexts(plustol),
+                        (filler != null ? global::QuaviRen.NoteTextHelper.ConcatParts(filler) + StringStore.Get(4436) : ""),
+                        global::QuaviRen.NoteTextHelper.ConcatParts(plustol),
                         
                         StringStore.Get(47518),
 
-                        TranslateHelper.JoinTexts(prefix),
-                        (suffix != null ? StringStore.Get(4436) + TranslateHelper.JoinTexts(suffix) : "")
+                        global::QuaviRen.NoteTextHelper.ConcatParts(prefix),
+                        (suffix != null ? StringStore.Get(4436) + global::QuaviRen.NoteTextHelper.ConcatParts(suffix) : "")
                     );
 
                     elements.Add(new ElementData(new object[] { dimension, StringStore.Get(47532) }, (int)swSelectType_e.swSelDIMENSIONS, translatedText));
@@ -1923,7 +1923,7 @@ namespace DraveTra.QuaviRen
                         };
 
                         if (
-                            !TranslateHelper.ContainsEntry(failedTranslations, notFoundString) &&
+                            !global::QuaviRen.NoteTextHelper.ContainsRowWithKey(failedTranslations, notFoundString) &&
                             cQuaviRen.CheckIfRelevant(notFoundString[0].ToString(), pwKernel.getoptions) &&
                             notFoundString[0].ToString() != ("")
                         )
@@ -1995,7 +1995,7 @@ namespace DraveTra.QuaviRen
                             }
                             else
                             {
-                                TranslateHelper.SetNoteText(ref note, element.Translation);
+                                global::QuaviRen.NoteTextHelper.SetLinkedText(ref note, element.Translation);
                             }
                             break;
                         case (int)swSelectType_e.swSelDIMENSIONS:

@@ -233,15 +233,15 @@ namespace DraveTra.QuaviRen
             while (note != null)
             {
                 //get note and get ride of sybtle differences between notes
-                if (!NoteTools.GetNoteClean(note, out text))
+                if (!global::QuaviRen.NoteTextHelper.TryGetOwnerName(note, out text))
                     return false;
 
                 // Notes whose text is shorter than two characters are not offered for translation.
-                if (NoteTools.GetNoteText(note).Length>1)
+                if (global::QuaviRen.NoteTextHelper.GetLinkedText(note).Length>1)
                 {   //add this note to the list
                     // The cleaned name from GetNoteClean is the list key, not the raw note name.
                     // This lets notes with slightly different raw names map to the same key.
-                    TranslateItem item = new TranslateItem(text, NoteTools.GetNoteText(note), (Annotation)note.GetAnnotation() as Annotation);
+                    TranslateItem item = new TranslateItem(text, global::QuaviRen.NoteTextHelper.GetLinkedText(note), (Annotation)note.GetAnnotation() as Annotation);
                     if (!Add(item.Name, item))
                     {   //see if there is more than one note with the same name
 
@@ -250,11 +250,11 @@ namespace DraveTra.QuaviRen
                             return false;
 
                         //get the note name
-                        if (!NoteTools.GetNoteClean(note, out text))
+                        if (!global::QuaviRen.NoteTextHelper.TryGetOwnerName(note, out text))
                             return false;
 
                         //make unique note
-                        TranslateItem item2 = new TranslateItem(text, NoteTools.GetNoteText(note), (Annotation)note.GetAnnotation() as Annotation);
+                        TranslateItem item2 = new TranslateItem(text, global::QuaviRen.NoteTextHelper.GetLinkedText(note), (Annotation)note.GetAnnotation() as Annotation);
                         if (!Add(item2.Name, item2))
                             return false;
                     }

@@ -20,6 +20,11 @@ namespace DraveTra.QuaviRen
     {
         #region Module: Functions
 
+        // The database types as the options hold them, and a granted right as a permission row
+        // reads back.
+        private const string MYODBC = "ODBC";
+        private const string SQLITE = "SQLite";
+        private const string TRUE = "True";
 
         /// <summary>
         /// Returns true only when a row of the chosen permission table grants the required rights
@@ -30,9 +35,9 @@ namespace DraveTra.QuaviRen
         {
             // The user name and password are appended only when a user name is set, so an empty
             // user name connects with the DSN's own credentials.
-            string connectionString = "DSN=" + aIpAuI35lI.getoptions.sDSN;
-            if (!string.IsNullOrEmpty(aIpAuI35lI.getoptions.sUserName))
-                connectionString = connectionString + ";UID=" + aIpAuI35lI.getoptions.sUserName + ";PWD=" + aIpAuI35lI.getoptions.sPassword;
+            string connectionString = "DSN=" + aPWT.getoptions.sDSN;
+            if (!string.IsNullOrEmpty(aPWT.getoptions.sUserName))
+                connectionString = connectionString + ";UID=" + aPWT.getoptions.sUserName + ";PWD=" + aPWT.getoptions.sPassword;
 
 
             using (var cn = new OdbcConnection())
@@ -48,8 +53,8 @@ namespace DraveTra.QuaviRen
                 {
                     // The message box is shown only in USERINTERFACE mode so that batch or silent
                     // runs never block on a dialog.
-                    if (aIpAuI35lI.Mode == VisibilityMode.USERINTERFACE)
-                        MessageBox.Show("There's a problem with your database. Please make sure that Access is not in exclusive user mode.\r\n" + Resources.MyODBC_SelectSQL_Error1 + "Database connection string: " + aIpAuI35lI.getoptions.sDSN + ");", "QuaviRen Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                    if (aPWT.Mode == VisibilityMode.USERINTERFACE)
+                        MessageBox.Show("There's a problem with your database. Please make sure that Access is not in exclusive user mode.\r\n" + Resources.MyODBC_SelectSQL_Error1 + "Database connection string: " + aPWT.getoptions.sDSN + ");", "QuaviRen Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                     return false;
                 }
 
@@ -115,18 +120,18 @@ namespace DraveTra.QuaviRen
         [MethodImpl(MethodImplOptions.NoInlining)]
         public System.Data.Common.DbConnection GetConnection()
         {
-            switch (aIpAuI35lI.getoptions.sDatabaseType)
+            switch (aPWT.getoptions.sDatabaseType)
             {
                 case MYODBC:
-                    string connectionString = "DSN=" + aIpAuI35lI.getoptions.sDSN;
-                    if (!string.IsNullOrEmpty(aIpAuI35lI.getoptions.sUserName))
-                        connectionString = connectionString + ";UID=" + aIpAuI35lI.getoptions.sUserName + ";PWD=" + aIpAuI35lI.getoptions.sPassword;
+                    string connectionString = "DSN=" + aPWT.getoptions.sDSN;
+                    if (!string.IsNullOrEmpty(aPWT.getoptions.sUserName))
+                        connectionString = connectionString + ";UID=" + aPWT.getoptions.sUserName + ";PWD=" + aPWT.getoptions.sPassword;
                     return new OdbcConnection(connectionString);
                 case SQLITE:
                     // This SQLite connection string is repeated verbatim in UpdateTraDatBuffer and
                     // SendTraDatBuffer; the three copies must stay alike or readers and writers
                     // will open the file with different pooling, journal and sync settings.
-                    string connectionString1 = "Data Source=" + aIpAuI35lI.getoptions.sSqliteDBPath + "; Pooling=true; FailIfMissing=false; Synchronous=Normal; Journal Mode=WAL; Read Only=false";
+                    string connectionString1 = "Data Source=" + aPWT.getoptions.sSqliteDBPath + "; Pooling=true; FailIfMissing=false; Synchronous=Normal; Journal Mode=WAL; Read Only=false";
                     return SQLiteConMgr.CreateConnection(connectionString1);
             }
             return null;
@@ -140,9 +145,9 @@ namespace DraveTra.QuaviRen
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void UpdateTraDatBuffer(ref DataTable myDataTable, ref ArrayList ALFilterData, string TargetLanguage = "", string SourceLanguage = "", int LayerID = 0, bool OmitDeactivatedProp = false)
         {
-            string connectionString = "Data Source=" + aIpAuI35lI.getoptions.sSqliteDBPath + "; Pooling=true; FailIfMissing=false; Synchronous=Normal; Journal Mode=WAL; Read Only=false";
+            string connectionString = "Data Source=" + aPWT.getoptions.sSqliteDBPath + "; Pooling=true; FailIfMissing=false; Synchronous=Normal; Journal Mode=WAL; Read Only=false";
 
-            aIpAuI35lI.Log("Connecting to: " + connectionString, true, true);
+            aPWT.Log("Connecting to: " + connectionString, true, true);
             // Every SQLite access in this class takes SQLiteConMgr.instanceLock, so a load can
             // never overlap a write-back from SendTraDatBuffer.
             lock (SQLiteConMgr.instanceLock)
@@ -154,7 +159,7 @@ namespace DraveTra.QuaviRen
                     {
                         if (cn.State == ConnectionState.Open)
                         {
-                            string strSelectSQL = "SELECT DSTR_ShowInTranslate, DSTR_AllowBatchRename FROM " + aIpAuI35lI.getoptions.TABLE_Translate_Groups + ";";
+                            string strSelectSQL = "SELECT DSTR_ShowInTranslate, DSTR_AllowBatchRename FROM " + aPWT.getoptions.TABLE_Translate_Groups + ";";
                             DataTable myDataTable1 = null;
                             DataTable schema = new DataTable();
 
@@ -192,7 +197,7 @@ namespace DraveTra.QuaviRen
                             }
                             catch (Exception ex)
                             {
-                                aIpAuI35lI.Log("Connecting to: " + ex.Message, true, true);
+                                aPWT.Log("Connecting to: " + ex.Message, true, true);
                                 bDBGroupsLoaded = false;
                             }
 
@@ -219,11 +224,11 @@ namespace DraveTra.QuaviRen
                                 datafields = "DSTR_AutoCAD_Name";
                                 foreach (string language in Languages)
                                 {
-                                    datafields = datafields + "," + ConvertLanguageTokens(language);
+                                    datafields = datafields + "," + global::QuaviRen.NoteTextHelper.AddPrefix(language);
                                 }
                             }
 
-                            strSelectSQL = string.Format("SELECT {0}, DSTR_TD_LayerID{1} FROM {2}", datafields, strAllowBatchRename, aIpAuI35lI.getoptions.TABLE_Translate_Data);
+                            strSelectSQL = string.Format("SELECT {0}, DSTR_TD_LayerID{1} FROM {2}", datafields, strAllowBatchRename, aPWT.getoptions.TABLE_Translate_Data);
 
 
                             try
@@ -267,7 +272,7 @@ namespace DraveTra.QuaviRen
                             }
                             catch (Exception ex)
                             {
-                                aIpAuI35lI.Log("Connecting to: " + ex.Message, true, true);
+                                aPWT.Log("Connecting to: " + ex.Message, true, true);
                                 bDBDataLoaded = false;
                                 // A failed data read also clears the layer-link flag, but the
                                 // layer query below still runs and can set it to true again.
@@ -284,7 +289,7 @@ namespace DraveTra.QuaviRen
                                     string ls_Languages = "";
                                     foreach (string language in Languages)
                                     {
-                                        string lang = ConvertLanguageTokens(language);
+                                        string lang = global::QuaviRen.NoteTextHelper.AddPrefix(language);
                                         // The source and target columns are skipped here because
                                         // the final SELECT puts them first, right after the item
                                         // name, so they are not selected twice.
@@ -294,14 +299,14 @@ namespace DraveTra.QuaviRen
                                     }
                                     string sorting = "";
                                     // sort the table based on the sort language field
-                                    if (aIpAuI35lI.getoptions.sSortLanguage != string.Empty)
+                                    if (aPWT.getoptions.sSortLanguage != string.Empty)
                                     {
-                                        if (myDataTable1.Columns.Contains(aIpAuI35lI.getoptions.sSortLanguage))
+                                        if (myDataTable1.Columns.Contains(aPWT.getoptions.sSortLanguage))
                                         {
                                             // search for the field id
                                             foreach (DataRow column in schema.Rows)
                                             {
-                                                if (column.ItemArray[0].ToString() == aIpAuI35lI.getoptions.sSortLanguage)
+                                                if (column.ItemArray[0].ToString() == aPWT.getoptions.sSortLanguage)
                                                 {
 
 
@@ -313,9 +318,9 @@ namespace DraveTra.QuaviRen
                                                     if (ReferenceEquals(column.ItemArray[12], typeof(int)) ||
 
                                                         ReferenceEquals(column.ItemArray[12], typeof(long))) // data types are integer or long
-                                                        sorting = " ORDER BY " + aIpAuI35lI.getoptions.TABLE_Translate_Data + "." + aIpAuI35lI.getoptions.sSortLanguage + (aIpAuI35lI.getoptions.bSortAscending ? " ASC" : " DESC");
+                                                        sorting = " ORDER BY " + aPWT.getoptions.TABLE_Translate_Data + "." + aPWT.getoptions.sSortLanguage + (aPWT.getoptions.bSortAscending ? " ASC" : " DESC");
                                                     if (ReferenceEquals(column.ItemArray[12], typeof(string))) // data types are strings
-                                                        sorting = " ORDER BY " + aIpAuI35lI.getoptions.TABLE_Translate_Data + "." + aIpAuI35lI.getoptions.sSortLanguage + (aIpAuI35lI.getoptions.bSortAscending ? " ASC" : " DESC");
+                                                        sorting = " ORDER BY " + aPWT.getoptions.TABLE_Translate_Data + "." + aPWT.getoptions.sSortLanguage + (aPWT.getoptions.bSortAscending ? " ASC" : " DESC");
                                                     break;
                                                 }
                                             }
@@ -325,16 +330,16 @@ namespace DraveTra.QuaviRen
                                             // This branch runs when the sort setting names a
                                             // column missing from the result, yet it still orders
                                             // by that setting's value.
-                                            sorting = " ORDER BY " + aIpAuI35lI.getoptions.TABLE_Translate_Data + "." + aIpAuI35lI.getoptions.sSortLanguage + (aIpAuI35lI.getoptions.bSortAscending ? " ASC" : " DESC");
+                                            sorting = " ORDER BY " + aPWT.getoptions.TABLE_Translate_Data + "." + aPWT.getoptions.sSortLanguage + (aPWT.getoptions.bSortAscending ? " ASC" : " DESC");
                                         }
                                     }
 
                                     // When source and target are the same language, the column is
                                     // listed once so the result has no duplicate column.
                                     if (SourceLanguage == TargetLanguage)
-                                        strSelectSQL = "SELECT DSTR_AutoCAD_Name, " + TargetLanguage + ls_Languages + " FROM " + aIpAuI35lI.getoptions.TABLE_Translate_Data + filter + sorting + ";";
+                                        strSelectSQL = "SELECT DSTR_AutoCAD_Name, " + TargetLanguage + ls_Languages + " FROM " + aPWT.getoptions.TABLE_Translate_Data + filter + sorting + ";";
                                     else
-                                        strSelectSQL = "SELECT DSTR_AutoCAD_Name, " + TargetLanguage + "," + SourceLanguage + ls_Languages + " FROM " + aIpAuI35lI.getoptions.TABLE_Translate_Data + filter + sorting + ";";
+                                        strSelectSQL = "SELECT DSTR_AutoCAD_Name, " + TargetLanguage + "," + SourceLanguage + ls_Languages + " FROM " + aPWT.getoptions.TABLE_Translate_Data + filter + sorting + ";";
 
                                     using (var cmdTgG = cn.CreateCommand())
                                     {
@@ -354,7 +359,7 @@ namespace DraveTra.QuaviRen
                                 }
                             }
 
-                            strSelectSQL = "SELECT DSTR_LinkedLayerName FROM " + aIpAuI35lI.getoptions.TABLE_Translate_Data_Layers + " ORDER BY DSTR_LinkedLayerName";
+                            strSelectSQL = "SELECT DSTR_LinkedLayerName FROM " + aPWT.getoptions.TABLE_Translate_LayerLink + " ORDER BY DSTR_LinkedLayerName";
 
                             try
                             {
@@ -385,7 +390,7 @@ namespace DraveTra.QuaviRen
                             }
                             catch (Exception ex)
                             {
-                                aIpAuI35lI.Log("Connecting to: " + ex.Message, true, true);
+                                aPWT.Log("Connecting to: " + ex.Message, true, true);
                                 bDBLayerLinkLoaded = false;
                                 return;
                             }
@@ -421,9 +426,9 @@ namespace DraveTra.QuaviRen
                     myDataTable = null;
                     bDBDataLoaded = false;
                     bDBLayerLinkLoaded = false;
-                    if (aIpAuI35lI.Mode == VisibilityMode.USERINTERFACE)
+                    if (aPWT.Mode == VisibilityMode.USERINTERFACE)
                         MessageBox.Show(ex.Message);
-                    aIpAuI35lI.Log("Connecting to: " + ex.Message, true, true);
+                    aPWT.Log("Connecting to: " + ex.Message, true, true);
                     return;
                 }
                 finally
@@ -443,7 +448,7 @@ namespace DraveTra.QuaviRen
         [MethodImpl(MethodImplOptions.NoInlining)]
         private bool SendTraDatBuffer(DataTable myDataTable, DataTable myDataTableUpd, DataTable myDataTableDel)
         {
-            string connectionString = "Data Source=" + aIpAuI35lI.getoptions.sSqliteDBPath + "; Pooling=true; FailIfMissing=false; Synchronous=Normal; Journal Mode=WAL; Read Only=false";
+            string connectionString = "Data Source=" + aPWT.getoptions.sSqliteDBPath + "; Pooling=true; FailIfMissing=false; Synchronous=Normal; Journal Mode=WAL; Read Only=false";
 
             lock (SQLiteConMgr.instanceLock)
             {
@@ -465,7 +470,7 @@ namespace DraveTra.QuaviRen
                                 {
                                     if (drdel.RowState == DataRowState.Deleted)
                                     {
-                                        string strSelectSQL = "SELECT DSTR_TD_LayerID FROM " + aIpAuI35lI.getoptions.TABLE_Translate_Data + " WHERE DSTR_ID=@id";
+                                        string strSelectSQL = "SELECT DSTR_TD_LayerID FROM " + aPWT.getoptions.TABLE_Translate_Data + " WHERE DSTR_ID=@id";
 
                                         dbc = cn.CreateCommand();
                                         dbc.CommandText = strSelectSQL;
@@ -476,7 +481,7 @@ namespace DraveTra.QuaviRen
                                         // lowered.
                                         if (LinkID > 0)
                                         {
-                                            string strDelLinkLayer = "UPDATE " + aIpAuI35lI.getoptions.TABLE_Translate_Data_Layers + " SET DSTR_LinkCounter=DSTR_LinkCounter-1 WHERE DSTR_LinkID=\"" + LinkID.ToString() + "\"";
+                                            string strDelLinkLayer = "UPDATE " + aPWT.getoptions.TABLE_Translate_LayerLink + " SET DSTR_LinkCounter=DSTR_LinkCounter-1 WHERE DSTR_LinkID=\"" + LinkID.ToString() + "\"";
                                             dbc = cn.CreateCommand();
                                             dbc.CommandText = strDelLinkLayer;
                                             dbc.ExecuteNonQuery();
@@ -488,7 +493,7 @@ namespace DraveTra.QuaviRen
                                         {
                                             // reset translate group values
                                             dbc = cn.CreateCommand();
-                                            dbc.CommandText = "UPDATE " + aIpAuI35lI.getoptions.TABLE_Translate_Data + " SET DSTR_TranslateGroup = 0 WHERE DSTR_ID = @id";
+                                            dbc.CommandText = "UPDATE " + aPWT.getoptions.TABLE_Translate_Data + " SET DSTR_TranslateGroup = 0 WHERE DSTR_ID = @id";
                                             AddParameter(dbc, "@id", drdel[0, DataRowVersion.Original]);
                                             dbc.ExecuteNonQuery();
                                         }
@@ -511,7 +516,7 @@ namespace DraveTra.QuaviRen
 
                                             using (var cmdC = cn.CreateCommand())
                                             {
-                                                cmdC.CommandText = "PRAGMA TABLE_INFO(" + aIpAuI35lI.getoptions.TABLE_Translate_Data + ")";
+                                                cmdC.CommandText = "PRAGMA TABLE_INFO(" + aPWT.getoptions.TABLE_Translate_Data + ")";
                                                 using (var reader = cmdC.ExecuteReader())
                                                 {
                                                     while (reader.Read())
@@ -525,7 +530,7 @@ namespace DraveTra.QuaviRen
 
                                         List<int> ignoreIndices = new List<int>();
 
-                                        string strInstSQL = "INSERT INTO " + aIpAuI35lI.getoptions.TABLE_Translate_Data + " (";
+                                        string strInstSQL = "INSERT INTO " + aPWT.getoptions.TABLE_Translate_Data + " (";
                                         for (int iC = 0; iC < myDataTable.Columns.Count; iC++)
                                         {
                                             // A column with an empty caption is still named in the
@@ -538,7 +543,7 @@ namespace DraveTra.QuaviRen
                                                 if (!dbColumns.Contains(myDataTable.Columns[iC].Caption))
                                                 {
                                                     dbc = cn.CreateCommand();
-                                                    dbc.CommandText = "ALTER TABLE " + aIpAuI35lI.getoptions.TABLE_Translate_Data + " ADD COLUMN " + QuoteIdentifier(myDataTable.Columns[iC].Caption) + " TEXT;";
+                                                    dbc.CommandText = "ALTER TABLE " + aPWT.getoptions.TABLE_Translate_Data + " ADD COLUMN " + QuoteIdentifier(myDataTable.Columns[iC].Caption) + " TEXT;";
                                                     dbc.ExecuteNonQuery();
                                                 }
                                             }
@@ -580,7 +585,7 @@ namespace DraveTra.QuaviRen
                                 {
                                     if (dbuRow.RowState == DataRowState.Modified)
                                     {
-                                        string strUpdSQL = "UPDATE " + aIpAuI35lI.getoptions.TABLE_Translate_Data + " SET ";
+                                        string strUpdSQL = "UPDATE " + aPWT.getoptions.TABLE_Translate_Data + " SET ";
                                         dbc = cn.CreateCommand();
                                         // Column 0 is the key and is used only in the WHERE
                                         // clause; every other column is written back whether or

@@ -17,7 +17,7 @@ namespace DraveTra.QuaviRen
 
         private void SaveLayerLinksToSqlite(ref ArrayList layerLinks, ArrayList changedRows)
         {
-            string conn = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(15964) + aIpAuI35lI.getoptions.sSqliteDBPath + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(15992);
+            string conn = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(15964) + aPWT.getoptions.sSqliteDBPath + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(15992);
 
             lock (DraveTraLibrary.SQLiteConMgr.instanceLock)
             {
@@ -33,7 +33,7 @@ namespace DraveTra.QuaviRen
                             {
                                 if (row[1].ToString() == "")
                                 {
-                                    string strSQLDelete = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36942) + aIpAuI35lI.getoptions.TABLE_Translate_LayerLink + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36970) + row[0].ToString() + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(13484);
+                                    string strSQLDelete = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36942) + aPWT.getoptions.TABLE_Translate_LayerLink + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36970) + row[0].ToString() + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(13484);
                                     cmd = conSqlite.CreateCommand();
                                     cmd.CommandText = strSQLDelete;
                                     cmd.ExecuteNonQuery();
@@ -41,7 +41,7 @@ namespace DraveTra.QuaviRen
                                 else
                                 {
                                     //Check if row already exists
-                                    string strSQLInsert = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(37018) + aIpAuI35lI.getoptions.TABLE_Translate_LayerLink + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36970) + row[0].ToString() + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(13484);
+                                    string strSQLInsert = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(37018) + aPWT.getoptions.TABLE_Translate_LayerLink + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36970) + row[0].ToString() + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(13484);
                                     cmd = conSqlite.CreateCommand();
                                     cmd.CommandText = strSQLInsert;
                                     cmd.CommandType = CommandType.Text;
@@ -49,7 +49,7 @@ namespace DraveTra.QuaviRen
                                     if (r > 0)
                                     {
                                         //UPDATE
-                                        strSQLInsert = String.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36872) + aIpAuI35lI.getoptions.TABLE_Translate_LayerLink + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(37064), row[1].ToString(), row[2].ToString(), row[3].ToString(), row[4].ToString(), row[5].ToString(), row[0].ToString());
+                                        strSQLInsert = String.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36872) + aPWT.getoptions.TABLE_Translate_LayerLink + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(37064), row[1].ToString(), row[2].ToString(), row[3].ToString(), row[4].ToString(), row[5].ToString(), row[0].ToString());
                                         cmd = conSqlite.CreateCommand();
                                         cmd.CommandText = strSQLInsert;
                                         cmd.ExecuteNonQuery();
@@ -57,7 +57,7 @@ namespace DraveTra.QuaviRen
                                     else
                                     {
                                         //INSERT
-                                        strSQLInsert = String.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36766) + aIpAuI35lI.getoptions.TABLE_Translate_LayerLink + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(37280), row[0].ToString(), row[1].ToString(), row[2].ToString(), row[3].ToString(), row[4].ToString(), row[5].ToString());
+                                        strSQLInsert = String.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36766) + aPWT.getoptions.TABLE_Translate_LayerLink + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(37280), row[0].ToString(), row[1].ToString(), row[2].ToString(), row[3].ToString(), row[4].ToString(), row[5].ToString());
                                         cmd = conSqlite.CreateCommand();
                                         cmd.CommandText = strSQLInsert;
                                         cmd.ExecuteNonQuery();
@@ -85,7 +85,7 @@ namespace DraveTra.QuaviRen
 
         public void InsertSQLITE_ItemToGroups(DataGridViewSelectedRowCollection rows, int[] groups)
         {
-            string conn = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(15964) + aIpAuI35lI.getoptions.sSqliteDBPath + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(15992);
+            string conn = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(15964) + aPWT.getoptions.sSqliteDBPath + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(15992);
 
             lock (DraveTraLibrary.SQLiteConMgr.instanceLock)
             {
@@ -97,7 +97,7 @@ namespace DraveTra.QuaviRen
                         if (conSqlite.State == ConnectionState.Open)
                         {
                             DbCommand cmd;
-                            string strSQLInsert = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36766) + aIpAuI35lI.getoptions.TABLE_Translate_GroupsData + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(37498);
+                            string strSQLInsert = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36766) + aPWT.getoptions.TABLE_Translate_GroupsData + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(37498);
                             int counter = 0;
                             foreach (DataGridViewRow row in rows)
                             {
@@ -148,7 +148,7 @@ namespace DraveTra.QuaviRen
 
         public void DeleteSQLITE_ItemFromGroups(DataGridViewSelectedRowCollection rows, int[] groups)
         {
-            string conn = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(15964) + aIpAuI35lI.getoptions.sSqliteDBPath + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(15992);
+            string conn = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(15964) + aPWT.getoptions.sSqliteDBPath + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(15992);
 
             lock (DraveTraLibrary.SQLiteConMgr.instanceLock)
             {
@@ -169,7 +169,7 @@ namespace DraveTra.QuaviRen
                                     int id = Convert.ToInt32(row.Cells[0].Value);
                                     if (row.Cells[fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(4472)].Value.ToString().Contains(translateGroup[1].ToString()))
                                     {
-                                        string strSQLDelete = String.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36942) + aIpAuI35lI.getoptions.TABLE_Translate_GroupsData + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(37640), id, group);
+                                        string strSQLDelete = String.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36942) + aPWT.getoptions.TABLE_Translate_GroupsData + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(37640), id, group);
                                         cmd = conSqlite.CreateCommand();
                                         cmd.CommandText = strSQLDelete;
                                         cmd.ExecuteNonQuery();
@@ -197,10 +197,10 @@ namespace DraveTra.QuaviRen
             try
             {
                 string sDataSource = "";
-                string sConnectionString = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(10822) + aIpAuI35lI.getoptions.sDSN;
-                if (!String.IsNullOrEmpty(aIpAuI35lI.getoptions.sUserName))
+                string sConnectionString = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(10822) + aPWT.getoptions.sDSN;
+                if (!String.IsNullOrEmpty(aPWT.getoptions.sUserName))
                 {
-                    sConnectionString += fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(10834) + aIpAuI35lI.getoptions.sUserName + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(10848) + aIpAuI35lI.getoptions.sPassword;
+                    sConnectionString += fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(10834) + aPWT.getoptions.sUserName + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(10848) + aPWT.getoptions.sPassword;
                 }
 
                 OdbcConnection connection = new OdbcConnection(sConnectionString);
@@ -221,7 +221,7 @@ namespace DraveTra.QuaviRen
 
                 if (connection.State == ConnectionState.Open)
                 {
-                    string sQuery = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(35462) + aIpAuI35lI.getoptions.TABLE_Translate_Groups;
+                    string sQuery = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(35462) + aPWT.getoptions.TABLE_Translate_Groups;
                     DataTable dtData = new DataTable();
                     DataTable dtSchema = new DataTable();
                     //Read Groups
@@ -264,17 +264,17 @@ namespace DraveTra.QuaviRen
                     string sGroupJoin = "";
                     if (bDBGroupsLoaded & loadGroups)
                     {
-                        if (CheckColumnsExist(new string[] { fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(11074) }, GetTableColumns(aIpAuI35lI.getoptions.TABLE_Translate_Groups, connection, out sTableInfo))
-                            && CheckColumnsExist(new string[] { fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(11074) }, GetTableColumns(aIpAuI35lI.getoptions.TABLE_Translate_GroupsData, connection, out sTableInfo)))
-                            sGroupJoin = string.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(37772), aIpAuI35lI.getoptions.TABLE_Translate_GroupsData, aIpAuI35lI.getoptions.TABLE_Translate_Groups);
+                        if (RequiredColsAvailable(new string[] { fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(11074) }, ReturnTableEmptyStringColumn(aPWT.getoptions.TABLE_Translate_Groups, connection, out sTableInfo))
+                            && RequiredColsAvailable(new string[] { fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(11074) }, ReturnTableEmptyStringColumn(aPWT.getoptions.TABLE_Translate_GroupsData, connection, out sTableInfo)))
+                            sGroupJoin = string.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(37772), aPWT.getoptions.TABLE_Translate_GroupsData, aPWT.getoptions.TABLE_Translate_Groups);
                     }
                     string sGroupFilter = "";
                     if (bDBGroupsLoaded && groupId > 0)
                     {
-                        if (CheckColumnsExist(new string[] { fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(11074) }, GetTableColumns(aIpAuI35lI.getoptions.TABLE_Translate_Data, connection, out sTableInfo))
-                            && CheckColumnsExist(new string[] { fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(11074) }, GetTableColumns(aIpAuI35lI.getoptions.TABLE_Translate_GroupsData, connection, out sTableInfo)))
-                            sGroupFilter = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38168) + aIpAuI35lI.getoptions.TABLE_Translate_GroupsData + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38196) + aIpAuI35lI.getoptions.TABLE_Translate_Data + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38208) + aIpAuI35lI.getoptions.TABLE_Translate_GroupsData
-                                + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38224) + aIpAuI35lI.getoptions.TABLE_Translate_GroupsData + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38278) + groupId.ToString();
+                        if (RequiredColsAvailable(new string[] { fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(11074) }, ReturnTableEmptyStringColumn(aPWT.getoptions.TABLE_Translate_Data, connection, out sTableInfo))
+                            && RequiredColsAvailable(new string[] { fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(11074) }, ReturnTableEmptyStringColumn(aPWT.getoptions.TABLE_Translate_GroupsData, connection, out sTableInfo)))
+                            sGroupFilter = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38168) + aPWT.getoptions.TABLE_Translate_GroupsData + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38196) + aPWT.getoptions.TABLE_Translate_Data + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38208) + aPWT.getoptions.TABLE_Translate_GroupsData
+                                + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38224) + aPWT.getoptions.TABLE_Translate_GroupsData + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38278) + groupId.ToString();
                     }
 
                     //Get Translations by language from Database
@@ -285,11 +285,11 @@ namespace DraveTra.QuaviRen
                         sColumns = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(3702);
                         foreach (string language in Languages)
                         {
-                            sColumns += fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36180) + U4h9oQxBGBD9Af7Ac7.x8PFN0IguK6dwdttyV.IAryUsVTOP(language);
+                            sColumns += fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36180) + global::QuaviRen.NoteTextHelper.AddPrefix(language);
                         }
                     }
 
-                    string sDataQuery = String.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36188), sColumns, sGroupJoin, aIpAuI35lI.getoptions.TABLE_Translate_Data);
+                    string sDataQuery = String.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36188), sColumns, sGroupJoin, aPWT.getoptions.TABLE_Translate_Data);
                     try
                     {
                         using (OdbcCommand cmdData = new OdbcCommand(sDataQuery, connection))
@@ -326,7 +326,7 @@ namespace DraveTra.QuaviRen
                     }
                     catch (Exception ex)
                     {
-                        aIpAuI35lI.Log(ex.ToString(), true, true);
+                        aPWT.Log(ex.ToString(), true, true);
                         bDBDataLoaded = false;
                         bDBLayerLinkLoaded = false;
                     }
@@ -339,26 +339,26 @@ namespace DraveTra.QuaviRen
                             string sOtherLanguages = "";
                             foreach (string language in Languages)
                             {
-                                string sLanguageColumn = U4h9oQxBGBD9Af7Ac7.x8PFN0IguK6dwdttyV.IAryUsVTOP(language);
+                                string sLanguageColumn = global::QuaviRen.NoteTextHelper.AddPrefix(language);
                                 if (sLanguageColumn == targetLanguage || sLanguageColumn == secondLanguage) continue;
-                                sOtherLanguages += string.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38328) + sLanguageColumn, aIpAuI35lI.getoptions.TABLE_Translate_Data);
+                                sOtherLanguages += string.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38328) + sLanguageColumn, aPWT.getoptions.TABLE_Translate_Data);
                             }
 
                             //sort target language right here if maps are sorted (but we need to know the sort)
                             string sOrderBy = "";
-                            if (dtData.Columns.Contains(aIpAuI35lI.getoptions.sSortLanguage))
+                            if (dtData.Columns.Contains(aPWT.getoptions.sSortLanguage))
                             {
                                 foreach (DataRow schemaRow in dtSchema.Rows)
                                 {
-                                    if (schemaRow.ItemArray[0].ToString() == aIpAuI35lI.getoptions.sSortLanguage)
+                                    if (schemaRow.ItemArray[0].ToString() == aPWT.getoptions.sSortLanguage)
                                     {
                                         if (Equals(schemaRow.ItemArray[5], typeof(int)) || Equals(schemaRow.ItemArray[5], typeof(Int64)))
                                         {
-                                            sOrderBy = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36248) + aIpAuI35lI.getoptions.TABLE_Translate_Data + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(8452) + aIpAuI35lI.getoptions.sSortLanguage + (aIpAuI35lI.getoptions.bSortAscending ? fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36286) : fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36272));
+                                            sOrderBy = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36248) + aPWT.getoptions.TABLE_Translate_Data + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(8452) + aPWT.getoptions.sSortLanguage + (aPWT.getoptions.bSortAscending ? fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36286) : fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36272));
                                         }
                                         if (Equals(schemaRow.ItemArray[5], typeof(string)))
                                         {
-                                            sOrderBy = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38344) + aIpAuI35lI.getoptions.TABLE_Translate_Data + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(8452) + aIpAuI35lI.getoptions.sSortLanguage + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38378) + (aIpAuI35lI.getoptions.bSortAscending ? fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36286) : fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36272));
+                                            sOrderBy = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38344) + aPWT.getoptions.TABLE_Translate_Data + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(8452) + aPWT.getoptions.sSortLanguage + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38378) + (aPWT.getoptions.bSortAscending ? fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36286) : fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36272));
                                         }
                                         break;
                                     }
@@ -367,10 +367,10 @@ namespace DraveTra.QuaviRen
                             }
                             else if (dtData.Columns.Contains(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(3702)))
                             {
-                                sOrderBy = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36248) + aIpAuI35lI.getoptions.TABLE_Translate_Data + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38418) + (aIpAuI35lI.getoptions.bSortAscending ? fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36286) : fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36272));
+                                sOrderBy = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36248) + aPWT.getoptions.TABLE_Translate_Data + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38418) + (aPWT.getoptions.bSortAscending ? fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36286) : fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36272));
                             }
-                            if (targetLanguage == secondLanguage) sDataQuery = string.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38428) + targetLanguage + sOtherLanguages + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36324) + aIpAuI35lI.getoptions.TABLE_Translate_Data + sGroupFilter + sOrderBy + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(35494), aIpAuI35lI.getoptions.TABLE_Translate_Data);
-                            else sDataQuery = string.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38428) + targetLanguage + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38328) + secondLanguage + sOtherLanguages + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36324) + aIpAuI35lI.getoptions.TABLE_Translate_Data + sGroupFilter + sOrderBy + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(35494), aIpAuI35lI.getoptions.TABLE_Translate_Data);
+                            if (targetLanguage == secondLanguage) sDataQuery = string.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38428) + targetLanguage + sOtherLanguages + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36324) + aPWT.getoptions.TABLE_Translate_Data + sGroupFilter + sOrderBy + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(35494), aPWT.getoptions.TABLE_Translate_Data);
+                            else sDataQuery = string.Format(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38428) + targetLanguage + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(38328) + secondLanguage + sOtherLanguages + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(36324) + aPWT.getoptions.TABLE_Translate_Data + sGroupFilter + sOrderBy + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(35494), aPWT.getoptions.TABLE_Translate_Data);
 
                             using (OdbcCommand cmdTranslations = new OdbcCommand(sDataQuery, connection))
                             {
@@ -387,7 +387,7 @@ namespace DraveTra.QuaviRen
                         }
                     }
                     //Get Layer Links from Database
-                    sQuery = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(35462) + aIpAuI35lI.getoptions.TABLE_Translate_LayerLink;
+                    sQuery = fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(35462) + aPWT.getoptions.TABLE_Translate_LayerLink;
                     try
                     {
                         using (OdbcCommand cmdLayerLinks = new OdbcCommand(sQuery, connection))
@@ -429,7 +429,7 @@ namespace DraveTra.QuaviRen
             }
             catch (Exception ex)
             {
-                aIpAuI35lI.Log(ex.Message, true, true);
+                aPWT.Log(ex.Message, true, true);
                 bDBDataLoaded = false;
                 bDBLayerLinkLoaded = false;
             }

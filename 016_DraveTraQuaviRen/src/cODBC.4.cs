@@ -26,9 +26,9 @@ namespace DraveTra.QuaviRen
 			// connect to the specified database
 			var Connection =
 				new OdbcConnection(
-					$"DSN={aIpAuI35lI.getoptions.sDSN}" + (string.IsNullOrEmpty(aIpAuI35lI.getoptions.sUserName)
+					$"DSN={aPWT.getoptions.sDSN}" + (string.IsNullOrEmpty(aPWT.getoptions.sUserName)
 						? ""
-						: $";UID={aIpAuI35lI.getoptions.sUserName};PWD={aIpAuI35lI.getoptions.sPassword}"));
+						: $";UID={aPWT.getoptions.sUserName};PWD={aPWT.getoptions.sPassword}"));
 
 			try
 			{
@@ -37,9 +37,9 @@ namespace DraveTra.QuaviRen
 			}
 			catch
 			{
-				if (aIpAuI35lI.Mode == cQuaviRen.VisibilityMode.USERINTERFACE)
+				if (aPWT.Mode == cQuaviRen.VisibilityMode.USERINTERFACE)
 					MessageBox.Show(
-						$"ODBC: {Resources.MyODBC_SelectSQL_Error1}{Resources.MyODBC_SelectSQL_Error2}{aIpAuI35lI.getoptions.sDSN}{Resources.MyODBC_SelectSQL_Error3}",
+						$"ODBC: {Resources.MyODBC_SelectSQL_Error1}{Resources.MyODBC_SelectSQL_Error2}{aPWT.getoptions.sDSN}{Resources.MyODBC_SelectSQL_Error3}",
 						"Translate", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 				return false;
 			}
@@ -60,14 +60,14 @@ namespace DraveTra.QuaviRen
 								// type, deleted rows are skipped silently and the method still
 								// returns true.
 								if (IsDatabaseType(new[] { "sql server" },
-									    SQL_GetDatabaseType(aIpAuI35lI.getoptions.TABLE_Translate_Data, Connection,
+									    SQL_GetDatabaseType(aPWT.getoptions.TABLE_Translate_Data, Connection,
 										    out SQL0)) &&
 								    IsDatabaseType(new[] { "sql server" },
-									    SQL_GetDatabaseType(aIpAuI35lI.getoptions.TABLE_Translate_GroupsData, Connection, out SQL0)))
+									    SQL_GetDatabaseType(aPWT.getoptions.TABLE_Translate_GroupsData, Connection, out SQL0)))
 								{
 									//determine, if the translate entity data exists.
 									var SQLDelete0 = "SELECT COUNT(*) " +
-									                 $"FROM [{aIpAuI35lI.getoptions.TABLE_Translate_Data}] WHERE [ID]=?";
+									                 $"FROM [{aPWT.getoptions.TABLE_Translate_Data}] WHERE [ID]=?";
 
 									var SQLCommand0 = new OdbcCommand(SQLDelete0, Connection);
 									// Deleted rows have no Current version, so the key is read
@@ -81,7 +81,7 @@ namespace DraveTra.QuaviRen
 									if (GroupDatasToDelete > 0)
 									{
 										SQLDelete0 = string.Format("SELECT COUNT(*) FROM [{0}] WHERE [ID]=?",
-											aIpAuI35lI.getoptions.TABLE_Translate_GroupsData);
+											aPWT.getoptions.TABLE_Translate_GroupsData);
 										SQLCommand0 = new OdbcCommand(SQLDelete0, Connection);
 										SQLCommand0.Parameters.AddWithValue("?", row[0, DataRowVersion.Original]?.ToString());
 										GroupDatasToDelete = Convert.ToInt32(SQLCommand0.ExecuteScalar());
@@ -94,7 +94,7 @@ namespace DraveTra.QuaviRen
 											//update the groups field, which serve as a link between the translate entity data, 
 											//and the actual groups the translate entity data belongs to.
 											if (IsDatabaseType(new[] { "SQL Server" },
-												    SQL_GetDatabaseType(aIpAuI35lI.getoptions.TABLE_Translate_GroupsData, Connection,
+												    SQL_GetDatabaseType(aPWT.getoptions.TABLE_Translate_GroupsData, Connection,
 													    out SQL0)))
 											{
 												// The Groups column is cleared only when groups are
@@ -106,7 +106,7 @@ namespace DraveTra.QuaviRen
 													SQLCommand0 = new OdbcCommand(
 														string.Format(
 															"UPDATE [{0}] SET [Groups]=NULL WHERE [ID]=?;",
-															aIpAuI35lI.getoptions.TABLE_Translate_GroupsData),
+															aPWT.getoptions.TABLE_Translate_GroupsData),
 														Connection);
 													SQLCommand0.Parameters.AddWithValue("?", row[0, DataRowVersion.Original]);
 													SQLCommand0.ExecuteNonQuery();
@@ -114,7 +114,7 @@ namespace DraveTra.QuaviRen
 
 												//Remove Translate Entity Data from Translate Entity Data table.
 												var MyNewString2 = "DELETE FROM [" +
-												                   aIpAuI35lI.getoptions.TABLE_Translate_Data +
+												                   aPWT.getoptions.TABLE_Translate_Data +
 												                   "] WHERE [ID]=?";
 												SQLCommand0 = new OdbcCommand(MyNewString2, Connection);
 												SQLCommand0.Parameters.AddWithValue("?", row[0, DataRowVersion.Original]?.ToString());
@@ -124,7 +124,7 @@ namespace DraveTra.QuaviRen
 										else
 										{
 											//Remove Translate Entity Data from Translate Entity Data table.
-											var MyNewString = "DELETE FROM [" + aIpAuI35lI.getoptions.TABLE_Translate_Data +
+											var MyNewString = "DELETE FROM [" + aPWT.getoptions.TABLE_Translate_Data +
 											                  "] WHERE [ID]=?";
 											SQLCommand0 = new OdbcCommand(MyNewString, Connection);
 											SQLCommand0.Parameters.AddWithValue("?", row[0, DataRowVersion.Original]?.ToString());
@@ -140,7 +140,7 @@ namespace DraveTra.QuaviRen
 						foreach (DataRow row in AddDataTable.Rows)
 							if (row.RowState == DataRowState.Added)
 							{
-								var SQL0 = "INSERT INTO [" + aIpAuI35lI.getoptions.TABLE_Translate_Data + "] (";
+								var SQL0 = "INSERT INTO [" + aPWT.getoptions.TABLE_Translate_Data + "] (";
 
 								// obtain the tables field names
 								for (var ii = 1; ii < AddDataTable.Columns.Count; ii++)
@@ -178,7 +178,7 @@ namespace DraveTra.QuaviRen
 						foreach (DataRow row in ModifyDataTable.Rows)
 							if (row.RowState == DataRowState.Modified)
 							{
-								var SQL0 = $"UPDATE [{aIpAuI35lI.getoptions.TABLE_Translate_Data}] SET ";
+								var SQL0 = $"UPDATE [{aPWT.getoptions.TABLE_Translate_Data}] SET ";
 
 								var Values = new List<string>();
 								// Every column except the ID is written on each update, even the
@@ -205,7 +205,7 @@ namespace DraveTra.QuaviRen
 				}
 				catch (Exception ex)
 				{
-					if (aIpAuI35lI.Mode == cQuaviRen.VisibilityMode.USERINTERFACE)
+					if (aPWT.Mode == cQuaviRen.VisibilityMode.USERINTERFACE)
 						MessageBox.Show(ex.Message);
 					// A failure partway through leaves the earlier deletes, inserts and updates
 					// committed, because no transaction wraps them.
@@ -238,9 +238,9 @@ namespace DraveTra.QuaviRen
 			// connect to the specified database
 			var Connection =
 				new OdbcConnection(
-					$"DSN={aIpAuI35lI.getoptions.sDSN}" + (string.IsNullOrEmpty(aIpAuI35lI.getoptions.sUserName)
+					$"DSN={aPWT.getoptions.sDSN}" + (string.IsNullOrEmpty(aPWT.getoptions.sUserName)
 						? ""
-						: $";UID={aIpAuI35lI.getoptions.sUserName};PWD={aIpAuI35lI.getoptions.sPassword}"));
+						: $";UID={aPWT.getoptions.sUserName};PWD={aPWT.getoptions.sPassword}"));
 
 			try
 			{
@@ -249,9 +249,9 @@ namespace DraveTra.QuaviRen
 			}
 			catch
 			{
-				if (aIpAuI35lI.Mode == cQuaviRen.VisibilityMode.USERINTERFACE)
+				if (aPWT.Mode == cQuaviRen.VisibilityMode.USERINTERFACE)
 					MessageBox.Show(
-						$"ODBC: {Resources.MyODBC_SelectSQL_Error1}{Resources.MyODBC_SelectSQL_Error2}{aIpAuI35lI.getoptions.sDSN}{Resources.MyODBC_SelectSQL_Error3}",
+						$"ODBC: {Resources.MyODBC_SelectSQL_Error1}{Resources.MyODBC_SelectSQL_Error2}{aPWT.getoptions.sDSN}{Resources.MyODBC_SelectSQL_Error3}",
 						"Translate", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 				// This only changes the local copy of the parameter. The caller's list is left as
 				// it was, and LELFR_Options is not cleared on this path.
@@ -272,7 +272,7 @@ namespace DraveTra.QuaviRen
 						{
 							//delete existing
 							var MySQLString = "DELETE FROM [" +
-							                  aIpAuI35lI.getoptions.TABLE_Translate_LayerLink +
+							                  aPWT.getoptions.TABLE_Translate_LayerLink +
 							                  "] WHERE [ID]=?";
 							var MyCommand = new OdbcCommand(MySQLString, Connection);
 							MyCommand.Parameters.AddWithValue("?", MyRowData[0].ToString());
@@ -282,7 +282,7 @@ namespace DraveTra.QuaviRen
 						{
 							//determine, if record already exists
 							var MySQLString = "SELECT COUNT(*) FROM [" +
-							                  aIpAuI35lI.getoptions.TABLE_Translate_LayerLink +
+							                  aPWT.getoptions.TABLE_Translate_LayerLink +
 							                  "] WHERE [ID]=?";
 							var MyCommand = new OdbcCommand(MySQLString, Connection)
 							{
@@ -295,7 +295,7 @@ namespace DraveTra.QuaviRen
 							{
 								//do update
 								MySQLString =
-									"UPDATE [" + aIpAuI35lI.getoptions.TABLE_Translate_LayerLink +
+									"UPDATE [" + aPWT.getoptions.TABLE_Translate_LayerLink +
 									"] SET [Source]=?,[Source_Optional]=?,[ElementName]=?,[ElementType]=?,[Attribute]=? WHERE [ID]=?;";
 
 								MyCommand = new OdbcCommand(MySQLString, Connection);
@@ -309,7 +309,7 @@ namespace DraveTra.QuaviRen
 							{
 								//do insert
 								MySQLString =
-									"INSERT INTO [" + aIpAuI35lI.getoptions.TABLE_Translate_LayerLink +
+									"INSERT INTO [" + aPWT.getoptions.TABLE_Translate_LayerLink +
 									"] (ID,Source,Source_Optional,ElementName,ElementType,Attribute) VALUES (?,?,?,?,?,?)";
 
 								MyCommand = new OdbcCommand(MySQLString, Connection);
@@ -323,7 +323,7 @@ namespace DraveTra.QuaviRen
 				{
 					// Errors are only logged. Execution then continues, and LELFR_Options is
 					// rebuilt from DB_Data even if some writes failed.
-					aIpAuI35lI.Log(ex.Message, true, true);
+					aPWT.Log(ex.Message, true, true);
 				}
 				finally
 				{
@@ -353,9 +353,9 @@ namespace DraveTra.QuaviRen
 			// connect to the specified database
 			var Connection =
 				new OdbcConnection(
-					$"DSN={aIpAuI35lI.getoptions.sDSN}" + (string.IsNullOrEmpty(aIpAuI35lI.getoptions.sUserName)
+					$"DSN={aPWT.getoptions.sDSN}" + (string.IsNullOrEmpty(aPWT.getoptions.sUserName)
 						? ""
-						: $";UID={aIpAuI35lI.getoptions.sUserName};PWD={aIpAuI35lI.getoptions.sPassword}"));
+						: $";UID={aPWT.getoptions.sUserName};PWD={aPWT.getoptions.sPassword}"));
 
 			try
 			{
@@ -364,9 +364,9 @@ namespace DraveTra.QuaviRen
 			}
 			catch
 			{
-				if (aIpAuI35lI.Mode == cQuaviRen.VisibilityMode.USERINTERFACE)
+				if (aPWT.Mode == cQuaviRen.VisibilityMode.USERINTERFACE)
 					MessageBox.Show(
-						$"ODBC: {Resources.MyODBC_SelectSQL_Error1}{Resources.MyODBC_SelectSQL_Error2}{aIpAuI35lI.getoptions.sDSN}{Resources.MyODBC_SelectSQL_Error3}",
+						$"ODBC: {Resources.MyODBC_SelectSQL_Error1}{Resources.MyODBC_SelectSQL_Error2}{aPWT.getoptions.sDSN}{Resources.MyODBC_SelectSQL_Error3}",
 						"Translate", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 				return;
 			}
@@ -377,7 +377,7 @@ namespace DraveTra.QuaviRen
 
 				try
 				{
-					var SQLTemp = "INSERT INTO [" + aIpAuI35lI.getoptions.TABLE_Translate_GroupsData +
+					var SQLTemp = "INSERT INTO [" + aPWT.getoptions.TABLE_Translate_GroupsData +
 					              "] (Item_Data_ID, Group_ID) VALUES";
 					var AddedItems = 0;
 
@@ -421,7 +421,7 @@ namespace DraveTra.QuaviRen
 				}
 				catch (Exception ex)
 				{
-					aIpAuI35lI.Log(ex.Message, true, true);
+					aPWT.Log(ex.Message, true, true);
 				}
 				finally
 				{
@@ -445,9 +445,9 @@ namespace DraveTra.QuaviRen
 			// connect to the specified database
 			var Connection =
 				new OdbcConnection(
-					$"DSN={aIpAuI35lI.getoptions.sDSN}" + (string.IsNullOrEmpty(aIpAuI35lI.getoptions.sUserName)
+					$"DSN={aPWT.getoptions.sDSN}" + (string.IsNullOrEmpty(aPWT.getoptions.sUserName)
 						? ""
-						: $";UID={aIpAuI35lI.getoptions.sUserName};PWD={aIpAuI35lI.getoptions.sPassword}"));
+						: $";UID={aPWT.getoptions.sUserName};PWD={aPWT.getoptions.sPassword}"));
 
 			try
 			{
@@ -456,9 +456,9 @@ namespace DraveTra.QuaviRen
 			}
 			catch
 			{
-				if (aIpAuI35lI.Mode == cQuaviRen.VisibilityMode.USERINTERFACE)
+				if (aPWT.Mode == cQuaviRen.VisibilityMode.USERINTERFACE)
 					MessageBox.Show(
-						$"ODBC: {Resources.MyODBC_SelectSQL_Error1}{Resources.MyODBC_SelectSQL_Error2}{aIpAuI35lI.getoptions.sDSN}{Resources.MyODBC_SelectSQL_Error3}",
+						$"ODBC: {Resources.MyODBC_SelectSQL_Error1}{Resources.MyODBC_SelectSQL_Error2}{aPWT.getoptions.sDSN}{Resources.MyODBC_SelectSQL_Error3}",
 						"Translate", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 				return;
 			}
@@ -482,7 +482,7 @@ namespace DraveTra.QuaviRen
 							// The IDs are formatted into the SQL as integers rather than bound as
 							// parameters. Both values come from int conversions.
 							var SQLTemp = string.Format(
-								"DELETE FROM [" + aIpAuI35lI.getoptions.TABLE_Translate_GroupsData +
+								"DELETE FROM [" + aPWT.getoptions.TABLE_Translate_GroupsData +
 								"] WHERE [Item_Data_ID]={0} AND [Group_ID]={1};", tempID, CommitGroup);
 
 							var SQLCommand0 = new OdbcCommand(SQLTemp, Connection);
@@ -494,7 +494,7 @@ namespace DraveTra.QuaviRen
 				}
 				catch (Exception ex)
 				{
-					aIpAuI35lI.Log(ex.Message, true, true);
+					aPWT.Log(ex.Message, true, true);
 				}
 				finally
 				{

@@ -1,9 +1,6 @@
 using System;
 using System.Linq;
 using System.Windows.Forms;
-using SWDataMgmt;
-using SWTools;
-using DraveTra.Solidworks.Translation;
 using System.Data.Odbc;
 using System.Data;
 using Microsoft.Office.Interop.Excel;
@@ -11,7 +8,6 @@ using System.IO.Compression;
 using System.Collections;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
-using gloCmp = SolidWorks.Interop.sldworks.Component2;
  
 namespace DraveTra.QuaviRen
 {
@@ -39,7 +35,7 @@ namespace DraveTra.QuaviRen
                 catch (Exception ex)
                 {
                     TryInitEXCELProcess();
-                    clsLog.Log(ex.Message, boolprint: true, boolSaveToLogFile: true);
+                    aPWT.Log(ex.Message, true, true);
                 }
 
                 xlWB.RefreshAll();
@@ -244,7 +240,7 @@ namespace DraveTra.QuaviRen
                 // Any failure shuts down the Excel process and clears both flags. Tables may be
                 // left partly filled.
                 CleanEXCELProcess();
-                clsLog.Log(ex.Message, boolprint: true, boolSaveToLogFile: true);
+                aPWT.Log(ex.Message, true, true);
                 bDBDataLoaded = false;
                 bDBLayerLinkLoaded = false;
             }

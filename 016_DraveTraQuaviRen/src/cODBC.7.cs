@@ -15,21 +15,21 @@ namespace DraveTra.QuaviRen
         public bool RewriteLayerLinkTable(ArrayList ArrDT)
         {
             string databaseType;
-            databaseType = aIpAuI35lI.getoptions.sDatabaseType;
-            // Each branch hands kjTAmgyAy2 by reference, so the called routine may replace that
+            databaseType = aPWT.getoptions.sDatabaseType;
+            // Each branch hands arrLNG_LayerLink by reference, so the called routine may replace that
             // field for later calls.
             if (databaseType == fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(4500))
-                SQLRewriteLayerLinkTable(ref kjTAmgyAy2, ArrDT);
+                SaveLayerLinkData(ref arrLNG_LayerLink, ArrDT);
             else if (databaseType == fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(3718))
-                ExcelRewriteLayerLinkTable(ref kjTAmgyAy2, ArrDT);
+                WriteRowsToLanguageSheet(ref arrLNG_LayerLink, ArrDT);
             else if (databaseType == fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(2744))
-                SQLITRewriteLayerLinkTable(ref kjTAmgyAy2, ArrDT);
+                SaveLayerLinksToSqlite(ref arrLNG_LayerLink, ArrDT);
             return true;
         }
         [MethodImpl(MethodImplOptions.NoInlining)]
         public void InsertItemToGroups(DataGridViewSelectedRowCollection rows, int[] groups)
         {
-            string databaseType = aIpAuI35lI.getoptions.sDatabaseType;
+            string databaseType = aPWT.getoptions.sDatabaseType;
             // Only two database types are handled here; for any other type the call does nothing.
             if (databaseType == fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(3718))
                 InsertSQL_ItemToGroups(rows, groups);
@@ -39,7 +39,7 @@ namespace DraveTra.QuaviRen
         [MethodImpl(MethodImplOptions.NoInlining)]
         public void DeleteItemFromGroups(DataGridViewSelectedRowCollection rows, int[] groups)
         {
-            string databaseType = aIpAuI35lI.getoptions.sDatabaseType;
+            string databaseType = aPWT.getoptions.sDatabaseType;
             // Same dispatch as InsertItemToGroups, so other database types silently skip the
             // delete.
             if (databaseType == fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(3718))
@@ -52,10 +52,10 @@ namespace DraveTra.QuaviRen
         public string GetLanguageByName(string sLanguage)
         {
             string functionReturnValue = "";
-            foreach (string sLang in GYVAcS210q)
+            foreach (string sLang in lLanguages)
             {
                 // Matches either the exact name or the name with a fixed prefix; the first match
-                // in GYVAcS210q wins.
+                // in lLanguages wins.
                 if (sLang == sLanguage || sLang == fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(4488) + sLanguage)
                     return sLang;
             }
@@ -68,11 +68,11 @@ namespace DraveTra.QuaviRen
             [MethodImpl(MethodImplOptions.NoInlining)]
             get
             {
-                // Copies GYVAcS210q into a new array, so changing the returned array leaves the
+                // Copies lLanguages into a new array, so changing the returned array leaves the
                 // list unchanged.
-                string[] sLanguages = new string[GYVAcS210q.Count];
+                string[] sLanguages = new string[lLanguages.Count];
                 int i = 0;
-                foreach (string sLanguage in GYVAcS210q)
+                foreach (string sLanguage in lLanguages)
                     sLanguages[i++] = sLanguage;
                 return sLanguages;
             }

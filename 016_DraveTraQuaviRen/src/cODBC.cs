@@ -9,7 +9,6 @@ using System.Runtime.InteropServices;
 using MsgBox = System.Windows.Forms.MessageBox;
 using Excel = Microsoft.Office.Interop.Excel;
 using DraveTra.QuaviRen.Kernel;
-using DraveTra.QuaviRen.Sheets;
 using DraveTra.QuaviRen.Properties;
 
 namespace DraveTra.QuaviRen
@@ -119,13 +118,13 @@ namespace DraveTra.QuaviRen
             {
                 case "EXCEL":                    
                     //Init the excel connection
-                    Open(aPWT.getoptions.sExcelDBPath, ref schemaTableReturn, ref arrLNG_LayerLink, "", "");
+                    LoadExpandedDB(aPWT.getoptions.sExcelDBPath, ref schemaTableReturn, ref arrLNG_LayerLink, "", "");
                     break;
                 case "MSSQL":
-                    Open_MSSQL_Connection(ref schemaTableReturn, ref arrLNG_LayerLink, "", "");
+                    LoadFromDatabase(ref schemaTableReturn, ref arrLNG_LayerLink, "", "");
                     break;
                 case "MYSQL":
-                    Open_MySQL_Connection(ref schemaTableReturn, ref arrLNG_LayerLink, "", "");
+                    UpdateTraDatBuffer(ref schemaTableReturn, ref arrLNG_LayerLink, "", "");
                     break;                
             }
 
@@ -500,8 +499,8 @@ namespace DraveTra.QuaviRen
             string _reflanguage = "";
             string _targetlanguage = "";
             
-            if (reflanguage.Length != 0) _reflanguage = cQuaviRen.ConvertText2Query(reflanguage);
-            if (targetlanguage.Length != 0) _targetlanguage = cQuaviRen.ConvertText2Query(targetlanguage);
+            if (reflanguage.Length != 0) _reflanguage = ConvertText2Query(reflanguage, aPWT);
+            if (targetlanguage.Length != 0) _targetlanguage = ConvertText2Query(targetlanguage, aPWT);
             ReturnTable = null;
             
             try
@@ -509,13 +508,13 @@ namespace DraveTra.QuaviRen
                 switch (aPWT.getoptions.sDatabaseType)
                 {
                     case "EXCEL":                    
-                        Open(aPWT.getoptions.sExcelDBPath, ref ReturnTable, ref arrLNG_LayerLink, _targetlanguage, _reflanguage);
+                        LoadExpandedDB(aPWT.getoptions.sExcelDBPath, ref ReturnTable, ref arrLNG_LayerLink, _targetlanguage, _reflanguage);
                         break;                
                     case "MSSQL":
-                        Open_MSSQL_Connection(ref ReturnTable, ref arrLNG_LayerLink, _targetlanguage, _reflanguage, iFilterGroup);
+                        LoadFromDatabase(ref ReturnTable, ref arrLNG_LayerLink, _targetlanguage, _reflanguage, iFilterGroup);
                         break;
                     case "MYSQL":
-                        Open_MySQL_Connection(ref ReturnTable, ref arrLNG_LayerLink, _targetlanguage, _reflanguage, iFilterGroup);
+                        UpdateTraDatBuffer(ref ReturnTable, ref arrLNG_LayerLink, _targetlanguage, _reflanguage, iFilterGroup);
                         break;
                 }
             }
@@ -535,13 +534,13 @@ namespace DraveTra.QuaviRen
             switch (aPWT.getoptions.sDatabaseType)
             {
                 case "EXCEL":
-                    Open(aPWT.getoptions.sExcelDBPath, ref ReturnTable, ref arrLNG_LayerLink, "", "");
+                    LoadExpandedDB(aPWT.getoptions.sExcelDBPath, ref ReturnTable, ref arrLNG_LayerLink, "", "");
                     break;                
                 case "MSSQL":
-                    Open_MSSQL_Connection(ref ReturnTable, ref arrLNG_LayerLink, "", "", 0, bAddGroupsColumn);
+                    LoadFromDatabase(ref ReturnTable, ref arrLNG_LayerLink, "", "", 0, bAddGroupsColumn);
                     break;
                 case "MYSQL":
-                    Open_MySQL_Connection(ref ReturnTable, ref arrLNG_LayerLink, "", "", 0, bAddGroupsColumn);
+                    UpdateTraDatBuffer(ref ReturnTable, ref arrLNG_LayerLink, "", "", 0, bAddGroupsColumn);
                     break;
             }
             if (ReturnTable == null) return false;

@@ -23,6 +23,11 @@ namespace DraveTra.QuaviRen.Kernel
     {
         public enum VisibilityMode { USERINTERFACE = 0, CONSOLE = 1 };
 
+        /// <summary>
+        /// The permission tables that cODBC.CheckDatabasePermissions checks.
+        /// </summary>
+        public static class dtypes { public const int DataTable = 0, LayersTable = 1, GroupsTable = 2; }
+
         DraveTraLibrary.Interface.IDraveTraLibrary m_draveTraLib = null;
         public DraveTraLibrary.Interface.IDraveTraLibrary DraveTraLib
         {

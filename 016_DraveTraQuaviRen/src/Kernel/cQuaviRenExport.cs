@@ -96,14 +96,14 @@ namespace DraveTra.QuaviRen.Kernel
                 mQuaviRen.DraveTraLib.ChangeCurrentLanguage();
 
                 frmStatusForm = new StatusForm();
-                frmStatusForm.cbLanguages.Items.Clear();
-                frmStatusForm.cbFormats.Items.Clear();
-                frmStatusForm.progressBar.Minimum = 1;
+                frmStatusForm.listBoxLanguage.Items.Clear();
+                frmStatusForm.listBoxOutputFormat.Items.Clear();
+                frmStatusForm.progressBarStatus.Minimum = 1;
                 // One progress step is made per enabled format per language. With 3 formats and 4
                 // languages the maximum is 12; with no languages the factor falls back to 1 so the
                 // maximum never drops below the minimum of 1.
-                frmStatusForm.progressBar.Maximum = iFormats * (mQuaviRen.ODBC.Languages.Count() == 0 ? 1 : mQuaviRen.ODBC.Languages.Count());
-                frmStatusForm.progressBar.Value = 1;
+                frmStatusForm.progressBarStatus.Maximum = iFormats * (mQuaviRen.ODBC.Languages.Count() == 0 ? 1 : mQuaviRen.ODBC.Languages.Count());
+                frmStatusForm.progressBarStatus.Value = 1;
                 // Reduces the full path to the bare file name without extension, for example
                 // "C:\\dwg\\Part1.SLDDRW" becomes "Part1", which is then used in every output
                 // folder and file name. A name with no dot would make LastIndexOf return -1 and
@@ -113,13 +113,13 @@ namespace DraveTra.QuaviRen.Kernel
 
                 foreach (string language in mQuaviRen.ODBC.Languages)
                 {
-                    frmStatusForm.cbLanguages.Items.Add(language);
+                    frmStatusForm.listBoxLanguage.Items.Add(language);
                 }
-                if (mQuaviRen.getoptions.bPDF) frmStatusForm.cbFormats.Items.Add(Properties.Resources.Export_Format_PDF);
-                if (mQuaviRen.getoptions.bDWG) frmStatusForm.cbFormats.Items.Add(Properties.Resources.Export_Format_DWG);
-                if (mQuaviRen.getoptions.bDXF) frmStatusForm.cbFormats.Items.Add(Properties.Resources.Export_Format_DXF);
-                if (mQuaviRen.getoptions.bEPS) frmStatusForm.cbFormats.Items.Add(Properties.Resources.Export_Format_EPS);
-                if (mQuaviRen.getoptions.bLeafletEPS) frmStatusForm.cbFormats.Items.Add(Properties.Resources.Export_Format_LeafletEPS);
+                if (mQuaviRen.getoptions.bPDF) frmStatusForm.listBoxOutputFormat.Items.Add(Properties.Resources.Export_Format_PDF);
+                if (mQuaviRen.getoptions.bDWG) frmStatusForm.listBoxOutputFormat.Items.Add(Properties.Resources.Export_Format_DWG);
+                if (mQuaviRen.getoptions.bDXF) frmStatusForm.listBoxOutputFormat.Items.Add(Properties.Resources.Export_Format_DXF);
+                if (mQuaviRen.getoptions.bEPS) frmStatusForm.listBoxOutputFormat.Items.Add(Properties.Resources.Export_Format_EPS);
+                if (mQuaviRen.getoptions.bLeafletEPS) frmStatusForm.listBoxOutputFormat.Items.Add(Properties.Resources.Export_Format_LeafletEPS);
 
                 if (mQuaviRen.Mode == cQuaviRen.VisibilityMode.USERINTERFACE)
                 {
@@ -238,14 +238,14 @@ namespace DraveTra.QuaviRen.Kernel
                 try
                 {
                     int iElements = 0;
-                    if (mQuaviRen.getoptions.HasTranslateAnnotations) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.ANNOTATIONS;
-                    if (mQuaviRen.getoptions.HasTranslateSheetFormat) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.SHEETFORMAT;
-                    if (mQuaviRen.getoptions.HasTranslateBlocks) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.BLOCKS;
-                    if (mQuaviRen.getoptions.HasTranslateBlockAttributes) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.BLOCKATTRIBUTES;
-                    if (mQuaviRen.getoptions.HasTranslateTables) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.TABLES;
-                    if (mQuaviRen.getoptions.HasTranslateDimensions) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.DIMENSIONS;
-                    if (mQuaviRen.getoptions.HasTranslateSurfaceSymbols) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.SURFACESYMBOLS;
-                    if (mQuaviRen.getoptions.HasTranslateFileProperties) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.FILEPROPERTIES;
+                    if (mQuaviRen.getoptions.HasTranslateAnnotations) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.ANNOTATIONS;
+                    if (mQuaviRen.getoptions.HasTranslateSheetFormat) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.SHEETFORMAT;
+                    if (mQuaviRen.getoptions.HasTranslateBlocks) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.BLOCKS;
+                    if (mQuaviRen.getoptions.HasTranslateBlockAttributes) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.BLOCKATTRIBUTES;
+                    if (mQuaviRen.getoptions.HasTranslateTables) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.TABLES;
+                    if (mQuaviRen.getoptions.HasTranslateDimensions) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.DIMENSIONS;
+                    if (mQuaviRen.getoptions.HasTranslateSurfaceSymbols) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.SURFACESYMBOLS;
+                    if (mQuaviRen.getoptions.HasTranslateFileProperties) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.FILEPROPERTIES;
                     // When no element type is selected, everything is translated rather than
                     // nothing.
                     if (iElements == 0)
@@ -300,14 +300,14 @@ namespace DraveTra.QuaviRen.Kernel
                 try
                 {
                     int iElements = 0;
-                    if (mQuaviRen.getoptions.HasTranslateAnnotations) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.ANNOTATIONS;
-                    if (mQuaviRen.getoptions.HasTranslateSheetFormat) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.SHEETFORMAT;
-                    if (mQuaviRen.getoptions.HasTranslateBlocks) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.BLOCKS;
-                    if (mQuaviRen.getoptions.HasTranslateBlockAttributes) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.BLOCKATTRIBUTES;
-                    if (mQuaviRen.getoptions.HasTranslateTables) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.TABLES;
-                    if (mQuaviRen.getoptions.HasTranslateDimensions) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.DIMENSIONS;
-                    if (mQuaviRen.getoptions.HasTranslateSurfaceSymbols) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.SURFACESYMBOLS;
-                    if (mQuaviRen.getoptions.HasTranslateFileProperties) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateElements.FILEPROPERTIES;
+                    if (mQuaviRen.getoptions.HasTranslateAnnotations) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.ANNOTATIONS;
+                    if (mQuaviRen.getoptions.HasTranslateSheetFormat) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.SHEETFORMAT;
+                    if (mQuaviRen.getoptions.HasTranslateBlocks) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.BLOCKS;
+                    if (mQuaviRen.getoptions.HasTranslateBlockAttributes) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.BLOCKATTRIBUTES;
+                    if (mQuaviRen.getoptions.HasTranslateTables) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.TABLES;
+                    if (mQuaviRen.getoptions.HasTranslateDimensions) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.DIMENSIONS;
+                    if (mQuaviRen.getoptions.HasTranslateSurfaceSymbols) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.SURFACESYMBOLS;
+                    if (mQuaviRen.getoptions.HasTranslateFileProperties) iElements = iElements | (int)cQuaviRen.cQuaviRenSettings.TranslateFilters_e.FILEPROPERTIES;
                     if (iElements == 0)
                     {
                         iElements = (int)cQuaviRen.cQuaviRenSettings.TranslateElements.ALL;
@@ -376,7 +376,7 @@ namespace DraveTra.QuaviRen.Kernel
                 frmStatusForm.SetCurrentFormat(Properties.Resources.Export_Format_PDF);
                 bool resultPDF = ExportPDF(lcurrdoc, Language, lpath);
                 mQuaviRen.Log(string.Format(Properties.Resources.EX_START_PDF_END, resultPDF), true, true);
-                frmStatusForm.progressBar.PerformStep();
+                frmStatusForm.progressBarStatus.PerformStep();
             }
             if (mQuaviRen.getoptions.bEPS)
             {
@@ -384,7 +384,7 @@ namespace DraveTra.QuaviRen.Kernel
                 frmStatusForm.SetCurrentFormat(Properties.Resources.Export_Format_EPS);
                 bool resultEPS = ExportEPS(lcurrdoc, Language, lpath);
                 mQuaviRen.Log(string.Format(Properties.Resources.EX_START_EPS_END, resultEPS), true, true);
-                frmStatusForm.progressBar.PerformStep();
+                frmStatusForm.progressBarStatus.PerformStep();
             }
             if (mQuaviRen.getoptions.bLeafletEPS)
             {
@@ -392,7 +392,7 @@ namespace DraveTra.QuaviRen.Kernel
                 frmStatusForm.SetCurrentFormat(Properties.Resources.Export_Format_LeafletEPS);
                 bool resultLeafletEPS = ExportLeafletEPS(lcurrdoc, Language, lpath);
                 mQuaviRen.Log(string.Format(Properties.Resources.EX_START_LEAFLET_END, resultLeafletEPS), true, true);
-                frmStatusForm.progressBar.PerformStep();
+                frmStatusForm.progressBarStatus.PerformStep();
             }
 
             if (mQuaviRen.getoptions.bDXF)
@@ -407,7 +407,7 @@ namespace DraveTra.QuaviRen.Kernel
                     boolstatus = mQuaviRen.SwApp.SetUserPreferenceIntegerValue(BuildDirectoryPreference, BuildDirectoryFile);
                     bool resultDXF = ExportDXF(lcurrdoc, Language, lpath);
                     mQuaviRen.Log(string.Format(Properties.Resources.EX_START_DXF_END, resultDXF), true, true);
-                    frmStatusForm.progressBar.PerformStep();
+                    frmStatusForm.progressBarStatus.PerformStep();
                 }
                 finally
                 {
@@ -424,7 +424,7 @@ namespace DraveTra.QuaviRen.Kernel
                     boolstatus = mQuaviRen.SwApp.SetUserPreferenceIntegerValue(BuildDirectoryPreference, BuildDirectoryFile);
                     bool resultDWG = ExportDWG(lcurrdoc, Language, lpath);
                     mQuaviRen.Log(string.Format(Properties.Resources.EX_START_DWG_END, resultDWG), true, true);
-                    frmStatusForm.progressBar.PerformStep();
+                    frmStatusForm.progressBarStatus.PerformStep();
                 }
                 finally
                 {
@@ -523,11 +523,11 @@ namespace DraveTra.QuaviRen.Kernel
             // characters.
             if (fullpath.Length > 45)
             {
-                frmStatusForm.tbFileName.Text = fullpath.Substring(0, 21) + "..." + fullpath.Substring(fullpath.Length - 20);
+                frmStatusForm.sizingLabel.Text = fullpath.Substring(0, 21) + "..." + fullpath.Substring(fullpath.Length - 20);
             }
             else
             {
-                frmStatusForm.tbFileName.Text = fullpath;
+                frmStatusForm.sizingLabel.Text = fullpath;
             }
             System.Windows.Forms.Application.DoEvents();
             res = true;
@@ -642,11 +642,11 @@ namespace DraveTra.QuaviRen.Kernel
 
                 if (retfilepath.Length > 45)
                 {
-                    frmStatusForm.tbFileName.Text = retfilepath.Substring(0, 21) + "..." + retfilepath.Substring(retfilepath.Length - 20);
+                    frmStatusForm.sizingLabel.Text = retfilepath.Substring(0, 21) + "..." + retfilepath.Substring(retfilepath.Length - 20);
                 }
                 else
                 {
-                    frmStatusForm.tbFileName.Text = retfilepath;
+                    frmStatusForm.sizingLabel.Text = retfilepath;
                 }
                 System.Windows.Forms.Application.DoEvents();
 
@@ -757,11 +757,11 @@ namespace DraveTra.QuaviRen.Kernel
 
                 if (retfilepath.Length > 45)
                 {
-                    frmStatusForm.tbFileName.Text = retfilepath.Substring(0, 21) + "..." + retfilepath.Substring(retfilepath.Length - 20);
+                    frmStatusForm.sizingLabel.Text = retfilepath.Substring(0, 21) + "..." + retfilepath.Substring(retfilepath.Length - 20);
                 }
                 else
                 {
-                    frmStatusForm.tbFileName.Text = retfilepath;
+                    frmStatusForm.sizingLabel.Text = retfilepath;
                 }
                 System.Windows.Forms.Application.DoEvents();
 
@@ -828,11 +828,11 @@ namespace DraveTra.QuaviRen.Kernel
 
             if (fullpath.Length > 45)
             {
-                frmStatusForm.tbFileName.Text = fullpath.Substring(0, 21) + "..." + fullpath.Substring(fullpath.Length - 20);
+                frmStatusForm.sizingLabel.Text = fullpath.Substring(0, 21) + "..." + fullpath.Substring(fullpath.Length - 20);
             }
             else
             {
-                frmStatusForm.tbFileName.Text = fullpath;
+                frmStatusForm.sizingLabel.Text = fullpath;
             }
             System.Windows.Forms.Application.DoEvents();
             res = true;
@@ -899,11 +899,11 @@ namespace DraveTra.QuaviRen.Kernel
 
             if (fullpath.Length > 45)
             {
-                frmStatusForm.tbFileName.Text = fullpath.Substring(0, 21) + "..." + fullpath.Substring(fullpath.Length - 20);
+                frmStatusForm.sizingLabel.Text = fullpath.Substring(0, 21) + "..." + fullpath.Substring(fullpath.Length - 20);
             }
             else
             {
-                frmStatusForm.tbFileName.Text = fullpath;
+                frmStatusForm.sizingLabel.Text = fullpath;
             }
             System.Windows.Forms.Application.DoEvents();
             res = true;

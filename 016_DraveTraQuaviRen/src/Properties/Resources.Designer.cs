@@ -988,5 +988,527 @@ namespace DraveTra.QuaviRen.Properties {
                 return ResourceManager.GetString("TranslateDrawing2Lng_Error1", resourceCulture);
             }
         }
+        
+        internal static string Add_rowsA {
+            get {
+                return ResourceManager.GetString("Add_rowsA", resourceCulture);
+            }
+        }
+        
+        internal static string Add_rowsB {
+            get {
+                return ResourceManager.GetString("Add_rowsB", resourceCulture);
+            }
+        }
+        
+        internal static string EXEPS_FINALTEMPOUTPUT {
+            get {
+                return ResourceManager.GetString("EXEPS_FINALTEMPOUTPUT", resourceCulture);
+            }
+        }
+        
+        internal static string EXPDF_ERROR1 {
+            get {
+                return ResourceManager.GetString("EXPDF_ERROR1", resourceCulture);
+            }
+        }
+        
+        internal static string EXPDF_FILE1 {
+            get {
+                return ResourceManager.GetString("EXPDF_FILE1", resourceCulture);
+            }
+        }
+        
+        internal static string EXPDF_FILE2 {
+            get {
+                return ResourceManager.GetString("EXPDF_FILE2", resourceCulture);
+            }
+        }
+        
+        internal static string EXPDF_FINALOUTPUT1 {
+            get {
+                return ResourceManager.GetString("EXPDF_FINALOUTPUT1", resourceCulture);
+            }
+        }
+        
+        internal static string EXPDF_FINALOUTPUT2 {
+            get {
+                return ResourceManager.GetString("EXPDF_FINALOUTPUT2", resourceCulture);
+            }
+        }
+        
+        internal static string EXPDF_PATH1 {
+            get {
+                return ResourceManager.GetString("EXPDF_PATH1", resourceCulture);
+            }
+        }
+        
+        internal static string EXPDF_PATH2 {
+            get {
+                return ResourceManager.GetString("EXPDF_PATH2", resourceCulture);
+            }
+        }
+        
+        internal static string EXPDF_RESULTS {
+            get {
+                return ResourceManager.GetString("EXPDF_RESULTS", resourceCulture);
+            }
+        }
+        
+        internal static string EX_ACTIVE {
+            get {
+                return ResourceManager.GetString("EX_ACTIVE", resourceCulture);
+            }
+        }
+        
+        internal static string EX_BACK {
+            get {
+                return ResourceManager.GetString("EX_BACK", resourceCulture);
+            }
+        }
+        
+        internal static string EX_CLOSE {
+            get {
+                return ResourceManager.GetString("EX_CLOSE", resourceCulture);
+            }
+        }
+        
+        internal static string EX_EPS_CMD {
+            get {
+                return ResourceManager.GetString("EX_EPS_CMD", resourceCulture);
+            }
+        }
+        
+        internal static string EX_EPS_CMD2 {
+            get {
+                return ResourceManager.GetString("EX_EPS_CMD2", resourceCulture);
+            }
+        }
+        
+        internal static string EX_EPS_CMD_END {
+            get {
+                return ResourceManager.GetString("EX_EPS_CMD_END", resourceCulture);
+            }
+        }
+        
+        internal static string EX_EPS_CMD_NL {
+            get {
+                return ResourceManager.GetString("EX_EPS_CMD_NL", resourceCulture);
+            }
+        }
+        
+        internal static string EX_File {
+            get {
+                return ResourceManager.GetString("EX_File", resourceCulture);
+            }
+        }
+        
+        internal static string EX_LEPS_CMD {
+            get {
+                return ResourceManager.GetString("EX_LEPS_CMD", resourceCulture);
+            }
+        }
+        
+        internal static string EX_SAVE {
+            get {
+                return ResourceManager.GetString("EX_SAVE", resourceCulture);
+            }
+        }
+        
+        internal static string EX_START_DWG {
+            get {
+                return ResourceManager.GetString("EX_START_DWG", resourceCulture);
+            }
+        }
+        
+        internal static string EX_START_DWG_END {
+            get {
+                return ResourceManager.GetString("EX_START_DWG_END", resourceCulture);
+            }
+        }
+        
+        internal static string EX_START_DXF {
+            get {
+                return ResourceManager.GetString("EX_START_DXF", resourceCulture);
+            }
+        }
+        
+        internal static string EX_START_DXF_END {
+            get {
+                return ResourceManager.GetString("EX_START_DXF_END", resourceCulture);
+            }
+        }
+        
+        internal static string EX_START_EPS {
+            get {
+                return ResourceManager.GetString("EX_START_EPS", resourceCulture);
+            }
+        }
+        
+        internal static string EX_START_EPS_END {
+            get {
+                return ResourceManager.GetString("EX_START_EPS_END", resourceCulture);
+            }
+        }
+        
+        internal static string EX_START_LEAFLET {
+            get {
+                return ResourceManager.GetString("EX_START_LEAFLET", resourceCulture);
+            }
+        }
+        
+        internal static string EX_START_LEAFLET_END {
+            get {
+                return ResourceManager.GetString("EX_START_LEAFLET_END", resourceCulture);
+            }
+        }
+        
+        internal static string EX_START_PDF {
+            get {
+                return ResourceManager.GetString("EX_START_PDF", resourceCulture);
+            }
+        }
+        
+        internal static string EX_START_PDF_END {
+            get {
+                return ResourceManager.GetString("EX_START_PDF_END", resourceCulture);
+            }
+        }
+        
+        internal static string EX_TRANSLATE {
+            get {
+                return ResourceManager.GetString("EX_TRANSLATE", resourceCulture);
+            }
+        }
+        
+        internal static string EX_TRANSLATE_LAYERED {
+            get {
+                return ResourceManager.GetString("EX_TRANSLATE_LAYERED", resourceCulture);
+            }
+        }
+        
+        internal static string EditDB_Column_IdText {
+            get {
+                return ResourceManager.GetString("EditDB_Column_IdText", resourceCulture);
+            }
+        }
+        
+        internal static string EditDB_GroupColumn_IdText {
+            get {
+                return ResourceManager.GetString("EditDB_GroupColumn_IdText", resourceCulture);
+            }
+        }
+        
+        internal static string Error {
+            get {
+                return ResourceManager.GetString("Error", resourceCulture);
+            }
+        }
+        
+        internal static string Export_Error {
+            get {
+                return ResourceManager.GetString("Export_Error", resourceCulture);
+            }
+        }
+        
+        internal static string Export_Format_DWG {
+            get {
+                return ResourceManager.GetString("Export_Format_DWG", resourceCulture);
+            }
+        }
+        
+        internal static string Export_Format_DXF {
+            get {
+                return ResourceManager.GetString("Export_Format_DXF", resourceCulture);
+            }
+        }
+        
+        internal static string Export_Format_EPS {
+            get {
+                return ResourceManager.GetString("Export_Format_EPS", resourceCulture);
+            }
+        }
+        
+        internal static string Export_Format_LeafletEPS {
+            get {
+                return ResourceManager.GetString("Export_Format_LeafletEPS", resourceCulture);
+            }
+        }
+        
+        internal static string Export_Format_PDF {
+            get {
+                return ResourceManager.GetString("Export_Format_PDF", resourceCulture);
+            }
+        }
+        
+        internal static string Export_PathDelimeter {
+            get {
+                return ResourceManager.GetString("Export_PathDelimeter", resourceCulture);
+            }
+        }
+        
+        internal static string Export_ReplaceDocument {
+            get {
+                return ResourceManager.GetString("Export_ReplaceDocument", resourceCulture);
+            }
+        }
+        
+        internal static string Export_ReplaceFormat {
+            get {
+                return ResourceManager.GetString("Export_ReplaceFormat", resourceCulture);
+            }
+        }
+        
+        internal static string Export_ReplaceLanguage {
+            get {
+                return ResourceManager.GetString("Export_ReplaceLanguage", resourceCulture);
+            }
+        }
+        
+        internal static string Help_FileSpecDE {
+            get {
+                return ResourceManager.GetString("Help_FileSpecDE", resourceCulture);
+            }
+        }
+        
+        internal static string Help_FileSpecEN {
+            get {
+                return ResourceManager.GetString("Help_FileSpecEN", resourceCulture);
+            }
+        }
+        
+        internal static string InitNewDravetra_Error {
+            get {
+                return ResourceManager.GetString("InitNewDravetra_Error", resourceCulture);
+            }
+        }
+        
+        internal static string MyODBC_SelectSQL_Error2 {
+            get {
+                return ResourceManager.GetString("MyODBC_SelectSQL_Error2", resourceCulture);
+            }
+        }
+        
+        internal static string MyODBC_SelectSQL_Error3 {
+            get {
+                return ResourceManager.GetString("MyODBC_SelectSQL_Error3", resourceCulture);
+            }
+        }
+        
+        internal static string NavigatedPage {
+            get {
+                return ResourceManager.GetString("NavigatedPage", resourceCulture);
+            }
+        }
+        
+        internal static string ODBC_UnknownError {
+            get {
+                return ResourceManager.GetString("ODBC_UnknownError", resourceCulture);
+            }
+        }
+        
+        internal static string PMPOptions_FormatSettings {
+            get {
+                return ResourceManager.GetString("PMPOptions_FormatSettings", resourceCulture);
+            }
+        }
+        
+        internal static string PMPTranslateDrawing_AttrCheckboxBlockAttributes {
+            get {
+                return ResourceManager.GetString("PMPTranslateDrawing_AttrCheckboxBlockAttributes", resourceCulture);
+            }
+        }
+        
+        internal static string PMPTranslateDrawing_AttrCheckboxCTBBlock {
+            get {
+                return ResourceManager.GetString("PMPTranslateDrawing_AttrCheckboxCTBBlock", resourceCulture);
+            }
+        }
+        
+        internal static string PMPTranslateDrawing_AttrCheckboxCTBLayers {
+            get {
+                return ResourceManager.GetString("PMPTranslateDrawing_AttrCheckboxCTBLayers", resourceCulture);
+            }
+        }
+        
+        internal static string PMPTranslateDrawing_AttrCheckboxConvertToBlock_AsSheet {
+            get {
+                return ResourceManager.GetString("PMPTranslateDrawing_AttrCheckboxConvertToBlock_AsSheet", resourceCulture);
+            }
+        }
+        
+        internal static string PMPTranslateDrawing_AttrCheckboxDimensions {
+            get {
+                return ResourceManager.GetString("PMPTranslateDrawing_AttrCheckboxDimensions", resourceCulture);
+            }
+        }
+        
+        internal static string PMPTranslateDrawing_AttrCheckboxSurfaceSymbols {
+            get {
+                return ResourceManager.GetString("PMPTranslateDrawing_AttrCheckboxSurfaceSymbols", resourceCulture);
+            }
+        }
+        
+        internal static string PMPTranslateDrawing_AttrCheckboxTables {
+            get {
+                return ResourceManager.GetString("PMPTranslateDrawing_AttrCheckboxTables", resourceCulture);
+            }
+        }
+        
+        internal static string PMPTranslateDrawing_AttrFileProperties {
+            get {
+                return ResourceManager.GetString("PMPTranslateDrawing_AttrFileProperties", resourceCulture);
+            }
+        }
+        
+        internal static string PMPTranslateDrawing_AttrTargetlanguage {
+            get {
+                return ResourceManager.GetString("PMPTranslateDrawing_AttrTargetlanguage", resourceCulture);
+            }
+        }
+        
+        internal static string PMPTranslateDrawing_AttrTargetlanguageFixed {
+            get {
+                return ResourceManager.GetString("PMPTranslateDrawing_AttrTargetlanguageFixed", resourceCulture);
+            }
+        }
+        
+        internal static string PMPTranslateDrawing_SheetModeActive {
+            get {
+                return ResourceManager.GetString("PMPTranslateDrawing_SheetModeActive", resourceCulture);
+            }
+        }
+        
+        internal static string PMPTranslateDrawing_SheetModeAll {
+            get {
+                return ResourceManager.GetString("PMPTranslateDrawing_SheetModeAll", resourceCulture);
+            }
+        }
+        
+        internal static string PMPTranslateDrawing_SheetModeCopied {
+            get {
+                return ResourceManager.GetString("PMPTranslateDrawing_SheetModeCopied", resourceCulture);
+            }
+        }
+        
+        internal static string Remove_rowsA {
+            get {
+                return ResourceManager.GetString("Remove_rowsA", resourceCulture);
+            }
+        }
+        
+        internal static string SaveError_Error1 {
+            get {
+                return ResourceManager.GetString("SaveError_Error1", resourceCulture);
+            }
+        }
+        
+        internal static string addColError {
+            get {
+                return ResourceManager.GetString("addColError", resourceCulture);
+            }
+        }
+        
+        internal static string addedColumn {
+            get {
+                return ResourceManager.GetString("addedColumn", resourceCulture);
+            }
+        }
+        
+        internal static string addedColumn1 {
+            get {
+                return ResourceManager.GetString("addedColumn1", resourceCulture);
+            }
+        }
+        
+        internal static string cannotConnectDatabase {
+            get {
+                return ResourceManager.GetString("cannotConnectDatabase", resourceCulture);
+            }
+        }
+        
+        internal static string cmdDisable {
+            get {
+                return ResourceManager.GetString("cmdDisable", resourceCulture);
+            }
+        }
+        
+        internal static string cmdDisableToolTip {
+            get {
+                return ResourceManager.GetString("cmdDisableToolTip", resourceCulture);
+            }
+        }
+        
+        internal static string createMaterials {
+            get {
+                return ResourceManager.GetString("createMaterials", resourceCulture);
+            }
+        }
+        
+        internal static string createVarODBCDriver {
+            get {
+                return ResourceManager.GetString("createVarODBCDriver", resourceCulture);
+            }
+        }
+        
+        internal static string databaseInstalled {
+            get {
+                return ResourceManager.GetString("databaseInstalled", resourceCulture);
+            }
+        }
+        
+        internal static string errorOnlineInstall {
+            get {
+                return ResourceManager.GetString("errorOnlineInstall", resourceCulture);
+            }
+        }
+        
+        internal static string existsColumn {
+            get {
+                return ResourceManager.GetString("existsColumn", resourceCulture);
+            }
+        }
+        
+        internal static string question {
+            get {
+                return ResourceManager.GetString("question", resourceCulture);
+            }
+        }
+        
+        internal static string removeColQuestion {
+            get {
+                return ResourceManager.GetString("removeColQuestion", resourceCulture);
+            }
+        }
+        
+        internal static string removedColumn {
+            get {
+                return ResourceManager.GetString("removedColumn", resourceCulture);
+            }
+        }
+        
+        internal static string removedColumn1 {
+            get {
+                return ResourceManager.GetString("removedColumn1", resourceCulture);
+            }
+        }
+        
+        internal static string removedInvalidColumn {
+            get {
+                return ResourceManager.GetString("removedInvalidColumn", resourceCulture);
+            }
+        }
+        
+        internal static string string_MiddledotToken {
+            get {
+                return ResourceManager.GetString("string_MiddledotToken", resourceCulture);
+            }
+        }
+        
+        internal static string string_RotTagToken {
+            get {
+                return ResourceManager.GetString("string_RotTagToken", resourceCulture);
+            }
+        }
     }
 }

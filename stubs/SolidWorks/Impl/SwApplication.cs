@@ -17,8 +17,28 @@ namespace SolidWorks.Interop.Impl
         private SwDocument activeDocument;
         private readonly Dictionary<int, SwCommandManager> commandManagers = new Dictionary<int, SwCommandManager>();
 
+        public dynamic ActivateDoc2(string Name, bool Silent, ref int Errors)
+        {
+            SwDocument document = Documents.FirstOrDefault(d => string.Equals(d.GetTitle(), Name, StringComparison.OrdinalIgnoreCase) || string.Equals(d.GetPathName(), Name, StringComparison.OrdinalIgnoreCase));
+            Errors = document == null ? 2 : 0;
+            if (document == null)
+                return null;
+            activeDocument = document;
+            ActiveDocChangeNotify?.Invoke();
+            return document;
+        }
+
         public event DSldWorksEvents_ActiveDocChangeNotifyEventHandler ActiveDocChangeNotify;
         public event DSldWorksEvents_ActiveModelDocChangeNotifyEventHandler ActiveModelDocChangeNotify;
+        public TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip)
+        {
+            var view = new SwTaskpaneView(this, ToolTip);
+            TaskpaneViews.Add(view);
+            return view;
+        }
+
+        public dynamic DefineAttribute(string Name) => new SwAttributeDef(Name);
+
         public event DSldWorksEvents_DocumentLoadNotify2EventHandler DocumentLoadNotify2;
         public event DSldWorksEvents_FileNewNotify2EventHandler FileNewNotify2;
         public event DSldWorksEvents_FileOpenPostNotifyEventHandler FileOpenPostNotify;
@@ -34,6 +54,11 @@ namespace SolidWorks.Interop.Impl
 
         public List<SwDocument> Documents { get; } = new List<SwDocument>();
 
+        /// <summary>Export settings for PDF (swExportPdfData, 1); other kinds have none.</summary>
+        public dynamic GetExportFileData(int FileType) => FileType == 1 ? new SwExportPdfData() : null;
+
+        public dynamic GetMathUtility() => new SwMathUtility();
+
         /// <summary>Controls the add-ins handed to the host (task panes, windows from handles).</summary>
         public List<System.Windows.Forms.Control> HostedControls { get; } = new List<System.Windows.Forms.Control>();
 
@@ -44,6 +69,14 @@ namespace SolidWorks.Interop.Impl
         public List<string> Messages { get; } = new List<string>();
 
         public List<SwPropertyManagerPage> Pages { get; } = new List<SwPropertyManagerPage>();
+
+        public bool SetUserPreferenceIntegerValue(int UserPreferenceValue, int Value)
+        {
+            UserPreferenceIntegers[UserPreferenceValue] = Value;
+            return true;
+        }
+
+        public List<SwTaskpaneView> TaskpaneViews { get; } = new List<SwTaskpaneView>();
 
         /// <summary>System options (swUserPreferenceStringValue_e): 46 decimal separator.</summary>
         public Dictionary<int, string> UserPreferenceStrings { get; } = new Dictionary<int, string> { [46] = "." };

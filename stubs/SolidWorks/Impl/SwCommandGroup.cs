@@ -14,6 +14,8 @@ namespace SolidWorks.Interop.Impl
         }
 
         public bool Activated { get; private set; }
+        public int AddCommandItem(string Name, int Position, string HintString, string ToolTip, int ImageListIndex, string CallbackFunction, string EnableMethod, int UserID) => AddCommandItem2(Name, Position, HintString, ToolTip, ImageListIndex, CallbackFunction, EnableMethod, UserID, 3);
+
         public IndexedProperty<int> CommandID => new IndexedProperty<int>((index, unused) => get_CommandID(index), (index, unused, value) => throw new System.NotSupportedException());
         public bool HasMenu { get; set; }
         public bool HasToolbar { get; set; }
@@ -26,6 +28,8 @@ namespace SolidWorks.Interop.Impl
         public string SmallIconList { get; set; }
         public string SmallMainIcon { get; set; }
         public string Title { get; }
+        public int ToolbarId => (UserId + 1) * 1000;
+
         public int UserId { get; }
 
         public bool Activate()

@@ -1,4 +1,4 @@
-// Stand-in for the SolidWorks CommandManager of one add-in: its command groups and tabs.
+// Stand-in for the SolidWorks CommandManager of one add-in: its command groups, flyouts and tabs.
 using System.Collections.Generic;
 using System.Linq;
 using SolidWorks.Interop.sldworks;
@@ -7,11 +7,26 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwCommandManager : CommandManager
     {
+        public FlyoutGroup CreateFlyoutGroup(int UserID, string Title, string ToolTip, string Hint, string SmallMainIcon, string LargeMainIcon, string SmallIconList, string LargeIconList, string CallbackFunction, string UpdateCallbackFunction)
+        {
+            var flyout = new SwFlyoutGroup(UserID, Title, CallbackFunction);
+            Flyouts[UserID] = flyout;
+            return flyout;
+        }
+
+        public FlyoutGroup CreateFlyoutGroup2(int UserID, string Title, string ToolTip, string Hint, object MainIconList, object IconList, string CallbackFunction, string UpdateCallbackFunction) => CreateFlyoutGroup(UserID, Title, ToolTip, Hint, null, null, null, null, CallbackFunction, UpdateCallbackFunction);
+
+        public Dictionary<int, SwFlyoutGroup> Flyouts { get; } = new Dictionary<int, SwFlyoutGroup>();
+
+        public FlyoutGroup GetFlyoutGroup(int UserID) => Flyouts.TryGetValue(UserID, out SwFlyoutGroup flyout) ? flyout : null;
+
         public Dictionary<int, SwCommandGroup> Groups { get; } = new Dictionary<int, SwCommandGroup>();
+
+        public bool RemoveFlyoutGroup(int UserID) => Flyouts.Remove(UserID);
 
         public List<SwCommandTab> Tabs { get; } = new List<SwCommandTab>();
 
-        public ICommandTab AddCommandTab(int DocType, string Name)
+        public CommandTab AddCommandTab(int DocType, string Name)
         {
             var tab = new SwCommandTab(DocType, Name);
             Tabs.Add(tab);
@@ -26,7 +41,7 @@ namespace SolidWorks.Interop.Impl
             return group;
         }
 
-        public ICommandTab GetCommandTab(int DocType, string Name) => Tabs.FirstOrDefault(t => t.DocType == DocType && t.Name == Name);
+        public CommandTab GetCommandTab(int DocType, string Name) => Tabs.FirstOrDefault(t => t.DocType == DocType && t.Name == Name);
 
         /// <summary>Nothing is kept between runs, so no earlier group is found.</summary>
         public bool GetGroupDataFromRegistry(int UserID, out object IdObject)

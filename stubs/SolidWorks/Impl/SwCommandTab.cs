@@ -12,11 +12,13 @@ namespace SolidWorks.Interop.Impl
             Name = name;
         }
 
+        public bool AddSeparator(CommandTabBox Box, int ID) => Boxes.Contains(Box as SwCommandTabBox);
+
         public List<SwCommandTabBox> Boxes { get; } = new List<SwCommandTabBox>();
         public int DocType { get; }
         public string Name { get; set; }
 
-        public ICommandTabBox AddCommandTabBox()
+        public CommandTabBox AddCommandTabBox()
         {
             var box = new SwCommandTabBox();
             Boxes.Add(box);

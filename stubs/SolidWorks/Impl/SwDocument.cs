@@ -22,6 +22,7 @@ namespace SolidWorks.Interop.Impl
         private DPartDocEvents_DestroyNotifyEventHandler partDestroy;
         private DPartDocEvents_NewSelectionNotifyEventHandler partNewSelection;
         private readonly SwSelectionMgr selectionManager;
+        private readonly SwSketchManager sketchManager = new SwSketchManager();
 
         public SwDocument(SwApplication application, string path, DocumentData data)
         {
@@ -45,9 +46,77 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Set by every change through the API and by SetSaveFlag; cleared by saving.</summary>
         public bool Dirty { get; set; }
 
+        /// <summary>The stand-in keeps no clipboard; nothing is copied.</summary>
+        public void EditCopy()
+        {
+        }
+
+        /// <summary>True while the sheet format (template) is edited instead of the sheet.</summary>
+        public bool EditingTemplate { get; private set; }
+
+        public void EditSheet() => EditingTemplate = false;
+
+        public void EditTemplate() => EditingTemplate = true;
+
         public ModelDocExtension Extension => new SwModelDocExtension(this);
 
+        public FeatureManager FeatureManager => new SwFeatureManager(this);
+
+        public int FeatureManagerWidth { get; private set; } = 250;
+
+        /// <summary>The stand-in's feature tree holds the document's attributes.</summary>
+        public dynamic FirstFeature() => Data.Attributes.Count == 0 ? null : new SwAttributeFeature(this, Data.Attributes[0]);
+
+        public bool ForceRebuild() => true;
+
+        public int GetFeatureManagerWidth() => FeatureManagerWidth;
+
+        public dynamic GetLayerManager() => new SwLayerMgr(this);
+
+        public void GraphicsRedraw2()
+        {
+        }
+
+        /// <summary>A note on the current sheet at its origin, on the current layer.</summary>
+        public dynamic InsertNote(string Text)
+        {
+            SheetData sheet = CurrentSheet;
+            if (sheet == null)
+                return null;
+            var note = new NoteData { Text = Text, Name = "DetailItem" + (sheet.Notes.Count + 1), Layer = Data.CurrentLayer ?? "" };
+            sheet.Notes.Add(note);
+            Dirty = true;
+            return new SwNote(this, sheet, note);
+        }
+
+        /// <summary>Nothing is ever copied (see EditCopy), so nothing is pasted.</summary>
+        public bool PasteSheet(int InsertOption, int RenameOption) => false;
+
         public string PathName { get; private set; }
+
+        public void ResetBlockingState()
+        {
+        }
+
+        public bool SaveAs4(string Name, int Version, int Options, ref int Errors, ref int Warnings) => SaveAsFile(Name, null, ref Errors, ref Warnings);
+
+        /// <summary>Saves as the document form (.sld*) or, for another format, writes a small
+        /// text file naming the format, the source document and the sheets it holds.</summary>
+        internal bool SaveAsFile(string path, object exportData, ref int errors, ref int warnings)
+        {
+            errors = 0;
+            warnings = 0;
+            string extension = Path.GetExtension(path).TrimStart('.').ToUpperInvariant();
+            if (extension.StartsWith("SLD"))
+            {
+                SaveTo(path);
+                return true;
+            }
+            var pdf = exportData as SwExportPdfData;
+            IEnumerable<string> sheets = pdf != null && pdf.Which == 2 ? new[] { CurrentSheet?.Name } : Data.Sheets.Select(s => s.Name);
+            File.WriteAllText(path, "format: " + extension + "\nsource: " + PathName + "\nsheets: " + string.Join(", ", sheets) + "\n");
+            return true;
+        }
 
         public object SelectionManager => selectionManager;
 
@@ -171,6 +240,17 @@ namespace SolidWorks.Interop.Impl
 
         public bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z) => false;
 
+        public void SetBlockingState(int StateID)
+        {
+        }
+
+        public int SetFeatureManagerWidth(int Width)
+        {
+            int previous = FeatureManagerWidth;
+            FeatureManagerWidth = Width;
+            return previous;
+        }
+
         public void SetSaveFlag() => Dirty = true;
 
         public void SheetNext() => StepSheet(1);
@@ -182,6 +262,16 @@ namespace SolidWorks.Interop.Impl
             int index = Data.Sheets.IndexOf(CurrentSheet) + step;
             if (index >= 0 && index < Data.Sheets.Count)
                 Data.ActiveSheet = Data.Sheets[index].Name;
+        }
+
+        public SketchManager SketchManager => sketchManager;
+
+        public void ViewZoomToSelection()
+        {
+        }
+
+        public void WindowRedraw()
+        {
         }
     }
 }

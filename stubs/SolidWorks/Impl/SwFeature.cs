@@ -19,6 +19,15 @@ namespace SolidWorks.Interop.Impl
             this.table = table;
         }
 
+        public dynamic GetFirstSubFeature() => null;
+
+        /// <summary>A table's feature is not part of the stand-in's feature tree.</summary>
+        public dynamic GetNextFeature() => null;
+
+        public dynamic GetNextSubFeature() => null;
+
+        public dynamic GetSpecificFeature2() => new SwGeneralTableFeature(document, view, table);
+
         public string Name
         {
             get { return table.Name; }

@@ -1,4 +1,4 @@
-// Stand-in for a SolidWorks Note in a drawing view: its text and position.
+// Stand-in for a SolidWorks Note in a drawing view: its text, name and position.
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 
@@ -18,7 +18,9 @@ namespace SolidWorks.Interop.Impl
 
         public NoteData Data { get; }
 
-        public Annotation GetAnnotation() => new SwAnnotation(new[] { Data.X, Data.Y, 0.0 });
+        public Annotation GetAnnotation() => new SwAnnotation(document, view, Data);
+
+        public string GetName() => Data.Name ?? "";
 
         public object GetNext()
         {
@@ -27,5 +29,25 @@ namespace SolidWorks.Interop.Impl
         }
 
         public string GetText() => Data.Text;
+
+        /// <summary>The note's text as entered (links to properties unresolved).</summary>
+        public string PropertyLinkedText
+        {
+            get { return Data.Text ?? ""; }
+            set { Data.Text = value; document.Dirty = true; }
+        }
+
+        public bool SetName(string NameIn)
+        {
+            Data.Name = NameIn;
+            document.Dirty = true;
+            return true;
+        }
+
+        public string TagName
+        {
+            get { return Data.Name ?? ""; }
+            set { Data.Name = value; document.Dirty = true; }
+        }
     }
 }

@@ -19,11 +19,32 @@ namespace SolidWorks.Interop.Impl
             Handler = handler;
         }
 
+        public dynamic AddTab(int Id, string Label, string IconFileName, int Options)
+        {
+            var tab = new SwPropertyManagerPageTab(this, Id, Label);
+            Tabs.Add(tab);
+            return tab;
+        }
+
         public IEnumerable<SwPropertyManagerPageControl> Controls => Groups.SelectMany(g => g.Controls);
         public List<SwPropertyManagerPageGroup> Groups { get; } = new List<SwPropertyManagerPageGroup>();
         public object Handler { get; }
+        public string Message { get; private set; }
+
         public int Options { get; }
+        public bool Pinned { get; set; }
+
+        public bool SetMessage3(string Message, int Visibility, int Expanded, string Caption)
+        {
+            this.Message = Message;
+            return true;
+        }
+
+        public int Show2(int Options) => Show();
+
         public bool Shown { get; private set; }
+        public List<SwPropertyManagerPageTab> Tabs { get; } = new List<SwPropertyManagerPageTab>();
+
         public string Title { get; }
 
         public object AddGroupBox(int Id, string Caption, int Options)
@@ -39,19 +60,21 @@ namespace SolidWorks.Interop.Impl
                 return;
             Shown = false;
             int reason = (int)(okay ? swPropertyManagerPageClose_e.swPropertyManagerPageClose_Okay : swPropertyManagerPageClose_e.swPropertyManagerPageClose_Cancel);
-            Raise(h => h.OnClose(reason), h => h.OnClose(reason));
-            Raise(h => h.AfterClose(), h => h.AfterClose());
+            Raise(h => h.OnClose(reason), h => h.OnClose(reason), h => h.OnClose(reason));
+            Raise(h => h.AfterClose(), h => h.AfterClose(), h => h.AfterClose());
         }
 
         public SwPropertyManagerPageControl Control(int id) => Controls.FirstOrDefault(c => c.Id == id);
 
         /// <summary>Calls the page's handler through the handler interface it implements.</summary>
-        internal void Raise(Action<IPropertyManagerPage2Handler8> handler8, Action<IPropertyManagerPage2Handler9> handler9)
+        internal void Raise(Action<IPropertyManagerPage2Handler8> handler8, Action<IPropertyManagerPage2Handler9> handler9, Action<IPropertyManagerPage2Handler3> handler3 = null)
         {
             if (Handler is IPropertyManagerPage2Handler9 h9)
                 handler9(h9);
             else if (Handler is IPropertyManagerPage2Handler8 h8)
                 handler8(h8);
+            else if (Handler is IPropertyManagerPage2Handler3 h3 && handler3 != null)
+                handler3(h3);
         }
 
         public int Show()

@@ -1,5 +1,6 @@
 // Stand-in for the controls of a SolidWorks PropertyManager page (text box, check box, option,
-// button, bitmap button, label, combo box, selection box, number box): their state. Setting a
+// button, bitmap button, label, combo box, selection box, number box, list box, window from
+// handle): their state. Setting a
 // value as the user does (Click, Type, Choose) calls the page handler as SolidWorks would.
 using System.Collections.Generic;
 using SolidWorks.Interop.sldworks;
@@ -10,7 +11,7 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwPropertyManagerPageControl : PropertyManagerPageTextbox, PropertyManagerPageCheckbox, PropertyManagerPageOption,
         PropertyManagerPageButton, PropertyManagerPageBitmapButton, PropertyManagerPageLabel, PropertyManagerPageCombobox,
-        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox
+        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox, PropertyManagerPageListbox, PropertyManagerPageWindowFromHandle
     {
         private readonly SwPropertyManagerPage page;
 
@@ -23,27 +24,95 @@ namespace SolidWorks.Interop.Impl
             Tip = tip;
         }
 
+        public bool AllowMultipleSelectOfSameEntity { get; set; }
+
+        public bool AllowSelectInMultipleBoxes { get; set; }
+
         public string Bitmap { get; private set; }
         public string Caption { get; set; }
         public bool Checked { get; set; }
+        public void Clear()
+        {
+            Items.Clear();
+            CurrentSelection = -1;
+        }
+
         public short ControlType { get; }
         public short CurrentSelection { get; set; } = -1;
+        /// <summary>Removes the item; answers the number of items left, -1 for no such item.</summary>
+        public int DeleteItem(short Item)
+        {
+            if (Item < 0 || Item >= Items.Count)
+                return -1;
+            Items.RemoveAt(Item);
+            return Items.Count;
+        }
+
         public bool Enabled { get; set; } = true;
+        /// <summary>The selected list items (the current selection), null when none is.</summary>
+        public dynamic GetSelectedItems() => CurrentSelection < 0 ? null : new short[] { CurrentSelection };
+
         public short Height { get; set; }
         public int Id { get; }
+        public int ItemCount => Items.Count;
+
         public List<string> Items { get; } = new List<string>();
+        public int Mark { get; set; }
+
+        public int[] SelectionFilters { get; private set; }
+
+        public bool SetPictureLabelByName(string ColorBitmap, string MaskBitmap)
+        {
+            Bitmap = ColorBitmap;
+            return true;
+        }
+
+        public void SetSelectionColor(bool UseSystemDefault, int Color)
+        {
+        }
+
+        public bool SetSelectionFilters(object Filters)
+        {
+            SelectionFilters = (int[])Filters;
+            return true;
+        }
+
+        public void SetSelectionFocus()
+        {
+        }
+
+        /// <summary>Shows the window of the handle in the control (the host lists it).</summary>
+        public bool SetWindowHandlex64(long Handle)
+        {
+            WindowHandle = Handle;
+            return true;
+        }
+
+        public bool SingleEntityOnly { get; set; }
+
+        public int Style { get; set; }
+
         public string Text { get; set; } = "";
-        public string Tip { get; }
+        /// <summary>The text of a combo box item.</summary>
+        public string this[short Item] => Item >= 0 && Item < Items.Count ? Items[Item] : "";
+
+        public string Tip { get; set; }
         public double Value { get; set; }
         public short Width { get; set; }
 
-        public void AddItems(object Texts) => Items.AddRange((string[])Texts);
+        public void AddItems(object Texts) => Items.AddRange(Texts as string[] ?? new[] { (string)Texts });
+
+        int IPropertyManagerPageListbox.AddItems(object Texts)
+        {
+            AddItems(Texts);
+            return Items.Count;
+        }
 
         /// <summary>The user chooses an item of a combo box.</summary>
         public void Choose(int item)
         {
             CurrentSelection = (short)item;
-            page.Raise(h => h.OnComboboxSelectionChanged(Id, item), h => h.OnComboboxSelectionChanged(Id, item));
+            page.Raise(h => h.OnComboboxSelectionChanged(Id, item), h => h.OnComboboxSelectionChanged(Id, item), h => h.OnComboboxSelectionChanged(Id, item));
         }
 
         /// <summary>The user clicks the control: a check box toggles, an option is set, a button is pressed.</summary>
@@ -53,14 +122,14 @@ namespace SolidWorks.Interop.Impl
             {
                 case swPropertyManagerPageControlType_e.swControlType_Checkbox:
                     Checked = !Checked;
-                    page.Raise(h => h.OnCheckboxCheck(Id, Checked), h => h.OnCheckboxCheck(Id, Checked));
+                    page.Raise(h => h.OnCheckboxCheck(Id, Checked), h => h.OnCheckboxCheck(Id, Checked), h => h.OnCheckboxCheck(Id, Checked));
                     break;
                 case swPropertyManagerPageControlType_e.swControlType_Option:
                     Checked = true;
-                    page.Raise(h => h.OnOptionCheck(Id), h => h.OnOptionCheck(Id));
+                    page.Raise(h => h.OnOptionCheck(Id), h => h.OnOptionCheck(Id), h => h.OnOptionCheck(Id));
                     break;
                 default:
-                    page.Raise(h => h.OnButtonPress(Id), h => h.OnButtonPress(Id));
+                    page.Raise(h => h.OnButtonPress(Id), h => h.OnButtonPress(Id), h => h.OnButtonPress(Id));
                     break;
             }
         }
@@ -81,7 +150,9 @@ namespace SolidWorks.Interop.Impl
         public void Type(string text)
         {
             Text = text;
-            page.Raise(h => h.OnTextboxChanged(Id, text), h => h.OnTextboxChanged(Id, text));
+            page.Raise(h => h.OnTextboxChanged(Id, text), h => h.OnTextboxChanged(Id, text), h => h.OnTextboxChanged(Id, text));
         }
+
+        public long WindowHandle { get; private set; }
     }
 }

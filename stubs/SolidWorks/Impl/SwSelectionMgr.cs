@@ -43,11 +43,25 @@ namespace SolidWorks.Interop.Impl
             return null;
         }
 
+        /// <summary>Deselects the object at the (1-based) index; answers how many were deselected.</summary>
+        public int DeSelect2(object AtIndex, int Mark)
+        {
+            var entry = Entry(System.Convert.ToInt32(AtIndex), Mark);
+            if (entry == null)
+                return 0;
+            selected.Remove(entry.Value);
+            return 1;
+        }
+
+        public int GetSelectedObjectCount() => GetSelectedObjectCount2(-1);
+
         public int GetSelectedObjectCount2(int Mark) => selected.FindAll(e => Mark == -1 || e.mark == Mark).Count;
 
         public object GetSelectedObject6(int Index, int Mark) => Entry(Index, Mark)?.item;
 
         public View GetSelectedObjectsDrawingView2(int Index, int Mark) => Entry(Index, Mark)?.view;
+
+        public int GetSelectedObjectType(int AtIndex) => GetSelectedObjectType3(AtIndex, -1);
 
         public int GetSelectedObjectType3(int Index, int Mark) => Entry(Index, Mark)?.type ?? 0;
 

@@ -14,6 +14,12 @@ namespace SolidWorks.Interop.Impl
             Data = data;
         }
 
+        public string CustomPropertyView
+        {
+            get { return Data.CustomPropertyView ?? ""; }
+            set { Data.CustomPropertyView = value; document.Dirty = true; }
+        }
+
         public SheetData Data { get; }
 
         public string GetName() => Data.Name;
@@ -25,5 +31,7 @@ namespace SolidWorks.Interop.Impl
             Height = Data.Height;
             return 12;
         }
+
+        public dynamic GetTemplateSketch() => new SwSketch();
     }
 }

@@ -32,6 +32,21 @@ namespace SolidWorks.Interop.Impl
 
         public GeneralTableFeature GeneralTableFeature => new SwGeneralTableFeature(document, view, Data);
 
+        public string get_DisplayedText(int Row, int Column) => GetCell(Row, Column);
+
+        /// <summary>The column's title: its cell in the first (header) row.</summary>
+        public string GetColumnTitle(int Index) => Data.Rows.Count == 0 ? "" : GetCell(0, Index);
+
+        /// <summary>Tables of the stand-in are never split.</summary>
+        public bool GetSplitInformation(ref int Index, ref int Count, ref int RangeStart, ref int RangeEnd)
+        {
+            Index = 0;
+            Count = 1;
+            RangeStart = 0;
+            RangeEnd = Data.Rows.Count - 1;
+            return false;
+        }
+
         public int GridLineWeight { get { return Data.GridLineWeight; } set { Data.GridLineWeight = value; Changed(); } }
 
         public IndexedProperty<bool> RowHidden => new IndexedProperty<bool>((row, unused) => Data.Rows[row].Hidden, (row, unused, value) => { Data.Rows[row].Hidden = value; Changed(); });
@@ -39,9 +54,17 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Rows shown (hidden rows left out).</summary>
         public int RowCount => Data.Rows.Count(r => !r.Hidden);
 
+        public void set_Text2(int Row, int Column, bool Shared, string Text) => SetCell(Row, Column, Text);
+
         public IndexedProperty<string> Text => new IndexedProperty<string>(GetCell, SetCell);
 
         public IndexedProperty3<string> Text2 => new IndexedProperty3<string>((row, column, useText) => GetCell(row, column), (row, column, useText, value) => SetCell(row, column, value));
+
+        public string this[int Row, int Column]
+        {
+            get { return GetCell(Row, Column); }
+            set { SetCell(Row, Column, value); }
+        }
 
         public int TotalRowCount => Data.Rows.Count;
 
@@ -87,5 +110,8 @@ namespace SolidWorks.Interop.Impl
             cells[column] = value;
             Changed();
         }
+
+        /// <summary>swTableAnnotationType_e: 0, a general table.</summary>
+        public int Type => 0;
     }
 }

@@ -20,6 +20,31 @@ namespace SolidWorks.Interop.Impl
 
         public ViewData Data { get; }
 
+        /// <summary>The stand-in keeps no surface-finish symbols.</summary>
+        public dynamic GetFirstSFSymbol() => null;
+
+        public int GetNoteCount() => Data.Notes.Count;
+
+        public dynamic GetNotes() => Data.Notes.Count == 0 ? null : Data.Notes.Select(n => (object)new SwNote(document, Data, n)).ToArray();
+
+        public dynamic GetSketch() => new SwSketch();
+
+        public int GetTableAnnotationCount() => Data.Tables.Count;
+
+        public dynamic GetTableAnnotations() => Data.Tables.Count == 0 ? null : Data.Tables.Select(t => (object)new SwTableAnnotation(document, Data, t)).ToArray();
+
+        public string Name
+        {
+            get { return Data.Name; }
+            set { Data.Name = value; document.Dirty = true; }
+        }
+
+        public string ReferencedConfiguration
+        {
+            get { return Data.ReferencedConfiguration ?? ""; }
+            set { Data.ReferencedConfiguration = value; document.Dirty = true; }
+        }
+
         public ModelDoc2 ReferencedDocument
         {
             get
@@ -46,5 +71,8 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>The view's box on the sheet; the sheet's own view covers the whole sheet.</summary>
         public object GetOutline() => Data == sheet ? new[] { 0.0, 0.0, sheet.Width, sheet.Height } : Data.Outline ?? new double[4];
+
+        /// <summary>swDrawingViewTypes_e: 1 the sheet, 7 a model view.</summary>
+        public int Type => Data == sheet ? 1 : 7;
     }
 }

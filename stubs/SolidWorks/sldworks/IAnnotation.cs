@@ -3,6 +3,13 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IAnnotation
     {
+        string GetName();
         object GetPosition();
+        new int GetType();
+        string Layer { get; set; }
+        dynamic Owner { get; }
+        int OwnerType { get; }
+        bool Select2(bool AppendFlag, int Mark);
+        int Visible { get; set; }
     }
 }

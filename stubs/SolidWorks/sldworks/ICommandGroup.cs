@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface ICommandGroup
     {
         bool Activate();
+        int AddCommandItem(string Name, int Position, string HintString, string ToolTip, int ImageListIndex, string CallbackFunction, string EnableMethod, int UserID);
         int AddCommandItem2(string Name, int Position, string HintString, string ToolTip, int ImageListIndex, string CallbackFunction, string EnableMethod, int UserID, int MenuTBOption);
         IndexedProperty<int> CommandID { get; }
         int get_CommandID(int Index);
@@ -16,5 +17,6 @@ namespace SolidWorks.Interop.sldworks
         int ShowInDocumentType { get; set; }
         string SmallIconList { get; set; }
         string SmallMainIcon { get; set; }
+        int ToolbarId { get; }
     }
 }

@@ -3,7 +3,8 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ICommandTab
     {
-        ICommandTabBox AddCommandTabBox();
+        CommandTabBox AddCommandTabBox();
+        bool AddSeparator(CommandTabBox Box, int ID);
         string Name { get; set; }
     }
 }

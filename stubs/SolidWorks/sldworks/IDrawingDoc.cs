@@ -4,11 +4,15 @@ namespace SolidWorks.Interop.sldworks
     public interface IDrawingDoc
     {
         bool ActivateSheet(string Name);
-        object GetCurrentSheet();
+        void EditSheet();
+        void EditTemplate();
+        bool ForceRebuild();
+        dynamic GetCurrentSheet();
         object GetFirstView();
         int GetSheetCount();
         object GetSheetNames();
         TableAnnotation InsertTableAnnotation2(bool UseAnchorPoint, double X, double Y, int AnchorType, string TableTemplate, int Rows, int Columns);
+        bool PasteSheet(int InsertOption, int RenameOption);
         void SheetNext();
         void SheetPrevious();
     }

@@ -3,6 +3,10 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IFeature
     {
+        dynamic GetFirstSubFeature();
+        dynamic GetNextFeature();
+        dynamic GetNextSubFeature();
+        dynamic GetSpecificFeature2();
         string GetTypeName2();
         string Name { get; set; }
         bool Select2(bool Append, int Mark);

@@ -4,7 +4,11 @@ namespace SolidWorks.Interop.sldworks
     public interface INote
     {
         Annotation GetAnnotation();
-        object GetNext();
+        string GetName();
+        dynamic GetNext();
         string GetText();
+        string PropertyLinkedText { get; set; }
+        bool SetName(string NameIn);
+        string TagName { get; set; }
     }
 }

@@ -6,6 +6,8 @@ namespace SolidWorks.Interop.sldworks
         bool Enabled { get; set; }
         short Height { get; set; }
         int Id { get; }
+        bool SetPictureLabelByName(string ColorBitmap, string MaskBitmap);
+        string Tip { get; set; }
         short Width { get; set; }
     }
 }

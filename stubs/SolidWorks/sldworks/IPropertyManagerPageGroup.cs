@@ -3,7 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageGroup
     {
-        object AddControl(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip);
-        object AddControl2(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip);
+        dynamic AddControl(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip);
+        dynamic AddControl2(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip);
     }
 }

@@ -3,7 +3,9 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISheet
     {
+        string CustomPropertyView { get; set; }
         string GetName();
         int GetSize(ref double Width, ref double Height);
+        dynamic GetTemplateSketch();
     }
 }

@@ -3,15 +3,20 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISldWorks
     {
-        object ActiveDoc { get; }
+        dynamic ActivateDoc2(string Name, bool Silent, ref int Errors);
+        dynamic ActiveDoc { get; }
         bool AddMenuItem3(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
         bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName);
         void CloseDoc(string Name);
         object CreatePropertyManagerPage(string Title, int Options, object Handler, ref int Errors);
+        TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip);
+        dynamic DefineAttribute(string Name);
         object Frame();
         ICommandManager GetCommandManager(int Cookie);
+        dynamic GetExportFileData(int FileType);
         object GetFirstDocument();
         string GetLocalizedMenuName(int MenuId);
+        dynamic GetMathUtility();
         string GetOpenFileName(string DialogTitle, string InitialFileName, string FileFilter, out int OpenOptions, out string ConfigName, out string DisplayName);
         int GetUserPreferenceIntegerValue(int UserPreference);
         string GetUserPreferenceStringValue(int UserPreference);
@@ -22,5 +27,6 @@ namespace SolidWorks.Interop.sldworks
         void SendMsgToUser(string Message);
         int SendMsgToUser2(string Message, int Icon, int Buttons);
         bool SetAddinCallbackInfo(int ModuleHandle, object AddinCallbacks, int Cookie);
+        bool SetUserPreferenceIntegerValue(int UserPreferenceValue, int Value);
     }
 }

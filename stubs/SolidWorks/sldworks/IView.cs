@@ -3,12 +3,21 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IView
     {
-        object GetFirstDisplayDimension5();
-        object GetFirstNote();
+        dynamic GetFirstDisplayDimension5();
+        dynamic GetFirstNote();
+        dynamic GetFirstSFSymbol();
         TableAnnotation GetFirstTableAnnotation();
         string GetName2();
-        object GetNextView();
+        dynamic GetNextView();
+        int GetNoteCount();
+        dynamic GetNotes();
         object GetOutline();
+        dynamic GetSketch();
+        int GetTableAnnotationCount();
+        dynamic GetTableAnnotations();
+        string Name { get; set; }
+        string ReferencedConfiguration { get; set; }
         ModelDoc2 ReferencedDocument { get; }
+        int Type { get; }
     }
 }

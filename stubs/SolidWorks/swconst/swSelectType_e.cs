@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.swconst
     public enum swSelectType_e
     {
         swSelNOTHING = 0,
+        swSelDRAWINGVIEWS = 12,
         swSelGTOLS = 13,
         swSelDIMENSIONS = 14,
         swSelNOTES = 15,
@@ -12,5 +13,9 @@ namespace SolidWorks.Interop.swconst
         swSelDATUMTAGS = 36,
         swSelWELDS = 38,
         swSelDTMTARGS = 40,
+        swSelBLOCKINST = 93,
+        swSelBOMS = 97,
+        swSelANNOTATIONTABLES = 98,
+        swSelSUBSKETCHINST = 114,
     }
 }

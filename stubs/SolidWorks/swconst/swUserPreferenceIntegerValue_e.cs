@@ -4,5 +4,6 @@ namespace SolidWorks.Interop.swconst
     public enum swUserPreferenceIntegerValue_e
     {
         swSystemColorsViewportBackground = 99,
+        swSystemColorsSelectedItem1 = 100,
     }
 }

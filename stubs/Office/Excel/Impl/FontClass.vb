@@ -5,6 +5,8 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class FontClass
         Implements Font
 
+        Public Property Bold As Object = False Implements Font.Bold
+
         Public Property Size As Object = 11 Implements Font.Size
 
     End Class

@@ -18,6 +18,11 @@ namespace SolidWorks.Interop.Impl.Data
         public string Name { get; set; }
         public int Precision { get; set; } = 2;
         public string Prefix { get; set; } = "";
+
+        /// <summary>The texts beside the value by swDimensionTextParts_e (2 suffix, 3 callout
+        /// above, 4 callout below) and the lower text (0).</summary>
+        [System.Xml.Serialization.XmlElement("Text")]
+        public List<PropertyData> Texts { get; set; } = new List<PropertyData>();
         public string ShaftFit { get; set; } = "";
         public double ToleranceMax { get; set; }
         public double ToleranceMin { get; set; }

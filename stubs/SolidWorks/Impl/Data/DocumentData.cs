@@ -10,9 +10,18 @@ namespace SolidWorks.Interop.Impl.Data
     {
         public string ActiveConfiguration { get; set; }
         public string ActiveSheet { get; set; }
+        [XmlElement("Attribute")]
+        public List<AttributeData> Attributes { get; set; } = new List<AttributeData>();
+
         [XmlElement("Configuration")]
         public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
         /// <summary>The file's own custom properties.</summary>
+        /// <summary>The layer new annotations go on.</summary>
+        public string CurrentLayer { get; set; }
+
+        [XmlElement("Layer")]
+        public List<LayerData> Layers { get; set; } = new List<LayerData>();
+
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
         [XmlElement("Sheet")]

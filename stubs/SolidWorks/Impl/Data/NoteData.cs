@@ -8,6 +8,16 @@ namespace SolidWorks.Interop.Impl.Data
     public class NoteData
     {
         [XmlAttribute]
+        public bool Hidden { get; set; }
+
+        /// <summary>The layer the note is on, "" for none.</summary>
+        [XmlAttribute]
+        public string Layer { get; set; } = "";
+
+        [XmlAttribute]
+        public string Name { get; set; }
+
+        [XmlAttribute]
         public string Text { get; set; }
         [XmlAttribute]
         public double X { get; set; }

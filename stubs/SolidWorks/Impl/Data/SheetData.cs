@@ -8,6 +8,9 @@ namespace SolidWorks.Interop.Impl.Data
     /// <summary>A drawing sheet; its own dimensions and tables are those of the sheet view.</summary>
     public class SheetData : ViewData
     {
+        /// <summary>The view whose model's properties the sheet format shows.</summary>
+        public string CustomPropertyView { get; set; }
+
         public double Height { get; set; } = 0.297;
         [XmlElement("View")]
         public List<ViewData> Views { get; set; } = new List<ViewData>();

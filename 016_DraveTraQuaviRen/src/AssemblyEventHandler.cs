@@ -1,0 +1,37 @@
+using SolidWorks.Interop.sldworks;
+
+namespace DraveTra.QuaviRen
+{
+    /// <summary>
+    /// Follows one assembly document: when it is closed, it leaves the add-in's table.
+    /// </summary>
+    public class AssemblyEventHandler : DocumentEventHandler
+    {
+        private AssemblyDoc doc;
+
+        public AssemblyEventHandler(ModelDoc2 modDoc, SwAddin addin) : base(modDoc, addin)
+        {
+            doc = (AssemblyDoc)modDoc;
+        }
+
+        public override bool AttachEventHandlers()
+        {
+            doc.DestroyNotify += OnDestroy;
+            ConnectModelViews();
+            return true;
+        }
+
+        public override bool DetachEventHandlers()
+        {
+            doc.DestroyNotify -= OnDestroy;
+            RemoveFromAddin();
+            return true;
+        }
+
+        public int OnDestroy()
+        {
+            DetachEventHandlers();
+            return 0;
+        }
+    }
+}

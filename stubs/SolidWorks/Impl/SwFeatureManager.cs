@@ -1,0 +1,18 @@
+// Stand-in for the SolidWorks FeatureManager of a document: the stand-in's feature tree holds
+// the document's attributes.
+using SolidWorks.Interop.sldworks;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwFeatureManager : FeatureManager
+    {
+        private readonly SwDocument document;
+
+        public SwFeatureManager(SwDocument document)
+        {
+            this.document = document;
+        }
+
+        public int GetFeatureCount(bool TopLevelOnly) => document.Data.Attributes.Count;
+    }
+}

@@ -1,0 +1,10 @@
+// Stand-in for the SolidWorks API interface ICustomPropertyManager (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface ICustomPropertyManager
+    {
+        int Get6(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut, out bool WasResolved, out bool LinkToProperty);
+        dynamic GetNames();
+        int Set2(string FieldName, string FieldValue);
+    }
+}

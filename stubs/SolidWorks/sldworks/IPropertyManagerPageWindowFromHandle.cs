@@ -1,0 +1,9 @@
+// Stand-in for the SolidWorks API interface IPropertyManagerPageWindowFromHandle (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IPropertyManagerPageWindowFromHandle
+    {
+        short Height { get; set; }
+        bool SetWindowHandlex64(long Handle);
+    }
+}

@@ -1,0 +1,11 @@
+// Stand-in for the SolidWorks API interface ISketchBlockDefinition (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface ISketchBlockDefinition
+    {
+        dynamic GetDisplayDimensions();
+        Feature GetFeature();
+        dynamic GetInstances();
+        dynamic GetNotes();
+    }
+}

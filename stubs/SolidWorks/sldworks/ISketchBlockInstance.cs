@@ -1,0 +1,14 @@
+// Stand-in for the SolidWorks API interface ISketchBlockInstance (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface ISketchBlockInstance
+    {
+        SketchBlockDefinition Definition { get; }
+        int GetAttributeCount();
+        dynamic GetAttributes();
+        string GetAttributeValue(string TagName);
+        string Name { get; set; }
+        bool Select(bool AppendFlag, object Data);
+        bool SetAttributeValue(string TagName, string Value);
+    }
+}

@@ -1,0 +1,22 @@
+// Stand-in for a COM property of the SolidWorks API that takes one name argument, such as
+// ModelDocExtension.CustomPropertyManager(configuration): VB reads it as obj.Prop(name); C#
+// through the indexer.
+using System;
+
+namespace SolidWorks.Interop.sldworks
+{
+    public class IndexedPropertyByName<T>
+    {
+        private readonly Func<string, T> getter;
+
+        public IndexedPropertyByName(Func<string, T> getter)
+        {
+            this.getter = getter;
+        }
+
+        public T this[string name]
+        {
+            get { return getter(name); }
+        }
+    }
+}

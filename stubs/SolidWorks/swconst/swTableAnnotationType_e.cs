@@ -1,0 +1,10 @@
+// Stand-in for the SolidWorks API enumeration swTableAnnotationType_e (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.swconst
+{
+    public enum swTableAnnotationType_e
+    {
+        swTableAnnotation_General = 0,
+        swTableAnnotation_HoleChart = 1,
+        swTableAnnotation_BillOfMaterials = 2,
+    }
+}
