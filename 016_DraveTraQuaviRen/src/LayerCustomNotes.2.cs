@@ -20,19 +20,19 @@ namespace DraveTra.QuaviRen
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void Init()
 		{
-			if (aVG96u9g15.ODBC.bDBDataLoaded == false)
+			if (quaviRen.ODBC.bDBDataLoaded == false)
 			{
-			    aVG96u9g15.SwApp.SendMsgToUser(Resources.ShowEditDB_Error1_1 + aVG96u9g15.getoptions.sDatabaseType + Resources.ShowEditDB_Error1_2);
+			    quaviRen.SwApp.SendMsgToUser(Resources.ShowEditDB_Error1_1 + quaviRen.getoptions.sDatabaseType + Resources.ShowEditDB_Error1_2);
 			}
 			else 
 			{
 				LoadOptions();
-				U2e246UNac.Checked = aVG96u9g15.LayerCustomNotes_SkipFollowing;
+				checkBox2.Checked = quaviRen.LayerCustomNotes_SkipFollowing;
 				ArrayList layerLinks = null;
-				bCC9IkOeyZ.Rows.Clear();
-				if (aVG96u9g15.ODBC != null)
+				dgvCustomNotes.Rows.Clear();
+				if (quaviRen.ODBC != null)
 				{
-					layerLinks = aVG96u9g15.ODBC.ArrLNG_LayerLink;
+					layerLinks = quaviRen.ODBC.ArrLNG_LayerLink;
 				}
 				else 
 				{
@@ -42,9 +42,9 @@ namespace DraveTra.QuaviRen
 				table.Columns.Add("Layer", typeof(String));
 				table.Columns.Add("Text", typeof(String));
 				String defaultLayer = "";
-				if (RSX9nTjQpb != String.Empty)
+				if (_noteText != String.Empty)
 				{
-				    String text = RSX9nTjQpb;
+				    String text = _noteText;
 					// The default layer is always added first and the other layers follow, so the
 					// grid's first row is the default layer.
 					for (int i = 0; i < layerLinks.Count; i++)
@@ -58,7 +58,7 @@ namespace DraveTra.QuaviRen
 							defaultLayer = link[0].ToString();
 							// The text goes into the default row only when the check against that
 							// layer name accepts it; otherwise the cell stays empty.
-							table.Rows.Add(link[0], Nq39FbZt8d(text, link[0].ToString()) ? text : "");
+							table.Rows.Add(link[0], HasTranslation(text, link[0].ToString()) ? text : "");
 							break;
 						}
 					}
@@ -77,7 +77,7 @@ namespace DraveTra.QuaviRen
 						}
 					}
 				}
-				else if (tpX9V7bKRS != null)
+				else if (_noteData != null)
 				{
 				    for (int i = 0; i < layerLinks.Count; i++)
 					{
@@ -87,7 +87,7 @@ namespace DraveTra.QuaviRen
 						{
 							int columnIndex = 1;
 							
-							DataGridViewColumnCollection columns = (DataGridViewColumnCollection)tpX9V7bKRS[0];
+							DataGridViewColumnCollection columns = (DataGridViewColumnCollection)_noteData[0];
 							
 							for (int j = 0; j < columns.Count; j++)
 							{
@@ -103,7 +103,7 @@ namespace DraveTra.QuaviRen
 								}
 							}
 							
-							DataGridViewRow sourceRow = (DataGridViewRow)tpX9V7bKRS[1];
+							DataGridViewRow sourceRow = (DataGridViewRow)_noteData[1];
 							defaultLayer = link[0].ToString();
 							table.Rows.Add(
 								link[0],
@@ -119,7 +119,7 @@ namespace DraveTra.QuaviRen
 							if (link[0].ToString() != cQuaviRen.CnvrtString(table.Rows[0].ItemArray[0]))
 							{
 								int columnIndex = 1;
-								DataGridViewColumnCollection columns = (DataGridViewColumnCollection)tpX9V7bKRS[0];
+								DataGridViewColumnCollection columns = (DataGridViewColumnCollection)_noteData[0];
 								for (int j = 0; j < columns.Count; j++)
 								{
 									DataGridViewColumn column = columns[j];
@@ -130,7 +130,7 @@ namespace DraveTra.QuaviRen
 										break;
 									}
 								}
-								DataGridViewRow sourceRow = (DataGridViewRow)tpX9V7bKRS[1];
+								DataGridViewRow sourceRow = (DataGridViewRow)_noteData[1];
 								table.Rows.Add(
 									link[0],
 									sourceRow.Cells[columnIndex].Value.ToString());
@@ -168,27 +168,27 @@ namespace DraveTra.QuaviRen
 				}
 				if (table.Rows.Count > 0)
 				{
-				    bCC9IkOeyZ.DataSource = table;
-					if (aVG96u9g15.Mode == cQuaviRen.VisibilityMode.USERINTERFACE)
+				    dgvCustomNotes.DataSource = table;
+					if (quaviRen.Mode == cQuaviRen.VisibilityMode.USERINTERFACE)
 					{
-					    bCC9IkOeyZ.Columns[0].ReadOnly = true;
-					    bCC9IkOeyZ.Columns[0].Width = 150;
-					    bCC9IkOeyZ.Columns[0].AutoSizeMode = DataGridViewAutoSizeColumnMode.None;
-					    bCC9IkOeyZ.Columns[0].DefaultCellStyle.BackColor = Color.LightGray;
-					    bCC9IkOeyZ.Columns[1].DefaultCellStyle.WrapMode = DataGridViewTriState.True;
+					    dgvCustomNotes.Columns[0].ReadOnly = true;
+					    dgvCustomNotes.Columns[0].Width = 150;
+					    dgvCustomNotes.Columns[0].AutoSizeMode = DataGridViewAutoSizeColumnMode.None;
+					    dgvCustomNotes.Columns[0].DefaultCellStyle.BackColor = Color.LightGray;
+					    dgvCustomNotes.Columns[1].DefaultCellStyle.WrapMode = DataGridViewTriState.True;
 					}
 					// This highlights the default layer's row.
-					if (bCC9IkOeyZ.Rows[0].Cells[0].Value.ToString() == defaultLayer)
-						bCC9IkOeyZ.Rows[0].DefaultCellStyle.ForeColor = Color.Blue;
-				    ModelDoc2 model = aVG96u9g15.SwModel;
+					if (dgvCustomNotes.Rows[0].Cells[0].Value.ToString() == defaultLayer)
+						dgvCustomNotes.Rows[0].DefaultCellStyle.ForeColor = Color.Blue;
+				    ModelDoc2 model = quaviRen.SwModel;
 					SelectionMgr selectionManager = (SelectionMgr)model.SelectionManager;
-					rKG9lC8KYs = (TextFormat)model.GetUserPreferenceTextFormat(19);
-					llX9gc5its.Clear();
+					docTextFormat = (TextFormat)model.GetUserPreferenceTextFormat(19);
+					blockNotes.Clear();
 					int foundIndex = -1;
 					// The selection is used when exactly one object is selected, or when a
 					// selected note's linked text equals the passed text; SelectObject then
 					// reports that note's index through foundIndex.
-					if (selectionManager.GetSelectedObjectCount() == 1 || SelectObject(selectionManager, RSX9nTjQpb, out foundIndex))
+					if (selectionManager.GetSelectedObjectCount() == 1 || SelectObject(selectionManager, _noteText, out foundIndex))
 					{
 						int selectedIndex = 1;
 						if (foundIndex != -1)
@@ -196,12 +196,12 @@ namespace DraveTra.QuaviRen
 						if (selectionManager.GetSelectedObjectType(selectedIndex) == 114)
 						{
 						    bPreSelection = true;
-							IO52jCG8Ht.Visible = true;
-							frK9aFYYnx.Visible = false;
-							FeR9UP96X6 = (SketchBlockInstance)selectionManager.GetSelectedObject6(selectedIndex, -1);
-							osw9fXfmK5 = FeR9UP96X6.InstancePosition;
-							SketchBlockDefinition definition = FeR9UP96X6.Definition;
-							aiq90qMReW = definition.InsertionPoint;
+							button7.Visible = true;
+							button1.Visible = false;
+							blockInstance = (SketchBlockInstance)selectionManager.GetSelectedObject6(selectedIndex, -1);
+							_point1 = blockInstance.InstancePosition;
+							SketchBlockDefinition definition = blockInstance.Definition;
+							insertionPoint = definition.InsertionPoint;
 							object[] notes = (object[])definition.GetNotes();
 							Annotation annotation = null;
 							foreach (Note note in notes)
@@ -220,20 +220,20 @@ namespace DraveTra.QuaviRen
 										// format and the document-format flag.
 										if (link[2].ToString() == "True")
 										{
-											DtJ9RUflC5 = (TextFormat)annotation.GetTextFormat(0);
-											CZy9zhx3gc.Checked = annotation.GetUseDocTextFormat(0);
+											noteTextFormat = (TextFormat)annotation.GetTextFormat(0);
+											chkUseDocTextFormat.Checked = annotation.GetUseDocTextFormat(0);
 										}
 										// TagName is cleared on every matched note before the note
 										// is recorded.
 										note.TagName = "";
 										// Each entry holds the grid layer name, the drawing layer
 										// name and the note itself.
-										llX9gc5its.Add(new object[] { link[0].ToString(), annotation.Layer, note });
+										blockNotes.Add(new object[] { link[0].ToString(), annotation.Layer, note });
 										layerName = link[0].ToString();
 										break;
 									}
 								}
-								foreach (DataGridViewRow row in bCC9IkOeyZ.Rows)
+								foreach (DataGridViewRow row in dgvCustomNotes.Rows)
 								{
 									if (row.Cells[0].Value.ToString() == layerName)
 									{
@@ -245,81 +245,81 @@ namespace DraveTra.QuaviRen
 						}
 						else 
 						{
-							IO52jCG8Ht.Visible = false;
-							frK9aFYYnx.Visible = true;
+							button7.Visible = false;
+							button1.Visible = true;
 						}
-						if (RSX9nTjQpb != String.Empty && selectionManager.GetSelectedObjectType(selectedIndex) == 15) /* swSelNOTES */
+						if (_noteText != String.Empty && selectionManager.GetSelectedObjectType(selectedIndex) == 15) /* swSelNOTES */
 						{
 						    bPreSelection = true;
-							F0S9iVNss3 = (Note)selectionManager.GetSelectedObject6(selectedIndex, -1);
-							if (F0S9iVNss3 != null)
+							sourceNote = (Note)selectionManager.GetSelectedObject6(selectedIndex, -1);
+							if (sourceNote != null)
 							{
-								Annotation annotation = (Annotation)F0S9iVNss3.GetAnnotation();
+								Annotation annotation = (Annotation)sourceNote.GetAnnotation();
 								object position = annotation.GetPosition();
 								// The annotation position is turned into a MathPoint so it can be
 								// stored in the same field as a block instance position.
-								MathPoint point = (MathPoint)((MathUtility)aVG96u9g15.SwApp.GetMathUtility()).CreatePoint(
+								MathPoint point = (MathPoint)((MathUtility)quaviRen.SwApp.GetMathUtility()).CreatePoint(
 									new object[] {
 										((dynamic)position)[0],
 										((dynamic)position)[1],
 										((dynamic)position)[2]
 									});
-								osw9fXfmK5 = point;
-								string noteText = F0S9iVNss3.PropertyLinkedText;
+								_point1 = point;
+								string noteText = sourceNote.PropertyLinkedText;
 								// A single note fills only the first row, which is the default
 								// layer.
-								bCC9IkOeyZ.Rows[0].Cells[1].Value = noteText;
-								DtJ9RUflC5 = (TextFormat)annotation.GetTextFormat(0);
-								CZy9zhx3gc.Checked = annotation.GetUseDocTextFormat(0);
+								dgvCustomNotes.Rows[0].Cells[1].Value = noteText;
+								noteTextFormat = (TextFormat)annotation.GetTextFormat(0);
+								chkUseDocTextFormat.Checked = annotation.GetUseDocTextFormat(0);
 								// When skipping, a saved format replaces the note's own format;
 								// with no saved options, the document format is used.
-								if (U2e246UNac.Checked)
+								if (checkBox2.Checked)
 								{
 									if (useOptions != null)
 									{
 										if (useOptions[2] != null)
 										{
-											uqN9tSpix7 = (TextFormat)useOptions[2];
-											CZy9zhx3gc.Checked = false;
+											customTextFormat = (TextFormat)useOptions[2];
+											chkUseDocTextFormat.Checked = false;
 										}
 									}
 									else 
 									{
-										uqN9tSpix7 = null;
-										CZy9zhx3gc.Checked = true;
+										customTextFormat = null;
+										chkUseDocTextFormat.Checked = true;
 									}
 								}
 							}
 						}
 					}
-					PfM9EGOC1W(false);
-				    R8D9SZPkFT = null;
-					if (uqN9tSpix7 != null)
+					findTranslations(false);
+				    _font = null;
+					if (customTextFormat != null)
 					{
 					    FontStyle fontStyle = FontStyle.Regular;
-						if (uqN9tSpix7.Bold)
+						if (customTextFormat.Bold)
 							fontStyle |= System.Drawing.FontStyle.Bold;
-						if (uqN9tSpix7.Italic)
+						if (customTextFormat.Italic)
 							fontStyle |= System.Drawing.FontStyle.Italic;
-						if (uqN9tSpix7.Strikeout)
+						if (customTextFormat.Strikeout)
 							fontStyle |= System.Drawing.FontStyle.Strikeout;
-						if (uqN9tSpix7.Underline)
+						if (customTextFormat.Underline)
 							fontStyle |= System.Drawing.FontStyle.Underline;
-						R8D9SZPkFT = new Font(uqN9tSpix7.TypeFaceName, (float)uqN9tSpix7.CharHeightInPts, fontStyle);
+						_font = new Font(customTextFormat.TypeFaceName, (float)customTextFormat.CharHeightInPts, fontStyle);
 					}
 					else 
 					{
 						// Without a saved format, the format read from the selection is used, and
 						// no preview font is built.
-						uqN9tSpix7 = DtJ9RUflC5;
+						customTextFormat = noteTextFormat;
 					}
 				}
 				// With the skip option on, the dialog stays hidden and processing runs directly
 				// with the loaded choices.
-				if (U2e246UNac.Checked)
+				if (checkBox2.Checked)
 				{
 					Visible = false;
-					Pba9sKyYuG();
+					InsertCustomNotes();
 				}
 			}
 		}
@@ -331,16 +331,16 @@ namespace DraveTra.QuaviRen
 			{
 				// useOptions holds the choice 1 or 2 at index 0, the use-document-format flag at
 				// index 1, and the saved TextFormat or null at index 2.
-				Qfb9hTMmDT.Checked = ((int)useOptions[0] == 1);
-				zaj9rv1BZY.Checked = ((int)useOptions[0] == 2);
-				CZy9zhx3gc.Checked = (bool)useOptions[1];
-				uqN9tSpix7 = (TextFormat)useOptions[2] != null ? (TextFormat)useOptions[2] : null;
+				radioButton1.Checked = ((int)useOptions[0] == 1);
+				radioButton2.Checked = ((int)useOptions[0] == 2);
+				chkUseDocTextFormat.Checked = (bool)useOptions[1];
+				customTextFormat = (TextFormat)useOptions[2] != null ? (TextFormat)useOptions[2] : null;
 			}
 			
 			// Without a custom format, the document format must be in use so that a format is
 			// always defined.
-			if (uqN9tSpix7 == null && !CZy9zhx3gc.Checked)
-				CZy9zhx3gc.Checked = true;
+			if (customTextFormat == null && !chkUseDocTextFormat.Checked)
+				chkUseDocTextFormat.Checked = true;
 		}
 		
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -363,17 +363,17 @@ namespace DraveTra.QuaviRen
 		{
 			// The value 1 is kept when neither option is checked.
 			int selection = 1;
-			if (Qfb9hTMmDT.Checked)
+			if (radioButton1.Checked)
 			{
 				selection = 1;
 			}
-			else if (zaj9rv1BZY.Checked)
+			else if (radioButton2.Checked)
 			{
 				selection = 2;
 			}
 			// The choices are stored in useOptions so LoadOptions can restore them on a later run.
-			useOptions = new object[] { selection, CZy9zhx3gc.Checked, uqN9tSpix7 };
-			Pba9sKyYuG();
+			useOptions = new object[] { selection, chkUseDocTextFormat.Checked, customTextFormat };
+			InsertCustomNotes();
 		}
 		
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -386,17 +386,17 @@ namespace DraveTra.QuaviRen
 		public void Save()
 		{
 			int selection = 1;
-			if (Qfb9hTMmDT.Checked)
+			if (radioButton1.Checked)
 			{
 				selection = 1;
 			}
-			else if (zaj9rv1BZY.Checked)
+			else if (radioButton2.Checked)
 			{
 				selection = 2;
 			}
 			// Save also carries over the fourth entry of the previous options unchanged.
-			useOptions = new object[] { selection, CZy9zhx3gc.Checked, uqN9tSpix7, useOptions[3] };
-			Pba9sKyYuG();
+			useOptions = new object[] { selection, chkUseDocTextFormat.Checked, customTextFormat, useOptions[3] };
+			InsertCustomNotes();
 		}
 	}
 }

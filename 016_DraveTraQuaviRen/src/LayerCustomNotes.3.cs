@@ -57,7 +57,7 @@ namespace DraveTra.QuaviRen
               // extent[1]=0.010 and extent[4]=0.014 give 0.004.
               pos[1] = extent[4] - extent[1];
               pos[2] = 0.0;
-              pos = this.ToPointArray(pos);
+              pos = this.ScaleNotePosition(pos);
               // Leader points are flat x,y,z triplets, so the last point's x and y sit at count-3
               // and count-2. For example, two points give length 6, so indices 3 and 4 are read.
               int count = ((double[]) leaderPoints).Length;
@@ -142,7 +142,7 @@ namespace DraveTra.QuaviRen
                     {
                       // WriteText takes the note by ref and may replace it, so note1 is checked
                       // for null again before it is used.
-                      NoteTextWriter.Instance.WriteText(ref note1, text);
+                      global::QuaviRen.NoteTextHelper.SetLinkedText(ref note1, text);
                       if (note1 != null)
                       {
                         annotation = (Annotation) note1.GetAnnotation();
@@ -158,7 +158,7 @@ namespace DraveTra.QuaviRen
                       note1 = (Note) this.quaviRen.SwModel.InsertNote(text);
                       if (note1 != null)
                       {
-                        NoteTextWriter.Instance.WriteText(ref note1, text);
+                        global::QuaviRen.NoteTextHelper.SetLinkedText(ref note1, text);
                         annotation = (Annotation) note1.GetAnnotation();
                         // A freshly inserted note takes the layer linked to this language.
                         annotation.Layer = objArray1[1].ToString();
@@ -169,7 +169,7 @@ namespace DraveTra.QuaviRen
                         if (this.leaderEntity != null)
                         {
                           dynamic arrayData = this.blockInstance.InstancePosition.ArrayData;
-                          bool positioned = (bool) annotation.GetType().InvokeMember(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(31814), BindingFlags.InvokeMethod, null, annotation, new object[3]
+                          bool positioned = (bool) ((object)annotation).GetType().InvokeMember(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(31814), BindingFlags.InvokeMethod, null, annotation, new object[3]
                           {
                             arrayData[0],
                             arrayData[0],
@@ -231,7 +231,7 @@ namespace DraveTra.QuaviRen
                     note1 = (Note) this.quaviRen.SwModel.InsertNote(text);
                     if (note1 != null)
                     {
-                      NoteTextWriter.Instance.WriteText(ref note1, text);
+                      global::QuaviRen.NoteTextHelper.SetLinkedText(ref note1, text);
                       annotation = (Annotation) note1.GetAnnotation();
                       annotation.Layer = objArray1[1].ToString();
                       if (this.customTextFormat != null)
@@ -245,7 +245,7 @@ namespace DraveTra.QuaviRen
                           // The new note is lifted by its own height above the leader end point
                           // and nudged 0.00005 in x, so its bottom edge sits at the leader end.
                           dynamic extent = note1.GetExtent();
-                          annotation.GetType().InvokeMember(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(31892), BindingFlags.InvokeMethod, null, annotation, new object[3]
+                          ((object)annotation).GetType().InvokeMember(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(31892), BindingFlags.InvokeMethod, null, annotation, new object[3]
                           {
                             numArray[0] + 5E-05,
                             numArray[1] + (extent[4] - extent[1]),
@@ -286,7 +286,7 @@ namespace DraveTra.QuaviRen
           this.quaviRen.SwModel.SketchManager.AddToDB = true;
           // The block's insertion point is the leader end, or the note position when there is no
           // leader.
-          double[] Pos = this.ToPointArray(numArray);
+          double[] Pos = this.ScaleNotePosition(numArray);
           SketchBlockDefinition blockFromSelected = this.quaviRen.SwModel.SketchManager.MakeSketchBlockFromSelected((MathPoint) mathUtility.CreatePoint((object) Pos));
           if (blockFromSelected != null)
           {
@@ -303,7 +303,7 @@ namespace DraveTra.QuaviRen
                 this.blockInstance.Scale2 = 1.0;
                 if (this.sourceNote.IsAttached())
                   this.blockInstance.SetLeader(1, arrowHeadStyleAtIndex);
-                this.blockInstance.InstancePosition = (MathPoint) mathUtility.CreatePoint((object) this.ToPointArray(attachPos));
+                this.blockInstance.InstancePosition = (MathPoint) mathUtility.CreatePoint((object) this.ScaleNotePosition(attachPos));
               }
             }
             // ReturnValue is set only when a block instance exists.

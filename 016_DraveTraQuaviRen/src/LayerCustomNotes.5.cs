@@ -16,20 +16,20 @@ namespace DraveTra.QuaviRen
         /// </summary>
         private void findTranslations(bool moreThanOne = false)
         {
-            vp425oLglc.Text = "Max Translations";
+            label1.Text = "Max Translations";
             // An empty source text means there is nothing to look up, so the grid is left
             // untouched.
-            if (bCC9IkOeyZ.Rows[0].Cells[1].Value.ToString() == "") return;
+            if (dgvCustomNotes.Rows[0].Cells[1].Value.ToString() == "") return;
             List<Translate.ElementData> EData = new List<Translate.ElementData>();
-            EData.Add(new Translate.ElementData(new object[1],-1, bCC9IkOeyZ.Rows[0].Cells[1].Value.ToString()));
+            EData.Add(new Translate.ElementData(new object[1],-1, dgvCustomNotes.Rows[0].Cells[1].Value.ToString()));
             // EData holds a single entry, so every result below is read from EData[0].
-            Translate.GetTranslatedText2(aVG96u9g15, EData,true);
+            Translate.GetTranslatedText2(quaviRen, EData,true);
             
             // When the source text has placeholders, each of its translations has them filled in
             // from the source values before it is written.
             if (EData[0].Placeholders.Count > 0)
             {
-                vp425oLglc.Text = EData[0].Translations.Count + "";
+                label1.Text = EData[0].Translations.Count + "";
                 var myTranslation = EData[0].Translations[0];
                 // The non-short-circuit & still evaluates both sides; the picker is only shown
                 // when several matches exist and the caller asked for it. Cancelling the picker
@@ -42,20 +42,20 @@ namespace DraveTra.QuaviRen
                         myTranslation = EData[0].Translations[fsm.selectedRowIndex];
                     }
                 }
-                for (int i = 0; i < bCC9IkOeyZ.Rows.Count; i++)
+                for (int i = 0; i < dgvCustomNotes.Rows.Count; i++)
                 {
-                    DataGridViewRow dgvr = bCC9IkOeyZ.Rows[i];
+                    DataGridViewRow dgvr = dgvCustomNotes.Rows[i];
                     for (int j = 0; j < myTranslation.Count; j++)
                     {
 
                         // A grid language also matches a stored language written with a leading
                         // "~", so "EN" matches both "EN" and "~EN".
-                        if (dgvr.Cells[0].Value.ToString() == aVG96u9g15.ODBC.Languages[j].ToString()
+                        if (dgvr.Cells[0].Value.ToString() == quaviRen.ODBC.Languages[j].ToString()
                             ||
-                            "~" + dgvr.Cells[0].Value.ToString() == aVG96u9g15.ODBC.Languages[j].ToString())
+                            "~" + dgvr.Cells[0].Value.ToString() == quaviRen.ODBC.Languages[j].ToString())
                         {
                                 string toInsert = cQuaviRen.CnvrtString(myTranslation[j]);
-                                if (toInsert.Contains(DraveTra.QuaviRen.Translate.Placeholder))
+                                if (toInsert.Contains(StringStore.Get(10072)))
                                 {
                                     if (EData[0].Placeholders.Count > 0)
                                     {
@@ -64,11 +64,11 @@ namespace DraveTra.QuaviRen
                                             // Replace swaps every placeholder at once, so after
                                             // the first pass none remain and later values change
                                             // nothing.
-                                            toInsert = toInsert.Replace(DraveTra.QuaviRen.Translate.Placeholder, EData[0].Placeholders[cc].ToString());
+                                            toInsert = toInsert.Replace(StringStore.Get(10072), EData[0].Placeholders[cc].ToString());
                                         }
                                     }
                                 }
-                                if (aVG96u9g15.getoptions.sDatabaseType == "odbc" || aVG96u9g15.getoptions.sDatabaseType == "mysql")
+                                if (quaviRen.getoptions.sDatabaseType == "odbc" || quaviRen.getoptions.sDatabaseType == "mysql")
                                 {
                                     // The padding spaces around each replacement are part of the
                                     // inserted text.
@@ -88,7 +88,7 @@ namespace DraveTra.QuaviRen
             }
             else if (EData[0].Translations.Count > 0)
             {
-                vp425oLglc.Text = EData[0].Translations.Count + "";
+                label1.Text = EData[0].Translations.Count + "";
                 // This branch starts from TranslationsRow rather than Translations, but a pick
                 // from the dialog still comes from Translations.
                 var myTranslation = EData[0].TranslationsRow[0];
@@ -100,18 +100,18 @@ namespace DraveTra.QuaviRen
                         myTranslation = EData[0].Translations[fsm.selectedRowIndex];
                     }
                 }
-                for (int i = 0; i < bCC9IkOeyZ.Rows.Count; i++)
+                for (int i = 0; i < dgvCustomNotes.Rows.Count; i++)
                 {
-                    DataGridViewRow dgvr = bCC9IkOeyZ.Rows[i];
+                    DataGridViewRow dgvr = dgvCustomNotes.Rows[i];
                     for (int j = 0; j < myTranslation.Count; j++)
                     {
 
-                        if (dgvr.Cells[0].Value.ToString() == aVG96u9g15.ODBC.Languages[j].ToString()
+                        if (dgvr.Cells[0].Value.ToString() == quaviRen.ODBC.Languages[j].ToString()
                             ||
-                            "~" + dgvr.Cells[0].Value.ToString() == aVG96u9g15.ODBC.Languages[j].ToString())
+                            "~" + dgvr.Cells[0].Value.ToString() == quaviRen.ODBC.Languages[j].ToString())
                         {
                             string toInsert = cQuaviRen.CnvrtString(myTranslation[j]);
-                            if (aVG96u9g15.getoptions.sDatabaseType == "odbc" || aVG96u9g15.getoptions.sDatabaseType == "mysql")
+                            if (quaviRen.getoptions.sDatabaseType == "odbc" || quaviRen.getoptions.sDatabaseType == "mysql")
                             {
                                 toInsert = toInsert.Replace("^1", " " + Translate.Replacement(1) + " ");
                                 toInsert = toInsert.Replace("^2", " " + Translate.Replacement(2) + " ");
@@ -129,20 +129,20 @@ namespace DraveTra.QuaviRen
 		{
             // The placeholders are counted in the query form of the source text, not in the raw
             // cell value.
-            string queryText = cODBC.ConvertText2Query(bCC9IkOeyZ.Rows[0].Cells[1].Value.ToString(), aVG96u9g15);
-            string[] splitter = queryText.Split(new string[] { DraveTra.QuaviRen.Translate.Placeholder }, StringSplitOptions.None);
+            string queryText = cODBC.ConvertText2Query(dgvCustomNotes.Rows[0].Cells[1].Value.ToString(), quaviRen);
+            string[] splitter = queryText.Split(new string[] { StringStore.Get(10072) }, StringSplitOptions.None);
 
             // Split returns more than one part only when at least one placeholder is present.
-            if (splitter.Length > 1 && Regex.Matches(queryText, DraveTra.QuaviRen.Translate.Placeholder).Count > 0)
+            if (splitter.Length > 1 && Regex.Matches(queryText, StringStore.Get(10072)).Count > 0)
             {
                 string[] placeholders = null;
-                FormFillPlaceholder fillPlaceholder = new FormFillPlaceholder(Regex.Matches(queryText, DraveTra.QuaviRen.Translate.Placeholder).Count, queryText);
+                FormFillPlaceholder fillPlaceholder = new FormFillPlaceholder(Regex.Matches(queryText, StringStore.Get(10072)).Count, queryText);
                 // The dialog's result is not checked; whatever placeholders it holds are applied
                 // to every row.
                 fillPlaceholder.ShowDialog();
                 placeholders = fillPlaceholder.placeholders;
 
-                foreach (DataGridViewRow dr in bCC9IkOeyZ.Rows)
+                foreach (DataGridViewRow dr in dgvCustomNotes.Rows)
                 {
                     dr.Cells[1].Value = FormFillPlaceholder.GetFilledPlaceholderText(placeholders, dr.Cells[1].Value.ToString());
                 }
@@ -156,9 +156,9 @@ namespace DraveTra.QuaviRen
         #region Dispose
         protected override void Dispose(bool disposing)
         {
-            if (disposing && wPc9WAhnd5 != null)
+            if (disposing && components != null)
             {
-                wPc9WAhnd5.Dispose();
+                components.Dispose();
             }
             base.Dispose(disposing);
         }

@@ -10,280 +10,295 @@ namespace DraveTra.QuaviRen
     {
         private void InitializeComponent()
         {
-            this.wPc9WAhnd5 = new System.ComponentModel.Container();
+            this.components = new System.ComponentModel.Container();
             System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(LayerCustomNotes));
-            this.frK9aFYYnx = new System.Windows.Forms.Button();
-            this.bCC9IkOeyZ = new System.Windows.Forms.DataGridView();
-            this.Qfb9hTMmDT = new System.Windows.Forms.RadioButton();
-            this.yAa9PB6AMg = new System.Windows.Forms.GroupBox();
-            this.zaj9rv1BZY = new System.Windows.Forms.RadioButton();
-            this.yIb9QAMfXf = new System.Windows.Forms.GroupBox();
-            this.fj52DhoGTb = new System.Windows.Forms.Button();
-            this.CZy9zhx3gc = new System.Windows.Forms.CheckBox();
-            this.aY797CX35w = new System.Windows.Forms.Button();
-            this.HIQ2vqEoSy = new System.Windows.Forms.Button();
-            this.vp425oLglc = new System.Windows.Forms.Label();
-            this.wK723cuck5 = new System.Windows.Forms.Label();
-            this.zey9MyYCKX = new System.Windows.Forms.FontDialog();
-            this.U2e246UNac = new System.Windows.Forms.CheckBox();
-            this.M4Y2XkZtHd = new System.Windows.Forms.Button();
-            this.g8d2LwvlkO = new System.Windows.Forms.Button();
-            this.IO52jCG8Ht = new System.Windows.Forms.Button();
-            this.D2c2qlMa2s = new System.Windows.Forms.ToolTip(this.wPc9WAhnd5);
-            this.Fyh2plpe9n = new System.Windows.Forms.Panel();
-            this.VMj29Ta35S = new System.Windows.Forms.Panel();
-            this.bU122Wnfap = new System.Windows.Forms.Panel();
-            this.y7B28hJOkB = new System.Windows.Forms.Label();
-            this.GMc2AuHiHl = new System.Windows.Forms.Label();
-            this.YJA2xiHTO3 = new System.Windows.Forms.Panel();
-            this.nQV2y771i7 = new System.Windows.Forms.Panel();
-            ((System.ComponentModel.ISupportInitialize)(this.bCC9IkOeyZ)).BeginInit();
-            this.yAa9PB6AMg.SuspendLayout();
-            this.yIb9QAMfXf.SuspendLayout();
-            this.Fyh2plpe9n.SuspendLayout();
-            this.bU122Wnfap.SuspendLayout();
-            this.nQV2y771i7.SuspendLayout();
+            this.button1 = new System.Windows.Forms.Button();
+            this.dgvCustomNotes = new System.Windows.Forms.DataGridView();
+            this.radioButton1 = new System.Windows.Forms.RadioButton();
+            this.groupBox1 = new System.Windows.Forms.GroupBox();
+            this.radioButton2 = new System.Windows.Forms.RadioButton();
+            this.groupBox2 = new System.Windows.Forms.GroupBox();
+            this.button2 = new System.Windows.Forms.Button();
+            this.chkUseDocTextFormat = new System.Windows.Forms.CheckBox();
+            this.button3 = new System.Windows.Forms.Button();
+            this.button4 = new System.Windows.Forms.Button();
+            this.label1 = new System.Windows.Forms.Label();
+            this.label2 = new System.Windows.Forms.Label();
+            this.fontDialog = new System.Windows.Forms.FontDialog();
+            this.checkBox2 = new System.Windows.Forms.CheckBox();
+            this.button5 = new System.Windows.Forms.Button();
+            this.button6 = new System.Windows.Forms.Button();
+            this.button7 = new System.Windows.Forms.Button();
+            this.toolTip = new System.Windows.Forms.ToolTip(this.components);
+            this.panel1 = new System.Windows.Forms.Panel();
+            this.panel2 = new System.Windows.Forms.Panel();
+            this.panel3 = new System.Windows.Forms.Panel();
+            this.label3 = new System.Windows.Forms.Label();
+            this.label4 = new System.Windows.Forms.Label();
+            this.panel4 = new System.Windows.Forms.Panel();
+            this.panel5 = new System.Windows.Forms.Panel();
+            this.chkSkipEmpty = new System.Windows.Forms.CheckBox();
+            this.chkUseFirstText = new System.Windows.Forms.CheckBox();
+            ((System.ComponentModel.ISupportInitialize)(this.dgvCustomNotes)).BeginInit();
+            this.groupBox1.SuspendLayout();
+            this.groupBox2.SuspendLayout();
+            this.panel1.SuspendLayout();
+            this.panel3.SuspendLayout();
+            this.panel5.SuspendLayout();
             this.SuspendLayout();
             // 
             // OKButton
             // 
-            resources.ApplyResources(this.frK9aFYYnx, "OKButton");
-            this.frK9aFYYnx.Name = "OKButton";
-            this.D2c2qlMa2s.SetToolTip(this.frK9aFYYnx, resources.GetString("OKButton.ToolTip"));
-            this.frK9aFYYnx.UseVisualStyleBackColor = true;
-            this.frK9aFYYnx.Click += new System.EventHandler(this.cmbOK_Click);
+            resources.ApplyResources(this.button1, "OKButton");
+            this.button1.Name = "OKButton";
+            this.toolTip.SetToolTip(this.button1, resources.GetString("OKButton.ToolTip"));
+            this.button1.UseVisualStyleBackColor = true;
+            this.button1.Click += new System.EventHandler(this.btnOK_Click);
             // 
             // advCustNotesDataGridView
             // 
-            resources.ApplyResources(this.bCC9IkOeyZ, "advCustNotesDataGridView");
-            this.bCC9IkOeyZ.AllowUserToAddRows = false;
-            this.bCC9IkOeyZ.AllowUserToDeleteRows = false;
-            this.bCC9IkOeyZ.AllowUserToResizeColumns = false;
-            this.bCC9IkOeyZ.AllowUserToResizeRows = false;
-            this.bCC9IkOeyZ.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill;
-            this.bCC9IkOeyZ.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells;
-            this.bCC9IkOeyZ.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize;
-            this.bCC9IkOeyZ.MultiSelect = false;
-            this.bCC9IkOeyZ.Name = "advCustNotesDataGridView";
-            this.D2c2qlMa2s.SetToolTip(this.bCC9IkOeyZ, resources.GetString("advCustNotesDataGridView.ToolTip"));
-            this.bCC9IkOeyZ.CellFormatting += new System.Windows.Forms.DataGridViewCellFormattingEventHandler(this.dgv_CellFormatting);
+            resources.ApplyResources(this.dgvCustomNotes, "advCustNotesDataGridView");
+            this.dgvCustomNotes.AllowUserToAddRows = false;
+            this.dgvCustomNotes.AllowUserToDeleteRows = false;
+            this.dgvCustomNotes.AllowUserToResizeColumns = false;
+            this.dgvCustomNotes.AllowUserToResizeRows = false;
+            this.dgvCustomNotes.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill;
+            this.dgvCustomNotes.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells;
+            this.dgvCustomNotes.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize;
+            this.dgvCustomNotes.MultiSelect = false;
+            this.dgvCustomNotes.Name = "advCustNotesDataGridView";
+            this.toolTip.SetToolTip(this.dgvCustomNotes, resources.GetString("advCustNotesDataGridView.ToolTip"));
+            this.dgvCustomNotes.CellFormatting += new System.Windows.Forms.DataGridViewCellFormattingEventHandler(this.dgvNotes_CellFormatting);
             // 
             // TechDraw
             // 
-            resources.ApplyResources(this.Qfb9hTMmDT, "TechDraw");
-            this.Qfb9hTMmDT.BackColor = System.Drawing.Color.WhiteSmoke;
-            this.Qfb9hTMmDT.Checked = true;
-            this.Qfb9hTMmDT.Name = "TechDraw";
-            this.Qfb9hTMmDT.TabStop = true;
-            this.D2c2qlMa2s.SetToolTip(this.Qfb9hTMmDT, resources.GetString("TechDraw.ToolTip"));
-            this.Qfb9hTMmDT.UseVisualStyleBackColor = false;
+            resources.ApplyResources(this.radioButton1, "TechDraw");
+            this.radioButton1.BackColor = System.Drawing.Color.WhiteSmoke;
+            this.radioButton1.Checked = true;
+            this.radioButton1.Name = "TechDraw";
+            this.radioButton1.TabStop = true;
+            this.toolTip.SetToolTip(this.radioButton1, resources.GetString("TechDraw.ToolTip"));
+            this.radioButton1.UseVisualStyleBackColor = false;
             // 
             // techDrawOptionsGroupBox
             // 
-            resources.ApplyResources(this.yAa9PB6AMg, "techDrawOptionsGroupBox");
-            this.yAa9PB6AMg.BackColor = System.Drawing.Color.WhiteSmoke;
-            this.yAa9PB6AMg.Controls.Add(this.zaj9rv1BZY);
-            this.yAa9PB6AMg.Controls.Add(this.Qfb9hTMmDT);
-            this.yAa9PB6AMg.FlatStyle = System.Windows.Forms.FlatStyle.System;
-            this.yAa9PB6AMg.Name = "techDrawOptionsGroupBox";
-            this.yAa9PB6AMg.TabStop = false;
-            this.D2c2qlMa2s.SetToolTip(this.yAa9PB6AMg, resources.GetString("techDrawOptionsGroupBox.ToolTip"));
+            resources.ApplyResources(this.groupBox1, "techDrawOptionsGroupBox");
+            this.groupBox1.BackColor = System.Drawing.Color.WhiteSmoke;
+            this.groupBox1.Controls.Add(this.radioButton2);
+            this.groupBox1.Controls.Add(this.radioButton1);
+            this.groupBox1.FlatStyle = System.Windows.Forms.FlatStyle.System;
+            this.groupBox1.Name = "techDrawOptionsGroupBox";
+            this.groupBox1.TabStop = false;
+            this.toolTip.SetToolTip(this.groupBox1, resources.GetString("techDrawOptionsGroupBox.ToolTip"));
             // 
             // OSS_Checkbox
             // 
-            resources.ApplyResources(this.zaj9rv1BZY, "OSS_Checkbox");
-            this.zaj9rv1BZY.BackColor = System.Drawing.Color.WhiteSmoke;
-            this.zaj9rv1BZY.Name = "OSS_Checkbox";
-            this.D2c2qlMa2s.SetToolTip(this.zaj9rv1BZY, resources.GetString("OSS_Checkbox.ToolTip"));
-            this.zaj9rv1BZY.UseVisualStyleBackColor = false;
+            resources.ApplyResources(this.radioButton2, "OSS_Checkbox");
+            this.radioButton2.BackColor = System.Drawing.Color.WhiteSmoke;
+            this.radioButton2.Name = "OSS_Checkbox";
+            this.toolTip.SetToolTip(this.radioButton2, resources.GetString("OSS_Checkbox.ToolTip"));
+            this.radioButton2.UseVisualStyleBackColor = false;
             // 
             // advCustNotesGroupBox
             // 
-            resources.ApplyResources(this.yIb9QAMfXf, "advCustNotesGroupBox");
-            this.yIb9QAMfXf.BackColor = System.Drawing.Color.WhiteSmoke;
-            this.yIb9QAMfXf.Controls.Add(this.fj52DhoGTb);
-            this.yIb9QAMfXf.Controls.Add(this.CZy9zhx3gc);
-            this.yIb9QAMfXf.Controls.Add(this.bCC9IkOeyZ);
-            this.yIb9QAMfXf.Controls.Add(this.aY797CX35w);
-            this.yIb9QAMfXf.FlatStyle = System.Windows.Forms.FlatStyle.System;
-            this.yIb9QAMfXf.Name = "advCustNotesGroupBox";
-            this.yIb9QAMfXf.TabStop = false;
-            this.D2c2qlMa2s.SetToolTip(this.yIb9QAMfXf, resources.GetString("advCustNotesGroupBox.ToolTip"));
+            resources.ApplyResources(this.groupBox2, "advCustNotesGroupBox");
+            this.groupBox2.BackColor = System.Drawing.Color.WhiteSmoke;
+            this.groupBox2.Controls.Add(this.button2);
+            this.groupBox2.Controls.Add(this.chkUseDocTextFormat);
+            this.groupBox2.Controls.Add(this.dgvCustomNotes);
+            this.groupBox2.Controls.Add(this.button3);
+            this.groupBox2.FlatStyle = System.Windows.Forms.FlatStyle.System;
+            this.groupBox2.Name = "advCustNotesGroupBox";
+            this.groupBox2.TabStop = false;
+            this.toolTip.SetToolTip(this.groupBox2, resources.GetString("advCustNotesGroupBox.ToolTip"));
             // 
             // txtFontFlipIt
             // 
-            resources.ApplyResources(this.fj52DhoGTb, "txtFontFlipIt");
-            this.fj52DhoGTb.Name = "txtFontFlipIt";
-            this.D2c2qlMa2s.SetToolTip(this.fj52DhoGTb, resources.GetString("txtFontFlipIt.ToolTip"));
-            this.fj52DhoGTb.UseVisualStyleBackColor = true;
-            this.fj52DhoGTb.Click += new System.EventHandler(this.FlipItButton_Click);
+            resources.ApplyResources(this.button2, "txtFontFlipIt");
+            this.button2.Name = "txtFontFlipIt";
+            this.toolTip.SetToolTip(this.button2, resources.GetString("txtFontFlipIt.ToolTip"));
+            this.button2.UseVisualStyleBackColor = true;
+            this.button2.Click += new System.EventHandler(this.btnCancel_Click);
             // 
             // AC_AutoSizeCol_Checkbox
             // 
-            resources.ApplyResources(this.CZy9zhx3gc, "AC_AutoSizeCol_Checkbox");
-            this.CZy9zhx3gc.BackColor = System.Drawing.Color.WhiteSmoke;
-            this.CZy9zhx3gc.Checked = true;
-            this.CZy9zhx3gc.CheckState = System.Windows.Forms.CheckState.Checked;
-            this.CZy9zhx3gc.Name = "AC_AutoSizeCol_Checkbox";
-            this.D2c2qlMa2s.SetToolTip(this.CZy9zhx3gc, resources.GetString("AC_AutoSizeCol_Checkbox.ToolTip"));
-            this.CZy9zhx3gc.UseVisualStyleBackColor = false;
-            this.CZy9zhx3gc.CheckedChanged += new System.EventHandler(this.AC_AutoSizeCol_Checkbox_CheckedChanged);
+            resources.ApplyResources(this.chkUseDocTextFormat, "AC_AutoSizeCol_Checkbox");
+            this.chkUseDocTextFormat.BackColor = System.Drawing.Color.WhiteSmoke;
+            this.chkUseDocTextFormat.Checked = true;
+            this.chkUseDocTextFormat.CheckState = System.Windows.Forms.CheckState.Checked;
+            this.chkUseDocTextFormat.Name = "AC_AutoSizeCol_Checkbox";
+            this.toolTip.SetToolTip(this.chkUseDocTextFormat, resources.GetString("AC_AutoSizeCol_Checkbox.ToolTip"));
+            this.chkUseDocTextFormat.UseVisualStyleBackColor = false;
+            this.chkUseDocTextFormat.CheckedChanged += new System.EventHandler(this.chkUseDocumentFont_CheckedChanged);
             // 
             // AC_Remove_Checkbox
             // 
-            resources.ApplyResources(this.aY797CX35w, "AC_Remove_Checkbox");
-            this.aY797CX35w.Name = "AC_Remove_Checkbox";
-            this.D2c2qlMa2s.SetToolTip(this.aY797CX35w, resources.GetString("AC_Remove_Checkbox.ToolTip"));
-            this.aY797CX35w.UseVisualStyleBackColor = true;
-            this.aY797CX35w.Click += new System.EventHandler(this.btnRemove_Click);
+            resources.ApplyResources(this.button3, "AC_Remove_Checkbox");
+            this.button3.Name = "AC_Remove_Checkbox";
+            this.toolTip.SetToolTip(this.button3, resources.GetString("AC_Remove_Checkbox.ToolTip"));
+            this.button3.UseVisualStyleBackColor = true;
+            this.button3.Click += new System.EventHandler(this.btnFont_Click);
             // 
             // btnMoveUp
             // 
-            resources.ApplyResources(this.HIQ2vqEoSy, "btnMoveUp");
-            this.HIQ2vqEoSy.Name = "btnMoveUp";
-            this.D2c2qlMa2s.SetToolTip(this.HIQ2vqEoSy, resources.GetString("btnMoveUp.ToolTip"));
-            this.HIQ2vqEoSy.UseVisualStyleBackColor = true;
-            this.HIQ2vqEoSy.Click += new System.EventHandler(this.btnMoveUp_Click);
+            resources.ApplyResources(this.button4, "btnMoveUp");
+            this.button4.Name = "btnMoveUp";
+            this.toolTip.SetToolTip(this.button4, resources.GetString("btnMoveUp.ToolTip"));
+            this.button4.UseVisualStyleBackColor = true;
+            this.button4.Click += new System.EventHandler(this.ShowWithLayer_Click);
             // 
             // label3
             // 
-            resources.ApplyResources(this.vp425oLglc, "label3");
-            this.vp425oLglc.BackColor = System.Drawing.Color.WhiteSmoke;
-            this.vp425oLglc.FlatStyle = System.Windows.Forms.FlatStyle.System;
-            this.vp425oLglc.Name = "label3";
-            this.D2c2qlMa2s.SetToolTip(this.vp425oLglc, resources.GetString("label3.ToolTip"));
+            resources.ApplyResources(this.label1, "label3");
+            this.label1.BackColor = System.Drawing.Color.WhiteSmoke;
+            this.label1.FlatStyle = System.Windows.Forms.FlatStyle.System;
+            this.label1.Name = "label3";
+            this.toolTip.SetToolTip(this.label1, resources.GetString("label3.ToolTip"));
             // 
             // label2
             // 
-            resources.ApplyResources(this.wK723cuck5, "label2");
-            this.wK723cuck5.BackColor = System.Drawing.Color.WhiteSmoke;
-            this.wK723cuck5.FlatStyle = System.Windows.Forms.FlatStyle.System;
-            this.wK723cuck5.Name = "label2";
-            this.D2c2qlMa2s.SetToolTip(this.wK723cuck5, resources.GetString("label2.ToolTip"));
+            resources.ApplyResources(this.label2, "label2");
+            this.label2.BackColor = System.Drawing.Color.WhiteSmoke;
+            this.label2.FlatStyle = System.Windows.Forms.FlatStyle.System;
+            this.label2.Name = "label2";
+            this.toolTip.SetToolTip(this.label2, resources.GetString("label2.ToolTip"));
             // 
             // cdLayerFont
             // 
-            this.zey9MyYCKX.AllowSimulations = false;
-            this.zey9MyYCKX.AllowVectorFonts = false;
-            this.zey9MyYCKX.AllowVerticalFonts = false;
-            this.zey9MyYCKX.ScriptsOnly = true;
+            this.fontDialog.AllowSimulations = false;
+            this.fontDialog.AllowVectorFonts = false;
+            this.fontDialog.AllowVerticalFonts = false;
+            this.fontDialog.ScriptsOnly = true;
             // 
             // AC_ShowAllCol_Checkbox
             // 
-            resources.ApplyResources(this.U2e246UNac, "AC_ShowAllCol_Checkbox");
-            this.U2e246UNac.BackColor = System.Drawing.Color.WhiteSmoke;
-            this.U2e246UNac.Name = "AC_ShowAllCol_Checkbox";
-            this.D2c2qlMa2s.SetToolTip(this.U2e246UNac, resources.GetString("AC_ShowAllCol_Checkbox.ToolTip"));
-            this.U2e246UNac.UseVisualStyleBackColor = false;
-            this.U2e246UNac.CheckedChanged += new System.EventHandler(this.AC_ShowallCol_Checkbox_CheckedChanged);
+            resources.ApplyResources(this.checkBox2, "AC_ShowAllCol_Checkbox");
+            this.checkBox2.BackColor = System.Drawing.Color.WhiteSmoke;
+            this.checkBox2.Name = "AC_ShowAllCol_Checkbox";
+            this.toolTip.SetToolTip(this.checkBox2, resources.GetString("AC_ShowAllCol_Checkbox.ToolTip"));
+            this.checkBox2.UseVisualStyleBackColor = false;
+            this.checkBox2.CheckedChanged += new System.EventHandler(this.chkSkipFollowing_CheckedChanged);
             // 
             // btnAdd
             // 
-            resources.ApplyResources(this.M4Y2XkZtHd, "btnAdd");
-            this.M4Y2XkZtHd.Name = "btnAdd";
-            this.D2c2qlMa2s.SetToolTip(this.M4Y2XkZtHd, resources.GetString("btnAdd.ToolTip"));
-            this.M4Y2XkZtHd.UseVisualStyleBackColor = true;
-            this.M4Y2XkZtHd.Click += new System.EventHandler(this.btnAdd_Click);
+            resources.ApplyResources(this.button5, "btnAdd");
+            this.button5.Name = "btnAdd";
+            this.toolTip.SetToolTip(this.button5, resources.GetString("btnAdd.ToolTip"));
+            this.button5.UseVisualStyleBackColor = true;
+            this.button5.Click += new System.EventHandler(this.OnSave);
             // 
             // btnClear
             // 
-            resources.ApplyResources(this.g8d2LwvlkO, "btnClear");
-            this.g8d2LwvlkO.Name = "btnClear";
-            this.D2c2qlMa2s.SetToolTip(this.g8d2LwvlkO, resources.GetString("btnClear.ToolTip"));
-            this.g8d2LwvlkO.UseVisualStyleBackColor = true;
-            this.g8d2LwvlkO.Click += new System.EventHandler(this.btnClear_Click);
+            resources.ApplyResources(this.button6, "btnClear");
+            this.button6.Name = "btnClear";
+            this.toolTip.SetToolTip(this.button6, resources.GetString("btnClear.ToolTip"));
+            this.button6.UseVisualStyleBackColor = true;
+            this.button6.Click += new System.EventHandler(this.LayerCustomNotes_resetBtn);
             // 
             // btnLoad
             // 
-            resources.ApplyResources(this.IO52jCG8Ht, "btnLoad");
-            this.IO52jCG8Ht.Name = "btnLoad";
-            this.D2c2qlMa2s.SetToolTip(this.IO52jCG8Ht, resources.GetString("btnLoad.ToolTip"));
-            this.IO52jCG8Ht.UseVisualStyleBackColor = true;
-            this.IO52jCG8Ht.Click += new System.EventHandler(this.btnLoad_Click);
+            resources.ApplyResources(this.button7, "btnLoad");
+            this.button7.Name = "btnLoad";
+            this.toolTip.SetToolTip(this.button7, resources.GetString("btnLoad.ToolTip"));
+            this.button7.UseVisualStyleBackColor = true;
+            this.button7.Click += new System.EventHandler(this.OnApply);
             // 
             // panelHome
             // 
-            resources.ApplyResources(this.Fyh2plpe9n, "panelHome");
-            this.Fyh2plpe9n.Controls.Add(this.VMj29Ta35S);
-            this.Fyh2plpe9n.Name = "panelHome";
-            this.D2c2qlMa2s.SetToolTip(this.Fyh2plpe9n, resources.GetString("panelHome.ToolTip"));
+            resources.ApplyResources(this.panel1, "panelHome");
+            this.panel1.Controls.Add(this.panel2);
+            this.panel1.Name = "panelHome";
+            this.toolTip.SetToolTip(this.panel1, resources.GetString("panelHome.ToolTip"));
             // 
             // panelAdvCustNotesMain
             // 
-            resources.ApplyResources(this.VMj29Ta35S, "panelAdvCustNotesMain");
-            this.VMj29Ta35S.Name = "panelAdvCustNotesMain";
-            this.D2c2qlMa2s.SetToolTip(this.VMj29Ta35S, resources.GetString("panelAdvCustNotesMain.ToolTip"));
+            resources.ApplyResources(this.panel2, "panelAdvCustNotesMain");
+            this.panel2.Name = "panelAdvCustNotesMain";
+            this.toolTip.SetToolTip(this.panel2, resources.GetString("panelAdvCustNotesMain.ToolTip"));
             // 
             // panel2
             // 
-            resources.ApplyResources(this.bU122Wnfap, "panel2");
-            this.bU122Wnfap.Controls.Add(this.y7B28hJOkB);
-            this.bU122Wnfap.Controls.Add(this.GMc2AuHiHl);
-            this.bU122Wnfap.Controls.Add(this.YJA2xiHTO3);
-            this.bU122Wnfap.Name = "panel2";
-            this.D2c2qlMa2s.SetToolTip(this.bU122Wnfap, resources.GetString("panel2.ToolTip"));
+            resources.ApplyResources(this.panel3, "panel2");
+            this.panel3.Controls.Add(this.label3);
+            this.panel3.Controls.Add(this.label4);
+            this.panel3.Controls.Add(this.panel4);
+            this.panel3.Name = "panel2";
+            this.toolTip.SetToolTip(this.panel3, resources.GetString("panel2.ToolTip"));
             // 
             // lblAdvCustNotes_Title
             // 
-            resources.ApplyResources(this.y7B28hJOkB, "lblAdvCustNotes_Title");
-            this.y7B28hJOkB.BackColor = System.Drawing.Color.WhiteSmoke;
-            this.y7B28hJOkB.FlatStyle = System.Windows.Forms.FlatStyle.System;
-            this.y7B28hJOkB.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(140)))), ((int)(((byte)(140)))), ((int)(((byte)(140)))));
-            this.y7B28hJOkB.Name = "lblAdvCustNotes_Title";
-            this.D2c2qlMa2s.SetToolTip(this.y7B28hJOkB, resources.GetString("lblAdvCustNotes_Title.ToolTip"));
+            resources.ApplyResources(this.label3, "lblAdvCustNotes_Title");
+            this.label3.BackColor = System.Drawing.Color.WhiteSmoke;
+            this.label3.FlatStyle = System.Windows.Forms.FlatStyle.System;
+            this.label3.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(140)))), ((int)(((byte)(140)))), ((int)(((byte)(140)))));
+            this.label3.Name = "lblAdvCustNotes_Title";
+            this.toolTip.SetToolTip(this.label3, resources.GetString("lblAdvCustNotes_Title.ToolTip"));
             // 
             // lblUserSelection_Title
             // 
-            resources.ApplyResources(this.GMc2AuHiHl, "lblUserSelection_Title");
-            this.GMc2AuHiHl.BackColor = System.Drawing.Color.WhiteSmoke;
-            this.GMc2AuHiHl.FlatStyle = System.Windows.Forms.FlatStyle.System;
-            this.GMc2AuHiHl.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(140)))), ((int)(((byte)(140)))), ((int)(((byte)(140)))));
-            this.GMc2AuHiHl.Name = "lblUserSelection_Title";
-            this.D2c2qlMa2s.SetToolTip(this.GMc2AuHiHl, resources.GetString("lblUserSelection_Title.ToolTip"));
+            resources.ApplyResources(this.label4, "lblUserSelection_Title");
+            this.label4.BackColor = System.Drawing.Color.WhiteSmoke;
+            this.label4.FlatStyle = System.Windows.Forms.FlatStyle.System;
+            this.label4.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(140)))), ((int)(((byte)(140)))), ((int)(((byte)(140)))));
+            this.label4.Name = "lblUserSelection_Title";
+            this.toolTip.SetToolTip(this.label4, resources.GetString("lblUserSelection_Title.ToolTip"));
             // 
             // panel1
             // 
-            resources.ApplyResources(this.YJA2xiHTO3, "panel1");
-            this.YJA2xiHTO3.Name = "panel1";
-            this.D2c2qlMa2s.SetToolTip(this.YJA2xiHTO3, resources.GetString("panel1.ToolTip"));
+            resources.ApplyResources(this.panel4, "panel1");
+            this.panel4.Name = "panel1";
+            this.toolTip.SetToolTip(this.panel4, resources.GetString("panel1.ToolTip"));
             // 
             // panelUserSelection
             // 
-            resources.ApplyResources(this.nQV2y771i7, "panelUserSelection");
-            this.nQV2y771i7.Controls.Add(this.vp425oLglc);
-            this.nQV2y771i7.Controls.Add(this.HIQ2vqEoSy);
-            this.nQV2y771i7.Controls.Add(this.wK723cuck5);
-            this.nQV2y771i7.Controls.Add(this.yIb9QAMfXf);
-            this.nQV2y771i7.Controls.Add(this.M4Y2XkZtHd);
-            this.nQV2y771i7.Controls.Add(this.frK9aFYYnx);
-            this.nQV2y771i7.Controls.Add(this.yAa9PB6AMg);
-            this.nQV2y771i7.Controls.Add(this.g8d2LwvlkO);
-            this.nQV2y771i7.Controls.Add(this.IO52jCG8Ht);
-            this.nQV2y771i7.Controls.Add(this.U2e246UNac);
-            this.nQV2y771i7.Name = "panelUserSelection";
-            this.D2c2qlMa2s.SetToolTip(this.nQV2y771i7, resources.GetString("panelUserSelection.ToolTip"));
+            resources.ApplyResources(this.panel5, "panelUserSelection");
+            this.panel5.Controls.Add(this.label1);
+            this.panel5.Controls.Add(this.button4);
+            this.panel5.Controls.Add(this.label2);
+            this.panel5.Controls.Add(this.groupBox2);
+            this.panel5.Controls.Add(this.button5);
+            this.panel5.Controls.Add(this.button1);
+            this.panel5.Controls.Add(this.groupBox1);
+            this.panel5.Controls.Add(this.button6);
+            this.panel5.Controls.Add(this.button7);
+            this.panel5.Controls.Add(this.checkBox2);
+            this.panel5.Controls.Add(this.chkSkipEmpty);
+            this.panel5.Controls.Add(this.chkUseFirstText);
+            // 
+            // chkSkipEmpty, chkUseFirstText: languages left empty are skipped, or get the first text
+            // 
+            this.chkSkipEmpty.AutoSize = true;
+            this.chkSkipEmpty.Location = new System.Drawing.Point(8, 8);
+            this.chkSkipEmpty.Name = "chkSkipEmpty";
+            this.chkSkipEmpty.Text = "Skip empty";
+            this.chkUseFirstText.AutoSize = true;
+            this.chkUseFirstText.Location = new System.Drawing.Point(8, 28);
+            this.chkUseFirstText.Name = "chkUseFirstText";
+            this.chkUseFirstText.Text = "Use first text";
+            this.panel5.Name = "panelUserSelection";
+            this.toolTip.SetToolTip(this.panel5, resources.GetString("panelUserSelection.ToolTip"));
             // 
             // LayerCustomNotes
             // 
             resources.ApplyResources(this, "$this");
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
-            this.Controls.Add(this.nQV2y771i7);
-            this.Controls.Add(this.Fyh2plpe9n);
-            this.Controls.Add(this.bU122Wnfap);
+            this.Controls.Add(this.panel5);
+            this.Controls.Add(this.panel1);
+            this.Controls.Add(this.panel3);
             this.Name = "LayerCustomNotes";
-            this.D2c2qlMa2s.SetToolTip(this, resources.GetString("$this.ToolTip"));
-            this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.frmAdvCustomNotesDialog_FormClosing);
-            this.Load += new System.EventHandler(this.frmAdvCustomNotesDialog_Load);
-            ((System.ComponentModel.ISupportInitialize)(this.bCC9IkOeyZ)).EndInit();
-            this.yAa9PB6AMg.ResumeLayout(false);
-            this.yAa9PB6AMg.PerformLayout();
-            this.yIb9QAMfXf.ResumeLayout(false);
-            this.yIb9QAMfXf.PerformLayout();
-            this.Fyh2plpe9n.ResumeLayout(false);
-            this.bU122Wnfap.ResumeLayout(false);
-            this.bU122Wnfap.PerformLayout();
-            this.nQV2y771i7.ResumeLayout(false);
-            this.nQV2y771i7.PerformLayout();
+            this.toolTip.SetToolTip(this, resources.GetString("$this.ToolTip"));
+            this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.LayerCustomNotes_FormClosing);
+            this.Load += new System.EventHandler(this.OnInit);
+            ((System.ComponentModel.ISupportInitialize)(this.dgvCustomNotes)).EndInit();
+            this.groupBox1.ResumeLayout(false);
+            this.groupBox1.PerformLayout();
+            this.groupBox2.ResumeLayout(false);
+            this.groupBox2.PerformLayout();
+            this.panel1.ResumeLayout(false);
+            this.panel3.ResumeLayout(false);
+            this.panel3.PerformLayout();
+            this.panel5.ResumeLayout(false);
+            this.panel5.PerformLayout();
             this.ResumeLayout(false);
 
         }

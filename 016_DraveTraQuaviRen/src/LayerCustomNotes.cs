@@ -16,34 +16,37 @@ namespace DraveTra.QuaviRen
 {
   public partial class LayerCustomNotes : Form
   {
-    private cQuaviRen _translate;
+    private cQuaviRen quaviRen;
     public bool bCancelFollowing;
     public object[] useOptions;
     public bool bPreSelection;
-    private TextFormat _textFormat1;
-    private TextFormat _textFormat2;
-    private TextFormat _textFormat3;
+    private TextFormat docTextFormat;
+    private TextFormat customTextFormat;
+    private TextFormat noteTextFormat;
     public SketchBlockInstance ReturnValue;
-    private SketchBlockInstance _blockInstance;
+    private SketchBlockInstance blockInstance;
     private MathPoint _point1;
-    private MathPoint _point2;
-    private Note _note;
+    private MathPoint insertionPoint;
+    private Note sourceNote;
     private string _noteText;
     private object[] _noteData;
     private Font _font;
-    private ArrayList _items;
-    private LayerCustomNotes.ClosingState _closingState;
+    private ArrayList blockNotes;
+    private LayerCustomNotes.ClosingState closingState;
     private IContainer components;
     private Button button1;
-    private DataGridView dataGridView;
+    private DataGridView dgvCustomNotes;
     private RadioButton radioButton1;
     private GroupBox groupBox1;
     private RadioButton radioButton2;
     private GroupBox groupBox2;
     private FontDialog fontDialog;
     private Button button2;
-    private CheckBox checkBox1;
+    private CheckBox chkUseDocTextFormat;
     private CheckBox checkBox2;
+    private CheckBox chkSkipEmpty;
+    private CheckBox chkUseFirstText;
+    private object leaderEntity;
     private Button button3;
     private Button button4;
     private Button button5;
@@ -63,29 +66,29 @@ namespace DraveTra.QuaviRen
     [MethodImpl(MethodImplOptions.NoInlining)]
     public LayerCustomNotes(cQuaviRen quaviRen, string sNoteText_IN = "", object[] options = null)
     {
-      _translate = null;
+      this.quaviRen = null;
       bCancelFollowing = false;
       useOptions = null;
       bPreSelection = false;
-      _textFormat1 = null;
-      _textFormat2 = null;
-      _textFormat3 = null;
+      docTextFormat = null;
+      customTextFormat = null;
+      noteTextFormat = null;
       ReturnValue = null;
-      _blockInstance = null;
+      blockInstance = null;
       _point1 = null;
-      _point2 = null;
-      _note = null;
+      insertionPoint = null;
+      sourceNote = null;
       _noteText = "";
       _noteData = null;
       _font = null;
-      _items = new ArrayList();
-      _closingState = LayerCustomNotes.ClosingState.OPEN;
+      blockNotes = new ArrayList();
+      closingState = LayerCustomNotes.ClosingState.OPEN;
       components = null;
-      _translate = quaviRen;
+      this.quaviRen = quaviRen;
       // Switches the current language before InitializeComponent, so the controls are built under
       // that language.
       quaviRen.DraveTraLib.ChangeCurrentLanguage();
-      _closingState = LayerCustomNotes.ClosingState.OPEN;
+      closingState = LayerCustomNotes.ClosingState.OPEN;
       InitializeComponent();
       _noteText = sNoteText_IN;
       useOptions = options;
@@ -94,27 +97,27 @@ namespace DraveTra.QuaviRen
     [MethodImpl(MethodImplOptions.NoInlining)]
     public LayerCustomNotes(cQuaviRen quaviRen, object[] oData_IN = null, object[] options = null)
     {
-      _translate = null;
+      this.quaviRen = null;
       bCancelFollowing = false;
       useOptions = null;
       bPreSelection = false;
-      _textFormat1 = null;
-      _textFormat2 = null;
-      _textFormat3 = null;
+      docTextFormat = null;
+      customTextFormat = null;
+      noteTextFormat = null;
       ReturnValue = null;
-      _blockInstance = null;
+      blockInstance = null;
       _point1 = null;
-      _point2 = null;
-      _note = null;
+      insertionPoint = null;
+      sourceNote = null;
       _noteText = "";
       _noteData = null;
       _font = null;
-      _items = new ArrayList();
-      _closingState = LayerCustomNotes.ClosingState.OPEN;
+      blockNotes = new ArrayList();
+      closingState = LayerCustomNotes.ClosingState.OPEN;
       components = null;
-      _translate = quaviRen;
+      this.quaviRen = quaviRen;
       quaviRen.DraveTraLib.ChangeCurrentLanguage();
-      _closingState = LayerCustomNotes.ClosingState.OPEN;
+      closingState = LayerCustomNotes.ClosingState.OPEN;
       InitializeComponent();
       _noteData = oData_IN;
       useOptions = options;
@@ -141,14 +144,14 @@ namespace DraveTra.QuaviRen
         string str;
         // Selects the backend by the configured database type string. Any other value leaves row
         // null, so the method returns false without opening a connection or logging.
-        switch (_translate.getoptions.sDatabaseType)
+        switch (quaviRen.getoptions.sDatabaseType)
         {
           case "MS Access":
-            str = "Dsn=" + _translate.getoptions.sDSN;
+            str = "Dsn=" + quaviRen.getoptions.sDSN;
             // Credentials are appended only when a user name is set. Otherwise the DSN's own
             // settings are used. Example: DSN "X" with user "u" gives "Dsn=X;Uid=u;Pwd=...".
-            if (!string.IsNullOrEmpty(_translate.getoptions.sUserName))
-              str = str + ";Uid=" + _translate.getoptions.sUserName + ";Pwd=" + _translate.getoptions.sPassword;
+            if (!string.IsNullOrEmpty(quaviRen.getoptions.sUserName))
+              str = str + ";Uid=" + quaviRen.getoptions.sUserName + ";Pwd=" + quaviRen.getoptions.sPassword;
             using (dbConnection =  new OdbcConnection(str))
             {
               if (dbConnection.State != ConnectionState.Open)
@@ -166,7 +169,7 @@ namespace DraveTra.QuaviRen
               // when the connection is actually open. Otherwise row stays null.
               if (dbConnection.State == ConnectionState.Open)
               {
-                DataTable dataTable = Translate.QueryTranslation(_translate, dbConnection, text, language, exactMatch);
+                DataTable dataTable = Translate.QueryTranslation(quaviRen, dbConnection, text, language, exactMatch);
                 if (dataTable.Rows.Count > 0)
                   row = dataTable.Rows[0];
               }
@@ -176,7 +179,7 @@ namespace DraveTra.QuaviRen
               break;
             }
           case "SQLite":
-            str = "Data Source=" + _translate.getoptions.sSqliteDBPath + ";Version=3;";
+            str = "Data Source=" + quaviRen.getoptions.sSqliteDBPath + ";Version=3;";
             // Connections to the SQLite file are created and used under the shared SQLiteConMgr
             // lock, so lookups from different callers reach the file one at a time.
             lock (SQLiteConMgr.instanceLock)
@@ -196,7 +199,7 @@ namespace DraveTra.QuaviRen
                 }
                 if (dbConnection.State == ConnectionState.Open)
                 {
-                  DataTable dataTable = Translate.QueryTranslation(_translate, dbConnection, text, language, exactMatch);
+                  DataTable dataTable = Translate.QueryTranslation(quaviRen, dbConnection, text, language, exactMatch);
                   if (dataTable.Rows.Count > 0)
                     row = dataTable.Rows[0];
                 }
@@ -208,7 +211,7 @@ namespace DraveTra.QuaviRen
       }
       catch (Exception ex)
       {
-        _translate.Log(ex.Message, true, true);
+        quaviRen.Log(ex.Message, true, true);
         return false;
       }
       // Success means at least one row came back, and only the first row of the query result is

@@ -23,7 +23,7 @@ using DraveTraLibrary;
 
 namespace DraveTra.QuaviRen
 {
-    public class Translate
+    public partial class Translate
     {
         private const int FILE_PROPERTY_TYPE = -3;
 

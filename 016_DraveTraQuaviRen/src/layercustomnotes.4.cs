@@ -15,7 +15,7 @@ namespace DraveTra.QuaviRen
             double[] adResult = new double[3];
 
             //This routine applies the sheet scale or the view scale and view origin to the position of a note
-            SolidWorks.Interop.sldworks.View oView = (SolidWorks.Interop.sldworks.View)((DrawingDoc)aVG96u9g15.SwApp.ActiveDoc).ActiveDrawingView;   //If it is a drawing, get the current view
+            SolidWorks.Interop.sldworks.View oView = (SolidWorks.Interop.sldworks.View)((DrawingDoc)quaviRen.SwApp.ActiveDoc).ActiveDrawingView;   //If it is a drawing, get the current view
             // Both factors start at 1.0 so that, without a scale, the position passes through
             // unchanged.
             double lX = 1.0D;
@@ -24,7 +24,7 @@ namespace DraveTra.QuaviRen
             if (oView == null)
             {
                 //This code is executed if there is no Active Drawing View, so the sheet scale is used
-                Sheet oSheet = (Sheet)((DrawingDoc)aVG96u9g15.SwApp.ActiveDoc).GetCurrentSheet();
+                Sheet oSheet = (Sheet)((DrawingDoc)quaviRen.SwApp.ActiveDoc).GetCurrentSheet();
                 dynamic oProps = oSheet.GetProperties();
                 if (oProps != null)
                 {
@@ -62,33 +62,33 @@ namespace DraveTra.QuaviRen
             //This routine handles the Click even for the btnFont button
             //We launch the Font Selection Dialog, and if the user OKs it, the
             //we take the selected font and put it into TextFormat
-            if (this.R8D9SZPkFT != null)
+            if (this._font != null)
             {
                 // Start the font dialog from the font picked earlier so the user's last choice is
                 // kept.
-                this.zey9MyYCKX.Font = this.R8D9SZPkFT;
+                this.fontDialog.Font = this._font;
             }
-            System.Windows.Forms.DialogResult oResult = this.zey9MyYCKX.ShowDialog();
+            System.Windows.Forms.DialogResult oResult = this.fontDialog.ShowDialog();
             Font oNewFont;
 
             if (oResult == System.Windows.Forms.DialogResult.OK)
             {
                 //If the user clicked OK, get the selected font
-                oNewFont = this.zey9MyYCKX.Font;
+                oNewFont = this.fontDialog.Font;
 
                 //The TextFormat at the top of the list, the Note TextFormat,
                 //becomes the currently selected TextFormat
-                this.uqN9tSpix7 = this.rKG9lC8KYs;
+                this.customTextFormat = this.docTextFormat;
 
                 //Format it like the font that the user selected
-                this.uqN9tSpix7.TypeFaceName = oNewFont.Name;
-                this.uqN9tSpix7.Bold = oNewFont.Bold;
-                this.uqN9tSpix7.Italic = oNewFont.Italic;
-                this.uqN9tSpix7.Strikeout = oNewFont.Strikeout;
-                this.uqN9tSpix7.Underline = oNewFont.Underline;
+                this.customTextFormat.TypeFaceName = oNewFont.Name;
+                this.customTextFormat.Bold = oNewFont.Bold;
+                this.customTextFormat.Italic = oNewFont.Italic;
+                this.customTextFormat.Strikeout = oNewFont.Strikeout;
+                this.customTextFormat.Underline = oNewFont.Underline;
                 // Convert.ToInt16 rounds the point size to a whole number, so 10.5 becomes 10
                 // (banker's rounding), and the fractional size is lost.
-                this.uqN9tSpix7.CharHeightInPts = System.Convert.ToInt16(oNewFont.Size);
+                this.customTextFormat.CharHeightInPts = System.Convert.ToInt16(oNewFont.Size);
             }
         }
 
@@ -96,15 +96,15 @@ namespace DraveTra.QuaviRen
         {
             // With the document font in use, the font button would have no effect, so it is turned
             // off.
-            if (this.CZy9zhx3gc.Checked)
+            if (this.chkUseDocTextFormat.Checked)
             {
                 //If the checkbox is checked, then disable the printer fonts button
-                this.aY797CX35w.Enabled = false;
+                this.button3.Enabled = false;
             }
             else
             {
                 //If the checkbox is unchecked, enable the printer fonts button
-                this.aY797CX35w.Enabled = true;
+                this.button3.Enabled = true;
             }
         }
 
@@ -117,7 +117,7 @@ namespace DraveTra.QuaviRen
                 // Only the displayed text is changed; the cell's underlying value stays as it was.
                 sValue = sValue.Replace("[string 4424]", "[string 4436]");
                 // The extra replacements apply only for these two database types.
-                if (this.aVG96u9g15.getoptions.sDatabaseType == "[string 3718]" || this.aVG96u9g15.getoptions.sDatabaseType == "[string 2744]")
+                if (this.quaviRen.getoptions.sDatabaseType == "[string 3718]" || this.quaviRen.getoptions.sDatabaseType == "[string 2744]")
                 {
                     sValue = sValue.Replace("[string 4444]", "[string 4452]");
                     sValue = sValue.Replace("[string 4458]", "[string 4466]");
@@ -129,12 +129,12 @@ namespace DraveTra.QuaviRen
         private void chkSkipFollowing_CheckedChanged(object sender, System.EventArgs e)
         {
             //Set the LayerCustomNotes_SkipFollowing flag to the state of the checkbox
-            this.aVG96u9g15.LayerCustomNotes_SkipFollowing = this.U2e246UNac.Checked;
+            this.quaviRen.LayerCustomNotes_SkipFollowing = this.checkBox2.Checked;
         }
 
         private void btnOK_Click(object sender, System.EventArgs e)
         {
-            this.rbK9NtysCp = LayerCustomNotes.ClosingState.USER;
+            this.closingState = LayerCustomNotes.ClosingState.USER;
             this.Close();
         }
 
@@ -142,7 +142,7 @@ namespace DraveTra.QuaviRen
         {
             // Cancel stops the notes that follow as well as this one, unlike OK.
             this.bCancelFollowing = true;
-            this.rbK9NtysCp = LayerCustomNotes.ClosingState.USER;
+            this.closingState = LayerCustomNotes.ClosingState.USER;
             this.Close();
 
         }
@@ -157,11 +157,11 @@ namespace DraveTra.QuaviRen
                 //If the dialog isn't closed by the user, do nothing
                 //If the user is closing the dialog by clicking the X button
                 //then cancel all further notes processing
-                if (this.rbK9NtysCp == LayerCustomNotes.ClosingState.OPEN)
+                if (this.closingState == LayerCustomNotes.ClosingState.OPEN)
                 {
                     // Closing with the X button is treated like Cancel, so the notes that follow
                     // are stopped too.
-                    this.rbK9NtysCp = LayerCustomNotes.ClosingState.OTHER;
+                    this.closingState = LayerCustomNotes.ClosingState.OTHER;
                     this.bCancelFollowing = true;
                 }
             }
@@ -169,7 +169,7 @@ namespace DraveTra.QuaviRen
 
         private void ShowWithLayer_Click(object sender, System.EventArgs e)
         {
-            this.PfM9EGOC1W(true);
+            this.findTranslations(true);
         }
     }
 }

@@ -25,12 +25,23 @@ namespace SolidWorks.Interop.Impl
             this.note = note;
         }
 
+        public int GetArrowHeadStyleAtIndex(int Index) => 0;
+
+        /// <summary>The stand-in's notes have no leaders.</summary>
+        public dynamic GetLeaderPointsAtIndex(int Index) => null;
+
+        public int GetLeaderStyle() => 0;
+
         public string GetName() => note?.Name ?? "";
 
         public object GetPosition() => position;
 
+        public dynamic GetTextFormat(int Index) => note == null ? new SwTextFormat() : new SwTextFormat { TypeFaceName = note.Font, CharHeightInPts = note.FontSize };
+
         /// <summary>swAnnotationType_e: 6 for a note, 0 for the others.</summary>
         public new int GetType() => note != null ? 6 : 0;
+
+        public bool GetUseDocTextFormat(int Index) => note == null || note.UseDocTextFormat;
 
         public string Layer
         {
@@ -63,6 +74,30 @@ namespace SolidWorks.Interop.Impl
             if (!AppendFlag)
                 selection.Clear();
             selection.Select(new SwNote(document, view, note), 15, Mark);
+            return true;
+        }
+
+        public bool SetPosition(double X, double Y, double Z)
+        {
+            if (note == null)
+                return false;
+            note.X = X;
+            note.Y = Y;
+            document.Dirty = true;
+            return true;
+        }
+
+        public bool SetTextFormat(int Index, bool UseDoc, object TextFormat)
+        {
+            if (note == null)
+                return false;
+            note.UseDocTextFormat = UseDoc;
+            if (TextFormat is SwTextFormat format)
+            {
+                note.Font = format.TypeFaceName;
+                note.FontSize = format.CharHeightInPts;
+            }
+            document.Dirty = true;
             return true;
         }
 

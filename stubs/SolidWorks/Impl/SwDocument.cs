@@ -39,6 +39,9 @@ namespace SolidWorks.Interop.Impl
         event DPartDocEvents_DestroyNotifyEventHandler DPartDocEvents_Event.DestroyNotify { add { partDestroy += value; } remove { partDestroy -= value; } }
         event DPartDocEvents_NewSelectionNotifyEventHandler DPartDocEvents_Event.NewSelectionNotify { add { partNewSelection += value; } remove { partNewSelection -= value; } }
 
+        /// <summary>The first drawing view of the current sheet, null when it has none.</summary>
+        public dynamic ActiveDrawingView => CurrentSheet == null || CurrentSheet.Views.Count == 0 ? null : new SwView(this, CurrentSheet, CurrentSheet.Views[0]);
+
         public SwApplication Application { get; }
 
         public DocumentData Data { get; }
@@ -50,6 +53,8 @@ namespace SolidWorks.Interop.Impl
         public void EditCopy()
         {
         }
+
+        public void EditDelete() => DeleteSelection(false);
 
         /// <summary>True while the sheet format (template) is edited instead of the sheet.</summary>
         public bool EditingTemplate { get; private set; }
@@ -72,6 +77,9 @@ namespace SolidWorks.Interop.Impl
         public int GetFeatureManagerWidth() => FeatureManagerWidth;
 
         public dynamic GetLayerManager() => new SwLayerMgr(this);
+
+        /// <summary>The document's text format (a note's default font).</summary>
+        public dynamic GetUserPreferenceTextFormat(int UserPreferenceValue) => new SwTextFormat();
 
         public void GraphicsRedraw2()
         {

@@ -10,6 +10,6 @@ namespace SolidWorks.Interop.Impl
             ArrayData = arrayData;
         }
 
-        public double[] ArrayData { get; }
+        public dynamic ArrayData { get; set; }
     }
 }

@@ -1,4 +1,5 @@
 // Stand-in for a SolidWorks Note in a drawing view: its text, name and position.
+using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 
@@ -20,6 +21,17 @@ namespace SolidWorks.Interop.Impl
 
         public Annotation GetAnnotation() => new SwAnnotation(document, view, Data);
 
+        public dynamic GetAttachPos() => new[] { Data.X, Data.Y, 0.0 };
+
+        /// <summary>The note's box (lower left, upper right) from its text: 2.5 mm per
+        /// character, 3.5 mm per line.</summary>
+        public dynamic GetExtent()
+        {
+            string[] lines = (Data.Text ?? "").Split('\n');
+            double width = lines.Max(l => l.Length) * 0.0025, height = lines.Length * 0.0035;
+            return new[] { Data.X, Data.Y, 0.0, Data.X + width, Data.Y + height, 0.0 };
+        }
+
         public string GetName() => Data.Name ?? "";
 
         public object GetNext()
@@ -29,6 +41,9 @@ namespace SolidWorks.Interop.Impl
         }
 
         public string GetText() => Data.Text;
+
+        /// <summary>The stand-in's notes are never attached to an entity.</summary>
+        public bool IsAttached() => false;
 
         /// <summary>The note's text as entered (links to properties unresolved).</summary>
         public string PropertyLinkedText

@@ -24,6 +24,9 @@ namespace SolidWorks.Interop.Impl
 
         public string GetName() => Data.Name;
 
+        /// <summary>Paper size (12 user defined), template, scale, first angle, width, height.</summary>
+        public dynamic GetProperties() => new[] { 12.0, 12.0, 1.0, 1.0, 1.0, Data.Width, Data.Height, 0.0 };
+
         /// <summary>The sheet's width and height in metres; answers swDwgPapersUserDefined (12).</summary>
         public int GetSize(ref double Width, ref double Height)
         {

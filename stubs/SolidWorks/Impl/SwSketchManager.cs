@@ -8,6 +8,10 @@ namespace SolidWorks.Interop.Impl
     {
         public bool AddToDB { get; set; }
 
+        public bool EditSketchBlock() => false;
+
+        public bool EndEditSketchBlock(bool Rebuild) => false;
+
         public dynamic MakeSketchBlockFromSelected(object InsertionPoint) => null;
     }
 }

@@ -39,6 +39,23 @@ namespace SolidWorks.Interop.Impl
             set { Data.Name = value; document.Dirty = true; }
         }
 
+        /// <summary>The centre of the view's box on the sheet; setting it moves the box.</summary>
+        public dynamic Position
+        {
+            get
+            {
+                double[] box = (double[])GetOutline();
+                return new[] { (box[0] + box[2]) / 2, (box[1] + box[3]) / 2 };
+            }
+            set
+            {
+                double[] box = (double[])GetOutline(), position = (double[])(object)value;
+                double dx = position[0] - (box[0] + box[2]) / 2, dy = position[1] - (box[1] + box[3]) / 2;
+                Data.Outline = new[] { box[0] + dx, box[1] + dy, box[2] + dx, box[3] + dy };
+                document.Dirty = true;
+            }
+        }
+
         public string ReferencedConfiguration
         {
             get { return Data.ReferencedConfiguration ?? ""; }
@@ -71,6 +88,12 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>The view's box on the sheet; the sheet's own view covers the whole sheet.</summary>
         public object GetOutline() => Data == sheet ? new[] { 0.0, 0.0, sheet.Width, sheet.Height } : Data.Outline ?? new double[4];
+
+        public double ScaleDecimal
+        {
+            get { return Data.Scale; }
+            set { Data.Scale = value; document.Dirty = true; }
+        }
 
         /// <summary>swDrawingViewTypes_e: 1 the sheet, 7 a model view.</summary>
         public int Type => Data == sheet ? 1 : 7;

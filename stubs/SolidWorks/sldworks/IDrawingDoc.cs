@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IDrawingDoc
     {
         bool ActivateSheet(string Name);
+        dynamic ActiveDrawingView { get; }
         void EditSheet();
         void EditTemplate();
         bool ForceRebuild();

@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IMathPoint
     {
+        dynamic ArrayData { get; set; }
     }
 }

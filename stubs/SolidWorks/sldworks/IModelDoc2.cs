@@ -6,6 +6,7 @@ namespace SolidWorks.Interop.sldworks
         void ClearSelection2(bool All);
         bool DeleteSelection(bool Confirm);
         void EditCopy();
+        void EditDelete();
         bool EditRebuild3();
         ModelDocExtension Extension { get; }
         FeatureManager FeatureManager { get; }
@@ -20,6 +21,7 @@ namespace SolidWorks.Interop.sldworks
         string GetTitle();
         int GetType();
         int GetUserPreferenceIntegerValue(int UserPreferenceValue);
+        dynamic GetUserPreferenceTextFormat(int UserPreferenceValue);
         void GraphicsRedraw2();
         dynamic InsertNote(string Text);
         bool IsOpenedViewOnly();

@@ -4,9 +4,12 @@ namespace SolidWorks.Interop.sldworks
     public interface INote
     {
         Annotation GetAnnotation();
+        dynamic GetAttachPos();
+        dynamic GetExtent();
         string GetName();
         dynamic GetNext();
         string GetText();
+        bool IsAttached();
         string PropertyLinkedText { get; set; }
         bool SetName(string NameIn);
         string TagName { get; set; }

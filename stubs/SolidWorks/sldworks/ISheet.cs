@@ -5,6 +5,7 @@ namespace SolidWorks.Interop.sldworks
     {
         string CustomPropertyView { get; set; }
         string GetName();
+        dynamic GetProperties();
         int GetSize(ref double Width, ref double Height);
         dynamic GetTemplateSketch();
     }

@@ -7,5 +7,6 @@ namespace SolidWorks.Interop.sldworks
         Feature GetFeature();
         dynamic GetInstances();
         dynamic GetNotes();
+        MathPoint InsertionPoint { get; set; }
     }
 }

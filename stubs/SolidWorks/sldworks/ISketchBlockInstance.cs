@@ -7,8 +7,11 @@ namespace SolidWorks.Interop.sldworks
         int GetAttributeCount();
         dynamic GetAttributes();
         string GetAttributeValue(string TagName);
+        MathPoint InstancePosition { get; set; }
         string Name { get; set; }
+        double Scale2 { get; set; }
         bool Select(bool AppendFlag, object Data);
         bool SetAttributeValue(string TagName, string Value);
+        bool SetLeader(int LeaderStyle, int ArrowStyle);
     }
 }

@@ -4,6 +4,8 @@ namespace SolidWorks.Interop.sldworks
     public interface ISketchManager
     {
         bool AddToDB { get; set; }
+        bool EditSketchBlock();
+        bool EndEditSketchBlock(bool Rebuild);
         dynamic MakeSketchBlockFromSelected(object InsertionPoint);
     }
 }

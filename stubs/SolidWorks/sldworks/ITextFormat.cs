@@ -3,5 +3,11 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ITextFormat
     {
+        bool Bold { get; set; }
+        int CharHeightInPts { get; set; }
+        bool Italic { get; set; }
+        bool Strikeout { get; set; }
+        string TypeFaceName { get; set; }
+        bool Underline { get; set; }
     }
 }

@@ -16,8 +16,10 @@ namespace SolidWorks.Interop.sldworks
         int GetTableAnnotationCount();
         dynamic GetTableAnnotations();
         string Name { get; set; }
+        dynamic Position { get; set; }
         string ReferencedConfiguration { get; set; }
         ModelDoc2 ReferencedDocument { get; }
+        double ScaleDecimal { get; set; }
         int Type { get; }
     }
 }

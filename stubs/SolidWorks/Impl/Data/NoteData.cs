@@ -7,6 +7,13 @@ namespace SolidWorks.Interop.Impl.Data
     /// <summary>A note; X and Y: its text point on the sheet in metres.</summary>
     public class NoteData
     {
+        /// <summary>The note's own font when it does not use the document's text format.</summary>
+        [XmlAttribute]
+        public string Font { get; set; } = "Arial";
+
+        [XmlAttribute]
+        public int FontSize { get; set; } = 10;
+
         [XmlAttribute]
         public bool Hidden { get; set; }
 
@@ -19,6 +26,9 @@ namespace SolidWorks.Interop.Impl.Data
 
         [XmlAttribute]
         public string Text { get; set; }
+
+        [XmlAttribute]
+        public bool UseDocTextFormat { get; set; } = true;
         [XmlAttribute]
         public double X { get; set; }
         [XmlAttribute]

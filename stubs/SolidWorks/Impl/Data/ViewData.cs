@@ -20,6 +20,10 @@ namespace SolidWorks.Interop.Impl.Data
 
         [XmlAttribute]
         public string ReferencedDocument { get; set; }
+        /// <summary>The view's scale (1 = 1:1).</summary>
+        [XmlAttribute]
+        public double Scale { get; set; } = 1;
+
         [XmlElement("Table")]
         public List<TableData> Tables { get; set; } = new List<TableData>();
     }
