@@ -18,8 +18,8 @@ namespace DraveTra.QuaviRen
                 }
                 catch
                 {
-                    Uyx3GmXLdL.Text = "Invalid Database Connection";
-                    Uyx3GmXLdL.ForeColor = Color.Red;
+                    labelPage4AResult.Text = "Invalid Database Connection";
+                    labelPage4AResult.ForeColor = Color.Red;
                     return;
                 }
                 if(conn.State == ConnectionState.Open)
@@ -30,7 +30,7 @@ namespace DraveTra.QuaviRen
                         // a single seed row of ('0', '0') is inserted and read back, so "Found" is
                         // shown only when exactly one seed row exists afterwards.
                         OdbcCommand cmd = new OdbcCommand
-                            (string.Format("SELECT Count(*) FROM {0}.TABLES", HDa5ooNnNw.getoptions.TABLE_Translate_Data),
+                            (string.Format("SELECT Count(*) FROM {0}.TABLES", _quaviRen.getoptions.TABLE_Translate_Data),
                              conn);
                         // Convert.ToInt32 also accepts the wider integer types some ODBC drivers
                         // return for COUNT(*).
@@ -38,29 +38,29 @@ namespace DraveTra.QuaviRen
                         if(count == 0)
                         {
                             cmd = new OdbcCommand
-                                ("INSERT INTO `" + HDa5ooNnNw.getoptions.TABLE_Translate_Data + "` (`numProperty` ,`strValue`)" +
+                                ("INSERT INTO `" + _quaviRen.getoptions.TABLE_Translate_Data + "` (`numProperty` ,`strValue`)" +
                                  "VALUES ('0', '0')", conn);
                             cmd.ExecuteNonQuery();
                             cmd = new OdbcCommand
-                                ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data +
+                                ("SELECT COUNT(*) FROM " + _quaviRen.getoptions.TABLE_Translate_Data +
                                  " WHERE numProperty=0 And strValue=0", conn);
                             count = Convert.ToInt32(cmd.ExecuteScalar());
                             // Any count other than exactly one, for example a duplicate seed, is
                             // reported as a failure to create the table.
                             if(count == 1)
                             {
-                                Uyx3GmXLdL.Text = "Table " + HDa5ooNnNw.getoptions.TABLE_Translate_Data +
+                                labelPage4AResult.Text = "Table " + _quaviRen.getoptions.TABLE_Translate_Data +
                                     " Found";
-                                Uyx3GmXLdL.ForeColor = Color.Green;
+                                labelPage4AResult.ForeColor = Color.Green;
                                 // Disables the create control once the table is confirmed, so the
                                 // seed insert cannot be run a second time from the form.
-                                jcy3bA1LVL.Enabled = false;
+                                buttonPage4A.Enabled = false;
                             }
                             else
                             {
-                                Uyx3GmXLdL.Text = "Unable to Create Table " +
-                                    HDa5ooNnNw.getoptions.TABLE_Translate_Data;
-                                Uyx3GmXLdL.ForeColor = Color.Red;
+                                labelPage4AResult.Text = "Unable to Create Table " +
+                                    _quaviRen.getoptions.TABLE_Translate_Data;
+                                labelPage4AResult.ForeColor = Color.Red;
                             }
                         }
                     }
@@ -75,7 +75,7 @@ namespace DraveTra.QuaviRen
             // Rescans even after a failed seed or a caught error, so the table list reflects
             // whatever the database now holds. It is skipped only when the connection could not be
             // opened.
-            RescanExistingDatabasesForTables();
+            connectioncheck();
         }
         
         void ButtonCreateTable_LayerLinkClick(object sender, EventArgs e)
@@ -88,8 +88,8 @@ namespace DraveTra.QuaviRen
                 }
                 catch
                 {
-                    e0c3KhqR7G.Text = "Invalid Database Connection";
-                    e0c3KhqR7G.ForeColor = Color.Red;
+                    labelPage4CResult.Text = "Invalid Database Connection";
+                    labelPage4CResult.ForeColor = Color.Red;
                     return;
                 }
                 if(conn.State == ConnectionState.Open)
@@ -99,31 +99,31 @@ namespace DraveTra.QuaviRen
                         // Uses the same seed-and-verify sequence as the data table, with ('0',
                         // '0') written into numProperty and strGroup.
                         OdbcCommand cmd = new OdbcCommand
-                            (string.Format("SELECT Count(*) FROM {0}.TABLES", HDa5ooNnNw.getoptions.TABLE_Translate_LayerLink),
+                            (string.Format("SELECT Count(*) FROM {0}.TABLES", _quaviRen.getoptions.TABLE_Translate_LayerLink),
                              conn);
                         int count = Convert.ToInt32(cmd.ExecuteScalar());
                         if(count == 0)
                         {
                             cmd = new OdbcCommand
-                                ("INSERT INTO `" + HDa5ooNnNw.getoptions.TABLE_Translate_LayerLink + "` (`numProperty` ,`strGroup`)" +
+                                ("INSERT INTO `" + _quaviRen.getoptions.TABLE_Translate_LayerLink + "` (`numProperty` ,`strGroup`)" +
                                  "VALUES ('0', '0')", conn);
                             cmd.ExecuteNonQuery();
                             cmd = new OdbcCommand
-                                ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_LayerLink +
+                                ("SELECT COUNT(*) FROM " + _quaviRen.getoptions.TABLE_Translate_LayerLink +
                                  " WHERE numProperty=0 And strValue=0", conn);
                             count = Convert.ToInt32(cmd.ExecuteScalar());
                             if(count == 1)
                             {
-                                e0c3KhqR7G.Text = "Table " + HDa5ooNnNw.getoptions.TABLE_Translate_LayerLink +
+                                labelPage4CResult.Text = "Table " + _quaviRen.getoptions.TABLE_Translate_LayerLink +
                                     " Found";
-                                e0c3KhqR7G.ForeColor = Color.Green;
-                                INI3JrYSWS.Enabled = false;
+                                labelPage4CResult.ForeColor = Color.Green;
+                                buttonPage4C.Enabled = false;
                             }
                             else
                             {
-                                e0c3KhqR7G.Text = "Unable to Create Table " +
-                                    HDa5ooNnNw.getoptions.TABLE_Translate_LayerLink;
-                                e0c3KhqR7G.ForeColor = Color.Red;
+                                labelPage4CResult.Text = "Unable to Create Table " +
+                                    _quaviRen.getoptions.TABLE_Translate_LayerLink;
+                                labelPage4CResult.ForeColor = Color.Red;
                             }
                         }
                     }
@@ -134,74 +134,74 @@ namespace DraveTra.QuaviRen
                 }
             }
             // Rescans after the attempt so the tables grid reflects the current database state.
-            RescanExistingDatabasesForTables();
+            connectioncheck();
         }
         
         void RefreshDSNList(object sender, EventArgs e)
         {
-            HvS33VArIG.Text = "";
-            HvS33VArIG.ForeColor = Color.Black;
-            if(BOw3fDUWjU.SelectedIndex != -1)
+            labelPage2Line3.Text = "";
+            labelPage2Line3.ForeColor = Color.Black;
+            if(comboBoxPage3.SelectedIndex != -1)
             {
-                Pdk3Rq9GTW.Enabled = true;
+                buttonPage3A.Enabled = true;
                 // Falls back to the DSN name "PERFORMWORKS_0" when no DSN is configured. Because
                 // of this fallback, the empty-name test below only applies if that fallback
                 // changes.
-                Bm856x1DnH = HDa5ooNnNw.getoptions.sDSN != "" ? HDa5ooNnNw.getoptions.sDSN : "PERFORMWORKS_0";
+                _selectedDSNName = _quaviRen.getoptions.sDSN != "" ? _quaviRen.getoptions.sDSN : "PERFORMWORKS_0";
                 Microsoft.Win32.RegistryKey key = default(Microsoft.Win32.RegistryKey);
                 // A system DSN is treated as present only if its key exists under
-                // HKLM\SOFTWARE\ODBC\ODBC.INI. A missing key enables gQl3lqQFSD and disables
-                // Pdk3Rq9GTW.
-                key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(@"SOFTWARE\ODBC\ODBC.INI\" + Bm856x1DnH +
+                // HKLM\SOFTWARE\ODBC\ODBC.INI. A missing key enables buttonPage3B and disables
+                // buttonPage3A.
+                key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(@"SOFTWARE\ODBC\ODBC.INI\" + _selectedDSNName +
                                                                        @"\");
-                if(Bm856x1DnH == "" || (key == null))
+                if(_selectedDSNName == "" || (key == null))
                 {
-                    gQl3lqQFSD.Enabled = true;
-                    Pdk3Rq9GTW.Enabled = false;
+                    buttonPage3B.Enabled = true;
+                    buttonPage3A.Enabled = false;
                 }
                 else
                 {
-                    gQl3lqQFSD.Enabled = false;
-                    Pdk3Rq9GTW.Enabled = true;
+                    buttonPage3B.Enabled = false;
+                    buttonPage3A.Enabled = true;
                 }
             }
             else
             {
-                Pdk3Rq9GTW.Enabled = false;
-                gQl3lqQFSD.Enabled = false;
+                buttonPage3A.Enabled = false;
+                buttonPage3B.Enabled = false;
             }
         }
         
         void CBDatabaseNameSelectedIndexChanged(object sender, EventArgs e)
         {
-            RescanExistingDatabasesForTables();
+            connectioncheck();
         }
         
         void tabControlSelectedIndexChanged(object sender, EventArgs e)
         {
-            string strTabName = HIO5SNjYGn.SelectedTab.Name;
+            string strTabName = tabControlWizard.SelectedTab.Name;
             // Refreshes the fixed tab first, then the selected one, so the selected tab's state is
             // applied last.
-            RefreshTab("tabPageData");
-            RefreshTab(strTabName);
+            changeTab("tabPageData");
+            changeTab(strTabName);
         }
         
         void TabControl1SelectedIndexChanged(object sender, EventArgs e)
         {
-            string strTabName = HIO5SNjYGn.SelectedTab.Name;
+            string strTabName = tabControlWizard.SelectedTab.Name;
             // Repopulates the database list before the refreshes, so they work against the current
             // list.
-            PopulateDatabases();
-            RefreshTab("tabPageDatabase");
-            RefreshTab(strTabName);
+            testSQLServerConnection();
+            changeTab("tabPageDatabase");
+            changeTab(strTabName);
         }
         
         void ButtonTablesClick(object sender, EventArgs e)
         {
-            string strTabName = HIO5SNjYGn.SelectedTab.Name;
-            RescanExistingDatabasesForTables();
-            RefreshTab("tabPageTables");
-            RefreshTab(strTabName);
+            string strTabName = tabControlWizard.SelectedTab.Name;
+            connectioncheck();
+            changeTab("tabPageTables");
+            changeTab(strTabName);
         }
         
         void SetupWizardLoad(object sender, EventArgs e)
@@ -213,9 +213,9 @@ namespace DraveTra.QuaviRen
         
         void ButtonStartClick(object sender, EventArgs e)
         {
-            string strTabName = HIO5SNjYGn.SelectedTab.Name;
-            RefreshTab("tabPageStart");
-            RefreshTab(strTabName);
+            string strTabName = tabControlWizard.SelectedTab.Name;
+            changeTab("tabPageStart");
+            changeTab(strTabName);
         }
         
         void EventForm_Resize(object sender, EventArgs e)
@@ -247,8 +247,8 @@ namespace DraveTra.QuaviRen
                     }
                     catch
                     {
-                        Uyx3GmXLdL.Text = "Invalid Database Connection";
-                        Uyx3GmXLdL.ForeColor = Color.Red;
+                        labelPage4AResult.Text = "Invalid Database Connection";
+                        labelPage4AResult.ForeColor = Color.Red;
                         return;
                     }
                     if(conn.State == ConnectionState.Open)
@@ -259,7 +259,7 @@ namespace DraveTra.QuaviRen
                         if(haV50S7BRw.Contains("numProperty") && haV50S7BRw.Contains("strValue"))
                         {
                             OdbcCommand cmd = new OdbcCommand
-                                ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data + " WHERE numProperty=?", conn);
+                                ("SELECT COUNT(*) FROM " + _quaviRen.getoptions.TABLE_Translate_Data + " WHERE numProperty=?", conn);
                             cmd.Parameters.AddWithValue("@numProperty", e.Row.Cells[0].Value.ToString());
                             int count = Convert.ToInt32(cmd.ExecuteScalar());
                             // Deletes only when exactly one matching row exists. A count of zero
@@ -267,11 +267,11 @@ namespace DraveTra.QuaviRen
                             if(count == 1)
                             {
                                 cmd = new OdbcCommand
-                                    ("DELETE FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data + " WHERE numProperty=?", conn);
+                                    ("DELETE FROM " + _quaviRen.getoptions.TABLE_Translate_Data + " WHERE numProperty=?", conn);
                                 cmd.Parameters.AddWithValue("@numProperty", e.Row.Cells[0].Value.ToString());
                                 cmd.ExecuteNonQuery();
                                 cmd = new OdbcCommand
-                                    ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data +
+                                    ("SELECT COUNT(*) FROM " + _quaviRen.getoptions.TABLE_Translate_Data +
                                      " WHERE numProperty=?", conn);
                                 cmd.Parameters.AddWithValue("@numProperty", e.Row.Cells[0].Value.ToString());
                                 count = Convert.ToInt32(cmd.ExecuteScalar());
@@ -279,20 +279,20 @@ namespace DraveTra.QuaviRen
                                 // row left for the property.
                                 if(count == 0)
                                 {
-                                    Uyx3GmXLdL.Text = "Property '" + e.Row.Cells[0].Value + "' Removed";
-                                    Uyx3GmXLdL.ForeColor = Color.Green;
-                                    jcy3bA1LVL.Enabled = false;
+                                    labelPage4AResult.Text = "Property '" + e.Row.Cells[0].Value + "' Removed";
+                                    labelPage4AResult.ForeColor = Color.Green;
+                                    buttonPage4A.Enabled = false;
                                     cmd = new OdbcCommand
-                                        ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data, conn);
+                                        ("SELECT COUNT(*) FROM " + _quaviRen.getoptions.TABLE_Translate_Data, conn);
                                     // The displayed next value is the current row count, seed row
                                     // included. For example, the seed plus two properties shows 3.
                                     int nextValue = Convert.ToInt32(cmd.ExecuteScalar());
-                                    oSl3eJgZh5.Text = nextValue.ToString();
+                                    labelPage4A.Text = nextValue.ToString();
                                 }
                                 else
                                 {
-                                    Uyx3GmXLdL.Text = "Failed to remove '" + e.Row.Cells[0].Value + "'";
-                                    Uyx3GmXLdL.ForeColor = Color.Red;
+                                    labelPage4AResult.Text = "Failed to remove '" + e.Row.Cells[0].Value + "'";
+                                    labelPage4AResult.ForeColor = Color.Red;
                                 }
                             }
                         }
@@ -315,12 +315,12 @@ namespace DraveTra.QuaviRen
                 if(e.FormattedValue.ToString() == "")
                 {
                     e.Cancel = true;
-                    pXJ3uMD7gV.Rows[e.RowIndex].ErrorText = "Property Value Cannot be Empty";
+                    gridPage4D.Rows[e.RowIndex].ErrorText = "Property Value Cannot be Empty";
                 }
                 else if(e.FormattedValue.ToString() == "0")
                 {
                     e.Cancel = true;
-                    pXJ3uMD7gV.Rows[e.RowIndex].ErrorText = "Property Value Cannot be Empty";
+                    gridPage4D.Rows[e.RowIndex].ErrorText = "Property Value Cannot be Empty";
                 }
                 else
                 {
@@ -332,11 +332,11 @@ namespace DraveTra.QuaviRen
                         }
                         catch
                         {
-                            Uyx3GmXLdL.Text = "Invalid Database Connection";
-                            Uyx3GmXLdL.ForeColor = Color.Red;
+                            labelPage4AResult.Text = "Invalid Database Connection";
+                            labelPage4AResult.ForeColor = Color.Red;
                             // On a connection failure the edit is ended and the flag cleared, so
                             // validation does not keep running against an unreachable database.
-                            pXJ3uMD7gV.EndEdit();
+                            gridPage4D.EndEdit();
                             e6J5l3O6tP = false;
                             return;
                         }
@@ -345,7 +345,7 @@ namespace DraveTra.QuaviRen
                             if(haV50S7BRw.Contains("numProperty"))
                             {
                                 OdbcCommand cmd = new OdbcCommand
-                                    ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data +
+                                    ("SELECT COUNT(*) FROM " + _quaviRen.getoptions.TABLE_Translate_Data +
                                      " WHERE numProperty=?", conn);
                                 cmd.Parameters.AddWithValue("@numProperty", e.FormattedValue.ToString());
                                 int count = Convert.ToInt32(cmd.ExecuteScalar());
@@ -354,7 +354,7 @@ namespace DraveTra.QuaviRen
                                 if(count == 1)
                                 {
                                     e.Cancel = true;
-                                    pXJ3uMD7gV.Rows[e.RowIndex].ErrorText =
+                                    gridPage4D.Rows[e.RowIndex].ErrorText =
                                         "NOTICE\nThere can only be one inforamtion value per property.\nIf you wish to change this item please double click on the item in the list and make the change.";
                                     return;
                                 }
@@ -369,25 +369,25 @@ namespace DraveTra.QuaviRen
         {
             if(e6J5l3O6tP)
             {
-                if(pXJ3uMD7gV.Rows[e.RowIndex] == null)
+                if(gridPage4D.Rows[e.RowIndex] == null)
                 {
-                    pXJ3uMD7gV.Rows[e.RowIndex].ErrorText = "";
+                    gridPage4D.Rows[e.RowIndex].ErrorText = "";
                     e6J5l3O6tP = false;
-                    pXJ3uMD7gV.EndEdit();
-                    pXJ3uMD7gV.Rows.RemoveAt(e.RowIndex);
+                    gridPage4D.EndEdit();
+                    gridPage4D.Rows.RemoveAt(e.RowIndex);
                     return;
                 }
                 // A row with no value in its first cell is dropped from the grid instead of being
                 // inserted.
-                if(pXJ3uMD7gV.Rows[e.RowIndex].Cells[0].Value == null)
+                if(gridPage4D.Rows[e.RowIndex].Cells[0].Value == null)
                 {
-                    pXJ3uMD7gV.Rows[e.RowIndex].ErrorText = "";
+                    gridPage4D.Rows[e.RowIndex].ErrorText = "";
                     e6J5l3O6tP = false;
-                    pXJ3uMD7gV.EndEdit();
-                    pXJ3uMD7gV.Rows.RemoveAt(e.RowIndex);
+                    gridPage4D.EndEdit();
+                    gridPage4D.Rows.RemoveAt(e.RowIndex);
                     return;
                 }
-                pXJ3uMD7gV.Rows[e.RowIndex].ErrorText = "";
+                gridPage4D.Rows[e.RowIndex].ErrorText = "";
                 using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
                 {
                     try
@@ -396,8 +396,8 @@ namespace DraveTra.QuaviRen
                     }
                     catch
                     {
-                        Uyx3GmXLdL.Text = "Invalid Database Connection";
-                        Uyx3GmXLdL.ForeColor = Color.Red;
+                        labelPage4AResult.Text = "Invalid Database Connection";
+                        labelPage4AResult.ForeColor = Color.Red;
                         return;
                     }
                     if(conn.State == ConnectionState.Open)
@@ -405,47 +405,47 @@ namespace DraveTra.QuaviRen
                         if(haV50S7BRw.Contains("numProperty") && haV50S7BRw.Contains("strValue"))
                         {
                             OdbcCommand cmd = new OdbcCommand
-                                ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data + " WHERE numProperty=?", conn);
-                            cmd.Parameters.AddWithValue("@numProperty", pXJ3uMD7gV.Rows[e.RowIndex].Cells[0].Value.ToString());
+                                ("SELECT COUNT(*) FROM " + _quaviRen.getoptions.TABLE_Translate_Data + " WHERE numProperty=?", conn);
+                            cmd.Parameters.AddWithValue("@numProperty", gridPage4D.Rows[e.RowIndex].Cells[0].Value.ToString());
                             int count = Convert.ToInt32(cmd.ExecuteScalar());
                             // Inserts only when the property is not yet stored, using '0' as the
                             // placeholder value. The row is then read back to confirm it.
                             if(count == 0)
                             {
                                 cmd = new OdbcCommand
-                                    ("INSERT INTO `" + HDa5ooNnNw.getoptions.TABLE_Translate_Data + "` (`numProperty` ,`strValue`)" +
+                                    ("INSERT INTO `" + _quaviRen.getoptions.TABLE_Translate_Data + "` (`numProperty` ,`strValue`)" +
                                      "VALUES (?, '0')", conn);
-                                cmd.Parameters.AddWithValue("@numProperty", pXJ3uMD7gV.Rows[e.RowIndex].Cells[0].Value.ToString());
+                                cmd.Parameters.AddWithValue("@numProperty", gridPage4D.Rows[e.RowIndex].Cells[0].Value.ToString());
                                 cmd.ExecuteNonQuery();
                                 cmd = new OdbcCommand
-                                    ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data +
+                                    ("SELECT COUNT(*) FROM " + _quaviRen.getoptions.TABLE_Translate_Data +
                                      " WHERE numProperty=?", conn);
-                                cmd.Parameters.AddWithValue("@numProperty", pXJ3uMD7gV.Rows[e.RowIndex].Cells[0].Value.ToString());
+                                cmd.Parameters.AddWithValue("@numProperty", gridPage4D.Rows[e.RowIndex].Cells[0].Value.ToString());
                                 count = Convert.ToInt32(cmd.ExecuteScalar());
                                 if(count == 1)
                                 {
-                                    Uyx3GmXLdL.Text = "Property '" + pXJ3uMD7gV.Rows[e.RowIndex].Cells[0].Value +
+                                    labelPage4AResult.Text = "Property '" + gridPage4D.Rows[e.RowIndex].Cells[0].Value +
                                         "' Updated";
-                                    Uyx3GmXLdL.ForeColor = Color.Green;
+                                    labelPage4AResult.ForeColor = Color.Green;
                                     // Disables the create control after a confirmed insert, as in
                                     // the Shown handler.
-                                    jcy3bA1LVL.Enabled = false;
+                                    buttonPage4A.Enabled = false;
                                 }
                                 else
                                 {
-                                    Uyx3GmXLdL.Text = "Failed to Update '" + pXJ3uMD7gV.Rows[e.RowIndex].Cells[
+                                    labelPage4AResult.Text = "Failed to Update '" + gridPage4D.Rows[e.RowIndex].Cells[
                                         0].Value + "'";
-                                    Uyx3GmXLdL.ForeColor = Color.Red;
+                                    labelPage4AResult.ForeColor = Color.Red;
                                 }
                             }
                             else
                             {
                                 // The property already exists, so the new grid row is discarded
                                 // and nothing is written.
-                                pXJ3uMD7gV.Rows[e.RowIndex].ErrorText = "";
+                                gridPage4D.Rows[e.RowIndex].ErrorText = "";
                                 e6J5l3O6tP = false;
-                                pXJ3uMD7gV.EndEdit();
-                                pXJ3uMD7gV.Rows.RemoveAt(e.RowIndex);
+                                gridPage4D.EndEdit();
+                                gridPage4D.Rows.RemoveAt(e.RowIndex);
                                 return;
                             }
                         }
@@ -454,7 +454,7 @@ namespace DraveTra.QuaviRen
                 // Clears the flag and locks the row, so the stored property cannot be edited in
                 // place.
                 e6J5l3O6tP = false;
-                pXJ3uMD7gV.Rows[e.RowIndex].ReadOnly = true;
+                gridPage4D.Rows[e.RowIndex].ReadOnly = true;
             }
         }
         
@@ -463,7 +463,7 @@ namespace DraveTra.QuaviRen
             // Clears the new-entry flag, so editing an existing row skips the duplicate check and
             // the insert.
             e6J5l3O6tP = false;
-            pXJ3uMD7gV.Rows[e.RowIndex].ErrorText = "";
+            gridPage4D.Rows[e.RowIndex].ErrorText = "";
             using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
             {
                 try
@@ -472,8 +472,8 @@ namespace DraveTra.QuaviRen
                 }
                 catch
                 {
-                    Uyx3GmXLdL.Text = "Invalid Database Connection";
-                    Uyx3GmXLdL.ForeColor = Color.Red;
+                    labelPage4AResult.Text = "Invalid Database Connection";
+                    labelPage4AResult.ForeColor = Color.Red;
                     return;
                 }
                 if(conn.State == ConnectionState.Open)
@@ -481,10 +481,10 @@ namespace DraveTra.QuaviRen
                     if(haV50S7BRw.Contains("numProperty"))
                     {
                         OdbcCommand cmd = new OdbcCommand
-                            ("SELECT COUNT(*) FROM " + HDa5ooNnNw.getoptions.TABLE_Translate_Data, conn);
+                            ("SELECT COUNT(*) FROM " + _quaviRen.getoptions.TABLE_Translate_Data, conn);
                         // Recomputes the next value from the row count, as after a delete.
                         int nextValue = Convert.ToInt32(cmd.ExecuteScalar());
-                        oSl3eJgZh5.Text = nextValue.ToString();
+                        labelPage4A.Text = nextValue.ToString();
                     }
                 }
             }
@@ -504,7 +504,7 @@ namespace DraveTra.QuaviRen
                 if(e.FormattedValue.ToString() == "")
                 {
                     e.Cancel = true;
-                    nmsvyHTYwb.Rows[e.RowIndex].ErrorText = "Group Name Cannot be Empty";
+                    gridPage4B.Rows[e.RowIndex].ErrorText = "Group Name Cannot be Empty";
                 }
                 else
                 {
@@ -516,9 +516,9 @@ namespace DraveTra.QuaviRen
                         }
                         catch
                         {
-                            Uyx3GmXLdL.Text = "Invalid Database Connection";
-                            Uyx3GmXLdL.ForeColor = Color.Red;
-                            nmsvyHTYwb.EndEdit();
+                            labelPage4AResult.Text = "Invalid Database Connection";
+                            labelPage4AResult.ForeColor = Color.Red;
+                            gridPage4B.EndEdit();
                             Obe5tlm6ZC = false;
                             return;
                         }
@@ -532,7 +532,7 @@ namespace DraveTra.QuaviRen
                                     (
                                         string.Format(
                                             "SELECT COUNT(strGroup) FROM {0} WHERE strGroup=?",
-                                            HDa5ooNnNw.getoptions.TABLE_Translate_Groups), conn);
+                                            _quaviRen.getoptions.TABLE_Translate_Groups), conn);
                                 cmd.Parameters.AddWithValue("@strGroup", e.FormattedValue.ToString());
                                 int count = Convert.ToInt32(cmd.ExecuteScalar());
                                 // An existing group with the same name blocks the entry, and the
@@ -540,7 +540,7 @@ namespace DraveTra.QuaviRen
                                 if(count == 1)
                                 {
                                     e.Cancel = true;
-                                    nmsvyHTYwb.Rows[e.RowIndex].ErrorText =
+                                    gridPage4B.Rows[e.RowIndex].ErrorText =
                                         "NOTICE\nThere can only be one inforamtion value per Group Name.\nIf you wish to change this item please double click on the item in the list and make the change.";
                                     return;
                                 }

@@ -18,8 +18,8 @@ namespace DraveTra.QuaviRen
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void connectioncheck(){
             // This is enabled before the attempt and turned off again only when Open throws.
-            njl39mNgy0.Enabled = true;
-            string connectionString = "DSN=" + Bm856x1DnH + ";UID=" + qYZ5dKLFjS + ";PWD=" + wpa5Buiyha;
+            buttonPage2B.Enabled = true;
+            string connectionString = "DSN=" + _selectedDSNName + ";UID=" + _userName + ";PWD=" + _password;
             using (OdbcConnection conn = new OdbcConnection(connectionString))
             {
                 try
@@ -28,26 +28,26 @@ namespace DraveTra.QuaviRen
                 }
                 catch
                 {
-                    HvS33VArIG.Text = "Access Failed";
-                    HvS33VArIG.ForeColor = Color.Red;
-                    njl39mNgy0.Enabled = false;
+                    labelPage2Line3.Text = "Access Failed";
+                    labelPage2Line3.ForeColor = Color.Red;
+                    buttonPage2B.Enabled = false;
                     return;
                 }
                 if (conn.State == ConnectionState.Open)
                 {
                     // The connection string is kept only once the connection has opened.
                     sZl5RyYUQ2 = connectionString;
-                    HvS33VArIG.Text = "Access Granted";
-                    HvS33VArIG.ForeColor = Color.Green;
-                    this.HDa5ooNnNw.getoptions.sDatabaseType = "ODBC";
-                    this.HDa5ooNnNw.getoptions.sUserName = qYZ5dKLFjS;
-                    this.HDa5ooNnNw.getoptions.sPassword = wpa5Buiyha;
-                    this.HDa5ooNnNw.getoptions.sDSN = Bm856x1DnH;
+                    labelPage2Line3.Text = "Access Granted";
+                    labelPage2Line3.ForeColor = Color.Green;
+                    this._quaviRen.getoptions.sDatabaseType = "ODBC";
+                    this._quaviRen.getoptions.sUserName = _userName;
+                    this._quaviRen.getoptions.sPassword = _password;
+                    this._quaviRen.getoptions.sDSN = _selectedDSNName;
                     // The DSN, user and password are saved before the tables are read, so they
                     // persist even if a later query throws.
-                    this.HDa5ooNnNw.getoptions.writesettings();
+                    this._quaviRen.getoptions.writesettings();
 
-                    OdbcCommand command = new OdbcCommand("SELECT * FROM " + this.HDa5ooNnNw.getoptions.TABLE_Translate_Data, conn);
+                    OdbcCommand command = new OdbcCommand("SELECT * FROM " + this._quaviRen.getoptions.TABLE_Translate_Data, conn);
 
                     OdbcDataReader reader = command.ExecuteReader();
                     DataTable table = new DataTable();
@@ -67,19 +67,19 @@ namespace DraveTra.QuaviRen
                         switch (item)
                         {
                             case "Client":
-                                PKpvUWDwJp.ForeColor = Color.DarkGreen;
+                                labelPage4AStatus1.ForeColor = Color.DarkGreen;
                                 break;
                             case "Vendor":
-                                frgvfj5gYG.ForeColor = Color.DarkGreen;
+                                labelPage4AStatus2.ForeColor = Color.DarkGreen;
                                 break;
                             case "Map":
-                                NvUv0g5Oc8.ForeColor = Color.DarkGreen;
+                                labelPage4AStatus3.ForeColor = Color.DarkGreen;
                                 break;
                             case "Block":
-                                xWDvtCmJe8.ForeColor = Color.DarkGreen;
+                                labelPage4AStatus4.ForeColor = Color.DarkGreen;
                                 break;
                             case "Standard":
-                                L5GvllQEQP.ForeColor = Color.DarkGreen;
+                                labelPage4AStatus5.ForeColor = Color.DarkGreen;
                                 break;
                         }
                     }
@@ -88,15 +88,15 @@ namespace DraveTra.QuaviRen
                     // only unknown names still enables it.
                     if(haV50S7BRw.Count == 0)
                     {
-                        pXJ3uMD7gV.Enabled = false;
+                        gridPage4D.Enabled = false;
                     }
                     else
                     {
-                        pXJ3uMD7gV.Enabled = true;
+                        gridPage4D.Enabled = true;
                     }
 
 
-                    command = new OdbcCommand("SELECT * FROM " + this.HDa5ooNnNw.getoptions.TABLE_Translate_Groups, conn);
+                    command = new OdbcCommand("SELECT * FROM " + this._quaviRen.getoptions.TABLE_Translate_Groups, conn);
 
                     reader = command.ExecuteReader();
                    
@@ -114,35 +114,35 @@ namespace DraveTra.QuaviRen
                         switch (item)
                         {
                             case "Client":
-                                tnovwX6EQD.ForeColor = Color.DarkGreen;
+                                labelPage4BStatus1.ForeColor = Color.DarkGreen;
                                 break;
                             case "Vendor":
-                                iXxvorLAmb.ForeColor = Color.DarkGreen;
+                                labelPage4BStatus2.ForeColor = Color.DarkGreen;
                                 break;
                             case "Map":
-                                yPovZUIlvL.ForeColor = Color.DarkGreen;
+                                labelPage4BStatus3.ForeColor = Color.DarkGreen;
                                 break;
                             case "Block":
-                                RXhvC06BM5.ForeColor = Color.DarkGreen;
+                                labelPage4BStatus4.ForeColor = Color.DarkGreen;
                                 break;
                             case "Standard":
-                                nJQvcucgV0.ForeColor = Color.DarkGreen;
+                                labelPage4BStatus5.ForeColor = Color.DarkGreen;
                                 break;
                         }
                     }
 
                     if (hWO5feCaZC.Count == 0)
                     {
-                        nmsvyHTYwb.Enabled = false;
+                        gridPage4B.Enabled = false;
                     }
                     else
                     {
-                        nmsvyHTYwb.Enabled = true;
+                        gridPage4B.Enabled = true;
                     }
 
 
 
-                    command = new OdbcCommand("SELECT * FROM " + this.HDa5ooNnNw.getoptions.TABLE_Translate_LayerLink, conn);
+                    command = new OdbcCommand("SELECT * FROM " + this._quaviRen.getoptions.TABLE_Translate_LayerLink, conn);
 
                     reader = command.ExecuteReader();
                    
@@ -160,25 +160,25 @@ namespace DraveTra.QuaviRen
                         switch (item)
                         {
                             case "Client":
-                                GKJvBybeFF.ForeColor = Color.DarkGreen;
+                                labelPage4CStatus1.ForeColor = Color.DarkGreen;
                                 break;
                             case "Vendor":
-                                Y8uvRE8fkP.ForeColor = Color.DarkGreen;
+                                labelPage4CStatus2.ForeColor = Color.DarkGreen;
                                 break;
                             case "Map":
-                                A1xv6BuGVo.ForeColor = Color.DarkGreen;
+                                labelPage4CStatus3.ForeColor = Color.DarkGreen;
                                 break;
                             case "Block":
-                                RPjvd44QZG.ForeColor = Color.DarkGreen;
+                                labelPage4CStatus4.ForeColor = Color.DarkGreen;
                                 break;
                             case "Standard":
-                                OFJvEisTJc.ForeColor = Color.DarkGreen;
+                                labelPage4CStatus5.ForeColor = Color.DarkGreen;
                                 break;
                         }
                     }
 
 
-                    command = new OdbcCommand("SELECT * FROM " + this.HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData, conn);
+                    command = new OdbcCommand("SELECT * FROM " + this._quaviRen.getoptions.TABLE_Translate_GroupsData, conn);
 
                     reader = command.ExecuteReader();
                     DataTable table4 = new DataTable();
@@ -196,19 +196,19 @@ namespace DraveTra.QuaviRen
                         switch (item)
                         {
                             case "Client":
-                                vEJvgHQULp.ForeColor = Color.DarkGreen;
+                                labelPage4DStatus1.ForeColor = Color.DarkGreen;
                                 break;
                             case "Vendor":
-                                h9rvWohj1d.ForeColor = Color.DarkGreen;
+                                labelPage4DStatus2.ForeColor = Color.DarkGreen;
                                 break;
                             case "Map":
-                                UOWvNyeOKR.ForeColor = Color.DarkGreen;
+                                labelPage4DStatus3.ForeColor = Color.DarkGreen;
                                 break;
                             case "Block":
-                                l96vSQ4amJ.ForeColor = Color.DarkGreen;
+                                labelPage4DStatus4.ForeColor = Color.DarkGreen;
                                 break;
                             case "Standard":
-                                lI9vVJvOna.ForeColor = Color.DarkGreen;
+                                labelPage4DStatus5.ForeColor = Color.DarkGreen;
                                 break;
                         }
                     }
@@ -220,122 +220,122 @@ namespace DraveTra.QuaviRen
                     {
                         // Users can add rows only when the "Standard" marker is also present.
                         if (haV50S7BRw.Contains("Standard"))
-                            pXJ3uMD7gV.AllowUserToAddRows = true;
+                            gridPage4D.AllowUserToAddRows = true;
                         else
-                            pXJ3uMD7gV.AllowUserToAddRows = false;
+                            gridPage4D.AllowUserToAddRows = false;
 
-                        pXJ3uMD7gV.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
-                        pXJ3uMD7gV.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None;
-                        pXJ3uMD7gV.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None;
-                        pXJ3uMD7gV.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing;
-                        pXJ3uMD7gV.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing;
+                        gridPage4D.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
+                        gridPage4D.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None;
+                        gridPage4D.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None;
+                        gridPage4D.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing;
+                        gridPage4D.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing;
 
-                        command = new OdbcCommand("select count(Setting) AS [Count] FROM " + this.HDa5ooNnNw.getoptions.TABLE_Translate_Data, conn);
+                        command = new OdbcCommand("select count(Setting) AS [Count] FROM " + this._quaviRen.getoptions.TABLE_Translate_Data, conn);
 
                         int count = Convert.ToInt32(command.ExecuteScalar());
                         // The table counts as correct only when count(Setting) returns exactly 1.
                         // Both 0 and 2 or more lead to the "incorrect" branch.
                         if (count == 1)
                         {
-                            jcy3bA1LVL.Enabled = false;
-                            pXJ3uMD7gV.Enabled = true;
+                            buttonPage4A.Enabled = false;
+                            gridPage4D.Enabled = true;
                             // Rows whose Client is 'PWLOCK' are dropped by the query. Any row
                             // whose Setting is "pwlock", in any case, is also skipped below.
-                            command = new OdbcCommand("SELECT * FROM " + this.HDa5ooNnNw.getoptions.TABLE_Translate_Data + " where Client <> 'PWLOCK' Order By SettingID ASC", conn);
+                            command = new OdbcCommand("SELECT * FROM " + this._quaviRen.getoptions.TABLE_Translate_Data + " where Client <> 'PWLOCK' Order By SettingID ASC", conn);
                             reader = command.ExecuteReader();
                             table = new DataTable();
                             table.Load(reader);
 
-                            pXJ3uMD7gV.Rows.Clear();
+                            gridPage4D.Rows.Clear();
 
                             foreach (DataRow row in table.Rows)
                             {
                                 string temp = row["Setting"].ToString();
                                 if (temp.ToLower() != "pwlock")
                                 {
-                                    int n = pXJ3uMD7gV.Rows.Add(new object[] { temp });
+                                    int n = gridPage4D.Rows.Add(new object[] { temp });
                                     // Loaded rows are read-only. Only a row the user adds can be
                                     // edited.
-                                    pXJ3uMD7gV.Rows[n].ReadOnly = true;
+                                    gridPage4D.Rows[n].ReadOnly = true;
                                 }
                             }
                             // This shows the row count minus one, so 5 loaded rows display as 4
                             // and an empty result displays as -1.
-                            oSl3eJgZh5.Text = (table.Rows.Count -1).ToString();
+                            labelPage4A.Text = (table.Rows.Count -1).ToString();
 
                            
-                            command = new OdbcCommand("select count(Setting) AS [Count] FROM " + this.HDa5ooNnNw.getoptions.TABLE_Translate_Data, conn);
+                            command = new OdbcCommand("select count(Setting) AS [Count] FROM " + this._quaviRen.getoptions.TABLE_Translate_Data, conn);
                           
                             // This repeats the count query above on the same connection. With no
                             // change in between, it shows the same value, which is 1 on this
                             // branch.
                             count = Convert.ToInt32(command.ExecuteScalar());
-                            rVf3T8ZOYP.Text = count.ToString();
-                            Uyx3GmXLdL.Text = "Available";
-                            Uyx3GmXLdL.ForeColor = Color.Green;
+                            labelPage4B.Text = count.ToString();
+                            labelPage4AResult.Text = "Available";
+                            labelPage4AResult.ForeColor = Color.Green;
                         }
                         else
                         {
-                            jcy3bA1LVL.Enabled = true;
-                            pXJ3uMD7gV.Enabled = false;
-                            Uyx3GmXLdL.Text = "Table '" + HDa5ooNnNw.getoptions.TABLE_Translate_Data + "' is incorrect!";
-                            Uyx3GmXLdL.ForeColor = Color.Red;
+                            buttonPage4A.Enabled = true;
+                            gridPage4D.Enabled = false;
+                            labelPage4AResult.Text = "Table '" + _quaviRen.getoptions.TABLE_Translate_Data + "' is incorrect!";
+                            labelPage4AResult.ForeColor = Color.Red;
                         }
                     }
                     else
                     {
-                        jcy3bA1LVL.Enabled = true;
+                        buttonPage4A.Enabled = true;
                     }
                     // The layer-link table check also keys on its own "Client" marker and counts
                     // the Setting column.
                     if (GPN5iNnaOs.Contains("Client"))
                     {
-                        command = new OdbcCommand("select count(Setting) AS [Count] FROM " + this.HDa5ooNnNw.getoptions.TABLE_Translate_LayerLink, conn);
+                        command = new OdbcCommand("select count(Setting) AS [Count] FROM " + this._quaviRen.getoptions.TABLE_Translate_LayerLink, conn);
                         int count = Convert.ToInt32(command.ExecuteScalar());
                         if (count == 1)
                         {
-                            INI3JrYSWS.Enabled = false;
-                            command = new OdbcCommand("select count(Setting) AS [Count] FROM " + this.HDa5ooNnNw.getoptions.TABLE_Translate_LayerLink, conn);
+                            buttonPage4C.Enabled = false;
+                            command = new OdbcCommand("select count(Setting) AS [Count] FROM " + this._quaviRen.getoptions.TABLE_Translate_LayerLink, conn);
                             count = Convert.ToInt32(command.ExecuteScalar());
-                            b623yvWiQx.Text = count.ToString();
-                            e0c3KhqR7G.Text = "Available";
-                            e0c3KhqR7G.ForeColor = Color.Green;
+                            labelPage4C1.Text = count.ToString();
+                            labelPage4CResult.Text = "Available";
+                            labelPage4CResult.ForeColor = Color.Green;
                         }
                         else
                         {
-                            INI3JrYSWS.Enabled = true;
-                            e0c3KhqR7G.Text = "Table '" + HDa5ooNnNw.getoptions.TABLE_Translate_LayerLink + "' is incorrect!";
-                            e0c3KhqR7G.ForeColor = Color.Red;
+                            buttonPage4C.Enabled = true;
+                            labelPage4CResult.Text = "Table '" + _quaviRen.getoptions.TABLE_Translate_LayerLink + "' is incorrect!";
+                            labelPage4CResult.ForeColor = Color.Red;
                         }
                     }
                     else
                     {
-                        INI3JrYSWS.Enabled = true;
+                        buttonPage4C.Enabled = true;
                     }
 
                     // The group-data result is also needed further down. It decides whether the
                     // groups grid is filled through a join with this table.
                     if (ip75nkHHUG.Contains("Client"))
                     {
-                        command = new OdbcCommand("select count(Setting) AS [Count] FROM " + this.HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData, conn);
+                        command = new OdbcCommand("select count(Setting) AS [Count] FROM " + this._quaviRen.getoptions.TABLE_Translate_GroupsData, conn);
 
                         int count = Convert.ToInt32(command.ExecuteScalar());
                         if (count == 1)
                         {
-                            IWSvatFLjX.Enabled = false;
-                            MFuvhtMXtB.Text = "Available";
-                            MFuvhtMXtB.ForeColor = Color.Green;
+                            buttonPage4D.Enabled = false;
+                            labelPage4DResult.Text = "Available";
+                            labelPage4DResult.ForeColor = Color.Green;
                         }
                         else
                         {
-                            IWSvatFLjX.Enabled = true;
-                            MFuvhtMXtB.Text = "Table '" + HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData + "' is incorrect!";
-                            MFuvhtMXtB.ForeColor = Color.Red;
+                            buttonPage4D.Enabled = true;
+                            labelPage4DResult.Text = "Table '" + _quaviRen.getoptions.TABLE_Translate_GroupsData + "' is incorrect!";
+                            labelPage4DResult.ForeColor = Color.Red;
                         }
                     }
                     else
                     {
-                        IWSvatFLjX.Enabled = true;
+                        buttonPage4D.Enabled = true;
                     }
 
                     // The groups table is checked only when its own "Client" marker exists. Rows
@@ -343,80 +343,80 @@ namespace DraveTra.QuaviRen
                     if (hWO5feCaZC.Contains("Client"))
                     {
                         if (hWO5feCaZC.Contains("Vendor"))
-                            nmsvyHTYwb.AllowUserToAddRows = true;
+                            gridPage4B.AllowUserToAddRows = true;
                         else
-                            nmsvyHTYwb.AllowUserToAddRows = false;
+                            gridPage4B.AllowUserToAddRows = false;
 
 
-                        nmsvyHTYwb.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
-                        nmsvyHTYwb.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None;
-                        nmsvyHTYwb.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None;
-                        nmsvyHTYwb.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing;
-                        nmsvyHTYwb.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing;
+                        gridPage4B.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
+                        gridPage4B.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None;
+                        gridPage4B.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None;
+                        gridPage4B.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing;
+                        gridPage4B.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing;
 
 
-                        command = new OdbcCommand("select count(Setting) AS [Count] FROM " + this.HDa5ooNnNw.getoptions.TABLE_Translate_Groups, conn);
+                        command = new OdbcCommand("select count(Setting) AS [Count] FROM " + this._quaviRen.getoptions.TABLE_Translate_Groups, conn);
 
                         int count = Convert.ToInt32(command.ExecuteScalar());
                         if (count == 1)
                         {
-                            tSovuhwR3X.Enabled = false;
-                            nmsvyHTYwb.Enabled = true;
+                            buttonPage4B.Enabled = false;
+                            gridPage4B.Enabled = true;
 
                             // When group-data has a "Client" marker, the groups grid is filled
                             // from a join on KeyField grouped by BlockType. Otherwise it lists
                             // Name from the groups table alone.
                             if (ip75nkHHUG.Contains("Client"))
                             {
-                                command = new OdbcCommand("select B.BlockType , Min(B.BlockType) AS [BlockType] FROM " + this.HDa5ooNnNw.getoptions.TABLE_Translate_Groups + " A, " + this.HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData + " B WHERE A.KeyField = B.KeyField GROUP BY B.BlockType", conn);
+                                command = new OdbcCommand("select B.BlockType , Min(B.BlockType) AS [BlockType] FROM " + this._quaviRen.getoptions.TABLE_Translate_Groups + " A, " + this._quaviRen.getoptions.TABLE_Translate_GroupsData + " B WHERE A.KeyField = B.KeyField GROUP BY B.BlockType", conn);
                                 reader = command.ExecuteReader();
                                 table = new DataTable();
                                 table.Load(reader);
 
                                 // Rows are cleared before refilling, so calling this method again
                                 // does not duplicate entries.
-                                nmsvyHTYwb.Rows.Clear();
+                                gridPage4B.Rows.Clear();
 
                                 foreach (DataRow row in table.Rows)
                                 {
-                                    int n = nmsvyHTYwb.Rows.Add(new object[] { row["Name"].ToString(), row["BlockType"].ToString() });
-                                    nmsvyHTYwb.Rows[n].ReadOnly = true;
+                                    int n = gridPage4B.Rows.Add(new object[] { row["Name"].ToString(), row["BlockType"].ToString() });
+                                    gridPage4B.Rows[n].ReadOnly = true;
                                 }
                             }
                             else
                             {
-                                command = new OdbcCommand("select Name AS [Name] FROM " + this.HDa5ooNnNw.getoptions.TABLE_Translate_Groups, conn);
+                                command = new OdbcCommand("select Name AS [Name] FROM " + this._quaviRen.getoptions.TABLE_Translate_Groups, conn);
                                 reader = command.ExecuteReader();
                                 table = new DataTable();
                                 table.Load(reader);
 
-                                nmsvyHTYwb.Rows.Clear();
+                                gridPage4B.Rows.Clear();
 
                                 foreach (DataRow row in table.Rows)
                                 {
-                                    int n = nmsvyHTYwb.Rows.Add(new object[] { row["Name"].ToString() });
-                                    nmsvyHTYwb.Rows[n].ReadOnly = true;
+                                    int n = gridPage4B.Rows.Add(new object[] { row["Name"].ToString() });
+                                    gridPage4B.Rows[n].ReadOnly = true;
                                 }
                             }
 
-                            wjnvrFx7KM.Text = "Available";
-                            wjnvrFx7KM.ForeColor = Color.Green;
+                            labelPage4BResult.Text = "Available";
+                            labelPage4BResult.ForeColor = Color.Green;
                         }
                         else
                         {
-                            tSovuhwR3X.Enabled = true;
-                            nmsvyHTYwb.Enabled = false;
+                            buttonPage4B.Enabled = true;
+                            gridPage4B.Enabled = false;
 
 
-                            wjnvrFx7KM.Text = "Table '" + HDa5ooNnNw.getoptions.TABLE_Translate_Groups + "' is incorrect!";
-                            wjnvrFx7KM.ForeColor = Color.Red;
+                            labelPage4BResult.Text = "Table '" + _quaviRen.getoptions.TABLE_Translate_Groups + "' is incorrect!";
+                            labelPage4BResult.ForeColor = Color.Red;
                         }
                     }
                     else
                     {
                         // If the "Client" marker is missing, only this button is enabled. The grid
                         // and the status label keep their earlier state.
-                        tSovuhwR3X.Enabled = true;
+                        buttonPage4B.Enabled = true;
                     }
                 }
             }
@@ -434,11 +434,11 @@ namespace DraveTra.QuaviRen
                 string driverName = "ODBC Driver";
                 // An empty stored DSN falls back to the name "Access". Any other stored name is
                 // reused, so a second run overwrites the same DSN entry.
-                string lastDSNvalue = HDa5ooNnNw.getoptions.sDSN != "" ? HDa5ooNnNw.getoptions.sDSN : "Access";
+                string lastDSNvalue = _quaviRen.getoptions.sDSN != "" ? _quaviRen.getoptions.sDSN : "Access";
                 // A server must be selected first, because a SelectedIndex of -1 makes the Items
                 // indexer throw.
-                string server = BOw3fDUWjU.Items[BOw3fDUWjU.SelectedIndex].ToString();
-                string DB = Lgu5Ev7UJ9;
+                string server = comboBoxPage3.Items[comboBoxPage3.SelectedIndex].ToString();
+                string DB = _WorkingDBName;
                 string Authentication = "Windows Authentication";
                 bool connectionPooling = false;
                 // The driver path comes from the machine-wide ODBCINST.INI key. If that key cannot
@@ -464,16 +464,16 @@ namespace DraveTra.QuaviRen
                 key4.SetValue("Server", (object)server);
                 key4.SetValue("Trusted_Connection", (object)Authentication);
                 key4.SetValue("Driver", (object)odbcPath);
-                key4.SetValue("Username", (object)qYZ5dKLFjS);
+                key4.SetValue("Username", (object)_userName);
                 key4.SetValue("Database", (object)DB);
                 key4.SetValue("Server", (object)server);
-                key4.SetValue("User", (object)qYZ5dKLFjS);
+                key4.SetValue("User", (object)_userName);
                 // connectionPooling is fixed to false above, so this always stores "No".
                 key4.SetValue("Pooling", (object)(connectionPooling ? "Yes" : "No"));
             
                 // This string is built like the one in connectioncheck, so the DSN that passes
                 // here is the same one connectioncheck will open later.
-                string connStr = "DSN=" + lastDSNvalue + ";UID=" + qYZ5dKLFjS + ";PWD=" + wpa5Buiyha;
+                string connStr = "DSN=" + lastDSNvalue + ";UID=" + _userName + ";PWD=" + _password;
                 using (OdbcConnection conn = new System.Data.Odbc.OdbcConnection(connStr))
                 {
                     try
@@ -481,37 +481,37 @@ namespace DraveTra.QuaviRen
                         conn.Open();
                         if (!(conn.State == ConnectionState.Open))
                         {
-                            HvS33VArIG.Text = "Access Failed";
-                            HvS33VArIG.ForeColor = Color.Red;
+                            labelPage2Line3.Text = "Access Failed";
+                            labelPage2Line3.ForeColor = Color.Red;
                             return;
                         }
                     }
                     catch
                     {
-                        HvS33VArIG.Text = "Access Failed";
-                        HvS33VArIG.ForeColor = Color.Red;
+                        labelPage2Line3.Text = "Access Failed";
+                        labelPage2Line3.ForeColor = Color.Red;
                         return ;
                     }
                 }
                 // This is set only after a successful open, so connectioncheck never builds its
                 // string from a DSN that failed here.
-                Bm856x1DnH = lastDSNvalue;
-                nsf3UF0SJb.Text = "Connection Passed";
-                nsf3UF0SJb.ForeColor = Color.Green;
+                _selectedDSNName = lastDSNvalue;
+                labelPage3Line8.Text = "Connection Passed";
+                labelPage3Line8.ForeColor = Color.Green;
                 // This clears any earlier "Access Failed" text so only the "Connection Passed"
                 // status is shown.
-                HvS33VArIG.Text = "";
-                HvS33VArIG.ForeColor = Color.Black;
-                this.HDa5ooNnNw.getoptions.sUserName = qYZ5dKLFjS;
-                this.HDa5ooNnNw.getoptions.sPassword = wpa5Buiyha;
-                this.HDa5ooNnNw.getoptions.sDatabaseType = "ODBC";
-                this.HDa5ooNnNw.getoptions.sDSN = lastDSNvalue;
+                labelPage2Line3.Text = "";
+                labelPage2Line3.ForeColor = Color.Black;
+                this._quaviRen.getoptions.sUserName = _userName;
+                this._quaviRen.getoptions.sPassword = _password;
+                this._quaviRen.getoptions.sDatabaseType = "ODBC";
+                this._quaviRen.getoptions.sDSN = lastDSNvalue;
                 // Settings are persisted only once the test connection has succeeded.
-                this.HDa5ooNnNw.getoptions.writesettings();
+                this._quaviRen.getoptions.writesettings();
 
-                zth3Cxpiur.Enabled = true;
-                gQl3lqQFSD.Enabled = false;
-                Pdk3Rq9GTW.Enabled = false;
+                buttonPage3.Enabled = true;
+                buttonPage3B.Enabled = false;
+                buttonPage3A.Enabled = false;
             }
     }
 }

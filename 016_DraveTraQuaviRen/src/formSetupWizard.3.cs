@@ -22,30 +22,30 @@ namespace DraveTra.QuaviRen
         {
             if (Obe5tlm6ZC)
             {
-                if (nmsvyHTYwb.Rows[e.RowIndex] == null)
+                if (gridPage4B.Rows[e.RowIndex] == null)
                 {
-                    nmsvyHTYwb.Rows[e.RowIndex].ErrorText = "";
+                    gridPage4B.Rows[e.RowIndex].ErrorText = "";
                     Obe5tlm6ZC = false;
-                    nmsvyHTYwb.EndEdit();
+                    gridPage4B.EndEdit();
                     // Clearing the flag and ending the edit before RemoveAt means the removal
                     // cannot re-enter this handler with the flag still raised.
-                    nmsvyHTYwb.Rows.RemoveAt(e.RowIndex);
+                    gridPage4B.Rows.RemoveAt(e.RowIndex);
                 }
-                else if (nmsvyHTYwb.Rows[e.RowIndex].Cells[0].Value == null)
+                else if (gridPage4B.Rows[e.RowIndex].Cells[0].Value == null)
                 {
-                    nmsvyHTYwb.Rows[e.RowIndex].ErrorText = "";
+                    gridPage4B.Rows[e.RowIndex].ErrorText = "";
                     Obe5tlm6ZC = false;
-                    nmsvyHTYwb.EndEdit();
-                    nmsvyHTYwb.Rows.RemoveAt(e.RowIndex);
+                    gridPage4B.EndEdit();
+                    gridPage4B.Rows.RemoveAt(e.RowIndex);
                 }
                 else
                 {
-                    nmsvyHTYwb.Rows[e.RowIndex].ErrorText = "";
-                    string groupName = nmsvyHTYwb.Rows[e.RowIndex].Cells[0].Value?.ToString();
+                    gridPage4B.Rows[e.RowIndex].ErrorText = "";
+                    string groupName = gridPage4B.Rows[e.RowIndex].Cells[0].Value?.ToString();
                     using (OdbcConnection dbcon = new OdbcConnection(sZl5RyYUQ2))
                     {
                         try { dbcon.Open(); }
-                        catch { Uyx3GmXLdL.Text = "Datenverbindungsfehler!"; Uyx3GmXLdL.ForeColor = Color.Red; return; }
+                        catch { labelPage4AResult.Text = "Datenverbindungsfehler!"; labelPage4AResult.ForeColor = Color.Red; return; }
                         if (dbcon.State == ConnectionState.Open)
                         {
                             // Names are written only when hWO5feCaZC lists both WorksID and
@@ -56,7 +56,7 @@ namespace DraveTra.QuaviRen
                                 // The table name comes from settings and is put into the SQL text.
                                 // The group name is always passed as a positional ODBC parameter,
                                 // so the "@GroupName" label does not matter.
-                                OdbcCommand odbcCom = new OdbcCommand(string.Format("SELECT COUNT(*) FROM {0} WHERE GroupName = ?;", HDa5ooNnNw.getoptions.TABLE_Translate_Groups), dbcon);
+                                OdbcCommand odbcCom = new OdbcCommand(string.Format("SELECT COUNT(*) FROM {0} WHERE GroupName = ?;", _quaviRen.getoptions.TABLE_Translate_Groups), dbcon);
                                 odbcCom.Parameters.AddWithValue("@GroupName", groupName);
                                 int iResult = Convert.ToInt32(odbcCom.ExecuteScalar());
                                 // A count of 0 means the name is new and can be inserted. Any
@@ -64,7 +64,7 @@ namespace DraveTra.QuaviRen
                                 // duplicate is not added twice.
                                 if (iResult == 0)
                                 {
-                                    odbcCom = new OdbcCommand(string.Format("INSERT INTO {0} (GroupName) VALUES(?);", HDa5ooNnNw.getoptions.TABLE_Translate_Groups), dbcon);
+                                    odbcCom = new OdbcCommand(string.Format("INSERT INTO {0} (GroupName) VALUES(?);", _quaviRen.getoptions.TABLE_Translate_Groups), dbcon);
                                     odbcCom.Parameters.AddWithValue("@GroupName", groupName);
                                     odbcCom.ExecuteNonQuery();
 
@@ -72,17 +72,17 @@ namespace DraveTra.QuaviRen
                                     // Exactly 1 is taken as success. With 0 or more than 1, the
                                     // user sees the "Kein Eintrag" message and no dictionary entry
                                     // is made.
-                                    odbcCom = new OdbcCommand(string.Format("SELECT COUNT(*) FROM {0} WHERE GroupName = ?;", HDa5ooNnNw.getoptions.TABLE_Translate_Groups), dbcon);
+                                    odbcCom = new OdbcCommand(string.Format("SELECT COUNT(*) FROM {0} WHERE GroupName = ?;", _quaviRen.getoptions.TABLE_Translate_Groups), dbcon);
                                     odbcCom.Parameters.AddWithValue("@GroupName", groupName);
                                     iResult = Convert.ToInt32(odbcCom.ExecuteScalar());
                                     if (iResult == 1)
                                     {
-                                        Uyx3GmXLdL.Text = "Eintrag für '" + nmsvyHTYwb.Rows[e.RowIndex].Cells[0].Value?.ToString() + "' gefunden";
-                                        Uyx3GmXLdL.ForeColor = Color.Green;
+                                        labelPage4AResult.Text = "Eintrag für '" + gridPage4B.Rows[e.RowIndex].Cells[0].Value?.ToString() + "' gefunden";
+                                        labelPage4AResult.ForeColor = Color.Green;
 
-                                        jcy3bA1LVL.Enabled = false;
+                                        buttonPage4A.Enabled = false;
 
-                                        odbcCom = new OdbcCommand(string.Format("SELECT * FROM {0} WHERE GroupName = ?;", HDa5ooNnNw.getoptions.TABLE_Translate_Groups), dbcon);
+                                        odbcCom = new OdbcCommand(string.Format("SELECT * FROM {0} WHERE GroupName = ?;", _quaviRen.getoptions.TABLE_Translate_Groups), dbcon);
                                         odbcCom.Parameters.AddWithValue("@GroupName", groupName);
                                         // ExecuteScalar returns the first column of the first row,
                                         // so the value taken from SELECT * depends on the column
@@ -92,20 +92,20 @@ namespace DraveTra.QuaviRen
                                         // handlers look a group up by element 1, so the name must
                                         // stay in that slot. Dictionary.Add throws if the key is
                                         // already present.
-                                        HDa5ooNnNw.ODBC.DictTranslateGroups.Add(i, new object[] { i, nmsvyHTYwb.Rows[e.RowIndex].Cells[0].Value, "" });
+                                        _quaviRen.ODBC.DictTranslateGroups.Add(i, new object[] { i, gridPage4B.Rows[e.RowIndex].Cells[0].Value, "" });
                                     }
-                                    else { Uyx3GmXLdL.Text = "Kein Eintrag für '" + nmsvyHTYwb.Rows[e.RowIndex].Cells[0].Value?.ToString() + "';"; Uyx3GmXLdL.ForeColor = Color.Red; }
+                                    else { labelPage4AResult.Text = "Kein Eintrag für '" + gridPage4B.Rows[e.RowIndex].Cells[0].Value?.ToString() + "';"; labelPage4AResult.ForeColor = Color.Red; }
 
                                 }
                                 else
                                 {
-                                    nmsvyHTYwb.Rows[e.RowIndex].ErrorText = "";
+                                    gridPage4B.Rows[e.RowIndex].ErrorText = "";
                                     Obe5tlm6ZC = false;
-                                    nmsvyHTYwb.EndEdit();
+                                    gridPage4B.EndEdit();
                                     // The row is removed and the method returns at once, so the
                                     // flag clearing after the using block is not needed on this
                                     // path.
-                                    nmsvyHTYwb.Rows.RemoveAt(e.RowIndex);
+                                    gridPage4B.Rows.RemoveAt(e.RowIndex);
                                     return;
                                 }
                             }
@@ -122,8 +122,8 @@ namespace DraveTra.QuaviRen
         private void OdbcGroupsGrid_RowValidated(object sender, DataGridViewCellEventArgs e)
         {
             Obe5tlm6ZC = false;
-            nmsvyHTYwb.Rows[e.RowIndex].ErrorText = "";
-            nmsvyHTYwb.Rows[e.RowIndex].ReadOnly = true;
+            gridPage4B.Rows[e.RowIndex].ErrorText = "";
+            gridPage4B.Rows[e.RowIndex].ReadOnly = true;
         }
         /// <summary>
         /// Deletes the group and its data rows from the ODBC tables before the grid removes the
@@ -135,21 +135,21 @@ namespace DraveTra.QuaviRen
             using (OdbcConnection dbcon = new OdbcConnection(sZl5RyYUQ2))
             {
                 try { dbcon.Open(); }
-                catch { Uyx3GmXLdL.Text = "Datenverbindungsfehler!"; Uyx3GmXLdL.ForeColor = Color.Red; return; }
+                catch { labelPage4AResult.Text = "Datenverbindungsfehler!"; labelPage4AResult.ForeColor = Color.Red; return; }
                 if (dbcon.State == ConnectionState.Open)
                 {
                     if (hWO5feCaZC.Contains("ObjectName"))
                     {
                         // FirstOrDefault on a dictionary gives a default pair when no name
                         // matches, so i is then 0 and the deletes target GroupIndex 0.
-                        int i = HDa5ooNnNw.ODBC.DictTranslateGroups.FirstOrDefault(group => group.Value[1].ToString() == e.Row.Cells[0].Value.ToString()).Key;
+                        int i = _quaviRen.ODBC.DictTranslateGroups.FirstOrDefault(group => group.Value[1].ToString() == e.Row.Cells[0].Value.ToString()).Key;
                         OdbcCommand odbcCom;
 
                         // In this handler the group row is deleted before its data rows.
-                        odbcCom = new OdbcCommand(string.Format("DELETE FROM {0} WHERE GroupIndex = '{1}';", HDa5ooNnNw.getoptions.TABLE_Translate_Groups, i), dbcon);
+                        odbcCom = new OdbcCommand(string.Format("DELETE FROM {0} WHERE GroupIndex = '{1}';", _quaviRen.getoptions.TABLE_Translate_Groups, i), dbcon);
                         odbcCom.ExecuteNonQuery();
 
-                        odbcCom = new OdbcCommand(string.Format("DELETE FROM {0} WHERE GroupIndex = '{1}';", HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData, i), dbcon);
+                        odbcCom = new OdbcCommand(string.Format("DELETE FROM {0} WHERE GroupIndex = '{1}';", _quaviRen.getoptions.TABLE_Translate_GroupsData, i), dbcon);
                         odbcCom.ExecuteNonQuery();
                     }
                 }
@@ -170,13 +170,13 @@ namespace DraveTra.QuaviRen
                 if (e.FormattedValue.ToString() == "")
                 {
                     e.Cancel = true;
-                    u5YveTkZAi.Rows[e.RowIndex].ErrorText = "Bitte einen gültigen TEXT eingeben!";
+                    gridPage6B.Rows[e.RowIndex].ErrorText = "Bitte einen gültigen TEXT eingeben!";
                 }
                 else
                 {
                     // FailIfMissing=True makes opening fail when the database file does not exist,
                     // instead of creating an empty one.
-                    string sSQLString = "Data Source=" + HDa5ooNnNw.getoptions.sSqliteDBPath + ";Pooling=True;FailIfMissing=True";
+                    string sSQLString = "Data Source=" + _quaviRen.getoptions.sSqliteDBPath + ";Pooling=True;FailIfMissing=True";
                     // All SQLite access in this form runs under SQLiteConMgr.instanceLock, so only
                     // one connection opened here runs at a time.
                     lock (SQLiteConMgr.instanceLock)
@@ -190,12 +190,12 @@ namespace DraveTra.QuaviRen
                                     DbCommand sqliteCmd; sqliteCmd = sqliteCon.CreateCommand(); sqliteCmd.CommandText = "SELECT COUNT(*) FROM Translate_Groups WHERE GroupName = @GroupName;"; AddParameter(sqliteCmd, "@GroupName", e.FormattedValue.ToString()); int iResult = Convert.ToInt32(sqliteCmd.ExecuteScalar());
                                     // A name already stored once cancels the edit and keeps the
                                     // cell open with an error text.
-                                    if (iResult == 1) { e.Cancel = true; u5YveTkZAi.Rows[e.RowIndex].ErrorText = "Dieser Eintrag existiert bereits!"; return; }
+                                    if (iResult == 1) { e.Cancel = true; gridPage6B.Rows[e.RowIndex].ErrorText = "Dieser Eintrag existiert bereits!"; return; }
                                 }
                                 sqliteCon.Dispose();
                             }
                         }
-                        catch { wZFv5DSNuf.Text = "Datenverbindungsfehler!"; wZFv5DSNuf.ForeColor = Color.Red; u5YveTkZAi.EndEdit(); Obe5tlm6ZC = false; return; }
+                        catch { labelPage6BResult.Text = "Datenverbindungsfehler!"; labelPage6BResult.ForeColor = Color.Red; gridPage6B.EndEdit(); Obe5tlm6ZC = false; return; }
                         finally { GC.Collect(); GC.WaitForPendingFinalizers(); }
                     }
                 }
@@ -209,25 +209,25 @@ namespace DraveTra.QuaviRen
         {
             if (Obe5tlm6ZC)
             {
-                if (u5YveTkZAi.Rows[e.RowIndex] == null)
+                if (gridPage6B.Rows[e.RowIndex] == null)
                 {
-                    u5YveTkZAi.Rows[e.RowIndex].ErrorText = "";
+                    gridPage6B.Rows[e.RowIndex].ErrorText = "";
                     Obe5tlm6ZC = false;
-                    u5YveTkZAi.EndEdit();
-                    u5YveTkZAi.Rows.RemoveAt(e.RowIndex);
+                    gridPage6B.EndEdit();
+                    gridPage6B.Rows.RemoveAt(e.RowIndex);
                 }
-                else if (u5YveTkZAi.Rows[e.RowIndex].Cells[0].Value == null)
+                else if (gridPage6B.Rows[e.RowIndex].Cells[0].Value == null)
                 {
-                    u5YveTkZAi.Rows[e.RowIndex].ErrorText = "";
+                    gridPage6B.Rows[e.RowIndex].ErrorText = "";
                     Obe5tlm6ZC = false;
-                    u5YveTkZAi.EndEdit();
-                    u5YveTkZAi.Rows.RemoveAt(e.RowIndex);
+                    gridPage6B.EndEdit();
+                    gridPage6B.Rows.RemoveAt(e.RowIndex);
                 }
                 else
                 {
-                    u5YveTkZAi.Rows[e.RowIndex].ErrorText = "";
-                    string groupName = u5YveTkZAi.Rows[e.RowIndex].Cells[0].Value?.ToString();
-                    string sSQLString = "Data Source=" + HDa5ooNnNw.getoptions.sSqliteDBPath + ";Pooling=True;FailIfMissing=True";
+                    gridPage6B.Rows[e.RowIndex].ErrorText = "";
+                    string groupName = gridPage6B.Rows[e.RowIndex].Cells[0].Value?.ToString();
+                    string sSQLString = "Data Source=" + _quaviRen.getoptions.sSqliteDBPath + ";Pooling=True;FailIfMissing=True";
                     lock (SQLiteConMgr.instanceLock)
                     {
                         try
@@ -245,30 +245,30 @@ namespace DraveTra.QuaviRen
                                         sqliteCmd = sqliteCon.CreateCommand(); sqliteCmd.CommandText = "SELECT COUNT(*) FROM Translate_Groups WHERE GroupName = @GroupName;"; AddParameter(sqliteCmd, "@GroupName", groupName); iResult = Convert.ToInt32(sqliteCmd.ExecuteScalar());
                                         if (iResult == 1)
                                         {
-                                            wZFv5DSNuf.Text = "Eintrag für '" + u5YveTkZAi.Rows[e.RowIndex].Cells[0].Value?.ToString() + "' gefunden"; wZFv5DSNuf.ForeColor = Color.Green;
+                                            labelPage6BResult.Text = "Eintrag für '" + gridPage6B.Rows[e.RowIndex].Cells[0].Value?.ToString() + "' gefunden"; labelPage6BResult.ForeColor = Color.Green;
 
-                                            d8qv4ZDtGS.Enabled = false;
+                                            buttonPage6D1.Enabled = false;
 
                                             // Unlike the ODBC path, the key is read explicitly
                                             // from the GroupIndex column.
                                             sqliteCmd = sqliteCon.CreateCommand(); sqliteCmd.CommandText = "SELECT GroupIndex FROM Translate_Groups WHERE GroupName = @GroupName;"; AddParameter(sqliteCmd, "@GroupName", groupName); int i = Convert.ToInt32(sqliteCmd.ExecuteScalar());
-                                            HDa5ooNnNw.ODBC.DictTranslateGroups.Add(i, new object[] { i, u5YveTkZAi.Rows[e.RowIndex].Cells[0].Value, "" });
+                                            _quaviRen.ODBC.DictTranslateGroups.Add(i, new object[] { i, gridPage6B.Rows[e.RowIndex].Cells[0].Value, "" });
                                         }
-                                        else { wZFv5DSNuf.Text = "Kein Eintrag für '" + u5YveTkZAi.Rows[e.RowIndex].Cells[0].Value?.ToString() + "';"; wZFv5DSNuf.ForeColor = Color.Red; }
+                                        else { labelPage6BResult.Text = "Kein Eintrag für '" + gridPage6B.Rows[e.RowIndex].Cells[0].Value?.ToString() + "';"; labelPage6BResult.ForeColor = Color.Red; }
                                     }
                                     else
                                     {
-                                        u5YveTkZAi.Rows[e.RowIndex].ErrorText = "";
+                                        gridPage6B.Rows[e.RowIndex].ErrorText = "";
                                         Obe5tlm6ZC = false;
-                                        u5YveTkZAi.EndEdit();
-                                        u5YveTkZAi.Rows.RemoveAt(e.RowIndex);
+                                        gridPage6B.EndEdit();
+                                        gridPage6B.Rows.RemoveAt(e.RowIndex);
                                         return;
                                     }
                                 }
                                 sqliteCon.Dispose();
                             }
                         }
-                        catch { wZFv5DSNuf.Text = "Datenverbindungsfehler!"; wZFv5DSNuf.ForeColor = Color.Red; return; }
+                        catch { labelPage6BResult.Text = "Datenverbindungsfehler!"; labelPage6BResult.ForeColor = Color.Red; return; }
                         finally { Obe5tlm6ZC = false; GC.Collect(); GC.WaitForPendingFinalizers(); }
                     }
                 }
@@ -277,8 +277,8 @@ namespace DraveTra.QuaviRen
         private void SqliteGroupsGrid_RowValidated(object sender, DataGridViewCellEventArgs e)
         {
             Obe5tlm6ZC = false;
-            u5YveTkZAi.Rows[e.RowIndex].ErrorText = "";
-            u5YveTkZAi.Rows[e.RowIndex].ReadOnly = true;
+            gridPage6B.Rows[e.RowIndex].ErrorText = "";
+            gridPage6B.Rows[e.RowIndex].ReadOnly = true;
         }
         /// <summary>
         /// In SQLite the data rows are deleted first and the group row second, both keyed by the
@@ -287,7 +287,7 @@ namespace DraveTra.QuaviRen
         private void SqliteGroupsGrid_UserDeletingRow(object sender, DataGridViewRowCancelEventArgs e)
         {
             if (e.Row.Cells[0].Value == null) return;
-            string sSQLString = "Data Source=" + HDa5ooNnNw.getoptions.sSqliteDBPath + ";Pooling=True;FailIfMissing=True";
+            string sSQLString = "Data Source=" + _quaviRen.getoptions.sSqliteDBPath + ";Pooling=True;FailIfMissing=True";
             lock (SQLiteConMgr.instanceLock)
             {
                 try
@@ -298,7 +298,7 @@ namespace DraveTra.QuaviRen
                         {
                             // When no dictionary entry has this name, index is 0 and the deletes
                             // target GroupIndex 0.
-                            var index = HDa5ooNnNw.ODBC.DictTranslateGroups.FirstOrDefault(group => group.Value[1].ToString() == e.Row.Cells[0].Value.ToString()).Key;
+                            var index = _quaviRen.ODBC.DictTranslateGroups.FirstOrDefault(group => group.Value[1].ToString() == e.Row.Cells[0].Value.ToString()).Key;
 
                             DbCommand SQLiteCmd;
                             SQLiteCmd = sqliteCon.CreateCommand(); SQLiteCmd.CommandText = string.Format("DELETE FROM {0} WHERE GroupIndex = '{1}';", "Translate_GroupsData", index); SQLiteCmd.ExecuteNonQuery();
@@ -308,7 +308,7 @@ namespace DraveTra.QuaviRen
                         sqliteCon.Dispose();
                     }
                 }
-                catch { wZFv5DSNuf.Text = "Datenverbindungsfehler!"; wZFv5DSNuf.ForeColor = Color.Red; return; }
+                catch { labelPage6BResult.Text = "Datenverbindungsfehler!"; labelPage6BResult.ForeColor = Color.Red; return; }
                 finally { GC.Collect(); GC.WaitForPendingFinalizers(); }
             }
         }
@@ -319,7 +319,7 @@ namespace DraveTra.QuaviRen
         /// </summary>
         private void CheckSqliteDatabase()
         {
-            string sSQLString = "Data Source=" + HDa5ooNnNw.getoptions.sSqliteDBPath + ";Pooling=True;FailIfMissing=True";
+            string sSQLString = "Data Source=" + _quaviRen.getoptions.sSqliteDBPath + ";Pooling=True;FailIfMissing=True";
             int i;
             lock (SQLiteConMgr.instanceLock)
             {
@@ -330,75 +330,75 @@ namespace DraveTra.QuaviRen
                         sqliteCon.Dispose();
                     }
                 }
-                catch { RXq3anCLXZ.Text = "Datenbankverbindungsfehler!"; RXq3anCLXZ.ForeColor = Color.Red; return; }
+                catch { labelPage6AResult.Text = "Datenbankverbindungsfehler!"; labelPage6AResult.ForeColor = Color.Red; return; }
                 finally { GC.Collect(); GC.WaitForPendingFinalizers(); }
             }
 
-            RXq3anCLXZ.Text = "DB-Verbindung hergestellt"; RXq3anCLXZ.ForeColor = Color.Green; HDa5ooNnNw.getoptions.sDatabaseType = "SQLite"; HDa5ooNnNw.getoptions.writesettings();
+            labelPage6AResult.Text = "DB-Verbindung hergestellt"; labelPage6AResult.ForeColor = Color.Green; _quaviRen.getoptions.sDatabaseType = "SQLite"; _quaviRen.getoptions.writesettings();
 
-            // Y115JSkT9V reports 1 in i when the table check succeeds. The group-creation control
+            // RunScalar reports 1 in i when the table check succeeds. The group-creation control
             // is disabled then and enabled when the table is absent.
-            Y115JSkT9V("Translate_Groups", out i);
+            RunScalar("Translate_Groups", out i);
             if (i == 1)
             {
-                d8qv4ZDtGS.Enabled = false;
-                AU4v3xTeeY.Enabled = true;
-                List<string> groupNames = Iwc5KY9hhl("Translate_Groups", true);
-                y2CvDyMNI8.Text = groupNames.Count.ToString();
+                buttonPage6D1.Enabled = false;
+                gridPage6D.Enabled = true;
+                List<string> groupNames = RunSelectVars("Translate_Groups", true);
+                labelPage6D1.Text = groupNames.Count.ToString();
 
-                Y115JSkT9V("Translate_Groups.GroupIndex", out i);
-                Ip7vXehwn6.Text = i.ToString();
-                wZFv5DSNuf.Text = "Okay";
-                wZFv5DSNuf.ForeColor = Color.Green;
+                RunScalar("Translate_Groups.GroupIndex", out i);
+                labelPage6C1.Text = i.ToString();
+                labelPage6BResult.Text = "Okay";
+                labelPage6BResult.ForeColor = Color.Green;
             }
-            else { d8qv4ZDtGS.Enabled = true; AU4v3xTeeY.Enabled = false; wZFv5DSNuf.Text = "Fehler! - Tabelle in der Datenbank nicht gefunden"; wZFv5DSNuf.ForeColor = Color.Red; }
+            else { buttonPage6D1.Enabled = true; gridPage6D.Enabled = false; labelPage6BResult.Text = "Fehler! - Tabelle in der Datenbank nicht gefunden"; labelPage6BResult.ForeColor = Color.Red; }
 
-            Y115JSkT9V("User", out i);
+            RunScalar("User", out i);
             if (i == 1)
             {
-                Y115JSkT9V("User.UserName", out i);
-                // SFW3rTGI5e gets one less than the value from the column check. The Settings and
+                RunScalar("User.UserName", out i);
+                // labelPage6B gets one less than the value from the column check. The Settings and
                 // FileSettings branches below write to the same label, so the last branch that
                 // succeeds determines what is shown.
-                SFW3rTGI5e.Text = (i - 1).ToString();
-                yPD37Wl05U.Text = "Okay";
-                yPD37Wl05U.ForeColor = Color.Green;
+                labelPage6B.Text = (i - 1).ToString();
+                labelPage6A.Text = "Okay";
+                labelPage6A.ForeColor = Color.Green;
             }
             else
             {
-                XDf3QqSxy9.Enabled = true;
-                yPD37Wl05U.Text = "Fehler!";
-                yPD37Wl05U.ForeColor = Color.Red;
+                buttonPage6D2.Enabled = true;
+                labelPage6A.Text = "Fehler!";
+                labelPage6A.ForeColor = Color.Red;
             }
 
-            Y115JSkT9V("Settings", out i);
+            RunScalar("Settings", out i);
             if (i == 1)
             {
-                Y115JSkT9V("UserSettings.UserName", out i);
-                SFW3rTGI5e.Text = (i - 1).ToString();
-                q3XpjAZMHC.Text = "Okay";
-                q3XpjAZMHC.ForeColor = Color.Green;
+                RunScalar("UserSettings.UserName", out i);
+                labelPage6B.Text = (i - 1).ToString();
+                labelPage6DResult.Text = "Okay";
+                labelPage6DResult.ForeColor = Color.Green;
             }
             else
             {
-                mwfp4NXjBW.Enabled = true;
-                q3XpjAZMHC.Text = "Fehler!";
-                q3XpjAZMHC.ForeColor = Color.Red;
+                buttonPage6C.Enabled = true;
+                labelPage6DResult.Text = "Fehler!";
+                labelPage6DResult.ForeColor = Color.Red;
             }
 
-            Y115JSkT9V("FileSettings", out i);
+            RunScalar("FileSettings", out i);
             if (i == 1)
             {
-                Y115JSkT9V("FileSettings.LastOutPutPath", out i);
-                SFW3rTGI5e.Text = (i - 1).ToString();
-                Vajvzuot6C.Text = "Okay";
-                Vajvzuot6C.ForeColor = Color.Green;
+                RunScalar("FileSettings.LastOutPutPath", out i);
+                labelPage6B.Text = (i - 1).ToString();
+                labelPage6CResult.Text = "Okay";
+                labelPage6CResult.ForeColor = Color.Green;
             }
             else
             {
-                lMnvMkYfES.Enabled = true;
-                Vajvzuot6C.Text = "Fehler!";
-                Vajvzuot6C.ForeColor = Color.Red;
+                buttonPage6B.Enabled = true;
+                labelPage6CResult.Text = "Fehler!";
+                labelPage6CResult.ForeColor = Color.Red;
             }
 
             lock (SQLiteConMgr.instanceLock)
@@ -419,11 +419,11 @@ namespace DraveTra.QuaviRen
                                     // The grid is cleared before loading, so calling this method
                                     // again does not duplicate rows. Loaded rows are read-only
                                     // like validated ones.
-                                    u5YveTkZAi.Rows.Clear();
+                                    gridPage6B.Rows.Clear();
                                     foreach (DataRow item in dtbl.Rows)
                                     {
-                                        int rowId = u5YveTkZAi.Rows.Add(new object[] { item["GroupName"].ToString(), item["GroupData"].ToString() });
-                                        u5YveTkZAi.Rows[rowId].ReadOnly = true;
+                                        int rowId = gridPage6B.Rows.Add(new object[] { item["GroupName"].ToString(), item["GroupData"].ToString() });
+                                        gridPage6B.Rows[rowId].ReadOnly = true;
                                     }
                                 }
                             }
@@ -442,7 +442,7 @@ namespace DraveTra.QuaviRen
         private void ExecuteSqliteNonQuery(string sql, out bool success)
         {
             success = false;
-            string sSQLString = "Data Source=" + HDa5ooNnNw.getoptions.sSqliteDBPath + ";Pooling=True;FailIfMissing=True";
+            string sSQLString = "Data Source=" + _quaviRen.getoptions.sSqliteDBPath + ";Pooling=True;FailIfMissing=True";
             lock (SQLiteConMgr.instanceLock)
             {
                 try
@@ -465,7 +465,7 @@ namespace DraveTra.QuaviRen
         /// </summary>
         private void ExecuteSqliteNonQuery(string sql)
         {
-            string sSQLString = "Data Source=" + HDa5ooNnNw.getoptions.sSqliteDBPath + ";Pooling=True;FailIfMissing=True";
+            string sSQLString = "Data Source=" + _quaviRen.getoptions.sSqliteDBPath + ";Pooling=True;FailIfMissing=True";
             lock (SQLiteConMgr.instanceLock)
             {
                 try

@@ -16,7 +16,7 @@ namespace DraveTra.QuaviRen
         private void RunScalar(string sql, out int intReturn)
         {
             intReturn = -1;
-            string connectionString = "URI=file:" + HDa5ooNnNw.getoptions.sSqliteDBPath +
+            string connectionString = "URI=file:" + _quaviRen.getoptions.sSqliteDBPath +
                                       "\\DraveTra.WL.Sqlite.Kernel.Shaded.db";
             // Every database touch in this form holds SQLiteConMgr.instanceLock, so wizard
             // commands never overlap each other or other users of that lock.
@@ -61,7 +61,7 @@ namespace DraveTra.QuaviRen
             List<string> list = new List<string>();
             results = list.ToArray();
 
-            string connectionString = "URI=file:" + HDa5ooNnNw.getoptions.sSqliteDBPath +
+            string connectionString = "URI=file:" + _quaviRen.getoptions.sSqliteDBPath +
                                       "\\DraveTra.WL.Sqlite.Kernel.Shaded.db";
 
             lock (SQLiteConMgr.instanceLock)
@@ -112,7 +112,7 @@ namespace DraveTra.QuaviRen
         {
             List<string> list = new List<string>();
 
-            string connectionString = "URI=file:" + HDa5ooNnNw.getoptions.sSqliteDBPath +
+            string connectionString = "URI=file:" + _quaviRen.getoptions.sSqliteDBPath +
                                       "\\DraveTra.WL.Sqlite.Kernel.Shaded.db";
 
             lock (SQLiteConMgr.instanceLock)
@@ -156,7 +156,7 @@ namespace DraveTra.QuaviRen
 
             if (updateView)
             {
-                AU4v3xTeeY.Rows.Clear();
+                gridPage6D.Rows.Clear();
 
                 foreach (string s in list)
                 {
@@ -164,10 +164,10 @@ namespace DraveTra.QuaviRen
                     // deleted. The check ignores case.
                     if (s.ToLower() == "expression") continue;
 
-                    int index = AU4v3xTeeY.Rows.Add(s);
+                    int index = gridPage6D.Rows.Add(s);
                     // Rows loaded from the database are read-only. Only a new row can be typed
                     // into.
-                    AU4v3xTeeY.Rows[index].ReadOnly = true;
+                    gridPage6D.Rows[index].ReadOnly = true;
                 }
             }
 
@@ -210,7 +210,7 @@ namespace DraveTra.QuaviRen
         /// </summary>
         private void OnOnlineBtn(object sender, EventArgs e)
         {
-            string connectionString = "URI=file:" + HDa5ooNnNw.getoptions.sSqliteDBPath +
+            string connectionString = "URI=file:" + _quaviRen.getoptions.sSqliteDBPath +
                                       "\\DraveTra.WL.Sqlite.Kernel.Shaded.db";
             lock (SQLiteConMgr.instanceLock)
             {
@@ -228,8 +228,8 @@ namespace DraveTra.QuaviRen
                 }
                 catch
                 {
-                    wZFv5DSNuf.Text = QuaviRen.Properties.Resources.cannotConnectDatabase;
-                    wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
+                    labelPage6BResult.Text = QuaviRen.Properties.Resources.cannotConnectDatabase;
+                    labelPage6BResult.ForeColor = System.Drawing.Color.Red;
                     return;
                 }
                 finally
@@ -248,31 +248,31 @@ namespace DraveTra.QuaviRen
             // table triggers the create script.
             if (intReturn == 0)
             {
-                RunImport(DraveTra.QuaviRen.Properties.Resources.createMaterials, out bool executeResult);
+                ExecuteSqliteNonQuery(DraveTra.QuaviRen.Properties.Resources.createMaterials, out bool executeResult);
 
                 // The install counts as successful only when a second lookup finds the table. The
-                // result flag of RunImport is not checked.
+                // result flag of ExecuteSqliteNonQuery is not checked.
                 RunScalar(
                     "SELECT COUNT(*) as [EXISTS] from sqlite_master where name = 'materials' and type = 'table';",
                     out intReturn);
 
                 if (intReturn == 1)
                 {
-                    wZFv5DSNuf.Text = QuaviRen.Properties.Resources.databaseInstalled;
-                    wZFv5DSNuf.ForeColor = System.Drawing.Color.Green;
+                    labelPage6BResult.Text = QuaviRen.Properties.Resources.databaseInstalled;
+                    labelPage6BResult.ForeColor = System.Drawing.Color.Green;
                     // The install button is disabled only after a verified install.
-                    d8qv4ZDtGS.Enabled = false;
+                    buttonPage6D1.Enabled = false;
                 }
                 else
                 {
-                    wZFv5DSNuf.Text = QuaviRen.Properties.Resources.errorOnlineInstall;
-                    wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
+                    labelPage6BResult.Text = QuaviRen.Properties.Resources.errorOnlineInstall;
+                    labelPage6BResult.ForeColor = System.Drawing.Color.Red;
                 }
             }
 
             // The view is refreshed on every path that gets past the connection probe, including
             // when the table already existed.
-            UpdateView();
+            CheckSqliteDatabase();
         }
 
         /// <summary>
@@ -281,7 +281,7 @@ namespace DraveTra.QuaviRen
         /// </summary>
         private void OnOupDrvInstBtn(object sender, EventArgs e)
         {
-            string connectionString = "URI=file:" + HDa5ooNnNw.getoptions.sSqliteDBPath +
+            string connectionString = "URI=file:" + _quaviRen.getoptions.sSqliteDBPath +
                                       "\\DraveTra.WL.Sqlite.Kernel.Shaded.db";
 
             lock (SQLiteConMgr.instanceLock)
@@ -300,8 +300,8 @@ namespace DraveTra.QuaviRen
                 }
                 catch
                 {
-                    yPD37Wl05U.Text = QuaviRen.Properties.Resources.cannotConnectDatabase;
-                    yPD37Wl05U.ForeColor = System.Drawing.Color.Red;
+                    labelPage6A.Text = QuaviRen.Properties.Resources.cannotConnectDatabase;
+                    labelPage6A.ForeColor = System.Drawing.Color.Red;
                     return;
                 }
                 finally
@@ -319,7 +319,7 @@ namespace DraveTra.QuaviRen
             if (intReturn == 0)
             {
 
-                RunImport(QuaviRen.Properties.Resources.createVarODBCDriver, out bool executeResult);
+                ExecuteSqliteNonQuery(QuaviRen.Properties.Resources.createVarODBCDriver, out bool executeResult);
                 
 
                 RunScalar(
@@ -328,18 +328,18 @@ namespace DraveTra.QuaviRen
 
                 if (intReturn == 1)
                 {
-                    yPD37Wl05U.Text = QuaviRen.Properties.Resources.databaseInstalled;
-                    yPD37Wl05U.ForeColor = System.Drawing.Color.Green;
-                    XDf3QqSxy9.Enabled = false;
+                    labelPage6A.Text = QuaviRen.Properties.Resources.databaseInstalled;
+                    labelPage6A.ForeColor = System.Drawing.Color.Green;
+                    buttonPage6D2.Enabled = false;
                 }
                 else
                 {
-                    yPD37Wl05U.Text = QuaviRen.Properties.Resources.errorOnlineInstall;
-                    yPD37Wl05U.ForeColor = System.Drawing.Color.Red;
+                    labelPage6A.Text = QuaviRen.Properties.Resources.errorOnlineInstall;
+                    labelPage6A.ForeColor = System.Drawing.Color.Red;
                 }
             }
 
-            UpdateView();
+            CheckSqliteDatabase();
         }
 
         /// <summary>
@@ -350,7 +350,7 @@ namespace DraveTra.QuaviRen
             if (e.Row.Cells[0].Value == null) return;
 
             // The last remaining row can never be removed.
-            if (AU4v3xTeeY.Rows.Count == 1)
+            if (gridPage6D.Rows.Count == 1)
             {
                 e.Cancel = true;
             }
@@ -367,7 +367,7 @@ namespace DraveTra.QuaviRen
                 }
                 else
                 {
-                    string connectionString = "URI=file:" + HDa5ooNnNw.getoptions.sSqliteDBPath +
+                    string connectionString = "URI=file:" + _quaviRen.getoptions.sSqliteDBPath +
                                               "\\DraveTra.WL.Sqlite.Kernel.Shaded.db";
 
                     lock (SQLiteConMgr.instanceLock)
@@ -386,8 +386,8 @@ namespace DraveTra.QuaviRen
                         }
                         catch
                         {
-                            wZFv5DSNuf.Text = QuaviRen.Properties.Resources.cannotConnectDatabase;
-                            wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
+                            labelPage6BResult.Text = QuaviRen.Properties.Resources.cannotConnectDatabase;
+                            labelPage6BResult.ForeColor = System.Drawing.Color.Red;
                             return;
                         }
                         finally
@@ -401,8 +401,8 @@ namespace DraveTra.QuaviRen
 
                     if (varList == null)
                     {
-                        wZFv5DSNuf.Text = "Variable(s) do not exists!";
-                        wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
+                        labelPage6BResult.Text = "Variable(s) do not exists!";
+                        labelPage6BResult.ForeColor = System.Drawing.Color.Red;
                     }
                     else if (varList.Count > 0 && varList.Contains<object>(e.Row.Cells[0].Value))
                     {
@@ -411,14 +411,14 @@ namespace DraveTra.QuaviRen
                         // generated lists.
                         string strOut = PrepareVarString(varList, ref selectOut, e.Row.Cells[0].Value.ToString());
 
-                        RunImport(
+                        ExecuteSqliteNonQuery(
                             "UPDATE [varVariables] SET [TranslateValue] = '\"'||[fav_prd_code]||'\"' WHERE varName = 'expression' " + strOut + ";",
                             out bool updateVarTable);
-                        RunImport(
+                        ExecuteSqliteNonQuery(
                             "UPDATE [variableFormat] SET [TranslateValue] = '\"'||[fav_prd_code]||'\"' WHERE varName = 'expression' " + selectOut + ";",
                             out bool updateVarFormatTable);
-                        RunImport("DROP TABLE IF EXISTS [variable];", out bool dropVarTable);
-                        RunImport("DELETE from [variable] WHERE varName = 'expression';",
+                        ExecuteSqliteNonQuery("DROP TABLE IF EXISTS [variable];", out bool dropVarTable);
+                        ExecuteSqliteNonQuery("DELETE from [variable] WHERE varName = 'expression';",
                             out bool deleteVarTable);
 
                         // The list is read again, and removal is reported as successful only if
@@ -427,17 +427,17 @@ namespace DraveTra.QuaviRen
 
                         if (varList.Count > 0 && !varList.Contains<object>(e.Row.Cells[0].Value))
                         {
-                            wZFv5DSNuf.Text = QuaviRen.Properties.Resources.removedColumn +
+                            labelPage6BResult.Text = QuaviRen.Properties.Resources.removedColumn +
                                           e.Row.Cells[0].Value?.ToString() + QuaviRen.Properties.Resources.removedColumn1;
-                            wZFv5DSNuf.ForeColor = System.Drawing.Color.Green;
-                            d8qv4ZDtGS.Enabled = false;
-                            y2CvDyMNI8.Text = varList.Count.ToString();
+                            labelPage6BResult.ForeColor = System.Drawing.Color.Green;
+                            buttonPage6D1.Enabled = false;
+                            labelPage6D1.Text = varList.Count.ToString();
                         }
                         else
                         {
-                            wZFv5DSNuf.Text = QuaviRen.Properties.Resources.removedColumn +
+                            labelPage6BResult.Text = QuaviRen.Properties.Resources.removedColumn +
                                           e.Row.Cells[0].Value?.ToString() + QuaviRen.Properties.Resources.removedInvalidColumn;
-                            wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
+                            labelPage6BResult.ForeColor = System.Drawing.Color.Red;
                         }
                     }
                 }
@@ -462,16 +462,16 @@ namespace DraveTra.QuaviRen
                 if (e.FormattedValue.ToString() == "")
                 {
                     e.Cancel = true;
-                    AU4v3xTeeY.Rows[e.RowIndex].ErrorText = QuaviRen.Properties.Resources.addColError;
+                    gridPage6D.Rows[e.RowIndex].ErrorText = QuaviRen.Properties.Resources.addColError;
                 }
                 else if (e.FormattedValue.ToString() == "Expression")
                 {
                     e.Cancel = true;
-                    AU4v3xTeeY.Rows[e.RowIndex].ErrorText = QuaviRen.Properties.Resources.addColError;
+                    gridPage6D.Rows[e.RowIndex].ErrorText = QuaviRen.Properties.Resources.addColError;
                 }
                 else
                 {
-                    string connectionString = "URI=file:" + HDa5ooNnNw.getoptions.sSqliteDBPath +
+                    string connectionString = "URI=file:" + _quaviRen.getoptions.sSqliteDBPath +
                                               "\\DraveTra.WL.Sqlite.Kernel.Shaded.db";
                     lock (SQLiteConMgr.instanceLock)
                     {
@@ -489,9 +489,9 @@ namespace DraveTra.QuaviRen
                         }
                         catch
                         {
-                            wZFv5DSNuf.Text = QuaviRen.Properties.Resources.cannotConnectDatabase;
-                            wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
-                            AU4v3xTeeY.EndEdit();
+                            labelPage6BResult.Text = QuaviRen.Properties.Resources.cannotConnectDatabase;
+                            labelPage6BResult.ForeColor = System.Drawing.Color.Red;
+                            gridPage6D.EndEdit();
                             e6J5l3O6tP = false;
                             return;
                         }
@@ -508,7 +508,7 @@ namespace DraveTra.QuaviRen
                     if (varList.Contains(e.FormattedValue.ToString()))
                     {
                         e.Cancel = true;
-                        AU4v3xTeeY.Rows[e.RowIndex].ErrorText = QuaviRen.Properties.Resources.existsColumn;
+                        gridPage6D.Rows[e.RowIndex].ErrorText = QuaviRen.Properties.Resources.existsColumn;
                     }
                     else
                     {
@@ -524,25 +524,25 @@ namespace DraveTra.QuaviRen
             {
                 // A row with no name is dropped, and the flag is cleared first so removing the row
                 // does not run this handler again.
-                if (AU4v3xTeeY.Rows[e.RowIndex] == null)
+                if (gridPage6D.Rows[e.RowIndex] == null)
                 {
-                    AU4v3xTeeY.Rows[e.RowIndex].ErrorText = string.Empty;
+                    gridPage6D.Rows[e.RowIndex].ErrorText = string.Empty;
                     e6J5l3O6tP = false;
-                    AU4v3xTeeY.EndEdit();
-                    AU4v3xTeeY.Rows.RemoveAt(e.RowIndex);
+                    gridPage6D.EndEdit();
+                    gridPage6D.Rows.RemoveAt(e.RowIndex);
                 }
-                else if (AU4v3xTeeY.Rows[e.RowIndex].Cells[0].Value == null)
+                else if (gridPage6D.Rows[e.RowIndex].Cells[0].Value == null)
                 {
-                    AU4v3xTeeY.Rows[e.RowIndex].ErrorText = string.Empty;
+                    gridPage6D.Rows[e.RowIndex].ErrorText = string.Empty;
                     e6J5l3O6tP = false;
-                    AU4v3xTeeY.EndEdit();
-                    AU4v3xTeeY.Rows.RemoveAt(e.RowIndex);
+                    gridPage6D.EndEdit();
+                    gridPage6D.Rows.RemoveAt(e.RowIndex);
                 }
                 else
                 {
-                    AU4v3xTeeY.Rows[e.RowIndex].ErrorText = "";
+                    gridPage6D.Rows[e.RowIndex].ErrorText = "";
 
-                    string connectionString = "URI=file:" + HDa5ooNnNw.getoptions.sSqliteDBPath +
+                    string connectionString = "URI=file:" + _quaviRen.getoptions.sSqliteDBPath +
                                               "\\DraveTra.WL.Sqlite.Kernel.Shaded.db";
 
                     lock (SQLiteConMgr.instanceLock)
@@ -561,8 +561,8 @@ namespace DraveTra.QuaviRen
                         }
                         catch
                         {
-                            wZFv5DSNuf.Text = QuaviRen.Properties.Resources.cannotConnectDatabase;
-                            wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
+                            labelPage6BResult.Text = QuaviRen.Properties.Resources.cannotConnectDatabase;
+                            labelPage6BResult.ForeColor = System.Drawing.Color.Red;
                             return;
                         }
                         finally
@@ -576,46 +576,46 @@ namespace DraveTra.QuaviRen
 
                     // The column is added only when the name is not already stored. Brackets are
                     // doubled so the name stays a single quoted identifier.
-                    if (!varList.Contains<object>(AU4v3xTeeY.Rows[e.RowIndex].Cells[0].Value))
+                    if (!varList.Contains<object>(gridPage6D.Rows[e.RowIndex].Cells[0].Value))
                     {
                         // New columns are TEXT NOT NULL with the default 'NA', so existing rows
                         // get a value right away.
-                        RunImport("ALTER TABLE [variable] ADD [" + AU4v3xTeeY.Rows[e.RowIndex].Cells[0].Value?.ToString().Replace("]", "]]") +
+                        ExecuteSqliteNonQuery("ALTER TABLE [variable] ADD [" + gridPage6D.Rows[e.RowIndex].Cells[0].Value?.ToString().Replace("]", "]]") +
                                       "] TEXT NOT NULL DEFAULT 'NA';", out bool addColumn);
 
-                        // Success is judged by reading the list again, not by the RunImport flag.
+                        // Success is judged by reading the list again, not by the ExecuteSqliteNonQuery flag.
                         varList = RunSelectVars("varVariables", false);
 
-                        if (varList.Contains<object>(AU4v3xTeeY.Rows[e.RowIndex].Cells[0].Value))
+                        if (varList.Contains<object>(gridPage6D.Rows[e.RowIndex].Cells[0].Value))
                         {
-                            wZFv5DSNuf.Text = QuaviRen.Properties.Resources.removedColumn +
-                                          AU4v3xTeeY.Rows[e.RowIndex].Cells[0].Value?.ToString() + QuaviRen.Properties.Resources.addedColumn1;
-                            wZFv5DSNuf.ForeColor = System.Drawing.Color.Green;
-                            d8qv4ZDtGS.Enabled = false;
+                            labelPage6BResult.Text = QuaviRen.Properties.Resources.removedColumn +
+                                          gridPage6D.Rows[e.RowIndex].Cells[0].Value?.ToString() + QuaviRen.Properties.Resources.addedColumn1;
+                            labelPage6BResult.ForeColor = System.Drawing.Color.Green;
+                            buttonPage6D1.Enabled = false;
                         }
                         else
                         {
-                            wZFv5DSNuf.Text = QuaviRen.Properties.Resources.addedColumn +
-                                          AU4v3xTeeY.Rows[e.RowIndex].Cells[0].Value?.ToString() +
+                            labelPage6BResult.Text = QuaviRen.Properties.Resources.addedColumn +
+                                          gridPage6D.Rows[e.RowIndex].Cells[0].Value?.ToString() +
                                           QuaviRen.Properties.Resources.removedInvalidColumn;
-                            wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
+                            labelPage6BResult.ForeColor = System.Drawing.Color.Red;
                         }
                     }
                     else
                     {
                         // A name that already exists removes the grid row instead of adding a
                         // duplicate column.
-                        AU4v3xTeeY.Rows[e.RowIndex].ErrorText = "";
+                        gridPage6D.Rows[e.RowIndex].ErrorText = "";
                         e6J5l3O6tP = false;
-                        AU4v3xTeeY.EndEdit();
-                        AU4v3xTeeY.Rows.RemoveAt(e.RowIndex);
+                        gridPage6D.EndEdit();
+                        gridPage6D.Rows.RemoveAt(e.RowIndex);
                         return;
                     }
 
                     e6J5l3O6tP = false;
                     // A row that was saved becomes read-only, so renaming it later cannot go out
                     // of step with the stored column.
-                    AU4v3xTeeY.Rows[e.RowIndex].ReadOnly = true;
+                    gridPage6D.Rows[e.RowIndex].ReadOnly = true;
                 }
             }
         }
@@ -628,9 +628,9 @@ namespace DraveTra.QuaviRen
         {
             e6J5l3O6tP = false;
 
-            AU4v3xTeeY.Rows[e.RowIndex].ErrorText = string.Empty;
+            gridPage6D.Rows[e.RowIndex].ErrorText = string.Empty;
 
-            string connectionString = "URI=file:" + HDa5ooNnNw.getoptions.sSqliteDBPath +
+            string connectionString = "URI=file:" + _quaviRen.getoptions.sSqliteDBPath +
                                       "\\DraveTra.WL.Sqlite.Kernel.Shaded.db";
 
             lock (SQLiteConMgr.instanceLock)
@@ -649,8 +649,8 @@ namespace DraveTra.QuaviRen
                 }
                 catch
                 {
-                    wZFv5DSNuf.Text = QuaviRen.Properties.Resources.cannotConnectDatabase;
-                    wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
+                    labelPage6BResult.Text = QuaviRen.Properties.Resources.cannotConnectDatabase;
+                    labelPage6BResult.ForeColor = System.Drawing.Color.Red;
                     return;
                 }
                 finally
@@ -661,7 +661,7 @@ namespace DraveTra.QuaviRen
             }
 
             var varList = RunSelectVars("varVariables", false);
-            y2CvDyMNI8.Text = varList.Count.ToString();
+            labelPage6D1.Text = varList.Count.ToString();
         }
 
         /// <summary>
@@ -670,25 +670,25 @@ namespace DraveTra.QuaviRen
         /// </summary>
         private void formSetupWizard_FormClosing(object sender, FormClosingEventArgs e)
         {
-            HDa5ooNnNw.ODBC.InitLanguage();
+            _quaviRen.ODBC.InitLanguage();
             MessageBox.Show(DraveTra.QuaviRen.Properties.Resources.restartAddIn);
         }
 
         private void btnInputDBImport_Click(object sender, EventArgs e)
         {
             string inputApplPath = "";
-            HDa5ooNnNw.DraveTraLib.GetDataPath("Translate\\Input", ref inputApplPath);
+            _quaviRen.DraveTraLib.GetDataPath("Translate\\Input", ref inputApplPath);
 
-            HD7vA9B6m3.InitialDirectory = inputApplPath;
-            HD7vA9B6m3.Filter = "CSV files (*.csv)|*.csv";
+            openFileDialog.InitialDirectory = inputApplPath;
+            openFileDialog.Filter = "CSV files (*.csv)|*.csv";
             System.Data.DataTable dataTable = null;
-            if (HD7vA9B6m3.ShowDialog() == DialogResult.OK)
+            if (openFileDialog.ShowDialog() == DialogResult.OK)
             {
-                if (File.Exists(HD7vA9B6m3.FileName))
+                if (File.Exists(openFileDialog.FileName))
                 {
                     // Parsed with a header row. The returned table is named fav_variableFormats,
                     // and that name is what the rewrite receives.
-                    dataTable = GetDataTableForCSV(HD7vA9B6m3.FileName, out string err, true, 1, ",");
+                    dataTable = GetDataTableForCSV(openFileDialog.FileName, out string err, true, 1, ",");
                 }
             }
 
@@ -697,9 +697,9 @@ namespace DraveTra.QuaviRen
             if (dataTable == null) return;
             // Every parsed row is still in the Added state, so GetChanges(Added) hands over all of
             // them as new rows.
-            HDa5ooNnNw.ODBC.RewriteTable(dataTable, new Dictionary<int, System.Data.DataRow>(),
+            _quaviRen.ODBC.RewriteTable(dataTable, new Dictionary<int, System.Data.DataRow>(),
                 dataTable.GetChanges(System.Data.DataRowState.Added), false);
-            UpdateView();
+            CheckSqliteDatabase();
         }
 
         public System.Data.DataTable GetDataTableForCSV(string file, out string err, bool HasColumnHeader = true, int StartAtRow = 1,

@@ -25,9 +25,9 @@ namespace DraveTra.QuaviRen {
                               }
                               catch
                               {
-                                  Uyx3GmXLdL.Text = DraveTra.QuaviRen.Programing.cLanguage.strNotOpenDBFile;
-                                  Uyx3GmXLdL.ForeColor = System.Drawing.Color.Red;
-                                  // This return skips UpdateDBFilesStatus, so only the red label
+                                  labelPage4AResult.Text = DraveTra.QuaviRen.Programing.cLanguage.strNotOpenDBFile;
+                                  labelPage4AResult.ForeColor = System.Drawing.Color.Red;
+                                  // This return skips connectioncheck, so only the red label
                                   // reflects the failed open.
                                   return;
                               }
@@ -39,38 +39,38 @@ namespace DraveTra.QuaviRen {
                                       // must be a plain identifier. Any exception from the count,
                                       // the create or the recount is shown in a message box, and
                                       // the label is left unchanged.
-                                      OdbcCommand _cmd = new OdbcCommand("select count(1) from main." + HDa5ooNnNw.getoptions.TABLE_Translate_Groups, _conn);
+                                      OdbcCommand _cmd = new OdbcCommand("select count(1) from main." + _quaviRen.getoptions.TABLE_Translate_Groups, _conn);
                                       int _result = Convert.ToInt32(_cmd.ExecuteScalar());
 
                                       // The table is created only when the count returns 0. Any
                                       // other count leaves the label and the button as they were.
                                       if (_result == 0)
                                       {
-                                          _cmd = new OdbcCommand("CREATE TABLE "+HDa5ooNnNw.getoptions.TABLE_Translate_Groups +"(GROUP_TYPE varchar," +
+                                          _cmd = new OdbcCommand("CREATE TABLE "+_quaviRen.getoptions.TABLE_Translate_Groups +"(GROUP_TYPE varchar," +
                                       "CREATED_DATE DATETIME," +
                                       "MODIFIED_DATE DATETIME)", _conn);
 
                                           _cmd.ExecuteNonQuery();
 
 
-                                          _cmd = new OdbcCommand("select count(1) from "+ HDa5ooNnNw.getoptions.TABLE_Translate_Groups+ " where GROUP_TYPE in ('KERNEL', 'APPLICATION')", _conn);
+                                          _cmd = new OdbcCommand("select count(1) from "+ _quaviRen.getoptions.TABLE_Translate_Groups+ " where GROUP_TYPE in ('KERNEL', 'APPLICATION')", _conn);
                                           _result = Convert.ToInt32(_cmd.ExecuteScalar());
 
                                           // Success requires a count of exactly 1. Then the label
-                                          // turns green and jcy3bA1LVL is disabled so the step
+                                          // turns green and buttonPage4A is disabled so the step
                                           // cannot be repeated. Any other count shows the failure
                                           // text in red.
                                           if (_result == 1)
                                           {
-                                              Uyx3GmXLdL.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_done + HDa5ooNnNw.getoptions.TABLE_Translate_Groups + DraveTra.QuaviRen.Programing.cLanguage.strDBExists;
-                                              Uyx3GmXLdL.ForeColor = System.Drawing.Color.Green;
-                                              jcy3bA1LVL.Enabled = false;
+                                              labelPage4AResult.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_done + _quaviRen.getoptions.TABLE_Translate_Groups + DraveTra.QuaviRen.Programing.cLanguage.strDBExists;
+                                              labelPage4AResult.ForeColor = System.Drawing.Color.Green;
+                                              buttonPage4A.Enabled = false;
 
                                           }
                                           else
                                           {
-                                              Uyx3GmXLdL.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_fail + HDa5ooNnNw.getoptions.TABLE_Translate_Groups + DraveTra.QuaviRen.Programing.cLanguage.strDBTable_fail;
-                                              Uyx3GmXLdL.ForeColor = System.Drawing.Color.Red;
+                                              labelPage4AResult.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_fail + _quaviRen.getoptions.TABLE_Translate_Groups + DraveTra.QuaviRen.Programing.cLanguage.strDBTable_fail;
+                                              labelPage4AResult.ForeColor = System.Drawing.Color.Red;
                                           }
                                       }
                                   }
@@ -83,7 +83,7 @@ namespace DraveTra.QuaviRen {
                               // Runs after the using block, so the status refresh happens whether
                               // or not a table was created. An open failure is the only case that
                               // skips it.
-                              UpdateDBFilesStatus(); 
+                              connectioncheck(); 
         }
 
 
@@ -98,8 +98,8 @@ namespace DraveTra.QuaviRen {
                               }
                               catch
                               {
-                                  Uyx3GmXLdL.Text = DraveTra.QuaviRen.Programing.cLanguage.strNotOpenDBFile;
-                                  Uyx3GmXLdL.ForeColor = System.Drawing.Color.Red;
+                                  labelPage4AResult.Text = DraveTra.QuaviRen.Programing.cLanguage.strNotOpenDBFile;
+                                  labelPage4AResult.ForeColor = System.Drawing.Color.Red;
                                   return;
                               }
                               if (_conn.State == ConnectionState.Open)
@@ -109,7 +109,7 @@ namespace DraveTra.QuaviRen {
                                       // Same flow as the groups button but for
                                       // TABLE_Translate_GroupsData. Its label and button are
                                       // shared with that handler.
-                                      OdbcCommand _cmd = new OdbcCommand("select count(1) from main." + HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData, _conn);
+                                      OdbcCommand _cmd = new OdbcCommand("select count(1) from main." + _quaviRen.getoptions.TABLE_Translate_GroupsData, _conn);
                                       int _result = Convert.ToInt32(_cmd.ExecuteScalar());
 
                                       if (_result == 0)
@@ -117,7 +117,7 @@ namespace DraveTra.QuaviRen {
                                           // Columns: an integer Groups_ID key, the group type and
                                           // keyword, the language id and text, and who changed the
                                           // row and when.
-                                          _cmd = new OdbcCommand("CREATE TABLE " + HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData + "(Groups_ID Integer  AUTO_INCREMENT PRIMARY KEY," +
+                                          _cmd = new OdbcCommand("CREATE TABLE " + _quaviRen.getoptions.TABLE_Translate_GroupsData + "(Groups_ID Integer  AUTO_INCREMENT PRIMARY KEY," +
                                       "GROUP_TYPE varchar," +
                                       "GROUP_KEYWORD varchar," +
                                       "LANGUAGE_ID varchar," +
@@ -130,22 +130,22 @@ namespace DraveTra.QuaviRen {
                                           _cmd.ExecuteNonQuery();
 
 
-                                          _cmd = new OdbcCommand("select count(Groups_ID) from " + HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData + "", _conn);
+                                          _cmd = new OdbcCommand("select count(Groups_ID) from " + _quaviRen.getoptions.TABLE_Translate_GroupsData + "", _conn);
                                           _result = Convert.ToInt32(_cmd.ExecuteScalar());
 
-                                          // As above, the green state and the disabled jcy3bA1LVL
+                                          // As above, the green state and the disabled buttonPage4A
                                           // depend on the count being exactly 1.
                                           if (_result == 1)
                                           {
-                                              Uyx3GmXLdL.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_done + HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData + DraveTra.QuaviRen.Programing.cLanguage.strDBExists;
-                                              Uyx3GmXLdL.ForeColor = System.Drawing.Color.Green;
-                                              jcy3bA1LVL.Enabled = false;
+                                              labelPage4AResult.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_done + _quaviRen.getoptions.TABLE_Translate_GroupsData + DraveTra.QuaviRen.Programing.cLanguage.strDBExists;
+                                              labelPage4AResult.ForeColor = System.Drawing.Color.Green;
+                                              buttonPage4A.Enabled = false;
 
                                           }
                                           else
                                           {
-                                              Uyx3GmXLdL.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_fail + HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData + DraveTra.QuaviRen.Programing.cLanguage.strDBTable_fail;
-                                              Uyx3GmXLdL.ForeColor = System.Drawing.Color.Red;
+                                              labelPage4AResult.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_fail + _quaviRen.getoptions.TABLE_Translate_GroupsData + DraveTra.QuaviRen.Programing.cLanguage.strDBTable_fail;
+                                              labelPage4AResult.ForeColor = System.Drawing.Color.Red;
                                           }
                                       }
                                   }
@@ -156,7 +156,7 @@ namespace DraveTra.QuaviRen {
                               }
                           }
                               // Refreshes the ODBC status on every path except a failed open.
-                              UpdateDBFilesStatus(); 
+                              connectioncheck(); 
         }
 
 
@@ -165,7 +165,7 @@ namespace DraveTra.QuaviRen {
             // The connection string always points at DraveTra.dat inside sSqliteDBPath and
             // requests SQLite format 3. A trailing backslash in the path gives a doubled
             // separator.
-            string _filePath = @"data Source=" + HDa5ooNnNw.getoptions.sSqliteDBPath + @"\DraveTra.dat;Version=3";
+            string _filePath = @"data Source=" + _quaviRen.getoptions.sSqliteDBPath + @"\DraveTra.dat;Version=3";
 
             // Taken around the probe so it does not overlap with other code that locks the same
             // SQLiteConMgr.instanceLock object.
@@ -186,9 +186,9 @@ namespace DraveTra.QuaviRen {
                 }
                 catch
                 {
-                    wZFv5DSNuf.Text = DraveTra.QuaviRen.Programing.cLanguage.strNotOpenDBFile;
-                    wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
-                    // Returning here skips both the table step and UpdateSQLiteFilesStatus, so the
+                    labelPage6BResult.Text = DraveTra.QuaviRen.Programing.cLanguage.strNotOpenDBFile;
+                    labelPage6BResult.ForeColor = System.Drawing.Color.Red;
+                    // Returning here skips both the table step and CheckSqliteDatabase, so the
                     // status area keeps showing the red message.
                     return;
 
@@ -207,26 +207,26 @@ namespace DraveTra.QuaviRen {
                 int _result;
                 // CheckDB_Table returns its answer through _result. Creation is attempted only
                 // when it reports 0.
-                CheckDB_Table(HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData, out _result);
+                CheckDB_Table(_quaviRen.getoptions.TABLE_Translate_GroupsData, out _result);
                 if (_result == 0)
                 {
                     bool _o_isException;
                     // The result of the create is judged by the second CheckDB_Table call, not by
                     // _o_isException.
-                    createTableTranslateGroupsData(HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData, out _o_isException);
+                    createTableTranslateGroupsData(_quaviRen.getoptions.TABLE_Translate_GroupsData, out _o_isException);
 
-                    CheckDB_Table(HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData, out _result);
-                    // Only a result of 1 marks the step done and disables mwfp4NXjBW.
+                    CheckDB_Table(_quaviRen.getoptions.TABLE_Translate_GroupsData, out _result);
+                    // Only a result of 1 marks the step done and disables buttonPage6C.
                     if (_result == 1)
                     {
-                        wZFv5DSNuf.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_done + HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData + DraveTra.QuaviRen.Programing.cLanguage.strDBExists;
-                        wZFv5DSNuf.ForeColor = System.Drawing.Color.Green;
-                        mwfp4NXjBW.Enabled = false;
+                        labelPage6BResult.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_done + _quaviRen.getoptions.TABLE_Translate_GroupsData + DraveTra.QuaviRen.Programing.cLanguage.strDBExists;
+                        labelPage6BResult.ForeColor = System.Drawing.Color.Green;
+                        buttonPage6C.Enabled = false;
                     }
                     else
                     {
-                        wZFv5DSNuf.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_fail + HDa5ooNnNw.getoptions.TABLE_Translate_GroupsData + DraveTra.QuaviRen.Programing.cLanguage.strDBTable_fail;
-                        wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
+                        labelPage6BResult.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_fail + _quaviRen.getoptions.TABLE_Translate_GroupsData + DraveTra.QuaviRen.Programing.cLanguage.strDBTable_fail;
+                        labelPage6BResult.ForeColor = System.Drawing.Color.Red;
                     }
                 }
             }
@@ -234,7 +234,7 @@ namespace DraveTra.QuaviRen {
 
 
             // Reached after the table step, or directly when the table check did not return 0.
-            UpdateSQLiteFilesStatus();
+            CheckSqliteDatabase();
         }
 
         #endregion
@@ -242,9 +242,9 @@ namespace DraveTra.QuaviRen {
         #region [ OnClick ]
         void OntabsSetupWizard_OnClick(object sender, EventArgs e)
         {
-            // Stops when the mmV5UDnoE8 flag is set, or when no tab is selected (index -1).
-            if (mmV5UDnoE8 == true) return;
-            if (HIO5SNjYGn.SelectedIndex == -1) return;
+            // Stops when the _handlingEvents flag is set, or when no tab is selected (index -1).
+            if (_handlingEvents == true) return;
+            if (tabControlWizard.SelectedIndex == -1) return;
         }
         #endregion
 
@@ -252,11 +252,11 @@ namespace DraveTra.QuaviRen {
         #region [ Code Disposing ]
         protected override void Dispose(bool disposing)
         {
-            // UvA5VfbVdI is released only on an explicit Dispose, not from a finalizer, and only
+            // components is released only on an explicit Dispose, not from a finalizer, and only
             // when it was created.
-            if (disposing && UvA5VfbVdI != null)
+            if (disposing && components != null)
             {
-                UvA5VfbVdI.Dispose();
+                components.Dispose();
             }
             base.Dispose(disposing);
         }
@@ -267,7 +267,7 @@ namespace DraveTra.QuaviRen {
         #region [ Generated DraveTra Key  Metadata ]
         void btnCheckFile_ScriptingCommand00_Click(object sender, EventArgs e)
         {
-            string _filePath = @"data Source=" + HDa5ooNnNw.getoptions.sSqliteDBPath + @"\DraveTra.dat;Version=3";
+            string _filePath = @"data Source=" + _quaviRen.getoptions.sSqliteDBPath + @"\DraveTra.dat;Version=3";
 
             // Same probe as btnSQLiteFilePath_Click: lock, open, dispose, then force finalizers
             // before the table step.
@@ -286,8 +286,8 @@ namespace DraveTra.QuaviRen {
                 }
                 catch
                 {
-                    wZFv5DSNuf.Text = DraveTra.QuaviRen.Programing.cLanguage.strNotOpenDBFile;
-                    wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
+                    labelPage6BResult.Text = DraveTra.QuaviRen.Programing.cLanguage.strNotOpenDBFile;
+                    labelPage6BResult.ForeColor = System.Drawing.Color.Red;
                     return;
 
                 }
@@ -301,34 +301,34 @@ namespace DraveTra.QuaviRen {
             /*** T_Translate_Groups ***/
             {
                 int _result;
-                CheckDB_Table(HDa5ooNnNw.getoptions.TABLE_Translate_Groups, out _result);
+                CheckDB_Table(_quaviRen.getoptions.TABLE_Translate_Groups, out _result);
                 if (_result == 0)
                 {
                     bool _o_isException;
                     // Passes TABLE_Translate_Groups to the same create helper that the GroupsData
                     // step uses.
-                    createTableTranslateGroupsData(HDa5ooNnNw.getoptions.TABLE_Translate_Groups, out _o_isException);
+                    createTableTranslateGroupsData(_quaviRen.getoptions.TABLE_Translate_Groups, out _o_isException);
 
-                    CheckDB_Table(HDa5ooNnNw.getoptions.TABLE_Translate_Groups, out _result);
-                    // A result of 1 turns the shared wZFv5DSNuf label green and disables
-                    // lMnvMkYfES.
+                    CheckDB_Table(_quaviRen.getoptions.TABLE_Translate_Groups, out _result);
+                    // A result of 1 turns the shared labelPage6BResult label green and disables
+                    // buttonPage6B.
                     if (_result == 1)
                     {
-                        wZFv5DSNuf.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_done + HDa5ooNnNw.getoptions.TABLE_Translate_Groups + DraveTra.QuaviRen.Programing.cLanguage.strDBExists;
-                        wZFv5DSNuf.ForeColor = System.Drawing.Color.Green;
-                        lMnvMkYfES.Enabled = false;
+                        labelPage6BResult.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_done + _quaviRen.getoptions.TABLE_Translate_Groups + DraveTra.QuaviRen.Programing.cLanguage.strDBExists;
+                        labelPage6BResult.ForeColor = System.Drawing.Color.Green;
+                        buttonPage6B.Enabled = false;
                     }
                     else
                     {
-                        wZFv5DSNuf.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_fail + HDa5ooNnNw.getoptions.TABLE_Translate_Groups + DraveTra.QuaviRen.Programing.cLanguage.strDBTable_fail;
-                        wZFv5DSNuf.ForeColor = System.Drawing.Color.Red;
+                        labelPage6BResult.Text = DraveTra.QuaviRen.Programing.cLanguage.strCreateDBFile_fail + _quaviRen.getoptions.TABLE_Translate_Groups + DraveTra.QuaviRen.Programing.cLanguage.strDBTable_fail;
+                        labelPage6BResult.ForeColor = System.Drawing.Color.Red;
                     }
                 }
             }
 
 
 
-            UpdateSQLiteFilesStatus();
+            CheckSqliteDatabase();
 
         }
         #endregion

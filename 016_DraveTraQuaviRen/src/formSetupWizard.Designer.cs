@@ -196,7 +196,7 @@ namespace DraveTra.QuaviRen
             tabControlWizard.Name = EncodedStrings.Table.Get(20938);
             tabControlWizard.SelectedIndex = 0;
             toolTip.SetToolTip(tabControlWizard, resources.GetString(EncodedStrings.Table.Get(20964)));
-            tabControlWizard.SelectedIndexChanged += tabControlWizard_SelectedIndexChanged;
+            tabControlWizard.SelectedIndexChanged += OntabsSetupWizard_OnClick;
             // 
             // tabPage1
             // 
@@ -219,7 +219,7 @@ namespace DraveTra.QuaviRen
             buttonPage1.Name = EncodedStrings.Table.Get(21040);
             toolTip.SetToolTip(buttonPage1, resources.GetString(EncodedStrings.Table.Get(21074)));
             buttonPage1.UseVisualStyleBackColor = true;
-            buttonPage1.Click += buttonPage1_Click;
+            buttonPage1.Click += rdo_CheckedChanged;
             // 
             // labelPage1Line1
             // 
@@ -289,7 +289,7 @@ namespace DraveTra.QuaviRen
             buttonPage2A.Name = EncodedStrings.Table.Get(21488);
             toolTip.SetToolTip(buttonPage2A, resources.GetString(EncodedStrings.Table.Get(21516)));
             buttonPage2A.UseVisualStyleBackColor = true;
-            buttonPage2A.Click += buttonPage2A_Click;
+            buttonPage2A.Click += RefreshDSNList;
             // 
             // buttonPage2B
             // 
@@ -297,7 +297,7 @@ namespace DraveTra.QuaviRen
             buttonPage2B.Name = EncodedStrings.Table.Get(21560);
             toolTip.SetToolTip(buttonPage2B, resources.GetString(EncodedStrings.Table.Get(21580)));
             buttonPage2B.UseVisualStyleBackColor = true;
-            buttonPage2B.Click += buttonPage2B_Click;
+            buttonPage2B.Click += testSQLServerConnection_SelectedIndexChanged;
             // 
             // labelPage2
             // 
@@ -311,7 +311,7 @@ namespace DraveTra.QuaviRen
             buttonPage2C.Name = EncodedStrings.Table.Get(21704);
             toolTip.SetToolTip(buttonPage2C, resources.GetString(EncodedStrings.Table.Get(21744)));
             buttonPage2C.UseVisualStyleBackColor = true;
-            buttonPage2C.Click += buttonPage2C_Click;
+            buttonPage2C.Click += ButtonStartClick;
             // 
             // groupBoxPage2
             // 
@@ -357,7 +357,7 @@ namespace DraveTra.QuaviRen
             buttonPage2Group.Name = EncodedStrings.Table.Get(22080);
             toolTip.SetToolTip(buttonPage2Group, resources.GetString(EncodedStrings.Table.Get(22106)));
             buttonPage2Group.UseVisualStyleBackColor = true;
-            buttonPage2Group.Click += buttonPage2Group_Click;
+            buttonPage2Group.Click += SQLServerTabItemEvents;
             // 
             // textBoxPage2A
             // 
@@ -399,7 +399,7 @@ namespace DraveTra.QuaviRen
             buttonPage3.Name = EncodedStrings.Table.Get(22426);
             toolTip.SetToolTip(buttonPage3, resources.GetString(EncodedStrings.Table.Get(22460)));
             buttonPage3.UseVisualStyleBackColor = true;
-            buttonPage3.Click += buttonPage3_Click;
+            buttonPage3.Click += ButtonTablesClick;
             // 
             // groupBoxPage3
             // 
@@ -470,7 +470,7 @@ namespace DraveTra.QuaviRen
             buttonPage3A.Name = EncodedStrings.Table.Get(22986);
             toolTip.SetToolTip(buttonPage3A, resources.GetString(EncodedStrings.Table.Get(23014)));
             buttonPage3A.UseVisualStyleBackColor = true;
-            buttonPage3A.Click += buttonPage3A_Click;
+            buttonPage3A.Click += RefreshDSNList;
             // 
             // buttonPage3B
             // 
@@ -478,7 +478,7 @@ namespace DraveTra.QuaviRen
             buttonPage3B.Name = EncodedStrings.Table.Get(23058);
             toolTip.SetToolTip(buttonPage3B, resources.GetString(EncodedStrings.Table.Get(23090)));
             buttonPage3B.UseVisualStyleBackColor = true;
-            buttonPage3B.Click += buttonPage3B_Click;
+            buttonPage3B.Click += testSQLServerConnection_SelectedIndexChanged;
             // 
             // pictureBoxPage3
             // 
@@ -509,7 +509,7 @@ namespace DraveTra.QuaviRen
             comboBoxPage3.FormattingEnabled = true;
             comboBoxPage3.Name = EncodedStrings.Table.Get(23378);
             toolTip.SetToolTip(comboBoxPage3, resources.GetString(EncodedStrings.Table.Get(23406)));
-            comboBoxPage3.SelectedIndexChanged += comboBoxPage3_SelectedIndexChanged;
+            comboBoxPage3.SelectedIndexChanged += CBDatabaseNameSelectedIndexChanged;
             // 
             // tabPage4
             // 
@@ -605,7 +605,7 @@ namespace DraveTra.QuaviRen
             buttonPage4A.Name = EncodedStrings.Table.Get(24224);
             toolTip.SetToolTip(buttonPage4A, resources.GetString(EncodedStrings.Table.Get(24278)));
             buttonPage4A.UseVisualStyleBackColor = true;
-            buttonPage4A.Click += buttonPage4A_Click;
+            buttonPage4A.Click += formSetupWizard_Shown;
             // 
             // labelPage4A
             // 
@@ -657,7 +657,7 @@ namespace DraveTra.QuaviRen
             buttonPage4B.Name = EncodedStrings.Table.Get(24732);
             toolTip.SetToolTip(buttonPage4B, resources.GetString(EncodedStrings.Table.Get(24778)));
             buttonPage4B.UseVisualStyleBackColor = true;
-            buttonPage4B.Click += buttonPage4B_Click;
+            buttonPage4B.Click += btnTable_Translate_Groups_Click;
             // 
             // groupBoxPage4BStatus
             // 
@@ -721,11 +721,11 @@ namespace DraveTra.QuaviRen
             gridPage4B.Columns.AddRange(new System.Windows.Forms.DataGridViewColumn[] { columnPage4B1, columnPage4B2 });
             gridPage4B.Name = EncodedStrings.Table.Get(25380);
             toolTip.SetToolTip(gridPage4B, resources.GetString(EncodedStrings.Table.Get(25400)));
-            gridPage4B.CellBeginEdit += gridPage4B_CellBeginEdit;
-            gridPage4B.CellEndEdit += gridPage4B_CellEndEdit;
-            gridPage4B.CellValidating += gridPage4B_CellValidating;
-            gridPage4B.CellValueChanged += gridPage4B_CellValueChanged;
-            gridPage4B.UserDeletingRow += gridPage4B_UserDeletingRow;
+            gridPage4B.CellBeginEdit += GroupsGrid_CellBeginEdit;
+            gridPage4B.CellEndEdit += OdbcGroupsGrid_CellEndEdit;
+            gridPage4B.CellValidating += DataGridView2CellValidating;
+            gridPage4B.CellValueChanged += OdbcGroupsGrid_RowValidated;
+            gridPage4B.UserDeletingRow += OdbcGroupsGrid_UserDeletingRow;
             // 
             // columnPage4B1
             // 
@@ -845,7 +845,7 @@ namespace DraveTra.QuaviRen
             buttonPage4C.Name = EncodedStrings.Table.Get(26344);
             toolTip.SetToolTip(buttonPage4C, resources.GetString(EncodedStrings.Table.Get(26396)));
             buttonPage4C.UseVisualStyleBackColor = true;
-            buttonPage4C.Click += buttonPage4C_Click;
+            buttonPage4C.Click += ButtonCreateTable_LayerLinkClick;
             // 
             // labelPage4C3
             // 
@@ -886,7 +886,7 @@ namespace DraveTra.QuaviRen
             buttonPage4D.Name = EncodedStrings.Table.Get(26688);
             toolTip.SetToolTip(buttonPage4D, resources.GetString(EncodedStrings.Table.Get(26730)));
             buttonPage4D.UseVisualStyleBackColor = true;
-            buttonPage4D.Click += buttonPage4D_Click;
+            buttonPage4D.Click += OnTable_Translate_GroupsData_Click;
             // 
             // groupBoxPage4DStatus
             // 
@@ -996,11 +996,11 @@ namespace DraveTra.QuaviRen
             gridPage4D.MultiSelect = false;
             gridPage4D.Name = EncodedStrings.Table.Get(27674);
             toolTip.SetToolTip(gridPage4D, resources.GetString(EncodedStrings.Table.Get(27700)));
-            gridPage4D.CellBeginEdit += gridPage4D_CellBeginEdit;
-            gridPage4D.CellEndEdit += gridPage4D_CellEndEdit;
-            gridPage4D.CellValidating += gridPage4D_CellValidating;
-            gridPage4D.CellValueChanged += gridPage4D_CellValueChanged;
-            gridPage4D.UserDeletingRow += gridPage4D_UserDeletingRow;
+            gridPage4D.CellBeginEdit += DataGridView1CancelEdit;
+            gridPage4D.CellEndEdit += DataGridView1RowHeaderMouseDoubleClick;
+            gridPage4D.CellValidating += DataGridView1CellValidating;
+            gridPage4D.CellValueChanged += DataGridView1CellValueChanged;
+            gridPage4D.UserDeletingRow += DataGridView1UserDeletingRow;
             // 
             // columnPage4D
             // 
@@ -1029,7 +1029,7 @@ namespace DraveTra.QuaviRen
             buttonPage5A.Name = EncodedStrings.Table.Get(27882);
             toolTip.SetToolTip(buttonPage5A, resources.GetString(EncodedStrings.Table.Get(27936)));
             buttonPage5A.UseVisualStyleBackColor = true;
-            buttonPage5A.Click += buttonPage2A_Click;
+            buttonPage5A.Click += RefreshDSNList;
             // 
             // buttonPage5B
             // 
@@ -1078,7 +1078,7 @@ namespace DraveTra.QuaviRen
             buttonPage6A.Name = EncodedStrings.Table.Get(28284);
             toolTip.SetToolTip(buttonPage6A, resources.GetString(EncodedStrings.Table.Get(28342)));
             buttonPage6A.UseVisualStyleBackColor = true;
-            buttonPage6A.Click += buttonPage6A_Click;
+            buttonPage6A.Click += btnSQLiteFilePath_Click;
             // 
             // labelPage6A
             // 
@@ -1129,7 +1129,7 @@ namespace DraveTra.QuaviRen
             buttonPage6B.Name = EncodedStrings.Table.Get(28844);
             toolTip.SetToolTip(buttonPage6B, resources.GetString(EncodedStrings.Table.Get(28894)));
             buttonPage6B.UseVisualStyleBackColor = true;
-            buttonPage6B.Click += buttonPage6B_Click;
+            buttonPage6B.Click += btnCheckFile_ScriptingCommand00_Click;
             // 
             // gridPage6B
             // 
@@ -1140,11 +1140,11 @@ namespace DraveTra.QuaviRen
             gridPage6B.Columns.AddRange(new System.Windows.Forms.DataGridViewColumn[] { columnPage6B1, columnPage6B2 });
             gridPage6B.Name = EncodedStrings.Table.Get(28960);
             toolTip.SetToolTip(gridPage6B, resources.GetString(EncodedStrings.Table.Get(28994)));
-            gridPage6B.CellBeginEdit += gridPage6B_CellBeginEdit;
-            gridPage6B.CellEndEdit += gridPage6B_CellEndEdit;
-            gridPage6B.CellValidating += gridPage6B_CellValidating;
-            gridPage6B.CellValueChanged += gridPage6B_CellValueChanged;
-            gridPage6B.UserDeletingRow += gridPage6B_UserDeletingRow;
+            gridPage6B.CellBeginEdit += GroupsGrid_CellBeginEdit;
+            gridPage6B.CellEndEdit += SqliteGroupsGrid_CellEndEdit;
+            gridPage6B.CellValidating += SqliteGroupsGrid_CellValidating;
+            gridPage6B.CellValueChanged += SqliteGroupsGrid_RowValidated;
+            gridPage6B.UserDeletingRow += SqliteGroupsGrid_UserDeletingRow;
             // 
             // columnPage6B1
             // 
@@ -1210,7 +1210,7 @@ namespace DraveTra.QuaviRen
             buttonPage6C.Name = EncodedStrings.Table.Get(29506);
             toolTip.SetToolTip(buttonPage6C, resources.GetString(EncodedStrings.Table.Get(29572)));
             buttonPage6C.UseVisualStyleBackColor = true;
-            buttonPage6C.Click += buttonPage6C_Click;
+            buttonPage6C.Click += OnOnlineBtn;
             // 
             // labelPage6C3
             // 
@@ -1251,7 +1251,7 @@ namespace DraveTra.QuaviRen
             buttonPage6D1.Name = EncodedStrings.Table.Get(29880);
             toolTip.SetToolTip(buttonPage6D1, resources.GetString(EncodedStrings.Table.Get(29912)));
             buttonPage6D1.UseVisualStyleBackColor = true;
-            buttonPage6D1.Click += buttonPage6D1_Click;
+            buttonPage6D1.Click += OnOupDrvInstBtn;
             // 
             // buttonPage6D2
             // 
@@ -1259,7 +1259,7 @@ namespace DraveTra.QuaviRen
             buttonPage6D2.Name = EncodedStrings.Table.Get(29960);
             toolTip.SetToolTip(buttonPage6D2, resources.GetString(EncodedStrings.Table.Get(30016)));
             buttonPage6D2.UseVisualStyleBackColor = true;
-            buttonPage6D2.Click += buttonPage6D2_Click;
+            buttonPage6D2.Click += btnInputDBImport_Click;
             // 
             // labelPage6D1
             // 
@@ -1316,11 +1316,11 @@ namespace DraveTra.QuaviRen
             gridPage6D.MultiSelect = false;
             gridPage6D.Name = EncodedStrings.Table.Get(30580);
             toolTip.SetToolTip(gridPage6D, resources.GetString(EncodedStrings.Table.Get(30620)));
-            gridPage6D.CellBeginEdit += gridPage6D_CellBeginEdit;
-            gridPage6D.CellEndEdit += gridPage6D_CellEndEdit;
-            gridPage6D.CellValidating += gridPage6D_CellValidating;
-            gridPage6D.CellValueChanged += gridPage6D_CellValueChanged;
-            gridPage6D.UserDeletingRow += gridPage6D_UserDeletingRow;
+            gridPage6D.CellBeginEdit += dataGridView1_UserDeletingRow;
+            gridPage6D.CellEndEdit += dataGridView1_UserAddedRow;
+            gridPage6D.CellValidating += dataGridView1_CellValidating;
+            gridPage6D.CellValueChanged += dataGridView1_CellValueChanged;
+            gridPage6D.UserDeletingRow += btnRemove_Click;
             // 
             // columnPage6D
             // 
@@ -1340,7 +1340,7 @@ namespace DraveTra.QuaviRen
             buttonPanel.Name = EncodedStrings.Table.Get(30784);
             toolTip.SetToolTip(buttonPanel, resources.GetString(EncodedStrings.Table.Get(30804)));
             buttonPanel.UseVisualStyleBackColor = true;
-            buttonPanel.Click += buttonPanel_Click;
+            buttonPanel.Click += btn_Cancel_Click;
             // 
             // tabControlSecondary
             // 
@@ -1410,7 +1410,7 @@ namespace DraveTra.QuaviRen
             SizeGripStyle = SizeGripStyle.Hide;
             toolTip.SetToolTip(this, resources.GetString(EncodedStrings.Table.Get(31284)));
             FormClosing += formSetupWizard_FormClosing;
-            Load += formSetupWizard_Load;
+            Load += SetupWizardLoad;
             tabControlWizard.ResumeLayout(false);
             tabPage1.ResumeLayout(false);
             tabPage1.PerformLayout();
@@ -1463,5 +1463,147 @@ namespace DraveTra.QuaviRen
             panelContent.ResumeLayout(false);
             ResumeLayout(false);
         }
+
+        private System.Windows.Forms.TabControl tabControlWizard;
+        private System.Windows.Forms.TabPage tabPage1;
+        private System.Windows.Forms.Button buttonPage1;
+        private System.Windows.Forms.Label labelPage1Line1;
+        private System.Windows.Forms.Label labelPage1Line2;
+        private System.Windows.Forms.Label labelPage1Line3;
+        private System.Windows.Forms.Label labelPage1Line4;
+        private System.Windows.Forms.Label labelPage1Line5;
+        private System.Windows.Forms.RadioButton radioButtonPage1A;
+        private System.Windows.Forms.RadioButton radioButtonPage1B;
+        private System.Windows.Forms.TabPage tabPage2;
+        private System.Windows.Forms.Button buttonPage2A;
+        private System.Windows.Forms.Button buttonPage2B;
+        private System.Windows.Forms.Label labelPage2;
+        private System.Windows.Forms.Button buttonPage2C;
+        private System.Windows.Forms.GroupBox groupBoxPage2;
+        private System.Windows.Forms.Label labelPage2Line1;
+        private System.Windows.Forms.Label labelPage2Line2;
+        private System.Windows.Forms.Label labelPage2Line3;
+        private System.Windows.Forms.Button buttonPage2Group;
+        private System.Windows.Forms.TextBox textBoxPage2A;
+        private System.Windows.Forms.Label labelPage2Line4;
+        private System.Windows.Forms.TextBox textBoxPage2B;
+        private System.Windows.Forms.TextBox textBoxPage2C;
+        private System.Windows.Forms.TabPage tabPage3;
+        private System.Windows.Forms.Button buttonPage3;
+        private System.Windows.Forms.GroupBox groupBoxPage3;
+        private System.Windows.Forms.Label labelPage3Line1;
+        private System.Windows.Forms.Label labelPage3Line2;
+        private System.Windows.Forms.Label labelPage3Line3;
+        private System.Windows.Forms.Label labelPage3Line4;
+        private System.Windows.Forms.Label labelPage3Line5;
+        private System.Windows.Forms.Label labelPage3Line6;
+        private System.Windows.Forms.Button buttonPage3A;
+        private System.Windows.Forms.Button buttonPage3B;
+        private System.Windows.Forms.PictureBox pictureBoxPage3;
+        private System.Windows.Forms.Label labelPage3Line7;
+        private System.Windows.Forms.Label labelPage3Line8;
+        private System.Windows.Forms.ComboBox comboBoxPage3;
+        private System.Windows.Forms.TabPage tabPage4;
+        private System.Windows.Forms.GroupBox groupBoxPage4;
+        private System.Windows.Forms.GroupBox groupBoxPage4A;
+        private System.Windows.Forms.GroupBox groupBoxPage4AStatus;
+        private System.Windows.Forms.Label labelPage4AStatus1;
+        private System.Windows.Forms.Label labelPage4AStatus2;
+        private System.Windows.Forms.Label labelPage4AStatus3;
+        private System.Windows.Forms.Label labelPage4AStatus4;
+        private System.Windows.Forms.Label labelPage4AStatus5;
+        private System.Windows.Forms.Button buttonPage4A;
+        private System.Windows.Forms.Label labelPage4A;
+        private System.Windows.Forms.Label labelPage4AResult;
+        private System.Windows.Forms.GroupBox groupBoxPage4B;
+        private System.Windows.Forms.Label labelPage4B;
+        private System.Windows.Forms.Label labelPage4BResult;
+        private System.Windows.Forms.Button buttonPage4B;
+        private System.Windows.Forms.GroupBox groupBoxPage4BStatus;
+        private System.Windows.Forms.Label labelPage4BStatus1;
+        private System.Windows.Forms.Label labelPage4BStatus2;
+        private System.Windows.Forms.Label labelPage4BStatus3;
+        private System.Windows.Forms.Label labelPage4BStatus4;
+        private System.Windows.Forms.Label labelPage4BStatus5;
+        private System.Windows.Forms.DataGridView gridPage4B;
+        private System.Windows.Forms.DataGridViewTextBoxColumn columnPage4B1;
+        private System.Windows.Forms.DataGridViewTextBoxColumn columnPage4B2;
+        private System.Windows.Forms.Label labelPage4Title1;
+        private System.Windows.Forms.Label labelPage4Title2;
+        private System.Windows.Forms.GroupBox groupBoxPage4C;
+        private System.Windows.Forms.GroupBox groupBoxPage4CStatus;
+        private System.Windows.Forms.Label labelPage4CStatus1;
+        private System.Windows.Forms.Label labelPage4CStatus2;
+        private System.Windows.Forms.Label labelPage4CStatus3;
+        private System.Windows.Forms.Label labelPage4CStatus4;
+        private System.Windows.Forms.Label labelPage4CStatus5;
+        private System.Windows.Forms.Label labelPage4C1;
+        private System.Windows.Forms.Label labelPage4C2;
+        private System.Windows.Forms.Button buttonPage4C;
+        private System.Windows.Forms.Label labelPage4C3;
+        private System.Windows.Forms.Label labelPage4CResult;
+        private System.Windows.Forms.GroupBox groupBoxPage4D;
+        private System.Windows.Forms.Button buttonPage4D;
+        private System.Windows.Forms.GroupBox groupBoxPage4DStatus;
+        private System.Windows.Forms.Label labelPage4DStatus1;
+        private System.Windows.Forms.Label labelPage4DStatus2;
+        private System.Windows.Forms.Label labelPage4DStatus3;
+        private System.Windows.Forms.Label labelPage4DStatus4;
+        private System.Windows.Forms.Label labelPage4DStatus5;
+        private System.Windows.Forms.Label labelPage4D1;
+        private System.Windows.Forms.Label labelPage4D2;
+        private System.Windows.Forms.Label labelPage4D3;
+        private System.Windows.Forms.Label labelPage4D4;
+        private System.Windows.Forms.Label labelPage4D5;
+        private System.Windows.Forms.Label labelPage4DResult;
+        private System.Windows.Forms.DataGridView gridPage4D;
+        private System.Windows.Forms.DataGridViewTextBoxColumn columnPage4D;
+        private System.Windows.Forms.Label labelPage4Footer;
+        private System.Windows.Forms.TabPage tabPage5;
+        private System.Windows.Forms.Button buttonPage5A;
+        private System.Windows.Forms.Button buttonPage5B;
+        private System.Windows.Forms.TabPage tabPage6;
+        private System.Windows.Forms.GroupBox groupBoxPage6;
+        private System.Windows.Forms.GroupBox groupBoxPage6A;
+        private System.Windows.Forms.Button buttonPage6A;
+        private System.Windows.Forms.Label labelPage6A;
+        private System.Windows.Forms.Label labelPage6AResult;
+        private System.Windows.Forms.GroupBox groupBoxPage6B;
+        private System.Windows.Forms.Label labelPage6B;
+        private System.Windows.Forms.Label labelPage6BResult;
+        private System.Windows.Forms.Button buttonPage6B;
+        private System.Windows.Forms.DataGridView gridPage6B;
+        private System.Windows.Forms.DataGridViewTextBoxColumn columnPage6B1;
+        private System.Windows.Forms.DataGridViewTextBoxColumn columnPage6B2;
+        private System.Windows.Forms.Label labelPage6Title1;
+        private System.Windows.Forms.Label labelPage6Title2;
+        private System.Windows.Forms.GroupBox groupBoxPage6C;
+        private System.Windows.Forms.Label labelPage6C1;
+        private System.Windows.Forms.Label labelPage6C2;
+        private System.Windows.Forms.Button buttonPage6C;
+        private System.Windows.Forms.Label labelPage6C3;
+        private System.Windows.Forms.Label labelPage6CResult;
+        private System.Windows.Forms.GroupBox groupBoxPage6D;
+        private System.Windows.Forms.Button buttonPage6D1;
+        private System.Windows.Forms.Button buttonPage6D2;
+        private System.Windows.Forms.Label labelPage6D1;
+        private System.Windows.Forms.Label labelPage6D2;
+        private System.Windows.Forms.Label labelPage6D3;
+        private System.Windows.Forms.Label labelPage6D4;
+        private System.Windows.Forms.Label labelPage6D5;
+        private System.Windows.Forms.Label labelPage6DResult;
+        private System.Windows.Forms.DataGridView gridPage6D;
+        private System.Windows.Forms.DataGridViewTextBoxColumn columnPage6D;
+        private System.Windows.Forms.Label labelPage6Footer;
+        private System.Windows.Forms.Button buttonPanel;
+        private System.Windows.Forms.ToolTip toolTip;
+        private System.Windows.Forms.TabControl tabControlSecondary;
+        private System.Windows.Forms.Panel panelTop;
+        private System.Windows.Forms.Panel panelTopInner;
+        private System.Windows.Forms.Panel panelBottom;
+        private System.Windows.Forms.Label labelBottom;
+        private System.Windows.Forms.Panel panelBottomInner;
+        private System.Windows.Forms.Panel panelContent;
+        private System.Windows.Forms.OpenFileDialog openFileDialog;
     }
 }
