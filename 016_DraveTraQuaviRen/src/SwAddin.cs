@@ -248,8 +248,8 @@ namespace DraveTra.QuaviRen
             string locName = m_SwApp.GetLocalizedMenuName(6);
             for (int i = 0; i <= 3; i++)
             {
-                m_SwApp.RemoveMenu(i, "&Einfügen" + locName, "Help_Callback");
-                m_SwApp.RemoveMenu(i, "&Einfügen" + locName, "UpdateCheck_Callback");
+                m_SwApp.RemoveMenu(i, "&Einfügen" + locName, "Help");
+                m_SwApp.RemoveMenu(i, "&Einfügen" + locName, "Info");
             }
 
             QuaviRen.ODBC.CleanEXCELProcess();
@@ -397,11 +397,11 @@ namespace DraveTra.QuaviRen
             }
             #endregion
 
-            cmdIndex0 = cmdGroup.AddCommandItem(Properties.Resources.CmdMgr_Item1_Name, -1, Properties.Resources.CmdMgr_Item1_Hint, Properties.Resources.CmdMgr_Item1_Tooltip, 0, "TranslateCB", "Enable_TranslateCB", 0);
-            cmdIndex1 = cmdGroup.AddCommandItem(Properties.Resources.CmdMgr_Item2_Name, -1, Properties.Resources.CmdMgr_Item2_Hint, Properties.Resources.CmdMgr_Item2_Tooltip, 4, "CB_TranslateDrawing", "Enable_CB_TranslateDrawing", 0);
-            cmdIndex2 = cmdGroup.AddCommandItem(Properties.Resources.CmdMgr_Item3_Name, -1, Properties.Resources.CmdMgr_Item3_Hint, Properties.Resources.CmdMgr_Item3_Tooltip, 2, "AddCB", "Enable_AddCB", 0);
-            cmdIndex4 = cmdGroup.AddCommandItem(Properties.Resources.Flyout2_Item1_Name, -1, Properties.Resources.Flyout2_Item1_Hint, Properties.Resources.Flyout2_Item1_Hint, 5, "OptionsCB", "Enable_OptionsCB", 0);
-            cmdIndex5 = cmdGroup.AddCommandItem(Properties.Resources.Flyout2_Item2_Name, -1, Properties.Resources.Flyout2_Item2_Hint, Properties.Resources.Flyout2_Item2_Hint, 6, "LayerOptionsCB", "Enable_LayerOptionsCB", 0);
+            cmdIndex0 = cmdGroup.AddCommandItem(Properties.Resources.CmdMgr_Item1_Name, -1, Properties.Resources.CmdMgr_Item1_Hint, Properties.Resources.CmdMgr_Item1_Tooltip, 0, "ShowEditDB", "EnableEditDB", 0);
+            cmdIndex1 = cmdGroup.AddCommandItem(Properties.Resources.CmdMgr_Item2_Name, -1, Properties.Resources.CmdMgr_Item2_Hint, Properties.Resources.CmdMgr_Item2_Tooltip, 4, "ShowTranslateDrawing", "EnableTranslateDrawing", 0);
+            cmdIndex2 = cmdGroup.AddCommandItem(Properties.Resources.CmdMgr_Item3_Name, -1, Properties.Resources.CmdMgr_Item3_Hint, Properties.Resources.CmdMgr_Item3_Tooltip, 2, "ShowAdd", "EnableAdd", 0);
+            cmdIndex4 = cmdGroup.AddCommandItem(Properties.Resources.Flyout2_Item1_Name, -1, Properties.Resources.Flyout2_Item1_Hint, Properties.Resources.Flyout2_Item1_Hint, 5, "ShowOptions", "EnableOptions", 0);
+            cmdIndex5 = cmdGroup.AddCommandItem(Properties.Resources.Flyout2_Item2_Name, -1, Properties.Resources.Flyout2_Item2_Hint, Properties.Resources.Flyout2_Item2_Hint, 6, "ShowLayerOptions", "EnableLayerOptions", 0);
             // The note-configuration command is only added when the registry value exists and
             // equals "0". If the value is absent or holds anything else, cmdIndex3 stays -1, and
             // the tab logic below then switches bUseAttributes off.
@@ -409,10 +409,10 @@ namespace DraveTra.QuaviRen
             {
                 if (Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\\SOFTWARE\\DraveTra\\QuaviRen", "ShowDetailedTranslateDlg", null).ToString() == "0")
                 {
-                    cmdIndex3 = cmdGroup.AddCommandItem(Properties.Resources.CmdMgr_Item5_Name, -1, Properties.Resources.CmdMgr_Item5_Hint, Properties.Resources.CmdMgr_Item5_Tooltip, 1, "ConfigNoteCB", "Enable_ConfigNoteCB", 0);
+                    cmdIndex3 = cmdGroup.AddCommandItem(Properties.Resources.CmdMgr_Item5_Name, -1, Properties.Resources.CmdMgr_Item5_Hint, Properties.Resources.CmdMgr_Item5_Tooltip, 1, "ShowConfigNote", "EnableConfigNote", 0);
                 }
             }
-            cmdIndex6 = cmdGroup.AddCommandItem(Properties.Resources.CmdMgr_Item4_Name, -1, Properties.Resources.CmdMgr_Item4_Hint, Properties.Resources.CmdMgr_Item4_Tooltip, 7, "HelpCB", "Enable_HelpCB", 0);
+            cmdIndex6 = cmdGroup.AddCommandItem(Properties.Resources.CmdMgr_Item4_Name, -1, Properties.Resources.CmdMgr_Item4_Hint, Properties.Resources.CmdMgr_Item4_Tooltip, 7, "Help", "EnableHelp", 0);
 
 
 
@@ -424,14 +424,14 @@ namespace DraveTra.QuaviRen
             #region Flyout
             if (QuaviRen.DraveTraLib.GetSWXVersion() >= 2016)
             {
-                gFlyout = m_CmdMgr.CreateFlyoutGroup2(flyoutGroup1ID, Properties.Resources.CmdMgr_Item6_Name, Properties.Resources.CmdMgr_Item6_Hint, Properties.Resources.CmdMgr_Item6_Tooltip, subFlyoutCmdIconList, mainCmdIconList, "LayersFlyoutCB", "Enable_LayersFlyoutCB");
+                gFlyout = m_CmdMgr.CreateFlyoutGroup2(flyoutGroup1ID, Properties.Resources.CmdMgr_Item6_Name, Properties.Resources.CmdMgr_Item6_Hint, Properties.Resources.CmdMgr_Item6_Tooltip, subFlyoutCmdIconList, mainCmdIconList, "Flyout_Sprachlayer", "UpdFlyout_Sprachlayer");
                 gFlyout.FlyoutType = (int)swCommandFlyoutStyle_e.swCommandFlyoutStyle_Simple;
             }
             else
             {
                 string activeSmallIcon = m_BmpHandler.CreateFileFromResourceBitmap("DraveTra.QuaviRen.Icons.Toolbar.20PXPW_Layers.bmp", thisAssem);
                 string activeLargeIcon = m_BmpHandler.CreateFileFromResourceBitmap("DraveTra.QuaviRen.Icons.Toolbar.32PXPW_Layers.bmp", thisAssem);
-                gFlyout = m_CmdMgr.CreateFlyoutGroup(flyoutGroup1ID, Properties.Resources.CmdMgr_Item6_Name, Properties.Resources.CmdMgr_Item6_Hint, Properties.Resources.CmdMgr_Item6_Tooltip, activeSmallIcon, activeLargeIcon, cmdGroup.SmallIconList, cmdGroup.LargeIconList, "LayersFlyoutCB", "Enable_LayersFlyoutCB");
+                gFlyout = m_CmdMgr.CreateFlyoutGroup(flyoutGroup1ID, Properties.Resources.CmdMgr_Item6_Name, Properties.Resources.CmdMgr_Item6_Hint, Properties.Resources.CmdMgr_Item6_Tooltip, activeSmallIcon, activeLargeIcon, cmdGroup.SmallIconList, cmdGroup.LargeIconList, "Flyout_Sprachlayer", "UpdFlyout_Sprachlayer");
                 gFlyout.FlyoutType = (int)swCommandFlyoutStyle_e.swCommandFlyoutStyle_Simple;
 
             }
@@ -535,8 +535,8 @@ namespace DraveTra.QuaviRen
             // the same loop.
             for (int i = 0; i <= 3; i++)
             {
-                m_SwApp.AddMenuItem3(i, addinID, "&Einfügen" + locName, 0, "Help_Callback", "", "", "");
-                m_SwApp.AddMenuItem3(i, addinID, "&Einfügen" + locName, -1, "UpdateCheck_Callback", "", "", "");
+                m_SwApp.AddMenuItem3(i, addinID, "&Einfügen" + locName, 0, "Help", "", "", "");
+                m_SwApp.AddMenuItem3(i, addinID, "&Einfügen" + locName, -1, "Info", "", "", "");
             }
             #endregion
         }
@@ -553,8 +553,8 @@ namespace DraveTra.QuaviRen
             string locName = m_SwApp.GetLocalizedMenuName(6);
             for (int i = 0; i <= 3; i++)
             {
-                m_SwApp.RemoveMenu(i, "&Einfügen" + locName, "Help_Callback");
-                m_SwApp.RemoveMenu(i, "&Einfügen" + locName, "UpdateCheck_Callback");
+                m_SwApp.RemoveMenu(i, "&Einfügen" + locName, "Help");
+                m_SwApp.RemoveMenu(i, "&Einfügen" + locName, "Info");
             }
         }
 
@@ -693,7 +693,7 @@ namespace DraveTra.QuaviRen
             gFlyout = m_CmdMgr.GetFlyoutGroup(flyoutGroup1ID);
             gFlyout.RemoveAllCommandItems();
 
-            int itemIndex = gFlyout.AddCommandItem(Properties.Resources.Flyout1_Item1_Name, Properties.Resources.Flyout1_Item1_Hint, 6, "TranslateLayerCB", "TranslateLayerCBDone");
+            int itemIndex = gFlyout.AddCommandItem(Properties.Resources.Flyout1_Item1_Name, Properties.Resources.Flyout1_Item1_Hint, 6, "TranslateAndExport", "UpdTranslateAndExport");
             bool AddLayer = false;
 
             LayerMgr swLayerMgr = (LayerMgr)((ModelDoc2)SwApp.ActiveDoc).GetLayerManager();
