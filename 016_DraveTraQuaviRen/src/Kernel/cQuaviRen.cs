@@ -1010,6 +1010,10 @@ namespace DraveTra.QuaviRen.Kernel
                 result = swAttrDef.AddParameter(@"ELEMENTS", (int)swParamType_e.swParamTypeString, 0, 0);
                 result = swAttrDef.AddParameter(@"BLOCKATTRIBUTES", (int)swParamType_e.swParamTypeString, 0, 0);
                 result = swAttrDef.AddParameter(@"FILEPROPERTIES", (int)swParamType_e.swParamTypeString, 0, 0);
+                result = swAttrDef.AddParameter(@"UseLayer", (int)swParamType_e.swParamTypeString, 0, 0);
+                result = swAttrDef.AddParameter(@"textmap_data", (int)swParamType_e.swParamTypeString, 0, 0);
+                result = swAttrDef.AddParameter(@"CustomNote", (int)swParamType_e.swParamTypeString, 0, 0);
+                result = swAttrDef.AddParameter(@"DontTranslateNames", (int)swParamType_e.swParamTypeString, 0, 0);
 
                 result = swAttrDef.Register();
 

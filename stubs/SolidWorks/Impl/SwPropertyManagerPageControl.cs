@@ -11,7 +11,8 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwPropertyManagerPageControl : PropertyManagerPageTextbox, PropertyManagerPageCheckbox, PropertyManagerPageOption,
         PropertyManagerPageButton, PropertyManagerPageBitmapButton, PropertyManagerPageLabel, PropertyManagerPageCombobox,
-        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox, PropertyManagerPageListbox, PropertyManagerPageWindowFromHandle
+        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox, PropertyManagerPageListbox, PropertyManagerPageWindowFromHandle,
+        PropertyManagerPageControl
     {
         private readonly SwPropertyManagerPage page;
 

@@ -1,0 +1,76 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using System.Xml.Serialization;
+using DraveTra.QuaviRen;
+using Microsoft.Win32;
+using SolidWorks.Interop.Impl;
+using SolidWorks.Interop.Impl.Data;
+using Xunit;
+
+namespace QuaviRen.Tests
+{
+    /// <summary>
+    /// Connects the add-in to the stand-in application as SwHost does, on drawings the tests write;
+    /// the licence server at 127.0.0.1 (nothing listens there, so the add-in runs unlicensed).
+    /// </summary>
+    public sealed class Host : IDisposable
+    {
+        public const string Options = @"HKEY_CURRENT_USER\Software\CV.ConfigurationTranslate";
+        public readonly SwApplication App = new SwApplication();
+        public readonly SwAddin Addin = new SwAddin();
+        public readonly string Folder = Path.Combine(Path.GetTempPath(), "QuaviRen.Tests", Guid.NewGuid().ToString("N"));
+        public readonly List<string> Dialogs = new List<string>();
+        private readonly Timer timer = new Timer { Interval = 100 };
+
+        public Host(string databaseType = "Excel", Action<Host> setup = null)
+        {
+            Directory.CreateDirectory(Folder);
+            Registry.SetValue(@"HKEY_CURRENT_USER\Software\PWNetzlizenz\misc", "serverip", "127.0.0.1");
+            Registry.SetValue(Options, "DatabaseType", databaseType);
+            setup?.Invoke(this);
+            timer.Tick += (sender, e) =>
+            {
+                foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList())
+                {
+                    Dialogs.Add(form.GetType().Name);
+                    form.Close();
+                }
+            };
+            timer.Start();
+            Assert.True(Addin.ConnectToSW(App, 1));
+        }
+
+        public SwDocument Open(DocumentData document)
+        {
+            string file = Path.Combine(Folder, "Drawing" + App.Documents.Count + ".slddrw");
+            using (var stream = File.Create(file))
+                new XmlSerializer(typeof(DocumentData)).Serialize(stream, document);
+            int errors = 0, warnings = 0;
+            return (SwDocument)App.OpenDoc6(file, 3, 0, "", ref errors, ref warnings);
+        }
+
+        /// <summary>A drawing with the language layers "DE" and "EN" and the notes on its sheet.</summary>
+        public static DocumentData Drawing(params NoteData[] notes)
+        {
+            var sheet = new SheetData { Name = "Sheet1" };
+            var view = new ViewData { Name = "Drawing View1", Outline = new[] { 0.05, 0.05, 0.15, 0.15 } };
+            sheet.Views.Add(view);
+            sheet.Notes.AddRange(notes);
+            var document = new DocumentData { Type = 3, ActiveSheet = "Sheet1" };
+            document.Layers.Add(new LayerData { Name = "DE" });
+            document.Layers.Add(new LayerData { Name = "EN" });
+            document.Sheets.Add(sheet);
+            return document;
+        }
+
+        public void Dispose()
+        {
+            timer.Stop();
+            try { Addin.DisconnectFromSW(); } catch (Exception) { }
+            try { Directory.Delete(Folder, true); } catch (Exception) { }
+        }
+    }
+}

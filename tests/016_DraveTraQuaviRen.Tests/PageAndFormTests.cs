@@ -1,0 +1,45 @@
+using System;
+using System.Linq;
+using System.Windows.Forms;
+using DraveTra.QuaviRen;
+using SolidWorks.Interop.Impl;
+using SolidWorks.Interop.Impl.Data;
+using Xunit;
+
+namespace QuaviRen.Tests
+{
+    public class PageAndFormTests
+    {
+        [Theory]
+        [InlineData("ShowTranslateDrawing")]
+        [InlineData("ShowOptions")]
+        [InlineData("ShowConfigNote")]
+        public void TheCommandShowsItsPage(string callback)
+        {
+            using (var host = new Host())
+            {
+                host.Open(Host.Drawing(new NoteData { Text = "Hallo", Name = "DetailItem1" }));
+                if (callback == "ShowConfigNote")
+                    ((SwSelectionMgr)((SwDocument)host.App.ActiveDoc).SelectionManager).Select(((SolidWorks.Interop.sldworks.View)host.App.Documents[0].GetFirstView()).GetFirstNote(), 15);
+                host.Addin.GetType().GetMethod(callback).Invoke(host.Addin, null);
+                Assert.Contains(host.App.Pages, p => p.Shown);
+            }
+        }
+
+        [Fact]
+        public void TheFormsOpen()
+        {
+            using (var host = new Host())
+            {
+                host.Open(Host.Drawing());
+                var kernel = host.Addin.QuaviRen;
+                foreach (Form form in new Form[] { new formSetupWizard(kernel), new LayerCustomNotes(kernel, "Hallo", null), new EditDB(kernel), new StatusForm(), new FormFailedTranslations(kernel, new System.Collections.ArrayList()) })
+                {
+                    form.Show();
+                    Assert.True(form.Visible, form.GetType().Name);
+                    form.Close();
+                }
+            }
+        }
+    }
+}
