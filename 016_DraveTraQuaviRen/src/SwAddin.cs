@@ -417,7 +417,7 @@ namespace DraveTra.QuaviRen
 
 
             cmdGroup.HasMenu = false;
-            cmdGroup.ShowInDocumentType = (int)(swDocTemplateTypes_e.swDocTemplateTypeASSEMBLY);
+            cmdGroup.ShowInDocumentType = (int)(swDocTemplateTypes_e.swDocTemplateTypeDRAWING);
             cmdGroup.HasToolbar = true;
             cmdGroup.Activate();
             bool cmdTabRemovalOverride = ignorePreviousVersion;
