@@ -83,7 +83,7 @@ namespace DraveTra.QuaviRen
                 text = text.Replace("(rt/", "(" + Resources.string_RotTagToken + "/");
                 // Access and SQLite data are shown with token marks added around the middle-dot
                 // markers. Only the displayed value changes; the cell data stays as stored.
-                if (_quaviRen.getoptions.sDatabaseType == "Access" | _quaviRen.getoptions.sDatabaseType == "SQLite")
+                if (_quaviRen.getoptions.sDatabaseType == "ODBC" | _quaviRen.getoptions.sDatabaseType == "SQLite")
                 {
                     text = text.Replace("(·", "(·/");
                     text = text.Replace("/·)", "/·_" + Resources.string_MiddledotToken + ")");
@@ -1128,7 +1128,7 @@ namespace DraveTra.QuaviRen
         {
             // For Access, the group menu is blocked when groups are read-only or the groups table
             // cannot be written.
-            if (_quaviRen.getoptions.sDatabaseType == "Access" &&
+            if (_quaviRen.getoptions.sDatabaseType == "ODBC" &&
                 (_quaviRen.getoptions.bDBGroupsReadOnly ||
                  !_quaviRen.ODBC.CheckDatabasePermissions(cQuaviRen.dtypes.GroupsTable)))
             {

@@ -68,7 +68,7 @@ namespace DraveTra.QuaviRen
                                         }
                                     }
                                 }
-                                if (quaviRen.getoptions.sDatabaseType == "odbc" || quaviRen.getoptions.sDatabaseType == "mysql")
+                                if (quaviRen.getoptions.sDatabaseType == "ODBC" || quaviRen.getoptions.sDatabaseType == "SQLite")
                                 {
                                     // The padding spaces around each replacement are part of the
                                     // inserted text.
@@ -111,7 +111,7 @@ namespace DraveTra.QuaviRen
                             "~" + dgvr.Cells[0].Value.ToString() == quaviRen.ODBC.Languages[j].ToString())
                         {
                             string toInsert = cQuaviRen.CnvrtString(myTranslation[j]);
-                            if (quaviRen.getoptions.sDatabaseType == "odbc" || quaviRen.getoptions.sDatabaseType == "mysql")
+                            if (quaviRen.getoptions.sDatabaseType == "ODBC" || quaviRen.getoptions.sDatabaseType == "SQLite")
                             {
                                 toInsert = toInsert.Replace("^1", " " + Translate.Replacement(1) + " ");
                                 toInsert = toInsert.Replace("^2", " " + Translate.Replacement(2) + " ");

@@ -146,7 +146,7 @@ namespace DraveTra.QuaviRen
         // null, so the method returns false without opening a connection or logging.
         switch (quaviRen.getoptions.sDatabaseType)
         {
-          case "MS Access":
+          case "ODBC":
             str = "Dsn=" + quaviRen.getoptions.sDSN;
             // Credentials are appended only when a user name is set. Otherwise the DSN's own
             // settings are used. Example: DSN "X" with user "u" gives "Dsn=X;Uid=u;Pwd=...".

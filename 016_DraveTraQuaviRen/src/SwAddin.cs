@@ -878,7 +878,7 @@ namespace DraveTra.QuaviRen
         {
             QuaviRen.ODBC.TryInitEXCELProcess();
 
-            if (!QuaviRen.ODBC.bDBDataLoaded && QuaviRen.getoptions.sDatabaseType == "ACCESS")
+            if (!QuaviRen.ODBC.bDBDataLoaded && QuaviRen.getoptions.sDatabaseType == "ODBC")
                 SwApp.SendMsgToUser(Properties.Resources.ShowEditDB_Error1_1 + QuaviRen.getoptions.sDatabaseType + Properties.Resources.ShowEditDB_Error1_2);
             else
             {

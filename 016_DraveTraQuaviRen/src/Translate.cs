@@ -52,7 +52,7 @@ namespace DraveTra.QuaviRen
             {
                 switch (quaviRen.getoptions.sDatabaseType)
                 {
-                    case "Access":
+                    case "ODBC":
                         string connectionString_Access = StringStore.Get(10822) + quaviRen.getoptions.sDSN;
                         if (!String.IsNullOrEmpty(quaviRen.getoptions.sUserName))
                         {

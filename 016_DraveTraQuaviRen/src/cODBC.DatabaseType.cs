@@ -29,6 +29,23 @@ namespace DraveTra.QuaviRen
         }
 
         /// <summary>
+        /// GetWindowThreadProcessId where Windows' user32 is there; elsewhere no process is known
+        /// (0), so no Excel process is recorded to be ended later.
+        /// </summary>
+        private static int WindowProcessId(IntPtr handle, out int processId)
+        {
+            try
+            {
+                return GetWindowThreadProcessId(handle, out processId);
+            }
+            catch (Exception ex) when (ex is DllNotFoundException || ex is EntryPointNotFoundException)
+            {
+                processId = 0;
+                return 0;
+            }
+        }
+
+        /// <summary>
         /// True when the database product name contains one of the names, whatever their case.
         /// </summary>
         private static bool IsDatabaseType(string[] names, string databaseType)

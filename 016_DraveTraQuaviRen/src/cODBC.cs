@@ -116,14 +116,14 @@ namespace DraveTra.QuaviRen
             System.Data.DataTable schemaTableReturn = new DataTable();
             switch (aPWT.getoptions.sDatabaseType)
             {
-                case "EXCEL":                    
+                case "Excel":                    
                     //Init the excel connection
                     LoadExpandedDB(aPWT.getoptions.sExcelDBPath, ref schemaTableReturn, ref arrLNG_LayerLink, "", "");
                     break;
-                case "MSSQL":
+                case "ODBC":
                     LoadFromDatabase(ref schemaTableReturn, ref arrLNG_LayerLink, "", "");
                     break;
-                case "MYSQL":
+                case "SQLite":
                     UpdateTraDatBuffer(ref schemaTableReturn, ref arrLNG_LayerLink, "", "");
                     break;                
             }
@@ -212,7 +212,7 @@ namespace DraveTra.QuaviRen
         /// </summary>
         public void TryInitEXCELProcess()
         {
-            if (aPWT.getoptions.sDatabaseType == "EXCEL")
+            if (aPWT.getoptions.sDatabaseType == "Excel")
             {
                 bool NewInstance = false;
 
@@ -243,9 +243,9 @@ namespace DraveTra.QuaviRen
                         // The dummy is created first and recorded under its own settings key. The
                         // instance actually used for the workbook is the second one, created at
                         // xlApp.
-                        xlDummy = (Excel.Application)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid("00024500-0000-0000-C000-000000000046")));
+                        xlDummy = (Excel.Application)Microsoft.VisualBasic.Interaction.CreateObject("Excel.Application");
                         int PID;
-                        int hwnd = GetWindowThreadProcessId(new System.IntPtr( xlDummy.Hwnd), out PID);
+                        int hwnd = WindowProcessId(new System.IntPtr( xlDummy.Hwnd), out PID);
                         // A PID of 0 means the window could not be mapped to a process. The stored
                         // id is then left unchanged.
                         if (xlDummy != null && PID != 0)
@@ -257,9 +257,9 @@ namespace DraveTra.QuaviRen
                             Settings.Default.Save();
                         }
 
-                        xlApp = (Excel.Application)Activator.CreateInstance(Type.GetTypeFromProgID("Excel.Application"));
+                        xlApp = (Excel.Application)Microsoft.VisualBasic.Interaction.CreateObject("Excel.Application");
                         int PID2;
-                        int hwnd2 = GetWindowThreadProcessId(new System.IntPtr(xlApp.Hwnd), out PID2);
+                        int hwnd2 = WindowProcessId(new System.IntPtr(xlApp.Hwnd), out PID2);
                         if (xlApp != null && PID2 != 0)
                         {
                             Settings.Default.Reload();
@@ -507,13 +507,13 @@ namespace DraveTra.QuaviRen
             {
                 switch (aPWT.getoptions.sDatabaseType)
                 {
-                    case "EXCEL":                    
+                    case "Excel":                    
                         LoadExpandedDB(aPWT.getoptions.sExcelDBPath, ref ReturnTable, ref arrLNG_LayerLink, _targetlanguage, _reflanguage);
                         break;                
-                    case "MSSQL":
+                    case "ODBC":
                         LoadFromDatabase(ref ReturnTable, ref arrLNG_LayerLink, _targetlanguage, _reflanguage, iFilterGroup);
                         break;
-                    case "MYSQL":
+                    case "SQLite":
                         UpdateTraDatBuffer(ref ReturnTable, ref arrLNG_LayerLink, _targetlanguage, _reflanguage, iFilterGroup);
                         break;
                 }
@@ -533,13 +533,13 @@ namespace DraveTra.QuaviRen
             ReturnTable = null;
             switch (aPWT.getoptions.sDatabaseType)
             {
-                case "EXCEL":
+                case "Excel":
                     LoadExpandedDB(aPWT.getoptions.sExcelDBPath, ref ReturnTable, ref arrLNG_LayerLink, "", "");
                     break;                
-                case "MSSQL":
+                case "ODBC":
                     LoadFromDatabase(ref ReturnTable, ref arrLNG_LayerLink, "", "", 0, bAddGroupsColumn);
                     break;
-                case "MYSQL":
+                case "SQLite":
                     UpdateTraDatBuffer(ref ReturnTable, ref arrLNG_LayerLink, "", "", 0, bAddGroupsColumn);
                     break;
             }
@@ -678,7 +678,7 @@ namespace DraveTra.QuaviRen
                 // stripped before escaping.
                 returntext = DraveTra.QuaviRen.Kernel.cQuaviRen.ExtractTags(returntext, quaviRen.getoptions.rxFontFormat);
             }
-            if (quaviRen.getoptions.sDatabaseType == "MSSQL" || quaviRen.getoptions.sDatabaseType == "MYSQL")
+            if (quaviRen.getoptions.sDatabaseType == "ODBC" || quaviRen.getoptions.sDatabaseType == "SQLite")
             {
                 // The backslash is doubled first, so the backslashes added on the next lines are
                 // not doubled again. Example: 50%_a becomes 50\%\_a.

@@ -962,7 +962,7 @@ namespace DraveTra.QuaviRen
 
             // ohne Anmeldedaten auf Access/Excel umschalten
             if (YMaGQ7QtI == "" || vrpuiYX27 == "")
-                sDatabaseType = "Access/Excel";
+                sDatabaseType = "Excel";
 
 
             // Dokumenteigenschaften die übersetzt werden
@@ -1118,7 +1118,7 @@ namespace DraveTra.QuaviRen
 
             // Datenbankeigenschaften
             // Access
-            sDatabaseType = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "DatabaseType", "Access/Excel"));
+            sDatabaseType = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "DatabaseType", "Excel"));
             YMaGQ7QtI = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "DSN", "WorldData"));
             // Benutzer
             vrpuiYX27 = CryptHelper.Crypt(Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "UserName", "")), "password", CryptHelper.CryptType.Decrypt);
@@ -1234,8 +1234,8 @@ namespace DraveTra.QuaviRen
             sSheetMode = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "SheetMode", "0"));
 
             // ohne vollständige Anmeldedaten auf Access/Excel umschalten
-            if (sDatabaseType == "Access" && (YMaGQ7QtI == "" || vrpuiYX27 == "" || wyvm7SRrE == ""))
-                sDatabaseType = "Access/Excel";
+            if (sDatabaseType == "ODBC" && (YMaGQ7QtI == "" || vrpuiYX27 == "" || wyvm7SRrE == ""))
+                sDatabaseType = "Excel";
 
 
             // Dokumenteigenschaften die übersetzt werden

@@ -28,6 +28,8 @@ namespace QuaviRen.Tests
         public Host(string databaseType = "Excel", Action<Host> setup = null)
         {
             Directory.CreateDirectory(Folder);
+            Registry.SetValue(@"HKEY_CURRENT_USER\Software\DraveTra\DataPath", "DraveTra", Folder);
+            File.WriteAllText(Path.Combine(Folder, "XLIFF_Demo.xlsx"), Workbook);
             Registry.SetValue(@"HKEY_CURRENT_USER\Software\PWNetzlizenz\misc", "serverip", "127.0.0.1");
             Registry.SetValue(Options, "DatabaseType", databaseType);
             setup?.Invoke(this);
@@ -42,6 +44,10 @@ namespace QuaviRen.Tests
             timer.Start();
             Assert.True(Addin.ConnectToSW(App, 1));
         }
+
+        /// <summary>The Excel translation database (the Office stand-in's text form): the texts
+        /// per language and the language layers (language, layer, main layer, red, green, blue).</summary>
+        public const string Workbook = "[Data]\nID\tDE\tEN\n1\tHallo\tHello\n2\tWelt\tWorld\n[LayerLink]\nDE\tDE\t1\t0\t0\t0\nEN\tEN\t0\t0\t0\t255\n";
 
         public SwDocument Open(DocumentData document)
         {

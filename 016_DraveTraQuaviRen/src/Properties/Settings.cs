@@ -30,7 +30,7 @@ namespace DraveTra.QuaviRen.Properties
         }
 
         [global::System.Configuration.UserScopedSetting()]
-        [global::System.Configuration.DefaultSettingValue("0")]
+        [global::System.Configuration.DefaultSettingValue("-1")]
         public int iDummyExcelProcessID
         {
             get { return (int)this["iDummyExcelProcessID"]; }
@@ -62,7 +62,7 @@ namespace DraveTra.QuaviRen.Properties
         }
 
         [global::System.Configuration.UserScopedSetting()]
-        [global::System.Configuration.DefaultSettingValue("0")]
+        [global::System.Configuration.DefaultSettingValue("-1")]
         public int iExcelProcessID
         {
             get { return (int)this["iExcelProcessID"]; }
