@@ -10,6 +10,9 @@ using SolidWorks.Interop.Impl;
 using SolidWorks.Interop.Impl.Data;
 using Xunit;
 
+// The tests share the registry, the user settings and the Windows Forms message loop.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace QuaviRen.Tests
 {
     /// <summary>

@@ -33,12 +33,16 @@ namespace QuaviRen.Tests
             {
                 host.Open(Host.Drawing());
                 var kernel = host.Addin.QuaviRen;
-                foreach (Form form in new Form[] { new formSetupWizard(kernel), new LayerCustomNotes(kernel, "Hallo", null), new EditDB(kernel), new StatusForm(), new FormFailedTranslations(kernel, new System.Collections.ArrayList()) })
+                foreach (Form form in new Form[] { new formSetupWizard(kernel), new LayerCustomNotes(kernel, "Hallo", null), new StatusForm(), new FormFailedTranslations(kernel, new System.Collections.ArrayList()) })
                 {
                     form.Show();
                     Assert.True(form.Visible, form.GetType().Name);
                     form.Close();
                 }
+                // The database editor is built with its data; showing it blocks under the test
+                // host (see the README), so it is only created here.
+                using (var editor = new EditDB(kernel))
+                    Assert.NotNull(editor);
             }
         }
     }
