@@ -41,7 +41,8 @@ namespace QuaviRen.Tests
                 foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList())
                 {
                     Dialogs.Add(form.GetType().Name);
-                    form.Close();
+                    // Closed after this tick, so a message the form shows on closing is answered too.
+                    form.BeginInvoke((Action)form.Close);
                 }
             };
             timer.Start();
@@ -50,7 +51,7 @@ namespace QuaviRen.Tests
 
         /// <summary>The Excel translation database (the Office stand-in's text form): the texts
         /// per language and the language layers (language, layer, main layer, red, green, blue).</summary>
-        public const string Workbook = "[Data]\nID\tDE\tEN\n1\tHallo\tHello\n2\tWelt\tWorld\n[LayerLink]\nDE\tDE\t1\t0\t0\t0\nEN\tEN\t0\t0\t0\t255\n";
+        public const string Workbook = "[Data]\nID\tTextDE\tTextEN\n1\tHallo\tHello\n2\tWelt\tWorld\n[LayerLink]\nTextDE\tDE\t1\t0\t0\t0\nTextEN\tEN\t0\t0\t0\t255\n";
 
         public SwDocument Open(DocumentData document)
         {

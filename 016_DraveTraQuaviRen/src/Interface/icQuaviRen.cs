@@ -71,7 +71,7 @@ namespace DraveTra.QuaviRen.Interface
 			// Check
 			if ( (this.pwt == null) || (this.solidWorksApp == null) )
 			{
-				this.pwt.Log("ERROR: Handles to SolidWorks or QuaviRen are null! Return", true, true);
+				this.pwt?.Log("ERROR: Handles to SolidWorks or QuaviRen are null! Return", true, true);
 				return false;
 			}
 
@@ -115,7 +115,7 @@ namespace DraveTra.QuaviRen.Interface
 			// Check
 			if ((this.pwt == null) || (this.solidWorksApp == null))
 			{
-				this.pwt.Log("ERROR: Handles to SolidWorks or QuaviRen are null! Return", true, true);
+				this.pwt?.Log("ERROR: Handles to SolidWorks or QuaviRen are null! Return", true, true);
 				return false;
 			}
 
@@ -150,7 +150,7 @@ namespace DraveTra.QuaviRen.Interface
 			// Check
 			if ( (this.pwt == null) || (this.solidWorksApp == null) )
 			{
-				this.pwt.Log("ERROR: Handles to SolidWorks or QuaviRen are null! Return", true, true);
+				this.pwt?.Log("ERROR: Handles to SolidWorks or QuaviRen are null! Return", true, true);
 				return false;
 			}
 
@@ -240,7 +240,7 @@ namespace DraveTra.QuaviRen.Interface
 
 			if (this.pwt == null)
 			{
-				this.pwt.Log("ERROR: Handle to QuaviRen is null! Return", true, true);
+				this.pwt?.Log("ERROR: Handle to QuaviRen is null! Return", true, true);
 				return false;
 			}
 
