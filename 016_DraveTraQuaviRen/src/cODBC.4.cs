@@ -158,10 +158,6 @@ namespace DraveTra.QuaviRen
 									var CharAdd = ii != AddDataTable.Columns.Count - 1 ? "," : "";
 
 									var Temp = row[ii].ToString();
-									// Values are passed as parameters, so this doubling is stored
-									// as it stands. For example, the text 5" becomes 5"" in the
-									// database.
-									Temp = Temp.Replace("\"", "\"\"");
 									SQL0 += $"?{CharAdd}";
 									Values.Add(Temp);
 								}
@@ -188,7 +184,6 @@ namespace DraveTra.QuaviRen
 									var CharAdd = ii != ModifyDataTable.Columns.Count - 1 ? "," : "";
 
 									var Temp = row[ii].ToString();
-									Temp = Temp.Replace("\"", "\"\"");
 									SQL0 += $"{ModifyDataTable.Columns[ii].Caption}=?{CharAdd}";
 									Values.Add(Temp);
 								}

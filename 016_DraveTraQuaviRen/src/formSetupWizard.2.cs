@@ -458,7 +458,7 @@ namespace DraveTra.QuaviRen
                 // The value name under ODBC.INI is the DSN name and its data is the driver name.
                 // This pairs the entry with the subkey written below.
                 key3.SetValue(lastDSNvalue, (object)driverName);
-                Microsoft.Win32.RegistryKey key4 = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(strKeyODBC + lastDSNvalue);
+                Microsoft.Win32.RegistryKey key4 = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(strKeyODBC + subKeysODBC + "\\" + lastDSNvalue);
                 if (key4 == null)
                     System.Windows.Forms.MessageBox.Show("Unable to createsubkey");
                 key4.SetValue("Server", (object)server);

@@ -44,7 +44,9 @@ namespace QuaviRen.Tests
             using (var connection = new System.Data.Odbc.OdbcConnection("DSN=QuaviRenTest"))
             {
                 connection.Open();
-                foreach (string sql in new[] { "DROP TABLE IF EXISTS [TABLE_Translate_Data]", "CREATE TABLE [TABLE_Translate_Data] ([ID] INT, [TextDE] VARCHAR(200), [TextEN] VARCHAR(200))" })
+                foreach (string sql in new[] { "DROP TABLE IF EXISTS [TABLE_Translate_Data]", "CREATE TABLE [TABLE_Translate_Data] ([ID] INT, [TextDE] VARCHAR(200), [TextEN] VARCHAR(200))",
+                    "DROP TABLE IF EXISTS [_dstr_Permissions]", "CREATE TABLE [_dstr_Permissions] ([Connection] VARCHAR(10), [DSTR_HasSelect] BIT, [DSTR_HasInsert] BIT, [DSTR_HasUpdate] BIT, [DSTR_HasDelete] BIT)",
+                    "INSERT INTO [_dstr_Permissions] VALUES ('Valid', 1, 1, 1, 1)" })
                     new System.Data.Odbc.OdbcCommand(sql, connection).ExecuteNonQuery();
             }
         }
@@ -57,6 +59,24 @@ namespace QuaviRen.Tests
                 DraveTra.QuaviRen.Interface.IQuaviRen api = new DraveTra.QuaviRen.Interface.icQuaviRen(host.App, true);
                 Assert.True(api.GetLanguages(out string languages));
                 Assert.Equal("DE,EN", languages);
+            }
+        }
+    
+        [Fact]
+        public void EditedTextsAreSavedToTheOdbcDatabaseAsTyped()
+        {
+            using (var host = new Host("ODBC", OdbcDatabase))
+            {
+                var table = new System.Data.DataTable();
+                foreach (string column in new[] { "ID", "TextDE", "TextEN" })
+                    table.Columns.Add(column);
+                table.Rows.Add("3", "5\" Rohr", "5\" pipe");
+                Assert.True(host.Addin.QuaviRen.ODBC.RewriteTable(table.Clone(), new System.Collections.Generic.Dictionary<int, System.Data.DataRow>(), table));
+                using (var connection = new System.Data.Odbc.OdbcConnection("DSN=QuaviRenTest"))
+                {
+                    connection.Open();
+                    Assert.Equal("5\" pipe", new System.Data.Odbc.OdbcCommand("SELECT [TextEN] FROM [TABLE_Translate_Data]", connection).ExecuteScalar());
+                }
             }
         }
     }
