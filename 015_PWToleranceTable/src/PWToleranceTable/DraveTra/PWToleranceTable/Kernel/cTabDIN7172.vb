@@ -4,7 +4,7 @@ Namespace PWToleranceTable.DraveTra.PWToleranceTable.Kernel
     ''' ISO 286 unit i = 0.004 D + 2.1 (D geometric mean of the range) times 7 ... 1000 for
     ''' IT5 ... IT16 (index 0 ... 11), size ranges 3150-4000, 4000-5000, 5000-6300, 6300-8000,
     ''' 8000-10000 mm; grundabm (holes) and grundabmw (shafts) by deviation type and fine size
-    ''' range (0 ... 9: 3150-3550 ... 9000-10000 mm), not entered yet (-1).
+    ''' range (0 ... 9: 3150-3550 ... 9000-10000 mm): no value (-1), as in cTabDINENISO286.
     ''' </summary>
     Friend NotInheritable Class cTabDIN7172
         Friend Shared ReadOnly grundtol(,) As Double = {

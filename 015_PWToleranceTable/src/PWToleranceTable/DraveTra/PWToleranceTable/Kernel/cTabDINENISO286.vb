@@ -6,7 +6,8 @@ Namespace PWToleranceTable.DraveTra.PWToleranceTable.Kernel
     ''' grundabm (holes) and grundabmw (shafts): fundamental deviation in um by deviation type
     ''' (typ 0 ... 107, as cTolTab numbers them) and fine size range (0 ... 40: 0-3, 3-6, 6-10,
     ''' 10-14, 14-18, ... 2800-3150 mm); -1 = no value, which cTolTab reports as an invalid fit.
-    ''' The deviation values are not entered yet, so every fit is reported as invalid.
+    ''' cTolTab numbers the deviation types by fit letters that are hidden strings, so which letter
+    ''' a type stands for is not known here and the deviations are held as no value.
     ''' </summary>
     Friend NotInheritable Class cTabDINENISO286
         Friend Shared ReadOnly grundtol(,) As Double = {
