@@ -13,68 +13,68 @@ namespace ZalreDor
         public void AssemblySelection(SldWorks oSWApp)
         {
             dynamic tmp = oSWApp.ActiveDoc;
-            lI96RX0mnM = tmp;
+            activeDoc = tmp;
             dynamic gTmp;
-            gTmp = lI96RX0mnM.SelectionManager;
-            ydH6UkqSMI = gTmp;
+            gTmp = activeDoc.SelectionManager;
+            selectMgr = gTmp;
 
             // A selection type of 47 ends the handler before any field is touched, so the pane
             // keeps showing the previous model.
-            int selType = ydH6UkqSMI.GetSelectedObjectType3(1, -1);
+            int selType = selectMgr.GetSelectedObjectType3(1, -1);
             if (selType == 47) { return; }
 
             dynamic tmpC;
             dynamic tmpD;
-            tmpC = ydH6UkqSMI.GetSelectedObjectsComponent2(1);
+            tmpC = selectMgr.GetSelectedObjectsComponent2(1);
             Component2 vComp = tmpC;
 
             if (vComp != null)
             {
                 // The assembly reference is cleared here, so GetActiveDoc falls back to it only
                 // while no component document is set.
-                dynamic tmp1 = lI96RX0mnM;
-                lI96RX0mnM = null;
+                dynamic tmp1 = activeDoc;
+                activeDoc = null;
                 // A suppressed component still sets the active document and its units, but its
                 // fields and properties are left as they were.
                 if ((vComp.GetSuppression()) != (int)swComponentSuppressionState_e.swComponentSuppressed)
                 {
                     tmpD = vComp.GetModelDoc2();
-                    BuD6vlkrcZ = tmpD;
+                    lastDoc = tmpD;
 
-                    if (BuD6vlkrcZ != null)
+                    if (lastDoc != null)
                     {
-                        tmpC = BuD6vlkrcZ.SelectionManager;
-                        ydH6UkqSMI = tmpC;
+                        tmpC = lastDoc.SelectionManager;
+                        selectMgr = tmpC;
 
-                        Frk6Q8hEbh = BuD6vlkrcZ.ConfigurationManager;
+                        ConfigMgr = lastDoc.ConfigurationManager;
 
-                        PaintUOM(BuD6vlkrcZ);
-                        LoadProps(BuD6vlkrcZ);
+                        SetConfigListData(lastDoc);
+                        SetCutlistListData(lastDoc);
 
                         // This flag is raised while the fields are filled and lowered afterwards,
                         // so any handler that checks it can ignore these programmatic text
                         // changes.
-                        k506xcMSJL = true;
+                        bSkipSummaryEvent = true;
 
-                        rNZrM5p2S4.Text = BuD6vlkrcZ[CustomPropsNames.Project];
-                        MjyrTrnb6k.Text = BuD6vlkrcZ[CustomPropsNames.CostCenter];
-                        tbdrdOonDN.Text = BuD6vlkrcZ[CustomPropsNames.Quantity];
-                        zMBrIpDBlS.Text = BuD6vlkrcZ[CustomPropsNames.Description];
-                        bsGrKfPwIx.Text = BuD6vlkrcZ[CustomPropsNames.PWBeam];
-                        tmyrlnsYyS.Text = BuD6vlkrcZ[CustomPropsNames.Finish];
-                        np8rflBOfN.Text = BuD6vlkrcZ[CustomPropsNames.PartNumber];
-                        H6traRhx8v.Text = BuD6vlkrcZ[CustomPropsNames.Revision];
+                        Text_AuthorValue.Text = lastDoc.SummaryInfo[CustomPropsNames.Project];
+                        Text_CommentsValue.Text = lastDoc.SummaryInfo[CustomPropsNames.CostCenter];
+                        lbl_CreateDateValue.Text = lastDoc.SummaryInfo[CustomPropsNames.Quantity];
+                        Text_KeywordsValue.Text = lastDoc.SummaryInfo[CustomPropsNames.Description];
+                        lbl_SaveDateValue.Text = lastDoc.SummaryInfo[CustomPropsNames.PWBeam];
+                        lbl_SavedByValue.Text = lastDoc.SummaryInfo[CustomPropsNames.Finish];
+                        Text_SubjectValue.Text = lastDoc.SummaryInfo[CustomPropsNames.PartNumber];
+                        Text_TitleValue.Text = lastDoc.SummaryInfo[CustomPropsNames.Revision];
 
                         // This moves the caret to the end of the revision text rather than
                         // selecting all of it.
-                        H6traRhx8v.Select();
-                        H6traRhx8v.Select(H6traRhx8v.Text.Length, (H6traRhx8v.Text.Length + 1));
+                        Text_TitleValue.Select();
+                        Text_TitleValue.Select(Text_TitleValue.Text.Length, (Text_TitleValue.Text.Length + 1));
 
-                        k506xcMSJL = false;
+                        bSkipSummaryEvent = false;
 
                         ReloadCustom2();
-                        ReadConfig(BuD6vlkrcZ);
-                        ReadCutlist(BuD6vlkrcZ);
+                        ReadConfig(lastDoc);
+                        ReadCutlist(lastDoc);
 
                     }
                     else
@@ -85,14 +85,14 @@ namespace ZalreDor
                 else
                 {
                     tmpD = vComp.GetModelDoc2();
-                    BuD6vlkrcZ = tmpD;
+                    lastDoc = tmpD;
 
-                    PaintUOM(BuD6vlkrcZ);
+                    SetConfigListData(lastDoc);
                 }
             }
             else if (selType == (int)swSelectType_e.swSelNOTHING)
             {
-                BuD6vlkrcZ = null;
+                lastDoc = null;
                 DocOpen(oSWApp);
             }
 
@@ -101,33 +101,33 @@ namespace ZalreDor
         public void DrawingSelection(SldWorks oSWApp)
         {
             dynamic tmpD = oSWApp.ActiveDoc;
-            lI96RX0mnM = tmpD;
+            activeDoc = tmpD;
 
-            dynamic tmpE = lI96RX0mnM.SelectionManager;
-            ydH6UkqSMI = tmpE;
+            dynamic tmpE = activeDoc.SelectionManager;
+            selectMgr = tmpE;
 
             dynamic ddDoc;
             dynamic vitemDocComp;
             Component2 vComp = null;
             dynamic tmpV;
 
-            SolidWorks.Interop.sldworks.View drwVeiw = ydH6UkqSMI.GetSelectedObjectsDrawingView2(1, -1);
+            SolidWorks.Interop.sldworks.View drwVeiw = selectMgr.GetSelectedObjectsDrawingView2(1, -1);
 
             if (drwVeiw != null)
             {
-                dynamic tmpC = lI96RX0mnM;
-                lI96RX0mnM = null;
+                dynamic tmpC = activeDoc;
+                activeDoc = null;
 
                 // The loop stops at the first component, edge, face or vertex. A drawing view
                 // found earlier is replaced with null by any later selection that is not a view,
                 // component, edge, face or vertex.
-                for (int i = 1; i <= ydH6UkqSMI.GetSelectedObjectCount2(-1); i++)
+                for (int i = 1; i <= selectMgr.GetSelectedObjectCount2(-1); i++)
                 {
-                    int selType = ydH6UkqSMI.GetSelectedObjectType3(i, -1);
+                    int selType = selectMgr.GetSelectedObjectType3(i, -1);
 
                     if (selType == (int)swSelectType_e.swSelCOMPONENTS)
                     {
-                        vitemDocComp = ydH6UkqSMI.GetSelectedObject6(i, -1);
+                        vitemDocComp = selectMgr.GetSelectedObject6(i, -1);
                         ddDoc = vitemDocComp;
                         vComp = ddDoc.Component;
                         break;
@@ -139,15 +139,15 @@ namespace ZalreDor
                         // This flag records that the view was picked through geometry. The next
                         // call with no view selected then clears it instead of resetting the pane
                         // to the open document.
-                        V3u6J8sQqR = true;
-                        tmpV = ydH6UkqSMI.GetSelectedObject6(i, -1);
+                        defaultCheck5 = true;
+                        tmpV = selectMgr.GetSelectedObject6(i, -1);
                         dynamic tmpComp1 = tmpV.GetComponent();
                         vComp = tmpComp1;
                         break;
                     }
                     if (selType == (int)swSelectType_e.swSelDRAWINGVIEWS)
                     {
-                        dynamic selView = ydH6UkqSMI.GetSelectedObject6(i, -1);
+                        dynamic selView = selectMgr.GetSelectedObject6(i, -1);
                         dynamic selDrwComp = selView.RootDrawingComponent;
                         vComp = selDrwComp.Component;
                     }
@@ -160,23 +160,23 @@ namespace ZalreDor
                 if(vComp != null)
                 {
                     dynamic tmpCM = vComp.GetModelDoc2();
-                    BuD6vlkrcZ = tmpCM;
+                    lastDoc = tmpCM;
                 } else
                 {
                     // When no component is found, the model referenced by the selected view is
                     // used instead.
-                    BuD6vlkrcZ = drwVeiw.ReferencedDocument;
+                    lastDoc = drwVeiw.ReferencedDocument;
                 }
 
-                if (BuD6vlkrcZ != null)
+                if (lastDoc != null)
                 {
-                    dynamic tmpCC = BuD6vlkrcZ.SelectionManager;
-                    ydH6UkqSMI = tmpCC;
+                    dynamic tmpCC = lastDoc.SelectionManager;
+                    selectMgr = tmpCC;
 
-                    Frk6Q8hEbh = BuD6vlkrcZ.ConfigurationManager;
+                    ConfigMgr = lastDoc.ConfigurationManager;
 
-                    PaintUOM(BuD6vlkrcZ);
-                    LoadProps(BuD6vlkrcZ);
+                    SetConfigListData(lastDoc);
+                    SetCutlistListData(lastDoc);
                     ReloadIT();
 
 
@@ -191,12 +191,12 @@ namespace ZalreDor
             {
                 // A selection with no view resets the pane only when the previous pick was not
                 // geometry. The flag is cleared either way.
-                if(V3u6J8sQqR == false)
+                if(defaultCheck5 == false)
                 {
-                    BuD6vlkrcZ = null;
+                    lastDoc = null;
                     DocOpen(oSWApp);
                 }
-                V3u6J8sQqR = false;
+                defaultCheck5 = false;
             }
         }        
         #endregion Selection Changed events
@@ -211,19 +211,19 @@ namespace ZalreDor
         {
             ModelDoc2 thismodel = GetActiveDoc();
             dynamic tmpEXT = thismodel.Extension;
-            K3Y6s8Joro = tmpEXT[""];
-            dynamic tmp1 = this.ALqrcxDoqB;
-            tmp1.Text = GetFriendlyName(thismodel);
+            customProperties = tmpEXT.CustomPropertyManager[""];
+            dynamic tmp1 = this.lbl_CustomPropPage;
+            tmp1.Text = GetDocumentTitle(thismodel);
 
             // The count shows every property, even when an unlicensed copy lists only five rows.
-            this.U8Zr1kuELV.Text = String.Concat(K3Y6s8Joro.Count.ToString(), " Properties");
+            this.text_cutboxCount.Text = String.Concat(customProperties.Count.ToString(), " Properties");
 
 
-            dynamic tmpNames = K3Y6s8Joro.GetNames();
+            dynamic tmpNames = customProperties.GetNames();
             string[] strVals = tmpNames;
             bool hitZeroPoint = false;
 
-            WM9rPsObEj.Rows.Clear();
+            dataGridViewCustom.Rows.Clear();
 
             if (strVals != null)
             {
@@ -234,16 +234,16 @@ namespace ZalreDor
                     string strVal2 = "";
 
                     // Each row shows the evaluated value from the second output, not the raw text.
-                    K3Y6s8Joro.Get4(strNam, false, out strVal, out strVal2);
+                    customProperties.Get4(strNam, false, out strVal, out strVal2);
 
-                    GridTextComboBoxColumn(this.WM9rPsObEj, 0, strNam);
-                    GridTextComboBoxColumn(this.WM9rPsObEj, 1, strVal2);
+                    AddComboColumnItem(this.dataGridViewCustom, 0, strNam);
+                    AddComboColumnItem(this.dataGridViewCustom, 1, strVal2);
 
-                    WM9rPsObEj.Rows.Add(strNam, strVal2);
+                    dataGridViewCustom.Rows.Add(strNam, strVal2);
 
                     // When unlicensed, the loop stops after index 4, so the grid holds at most
                     // five rows.
-                    if(Licensing.IsLicensed == false && i>=4)
+                    if(uAddin.IsLicensed == false && i>=4)
                     {
                         hitZeroPoint = true;
                         break;
@@ -258,14 +258,14 @@ namespace ZalreDor
             // new-row line and is visible. Otherwise adding rows is turned back on.
             if (hitZeroPoint)
             {
-                if (WM9rPsObEj.NewRowIndex != -1 && WM9rPsObEj.Visible == true)
+                if (dataGridViewCustom.NewRowIndex != -1 && dataGridViewCustom.Visible == true)
                 {
-                    WM9rPsObEj.AllowUserToAddRows = false;
+                    dataGridViewCustom.AllowUserToAddRows = false;
 
                 }
             } else
             {
-                WM9rPsObEj.AllowUserToAddRows = true;
+                dataGridViewCustom.AllowUserToAddRows = true;
             }
         }
 
@@ -280,12 +280,12 @@ namespace ZalreDor
         public ModelDoc2 GetActiveDoc()
         {
             ModelDoc2 swModel = null;
-            if (BuD6vlkrcZ != null)
+            if (lastDoc != null)
             {
-                swModel = (ModelDoc2)BuD6vlkrcZ;
-            } else if(lI96RX0mnM != null)
+                swModel = (ModelDoc2)lastDoc;
+            } else if(activeDoc != null)
             {
-                swModel = (ModelDoc2)lI96RX0mnM;
+                swModel = (ModelDoc2)activeDoc;
             }
 
             return swModel;
@@ -296,7 +296,7 @@ namespace ZalreDor
         /// "C:\\Parts\\bracket.sldprt" gives "bracket.sldprt". An unsaved document has an empty
         /// path, so its title is used instead.
         /// </summary>
-        private String GetFriendlyName(ModelDoc2 swModel)
+        private String GetDocumentTitle(ModelDoc2 swModel)
         {
             string n = swModel.GetPathName().ToString();
             if (n!="") {

@@ -19,63 +19,63 @@ namespace ZalreDor
         {
             // Filter options are read again on every call, so a change to the registry settings
             // applies on the next filter. By default the name is filtered and the value is not.
-            bFilterName = Convert.ToBoolean(AddinState.regKey.GetValue(StringResources.Get(800), 1));
-            bFilterValue = Convert.ToBoolean(AddinState.regKey.GetValue(StringResources.Get(826), 0));
+            bFilterName = Convert.ToBoolean(uAddin.regKey.GetValue(StringResources.Get(800), 1));
+            bFilterValue = Convert.ToBoolean(uAddin.regKey.GetValue(StringResources.Get(826), 0));
             if (GetActiveDoc() == null)
                 return;
 
             if (tab == StringResources.Get(662))
             {
-                FilterRows(WM9rPsObEj, uf2rCMIsWd, bFilterName, bFilterValue);
-                if (WM9rPsObEj.Columns.Count > 0)
-                    WM9rPsObEj.Columns[1].AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
+                FilterRows(dataGridViewCustom, Text_CustomFilter, bFilterName, bFilterValue);
+                if (dataGridViewCustom.Columns.Count > 0)
+                    dataGridViewCustom.Columns[1].AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
                 // The count label shows only rows that the filter left visible.
-                kcHrVPcjFD.Text = StringResources.Get(854) + WM9rPsObEj.Rows.Cast<DataGridViewRow>().Where(row => row.Visible).Count().ToString() + StringResources.Get(892);
+                labelCustom5.Text = StringResources.Get(854) + dataGridViewCustom.Rows.Cast<DataGridViewRow>().Where(row => row.Visible).Count().ToString() + StringResources.Get(892);
                 // With an empty filter the full list is shown, so adding rows is allowed again.
                 // While a filter is active, the new row is removed so no property is added into a
                 // partial view.
-                if (uf2rCMIsWd.Text == "")
+                if (Text_CustomFilter.Text == "")
                 {
-                    WM9rPsObEj.AllowUserToAddRows = true;
+                    dataGridViewCustom.AllowUserToAddRows = true;
                     return;
                 }
-                if (WM9rPsObEj.NewRowIndex != -1 && WM9rPsObEj.Visible)
+                if (dataGridViewCustom.NewRowIndex != -1 && dataGridViewCustom.Visible)
                 {
-                    WM9rPsObEj.AllowUserToAddRows = false;
+                    dataGridViewCustom.AllowUserToAddRows = false;
                     return;
                 }
             }
             else if (tab == StringResources.Get(946))
             {
-                FilterRows(SeoT64sc5O, LKmrtAmTyZ, bFilterName, bFilterValue);
-                if (SeoT64sc5O.Columns.Count > 0)
-                    SeoT64sc5O.Columns[1].AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
-                XvjrgR9Gtr.Text = StringResources.Get(854) + SeoT64sc5O.Rows.Cast<DataGridViewRow>().Where(row => row.Visible).Count().ToString() + StringResources.Get(892);
-                if (LKmrtAmTyZ.Text == "")
+                FilterRows(dataGridViewConfiguration, textBoxConfiguration, bFilterName, bFilterValue);
+                if (dataGridViewConfiguration.Columns.Count > 0)
+                    dataGridViewConfiguration.Columns[1].AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
+                labelConfiguration7.Text = StringResources.Get(854) + dataGridViewConfiguration.Rows.Cast<DataGridViewRow>().Where(row => row.Visible).Count().ToString() + StringResources.Get(892);
+                if (textBoxConfiguration.Text == "")
                 {
-                    SeoT64sc5O.AllowUserToAddRows = true;
+                    dataGridViewConfiguration.AllowUserToAddRows = true;
                     return;
                 }
-                if (SeoT64sc5O.NewRowIndex != -1 && SeoT64sc5O.Visible)
+                if (dataGridViewConfiguration.NewRowIndex != -1 && dataGridViewConfiguration.Visible)
                 {
-                    SeoT64sc5O.AllowUserToAddRows = false;
+                    dataGridViewConfiguration.AllowUserToAddRows = false;
                     return;
                 }
             }
             else if (tab == StringResources.Get(962))
             {
-                FilterRows(ggxTdedEul, P8HTZ4ff0K, bFilterName, bFilterValue);
-                if (ggxTdedEul.Columns.Count > 0)
-                    ggxTdedEul.Columns[1].AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
-                l2yTSQQ2kR.Text = StringResources.Get(854) + ggxTdedEul.Rows.Cast<DataGridViewRow>().Where(row => row.Visible).Count().ToString() + StringResources.Get(892);
-                if (P8HTZ4ff0K.Text == "")
+                FilterRows(dataGridViewItem, textBoxItem, bFilterName, bFilterValue);
+                if (dataGridViewItem.Columns.Count > 0)
+                    dataGridViewItem.Columns[1].AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
+                labelItem3.Text = StringResources.Get(854) + dataGridViewItem.Rows.Cast<DataGridViewRow>().Where(row => row.Visible).Count().ToString() + StringResources.Get(892);
+                if (textBoxItem.Text == "")
                 {
-                    ggxTdedEul.AllowUserToAddRows = true;
+                    dataGridViewItem.AllowUserToAddRows = true;
                     return;
                 }
-                if (ggxTdedEul.NewRowIndex != -1 && ggxTdedEul.Visible)
+                if (dataGridViewItem.NewRowIndex != -1 && dataGridViewItem.Visible)
                 {
-                    ggxTdedEul.AllowUserToAddRows = false;
+                    dataGridViewItem.AllowUserToAddRows = false;
                 }
             }
         }
@@ -125,30 +125,30 @@ namespace ZalreDor
             if (UsedDoc == null || ((IModelDoc2)UsedDoc).GetType() == (int)swDocumentTypes_e.swDocDRAWING)
                 return;
 
-            if (nEsru7Nudn.SelectedItem != null)
+            if (comboBoxConfiguration.SelectedItem != null)
             {
                 try
                 {
                     // The indexer may throw for a configuration name it cannot resolve. The catch
                     // turns that into null so the method returns without touching the grid.
-                    K3Y6s8Joro = UsedDoc.Extension.CustomPropertyManager[nEsru7Nudn.SelectedItem.ToString()];
+                    customProperties = UsedDoc.Extension.CustomPropertyManager[comboBoxConfiguration.SelectedItem.ToString()];
                 }
                 catch
                 {
-                    K3Y6s8Joro = null;
+                    customProperties = null;
                 }
             }
-            if (K3Y6s8Joro == null)
+            if (customProperties == null)
                 return;
 
-            BDar7Ugu3E.Text = GetDocumentTitle(UsedDoc);
-            LuJr5c8WvB.Text = K3Y6s8Joro.Count.ToString() + StringResources.Get(610);
-            XSSrRHfcVY.Text = nEsru7Nudn.SelectedItem != null ? nEsru7Nudn.SelectedItem.ToString() : string.Empty;
-            string[] names = (string[])K3Y6s8Joro.GetNames();
+            labelConfiguration2.Text = GetDocumentTitle(UsedDoc);
+            labelConfiguration3.Text = customProperties.Count.ToString() + StringResources.Get(610);
+            labelConfiguration5.Text = comboBoxConfiguration.SelectedItem != null ? comboBoxConfiguration.SelectedItem.ToString() : string.Empty;
+            string[] names = (string[])customProperties.GetNames();
             // Set before Rows.Clear so that grid events raised while the grid is refilled are
             // skipped. It is cleared only after filtering and marking are done.
             bSkipConfigEvent = true;
-            SeoT64sc5O.Rows.Clear();
+            dataGridViewConfiguration.Rows.Clear();
             bool limited = false;
             if (names != null)
             {
@@ -158,14 +158,14 @@ namespace ZalreDor
                     string name = names[i];
                     string value = "";
                     string resolved = "";
-                    K3Y6s8Joro.Get4(name, false, out value, out resolved);
-                    AdjustColumnWidth(SeoT64sc5O, 0, name);
-                    AdjustColumnWidth(SeoT64sc5O, 1, resolved);
-                    SeoT64sc5O.Rows.Add(new string[] { name, resolved });
+                    customProperties.Get4(name, false, out value, out resolved);
+                    AddComboColumnItem(dataGridViewConfiguration, 0, name);
+                    AddComboColumnItem(dataGridViewConfiguration, 1, resolved);
+                    dataGridViewConfiguration.Rows.Add(new string[] { name, resolved });
                     // Row i is added before this check, so an unlicensed copy shows rows 0 through
                     // 4, five properties in all, and then stops. For example, with 12 names only 5
                     // rows appear.
-                    if (!AddinState.IsLicensed && i >= 4)
+                    if (!uAddin.IsLicensed && i >= 4)
                     {
                         limited = true;
                         break;
@@ -182,15 +182,15 @@ namespace ZalreDor
                 // A limited list must not offer the blank new row, or an unlicensed user could add
                 // properties past the five shown. The flag is only cleared while the grid is
                 // visible and still has a new row.
-                if (SeoT64sc5O.NewRowIndex != -1 && SeoT64sc5O.Visible)
+                if (dataGridViewConfiguration.NewRowIndex != -1 && dataGridViewConfiguration.Visible)
                 {
-                    SeoT64sc5O.AllowUserToAddRows = false;
+                    dataGridViewConfiguration.AllowUserToAddRows = false;
                     return;
                 }
             }
             else
             {
-                SeoT64sc5O.AllowUserToAddRows = true;
+                dataGridViewConfiguration.AllowUserToAddRows = true;
             }
         }
 
@@ -198,37 +198,37 @@ namespace ZalreDor
         {
             // The cut-list grid is cleared before any early return, so a null document or a
             // drawing leaves it empty instead of stale.
-            ggxTdedEul.Rows.Clear();
+            dataGridViewItem.Rows.Clear();
             if (UsedDoc == null)
                 return;
 
-            DJqTEOrvwV.Text = GetDocumentTitle(UsedDoc);
+            labelItem2.Text = GetDocumentTitle(UsedDoc);
             if (((IModelDoc2)UsedDoc).GetType() == (int)swDocumentTypes_e.swDocDRAWING)
                 return;
 
             Feature feature = null;
-            if (lMJTjkB3vm.SelectedItem != null)
+            if (comboBoxItem.SelectedItem != null)
             {
                 // FeatureByName is reached through the part or assembly interface, chosen by
                 // document type. Other types leave feature null and return below.
                 if (((IModelDoc2)UsedDoc).GetType() == (int)swDocumentTypes_e.swDocPART)
-                    feature = (Feature)((PartDoc)UsedDoc).FeatureByName(lMJTjkB3vm.SelectedItem.ToString());
+                    feature = (Feature)((PartDoc)UsedDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());
                 if (((IModelDoc2)UsedDoc).GetType() == (int)swDocumentTypes_e.swDocASSEMBLY)
-                    feature = (Feature)((AssemblyDoc)UsedDoc).FeatureByName(lMJTjkB3vm.SelectedItem.ToString());
+                    feature = (Feature)((AssemblyDoc)UsedDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());
 
                 if (feature != null)
-                    K3Y6s8Joro = feature.CustomPropertyManager;
+                    customProperties = feature.CustomPropertyManager;
                 else
-                    K3Y6s8Joro = null;
+                    customProperties = null;
             }
             // When no folder is selected, the feature stays null, so the method returns even if
             // the property manager still holds an earlier value.
-            if (K3Y6s8Joro == null || feature == null)
+            if (customProperties == null || feature == null)
                 return;
 
-            l2yTSQQ2kR.Text = K3Y6s8Joro.Count.ToString() + StringResources.Get(610);
-            qIeTp90QDN.Text = lMJTjkB3vm.SelectedItem.ToString();
-            string[] names = (string[])K3Y6s8Joro.GetNames();
+            labelItem3.Text = customProperties.Count.ToString() + StringResources.Get(610);
+            labelItem6.Text = comboBoxItem.SelectedItem.ToString();
+            string[] names = (string[])customProperties.GetNames();
             bool limited = false;
             if (names != null)
             {
@@ -238,13 +238,13 @@ namespace ZalreDor
                     string name = names[i];
                     string value = "";
                     string resolved = "";
-                    K3Y6s8Joro.Get4(name, false, out value, out resolved);
-                    AdjustColumnWidth(ggxTdedEul, 0, name);
-                    AdjustColumnWidth(ggxTdedEul, 1, resolved);
-                    ggxTdedEul.Rows.Add(new string[] { name, resolved });
+                    customProperties.Get4(name, false, out value, out resolved);
+                    AddComboColumnItem(dataGridViewItem, 0, name);
+                    AddComboColumnItem(dataGridViewItem, 1, resolved);
+                    dataGridViewItem.Rows.Add(new string[] { name, resolved });
                     // Same five-row limit as the configuration grid: the check comes after the
                     // add, so the fifth row (i == 4) is still shown.
-                    if (!AddinState.IsLicensed && i >= 4)
+                    if (!uAddin.IsLicensed && i >= 4)
                     {
                         limited = true;
                         break;
@@ -256,15 +256,15 @@ namespace ZalreDor
             bSkipCutlistEvent = false;
             if (limited)
             {
-                if (ggxTdedEul.NewRowIndex != -1 && ggxTdedEul.Visible)
+                if (dataGridViewItem.NewRowIndex != -1 && dataGridViewItem.Visible)
                 {
-                    ggxTdedEul.AllowUserToAddRows = false;
+                    dataGridViewItem.AllowUserToAddRows = false;
                     return;
                 }
             }
             else
             {
-                ggxTdedEul.AllowUserToAddRows = true;
+                dataGridViewItem.AllowUserToAddRows = true;
             }
         }
 
@@ -282,13 +282,13 @@ namespace ZalreDor
 
             // The list keeps at most three entries. Once full, the oldest entry at index 0 is
             // dropped before the new one is added.
-            if (S5b6HTBIGh.Count < 3)
+            if (Custom2RelationData.Count < 3)
             {
-                S5b6HTBIGh.Add(entry);
+                Custom2RelationData.Add(entry);
                 return;
             }
-            S5b6HTBIGh.RemoveAt(0);
-            S5b6HTBIGh.Add(entry);
+            Custom2RelationData.RemoveAt(0);
+            Custom2RelationData.Add(entry);
         }
 
         public static bool HasRowAt(DataGridView dt, int index)
@@ -303,8 +303,8 @@ namespace ZalreDor
             {
                 // On Tab, focus moves to the target box and the caret is placed after its existing
                 // text. The length passed past the end selects nothing.
-                np8rflBOfN.Select();
-                np8rflBOfN.Select(np8rflBOfN.Text.Length, np8rflBOfN.Text.Length + 1);
+                Text_SubjectValue.Select();
+                Text_SubjectValue.Select(Text_SubjectValue.Text.Length, Text_SubjectValue.Text.Length + 1);
             }
         }
 
@@ -312,8 +312,8 @@ namespace ZalreDor
         {
             if (e.KeyCode == Keys.Tab)
             {
-                rNZrM5p2S4.Select();
-                rNZrM5p2S4.Select(rNZrM5p2S4.Text.Length, rNZrM5p2S4.Text.Length + 1);
+                Text_AuthorValue.Select();
+                Text_AuthorValue.Select(Text_AuthorValue.Text.Length, Text_AuthorValue.Text.Length + 1);
             }
         }
 
@@ -321,8 +321,8 @@ namespace ZalreDor
         {
             if (e.KeyCode == Keys.Tab)
             {
-                zMBrIpDBlS.Select();
-                zMBrIpDBlS.Select(zMBrIpDBlS.Text.Length, zMBrIpDBlS.Text.Length + 1);
+                Text_KeywordsValue.Select();
+                Text_KeywordsValue.Select(Text_KeywordsValue.Text.Length, Text_KeywordsValue.Text.Length + 1);
             }
         }
 
@@ -330,8 +330,8 @@ namespace ZalreDor
         {
             if (e.KeyCode == Keys.Tab)
             {
-                MjyrTrnb6k.Select();
-                MjyrTrnb6k.Select(MjyrTrnb6k.Text.Length, MjyrTrnb6k.Text.Length + 1);
+                Text_CommentsValue.Select();
+                Text_CommentsValue.Select(Text_CommentsValue.Text.Length, Text_CommentsValue.Text.Length + 1);
             }
         }
 
@@ -339,8 +339,8 @@ namespace ZalreDor
         {
             if (e.KeyCode == Keys.Tab)
             {
-                H6traRhx8v.Select();
-                H6traRhx8v.Select(H6traRhx8v.Text.Length, H6traRhx8v.Text.Length + 1);
+                Text_TitleValue.Select();
+                Text_TitleValue.Select(Text_TitleValue.Text.Length, Text_TitleValue.Text.Length + 1);
             }
         }
 
@@ -352,13 +352,13 @@ namespace ZalreDor
         private void DeleteCustomProperties()
         {
             // While this flag is set, the delete does nothing and the pane is not reloaded.
-            if (ix06Gjr8hG)
+            if (defaultCheck1)
                 return;
 
             ModelDoc2 doc = GetActiveDoc();
-            if (K3Y6s8Joro != null)
+            if (customProperties != null)
             {
-                DataGridViewSelectedRowCollection selected = WM9rPsObEj.SelectedRows;
+                DataGridViewSelectedRowCollection selected = dataGridViewCustom.SelectedRows;
                 int lastIndex = 0;
                 foreach (DataGridViewRow row in selected)
                 {
@@ -368,20 +368,20 @@ namespace ZalreDor
                         // The property is deleted from the model before its row is removed.
                         // lastIndex keeps the index of the last row handled so that a nearby row
                         // can be selected afterwards.
-                        K3Y6s8Joro.Delete(name);
+                        customProperties.Delete(name);
                         lastIndex = row.Index;
-                        WM9rPsObEj.Rows.RemoveAt(row.Index);
+                        dataGridViewCustom.Rows.RemoveAt(row.Index);
                     }
                 }
-                ALqrcxDoqB.Text = GetDocumentTitle(doc);
-                U8Zr1kuELV.Text = K3Y6s8Joro.Count.ToString() + StringResources.Get(610);
+                lbl_CustomPropPage.Text = GetDocumentTitle(doc);
+                text_cutboxCount.Text = customProperties.Count.ToString() + StringResources.Get(610);
                 ApplyFilter(StringResources.Get(662));
                 // After deleting, the row above the last removed one is selected. When that index
                 // is 0, the first remaining row is selected, if there is one.
                 if (lastIndex != 0)
-                    WM9rPsObEj.Rows[lastIndex - 1].Selected = true;
-                else if (WM9rPsObEj.Rows.Count > 0)
-                    WM9rPsObEj.Rows[lastIndex].Selected = true;
+                    dataGridViewCustom.Rows[lastIndex - 1].Selected = true;
+                else if (dataGridViewCustom.Rows.Count > 0)
+                    dataGridViewCustom.Rows[lastIndex].Selected = true;
                 // Marks the document as changed so SOLIDWORKS offers to save the deleted
                 // properties.
                 doc.SetSaveFlag();
@@ -397,31 +397,31 @@ namespace ZalreDor
 
         private void DeleteConfigProperties()
         {
-            if (ix06Gjr8hG)
+            if (defaultCheck1)
                 return;
 
             ModelDoc2 doc = GetActiveDoc();
-            if (K3Y6s8Joro != null)
+            if (customProperties != null)
             {
-                DataGridViewSelectedRowCollection selected = SeoT64sc5O.SelectedRows;
+                DataGridViewSelectedRowCollection selected = dataGridViewConfiguration.SelectedRows;
                 int lastIndex = 0;
                 foreach (DataGridViewRow row in selected)
                 {
                     if (row.Cells[0].Value != null)
                     {
                         string name = row.Cells[0].Value.ToString();
-                        K3Y6s8Joro.Delete(name);
+                        customProperties.Delete(name);
                         lastIndex = row.Index;
-                        SeoT64sc5O.Rows.RemoveAt(row.Index);
+                        dataGridViewConfiguration.Rows.RemoveAt(row.Index);
                     }
                 }
-                BDar7Ugu3E.Text = GetDocumentTitle(doc);
-                LuJr5c8WvB.Text = K3Y6s8Joro.Count.ToString() + StringResources.Get(610);
+                labelConfiguration2.Text = GetDocumentTitle(doc);
+                labelConfiguration3.Text = customProperties.Count.ToString() + StringResources.Get(610);
                 ApplyFilter(StringResources.Get(946));
                 if (lastIndex != 0)
-                    SeoT64sc5O.Rows[lastIndex - 1].Selected = true;
-                else if (SeoT64sc5O.Rows.Count > 0)
-                    SeoT64sc5O.Rows[lastIndex].Selected = true;
+                    dataGridViewConfiguration.Rows[lastIndex - 1].Selected = true;
+                else if (dataGridViewConfiguration.Rows.Count > 0)
+                    dataGridViewConfiguration.Rows[lastIndex].Selected = true;
                 doc.SetSaveFlag();
             }
             ReloadIT();
@@ -429,13 +429,13 @@ namespace ZalreDor
 
         private void DeleteCutlistProperties()
         {
-            if (ix06Gjr8hG)
+            if (defaultCheck1)
                 return;
 
             ModelDoc2 doc = GetActiveDoc();
-            if (K3Y6s8Joro != null)
+            if (customProperties != null)
             {
-                DataGridViewSelectedRowCollection selected = ggxTdedEul.SelectedRows;
+                DataGridViewSelectedRowCollection selected = dataGridViewItem.SelectedRows;
                 int lastIndex = 0;
                 foreach (DataGridViewRow row in selected)
                 {
@@ -444,20 +444,20 @@ namespace ZalreDor
                         string name = row.Cells[0].Value.ToString();
                         // Here a row is removed only when the property manager reports a
                         // successful delete, so a property that could not be deleted stays listed.
-                        if (K3Y6s8Joro.Delete(name) == (int)swCustomInfoDeleteResult_e.swCustomInfoDeleteResult_OK)
+                        if (customProperties.Delete(name) == (int)swCustomInfoDeleteResult_e.swCustomInfoDeleteResult_OK)
                         {
                             lastIndex = row.Index;
-                            ggxTdedEul.Rows.RemoveAt(row.Index);
+                            dataGridViewItem.Rows.RemoveAt(row.Index);
                         }
                     }
                 }
-                DJqTEOrvwV.Text = GetDocumentTitle(doc);
-                l2yTSQQ2kR.Text = K3Y6s8Joro.Count.ToString() + StringResources.Get(610);
+                labelItem2.Text = GetDocumentTitle(doc);
+                labelItem3.Text = customProperties.Count.ToString() + StringResources.Get(610);
                 ApplyFilter(StringResources.Get(962));
                 if (lastIndex != 0)
-                    ggxTdedEul.Rows[lastIndex - 1].Selected = true;
-                else if (ggxTdedEul.Rows.Count > 0)
-                    ggxTdedEul.Rows[lastIndex].Selected = true;
+                    dataGridViewItem.Rows[lastIndex - 1].Selected = true;
+                else if (dataGridViewItem.Rows.Count > 0)
+                    dataGridViewItem.Rows[lastIndex].Selected = true;
                 doc.SetSaveFlag();
             }
             ReloadIT();
@@ -483,84 +483,84 @@ namespace ZalreDor
 
         private void MarkLinkedCutlistRows()
         {
-            if (K3Y6s8Joro == null)
+            if (customProperties == null)
                 return;
 
-            for (int i = 0; i < ggxTdedEul.Rows.Count; i++)
+            for (int i = 0; i < dataGridViewItem.Rows.Count; i++)
             {
-                if (ggxTdedEul.Rows[i].Cells[0].Value == null)
+                if (dataGridViewItem.Rows[i].Cells[0].Value == null)
                     continue;
 
                 // Each row is first reset to white and editable, so a value that no longer links
                 // loses its grey from an earlier pass.
-                ggxTdedEul.Rows[i].DefaultCellStyle.BackColor = Color.White;
-                ggxTdedEul.Rows[i].Cells[1].ReadOnly = false;
-                string name = ggxTdedEul.Rows[i].Cells[0].Value.ToString();
+                dataGridViewItem.Rows[i].DefaultCellStyle.BackColor = Color.White;
+                dataGridViewItem.Rows[i].Cells[1].ReadOnly = false;
+                string name = dataGridViewItem.Rows[i].Cells[0].Value.ToString();
                 string raw = "";
                 string resolved = "";
                 bool wasResolved = false;
                 // Get5 is called with cached values allowed. Rows whose property is no longer
                 // present keep the white reset.
-                if (K3Y6s8Joro.Get5(name, true, out raw, out resolved, out wasResolved) != (int)swCustomInfoGetResult_e.swCustomInfoGetResult_NotPresent)
+                if (customProperties.Get5(name, true, out raw, out resolved, out wasResolved) != (int)swCustomInfoGetResult_e.swCustomInfoGetResult_NotPresent)
                 {
                     string folder = "";
-                    if (lMJTjkB3vm.SelectedItem != null)
-                        folder = lMJTjkB3vm.SelectedItem.ToString();
+                    if (comboBoxItem.SelectedItem != null)
+                        folder = comboBoxItem.SelectedItem.ToString();
                     // Cut-list values are greyed when they hold either link marker, or a reference
                     // built from the selected cut-list folder name. The folder name is empty when
                     // no folder is selected.
                     if (raw.Contains(StringResources.Get(980)) || raw.Contains(StringResources.Get(994)) || raw.Contains(StringResources.Get(1006) + folder + StringResources.Get(1016)))
-                        ggxTdedEul.Rows[i].DefaultCellStyle.BackColor = Color.LightGray;
+                        dataGridViewItem.Rows[i].DefaultCellStyle.BackColor = Color.LightGray;
                 }
             }
         }
 
         private void MarkLinkedConfigRows()
         {
-            if (K3Y6s8Joro == null)
+            if (customProperties == null)
                 return;
 
-            for (int i = 0; i < SeoT64sc5O.Rows.Count; i++)
+            for (int i = 0; i < dataGridViewConfiguration.Rows.Count; i++)
             {
-                if (SeoT64sc5O.Rows[i].Cells[0].Value == null)
+                if (dataGridViewConfiguration.Rows[i].Cells[0].Value == null)
                     continue;
 
-                SeoT64sc5O.Rows[i].DefaultCellStyle.BackColor = Color.White;
-                SeoT64sc5O.Rows[i].Cells[1].ReadOnly = false;
-                string name = SeoT64sc5O.Rows[i].Cells[0].Value.ToString();
+                dataGridViewConfiguration.Rows[i].DefaultCellStyle.BackColor = Color.White;
+                dataGridViewConfiguration.Rows[i].Cells[1].ReadOnly = false;
+                string name = dataGridViewConfiguration.Rows[i].Cells[0].Value.ToString();
                 string raw = "";
                 string resolved = "";
                 bool wasResolved = false;
-                if (K3Y6s8Joro.Get5(name, true, out raw, out resolved, out wasResolved) != (int)swCustomInfoGetResult_e.swCustomInfoGetResult_NotPresent)
+                if (customProperties.Get5(name, true, out raw, out resolved, out wasResolved) != (int)swCustomInfoGetResult_e.swCustomInfoGetResult_NotPresent)
                 {
                     // Configuration and general rows check only the two link markers, not the
                     // folder form used for cut-list rows.
                     if (raw.Contains(StringResources.Get(980)) || raw.Contains(StringResources.Get(994)))
-                        SeoT64sc5O.Rows[i].DefaultCellStyle.BackColor = Color.LightGray;
+                        dataGridViewConfiguration.Rows[i].DefaultCellStyle.BackColor = Color.LightGray;
                 }
             }
         }
 
         private void MarkLinkedCustomRows()
         {
-            if (K3Y6s8Joro == null)
+            if (customProperties == null)
                 return;
 
-            for (int i = 0; i < WM9rPsObEj.Rows.Count; i++)
+            for (int i = 0; i < dataGridViewCustom.Rows.Count; i++)
             {
-                if (WM9rPsObEj.Rows[i].Cells[0].Value == null)
+                if (dataGridViewCustom.Rows[i].Cells[0].Value == null)
                     continue;
 
-                WM9rPsObEj.Rows[i].DefaultCellStyle.BackColor = Color.White;
-                WM9rPsObEj.Rows[i].Cells[1].ReadOnly = false;
-                string name = WM9rPsObEj.Rows[i].Cells[0].Value.ToString();
+                dataGridViewCustom.Rows[i].DefaultCellStyle.BackColor = Color.White;
+                dataGridViewCustom.Rows[i].Cells[1].ReadOnly = false;
+                string name = dataGridViewCustom.Rows[i].Cells[0].Value.ToString();
                 string raw = "";
                 string resolved = "";
                 bool wasResolved = false;
-                if (K3Y6s8Joro.Get5(name, true, out raw, out resolved, out wasResolved) != (int)swCustomInfoGetResult_e.swCustomInfoGetResult_NotPresent)
+                if (customProperties.Get5(name, true, out raw, out resolved, out wasResolved) != (int)swCustomInfoGetResult_e.swCustomInfoGetResult_NotPresent)
                 {
                     if (raw.Contains(StringResources.Get(980)) || raw.Contains(StringResources.Get(994)))
-                        WM9rPsObEj.Rows[i].DefaultCellStyle.BackColor = Color.LightGray;
+                        dataGridViewCustom.Rows[i].DefaultCellStyle.BackColor = Color.LightGray;
                 }
             }
         }
@@ -577,12 +577,12 @@ namespace ZalreDor
 
         private void OnConfigActionClick(object sender, EventArgs e)
         {
-            ProcessTab(StringResources.Get(946));
+            OpenSettings(StringResources.Get(946));
         }
 
         private void OnCustomActionClick(object sender, EventArgs e)
         {
-            ProcessTab(StringResources.Get(662));
+            OpenSettings(StringResources.Get(662));
         }
 
         private void OnConfigSelected(object sender, EventArgs e)

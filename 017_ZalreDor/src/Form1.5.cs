@@ -20,33 +20,33 @@ namespace ZalreDor
 			ModelDoc2 swDoc = GetActiveDoc();
 			if (swDoc != null)
 			{
-				if (WM9rPsObEj.SelectedRows.Count > 0)
+				if (dataGridViewCustom.SelectedRows.Count > 0)
 				{
-					sP8rAWd9mR.Enabled = true;
+					buttonCustom4.Enabled = true;
 
-					DataGridViewSelectedRowCollection ReadOnlyCollection = WM9rPsObEj.SelectedRows;
+					DataGridViewSelectedRowCollection ReadOnlyCollection = dataGridViewCustom.SelectedRows;
 					if (ReadOnlyCollection.Count > 1)
 					{
-						sP8rAWd9mR.Enabled = true;
+						buttonCustom4.Enabled = true;
 						foreach (var selectedRow in ReadOnlyCollection)
 						{
-							if (((DataGridViewRow)selectedRow).Index == WM9rPsObEj.Rows.Count - 1)
+							if (((DataGridViewRow)selectedRow).Index == dataGridViewCustom.Rows.Count - 1)
 							{
-								sP8rAWd9mR.Enabled = false;
+								buttonCustom4.Enabled = false;
 								return;
 							}
 						}
 					}
 					else
 					{
-						if (ReadOnlyCollection[0].Index == WM9rPsObEj.Rows.Count - 1)
+						if (ReadOnlyCollection[0].Index == dataGridViewCustom.Rows.Count - 1)
 						{
-							sP8rAWd9mR.Enabled = false;
+							buttonCustom4.Enabled = false;
 							return;
 						}
 						else
 						{
-							sP8rAWd9mR.Enabled = true;
+							buttonCustom4.Enabled = true;
 							return;
 						}
 					}
@@ -54,19 +54,19 @@ namespace ZalreDor
 				}
 				else
 				{
-					sP8rAWd9mR.Enabled = false;
+					buttonCustom4.Enabled = false;
 					return;
 				}
 			}
 			else
 			{
-				sP8rAWd9mR.Enabled = false;
+				buttonCustom4.Enabled = false;
 			}
 		}
 
 		private void FileGrid_CellEndEdit(object sender, DataGridViewCellEventArgs o)
 		{
-			if (ix06Gjr8hG == true)
+			if (defaultCheck1 == true)
 			{
 				return;
 			}
@@ -75,36 +75,36 @@ namespace ZalreDor
 
 			if (swDoc != null)
 			{
-				if (HasRowAt(WM9rPsObEj, o.RowIndex) == false)
+				if (HasRowAt(dataGridViewCustom, o.RowIndex) == false)
 				{
 					return;
 				}
-				if (WM9rPsObEj.Rows[o.RowIndex].Cells[1].Value == null)
+				if (dataGridViewCustom.Rows[o.RowIndex].Cells[1].Value == null)
 				{
-					WM9rPsObEj.Rows[o.RowIndex].Cells[1].Value = "";
+					dataGridViewCustom.Rows[o.RowIndex].Cells[1].Value = "";
 				}
-				if (WM9rPsObEj.Rows[o.RowIndex] != null)
+				if (dataGridViewCustom.Rows[o.RowIndex] != null)
 				{
-					if (WM9rPsObEj.Rows[o.RowIndex].Cells[0].Value != null)
+					if (dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value != null)
 					{
-						if (pwf6hArfmn == true)
+						if (defaultCheck2 == true)
 						{
-							K3Y6s8Joro.Set(WM9rPsObEj.Rows[o.RowIndex].Cells[0].Value.ToString(), WM9rPsObEj.Rows[o.RowIndex].Cells[1].Value.ToString());
+							customProperties.Set(dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value.ToString(), dataGridViewCustom.Rows[o.RowIndex].Cells[1].Value.ToString());
 
 							swDoc.SetSaveFlag();
 
-							if (WM9rPsObEj.Rows[o.RowIndex].Cells[1].Value.ToString().Contains("$PRPSHEET:") || WM9rPsObEj.Rows[o.RowIndex].Cells[1].Value.ToString().Contains("$LINKEDPROP:"))
+							if (dataGridViewCustom.Rows[o.RowIndex].Cells[1].Value.ToString().Contains("$PRPSHEET:") || dataGridViewCustom.Rows[o.RowIndex].Cells[1].Value.ToString().Contains("$LINKEDPROP:"))
 							{
-								if (HasRowAt(WM9rPsObEj, o.RowIndex))
+								if (HasRowAt(dataGridViewCustom, o.RowIndex))
 								{
-									WM9rPsObEj.Rows[o.RowIndex].DefaultCellStyle.BackColor = Color.LightGray;
+									dataGridViewCustom.Rows[o.RowIndex].DefaultCellStyle.BackColor = Color.LightGray;
 								}
 							}
 							else
 							{
-								if (HasRowAt(WM9rPsObEj, o.RowIndex))
+								if (HasRowAt(dataGridViewCustom, o.RowIndex))
 								{
-									WM9rPsObEj.Rows[o.RowIndex].DefaultCellStyle.BackColor = Color.White;
+									dataGridViewCustom.Rows[o.RowIndex].DefaultCellStyle.BackColor = Color.White;
 								}
 							}
 						}
@@ -113,23 +113,23 @@ namespace ZalreDor
 					{
 						if ((o.ColumnIndex == 0))
 						{
-							if (WM9rPsObEj.Rows[o.RowIndex].Cells[0].Value == null || WM9rPsObEj.Rows[o.RowIndex].Cells[0].Value.ToString() == string.Empty)
+							if (dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value == null || dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value.ToString() == string.Empty)
 							{
 								BeginInvoke((MethodInvoker)delegate ()
 		{
-			WM9rPsObEj.Rows.Remove(WM9rPsObEj.Rows[o.RowIndex]);
+			dataGridViewCustom.Rows.Remove(dataGridViewCustom.Rows[o.RowIndex]);
 		});
 							}
 						}
 					}
 				}
 			}
-			pwf6hArfmn = false;
+			defaultCheck2 = false;
 		}
 
 		private void FileGrid_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs o)
 		{
-			if (ix06Gjr8hG == true)
+			if (defaultCheck1 == true)
 			{
 				return;
 			}
@@ -137,41 +137,41 @@ namespace ZalreDor
 			ModelDoc2 swDoc = GetActiveDoc();
 			if (swDoc != null)
 			{
-				K3Y6s8Joro = swDoc.Extension.get_CustomPropertyManager("");
+				customProperties = swDoc.Extension.get_CustomPropertyManager("");
 
 
 
-				if (o.RowIndex.ToString() != WM9rPsObEj.Rows.Count.ToString())
+				if (o.RowIndex.ToString() != dataGridViewCustom.Rows.Count.ToString())
 				{
-					DataGridViewComboBoxCell nameCell = (DataGridViewComboBoxCell)WM9rPsObEj.Rows[o.RowIndex].Cells[0];
+					DataGridViewComboBoxCell nameCell = (DataGridViewComboBoxCell)dataGridViewCustom.Rows[o.RowIndex].Cells[0];
 					if (o.ColumnIndex == 0)
 					{
 						if (nameCell.FormattedValue.ToString() != "")
 						{
 							o.Cancel = true;
-							WM9rPsObEj.EndEdit();
+							dataGridViewCustom.EndEdit();
 							return;
 						}
 					}
 					if (o.ColumnIndex == 1 && nameCell.FormattedValue.ToString() == "")
 					{
 						o.Cancel = true;
-						WM9rPsObEj.EndEdit();
+						dataGridViewCustom.EndEdit();
 						return;
 					}
 
 					if (o.ColumnIndex == 0)
 					{
 						#region Generate enum items
-						string year = DraveTra.GetVersionYear(OJi6wYDOAn.GetLatestSupportedFileVersion());
+						string year = DraveTra.GetVersionYear(swApp.GetLatestSupportedFileVersion());
 						string[] lines = null;
-						RegistryKey hkcuKey = Registry.CurrentUser.OpenSubKey(string.Concat(dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(4428), year, dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(4494)));
+						RegistryKey hkcuKey = Registry.CurrentUser.OpenSubKey(string.Concat(StringResources.Get(4428), year, StringResources.Get(4494)));
 						if (hkcuKey != null)
 						{
 							string result = hkcuKey.GetValue("BackupDir", "").ToString();
 							if (result != string.Empty)
 							{
-								string dir = Path.Combine(result, dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(4576));
+								string dir = Path.Combine(result, StringResources.Get(4576));
 								if (System.IO.File.Exists(dir))
 								{
 									lines = System.IO.File.ReadAllLines(dir);
@@ -188,28 +188,28 @@ namespace ZalreDor
 
 					if (o.ColumnIndex == 1)
 					{
-						DataGridViewComboBoxCell valueCell = (DataGridViewComboBoxCell)WM9rPsObEj.Rows[o.RowIndex].Cells[1];
+						DataGridViewComboBoxCell valueCell = (DataGridViewComboBoxCell)dataGridViewCustom.Rows[o.RowIndex].Cells[1];
 
 						string rawValue = "";
 						string resolvedValue = "";
 
-						K3Y6s8Joro.Get4(WM9rPsObEj.Rows[o.RowIndex].Cells[0].Value.ToString(), false, out rawValue, out resolvedValue);
+						customProperties.Get4(dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value.ToString(), false, out rawValue, out resolvedValue);
 
-						ClavlNvOY(ref valueCell, resolvedValue, rawValue);
+						FillPropertyNameItems(ref valueCell, resolvedValue, rawValue);
 						if (valueCell.Items.Contains(rawValue) == false)
 						{
-							rTMbCaFoN(rawValue);
+							AddRecentEntry(rawValue);
 						}
 					}
 				}
 				else
 				{
-					if (((DataGridViewComboBoxCell)WM9rPsObEj.Rows[o.RowIndex].Cells[0]).Value.ToString() == "")
+					if (((DataGridViewComboBoxCell)dataGridViewCustom.Rows[o.RowIndex].Cells[0]).Value.ToString() == "")
 					{
 						if (o.ColumnIndex == 1)
 						{
 							o.Cancel = true;
-							WM9rPsObEj.EndEdit();
+							dataGridViewCustom.EndEdit();
 							return;
 						}
 					}
@@ -219,46 +219,46 @@ namespace ZalreDor
 
 		private void FileGrid_CellValueChanged(object sender, DataGridViewCellEventArgs o)
 		{
-			if (ix06Gjr8hG == true)
+			if (defaultCheck1 == true)
 			{
 				return;
 			}
 
 			ModelDoc2 swDoc = GetActiveDoc();
-			if (swDoc != null && wWU69S8yw7 == false)
+			if (swDoc != null && defaultCheck3 == false)
 			{
-				K3Y6s8Joro = swDoc.Extension.get_CustomPropertyManager("");
-				if (o.RowIndex.ToString() != K3Y6s8Joro.Count.ToString())
+				customProperties = swDoc.Extension.get_CustomPropertyManager("");
+				if (o.RowIndex.ToString() != customProperties.Count.ToString())
 				{
-					pwf6hArfmn = true;
+					defaultCheck2 = true;
 				}
 				else
 				{
 					if (o.ColumnIndex == 0)
 					{
-						if (WM9rPsObEj.Rows[o.RowIndex].Cells[0].Value != null)
+						if (dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value != null)
 						{
-							if (WM9rPsObEj.Rows[o.RowIndex].Cells[0].Value.ToString() != string.Empty)
+							if (dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value.ToString() != string.Empty)
 							{
-								String[] propertyNames = (String[])K3Y6s8Joro.GetNames() ?? new String[0];
-								string newName = WM9rPsObEj.Rows[o.RowIndex].Cells[0].FormattedValue.ToString();
+								String[] propertyNames = (String[])customProperties.GetNames() ?? new String[0];
+								string newName = dataGridViewCustom.Rows[o.RowIndex].Cells[0].FormattedValue.ToString();
 								IEnumerable<string> matches = propertyNames.Where(delegate (string existingName)
 								{
 									return existingName == newName;
 								});
 								if (matches.Any<string>())
 								{
-									DataGridViewRow duplicateRow = WM9rPsObEj.Rows[o.RowIndex];
-									WM9rPsObEj.Rows.Remove(duplicateRow);
+									DataGridViewRow duplicateRow = dataGridViewCustom.Rows[o.RowIndex];
+									dataGridViewCustom.Rows.Remove(duplicateRow);
 									return;
 								}
 								else
 								{
-									K3Y6s8Joro.Add2(WM9rPsObEj.Rows[o.RowIndex].Cells[0].Value.ToString(), 30, "");
+									customProperties.Add2(dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value.ToString(), 30, "");
 
-									ALqrcxDoqB.Text = TYYjZ1n3H(swDoc);
-									U8Zr1kuELV.Text = K3Y6s8Joro.Count.ToString() + dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(610);
-									kcHrVPcjFD.Text = dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(854) + WM9rPsObEj.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow gridRow) => ((string)((DataGridViewComboBoxCell)gridRow.Cells[0]).Value != "")).Count().ToString() + dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(892);
+									lbl_CustomPropPage.Text = GetDocumentTitle(swDoc);
+									text_cutboxCount.Text = customProperties.Count.ToString() + StringResources.Get(610);
+									labelCustom5.Text = StringResources.Get(854) + dataGridViewCustom.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow gridRow) => ((string)((DataGridViewComboBoxCell)gridRow.Cells[0]).Value != "")).Count().ToString() + StringResources.Get(892);
 
 									swDoc.SetSaveFlag();
 								}
@@ -280,7 +280,7 @@ namespace ZalreDor
 
 		private void ConfigGrid_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs o)
 		{
-			if (ix06Gjr8hG == true)
+			if (defaultCheck1 == true)
 			{
 				return;
 			}
@@ -288,48 +288,48 @@ namespace ZalreDor
 			ModelDoc2 swDoc = GetActiveDoc();
 			if (swDoc != null)
 			{
-				if (nEsru7Nudn.SelectedItem != null)
+				if (comboBoxConfiguration.SelectedItem != null)
 				{
-					Kat6njs6Rg = nEsru7Nudn.SelectedItem.ToString();
-					Configuration swConfig = (Configuration)swDoc.GetConfigurationByName(Kat6njs6Rg);
-					K3Y6s8Joro = swConfig.CustomPropertyManager;
+					strLastDoc = comboBoxConfiguration.SelectedItem.ToString();
+					Configuration swConfig = (Configuration)swDoc.GetConfigurationByName(strLastDoc);
+					customProperties = swConfig.CustomPropertyManager;
 				}
-				if (K3Y6s8Joro == null)
+				if (customProperties == null)
 				{
 					return;
 				}
 
-				if (o.RowIndex.ToString() != SeoT64sc5O.Rows.Count.ToString())
+				if (o.RowIndex.ToString() != dataGridViewConfiguration.Rows.Count.ToString())
 				{
-					DataGridViewComboBoxCell nameCell = (DataGridViewComboBoxCell)SeoT64sc5O.Rows[o.RowIndex].Cells[0];
+					DataGridViewComboBoxCell nameCell = (DataGridViewComboBoxCell)dataGridViewConfiguration.Rows[o.RowIndex].Cells[0];
 					if (o.ColumnIndex == 0)
 					{
 						if (nameCell.FormattedValue.ToString() != string.Empty)
 						{
 							o.Cancel = true;
-							SeoT64sc5O.EndEdit();
+							dataGridViewConfiguration.EndEdit();
 							return;
 						}
 					}
 					if (o.ColumnIndex == 1 && nameCell.FormattedValue.ToString() == string.Empty)
 					{
 						o.Cancel = true;
-						SeoT64sc5O.EndEdit();
+						dataGridViewConfiguration.EndEdit();
 						return;
 					}
 
 					if (o.ColumnIndex == 0)
 					{
 						#region Generate enum items
-						string year = DraveTra.GetVersionYear(OJi6wYDOAn.GetLatestSupportedFileVersion());
+						string year = DraveTra.GetVersionYear(swApp.GetLatestSupportedFileVersion());
 						string[] lines = null;
-						RegistryKey hkcuKey = Registry.CurrentUser.OpenSubKey(string.Concat(dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(4428), year, dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(4494)));
+						RegistryKey hkcuKey = Registry.CurrentUser.OpenSubKey(string.Concat(StringResources.Get(4428), year, StringResources.Get(4494)));
 						if (hkcuKey != null)
 						{
 							string result = hkcuKey.GetValue("BackupDir", "").ToString();
 							if (result != string.Empty)
 							{
-								string dir = Path.Combine(result, dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(4576));
+								string dir = Path.Combine(result, StringResources.Get(4576));
 								if (System.IO.File.Exists(dir))
 								{
 									lines = System.IO.File.ReadAllLines(dir);
@@ -346,19 +346,19 @@ namespace ZalreDor
 
 					if (o.ColumnIndex == 1)
 					{
-						DataGridViewComboBoxCell valueCell = (DataGridViewComboBoxCell)SeoT64sc5O.Rows[o.RowIndex].Cells[1];
+						DataGridViewComboBoxCell valueCell = (DataGridViewComboBoxCell)dataGridViewConfiguration.Rows[o.RowIndex].Cells[1];
 
 						bSkipConfigEvent = true;
 
 						string rawValue = "";
 						string resolvedValue = "";
 
-						K3Y6s8Joro.Get4(SeoT64sc5O.Rows[o.RowIndex].Cells[0].Value.ToString(), false, out rawValue, out resolvedValue);
+						customProperties.Get4(dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value.ToString(), false, out rawValue, out resolvedValue);
 
-						ClavlNvOY(ref valueCell, resolvedValue, rawValue);
+						FillPropertyNameItems(ref valueCell, resolvedValue, rawValue);
 						if (valueCell.Items.Contains(rawValue) == false)
 						{
-							rTMbCaFoN(rawValue);
+							AddRecentEntry(rawValue);
 						}
 
 						bSkipConfigEvent = false;
@@ -366,12 +366,12 @@ namespace ZalreDor
 				}
 				else
 				{
-					if (((DataGridViewComboBoxCell)SeoT64sc5O.Rows[o.RowIndex].Cells[0]).Value.ToString() == string.Empty)
+					if (((DataGridViewComboBoxCell)dataGridViewConfiguration.Rows[o.RowIndex].Cells[0]).Value.ToString() == string.Empty)
 					{
 						if (o.ColumnIndex == 1)
 						{
 							o.Cancel = true;
-							SeoT64sc5O.EndEdit();
+							dataGridViewConfiguration.EndEdit();
 							return;
 						}
 					}
@@ -381,17 +381,17 @@ namespace ZalreDor
 
 		private void ConfigGrid_CellClick(object sender, DataGridViewCellEventArgs o)
 		{
-			if (ix06Gjr8hG == true)
+			if (defaultCheck1 == true)
 			{
 				return;
 			}
 
-			SeoT64sc5O.BeginEdit(true);
+			dataGridViewConfiguration.BeginEdit(true);
 		}
 
 		private void ConfigGrid_CellEndEdit(object sender, DataGridViewCellEventArgs o)
 		{
-			if (ix06Gjr8hG == true)
+			if (defaultCheck1 == true)
 			{
 				return;
 			}
@@ -399,36 +399,36 @@ namespace ZalreDor
 			ModelDoc2 swDoc = GetActiveDoc();
 			if (swDoc != null)
 			{
-				if (HasRowAt(SeoT64sc5O, o.RowIndex) == false)
+				if (HasRowAt(dataGridViewConfiguration, o.RowIndex) == false)
 				{
 					return;
 				}
-				if (SeoT64sc5O.Rows[o.RowIndex].Cells[1].Value == null)
+				if (dataGridViewConfiguration.Rows[o.RowIndex].Cells[1].Value == null)
 				{
-					SeoT64sc5O.Rows[o.RowIndex].Cells[1].Value = "";
+					dataGridViewConfiguration.Rows[o.RowIndex].Cells[1].Value = "";
 				}
-				if (SeoT64sc5O.Rows[o.RowIndex] != null)
+				if (dataGridViewConfiguration.Rows[o.RowIndex] != null)
 				{
-					if (SeoT64sc5O.Rows[o.RowIndex].Cells[0].Value != null)
+					if (dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value != null)
 					{
-						if (pwf6hArfmn == true)
+						if (defaultCheck2 == true)
 						{
-							K3Y6s8Joro.Set(SeoT64sc5O.Rows[o.RowIndex].Cells[0].Value.ToString(), SeoT64sc5O.Rows[o.RowIndex].Cells[1].Value.ToString());
+							customProperties.Set(dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value.ToString(), dataGridViewConfiguration.Rows[o.RowIndex].Cells[1].Value.ToString());
 
 							swDoc.SetSaveFlag();
 
-							if (SeoT64sc5O.Rows[o.RowIndex].Cells[1].Value.ToString().Contains("$PRPSHEET:") || SeoT64sc5O.Rows[o.RowIndex].Cells[1].Value.ToString().Contains("$LINKEDPROP:"))
+							if (dataGridViewConfiguration.Rows[o.RowIndex].Cells[1].Value.ToString().Contains("$PRPSHEET:") || dataGridViewConfiguration.Rows[o.RowIndex].Cells[1].Value.ToString().Contains("$LINKEDPROP:"))
 							{
-								if (HasRowAt(SeoT64sc5O, o.RowIndex))
+								if (HasRowAt(dataGridViewConfiguration, o.RowIndex))
 								{
-									SeoT64sc5O.Rows[o.RowIndex].DefaultCellStyle.BackColor = Color.LightGray;
+									dataGridViewConfiguration.Rows[o.RowIndex].DefaultCellStyle.BackColor = Color.LightGray;
 								}
 							}
 							else
 							{
-								if (HasRowAt(SeoT64sc5O, o.RowIndex))
+								if (HasRowAt(dataGridViewConfiguration, o.RowIndex))
 								{
-									SeoT64sc5O.Rows[o.RowIndex].DefaultCellStyle.BackColor = Color.White;
+									dataGridViewConfiguration.Rows[o.RowIndex].DefaultCellStyle.BackColor = Color.White;
 								}
 							}
 						}
@@ -437,68 +437,68 @@ namespace ZalreDor
 					{
 						if ((o.ColumnIndex == 0))
 						{
-							if (SeoT64sc5O.Rows[o.RowIndex].Cells[0].Value == null || SeoT64sc5O.Rows[o.RowIndex].Cells[0].Value.ToString() == string.Empty)
+							if (dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value == null || dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value.ToString() == string.Empty)
 							{
 								BeginInvoke((MethodInvoker)delegate ()
 		{
-			SeoT64sc5O.Rows.Remove(SeoT64sc5O.Rows[o.RowIndex]);
+			dataGridViewConfiguration.Rows.Remove(dataGridViewConfiguration.Rows[o.RowIndex]);
 		});
 							}
 						}
 					}
 				}
 			}
-			pwf6hArfmn = false;
+			defaultCheck2 = false;
 		}
 
 		private void ConfigGrid_CellValidating(object sender, DataGridViewCellValidatingEventArgs o)
 		{
-			njnPCOg2p(SeoT64sc5O, o.ColumnIndex, o.FormattedValue.ToString());
+			AddComboColumnItem(dataGridViewConfiguration, o.ColumnIndex, o.FormattedValue.ToString());
 		}
 
 		private void ConfigGrid_CellValueChanged(object sender, DataGridViewCellEventArgs o)
 		{
-			if (ix06Gjr8hG == true)
+			if (defaultCheck1 == true)
 			{
 				return;
 			}
 
 			ModelDoc2 swDoc = GetActiveDoc();
-			if (swDoc != null && wWU69S8yw7 == false)
+			if (swDoc != null && defaultCheck3 == false && bSkipConfigEvent == false)
 			{
-				Configuration swConfig = (Configuration)swDoc.GetConfigurationByName(Kat6njs6Rg);
-				K3Y6s8Joro = swConfig.CustomPropertyManager;
+				Configuration swConfig = (Configuration)swDoc.GetConfigurationByName(strLastDoc);
+				customProperties = swConfig.CustomPropertyManager;
 
-				if (o.RowIndex.ToString() != K3Y6s8Joro.Count.ToString())
+				if (o.RowIndex.ToString() != customProperties.Count.ToString())
 				{
-					pwf6hArfmn = true;
+					defaultCheck2 = true;
 				}
 				else
 				{
 					if (o.ColumnIndex == 0)
 					{
-						if (SeoT64sc5O.Rows[o.RowIndex].Cells[0].Value != null)
+						if (dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value != null)
 						{
-							if (SeoT64sc5O.Rows[o.RowIndex].Cells[0].Value.ToString() != string.Empty)
+							if (dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value.ToString() != string.Empty)
 							{
-								string[] propertyNames = (string[])K3Y6s8Joro.GetNames() ?? new string[0];
-								string newName = SeoT64sc5O.Rows[o.RowIndex].Cells[0].FormattedValue.ToString();
+								string[] propertyNames = (string[])customProperties.GetNames() ?? new string[0];
+								string newName = dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].FormattedValue.ToString();
 								IEnumerable<string> matches = propertyNames.Where((string existingName) => existingName == newName);
 
 								if (matches.Any<string>())
 								{
-									DataGridViewRow duplicateRow = SeoT64sc5O.Rows[o.RowIndex];
-									SeoT64sc5O.Rows.Remove(duplicateRow);
+									DataGridViewRow duplicateRow = dataGridViewConfiguration.Rows[o.RowIndex];
+									dataGridViewConfiguration.Rows.Remove(duplicateRow);
 									return;
 								}
 								else
 								{
-									K3Y6s8Joro.Add2(SeoT64sc5O.Rows[o.RowIndex].Cells[0].Value.ToString(), 30, "");
+									customProperties.Add2(dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value.ToString(), 30, "");
 
-									BDar7Ugu3E.Text = TYYjZ1n3H(swDoc);
+									labelConfiguration2.Text = GetDocumentTitle(swDoc);
 
-									LuJr5c8WvB.Text = K3Y6s8Joro.Count.ToString() + dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(610);
-									XvjrgR9Gtr.Text = dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(854) + SeoT64sc5O.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow gridRow) => ((string)((DataGridViewComboBoxCell)gridRow.Cells[0]).Value != "")).Count().ToString() + dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(892);
+									labelConfiguration3.Text = customProperties.Count.ToString() + StringResources.Get(610);
+									labelConfiguration7.Text = StringResources.Get(854) + dataGridViewConfiguration.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow gridRow) => ((string)((DataGridViewComboBoxCell)gridRow.Cells[0]).Value != "")).Count().ToString() + StringResources.Get(892);
 
 									swDoc.SetSaveFlag();
 								}
@@ -521,29 +521,29 @@ namespace ZalreDor
 
 		private void ConfigGrid_EditingControlShowing(object sender, DataGridViewEditingControlShowingEventArgs o)
 		{
-			if (SeoT64sc5O.CurrentCellAddress.X == 0)
+			if (dataGridViewConfiguration.CurrentCellAddress.X == 0)
 			{
 				ComboBox nameBox = o.Control as ComboBox;
 				if (nameBox != null)
 				{
-					o.CellStyle.BackColor = SeoT64sc5O.DefaultCellStyle.BackColor;
+					o.CellStyle.BackColor = dataGridViewConfiguration.DefaultCellStyle.BackColor;
 					nameBox.AutoCompleteMode = AutoCompleteMode.None;
 					nameBox.DropDownStyle = ComboBoxStyle.DropDown;
-					nameBox.TextChanged -= new EventHandler(DFfQhka90);
-					nameBox.TextChanged += new EventHandler(DFfQhka90);
+					nameBox.TextChanged -= new EventHandler(ConfigGridEditor_TextChanged);
+					nameBox.TextChanged += new EventHandler(ConfigGridEditor_TextChanged);
 				}
 				return;
 			}
 
-			if (SeoT64sc5O.CurrentCellAddress.X == 1)
+			if (dataGridViewConfiguration.CurrentCellAddress.X == 1)
 			{
 				ComboBox valueBox = o.Control as ComboBox;
 				if (valueBox != null)
 				{
 					valueBox.AutoCompleteMode = AutoCompleteMode.None;
 					valueBox.DropDownStyle = ComboBoxStyle.DropDown;
-					valueBox.TextChanged -= new EventHandler(DFfQhka90);
-					valueBox.TextChanged += new EventHandler(DFfQhka90);
+					valueBox.TextChanged -= new EventHandler(ConfigGridEditor_TextChanged);
+					valueBox.TextChanged += new EventHandler(ConfigGridEditor_TextChanged);
 				}
 			}
 		}
@@ -553,33 +553,33 @@ namespace ZalreDor
 			ModelDoc2 swDoc = GetActiveDoc();
 			if (swDoc != null)
 			{
-				if (SeoT64sc5O.SelectedRows.Count > 0)
+				if (dataGridViewConfiguration.SelectedRows.Count > 0)
 				{
-					pSerXihMhP.Enabled = true;
+					buttonConfiguration4.Enabled = true;
 
-					DataGridViewSelectedRowCollection ReadOnlyCollection = SeoT64sc5O.SelectedRows;
+					DataGridViewSelectedRowCollection ReadOnlyCollection = dataGridViewConfiguration.SelectedRows;
 					if (ReadOnlyCollection.Count > 1)
 					{
-						pSerXihMhP.Enabled = true;
+						buttonConfiguration4.Enabled = true;
 						foreach (var selectedRow in ReadOnlyCollection)
 						{
-							if (((DataGridViewRow)selectedRow).Index == SeoT64sc5O.Rows.Count - 1)
+							if (((DataGridViewRow)selectedRow).Index == dataGridViewConfiguration.Rows.Count - 1)
 							{
-								pSerXihMhP.Enabled = false;
+								buttonConfiguration4.Enabled = false;
 								return;
 							}
 						}
 					}
 					else
 					{
-						if (ReadOnlyCollection[0].Index == SeoT64sc5O.Rows.Count - 1)
+						if (ReadOnlyCollection[0].Index == dataGridViewConfiguration.Rows.Count - 1)
 						{
-							pSerXihMhP.Enabled = false;
+							buttonConfiguration4.Enabled = false;
 							return;
 						}
 						else
 						{
-							pSerXihMhP.Enabled = true;
+							buttonConfiguration4.Enabled = true;
 							return;
 						}
 					}
@@ -587,13 +587,13 @@ namespace ZalreDor
 				}
 				else
 				{
-					pSerXihMhP.Enabled = false;
+					buttonConfiguration4.Enabled = false;
 					return;
 				}
 			}
 			else
 			{
-				pSerXihMhP.Enabled = false;
+				buttonConfiguration4.Enabled = false;
 			}
 		}
 
@@ -604,11 +604,11 @@ namespace ZalreDor
 
 		private void FileGrid_CellFormatting(object sender, DataGridViewCellFormattingEventArgs o)
 		{
-			if (WM9rPsObEj.Rows[o.RowIndex].Cells[o.ColumnIndex].Value == null)
+			if (dataGridViewCustom.Rows[o.RowIndex].Cells[o.ColumnIndex].Value == null)
 			{
 				return;
 			}
-			if (WM9rPsObEj.Rows[o.RowIndex].Cells[0].Value == null)
+			if (dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value == null)
 			{
 				return;
 			}
@@ -619,17 +619,17 @@ namespace ZalreDor
 				{
 					string rawValue = "";
 					string resolvedValue = "";
-					K3Y6s8Joro.Get4(WM9rPsObEj.Rows[o.RowIndex].Cells[0].Value.ToString(), false, out rawValue, out resolvedValue);
-					wWU69S8yw7 = true;
-					if (HasRowAt(WM9rPsObEj, o.RowIndex))
+					customProperties.Get4(dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value.ToString(), false, out rawValue, out resolvedValue);
+					defaultCheck3 = true;
+					if (HasRowAt(dataGridViewCustom, o.RowIndex))
 					{
 						if (rawValue.ToString().Contains("$PRPSHEET:") || rawValue.ToString().Contains("$LINKEDPROP:"))   //DataRows that are linked has a grey color
 						{
-							if (HasRowAt(WM9rPsObEj, o.RowIndex))
+							if (HasRowAt(dataGridViewCustom, o.RowIndex))
 							{
-								if (WM9rPsObEj.Rows[o.RowIndex].Cells[1].IsInEditMode == false)   //Check if the cell is in edit mode
+								if (dataGridViewCustom.Rows[o.RowIndex].Cells[1].IsInEditMode == false)   //Check if the cell is in edit mode
 								{
-									njnPCOg2p(WM9rPsObEj, o.ColumnIndex, resolvedValue);
+									AddComboColumnItem(dataGridViewCustom, o.ColumnIndex, resolvedValue);
 									o.Value = resolvedValue;
 									o.FormattingApplied = true;
 								}
@@ -641,16 +641,16 @@ namespace ZalreDor
 						}
 						else    //DataRows that are NOT linked
 						{
-							if (HasRowAt(WM9rPsObEj, o.RowIndex))
+							if (HasRowAt(dataGridViewCustom, o.RowIndex))
 							{
-								if (pwf6hArfmn == true)  //Check if cell has been manually edited
+								if (defaultCheck2 == true)  //Check if cell has been manually edited
 								{
 									o.Value = rawValue;
 								}
 							}
 						}
 					}
-					wWU69S8yw7 = false;
+					defaultCheck3 = false;
 				}
 			}
 			catch (Exception ex)

@@ -1,7 +1,4 @@
-using DraveTra.Applications;
-using DraveTra.Applications.Input;
 using DraveTraLibrary;
-using ZalreDor.Properties;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
 using System;
@@ -66,24 +63,24 @@ namespace ZalreDor
         {
             // Always called with null first, so the second call with the field never follows
             // straight after an earlier one with no reset between them.
-            fGKEqXfUT(null);
-            if (BuD6vlkrcZ != null)
+            SetCutlistListData(null);
+            if (lastDoc != null)
             {
-                fGKEqXfUT(BuD6vlkrcZ);
+                SetCutlistListData(lastDoc);
                 return;
             }
-            WbdiXITme(null);
+            SetConfigListData(null);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Form1_Deactivate(object e, EventArgs o)
         {
-            if (BuD6vlkrcZ != null)
+            if (lastDoc != null)
             {
-                WbdiXITme(BuD6vlkrcZ);
+                SetConfigListData(lastDoc);
                 return;
             }
-            WbdiXITme(null);
+            SetConfigListData(null);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -91,16 +88,16 @@ namespace ZalreDor
         {
             // The hook is released only when disposing and the other field is set; otherwise
             // neither is touched and only the base disposal runs.
-            if (disposing && MkP6PmyWdh != null)
+            if (disposing && components != null)
             {
-                if (COV643bOol != null)
+                if (hook != null)
                 {
-                    COV643bOol.Uninstall();
+                    hook.Uninstall();
                     // Cleared after Uninstall so a second Dispose cannot uninstall twice.
-                    COV643bOol = null;
+                    hook = null;
                 }
 
-                MkP6PmyWdh.Dispose();
+                components.Dispose();
             }
 
             base.Dispose(disposing);

@@ -7,8 +7,6 @@ using System.IO.Pipes;
 using System.Text;
 using System.Windows.Forms;
 using DraveTraLibrary;
-using ZalreDor.Message_schemes;
-using ZalreDor.Output_Schemes;
 
 namespace ZalreDor
 {
@@ -36,11 +34,11 @@ namespace ZalreDor
             this.buttonSummaryApply = new Button();
             this.pictureBoxHelpSummary = new PictureBox();
             this.pictureBoxSummary = new PictureBox();
-            this.textBoxSummary1 = new TextBox();
-            this.textBoxSummary2 = new TextBox();
-            this.textBoxSummary3 = new TextBox();
-            this.textBoxSummary4 = new TextBox();
-            this.textBoxSummary5 = new TextBox();
+            this.Text_TitleValue = new TextBox();
+            this.Text_SubjectValue = new TextBox();
+            this.Text_AuthorValue = new TextBox();
+            this.Text_KeywordsValue = new TextBox();
+            this.Text_CommentsValue = new TextBox();
             this.labelSummary1 = new Label();
             this.labelSummary2 = new Label();
             this.labelSummary3 = new Label();
@@ -49,9 +47,9 @@ namespace ZalreDor
             this.labelSummary6 = new Label();
             this.labelSummary7 = new Label();
             this.labelSummary8 = new Label();
-            this.labelSummary9 = new Label();
-            this.labelSummary10 = new Label();
-            this.labelSummary11 = new Label();
+            this.lbl_SavedByValue = new Label();
+            this.lbl_CreateDateValue = new Label();
+            this.lbl_SaveDateValue = new Label();
             this.tabPageCustom = new TabPage();
             this.dataGridViewCustom = new DataGridView();
             this.columnCustomName = new DataGridViewComboBoxColumn();
@@ -62,11 +60,11 @@ namespace ZalreDor
             this.buttonCustom3 = new Button();
             this.buttonCustom4 = new Button();
             this.labelCustom1 = new Label();
-            this.labelCustom2 = new Label();
-            this.textBoxCustom = new TextBox();
+            this.lbl_CustomPropPage = new Label();
+            this.Text_CustomFilter = new TextBox();
             this.labelCustom3 = new Label();
             this.buttonCustom5 = new Button();
-            this.labelCustom4 = new Label();
+            this.text_cutboxCount = new Label();
             this.labelCustom5 = new Label();
             this.tabPageConfiguration = new TabPage();
             this.dataGridViewConfiguration = new DataGridView();
@@ -182,7 +180,7 @@ namespace ZalreDor
             this.tabControl1.Name = "tabControl1";
             this.tabControl1.SelectedIndex = 0;
             this.tabControl1.DrawItem += new DrawItemEventHandler(this.tabControl1_DrawItem);
-            this.tabControl1.SelectedIndexChanged += new EventHandler(this.tabControl1_SelectedIndexChanged);
+            this.tabControl1.SelectedIndexChanged += new EventHandler(this.OnReload);
             // 
             // tabPageSummary
             // 
@@ -192,11 +190,11 @@ namespace ZalreDor
             this.tabPageSummary.Controls.Add(this.buttonSummaryApply);
             this.tabPageSummary.Controls.Add(this.pictureBoxHelpSummary);
             this.tabPageSummary.Controls.Add(this.pictureBoxSummary);
-            this.tabPageSummary.Controls.Add(this.textBoxSummary1);
-            this.tabPageSummary.Controls.Add(this.textBoxSummary2);
-            this.tabPageSummary.Controls.Add(this.textBoxSummary3);
-            this.tabPageSummary.Controls.Add(this.textBoxSummary4);
-            this.tabPageSummary.Controls.Add(this.textBoxSummary5);
+            this.tabPageSummary.Controls.Add(this.Text_TitleValue);
+            this.tabPageSummary.Controls.Add(this.Text_SubjectValue);
+            this.tabPageSummary.Controls.Add(this.Text_AuthorValue);
+            this.tabPageSummary.Controls.Add(this.Text_KeywordsValue);
+            this.tabPageSummary.Controls.Add(this.Text_CommentsValue);
             this.tabPageSummary.Controls.Add(this.labelSummary1);
             this.tabPageSummary.Controls.Add(this.labelSummary2);
             this.tabPageSummary.Controls.Add(this.labelSummary3);
@@ -205,9 +203,9 @@ namespace ZalreDor
             this.tabPageSummary.Controls.Add(this.labelSummary6);
             this.tabPageSummary.Controls.Add(this.labelSummary7);
             this.tabPageSummary.Controls.Add(this.labelSummary8);
-            this.tabPageSummary.Controls.Add(this.labelSummary9);
-            this.tabPageSummary.Controls.Add(this.labelSummary10);
-            this.tabPageSummary.Controls.Add(this.labelSummary11);
+            this.tabPageSummary.Controls.Add(this.lbl_SavedByValue);
+            this.tabPageSummary.Controls.Add(this.lbl_CreateDateValue);
+            this.tabPageSummary.Controls.Add(this.lbl_SaveDateValue);
             this.tabPageSummary.Name = "tabPageSummary";
             // 
             // buttonSummaryApply
@@ -216,7 +214,7 @@ namespace ZalreDor
             this.buttonSummaryApply.Name = "buttonSummaryApply";
             this.toolTip1.SetToolTip(this.buttonSummaryApply, resources.GetString("buttonSummaryApply.ToolTip"));
             this.buttonSummaryApply.UseVisualStyleBackColor = true;
-            this.buttonSummaryApply.Click += new EventHandler(this.buttonSummaryApply_Click);
+            this.buttonSummaryApply.Click += new EventHandler(this.OnReloadTriggered);
             // 
             // pictureBoxHelpSummary
             // 
@@ -224,9 +222,9 @@ namespace ZalreDor
             this.pictureBoxHelpSummary.BackColor = Color.Transparent;
             this.pictureBoxHelpSummary.Name = "pictureBoxHelpSummary";
             this.pictureBoxHelpSummary.TabStop = false;
-            this.pictureBoxHelpSummary.MouseClick += new MouseEventHandler(this.pictureBoxHelp_MouseClick);
-            this.pictureBoxHelpSummary.MouseLeave += new EventHandler(this.pictureBoxHelp_MouseLeave);
-            this.pictureBoxHelpSummary.MouseHover += new EventHandler(this.pictureBoxHelp_MouseHover);
+            this.pictureBoxHelpSummary.MouseClick += new MouseEventHandler(this.OpenHelpFile_MouseClick);
+            this.pictureBoxHelpSummary.MouseLeave += new EventHandler(this.ShowDefaultImage);
+            this.pictureBoxHelpSummary.MouseHover += new EventHandler(this.ShowActiveImage);
             // 
             // pictureBoxSummary
             // 
@@ -234,45 +232,45 @@ namespace ZalreDor
             this.pictureBoxSummary.Name = "pictureBoxSummary";
             this.pictureBoxSummary.TabStop = false;
             // 
-            // textBoxSummary1
+            // Text_TitleValue
             // 
-            resources.ApplyResources(this.textBoxSummary1, "textBoxSummary1");
-            this.textBoxSummary1.BorderStyle = BorderStyle.FixedSingle;
-            this.textBoxSummary1.Name = "textBoxSummary1";
-            this.textBoxSummary1.TextChanged += new EventHandler(this.textBoxSummary1_TextChanged);
-            this.textBoxSummary1.KeyDown += new KeyEventHandler(this.textBoxSummary1_KeyDown);
+            resources.ApplyResources(this.Text_TitleValue, "Text_TitleValue");
+            this.Text_TitleValue.BorderStyle = BorderStyle.FixedSingle;
+            this.Text_TitleValue.Name = "Text_TitleValue";
+            this.Text_TitleValue.TextChanged += new EventHandler(this.textBoxSummary1_TextChanged);
+            this.Text_TitleValue.KeyDown += new KeyEventHandler(this.TabFocusFieldA);
             // 
-            // textBoxSummary2
+            // Text_SubjectValue
             // 
-            resources.ApplyResources(this.textBoxSummary2, "textBoxSummary2");
-            this.textBoxSummary2.BorderStyle = BorderStyle.FixedSingle;
-            this.textBoxSummary2.Name = "textBoxSummary2";
-            this.textBoxSummary2.TextChanged += new EventHandler(this.textBoxSummary2_TextChanged);
-            this.textBoxSummary2.KeyDown += new KeyEventHandler(this.textBoxSummary2_KeyDown);
+            resources.ApplyResources(this.Text_SubjectValue, "Text_SubjectValue");
+            this.Text_SubjectValue.BorderStyle = BorderStyle.FixedSingle;
+            this.Text_SubjectValue.Name = "Text_SubjectValue";
+            this.Text_SubjectValue.TextChanged += new EventHandler(this.textBoxSummary2_TextChanged);
+            this.Text_SubjectValue.KeyDown += new KeyEventHandler(this.TabFocusFieldB);
             // 
-            // textBoxSummary3
+            // Text_AuthorValue
             // 
-            resources.ApplyResources(this.textBoxSummary3, "textBoxSummary3");
-            this.textBoxSummary3.BorderStyle = BorderStyle.FixedSingle;
-            this.textBoxSummary3.Name = "textBoxSummary3";
-            this.textBoxSummary3.TextChanged += new EventHandler(this.textBoxSummary3_TextChanged);
-            this.textBoxSummary3.KeyDown += new KeyEventHandler(this.textBoxSummary3_KeyDown);
+            resources.ApplyResources(this.Text_AuthorValue, "Text_AuthorValue");
+            this.Text_AuthorValue.BorderStyle = BorderStyle.FixedSingle;
+            this.Text_AuthorValue.Name = "Text_AuthorValue";
+            this.Text_AuthorValue.TextChanged += new EventHandler(this.textBoxSummary3_TextChanged);
+            this.Text_AuthorValue.KeyDown += new KeyEventHandler(this.TabFocusFieldC);
             // 
-            // textBoxSummary4
+            // Text_KeywordsValue
             // 
-            resources.ApplyResources(this.textBoxSummary4, "textBoxSummary4");
-            this.textBoxSummary4.BorderStyle = BorderStyle.FixedSingle;
-            this.textBoxSummary4.Name = "textBoxSummary4";
-            this.textBoxSummary4.TextChanged += new EventHandler(this.textBoxSummary4_TextChanged);
-            this.textBoxSummary4.KeyDown += new KeyEventHandler(this.textBoxSummary4_KeyDown);
+            resources.ApplyResources(this.Text_KeywordsValue, "Text_KeywordsValue");
+            this.Text_KeywordsValue.BorderStyle = BorderStyle.FixedSingle;
+            this.Text_KeywordsValue.Name = "Text_KeywordsValue";
+            this.Text_KeywordsValue.TextChanged += new EventHandler(this.textBoxSummary4_TextChanged);
+            this.Text_KeywordsValue.KeyDown += new KeyEventHandler(this.TabFocusFieldD);
             // 
-            // textBoxSummary5
+            // Text_CommentsValue
             // 
-            resources.ApplyResources(this.textBoxSummary5, "textBoxSummary5");
-            this.textBoxSummary5.BorderStyle = BorderStyle.FixedSingle;
-            this.textBoxSummary5.Name = "textBoxSummary5";
-            this.textBoxSummary5.TextChanged += new EventHandler(this.textBoxSummary5_TextChanged);
-            this.textBoxSummary5.KeyDown += new KeyEventHandler(this.textBoxSummary5_KeyDown);
+            resources.ApplyResources(this.Text_CommentsValue, "Text_CommentsValue");
+            this.Text_CommentsValue.BorderStyle = BorderStyle.FixedSingle;
+            this.Text_CommentsValue.Name = "Text_CommentsValue";
+            this.Text_CommentsValue.TextChanged += new EventHandler(this.textBoxSummary5_TextChanged);
+            this.Text_CommentsValue.KeyDown += new KeyEventHandler(this.TabFocusFieldE);
             // 
             // labelSummary1
             // 
@@ -322,23 +320,23 @@ namespace ZalreDor
             this.labelSummary8.FlatStyle = FlatStyle.System;
             this.labelSummary8.Name = "labelSummary8";
             // 
-            // labelSummary9
+            // lbl_SavedByValue
             // 
-            resources.ApplyResources(this.labelSummary9, "labelSummary9");
-            this.labelSummary9.FlatStyle = FlatStyle.System;
-            this.labelSummary9.Name = "labelSummary9";
+            resources.ApplyResources(this.lbl_SavedByValue, "lbl_SavedByValue");
+            this.lbl_SavedByValue.FlatStyle = FlatStyle.System;
+            this.lbl_SavedByValue.Name = "lbl_SavedByValue";
             // 
-            // labelSummary10
+            // lbl_CreateDateValue
             // 
-            resources.ApplyResources(this.labelSummary10, "labelSummary10");
-            this.labelSummary10.FlatStyle = FlatStyle.System;
-            this.labelSummary10.Name = "labelSummary10";
+            resources.ApplyResources(this.lbl_CreateDateValue, "lbl_CreateDateValue");
+            this.lbl_CreateDateValue.FlatStyle = FlatStyle.System;
+            this.lbl_CreateDateValue.Name = "lbl_CreateDateValue";
             // 
-            // labelSummary11
+            // lbl_SaveDateValue
             // 
-            resources.ApplyResources(this.labelSummary11, "labelSummary11");
-            this.labelSummary11.FlatStyle = FlatStyle.System;
-            this.labelSummary11.Name = "labelSummary11";
+            resources.ApplyResources(this.lbl_SaveDateValue, "lbl_SaveDateValue");
+            this.lbl_SaveDateValue.FlatStyle = FlatStyle.System;
+            this.lbl_SaveDateValue.Name = "lbl_SaveDateValue";
             // 
             // tabPageCustom
             // 
@@ -350,11 +348,11 @@ namespace ZalreDor
             this.tabPageCustom.Controls.Add(this.buttonCustom3);
             this.tabPageCustom.Controls.Add(this.buttonCustom4);
             this.tabPageCustom.Controls.Add(this.labelCustom1);
-            this.tabPageCustom.Controls.Add(this.labelCustom2);
-            this.tabPageCustom.Controls.Add(this.textBoxCustom);
+            this.tabPageCustom.Controls.Add(this.lbl_CustomPropPage);
+            this.tabPageCustom.Controls.Add(this.Text_CustomFilter);
             this.tabPageCustom.Controls.Add(this.labelCustom3);
             this.tabPageCustom.Controls.Add(this.buttonCustom5);
-            this.tabPageCustom.Controls.Add(this.labelCustom4);
+            this.tabPageCustom.Controls.Add(this.text_cutboxCount);
             this.tabPageCustom.Controls.Add(this.labelCustom5);
             resources.ApplyResources(this.tabPageCustom, "tabPageCustom");
             this.tabPageCustom.Name = "tabPageCustom";
@@ -362,24 +360,24 @@ namespace ZalreDor
             // dataGridViewCustom
             // 
             resources.ApplyResources(this.dataGridViewCustom, "dataGridViewCustom");
-            this.dataGridViewCustom.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.DisplayedCells;
             this.dataGridViewCustom.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.DisplayedCells;
             this.dataGridViewCustom.BackgroundColor = Color.WhiteSmoke;
             this.dataGridViewCustom.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize;
             this.dataGridViewCustom.Columns.AddRange(new DataGridViewColumn[] {
             this.columnCustomName,
             this.columnCustomValue});
+            this.dataGridViewCustom.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.DisplayedCells;
             this.dataGridViewCustom.Name = "dataGridViewCustom";
-            this.dataGridViewCustom.CellBeginEdit += new DataGridViewCellCancelEventHandler(this.dataGridViewCustom_CellBeginEdit);
-            this.dataGridViewCustom.CellClick += new DataGridViewCellEventHandler(this.dataGridViewCustom_CellClick);
-            this.dataGridViewCustom.CellEndEdit += new DataGridViewCellEventHandler(this.dataGridViewCustom_CellEndEdit);
-            this.dataGridViewCustom.CellFormatting += new DataGridViewCellFormattingEventHandler(this.dataGridViewCustom_CellFormatting);
-            this.dataGridViewCustom.CellValidating += new DataGridViewCellValidatingEventHandler(this.dataGridViewCustom_CellValidating);
-            this.dataGridViewCustom.CellValueChanged += new DataGridViewCellEventHandler(this.dataGridViewCustom_CellValueChanged);
-            this.dataGridViewCustom.ColumnAdded += new DataGridViewColumnEventHandler(this.dataGridViewCustom_ColumnAdded);
-            this.dataGridViewCustom.DataError += new DataGridViewDataErrorEventHandler(this.dataGridViewCustom_DataError);
-            this.dataGridViewCustom.EditingControlShowing += new DataGridViewEditingControlShowingEventHandler(this.dataGridViewCustom_EditingControlShowing);
-            this.dataGridViewCustom.SelectionChanged += new EventHandler(this.dataGridViewCustom_SelectionChanged);
+            this.dataGridViewCustom.CellBeginEdit += new DataGridViewCellCancelEventHandler(this.FileGrid_CellBeginEdit);
+            this.dataGridViewCustom.CellClick += new DataGridViewCellEventHandler(this.CustomGrid_CellEnter);
+            this.dataGridViewCustom.CellEndEdit += new DataGridViewCellEventHandler(this.FileGrid_CellEndEdit);
+            this.dataGridViewCustom.CellFormatting += new DataGridViewCellFormattingEventHandler(this.FileGrid_CellFormatting);
+            this.dataGridViewCustom.CellValidating += new DataGridViewCellValidatingEventHandler(this.CustomGrid_CellValidating);
+            this.dataGridViewCustom.CellValueChanged += new DataGridViewCellEventHandler(this.FileGrid_CellValueChanged);
+            this.dataGridViewCustom.ColumnAdded += new DataGridViewColumnEventHandler(this.FileGrid_ColumnAdded);
+            this.dataGridViewCustom.DataError += new DataGridViewDataErrorEventHandler(this.FileGrid_DataError);
+            this.dataGridViewCustom.EditingControlShowing += new DataGridViewEditingControlShowingEventHandler(this.CustomGrid_EditingControlShowing);
+            this.dataGridViewCustom.SelectionChanged += new EventHandler(this.FileGrid_SelectionChanged);
             // 
             // columnCustomName
             // 
@@ -402,16 +400,16 @@ namespace ZalreDor
             this.pictureBoxHelpCustom.BackColor = Color.Transparent;
             this.pictureBoxHelpCustom.Name = "pictureBoxHelpCustom";
             this.pictureBoxHelpCustom.TabStop = false;
-            this.pictureBoxHelpCustom.MouseClick += new MouseEventHandler(this.pictureBoxHelp_MouseClick);
-            this.pictureBoxHelpCustom.MouseLeave += new EventHandler(this.pictureBoxHelp_MouseLeave);
-            this.pictureBoxHelpCustom.MouseHover += new EventHandler(this.pictureBoxHelp_MouseHover);
+            this.pictureBoxHelpCustom.MouseClick += new MouseEventHandler(this.OpenHelpFile_MouseClick);
+            this.pictureBoxHelpCustom.MouseLeave += new EventHandler(this.ShowDefaultImage);
+            this.pictureBoxHelpCustom.MouseHover += new EventHandler(this.ShowActiveImage);
             // 
             // buttonCustom1
             // 
             resources.ApplyResources(this.buttonCustom1, "buttonCustom1");
             this.buttonCustom1.Name = "buttonCustom1";
             this.buttonCustom1.UseVisualStyleBackColor = true;
-            this.buttonCustom1.Click += new EventHandler(this.buttonCustom1_Click);
+            this.buttonCustom1.Click += new EventHandler(this.OnCustomActionClick);
             // 
             // buttonCustom2
             // 
@@ -419,7 +417,7 @@ namespace ZalreDor
             this.buttonCustom2.Name = "buttonCustom2";
             this.toolTip1.SetToolTip(this.buttonCustom2, resources.GetString("buttonCustom2.ToolTip"));
             this.buttonCustom2.UseVisualStyleBackColor = true;
-            this.buttonCustom2.Click += new EventHandler(this.buttonCustom2_Click);
+            this.buttonCustom2.Click += new EventHandler(this.OnReloadClick);
             // 
             // buttonCustom3
             // 
@@ -427,7 +425,7 @@ namespace ZalreDor
             this.buttonCustom3.Name = "buttonCustom3";
             this.toolTip1.SetToolTip(this.buttonCustom3, resources.GetString("buttonCustom3.ToolTip"));
             this.buttonCustom3.UseVisualStyleBackColor = true;
-            this.buttonCustom3.Click += new EventHandler(this.buttonCustom3_Click);
+            this.buttonCustom3.Click += new EventHandler(this.OnDeleteCustomClick);
             // 
             // buttonCustom4
             // 
@@ -435,7 +433,7 @@ namespace ZalreDor
             this.buttonCustom4.Name = "buttonCustom4";
             this.toolTip1.SetToolTip(this.buttonCustom4, resources.GetString("buttonCustom4.ToolTip"));
             this.buttonCustom4.UseVisualStyleBackColor = true;
-            this.buttonCustom4.Click += new EventHandler(this.buttonCustom4_Click);
+            this.buttonCustom4.Click += new EventHandler(this.MergeCustomProperties_Click);
             // 
             // labelCustom1
             // 
@@ -443,18 +441,18 @@ namespace ZalreDor
             this.labelCustom1.FlatStyle = FlatStyle.System;
             this.labelCustom1.Name = "labelCustom1";
             // 
-            // labelCustom2
+            // lbl_CustomPropPage
             // 
-            resources.ApplyResources(this.labelCustom2, "labelCustom2");
-            this.labelCustom2.FlatStyle = FlatStyle.System;
-            this.labelCustom2.Name = "labelCustom2";
+            resources.ApplyResources(this.lbl_CustomPropPage, "lbl_CustomPropPage");
+            this.lbl_CustomPropPage.FlatStyle = FlatStyle.System;
+            this.lbl_CustomPropPage.Name = "lbl_CustomPropPage";
             // 
-            // textBoxCustom
+            // Text_CustomFilter
             // 
-            resources.ApplyResources(this.textBoxCustom, "textBoxCustom");
-            this.textBoxCustom.BorderStyle = BorderStyle.FixedSingle;
-            this.textBoxCustom.Name = "textBoxCustom";
-            this.textBoxCustom.TextChanged += new EventHandler(this.textBoxCustom_TextChanged);
+            resources.ApplyResources(this.Text_CustomFilter, "Text_CustomFilter");
+            this.Text_CustomFilter.BorderStyle = BorderStyle.FixedSingle;
+            this.Text_CustomFilter.Name = "Text_CustomFilter";
+            this.Text_CustomFilter.TextChanged += new EventHandler(this.OnCustomFilterChanged);
             // 
             // labelCustom3
             // 
@@ -468,13 +466,13 @@ namespace ZalreDor
             this.buttonCustom5.Name = "buttonCustom5";
             this.toolTip1.SetToolTip(this.buttonCustom5, resources.GetString("buttonCustom5.ToolTip"));
             this.buttonCustom5.UseVisualStyleBackColor = true;
-            this.buttonCustom5.Click += new EventHandler(this.buttonCustom5_Click);
+            this.buttonCustom5.Click += new EventHandler(this.ClearFirstTextBox_Click);
             // 
-            // labelCustom4
+            // text_cutboxCount
             // 
-            resources.ApplyResources(this.labelCustom4, "labelCustom4");
-            this.labelCustom4.FlatStyle = FlatStyle.System;
-            this.labelCustom4.Name = "labelCustom4";
+            resources.ApplyResources(this.text_cutboxCount, "text_cutboxCount");
+            this.text_cutboxCount.FlatStyle = FlatStyle.System;
+            this.text_cutboxCount.Name = "text_cutboxCount";
             // 
             // labelCustom5
             // 
@@ -507,24 +505,24 @@ namespace ZalreDor
             // dataGridViewConfiguration
             // 
             resources.ApplyResources(this.dataGridViewConfiguration, "dataGridViewConfiguration");
-            this.dataGridViewConfiguration.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.DisplayedCells;
             this.dataGridViewConfiguration.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.DisplayedCells;
             this.dataGridViewConfiguration.BackgroundColor = Color.WhiteSmoke;
             this.dataGridViewConfiguration.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize;
             this.dataGridViewConfiguration.Columns.AddRange(new DataGridViewColumn[] {
             this.columnConfigurationName,
             this.columnConfigurationValue});
+            this.dataGridViewConfiguration.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.DisplayedCells;
             this.dataGridViewConfiguration.Name = "dataGridViewConfiguration";
-            this.dataGridViewConfiguration.CellBeginEdit += new DataGridViewCellCancelEventHandler(this.dataGridViewConfiguration_CellBeginEdit);
-            this.dataGridViewConfiguration.CellClick += new DataGridViewCellEventHandler(this.dataGridViewConfiguration_CellClick);
-            this.dataGridViewConfiguration.CellEndEdit += new DataGridViewCellEventHandler(this.dataGridViewConfiguration_CellEndEdit);
+            this.dataGridViewConfiguration.CellBeginEdit += new DataGridViewCellCancelEventHandler(this.ConfigGrid_CellBeginEdit);
+            this.dataGridViewConfiguration.CellClick += new DataGridViewCellEventHandler(this.ConfigGrid_CellClick);
+            this.dataGridViewConfiguration.CellEndEdit += new DataGridViewCellEventHandler(this.ConfigGrid_CellEndEdit);
             this.dataGridViewConfiguration.CellFormatting += new DataGridViewCellFormattingEventHandler(this.dataGridViewConfiguration_CellFormatting);
-            this.dataGridViewConfiguration.CellValidating += new DataGridViewCellValidatingEventHandler(this.dataGridViewConfiguration_CellValidating);
-            this.dataGridViewConfiguration.CellValueChanged += new DataGridViewCellEventHandler(this.dataGridViewConfiguration_CellValueChanged);
-            this.dataGridViewConfiguration.ColumnAdded += new DataGridViewColumnEventHandler(this.dataGridViewConfiguration_ColumnAdded);
-            this.dataGridViewConfiguration.DataError += new DataGridViewDataErrorEventHandler(this.dataGridViewConfiguration_DataError);
-            this.dataGridViewConfiguration.EditingControlShowing += new DataGridViewEditingControlShowingEventHandler(this.dataGridViewConfiguration_EditingControlShowing);
-            this.dataGridViewConfiguration.SelectionChanged += new EventHandler(this.dataGridViewConfiguration_SelectionChanged);
+            this.dataGridViewConfiguration.CellValidating += new DataGridViewCellValidatingEventHandler(this.ConfigGrid_CellValidating);
+            this.dataGridViewConfiguration.CellValueChanged += new DataGridViewCellEventHandler(this.ConfigGrid_CellValueChanged);
+            this.dataGridViewConfiguration.ColumnAdded += new DataGridViewColumnEventHandler(this.ConfigGrid_ColumnAdded);
+            this.dataGridViewConfiguration.DataError += new DataGridViewDataErrorEventHandler(this.ConfigGrid_DataError);
+            this.dataGridViewConfiguration.EditingControlShowing += new DataGridViewEditingControlShowingEventHandler(this.ConfigGrid_EditingControlShowing);
+            this.dataGridViewConfiguration.SelectionChanged += new EventHandler(this.ConfigGrid_SelectionChanged);
             // 
             // columnConfigurationName
             // 
@@ -565,16 +563,16 @@ namespace ZalreDor
             this.pictureBoxHelpConfiguration.BackColor = Color.Transparent;
             this.pictureBoxHelpConfiguration.Name = "pictureBoxHelpConfiguration";
             this.pictureBoxHelpConfiguration.TabStop = false;
-            this.pictureBoxHelpConfiguration.MouseClick += new MouseEventHandler(this.pictureBoxHelp_MouseClick);
-            this.pictureBoxHelpConfiguration.MouseLeave += new EventHandler(this.pictureBoxHelp_MouseLeave);
-            this.pictureBoxHelpConfiguration.MouseHover += new EventHandler(this.pictureBoxHelp_MouseHover);
+            this.pictureBoxHelpConfiguration.MouseClick += new MouseEventHandler(this.OpenHelpFile_MouseClick);
+            this.pictureBoxHelpConfiguration.MouseLeave += new EventHandler(this.ShowDefaultImage);
+            this.pictureBoxHelpConfiguration.MouseHover += new EventHandler(this.ShowActiveImage);
             // 
             // buttonConfiguration1
             // 
             resources.ApplyResources(this.buttonConfiguration1, "buttonConfiguration1");
             this.buttonConfiguration1.Name = "buttonConfiguration1";
             this.buttonConfiguration1.UseVisualStyleBackColor = true;
-            this.buttonConfiguration1.Click += new EventHandler(this.buttonConfiguration1_Click);
+            this.buttonConfiguration1.Click += new EventHandler(this.OnConfigActionClick);
             // 
             // buttonConfiguration2
             // 
@@ -582,7 +580,7 @@ namespace ZalreDor
             this.buttonConfiguration2.Name = "buttonConfiguration2";
             this.toolTip1.SetToolTip(this.buttonConfiguration2, resources.GetString("buttonConfiguration2.ToolTip"));
             this.buttonConfiguration2.UseVisualStyleBackColor = true;
-            this.buttonConfiguration2.Click += new EventHandler(this.buttonConfiguration2_Click);
+            this.buttonConfiguration2.Click += new EventHandler(this.OnReloadRequested);
             // 
             // labelConfiguration1
             // 
@@ -596,7 +594,7 @@ namespace ZalreDor
             this.buttonConfiguration3.Name = "buttonConfiguration3";
             this.toolTip1.SetToolTip(this.buttonConfiguration3, resources.GetString("buttonConfiguration3.ToolTip"));
             this.buttonConfiguration3.UseVisualStyleBackColor = true;
-            this.buttonConfiguration3.Click += new EventHandler(this.buttonConfiguration3_Click);
+            this.buttonConfiguration3.Click += new EventHandler(this.OnDeleteConfigClick);
             // 
             // buttonConfiguration4
             // 
@@ -604,7 +602,7 @@ namespace ZalreDor
             this.buttonConfiguration4.Name = "buttonConfiguration4";
             this.toolTip1.SetToolTip(this.buttonConfiguration4, resources.GetString("buttonConfiguration4.ToolTip"));
             this.buttonConfiguration4.UseVisualStyleBackColor = true;
-            this.buttonConfiguration4.Click += new EventHandler(this.buttonConfiguration4_Click);
+            this.buttonConfiguration4.Click += new EventHandler(this.MergeConfigProperties_Click);
             // 
             // labelConfiguration2
             // 
@@ -624,7 +622,7 @@ namespace ZalreDor
             this.textBoxConfiguration.BackColor = Color.White;
             this.textBoxConfiguration.BorderStyle = BorderStyle.FixedSingle;
             this.textBoxConfiguration.Name = "textBoxConfiguration";
-            this.textBoxConfiguration.TextChanged += new EventHandler(this.textBoxConfiguration_TextChanged);
+            this.textBoxConfiguration.TextChanged += new EventHandler(this.OnConfigFilterChanged);
             // 
             // labelConfiguration4
             // 
@@ -644,7 +642,7 @@ namespace ZalreDor
             this.buttonConfiguration5.Name = "buttonConfiguration5";
             this.toolTip1.SetToolTip(this.buttonConfiguration5, resources.GetString("buttonConfiguration5.ToolTip"));
             this.buttonConfiguration5.UseVisualStyleBackColor = true;
-            this.buttonConfiguration5.Click += new EventHandler(this.buttonConfiguration5_Click);
+            this.buttonConfiguration5.Click += new EventHandler(this.ClearSecondTextBox_Click);
             // 
             // comboBoxConfiguration
             // 
@@ -652,8 +650,8 @@ namespace ZalreDor
             this.comboBoxConfiguration.DropDownStyle = ComboBoxStyle.DropDownList;
             this.comboBoxConfiguration.FormattingEnabled = true;
             this.comboBoxConfiguration.Name = "comboBoxConfiguration";
-            this.comboBoxConfiguration.DropDown += new EventHandler(this.comboBoxConfiguration_DropDown);
-            this.comboBoxConfiguration.SelectionChangeCommitted += new EventHandler(this.comboBoxConfiguration_SelectionChangeCommitted);
+            this.comboBoxConfiguration.DropDown += new EventHandler(this.IgnoreEvent);
+            this.comboBoxConfiguration.SelectionChangeCommitted += new EventHandler(this.OnConfigSelected);
             // 
             // labelConfiguration6
             // 
@@ -712,9 +710,9 @@ namespace ZalreDor
             this.pictureBoxHelpItem.BackColor = Color.Transparent;
             this.pictureBoxHelpItem.Name = "pictureBoxHelpItem";
             this.pictureBoxHelpItem.TabStop = false;
-            this.pictureBoxHelpItem.MouseClick += new MouseEventHandler(this.pictureBoxHelp_MouseClick);
-            this.pictureBoxHelpItem.MouseLeave += new EventHandler(this.pictureBoxHelp_MouseLeave);
-            this.pictureBoxHelpItem.MouseHover += new EventHandler(this.pictureBoxHelp_MouseHover);
+            this.pictureBoxHelpItem.MouseClick += new MouseEventHandler(this.OpenHelpFile_MouseClick);
+            this.pictureBoxHelpItem.MouseLeave += new EventHandler(this.ShowDefaultImage);
+            this.pictureBoxHelpItem.MouseHover += new EventHandler(this.ShowActiveImage);
             // 
             // buttonItem1
             // 
@@ -751,13 +749,13 @@ namespace ZalreDor
             // dataGridViewItem
             // 
             resources.ApplyResources(this.dataGridViewItem, "dataGridViewItem");
-            this.dataGridViewItem.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.DisplayedCells;
             this.dataGridViewItem.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.DisplayedCells;
             this.dataGridViewItem.BackgroundColor = Color.WhiteSmoke;
             this.dataGridViewItem.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize;
             this.dataGridViewItem.Columns.AddRange(new DataGridViewColumn[] {
             this.columnItemName,
             this.columnItemValue});
+            this.dataGridViewItem.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.DisplayedCells;
             this.dataGridViewItem.Name = "dataGridViewItem";
             this.dataGridViewItem.CellBeginEdit += new DataGridViewCellCancelEventHandler(this.dataGridViewItem_CellBeginEdit);
             this.dataGridViewItem.CellClick += new DataGridViewCellEventHandler(this.dataGridViewItem_CellClick);
@@ -856,7 +854,7 @@ namespace ZalreDor
             this.buttonLink.Tag = "TAG_PLACEHOLDER";
             this.toolTip1.SetToolTip(this.buttonLink, resources.GetString("buttonLink.ToolTip"));
             this.buttonLink.UseVisualStyleBackColor = true;
-            this.buttonLink.Click += new EventHandler(this.link_Click);
+            this.buttonLink.Click += new EventHandler(this.StartDiffTool_Click);
             // 
             // pictureBoxLink
             // 
@@ -865,7 +863,7 @@ namespace ZalreDor
             this.pictureBoxLink.Name = "pictureBoxLink";
             this.pictureBoxLink.TabStop = false;
             this.toolTip1.SetToolTip(this.pictureBoxLink, resources.GetString("pictureBoxLink.ToolTip"));
-            this.pictureBoxLink.Click += new EventHandler(this.link_Click);
+            this.pictureBoxLink.Click += new EventHandler(this.StartDiffTool_Click);
             // 
             // panelFooter
             // 
@@ -935,7 +933,7 @@ namespace ZalreDor
             this.KeyPreview = true;
             this.Name = "Form1";
             this.WindowState = FormWindowState.Maximized;
-            this.Resize += new EventHandler(this.Form1_Resize);
+            this.Resize += new EventHandler(this.IgnoreEvent);
             this.panel1.ResumeLayout(false);
             this.panel1.PerformLayout();
             this.tabControl1.ResumeLayout(false);

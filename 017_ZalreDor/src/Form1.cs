@@ -53,95 +53,95 @@ namespace ZalreDor
         private System.ComponentModel.IContainer? components = null;
         public Label label_demoNotice;
         public Panel panel1;
-        private Label label_demoHeader;
-        private Label label_demoDetails;
-        private Label label_demoLink;
+        private Label labelInfo1;
+        private Label labelInfo2;
+        private Label labelInfo3;
         public TabControl tabControl1;
-        private TabPage tabPage_Summary;
-        private TextBox Text_CommentsValue;
-        private TextBox Text_KeywordsValue;
-        private TextBox Text_AuthorValue;
-        private TextBox Text_SubjectValue;
+        private TabPage tabPageSummary;
+        private Button buttonSummaryApply;
+        private PictureBox pictureBoxHelpSummary;
+        private PictureBox pictureBoxSummary;
         private TextBox Text_TitleValue;
-        private Label lbl_SaveDateValue;
-        private Label lbl_CreateDateValue;
+        private TextBox Text_SubjectValue;
+        private TextBox Text_AuthorValue;
+        private TextBox Text_KeywordsValue;
+        private TextBox Text_CommentsValue;
+        private Label labelSummary1;
+        private Label labelSummary2;
+        private Label labelSummary3;
+        private Label labelSummary4;
+        private Label labelSummary5;
+        private Label labelSummary6;
+        private Label labelSummary7;
+        private Label labelSummary8;
         private Label lbl_SavedByValue;
-        private Label summaryLabel1;
-        private Label summaryLabel2;
-        private Label summaryLabel3;
-        private Label summaryLabel4;
-        private Label summaryLabel5;
-        private Label summaryLabel6;
-        private Label summaryLabel7;
-        private Label summaryLabel8;
-        private TabPage tabPage_Custom;
-        private Label customLabel1;
-        private Label customLabel2;
-        private TextBox Text_CustomFilter;
-        private Label customLabel3;
-        private Button btn_CustomApply;
+        private Label lbl_CreateDateValue;
+        private Label lbl_SaveDateValue;
+        private TabPage tabPageCustom;
+        private DataGridView dataGridViewCustom;
+        private DataGridViewComboBoxColumn columnCustomName;
+        private DataGridViewComboBoxColumn columnCustomValue;
+        private PictureBox pictureBoxHelpCustom;
+        private Button buttonCustom1;
+        private Button buttonCustom2;
+        private Button buttonCustom3;
+        private Button buttonCustom4;
+        private Label labelCustom1;
         private Label lbl_CustomPropPage;
+        private TextBox Text_CustomFilter;
+        private Label labelCustom3;
+        private Button buttonCustom5;
         private Label text_cutboxCount;
-        private TabPage tabPage_Configuration;
-        private Label lbl_ConfigStatus;
-        private Label configLabel1;
-        private TextBox Text_SurfArea;
-        private Label configLabel2;
-        private Label Text_Volume;
-        private Button btn_ConfigApply;
-        private ComboBox cb_Configuration;
-        private Label configLabel3;
-        private Label QW_Mass;
+        private Label labelCustom5;
+        private TabPage tabPageConfiguration;
+        private DataGridView dataGridViewConfiguration;
+        private DataGridViewComboBoxColumn columnConfigurationName;
+        private DataGridViewComboBoxColumn columnConfigurationValue;
+        private PictureBox pictureBoxHelpConfiguration;
+        private Button buttonConfiguration1;
+        private Button buttonConfiguration2;
+        private Label labelConfiguration1;
+        private Button buttonConfiguration3;
+        private Button buttonConfiguration4;
+        private Label labelConfiguration2;
+        private Label labelConfiguration3;
+        private TextBox textBoxConfiguration;
+        private Label labelConfiguration4;
+        private Label labelConfiguration5;
+        private Button buttonConfiguration5;
+        private ComboBox comboBoxConfiguration;
+        private Label labelConfiguration6;
+        private Label labelConfiguration7;
+        private TabPage tabPageItem;
+        private Label labelItem1;
+        private Label labelItem2;
+        private Label labelItem3;
+        private PictureBox pictureBoxHelpItem;
+        private Button buttonItem1;
+        private Button buttonItem2;
+        private Button buttonItem3;
+        private Button buttonItem4;
+        private DataGridView dataGridViewItem;
+        private DataGridViewComboBoxColumn columnItemName;
+        private DataGridViewComboBoxColumn columnItemValue;
+        private Label labelItem4;
+        private TextBox textBoxItem;
+        private Label labelItem5;
+        private Label labelItem6;
+        private ComboBox comboBoxItem;
+        private Label labelItem7;
         private PictureBox pictureBox1;
         private ToolTip toolTip1;
-        private Button button1;
-        private Button button2;
-        private Button button3;
-        private Button button4;
-        internal PictureBox pictureBox2;
-        private Label label1;
-        private Button button5;
-        private Button button6;
-        private PictureBox pictureBox3;
-        internal Panel panel2;
-        internal Panel panel3;
-        internal Panel panel4;
-        internal Label label2;
-        internal Label label3;
-        internal Panel panel5;
-        internal Panel panel6;
-        private Button button7;
-        private Button button8;
-        private Button button9;
-        private PictureBox pictureBox4;
-        private PictureBox pictureBox5;
-        private DataGridView CUS_TASKPageView;
-        private DataGridViewComboBoxColumn CUS_NameColumn;
-        private DataGridViewComboBoxColumn CUS_ValueColumn;
-        private DataGridView CUS_TASKView;
-        private Button button10;
-        private TabPage tabPage_Cutlist;
-        private PictureBox pictureBox6;
-        private Button button11;
-        private Button button12;
-        private Button button13;
-        private Button button14;
-        private DataGridView CTL_BodyPageView;
-        private Label cutlistLabel1;
-        private TextBox Text_FullVol;
-        private Label cutlistLabel2;
-        private Label Text_Kode;
-        private ComboBox cb_body;
-        private Label cutlistLabel3;
-        private Label lbl_bodyPamPam;
-        private Label Text_FullTol;
-        private Label Text_KClass;
-        private TableLayoutPanel tableLayoutPanel1;
-        private PictureBox pictureBox7;
-        private DataGridViewComboBoxColumn comboColumn1;
-        private DataGridViewComboBoxColumn comboColumn2;
-        private DataGridViewComboBoxColumn comboColumn3;
-        private DataGridViewComboBoxColumn comboColumn4;
+        private Button buttonLink;
+        private PictureBox pictureBoxLink;
+        private Panel panelFooter;
+        private Panel panelFooterInner;
+        private Panel panelHeader;
+        private TableLayoutPanel tableLayoutPanelHeader;
+        private Label labelHeader1;
+        private Label labelHeader2;
+        private Panel panelHeaderSpacer;
+        private Panel panelMain;
 
         public Form1(SldWorks oSWApp_IN, SwAddin uAddin_IN, string sRegPath_IN)
         {
@@ -206,12 +206,12 @@ namespace ZalreDor
 
             // Each grid is checked on its own, and only the grid that has focus loses rows. If no
             // grid has focus, nothing is removed.
-            if (CUS_TASKPageView.Focused)
-                CUS_TASKPane_Button_RemoveCurrent_Supermethod();
-            if (CUS_TASKView.Focused)
-                REL_TASKpane_Button_RemoveCurrent_Supermethod();
-            if (CTL_BodyPageView.Focused)
-                CP_TASKpane_Button_RemoveCurrent_Supermethod();
+            if (dataGridViewCustom.Focused)
+                DeleteCustomProperties();
+            if (dataGridViewConfiguration.Focused)
+                DeleteConfigProperties();
+            if (dataGridViewItem.Focused)
+                DeleteCutlistProperties();
         }
 
         public void DocOpen(SldWorks oSWApp)
@@ -261,7 +261,7 @@ namespace ZalreDor
 
         private void SetConfigListData(ModelDoc2? doc = null)
         {
-            cb_Configuration.Items.Clear();
+            comboBoxConfiguration.Items.Clear();
             // When no document is passed in, the current active document is used.
             if (doc == null)
                 doc = activeDoc;
@@ -273,36 +273,36 @@ namespace ZalreDor
                     for (var j = 0; j < varConfNames.Length; j++)
                     {
                         var sConfigName = varConfNames[j].ToString();
-                        cb_Configuration.Items.Add(sConfigName);
-                        Configuration swConfiguration = doc.GetActiveConfiguration();
+                        comboBoxConfiguration.Items.Add(sConfigName);
+                        Configuration swConfiguration = (Configuration)doc.GetActiveConfiguration();
                         // The active configuration is selected by its position in the name list.
                         // This only works because items are added in the same order as the names
                         // array.
                         if (sConfigName == swConfiguration.Name)
-                            cb_Configuration.SelectedIndex = j;
+                            comboBoxConfiguration.SelectedIndex = j;
                     }
                 }
             }
             // With no configurations, the configuration fields and the grid are emptied. Adding
             // new rows is turned off so the grid shows no blank entry row.
-            if (cb_Configuration.Items.Count == 0)
+            if (comboBoxConfiguration.Items.Count == 0)
             {
-                cb_Configuration.Items.Clear();
-                QW_Mass.Text = "";
-                Text_Volume.Text = "";
-                Text_SurfArea.Text = "";
-                lbl_ConfigStatus.Text = "";
-                CUS_TASKView.Rows.Clear();
-                if (CUS_TASKView.NewRowIndex != -1 && CUS_TASKView.Visible)
-                    CUS_TASKView.AllowUserToAddRows = false;
+                comboBoxConfiguration.Items.Clear();
+                labelConfiguration3.Text = "";
+                labelConfiguration5.Text = "";
+                textBoxConfiguration.Text = "";
+                labelConfiguration2.Text = "";
+                dataGridViewConfiguration.Rows.Clear();
+                if (dataGridViewConfiguration.NewRowIndex != -1 && dataGridViewConfiguration.Visible)
+                    dataGridViewConfiguration.AllowUserToAddRows = false;
             }
-            else if (cb_Configuration.SelectedIndex < 0)
-                cb_Configuration.SelectedIndex = 0;
+            else if (comboBoxConfiguration.SelectedIndex < 0)
+                comboBoxConfiguration.SelectedIndex = 0;
         }
 
         private void SetCutlistListData(ModelDoc2? doc = null)
         {
-            cb_body.Items.Clear();
+            comboBoxItem.Items.Clear();
             if (doc == null)
                 doc = activeDoc;
             if (doc != null)
@@ -324,8 +324,8 @@ namespace ZalreDor
                             {
                                 // The same body folder name is added only once, even if it is
                                 // reached more than once.
-                                if (!Enumerable.Any(cb_body.Items.Cast<string>().Where(s => s == swSubFeature.Name)))
-                                    cb_body.Items.Add(swSubFeature.Name);
+                                if (!Enumerable.Any(comboBoxItem.Items.Cast<string>().Where(s => s == swSubFeature.Name)))
+                                    comboBoxItem.Items.Add(swSubFeature.Name);
 
                             }
                             swSubFeature = swSubFeature.GetNextSubFeature();
@@ -344,20 +344,20 @@ namespace ZalreDor
             }
             // With no bodies found, the cut-list fields and grid are emptied and adding new rows
             // is turned off.
-            if (cb_body.Items.Count == 0)
+            if (comboBoxItem.Items.Count == 0)
             {
-                cb_body.Items.Clear();
-                lbl_bodyPamPam.Text = "";
-                Text_KClass.Text = "";
-                Text_Kode.Text = "";
-                Text_FullVol.Text = "";
-                Text_FullTol.Text = "";
-                CTL_BodyPageView.Rows.Clear();
-                if (CTL_BodyPageView.NewRowIndex != -1 && CTL_BodyPageView.Visible)
-                    CTL_BodyPageView.AllowUserToAddRows = false;
+                comboBoxItem.Items.Clear();
+                labelItem3.Text = "";
+                labelItem6.Text = "";
+                labelItem2.Text = "";
+                textBoxItem.Text = "";
+                labelItem7.Text = "";
+                dataGridViewItem.Rows.Clear();
+                if (dataGridViewItem.NewRowIndex != -1 && dataGridViewItem.Visible)
+                    dataGridViewItem.AllowUserToAddRows = false;
             }
             else
-                cb_body.SelectedIndex = 0;
+                comboBoxItem.SelectedIndex = 0;
         }
 
 
@@ -390,8 +390,8 @@ namespace ZalreDor
                             customProperties.Get4(sPropName, false, out sPropValue, out sPropValue2);
                             // Rows are added to the grid without clearing what is already there.
                             // Selecting the same folder twice therefore repeats its properties.
-                            AddRowData(CUS_TASKPageView, 0, sPropName);
-                            AddRowData(CUS_TASKPageView, 1, sPropValue2);
+                            AddComboColumnItem(dataGridViewCustom, 0, sPropName);
+                            AddComboColumnItem(dataGridViewCustom, 1, sPropValue2);
                         }
                     }
                     UpdateStatusText("");

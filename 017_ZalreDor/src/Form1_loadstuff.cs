@@ -18,89 +18,89 @@ namespace ZalreDor
 		{
 			try
 			{
-				lI96RX0mnM = (ModelDoc2)OJi6wYDOAn.ActiveDoc;
+				this.activeDoc = (ModelDoc2)swApp.ActiveDoc;
 				ModelDoc2 activeDoc = GetActiveDoc();
 				// A missing registry value falls back to 0, which converts to false, so the grids
 				// stay editable by default.
-				ix06Gjr8hG = Convert.ToBoolean(gWR6eVdaGo.regKey.GetValue(dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(678), 0));
-				WM9rPsObEj.ReadOnly = ix06Gjr8hG;
-				SeoT64sc5O.ReadOnly = ix06Gjr8hG;
-				ggxTdedEul.ReadOnly = ix06Gjr8hG;
+				defaultCheck1 = Convert.ToBoolean(uAddin.regKey.GetValue(StringResources.Get(678), 0));
+				dataGridViewCustom.ReadOnly = defaultCheck1;
+				dataGridViewConfiguration.ReadOnly = defaultCheck1;
+				dataGridViewItem.ReadOnly = defaultCheck1;
 				// The add-row flag is changed only when a new row is already present, and the
 				// delete flag only when real rows exist, so empty grids keep their current flags.
-				if (WM9rPsObEj.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => row.IsNewRow).Count() > 0)
+				if (dataGridViewCustom.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => row.IsNewRow).Count() > 0)
 				{
-					WM9rPsObEj.AllowUserToAddRows = !ix06Gjr8hG;
+					dataGridViewCustom.AllowUserToAddRows = !defaultCheck1;
 				}
-				if (SeoT64sc5O.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => row.IsNewRow).Count() > 0)
+				if (dataGridViewConfiguration.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => row.IsNewRow).Count() > 0)
 				{
-					SeoT64sc5O.AllowUserToAddRows = !ix06Gjr8hG;
+					dataGridViewConfiguration.AllowUserToAddRows = !defaultCheck1;
 				}
-				if (ggxTdedEul.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => row.IsNewRow).Count() > 0)
+				if (dataGridViewItem.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => row.IsNewRow).Count() > 0)
 				{
-					ggxTdedEul.AllowUserToAddRows = !ix06Gjr8hG;
+					dataGridViewItem.AllowUserToAddRows = !defaultCheck1;
 				}
-				if (WM9rPsObEj.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => !row.IsNewRow).Count() > 0)
+				if (dataGridViewCustom.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => !row.IsNewRow).Count() > 0)
 				{
-					WM9rPsObEj.AllowUserToDeleteRows = !ix06Gjr8hG;
+					dataGridViewCustom.AllowUserToDeleteRows = !defaultCheck1;
 				}
-				if (SeoT64sc5O.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => !row.IsNewRow).Count() > 0)
+				if (dataGridViewConfiguration.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => !row.IsNewRow).Count() > 0)
 				{
-					SeoT64sc5O.AllowUserToDeleteRows = !ix06Gjr8hG;
+					dataGridViewConfiguration.AllowUserToDeleteRows = !defaultCheck1;
 				}
-				if (ggxTdedEul.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => !row.IsNewRow).Count() > 0)
+				if (dataGridViewItem.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => !row.IsNewRow).Count() > 0)
 				{
-					ggxTdedEul.AllowUserToDeleteRows = !ix06Gjr8hG;
+					dataGridViewItem.AllowUserToDeleteRows = !defaultCheck1;
 				}
 				// Clear the pane when no document is active or the application is in a blocking
 				// state, because reading properties then is not possible.
-				if (activeDoc == null || lI96RX0mnM.GetBlockingState() != (int)swBlockingStates_e.swNoBlock)
+				if (activeDoc == null || this.activeDoc.GetBlockingState() != (int)swBlockingStates_e.swNoBlock)
 				{
 					ClearTaskPage();
 					return;
 				}
-				if (tabControl1.SelectedTab.Name == dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(700))
+				if (tabControl1.SelectedTab.Name == StringResources.Get(700))
 				{
 					// This flag is true only while the fields are filled from the document and is
 					// set back to false right after.
-					k506xcMSJL = true;
-					rNZrM5p2S4.Text = activeDoc[2];
-					MjyrTrnb6k.Text = activeDoc[4];
-					tbdrdOonDN.Text = activeDoc[6];
-					zMBrIpDBlS.Text = activeDoc[3];
-					bsGrKfPwIx.Text = activeDoc[7];
-					tmyrlnsYyS.Text = activeDoc[5];
-					np8rflBOfN.Text = activeDoc[1];
-					H6traRhx8v.Text = activeDoc[0];
+					bSkipSummaryEvent = true;
+					Text_AuthorValue.Text = activeDoc.SummaryInfo[2];
+					Text_CommentsValue.Text = activeDoc.SummaryInfo[4];
+					lbl_CreateDateValue.Text = activeDoc.SummaryInfo[6];
+					Text_KeywordsValue.Text = activeDoc.SummaryInfo[3];
+					lbl_SaveDateValue.Text = activeDoc.SummaryInfo[7];
+					lbl_SavedByValue.Text = activeDoc.SummaryInfo[5];
+					Text_SubjectValue.Text = activeDoc.SummaryInfo[1];
+					Text_TitleValue.Text = activeDoc.SummaryInfo[0];
 					// Focus the first field and put the caret at the end of its text.
-					H6traRhx8v.Select();
-					H6traRhx8v.Select(H6traRhx8v.Text.Length, H6traRhx8v.Text.Length + 1);
-					k506xcMSJL = false;
+					Text_TitleValue.Select();
+					Text_TitleValue.Select(Text_TitleValue.Text.Length, Text_TitleValue.Text.Length + 1);
+					bSkipSummaryEvent = false;
 				}
-				if (tabControl1.SelectedTab.Name == dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(720))
+				if (tabControl1.SelectedTab.Name == StringResources.Get(720))
 				{
 					ReloadCustom2();
 				}
-				if (tabControl1.SelectedTab.Name == dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(740))
+				if (tabControl1.SelectedTab.Name == StringResources.Get(740))
 				{
 					// A configuration already picked in the list is read from the active document,
 					// and a component selection is followed only when nothing is picked there.
-					if (nEsru7Nudn.SelectedItem != null)
+					if (comboBoxConfiguration.SelectedItem != null)
 					{
 						ReadConfig(activeDoc);
 					}
-					else if (((SelectionMgr)lI96RX0mnM.SelectionManager).GetSelectedObjectCount2(-1) == 1 && ((SelectionMgr)lI96RX0mnM.SelectionManager).GetSelectedObjectType3(1, -1) == (int)swSelectType_e.swSelCOMPONENTS)
+					else if (((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObjectCount2(-1) == 1 && ((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObjectType3(1, -1) == (int)swSelectType_e.swSelCOMPONENTS)
 					{
 						Component2 component = null;
 						// In a drawing the selection is a DrawingComponent wrapping the component,
 						// while in an assembly it is the Component2 itself.
-						if (((IModelDoc2)lI96RX0mnM).GetType() == (int)swDocumentTypes_e.swDocDRAWING)
+						if (((IModelDoc2)this.activeDoc).GetType() == (int)swDocumentTypes_e.swDocDRAWING)
 						{
-							component = ((DrawingComponent)((SelectionMgr)lI96RX0mnM.SelectionManager).GetSelectedObject6(1, -1)).Component;
+							component = ((DrawingComponent)((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObject6(1, -1)).Component;
 						}
 						else
 						{
-							component = (Component2)((SelectionMgr)lI96RX0mnM.SelectionManager).GetSelectedObject6(1, -1);
+							component = (Component2)((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObject6(1, -1);
 						}
 						if (component != null)
 						{
@@ -110,21 +110,21 @@ namespace ZalreDor
 								// Point the selection and configuration managers at the
 								// component's own document so the reads below use it and not the
 								// assembly or drawing.
-								ydH6UkqSMI = (SelectionMgr)componentDoc.SelectionManager;
-								Frk6Q8hEbh = componentDoc.ConfigurationManager;
-								WbdiXITme(componentDoc);
-								k506xcMSJL = true;
-								rNZrM5p2S4.Text = componentDoc[2];
-								MjyrTrnb6k.Text = componentDoc[4];
-								tbdrdOonDN.Text = componentDoc[6];
-								zMBrIpDBlS.Text = componentDoc[3];
-								bsGrKfPwIx.Text = componentDoc[7];
-								tmyrlnsYyS.Text = componentDoc[5];
-								np8rflBOfN.Text = componentDoc[1];
-								H6traRhx8v.Text = componentDoc[0];
-								H6traRhx8v.Select();
-								H6traRhx8v.Select(H6traRhx8v.Text.Length, H6traRhx8v.Text.Length + 1);
-								k506xcMSJL = false;
+								selectMgr = (SelectionMgr)componentDoc.SelectionManager;
+								ConfigMgr = componentDoc.ConfigurationManager;
+								SetConfigListData(componentDoc);
+								bSkipSummaryEvent = true;
+								Text_AuthorValue.Text = componentDoc.SummaryInfo[2];
+								Text_CommentsValue.Text = componentDoc.SummaryInfo[4];
+								lbl_CreateDateValue.Text = componentDoc.SummaryInfo[6];
+								Text_KeywordsValue.Text = componentDoc.SummaryInfo[3];
+								lbl_SaveDateValue.Text = componentDoc.SummaryInfo[7];
+								lbl_SavedByValue.Text = componentDoc.SummaryInfo[5];
+								Text_SubjectValue.Text = componentDoc.SummaryInfo[1];
+								Text_TitleValue.Text = componentDoc.SummaryInfo[0];
+								Text_TitleValue.Select();
+								Text_TitleValue.Select(Text_TitleValue.Text.Length, Text_TitleValue.Text.Length + 1);
+								bSkipSummaryEvent = false;
 								ReloadCustom2();
 								ReadConfig(componentDoc);
 							}
@@ -139,54 +139,54 @@ namespace ZalreDor
 						{
 							// With no component behind the selection, fall back to the normal
 							// open-document load.
-							DocOpen(OJi6wYDOAn);
+							DocOpen(swApp);
 						}
 					}
 					else
 					{
-						DocOpen(OJi6wYDOAn);
+						DocOpen(swApp);
 					}
 				}
-				if (tabControl1.SelectedTab.Name == dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(760))
+				if (tabControl1.SelectedTab.Name == StringResources.Get(760))
 				{
-					if (lMJTjkB3vm.SelectedItem != null)
+					if (comboBoxItem.SelectedItem != null)
 					{
 						ReadCutlist(activeDoc);
 					}
-					else if (((SelectionMgr)lI96RX0mnM.SelectionManager).GetSelectedObjectCount2(-1) == 1 && ((SelectionMgr)lI96RX0mnM.SelectionManager).GetSelectedObjectType3(1, -1) == (int)swSelectType_e.swSelCOMPONENTS)
+					else if (((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObjectCount2(-1) == 1 && ((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObjectType3(1, -1) == (int)swSelectType_e.swSelCOMPONENTS)
 					{
 						Component2 selectedComponent = null;
-						if (((IModelDoc2)lI96RX0mnM).GetType() == (int)swDocumentTypes_e.swDocDRAWING)
+						if (((IModelDoc2)this.activeDoc).GetType() == (int)swDocumentTypes_e.swDocDRAWING)
 						{
-							selectedComponent = ((DrawingComponent)((SelectionMgr)lI96RX0mnM.SelectionManager).GetSelectedObject6(1, -1)).Component;
+							selectedComponent = ((DrawingComponent)((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObject6(1, -1)).Component;
 						}
 						else
 						{
-							selectedComponent = (Component2)((SelectionMgr)lI96RX0mnM.SelectionManager).GetSelectedObject6(1, -1);
+							selectedComponent = (Component2)((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObject6(1, -1);
 						}
 						if (selectedComponent != null)
 						{
 							ModelDoc2 selectedDoc = (ModelDoc2)selectedComponent.GetModelDoc2();
 							if (selectedDoc != null)
 							{
-								ydH6UkqSMI = (SelectionMgr)selectedDoc.SelectionManager;
-								Frk6Q8hEbh = selectedDoc.ConfigurationManager;
-								WbdiXITme(selectedDoc);
-								// The cut-list path also calls fGKEqXfUT before filling the
+								selectMgr = (SelectionMgr)selectedDoc.SelectionManager;
+								ConfigMgr = selectedDoc.ConfigurationManager;
+								SetConfigListData(selectedDoc);
+								// The cut-list path also calls SetCutlistListData before filling the
 								// fields, which the configuration path does not.
-								fGKEqXfUT(selectedDoc);
-								k506xcMSJL = true;
-								rNZrM5p2S4.Text = selectedDoc[2];
-								MjyrTrnb6k.Text = selectedDoc[4];
-								tbdrdOonDN.Text = selectedDoc[6];
-								zMBrIpDBlS.Text = selectedDoc[3];
-								bsGrKfPwIx.Text = selectedDoc[7];
-								tmyrlnsYyS.Text = selectedDoc[5];
-								np8rflBOfN.Text = selectedDoc[1];
-								H6traRhx8v.Text = selectedDoc[0];
-								H6traRhx8v.Select();
-								H6traRhx8v.Select(H6traRhx8v.Text.Length, H6traRhx8v.Text.Length + 1);
-								k506xcMSJL = false;
+								SetCutlistListData(selectedDoc);
+								bSkipSummaryEvent = true;
+								Text_AuthorValue.Text = selectedDoc.SummaryInfo[2];
+								Text_CommentsValue.Text = selectedDoc.SummaryInfo[4];
+								lbl_CreateDateValue.Text = selectedDoc.SummaryInfo[6];
+								Text_KeywordsValue.Text = selectedDoc.SummaryInfo[3];
+								lbl_SaveDateValue.Text = selectedDoc.SummaryInfo[7];
+								lbl_SavedByValue.Text = selectedDoc.SummaryInfo[5];
+								Text_SubjectValue.Text = selectedDoc.SummaryInfo[1];
+								Text_TitleValue.Text = selectedDoc.SummaryInfo[0];
+								Text_TitleValue.Select();
+								Text_TitleValue.Select(Text_TitleValue.Text.Length, Text_TitleValue.Text.Length + 1);
+								bSkipSummaryEvent = false;
 								ReloadCustom2();
 								ReadConfig(selectedDoc);
 								ReadCutlist(selectedDoc);
@@ -198,19 +198,19 @@ namespace ZalreDor
 						}
 						else
 						{
-							DocOpen(OJi6wYDOAn);
+							DocOpen(swApp);
 						}
 					}
 					else
 					{
-						DocOpen(OJi6wYDOAn);
+						DocOpen(swApp);
 					}
 				}
 			}
 			catch (Exception ex)
 			{
 				// Any failure during reload is shown to the user and not passed to the caller.
-				MessageBox.Show(dw0Xf7wHRLBfc2dd3Q.sMPWWIeMGNtJBrHJgF.WNmfUsGpAZ(780) + ex.Message + ex.StackTrace);
+				MessageBox.Show(StringResources.Get(780) + ex.Message + ex.StackTrace);
 			}
 		}
 
@@ -221,55 +221,55 @@ namespace ZalreDor
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void ClearTaskPage()
 		{
-			rNZrM5p2S4.Text = "";
-			MjyrTrnb6k.Text = "";
-			tbdrdOonDN.Text = "";
-			zMBrIpDBlS.Text = "";
-			bsGrKfPwIx.Text = "";
-			tmyrlnsYyS.Text = "";
-			np8rflBOfN.Text = "";
-			H6traRhx8v.Text = "";
-			ALqrcxDoqB.Text = "";
-			U8Zr1kuELV.Text = "";
-			uf2rCMIsWd.Text = "";
-			kcHrVPcjFD.Text = "";
-			WM9rPsObEj.Rows.Clear();
+			Text_AuthorValue.Text = "";
+			Text_CommentsValue.Text = "";
+			lbl_CreateDateValue.Text = "";
+			Text_KeywordsValue.Text = "";
+			lbl_SaveDateValue.Text = "";
+			lbl_SavedByValue.Text = "";
+			Text_SubjectValue.Text = "";
+			Text_TitleValue.Text = "";
+			lbl_CustomPropPage.Text = "";
+			text_cutboxCount.Text = "";
+			Text_CustomFilter.Text = "";
+			labelCustom5.Text = "";
+			dataGridViewCustom.Rows.Clear();
 			// The placeholder new row is turned off only on a visible grid that still shows one,
 			// so the empty grid offers no blank row.
-			if (WM9rPsObEj.NewRowIndex != -1 && WM9rPsObEj.Visible)
+			if (dataGridViewCustom.NewRowIndex != -1 && dataGridViewCustom.Visible)
 			{
-				WM9rPsObEj.AllowUserToAddRows = false;
+				dataGridViewCustom.AllowUserToAddRows = false;
 			}
-			nEsru7Nudn.Items.Clear();
-			LuJr5c8WvB.Text = "";
-			XSSrRHfcVY.Text = "";
-			BDar7Ugu3E.Text = "";
-			LKmrtAmTyZ.Text = "";
-			XvjrgR9Gtr.Text = "";
-			SeoT64sc5O.Rows.Clear();
-			if (SeoT64sc5O.NewRowIndex != -1 && SeoT64sc5O.Visible)
+			comboBoxConfiguration.Items.Clear();
+			labelConfiguration3.Text = "";
+			labelConfiguration5.Text = "";
+			labelConfiguration2.Text = "";
+			textBoxConfiguration.Text = "";
+			labelConfiguration7.Text = "";
+			dataGridViewConfiguration.Rows.Clear();
+			if (dataGridViewConfiguration.NewRowIndex != -1 && dataGridViewConfiguration.Visible)
 			{
-				SeoT64sc5O.AllowUserToAddRows = false;
+				dataGridViewConfiguration.AllowUserToAddRows = false;
 			}
-			lMJTjkB3vm.Items.Clear();
-			l2yTSQQ2kR.Text = "";
-			P8HTZ4ff0K.Text = "";
-			qIeTp90QDN.Text = "";
-			DJqTEOrvwV.Text = "";
-			XvjrgR9Gtr.Text = "";
-			ggxTdedEul.Rows.Clear();
-			if (ggxTdedEul.NewRowIndex != -1 && ggxTdedEul.Visible)
+			comboBoxItem.Items.Clear();
+			labelItem3.Text = "";
+			textBoxItem.Text = "";
+			labelItem6.Text = "";
+			labelItem2.Text = "";
+			labelConfiguration7.Text = "";
+			dataGridViewItem.Rows.Clear();
+			if (dataGridViewItem.NewRowIndex != -1 && dataGridViewItem.Visible)
 			{
-				ggxTdedEul.AllowUserToAddRows = false;
+				dataGridViewItem.AllowUserToAddRows = false;
 			}
 			// Release the document references so a later reload starts fresh and nothing points at
 			// a closed model.
-			BuD6vlkrcZ = null;
-			lI96RX0mnM = null;
-			ydH6UkqSMI = null;
-			Frk6Q8hEbh = null;
-			K3Y6s8Joro = null;
-			V3u6J8sQqR = false;
+			lastDoc = null;
+			this.activeDoc = null;
+			selectMgr = null;
+			ConfigMgr = null;
+			customProperties = null;
+			defaultCheck5 = false;
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -277,7 +277,7 @@ namespace ZalreDor
 		{
 			// The pane is cleared only when the last document is closed, and it keeps its contents
 			// while others stay open.
-			if (gWR6eVdaGo.OpenDocs.Count == 0)
+			if (uAddin.OpenDocs.Count == 0)
 			{
 				ClearTaskPage();
 			}
@@ -286,11 +286,11 @@ namespace ZalreDor
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void OpenSettings(string value)
 		{
-			(new FormSettings(gWR6eVdaGo, dMs6O879Jl)).ShowDialog();
+			(new FormSettings(uAddin, sRegPath)).ShowDialog();
 			// Reload after the modal dialog closes so a changed read-only setting is applied to
 			// the grids at once.
 			ReloadIT();
-			zwhpPNSDx(value);
+			ApplyFilter(value);
 		}
 	}
 }

@@ -3,7 +3,6 @@ using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
 using SolidWorks.Interop.swpublished;
 using Microsoft.CSharp.RuntimeBinder;
-using DraveTra;
 using Microsoft.Win32;
 
 namespace ZalreDor

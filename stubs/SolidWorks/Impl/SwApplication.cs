@@ -85,6 +85,8 @@ namespace SolidWorks.Interop.Impl
             return page;
         }
 
+        public TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip) => new SwTaskpaneView(this, Bitmap, ToolTip);
+
         public object Frame() => new SwFrame();
 
         public ICommandManager GetCommandManager(int Cookie)
@@ -94,7 +96,39 @@ namespace SolidWorks.Interop.Impl
             return manager;
         }
 
+        /// <summary>The documents a document references (components, the models of drawing
+        /// views), as (file name, path, read-only) triples; null when it references none.</summary>
+        public dynamic GetDocumentDependencies2(string Document, bool Traverseflag, bool Searchflag, bool AddReadOnlyInfo)
+        {
+            var found = new List<string>();
+            CollectDependencies(Path.GetFullPath(Document), Traverseflag, found);
+            if (found.Count == 0)
+                return null;
+            return found.SelectMany(path => AddReadOnlyInfo ? new object[] { Path.GetFileName(path), path, false } : new object[] { Path.GetFileName(path), path }).ToArray();
+        }
+
+        private void CollectDependencies(string document, bool traverse, List<string> found)
+        {
+            if (!File.Exists(document))
+                return;
+            SwDocument source = Documents.FirstOrDefault(d => d.GetPathName() == document) ?? SwDocument.Load(this, document);
+            string folder = Path.GetDirectoryName(document);
+            IEnumerable<string> references = source.Data.Components.Select(c => c.Path)
+                .Concat(source.Data.Sheets.SelectMany(s => s.Views).Select(v => v.ReferencedDocument).Where(p => !string.IsNullOrEmpty(p)));
+            foreach (string reference in references.Select(p => Path.GetFullPath(Path.Combine(folder, p))).Distinct())
+            {
+                if (found.Contains(reference))
+                    continue;
+                found.Add(reference);
+                if (traverse)
+                    CollectDependencies(reference, true, found);
+            }
+        }
+
         public object GetFirstDocument() => Documents.FirstOrDefault();
+
+        /// <summary>The file version of the release (2022 = 15000).</summary>
+        public int GetLatestSupportedFileVersion() => (int.Parse(Revision.Split('.')[0]) - 15) * 1000;
 
         public string GetLocalizedMenuName(int MenuId)
         {

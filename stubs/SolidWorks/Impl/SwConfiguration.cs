@@ -14,6 +14,8 @@ namespace SolidWorks.Interop.Impl
             Data = data;
         }
 
+        public CustomPropertyManager CustomPropertyManager => new SwCustomPropertyManager(document, Data.Properties);
+
         public ConfigurationData Data { get; }
 
         public string Name

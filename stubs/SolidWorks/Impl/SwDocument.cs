@@ -15,10 +15,12 @@ namespace SolidWorks.Interop.Impl
     public class SwDocument : ModelDoc2, PartDoc, DrawingDoc, AssemblyDoc
     {
         private static readonly XmlSerializer Serializer = new XmlSerializer(typeof(DocumentData));
+        private DAssemblyDocEvents_ActiveConfigChangePostNotifyEventHandler assemblyActiveConfigChange;
         private DAssemblyDocEvents_DestroyNotifyEventHandler assemblyDestroy;
         private DAssemblyDocEvents_NewSelectionNotifyEventHandler assemblyNewSelection;
         private DDrawingDocEvents_DestroyNotifyEventHandler drawingDestroy;
         private DDrawingDocEvents_NewSelectionNotifyEventHandler drawingNewSelection;
+        private DPartDocEvents_ActiveConfigChangePostNotifyEventHandler partActiveConfigChange;
         private DPartDocEvents_DestroyNotifyEventHandler partDestroy;
         private DPartDocEvents_NewSelectionNotifyEventHandler partNewSelection;
         private readonly SwSelectionMgr selectionManager;
@@ -31,14 +33,18 @@ namespace SolidWorks.Interop.Impl
             selectionManager = new SwSelectionMgr(this);
         }
 
+        event DAssemblyDocEvents_ActiveConfigChangePostNotifyEventHandler DAssemblyDocEvents_Event.ActiveConfigChangePostNotify { add { assemblyActiveConfigChange += value; } remove { assemblyActiveConfigChange -= value; } }
         event DAssemblyDocEvents_DestroyNotifyEventHandler DAssemblyDocEvents_Event.DestroyNotify { add { assemblyDestroy += value; } remove { assemblyDestroy -= value; } }
         event DAssemblyDocEvents_NewSelectionNotifyEventHandler DAssemblyDocEvents_Event.NewSelectionNotify { add { assemblyNewSelection += value; } remove { assemblyNewSelection -= value; } }
         event DDrawingDocEvents_DestroyNotifyEventHandler DDrawingDocEvents_Event.DestroyNotify { add { drawingDestroy += value; } remove { drawingDestroy -= value; } }
         event DDrawingDocEvents_NewSelectionNotifyEventHandler DDrawingDocEvents_Event.NewSelectionNotify { add { drawingNewSelection += value; } remove { drawingNewSelection -= value; } }
+        event DPartDocEvents_ActiveConfigChangePostNotifyEventHandler DPartDocEvents_Event.ActiveConfigChangePostNotify { add { partActiveConfigChange += value; } remove { partActiveConfigChange -= value; } }
         event DPartDocEvents_DestroyNotifyEventHandler DPartDocEvents_Event.DestroyNotify { add { partDestroy += value; } remove { partDestroy -= value; } }
         event DPartDocEvents_NewSelectionNotifyEventHandler DPartDocEvents_Event.NewSelectionNotify { add { partNewSelection += value; } remove { partNewSelection -= value; } }
 
         public SwApplication Application { get; }
+
+        public ConfigurationManager ConfigurationManager => new SwConfigurationManager(this);
 
         public DocumentData Data { get; }
 
@@ -68,6 +74,23 @@ namespace SolidWorks.Interop.Impl
 
         public bool EditRebuild3() => true;
 
+        public dynamic FeatureByName(string Name) => FindFeature(Data.Features, Name);
+
+        private SwTreeFeature FindFeature(List<FeatureData> features, string name)
+        {
+            foreach (FeatureData feature in features)
+            {
+                if (feature.Name == name)
+                    return new SwTreeFeature(this, features, feature);
+                SwTreeFeature found = FindFeature(feature.SubFeatures, name);
+                if (found != null)
+                    return found;
+            }
+            return null;
+        }
+
+        public dynamic FirstFeature() => Data.Features.Count == 0 ? null : new SwTreeFeature(this, Data.Features, Data.Features[0]);
+
         public bool ForceRebuild3(bool TopOnly) => true;
 
         public object GetActiveConfiguration()
@@ -75,6 +98,17 @@ namespace SolidWorks.Interop.Impl
             ConfigurationData configuration = Data.Configurations.FirstOrDefault(c => c.Name == Data.ActiveConfiguration) ?? Data.Configurations.FirstOrDefault();
             return configuration == null ? null : new SwConfiguration(this, configuration);
         }
+
+        /// <summary>swBlockingStates_e: nothing blocks the stand-in's documents.</summary>
+        public int GetBlockingState() => 0;
+
+        public dynamic GetConfigurationByName(string Name)
+        {
+            ConfigurationData configuration = Data.Configurations.FirstOrDefault(c => c.Name == Name);
+            return configuration == null ? null : new SwConfiguration(this, configuration);
+        }
+
+        public dynamic GetConfigurationNames() => Data.Configurations.Select(c => c.Name).ToArray();
 
         public object GetCurrentSheet() => CurrentSheet == null ? null : new SwSheet(this, CurrentSheet);
 
@@ -154,6 +188,17 @@ namespace SolidWorks.Interop.Impl
             drawingNewSelection?.Invoke();
         }
 
+        /// <summary>Activates a configuration as the user does (raises ActiveConfigChangePostNotify).</summary>
+        public bool ShowConfiguration2(string Name)
+        {
+            if (Data.Configurations.All(c => c.Name != Name))
+                return false;
+            Data.ActiveConfiguration = Name;
+            partActiveConfigChange?.Invoke();
+            assemblyActiveConfigChange?.Invoke();
+            return true;
+        }
+
         public bool Save3(int Options, ref int Errors, ref int Warnings)
         {
             Errors = 0;
@@ -172,6 +217,16 @@ namespace SolidWorks.Interop.Impl
         public bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z) => false;
 
         public void SetSaveFlag() => Dirty = true;
+
+        public IndexedProperty<string> SummaryInfo => new IndexedProperty<string>(
+            (index, unused) => index < Data.SummaryInfo.Count ? Data.SummaryInfo[index] ?? "" : "",
+            (index, unused, value) =>
+            {
+                while (Data.SummaryInfo.Count <= index)
+                    Data.SummaryInfo.Add("");
+                Data.SummaryInfo[index] = value;
+                Dirty = true;
+            });
 
         public void SheetNext() => StepSheet(1);
 

@@ -19,6 +19,9 @@ namespace SolidWorks.Interop.Impl
             this.table = table;
         }
 
+        /// <summary>A table feature holds no custom properties.</summary>
+        public CustomPropertyManager CustomPropertyManager => null;
+
         public string Name
         {
             get { return table.Name; }
@@ -31,6 +34,12 @@ namespace SolidWorks.Interop.Impl
             document.Dirty |= removed;
             return removed;
         }
+
+        public dynamic GetFirstSubFeature() => null;
+
+        public dynamic GetNextFeature() => null;
+
+        public dynamic GetNextSubFeature() => null;
 
         public string GetTypeName2() => "GeneralTableFeature";
 

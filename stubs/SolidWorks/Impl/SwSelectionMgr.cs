@@ -47,6 +47,15 @@ namespace SolidWorks.Interop.Impl
 
         public object GetSelectedObject6(int Index, int Mark) => Entry(Index, Mark)?.item;
 
+        public dynamic GetSelectedObjectsComponent2(int Index) => GetSelectedObjectsComponent4(Index, -1);
+
+        /// <summary>The component selected, or the component of a selected drawing component.</summary>
+        public Component2 GetSelectedObjectsComponent4(int Index, int Mark)
+        {
+            object item = Entry(Index, Mark)?.item;
+            return item as Component2 ?? (item as DrawingComponent)?.Component;
+        }
+
         public View GetSelectedObjectsDrawingView2(int Index, int Mark) => Entry(Index, Mark)?.view;
 
         public int GetSelectedObjectType3(int Index, int Mark) => Entry(Index, Mark)?.type ?? 0;

@@ -30,6 +30,9 @@ namespace SolidWorks.Interop.Impl
             }
         }
 
+        /// <summary>The view shows a whole model (a part or an assembly), not one component.</summary>
+        public DrawingComponent RootDrawingComponent => new SwDrawingComponent(null);
+
         public object GetFirstDisplayDimension5() => Data.Dimensions.Count == 0 ? null : new SwDisplayDimension(document, Data, Data.Dimensions[0]);
 
         public object GetFirstNote() => Data.Notes.Count == 0 ? null : new SwNote(document, Data, Data.Notes[0]);

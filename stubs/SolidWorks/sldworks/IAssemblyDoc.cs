@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IAssemblyDoc
     {
+        dynamic FeatureByName(string Name);
     }
 }

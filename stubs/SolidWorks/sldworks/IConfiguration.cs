@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IConfiguration
     {
+        CustomPropertyManager CustomPropertyManager { get; }
         string Name { get; set; }
     }
 }

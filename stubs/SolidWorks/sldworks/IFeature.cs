@@ -3,6 +3,10 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IFeature
     {
+        CustomPropertyManager CustomPropertyManager { get; }
+        dynamic GetFirstSubFeature();
+        dynamic GetNextFeature();
+        dynamic GetNextSubFeature();
         string GetTypeName2();
         string Name { get; set; }
         bool Select2(bool Append, int Mark);

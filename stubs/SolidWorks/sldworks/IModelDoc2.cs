@@ -4,11 +4,16 @@ namespace SolidWorks.Interop.sldworks
     public interface IModelDoc2
     {
         void ClearSelection2(bool All);
+        ConfigurationManager ConfigurationManager { get; }
         bool DeleteSelection(bool Confirm);
         bool EditRebuild3();
         ModelDocExtension Extension { get; }
+        dynamic FirstFeature();
         bool ForceRebuild3(bool TopOnly);
         object GetActiveConfiguration();
+        int GetBlockingState();
+        dynamic GetConfigurationByName(string Name);
+        dynamic GetConfigurationNames();
         string GetCustomInfoValue(string Configuration, string FieldName);
         object GetNext();
         string GetPathName();
@@ -20,5 +25,6 @@ namespace SolidWorks.Interop.sldworks
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
         object SelectionManager { get; }
         void SetSaveFlag();
+        IndexedProperty<string> SummaryInfo { get; }
     }
 }

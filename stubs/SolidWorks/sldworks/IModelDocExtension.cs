@@ -3,6 +3,8 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IModelDocExtension
     {
+        NamedProperty<CustomPropertyManager> CustomPropertyManager { get; }
         bool DeleteSelection2(int Options);
+        CustomPropertyManager get_CustomPropertyManager(string ConfigName);
     }
 }

@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPartDoc
     {
+        dynamic FeatureByName(string Name);
     }
 }

@@ -5,6 +5,8 @@ namespace SolidWorks.Interop.sldworks
     {
         object GetSelectedObject6(int Index, int Mark);
         int GetSelectedObjectCount2(int Mark);
+        dynamic GetSelectedObjectsComponent2(int Index);
+        Component2 GetSelectedObjectsComponent4(int Index, int Mark);
         View GetSelectedObjectsDrawingView2(int Index, int Mark);
         int GetSelectedObjectType3(int Index, int Mark);
         object GetSelectionPoint2(int Index, int Mark);

@@ -8,9 +8,12 @@ namespace SolidWorks.Interop.sldworks
         bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName);
         void CloseDoc(string Name);
         object CreatePropertyManagerPage(string Title, int Options, object Handler, ref int Errors);
+        TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip);
         object Frame();
         ICommandManager GetCommandManager(int Cookie);
+        dynamic GetDocumentDependencies2(string Document, bool Traverseflag, bool Searchflag, bool AddReadOnlyInfo);
         object GetFirstDocument();
+        int GetLatestSupportedFileVersion();
         string GetLocalizedMenuName(int MenuId);
         string GetOpenFileName(string DialogTitle, string InitialFileName, string FileFilter, out int OpenOptions, out string ConfigName, out string DisplayName);
         int GetUserPreferenceIntegerValue(int UserPreference);

@@ -10,5 +10,6 @@ namespace SolidWorks.Interop.sldworks
         object GetNextView();
         object GetOutline();
         ModelDoc2 ReferencedDocument { get; }
+        DrawingComponent RootDrawingComponent { get; }
     }
 }

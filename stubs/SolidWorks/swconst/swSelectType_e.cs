@@ -4,10 +4,15 @@ namespace SolidWorks.Interop.swconst
     public enum swSelectType_e
     {
         swSelNOTHING = 0,
+        swSelEDGES = 1,
+        swSelFACES = 2,
+        swSelVERTICES = 3,
+        swSelDRAWINGVIEWS = 12,
         swSelGTOLS = 13,
         swSelDIMENSIONS = 14,
         swSelNOTES = 15,
         swSelSHEETS = 19,
+        swSelCOMPONENTS = 20,
         swSelSFSYMBOLS = 35,
         swSelDATUMTAGS = 36,
         swSelWELDS = 38,

@@ -10,13 +10,21 @@ namespace SolidWorks.Interop.Impl.Data
     {
         public string ActiveConfiguration { get; set; }
         public string ActiveSheet { get; set; }
+        [XmlElement("Component")]
+        public List<ComponentData> Components { get; set; } = new List<ComponentData>();
         [XmlElement("Configuration")]
         public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
+        [XmlElement("Feature")]
+        public List<FeatureData> Features { get; set; } = new List<FeatureData>();
         /// <summary>The file's own custom properties.</summary>
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
         [XmlElement("Sheet")]
         public List<SheetData> Sheets { get; set; } = new List<SheetData>();
+        /// <summary>The summary information by swSummInfoField_e: title, subject, author,
+        /// keywords, comment, saved by, created, saved.</summary>
+        [XmlElement("Summary")]
+        public List<string> SummaryInfo { get; set; } = new List<string>();
         /// <summary>swDocumentTypes_e: 1 part, 2 assembly, 3 drawing.</summary>
         public int Type { get; set; }
     }

@@ -1,0 +1,67 @@
+using System;
+using System.Windows.Forms;
+using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
+
+namespace ZalreDor
+{
+    /// <summary>
+    /// Members of the pane that its other parts use and that stood nowhere: the add-in it
+    /// belongs to, the summary fields written back to the document, and small helpers.
+    /// </summary>
+    public partial class Form1 : Form
+    {
+        private SwAddin uAddin;
+        private string REfdS4Drnc;
+
+        /// <summary>Filters the custom grid and greys its linked values, as after each edit.</summary>
+        private void FormatPropGrid()
+        {
+            ApplyFilter(StringResources.Get(662));
+            MarkLinkedCustomRows();
+        }
+
+        private void UpdateStatusText(string text)
+        {
+            labelCustom5.Text = text;
+        }
+
+        /// <summary>A summary field typed in by the user goes to the document; while the pane
+        /// fills the fields itself (bSkipSummaryEvent) nothing is written.</summary>
+        private void WriteSummaryInfo(swSummInfoField_e field, TextBox textBox)
+        {
+            if (bSkipSummaryEvent)
+                return;
+            ModelDoc2 doc = GetActiveDoc();
+            if (doc == null)
+                return;
+            doc.SummaryInfo[(int)field] = textBox.Text;
+            doc.SetSaveFlag();
+        }
+
+        private void textBoxSummary1_TextChanged(object sender, EventArgs e)
+        {
+            WriteSummaryInfo(swSummInfoField_e.swSumInfoTitle, Text_TitleValue);
+        }
+
+        private void textBoxSummary2_TextChanged(object sender, EventArgs e)
+        {
+            WriteSummaryInfo(swSummInfoField_e.swSumInfoSubject, Text_SubjectValue);
+        }
+
+        private void textBoxSummary3_TextChanged(object sender, EventArgs e)
+        {
+            WriteSummaryInfo(swSummInfoField_e.swSumInfoAuthor, Text_AuthorValue);
+        }
+
+        private void textBoxSummary4_TextChanged(object sender, EventArgs e)
+        {
+            WriteSummaryInfo(swSummInfoField_e.swSumInfoKeywords, Text_KeywordsValue);
+        }
+
+        private void textBoxSummary5_TextChanged(object sender, EventArgs e)
+        {
+            WriteSummaryInfo(swSummInfoField_e.swSumInfoComment, Text_CommentsValue);
+        }
+    }
+}

@@ -1,0 +1,48 @@
+// Stand-in for a SolidWorks Component2 of an assembly: the document it places, loaded (not
+// activated) when asked for.
+using System.IO;
+using System.Linq;
+using SolidWorks.Interop.Impl.Data;
+using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwComponent : Component2
+    {
+        private readonly SwDocument assembly;
+
+        public SwComponent(SwDocument assembly, ComponentData data)
+        {
+            this.assembly = assembly;
+            Data = data;
+        }
+
+        public ComponentData Data { get; }
+
+        public string Name2
+        {
+            get => Data.Name;
+            set { Data.Name = value; assembly.Dirty = true; }
+        }
+
+        public dynamic GetModelDoc() => GetModelDoc2();
+
+        /// <summary>The placed document, null for a suppressed component or a missing file.</summary>
+        public dynamic GetModelDoc2()
+        {
+            if (Data.Suppressed)
+                return null;
+            string path = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(assembly.PathName), Data.Path));
+            SwDocument document = assembly.Application.Documents.FirstOrDefault(d => d.GetPathName() == path);
+            if (document == null && File.Exists(path))
+            {
+                document = SwDocument.Load(assembly.Application, path);
+                assembly.Application.Documents.Add(document);
+            }
+            return document;
+        }
+
+        public int GetSuppression() => (int)(Data.Suppressed ? swComponentSuppressionState_e.swComponentSuppressed : swComponentSuppressionState_e.swComponentFullyResolved);
+    }
+}

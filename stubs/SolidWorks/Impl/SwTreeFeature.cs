@@ -1,0 +1,54 @@
+// Stand-in for a SolidWorks Feature of the design tree (cut-list folders and their body
+// folders), walked with GetNextFeature / GetFirstSubFeature / GetNextSubFeature.
+using System.Collections.Generic;
+using SolidWorks.Interop.Impl.Data;
+using SolidWorks.Interop.sldworks;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwTreeFeature : Feature
+    {
+        private readonly SwDocument document;
+        private readonly List<FeatureData> siblings;
+
+        public SwTreeFeature(SwDocument document, List<FeatureData> siblings, FeatureData data)
+        {
+            this.document = document;
+            this.siblings = siblings;
+            Data = data;
+        }
+
+        public CustomPropertyManager CustomPropertyManager => new SwCustomPropertyManager(document, Data.Properties);
+
+        public FeatureData Data { get; }
+
+        public string Name
+        {
+            get => Data.Name;
+            set { Data.Name = value; document.Dirty = true; }
+        }
+
+        public dynamic GetFirstSubFeature() => Data.SubFeatures.Count == 0 ? null : new SwTreeFeature(document, Data.SubFeatures, Data.SubFeatures[0]);
+
+        public dynamic GetNextFeature() => Next();
+
+        public dynamic GetNextSubFeature() => Next();
+
+        public string GetTypeName2() => Data.Type;
+
+        private SwTreeFeature Next()
+        {
+            int index = siblings.IndexOf(Data) + 1;
+            return index < siblings.Count ? new SwTreeFeature(document, siblings, siblings[index]) : null;
+        }
+
+        public bool Select2(bool Append, int Mark)
+        {
+            var selection = (SwSelectionMgr)document.SelectionManager;
+            if (!Append)
+                selection.Clear();
+            selection.Select(this, Data.Type == "CutListFolder" || Data.Type == "SolidBodyFolder" ? 107 : 0, Mark);
+            return true;
+        }
+    }
+}

@@ -1,0 +1,14 @@
+// Stand-in for the SolidWorks API interface ICustomPropertyManager (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface ICustomPropertyManager
+    {
+        int Add2(string FieldName, int FieldType, string FieldValue);
+        int Count { get; }
+        int Delete(string FieldName);
+        bool Get4(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut);
+        int Get5(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut, out bool WasResolved);
+        object GetNames();
+        int Set(string FieldName, string FieldValue);
+    }
+}

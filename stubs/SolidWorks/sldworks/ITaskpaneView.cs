@@ -1,0 +1,9 @@
+// Stand-in for the SolidWorks API interface ITaskpaneView (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface ITaskpaneView
+    {
+        bool DeleteView();
+        bool DisplayWindowFromHandlex64(long Handle);
+    }
+}

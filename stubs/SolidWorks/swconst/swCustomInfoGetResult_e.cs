@@ -1,0 +1,10 @@
+// Stand-in for the SolidWorks API enumeration swCustomInfoGetResult_e (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.swconst
+{
+    public enum swCustomInfoGetResult_e
+    {
+        swCustomInfoGetResult_CachedValue = 0,
+        swCustomInfoGetResult_ResolvedValue = 1,
+        swCustomInfoGetResult_NotPresent = 2,
+    }
+}
