@@ -224,6 +224,8 @@ namespace ZalreDor
             bool hitZeroPoint = false;
 
             dataGridViewCustom.Rows.Clear();
+            // Mono raises CellValueChanged for rows added with values (.NET does not): ignored.
+            defaultCheck3 = true;
 
             if (strVals != null)
             {
@@ -251,6 +253,7 @@ namespace ZalreDor
                 }
             }
 
+            defaultCheck3 = false;
             tmp1 = this;
             tmp1.FormatPropGrid();
 

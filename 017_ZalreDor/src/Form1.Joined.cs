@@ -21,6 +21,32 @@ namespace ZalreDor
             MarkLinkedCustomRows();
         }
 
+        /// <summary>Puts a property into the grid: a name starts a new row, a value fills the
+        /// newest row.</summary>
+        private void AddRowData(DataGridView grid, int columnIndex, string value)
+        {
+            AddComboColumnItem(grid, columnIndex, value);
+            defaultCheck3 = true;
+            if (columnIndex == 0)
+                grid.Rows.Add(value);
+            else
+                grid.Rows[grid.Rows.Count - (grid.AllowUserToAddRows ? 2 : 1)].Cells[columnIndex].Value = value;
+            defaultCheck3 = false;
+        }
+
+        private static Control FindFocused(Control parent)
+        {
+            foreach (Control control in parent.Controls)
+            {
+                if (control.Focused)
+                    return control;
+                Control inner = FindFocused(control);
+                if (inner != null)
+                    return inner;
+            }
+            return null;
+        }
+
         private void UpdateStatusText(string text)
         {
             labelCustom5.Text = text;

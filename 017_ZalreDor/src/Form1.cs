@@ -40,8 +40,9 @@ namespace ZalreDor
             set { bShiftIsDown = value; }
         }
 
-        [DllImport("user32.dll", ExactSpelling = true, CharSet = CharSet.Auto)]
-        static extern IntPtr GetFocus();
+        // The window with the keyboard focus, among the pane's own controls (user32's GetFocus
+        // is not there under Mono; only a Delete aimed at the pane is consumed anyway).
+        IntPtr GetFocus() => FindFocused(this)?.Handle ?? IntPtr.Zero;
 
         [DllImport("user32.dll", CharSet = CharSet.Auto, ExactSpelling = true)]
         private static extern bool SetForegroundWindow(IntPtr hWnd);
@@ -390,8 +391,8 @@ namespace ZalreDor
                             customProperties.Get4(sPropName, false, out sPropValue, out sPropValue2);
                             // Rows are added to the grid without clearing what is already there.
                             // Selecting the same folder twice therefore repeats its properties.
-                            AddComboColumnItem(dataGridViewCustom, 0, sPropName);
-                            AddComboColumnItem(dataGridViewCustom, 1, sPropValue2);
+                            AddRowData(dataGridViewCustom, 0, sPropName);
+                            AddRowData(dataGridViewCustom, 1, sPropValue2);
                         }
                     }
                     UpdateStatusText("");
