@@ -67,7 +67,7 @@ namespace ZalreDor
                 FilterRows(dataGridViewItem, textBoxItem, bFilterName, bFilterValue);
                 if (dataGridViewItem.Columns.Count > 0)
                     dataGridViewItem.Columns[1].AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
-                labelItem3.Text = StringResources.Get(854) + dataGridViewItem.Rows.Cast<DataGridViewRow>().Where(row => row.Visible).Count().ToString() + StringResources.Get(892);
+                labelItem7.Text = StringResources.Get(854) + dataGridViewItem.Rows.Cast<DataGridViewRow>().Where(row => row.Visible).Count().ToString() + StringResources.Get(892);
                 if (textBoxItem.Text == "")
                 {
                     dataGridViewItem.AllowUserToAddRows = true;

@@ -178,7 +178,7 @@ namespace ZalreDor
                             string name = row.Cells[0].Value.ToString();
                             string value = row.Cells[1].Value.ToString();
                             properties.Add(new string[] { name, value });
-                            dataGridViewCustom.Rows[rowIndex].Selected = false;
+                            dataGridViewCustom.Rows[row.Index].Selected = false;
                         }
                     }
                 }
@@ -220,7 +220,7 @@ namespace ZalreDor
                         string name = row.Cells[0].Value.ToString();
                         string value = row.Cells[1].Value.ToString();
                         properties.Add(new string[] { name, value });
-                        dataGridViewConfiguration.Rows[rowIndex].Selected = false;
+                        dataGridViewConfiguration.Rows[row.Index].Selected = false;
                     }
                 }
                 ModelDoc2 activeDoc = GetActiveDoc();
@@ -235,10 +235,10 @@ namespace ZalreDor
                         mergeDialog.ShowDialog();
                     }
                 }
-                else
-                {
-                    swApp.SendMsgToUser2(StringResources.Get(3362), (int)swMessageBoxIcon_e.swMbInformation, (int)swMessageBoxBtn_e.swMbOk);
-                }
+            }
+            else
+            {
+                swApp.SendMsgToUser2(StringResources.Get(3362), (int)swMessageBoxIcon_e.swMbInformation, (int)swMessageBoxBtn_e.swMbOk);
             }
         }
         [MethodImpl(MethodImplOptions.NoInlining)]

@@ -132,9 +132,7 @@ namespace ZalreDor
                             name,
                             fname
                         });
-                        // Clears the selection of the row at index 0 only, since index is never
-                        // advanced.
-                        this.dataGridViewItem.Rows[index].Selected = false;
+                        this.dataGridViewItem.Rows[row.Index].Selected = false;
                     }
                 }
                 ModelDoc2 localModelDoc = this.GetActiveDoc();
@@ -248,9 +246,7 @@ namespace ZalreDor
                         if (o.ColumnIndex == 1)
                         {
                             DataGridViewComboBoxCell comboBox2 = (DataGridViewComboBoxCell)this.dataGridViewItem.Rows[o.RowIndex].Cells[1];
-                            // The flags set and cleared here differ in name; they are left as they
-                            // stand.
-                            this.bSkipConfigEvent = true;
+                            this.bSkipCutlistEvent = true;
                             string propertyValue = "";
                             string fullname = "";
                             this.customProperties.Get4(this.dataGridViewItem.Rows[o.RowIndex].Cells[0].Value.ToString(),false, out propertyValue, out fullname);

@@ -256,7 +256,7 @@ namespace ZalreDor
 			textBoxItem.Text = "";
 			labelItem6.Text = "";
 			labelItem2.Text = "";
-			labelConfiguration7.Text = "";
+			labelItem7.Text = "";
 			dataGridViewItem.Rows.Clear();
 			if (dataGridViewItem.NewRowIndex != -1 && dataGridViewItem.Visible)
 			{

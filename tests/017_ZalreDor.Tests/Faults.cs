@@ -1,0 +1,62 @@
+using System;
+using System.Windows.Forms;
+using SolidWorks.Interop.Impl;
+using Xunit;
+
+namespace ZalreDor.Tests
+{
+    /// <summary>The faults seen in the pane's rules, each through the handler that had it.</summary>
+    [Collection("registry")]
+    public class Faults
+    {
+        [Fact]
+        public void MergeDeselectsEveryMergedRow()
+        {
+            using (var host = new Host())
+            {
+                host.Open(Host.Part(Host.Property("Size", "40x10"), Host.Property("Length", "120"), Host.Property("Finish", "painted")), "Bracket.sldprt");
+                var grid = host.Control<DataGridView>("dataGridViewCustom");
+                grid.ClearSelection();
+                grid.Rows[1].Selected = true;
+                grid.Rows[2].Selected = true;
+                host.Call("MergeCustomProperties_Click", null, EventArgs.Empty);
+                Assert.Empty(grid.SelectedRows);
+            }
+        }
+
+        [Fact]
+        public void ConfigurationMergeWithNothingSelectedTellsTheUser()
+        {
+            using (var host = new Host())
+            {
+                host.Open(Host.Part(), "Bracket.sldprt");
+                host.Control<DataGridView>("dataGridViewConfiguration").ClearSelection();
+                host.Call("MergeConfigProperties_Click", null, EventArgs.Empty);
+                Assert.Equal(new[] { StringResources.Get(3362) }, host.App.Messages);
+            }
+        }
+
+        [Fact]
+        public void ConfigurationIsFollowedAfterACutListEdit()
+        {
+            using (var host = new Host())
+            {
+                SwDocument part = host.Open(Host.Part(), "Bracket.sldprt");
+                host.Call("dataGridViewItem_CellBeginEdit", host.Control<DataGridView>("dataGridViewItem"), new DataGridViewCellCancelEventArgs(1, 0));
+                part.ShowConfiguration2("Long");
+                Assert.Equal("Long", host.Control<ComboBox>("comboBoxConfiguration").SelectedItem);
+            }
+        }
+
+        [Fact]
+        public void CutListFilterCountsIntoItsOwnLabel()
+        {
+            using (var host = new Host())
+            {
+                host.Open(Host.Part(), "Bracket.sldprt");
+                Assert.Equal("1" + StringResources.Get(610), host.Control<Label>("labelItem3").Text);
+                Assert.StartsWith(StringResources.Get(854), host.Control<Label>("labelItem7").Text);
+            }
+        }
+    }
+}
