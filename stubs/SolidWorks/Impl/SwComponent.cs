@@ -20,12 +20,6 @@ namespace SolidWorks.Interop.Impl
 
         public ComponentData Data { get; }
 
-        public string Name2
-        {
-            get => Data.Name;
-            set { Data.Name = value; assembly.Dirty = true; }
-        }
-
         public dynamic GetModelDoc() => GetModelDoc2();
 
         /// <summary>The placed document, null for a suppressed component or a missing file.</summary>

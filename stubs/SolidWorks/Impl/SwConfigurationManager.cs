@@ -11,7 +11,5 @@ namespace SolidWorks.Interop.Impl
         {
             this.document = document;
         }
-
-        public Configuration ActiveConfiguration => (Configuration)document.GetActiveConfiguration();
     }
 }

@@ -14,13 +14,7 @@ namespace SolidWorks.Interop.Impl
         public SwTaskpaneView(SwApplication application, string bitmap, string toolTip)
         {
             this.application = application;
-            Bitmap = bitmap;
-            ToolTip = toolTip;
         }
-
-        public string Bitmap { get; }
-
-        public string ToolTip { get; }
 
         public bool DeleteView()
         {

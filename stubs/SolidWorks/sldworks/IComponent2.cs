@@ -6,6 +6,5 @@ namespace SolidWorks.Interop.sldworks
         dynamic GetModelDoc();
         dynamic GetModelDoc2();
         int GetSuppression();
-        string Name2 { get; set; }
     }
 }

@@ -4,10 +4,7 @@ namespace SolidWorks.Interop.swconst
     public enum swComponentSuppressionState_e
     {
         swComponentSuppressed = 0,
-        swComponentLightweight = 1,
         swComponentFullyResolved = 2,
         swComponentResolved = 3,
-        swComponentFullyLightweight = 4,
-        swComponentInternalIdMismatch = 5,
     }
 }

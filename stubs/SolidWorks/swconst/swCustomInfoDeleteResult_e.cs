@@ -4,7 +4,5 @@ namespace SolidWorks.Interop.swconst
     public enum swCustomInfoDeleteResult_e
     {
         swCustomInfoDeleteResult_OK = 0,
-        swCustomInfoDeleteResult_NotPresent = 1,
-        swCustomInfoDeleteResult_LinkedProp = 2,
     }
 }

@@ -3,8 +3,6 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swCustomInfoGetResult_e
     {
-        swCustomInfoGetResult_CachedValue = 0,
-        swCustomInfoGetResult_ResolvedValue = 1,
         swCustomInfoGetResult_NotPresent = 2,
     }
 }

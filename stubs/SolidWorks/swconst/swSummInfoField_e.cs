@@ -11,7 +11,5 @@ namespace SolidWorks.Interop.swconst
         swSumInfoSavedBy = 5,
         swSumInfoCreateDate = 6,
         swSumInfoSaveDate = 7,
-        swSumInfoCreateDate2 = 8,
-        swSumInfoSaveDate2 = 9,
     }
 }
