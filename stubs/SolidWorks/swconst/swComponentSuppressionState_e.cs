@@ -1,0 +1,10 @@
+// Stand-in for the SolidWorks API enumeration swComponentSuppressionState_e (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.swconst
+{
+    public enum swComponentSuppressionState_e
+    {
+        swComponentSuppressed = 0,
+        swComponentFullyResolved = 2,
+        swComponentResolved = 3,
+    }
+}
