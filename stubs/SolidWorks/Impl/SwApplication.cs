@@ -54,6 +54,18 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Major release counted from 1992 (31 = 2023), as RevisionNumber reports it.</summary>
         public string Revision { get; set; } = "31.1.0";
 
+        /// <summary>Makes an open document the active one; null (error 2) when it is not open.</summary>
+        public object ActivateDoc3(string Name, bool UseUserPreferences, int Option, ref int Errors)
+        {
+            SwDocument document = Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), Name, StringComparison.OrdinalIgnoreCase) || d.GetTitle() == Name);
+            Errors = document == null ? 2 : 0;
+            if (document == null)
+                return null;
+            activeDocument = document;
+            ActiveDocChangeNotify?.Invoke();
+            return document;
+        }
+
         public bool AddMenuItem3(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName)
         {
             MenuItems.Add(DocumentType + "|" + Cookie + "|" + MenuItem + "|" + MenuCallback);
@@ -77,6 +89,12 @@ namespace SolidWorks.Interop.Impl
             ActiveDocChangeNotify?.Invoke();
         }
 
+        public void CloseAllDocuments(bool IncludeUnsaved)
+        {
+            foreach (SwDocument document in Documents.ToList())
+                CloseDoc(document.GetPathName());
+        }
+
         public object CreatePropertyManagerPage(string Title, int Options, object Handler, ref int Errors)
         {
             var page = new SwPropertyManagerPage(Title, Options, Handler);
@@ -86,6 +104,16 @@ namespace SolidWorks.Interop.Impl
         }
 
         public TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip) => new SwTaskpaneView(this, Bitmap, ToolTip);
+
+        /// <summary>Closes every document and ends the application.</summary>
+        public void ExitApp()
+        {
+            CloseAllDocuments(true);
+            Exited = true;
+        }
+
+        /// <summary>Set by ExitApp.</summary>
+        public bool Exited { get; private set; }
 
         public object Frame() => new SwFrame();
 
@@ -189,9 +217,28 @@ namespace SolidWorks.Interop.Impl
 
         public string RevisionNumber() => Revision;
 
+        public bool UserControl { get; set; }
+
+        /// <summary>The releases the file was saved in, from the document file.</summary>
+        public dynamic VersionHistory(string FileName)
+        {
+            SwDocument document = Documents.FirstOrDefault(d => d.GetPathName() == Path.GetFullPath(FileName));
+            if (document == null && !File.Exists(FileName))
+                return null;
+            return (document ?? SwDocument.Load(this, Path.GetFullPath(FileName))).Data.VersionHistory.ToArray();
+        }
+
+        public bool Visible { get; set; }
+
         /// <summary>The user's integer preferences (swUserPreferenceIntegerValue_e) as set in
         /// the options; a preference not set reads 0.</summary>
         public Dictionary<int, int> UserPreferenceIntegers { get; } = new Dictionary<int, int>();
+
+        public bool SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag)
+        {
+            UserPreferenceToggles[UserPreferenceValue] = OnFlag;
+            return true;
+        }
 
         public void SendMsgToUser(string Message) => SendMsgToUser2(Message, (int)swMessageBoxIcon_e.swMbInformation, (int)swMessageBoxBtn_e.swMbOk);
 

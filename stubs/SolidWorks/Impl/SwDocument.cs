@@ -74,6 +74,7 @@ namespace SolidWorks.Interop.Impl
 
         public bool EditRebuild3() => true;
 
+        public FeatureManager FeatureManager => new SwFeatureManager();
         public dynamic FeatureByName(string Name) => FindFeature(Data.Features, Name);
 
         private SwTreeFeature FindFeature(List<FeatureData> features, string name)
@@ -99,6 +100,13 @@ namespace SolidWorks.Interop.Impl
             return configuration == null ? null : new SwConfiguration(this, configuration);
         }
 
+        /// <summary>The bodies of the type (swBodyType_e, -1 all); null when there is none.</summary>
+        public dynamic GetBodies2(int BodyType, bool BVisibleOnly)
+        {
+            object[] bodies = Data.Bodies.Where(b => (BodyType == -1 || b.Type == BodyType) && (b.Visible || !BVisibleOnly)).Select(b => (object)new SwBody(b)).ToArray();
+            return bodies.Length == 0 ? null : bodies;
+        }
+
         /// <summary>swBlockingStates_e: nothing blocks the stand-in's documents.</summary>
         public int GetBlockingState() => 0;
 
@@ -108,6 +116,7 @@ namespace SolidWorks.Interop.Impl
             return configuration == null ? null : new SwConfiguration(this, configuration);
         }
 
+        public int GetConfigurationCount() => Data.Configurations.Count;
         public dynamic GetConfigurationNames() => Data.Configurations.Select(c => c.Name).ToArray();
 
         public object GetCurrentSheet() => CurrentSheet == null ? null : new SwSheet(this, CurrentSheet);
@@ -130,6 +139,7 @@ namespace SolidWorks.Interop.Impl
 
         public object GetSheetNames() => Data.Sheets.Select(s => s.Name).ToArray();
 
+        public int GetTessellationQuality() => Data.TessellationQuality;
         public string GetTitle() => Path.GetFileName(PathName);
 
         public new int GetType() => Data.Type;
@@ -167,6 +177,11 @@ namespace SolidWorks.Interop.Impl
         }
 
         public bool IsOpenedViewOnly() => false;
+
+        public bool IsWeldment() => Data.Weldment;
+
+        /// <summary>The summary information field (swSummInfoField_e), as Model(n) reads it.</summary>
+        public string this[int FieldId] => SummaryInfo[FieldId];
 
         public static SwDocument Load(SwApplication application, string path)
         {
@@ -237,6 +252,11 @@ namespace SolidWorks.Interop.Impl
             int index = Data.Sheets.IndexOf(CurrentSheet) + step;
             if (index >= 0 && index < Data.Sheets.Count)
                 Data.ActiveSheet = Data.Sheets[index].Name;
+        }
+
+        /// <summary>The stand-in draws nothing, so there is no view to fit.</summary>
+        public void ViewZoomtofit2()
+        {
         }
     }
 }

@@ -19,6 +19,9 @@ namespace SolidWorks.Interop.Impl
             this.table = table;
         }
 
+        /// <summary>A table feature keeps no history.</summary>
+        public string CreatedBy => "";
+
         /// <summary>A table feature holds no custom properties.</summary>
         public CustomPropertyManager CustomPropertyManager => null;
 
@@ -35,7 +38,17 @@ namespace SolidWorks.Interop.Impl
             return removed;
         }
 
+        public string DateCreated => "";
+
+        public string DateModified => "";
+
+        public int GetCreatedVersion() => 0;
+
+        public dynamic GetDefinition() => null;
+
         public dynamic GetFirstSubFeature() => null;
+
+        public int GetModifiedVersion() => 0;
 
         public dynamic GetNextFeature() => null;
 

@@ -14,6 +14,9 @@ namespace SolidWorks.Interop.Impl
             this.document = document;
         }
 
+        /// <summary>The mass properties stored in the document file (zero when none is).</summary>
+        public MassProperty CreateMassProperty() => new SwMassProperty(document.Data.MassProperties ?? new MassPropertiesData());
+
         public NamedProperty<CustomPropertyManager> CustomPropertyManager => new NamedProperty<CustomPropertyManager>(get_CustomPropertyManager);
 
         public bool DeleteSelection2(int Options) => document.DeleteSelection(false);
@@ -27,5 +30,24 @@ namespace SolidWorks.Interop.Impl
             ConfigurationData configuration = document.Data.Configurations.FirstOrDefault(c => c.Name == ConfigName);
             return configuration == null ? null : new SwCustomPropertyManager(document, configuration.Properties);
         }
+
+        public int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption) => document.GetUserPreferenceIntegerValue(UserPreferenceValue);
+
+        /// <summary>The rebuild problems of the active configuration: features, error codes and
+        /// whether each is only a warning.</summary>
+        public bool GetWhatsWrong(out object Features, out object ErrorCodes, out object Warnings)
+        {
+            var problems = ActiveConfiguration?.WhatsWrong ?? new System.Collections.Generic.List<WhatsWrongData>();
+            Features = problems.Select(p => document.FeatureByName(p.Feature)).ToArray();
+            ErrorCodes = problems.Select(p => p.Code).ToArray();
+            Warnings = problems.Select(p => p.Warning).ToArray();
+            return problems.Count > 0;
+        }
+
+        public int GetWhatsWrongCount() => ActiveConfiguration?.WhatsWrong.Count ?? 0;
+
+        private ConfigurationData ActiveConfiguration => document.Data.Configurations.FirstOrDefault(c => c.Name == document.Data.ActiveConfiguration) ?? document.Data.Configurations.FirstOrDefault();
+
+        public bool IsFutureVersion() => document.Data.FutureVersion;
     }
 }

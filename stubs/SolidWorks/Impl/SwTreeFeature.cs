@@ -18,7 +18,13 @@ namespace SolidWorks.Interop.Impl
             Data = data;
         }
 
+        public string CreatedBy => Data.CreatedBy;
+
         public CustomPropertyManager CustomPropertyManager => new SwCustomPropertyManager(document, Data.Properties);
+
+        public string DateCreated => Data.Created;
+
+        public string DateModified => Data.Modified;
 
         public FeatureData Data { get; }
 
@@ -28,7 +34,14 @@ namespace SolidWorks.Interop.Impl
             set { Data.Name = value; document.Dirty = true; }
         }
 
+        public int GetCreatedVersion() => Data.CreatedVersion;
+
+        /// <summary>The definition of a "SheetMetal" feature; null for other features.</summary>
+        public dynamic GetDefinition() => Data.Type == "SheetMetal" ? new SwSheetMetalFeatureData(Data) : null;
+
         public dynamic GetFirstSubFeature() => Data.SubFeatures.Count == 0 ? null : new SwTreeFeature(document, Data.SubFeatures, Data.SubFeatures[0]);
+
+        public int GetModifiedVersion() => Data.ModifiedVersion;
 
         public dynamic GetNextFeature() => Next();
 

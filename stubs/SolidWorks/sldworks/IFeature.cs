@@ -3,8 +3,14 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IFeature
     {
+        string CreatedBy { get; }
         CustomPropertyManager CustomPropertyManager { get; }
+        string DateCreated { get; }
+        string DateModified { get; }
+        int GetCreatedVersion();
+        dynamic GetDefinition();
         dynamic GetFirstSubFeature();
+        int GetModifiedVersion();
         dynamic GetNextFeature();
         dynamic GetNextSubFeature();
         string GetTypeName2();

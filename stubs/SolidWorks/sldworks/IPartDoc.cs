@@ -4,5 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IPartDoc
     {
         dynamic FeatureByName(string Name);
+        dynamic GetBodies2(int BodyType, bool BVisibleOnly);
+        bool IsWeldment();
     }
 }

@@ -3,12 +3,15 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISldWorks
     {
+        object ActivateDoc3(string Name, bool UseUserPreferences, int Option, ref int Errors);
         object ActiveDoc { get; }
         bool AddMenuItem3(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
         bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName);
+        void CloseAllDocuments(bool IncludeUnsaved);
         void CloseDoc(string Name);
         object CreatePropertyManagerPage(string Title, int Options, object Handler, ref int Errors);
         TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip);
+        void ExitApp();
         object Frame();
         ICommandManager GetCommandManager(int Cookie);
         dynamic GetDocumentDependencies2(string Document, bool Traverseflag, bool Searchflag, bool AddReadOnlyInfo);
@@ -25,5 +28,9 @@ namespace SolidWorks.Interop.sldworks
         void SendMsgToUser(string Message);
         int SendMsgToUser2(string Message, int Icon, int Buttons);
         bool SetAddinCallbackInfo(int ModuleHandle, object AddinCallbacks, int Cookie);
+        bool SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag);
+        bool UserControl { get; set; }
+        dynamic VersionHistory(string FileName);
+        bool Visible { get; set; }
     }
 }

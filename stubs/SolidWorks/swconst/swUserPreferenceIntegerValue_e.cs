@@ -4,5 +4,9 @@ namespace SolidWorks.Interop.swconst
     public enum swUserPreferenceIntegerValue_e
     {
         swSystemColorsViewportBackground = 99,
+        swUnitsMassPropDecimalPlaces = 168,
+        swUnitsMassPropLength = 169,
+        swUnitsMassPropMass = 170,
+        swUnitsMassPropVolume = 171,
     }
 }

@@ -182,7 +182,7 @@ Partial Public Class formMain
 
         ElseIf dateiENdung = ".vwx" Then
 
-            If af2UUuEwRC(drawingTemplate, targetPath, errorText) = False Or errorText <> "" Then
+            If WriteHtml(drawingTemplate, targetPath, errorText) = False Or errorText <> "" Then
 
                 If errorText = "" Then
 

@@ -52,7 +52,7 @@ Partial Public Class formMain
 
                 Try
                     'Call the function that parses the document references.
-                    If _exportContext._checker.CheckDocument(_exportContext._flag, fileName, _exportContext._owner._isCancelRequested,
+                    If _exportContext._documentWorker.ProcessDocuments(_exportContext._flag, fileName, _exportContext._owner._isCancelRequested,
                                                              _exportContext._owner._resultsShown,
                                                              _exportContext._owner._compactLayout,
                                                              _exportContext._owner._demoLimitReached,

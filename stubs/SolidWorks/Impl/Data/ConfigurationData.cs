@@ -12,5 +12,7 @@ namespace SolidWorks.Interop.Impl.Data
         public string Name { get; set; }
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
+        [XmlElement("WhatsWrong")]
+        public List<WhatsWrongData> WhatsWrong { get; set; } = new List<WhatsWrongData>();
     }
 }

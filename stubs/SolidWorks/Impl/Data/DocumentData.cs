@@ -10,12 +10,17 @@ namespace SolidWorks.Interop.Impl.Data
     {
         public string ActiveConfiguration { get; set; }
         public string ActiveSheet { get; set; }
+        [XmlElement("Body")]
+        public List<BodyData> Bodies { get; set; } = new List<BodyData>();
         [XmlElement("Component")]
         public List<ComponentData> Components { get; set; } = new List<ComponentData>();
         [XmlElement("Configuration")]
         public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
         [XmlElement("Feature")]
         public List<FeatureData> Features { get; set; } = new List<FeatureData>();
+        /// <summary>Saved by a later release than the one that opens it.</summary>
+        public bool FutureVersion { get; set; }
+        public MassPropertiesData MassProperties { get; set; }
         /// <summary>The file's own custom properties.</summary>
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
@@ -25,7 +30,18 @@ namespace SolidWorks.Interop.Impl.Data
         /// keywords, comment, saved by, created, saved.</summary>
         [XmlElement("Summary")]
         public List<string> SummaryInfo { get; set; } = new List<string>();
+        /// <summary>The image quality of shaded display (swImageQualityShaded...).</summary>
+        public int TessellationQuality { get; set; }
         /// <summary>swDocumentTypes_e: 1 part, 2 assembly, 3 drawing.</summary>
         public int Type { get; set; }
+        /// <summary>The releases the file was saved in, as VersionHistory gives them:
+        /// "file version&amp;service pack codesBuild...".</summary>
+        [XmlElement("Version")]
+        public List<string> VersionHistory { get; set; } = new List<string>();
+        public bool Weldment { get; set; }
+
+        public bool ShouldSerializeFutureVersion() => FutureVersion;
+        public bool ShouldSerializeTessellationQuality() => TessellationQuality != 0;
+        public bool ShouldSerializeWeldment() => Weldment;
     }
 }

@@ -10,12 +10,30 @@ namespace SolidWorks.Interop.Impl.Data
     public class FeatureData
     {
         [XmlAttribute]
+        public string CreatedBy { get; set; } = "";
+        [XmlAttribute]
+        public string Created { get; set; } = "";
+        /// <summary>The release (major revision) that created the feature.</summary>
+        [XmlAttribute]
+        public int CreatedVersion { get; set; }
+        [XmlAttribute]
+        public string Modified { get; set; } = "";
+        [XmlAttribute]
+        public int ModifiedVersion { get; set; }
+        [XmlAttribute]
         public string Name { get; set; }
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
         [XmlElement("Feature")]
         public List<FeatureData> SubFeatures { get; set; } = new List<FeatureData>();
+        /// <summary>The thickness of a "SheetMetal" feature (m).</summary>
+        [XmlAttribute]
+        public double Thickness { get; set; }
         [XmlAttribute]
         public string Type { get; set; }
+
+        public bool ShouldSerializeCreatedVersion() => CreatedVersion != 0;
+        public bool ShouldSerializeModifiedVersion() => ModifiedVersion != 0;
+        public bool ShouldSerializeThickness() => Thickness != 0;
     }
 }
