@@ -264,7 +264,7 @@ Friend Class DocumentBatchWorker
             Case 18
                 str_ErrorDesc = "Rebuild error 18"
             Case 19
-                str_ErrorDesc = "Rebuild error 18"
+                str_ErrorDesc = "Rebuild error 19"
             Case 30
                 str_ErrorDesc = "Rebuild error 30"
             Case 31
@@ -373,7 +373,7 @@ Friend Class DocumentBatchWorker
         ' For any other extension, i_DocType keeps the value passed in, which may be left over
         ' from the previous call.
         Select Case str_FileExt
-            Case ".SLDPRT"
+            Case ".SLDPRT", ".SLDLFP"
                 i_DocType = swDocumentTypes_e.swDocPART
                 If bl_Repair = False Then
                     OtherOpenCount += 1
@@ -385,13 +385,13 @@ Friend Class DocumentBatchWorker
                     PartOpenCount += 1
                 End If
 
-            Case ".ASM"
+            Case ".ASM", ".SLDASM"
                 i_DocType = swDocumentTypes_e.swDocASSEMBLY
                 If bl_Repair = False Then
                     AssemblyOpenCount += 1
                 End If
 
-            Case ".DRW"
+            Case ".DRW", ".SLDDRW"
                 i_DocType = swDocumentTypes_e.swDocDRAWING
                 If bl_Repair = False Then
                     ReadOnlyOpenCount += 1

@@ -37,9 +37,9 @@ Friend Module SolidWorksLauncher
 
         If IsNothing(mySwApp) Then
             Try
-                ' The number picks a versioned ProgID, e.g. 30 gives "Sldworks.application30"; an
+                ' The number picks a versioned ProgID, e.g. 30 gives "Sldworks.application.30"; an
                 ' empty server name means the local machine.
-                mySwApp = CType(CreateObject("Sldworks.application" & newSession.ToString, ""), ISldWorks)
+                mySwApp = CType(CreateObject("Sldworks.application." & newSession.ToString, ""), ISldWorks)
                 isNewSession = True
             Catch
                 mySwApp = Nothing

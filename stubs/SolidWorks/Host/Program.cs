@@ -180,6 +180,8 @@ namespace SwHost
                 key.SetValue("SolidWorks Folder", AppDomain.CurrentDomain.BaseDirectory);
             using (RegistryKey key = Registry.CurrentUser.CreateSubKey(@"Software\SolidWorks\SldWorks.Application." + major))
                 key.SetValue("", "SldWorks.Application");
+            using (RegistryKey key = Registry.ClassesRoot.CreateSubKey(@"SldWorks.Application." + major + @"\CLSID"))
+                key.SetValue("", typeof(SwApplication).GUID.ToString("B"));
             Console.WriteLine("registered SOLIDWORKS " + year + " (" + app.RevisionNumber() + ")");
             return 0;
         }

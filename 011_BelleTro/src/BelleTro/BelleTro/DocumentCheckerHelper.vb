@@ -39,6 +39,8 @@ Namespace BelleTro.BelleTro
                 ' Maps the version-independent ProgID to the current CLSID, then back to a
                 ' versioned ProgID. The suffix after the last dot is the version, e.g.
                 ' "SldWorks.Application.30" gives "30".
+                ' Without ole32 (as under Mono) the current version stays unknown.
+                Try
                 If Not CLSIDFromProgID("SldWorks.Application", tmpClsID) = 0 Then
                     ok = False
                 End If
@@ -57,6 +59,9 @@ Namespace BelleTro.BelleTro
                         End If
                     End If
                 End If
+                Catch
+                    ok = False
+                End Try
                 ' Runs even when ok is False, so the list is filled either way.
                 For i As Integer = 20 To 40
                     Try

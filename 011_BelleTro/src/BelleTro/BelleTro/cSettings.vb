@@ -537,9 +537,10 @@ Public Class cSettings
                 Catch
                 End Try
             End If
-            ' Values below 1 or above 50 become 20 in memory only. The stored value stays until
-            ' WriteSettings saves the clamped one. Example: a stored 0 or 75 loads as 20.
-            If val < 1 Or val > 50 Then
+            ' Values below 1 or above 1000 (the settings dialog's range) become 20 in memory only.
+            ' The stored value stays until WriteSettings saves the clamped one. Example: a stored 0
+            ' or 1500 loads as 20.
+            If val < 1 Or val > 1000 Then
                 val = 20
             End If
             RestartSWCounter = val
@@ -722,7 +723,7 @@ Public Class cSettings
             End Try
             Try
                 ' The counter is saved as it stands. ReadSettings replaces anything outside 1 to
-                ' 50 with 20 on the next load.
+                ' 1000 with 20 on the next load.
                 my_reg.SetValue(My.usedStrings.Strings.RESTARTSW, RestartSWCounter, RegistryValueKind.DWord)
             Catch
             End Try

@@ -264,9 +264,9 @@ nextpart:
             Dim strFilePaths() As String = CType(e.Data.GetData(DataFormats.FileDrop), String())
             For Each strFilePath As String In strFilePaths
 
-                ' A dropped folder is only expanded when _checkRunning is True. A dropped file
-                ' always goes on to the extension filter below.
-                If (My.Computer.FileSystem.DirectoryExists(strFilePath) And _checkRunning) _
+                ' A dropped folder is only expanded when "with subfolders" is checked. A dropped
+                ' file always goes on to the extension filter below.
+                If (My.Computer.FileSystem.DirectoryExists(strFilePath) And chbSubFolder.Checked) _
         Or Not My.Computer.FileSystem.DirectoryExists(strFilePath) Then
 
                     If My.Computer.FileSystem.DirectoryExists(strFilePath) Then

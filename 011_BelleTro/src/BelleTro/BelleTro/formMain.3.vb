@@ -169,8 +169,12 @@ Partial Public Class formMain
                 Exit Sub
             End If
             Dim PWX2 As New DraveTra
-            ' A failed version check ends the run silently, without a message.
-            If PWX2.IsValidSWXVersion(CType(batchWorker._exportContext._solidWorksApp, SldWorks), Nothing, StringLookup.GetString(5186), False, 2) = False Then Exit Sub
+            ' A failed version check closes the started application and ends the run silently,
+            ' without a message.
+            If PWX2.IsValidSWXVersion(CType(batchWorker._exportContext._solidWorksApp, SldWorks), Nothing, StringLookup.GetString(5186), False, 2) = False Then
+                SolidWorksControl.SolidWorksLauncher.CloseSolidWorks(checkContext._solidWorksApp, checkContext._completed)
+                Exit Sub
+            End If
 
             ' Cleared so that only text set during this run is shown after the dialog closes.
             batchWorker._currentName = ""

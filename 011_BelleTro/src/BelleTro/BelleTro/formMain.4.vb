@@ -262,7 +262,7 @@ Partial Public Class formMain
 
   End Sub
 
-  Private Sub formMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+  Private Sub formMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
     ' The prompt appears only if no export has succeeded and at least one grid has rows.
     If _exportCompleted = False Then
