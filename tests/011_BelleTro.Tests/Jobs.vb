@@ -17,4 +17,34 @@ Public Class Jobs
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FileListFromFolderSearchDropDeleteAndClear()
+        Using program As New Program()
+            Dim part = program.Write("a.SLDPRT", Program.Part())
+            Dim assembly = program.Write("sub/b.sldasm", New SolidWorks.Interop.Impl.Data.DocumentData With {.Type = 2})
+            program.Write("sub/~b.sldasm", New SolidWorks.Interop.Impl.Data.DocumentData With {.Type = 2})
+            program.Write("sub/c.sldlfp", Program.Part())
+            File.WriteAllText(Path.Combine(program.Folder, "d.txt"), "")
+
+            ' The folder search as "Add folders..." runs it, behind the progress dialog.
+            Dim found As New List(Of String)
+            Dim progress As New DraveTraLibrary.FormProgress
+            AddHandler progress.bw.DoWork, Sub(s, args) program.Invoke("CollectFiles", False, progress, args, found, New DirectoryInfo(program.Folder), True, True, False, True, False)
+            progress.ShowDialog()
+            Assert.Equal({part, assembly}, found.OrderBy(Function(f) f))
+
+            Dim drop As New DataObject(DataFormats.FileDrop, New String() {part, Path.Combine(program.Folder, "d.txt"), part})
+            program.Invoke("OnListDragDrop", program.Form.lbDataToCheck, New DragEventArgs(drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+            Assert.Equal({part}, program.Form.lbDataToCheck.Items.Cast(Of String)())
+
+            program.Form.lbDataToCheck.Items.Add(assembly)
+            program.Form.lbDataToCheck.SelectedItem = part
+            program.Invoke("OnListKeyDown", program.Form.lbDataToCheck, New KeyEventArgs(Keys.Delete))
+            Assert.Equal({assembly}, program.Form.lbDataToCheck.Items.Cast(Of String)())
+            program.Form.btnClearListBox.PerformClick()
+            Assert.Empty(program.Form.lbDataToCheck.Items)
+            Assert.EndsWith(": 0", program.Form.lDataCount.Text)
+        End Using
+    End Sub
+
 End Class

@@ -1,0 +1,57 @@
+Imports BelleTro.BelleTro
+Imports SolidWorks.Interop.Impl.Data
+
+''' <summary>
+''' One check run, shared by the check and export tests: five parts, a drawing of the first and a
+''' sixth part, all options on, a restart of the application after every second file.
+''' </summary>
+Public Class CheckRun
+    Implements IDisposable
+
+    Public ReadOnly Program As New Program(New Dictionary(Of String, Object) From {{"RestartSW", 2}, {"OnlyLoadingTime", 0}, {"CheckAllConfigs", 1}, {"Rebuild", 1}, {"DocHistory", 1}, {"FeatureHistory", 1}})
+    Public ReadOnly Files As New List(Of String)
+
+    Public Sub New()
+        For i As Integer = 1 To 4
+            Files.Add(Program.Write("Part" & i & ".sldprt", Program.Part()))
+        Next
+        Dim drawing As New DocumentData With {.Type = 3, .ActiveSheet = "Sheet1"}
+        drawing.Sheets.Add(New SheetData With {.Name = "Sheet1"})
+        drawing.VersionHistory.Add("16000&2Build")
+        Files.Add(Program.Write("Part1.SLDDRW", drawing))
+        Files.Add(Program.Write("Part6.sldprt", Program.Part()))
+        Program.Form.lbDataToCheck.Items.AddRange(Files.ToArray())
+        Program.Form.btnStart.PerformClick()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Program.Dispose()
+    End Sub
+End Class
+
+Public Class Check
+    Implements IClassFixture(Of CheckRun)
+
+    Private ReadOnly run As CheckRun
+
+    Public Sub New(run As CheckRun)
+        Me.run = run
+    End Sub
+
+    Private Function Column(grid As DataGridView, index As Integer) As List(Of String)
+        Return grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(index).Value)).ToList()
+    End Function
+
+    <Fact>
+    Public Sub UnlicensedChecksTheFirstFiveFilesIntoTheFourGrids()
+        Dim form = run.Program.Form
+        Assert.Equal(run.Files.Take(5), Column(form.dgvAllgemeines, 2))
+        Assert.Equal(run.Files.Take(5), Column(form.dgvDocHistory, 1))
+        Assert.Equal("2022 15000, 2023 16000", form.dgvDocHistory.Rows(0).Cells(2).Value)
+        Assert.Equal("SP 1.0, SP 2.0, 3.0", form.dgvDocHistory.Rows(0).Cells(3).Value)
+        Assert.Equal("Boss-Extrude1", form.dgvFeatHistory.Rows(0).Cells(2).Value)
+        Assert.Equal({run.Files(4)}, Column(form.dgvMasseneigenschaften, 1))
+        Assert.Contains(run.Program.Messages, Function(m) m.Contains("OnCheckDocuments"))
+    End Sub
+
+End Class
