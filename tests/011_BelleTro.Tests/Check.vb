@@ -54,4 +54,53 @@ Public Class Check
         Assert.Contains(run.Program.Messages, Function(m) m.Contains("OnCheckDocuments"))
     End Sub
 
+    Private Function Export(target As String, Optional excelTemplate As String = "", Optional htmlTemplate As String = "") As String
+        Dim args As Object() = {excelTemplate, htmlTemplate, target, ""}
+        Dim ok = CBool(run.Program.Invoke("ExportByExtension", args))
+        Return If(ok, "", "failed: ") & CStr(args(3))
+    End Function
+
+    <Fact>
+    Public Sub ExportsAWorkbookFromTheTemplate()
+        Dim template = Path.Combine(run.Program.Folder, "Template.xltx")
+        File.WriteAllText(template, "[Allgemeines]" & vbLf & "old" & vbLf)
+        Dim target = Path.Combine(run.Program.Folder, "Report.docx")
+        Assert.Equal("", Export(target, excelTemplate:=template))
+        Dim text = File.ReadAllText(target)
+        Assert.Contains("[Feature Historie]", text)
+        Assert.Contains("[Doc Historie]", text)
+        Assert.Contains("[Masseneigenschaften]", text)
+        Assert.Contains("Pfad" & vbTab, text)
+        Assert.Contains(run.Files(4), text)
+    End Sub
+
+    <Fact>
+    Public Sub ExportsTheHtmlReportFromTheTemplate()
+        Dim template = Path.Combine(run.Program.Folder, "Report.html")
+        File.WriteAllText(template, "<table><!--the_data_1--><!--the_data_2--></table><table><!--the_info_1--><!--the_info_2--></table>")
+        Dim target = Path.Combine(run.Program.Folder, "Report.vwx")
+        Assert.Equal("", Export(target, htmlTemplate:=template))
+        Dim html = File.ReadAllText(target)
+        Assert.Contains("<th name=""caPathname"">Pfad</th>", html)
+        Assert.Contains("<td name=""cVersion"">2022 15000, 2023 16000</td>", html)
+        Assert.DoesNotContain("<!--the_", html)
+    End Sub
+
+    <Fact>
+    Public Sub ExportsThePdfReport()
+        Dim target = Path.Combine(run.Program.Folder, "Report.vwt")
+        Dim message = Export(target)
+        Assert.True(File.ReadAllBytes(target).Take(5).SequenceEqual(Text.Encoding.ASCII.GetBytes("%PDF-")))
+        ' The mass grid's columns carry the check tables' hidden-string placeholders as headers,
+        ' so that table is left out; the other three are drawn.
+        Assert.Equal("failed: Error occured when outputing maßeigenschaften table of the overview page: One of the row of the table could not be found.", message)
+    End Sub
+
+    <Fact>
+    Public Sub TextExportAsksForFeatureAndValuesColumns()
+        Dim target = Path.Combine(run.Program.Folder, "Report.xlsx")
+        Assert.Equal("failed: Einige Exportdaten fehlen!", Export(target))
+        Assert.False(File.Exists(Path.Combine(run.Program.Folder, "Report_Phase.xlsx")))
+    End Sub
+
 End Class
