@@ -2,6 +2,9 @@ Imports System.Xml.Serialization
 Imports BelleTro.BelleTro
 Imports SolidWorks.Interop.Impl.Data
 
+' The forms share the registry settings and the open-form list: one test at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Starts the program's main form as My.MyApplication does (its Load runs OnFormLoad), behind
 ''' the licence check: the licence server is asked at 127.0.0.1 and refuses. The installed release
@@ -24,8 +27,10 @@ Public Class Program
         Using key = Registry.ClassesRoot.CreateSubKey("SldWorks.Application.31\CLSID")
             key.SetValue("", GetType(SolidWorks.Interop.Impl.SwApplication).GUID.ToString("B"))
         End Using
-        Registry.CurrentUser.DeleteSubKeyTree(SettingsKey, False)
         Using key = Registry.CurrentUser.CreateSubKey(SettingsKey)
+            For Each name In key.GetValueNames()
+                key.DeleteValue(name)
+            Next
             For Each setting In If(settings, New Dictionary(Of String, Object))
                 key.SetValue(setting.Key, setting.Value)
             Next
@@ -87,7 +92,6 @@ Public Class Program
     Public Sub Dispose() Implements IDisposable.Dispose
         timer.Stop()
         Form.Dispose()
-        Registry.CurrentUser.DeleteSubKeyTree(SettingsKey, False)
         Directory.Delete(Folder, True)
     End Sub
 End Class
