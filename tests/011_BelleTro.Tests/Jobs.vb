@@ -47,4 +47,58 @@ Public Class Jobs
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SettingsDialogSetsTheRestartCounterAndExportDialogTheSeparator()
+        Using program As New Program()
+            program.DialogAction = Function(dialog)
+                                       If Not TypeOf dialog Is formSettings Then Return False
+                                       CType(dialog.Controls("numRestarts"), NumericUpDown).Value = 7
+                                       CType(dialog.Controls("btnOK"), Button).PerformClick()
+                                       Return True
+                                   End Function
+            program.Form.btnSettings.PerformClick()
+            Assert.Equal(7, Registry.GetValue("HKEY_CURRENT_USER\" & Program.SettingsKey, "RestartSW", 0))
+
+            Dim settings = program.Field(Of cSettings)("_settings")
+            Using dialog As New Export(settings)
+                Dim others = CType(dialog.Controls.Find("optOthers", True).Single(), RadioButton)
+                others.Checked = True
+                dialog.Controls.Find("txtOthers", True).Single().Text = "|"
+                dialog.Controls.Find("txtTemplateFileHtml", True).Single().Text = "/tmp/Report.html"
+                GetType(Export).GetMethod("Save_GUI", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(dialog, Nothing)
+                GetType(formMain).GetField("_settings", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(program.Form, dialog.GetSettings)
+            End Using
+            Assert.Equal("|", program.Invoke("GetExportSeparator"))
+            Assert.Equal("/tmp/Report.html", program.Field(Of cSettings)("_settings").Export_HtmlTemplateFile)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LicenceFormHelpAndTheClosePromptThatSavesTheSettings()
+        Using program As New Program()
+            program.Messages.Clear()
+            program.Form.btnInfoLicense.PerformClick()
+            Assert.Equal(2, program.Messages.Count)
+            Assert.EndsWith(" [NOT LICENSED]", program.Form.Text)
+            program.Form.btnHelp.PerformClick()
+            Assert.Contains("konnte nicht gefunden werden", program.Messages.Last())
+
+            Dim table As New DataTable
+            table.Columns.Add("#3206", GetType(Integer))
+            table.Rows.Add(1)
+            program.Form.dgvAllgemeines.DataSource = table
+            program.Form.chbAssem.Checked = True
+            program.DialogAction = Function(dialog)
+                                       dialog.Controls.OfType(Of Button)().OrderBy(Function(b) b.Left).Last().PerformClick()
+                                       Return True
+                                   End Function
+            program.Form.Close()
+            Assert.True(program.Form.Visible)
+            Assert.Equal(0, Registry.GetValue("HKEY_CURRENT_USER\" & Program.SettingsKey, "UseAssemblies", 0))
+            program.DialogAction = Nothing
+            program.Form.Close()
+            Assert.Equal(1, Registry.GetValue("HKEY_CURRENT_USER\" & Program.SettingsKey, "UseAssemblies", 0))
+        End Using
+    End Sub
+
 End Class
