@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports BelleTro.BelleTro
 Imports SolidWorks.Interop.Impl.Data
 
@@ -90,7 +91,7 @@ Public Class Check
     Public Sub ExportsThePdfReport()
         Dim target = Path.Combine(run.Program.Folder, "Report.vwt")
         Dim message = Export(target)
-        Assert.True(File.ReadAllBytes(target).Take(5).SequenceEqual(Text.Encoding.ASCII.GetBytes("%PDF-")))
+        Assert.True(File.ReadAllBytes(target).Take(5).SequenceEqual(System.Text.Encoding.ASCII.GetBytes("%PDF-")))
         ' The mass grid's columns carry the check tables' hidden-string placeholders as headers,
         ' so that table is left out; the other three are drawn.
         Assert.Equal("failed: Error occured when outputing maßeigenschaften table of the overview page: One of the row of the table could not be found.", message)
@@ -101,6 +102,18 @@ Public Class Check
         Dim target = Path.Combine(run.Program.Folder, "Report.xlsx")
         Assert.Equal("failed: Einige Exportdaten fehlen!", Export(target))
         Assert.False(File.Exists(Path.Combine(run.Program.Folder, "Report_Phase.xlsx")))
+    End Sub
+
+    <Fact>
+    Public Sub GridsSortByTheClickedColumnAndMarkTheirCells()
+        Dim form = run.Program.Form
+        Dim click = New DataGridViewCellMouseEventArgs(2, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        run.Program.Invoke("SortGeneralGridColumn", form.dgvAllgemeines, click)
+        Assert.Equal(run.Files.Take(5).OrderBy(Function(f) f, StringComparer.Ordinal), Column(form.dgvAllgemeines, 2))
+        run.Program.Invoke("SortGeneralGridColumn", form.dgvAllgemeines, click)
+        Assert.Equal(run.Files.Take(5).OrderByDescending(Function(f) f, StringComparer.Ordinal), Column(form.dgvAllgemeines, 2))
+        Assert.Equal(Color.LightGray, form.dgvAllgemeines.Rows(1).Cells(0).Style.BackColor)
+        Assert.Equal(Color.White, form.dgvAllgemeines.Columns(2).HeaderCell.Style.ForeColor)
     End Sub
 
 End Class
