@@ -18,13 +18,13 @@ namespace SolidWorks.Interop.Impl
             Data = data;
         }
 
-        public string CreatedBy => Data.CreatedBy;
+        public string CreatedBy => Data.CreatedBy ?? "";
 
         public CustomPropertyManager CustomPropertyManager => new SwCustomPropertyManager(document, Data.Properties);
 
-        public string DateCreated => Data.Created;
+        public string DateCreated => Data.Created ?? "";
 
-        public string DateModified => Data.Modified;
+        public string DateModified => Data.Modified ?? "";
 
         public FeatureData Data { get; }
 

@@ -10,14 +10,14 @@ namespace SolidWorks.Interop.Impl.Data
     public class FeatureData
     {
         [XmlAttribute]
-        public string CreatedBy { get; set; } = "";
+        public string CreatedBy { get; set; }
         [XmlAttribute]
-        public string Created { get; set; } = "";
+        public string Created { get; set; }
         /// <summary>The release (major revision) that created the feature.</summary>
         [XmlAttribute]
         public int CreatedVersion { get; set; }
         [XmlAttribute]
-        public string Modified { get; set; } = "";
+        public string Modified { get; set; }
         [XmlAttribute]
         public int ModifiedVersion { get; set; }
         [XmlAttribute]
