@@ -116,4 +116,37 @@ Public Class Check
         Assert.Equal(Color.White, form.dgvAllgemeines.Columns(2).HeaderCell.Style.ForeColor)
     End Sub
 
+    <Fact>
+    Public Sub ExportDialogTakesTheTemplateAndTheTargetAndExports()
+        Dim template = Path.Combine(run.Program.Folder, "Dialog.html")
+        File.WriteAllText(template, "<!--the_modelhistory_1--><!--the_modelhistory_2-->")
+        Dim target = Path.Combine(run.Program.Folder, "Dialog.vwx")
+        Dim exportShown As Boolean = False
+        run.Program.DialogAction = Function(dialog)
+                                       If TypeOf dialog Is Export AndAlso Not exportShown Then
+                                           exportShown = True
+                                           Walk(dialog).OfType(Of TextBox)().Single(Function(t) t.Name = "txtTemplateFileHtml").Text = template
+                                           ' Clicked after this tick, since it opens the save dialog.
+                                           dialog.BeginInvoke(New Action(AddressOf CType(Walk(dialog).Single(Function(c) c.Name = "button_ok"), Button).PerformClick))
+                                           Return True
+                                       End If
+                                       If dialog.GetType().Name <> "DialogForm" Then Return TypeOf dialog Is Export
+                                       Walk(dialog).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = target
+                                       Walk(dialog).OfType(Of Button)().Single(Function(b) b.Text = "Save").PerformClick()
+                                       Return True
+                                   End Function
+        Try
+            run.Program.Form.btnExport.PerformClick()
+        Finally
+            run.Program.DialogAction = Nothing
+        End Try
+        Assert.Contains("<td name=""cFeature"">Boss-Extrude1</td>", File.ReadAllText(target))
+        Assert.Equal(template, run.Program.Field(Of cSettings)("_settings").Export_HtmlTemplateFile)
+        Assert.True(run.Program.Field(Of Boolean)("_exportCompleted"))
+    End Sub
+
+    Private Shared Function Walk(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Walk(x)))
+    End Function
+
 End Class
