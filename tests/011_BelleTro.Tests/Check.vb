@@ -125,14 +125,14 @@ Public Class Check
         run.Program.DialogAction = Function(dialog)
                                        If TypeOf dialog Is Export AndAlso Not exportShown Then
                                            exportShown = True
-                                           Walk(dialog).OfType(Of TextBox)().Single(Function(t) t.Name = "txtTemplateFileHtml").Text = template
+                                           Program.Walk(dialog).OfType(Of TextBox)().Single(Function(t) t.Name = "txtTemplateFileHtml").Text = template
                                            ' Clicked after this tick, since it opens the save dialog.
-                                           dialog.BeginInvoke(New Action(AddressOf CType(Walk(dialog).Single(Function(c) c.Name = "button_ok"), Button).PerformClick))
+                                           dialog.BeginInvoke(New Action(AddressOf CType(Program.Walk(dialog).Single(Function(c) c.Name = "button_ok"), Button).PerformClick))
                                            Return True
                                        End If
                                        If dialog.GetType().Name <> "DialogForm" Then Return TypeOf dialog Is Export
-                                       Walk(dialog).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = target
-                                       Walk(dialog).OfType(Of Button)().Single(Function(b) b.Text = "Save").PerformClick()
+                                       Program.Walk(dialog).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = target
+                                       Program.Walk(dialog).OfType(Of Button)().Single(Function(b) b.Text = "Save").PerformClick()
                                        Return True
                                    End Function
         Try
@@ -144,9 +144,5 @@ Public Class Check
         Assert.Equal(template, run.Program.Field(Of cSettings)("_settings").Export_HtmlTemplateFile)
         Assert.True(run.Program.Field(Of Boolean)("_exportCompleted"))
     End Sub
-
-    Private Shared Function Walk(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Walk(x)))
-    End Function
 
 End Class

@@ -37,7 +37,16 @@ Public Class Jobs
             program.Invoke("OnListDragDrop", program.Form.lbDataToCheck, New DragEventArgs(drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
             Assert.Equal({part}, program.Form.lbDataToCheck.Items.Cast(Of String)())
 
-            program.Form.lbDataToCheck.Items.Add(assembly)
+            program.DialogAction = Function(dialog)
+                                       Dim all = Program.Walk(dialog).ToList()
+                                       all.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = assembly
+                                       all.OfType(Of Button)().Single(Function(b) b.Text = "Open").PerformClick()
+                                       Return True
+                                   End Function
+            program.Form.btnSearchFile.PerformClick()
+            program.DialogAction = Nothing
+            Assert.Equal({part, assembly}, program.Form.lbDataToCheck.Items.Cast(Of String)())
+
             program.Form.lbDataToCheck.SelectedItem = part
             program.Invoke("OnListKeyDown", program.Form.lbDataToCheck, New KeyEventArgs(Keys.Delete))
             Assert.Equal({assembly}, program.Form.lbDataToCheck.Items.Cast(Of String)())

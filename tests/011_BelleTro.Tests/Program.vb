@@ -60,6 +60,11 @@ Public Class Program
         Return CType(GetType(formMain).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Form), T)
     End Function
 
+    ''' <summary>A control and all controls inside it, e.g. of a file dialog.</summary>
+    Public Shared Function Walk(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Walk(x)))
+    End Function
+
     ''' <summary>Writes a document of the stand-in under the folder.</summary>
     Public Function Write(name As String, document As DocumentData) As String
         Dim file As String = Path.Combine(Folder, name)
