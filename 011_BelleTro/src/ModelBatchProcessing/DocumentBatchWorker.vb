@@ -15,8 +15,9 @@ Namespace ModelBatchProcessing
 Friend Class DocumentBatchWorker
 
     ''' <summary>
-    ''' Open counters by extension: .PRT adds to PartOpenCount, .SLDPRT to OtherOpenCount, .ASM to
-    ''' AssemblyOpenCount and .DRW to ReadOnlyOpenCount. Opens of referenced files are not counted.
+    ''' Open counters by extension: .PRT adds to PartOpenCount, .SLDPRT and .SLDLFP to
+    ''' OtherOpenCount, .ASM and .SLDASM to AssemblyOpenCount and .DRW and .SLDDRW to
+    ''' ReadOnlyOpenCount. Opens of referenced files are not counted.
     ''' </summary>
     Private PartOpenCount As Integer
     Private PartFileSizeTotal As Integer
@@ -370,8 +371,7 @@ Friend Class DocumentBatchWorker
         str_FileExt = Right(str_FileDestination, str_FileDestination.Length - p + 1)
         str_FileExt = str_FileExt.ToUpper
 
-        ' For any other extension, i_DocType keeps the value passed in, which may be left over
-        ' from the previous call.
+        ' For any other extension, i_DocType keeps the value passed in.
         Select Case str_FileExt
             Case ".SLDPRT", ".SLDLFP"
                 i_DocType = swDocumentTypes_e.swDocPART
