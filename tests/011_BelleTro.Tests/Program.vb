@@ -23,7 +23,10 @@ Public Class Program
 
     Public Sub New(Optional settings As Dictionary(Of String, Object) = Nothing)
         Directory.CreateDirectory(Folder)
-        Registry.SetValue("HKEY_CURRENT_USER\Software\PWNetzlizenz\misc", "serverip", "127.0.0.1")
+        ' Left as it is where it already points at this machine (another test's licence server).
+        If Not CStr(Registry.GetValue("HKEY_CURRENT_USER\Software\PWNetzlizenz\misc", "serverip", "")).StartsWith("127.0.0.1") Then
+            Registry.SetValue("HKEY_CURRENT_USER\Software\PWNetzlizenz\misc", "serverip", "127.0.0.1")
+        End If
         Using key = Registry.ClassesRoot.CreateSubKey("SldWorks.Application.31\CLSID")
             key.SetValue("", GetType(SolidWorks.Interop.Impl.SwApplication).GUID.ToString("B"))
         End Using
