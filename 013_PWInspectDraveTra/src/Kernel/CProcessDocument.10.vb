@@ -36,7 +36,7 @@ Partial Public Class CProcessDocument
             Dim l_dSymbolPos(1) As Double
             Dim l_dSymbolWidth As Double = 0
             Dim l_dSymbolHeight As Double = 0
-            Dim l_bHasSymbol As Boolean = GetDatumTagSymbolBounds(swDatumTag, l_dSymbolPos, l_dSymbolWidth, l_dSymbolHeight)
+            Dim l_bHasSymbol As Boolean = GetDatumTagLineBounds(swDatumTag, l_dSymbolPos, l_dSymbolWidth, l_dSymbolHeight)
 
             If l_bHasText And l_bHasSymbol Then
                 ' Only the angle of the first text is used for the rotation, so both parts are
@@ -109,7 +109,7 @@ Partial Public Class CProcessDocument
             Dim l_dTextPos(1) As Double
             Dim l_dTextWidth As Double = 0
             Dim l_dTextHeight As Double = 0
-            Dim l_bHasText As Boolean = GetDatumTargetSymTextBounds(swDatumTargetSym, l_dTextPos, l_dTextWidth, l_dTextHeight)
+            Dim l_bHasText As Boolean = GetDatumTargetTextBounds(swDatumTargetSym, l_dTextPos, l_dTextWidth, l_dTextHeight)
 
             Dim l_dSymbolPos(1) As Double
             Dim l_dSymbolWidth As Double = 0
@@ -240,7 +240,7 @@ Partial Public Class CProcessDocument
             Dim l_dTextPos(1) As Double
             Dim l_dTextWidth As Double = 0
             Dim l_dTextHeight As Double = 0
-            Dim l_bHasText As Boolean = GetSFSymbolTextBounds(swSFSymbol, l_dTextPos, l_dTextWidth, l_dTextHeight)
+            Dim l_bHasText As Boolean = GetAnnotationTextBounds(swSFSymbol.GetAnnotation(), l_dTextPos, l_dTextWidth, l_dTextHeight)
 
             Dim l_dSymbolPos(1) As Double
             Dim l_dSymbolWidth As Double = 0

@@ -73,7 +73,7 @@ Private Sub StartExport()
 
         If rxGm5a1PSq().Excel Then
             excelDataSearch = CDlgOptionsFileformatDef.ResolveAll(w5YmbOeHSK(), rxGm5a1PSq().ExcelDataSearch, True)
-            qrCmF0pCJZ = New A5ZltGy8pggf9ageL3(Me, rxGm5a1PSq().ExcelTemplate,
+            qrCmF0pCJZ = New CExcelDocument(Me, rxGm5a1PSq().ExcelTemplate,
                                rxGm5a1PSq().SWDim, excelDataSearch, outputPath, exportOption,
                                rxGm5a1PSq().ExcelDialog, rxGm5a1PSq().ClearFields)
 
@@ -83,7 +83,7 @@ Private Sub StartExport()
 
         If rxGm5a1PSq().Access Then
             accessDataSearch = CDlgOptionsFileformatDef.ResolveAll(w5YmbOeHSK(), rxGm5a1PSq().AccessDataSearch, True)
-            eVVmBdfilr = New CProcessDocument.vI8neg6SG5h2xqJfOH(Me, rxGm5a1PSq().AccessTemplate,
+            eVVmBdfilr = New CProcessDocument.CWordDocument(Me, rxGm5a1PSq().AccessTemplate,
                                rxGm5a1PSq().SWDim, accessDataSearch, outputPath, exportOption,
                                rxGm5a1PSq().ExcelDialog, rxGm5a1PSq().ClearFields)
 
@@ -161,7 +161,7 @@ Private Sub StartExport()
                 ' FindWindow matches an Excel main window by its class name XLMAIN only. Zero
                 ' means none was found, and the focus is left unchanged.
                 If excelWindow <> IntPtr.Zero Then
-                    A5ZltGy8pggf9ageL3.SetForegroundWindow(excelWindow)
+                    CExcelDocument.SetForegroundWindow(excelWindow)
                 End If
             End If
 
@@ -197,7 +197,7 @@ Private Sub StartExport()
                 Dim accessWindow As IntPtr
                 accessWindow = eVVmBdfilr.gLuWFVVP6S()
                 If accessWindow <> IntPtr.Zero Then
-                    CProcessDocument.vI8neg6SG5h2xqJfOH.OaUW4Ziu8o(accessWindow)
+                    CProcessDocument.CWordDocument.OaUW4Ziu8o(accessWindow)
                 End If
             End If
 
@@ -245,7 +245,7 @@ Private Sub StartExport()
     End Sub
 
 
-    Partial Private Class A5ZltGy8pggf9ageL3
+    Partial Private Class CExcelDocument
         Private ReadOnly parentDocument As CProcessDocument = Nothing
         Private xlApp As Object = Nothing
         Private xlSheet As Microsoft.Office.Interop.Excel.Worksheet = Nothing

@@ -8,7 +8,7 @@ Partial Public Class CProcessDocument
 
 #Region "PartSupplier"
 
-    Partial Private Class A5ZltGy8pggf9ageL3
+    Partial Private Class CExcelDocument
         Private ReadOnly vgkWj2JE3o As CProcessDocument
         Private eSHWyl4Lvk As Object
         Private gdwW6sk6IW As Excel.Worksheet

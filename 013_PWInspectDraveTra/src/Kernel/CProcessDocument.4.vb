@@ -15,7 +15,7 @@ Namespace PWInspect.Kernel
 Partial Public Class CProcessDocument
 
 #Region "Properties"
-    Private qrCmF0pCJZ As A5ZltGy8pggf9ageL3
+    Private qrCmF0pCJZ As CExcelDocument
     Private vRHmayl1l3 As Boolean
     Private dWk7AhsF6E As List(Of View)
 #End Region

@@ -14,7 +14,7 @@ Partial Public Class CProcessDocument
 
 #Region " Eigenschaften "
 
-	Private eVVmBdfilr As EStudyDocument
+	Private eVVmBdfilr As CWordDocument
 	Private zRUmPEpVKa As Integer(,)
 	Private Q6emnum2DN As String(,)
 	Private uPEmrdN68a As Integer(,)

@@ -15,7 +15,7 @@ Namespace PWInspect.Kernel
         ''' Writes the bounding box of a datum target in its text frame. pos must have room for two
         ''' values. On a False return, pos, width and height are left at zero.
         ''' </summary>
-        Private Shared Function GetDatumTargetSymBounds(ByRef symbol As DatumTargetSym, ByRef pos() As Double, ByRef width As Double, ByRef height As Double) As Boolean
+        Private Shared Function GetDatumTargetSymSymbolBounds(ByRef symbol As DatumTargetSym, ByRef pos() As Double, ByRef width As Double, ByRef height As Double) As Boolean
             pos(0) = 0
             pos(1) = 0
             width = 0
@@ -105,7 +105,7 @@ Namespace PWInspect.Kernel
         ''' Same box as the datum target version. Leaders come from the weld symbol itself, and
         ''' unreadable lines are tolerated.
         ''' </summary>
-        Private Shared Function GetWeldSymbolBounds(ByRef symbol As WeldSymbol, ByRef pos() As Double, ByRef width As Double, ByRef height As Double) As Boolean
+        Private Shared Function GetWeldSymbolSymbolBounds(ByRef symbol As WeldSymbol, ByRef pos() As Double, ByRef width As Double, ByRef height As Double) As Boolean
             pos(0) = 0
             pos(1) = 0
             width = 0
@@ -277,7 +277,7 @@ Namespace PWInspect.Kernel
         ''' <summary>
         ''' Surface-finish box built from connected lines only. No leader filtering is done here.
         ''' </summary>
-        Private Shared Function GetSFSymbolBounds(ByRef symbol As SFSymbol, ByRef pos() As Double, ByRef width As Double, ByRef height As Double) As Boolean
+        Private Shared Function GetSFSymbolSymbolBounds(ByRef symbol As SFSymbol, ByRef pos() As Double, ByRef width As Double, ByRef height As Double) As Boolean
             pos(0) = 0
             pos(1) = 0
             width = 0
@@ -343,7 +343,7 @@ Namespace PWInspect.Kernel
                 Dim framePos(1) As Double
                 Dim frameWidth As Double = 0
                 Dim frameHeight As Double = 0
-                Dim hasFrame As Boolean = GetGtolFrameBounds(gtol, framePos, frameWidth, frameHeight)
+                Dim hasFrame As Boolean = GetGtolTextBounds(gtol, framePos, frameWidth, frameHeight)
                 Dim linePos(1) As Double
                 Dim lineWidth As Double = 0
                 Dim lineHeight As Double = 0

@@ -34,8 +34,8 @@ Namespace PWInspect.Kernel
         Private m_DocType As Integer = 0
 
         'Kapseln der Balloons, Arrows für das Positionieren
-        Private m_cBalloons As A5ZltGy8pggf9ageL3 = Nothing
-        Private m_cArrows As vI8neg6SG5h2xqJfOH = Nothing
+        Private m_cBalloons As CExcelDocument = Nothing
+        Private m_cArrows As CWordDocument = Nothing
         Private _bIsOptimized As Boolean = False
         Private m_swAddin As SwAddin = Nothing
         Private _QDAS As cQDAS = Nothing
@@ -360,21 +360,21 @@ Namespace PWInspect.Kernel
         End Property
 
         'Balloons Kapsel
-        Private Property Balloons() As A5ZltGy8pggf9ageL3
+        Private Property Balloons() As CExcelDocument
             Get
                 Return m_cBalloons
             End Get
-            Set(ByVal value As A5ZltGy8pggf9ageL3)
+            Set(ByVal value As CExcelDocument)
                 m_cBalloons = value
             End Set
         End Property
 
         'Arrows Kapsel
-        Private Property Arrows() As vI8neg6SG5h2xqJfOH
+        Private Property Arrows() As CWordDocument
             Get
                 Return m_cArrows
             End Get
-            Set(ByVal value As vI8neg6SG5h2xqJfOH)
+            Set(ByVal value As CWordDocument)
                 m_cArrows = value
             End Set
         End Property

@@ -21,6 +21,7 @@ namespace SolidWorks.Interop.Impl
         private DDrawingDocEvents_NewSelectionNotifyEventHandler drawingNewSelection;
         private DPartDocEvents_DestroyNotifyEventHandler partDestroy;
         private DPartDocEvents_NewSelectionNotifyEventHandler partNewSelection;
+        private readonly SwModelView modelView = new SwModelView();
         private readonly SwSelectionMgr selectionManager;
 
         public SwDocument(SwApplication application, string path, DocumentData data)
@@ -77,6 +78,8 @@ namespace SolidWorks.Interop.Impl
         }
 
         public object GetCurrentSheet() => CurrentSheet == null ? null : new SwSheet(this, CurrentSheet);
+
+        public object GetFirstModelView() => modelView;
 
         /// <summary>The property of the configuration (the file's own where Configuration is ""),
         /// "" when it has none.</summary>

@@ -10,6 +10,7 @@ namespace SolidWorks.Interop.sldworks
         bool ForceRebuild3(bool TopOnly);
         object GetActiveConfiguration();
         string GetCustomInfoValue(string Configuration, string FieldName);
+        object GetFirstModelView();
         object GetNext();
         string GetPathName();
         string GetTitle();

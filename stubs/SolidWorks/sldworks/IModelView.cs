@@ -1,0 +1,8 @@
+// Stand-in for the SolidWorks API interface IModelView (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IModelView
+    {
+        object GetNext();
+    }
+}
