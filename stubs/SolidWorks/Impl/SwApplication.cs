@@ -181,5 +181,12 @@ namespace SolidWorks.Interop.Impl
             this.AddinCallbacks[Cookie] = AddinCallbacks;
             return true;
         }
+
+        public bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName) { throw new System.NotImplementedException(); }
+        public int AddMenuPopupItem3(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName) { throw new System.NotImplementedException(); }
+        public string GetCurrentLanguage() { throw new System.NotImplementedException(); }
+        public object GetMathUtility() { throw new System.NotImplementedException(); }
+        public bool IsSame(object Object1, object Object2) { throw new System.NotImplementedException(); }
+        public bool RemoveMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName) { throw new System.NotImplementedException(); }
     }
 }

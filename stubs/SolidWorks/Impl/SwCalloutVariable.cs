@@ -24,5 +24,7 @@ namespace SolidWorks.Interop.Impl
         public int Type => data.Type;
         public string VariableName => data.Name;
         public int VariableType => data.VariableType;
+
+        public string UserReadableVariableName { get; set; }
     }
 }

@@ -22,5 +22,7 @@ namespace SolidWorks.Interop.Impl
             Boxes.Add(box);
             return box;
         }
+
+        public bool AddSeparator(CommandTabBox Box, int ID) { throw new System.NotImplementedException(); }
     }
 }

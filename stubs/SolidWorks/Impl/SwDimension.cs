@@ -36,5 +36,9 @@ namespace SolidWorks.Interop.Impl
         }
 
         public int GetToleranceType() => Data.ToleranceType;
+
+        public string FullName { get; set; }
+        public bool GetSystemChamferValues(ref double Length, ref double Angle) { throw new System.NotImplementedException(); }
+        public double GetValue2(string ConfigName) { throw new System.NotImplementedException(); }
     }
 }

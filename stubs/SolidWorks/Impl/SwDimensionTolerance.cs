@@ -28,5 +28,10 @@ namespace SolidWorks.Interop.Impl
             document.Dirty = true;
             return true;
         }
+
+        public string GetHoleFitValue() { throw new System.NotImplementedException(); }
+        public double GetMaxValue() { throw new System.NotImplementedException(); }
+        public double GetMinValue() { throw new System.NotImplementedException(); }
+        public string GetShaftFitValue() { throw new System.NotImplementedException(); }
     }
 }

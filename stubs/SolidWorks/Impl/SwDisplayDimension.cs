@@ -51,5 +51,12 @@ namespace SolidWorks.Interop.Impl
         public string GetText(int WhichText) => WhichText == 1 ? Data.Prefix : "";
 
         public bool IsHoleCallout() => Data.IsHoleCallout;
+
+        public object GetDimension2(int Index) { throw new System.NotImplementedException(); }
+        public object GetDisplayData() { throw new System.NotImplementedException(); }
+        public bool GetOverride() { throw new System.NotImplementedException(); }
+        public int GetPrimaryTolPrecision2() { throw new System.NotImplementedException(); }
+        public bool Inspection { get; set; }
+        public bool IsReferenceDim() { throw new System.NotImplementedException(); }
     }
 }

@@ -186,5 +186,22 @@ namespace SolidWorks.Interop.Impl
             if (index >= 0 && index < Data.Sheets.Count)
                 Data.ActiveSheet = Data.Sheets[index].Name;
         }
+
+        public object ActiveView { get; set; }
+        public object FirstFeature() { throw new System.NotImplementedException(); }
+        public bool GetSaveFlag() { throw new System.NotImplementedException(); }
+        public bool InsertNote(string Text) { throw new System.NotImplementedException(); }
+        public object SketchManager { get; set; }
+        public string SummaryInfo(int FieldId) { throw new System.NotImplementedException(); }
+        public void ViewZoomToSelection() { throw new System.NotImplementedException(); }
+        public void ViewZoomout() { throw new System.NotImplementedException(); }
+        public bool ActivateView(string ViewName) { throw new System.NotImplementedException(); }
+        public object ActiveDrawingView { get; set; }
+        public bool BreakView() { throw new System.NotImplementedException(); }
+        public object GetViews() { throw new System.NotImplementedException(); }
+        public object LayerManager { get; set; }
+        public bool SetCurrentLayer(string LayerName) { throw new System.NotImplementedException(); }
+        public bool UnBreakView() { throw new System.NotImplementedException(); }
+        public int ResolveAllLightWeightComponents(bool WarnUser) { throw new System.NotImplementedException(); }
     }
 }

@@ -42,5 +42,11 @@ namespace SolidWorks.Interop.Impl
             selection.Select(this, (int)swSelectType_e.swSelNOTHING, Mark);
             return true;
         }
+
+        public object GetFirstDisplayDimension() { throw new System.NotImplementedException(); }
+        public object GetNextDisplayDimension(object DisplayDimension) { throw new System.NotImplementedException(); }
+        public object GetNextFeature() { throw new System.NotImplementedException(); }
+        public object GetSpecificFeature2() { throw new System.NotImplementedException(); }
+        public bool IsSuppressed() { throw new System.NotImplementedException(); }
     }
 }

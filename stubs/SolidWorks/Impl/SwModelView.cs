@@ -15,5 +15,7 @@ namespace SolidWorks.Interop.Impl
         internal void RaiseDestroy(int destroyType) => DestroyNotify2?.Invoke(destroyType);
 
         internal void RaiseGraphicsRenderPost() => GraphicsRenderPostNotify?.Invoke();
+
+        public bool EnableGraphicsUpdate { get; set; }
     }
 }

@@ -27,5 +27,12 @@ namespace SolidWorks.Interop.Impl
         }
 
         public string GetText() => Data.Text;
+
+        public string GetName() { throw new System.NotImplementedException(); }
+        public string GetTextAtIndex(int Index) { throw new System.NotImplementedException(); }
+        public int GetTextCount() { throw new System.NotImplementedException(); }
+        public bool PropertyLinkedText { get; set; }
+        public bool SetName(string NameIn) { throw new System.NotImplementedException(); }
+        public bool SetText(string TextIn) { throw new System.NotImplementedException(); }
     }
 }

@@ -54,11 +54,23 @@ namespace SolidWorks.Interop.Impl
                 handler8(h8);
         }
 
+        public SwPropertyManagerPageControl FocusedSelectionbox { get; set; }
+
+        public string Message { get; private set; }
+
+        public bool SetMessage3(string Message, int Visibility, int Expanded, string Caption)
+        {
+            this.Message = Message;
+            return true;
+        }
+
         public int Show()
         {
             Shown = true;
             Raise(h => h.AfterActivation(), h => h.AfterActivation());
             return 0;
         }
+
+        public int Show2(int Options) => Show();
     }
 }

@@ -10,7 +10,7 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwPropertyManagerPageControl : PropertyManagerPageTextbox, PropertyManagerPageCheckbox, PropertyManagerPageOption,
         PropertyManagerPageButton, PropertyManagerPageBitmapButton, PropertyManagerPageLabel, PropertyManagerPageCombobox,
-        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox
+        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox, PropertyManagerPageListbox, PropertyManagerPageBitmap, PropertyManagerPageControl
     {
         private readonly SwPropertyManagerPage page;
 
@@ -83,5 +83,64 @@ namespace SolidWorks.Interop.Impl
             Text = text;
             page.Raise(h => h.OnTextboxChanged(Id, text), h => h.OnTextboxChanged(Id, text));
         }
+
+        public bool AllowMultipleSelectOfSameEntity { get; set; }
+        public string EditText { get; set; } = "";
+        public short ItemCount => (short)Items.Count;
+        int IPropertyManagerPageSelectionbox.ItemCount => Selections.Count;
+        public int Mark { get; set; }
+        public object Maximum { get; private set; }
+        public object Minimum { get; private set; }
+        public List<short> SelectedItems { get; } = new List<short>();
+        public object SelectionFilters { get; private set; }
+        public List<object> Selections { get; } = new List<object>();
+        public bool SpaceAfter { get; set; }
+        public int Style { get; set; }
+        string IPropertyManagerPageLabel.Value { get => Caption; set => Caption = value; }
+        public bool Visible { get; set; } = true;
+
+        public void Clear()
+        {
+            Items.Clear();
+            SelectedItems.Clear();
+            CurrentSelection = -1;
+        }
+
+        public object GetSelectedItems() => SelectedItems.ToArray();
+
+        public short GetSelectedItemsCount() => (short)SelectedItems.Count;
+
+        public string Item(short Index) => Index >= 0 && Index < Items.Count ? Items[Index] : "";
+
+        public string ItemText(short Index) => Item(Index);
+
+        public bool SetBitmapByName(string ColorBitmap, string MaskBitmap)
+        {
+            Bitmap = ColorBitmap;
+            return true;
+        }
+
+        public void SetLastSeparator()
+        {
+        }
+
+        public bool SetRange2(int Units, double Minimum, double Maximum, bool Inclusive, double Increment, double fastIncrement, double slowIncrement)
+        {
+            this.Minimum = Minimum;
+            this.Maximum = Maximum;
+            return true;
+        }
+
+        public void SetSelectedItem(short Item, bool Selected)
+        {
+            SelectedItems.Remove(Item);
+            if (Selected)
+                SelectedItems.Add(Item);
+            CurrentSelection = Selected ? Item : CurrentSelection;
+        }
+
+        public void SetSelectionFilters(object Filters) => SelectionFilters = Filters;
+
+        public void SetSelectionFocus() => page.FocusedSelectionbox = this;
     }
 }

@@ -27,5 +27,7 @@ namespace SolidWorks.Interop.Impl
         }
 
         public object AddControl2(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip) => AddControl(Id, ControlType, Caption, LeftAlign, Options, Tip);
+
+        public bool Visible { get; set; }
     }
 }

@@ -59,5 +59,9 @@ namespace SolidWorks.Interop.Impl
             selected.Add((item, type, mark, view, point ?? new double[] { 0, 0, 0 }));
             document.RaiseNewSelection();
         }
+
+        public object CreateSelectData() { throw new System.NotImplementedException(); }
+        public int GetSelectByIdSpecification(object SelectionObject, out string SelectByString, out string ObjectTypeStr, out int Type) { SelectByString = default; ObjectTypeStr = default; Type = default; throw new System.NotImplementedException(); }
+        public object GetSelectedObject3(int AtIndex) { throw new System.NotImplementedException(); }
     }
 }

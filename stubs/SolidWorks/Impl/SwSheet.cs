@@ -25,5 +25,10 @@ namespace SolidWorks.Interop.Impl
             Height = Data.Height;
             return 12;
         }
+
+        public object CustomPropertyView { get; set; }
+        public string GetDrawingZone(double X, double Y) { throw new System.NotImplementedException(); }
+        public object GetProperties() { throw new System.NotImplementedException(); }
+        public object GetViews() { throw new System.NotImplementedException(); }
     }
 }

@@ -87,5 +87,9 @@ namespace SolidWorks.Interop.Impl
             cells[column] = value;
             Changed();
         }
+
+        public string DisplayedText(int Row, int Column) { throw new System.NotImplementedException(); }
+        public int GetColumnType(int Index) { throw new System.NotImplementedException(); }
+        public int Type { get; set; }
     }
 }

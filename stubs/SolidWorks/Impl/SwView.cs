@@ -46,5 +46,34 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>The view's box on the sheet; the sheet's own view covers the whole sheet.</summary>
         public object GetOutline() => Data == sheet ? new[] { 0.0, 0.0, sheet.Width, sheet.Height } : Data.Outline ?? new double[4];
+
+        public double Angle { get; set; }
+        public object GetBaseView() { throw new System.NotImplementedException(); }
+        public int GetBreakLineCount2(out int Number) { Number = default; throw new System.NotImplementedException(); }
+        public object GetBreakLines() { throw new System.NotImplementedException(); }
+        public int GetDatumTagCount() { throw new System.NotImplementedException(); }
+        public object GetDatumTags() { throw new System.NotImplementedException(); }
+        public int GetDatumTargetSymCount() { throw new System.NotImplementedException(); }
+        public object GetDatumTargetSyms() { throw new System.NotImplementedException(); }
+        public object GetDimensionIds3() { throw new System.NotImplementedException(); }
+        public int GetDisplayDimensionCount() { throw new System.NotImplementedException(); }
+        public object GetDisplayDimensions() { throw new System.NotImplementedException(); }
+        public int GetGTolCount() { throw new System.NotImplementedException(); }
+        public object GetGTols() { throw new System.NotImplementedException(); }
+        public object GetNotes() { throw new System.NotImplementedException(); }
+        public string GetOrientationName() { throw new System.NotImplementedException(); }
+        public int GetSFSymbolCount() { throw new System.NotImplementedException(); }
+        public object GetSFSymbols() { throw new System.NotImplementedException(); }
+        public object GetSketch() { throw new System.NotImplementedException(); }
+        public object GetTableAnnotations() { throw new System.NotImplementedException(); }
+        public string GetUniqueName() { throw new System.NotImplementedException(); }
+        public int GetWeldSymbolCount() { throw new System.NotImplementedException(); }
+        public object GetWeldSymbols() { throw new System.NotImplementedException(); }
+        public bool IsBroken() { throw new System.NotImplementedException(); }
+        public string Name { get; set; }
+        public object Position { get; set; }
+        public string ReferencedConfiguration { get; set; }
+        public double ScaleDecimal { get; set; }
+        public int Type { get; set; }
     }
 }

@@ -3,6 +3,27 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IAnnotation
     {
+        object AnnotationView { get; }
+        object GetAttachedEntities3();
+        int GetAttachedEntityCount3();
+        object GetAttachedEntityTypes();
+        object GetDisplayData();
+        int GetLeaderCount();
+        object GetLeaderPointsAtIndex(int Index);
+        int GetLeaderStyle();
+        string GetName();
         object GetPosition();
+        object GetSpecificAnnotation();
+        object GetTextFormat(int Index);
+        int GetTextFormatCount();
+        bool IsDangling();
+        bool LoadStyle(string FileName);
+        object Owner { get; }
+        int OwnerType { get; }
+        bool Select2(bool AppendFlag, int Mark);
+        bool Select3(bool AppendFlag, SelectData Data);
+        bool SetPosition2(double X, double Y, double Z);
+        bool SetStyleName(string StyleName);
+        int Visible { get; set; }
     }
 }

@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IAnnotationView
     {
+        int AnnotationCount { get; }
+        object GetAnnotations2(bool IncludeSuppressed, int Filter, bool IncludeHidden, bool IncludeInvisibleAnnotations);
     }
 }

@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IAssemblyDoc
     {
+        int ResolveAllLightWeightComponents(bool WarnUser);
     }
 }

@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IBreakLine
     {
+        bool BreakSketchBlocks { get; set; }
     }
 }

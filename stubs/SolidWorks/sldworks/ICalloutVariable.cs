@@ -9,6 +9,7 @@ namespace SolidWorks.Interop.sldworks
         double ToleranceMin { get; set; }
         int ToleranceType { get; set; }
         int Type { get; }
+        string UserReadableVariableName { get; }
         string VariableName { get; }
         int VariableType { get; }
     }

@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ICurve
     {
+        double GetLength3(double StartParam, double EndParam);
     }
 }

@@ -3,9 +3,12 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IDimension
     {
+        string FullName { get; }
+        bool GetSystemChamferValues(ref double Length, ref double Angle);
         double GetSystemValue2(string Config_name);
         string GetToleranceFitValues();
         int GetToleranceType();
+        double GetValue2(string ConfigName);
         double SystemValue { get; set; }
         object Tolerance { get; }
     }

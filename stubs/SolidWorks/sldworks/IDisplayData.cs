@@ -3,5 +3,20 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IDisplayData
     {
+        int GetArcCount();
+        int GetArrowHeadCount();
+        int GetEllipseCount();
+        int GetLineCount();
+        int GetParabolaCount();
+        int GetPolygonCount();
+        int GetPolyLineCount();
+        double GetTextAngleAtIndex(int Index);
+        string GetTextAtIndex(int Index);
+        int GetTextCount();
+        double GetTextHeightAtIndex(int Index);
+        double GetTextInBoxWidthAtIndex(int Index);
+        double GetTextLineSpacingAtIndex(int Index);
+        object GetTextPositionAtIndex(int Index);
+        int GetTriangleCount();
     }
 }

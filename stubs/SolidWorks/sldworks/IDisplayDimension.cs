@@ -6,11 +6,17 @@ namespace SolidWorks.Interop.sldworks
         bool Diametric { get; set; }
         Annotation GetAnnotation();
         object GetDimension();
+        object GetDimension2(int Index);
+        object GetDisplayData();
         object GetHoleCalloutVariables();
         DisplayDimension GetNext3();
+        bool GetOverride();
         int GetPrimaryPrecision2();
+        int GetPrimaryTolPrecision2();
         string GetText(int WhichText);
+        bool Inspection { get; set; }
         bool IsHoleCallout();
+        bool IsReferenceDim();
         int Type2 { get; }
     }
 }

@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IEdge
     {
+        object GetCurve();
+        object GetCurveParams3();
     }
 }

@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IFace2
     {
+        object GetNextFace();
+        object GetTessTriangles(bool NoConversion);
     }
 }

@@ -3,7 +3,12 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IFeature
     {
+        object GetFirstDisplayDimension();
+        object GetNextDisplayDimension(object DisplayDimension);
+        object GetNextFeature();
+        object GetSpecificFeature2();
         string GetTypeName2();
+        bool IsSuppressed();
         string Name { get; set; }
         bool Select2(bool Append, int Mark);
     }

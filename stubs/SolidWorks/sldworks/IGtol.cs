@@ -3,5 +3,15 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IGtol
     {
+        double Angle { get; }
+        object GetAnnotation();
+        int GetLeaderCount();
+        object GetLeaderInfo();
+        object GetLineAtIndex(int Index);
+        int GetLineCount();
+        string GetTextAtIndex(int Index);
+        int GetTextCount();
+        double GetTextHeightAtIndex(int Index);
+        object GetTextPositionAtIndex(int Index);
     }
 }

@@ -3,5 +3,8 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ILayerMgr
     {
+        int AddLayer(string Name, string Desc, int Color, int Style, int Width);
+        string GetCurrentLayer();
+        object GetLayerList();
     }
 }

@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IMathPoint
     {
+        object ArrayData { get; set; }
+        object MultiplyTransform(MathTransform Transform);
     }
 }

@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IMathUtility
     {
+        object CreatePoint(object ArrayDataIn);
+        object CreateTransform(object ArrayDataIn);
     }
 }

@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IModelView
     {
+        bool EnableGraphicsUpdate { get; set; }
         object GetNext();
     }
 }

@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageBitmap
     {
+        short Height { get; set; }
+        bool SetBitmapByName(string ColorBitmap, string MaskBitmap);
     }
 }

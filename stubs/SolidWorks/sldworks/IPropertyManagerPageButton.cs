@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageButton
     {
+        bool Visible { get; set; }
     }
 }

@@ -4,5 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IPropertyManagerPageCheckbox
     {
         bool Checked { get; set; }
+        void SetLastSeparator();
+        bool SpaceAfter { get; set; }
     }
 }

@@ -4,6 +4,10 @@ namespace SolidWorks.Interop.sldworks
     public interface IPropertyManagerPageCombobox
     {
         void AddItems(object Texts);
+        void Clear();
         short CurrentSelection { get; set; }
+        string EditText { get; set; }
+        string Item(short Index);
+        int Style { get; set; }
     }
 }

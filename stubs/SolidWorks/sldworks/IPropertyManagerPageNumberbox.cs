@@ -3,6 +3,8 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageNumberbox
     {
+        bool SetRange2(int Units, double Minimum, double Maximum, bool Inclusive, double Increment, double fastIncrement, double slowIncrement);
+        string Text { get; set; }
         double Value { get; set; }
     }
 }

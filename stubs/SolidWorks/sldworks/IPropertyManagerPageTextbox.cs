@@ -3,6 +3,10 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageTextbox
     {
+        void SetLastSeparator();
+        bool SpaceAfter { get; set; }
+        int Style { get; set; }
         string Text { get; set; }
+        bool Visible { get; set; }
     }
 }

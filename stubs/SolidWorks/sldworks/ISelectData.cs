@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISelectData
     {
+        object View { get; set; }
     }
 }

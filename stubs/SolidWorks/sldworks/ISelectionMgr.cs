@@ -3,6 +3,9 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISelectionMgr
     {
+        object CreateSelectData();
+        int GetSelectByIdSpecification(object SelectionObject, out string SelectByString, out string ObjectTypeStr, out int Type);
+        object GetSelectedObject3(int AtIndex);
         object GetSelectedObject6(int Index, int Mark);
         int GetSelectedObjectCount2(int Mark);
         View GetSelectedObjectsDrawingView2(int Index, int Mark);

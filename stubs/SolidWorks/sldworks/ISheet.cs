@@ -3,7 +3,11 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISheet
     {
+        object CustomPropertyView { get; set; }
+        string GetDrawingZone(double X, double Y);
         string GetName();
+        object GetProperties();
         int GetSize(ref double Width, ref double Height);
+        object GetViews();
     }
 }

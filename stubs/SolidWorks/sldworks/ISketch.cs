@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISketch
     {
+        object GetSketchBlockInstances();
+        object RelationManager { get; }
     }
 }

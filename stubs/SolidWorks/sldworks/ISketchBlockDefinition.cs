@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISketchBlockDefinition
     {
+        string FileName { get; }
+        object GetInstances();
     }
 }

@@ -3,5 +3,8 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISketchRelation
     {
+        object GetEntities();
+        int GetEntitiesCount();
+        int GetRelationType();
     }
 }

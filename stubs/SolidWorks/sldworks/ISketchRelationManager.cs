@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISketchRelationManager
     {
+        object GetRelations(int Filter);
+        int GetRelationsCount(int Filter);
     }
 }

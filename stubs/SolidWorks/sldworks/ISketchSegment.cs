@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISketchSegment
     {
+        double GetLength();
+        string GetName();
     }
 }

@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IStatusBarPane
     {
+        string Text { get; set; }
     }
 }

@@ -3,5 +3,9 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISwOLEObject
     {
+        object Boundaries { get; }
+        object Clsid { get; }
+        string FileName { get; }
+        bool Select(bool AppendFlag);
     }
 }

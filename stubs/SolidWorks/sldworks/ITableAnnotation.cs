@@ -7,8 +7,10 @@ namespace SolidWorks.Interop.sldworks
         int AnchorType { get; set; }
         int BorderLineWeight { get; set; }
         int ColumnCount { get; }
+        string DisplayedText(int Row, int Column);
         GeneralTableFeature GeneralTableFeature { get; }
         Annotation GetAnnotation();
+        int GetColumnType(int Index);
         int GetHeaderCount();
         int GetHeaderStyle();
         TableAnnotation GetNext();
@@ -19,5 +21,6 @@ namespace SolidWorks.Interop.sldworks
         IndexedProperty<string> Text { get; }
         IndexedProperty3<string> Text2 { get; }
         int TotalRowCount { get; }
+        int Type { get; }
     }
 }

@@ -3,5 +3,8 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ITextFormat
     {
+        double CharHeight { get; set; }
+        int CharHeightInPts { get; set; }
+        string TypeFaceName { get; set; }
     }
 }

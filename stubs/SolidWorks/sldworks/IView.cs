@@ -3,12 +3,40 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IView
     {
+        double Angle { get; set; }
+        object GetBaseView();
+        int GetBreakLineCount2(out int Number);
+        object GetBreakLines();
+        int GetDatumTagCount();
+        object GetDatumTags();
+        int GetDatumTargetSymCount();
+        object GetDatumTargetSyms();
+        object GetDimensionIds3();
+        int GetDisplayDimensionCount();
+        object GetDisplayDimensions();
         object GetFirstDisplayDimension5();
         object GetFirstNote();
         TableAnnotation GetFirstTableAnnotation();
+        int GetGTolCount();
+        object GetGTols();
         string GetName2();
         object GetNextView();
+        object GetNotes();
+        string GetOrientationName();
         object GetOutline();
+        int GetSFSymbolCount();
+        object GetSFSymbols();
+        object GetSketch();
+        object GetTableAnnotations();
+        string GetUniqueName();
+        int GetWeldSymbolCount();
+        object GetWeldSymbols();
+        bool IsBroken();
+        string Name { get; set; }
+        object Position { get; set; }
+        string ReferencedConfiguration { get; set; }
         ModelDoc2 ReferencedDocument { get; }
+        double ScaleDecimal { get; set; }
+        int Type { get; }
     }
 }

@@ -3,5 +3,8 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swAnnotationVisibilityState_e
     {
+        swAnnotationVisibilityUnknown = -1,
+        swAnnotationHidden = 0,
+        swAnnotationVisible = 1,
     }
 }

@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swCommandItemType_e
     {
+        swMenuItem = 1,
+        swToolbarItem = 2,
     }
 }

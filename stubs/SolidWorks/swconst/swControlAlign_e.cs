@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swControlAlign_e
     {
+        swControlAlign_LeftEdge = 1,
+        swControlAlign_Indent = 2,
     }
 }

@@ -3,5 +3,8 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swDatumTargetShape_e
     {
+        swDatumTargetTypeNone = 0,
+        swDatumTargetCircle = 1,
+        swDatumTargetRectangle = 2,
     }
 }

@@ -3,5 +3,8 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swDimensionParamType_e
     {
+        swDimensionParamTypeUnknown = 0,
+        swDimensionParamTypeDoubleLinear = 1,
+        swDimensionParamTypeDoubleAngular = 2,
     }
 }

@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swLineStyles_e
     {
+        swLineCONTINUOUS = 0,
     }
 }

@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swLineWeights_e
     {
+        swLW_NORMAL = 1,
     }
 }

@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swPropMgrPageOptionStyle_e
     {
+        swPropMgrPageOptionStyle_FirstInGroup = 1,
     }
 }

@@ -3,5 +3,8 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swPropertyManagerPageCloseReasons_e
     {
+        swPropertyManagerPageClose_UnknownReason = 0,
+        swPropertyManagerPageClose_Okay = 1,
+        swPropertyManagerPageClose_Cancel = 2,
     }
 }

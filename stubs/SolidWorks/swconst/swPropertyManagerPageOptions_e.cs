@@ -3,5 +3,8 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swPropertyManagerPageOptions_e
     {
+        swPropertyManagerOptions_OkayButton = 1,
+        swPropertyManagerOptions_CancelButton = 2,
+        swPropertyManagerOptions_LockedPage = 4,
     }
 }

@@ -4,6 +4,9 @@ namespace SolidWorks.Interop.swconst
     public enum swSelectType_e
     {
         swSelNOTHING = 0,
+        swSelEDGES = 1,
+        swSelSKETCHSEGS = 9,
+        swSelDRAWINGVIEWS = 12,
         swSelGTOLS = 13,
         swSelDIMENSIONS = 14,
         swSelNOTES = 15,
@@ -12,5 +15,12 @@ namespace SolidWorks.Interop.swconst
         swSelDATUMTAGS = 36,
         swSelWELDS = 38,
         swSelDTMTARGS = 40,
+        swSelOLEITEMS = 48,
+        swSelCUSTOMSYMBOLS = 60,
+        swSelCTHREADS = 71,
+        swSelBLOCKINST = 93,
+        swSelHOLETABLEAXES = 98,
+        swSelANNOTATIONTABLES = 99,
+        swSelSUBSKETCHINST = 114,
     }
 }

@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swSketchRelationFilterType_e
     {
+        swAll = 0,
     }
 }

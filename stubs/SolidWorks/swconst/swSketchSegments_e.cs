@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swSketchSegments_e
     {
+        swSketchLINE = 0,
+        swSketchARC = 1,
     }
 }

@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swTableAnnotationType_e
     {
+        swTableAnnotation_HoleChart = 1,
     }
 }

@@ -3,6 +3,11 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swUserPreferenceIntegerValue_e
     {
+        swUnitsAngular = 26,
+        swDetailingLinearDimPrecision = 29,
+        swDetailingLinearTolPrecision = 30,
+        swDetailingAngularDimPrecision = 31,
+        swDetailingAngularTolPrecision = 32,
         swSystemColorsViewportBackground = 99,
     }
 }

@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swUserPreferenceOption_e
     {
+        swDetailingNoOptionSpecified = 0,
     }
 }

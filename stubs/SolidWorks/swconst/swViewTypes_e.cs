@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swViewTypes_e
     {
+        swDrawingSectionView = 2,
     }
 }

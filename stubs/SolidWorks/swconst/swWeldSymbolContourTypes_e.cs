@@ -3,5 +3,9 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swWeldSymbolContourTypes_e
     {
+        swWeldContourNone = 0,
+        swWeldContourFlat = 1,
+        swWeldContourConvex = 2,
+        swWeldContourConcave = 3,
     }
 }

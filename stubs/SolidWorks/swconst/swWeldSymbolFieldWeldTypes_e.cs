@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swWeldSymbolFieldWeldTypes_e
     {
+        swFieldWeld = 1,
+        swFlushWeld = 2,
     }
 }

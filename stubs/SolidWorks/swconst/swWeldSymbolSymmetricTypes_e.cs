@@ -3,5 +3,8 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swWeldSymbolSymmetricTypes_e
     {
+        swWeldSymmetricNone = 0,
+        swWeldSymmetric = 1,
+        swWeldSymmetricAllAround = 2,
     }
 }
