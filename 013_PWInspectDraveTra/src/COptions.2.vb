@@ -84,11 +84,11 @@ Partial Public Class COptions
     Public Sub readsettings(Optional ByVal INIFilename As String = "")
         ' Registry values load first, so a found INI file overrides them. A missing INI file is
         ' skipped without notice.
-        GetRegOptions()
+        GetReg()
 
         If Not String.IsNullOrEmpty(INIFilename) Then
             If IO.File.Exists(INIFilename) = True Then
-                GetIniOptions(INIFilename)
+                LoadOptionsFromUserFile(INIFilename)
             End If
         End If
     End Sub
