@@ -508,9 +508,9 @@ Namespace PWInspect
                 If String.IsNullOrEmpty(tmp) Then tmp = "False"
                 ' Only "False" disables this; any other nonempty text enables it.
                 If tmp = "False" Then
-                    OptFindElementsInSelection = False
+                    OptProcessViews = False
                 Else
-                    OptFindElementsInSelection = True
+                    OptProcessViews = True
                 End If
 
                 'Explorer.

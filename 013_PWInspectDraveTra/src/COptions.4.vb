@@ -830,7 +830,7 @@ Partial Public Class COptions
                 Catch
                 End Try
             End If
-            Selected = CBool(keyval)
+            OptProcessViews = CBool(keyval)
 
             key.Close()
 

@@ -57,17 +57,17 @@ Public Class DialogBLOCKFormat
     End Sub
 
     Private Sub addBUTBLOCKTEXT(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BLOCKTEXT.Click
-        SwitchAndAddButtontext(m_activeTB, "#TEXT#")
+        InsertSymbolInText(m_activeTB, "#TEXT#")
 
     End Sub
 
     Private Sub addTABULATOR(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Tabulator.Click
-        SwitchAndAddButtontext(m_activeTB, "[#]")
+        InsertSymbolInText(m_activeTB, "[#]")
 
     End Sub
 
     Private Sub addNEUZEILE(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles neueZeile.Click
-        SwitchAndAddButtontext(m_activeTB, "<#>")
+        InsertSymbolInText(m_activeTB, "<#>")
 
     End Sub
 
@@ -100,58 +100,58 @@ Public Class DialogBLOCKFormat
     End Sub
 
     Private Sub addBLOCKPATH(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BLOCKPATH.Click
-        SwitchAndAddButtontext(m_activeTB, "{PATH}")
+        InsertSymbolInText(m_activeTB, "{PATH}")
 
     End Sub
 
     Private Sub addBLOCKNAME(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BLOCKNAME.Click
-        SwitchAndAddButtontext(m_activeTB, "{NAME}")
+        InsertSymbolInText(m_activeTB, "{NAME}")
 
     End Sub
 
     Private Sub addBLOCKNAMEINTERNAL(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BLOCKNAMEINTERNAL.Click
-        SwitchAndAddButtontext(m_activeTB, "{NAMEINTERNAL}")
+        InsertSymbolInText(m_activeTB, "{NAMEINTERNAL}")
 
     End Sub
 
     Private Sub addBlattName(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BlattName.Click
-        SwitchAndAddButtontext(m_activeTB, "{BLATTNAME}")
+        InsertSymbolInText(m_activeTB, "{BLATTNAME}")
 
     End Sub
 
     Private Sub TextBox3_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox3.MouseClick
         ' sender is an Object, so SelectionStart is resolved by late binding at run time.
-        StoreCursorPosition(CInt(sender.SelectionStart))
+        SetTextCursorPosition(CInt(sender.SelectionStart))
 
     End Sub
 
     Private Sub TextBox3_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox3.MouseDoubleClick
-        SelectWordAtCursor(sender)
+        MarkText(sender)
 
     End Sub
 
     Private Sub TextBox2_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox2.MouseClick
-        StoreCursorPosition(CInt(sender.SelectionStart))
+        SetTextCursorPosition(CInt(sender.SelectionStart))
 
     End Sub
 
     Private Sub TextBox2_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox2.MouseDoubleClick
-        SelectWordAtCursor(sender)
+        MarkText(sender)
 
     End Sub
 
     Private Sub TextBox1_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox1.MouseClick
-        StoreCursorPosition(CInt(sender.SelectionStart))
+        SetTextCursorPosition(CInt(sender.SelectionStart))
 
     End Sub
 
     Private Sub TextBox1_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox1.MouseDoubleClick
-        SelectWordAtCursor(sender)
+        MarkText(sender)
 
     End Sub
 
     Private Sub addVIEWNAME(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewName.Click
-        SwitchAndAddButtontext(m_activeTB, "{VIEWNAME}")
+        InsertSymbolInText(m_activeTB, "{VIEWNAME}")
 
     End Sub
 End Class

@@ -75,23 +75,23 @@ Public Class DialogDATUMTARGETFormat
 
     Private Sub DATUMTEXT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DATUMTEXT.Click
         ' Each placeholder has the form "§Name;" and is inserted into the last focused box.
-        insertatcursorpos(Me.actTextBox, "§ModellTEXT;")
+        InsertSymbolInText(Me.actTextBox, "§ModellTEXT;")
     End Sub
     Private Sub DATUMNAME_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DATUMNAME.Click
-        insertatcursorpos(Me.actTextBox, "§ModellName;")
+        InsertSymbolInText(Me.actTextBox, "§ModellName;")
     End Sub
 
     Private Sub Tabulator_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Tabulator.Click
-        insertatcursorpos(Me.actTextBox, vbTab)
+        InsertSymbolInText(Me.actTextBox, vbTab)
     End Sub
 
     Private Sub neueZeile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles neueZeile.Click
-        insertatcursorpos(Me.actTextBox, vbCrLf)
+        InsertSymbolInText(Me.actTextBox, vbCrLf)
     End Sub
 
 
     Private Sub BlattName_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles BlattName.Click
-        insertatcursorpos(Me.actTextBox, "§SheetID;")
+        InsertSymbolInText(Me.actTextBox, "§SheetID;")
     End Sub
 
     ''' <summary>
@@ -119,47 +119,47 @@ Public Class DialogDATUMTARGETFormat
     End Sub
 
     Private Sub TextBox1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox1.MouseClick
-        textboxclick(sender.Focused)
+        SetTextCursorPosition(sender.SelectionStart)
     End Sub
 
     Private Sub TextBox1_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox1.MouseDoubleClick
-        textboxdoubleclick(sender)
+        MarkText(sender)
     End Sub
     Private Sub TextBox2_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox2.MouseClick
-        textboxclick(sender.Focused)
+        SetTextCursorPosition(sender.SelectionStart)
     End Sub
     Private Sub TextBox2_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox2.MouseDoubleClick
-        textboxdoubleclick(sender)
+        MarkText(sender)
     End Sub
     Private Sub TextBox3_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox3.MouseClick
-        textboxclick(sender.Focused)
+        SetTextCursorPosition(sender.SelectionStart)
     End Sub
     Private Sub TextBox3_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox3.MouseDoubleClick
-        textboxdoubleclick(sender)
+        MarkText(sender)
     End Sub
 
     Private Sub ViewName_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ViewName.Click
-        insertatcursorpos(Me.actTextBox, "§ViewName;")
+        InsertSymbolInText(Me.actTextBox, "§ViewName;")
     End Sub
 
     Private Sub DATUMTARGETFIRSTREF_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DATUMTARGETFIRSTREF.Click
-        insertatcursorpos(Me.actTextBox, "§DATUMTARGETFIRSTREF;")
+        InsertSymbolInText(Me.actTextBox, "§DATUMTARGETFIRSTREF;")
     End Sub
 
     Private Sub DATUMTARGETSECONDREF_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DATUMTARGETSECONDREF.Click
-        insertatcursorpos(Me.actTextBox, "§DATUMTARGETSECONDREF;")
+        InsertSymbolInText(Me.actTextBox, "§DATUMTARGETSECONDREF;")
     End Sub
 
     Private Sub DATUMTARGETTHIRDREF_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DATUMTARGETTHIRDREF.Click
-        insertatcursorpos(Me.actTextBox, "§DATUMTARGETTHIRDREF;")
+        InsertSymbolInText(Me.actTextBox, "§DATUMTARGETTHIRDREF;")
     End Sub
 
     Private Sub DATUMTARGETAREASIZE_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DATUMTARGETAREASIZE.Click
-        insertatcursorpos(Me.actTextBox, "§DATUMTARGETAREASIZE;")
+        InsertSymbolInText(Me.actTextBox, "§DATUMTARGETAREASIZE;")
     End Sub
 
     Private Sub DATUMTARGETAREASHAPE_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DATUMTARGETAREASHAPE.Click
-        insertatcursorpos(Me.actTextBox, "§DATUMTARGETAREASHAPE;")
+        InsertSymbolInText(Me.actTextBox, "§DATUMTARGETAREASHAPE;")
     End Sub
 
 End Class

@@ -70,71 +70,71 @@ Public Class DialogDIMFormat
 	End Sub
 
 	Private Sub DIMText_Click(sender As Object, e As EventArgs) Handles DIMText.Click
-		InsertText2DimText(objControl, "@DIMTEXT")
+		InsertSymbolInText(objControl, "@DIMTEXT")
 	End Sub
 
 	Private Sub DIMName_Click(sender As Object, e As EventArgs) Handles DIMName.Click
-		InsertText2DimText(objControl, "@DIMNAME")
+		InsertSymbolInText(objControl, "@DIMNAME")
 	End Sub
 
 	Private Sub Nennwert_Click(sender As Object, e As EventArgs) Handles Nennwert.Click
-		InsertText2DimText(objControl, "@NENNWERT")
+		InsertSymbolInText(objControl, "@NENNWERT")
 	End Sub
 
 	Private Sub MIDVAL_Click(sender As Object, e As EventArgs) Handles MIDVAL.Click
-		InsertText2DimText(objControl, "@MIDVAL")
+		InsertSymbolInText(objControl, "@MIDVAL")
 	End Sub
 
 	Private Sub MinTol_Click(sender As Object, e As EventArgs) Handles MinTol.Click
-		InsertText2DimText(objControl, "@MINTOL")
+		InsertSymbolInText(objControl, "@MINTOL")
 	End Sub
 
 	Private Sub MaxTOL_Click(sender As Object, e As EventArgs) Handles MaxTOL.Click
-		InsertText2DimText(objControl, "@MAXTOL")
+		InsertSymbolInText(objControl, "@MAXTOL")
 	End Sub
 
 	Private Sub ABSMIN_Click(sender As Object, e As EventArgs) Handles ABSMIN.Click
-		InsertText2DimText(objControl, "@ABSMIN")
+		InsertSymbolInText(objControl, "@ABSMIN")
 	End Sub
 
 	Private Sub ABSMAX_Click(sender As Object, e As EventArgs) Handles ABSMAX.Click
-		InsertText2DimText(objControl, "@ABSMAX")
+		InsertSymbolInText(objControl, "@ABSMAX")
 	End Sub
 
 	Private Sub FIT_Click(sender As Object, e As EventArgs) Handles FIT.Click
-		InsertText2DimText(objControl, "@FIT")
+		InsertSymbolInText(objControl, "@FIT")
 	End Sub
 
 	Private Sub HOLEFIT_Click(sender As Object, e As EventArgs) Handles HOLEFIT.Click
-		InsertText2DimText(objControl, "@HOLEFIT")
+		InsertSymbolInText(objControl, "@HOLEFIT")
 	End Sub
 
 	Private Sub SHAFTFIT_Click(sender As Object, e As EventArgs) Handles SHAFTFIT.Click
-		InsertText2DimText(objControl, "@SHAFTFIT")
+		InsertSymbolInText(objControl, "@SHAFTFIT")
 	End Sub
 
 	Private Sub TOLTEXT_Click(sender As Object, e As EventArgs) Handles TOLTEXT.Click
-		InsertText2DimText(objControl, "@TOLTEXT")
+		InsertSymbolInText(objControl, "@TOLTEXT")
 	End Sub
 
 	Private Sub GENTOL_Click(sender As Object, e As EventArgs) Handles GENTOL.Click
-		InsertText2DimText(objControl, "@GENTOL")
+		InsertSymbolInText(objControl, "@GENTOL")
 	End Sub
 
 	Private Sub TOLCLAS_Click(sender As Object, e As EventArgs) Handles TOLCLASS.Click
-		InsertText2DimText(objControl, "@TOLCLA")
+		InsertSymbolInText(objControl, "@TOLCLA")
 	End Sub
 
 	Private Sub Tabulator_Click(sender As Object, e As EventArgs) Handles Tabulator.Click
-		InsertText2DimText(objControl, "@TAB")
+		InsertSymbolInText(objControl, "@TAB")
 	End Sub
 
 	Private Sub neueZeile_Click(sender As Object, e As EventArgs) Handles neueZeile.Click
-		InsertText2DimText(objControl, "@LF")
+		InsertSymbolInText(objControl, "@LF")
 	End Sub
 
 	Private Sub BlattName_Click(sender As Object, e As EventArgs) Handles BlattName.Click
-		InsertText2DimText(objControl, "@BLATTNAME")
+		InsertSymbolInText(objControl, "@BLATTNAME")
 	End Sub
 
 	''' <summary>
@@ -149,11 +149,11 @@ Public Class DialogDIMFormat
 	End Sub
 
 	Private Sub TextBox1_MouseClick(sender As Object, e As MouseEventArgs) Handles TextBox1.MouseClick
-		MouseSelectText(sender.Text())
+		SetTextCursorPosition(sender.SelectionStart)
 	End Sub
 
 	Private Sub TextBox1_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles TextBox1.MouseDoubleClick
-		MouseDoubleClickSelectText(sender)
+		MarkText(sender)
 	End Sub
 	Private Sub TextBox2_GotFocus(sender As Object, e As EventArgs) Handles TextBox2.GotFocus
 		TextBox1.BackColor = Drawing.Color.White
@@ -163,11 +163,11 @@ Public Class DialogDIMFormat
 	End Sub
 
 	Private Sub TextBox2_MouseClick(sender As Object, e As MouseEventArgs) Handles TextBox2.MouseClick
-		MouseSelectText(sender.Text())
+		SetTextCursorPosition(sender.SelectionStart)
 	End Sub
 
 	Private Sub TextBox2_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles TextBox2.MouseDoubleClick
-		MouseDoubleClickSelectText(sender)
+		MarkText(sender)
 	End Sub
 	Private Sub TextBox3_GotFocus(sender As Object, e As EventArgs) Handles TextBox3.GotFocus
 		TextBox1.BackColor = Drawing.Color.White
@@ -177,15 +177,15 @@ Public Class DialogDIMFormat
 	End Sub
 
 	Private Sub TextBox3_MouseClick(sender As Object, e As MouseEventArgs) Handles TextBox3.MouseClick
-		MouseSelectText(sender.Text())
+		SetTextCursorPosition(sender.SelectionStart)
 	End Sub
 
 	Private Sub TextBox3_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles TextBox3.MouseDoubleClick
-		MouseDoubleClickSelectText(sender)
+		MarkText(sender)
 	End Sub
 
 	Private Sub ViewName_Click(sender As Object, e As EventArgs) Handles ViewName.Click
-		InsertText2DimText(objControl, "@VIEWNAME")
+		InsertSymbolInText(objControl, "@VIEWNAME")
 	End Sub
 
 End Class

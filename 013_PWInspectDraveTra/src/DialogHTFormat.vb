@@ -59,25 +59,25 @@ Partial Public Class DialogHTFormat
     ''' last had focus, as held in scursor.
     ''' </summary>
     Private Sub HTLABEL_Click(sender As Object, e As EventArgs) Handles HTLABEL.Click
-        settext(scursor, PWFunctions.LMOD_LABEL)
+        InsertSymbolInText(scursor, PWFunctions.LMOD_LABEL)
     End Sub
     Private Sub HTSIZE_Click(sender As Object, e As EventArgs) Handles HTSIZE.Click
-        settext(scursor, PWFunctions.LMOD_TEXTSIZE)
+        InsertSymbolInText(scursor, PWFunctions.LMOD_TEXTSIZE)
     End Sub
     Private Sub HTPOSX_Click(sender As Object, e As EventArgs) Handles HTPOSX.Click
-        settext(scursor, PWFunctions.LMOD_POSX)
+        InsertSymbolInText(scursor, PWFunctions.LMOD_POSX)
     End Sub
     Private Sub HTPOSY_Click(sender As Object, e As EventArgs) Handles HTPOSY.Click
-        settext(scursor, PWFunctions.LMOD_POSY)
+        InsertSymbolInText(scursor, PWFunctions.LMOD_POSY)
     End Sub
     Private Sub Tabulator_Click(sender As Object, e As EventArgs) Handles Tabulator.Click
-        settext(scursor, PWFunctions.LMOD_TAB)
+        InsertSymbolInText(scursor, PWFunctions.LMOD_TAB)
     End Sub
     Private Sub neueZeile_Click(sender As Object, e As EventArgs) Handles neueZeile.Click
-        settext(scursor, PWFunctions.LMOD_NEWROW)
+        InsertSymbolInText(scursor, PWFunctions.LMOD_NEWROW)
     End Sub
     Private Sub BlattName_Click(sender As Object, e As EventArgs) Handles BlattName.Click
-        settext(scursor, PWFunctions.LMOD_COLUMNNAME)
+        InsertSymbolInText(scursor, PWFunctions.LMOD_COLUMNNAME)
     End Sub
     ''' <summary>
     ''' Only one box is highlighted at a time, and it is the box that scursor points to.
@@ -105,34 +105,34 @@ Partial Public Class DialogHTFormat
     ''' SelectionStart is read late-bound from sender, which is the clicked text box.
     ''' </summary>
     Private Sub TextBox3_MouseClick(sender As Object, e As MouseEventArgs) Handles TextBox3.MouseClick
-        moveposition(sender.SelectionStart)
+        SetTextCursorPosition(sender.SelectionStart)
     End Sub
 
     Private Sub TextBox3_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles TextBox3.MouseDoubleClick
-        doMarkText(sender)
+        MarkText(sender)
     End Sub
 
 
     Private Sub TextBox2_MouseClick(sender As Object, e As MouseEventArgs) Handles TextBox2.MouseClick
-        moveposition(sender.SelectionStart)
+        SetTextCursorPosition(sender.SelectionStart)
     End Sub
 
     Private Sub TextBox2_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles TextBox2.MouseDoubleClick
-        doMarkText(sender)
+        MarkText(sender)
     End Sub
 
 
     Private Sub TextBox1_MouseClick(sender As Object, e As MouseEventArgs) Handles TextBox1.MouseClick
-        moveposition(sender.SelectionStart)
+        SetTextCursorPosition(sender.SelectionStart)
     End Sub
 
     Private Sub TextBox1_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles TextBox1.MouseDoubleClick
-        doMarkText(sender)
+        MarkText(sender)
     End Sub
 
 
     Private Sub ViewName_Click(sender As Object, e As EventArgs) Handles ViewName.Click
-        settext(scursor, PWFunctions.LMOD_VIEWNAME)
+        InsertSymbolInText(scursor, PWFunctions.LMOD_VIEWNAME)
     End Sub
 End Class
 End Namespace

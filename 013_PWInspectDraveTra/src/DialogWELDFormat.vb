@@ -80,23 +80,23 @@ Public Class DialogWELDFormat
     End Sub
 
     Private Sub WELDTEXT_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles WELDTEXT.Click
-        AddTextToForm(ThisTextBoxControl, "@")
+        InsertSymbolInText(ThisTextBoxControl, "@")
     End Sub
 
     Private Sub WELDNAME_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles WELDNAME.Click
-        AddTextToForm(ThisTextBoxControl, "!")
+        InsertSymbolInText(ThisTextBoxControl, "!")
     End Sub
 
     Private Sub Tabulator_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Tabulator.Click
-        AddTextToForm(ThisTextBoxControl, ControlChars.Tab)
+        InsertSymbolInText(ThisTextBoxControl, ControlChars.Tab)
     End Sub
 
     Private Sub neueZeile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles neueZeile.Click
-        AddTextToForm(ThisTextBoxControl, ControlChars.NewLine)
+        InsertSymbolInText(ThisTextBoxControl, ControlChars.NewLine)
     End Sub
 
     Private Sub BlattName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BlattName.Click
-        AddTextToForm(ThisTextBoxControl, "?")
+        InsertSymbolInText(ThisTextBoxControl, "?")
     End Sub
 
     ''' <summary>
@@ -125,70 +125,70 @@ Public Class DialogWELDFormat
     End Sub
 
     Private Sub TextBox3_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox3.MouseClick
-        TextBox2_MouseClick(e.Button)
+        SetTextCursorPosition(sender.SelectionStart)
     End Sub
 
     Private Sub TextBox3_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox3.MouseDoubleClick
-        TextBox_MouseDoubleClick(sender)
+        MarkText(sender)
     End Sub
 
     Private Sub TextBox2_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox2.MouseClick
-        TextBox2_MouseClick(e.Button)
+        SetTextCursorPosition(sender.SelectionStart)
     End Sub
 
     Private Sub TextBox2_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox2.MouseDoubleClick
-        TextBox_MouseDoubleClick(sender)
+        MarkText(sender)
     End Sub
 
 
     Private Sub TextBox1_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox1.MouseClick
-        TextBox2_MouseClick(e.Button)
+        SetTextCursorPosition(sender.SelectionStart)
     End Sub
 
     Private Sub TextBox1_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox1.MouseDoubleClick
-        TextBox_MouseDoubleClick(sender)
+        MarkText(sender)
     End Sub
 
     Private Sub ViewName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewName.Click
-        AddTextToForm(ThisTextBoxControl, "#")
+        InsertSymbolInText(ThisTextBoxControl, "#")
     End Sub
 
     Private Sub WELDRightTextAbove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WELDRightTextAbove.Click
         ' The "&" is not an escape in a VB string, so the inserted code starts with two
         ' ampersands.
-        AddTextToForm(ThisTextBoxControl, "&&WeldTextRightAbove")
+        InsertSymbolInText(ThisTextBoxControl, "&&WeldTextRightAbove")
     End Sub
 
     Private Sub WELDLeftTextAbove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WELDLeftTextAbove.Click
-        AddTextToForm(ThisTextBoxControl, "&&WeldTextLeftAbove")
+        InsertSymbolInText(ThisTextBoxControl, "&&WeldTextLeftAbove")
     End Sub
 
     Private Sub WELDLeftTextBelow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WELDLeftTextBelow.Click
-        AddTextToForm(ThisTextBoxControl, "&&WeldTextLeftBelow")
+        InsertSymbolInText(ThisTextBoxControl, "&&WeldTextLeftBelow")
     End Sub
 
     Private Sub WELDRightTextBelow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WELDRightTextBelow.Click
-        AddTextToForm(ThisTextBoxControl, "&&WeldTextRightBelow")
+        InsertSymbolInText(ThisTextBoxControl, "&&WeldTextRightBelow")
     End Sub
 
     Private Sub WELDProcessText_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WELDProcessText.Click
-        AddTextToForm(ThisTextBoxControl, "&&WeldTextProcess")
+        InsertSymbolInText(ThisTextBoxControl, "&&WeldTextProcess")
     End Sub
 
     Private Sub WELDStaggerTextAbove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WELDStaggerTextAbove.Click
-        AddTextToForm(ThisTextBoxControl, "&&WeldTextStaggerAbove")
+        InsertSymbolInText(ThisTextBoxControl, "&&WeldTextStaggerAbove")
     End Sub
 
     Private Sub WELDStaggerTextBelow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WELDStaggerTextBelow.Click
-        AddTextToForm(ThisTextBoxControl, "&&WeldTextStaggerBelow")
+        InsertSymbolInText(ThisTextBoxControl, "&&WeldTextStaggerBelow")
     End Sub
 
     Private Sub WELDContourAbove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WELDContourAbove.Click
-        AddTextToForm(ThisTextBoxControl, "&&WeldSymbolContourAbove")
+        InsertSymbolInText(ThisTextBoxControl, "&&WeldSymbolContourAbove")
     End Sub
 
     Private Sub WELDContourBelow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WELDContourBelow.Click
-        AddTextToForm(ThisTextBoxControl, "&&WeldSymbolContourBelow")
+        InsertSymbolInText(ThisTextBoxControl, "&&WeldSymbolContourBelow")
     End Sub
 
 End Class

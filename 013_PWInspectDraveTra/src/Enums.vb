@@ -63,8 +63,9 @@ Namespace GeneralToleranceTables
         ANGLE = 3
     End Enum
 
-    Public Enum DimItemUnit
-        mm = 0
-        degree = 1
-    End Enum
+    ''' <summary>Unit texts of a dimension.</summary>
+    Public Class DimItemUnit
+        Public Const mm As String = "mm"
+        Public Const degree As String = "°"
+    End Class
 End Namespace

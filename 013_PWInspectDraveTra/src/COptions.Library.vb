@@ -1,0 +1,19 @@
+Namespace PWInspect
+    Partial Public Class COptions
+        ''' <summary>How the INI options store True and False.</summary>
+        Private Const cBITo As String = "1"
+        Private Const cBIToF As String = "0"
+
+        Private Function LoadINIFile(ByVal path As String) As Boolean
+            Return m_DraveTraLibrary.LoadINIFile(path)
+        End Function
+
+        Private Function GetINIFileEntryValue(ByVal section As String, ByVal key As String) As String
+            Return m_DraveTraLibrary.GetINIFileEntryValue(section, key)
+        End Function
+
+        Private Function GetDataPath(ByVal key As String, ByRef path As String) As Boolean
+            Return m_DraveTraLibrary.GetDataPath(key, path)
+        End Function
+    End Class
+End Namespace
