@@ -4,6 +4,13 @@ Namespace PWInspect
         Private Const cBITo As String = "1"
         Private Const cBIToF As String = "0"
 
+        ''' <summary>Values of OptAllSheets: the active sheet, all sheets in one plan, a plan per sheet.</summary>
+        Public Enum SPBOptEnum
+            ActiveSheet = 0
+            SingleInspectionplan = 1
+            SeveralInspectionplans = 2
+        End Enum
+
         Private Function LoadINIFile(ByVal path As String) As Boolean
             Return m_DraveTraLibrary.LoadINIFile(path)
         End Function

@@ -28,8 +28,8 @@ Namespace PWInspect
 
     ''' <summary>How the symbols of all sheets go into inspection plans.</summary>
     Public Enum ALLSHEETSTYPE
-        ALL_SHEETS_SINGLE_INSPECTIONPLAN = 0
-        ALL_SHEETS_SEVERAL_INSPECTIONPLANS = 1
+        ALL_SHEETS_SINGLE_INSPECTIONPLAN = 1
+        ALL_SHEETS_SEVERAL_INSPECTIONPLANS = 2
     End Enum
 
     ''' <summary>Numbering order of the symbols: none, clockwise, by rows.</summary>

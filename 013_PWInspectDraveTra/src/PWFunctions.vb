@@ -359,4 +359,32 @@ Namespace PWInspect
         Roughnessvalue2 = 8
         Roughnessvalue3 = 9
     End Enum
+    ''' <summary>
+    ''' The same attribute names, select types and texts as reached from the kernel's other
+    ''' variant (block attributes = Cnames, select types = SELECT_OPTION_*).
+    ''' </summary>
+    Public Class Constants
+        Public Const annattnomindex As String = Cnames.Index
+        Public Const annattnomformat As String = Cnames.BlockFormat
+        Public Const annattnomtestmethod As String = Cnames.BlockTestMethod
+        Public Const annattchartext As String = Cnames.BlockText
+        Public Const annattcharttoltext As String = Cnames.BlockTolText
+        Public Const annattcharttoltype As String = Cnames.BlockTolType
+        Public Const annattgentol As String = Cnames.BlockGenTol
+        Public Const annattgentolclass As String = Cnames.BlockGenTolClass
+        Public Const swsnoteforpw As String = SELECT_OPTION_TEXT
+        Public Const swsgtolforpw As String = SELECT_OPTION_GTOL
+        Public Const swsSurfaceFinishSymbolforpw As String = SELECT_OPTION_SYMBOLTYPE1
+        Public Const swsdatumtargetforpw As String = SELECT_OPTION_DATUMTARGET
+        Public Const swsweldsymbolforpw As String = "WELD"
+        Public Const DimPrefix As String = INSP_BLOCKNAME_PREFIX
+        Public Const NoteNameSep As String = DESCRIPTION_MARK
+        Public Const txtnonflat As String = " (non-flat)"
+        Public Shared ReadOnly Property MSGTXTINVALIDINDEX As String = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.MSGTXTINVALIDINDEX
+        Public Shared ReadOnly Property TXTNOM As String = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.TXTNOM
+        Public Shared ReadOnly Property TXTTEXT As String = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.TXTTEXT
+        Public Shared ReadOnly Property TXTTEXT2 As String = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.TXTTEXT2
+        Public Shared ReadOnly Property TXTTOL As String = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.TXTTOL
+        Public Shared ReadOnly Property TXTTOL2 As String = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.TXTTOL2
+    End Class
 End Namespace

@@ -108,7 +108,7 @@ Namespace PWInspect
             Dim iCmdItem10 As Integer
             Dim iCmdItem11 As Integer
             Dim title As String = PRUEFPLAN
-            Dim hint As String = TOOLTIP
+            Dim hint As String = VersionEA.TOOLTIP
             ' These values are swDocumentTypes_e: none, part, assembly, drawing. Tabs and the help
             ' and info menu items are added once per document type, and RemoveCommandMgr loops
             ' over the same four values.

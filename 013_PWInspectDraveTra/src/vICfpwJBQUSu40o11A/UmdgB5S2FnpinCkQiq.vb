@@ -1,0 +1,81 @@
+Imports System
+
+Namespace Global.vICfpwJBQUSu40o11A
+    ''' <summary>
+    ''' Resources the callers ask for that the generated class lacks; they are held under their
+    ''' own names in the same resource file.
+    ''' </summary>
+    Partial Friend Class UmdgB5S2FnpinCkQiq
+        Friend Shared ReadOnly Property BetaPostfix() As String
+            Get
+                Return ResourceManager.GetString("BetaPostfix", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property CM() As String
+            Get
+                Return ResourceManager.GetString("CM", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property HYPEN() As String
+            Get
+                Return ResourceManager.GetString("HYPEN", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property [IN]() As String
+            Get
+                Return ResourceManager.GetString("IN", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property PMCTRLBUTTONSVIEWFIELDTEXT() As String
+            Get
+                Return ResourceManager.GetString("PMCTRLBUTTONSVIEWFIELDTEXT", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property PMPPAGECAPTION() As String
+            Get
+                Return ResourceManager.GetString("PMPPAGECAPTION", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property PMP_TITLE() As String
+            Get
+                Return ResourceManager.GetString("PMP_TITLE", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ST() As String
+            Get
+                Return ResourceManager.GetString("ST", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property TOLCLASS_EXTENTION() As String
+            Get
+                Return ResourceManager.GetString("TOLCLASS_EXTENTION", resourceCulture)
+            End Get
+        End Property
+
+        ' Names of embedded bitmaps (BitmapHandler.CreateFileFromResourceBitmap)
+        Friend Const BMA2Image As String = "PWInspect.BMA2Image.bmp"
+        Friend Const GroupDim As String = "PWInspect.GroupDim.bmp"
+        Friend Const GroupGTOL As String = "PWInspect.GroupGTOL.bmp"
+        Friend Const PSFORM1 As String = "PWInspect.PSFORM1.bmp"
+        Friend Const PSFORM2 As String = "PWInspect.PSFORM2.bmp"
+        Friend Const PSFORM3 As String = "PWInspect.PSFORM3.bmp"
+        Friend Const PSFORM4 As String = "PWInspect.PSFORM4.bmp"
+        Friend Const PSFORM5 As String = "PWInspect.PSFORM5.bmp"
+        Friend Const PSFORM6 As String = "PWInspect.PSFORM6.bmp"
+    End Class
+End Namespace
+
+Namespace My
+    ''' <summary>My.Resources is the add-in's one resource class.</summary>
+    Friend Class Resources
+        Inherits Global.vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq
+    End Class
+End Namespace
