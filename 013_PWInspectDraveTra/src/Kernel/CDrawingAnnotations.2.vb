@@ -10,8 +10,6 @@ Partial Public Class CDrawingAnnotations
     ''' m_process supplies item details and the Silent and CancelAsk state. m_data receives every
     ''' added feature.
     ''' </summary>
-    Private m_process As CProcessDocument
-    Private m_data As CColumnData
 
     ' Verarbeitung OLEs
     Private Sub AddOLEViewCOMOLE(ByVal swModel As DrawingDoc, ByVal bOleOnly As Boolean, ByVal sDrawnumber As String, _
@@ -44,10 +42,10 @@ Partial Public Class CDrawingAnnotations
             If swModelDoc2.Extension.GetOLEObjectCount(1) <> 0 Then
                 oOLEObjects = swModelDoc2.Extension.GetOLEObjects(1)
                 If Not IsNothing(oOLEObjects) Then
-                    oOLEObject = New COLEItem(GetSettings().OptOLEFormat)
+                    oOLEObject = New COLEItem(Options().OptOLEFormat)
                     For iCount = 0 To UBound(oOLEObjects)
                         swAnno = oOLEObjects(iCount)
-                        m_process.GetOLEInfo(sDrawnumber, sRev, swAnno, oOLEObject)
+                        m_oParent.GetOLEInfo(sDrawnumber, sRev, swAnno, oOLEObject)
 
                         ' An object whose first boundary point lies within 0.1 of the right sheet
                         ' edge and below 0.08 counts as title-block content and is skipped. Both
@@ -64,8 +62,8 @@ Partial Public Class CDrawingAnnotations
                             ' The align offsets are scaled by 1/1000 before being applied to sheet
                             ' coordinates. An X offset of 5 moves the point 0.005 left, and a Y
                             ' offset of 5 moves it 0.005 up.
-                            dPosX = dOleX - GetSettings().OptAlignXOffset / 1000
-                            dPosY = dOleY + GetSettings().OptAlignYOffset / 1000
+                            dPosX = dOleX - Options().OptAlignXOffset / 1000
+                            dPosY = dOleY + Options().OptAlignYOffset / 1000
                             dBdr = 0
 
                             ' The name comes from the loop index minus one, so the object at index
@@ -79,7 +77,7 @@ Partial Public Class CDrawingAnnotations
                             ' An object inside a sketch block keeps the index stored on the block.
                             ' Free objects are added only when bOleOnly is set, and they get the
                             ' next number.
-                            If Not IsOLEInSB(sDrawnumber, sAName, swSBInst) Then
+                            If Not FindInspectionBlock(sDrawnumber, sAName, swSBInst) Then
                                 If bOleOnly Then
                                     sDrZone = DirectCast(swModel.GetCurrentSheet, Sheet).GetDrawingZone(dPosX, dPosY)
                                     nIgnoreOLEIndex = GetNextIndex("")
@@ -88,7 +86,7 @@ Partial Public Class CDrawingAnnotations
                                     swAnno.Select(False)
                                     AskOLE(nIgnoreOLEIndex, sOleName & "@" & sAnno, oOLEObject, sDrZone)
                                     sAName = "#" & sOleName
-                                    AddView(sDrawnumber, sAnno, sRev, viewData, dPosX, dPosY, dBdr, 0, nIgnoreOLEIndex, sAName, oOLEObject.Text, oOLEObject.TolText, "", "", "", oOLEObject.Format, oOLEObject.TestMethod)
+                                    InsertInspectionBlock(sDrawnumber, sAnno, sRev, viewData, dPosX, dPosY, dBdr, 0, nIgnoreOLEIndex, sAName, oOLEObject.Text, oOLEObject.TolText, "", "", "", oOLEObject.Format, oOLEObject.TestMethod)
                                 End If    'gewaehlte ole importieren
                             Else        'sb gefunden
                                 'Position auf Blatt anpassen:
@@ -115,8 +113,8 @@ Partial Public Class CDrawingAnnotations
                                     ' attribute; for example, "07" is stored again as "7".
                                     swSBInst.SetAttributeValue(PARAM_X_INDEX, nSbIndex.ToString)
                                 Else
-                                    If Not (m_process.Silent) Then
-                                        GetMessenger().SendMsgToUser2(MSGTXTINVALIDINDEX & sSbIndex, 1, 2)
+                                    If Not (m_oParent.Silent) Then
+                                        SwApp().SendMsgToUser2(MSGTXTINVALIDINDEX & sSbIndex, 1, 2)
                                     End If
                                 End If
                             End If    'kein anhaengen ole gewaehlt
@@ -137,7 +135,7 @@ Partial Public Class CDrawingAnnotations
     Private Sub AskOLE(ByVal nIndex As Integer, ByVal sDefaultText As String, ByRef oOLEObject As COLEItem, ByVal sDrZone As String)
         Dim oAsk As ps_asktext
 
-        If GetSettings().OptOleask And Not m_process.CancelAsk And Not (m_process.Silent) Then
+        If Options().OptOleask And Not m_oParent.CancelAsk And Not (m_oParent.Silent) Then
             oAsk = New ps_asktext
             oAsk.Text = sDefaultText
             oAsk.Label1.Text = TXTNOM
@@ -152,13 +150,13 @@ Partial Public Class CDrawingAnnotations
                 oOLEObject.TolText = oAsk.TextBox2.Text
                 oOLEObject.Tol2Text = oAsk.TextBox3.Text
             End If
-            m_process.CancelAsk = oAsk.CancelAsk
+            m_oParent.CancelAsk = oAsk.CancelAsk
         End If
         ' Added even when the dialog is skipped or dismissed.
         AddOLEView(nIndex, oOLEObject, sDrZone)
     End Sub
     Private Sub AddOLEView(ByVal nIndex As Integer, ByVal oOLEObject As COLEItem, ByVal sDrZone As String)
-        m_data.Add(nIndex, oOLEObject.Text, oOLEObject.TolText, oOLEObject.Tol2Text, sDrZone, oOLEObject.TestMethod, "", oOLEObject)
+        m_ColumnData.Add(nIndex, oOLEObject.Text, oOLEObject.TolText, oOLEObject.Tol2Text, sDrZone, oOLEObject.TestMethod, "", oOLEObject)
     End Sub
 
     ' Verarbeitung Notes
@@ -177,49 +175,49 @@ Partial Public Class CDrawingAnnotations
         swAnnotation = NoteX.GetAnnotation
         Dim sAName As String
         Dim dText As Double = 0
-        CProcessDocument.GetPosForTEXT(swAnnotation, False, GetSettings().OptPSAlign, GetSettings().OptBlockScaleDec, GetSettings().OptBalloonType, _
-                                       GetSettings().OptPSRotate, GetSettings().OptAlignXOffset, GetSettings().OptAlignYOffset, x, y, z, dText, CType(swModel, ModelDoc2))
+        CProcessDocument.GetPosForTEXT(swAnnotation, False, Options().OptPSAlign, Options().OptBlockScaleDec, Options().OptBalloonType, _
+                                       Options().OptPSRotate, Options().OptAlignXOffset, Options().OptAlignYOffset, x, y, z, dText, CType(swModel, ModelDoc2))
         ' Filter: with the hole-table option on and the text option off, plain notes are skipped.
         ' With the text option on and the hole-table option off, hole-table notes are skipped.
         sText = GetHoletableEntry(NoteX, oTables)
         'Check for FOS and holetable
-        If Not (GetSettings().OptHoletable And sText = "" And Not GetSettings().OptText) AndAlso _
-           Not (GetSettings().OptText And sText <> "" And Not GetSettings().OptHoletable) Then
+        If Not (Options().OptHoletable And sText = "" And Not Options().OptText) AndAlso _
+           Not (Options().OptText And sText <> "" And Not Options().OptHoletable) Then
 
             ' With the filter above, hole-table notes are handled only under OptHoletable and
             ' plain notes only under OptText. A hole-table entry's text becomes the note text
             ' prefixed with "Pos: ".
-            If sText <> "" And GetSettings().OptHoletable Then
+            If sText <> "" And Options().OptHoletable Then
                 sText = "Pos: " & NoteX.GetText
             Else
-                If Not GetSettings().OptText Then Exit Sub
+                If Not Options().OptText Then Exit Sub
             End If
 
             sName = swAnnotation.GetName
             sAName = "#" & sName
             CObj(swModel).ClearSelection2()
 
-            Dim oTextItem As CTextItem = New CTextItem(GetSettings().OptTextFormat)
-            Dim oHTItem As CHTItem = New CHTItem(GetSettings().OptHoleTableFormat)
+            Dim oTextItem As CTextItem = New CTextItem(Options().OptTextFormat)
+            Dim oHTItem As CHTItem = New CHTItem(Options().OptHoleTableFormat)
             Dim sSbFormat As String
             Dim swSBInst As SketchBlockInstance = Nothing
-            If Not IsOLEInSB(sDrawnumber, sAName, swSBInst) Then
+            If Not FindInspectionBlock(sDrawnumber, sAName, swSBInst) Then
                 If bOleOnly Then
                     Dim sDrZone As String = DirectCast(swModel.GetCurrentSheet, Sheet).GetDrawingZone(x, y)
                     Dim nPosBubble As Integer = GetNextIndex("")
                     If sText = "" Then
                         Dim bBubbleFirst As Boolean = False
                         ' A False result drops the note without adding any feature.
-                        If m_process.GetTextInfo(sModelName, GetSettings().OptIgnoreDrivenNotes, sDrawnumber, sRev, swAnnotation, oTextItem) = False Then Exit Sub
+                        If m_oParent.GetTextInfo(sModelName, Options().OptIgnoreDrivenNotes, sDrawnumber, sRev, swAnnotation, oTextItem) = False Then Exit Sub
                         AskText(nPosBubble, NoteX.GetText, sName & "@" & sAnno, oTextItem, sDrZone, bBubbleFirst)
                         sAName = "#" & sName
-                        AddView(sDrawnumber, sAnno, sRev, viewData, x, y, 0, dText, nPosBubble, sAName, oTextItem.Text, oTextItem.TolText, oTextItem.TolType, oTextItem.GenTol, oTextItem.GenTolClass, oTextItem.Format, oTextItem.TestMethod)
+                        InsertInspectionBlock(sDrawnumber, sAnno, sRev, viewData, x, y, 0, dText, nPosBubble, sAName, oTextItem.Text, oTextItem.TolText, oTextItem.TolType, oTextItem.GenTol, oTextItem.GenTolClass, oTextItem.Format, oTextItem.TestMethod)
                     Else
                         Dim bBubbleFirst As Boolean = False
-                        m_process.GetHTInfo(sDrawnumber, sRev, swAnnotation, oHTItem, oTables)
+                        m_oParent.GetHTInfo(sDrawnumber, sRev, swAnnotation, oHTItem, oTables)
                         AskHoletableentry(nPosBubble, NoteX.GetText, sName & "@" & sAnno, oHTItem, sDrZone, bBubbleFirst)
                         sAName = "#" & sName
-                        AddView(sDrawnumber, sAnno, sRev, viewData, x, y, 0, dText, nPosBubble, sAName, oHTItem.Text, oHTItem.TolText, oHTItem.TolType, oHTItem.GenTol, oHTItem.GenTolClass, oHTItem.Format, oHTItem.TestMethod)
+                        InsertInspectionBlock(sDrawnumber, sAnno, sRev, viewData, x, y, 0, dText, nPosBubble, sAName, oHTItem.Text, oHTItem.TolText, oHTItem.TolType, oHTItem.GenTol, oHTItem.GenTolClass, oHTItem.Format, oHTItem.TestMethod)
                     End If
                 End If    'gewaehlte ole importieren
             Else        'sb gefunden
@@ -252,7 +250,7 @@ Partial Public Class CDrawingAnnotations
                     End If
                     If sText = "" Then
                         Dim bSbFirst As Boolean = False
-                        If m_process.GetTextInfo(sModelName, GetSettings().OptIgnoreDrivenNotes, sDrawnumber, sRev, swAnnotation, oTextItem) = False Then Exit Sub
+                        If m_oParent.GetTextInfo(sModelName, Options().OptIgnoreDrivenNotes, sDrawnumber, sRev, swAnnotation, oTextItem) = False Then Exit Sub
                         AddText(nSbIndex, oTextItem, sSbZone, bSbFirst)
                         ' The current values are written back to the block attributes, so they
                         ' stay with the sketch block.
@@ -264,7 +262,7 @@ Partial Public Class CDrawingAnnotations
                         swSBInst.SetAttributeValue(PARAM_X_GENTOLTYPE, oTextItem.GenTolClass)
                     Else    'Bohrungstabelle
                         Dim bSbFirst As Boolean = False
-                        m_process.GetHTInfo(sDrawnumber, sRev, swAnnotation, oHTItem, oTables)
+                        m_oParent.GetHTInfo(sDrawnumber, sRev, swAnnotation, oHTItem, oTables)
                         AddHoletableentry(nSbIndex, oHTItem, sSbZone, bSbFirst)
                         swSBInst.SetAttributeValue(PARAM_X_INDEX, nSbIndex.ToString)
                         swSBInst.SetAttributeValue(PARAM_X_TEXT, oHTItem.Text)
@@ -274,8 +272,8 @@ Partial Public Class CDrawingAnnotations
                         swSBInst.SetAttributeValue(PARAM_X_GENTOLTYPE, oHTItem.GenTolClass)
                     End If
                 Else
-                    If Not (m_process.Silent) Then
-                        GetMessenger().SendMsgToUser2(MSGTXTINVALIDINDEX & sSbIndex, 1, 2)
+                    If Not (m_oParent.Silent) Then
+                        SwApp().SendMsgToUser2(MSGTXTINVALIDINDEX & sSbIndex, 1, 2)
                     End If
                 End If
             End If    'kein anhaengen ole gewaehlt
@@ -291,7 +289,7 @@ Partial Public Class CDrawingAnnotations
                                   ByVal sDrZone As String, ByVal bFirst As Boolean)
         Dim oAsk As ps_asktext
 
-        If GetSettings().OptHoletableask And Not m_process.CancelAsk And Not (m_process.Silent) Then
+        If Options().OptHoletableask And Not m_oParent.CancelAsk And Not (m_oParent.Silent) Then
             oAsk = New ps_asktext
             oAsk.Text = sDefaultText
             oAsk.Label1.Text = TXTNOM
@@ -302,17 +300,17 @@ Partial Public Class CDrawingAnnotations
             oAsk.TextBox3.Text = oHTItem.Tol2Text
 
             'Mark selected balloon:
-            GetActiveModel().ClearSelection2(True)
+            ModelDocument().ClearSelection2(True)
             ' The note is selected by the "name@sAnno" string so that it is highlighted while the
             ' dialog is open.
-            GetActiveModel().Extension.SelectByID2(sName, "ANNOTATION", 0, 0, 0, False, -1, Nothing, 0)
+            ModelDocument().Extension.SelectByID2(sName, "ANNOTATION", 0, 0, 0, False, -1, Nothing, 0)
 
             If oAsk.ShowDialog() = DialogResult.OK Then
                 oHTItem.Text = oAsk.TextBox1.Text
                 oHTItem.TolText = oAsk.TextBox2.Text
                 oHTItem.Tol2Text = oAsk.TextBox3.Text
             End If
-            m_process.CancelAsk = oAsk.CancelAsk
+            m_oParent.CancelAsk = oAsk.CancelAsk
         End If
         AddHoletableentry(nIndex, oHTItem, sDrZone, bFirst)
     End Sub
@@ -320,14 +318,14 @@ Partial Public Class CDrawingAnnotations
         Dim sFirst As String = ""
         If bFirst Then sFirst = "editBF"
 
-        m_data.Add(nIndex, oHTItem.Text, oHTItem.TolText, oHTItem.Tol2Text, sDrZone, oHTItem.TestMethod, sFirst, oHTItem)
+        m_ColumnData.Add(nIndex, oHTItem.Text, oHTItem.TolText, oHTItem.Tol2Text, sDrZone, oHTItem.TestMethod, sFirst, oHTItem)
     End Sub
 
     Private Sub AskText(ByVal nIndex As Integer, ByVal sDefaultText As String, ByVal sName As String, ByRef oTextItem As CTextItem, _
                         ByVal sDrZone As String, ByVal bFirst As Boolean)
         Dim oAsk As ps_asktext
 
-        If GetSettings().OptTextask And Not m_process.CancelAsk And Not (m_process.Silent) Then
+        If Options().OptTextask And Not m_oParent.CancelAsk And Not (m_oParent.Silent) Then
             oAsk = New ps_asktext
             oAsk.Text = sDefaultText
             oAsk.Label1.Text = TXTNOM
@@ -338,15 +336,15 @@ Partial Public Class CDrawingAnnotations
             oAsk.TextBox3.Text = oTextItem.Tol2Text
 
             'Mark selected balloon:
-            GetActiveModel().ClearSelection2(True)
-            GetActiveModel().Extension.SelectByID2(sName, "ANNOTATION", 0, 0, 0, False, -1, Nothing, 0)
+            ModelDocument().ClearSelection2(True)
+            ModelDocument().Extension.SelectByID2(sName, "ANNOTATION", 0, 0, 0, False, -1, Nothing, 0)
 
             If oAsk.ShowDialog() = DialogResult.OK Then
                 oTextItem.Text = oAsk.TextBox1.Text
                 oTextItem.TolText = oAsk.TextBox2.Text
                 oTextItem.Tol2Text = oAsk.TextBox3.Text
             End If
-            m_process.CancelAsk = oAsk.CancelAsk
+            m_oParent.CancelAsk = oAsk.CancelAsk
         End If
         AddText(nIndex, oTextItem, sDrZone, bFirst)
     End Sub
@@ -355,7 +353,7 @@ Partial Public Class CDrawingAnnotations
         Dim sFirst As String = ""
         If bFirst Then sFirst = "editBF"
 
-        m_data.Add(nIndex, oTextItem.Text, oTextItem.TolText, oTextItem.Tol2Text, sDrZone, oTextItem.TestMethod, sFirst, oTextItem)
+        m_ColumnData.Add(nIndex, oTextItem.Text, oTextItem.TolText, oTextItem.Tol2Text, sDrZone, oTextItem.TestMethod, sFirst, oTextItem)
     End Sub
 
     ''' <summary>

@@ -13,8 +13,6 @@ Partial Public Class CDrawingAnnotations
     ''' SwDoc carries the silent and cancel-prompt state shared by all prompts. dimColData receives
     ''' every table row.
     ''' </summary>
-    Private SwDoc As CProcessDocument
-    Private dimColData As CColumnData
 
 #Region "Process Blocks"
 
@@ -64,14 +62,14 @@ Partial Public Class CDrawingAnnotations
 
         ' The lookup key is inline1, which has no order number. inline2 adds ID_ENDASI and the
         ' order number and is only shown to the user or used for selection.
-        If searchInTable(vsheetname, inline1, blockinstRep) = False Then
+        If FindInspectionBlock(vsheetname, inline1, blockinstRep) = False Then
 
             ' When safe is False, a new item is neither numbered nor recorded, but the closing
             ' rebuild still runs.
             If safe = True Then
                 Dim bRet As Boolean = False
 
-                Call SwDoc.GetBlockInfo(swDraw, vsheetname, blockname, blockinst, oBlockItem)
+                Call m_oParent.GetBlockInfo(swDraw, vsheetname, blockname, blockinst, oBlockItem)
 
                 ' New items take their zone from the position computed by GetPosForBlock with the
                 ' alignment, scale, balloon and rotation options, not from the raw insertion
@@ -80,11 +78,11 @@ Partial Public Class CDrawingAnnotations
                 CType(swModelDoc.GetCurrentSheet(), Sheet).GetDrawingZone(swPosXIn, swPosYIn)
 
                 ' A number is drawn only after the lookup misses and safe is True.
-                Dim strIndex As Integer = getIndex("")
+                Dim strIndex As Integer = GetNextIndex("")
 
                 Call AddBlockToMasterTable(strIndex, inline2, blockval, oBlockItem, sAsiZone, bRet)
 
-                Call AddBlockToReportData(vsheetname, strOrderNum, blockname, bv, _
+                Call InsertInspectionBlock(vsheetname, strOrderNum, blockname, bv, _
                                           swPosXIn, swPosYIn, swPosAlign, blockphase, strIndex, _
                                           inline1, oBlockItem.Text, oBlockItem.TolText, _
                                           oBlockItem.TolType, oBlockItem.GenTol, oBlockItem.GenTolClass, _
@@ -132,7 +130,7 @@ Partial Public Class CDrawingAnnotations
 
                 ' The stored format and test method are set before GetBlockInfo runs, so anything
                 ' it writes to those fields takes precedence.
-                Call SwDoc.GetBlockInfo(swDraw, vsheetname, blockname, blockinst, oBlockItem)
+                Call m_oParent.GetBlockInfo(swDraw, vsheetname, blockname, blockinst, oBlockItem)
 
                 Call AddRepeatedBlockToMasterTable(idnumId, oBlockItem, swAsiZone, repetitiveblock)
 
@@ -151,7 +149,7 @@ Partial Public Class CDrawingAnnotations
             Else
                 ' A non-numeric stored index adds nothing to the table and writes no attributes.
                 ' The item is only reported, and in silent mode not even that.
-                If SwDoc.Silent = False Then 'If No silent mode
+                If m_oParent.Silent = False Then 'If No silent mode
                     SwApp.SendMsgToUser2(DISMESS.MSGTXTINVALIDINDEX + idvalue, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
                 End If
             End If
@@ -172,7 +170,7 @@ Partial Public Class CDrawingAnnotations
 
         ' The prompt appears only when OptBlockAsk is on, prompts were not cancelled earlier, and
         ' the run is not silent. Otherwise the extracted text goes into the table unchanged.
-        If Options.OptBlockAsk = True And SwDoc.CancelAsk = False And SwDoc.Silent = False Then
+        If Options.OptBlockAsk = True And m_oParent.CancelAsk = False And m_oParent.Silent = False Then
             Dim opframe As ps_asktext = New ps_asktext
             Dim oResult As DialogResult
 
@@ -187,8 +185,8 @@ Partial Public Class CDrawingAnnotations
 
             ' The prior selection is cleared and the block is selected by name so the user can see
             ' which item the dialog refers to.
-            SwModel.ClearSelection2(True)
-            SwModel.Extension.SelectByID2(swAsmString, "BLOCK_SELECT_TYPE", 0, 0, 0, False, -1, Nothing, 0)
+            ModelDocument.ClearSelection2(True)
+            ModelDocument.Extension.SelectByID2(swAsmString, "BLOCK_SELECT_TYPE", 0, 0, 0, False, -1, Nothing, 0)
 
             oResult = opframe.ShowDialog()
 
@@ -201,7 +199,7 @@ Partial Public Class CDrawingAnnotations
 
             ' CancelAsk lives on SwDoc and is checked before every prompt. Once the user stops
             ' asking, later items are not asked either until it is reset.
-            SwDoc.CancelAsk = opframe.CancelAsk
+            m_oParent.CancelAsk = opframe.CancelAsk
         End If
         Call AddRepeatedBlockToMasterTable(swId, blockItem, asizone, repetitiveBlock)
     End Sub
@@ -219,7 +217,7 @@ Partial Public Class CDrawingAnnotations
         ' False, so ref stays empty.
         If RepetitiveBlock Then ref = CAMdimXpert.REF_AS_CAPTION
 
-        dimColData.Add(Id, blockItem.Text, blockItem.TolText, blockItem.Tol2Text, asizone, blockItem.TestMethod, ref, blockItem)
+        m_ColumnData.Add(Id, blockItem.Text, blockItem.TolText, blockItem.Tol2Text, asizone, blockItem.TestMethod, ref, blockItem)
     End Sub
 
 #End Region
@@ -280,17 +278,17 @@ Partial Public Class CDrawingAnnotations
 
         Dim swBlockInst As SketchBlockInstance = Nothing
 
-        If searchInTable(vSheetName, inline1, swBlockInst) = False Then
+        If FindInspectionBlock(vSheetName, inline1, swBlockInst) = False Then
 
             If safe = True Then
                 Dim RepetitiveBlock As Boolean = False
 
-                Call SwDoc.GetGeneralInfo(CType(swAnn, Annotation), oGeneralItem)
+                Call m_oParent.GetGeneralInfo(CType(swAnn, Annotation), oGeneralItem)
 
                 Dim sAsiZone As String = _
                    CType(swModelDoc.GetCurrentSheet(), Sheet).GetDrawingZone(swPosXIn, swPosYIn)
 
-                Dim strIndex As Integer = getIndex("")
+                Dim strIndex As Integer = GetNextIndex("")
 
                 ' inline2 is both the dialog title and the name used to select the annotation. The
                 ' editable text starts as the referenced-in-drawing caption, not the annotation's
@@ -299,7 +297,7 @@ Partial Public Class CDrawingAnnotations
 
                 ' Report data for a general annotation carries only key, number and position. All
                 ' text, tolerance, format and test-method fields are empty.
-                Call AddBlockToReportData(vSheetName, strOrderNumber, swViewName, bv, _
+                Call InsertInspectionBlock(vSheetName, strOrderNumber, swViewName, bv, _
                                           swPosXIn, swPosYIn, swPosAlign, blockphase, strIndex, _
                                           inline1, "", "", "", "", "", "", "")
             End If
@@ -329,7 +327,7 @@ Partial Public Class CDrawingAnnotations
                 '-- atribs
                 swBlockInst.SetAttributeValue(Cnames.Index, idnumId.ToString)
             Else
-                If SwDoc.Silent = False Then 'If No silent mode
+                If m_oParent.Silent = False Then 'If No silent mode
                     SwApp.SendMsgToUser2(DISMESS.MSGTXTINVALIDINDEX + idvalue, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
                 End If
             End If
@@ -345,7 +343,7 @@ Partial Public Class CDrawingAnnotations
 
         Dim refText As String = DISMESS.TXTREFERENCEDINDRAWING
 
-        If Options.OptGTOLAsk = True And SwDoc.CancelAsk = False And SwDoc.Silent = False Then
+        If Options.OptGTOLAsk = True And m_oParent.CancelAsk = False And m_oParent.Silent = False Then
             Dim opframe As ps_asktext = New ps_asktext
 
             opframe.Text = inline2
@@ -354,15 +352,15 @@ Partial Public Class CDrawingAnnotations
 
             opframe.TextBox1.Text = refText
 
-            SwModel.ClearSelection2(True)
-            SwModel.Extension.SelectByID2(swSelName, "ANNOTATION_SELECT_TYPE", 0, 0, 0, False, -1, Nothing, 0)
+            ModelDocument.ClearSelection2(True)
+            ModelDocument.Extension.SelectByID2(swSelName, "ANNOTATION_SELECT_TYPE", 0, 0, 0, False, -1, Nothing, 0)
 
             ' Cancelling keeps the default caption.
             If opframe.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 refText = opframe.TextBox1.Text
             End If
 
-            SwDoc.CancelAsk = opframe.CancelAsk
+            m_oParent.CancelAsk = opframe.CancelAsk
         End If
         Call AddRepeatedGeneralToMasterTable(swId, asizone, refText, repetitiveBlock)
     End Function
@@ -384,7 +382,7 @@ Partial Public Class CDrawingAnnotations
             caption = DISMESS.TXTREFERENCEDINDRAWING
         End If
 
-        dimColData.Add(Id, caption, "", "", asizone, "", ref, text)
+        m_ColumnData.Add(Id, caption, "", "", asizone, "", ref, text)
     End Sub
 
 #End Region
@@ -437,21 +435,21 @@ Partial Public Class CDrawingAnnotations
 
             Dim swBlockInst As SketchBlockInstance = Nothing
 
-            If searchInTable(vSheetName, inline1, swBlockInst) = False Then
+            If FindInspectionBlock(vSheetName, inline1, swBlockInst) = False Then
 
                 If saf = True Then
                     Dim RepetitiveBlock As Boolean = False
 
-                    Call SwDoc.GetDatumInfo(swDraw, vSheetName, swViewName, swdatumtag, oDatumItem)
+                    Call m_oParent.GetDatumInfo(swDraw, vSheetName, swViewName, swdatumtag, oDatumItem)
 
                     Dim sAsiZone As String = _
                        CType(swModelDoc.GetCurrentSheet(), Sheet).GetDrawingZone(swPosXIn, swPosYIn)
 
-                    Dim strIndex As Integer = getIndex("")
+                    Dim strIndex As Integer = GetNextIndex("")
 
-                    Call AddDatumToMasterTable(strIndex, inline2, inline2, oDatumItem, sAsiZone, RepetitiveBlock)
+                    Call AskDatumItem(strIndex, inline2, inline2, oDatumItem, sAsiZone, RepetitiveBlock)
 
-                    Call AddBlockToReportData(vSheetName, strOrderNumber, swViewName, bv, _
+                    Call InsertInspectionBlock(vSheetName, strOrderNumber, swViewName, bv, _
                                               swPosXIn, swPosYIn, swPosAlign, blockphase, strIndex, _
                                               inline1, oDatumItem.Text, oDatumItem.TolText, _
                                               oDatumItem.TolType, oDatumItem.GenTol, oDatumItem.GenTolClass, _
@@ -488,9 +486,9 @@ Partial Public Class CDrawingAnnotations
                     End If
                     '************************************
                     Dim RepetitiveBlock As Boolean = False
-                    Call SwDoc.GetDatumInfo(swDraw, vSheetName, swViewName, swdatumtag, oDatumItem)
+                    Call m_oParent.GetDatumInfo(swDraw, vSheetName, swViewName, swdatumtag, oDatumItem)
 
-                    Call AddRepeatedDatumToMasterTable(idnumId, oDatumItem, swAsiZone, RepetitiveBlock)
+                    Call AddDatumItem(idnumId, oDatumItem, swAsiZone, RepetitiveBlock)
 
                     '-- atribs
                     swBlockInst.SetAttributeValue(Cnames.Index, idnumId.ToString)
@@ -500,7 +498,7 @@ Partial Public Class CDrawingAnnotations
                     swBlockInst.SetAttributeValue(Cnames.BlockGenTol, oDatumItem.GenTol)
                     swBlockInst.SetAttributeValue(Cnames.BlockGenTolClass, oDatumItem.GenTolClass)
                 Else
-                    If SwDoc.Silent = False Then 'If No silent mode
+                    If m_oParent.Silent = False Then 'If No silent mode
                         SwApp.SendMsgToUser2(DISMESS.MSGTXTINVALIDINDEX + idvalue, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
                     End If
                 End If
@@ -558,21 +556,21 @@ Partial Public Class CDrawingAnnotations
 
             Dim swBlockInst As SketchBlockInstance = Nothing
 
-            If searchInTable(vSheetName, inline1, swBlockInst) = False Then
+            If FindInspectionBlock(vSheetName, inline1, swBlockInst) = False Then
 
                 If safe = True Then
                     Dim RepetitiveBlock As Boolean = False
 
-                    Call SwDoc.GetDatumTargetInfo(swDraw, vSheetName, swViewName, swdatumTarget, oDatumTargetItem)
+                    Call m_oParent.GetDatumTargetInfo(swDraw, vSheetName, swViewName, swdatumTarget, oDatumTargetItem)
 
                     Dim sAsiZone As String = _
                        CType(swModelDoc.GetCurrentSheet(), Sheet).GetDrawingZone(swPosXIn, swPosYIn)
 
-                    Dim strIndex As Integer = getIndex("")
+                    Dim strIndex As Integer = GetNextIndex("")
 
-                    Call AddDatumTargetToMasterTable(strIndex, inline2, inline2, oDatumTargetItem, sAsiZone, RepetitiveBlock)
+                    Call AskDatumTargetItem(strIndex, inline2, inline2, oDatumTargetItem, sAsiZone, RepetitiveBlock)
 
-                    Call AddBlockToReportData(vSheetName, strOrderNumber, swViewName, bv, _
+                    Call InsertInspectionBlock(vSheetName, strOrderNumber, swViewName, bv, _
                                               swPosXIn, swPosYIn, swPosAlign, blockphase, strIndex, _
                                               inline1, oDatumTargetItem.Text, oDatumTargetItem.TolText, _
                                               oDatumTargetItem.TolType, oDatumTargetItem.GenTol, oDatumTargetItem.GenTolClass, _
@@ -611,9 +609,9 @@ Partial Public Class CDrawingAnnotations
 
                     Dim RepetitiveBlock As Boolean = False
 
-                    Call SwDoc.GetDatumTargetInfo(swDraw, vSheetName, swViewName, swdatumTarget, oDatumTargetItem)
+                    Call m_oParent.GetDatumTargetInfo(swDraw, vSheetName, swViewName, swdatumTarget, oDatumTargetItem)
 
-                    Call AddRepeatedDatumTargetToMasterTable(idnumId, oDatumTargetItem, swAsiZone, RepetitiveBlock)
+                    Call AddDatumTargetItem(idnumId, oDatumTargetItem, swAsiZone, RepetitiveBlock)
 
                     'atribs
                     swBlockInst.SetAttributeValue(Cnames.Index, idnumId.ToString)
@@ -624,7 +622,7 @@ Partial Public Class CDrawingAnnotations
                     swBlockInst.SetAttributeValue(Cnames.BlockGenTolClass, oDatumTargetItem.GenTolClass)
 
                 Else
-                    If SwDoc.Silent = False Then 'If No silent mode
+                    If m_oParent.Silent = False Then 'If No silent mode
                         SwApp.SendMsgToUser2(DISMESS.MSGTXTINVALIDINDEX + idvalue, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
                     End If
                 End If

@@ -9,8 +9,6 @@ Imports PWInspect.DraveTra.Helpers
 
 Namespace PWInspect.Kernel
 Partial Public Class CDrawingAnnotations
-    Private QZ0IkpI9wh As CProcessDocument
-    Private bTwTThdmlr As CColumnData
 
     ''' <summary>
     ''' Handles one weld symbol. Nothing is placed or recorded unless OptWeld is set, though the
@@ -24,8 +22,8 @@ Partial Public Class CDrawingAnnotations
         Dim rotation As Double = 0
         ' posX, posY, posZ and rotation are ByRef outputs. In the create branch they serve both as
         ' the balloon insertion point and as the point for the zone lookup.
-        CProcessDocument.GetPosForWeld(weld, YSBIhCIYKm().OptPSAlign, YSBIhCIYKm().OptBlockScaleDec, YSBIhCIYKm().OptBalloonType, YSBIhCIYKm().OptPSRotate, YSBIhCIYKm().OptAlignXOffset, YSBIhCIYKm().OptAlignYOffset, posX, posY, posZ, rotation)
-        If YSBIhCIYKm().OptWeld Then
+        CProcessDocument.GetPosForWeld(weld, Options().OptPSAlign, Options().OptBlockScaleDec, Options().OptBalloonType, Options().OptPSRotate, Options().OptAlignXOffset, Options().OptAlignYOffset, posX, posY, posZ, rotation)
+        If Options().OptWeld Then
             Dim annotationName As String = weldAnnotation.GetName
             ' The block name comes from the annotation name, so each annotation maps to one
             ' balloon block per view. noteName also adds the sheet name and is what the dialog
@@ -33,23 +31,23 @@ Partial Public Class CDrawingAnnotations
             Dim blockName As String = Constants.DimPrefix & annotationName
             drawing.ClearSelection2()
             Dim noteName As String = blockName & Constants.NoteNameSep & sheetName
-            Dim weldItem As New cWeldItem(YSBIhCIYKm().OptWeldFormat)
+            Dim weldItem As New cWeldItem(Options().OptWeldFormat)
             Dim savedFormat As String
             Dim blockInstance As SketchBlockInstance = Nothing
             ' When wA1IG53KaZ returns False, a balloon is created only if createNew is set.
             ' Otherwise the symbol is skipped and no table row is written.
-            If Not wA1IG53KaZ(viewName, blockName, blockInstance) Then
+            If Not FindInspectionBlock(viewName, blockName, blockInstance) Then
                 If createNew Then
                     Dim nonFlat As Boolean = False
-                    QZ0IkpI9wh.GetWeldInfo(modelPath, viewName, configName, weld, weldItem)
+                    m_oParent.GetWeldInfo(modelPath, viewName, configName, weld, weldItem)
                     Dim zone As String = CType(drawing.GetCurrentSheet(), Sheet).GetDrawingZone(posX, posY)
                     ' The same newIndex goes to the table row and to the new balloon, so both
                     ' carry one number.
-                    Dim newIndex As Integer = Lp7IeM00Mc("")
+                    Dim newIndex As Integer = GetNextIndex("")
                     ' The dialog runs before GbaItAWVw0 so that any values the user edits are the
                     ' ones written to the balloon.
                     AskWeldItem(newIndex, noteName, noteName, weldItem, zone, nonFlat)
-                    GbaItAWVw0(viewName, sheetName, configName, brokenViewData, posX, posY, posZ, rotation, newIndex, blockName, weldItem.Text, weldItem.TolText, weldItem.TolType, weldItem.GenTol, weldItem.GenTolClass, weldItem.Format, weldItem.TestMethod)
+                    InsertInspectionBlock(viewName, sheetName, configName, brokenViewData, posX, posY, posZ, rotation, newIndex, blockName, weldItem.Text, weldItem.TolText, weldItem.TolType, weldItem.GenTol, weldItem.GenTolClass, weldItem.Format, weldItem.TestMethod)
                 End If
             Else
                 Dim currentSheet As Sheet = drawing.GetCurrentSheet
@@ -77,7 +75,7 @@ Partial Public Class CDrawingAnnotations
                     Dim nonFlat As Boolean = False
                     ' The saved format and test method are restored before GetWeldInfo, so the
                     ' item it receives already carries them.
-                    QZ0IkpI9wh.GetWeldInfo(modelPath, viewName, configName, weld, weldItem)
+                    m_oParent.GetWeldInfo(modelPath, viewName, configName, weld, weldItem)
                     ' Existing balloons never show the dialog. Their row is added straight from
                     ' the stored index and the refreshed values.
                     AddWeldItem(index, weldItem, zone, nonFlat)
@@ -91,7 +89,7 @@ Partial Public Class CDrawingAnnotations
                     blockInstance.SetAttributeValue(Constants.annattgentol, weldItem.GenTol)
                     blockInstance.SetAttributeValue(Constants.annattgentolclass, weldItem.GenTolClass)
                 Else
-                    If Not QZ0IkpI9wh.Silent Then drOIKQRY6y().SendMsgToUser2(Constants.MSGTXTINVALIDINDEX & indexText, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
+                    If Not m_oParent.Silent Then SwApp().SendMsgToUser2(Constants.MSGTXTINVALIDINDEX & indexText, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
                 End If
             End If
             ' Clears any selection left by the dialog step.
@@ -105,7 +103,7 @@ Partial Public Class CDrawingAnnotations
     ''' is not set. The row is added in every case.
     ''' </summary>
     Private Sub AskDatumItem(index As Integer, caption As String, selectName As String, ByRef item As CDatumItem, zone As String, nonFlat As Boolean)
-        If YSBIhCIYKm().OptDatumask And Not QZ0IkpI9wh.CancelAsk And Not QZ0IkpI9wh.Silent Then
+        If Options().OptDatumask And Not m_oParent.CancelAsk And Not m_oParent.Silent Then
 
             Dim askForm As New ps_asktext
             askForm.Text = caption
@@ -116,10 +114,10 @@ Partial Public Class CDrawingAnnotations
             askForm.TextBox2.Text = item.TolText
             askForm.TextBox3.Text = item.Tol2Text
 
-            aqMIFKqmmk().ClearSelection2(True)
+            ModelDocument().ClearSelection2(True)
             ' Selects the annotation on the drawing so the user can see which one the dialog
             ' refers to.
-            aqMIFKqmmk().Extension.SelectByID2(selectName, Constants.swsnoteforpw, 0, 0, 0, False, -1, Nothing, 0)
+            ModelDocument().Extension.SelectByID2(selectName, Constants.swsnoteforpw, 0, 0, 0, False, -1, Nothing, 0)
 
             ' Cancel keeps the values already taken from the model and still adds the row.
             If askForm.ShowDialog = DialogResult.OK Then
@@ -129,7 +127,7 @@ Partial Public Class CDrawingAnnotations
             End If
             ' CancelAsk can only become True here, because this line runs only while it is False.
             ' Once the user cancels all, every later dialog in this run is skipped.
-            QZ0IkpI9wh.CancelAsk = askForm.CancelAsk
+            m_oParent.CancelAsk = askForm.CancelAsk
         End If
 
         AddDatumItem(index, item, zone, nonFlat)
@@ -137,7 +135,7 @@ Partial Public Class CDrawingAnnotations
 
     Private Sub AskDatumTargetItem(index As Integer, caption As String, selectName As String, ByRef item As cDatumTargetItem, zone As String, nonFlat As Boolean)
         ' Same flow as AskDatumItem, with the datum-target ask option and selection type.
-        If YSBIhCIYKm().OptDatumTargetAsk And Not QZ0IkpI9wh.CancelAsk And Not QZ0IkpI9wh.Silent Then
+        If Options().OptDatumTargetAsk And Not m_oParent.CancelAsk And Not m_oParent.Silent Then
             Dim askForm As New ps_asktext
             askForm.Text = caption
             askForm.Label1.Text = Constants.TXTNOM
@@ -147,15 +145,15 @@ Partial Public Class CDrawingAnnotations
             askForm.TextBox2.Text = item.TolText
             askForm.TextBox3.Text = item.Tol2Text
 
-            aqMIFKqmmk().ClearSelection2(True)
-            aqMIFKqmmk().Extension.SelectByID2(selectName, Constants.swsdatumtargetforpw, 0, 0, 0, False, -1, Nothing, 0)
+            ModelDocument().ClearSelection2(True)
+            ModelDocument().Extension.SelectByID2(selectName, Constants.swsdatumtargetforpw, 0, 0, 0, False, -1, Nothing, 0)
 
             If askForm.ShowDialog = DialogResult.OK Then
                 item.Text = askForm.TextBox1.Text
                 item.TolText = askForm.TextBox2.Text
                 item.Tol2Text = askForm.TextBox3.Text
             End If
-            QZ0IkpI9wh.CancelAsk = askForm.CancelAsk
+            m_oParent.CancelAsk = askForm.CancelAsk
         End If
 
         AddDatumTargetItem(index, item, zone, nonFlat)
@@ -163,7 +161,7 @@ Partial Public Class CDrawingAnnotations
 
     Private Sub AskWeldItem(index As Integer, caption As String, selectName As String, ByRef item As cWeldItem, zone As String, nonFlat As Boolean)
         ' Same flow as AskDatumItem, with the weld ask option and weld-symbol selection type.
-        If YSBIhCIYKm().OptWeldAsk And Not QZ0IkpI9wh.CancelAsk And Not QZ0IkpI9wh.Silent Then
+        If Options().OptWeldAsk And Not m_oParent.CancelAsk And Not m_oParent.Silent Then
             Dim askForm As New ps_asktext
             askForm.Text = caption
             askForm.Label1.Text = Constants.TXTNOM
@@ -173,15 +171,15 @@ Partial Public Class CDrawingAnnotations
             askForm.TextBox2.Text = item.TolText
             askForm.TextBox3.Text = item.Tol2Text
 
-            aqMIFKqmmk().ClearSelection2(True)
-            aqMIFKqmmk().Extension.SelectByID2(selectName, Constants.swsweldsymbolforpw, 0, 0, 0, False, -1, Nothing, 0)
+            ModelDocument().ClearSelection2(True)
+            ModelDocument().Extension.SelectByID2(selectName, Constants.swsweldsymbolforpw, 0, 0, 0, False, -1, Nothing, 0)
 
             If askForm.ShowDialog = DialogResult.OK Then
                 item.Text = askForm.TextBox1.Text
                 item.TolText = askForm.TextBox2.Text
                 item.Tol2Text = askForm.TextBox3.Text
             End If
-            QZ0IkpI9wh.CancelAsk = askForm.CancelAsk
+            m_oParent.CancelAsk = askForm.CancelAsk
         End If
 
         AddWeldItem(index, item, zone, nonFlat)
@@ -198,7 +196,7 @@ Partial Public Class CDrawingAnnotations
         End If
         ' The item itself is passed along with its text fields, so the table row keeps a reference
         ' to it.
-        bTwTThdmlr.Add(index, item.Text, item.TolText, item.Tol2Text, zone, item.TestMethod, flatText, item)
+        m_ColumnData.Add(index, item.Text, item.TolText, item.Tol2Text, zone, item.TestMethod, flatText, item)
     End Sub
 
     Private Sub AddDatumTargetItem(index As Integer, ByRef item As cDatumTargetItem, zone As String, nonFlat As Boolean)
@@ -206,7 +204,7 @@ Partial Public Class CDrawingAnnotations
         If nonFlat Then
             flatText = Constants.txtnonflat
         End If
-        bTwTThdmlr.Add(index, item.Text, item.TolText, item.Tol2Text, zone, item.TestMethod, flatText, item)
+        m_ColumnData.Add(index, item.Text, item.TolText, item.Tol2Text, zone, item.TestMethod, flatText, item)
     End Sub
 
     Private Sub AddWeldItem(index As Integer, ByRef item As cWeldItem, zone As String, nonFlat As Boolean)
@@ -214,7 +212,7 @@ Partial Public Class CDrawingAnnotations
         If nonFlat Then
             flatText = Constants.txtnonflat
         End If
-        bTwTThdmlr.Add(index, item.Text, item.TolText, item.Tol2Text, zone, item.TestMethod, flatText, item)
+        m_ColumnData.Add(index, item.Text, item.TolText, item.Tol2Text, zone, item.TestMethod, flatText, item)
     End Sub
 
     ''' <summary>
@@ -230,24 +228,24 @@ Partial Public Class CDrawingAnnotations
         Dim posY As Double = 0
         Dim posZ As Double = 0
         Dim rotation As Double = 0
-        CProcessDocument.GetPosForGTOL(gtolSymbol, YSBIhCIYKm().OptPSAlign, YSBIhCIYKm().OptBlockScaleDec, YSBIhCIYKm().OptBalloonType, YSBIhCIYKm().OptPSRotate, YSBIhCIYKm().OptAlignXOffset, YSBIhCIYKm().OptAlignYOffset, posX, posY, posZ, rotation)
+        CProcessDocument.GetPosForGTOL(gtolSymbol, Options().OptPSAlign, Options().OptBlockScaleDec, Options().OptBalloonType, Options().OptPSRotate, Options().OptAlignXOffset, Options().OptAlignYOffset, posX, posY, posZ, rotation)
         annotationName = gtolAnnotation.GetName
         Dim blockName As String
         Dim noteName As String
         blockName = Constants.DimPrefix & annotationName
         drawing.ClearSelection2()
         noteName = blockName & Constants.NoteNameSep & sheetName
-        Dim gtolItem As New CGTOLItem(YSBIhCIYKm().OptGTOLFormat)
+        Dim gtolItem As New CGTOLItem(Options().OptGTOLFormat)
         Dim savedFormat As String
         Dim blockInstance As SketchBlockInstance = Nothing
-        If Not wA1IG53KaZ(viewName, blockName, blockInstance) Then
+        If Not FindInspectionBlock(viewName, blockName, blockInstance) Then
             If createNew Then
                 Dim nonFlat As Boolean = False
-                QZ0IkpI9wh.GetGTOLInfo(annotationIndex, modelPath, viewName, configName, gtolSymbol, gtolItem)
+                m_oParent.GetGTOLInfo(annotationIndex, modelPath, viewName, configName, gtolSymbol, gtolItem)
                 Dim zone As String = CType(drawing.GetCurrentSheet(), Sheet).GetDrawingZone(posX, posY)
-                Dim newIndex As Integer = Lp7IeM00Mc("")
+                Dim newIndex As Integer = GetNextIndex("")
                 AskGtolItem(newIndex, noteName, noteName, gtolItem, zone, nonFlat)
-                GbaItAWVw0(viewName, sheetName, configName, brokenViewData, posX, posY, posZ, rotation, newIndex, blockName, gtolItem.Text, gtolItem.TolText, gtolItem.TolType, gtolItem.GenTol, gtolItem.GenTolClass, gtolItem.Format, gtolItem.TestMethod)
+                InsertInspectionBlock(viewName, sheetName, configName, brokenViewData, posX, posY, posZ, rotation, newIndex, blockName, gtolItem.Text, gtolItem.TolText, gtolItem.TolType, gtolItem.GenTol, gtolItem.GenTolClass, gtolItem.Format, gtolItem.TestMethod)
             End If
         Else
             Dim currentSheet As Sheet = drawing.GetCurrentSheet
@@ -267,7 +265,7 @@ Partial Public Class CDrawingAnnotations
                 Dim testMethod As String = blockInstance.GetAttributeValue(Constants.annattnomtestmethod)
                 If Not testMethod Is Nothing Then gtolItem.TestMethod = testMethod
                 Dim nonFlat As Boolean = False
-                QZ0IkpI9wh.GetGTOLInfo(annotationIndex, modelPath, viewName, configName, gtolSymbol, gtolItem)
+                m_oParent.GetGTOLInfo(annotationIndex, modelPath, viewName, configName, gtolSymbol, gtolItem)
                 AddGtolItem(index, gtolItem, zone, nonFlat)
                 blockInstance.SetAttributeValue(Constants.annattnomindex, index.ToString)
                 blockInstance.SetAttributeValue(Constants.annattchartext, gtolItem.Text)
@@ -276,7 +274,7 @@ Partial Public Class CDrawingAnnotations
                 blockInstance.SetAttributeValue(Constants.annattgentol, gtolItem.GenTol)
                 blockInstance.SetAttributeValue(Constants.annattgentolclass, gtolItem.GenTolClass)
             Else
-                If Not QZ0IkpI9wh.Silent Then drOIKQRY6y().SendMsgToUser2(Constants.MSGTXTINVALIDINDEX & indexText, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
+                If Not m_oParent.Silent Then SwApp().SendMsgToUser2(Constants.MSGTXTINVALIDINDEX & indexText, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
             End If
         End If
         drawing.ClearSelection2()
@@ -287,7 +285,7 @@ Partial Public Class CDrawingAnnotations
     Private Sub AskGtolItem(index As Integer, caption As String, selectName As String, ByRef item As CGTOLItem, zone As String, nonFlat As Boolean)
         ' Unlike the other ask dialogs, the second and third labels use the tolerance captions
         ' TXTTOL and TXTTOL2.
-        If YSBIhCIYKm().OptGTOLask And Not QZ0IkpI9wh.CancelAsk And Not QZ0IkpI9wh.Silent Then
+        If Options().OptGTOLask And Not m_oParent.CancelAsk And Not m_oParent.Silent Then
             Dim askForm As New ps_asktext
             askForm.Text = caption
             askForm.Label1.Text = Constants.TXTNOM
@@ -297,15 +295,15 @@ Partial Public Class CDrawingAnnotations
             askForm.TextBox2.Text = item.TolText
             askForm.TextBox3.Text = item.Tol2Text
 
-            aqMIFKqmmk().ClearSelection2(True)
-            aqMIFKqmmk().Extension.SelectByID2(selectName, Constants.swsgtolforpw, 0, 0, 0, False, -1, Nothing, 0)
+            ModelDocument().ClearSelection2(True)
+            ModelDocument().Extension.SelectByID2(selectName, Constants.swsgtolforpw, 0, 0, 0, False, -1, Nothing, 0)
 
             If askForm.ShowDialog = DialogResult.OK Then
                 item.Text = askForm.TextBox1.Text
                 item.TolText = askForm.TextBox2.Text
                 item.Tol2Text = askForm.TextBox3.Text
             End If
-            QZ0IkpI9wh.CancelAsk = askForm.CancelAsk
+            m_oParent.CancelAsk = askForm.CancelAsk
         End If
         AddGtolItem(index, item, zone, nonFlat)
     End Sub
@@ -315,7 +313,7 @@ Partial Public Class CDrawingAnnotations
         If nonFlat Then
             flatText = Constants.txtnonflat
         End If
-        bTwTThdmlr.Add(index, item.Text, item.TolText, item.Tol2Text, zone, item.TestMethod, flatText, item)
+        m_ColumnData.Add(index, item.Text, item.TolText, item.Tol2Text, zone, item.TestMethod, flatText, item)
     End Sub
 
     ''' <summary>
@@ -328,23 +326,23 @@ Partial Public Class CDrawingAnnotations
         ' is not used.
         Dim posX, posY, posZ As Double
         Dim rotation As Double = 0
-        CProcessDocument.GetPosForSF(surfaceFinish, YSBIhCIYKm().OptPSAlign, YSBIhCIYKm().OptBlockScaleDec, YSBIhCIYKm().OptBalloonType, YSBIhCIYKm().OptPSRotate, YSBIhCIYKm().OptAlignXOffset, YSBIhCIYKm().OptAlignYOffset, posX, posY, posZ, rotation)
+        CProcessDocument.GetPosForSF(surfaceFinish, Options().OptPSAlign, Options().OptBlockScaleDec, Options().OptBalloonType, Options().OptPSRotate, Options().OptAlignXOffset, Options().OptAlignYOffset, posX, posY, posZ, rotation)
         Dim annotationName As String = surfaceFinish.GetAnnotation().GetName()
         Dim blockName As String = Constants.DimPrefix & annotationName
         drawing.ClearSelection2()
         Dim noteName As String = blockName & Constants.NoteNameSep & sheetName
-        Dim sfItem As New CSFItem(YSBIhCIYKm().OptSFFormat)
+        Dim sfItem As New CSFItem(Options().OptSFFormat)
         Dim savedFormat As String
         Dim blockInstance As SketchBlockInstance = Nothing
-        If Not wA1IG53KaZ(viewName, blockName, blockInstance) Then
+        If Not FindInspectionBlock(viewName, blockName, blockInstance) Then
             If createNew Then
                 Dim nonFlat As Boolean = False
-                QZ0IkpI9wh.GetSFInfo(annotationIndex, modelPath, viewName, configName, surfaceFinish, sfItem)
+                m_oParent.GetSFInfo(annotationIndex, modelPath, viewName, configName, surfaceFinish, sfItem)
                 Dim zone As String = CType(drawing.GetCurrentSheet(), Sheet).GetDrawingZone(posX, posY)
-                Dim newIndex As Integer = Lp7IeM00Mc("")
+                Dim newIndex As Integer = GetNextIndex("")
                 AskSFItem(newIndex, noteName, noteName, sfItem, zone, nonFlat)
                 ' Z is passed as 0 instead of posZ.
-                GbaItAWVw0(viewName, sheetName, configName, brokenViewData, posX, posY, 0, rotation, newIndex, blockName, sfItem.Text, sfItem.TolText, sfItem.TolType, sfItem.GenTol, sfItem.GenTolClass, sfItem.Format, sfItem.TestMethod)
+                InsertInspectionBlock(viewName, sheetName, configName, brokenViewData, posX, posY, 0, rotation, newIndex, blockName, sfItem.Text, sfItem.TolText, sfItem.TolType, sfItem.GenTol, sfItem.GenTolClass, sfItem.Format, sfItem.TestMethod)
             End If
         Else
             Dim currentSheet As Sheet = drawing.GetCurrentSheet
@@ -366,7 +364,7 @@ Partial Public Class CDrawingAnnotations
                 Dim testMethod As String = blockInstance.GetAttributeValue(Constants.annattnomtestmethod)
                 If Not testMethod Is Nothing Then sfItem.TestMethod = testMethod
                 Dim nonFlat As Boolean = False
-                QZ0IkpI9wh.GetSFInfo(annotationIndex, modelPath, viewName, configName, surfaceFinish, sfItem)
+                m_oParent.GetSFInfo(annotationIndex, modelPath, viewName, configName, surfaceFinish, sfItem)
                 AddSFItem(index, sfItem, zone, nonFlat)
                 blockInstance.SetAttributeValue(Constants.annattnomindex, index.ToString)
 
@@ -376,7 +374,7 @@ Partial Public Class CDrawingAnnotations
                 blockInstance.SetAttributeValue(Constants.annattgentol, sfItem.GenTol)
                 blockInstance.SetAttributeValue(Constants.annattgentolclass, sfItem.GenTolClass)
             Else
-                If Not QZ0IkpI9wh.Silent Then drOIKQRY6y().SendMsgToUser2(Constants.MSGTXTINVALIDINDEX & indexText, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
+                If Not m_oParent.Silent Then SwApp().SendMsgToUser2(Constants.MSGTXTINVALIDINDEX & indexText, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
             End If
         End If
 
@@ -387,7 +385,7 @@ Partial Public Class CDrawingAnnotations
 
     Private Sub AskSFItem(index As Integer, caption As String, selectName As String, ByRef item As CSFItem, zone As String, nonFlat As Boolean)
         ' Same flow as AskDatumItem, with the surface-finish ask option and selection type.
-        If YSBIhCIYKm().OptSurfaceFinishask And Not QZ0IkpI9wh.CancelAsk And Not QZ0IkpI9wh.Silent Then
+        If Options().OptSurfaceFinishask And Not m_oParent.CancelAsk And Not m_oParent.Silent Then
             Dim askForm As New ps_asktext
             askForm.Text = caption
             askForm.Label1.Text = Constants.TXTNOM
@@ -397,15 +395,15 @@ Partial Public Class CDrawingAnnotations
             askForm.TextBox2.Text = item.TolText
             askForm.TextBox3.Text = item.Tol2Text
 
-            aqMIFKqmmk().ClearSelection2(True)
-            aqMIFKqmmk().Extension.SelectByID2(selectName, Constants.swsSurfaceFinishSymbolforpw, 0, 0, 0, False, -1, Nothing, 0)
+            ModelDocument().ClearSelection2(True)
+            ModelDocument().Extension.SelectByID2(selectName, Constants.swsSurfaceFinishSymbolforpw, 0, 0, 0, False, -1, Nothing, 0)
 
             If askForm.ShowDialog = DialogResult.OK Then
                 item.Text = askForm.TextBox1.Text
                 item.TolText = askForm.TextBox2.Text
                 item.Tol2Text = askForm.TextBox3.Text
             End If
-            QZ0IkpI9wh.CancelAsk = askForm.CancelAsk
+            m_oParent.CancelAsk = askForm.CancelAsk
         End If
         AddSFItem(index, item, zone, nonFlat)
     End Sub
@@ -415,7 +413,7 @@ Partial Public Class CDrawingAnnotations
         If nonFlat Then
             flatText = Constants.txtnonflat
         End If
-        bTwTThdmlr.Add(index, item.Text, item.TolText, item.Tol2Text, zone, item.TestMethod, flatText, item)
+        m_ColumnData.Add(index, item.Text, item.TolText, item.Tol2Text, zone, item.TestMethod, flatText, item)
     End Sub
 
 End Class

@@ -7,10 +7,6 @@ Imports PWInspect.DraveTra.GeneralToleranceTables
 Namespace PWInspect.Kernel
 Partial Public Class CDrawingAnnotations
 
-	Private UnOIpNIxh4 As SolidWorks.Interop.sldworks.MathUtility
-	Private I9lIL20w0b As SolidWorks.Interop.sldworks.ModelDoc2
-	Private g5KIN3akRX As COptions
-	Private B1YTANyXpt As List(Of CInspectionSymbols)
 
 	''' <summary>
 	''' Links one display dimension to an inspection symbol. If a symbol for the dimension's item
@@ -35,7 +31,7 @@ ByVal displayDim As SolidWorks.Interop.sldworks.DisplayDimension) As Boolean
 		Dim itemName As String
 		Dim dimName As String
 		Dim angle As Double = 0
-		CProcessDocument.GetPosForTEXT(displayDim.GetAnnotation, displayDim.Inspection, YSBIhCIYKm.OptPSAlign, YSBIhCIYKm.OptBlockScaleDec, YSBIhCIYKm.OptBalloonType, YSBIhCIYKm.OptPSRotate, YSBIhCIYKm.OptAlignXOffset, YSBIhCIYKm.OptAlignYOffset, posX, posY, posZ, angle, I9lIL20w0b)
+		CProcessDocument.GetPosForTEXT(displayDim.GetAnnotation, displayDim.Inspection, Options.OptPSAlign, Options.OptBlockScaleDec, Options.OptBalloonType, Options.OptPSRotate, Options.OptAlignXOffset, Options.OptAlignYOffset, posX, posY, posZ, angle, m_oModelDoc)
 		dimName = CType(displayDim.GetDimension, Dimension).FullName
 		' itemName is taken from the full dimension name before the view name is appended. The
 		' lookup key therefore never contains the view. The suffixed dimName is used only as the
@@ -44,7 +40,7 @@ ByVal displayDim As SolidWorks.Interop.sldworks.DisplayDimension) As Boolean
 		dimName = dimName & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16036) & viewName
 		' The same method is called again before returning. Keep the two calls paired.
 		CallByName(drawing, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16004), CallType.Method)
-		Dim dimItem As New CDimItem(YSBIhCIYKm.OptDimFormat)
+		Dim dimItem As New CDimItem(Options.OptDimFormat)
 		Dim formatText As String
 		Dim genTol As String
 		Dim genTolClass As String
@@ -97,7 +93,7 @@ ByVal displayDim As SolidWorks.Interop.sldworks.DisplayDimension) As Boolean
 				Dim tolFlag As Boolean = False
 				' The stored format and general tolerance are set before GetTolInfo runs, so they
 				' are in place when it fills dimItem.
-				QZ0IkpI9wh.GetTolInfo(documentName, sheetName, referenceName, drawing, displayDim, dimItem, tolFlag)
+				m_oParent.GetTolInfo(documentName, sheetName, referenceName, drawing, displayDim, dimItem, tolFlag)
 				AddColumnEntry(index, dimItem, zone, tolFlag)
 				' Writes the refreshed texts back so the block matches the current dimension.
 				' Format and test method are not rewritten here.
@@ -108,16 +104,16 @@ ByVal displayDim As SolidWorks.Interop.sldworks.DisplayDimension) As Boolean
 				block.SetAttributeValue(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16172), dimItem.GenTol)
 				block.SetAttributeValue(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16188), dimItem.GenTolClass)
 			Else
-				If QZ0IkpI9wh.Silent = False Then
-					drOIKQRY6y.SendMsgToUser2(vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.MSGTXTINVALIDINDEX & indexText, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
+				If m_oParent.Silent = False Then
+					SwApp.SendMsgToUser2(vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.MSGTXTINVALIDINDEX & indexText, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
 				End If
 			End If
 		Else
 			If createNew Then
 				Dim tolFlag As Boolean = False
-				QZ0IkpI9wh.GetTolInfo(documentName, sheetName, referenceName, drawing, displayDim, dimItem, tolFlag)
+				m_oParent.GetTolInfo(documentName, sheetName, referenceName, drawing, displayDim, dimItem, tolFlag)
 				Dim zone As String = CType(drawing.GetCurrentSheet, SolidWorks.Interop.sldworks.Sheet).GetDrawingZone(posX, posY)
-				Dim index As Integer = Lp7IeM00Mc("")
+				Dim index As Integer = GetNextIndex("")
 				' AskDimensionText also adds the report row, so this path must not call
 				' AddColumnEntry itself.
 				AskDimensionText(index, dimName, dimName, dimItem, zone, tolFlag)
@@ -165,9 +161,9 @@ ByVal testMethod As String) As Boolean
 		Dim y As Double = posY
 		Dim z As Double = posZ
 		Dim blockAngle As Double = 0
-		block = cPruefsymbole.InsertBlockSWX(drOIKQRY6y, iI6IUZrSMN, brokenViewData, s4pIQcJwyC, x, y,
+		block = cPruefsymbole.InsertBlockSWX(SwApp, DrawingDocument, brokenViewData, ArrowFilename, x, y,
 			  z _
-			  , YSBIhCIYKm.OptBlockScaleDec, blockAngle, g5KIN3akRX.OptLayerName, QZ0IkpI9wh.Silent)
+			  , Options.OptBlockScaleDec, blockAngle, m_oOptions.OptLayerName, m_oParent.Silent)
 		If Not IsNothing(block) Then
 			block.SetAttributeValue(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16042), index.ToString)
 			block.SetAttributeValue(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(15940), itemName)
@@ -179,33 +175,33 @@ ByVal testMethod As String) As Boolean
 			block.SetAttributeValue(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16072), formatText)
 			block.SetAttributeValue(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16094), testMethod)
 			'Insert Sub-Block
-			If Not String.IsNullOrEmpty(eKnIvl3YEh) Then
+			If Not String.IsNullOrEmpty(BalloonFilename) Then
 				' Reset to the requested position, so the sub-block starts from the same values as
 				' the main block whatever the first insertion left in x, y, z and blockAngle.
 				x = posX
 				y = posY
 				z = posZ
 				blockAngle = 0
-				subBlock = cPruefsymbole.InsertBlockSWX(drOIKQRY6y, iI6IUZrSMN, brokenViewData, eKnIvl3YEh, x, y,
+				subBlock = cPruefsymbole.InsertBlockSWX(SwApp, DrawingDocument, brokenViewData, BalloonFilename, x, y,
 					 z _
-					 , YSBIhCIYKm.OptBlockScaleDec, blockAngle, g5KIN3akRX.OptLayerName, QZ0IkpI9wh.Silent)
+					 , Options.OptBlockScaleDec, blockAngle, m_oOptions.OptLayerName, m_oParent.Silent)
 				If IsNothing(subBlock) Then
 					GoTo ender
 				End If
 				Dim selectName As String = eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16524) & block.Name
 				' The main block is selected with a fresh selection and the sub-block is appended
 				' to it, so the following call acts on both.
-				aqMIFKqmmk.Extension.SelectByID2(selectName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16538), 0.1389556019684, 0.1357425091893, 0, False, 0, Nothing, 0)
+				ModelDocument.Extension.SelectByID2(selectName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16538), 0.1389556019684, 0.1357425091893, 0, False, 0, Nothing, 0)
 				selectName = eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16524) & subBlock.Name
-				aqMIFKqmmk.Extension.SelectByID2(selectName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16538), 0.145048566219, 0.1464051966278, 0, True, 0, Nothing, 0)
-				CallByName(iI6IUZrSMN, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16568), CallType.Method, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16612))
+				ModelDocument.Extension.SelectByID2(selectName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16538), 0.145048566219, 0.1464051966278, 0, True, 0, Nothing, 0)
+				CallByName(DrawingDocument, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16568), CallType.Method, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16612))
 			End If
 			' Built from x, y, z as left by the last insertion. Used only to place the sub-block.
 			Dim coords(2) As Double
 			coords(0) = x
 			coords(1) = y
 			coords(2) = z
-			point = UnOIpNIxh4.CreatePoint(coords)
+			point = mathUtil.CreatePoint(coords)
 			' The angle can only be set while unlocked. The main block is locked again afterwards,
 			' while the sub-block stays unlocked. Example: angle 1.5708 with blockAngle 0 gives a
 			' rotation of 1.5708.
@@ -229,7 +225,7 @@ ByVal testMethod As String) As Boolean
 			symbol.ListText = ""
 			symbol.ViewName = viewName
 			symbol.BlockInstance = block
-			B1YTANyXpt.Add(symbol)
+			m_ListSymbolBlocks.Add(symbol)
 			result = True
 		End If
 
@@ -251,7 +247,7 @@ ByRef dimItem As CDimItem,
  zone As String,
 ByVal tolFlag As Boolean)
 
-		If YSBIhCIYKm.OptDimask And QZ0IkpI9wh.CancelAsk = False And QZ0IkpI9wh.Silent = False Then
+		If Options.OptDimask And m_oParent.CancelAsk = False And m_oParent.Silent = False Then
 			' Schnittstelle für Dimensionsbezeichnungen fragen:
 			Dim dialog As New ps_dimtext
 			dialog.Text = title
@@ -262,14 +258,14 @@ ByVal tolFlag As Boolean)
 			dialog.TextBox2.Text = dimItem.TolText
 			dialog.TextBox3.Text = dimItem.Tol2Text
 			' Selecting the dimension shows the user which one the dialog refers to.
-			aqMIFKqmmk.ClearSelection2(True)
-			aqMIFKqmmk.Extension.SelectByID2(selectName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16420), 0, 0, 0, False, -1, Nothing, 0)
+			ModelDocument.ClearSelection2(True)
+			ModelDocument.Extension.SelectByID2(selectName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16420), 0, 0, 0, False, -1, Nothing, 0)
 		 If dialog.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 				dimItem.Text = dialog.TextBox1.Text
 				dimItem.TolText = dialog.TextBox2.Text
 				dimItem.Tol2Text = dialog.TextBox3.Text
 			End If
-			QZ0IkpI9wh.CancelAsk = dialog.CancelAsk
+			m_oParent.CancelAsk = dialog.CancelAsk
 		End If
 		AddColumnEntry(index, dimItem, zone, tolFlag)
 
@@ -286,14 +282,14 @@ ByVal tolFlag As Boolean)
 		If tolFlag = True Then
 			marker = eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16226)
 		End If
-		bTwTThdmlr.Add(index, dimItem.Text, dimItem.TolText, dimItem.Tol2Text, zone, dimItem.TestMethod, marker, dimItem)
+		m_ColumnData.Add(index, dimItem.Text, dimItem.TolText, dimItem.Tol2Text, zone, dimItem.TestMethod, marker, dimItem)
 
 	End Sub
 	''' <summary>
 	''' First throws when nothing matches. The empty Catch turns that into a False result. With
 	''' duplicate entries, the one added first wins.
 	''' </summary>
-	Private Function FindInspectionBlock(ByVal selectionName As String, ByVal sheetName As String, ByRef block As SketchBlockInstance) As Boolean
+	Private Function FindInspectionBlock(ByVal sheetName As String, ByVal selectionName As String, ByRef block As SketchBlockInstance) As Boolean
 		'Return True if block is found
 		'Block is returned in block
 
@@ -301,7 +297,7 @@ ByVal tolFlag As Boolean)
 
 		Try
 			Dim symbol As CInspectionSymbols
-			symbol = (From item In B1YTANyXpt Where item.ItemSelectionName = selectionName And item.Sheetname = sheetName).First
+			symbol = (From item In m_ListSymbolBlocks Where item.ItemSelectionName = selectionName And item.Sheetname = sheetName).First
 			If Not IsNothing(symbol) Then
 				block = symbol.BlockInstance
 			End If
@@ -535,7 +531,7 @@ ByVal tolFlag As Boolean)
 	Private Function ReadFeatureText() As String
 
 		Dim text As String = ""
-		Dim feature As Feature = aqMIFKqmmk.FirstFeature
+		Dim feature As Feature = ModelDocument.FirstFeature
 		Do Until IsNothing(feature)
 			If feature.Name = eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16720) Then
 				text = CStr(CallByName(CallByName(feature.GetSpecificFeature, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16736), CallType.Get, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16764)), eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16780), CallType.Get))

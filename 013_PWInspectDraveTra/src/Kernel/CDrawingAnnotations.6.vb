@@ -9,7 +9,6 @@ Partial Public Class CDrawingAnnotations
     ''' Values above 1 make ReadAnnotationsWithAttributes read all sheets instead of only the
     ''' current one.
     ''' </summary>
-    Private OUUIz3cVxu As Integer
 
 #Region " Methods for Annotations with Attributes "
     ''' <summary>
@@ -20,18 +19,18 @@ Partial Public Class CDrawingAnnotations
         Dim returnValue As Integer
         Dim iSheetIndex As Integer = -1
         Dim ActSheetNumber As Integer = -1
-        Dim swViewArr As Object = iI6IUZrSMN().GetViews
+        Dim swViewArr As Object = DrawingDocument().GetViews
         Dim swSheetObj As View = Nothing
         ' Values above 1 read every sheet. Otherwise only the current sheet is read, and a sheet
         ' index of -1 makes the method return 0.
-        Dim bAllSheets As Boolean = OUUIz3cVxu > 1
+        Dim bAllSheets As Boolean = m_NumSheets > 1
         Dim maxCount As Integer = 0
         If Not bAllSheets Then
             '--- Only annotations on current Sheet ---
             '-- get current sheet
-            iSheetIndex = CPruefsymbole.GetSheetIndex(iI6IUZrSMN().GetCurrentSheet.GetName(), swViewArr)
+            iSheetIndex = CPruefsymbole.GetSheetIndex(DrawingDocument().GetCurrentSheet.GetName(), swViewArr)
             ActSheetNumber = iSheetIndex
-            swSheetObj = iI6IUZrSMN().GetFirstView
+            swSheetObj = DrawingDocument().GetFirstView
         Else
             iSheetIndex = 0
             ActSheetNumber = UBound(swViewArr)
@@ -39,7 +38,7 @@ Partial Public Class CDrawingAnnotations
 
         Dim swSheetArr As Object
         If Not (iSheetIndex = -1 Or ActSheetNumber = -1) Then
-            Dim drawingName As String = System.IO.Path.GetFileNameWithoutExtension(aqMIFKqmmk().GetPathName)
+            Dim drawingName As String = System.IO.Path.GetFileNameWithoutExtension(ModelDocument().GetPathName)
             For ii = iSheetIndex To ActSheetNumber
                 If bAllSheets Then
                     ' Element 0 of each sheet's view array is the sheet itself, so its name
@@ -73,7 +72,7 @@ Partial Public Class CDrawingAnnotations
                                     ' The return value is the highest position number found, not
                                     ' the number of symbols.
                                     maxCount = Math.Max(maxCount, anno.Pos)
-                                    B1YTANyXpt.Add(anno)
+                                    m_ListSymbolBlocks.Add(anno)
                                 Catch
                                 End Try
                             End If
@@ -118,7 +117,7 @@ Partial Public Class CDrawingAnnotations
         sheetCount = 0
         viewCount = 0
         maxSymbolsPerView = 0
-        Dim swDraw As DrawingDoc = CType(aqMIFKqmmk(), DrawingDoc)
+        Dim swDraw As DrawingDoc = CType(ModelDocument(), DrawingDoc)
         If Not IsNothing(swDraw) Then
             Dim iSheetIndex As Integer = -1
             Dim ActSheetNumber As Integer = -1

@@ -30,7 +30,7 @@ Namespace PWInspect.Kernel
             Friend Sub DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
                 Dim state As g = Nothing
                 Dim annotationCount As Integer = 0
-                Dim sheetCount As Integer = at.OUUIz3cVxu
+                Dim sheetCount As Integer = at.m_NumSheets
                 ai = 1
                 Do While ai <= sheetCount
                     ' A new state per sheet carries over the sheet name, progress and view name
@@ -38,25 +38,25 @@ Namespace PWInspect.Kernel
                     state = New g(state)
                     state.Owner = Me
                     state.ViewName = ""
-                    Dim swSheet As Sheet = CType(at.iI6IUZrSMN().GetCurrentSheet(), Sheet)
+                    Dim swSheet As Sheet = CType(at.DrawingDocument().GetCurrentSheet(), Sheet)
                     state.SheetName = swSheet.GetName()
                     ' This is the percent of sheets started, rounded. Sheet 2 of 3 gives 66.67,
                     ' which is stored as 67. Convert.ToInt16 rounds half to even.
-                    state.Progress = Convert.ToInt16((CDbl(ai) / CDbl(at.OUUIz3cVxu)) * 100.0R)
+                    state.Progress = Convert.ToInt16((CDbl(ai) / CDbl(at.m_NumSheets)) * 100.0R)
                     ' Invoke blocks until UpdateStatus has run on the UI thread, so it reads ai
                     ' and this state before the worker changes them.
                     aj.status.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf state.UpdateStatus))
-                    If Not ak Then at.ys4I6X9Vnj(at.iI6IUZrSMN(), at.cEGTIf4Uhe)
+                    If Not ak Then at.CollectReferenceItems(at.DrawingDocument(), at.m_ListSelectedNames)
                     Dim views As List(Of View) = New List(Of View)
                     ' A given view list replaces the sheet's views and is used again on every
                     ' sheet pass.
                     If IsNothing(al) Then
                         Dim sheetViews As Object = swSheet.GetViews()
                         Dim firstView As View = Nothing
-                        If at.YSBIhCIYKm().OptFindElementsOnSheet = True Then
+                        If at.Options().OptFindElementsOnSheet = True Then
                             ' GetFirstView returns the sheet itself as a view, which brings in
                             ' annotations placed on the sheet rather than in a drawing view.
-                            firstView = CType(at.iI6IUZrSMN().GetFirstView(), View)
+                            firstView = CType(at.DrawingDocument().GetFirstView(), View)
                         End If
                         If Not IsNothing(firstView) Then views.Add(firstView)
                         If Not IsNothing(sheetViews) Then
@@ -71,8 +71,8 @@ Namespace PWInspect.Kernel
                         Dim refModel As ModelDoc2 = Nothing
                         Dim viewName As String = GetViewName(swView, state.ViewName)
                         Dim brokenviewdoc As String = GetReferencedDocumentFileName(swView, refModel)
-                        If Not IsNothing(at.g4HTmPEHIK) Then
-                            at.g4HTmPEHIK.AddRefDocumentProperties(refModel, "")
+                        If Not IsNothing(at.m_RefDocCtrl) Then
+                            at.m_RefDocCtrl.AddRefDocumentProperties(refModel, "")
                         End If
                         ' Named views whose name equals their orientation name are skipped, as is
                         ' the view named am.
@@ -92,16 +92,16 @@ Namespace PWInspect.Kernel
 
                         Dim viewUnbroken As Boolean = False
                         If swView.IsBroken() Then
-                            If at.YSBIhCIYKm().OptShowBlocksInBrokenViews = False Then
-                                at.aqMIFKqmmk().ClearSelection2(True)
+                            If at.Options().OptShowBlocksInBrokenViews = False Then
+                                at.ModelDocument().ClearSelection2(True)
 
                                 ' The view must be the only selection before UnBreakView.
                                 ' viewUnbroken records that the view was unbroken here, so that
                                 ' only such views are broken again after the pass.
-                                an = at.aqMIFKqmmk().Extension.SelectByID2(viewName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(28586), 0.0, 0.0, 0.0, False, 0, Nothing, 0)
+                                an = at.ModelDocument().Extension.SelectByID2(viewName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(28586), 0.0, 0.0, 0.0, False, 0, Nothing, 0)
                                 If an = True Then
                                     viewUnbroken = True
-                                    at.iI6IUZrSMN().UnBreakView()
+                                    at.DrawingDocument().UnBreakView()
                                 End If
                             End If
                             brokenData.isbrokenview = False
@@ -111,21 +111,21 @@ Namespace PWInspect.Kernel
                                 Dim breakLines As Object = swView.GetBreakLines()
                                 If Not IsNothing(breakLines) Then
                                     ' Only the first break line's setting is changed.
-                                    CType(breakLines(0), BreakLine).BreakSketchBlocks = Not at.YSBIhCIYKm().OptShowBlocksInBrokenViews
+                                    CType(breakLines(0), BreakLine).BreakSketchBlocks = Not at.Options().OptShowBlocksInBrokenViews
                                 End If
                             End If
                         Else
                             brokenData.isbrokenview = False
                         End If
-                        an = at.iI6IUZrSMN().ActivateView(viewName)
+                        an = at.DrawingDocument().ActivateView(viewName)
                         ' The current AutoSolve value is always saved, but it is changed and
                         ' restored only when OptBalloonType is 0.
-                        Dim blAutoSolve As Boolean = at.aqMIFKqmmk().SketchManager.AutoSolve
-                        If at.YSBIhCIYKm().OptBalloonType = 0 Then
+                        Dim blAutoSolve As Boolean = at.ModelDocument().SketchManager.AutoSolve
+                        If at.Options().OptBalloonType = 0 Then
                             ' Die Positionen werden so bercksichtigt, da diese bei autosolve = True vom System angepasst werden
                             ' und dann auch stimmen !!!
                             ' (Aufgezeichnet, bitte nicht ndern !!!)
-                            at.aqMIFKqmmk().SketchManager.AutoSolve = True
+                            at.ModelDocument().SketchManager.AutoSolve = True
                         End If
                         ' Note names are collected first and joined with the view name in the form
                         ' the later SelectByID2 call looks up.
@@ -138,7 +138,7 @@ Namespace PWInspect.Kernel
                             Dim swNote As Note = CType(swView.GetFirstNote(), Note)
                             Do While Not IsNothing(swNote)
                                 Dim notename As String = swNote.GetName()
-                                If at.QSfIyC5EkV(swNote, viewName) Then
+                                If at.IsSingleDimension(swNote, viewName) Then
                                     ReDim Preserve noteNames(noteCount)
                                     noteNames(noteCount) = notename & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16036) & viewName
                                     noteCount += 1
@@ -147,14 +147,14 @@ Namespace PWInspect.Kernel
                                 swNote = CType(swNote.GetNext(), Note)
                             Loop
 
-                            If at.YSBIhCIYKm().OptDim AndAlso swView.GetDisplayDimensionCount() > 0 Then
+                            If at.Options().OptDim AndAlso swView.GetDisplayDimensionCount() > 0 Then
                                 Dim dispDims As Object = swView.GetDisplayDimensions()
 
                                 For Each dispDim As DisplayDimension In dispDims
                                     ' The key joins the dimension's full name with the view name,
                                     ' so one dimension shown in two views gives two keys.
-                                    If at.QrLIocPjvW(at.cEGTIf4Uhe, dispDim.GetDimension.FullName & swView.Name, ak) Then
-                                        If at.u7xIjooTNw(dispDim.GetAnnotation()) Then
+                                    If at.IsInList(at.m_ListSelectedNames, dispDim.GetDimension.FullName & swView.Name, ak) Then
+                                        If at.HasDisplayData(dispDim.GetAnnotation()) Then
                                             annotationCount += 1
                                             ' A limit above -1 caps the count and -1 means no cap.
                                             ' The item that pushes the count past the limit is
@@ -162,12 +162,12 @@ Namespace PWInspect.Kernel
                                             ' sixth item ends the loop after five were handed on.
                                             ' This Exit For leaves only the dimension loop, and
                                             ' the check after the loop leaves the view loop.
-                                            If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then Exit For
+                                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
                                             ' Dimensions dropped by the inspection-only filter
                                             ' were already counted, so they still use up the
                                             ' limit.
-                                            If at.YSBIhCIYKm().OptInspectionOnly = False Or (at.YSBIhCIYKm().OptInspectionOnly = True And dispDim.Inspection = True) Then
-                                                at.DoyI5Vvf1O(at.iI6IUZrSMN(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, dispDim)
+                                            If at.Options().OptInspectionOnly = False Or (at.Options().OptInspectionOnly = True And dispDim.Inspection = True) Then
+                                                at.ProcessDisplayDimension(at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, dispDim)
                                             End If
                                         End If
                                     End If
@@ -175,73 +175,73 @@ Namespace PWInspect.Kernel
                             End If
                             ' Exit For here leaves the loop over views. The sheet loop then stops
                             ' at its own limit check.
-                            If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then swView = Nothing : Exit For
-                            If at.YSBIhCIYKm().OptSurfaceFinish AndAlso swView.GetSFSymbolCount() > 0 Then
+                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If at.Options().OptSurfaceFinish AndAlso swView.GetSFSymbolCount() > 0 Then
                                 Dim sfSymbols As Object = swView.GetSFSymbols()
                                 For Each sfSym As SFSymbol In sfSymbols
-                                    If at.QrLIocPjvW(at.cEGTIf4Uhe, sfSym.GetAnnotation.Name & swView.Name, ak) Then
+                                    If at.IsInList(at.m_ListSelectedNames, sfSym.GetAnnotation.Name & swView.Name, ak) Then
                                         ' Symbols whose names start with this prefix are skipped
                                         ' and not counted. Notes use the same test.
                                         If Not sfSym.GetAnnotation.Name.ToString.StartsWith(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48358)) Then
                                             annotationCount += 1
-                                            If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then Exit For
-                                            at.xA0I0KJ48h(ap, at.iI6IUZrSMN(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, sfSym)
+                                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
+                                            at.ProcessSurfaceFinish(ap, at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, sfSym)
                                         End If
                                     End If
                                 Next
                             End If
-                            If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then swView = Nothing : Exit For
-                            If at.YSBIhCIYKm().OptGTOL AndAlso swView.GetGTolCount() > 0 Then
+                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If at.Options().OptGTOL AndAlso swView.GetGTolCount() > 0 Then
                                 Dim gtols As Object = swView.GetGTols()
                                 For Each gtolObj As Gtol In gtols
-                                    If at.QrLIocPjvW(at.cEGTIf4Uhe, gtolObj.GetAnnotation.Name & swView.Name, ak) Then
-                                        If at.u7xIjooTNw(gtolObj.GetAnnotation()) Then
+                                    If at.IsInList(at.m_ListSelectedNames, gtolObj.GetAnnotation.Name & swView.Name, ak) Then
+                                        If at.HasDisplayData(gtolObj.GetAnnotation()) Then
                                             annotationCount += 1
-                                            If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then Exit For
-                                            at.zGjIxmBWU6(ap, at.iI6IUZrSMN(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, gtolObj)
+                                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
+                                            at.ProcessGtol(ap, at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, gtolObj)
                                         End If
                                     End If
                                 Next
                             End If
-                            If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then swView = Nothing : Exit For
-                            If at.YSBIhCIYKm().OptDatum AndAlso swView.GetDatumTagCount() > 0 Then
+                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If at.Options().OptDatum AndAlso swView.GetDatumTagCount() > 0 Then
                                 Dim datumTags As Object = swView.GetDatumTags()
                                 For Each datumTagObj As DatumTag In datumTags
-                                    If at.QrLIocPjvW(at.cEGTIf4Uhe, datumTagObj.GetAnnotation.Name & swView.Name, ak) Then
+                                    If at.IsInList(at.m_ListSelectedNames, datumTagObj.GetAnnotation.Name & swView.Name, ak) Then
                                         annotationCount += 1
-                                        If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then Exit For
-                                        at.LXMIT784lh(at.iI6IUZrSMN(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, datumTagObj)
+                                        If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
+                                        at.processDatumAnnotation(at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, datumTagObj)
                                     End If
                                 Next
                             End If
 
-                            If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then swView = Nothing : Exit For
-                            If at.YSBIhCIYKm().OptDatumTarget AndAlso swView.GetDatumTargetSymCount() > 0 Then
+                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If at.Options().OptDatumTarget AndAlso swView.GetDatumTargetSymCount() > 0 Then
                                 Dim targetSyms As Object = swView.GetDatumTargetSyms()
                                 For Each targetSym As DatumTargetSym In targetSyms
-                                    If at.QrLIocPjvW(at.cEGTIf4Uhe, targetSym.GetAnnotation.Name & swView.Name, ak) Then
+                                    If at.IsInList(at.m_ListSelectedNames, targetSym.GetAnnotation.Name & swView.Name, ak) Then
                                         annotationCount += 1
-                                        If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then Exit For
-                                        at.tjAImY3GtY(at.iI6IUZrSMN(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, targetSym)
+                                        If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
+                                        at.processDatumTargetAnnotation(at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, targetSym)
                                     End If
                                 Next
                             End If
-                            If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then swView = Nothing : Exit For
-                            If at.YSBIhCIYKm().OptWeld AndAlso swView.GetWeldSymbolCount() > 0 Then
+                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If at.Options().OptWeld AndAlso swView.GetWeldSymbolCount() > 0 Then
                                 Dim weldSymbols As Object = swView.GetWeldSymbols()
                                 For Each weldSym As WeldSymbol In weldSymbols
-                                    If at.QrLIocPjvW(at.cEGTIf4Uhe, weldSym.GetAnnotation.Name & swView.Name, ak) Then
+                                    If at.IsInList(at.m_ListSelectedNames, weldSym.GetAnnotation.Name & swView.Name, ak) Then
                                         annotationCount += 1
-                                        If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then Exit For
-                                        at.SpZI7a2Jwq(at.iI6IUZrSMN(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, weldSym)
+                                        If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
+                                        at.ProcessWeldSymbol(at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, weldSym)
                                     End If
                                 Next
                             End If
-                            If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then swView = Nothing : Exit For
+                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
                             ' Die Sketchblcke sind an und fr sich aus der Analyse ausgeschlossen
                             ' wohl aber mssen selbige behandelt werden, wenn sie einen Text beinhalten.
 
-                            If at.YSBIhCIYKm().OptBlock Then
+                            If at.Options().OptBlock Then
                                 Dim blockInstances As Object = CType(swView.GetSketch(), Sketch).GetSketchBlockInstances()
                                 If Not IsNothing(blockInstances) Then
                                     For blockIndex As Integer = 0 To UBound(blockInstances)
@@ -250,40 +250,40 @@ Namespace PWInspect.Kernel
                                         ' InStr returns 0 when the text is absent, so only block
                                         ' names without this text are taken.
                                         If InStr(blockName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(15954)) < 1 Then
-                                            If at.QrLIocPjvW(at.cEGTIf4Uhe, blockName & swView.Name, ak) Then
+                                            If at.IsInList(at.m_ListSelectedNames, blockName & swView.Name, ak) Then
                                                 annotationCount += 1
-                                                If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then Exit For
-                                                at.wVFPMnkbE(at.iI6IUZrSMN(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, blockInstance)
+                                                If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
+                                                at.processBlockInstance(at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, blockInstance)
                                             End If
                                         End If
                                     Next
                                 End If
                             End If
-                            If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then swView = Nothing : Exit For
-                            If at.YSBIhCIYKm().OptText Or at.YSBIhCIYKm().OptHoletable Then
+                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If at.Options().OptText Or at.Options().OptHoletable Then
                                 For noteIndex As Integer = 0 To noteCount - 1
                                     ' Clearing first makes the note the only selection, so index 1
                                     ' of the selection manager is this note.
-                                    at.aqMIFKqmmk().ClearSelection()
-                                    an = at.aqMIFKqmmk().Extension.SelectByID2(noteNames(noteIndex), eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16214), 0.0, 0.0, 0.0, False, 0, Nothing, 0)
+                                    at.ModelDocument().ClearSelection()
+                                    an = at.ModelDocument().Extension.SelectByID2(noteNames(noteIndex), eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16214), 0.0, 0.0, 0.0, False, 0, Nothing, 0)
                                     If an = True Then
-                                        Dim selMgr As SelectionMgr = CType(at.aqMIFKqmmk().SelectionManager, SelectionMgr)
+                                        Dim selMgr As SelectionMgr = CType(at.ModelDocument().SelectionManager, SelectionMgr)
                                         Dim Noteobj As Object = selMgr.GetSelectedObject3(1)
 
                                         ' A name lookup may select something other than a note.
                                         ' Only note selections are processed.
                                         If selMgr.GetSelectedObjectType3(1, -1) = swSelectType_e.swSelNOTES Then
-                                            If at.QrLIocPjvW(at.cEGTIf4Uhe, Noteobj.Name & swView.Name, ak) Then
+                                            If at.IsInList(at.m_ListSelectedNames, Noteobj.Name & swView.Name, ak) Then
                                                 If Not Noteobj.Name.ToString.StartsWith(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48358)) Then
                                                     annotationCount += 1
-                                                    If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then Exit For
-                                                    at.Vcu19G0y0(at.iI6IUZrSMN(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, CType(Noteobj, Note), aq, ar)
+                                                    If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
+                                                    at.AddQualityFeatures(at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, CType(Noteobj, Note), aq, ar)
                                                 End If
                                             End If
                                         End If
                                     End If
                                 Next
-                                at.aqMIFKqmmk().ClearSelection()
+                                at.ModelDocument().ClearSelection()
                             End If
                         Catch ex As Exception
                             ' An exception abandons the remaining annotation kinds of this view
@@ -292,21 +292,21 @@ Namespace PWInspect.Kernel
                         End Try
                         ' This restore sits after the Try, so an exception in the annotation pass
                         ' still restores AutoSolve.
-                        If at.YSBIhCIYKm().OptBalloonType = 0 Then
-                            at.aqMIFKqmmk().SketchManager.AutoSolve = blAutoSolve
+                        If at.Options().OptBalloonType = 0 Then
+                            at.ModelDocument().SketchManager.AutoSolve = blAutoSolve
                         End If
                         ' The selection changed during the pass, so the view is selected again by
                         ' name before BreakView.
                         If viewUnbroken = True Then
-                            If at.YSBIhCIYKm().OptShowBlocksInBrokenViews = False Then
-                                at.aqMIFKqmmk().ClearSelection2(True)
-                                an = at.aqMIFKqmmk().Extension.SelectByID2(viewName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(28586), 0.0, 0.0, 0.0, False, 0, Nothing, 0)
+                            If at.Options().OptShowBlocksInBrokenViews = False Then
+                                at.ModelDocument().ClearSelection2(True)
+                                an = at.ModelDocument().Extension.SelectByID2(viewName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(28586), 0.0, 0.0, 0.0, False, 0, Nothing, 0)
                                 If an = True Then
-                                    at.iI6IUZrSMN().BreakView()
+                                    at.DrawingDocument().BreakView()
                                 End If
                             End If
                         End If
-                        If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then swView = Nothing : Exit For
+                        If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
                         ' Cancellation is checked only after this view has been broken again and
                         ' AutoSolve restored.
                         If aj.bw.CancellationPending Then
@@ -319,22 +319,22 @@ Namespace PWInspect.Kernel
                     Next
                     ' After the limit there is no OLE pass, no sheet change and no further
                     ' progress report, yet the result is still True.
-                    If at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53() Then Exit Do
-                    If at.YSBIhCIYKm().OptOle Then
-                        If Not (at.xdlIZovJ53() > -1 And annotationCount > at.xdlIZovJ53()) Then
-                            Dim currentSheet As Sheet = CType(at.iI6IUZrSMN().GetCurrentSheet(), Sheet)
+                    If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit Do
+                    If at.Options().OptOle Then
+                        If Not (at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit()) Then
+                            Dim currentSheet As Sheet = CType(at.DrawingDocument().GetCurrentSheet(), Sheet)
                             If Not IsNothing(currentSheet) Then
                                 Dim currentSheetName As String = currentSheet.GetName()
-                                an = at.iI6IUZrSMN().ActivateSheet(currentSheetName)
+                                an = at.DrawingDocument().ActivateSheet(currentSheetName)
                                 Dim oleBrokenData As New cBrokenViewData
-                                at.A9augeL3W(at.iI6IUZrSMN(), ao, state.SheetName, currentSheetName, currentSheetName, oleBrokenData)
+                                at.AddOLEViewCOMOLE(at.DrawingDocument(), ao, state.SheetName, currentSheetName, currentSheetName, oleBrokenData)
                             End If
                         End If
                     End If
                     ' Sheets advance only through SheetNext, because each pass reads the current
                     ' sheet. With this flag False, every pass processes the same sheet again.
-                    If at.X1qIrgHlGp = True Then
-                        at.iI6IUZrSMN().SheetNext()
+                    If at.m_doSheets = True Then
+                        at.DrawingDocument().SheetNext()
                     End If
                     ' ReportProgress throws unless the worker has WorkerReportsProgress set.
                     aj.bw.ReportProgress(state.Progress)
@@ -375,7 +375,7 @@ Namespace PWInspect.Kernel
             Friend Sub UpdateStatus()
                 ' The text shows the sheet name, ai of the total sheets and the percentage. It
                 ' must run on the UI thread.
-                Owner.aj.status.Text = eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48394) & SheetName & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48412) & Owner.ai.ToString() & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48422) & Owner.at.OUUIz3cVxu.ToString() & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48432) & Progress.ToString() & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(37112)
+                Owner.aj.status.Text = eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48394) & SheetName & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48412) & Owner.ai.ToString() & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48422) & Owner.at.m_NumSheets.ToString() & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48432) & Progress.ToString() & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(37112)
             End Sub
 
             Friend Sub UpdateStatus2()
