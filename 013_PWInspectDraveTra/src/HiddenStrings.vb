@@ -51,3 +51,15 @@ Namespace PWInspect
         End Function
     End Module
 End Namespace
+
+Namespace PWInspect.Kernel
+    ''' <summary>The hidden strings reached as edit_strings.s&lt;id&gt;: placeholders "#" &amp; id.</summary>
+    Friend Class edit_strings
+        Friend Shared ReadOnly Property s15164 As String = "#15164"
+        Friend Shared ReadOnly Property s15318 As String = "#15318"
+        Friend Shared ReadOnly Property s15470 As String = "#15470"
+        Friend Shared ReadOnly Property s15628 As String = "#15628"
+        Friend Shared ReadOnly Property s15724 As String = "#15724"
+        Friend Shared ReadOnly Property s15784 As String = "#15784"
+    End Class
+End Namespace

@@ -379,7 +379,7 @@ Namespace PWInspect
         Public Const swsweldsymbolforpw As String = "WELD"
         Public Const DimPrefix As String = INSP_BLOCKNAME_PREFIX
         Public Const NoteNameSep As String = DESCRIPTION_MARK
-        Public Const txtnonflat As String = " (non-flat)"
+        Public Const txtnonflat As String = Kernel.CAMdimXpert.REF_AS_CAPTION
         Public Shared ReadOnly Property MSGTXTINVALIDINDEX As String = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.MSGTXTINVALIDINDEX
         Public Shared ReadOnly Property TXTNOM As String = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.TXTNOM
         Public Shared ReadOnly Property TXTTEXT As String = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.TXTTEXT

@@ -36,7 +36,7 @@ ByVal displayDim As SolidWorks.Interop.sldworks.DisplayDimension) As Boolean
 		' itemName is taken from the full dimension name before the view name is appended. The
 		' lookup key therefore never contains the view. The suffixed dimName is used only as the
 		' dialog title and selection name.
-		itemName = VfXIRrer7c(dimName)
+		itemName = ValuesWithoutInspDrawingNames(dimName)
 		dimName = dimName & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16036) & viewName
 		' The same method is called again before returning. Keep the two calls paired.
 		CallByName(drawing, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16004), CallType.Method)
@@ -220,7 +220,7 @@ ByVal testMethod As String) As Boolean
 			symbol.Sheetname = sheetName
 			' This selection name, together with the sheet name, is the key FindInspectionBlock
 			' searches for.
-			symbol.ItemSelectionName = XSUIOGhlIO(itemName)
+			symbol.ItemSelectionName = ValuesWithUnderline(itemName)
 			symbol.ItemName = itemName
 			symbol.ListText = ""
 			symbol.ViewName = viewName

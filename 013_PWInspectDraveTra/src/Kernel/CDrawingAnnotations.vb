@@ -155,7 +155,7 @@ Namespace PWInspect.Kernel
             '--> default the collecting of objects on all sheets
             If m_doSheets = True Then
                 ' This runs before the current sheet and the selection are read below.
-                SelectAllSheets(m_oDrawingDoc)
+                ActivateFirstSheet(m_oDrawingDoc)
             End If
 
             Dim sDefaultSheet As String = ""
@@ -319,7 +319,8 @@ Namespace PWInspect.Kernel
             oBW.AskForCanceling = True
             '*** WARNING BACKGROUNDWORKER NOT WORKING WITH CIRCLES, PROBLEMS WITH INVOKE ***
             '*** WARNING idView.BoundingBox in Backgroundworker is not working
-            AddHandler oBW.bw.DoWork, AddressOf ParseDrawingViews
+            Dim worker As New f With {.aj = oBW, .ak = bProcessSelectedAnnotationsOnly, .al = ListDrawingViews, .am = sHoleOwnerView, .ao = bInsertNewAnnotations, .ap = nLanguage, .aq = col, .ar = "", .at = Me}
+            AddHandler oBW.bw.DoWork, AddressOf worker.DoWork
             oBW.ShowDialog()
             oBW = Nothing
         End Function
@@ -332,7 +333,7 @@ Namespace PWInspect.Kernel
             ' Existing blocks are cleared before collecting again.
             m_ListSymbolBlocks.Clear()
 
-            m_vDimMark = CollectAllInspBlocks()
+            m_vDimMark = ReadAnnotationsWithAttributes()
 
         End Function
 
@@ -357,7 +358,7 @@ Namespace PWInspect.Kernel
 
                 ' Sheet-level marks are counted when either the find-on-sheet option or the OLE
                 ' option is set.
-                GetInspectionStatistics(m_oOptions.OptFindElementsOnSheet Or m_oOptions.OptOle, m_oOptions.OptAllSheets, nMaxInspPerView, nMaxInspPerTotal, nNumberOfViews)
+                CountInspectionSymbols(m_oOptions.OptFindElementsOnSheet Or m_oOptions.OptOle, m_oOptions.OptAllSheets, nMaxInspPerView, nMaxInspPerTotal, nNumberOfViews)
 
                 ' With no views, the sub exits before the final sort, so the column data stays as
                 ' it was.
@@ -479,7 +480,7 @@ Namespace PWInspect.Kernel
                 '*****************************************************
                 '* fill data in column data
                 '*****************************************************
-                Call FillEmptyRowsInViewmatrix(vInspectionData)
+                Call CalculateAngles(vInspectionData)
 
                 Dim nSortOrder As Integer
                 nSortOrder = m_oOptions.OptSortOrder
@@ -489,7 +490,7 @@ Namespace PWInspect.Kernel
                     nSortOrder = 1
                 End If
 
-                Dim p3 As CColumnData = MakeColumnData(m_oDrawingDoc, vInspectionData, m_ColumnData, nSortOrder)
+                Dim p3 As CColumnData = RenumberPositions(m_oDrawingDoc, vInspectionData, m_ColumnData, nSortOrder)
 
                 ' If MakeColumnData returns Nothing, the column data passed in is kept.
                 If Not IsNothing(p3) Then

@@ -63,7 +63,9 @@ namespace SolidWorks.Interop.Impl
 
         internal SheetData CurrentSheet => Data.Sheets.FirstOrDefault(s => s.Name == Data.ActiveSheet) ?? Data.Sheets.FirstOrDefault();
 
-        public void ClearSelection2(bool All) => selectionManager.Clear();
+        public void ClearSelection() => selectionManager.Clear();
+
+        public void ClearSelection2(bool All = false) => selectionManager.Clear();
 
         public bool DeleteSelection(bool Confirm) => selectionManager.DeleteSelected();
 
@@ -203,5 +205,6 @@ namespace SolidWorks.Interop.Impl
         public bool SetCurrentLayer(string LayerName) { throw new System.NotImplementedException(); }
         public bool UnBreakView() { throw new System.NotImplementedException(); }
         public int ResolveAllLightWeightComponents(bool WarnUser) { throw new System.NotImplementedException(); }
+
     }
 }

@@ -48,5 +48,7 @@ namespace SolidWorks.Interop.Impl
         public object GetNextFeature() { throw new System.NotImplementedException(); }
         public object GetSpecificFeature2() { throw new System.NotImplementedException(); }
         public bool IsSuppressed() { throw new System.NotImplementedException(); }
+
+        public object GetSpecificFeature() { throw new System.NotImplementedException(); }
     }
 }

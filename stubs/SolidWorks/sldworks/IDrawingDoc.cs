@@ -7,7 +7,7 @@ namespace SolidWorks.Interop.sldworks
         bool ActivateView(string ViewName);
         object ActiveDrawingView { get; }
         bool BreakView();
-        void ClearSelection2(bool All);
+        void ClearSelection2(bool All = false);
         object GetCurrentSheet();
         object GetFirstView();
         int GetSheetCount();

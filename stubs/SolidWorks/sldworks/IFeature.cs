@@ -6,6 +6,7 @@ namespace SolidWorks.Interop.sldworks
         object GetFirstDisplayDimension();
         object GetNextDisplayDimension(object DisplayDimension);
         object GetNextFeature();
+        object GetSpecificFeature();
         object GetSpecificFeature2();
         string GetTypeName2();
         bool IsSuppressed();

@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IModelDoc2
     {
         object ActiveView { get; }
+        void ClearSelection();
         void ClearSelection2(bool All);
         bool DeleteSelection(bool Confirm);
         bool EditRebuild3();

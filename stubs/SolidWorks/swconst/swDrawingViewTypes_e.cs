@@ -10,5 +10,6 @@ namespace SolidWorks.Interop.swconst
         swDrawingAuxiliaryView = 5,
         swDrawingStandardView = 6,
         swDrawingNamedView = 7,
+        swDrawingRelativeView = 8,
     }
 }
