@@ -269,11 +269,6 @@ Namespace PWInspect
         Public Const PSTESTMETHODLIST As String = "=$Z$1:$Z$20"
         Public Const m_Degree As String = "°"
 
-        ' Feature type names
-        Public Const ROUND As String = "Fillet"
-        Public Const RIBU2 As String = "Chamfer"
-        Public Const EXZEN As String = "Cosmetic Thread"
-
         ' Messages
         Public Const IPS_ERROR As String = "PT Inspect: "
         Public Const SC_PLEASE_START_AGAIN As String = "PT Inspect: please start again."

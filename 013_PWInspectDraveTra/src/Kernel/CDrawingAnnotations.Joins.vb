@@ -2,6 +2,11 @@ Imports SolidWorks.Interop.sldworks
 
 Namespace PWInspect.Kernel
     Partial Public Class CDrawingAnnotations
+        ' Feature type names (upper case) whose notes are looked up in the hole tables
+        Private Const ROUND As String = "FILLET"
+        Private Const RIBU2 As String = "CHAMFER"
+        Private Const EXZEN As String = "HOLEWZD"
+
         ''' <summary>
         ''' The next free inspection number of the document: the parent's counter, which then
         ''' moves on by one.

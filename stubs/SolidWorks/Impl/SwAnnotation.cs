@@ -12,7 +12,12 @@ namespace SolidWorks.Interop.Impl
             this.position = position;
         }
 
+        /// <summary>The annotation's kind (swAnnotationType_e), given by its owner.</summary>
+        public int AnnotationType { get; set; }
+
         public object GetPosition() => position;
+
+        public new int GetType() => AnnotationType;
 
         public object AnnotationView { get; set; }
         public object GetAttachedEntities3() { throw new System.NotImplementedException(); }

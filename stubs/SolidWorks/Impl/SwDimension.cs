@@ -37,7 +37,8 @@ namespace SolidWorks.Interop.Impl
 
         public int GetToleranceType() => Data.ToleranceType;
 
-        public string FullName { get; set; }
+        public string FullName => Data.Name;
+        public new int GetType() => Data.DimensionType;
         public bool GetSystemChamferValues(ref double Length, ref double Angle) { throw new System.NotImplementedException(); }
         public double GetValue2(string ConfigName) { throw new System.NotImplementedException(); }
     }

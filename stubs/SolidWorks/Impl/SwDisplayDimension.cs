@@ -52,7 +52,7 @@ namespace SolidWorks.Interop.Impl
 
         public bool IsHoleCallout() => Data.IsHoleCallout;
 
-        public object GetDimension2(int Index) { throw new System.NotImplementedException(); }
+        public Dimension GetDimension2(int Index) => (Dimension)GetDimension();
         public object GetDisplayData() { throw new System.NotImplementedException(); }
         public bool GetOverride() { throw new System.NotImplementedException(); }
         public int GetPrimaryTolPrecision2() { throw new System.NotImplementedException(); }

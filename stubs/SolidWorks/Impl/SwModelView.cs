@@ -12,6 +12,8 @@ namespace SolidWorks.Interop.Impl
 
         public object GetNext() => null;
 
+        public double Scale2 { get; set; } = 1;
+
         internal void RaiseDestroy(int destroyType) => DestroyNotify2?.Invoke(destroyType);
 
         internal void RaiseGraphicsRenderPost() => GraphicsRenderPostNotify?.Invoke();

@@ -94,7 +94,11 @@ namespace SolidWorks.Interop.Impl
         public List<short> SelectedItems { get; } = new List<short>();
         public object SelectionFilters { get; private set; }
         public List<object> Selections { get; } = new List<object>();
+        public short Left { get; set; }
+        public int OptionsForResize { get; set; }
+        public int SetLastSeparator { get; set; }
         public bool SpaceAfter { get; set; }
+        public short Top { get; set; }
         public int Style { get; set; }
         string IPropertyManagerPageLabel.Value { get => Caption; set => Caption = value; }
         public bool Visible { get; set; } = true;
@@ -110,6 +114,9 @@ namespace SolidWorks.Interop.Impl
 
         public short GetSelectedItemsCount() => (short)SelectedItems.Count;
 
+        [System.Runtime.CompilerServices.IndexerName("Entry")]
+        public string this[short Index] => Item(Index);
+
         public string Item(short Index) => Index >= 0 && Index < Items.Count ? Items[Index] : "";
 
         public string ItemText(short Index) => Item(Index);
@@ -118,10 +125,6 @@ namespace SolidWorks.Interop.Impl
         {
             Bitmap = ColorBitmap;
             return true;
-        }
-
-        public void SetLastSeparator()
-        {
         }
 
         public bool SetRange2(int Units, double Minimum, double Maximum, bool Inclusive, double Increment, double fastIncrement, double slowIncrement)

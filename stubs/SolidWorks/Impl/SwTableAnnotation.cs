@@ -88,7 +88,8 @@ namespace SolidWorks.Interop.Impl
             Changed();
         }
 
-        public string DisplayedText(int Row, int Column) { throw new System.NotImplementedException(); }
+        public string DisplayedText(int Row, int Column) => GetCell(Row, Column);
+        public string this[int Row, int Column] => GetCell(Row, Column);
         public int GetColumnType(int Index) { throw new System.NotImplementedException(); }
         public int Type { get; set; }
     }

@@ -16,6 +16,7 @@ namespace SolidWorks.Interop.sldworks
         object GetSpecificAnnotation();
         object GetTextFormat(int Index);
         int GetTextFormatCount();
+        new int GetType();
         bool IsDangling();
         bool LoadStyle(string FileName);
         object Owner { get; }

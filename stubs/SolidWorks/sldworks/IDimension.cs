@@ -8,6 +8,7 @@ namespace SolidWorks.Interop.sldworks
         double GetSystemValue2(string Config_name);
         string GetToleranceFitValues();
         int GetToleranceType();
+        new int GetType();
         double GetValue2(string ConfigName);
         double SystemValue { get; set; }
         object Tolerance { get; }

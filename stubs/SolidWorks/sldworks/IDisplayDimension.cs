@@ -6,7 +6,7 @@ namespace SolidWorks.Interop.sldworks
         bool Diametric { get; set; }
         Annotation GetAnnotation();
         object GetDimension();
-        object GetDimension2(int Index);
+        Dimension GetDimension2(int Index);
         object GetDisplayData();
         object GetHoleCalloutVariables();
         DisplayDimension GetNext3();

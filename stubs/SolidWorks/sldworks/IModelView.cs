@@ -5,5 +5,6 @@ namespace SolidWorks.Interop.sldworks
     {
         bool EnableGraphicsUpdate { get; set; }
         object GetNext();
+        double Scale2 { get; set; }
     }
 }

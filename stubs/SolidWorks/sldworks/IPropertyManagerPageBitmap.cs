@@ -3,7 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageBitmap
     {
-        short Height { get; set; }
         bool SetBitmapByName(string ColorBitmap, string MaskBitmap);
     }
 }

@@ -5,7 +5,7 @@ namespace SolidWorks.Interop.sldworks
     {
         bool Checked { get; set; }
         bool SetBitmapsByName2(string ColorBitmap, string MaskBitmap);
-        void SetLastSeparator();
+        int SetLastSeparator { get; set; }
         bool SpaceAfter { get; set; }
     }
 }

@@ -3,6 +3,5 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageButton
     {
-        bool Visible { get; set; }
     }
 }

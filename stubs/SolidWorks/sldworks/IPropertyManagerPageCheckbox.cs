@@ -4,7 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IPropertyManagerPageCheckbox
     {
         bool Checked { get; set; }
-        void SetLastSeparator();
+        int SetLastSeparator { get; set; }
         bool SpaceAfter { get; set; }
     }
 }

@@ -9,5 +9,7 @@ namespace SolidWorks.Interop.sldworks
         string EditText { get; set; }
         string Item(short Index);
         int Style { get; set; }
+        [System.Runtime.CompilerServices.IndexerName("Entry")]
+        string this[short Index] { get; }
     }
 }

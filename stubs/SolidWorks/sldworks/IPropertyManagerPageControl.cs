@@ -6,6 +6,9 @@ namespace SolidWorks.Interop.sldworks
         bool Enabled { get; set; }
         short Height { get; set; }
         int Id { get; }
+        short Left { get; set; }
+        int OptionsForResize { get; set; }
+        short Top { get; set; }
         bool Visible { get; set; }
         short Width { get; set; }
     }

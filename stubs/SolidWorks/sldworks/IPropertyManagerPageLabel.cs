@@ -6,6 +6,5 @@ namespace SolidWorks.Interop.sldworks
         string Caption { get; set; }
         bool SetLineTypeColorsByName2(string Bitmap, string MaskBitmap);
         string Value { get; set; }
-        bool Visible { get; set; }
     }
 }

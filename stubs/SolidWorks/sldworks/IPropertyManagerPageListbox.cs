@@ -6,15 +6,12 @@ namespace SolidWorks.Interop.sldworks
         void AddItems(object Texts);
         void Clear();
         short CurrentSelection { get; set; }
-        bool Enabled { get; set; }
         object GetSelectedItems();
         short GetSelectedItemsCount();
-        short Height { get; set; }
         string Item(short Index);
         short ItemCount { get; }
         string ItemText(short Index);
         void SetSelectedItem(short Item, bool Selected);
         int Style { get; set; }
-        bool Visible { get; set; }
     }
 }

@@ -3,10 +3,9 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageTextbox
     {
-        void SetLastSeparator();
+        int SetLastSeparator { get; set; }
         bool SpaceAfter { get; set; }
         int Style { get; set; }
         string Text { get; set; }
-        bool Visible { get; set; }
     }
 }

@@ -5,5 +5,6 @@ namespace SolidWorks.Interop.sldworks
     {
         double GetLength();
         string GetName();
+        new int GetType();
     }
 }

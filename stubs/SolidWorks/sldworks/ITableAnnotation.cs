@@ -20,6 +20,7 @@ namespace SolidWorks.Interop.sldworks
         IndexedProperty<bool> RowHidden { get; }
         IndexedProperty<string> Text { get; }
         IndexedProperty3<string> Text2 { get; }
+        string this[int Row, int Column] { get; }
         int TotalRowCount { get; }
         int Type { get; }
     }
