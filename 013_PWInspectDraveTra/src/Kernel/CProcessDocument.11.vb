@@ -177,10 +177,10 @@ Partial Public Class CProcessDocument
 
 				' General tolerance tables are used only when the IsAttribute setting is on;
 				' otherwise an untoleranced dimension has no text.
-				If CBool(GetToleranceSettings().IsAttribute) = True Then
+				If CBool(CurrentOptions().OptUseGenTol) = True Then
 
 					Try
-						szTol = GeneralTolTables.gettolvalue(CBool(GetToleranceSettings().IsMetric), dimitem, swdim, swdim.Type2, rNom)
+						szTol = GeneralTolTables.gettolvalue(CBool(CurrentOptions().OptTableonly), dimitem, swdim, swdim.Type2, rNom)
 						'Replace for the metric table
 						If Not String.IsNullOrEmpty(szTol) Then
 							' For angle units other than degrees or degree-minute(-second), the

@@ -18,7 +18,7 @@ Namespace PWInspect.Kernel
             holeFit = ""
             fitText = ""
             If Not IsNothing(callout) Then
-                Dim dimType As swDimensionType_e = GetDimensionType(CType(callout.VariableType, swCalloutVariable_e))
+                Dim dimType As swDimensionType_e = GetCalloutDimensionType(CType(callout.VariableType, swCalloutVariable_e))
                 Dim toleranceType As Integer = callout.ToleranceType
                 Dim isZeroTol As Boolean = False
                 ' For tolerance types 0, 1, 5 and 6 the callout limits are never read, and both
@@ -48,18 +48,18 @@ Namespace PWInspect.Kernel
                         tolText = ""
                         ' A general tolerance is looked up only when the license table reports
                         ' isBasic. Otherwise the method returns with empty text and zero limits.
-                        If Not CBool(GetLicenseTable().isBasic) Then
+                        If Not CBool(CurrentOptions().OptUseGenTol) Then
                             Return
                         End If
                         Try
                             ' The looked-up general tolerance is symmetric. The parsed value
                             ' becomes maxTol, and its negative becomes minTol.
-                            tolText = Me.GeneralTolTables.gettolvalue(GetLicenseTable().isAdvanced, dimItem, Nothing, CInt(dimType), nominal)
+                            tolText = Me.GeneralTolTables.gettolvalue(CurrentOptions().OptTableonly, dimItem, Nothing, CInt(dimType), nominal)
                             If Not String.IsNullOrEmpty(tolText) Then
                                 If isAngular Then
                                     If angleUnit = swAngleUnit_e.swDEGREES Then
                                         Dim valueText As String = tolText
-                                        valueText = CleanToleranceValue(tolText)
+                                        valueText = ConvertAngleToDecimal(tolText)
                                         valueText = valueText.Replace(".", ",")
                                         maxTol = Convert.ToDouble(valueText, CultureInfo.InvariantCulture)
                                         minTol = -maxTol
@@ -71,7 +71,7 @@ Namespace PWInspect.Kernel
                                         ' returned, and the limits are left as set above.
                                         If angleUnit = swAngleUnit_e.swDEG_MIN Or angleUnit = swAngleUnit_e.swDEG_MIN_SEC Then
                                             Dim degText As String = tolText
-                                            degText = CleanToleranceValue(tolText)
+                                            degText = ConvertAngleToDecimal(tolText)
                                             degText = degText.Replace(".", ",")
                                             maxTol = Convert.ToDouble(degText, CultureInfo.InvariantCulture)
                                             minTol = -maxTol

@@ -16,8 +16,8 @@ Partial Public Class CProcessDocument
 
         If IsNothing(Note) Then Return False
 
-        strBalloonText = Prepare(Note.GetText)
-        strNoteText = Prepare(Note.PropertyLinkedText)
+        strBalloonText = RemoveMarkedSegments(Note.GetText)
+        strNoteText = RemoveMarkedSegments(Note.PropertyLinkedText)
         ' A linked text carrying either exclude marker is never reported as a mismatch, whatever
         ' the balloon shows.
         If strNoteText.IndexOf(enumInfo.ExcludeBalloonString) > -1 Then Return False
@@ -44,7 +44,7 @@ Partial Public Class CProcessDocument
 
         If IsNothing(Note) Then Return False
 
-        strBalloonText = Prepare(Note.GetText)
+        strBalloonText = RemoveMarkedSegments(Note.GetText)
         strNoteText = ""
         ' in einfacher Notiz ist Balloontext "falsch"
         ' in mehrzeiliger Notiz ist Balloontext nur Zeile 1
@@ -55,7 +55,7 @@ Partial Public Class CProcessDocument
         ' Text lines are indexed from 1. Lines are joined with the separator between them but not
         ' after the last, so three lines give "a<sep>b<sep>c".
         For i = 1 To n
-            strNoteText &= Prepare(Note.GetTextAtIndex(i))
+            strNoteText &= RemoveMarkedSegments(Note.GetTextAtIndex(i))
             If i < Note.GetTextCount Then strNoteText &= enumInfo.annotationLineSeparator
         Next i
 

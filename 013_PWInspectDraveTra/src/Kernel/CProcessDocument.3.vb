@@ -317,7 +317,7 @@ Namespace PWInspect.Kernel
                 ' Two elements, one for x and one for y, filled by GetSymbolPositionGTOL together
                 ' with the symbol width and height.
                 ReDim symbolpoint(1)
-                Call GetSymbolPositionGTOL(swgtol, symbolpoint, symbolwidth, symbolheight)
+                Call GetGtolBounds(swgtol, symbolpoint, symbolwidth, symbolheight)
 
                 Call CalculateSymbolPosition(False, psalign, scale, balloontype, bRotate, symbolpoint, symbolwidth, symbolheight, offsetx, offsety, x, y, z, angle)
 
@@ -346,7 +346,7 @@ Namespace PWInspect.Kernel
                     angle = swDatum.GetTextAngleAtIndex(0)
 
                     ReDim symbolpoint(1)
-                    Call GetSymbolPositionDatum(swDatum, symbolpoint, symbolwidth, symbolheight)
+                    Call GetDatumTagBounds(swDatum, symbolpoint, symbolwidth, symbolheight)
 
                     Call CalculateSymbolPosition(False, psalign, scale, balloontype, bRotate, symbolpoint, symbolwidth, symbolheight, offsetx, offsety, x, y, z, angle)
 
@@ -376,7 +376,7 @@ Namespace PWInspect.Kernel
 
                 ReDim symbolpoint(1)
 
-                Call GetSymbolPositionDatumTarget(swDatumTarget, symbolpoint, symbolwidth, symbolheight)
+                Call GetDatumTargetSymBounds(swDatumTarget, symbolpoint, symbolwidth, symbolheight)
 
                 Call CalculateSymbolPosition(False, psalign, scale, balloontype, bRotate, symbolpoint, symbolwidth, symbolheight, offsetx, offsety, x, y, z, angle)
 
@@ -405,7 +405,7 @@ Namespace PWInspect.Kernel
 
                 ReDim symbolpoint(1)
 
-                Call GetSymbolPositionWeld(swWeld, symbolpoint, symbolwidth, symbolheight)
+                Call GetWeldSymbolBounds(swWeld, symbolpoint, symbolwidth, symbolheight)
 
                 Call CalculateSymbolPosition(False, psalign, scale, balloontype, bRotate, symbolpoint, symbolwidth, symbolheight, offsetx, offsety, x, y, z, angle)
 
@@ -484,7 +484,7 @@ Namespace PWInspect.Kernel
             lgesamt = 0
             lsichten = 0
 
-            Dim swDraw As SolidWorks.Interop.sldworks.DrawingDoc = CType(swModeld, SolidWorks.Interop.sldworks.DrawingDoc)
+            Dim swDraw As SolidWorks.Interop.sldworks.DrawingDoc = CType(swDoc, SolidWorks.Interop.sldworks.DrawingDoc)
 
             If Not IsNothing(swDraw) Then
                 Dim lstartsheet As Integer = -1

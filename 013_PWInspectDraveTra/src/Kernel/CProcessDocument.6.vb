@@ -108,7 +108,7 @@ Partial Public Class CProcessDocument
         SFItemx.TolText = SFItemx.TolText.Trim()
 
         ' This runs after every symbol field is set, so it gets the complete item.
-        GetSFFromSOEx(sheetname, viewname, SFItemx)
+        prepareSFFormat(sheetname, viewname, SFItemx)
 
         Return SFInfoName
 
@@ -234,7 +234,7 @@ Partial Public Class CProcessDocument
                         DimItemX.K2009 = DimItemType.Rohform
                         ' A statistical dimension supplies the whole text. The prefix is cleared
                         ' so it is not added a second time at the join below.
-                        CheckDimForStatistical = CheckForStatisticalDimension(swApp, swdispdim, DimResult)
+                        CheckDimForStatistical = GetThreadCalloutText(swApp, swdispdim, DimResult)
                         If CheckDimForStatistical Then
                             TolText = DimResult
                             TempPrefix = ""
@@ -249,7 +249,7 @@ Partial Public Class CProcessDocument
                         DimItemX.K2009 = DimItemType.Rohform
                         TolText = Replace(dimvalue, Decseparator, Othersign)
                     Case swDimensionType_e.swRadialDimension, swDimensionType_e.swDiameterDimension
-                        CheckDimForStatistical = CheckForStatisticalDimension(swApp, swdispdim, DimResult)
+                        CheckDimForStatistical = GetThreadCalloutText(swApp, swdispdim, DimResult)
                         If CheckDimForStatistical Then
                             DimItemX.K2009 = DraveTra.GeneralToleranceTables.DimItemType.Rohform
                             TolText = DimResult
@@ -318,7 +318,7 @@ Partial Public Class CProcessDocument
             ' This flag is reset before each call, so a value from an earlier dimension is not
             ' carried over.
             ValuesFromNeutralFile = False
-            GetSOTypeAndTol(swdispdim, IsAngle, UnitType, FitAccuracy, DimItemX, dimvalue, TolText2, lowertol, uppertol, ShaftFit, HoleFit, Fit, ValuesFromNeutralFile)
+            GetDimensionTolerance(swdispdim, IsAngle, UnitType, FitAccuracy, DimItemX, dimvalue, TolText2, lowertol, uppertol, ShaftFit, HoleFit, Fit, ValuesFromNeutralFile)
 
             If GeneralTol Then
                 TolText = ""
@@ -394,7 +394,7 @@ Partial Public Class CProcessDocument
                         If toladded Then
                             Dim textofseason As String = ""
                             dimvalue = swCalloutLengthVariable.Length * 1000
-                            GetSOTypeAndTol(swCalloutVariable, False, UnitType, FitAccuracy, DimItemX, dimvalue, textofseason, lowertol, uppertol, ShaftFit, HoleFit, Fit)
+                            GetToleranceText(swCalloutVariable, False, UnitType, FitAccuracy, DimItemX, dimvalue, textofseason, lowertol, uppertol, ShaftFit, HoleFit, Fit)
                             ' The placeholder keeps TolText2 aligned with TolText when no
                             ' tolerance text is found.
                             If textofseason = "" Then textofseason = "<TOL+-CALLOUT>"
@@ -406,7 +406,7 @@ Partial Public Class CProcessDocument
                             Dim nameoft As String = ""
                             Dim TypeName As String = ""
                             Dim Designation As String = ""
-                            GetSOTypeAndTol(swCalloutVariable, False, UnitType, FitAccuracy, DimItemX, swCalloutLengthVariable.Length * 1000, textofseason, dimval, unitofval, nameoft, TypeName, Designation)
+                            GetToleranceText(swCalloutVariable, False, UnitType, FitAccuracy, DimItemX, swCalloutLengthVariable.Length * 1000, textofseason, dimval, unitofval, nameoft, TypeName, Designation)
                             If textofseason = "" Then textofseason = "<TOL+-CALLOUT>"
                             TolText2 = TolText2 + textofseason
                         End If
@@ -421,7 +421,7 @@ Partial Public Class CProcessDocument
                         Dim nameoft As String = ""
                         Dim TypeName As String = ""
                         Dim Designation As String = ""
-                        GetSOTypeAndTol(swCalloutVariable, True, UnitType, FitAccuracy, DimItemX, swCalloutAngleVariable.Angle, textofseason, dimval, unitofval, nameoft, TypeName, Designation)
+                        GetToleranceText(swCalloutVariable, True, UnitType, FitAccuracy, DimItemX, swCalloutAngleVariable.Angle, textofseason, dimval, unitofval, nameoft, TypeName, Designation)
                         If textofseason = "" Then textofseason = "<TOL+-CALLOUT>"
                         TolText2 = TolText2 + textofseason
                     Case 3
@@ -453,7 +453,7 @@ Partial Public Class CProcessDocument
         DimItemX.Tol2Text = ""
 
         ' This runs last, so it sees the complete DimItemX.
-        GetDimFromSOEx(sheetname, viewname, DimItemX)
+        ApplyFormatTemplate(sheetname, viewname, DimItemX)
     End Sub 'GetTolInfo
 
 
@@ -492,7 +492,7 @@ Partial Public Class CProcessDocument
             Dim pointxy() As Double = {0.0, 0.0}
 
 
-            GetPosSF(swSF, pointxy, posx, posy)
+            GetSFSymbolBounds(swSF, pointxy, posx, posy)
 
             CalculateSymbolPosition(False, psalign, scale, balloontype, bRotate, pointxy, posx, posy, offsetx, offsety, x, y, z, angle)
             b = True

@@ -623,7 +623,7 @@ Partial Public Class CProcessDocument
                 Dim refpoint(1) As Double
                 Dim width As Double
                 Dim height As Double
-                GetPoseFromNotePts(swAnno, refpoint, width, height)
+                GetAnnotationTextBounds(swAnno, refpoint, width, height)
                 ' angle is passed ByRef and is reset to 0 inside the call when bRotate is False.
                 CalculateSymbolPosition(bInspection, psalign, scale, balloontype, bRotate, refpoint, width, height, offsetx, offsety, x, y, z, angle)
                 functionReturnValue = True

@@ -75,7 +75,7 @@ Namespace PWInspect.Kernel
                 ' Each line record holds a kind at index 0, start x,y,z at 1..3 and end x,y,z at
                 ' 4..6. So k takes 1 and 4, one pass per endpoint.
                 For k As Integer = 1 To 6 Step 3
-                    If Not IsLeaderPoint(CDbl(lineData(k)), CDbl(lineData(k + 1)), CDbl(lineData(k + 2)), leaderPts) Then
+                    If Not ContainsPoint(CDbl(lineData(k)), CDbl(lineData(k + 1)), CDbl(lineData(k + 2)), leaderPts) Then
                         Dim dx As Double = lineData(k) - position(0)
                         Dim dy As Double = lineData(k + 1) - position(1)
                         ' Rotating by -angle turns the offset into the text's frame, so the box is
@@ -157,7 +157,7 @@ Namespace PWInspect.Kernel
                     Dim lineData As Object = symbol.GetLineAtIndex(i)
                     Dim lineKind As Double = CDbl(lineData(0))
                     For k As Integer = 1 To 6 Step 3
-                        If Not IsLeaderPoint(CDbl(lineData(k)), CDbl(lineData(k + 1)), CDbl(lineData(k + 2)), leaderPts) Then
+                        If Not ContainsPoint(CDbl(lineData(k)), CDbl(lineData(k + 1)), CDbl(lineData(k + 2)), leaderPts) Then
                             Dim dx As Double = lineData(k) - position(0)
                             Dim dy As Double = lineData(k + 1) - position(1)
                             Dim rx As Object = dx * Math.Cos(-angle) - dy * Math.Sin(-angle)
@@ -217,7 +217,7 @@ Namespace PWInspect.Kernel
                 Dim lineData As Object = gtol.GetLineAtIndex(i)
                 Dim lineKind As Double = CDbl(lineData(0))
                 For k As Integer = 1 To 6 Step 3
-                    If Not IsLeaderPoint(CDbl(lineData(k)), CDbl(lineData(k + 1)), CDbl(lineData(k + 2)), leaderInfo) Then
+                    If Not ContainsPoint(CDbl(lineData(k)), CDbl(lineData(k + 1)), CDbl(lineData(k + 2)), leaderInfo) Then
                         Dim dx As Double = lineData(k) - position(0)
                         Dim dy As Double = lineData(k + 1) - position(1)
                         Dim rx As Object = dx * Math.Cos(-angle) - dy * Math.Sin(-angle)

@@ -225,7 +225,7 @@ Partial Public Class CProcessDocument
             GTOLItem.GenTol = ""
             GTOLItem.GenTolClass = ""
 
-            GetSelectedPosition(sheetname, viewname, GTOLItem)
+            FormatGTOLItemText(sheetname, viewname, GTOLItem)
 
         End If
 
@@ -258,7 +258,7 @@ Partial Public Class CProcessDocument
         DatumItemx.GenTol = ""
         DatumItemx.GenTolClass = ""
 
-        GetSelectedPosition(sheetname, viewname, DatumItemx)
+        FormatDatumItemText(sheetname, viewname, DatumItemx)
 
     End Sub
 
@@ -325,7 +325,7 @@ Partial Public Class CProcessDocument
         oDatumTargetItem.GenTol = ""
         oDatumTargetItem.GenTolClass = ""
 
-        GetSelectedPosition(sheetname, viewname, oDatumTargetItem)
+        FormatDatumTargetText(sheetname, viewname, oDatumTargetItem)
 
     End Sub
 
@@ -474,7 +474,7 @@ Partial Public Class CProcessDocument
         oWeld.GenTol = ""
         oWeld.GenTolClass = ""
 
-        GetSelectedPosition(sheetname, viewname, oWeld)
+        FormatWeldText(sheetname, viewname, oWeld)
 
     End Sub
 
@@ -586,7 +586,7 @@ Partial Public Class CProcessDocument
         TextItemx.GenTol = ""
         TextItemx.GenTolClass = ""
 
-        GetSelectedPosition(sheetname, viewname, TextItemx)
+        FormatText(sheetname, viewname, TextItemx)
 
         Return True
 

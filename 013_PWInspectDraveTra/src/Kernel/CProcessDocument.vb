@@ -236,7 +236,7 @@ Namespace PWInspect.Kernel
 
             m_GeneralTableTolerances = oGeneralTolTables
 
-            GeneralTolTables.Init(CurrentOptions().GeneralToleranceTable1File, CurrentOptions().GeneralToleranceTable2File, CurrentOptions().GeneralToleranceTable3File, CurrentOptions().GeneralToleranceTable4File, CurrentOptions().GeneralToleranceAngular1File, CurrentOptions().GeneralToleranceAngular2File)
+            GeneralTolTables.Init(CurrentOptions().OptGenTolLinear, CurrentOptions().OptGenTolLinClass, CurrentOptions().OptGenTolRadChamfer, CurrentOptions().OptGenTolRadChamferClass, CurrentOptions().OptGenTolAngular, CurrentOptions().OptGenTolAngClass)
 
 
             Call FillZoneSymbols()

@@ -34,7 +34,7 @@ Partial Public Class CProcessDocument
             Else
                 'the view is the sheet
                 'the sheets scale factor
-                msPageScale = GetPageScale(swSheet)
+                msPageScale = GetSheetScale(swSheet)
                 ' With no view the point is scaled by the sheet's own scale only, with no offset.
                 x_Sheet = x_View * msPageScale
                 y_Sheet = y_View * msPageScale
@@ -65,7 +65,7 @@ Partial Public Class CProcessDocument
             Else
                 'the view is the sheet
                 'the sheets scale factor
-                msPageScale = GetPageScale(swSheet)
+                msPageScale = GetSheetScale(swSheet)
                 x_View = x_Sheet / msPageScale
                 y_View = y_Sheet / msPageScale
             End If
@@ -350,7 +350,7 @@ Partial Public Class CProcessDocument
         If vDimID = "" Then
             GetViewName = aView.GetName2
             If bQuiet = False Then
-                GetMessenger().SendMsgToUser2(MSGPROBLEMNAMESECVIEW1 & GetViewName & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(17868) & MSGPROBLEMNAMESECVIEW2, 1, 2)
+                swApp().SendMsgToUser2(MSGPROBLEMNAMESECVIEW1 & GetViewName & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(17868) & MSGPROBLEMNAMESECVIEW2, 1, 2)
             End If
         Else
             ' Keeps the text after the last separator. For an ID of the form "A<sep>B" the result
@@ -386,7 +386,7 @@ Partial Public Class CProcessDocument
         OLEItemx.TolType = ""
         OLEItemx.GenTol = ""
         OLEItemx.GenTolClass = ""
-        GetNotes(sheetname, viewname, OLEItemx)
+        ReplaceTextWithContentOfOLEItem(sheetname, viewname, OLEItemx)
     End Sub
 
     ''' <summary>
