@@ -9,6 +9,7 @@ Partial Public Class CProcessDocument
     Private TEwmQf7gZg As Boolean               'zeigt an ob ein Datenübertrag (Bemaßung in Tabelle) durchgeführt wurde
 
 
+#If OTHER_VARIANT Then
     ''' <summary>
     ''' Hauptfunktion: Starten der Exports
     ''' </summary>
@@ -243,6 +244,7 @@ Private Sub StartExport()
         End If
 
     End Sub
+#End If
 
 
     Partial Private Class CExcelDocument

@@ -9,35 +9,25 @@ Partial Public Class CProcessDocument
 #Region "PartSupplier"
 
     Partial Private Class CExcelDocument
-        Private ReadOnly vgkWj2JE3o As CProcessDocument
-        Private eSHWyl4Lvk As Object
-        Private gdwW6sk6IW As Excel.Worksheet
-        Private prmWsDVOQr As Excel.Workbook
-        Private ReadOnly y2DWWqtJDR As Boolean
-        Private ReadOnly x19Wo2UEcT As COfficeOptions
-        Private ReadOnly SLSWlVhKm2 As String
-        Private ReadOnly nyFWONvGJy As String
-        Private lAjWRpwqTx As Boolean
-        Private mHWWeutQq6 As Integer
 
         <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
-        Private Function n75W7UQJaS() As Integer
+        Private Function SearchHeaderRowIndex() As Integer
             Dim I As Object
 
             ' Default start value when no workbook name refers to D4. The first matching name
             ' wins.
-            n75W7UQJaS = 2
+            SearchHeaderRowIndex = 2
 
             'Obtains the first column from defined name.
-            Dim oNames As Object = prmWsDVOQr.Names
+            Dim oNames As Object = xlBook.Names
             If oNames IsNot Nothing AndAlso Not oNames.Count = 0 Then
                 'Check if there is any defined name
                 For index As Integer = 1 To oNames.Count
                     Dim bGlitched As String = oNames(index).RefersToRange.Address
                     If bGlitched = "=$D$4:$D$4" Or bGlitched = "=D4" Then
-                        I = gdwW6sk6IW.Range(oNames(index).RefersToRange.ToString())
+                        I = xlSheet.Range(oNames(index).RefersToRange.ToString())
                         If Not IsNothing(I) Then
-                            n75W7UQJaS = I.Column
+                            SearchHeaderRowIndex = I.Column
                             Exit Function
                         End If
                     End If
@@ -61,173 +51,173 @@ Partial Public Class CProcessDocument
         End Function
 
         <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
-        Private Function ePyWDAt9U1() As Integer
-            Dim IMaxRow As Integer = gdwW6sk6IW.Cells.SpecialCells(Excel.XlCellType.xlCellTypeLastCell).Row, iTemplColumn As Integer = -1
+        Private Function SearchLastRowIndex() As Integer
+            Dim IMaxRow As Integer = xlSheet.Cells.SpecialCells(Excel.XlCellType.xlCellTypeLastCell).Row, iTemplColumn As Integer = -1
 
             ' The header search column is the position column, then the nominal column, then
             ' column 1.
-            If x19Wo2UEcT.PosCol > 0 Then
-                iTemplColumn = x19Wo2UEcT.PosCol
+            If officeOptionValues.PosCol > 0 Then
+                iTemplColumn = officeOptionValues.PosCol
             Else
-                If x19Wo2UEcT.NomCol > 0 Then
-                    iTemplColumn = x19Wo2UEcT.NomCol
+                If officeOptionValues.NomCol > 0 Then
+                    iTemplColumn = officeOptionValues.NomCol
                 End If
             End If
 
             If iTemplColumn = -1 Then
                 iTemplColumn = 1
-                For iRow As Integer = mHWWeutQq6 To IMaxRow
-                    If gdwW6sk6IW.Cells(iRow, 1).Value = Nothing Then
-                        If Not CType(gdwW6sk6IW.Cells(iRow, 1), Excel.Range).MergeCells Then
-                            gdwW6sk6IW.Cells(iRow, 1).EntireRow.Copy()
+                For iRow As Integer = m_StartRow To IMaxRow
+                    If xlSheet.Cells(iRow, 1).Value = Nothing Then
+                        If Not CType(xlSheet.Cells(iRow, 1), Excel.Range).MergeCells Then
+                            xlSheet.Cells(iRow, 1).EntireRow.Copy()
                         End If
                     End If
                 Next
             End If
 
             ' The search range starts one row above the first data row. So when the header text is
-            ' missing, the result is mHWWeutQq6 - 1, which callers treat as "no data rows".
-            ePyWDAt9U1 = ysSWddrbt9(gdwW6sk6IW.Range _
-                        (gdwW6sk6IW.Cells(mHWWeutQq6 - 1, iTemplColumn), gdwW6sk6IW.Cells(IMaxRow, iTemplColumn))) _
+            ' missing, the result is m_StartRow - 1, which callers treat as "no data rows".
+            SearchLastRowIndex = ysSWddrbt9(xlSheet.Range _
+                        (xlSheet.Cells(m_StartRow - 1, iTemplColumn), xlSheet.Cells(IMaxRow, iTemplColumn))) _
                         .Row
         End Function
 
         <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
-        Public Sub W3DWCa5lNU()
+        Public Sub Start()
             Try
                 ' Attaches to a running Excel instance first and starts a new one only if that
                 ' fails.
-                eSHWyl4Lvk = GetObject(Nothing, FEXCEL)
+                xlApp = GetObject(Nothing, FEXCEL)
             Catch exx As Exception
                 Try
-                    eSHWyl4Lvk = CreateObject(FEXCEL)
+                    xlApp = CreateObject(FEXCEL)
                 Catch ex As Exception
                     ' The message carries the failure from attaching, not from starting.
                     Throw New Exception(SWPWEXCELNOTFOUND & exx.Message)
                 End Try
             End Try
 
-            If IsNothing(eSHWyl4Lvk) Then
+            If IsNothing(xlApp) Then
                 Throw New Exception(ERRORNOEXCEL)
             End If
 
-            eSHWyl4Lvk.Visible = True
-            If y2DWWqtJDR Then
-                eSHWyl4Lvk.ActiveWindow.WindowState = Excel.XlWindowState.xlMaximized
+            xlApp.Visible = True
+            If exportOptionFlag Then
+                xlApp.ActiveWindow.WindowState = Excel.XlWindowState.xlMaximized
             End If
 
-            prmWsDVOQr = Nothing
+            xlBook = Nothing
 
-            ' A workbook already open under this name is reused, and lAjWRpwqTx records that.
+            ' A workbook already open under this name is reused, and saveInPlace records that.
             ' Otherwise the template is opened from its path.
             Try
-                prmWsDVOQr = eSHWyl4Lvk.Workbooks.Item(nyFWONvGJy)
-                lAjWRpwqTx = True
+                xlBook = xlApp.Workbooks.Item(targetFileName)
+                saveInPlace = True
             Catch ex As Exception
                 Try
-                    eSHWyl4Lvk.SheetsInNewWorkbook = 1
-                    prmWsDVOQr = eSHWyl4Lvk.Workbooks.Open(Filename:=SLSWlVhKm2)
-                    lAjWRpwqTx = False
+                    xlApp.SheetsInNewWorkbook = 1
+                    xlBook = xlApp.Workbooks.Open(Filename:=templatePath)
+                    saveInPlace = False
                 Catch exxxx As Exception
-                    Throw New Exception(exxxx.Message & SWPWCTEXCELPATH & ERRORCHECKTEMPLATE & SLSWlVhKm2)
+                    Throw New Exception(exxxx.Message & SWPWCTEXCELPATH & ERRORCHECKTEMPLATE & templatePath)
                 End Try
             End Try
 
-            If prmWsDVOQr Is Nothing Then
-                Throw New Exception(ERRORCREATEXLS & SWPWCTEXCELPATH & ERRORCHECKTEMPLATE & SLSWlVhKm2)
+            If xlBook Is Nothing Then
+                Throw New Exception(ERRORCREATEXLS & SWPWCTEXCELPATH & ERRORCHECKTEMPLATE & templatePath)
             End If
 
-            x19Wo2UEcT.SetCols(prmWsDVOQr)
+            officeOptionValues.SetCols(xlBook)
             ' When the workbook defines none of these columns, a fixed layout of columns 1 to 5 is
             ' assumed.
-            If x19Wo2UEcT.PosCol <= 0 And x19Wo2UEcT.InspectionCol <= 0 And x19Wo2UEcT.NomCol <= 0 And x19Wo2UEcT.TolCol _
-                <= 0 And x19Wo2UEcT.Tol2Col <= 0 Then
-                x19Wo2UEcT.PosCol = 1
-                x19Wo2UEcT.InspectionCol = 2
-                x19Wo2UEcT.NomCol = 3
-                x19Wo2UEcT.TolCol = 4
-                x19Wo2UEcT.Tol2Col = 5
+            If officeOptionValues.PosCol <= 0 And officeOptionValues.InspectionCol <= 0 And officeOptionValues.NomCol <= 0 And officeOptionValues.TolCol _
+                <= 0 And officeOptionValues.Tol2Col <= 0 Then
+                officeOptionValues.PosCol = 1
+                officeOptionValues.InspectionCol = 2
+                officeOptionValues.NomCol = 3
+                officeOptionValues.TolCol = 4
+                officeOptionValues.Tol2Col = 5
             End If
 
             ' Only the first worksheet is used.
-            gdwW6sk6IW = prmWsDVOQr.Worksheets.Item(1)
-            mHWWeutQq6 = n75W7UQJaS()
+            xlSheet = xlBook.Worksheets.Item(1)
+            m_StartRow = SearchHeaderRowIndex()
         End Sub
 
         <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
-        Public Sub MxNW2snXqU(ByVal swModel As ModelDoc2, ByVal bOption As Boolean, ByRef posValues As Integer(,), ByRef testMethods As String(,))
+        Public Sub UpdateDocument(ByVal swModel As ModelDoc2, ByVal bOption As Boolean, ByRef posValues As Integer(,), ByRef testMethods As String(,))
             posValues = Nothing
             testMethods = Nothing
             Dim iDocType As Integer = swModel.GetType
 
-            vgkWj2JE3o.PSNewIndex = ePyWDAt9U1()
+            parentDocument.PSNewIndex = SearchLastRowIndex()
             ' This happens only when the header text was not found. Otherwise the count is the
             ' header row minus the start row plus 2. For example, start row 5 and header at row 9
             ' give 6.
-            If mHWWeutQq6 > vgkWj2JE3o.PSNewIndex Then
-                vgkWj2JE3o.PSNewIndex = 1
+            If m_StartRow > parentDocument.PSNewIndex Then
+                parentDocument.PSNewIndex = 1
             Else
-                vgkWj2JE3o.PSNewIndex = vgkWj2JE3o.PSNewIndex - mHWWeutQq6 + 2
+                parentDocument.PSNewIndex = parentDocument.PSNewIndex - m_StartRow + 2
             End If
 
             'Modify template document
             Dim IPartNumber As String
             Dim bDeleteXLSIndex As Boolean = False
-            Dim iMaxXLSRow As Integer = ePyWDAt9U1()
+            Dim iMaxXLSRow As Integer = SearchLastRowIndex()
 
             ' Drawing annotations are processed only when the workbook was already open in Excel,
             ' not freshly opened from the template path.
-            If iDocType = swDocumentTypes_e.swDocDRAWING And lAjWRpwqTx Then
+            If iDocType = swDocumentTypes_e.swDocDRAWING And saveInPlace Then
                 Dim swDraw As DrawingDoc = CType(swModel, DrawingDoc)
                 ' Walks bottom-up from the header row to the first data row. Each non-empty
                 ' position decrements PSNewIndex once.
-                For iXLSRow As Integer = iMaxXLSRow To mHWWeutQq6 Step -1
+                For iXLSRow As Integer = iMaxXLSRow To m_StartRow Step -1
                     ' Falls back to column 1 when no position column is configured.
-                    If x19Wo2UEcT.PosCol > 0 Then
-                        IPartNumber = Trim(gdwW6sk6IW.Cells(iXLSRow, x19Wo2UEcT.PosCol).Value)
+                    If officeOptionValues.PosCol > 0 Then
+                        IPartNumber = Trim(xlSheet.Cells(iXLSRow, officeOptionValues.PosCol).Value)
                     Else
-                        IPartNumber = Trim(gdwW6sk6IW.Cells(iXLSRow, 1).Value)
+                        IPartNumber = Trim(xlSheet.Cells(iXLSRow, 1).Value)
                     End If
 
                     If Not String.IsNullOrEmpty(IPartNumber) Then
                         ' Runs only when both the position and test-method columns exist. A row
                         ' with a position is still counted without them.
-                        If x19Wo2UEcT.TestMethodCol > 0 And x19Wo2UEcT.PosCol > 0 Then
-                            SNpTJ7NG9E _
-                                (swDraw, bOption, Trim(gdwW6sk6IW.Cells(iXLSRow, x19Wo2UEcT.PosCol).Value),
-                                 Trim(gdwW6sk6IW.Cells(iXLSRow, x19Wo2UEcT.TestMethodCol).Value))
+                        If officeOptionValues.TestMethodCol > 0 And officeOptionValues.PosCol > 0 Then
+                            CProcessDocument.StoreTestMethod _
+                                (swDraw, bOption, Trim(xlSheet.Cells(iXLSRow, officeOptionValues.PosCol).Value),
+                                 Trim(xlSheet.Cells(iXLSRow, officeOptionValues.TestMethodCol).Value))
                         End If
-                        vgkWj2JE3o.PSNewIndex -= 1
+                        parentDocument.PSNewIndex -= 1
                         bDeleteXLSIndex = True
                     End If
                 Next
             End If
 
             ' Nothing is cleared when the header search found no data rows.
-            If iMaxXLSRow >= mHWWeutQq6 Then
-                If x19Wo2UEcT.PosCol > 0 And x19Wo2UEcT.TestMethodCol > 0 Then
+            If iMaxXLSRow >= m_StartRow Then
+                If officeOptionValues.PosCol > 0 And officeOptionValues.TestMethodCol > 0 Then
                     Dim oRng As Excel.Range = Nothing
-                    oRng = gdwW6sk6IW.Range _
-                               (gdwW6sk6IW.Cells(mHWWeutQq6, x19Wo2UEcT.PosCol), gdwW6sk6IW.Cells(iMaxXLSRow,
-                                                                                                   x19Wo2UEcT.PosCol))
+                    oRng = xlSheet.Range _
+                               (xlSheet.Cells(m_StartRow, officeOptionValues.PosCol), xlSheet.Cells(iMaxXLSRow,
+                                                                                                   officeOptionValues.PosCol))
                     ' Positions and test methods are read before the clearing below, so the caller
                     ' gets the old values. Both arrays stay Nothing unless both columns are
                     ' configured.
                     H5kWSo9QFL(oRng, posValues) 'Dades de validació de la cel·la d'inspecció.
 
-                    oRng = gdwW6sk6IW.Range _
-                               (gdwW6sk6IW.Cells(mHWWeutQq6, x19Wo2UEcT.TestMethodCol),
-                                gdwW6sk6IW.Cells(iMaxXLSRow, x19Wo2UEcT.TestMethodCol))
+                    oRng = xlSheet.Range _
+                               (xlSheet.Cells(m_StartRow, officeOptionValues.TestMethodCol),
+                                xlSheet.Cells(iMaxXLSRow, officeOptionValues.TestMethodCol))
                     VR4WJPL1A2(oRng, testMethods) 'Dades de validació de la cel·la d'inspecció.
                 End If
 
                 ' Each column is cleared in its own Try, so a failure on one column does not stop
                 ' the others.
-                If x19Wo2UEcT.TestMethodCol > 0 Then
+                If officeOptionValues.TestMethodCol > 0 Then
                     Try
-                        Dim oRngLoc As Excel.Range = gdwW6sk6IW.Range _
-                                                         (gdwW6sk6IW.Cells(mHWWeutQq6, x19Wo2UEcT.TestMethodCol),
-                                                          gdwW6sk6IW.Cells(iMaxXLSRow, x19Wo2UEcT.TestMethodCol))
+                        Dim oRngLoc As Excel.Range = xlSheet.Range _
+                                                         (xlSheet.Cells(m_StartRow, officeOptionValues.TestMethodCol),
+                                                          xlSheet.Cells(iMaxXLSRow, officeOptionValues.TestMethodCol))
                         ' Validation is removed together with the contents, so the test-method
                         ' column is left without a dropdown.
                         oRngLoc.Validation.Delete()
@@ -236,79 +226,79 @@ Partial Public Class CProcessDocument
                     End Try
                 End If
 
-                If x19Wo2UEcT.PosCol > 0 Then
+                If officeOptionValues.PosCol > 0 Then
                     Try
-                        gdwW6sk6IW.Range _
-                                  (gdwW6sk6IW.Cells(mHWWeutQq6, x19Wo2UEcT.PosCol),
-                                   gdwW6sk6IW.Cells(iMaxXLSRow, x19Wo2UEcT.PosCol)).ClearContents()
+                        xlSheet.Range _
+                                  (xlSheet.Cells(m_StartRow, officeOptionValues.PosCol),
+                                   xlSheet.Cells(iMaxXLSRow, officeOptionValues.PosCol)).ClearContents()
                     Catch ex As Exception
                     End Try
                 End If
 
-                If x19Wo2UEcT.TolCol > 0 Then
+                If officeOptionValues.TolCol > 0 Then
                     Try
-                        gdwW6sk6IW.Range _
-                                  (gdwW6sk6IW.Cells(mHWWeutQq6, x19Wo2UEcT.TolCol),
-                                   gdwW6sk6IW.Cells(iMaxXLSRow, x19Wo2UEcT.TolCol)).ClearContents()
+                        xlSheet.Range _
+                                  (xlSheet.Cells(m_StartRow, officeOptionValues.TolCol),
+                                   xlSheet.Cells(iMaxXLSRow, officeOptionValues.TolCol)).ClearContents()
                     Catch ex As Exception
                     End Try
                 End If
 
-                If x19Wo2UEcT.Tol2Col > 0 Then
+                If officeOptionValues.Tol2Col > 0 Then
                     Try
-                        gdwW6sk6IW.Range _
-                                  (gdwW6sk6IW.Cells(mHWWeutQq6, x19Wo2UEcT.Tol2Col),
-                                   gdwW6sk6IW.Cells(iMaxXLSRow, x19Wo2UEcT.Tol2Col)).ClearContents()
+                        xlSheet.Range _
+                                  (xlSheet.Cells(m_StartRow, officeOptionValues.Tol2Col),
+                                   xlSheet.Cells(iMaxXLSRow, officeOptionValues.Tol2Col)).ClearContents()
                     Catch ex As Exception
                     End Try
                 End If
 
-                If x19Wo2UEcT.NomCol > 0 Then
+                If officeOptionValues.NomCol > 0 Then
                     Try
-                        gdwW6sk6IW.Range _
-                                  (gdwW6sk6IW.Cells(mHWWeutQq6, x19Wo2UEcT.NomCol),
-                                   gdwW6sk6IW.Cells(iMaxXLSRow, x19Wo2UEcT.NomCol)).ClearContents()
+                        xlSheet.Range _
+                                  (xlSheet.Cells(m_StartRow, officeOptionValues.NomCol),
+                                   xlSheet.Cells(iMaxXLSRow, officeOptionValues.NomCol)).ClearContents()
                     Catch ex As Exception
                     End Try
                 End If
 
-                If x19Wo2UEcT.InspectionCol > 0 Then
+                If officeOptionValues.InspectionCol > 0 Then
                     Try
-                        gdwW6sk6IW.Range _
-                                  (gdwW6sk6IW.Cells(mHWWeutQq6, x19Wo2UEcT.InspectionCol),
-                                   gdwW6sk6IW.Cells(iMaxXLSRow, x19Wo2UEcT.InspectionCol)).ClearContents()
+                        xlSheet.Range _
+                                  (xlSheet.Cells(m_StartRow, officeOptionValues.InspectionCol),
+                                   xlSheet.Cells(iMaxXLSRow, officeOptionValues.InspectionCol)).ClearContents()
                     Catch ex As Exception
                     End Try
                 End If
 
-                If x19Wo2UEcT.PosRasterCol > 0 Then
+                If officeOptionValues.PosRasterCol > 0 Then
                     Try
-                        gdwW6sk6IW.Range _
-                                  (gdwW6sk6IW.Cells(mHWWeutQq6, x19Wo2UEcT.PosRasterCol),
-                                   gdwW6sk6IW.Cells _
-                                       (iMaxXLSRow, x19Wo2UEcT.PosRasterCol)).ClearContents()
+                        xlSheet.Range _
+                                  (xlSheet.Cells(m_StartRow, officeOptionValues.PosRasterCol),
+                                   xlSheet.Cells _
+                                       (iMaxXLSRow, officeOptionValues.PosRasterCol)).ClearContents()
                     Catch ex As Exception
                     End Try
                 End If
             End If
 
             ' Recomputed because the clearing above can change what the header search finds.
-            iMaxXLSRow = ePyWDAt9U1()
+            iMaxXLSRow = SearchLastRowIndex()
             If iDocType = swDocumentTypes_e.swDocDRAWING Then
                 If bDeleteXLSIndex Then
                     Dim swDraw As DrawingDoc = CType(swModel, DrawingDoc)
                     Dim iNewIndex As Integer = 1
 
-                    If iMaxXLSRow >= mHWWeutQq6 Then
+                    If iMaxXLSRow >= m_StartRow Then
                         iNewIndex = 1
                         ' Numbering counts every non-empty position cell in sheet order. The cell
-                        ' is overwritten only when YkRTSfEjn3 reports a match, but the counter
+                        ' is overwritten only when CProcessDocument.UpdatePositionNumber reports a match, but the counter
                         ' advances either way.
-                        For iXLSRow As Integer = mHWWeutQq6 To iMaxXLSRow
-                            Dim oCell As Excel.Range = gdwW6sk6IW.Cells(iXLSRow, x19Wo2UEcT.PosCol)
+                        For iXLSRow As Integer = m_StartRow To iMaxXLSRow
+                            Dim oCell As Excel.Range = xlSheet.Cells(iXLSRow, officeOptionValues.PosCol)
                             IPartNumber = oCell.Value.ToString.Trim
                             If IPartNumber <> Nothing Then
-                                If YkRTSfEjn3(swDraw, bOption, IPartNumber, iNewIndex) Then
+                                If CProcessDocument.UpdatePositionNumber(swDraw, bOption, IPartNumber, iNewIndex) Then
                                     oCell.Value = iNewIndex
                                 End If
                                 iNewIndex += 1
@@ -386,7 +376,7 @@ Partial Public Class CProcessDocument
         End Sub
 
         <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
-        Private Sub VYiWxBC7vC(ByVal oRange As Excel.Range)
+        Private Sub FormatTestMethodCells(ByVal oRange As Excel.Range)
             Try
                 With oRange.Validation
                     ' Existing validation is deleted first because Excel rejects Add on a cell

@@ -7,18 +7,16 @@ Namespace PWInspect.Kernel
 
 	Partial Public Class CProcessDocument
 		Partial Private Class CExcelDocument
-			Private m_Worksheet As Excel.Worksheet
-			Private ReadOnly m_Options As COfficeOptions
 			Private m_StartRow As Integer
 
 			Public Function WritePositions(ByVal iCol As Integer, ByVal aValues As Integer(,)) As Boolean
 				Dim iRow As Integer = Me.m_StartRow
 				If iCol > 0 Then
-					Dim sheet As Excel._Worksheet = Me.m_Worksheet
+					Dim sheet As Excel._Worksheet = Me.xlSheet
 					' Writes a single column of GetLength(0) rows starting at m_StartRow, so
 					' aValues must have exactly one column. A column of 0 or less writes nothing
 					' but still returns True.
-					Dim range As Excel.Range = sheet.Range(Me.m_Worksheet.Cells(iRow, iCol), Me.m_Worksheet.Cells((iRow + aValues.GetLength(0)) - 1, iCol))
+					Dim range As Excel.Range = sheet.Range(Me.xlSheet.Cells(iRow, iCol), Me.xlSheet.Cells((iRow + aValues.GetLength(0)) - 1, iCol))
 					range.Value(System.Reflection.Missing.Value) = aValues
 				End If
 				Return True
@@ -27,10 +25,10 @@ Namespace PWInspect.Kernel
 			Public Function WriteTestMethods(ByVal iCol As Integer, ByVal aValues As String(,)) As Boolean
 				Dim iRow As Integer = Me.m_StartRow
 				If iCol > 0 Then
-					Dim range As Excel.Range = Me.m_Worksheet.Range(Me.m_Worksheet.Cells(iRow, iCol), Me.m_Worksheet.Cells((iRow + aValues.GetLength(0)) - 1, iCol))
+					Dim range As Excel.Range = Me.xlSheet.Range(Me.xlSheet.Cells(iRow, iCol), Me.xlSheet.Cells((iRow + aValues.GetLength(0)) - 1, iCol))
 					range.Value(System.Reflection.Missing.Value) = aValues
 					' Only the configured test-method column gets the extra cell formatting.
-					If iCol = Me.m_Options.TestMethodCol Then
+					If iCol = Me.officeOptionValues.TestMethodCol Then
 						FormatTestMethodCells(range)
 					End If
 				End If

@@ -24,6 +24,7 @@ Partial Public Class CProcessDocument
 
 #Region " Methoden der Klasse "
 
+#If OTHER_VARIANT Then
 	''' <summary>
 	''' Fills the field  with the model properties
 	''' </summary>
@@ -51,7 +52,7 @@ Partial Public Class CProcessDocument
 		Dim matchfound As String
 
 
-		WordDoc = eVVmBdfilr.WordApp()		'get a variable pointing to the doc in memory for word
+		WordDoc = eVVmBdfilr.WordDocument()		'get a variable pointing to the doc in memory for word
 		swModelDoc = ModelDoc				'get a variable to point to current sw doc
 		swCustPropMgr = swModelDoc.Extension.CustomPropertyManager("")			'get props for the current doc
 		objarray = swCustPropMgr.GetNames									'Belongs to SwCustPropMgr
@@ -178,6 +179,7 @@ Partial Public Class CProcessDocument
 	End Sub
 
 
+#End If
 	''' <summary>
 	''' Legt die Anmerkungen der PS-Balloons für die Suchseite des akt. Modells
 	''' fest. Bei gefundenem Symbol, wo kein Balloon vorhanden ist, wird eine
@@ -193,7 +195,7 @@ Partial Public Class CProcessDocument
 		'************************************************************************************
 		'*	Immer nur die Symbole im aktuellen Blatt betrachten
 		'************************************************************************************
-		Dim mannos As CModelAnnotations = New CModelAnnotations(Me, SolidWorksAddIn, PWStudyApp, -1, StyleFile, StyleName, ModelOptions)
+		Dim mannos As CModelAnnotations = New CModelAnnotations(Me, swApp, swDoc, -1, StyleFile, StyleName, m_OptionsModel)
 
 		' Every early Return leaves the ByRef arguments as the caller passed them.
 		mannos.CollectSymbolAnnotations()
@@ -220,7 +222,7 @@ Partial Public Class CProcessDocument
 	''' <remarks></remarks>
 	Public Sub DeletePSAnnotations()
 		Dim annChecker As CModelAnnotations
-		annChecker = New CModelAnnotations(Me, SolidWorksAddIn, PWStudyApp, -1, StyleFile, StyleName, ModelOptions)
+		annChecker = New CModelAnnotations(Me, swApp, swDoc, -1, StyleFile, StyleName, m_OptionsModel)
 		annChecker.CollectSymbolAnnotations()
 		annChecker.DeleteSymbolAnnotations()
 	End Sub
@@ -264,7 +266,7 @@ Partial Public Class CProcessDocument
 		'************************************************************************************
 		Dim symbolname As String = ""
 		Dim annChecker As CModelAnnotations
-		annChecker = New CModelAnnotations(Me, SolidWorksAddIn, PWStudyApp, -1, StyleFile, StyleName, ModelOptions)
+		annChecker = New CModelAnnotations(Me, swApp, swDoc, -1, StyleFile, StyleName, m_OptionsModel)
 
 		' A single annotation that is not an inspection symbol returns here, before any collection
 		' work is done.
@@ -310,6 +312,7 @@ Partial Public Class CProcessDocument
 		End If
 	End Sub
 
+#If OTHER_VARIANT Then
 	''' <summary>
 	''' Main Work with the aktive Part or Assembly
 	''' </summary>
@@ -328,26 +331,26 @@ Partial Public Class CProcessDocument
 
 		' Without a balloon style file, nothing is collected or changed. As everywhere in this
 		' function, user messages are shown only when vRHmayl1l3 is False.
-		bCorrectFileFound = cPruefsymbole.GetBalloonFilenameModel(ModelOptions.StyleFile, CType(ModelOptions.StyleType, BALLOONTYPE), StyleFile, StyleName, errMsg)
+		bCorrectFileFound = cPruefsymbole.GetBalloonFilenameModel(m_OptionsModel.StyleFile, CType(m_OptionsModel.StyleType, BALLOONTYPE), StyleFile, StyleName, errMsg)
 		If (Not bCorrectFileFound) Then
 			If Not vRHmayl1l3 Then
 				If Not String.IsNullOrEmpty(errMsg) Then
-					SolidWorksAddIn.SendMsgToUser2(errMsg, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
+					swApp.SendMsgToUser2(errMsg, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
 				Else
-					SolidWorksAddIn.SendMsgToUser2("No file for balloon style in given sheet format.", swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
+					swApp.SendMsgToUser2("No file for balloon style in given sheet format.", swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
 				End If
 			End If
 			'Cancel all doing
 			Exit Function
 		End If
 
-		Dim mannos As CModelAnnotations = New CModelAnnotations(Me, SolidWorksAddIn, PWStudyApp, InspectSymbAssignFromSheet, StyleFile, StyleName, ModelOptions)
+		Dim mannos As CModelAnnotations = New CModelAnnotations(Me, swApp, swDoc, InspectSymbAssignFromSheet, StyleFile, StyleName, m_OptionsModel)
 
 		mannos.CollectSymbolAnnotations()
 
 		mannos.CollectAnnotations(bLookOnlyInActSheet)
 		If mannos.Annotations.Count = 0 Then
-			If Not vRHmayl1l3 Then SolidWorksAddIn.SendMsgToUser2("No annotation in active model. Nothing to do.", swMessageBoxIcon_e.swMbInformation, swMessageBoxBtn_e.swMbOk)
+			If Not vRHmayl1l3 Then swApp.SendMsgToUser2("No annotation in active model. Nothing to do.", swMessageBoxIcon_e.swMbInformation, swMessageBoxBtn_e.swMbOk)
 			' True means nothing was processed.
 			Return True
 		End If
@@ -359,7 +362,7 @@ Partial Public Class CProcessDocument
 		If bDeleteOldBalloons Then
 			mannos.RemoveInvalidAnnotationsFromDict(False)
 			If mannos.Annotations.Count = 0 Then
-				If Not vRHmayl1l3 Then SolidWorksAddIn.SendMsgToUser2("No annotation in active model. Nothing to do.", swMessageBoxIcon_e.swMbInformation, swMessageBoxBtn_e.swMbOk)
+				If Not vRHmayl1l3 Then swApp.SendMsgToUser2("No annotation in active model. Nothing to do.", swMessageBoxIcon_e.swMbInformation, swMessageBoxBtn_e.swMbOk)
 				Return True
 			End If
 			mannos.SetIdValues()
@@ -368,7 +371,7 @@ Partial Public Class CProcessDocument
 		Else
 			mannos.RemoveInvalidAnnotationsFromDict(True)
 			If mannos.Annotations.Count = 0 Then
-				If Not vRHmayl1l3 Then SolidWorksAddIn.SendMsgToUser2("Support list annotations are incorrect. Nothing to do.", swMessageBoxIcon_e.swMbInformation, swMessageBoxBtn_e.swMbOk)
+				If Not vRHmayl1l3 Then swApp.SendMsgToUser2("Support list annotations are incorrect. Nothing to do.", swMessageBoxIcon_e.swMbInformation, swMessageBoxBtn_e.swMbOk)
 				Return True
 			End If
 			SetReferences(mannos.Annotations)
@@ -379,12 +382,12 @@ Partial Public Class CProcessDocument
 		'************************************************************************************
 		sortedAnnotations = mannos.Annotations
 		' Sorting happens before SortWithMds, so the exports receive the sorted order.
-		CModelAnnotations.SortAnnotations(sortedAnnotations, ModelOptions.bSort)
+		CModelAnnotations.SortAnnotations(sortedAnnotations, m_OptionsModel.bSort)
 		Dim SortingWithMDS As Boolean = SortWithMds(sortedAnnotations, mannos.ReferencedDocumentData, errMsg)
 
 		' A failed MDS step only warns, and it stays silent when errMsg is empty.
 		If Not SortingWithMDS Then
-			If Not errMsg = String.Empty AndAlso Not vRHmayl1l3 Then SolidWorksAddIn.SendMsgToUser2("Temporary data & error -> " & errMsg, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
+			If Not errMsg = String.Empty AndAlso Not vRHmayl1l3 Then swApp.SendMsgToUser2("Temporary data & error -> " & errMsg, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
 		End If
 	End Function
 
@@ -411,13 +414,13 @@ Partial Public Class CProcessDocument
 
 	#Region " Referenzen absetzen in das Merkmal "
 	Private Sub SetReferences(d As Dictionary(Of String, CAnnoData))
-		If ModelOptions.ExportMDS Then
+		If m_OptionsModel.ExportMDS Then
 			' Returning here also skips the support-list step below whenever ExportMDS is set.
 			If IsNothing(zRUmPEpVKa) OrElse IsNothing(Q6emnum2DN) Then Return
 			SetTestMethods(d, zRUmPEpVKa, Q6emnum2DN)
 		End If
 
-		If ModelOptions.ExportSupportListReference AndAlso Not IsNothing(uPEmrdN68a) AndAlso Not IsNothing(xpnmz2qIoX) Then
+		If m_OptionsModel.ExportSupportListReference AndAlso Not IsNothing(uPEmrdN68a) AndAlso Not IsNothing(xpnmz2qIoX) Then
 			SetTestMethods(d, uPEmrdN68a, xpnmz2qIoX)
 		End If
 	End Sub
@@ -466,7 +469,7 @@ Partial Public Class CProcessDocument
 			TestMethodCol(i, 0) = columnData.TestMethodCol(i)
 		Next i
 		' The same arrays go to both exports, so MDS and reference output share identical rows.
-		If ModelOptions.ExportMDS Then
+		If m_OptionsModel.ExportMDS Then
 			MdsExport.SetIntegerColumn(MdsExport.Dimensions().PosCol, PosCol)
 			MdsExport.SetStringColumn(MdsExport.Dimensions().NomCol, NomCol)
 			MdsExport.SetStringColumn(MdsExport.Dimensions().TolCol, TolCol)
@@ -477,7 +480,7 @@ Partial Public Class CProcessDocument
 			MdsExport.SetStringColumn(MdsExport.Dimensions().TestMethodCol, TestMethodCol)
 		End If
 
-		If ModelOptions.ExportSupportListReference Then
+		If m_OptionsModel.ExportSupportListReference Then
 			ReferenceExport.SetIntegerColumn(ReferenceExport.Dimensions().PosCol, PosCol)
 			ReferenceExport.SetStringColumn(ReferenceExport.Dimensions().NomCol, NomCol)
 			ReferenceExport.SetStringColumn(ReferenceExport.Dimensions().TolCol, TolCol)
@@ -488,7 +491,7 @@ Partial Public Class CProcessDocument
 			ReferenceExport.SetStringColumn(ReferenceExport.Dimensions().TestMethodCol, TestMethodCol)
 		End If
 
-		If ModelOptions.ExportSupportList Then
+		If m_OptionsModel.ExportSupportList Then
 			If Not IsNothing(referencedDocumentData) Then
 				Try
 					' ValidateRefDocData fills Msg when it rejects the data. Any exception from
@@ -509,6 +512,7 @@ Partial Public Class CProcessDocument
 		Return String.IsNullOrEmpty(Msg)
 	End Function
 
+#End If
 #End Region
 
 End Class

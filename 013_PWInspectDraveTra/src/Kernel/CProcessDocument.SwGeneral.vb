@@ -5,6 +5,7 @@ Imports PWInspect.DraveTra.PWSwOle
 Namespace PWInspect.Kernel
 Partial Public Class CProcessDocument
 
+#If OTHER_VARIANT Then
     ''' <summary>
     ''' Returns True only when refMsg stays empty. A null or empty dictionary returns False and
     ''' leaves refMsg empty. Row i of every column array belongs to the i-th key in the dictionary's
@@ -114,6 +115,7 @@ Partial Public Class CProcessDocument
         Return String.IsNullOrEmpty(refMsg)
 
     End Function
+#End If
 
     ''' <summary>
     ''' A part or assembly is processed once. A drawing is processed sheet by sheet or only on the
@@ -121,19 +123,19 @@ Partial Public Class CProcessDocument
     ''' </summary>
     Public Sub BeginProcessing()
 
-        If Not Me.GetModelType() = SolidWorks.Interop.swconst.swDocumentTypes_e.swDocDRAWING Then
+        If Not Me.DocType() = SolidWorks.Interop.swconst.swDocumentTypes_e.swDocDRAWING Then
 
             PrimaryView()
 
         Else
 
-            Dim swDraw As SolidWorks.Interop.sldworks.DrawingDoc = Me.modelDoc
+            Dim swDraw As SolidWorks.Interop.sldworks.DrawingDoc = Me.swDoc
             ' The sheet is remembered by name because SheetNext changes the active sheet.
             Dim orgSheetname As String = swDraw.GetCurrentSheet.GetName
 
             ' Every sheet is walked only in the several-plans mode with SHOT_ONE_INSPECTIONPLAN
             ' off. Every other setting processes just the current sheet.
-            If gPowerPack.CAL_ALLSHEETSTYPE = ALLSHEETSTYPE.ALL_SHEETS_SEVERAL_INSPECTIONPLANS And gPowerPack.SHOT_ONE_INSPECTIONPLAN = False Then
+            If CurrentOptions().OptAllSheets = ALLSHEETSTYPE.ALL_SHEETS_SEVERAL_INSPECTIONPLANS And gPowerPack.SHOT_ONE_INSPECTIONPLAN = False Then
 
                 BeginPercentOverAllSheets(swDraw)
 
