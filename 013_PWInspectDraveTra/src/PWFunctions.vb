@@ -269,6 +269,21 @@ Namespace PWInspect
         Public Const PSTESTMETHODLIST As String = "=$Z$1:$Z$20"
         Public Const m_Degree As String = "°"
 
+        ' Tolerance texts
+        Public Const chrNon_convertible_toleran As String = "(n.c.)"
+        Public Const chrNon_convertible_toleran2 As String = "(n.c.)"
+        Public Const chrReference As String = "MIN"
+        Public Const chrMinimum As String = "MAX"
+
+        ' File-name tokens offered for the export file names (CDlgOptionsFileformatDef.ResolveAll)
+        Public Const FormatNameQDas As String = "$PRP:""SW-File Name"""
+        Public Const FormatDate As String = "$DATE:""yyyyMMdd"""
+        Public Const FormatTime As String = "$DATE:""HHmmss"""
+        Public Const FORMATNAMEEXCELFileTyp As String = "$PRP:""SW-Sheet Name"""
+        Public Const FORMATNAMEEXCELFile As String = "$PRP:""SW-File Name"""
+        Public Const FormatNameWordFileTyp As String = "$PRP:""SW-Sheet Name"""
+        Public Const FormatNameWordFile As String = "$PRP:""SW-File Name"""
+
         ' Messages
         Public Const IPS_ERROR As String = "PT Inspect: "
         Public Const SC_PLEASE_START_AGAIN As String = "PT Inspect: please start again."

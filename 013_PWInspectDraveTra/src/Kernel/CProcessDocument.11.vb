@@ -8,8 +8,6 @@ Imports PWInspect.DraveTra.GeneralToleranceTables
 Namespace PWInspect.Kernel
 Partial Public Class CProcessDocument
 
-	Private z9amL1aJpG As String
-	Private BH2mw98Tep As String
 
 #Region " Private Methods"
 
@@ -201,7 +199,7 @@ Partial Public Class CProcessDocument
 									' only maxval uses the decimal conversion.
 									szTol = ChrW(177) & szTol
 
-									szTol = Replace(szTol, ".", z9amL1aJpG, 1, -1)
+									szTol = Replace(szTol, ".", s_DCd, 1, -1)
 
 								ElseIf aUnit = swAngleUnit_e.swDEG_MIN Or aUnit = swAngleUnit_e.swDEG_MIN_SEC Then
 									Dim strMaxValue As String
@@ -213,7 +211,7 @@ Partial Public Class CProcessDocument
 									minval = -maxval
 									szTol = ChrW(177) & szTol
 
-									szTol = Replace(szTol, ".", z9amL1aJpG, 1, -1)
+									szTol = Replace(szTol, ".", s_DCd, 1, -1)
 
 								End If
 
@@ -228,7 +226,7 @@ Partial Public Class CProcessDocument
 								szTol = ChrW(177) & szTol
 
 
-								szTol = Replace(szTol, ".", z9amL1aJpG, 1, -1)
+								szTol = Replace(szTol, ".", s_DCd, 1, -1)
 
 							End If
 
@@ -239,18 +237,18 @@ Partial Public Class CProcessDocument
 
 						maxval = 0
 						minval = 0
-						szTol = ChrW(177) & szTol & " " & swconst.chrNon_convertible_toleran
+						szTol = ChrW(177) & szTol & " " & chrNon_convertible_toleran
 
-						szTol = Replace(szTol, ".", z9amL1aJpG, 1, -1)
+						szTol = Replace(szTol, ".", s_DCd, 1, -1)
 
 
 					Catch winOverFlowException As System.OverflowException
 
 						maxval = 0
 						minval = 0
-						szTol = ChrW(177) & szTol & " " & swconst.chrNon_convertible_toleran2
+						szTol = ChrW(177) & szTol & " " & chrNon_convertible_toleran2
 
-						szTol = Replace(szTol, ".", z9amL1aJpG, 1, -1)
+						szTol = Replace(szTol, ".", s_DCd, 1, -1)
 					End Try
 
 				End If
@@ -267,9 +265,9 @@ Partial Public Class CProcessDocument
 					szTol = "BSc " & minval.ToString & " - " & maxval.ToString
 				End If
 
-				' Explicit tolerance types replace BH2mw98Tep, while the general-table branch
+				' Explicit tolerance types replace s_Dcu, while the general-table branch
 				' replaces ".".
-				szTol = Replace(szTol, BH2mw98Tep, z9amL1aJpG, 1, -1)
+				szTol = Replace(szTol, s_Dcu, s_DCd, 1, -1)
 			Case swTolType_e.swTolLIMIT
 				If ischok Then
 					' Limit text adds the deviations to the nominal; for example nominal 10 with
@@ -279,7 +277,7 @@ Partial Public Class CProcessDocument
 					szTol = CStr(rNom + minval) & " / " & CStr(rNom + maxval)
 				End If
 
-				szTol = Replace(szTol, BH2mw98Tep, z9amL1aJpG, 1, -1)
+				szTol = Replace(szTol, s_Dcu, s_DCd, 1, -1)
 			Case swTolType_e.swTolSYMMETRIC
 				If ischok Then
 					' Symmetric tolerance takes the lower limit from maxval and ignores
@@ -290,11 +288,11 @@ Partial Public Class CProcessDocument
 					minval = -maxval
 					szTol = ChrW(177) & CStr(maxval)
 				End If
-				szTol = Replace(szTol, BH2mw98Tep, z9amL1aJpG, 1, -1)
+				szTol = Replace(szTol, s_Dcu, s_DCd, 1, -1)
 			Case swTolType_e.swTolMIN
-				szTol = swconst.chrReference
+				szTol = chrReference
 			Case swTolType_e.swTolMAX
-				szTol = swconst.chrMinimum
+				szTol = chrMinimum
 			Case swTolType_e.swTolFIT
                 sized_MatingFit = ""
                 MatingFit = Trim(DimT.GetHoleFitValue())
@@ -322,7 +320,7 @@ Partial Public Class CProcessDocument
                 Else
                     szTol = sized_MatingFit
                 End If
-                szTol = Replace(szTol, BH2mw98Tep, z9amL1aJpG, 1, -1)
+                szTol = Replace(szTol, s_Dcu, s_DCd, 1, -1)
             Case swTolType_e.swTolFITWITHTOL
                 sized_MatingFit = ""
                 MatingFit = Trim(DimT.GetHoleFitValue())
@@ -345,7 +343,7 @@ Partial Public Class CProcessDocument
                 Else
                     szTol = sized_MatingFit
                 End If
-                szTol = Replace(szTol, BH2mw98Tep, z9amL1aJpG, 1, -1)
+                szTol = Replace(szTol, s_Dcu, s_DCd, 1, -1)
 
             Case Else
                 szTol = ""

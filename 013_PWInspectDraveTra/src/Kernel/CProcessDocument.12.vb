@@ -64,7 +64,7 @@ Namespace PWInspect.Kernel
                                         maxTol = Convert.ToDouble(valueText, CultureInfo.InvariantCulture)
                                         minTol = -maxTol
                                         tolText = " (" & tolText
-                                        tolText = Replace(tolText, ",", Me.z9amL1aJpG)
+                                        tolText = Replace(tolText, ",", Me.s_DCd)
                                     Else
                                         ' For angle units other than degrees, degrees-minutes or
                                         ' degrees-minutes-seconds, the looked-up text is kept as
@@ -76,14 +76,14 @@ Namespace PWInspect.Kernel
                                             maxTol = Convert.ToDouble(degText, CultureInfo.InvariantCulture)
                                             minTol = -maxTol
                                             tolText = " (" & tolText
-                                            tolText = Replace(tolText, ",", Me.z9amL1aJpG)
+                                            tolText = Replace(tolText, ",", Me.s_DCd)
                                         End If
                                     End If
                                 Else
                                     maxTol = Convert.ToDouble(tolText, CultureInfo.InvariantCulture)
                                     minTol = -maxTol
                                     tolText = " (" & tolText
-                                    tolText = Replace(tolText, ",", Me.z9amL1aJpG)
+                                    tolText = Replace(tolText, ",", Me.s_DCd)
                                 End If
                             End If
                             Return
@@ -91,13 +91,13 @@ Namespace PWInspect.Kernel
                             maxTol = 0.0#
                             minTol = 0.0#
                             tolText = " (" & tolText & ") Format Exception"
-                            tolText = Replace(tolText, ",", Me.z9amL1aJpG)
+                            tolText = Replace(tolText, ",", Me.s_DCd)
                             Return
                         Catch ex As OverflowException
                             maxTol = 0.0#
                             minTol = 0.0#
                             tolText = " (" & tolText & ") OverFlow Exception"
-                            tolText = Replace(tolText, ",", Me.z9amL1aJpG)
+                            tolText = Replace(tolText, ",", Me.s_DCd)
                         End Try
                     Case swTolType_e.swTolBASIC
                         tolText = ""
@@ -107,7 +107,7 @@ Namespace PWInspect.Kernel
                         Else
                             tolText = "+" & minTol.ToString & ") +/-" & maxTol.ToString
                         End If
-                        tolText = Replace(tolText, Me.BH2mw98Tep, Me.z9amL1aJpG)
+                        tolText = Replace(tolText, Me.s_Dcu, Me.s_DCd)
                     Case swTolType_e.swTolLIMIT
                         If isAngular Then
                             ' Limit tolerances show the absolute bounds, not the offsets. For
@@ -117,7 +117,7 @@ Namespace PWInspect.Kernel
                         Else
                             tolText = CStr(nominal + minTol) & ",/," & CStr(nominal + maxTol)
                         End If
-                        tolText = Replace(tolText, Me.BH2mw98Tep, Me.z9amL1aJpG)
+                        tolText = Replace(tolText, Me.s_Dcu, Me.s_DCd)
                     Case swTolType_e.swTolSYMMETRIC
                         If isAngular Then
                             ' Only ToleranceMax is used for a symmetric tolerance. minTol is
@@ -128,7 +128,7 @@ Namespace PWInspect.Kernel
                             minTol = -maxTol
                             tolText = " (" & CStr(maxTol)
                         End If
-                        tolText = Replace(tolText, Me.BH2mw98Tep, Me.z9amL1aJpG)
+                        tolText = Replace(tolText, Me.s_Dcu, Me.s_DCd)
                     Case swTolType_e.swTolMIN
                         tolText = " (MIN)"
                     Case swTolType_e.swTolMAX
@@ -153,7 +153,7 @@ Namespace PWInspect.Kernel
                         Else
                             tolText = fitText
                         End If
-                        tolText = Replace(tolText, Me.BH2mw98Tep, Me.z9amL1aJpG)
+                        tolText = Replace(tolText, Me.s_Dcu, Me.s_DCd)
                     Case swTolType_e.swTolFIT
                         fitText = ""
                         holeFit = Trim(callout.HoleFit)
@@ -173,7 +173,7 @@ Namespace PWInspect.Kernel
                         Else
                             tolText = fitText
                         End If
-                        tolText = Replace(tolText, Me.BH2mw98Tep, Me.z9amL1aJpG)
+                        tolText = Replace(tolText, Me.s_Dcu, Me.s_DCd)
                     Case Else
                         tolText = ""
                 End Select

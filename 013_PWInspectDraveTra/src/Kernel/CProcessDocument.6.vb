@@ -19,7 +19,6 @@ Partial Public Class CProcessDocument
     ''' column 1 the English one, and rows 10 and 11 are suffixes for the all-around flag.
     ''' </summary>
     Private SFarray(,) As String
-    Private Decseparator, Othersign As String
 
 
 
@@ -216,18 +215,18 @@ Partial Public Class CProcessDocument
                 Select Case DimType
                     Case swDimensionType_e.swDimensionTypeUnknown
                         DimItemX.K2009 = DimItemType.Rohform
-                        ' The value is formatted as text, and then Decseparator is swapped for
-                        ' Othersign. With "," and "." respectively, 12.5 shown as "12,5" becomes
+                        ' The value is formatted as text, and then s_Dcu is swapped for
+                        ' s_DCd. With "," and "." respectively, 12.5 shown as "12,5" becomes
                         ' "12.5".
-                        TolText = Replace(dimvalue, Decseparator, Othersign)
+                        TolText = Replace(dimvalue, s_Dcu, s_DCd)
                     Case swDimensionType_e.swOrdinateDimension
                         If IsAngle Then
                             DimItemX.Unit = DimItemUnit.degree
                             DimItemX.K2009 = DimItemType.ANGLE
-                            TolText = Replace(dimvalue & Chr(176), Decseparator, Othersign)
+                            TolText = Replace(dimvalue & Chr(176), s_Dcu, s_DCd)
                         Else
                             DimItemX.K2009 = DimItemType.Rohform
-                            TolText = Replace(dimvalue, Decseparator, Othersign)
+                            TolText = Replace(dimvalue, s_Dcu, s_DCd)
                         End If
 
                     Case swDimensionType_e.swLinearDimension
@@ -239,15 +238,15 @@ Partial Public Class CProcessDocument
                             TolText = DimResult
                             TempPrefix = ""
                         Else
-                            TolText = Replace(dimvalue, Decseparator, Othersign)
+                            TolText = Replace(dimvalue, s_Dcu, s_DCd)
                         End If
                     Case swDimensionType_e.swAngularDimension
                         DimItemX.Unit = DimItemUnit.degree
                         DimItemX.K2009 = DimItemType.ANGLE
-                        TolText = Replace(dimvalue & Chr(176), Decseparator, Othersign)
+                        TolText = Replace(dimvalue & Chr(176), s_Dcu, s_DCd)
                     Case swDimensionType_e.swArcLengthDimension
                         DimItemX.K2009 = DimItemType.Rohform
-                        TolText = Replace(dimvalue, Decseparator, Othersign)
+                        TolText = Replace(dimvalue, s_Dcu, s_DCd)
                     Case swDimensionType_e.swRadialDimension, swDimensionType_e.swDiameterDimension
                         CheckDimForStatistical = GetThreadCalloutText(swApp, swdispdim, DimResult)
                         If CheckDimForStatistical Then
@@ -257,14 +256,14 @@ Partial Public Class CProcessDocument
                         Else
                             If swdispdim.Diametric Then
                                 DimItemX.K2009 = DraveTra.GeneralToleranceTables.DimItemType.Durchmesser
-                                TolText = "R" + Replace(dimvalue, Decseparator, Othersign)
+                                TolText = "R" + Replace(dimvalue, s_Dcu, s_DCd)
                             Else
                                 DimItemX.K2009 = DraveTra.GeneralToleranceTables.DimItemType.Radius
                                 ' "SW" is added only when the dimension has no prefix of its own.
                                 If TempPrefix = "" Then
-                                    TolText = "SW" + Replace(dimvalue, Decseparator, Othersign)
+                                    TolText = "SW" + Replace(dimvalue, s_Dcu, s_DCd)
                                 Else
-                                    TolText = Replace(dimvalue, Decseparator, Othersign)
+                                    TolText = Replace(dimvalue, s_Dcu, s_DCd)
                                 End If
                             End If
                         End If
@@ -278,12 +277,12 @@ Partial Public Class CProcessDocument
                             ' "1x45°". If the call fails, TolText stays empty and dimvalue keeps
                             ' the rounded GetValue2 value.
                             dimvalue = Round(dimvalue1 * 1000, GeneralTolAccuracy)
-                            TolText = Replace(dimvalue, Decseparator, Othersign) + "x" + Replace(Round(dimvalue2 * 180 / PI, FitAccuracy), Decseparator, Othersign) & Chr(176)
+                            TolText = Replace(dimvalue, s_Dcu, s_DCd) + "x" + Replace(Round(dimvalue2 * 180 / PI, FitAccuracy), s_Dcu, s_DCd) & Chr(176)
 
                         End If
                     Case Else
                         DimItemX.K2009 = DraveTra.GeneralToleranceTables.DimItemType.Rohform
-                        TolText = Replace(dimvalue, Decseparator, Othersign)
+                        TolText = Replace(dimvalue, s_Dcu, s_DCd)
 
                 End Select
 
@@ -388,7 +387,7 @@ Partial Public Class CProcessDocument
                     Case 1
 
                         swCalloutLengthVariable = swCalloutVariable
-                        TolText = TolText + Replace(swCalloutLengthVariable.Length * 1000, Decseparator, Othersign)
+                        TolText = TolText + Replace(swCalloutLengthVariable.Length * 1000, s_Dcu, s_DCd)
                         ' Only a tolerance variable at index 0 writes dimvalue, lowertol, uppertol
                         ' and the fits. The other calls pass throwaway locals.
                         If toladded Then
@@ -414,7 +413,7 @@ Partial Public Class CProcessDocument
                         swCalloutAngleVariable = swCalloutVariable
                         ' The angle is shown in degrees, but GetSOTypeAndTol below receives the
                         ' raw Angle value.
-                        TolText = TolText + Replace((swCalloutAngleVariable.Angle * 180 / PI) & Chr(176), Decseparator, Othersign)
+                        TolText = TolText + Replace((swCalloutAngleVariable.Angle * 180 / PI) & Chr(176), s_Dcu, s_DCd)
                         Dim textofseason As String = ""
                         Dim dimval As Double = 0.0
                         Dim unitofval As Double = 0.0
@@ -441,13 +440,13 @@ Partial Public Class CProcessDocument
         ' swap.
         DimItemX.MinTol = lowertol
         DimItemX.MaxTol = uppertol
-        DimItemX.DimMidVal = Replace(dimvalue + (uppertol + lowertol) / 2, Decseparator, Othersign)
-        DimItemX.DimAbsMin = Replace(dimvalue + lowertol, Decseparator, Othersign)
-        DimItemX.DimAbsMax = Replace(dimvalue + uppertol, Decseparator, Othersign)
+        DimItemX.DimMidVal = Replace(dimvalue + (uppertol + lowertol) / 2, s_Dcu, s_DCd)
+        DimItemX.DimAbsMin = Replace(dimvalue + lowertol, s_Dcu, s_DCd)
+        DimItemX.DimAbsMax = Replace(dimvalue + uppertol, s_Dcu, s_DCd)
         DimItemX.HoleFit = HoleFit
         DimItemX.ShaftFit = ShaftFit
         DimItemX.Fit = Fit
-        DimItemX.DimNom = Replace(dimvalue, Decseparator, Othersign)
+        DimItemX.DimNom = Replace(dimvalue, s_Dcu, s_DCd)
         DimItemX.Text = TolText
         DimItemX.TolText = TolText2
         DimItemX.Tol2Text = ""

@@ -135,9 +135,9 @@ Partial Public Class CProcessDocument
 
             ' Every sheet is walked only in the several-plans mode with SHOT_ONE_INSPECTIONPLAN
             ' off. Every other setting processes just the current sheet.
-            If CurrentOptions().OptAllSheets = ALLSHEETSTYPE.ALL_SHEETS_SEVERAL_INSPECTIONPLANS And gPowerPack.SHOT_ONE_INSPECTIONPLAN = False Then
+            If CurrentOptions().OptAllSheets = ALLSHEETSTYPE.ALL_SHEETS_SEVERAL_INSPECTIONPLANS And (CurrentOptions().OptAllSheets = ALLSHEETSTYPE.ALL_SHEETS_SINGLE_INSPECTIONPLAN) = False Then
 
-                BeginPercentOverAllSheets(swDraw)
+                ActivateFirstSheet(swDraw)
 
                 ' The loop runs GetSheetCount times. It starts at whichever sheet is active and
                 ' calls PrimaryView before moving to the next sheet.
@@ -204,9 +204,9 @@ Partial Public Class CProcessDocument
                     GTOLText = New cGTOLData
                     ' Text uses the caller's language index. GERText and ENText always use indexes
                     ' 0 and 1.
-                    GTOLText.Text = GetTolFromText(mystring, langindex, GTOLText.K2009)
-                    GTOLText.GERText = GetTolFromText(mystring, 0, GTOLText.K2009)
-                    GTOLText.ENText = GetTolFromText(mystring, 1, GTOLText.K2009)
+                    GTOLText.Text = TranslatePlaceholder(mystring, langindex, GTOLText.K2009)
+                    GTOLText.GERText = TranslatePlaceholder(mystring, 0, GTOLText.K2009)
+                    GTOLText.ENText = TranslatePlaceholder(mystring, 1, GTOLText.K2009)
                     GTOLText.TextExt = ""
 
                 Else
@@ -566,7 +566,7 @@ Partial Public Class CProcessDocument
         If Annotype = swAnnotationType_e.swNote Then
 
             swNote = annox.GetSpecificAnnotation()
-            _IsDrivenNote = GetNoteText(swNote, PureString)
+            _IsDrivenNote = ModifyBalloonText(swNote, PureString)
 
             If ignore_driven_notes And _IsDrivenNote Then
                 Return False

@@ -48,6 +48,24 @@ Namespace Global.vICfpwJBQUSu40o11A
             End Get
         End Property
 
+        Friend Shared ReadOnly Property STRING_QDAS_MAPPING_FILE_FILTER() As String
+            Get
+                Return ResourceManager.GetString("STRING_QDAS_MAPPING_FILE_FILTER", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property STRING_WORD_FILE_FILTER() As String
+            Get
+                Return ResourceManager.GetString("STRING_WORD_FILE_FILTER", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property STRING_XLT_FILE_FILTER_XLT_XLS() As String
+            Get
+                Return ResourceManager.GetString("STRING_XLT_FILE_FILTER_XLT_XLS", resourceCulture)
+            End Get
+        End Property
+
         Friend Shared ReadOnly Property ST() As String
             Get
                 Return ResourceManager.GetString("ST", resourceCulture)

@@ -192,7 +192,7 @@ namespace SolidWorks.Interop.Impl
         public object ActiveView { get; set; }
         public object FirstFeature() { throw new System.NotImplementedException(); }
         public bool GetSaveFlag() { throw new System.NotImplementedException(); }
-        public bool InsertNote(string Text) { throw new System.NotImplementedException(); }
+        public object InsertNote(string Text) { throw new System.NotImplementedException(); }
         public object SketchManager { get; set; }
         public string SummaryInfo(int FieldId) { throw new System.NotImplementedException(); }
         public void ViewZoomToSelection() { throw new System.NotImplementedException(); }
@@ -206,5 +206,6 @@ namespace SolidWorks.Interop.Impl
         public bool UnBreakView() { throw new System.NotImplementedException(); }
         public int ResolveAllLightWeightComponents(bool WarnUser) { throw new System.NotImplementedException(); }
 
+        public object GetPartBox(bool NoConversion) { throw new System.NotImplementedException(); }
     }
 }

@@ -4,6 +4,6 @@ namespace SolidWorks.Interop.sldworks
     public interface IAnnotationView
     {
         int AnnotationCount { get; }
-        object GetAnnotations2(bool IncludeSuppressed, int Filter, bool IncludeHidden, bool IncludeInvisibleAnnotations);
+        object GetAnnotations2(bool IncludeSuppressed, int Filter, bool IncludeHidden = false, bool IncludeInvisibleAnnotations = false);
     }
 }

@@ -20,7 +20,7 @@ namespace SolidWorks.Interop.sldworks
         string GetTitle();
         int GetType();
         int GetUserPreferenceIntegerValue(int UserPreferenceValue);
-        bool InsertNote(string Text);
+        object InsertNote(string Text);
         bool IsOpenedViewOnly();
         bool Save3(int Options, ref int Errors, ref int Warnings);
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
