@@ -168,18 +168,18 @@ Namespace PWInspect
                 docTypes(5) = iBmp.CreateFileFromResourceBitmap(ICON_TYPE_FAVORITE, bAssembly)
                 iCmdGroup.IconList = docTypes
 
-                docMainTypes(0) = iBmp.CreateFileFromResourceBitmap("", bAssembly)
-                docMainTypes(1) = iBmp.CreateFileFromResourceBitmap("", bAssembly)
-                docMainTypes(2) = iBmp.CreateFileFromResourceBitmap("", bAssembly)
-                docMainTypes(3) = iBmp.CreateFileFromResourceBitmap("", bAssembly)
-                docMainTypes(4) = iBmp.CreateFileFromResourceBitmap("", bAssembly)
-                docMainTypes(5) = iBmp.CreateFileFromResourceBitmap("", bAssembly)
+                docMainTypes(0) = iBmp.CreateFileFromResourceBitmap("PspgMA32ti.MainIcon20.bmp", bAssembly)
+                docMainTypes(1) = iBmp.CreateFileFromResourceBitmap("PspgMA32ti.MainIcon32.bmp", bAssembly)
+                docMainTypes(2) = iBmp.CreateFileFromResourceBitmap("PspgMA32ti.MainIcon40.bmp", bAssembly)
+                docMainTypes(3) = iBmp.CreateFileFromResourceBitmap("PspgMA32ti.MainIcon64.bmp", bAssembly)
+                docMainTypes(4) = iBmp.CreateFileFromResourceBitmap("PspgMA32ti.MainIcon96.bmp", bAssembly)
+                docMainTypes(5) = iBmp.CreateFileFromResourceBitmap("PspgMA32ti.MainIcon128.bmp", bAssembly)
                 iCmdGroup.MainIconList = docMainTypes
             Else
-                iCmdGroup.SmallIconList = iBmp.CreateFileFromResourceBitmap("", bAssembly)
-                iCmdGroup.LargeIconList = iBmp.CreateFileFromResourceBitmap("", bAssembly)
-                iCmdGroup.SmallMainIcon = iBmp.CreateFileFromResourceBitmap("", bAssembly)
-                iCmdGroup.LargeMainIcon = iBmp.CreateFileFromResourceBitmap("", bAssembly)
+                iCmdGroup.SmallIconList = iBmp.CreateFileFromResourceBitmap("PspgMA32ti.ToolbarSmall.bmp", bAssembly)
+                iCmdGroup.LargeIconList = iBmp.CreateFileFromResourceBitmap("PspgMA32ti.ToolbarLarge.bmp", bAssembly)
+                iCmdGroup.SmallMainIcon = iBmp.CreateFileFromResourceBitmap("PspgMA32ti.MainIconSmall.bmp", bAssembly)
+                iCmdGroup.LargeMainIcon = iBmp.CreateFileFromResourceBitmap("PspgMA32ti.MainIconLarge.bmp", bAssembly)
             End If
             Dim iconsType As Integer
 
@@ -195,9 +195,9 @@ Namespace PWInspect
             iCmdItem3 = iCmdGroup.AddCommandItem2(CMDITEMPSEDIT, 2, CMDITEMPSEDITHINT, CMDITEMPSEDITNAME, 2, ICON_EDITPS, ICONMASTER_EDITPS_OFF, 2, iconsType)
             iCmdItem7 = iCmdGroup.AddCommandItem2(CMDITEMSEARCHPS, 3, CMDITEMSEARCHPSHINT, CMDITEMSEARCHPS, 9, ICON_SEARCHPS_ON, ICONMASTER_SEARCHPS_ON, 9, iconsType)
             iCmdItem8 = iCmdGroup.AddCommandItem2(CMDITEMDELETEPSNAME, 4, CMDITEMDELETEPSHINT, CMDITEMDELETEPSNAME, 3, ICON_DELETEPS_ON, ICONMASTER_DELETEPS_ON, 3, iconsType)
-            iCmdItem9 = iCmdGroup.AddCommandItem2(CMDITEMUPDATETABLENAME, 5, CMDITEMUPDATETABLEHINT, CMDITEMUPDATETABLENAME, 4, ICON_UPDTABLE_OFF, ICON_UPDTABLE_OFF, 4, iconsType)
+            iCmdItem9 = iCmdGroup.AddCommandItem2(CMDITEMUPDATETABLENAME, 5, CMDITEMUPDATETABLEHINT, CMDITEMUPDATETABLENAME, 4, ICON_UPDTABLE_OFF, ICONMASTER_UPDTABLE_OFF, 4, iconsType)
             iCmdItem4 = iCmdGroup.AddCommandItem2(CMDITEMALIGNPSNAME, 6, CMDITEMALIGNPSHINT, CMDITEMALIGNPSNAME, 5, ICON_ALIGNPS_OFF, ICONMASTER_ALIGNPS_OFF, 5, iconsType)
-            iCmdItem5 = iCmdGroup.AddCommandItem2(CMDITEMALIGNALLPS, 7, CMDITEMALIGNALLPSHINT, CMDITEMALIGNALLPS, 8, ICON_ALIGNPS_OFF, ICONMASTER_ALIGNPS_OFF, 8, iconsType)
+            iCmdItem5 = iCmdGroup.AddCommandItem2(CMDITEMALIGNALLPS, 7, CMDITEMALIGNALLPSHINT, CMDITEMALIGNALLPS, 8, ICON_ALIGNALLPS_OFF, ICONMASTER_ALIGNALLPS_OFF, 8, iconsType)
             iCmdItem6 = iCmdGroup.AddCommandItem2(PMPKEEPNRCAPTION, 8, PMPKEEPNRTIP, PMPKEEPNRCAPTION, 7, ICON_NADELSETZEN_ON, ICONMASTER_NADELSETZEN_ON, 7, iconsType)
             iCmdItem10 = iCmdGroup.AddCommandItem2(CMDITEMOPTIONSNAME, 9, CMDITEMOPTIONSHINT, CMDITEMOPTIONSNAME, 6, ICON_OPTIONS, ICONMASTER_OPTIONS, 6, iconsType)
             ' The last item uses mainItemID11 (10) for position, image index and user ID alike.
@@ -220,7 +220,7 @@ Namespace PWInspect
             For Each nToolbarId As Integer In myToolbarArray
                 Dim oCmdTab As ICommandTab = myCmdMgr.GetCommandTab(nToolbarId, title)
                 Dim callbackHelp As String = CMDITEMHELPNAME & Global.Microsoft.VisualBasic.ChrW(9) & titleHelp
-                Dim commandMenubarHelp As String = ""
+                Dim commandMenubarHelp As String = CALLBACK_HELP
                 Dim userIDHelp = ""
                 Dim tooltipHelp As String = CMDITEMHELPHINT
                 SwApp.AddMenuItem4(nToolbarId,
@@ -233,7 +233,7 @@ Namespace PWInspect
                                        "")
 
                 Dim callbackInfo As String = CMDITEMINFONAME & Global.Microsoft.VisualBasic.ChrW(9) & titleHelp
-                Dim commandMenubarInfo As String = ""
+                Dim commandMenubarInfo As String = CALLBACK_ABOUT
                 Dim userIDInfo = ""
                 Dim tooltipInfo As String = CMDITEMINFOHINT
                 SwApp.AddMenuItem4(nToolbarId,
@@ -323,18 +323,18 @@ Namespace PWInspect
 
             ' These are drawing context-menu entries, one per selectable annotation type; block
             ' instances get two. RemoveCommandMgr must pass the same arguments to remove each one.
-            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDIMENSIONS, RMBCAPTION, "", RMBDIMCAPTION, RMBDIMTIP, "")
-            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelGTOLS, RMBCAPTION, "", RMBGTOLCAPTION, RMBGTOLTIP, "")
-            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelNOTES, RMBCAPTION, "", RMBTEXTCAPTION, RMBTEXTTIP, "")
-            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelSFSYMBOLS, RMBCAPTION, "", RMBSFCAPTION, RMBSFTIP, "")
-            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDATUMTAGS, RMBCAPTION, "", RMBDATUMCAPTION, RMBDATUMTIP, "")
-            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDTMTARGS, RMBCAPTION, "", RMBDATUMTARGETCAPTION, RMBDATUMTARGETTIP, "")
-            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelWELDS, RMBCAPTION, "", RMBWELDCAPTION, RMBWELDTIP, "")
-            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelOLEITEMS, RMBCAPTION, "", RMBOLECAPTION, RMBOLETIP, "")
-            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelSUBSKETCHINST, RMBCAPTION, "", RMBPS_BLOCK_CAPTION, RMBBLOCKTIP, "")
-            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelSUBSKETCHINST, RMBPSEDITCAPTION, "", RMBPSEDITCAPTION, RMBPSEDITTIP, "")
-            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelHOLETABLEAXES, RMBCAPTION, "", RMBCAPTIONHOLETABLE, RMBHOLETABLETIP, "")
-            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDRAWINGVIEWS, RMBVIEWCAPTION, "", RMBVIEWCAPTIONUPDATE, RMBVIEWTIP, "")
+            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDIMENSIONS, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBDIMCAPTION, RMBDIMTIP, "")
+            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelGTOLS, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBGTOLCAPTION, RMBGTOLTIP, "")
+            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelNOTES, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBTEXTCAPTION, RMBTEXTTIP, "")
+            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelSFSYMBOLS, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBSFCAPTION, RMBSFTIP, "")
+            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDATUMTAGS, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBDATUMCAPTION, RMBDATUMTIP, "")
+            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDTMTARGS, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBDATUMTARGETCAPTION, RMBDATUMTARGETTIP, "")
+            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelWELDS, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBWELDCAPTION, RMBWELDTIP, "")
+            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelOLEITEMS, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBOLECAPTION, RMBOLETIP, "")
+            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelSUBSKETCHINST, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBPS_BLOCK_CAPTION, RMBBLOCKTIP, "")
+            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelSUBSKETCHINST, RMBPSEDITCAPTION, CALLBACK_RMB_EDITSYMBOL, CALLBACK_RMB_EDITSYMBOL_ENABLE, RMBPSEDITTIP, "")
+            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelHOLETABLEAXES, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL_HOLETABLE, RMBCAPTIONHOLETABLE, RMBHOLETABLETIP, "")
+            SwApp.AddMenuPopupItem3(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDRAWINGVIEWS, RMBVIEWCAPTION, CALLBACK_RMB_VIEWALIGN, RMBVIEWCAPTIONUPDATE, RMBVIEWTIP, "")
 
             bAssembly = Nothing
         End Sub
@@ -346,18 +346,18 @@ Namespace PWInspect
         ''' </summary>
         Sub RemoveCommandMgr()
             Try
-                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDIMENSIONS, RMBCAPTION, "", RMBDIMCAPTION, RMBDIMTIP, "")
-                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelGTOLS, RMBCAPTION, "", RMBGTOLCAPTION, RMBGTOLTIP, "")
-                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelNOTES, RMBCAPTION, "", RMBTEXTCAPTION, RMBTEXTTIP, "")
-                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelSFSYMBOLS, RMBCAPTION, "", RMBSFCAPTION, RMBSFTIP, "")
-                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDATUMTAGS, RMBCAPTION, "", RMBDATUMCAPTION, RMBDATUMTIP, "")
-                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDTMTARGS, RMBCAPTION, "", RMBDATUMTARGETCAPTION, RMBDATUMTARGETTIP, "")
-                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelWELDS, RMBCAPTION, "", RMBWELDCAPTION, RMBWELDTIP, "")
-                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelOLEITEMS, RMBCAPTION, "", RMBOLECAPTION, RMBOLETIP, "")
-                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelSUBSKETCHINST, RMBCAPTION, "", RMBPS_BLOCK_CAPTION, RMBBLOCKTIP, "")
-                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelSUBSKETCHINST, RMBPSEDITCAPTION, "", RMBPSEDITCAPTION, RMBPSEDITTIP, "")
-                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelHOLETABLEAXES, RMBCAPTION, "", RMBCAPTIONHOLETABLE, RMBHOLETABLETIP, "")
-                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDRAWINGVIEWS, RMBVIEWCAPTION, "", RMBVIEWCAPTIONUPDATE, RMBVIEWTIP, "")
+                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDIMENSIONS, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBDIMCAPTION, RMBDIMTIP, "")
+                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelGTOLS, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBGTOLCAPTION, RMBGTOLTIP, "")
+                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelNOTES, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBTEXTCAPTION, RMBTEXTTIP, "")
+                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelSFSYMBOLS, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBSFCAPTION, RMBSFTIP, "")
+                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDATUMTAGS, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBDATUMCAPTION, RMBDATUMTIP, "")
+                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDTMTARGS, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBDATUMTARGETCAPTION, RMBDATUMTARGETTIP, "")
+                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelWELDS, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBWELDCAPTION, RMBWELDTIP, "")
+                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelOLEITEMS, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBOLECAPTION, RMBOLETIP, "")
+                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelSUBSKETCHINST, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL, RMBPS_BLOCK_CAPTION, RMBBLOCKTIP, "")
+                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelSUBSKETCHINST, RMBPSEDITCAPTION, CALLBACK_RMB_EDITSYMBOL, CALLBACK_RMB_EDITSYMBOL_ENABLE, RMBPSEDITTIP, "")
+                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelHOLETABLEAXES, RMBCAPTION, CALLBACK_RMB_ADDSYMBOL_HOLETABLE, RMBCAPTIONHOLETABLE, RMBHOLETABLETIP, "")
+                SwApp.RemoveMenuPopupItem2(swDocumentTypes_e.swDocDRAWING, myCookie, swSelectType_e.swSelDRAWINGVIEWS, RMBVIEWCAPTION, CALLBACK_RMB_VIEWALIGN, RMBVIEWCAPTIONUPDATE, RMBVIEWTIP, "")
 
                 Dim titleHelp As String = SwApp.GetLocalizedMenuName(6)
                 Dim callbackHelp As String
@@ -368,11 +368,11 @@ Namespace PWInspect
                 ' These are the same four document types as myToolbarArray in AddCommandMgr.
                 For Each nToolbarId As Integer In New Integer() {0, 1, 2, 3}
                     callbackHelp = CMDITEMHELPNAME & Global.Microsoft.VisualBasic.ChrW(9) & titleHelp
-                    commandMenubarHelp = ""
+                    commandMenubarHelp = CALLBACK_HELP
                     SwApp.RemoveMenu(nToolbarId, callbackHelp, commandMenubarHelp)
 
                     callbackInfo = CMDITEMINFONAME & Global.Microsoft.VisualBasic.ChrW(9) & titleHelp
-                    commandMenubarInfo = ""
+                    commandMenubarInfo = CALLBACK_ABOUT
                     SwApp.RemoveMenu(nToolbarId, callbackInfo, commandMenubarInfo)
                 Next
 

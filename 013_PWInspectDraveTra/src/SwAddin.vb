@@ -309,10 +309,10 @@ Namespace PWInspect
                 SBPane = Nothing
             End If
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(myCmdMgr)
+            If System.Runtime.InteropServices.Marshal.IsComObject(myCmdMgr) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(myCmdMgr)
             myCmdMgr = Nothing
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(iSwApp)
+            If System.Runtime.InteropServices.Marshal.IsComObject(iSwApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(iSwApp)
 
             iSwApp = Nothing
 

@@ -79,15 +79,15 @@ Namespace Global.vICfpwJBQUSu40o11A
         End Property
 
         ' Names of embedded bitmaps (BitmapHandler.CreateFileFromResourceBitmap)
-        Friend Const BMA2Image As String = "PWInspect.BMA2Image.bmp"
-        Friend Const GroupDim As String = "PWInspect.GroupDim.bmp"
-        Friend Const GroupGTOL As String = "PWInspect.GroupGTOL.bmp"
-        Friend Const PSFORM1 As String = "PWInspect.PSFORM1.bmp"
-        Friend Const PSFORM2 As String = "PWInspect.PSFORM2.bmp"
-        Friend Const PSFORM3 As String = "PWInspect.PSFORM3.bmp"
-        Friend Const PSFORM4 As String = "PWInspect.PSFORM4.bmp"
-        Friend Const PSFORM5 As String = "PWInspect.PSFORM5.bmp"
-        Friend Const PSFORM6 As String = "PWInspect.PSFORM6.bmp"
+        Friend Const BMA2Image As String = "PspgMA32ti.BMA2Image.bmp"
+        Friend Const GroupDim As String = "PspgMA32ti.GroupDim.bmp"
+        Friend Const GroupGTOL As String = "PspgMA32ti.GroupGTOL.bmp"
+        Friend Const PSFORM1 As String = "PspgMA32ti.PSFORM1.bmp"
+        Friend Const PSFORM2 As String = "PspgMA32ti.PSFORM2.bmp"
+        Friend Const PSFORM3 As String = "PspgMA32ti.PSFORM3.bmp"
+        Friend Const PSFORM4 As String = "PspgMA32ti.PSFORM4.bmp"
+        Friend Const PSFORM5 As String = "PspgMA32ti.PSFORM5.bmp"
+        Friend Const PSFORM6 As String = "PspgMA32ti.PSFORM6.bmp"
     End Class
 End Namespace
 

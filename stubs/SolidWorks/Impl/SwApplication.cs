@@ -85,7 +85,10 @@ namespace SolidWorks.Interop.Impl
             return page;
         }
 
-        public object Frame() => new SwFrame();
+        public object Frame() => new SwFrame(StatusBar);
+
+        /// <summary>The status bar pane the add-ins write to.</summary>
+        public SwStatusBarPane StatusBar { get; } = new SwStatusBarPane();
 
         public ICommandManager GetCommandManager(int Cookie)
         {
@@ -182,11 +185,25 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
-        public bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName) { throw new System.NotImplementedException(); }
-        public int AddMenuPopupItem3(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName) { throw new System.NotImplementedException(); }
-        public string GetCurrentLanguage() { throw new System.NotImplementedException(); }
-        public object GetMathUtility() { throw new System.NotImplementedException(); }
-        public bool IsSame(object Object1, object Object2) { throw new System.NotImplementedException(); }
-        public bool RemoveMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName) { throw new System.NotImplementedException(); }
+        public bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName) => AddMenuItem3(DocumentType, Cookie, MenuItem, Position, MenuCallback, MenuEnableMethod, HintString, BitmapFileName);
+
+        /// <summary>Recorded as "document type|cookie|popup select type:item|callback|enable method".</summary>
+        public int AddMenuPopupItem3(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName)
+        {
+            MenuItems.Add(DocumentType + "|" + Cookie + "|popup " + SelectType + ":" + Item + "|" + CallbackFcnAndModule + "|" + EnableMethod);
+            return MenuItems.Count;
+        }
+
+        /// <summary>The user interface language, as SolidWorks names it ("english", "german", ...).</summary>
+        public string Language { get; set; } = "english";
+
+        public string GetCurrentLanguage() => Language;
+
+        public object GetMathUtility() => new SwMathUtility();
+
+        public bool IsSame(object Object1, object Object2) => Equals(Object1, Object2);
+
+        public bool RemoveMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName)
+            => MenuItems.Remove(DocumentType + "|" + Cookie + "|popup " + SelectType + ":" + Item + "|" + CallbackFcnAndModule + "|" + EnableMethod);
     }
 }

@@ -23,6 +23,13 @@ namespace SolidWorks.Interop.Impl
             return box;
         }
 
-        public bool AddSeparator(CommandTabBox Box, int ID) { throw new System.NotImplementedException(); }
+        /// <summary>Command ids before which a separator stands.</summary>
+        public List<int> Separators { get; } = new List<int>();
+
+        public bool AddSeparator(CommandTabBox Box, int ID)
+        {
+            Separators.Add(ID);
+            return true;
+        }
     }
 }

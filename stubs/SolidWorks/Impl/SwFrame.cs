@@ -5,6 +5,13 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwFrame : Frame
     {
+        public SwFrame(StatusBarPane statusBar = null)
+        {
+            StatusBar = statusBar ?? new SwStatusBarPane();
+        }
+
         public int GetHWnd() => 0;
+
+        public StatusBarPane StatusBar { get; }
     }
 }
