@@ -184,9 +184,9 @@ Namespace PWInspect
 
         ' Defaults
         Public Const CON_TOLX As String = "0"
-        Public Const CON_TOLC As String = "Linear.txt"
-        Public Const CON_TOLA As String = "Angular.txt"
-        Public Const CON_TOLR As String = "RadiusChamfer.txt"
+        Public Const CON_TOLC As String = "ISO2768DIM(f,m,c,v).txt"
+        Public Const CON_TOLA As String = "ISO2768ANG(f,m,c,v).txt"
+        Public Const CON_TOLR As String = "ISO2768RAD(f,m,c,v).txt"
         Public Const CON_FALSE As String = "False"
         Public Const CMN_DOT As String = "."
         Public Const LAYER_NAME As String = "PWInspect"

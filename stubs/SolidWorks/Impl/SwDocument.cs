@@ -83,6 +83,8 @@ namespace SolidWorks.Interop.Impl
 
         public object GetFirstModelView() => modelView;
 
+        public object GetLayerManager() => LayerManager;
+
         /// <summary>The property of the configuration (the file's own where Configuration is ""),
         /// "" when it has none.</summary>
         public string GetCustomInfoValue(string Configuration, string FieldName)
@@ -201,8 +203,15 @@ namespace SolidWorks.Interop.Impl
         public object ActiveDrawingView { get; set; }
         public bool BreakView() { throw new System.NotImplementedException(); }
         public object GetViews() { throw new System.NotImplementedException(); }
-        public object LayerManager { get; set; }
-        public bool SetCurrentLayer(string LayerName) { throw new System.NotImplementedException(); }
+        public object LayerManager => new SwLayerMgr(this);
+        public bool SetCurrentLayer(string LayerName)
+        {
+            if (LayerName != "" && !Data.Layers.Any(l => l.Name == LayerName))
+                return false;
+            Data.CurrentLayer = LayerName;
+            Dirty = true;
+            return true;
+        }
         public bool UnBreakView() { throw new System.NotImplementedException(); }
         public int ResolveAllLightWeightComponents(bool WarnUser) { throw new System.NotImplementedException(); }
 

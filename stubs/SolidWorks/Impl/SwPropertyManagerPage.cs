@@ -39,9 +39,22 @@ namespace SolidWorks.Interop.Impl
                 return;
             Shown = false;
             int reason = (int)(okay ? swPropertyManagerPageClose_e.swPropertyManagerPageClose_Okay : swPropertyManagerPageClose_e.swPropertyManagerPageClose_Cancel);
-            Raise(h => h.OnClose(reason), h => h.OnClose(reason));
+            try
+            {
+                Raise(h => h.OnClose(reason), h => h.OnClose(reason));
+            }
+            catch (Exception error)
+            {
+                // As in SolidWorks, an error raised by OnClose keeps the page open.
+                Shown = true;
+                CloseError = error.Message;
+                return;
+            }
             Raise(h => h.AfterClose(), h => h.AfterClose());
         }
+
+        /// <summary>The error the handler raised to keep the page open at the last Close.</summary>
+        public string CloseError { get; private set; }
 
         public SwPropertyManagerPageControl Control(int id) => Controls.FirstOrDefault(c => c.Id == id);
 

@@ -15,6 +15,10 @@ namespace SolidWorks.Interop.Impl.Data
         /// <summary>The file's own custom properties.</summary>
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
+        /// <summary>The layer new sketch entities go to.</summary>
+        public string CurrentLayer { get; set; } = "";
+        [XmlElement("Layer")]
+        public List<LayerData> Layers { get; set; } = new List<LayerData>();
         [XmlElement("Sheet")]
         public List<SheetData> Sheets { get; set; } = new List<SheetData>();
         /// <summary>swDocumentTypes_e: 1 part, 2 assembly, 3 drawing.</summary>
