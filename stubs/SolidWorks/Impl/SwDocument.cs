@@ -52,6 +52,12 @@ namespace SolidWorks.Interop.Impl
 
         public object SelectionManager => selectionManager;
 
+        /// <summary>Document options (swUserPreferenceIntegerValue_e): 26 angular unit (1 degrees), 29-32 precisions.</summary>
+        public Dictionary<int, int> UserPreferenceIntegers { get; } = new Dictionary<int, int> { [26] = 1, [29] = 2, [30] = 2, [31] = 0, [32] = 0 };
+
+        /// <summary>Document options (swUserPreferenceToggle_e) set by the add-ins.</summary>
+        public Dictionary<int, bool> UserPreferenceToggles { get; } = new Dictionary<int, bool>();
+
         public bool ActivateSheet(string Name)
         {
             SheetData sheet = Data.Sheets.FirstOrDefault(s => s.Name == Name);

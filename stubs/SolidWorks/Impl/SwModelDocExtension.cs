@@ -1,5 +1,8 @@
 // Stand-in for the SolidWorks ModelDocExtension of a document.
+using System.Linq;
+using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
@@ -21,8 +24,47 @@ namespace SolidWorks.Interop.Impl
         public object GetAnnotations() { throw new System.NotImplementedException(); }
         public int GetOLEObjectCount(int Options) { throw new System.NotImplementedException(); }
         public object GetOLEObjects(int Options) { throw new System.NotImplementedException(); }
-        public int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption) { throw new System.NotImplementedException(); }
-        public bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, Callout Callout, int SelectOption) { throw new System.NotImplementedException(); }
-        public bool SetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption, bool Value) { throw new System.NotImplementedException(); }
+        public int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption) =>
+            document.UserPreferenceIntegers.TryGetValue(UserPreferenceValue, out int value) ? value : 0;
+        /// <summary>
+        /// Selects a drawing view ("DRAWINGVIEW", by its name or the sheet's) or a dimension
+        /// ("DIMENSION", "name@view") of the current sheet; other types are not found.
+        /// </summary>
+        public bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, Callout Callout, int SelectOption)
+        {
+            SwSelectionMgr selection = (SwSelectionMgr)document.SelectionManager;
+            if (!Append)
+                selection.Clear();
+            SheetData sheet = document.CurrentSheet;
+            if (sheet == null)
+                return false;
+            switch (Type)
+            {
+                case "DRAWINGVIEW":
+                    ViewData view = Name == sheet.Name ? sheet : sheet.Views.FirstOrDefault(v => v.Name == Name);
+                    if (view == null)
+                        return false;
+                    selection.Select(new SwView(document, sheet, view), (int)swSelectType_e.swSelDRAWINGVIEWS, Mark);
+                    return true;
+                case "DIMENSION":
+                    foreach (ViewData owner in sheet.Views)
+                    {
+                        DimensionData dimension = owner.Dimensions.FirstOrDefault(d => d.Name == Name || d.Name + "@" + owner.Name == Name);
+                        if (dimension != null)
+                        {
+                            selection.Select(new SwDisplayDimension(document, owner, dimension), (int)swSelectType_e.swSelDIMENSIONS, Mark, new SwView(document, sheet, owner));
+                            return true;
+                        }
+                    }
+                    return false;
+                default:
+                    return false;
+            }
+        }
+        public bool SetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption, bool Value)
+        {
+            document.UserPreferenceToggles[UserPreferenceValue] = Value;
+            return true;
+        }
     }
 }

@@ -48,32 +48,43 @@ namespace SolidWorks.Interop.Impl
         public object GetOutline() => Data == sheet ? new[] { 0.0, 0.0, sheet.Width, sheet.Height } : Data.Outline ?? new double[4];
 
         public double Angle { get; set; }
-        public object GetBaseView() { throw new System.NotImplementedException(); }
-        public int GetBreakLineCount2(out int Number) { Number = default; throw new System.NotImplementedException(); }
-        public object GetBreakLines() { throw new System.NotImplementedException(); }
-        public int GetDatumTagCount() { throw new System.NotImplementedException(); }
-        public object GetDatumTags() { throw new System.NotImplementedException(); }
-        public int GetDatumTargetSymCount() { throw new System.NotImplementedException(); }
-        public object GetDatumTargetSyms() { throw new System.NotImplementedException(); }
-        public object GetDimensionIds3() { throw new System.NotImplementedException(); }
-        public int GetDisplayDimensionCount() { throw new System.NotImplementedException(); }
-        public object GetDisplayDimensions() { throw new System.NotImplementedException(); }
-        public int GetGTolCount() { throw new System.NotImplementedException(); }
-        public object GetGTols() { throw new System.NotImplementedException(); }
-        public object GetNotes() { throw new System.NotImplementedException(); }
-        public string GetOrientationName() { throw new System.NotImplementedException(); }
-        public int GetSFSymbolCount() { throw new System.NotImplementedException(); }
-        public object GetSFSymbols() { throw new System.NotImplementedException(); }
-        public object GetSketch() { throw new System.NotImplementedException(); }
-        public object GetTableAnnotations() { throw new System.NotImplementedException(); }
-        public string GetUniqueName() { throw new System.NotImplementedException(); }
-        public int GetWeldSymbolCount() { throw new System.NotImplementedException(); }
-        public object GetWeldSymbols() { throw new System.NotImplementedException(); }
-        public bool IsBroken() { throw new System.NotImplementedException(); }
-        public string Name { get; set; }
-        public object Position { get; set; }
+        public object GetBaseView() => null;
+        /// <summary>Views here are never broken.</summary>
+        public int GetBreakLineCount2(out int Number) { Number = 0; return 0; }
+        public object GetBreakLines() => null;
+        public int GetDatumTagCount() => 0;
+        public object GetDatumTags() => null;
+        public int GetDatumTargetSymCount() => 0;
+        public object GetDatumTargetSyms() => null;
+        public object GetDimensionIds3() => Data.Dimensions.Count == 0 ? null : Data.Dimensions.Select(d => d.Name).ToArray();
+        public int GetDisplayDimensionCount() => Data.Dimensions.Count;
+        public object GetDisplayDimensions() => Data.Dimensions.Count == 0 ? null : Data.Dimensions.Select(d => (object)new SwDisplayDimension(document, Data, d)).ToArray();
+        public int GetGTolCount() => 0;
+        public object GetGTols() => null;
+        public object GetNotes() => Data.Notes.Count == 0 ? null : Data.Notes.Select(n => (object)new SwNote(document, Data, n)).ToArray();
+        public string GetOrientationName() => "";
+        public int GetSFSymbolCount() => 0;
+        public object GetSFSymbols() => null;
+        public object GetSketch() => null;
+        public object GetTableAnnotations() => Data.Tables.Count == 0 ? null : Data.Tables.Select(t => (object)new SwTableAnnotation(document, Data, t)).ToArray();
+        public string GetUniqueName() => Data.Name;
+        public int GetWeldSymbolCount() => 0;
+        public object GetWeldSymbols() => null;
+        public bool IsBroken() => false;
+        public string Name { get => Data.Name; set => Data.Name = value; }
+        /// <summary>The middle of the view's box on the sheet.</summary>
+        public object Position
+        {
+            get
+            {
+                double[] box = (double[])GetOutline();
+                return new[] { (box[0] + box[2]) / 2, (box[1] + box[3]) / 2 };
+            }
+            set { }
+        }
         public string ReferencedConfiguration { get; set; }
-        public double ScaleDecimal { get; set; }
-        public int Type { get; set; }
+        public double ScaleDecimal { get; set; } = 1;
+        /// <summary>swDrawingViewTypes_e: 1 the sheet, 7 a model view.</summary>
+        public int Type => Data == sheet ? 1 : 7;
     }
 }
