@@ -13,6 +13,7 @@ Public Class Host
     Implements IDisposable
 
     Public Const OptionsKey As String = "Software\DraveTra\SolidWorks\PWInspect"
+    Public Const ModelOptionsKey As String = "Software\DraveTra\SolidWorks\PWInspectModel"
     Public Const DataPathKey As String = "HKEY_CURRENT_USER\Software\DraveTra\DataPath"
     Public ReadOnly App As New SwApplication()
     Public ReadOnly Addin As New SwAddin()
@@ -26,6 +27,7 @@ Public Class Host
         Directory.CreateDirectory(Folder)
         Registry.SetValue("HKEY_CURRENT_USER\Software\PWNetzlizenz\misc", "serverip", "127.0.0.1")
         Registry.CurrentUser.DeleteSubKeyTree(OptionsKey, False)
+        Registry.CurrentUser.DeleteSubKeyTree(ModelOptionsKey, False)
         Registry.SetValue(DataPathKey, "data", Folder)
         For Each table In {"DIM", "RAD", "ANG"}
             File.WriteAllLines(Path.Combine(Folder, "ISO2768" & table & "(f,m,c,v).txt"),
@@ -84,10 +86,16 @@ Public Class Host
         Return Registry.GetValue("HKEY_CURRENT_USER\" & OptionsKey & "\" & subKey, name, Nothing)
     End Function
 
+    ''' <summary>The controls of a form, also those inside panels.</summary>
+    Public Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         timer.Stop()
         Addin.DisconnectFromSW()
         Registry.CurrentUser.DeleteSubKeyTree(OptionsKey, False)
+        Registry.CurrentUser.DeleteSubKeyTree(ModelOptionsKey, False)
         If savedDataPath Is Nothing Then
             Using key = Registry.CurrentUser.OpenSubKey("Software\DraveTra\DataPath", True)
                 key?.DeleteValue("data", False)

@@ -1,0 +1,92 @@
+Imports System.Windows.Forms
+Imports Microsoft.Win32
+Imports SolidWorks.Interop.Impl
+
+''' <summary>The options pages save the options on OK and put them back on Cancel; the format dialogs edit the formats.</summary>
+<Collection("registry")>
+Public Class Options
+
+    ''' <summary>The drawing options page, with the Excel and Word export off (their templates are checked on OK).</summary>
+    Private Shared Function ShowDrawingOptions(host As Host) As SwPropertyManagerPage
+        Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Export", "UseXLS", 0)
+        Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Export", "UseWord", 0)
+        host.Open(Host.Drawing())
+        host.Addin.ShowPMP()
+        Return host.App.Pages.Single(Function(p) p.Shown)
+    End Function
+
+    <Fact>
+    Public Sub OkSavesTheDrawingOptions()
+        Using host As New Host()
+            Dim page = ShowDrawingOptions(host)
+            Assert.Equal(1, Host.Stored("Dimension\Main", "GTOL"))
+            page.Control(7).Click()
+            page.Close(True)
+            Assert.False(page.Shown)
+            Assert.Equal(0, Host.Stored("Dimension\Main", "GTOL"))
+            Assert.False(host.Addin.pruefsym.GetOptions.OptGTOL)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CancelPutsTheDrawingOptionsBack()
+        Using host As New Host()
+            Dim page = ShowDrawingOptions(host)
+            page.Control(7).Click()
+            page.Close(False)
+            Assert.Equal(1, Host.Stored("Dimension\Main", "GTOL"))
+            Assert.True(host.Addin.pruefsym.GetOptions.OptGTOL)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OkWithAMissingExcelTemplateKeepsThePageOpen()
+        Using host As New Host()
+            host.Open(Host.Drawing())
+            host.Addin.ShowPMP()
+            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            page.Close(True)
+            Assert.True(page.Shown)
+            Assert.Contains(host.App.Messages, Function(m) m = "ERROR_EXCEL_TEMPLATE_NOT_EXISTS")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DimensionFormatDialogEditsTheThreeLines()
+        Using host As New Host()
+            Dim page = ShowDrawingOptions(host)
+            page.Control(45).Type("A@B@C")
+            Dim lines As String() = Nothing
+            Dim captions As New List(Of String)
+            host.OnDialog(Sub(form)
+                              Dim boxes = Host.Descendants(form).OfType(Of TextBox)().OrderBy(Function(b) b.Name).ToList()
+                              lines = boxes.Select(Function(b) b.Text).ToArray()
+                              captions.AddRange(Host.Descendants(form).OfType(Of Button)().Select(Function(b) b.Text))
+                              boxes(1).Text = "X"
+                              form.AcceptButton.PerformClick()
+                          End Sub)
+            page.Control(46).Click()
+            Assert.Equal({"A", "B", "C"}, lines)
+            Assert.Contains("DIMText", captions)
+            Assert.Equal("A@X@C", page.Control(45).Text)
+            Assert.Equal("A@X@C", host.Addin.pruefsym.GetOptions.OptDimFormat)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OkSavesTheModelOptions()
+        Using host As New Host()
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\FoldersAndFiles", "UseXLS", 0)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\FoldersAndFiles", "UseWord", 0)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\OutputFolder", "UseDocumentOutputFolder", 1)
+            host.Open(Host.Part(), ".sldprt")
+            host.Addin.ShowPMP()
+            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            Dim before As Boolean = host.Addin.pruefsym.GetOptionsModel.OptGTOL
+            page.Controls.Single(Function(c) c.Caption = "PMPCHECKGTOLCAPTION").Click()
+            page.Close(True)
+            Assert.False(page.Shown, page.CloseError)
+            Assert.Equal(Not before, host.Addin.pruefsym.GetOptionsModel.OptGTOL)
+        End Using
+    End Sub
+End Class
