@@ -2,7 +2,7 @@ Namespace PWInspect
 Public Class DialogDATUMTARGETFormat
 
     ''' <summary>
-    ''' rowtext carries the "@"-separated input into the dialog and the ";"-joined result back out
+    ''' rowtext carries the "@"-separated input into the dialog and the "@"-joined result back out
     ''' after OK.
     ''' </summary>
     Public rowtext As String
@@ -25,9 +25,9 @@ Public Class DialogDATUMTARGETFormat
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         DialogResult = DialogResult.OK
-        ' The three boxes are always joined with two ";" separators, even when boxes are empty.
-        ' For example, "A", "" and "C" give "A;;C".
-        rowtext = Me.TextBox1.Text + ";" + Me.TextBox2.Text + ";" + Me.TextBox3.Text
+        ' The three boxes are always joined with two "@" separators, even when boxes are empty.
+        ' For example, "A", "" and "C" give "A@@C".
+        rowtext = Me.TextBox1.Text + "@" + Me.TextBox2.Text + "@" + Me.TextBox3.Text
         Me.Close()
     End Sub
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click

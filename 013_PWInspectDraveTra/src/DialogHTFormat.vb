@@ -7,9 +7,9 @@ Partial Public Class DialogHTFormat
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
-        ' The result always holds three parts joined by "^", even when a box is empty, e.g.
-        ' "A^^C".
-        rowtext = TextBox1.Text & "^" & TextBox2.Text & "^" & TextBox3.Text
+        ' The result always holds three parts joined by "@", even when a box is empty, e.g.
+        ' "A@@C".
+        rowtext = TextBox1.Text & "@" & TextBox2.Text & "@" & TextBox3.Text
         Me.Close()
     End Sub
 

@@ -153,11 +153,11 @@ Public Class PMPageEAHandler
                         End If
                         page.pmpEATBFormat.Text = DATUMFormatDL.rowtext
                     Case ITEMTYPE.DATUMTARGET
-                        DATUMFormatDL.rowtext = page.pmpEATBFormat.Text
-                        If DATUMFormatDL.ShowDialog() <> DialogResult.OK Then
+                        DATUMTARGETFormatDL.rowtext = page.pmpEATBFormat.Text
+                        If DATUMTARGETFormatDL.ShowDialog() <> DialogResult.OK Then
                             Exit Sub
                         End If
-                        page.pmpEATBFormat.Text = DATUMFormatDL.rowtext
+                        page.pmpEATBFormat.Text = DATUMTARGETFormatDL.rowtext
                     Case ITEMTYPE.WELD
                         WELDFormatDL.rowtext = page.pmpEATBFormat.Text
                         If WELDFormatDL.ShowDialog() <> DialogResult.OK Then

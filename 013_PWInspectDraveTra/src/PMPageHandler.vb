@@ -652,15 +652,14 @@ Namespace PWInspect
                 'insection on Gentol options
                 Select Case id
                     Case .pmpCBTolLinID
-                        ' The stored table name gets a line feed appended, and SetCBClass looks
-                        ' the table up with that same string.
-                        Options.OptGenTolLinear = .pmpCBTolLin.Item(.pmpCBTolLin.CurrentSelection) & vbLf
+                        ' SetCBClass looks the table up with the stored name.
+                        Options.OptGenTolLinear = .pmpCBTolLin.Item(.pmpCBTolLin.CurrentSelection)
                         status = SetCBClass(Options.OptGenTolLinear, .pmpCBTolLinClass)
                     Case .pmpCBTolRadChamferID
-                        Options.OptGenTolRadChamfer = .pmpCBTolRadChamfer.Item(.pmpCBTolRadChamfer.CurrentSelection) & vbLf
+                        Options.OptGenTolRadChamfer = .pmpCBTolRadChamfer.Item(.pmpCBTolRadChamfer.CurrentSelection)
                         status = SetCBClass(Options.OptGenTolRadChamfer, .pmpCBTolRadChamferClass)
                     Case .pmpCBTolAngularID
-                        Options.OptGenTolAngular = .pmpCBTolAngular.Item(.pmpCBTolAngular.CurrentSelection) & vbLf
+                        Options.OptGenTolAngular = .pmpCBTolAngular.Item(.pmpCBTolAngular.CurrentSelection)
                         status = SetCBClass(Options.OptGenTolAngular, .pmpCBTolAngularClass)
                     Case .pmpCBTolLinClassID
                         ' Classes are stored as the combo index, not as the class name, so they

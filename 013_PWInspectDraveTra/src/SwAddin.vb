@@ -131,9 +131,9 @@ Namespace PWInspect
         '------------------------------------
 #Region "Registration"
         ''' <summary>
-        ''' Runs during COM registration. It writes the SwAddinAttribute data under a key named by
-        ''' the class GUID in HKLM. It writes the LoadAtStartup flag as a DWORD under the same name
-        ''' in HKCU.
+        ''' Runs during COM registration. It writes the SwAddinAttribute data under the add-in key
+        ''' named by the class GUID in HKLM. It writes the LoadAtStartup flag as a DWORD under the
+        ''' start-up key of the same GUID in HKCU.
         ''' </summary>
         <ComRegisterFunction()> _
         Public Shared Sub RegisterFunction(ByVal t As Type)
@@ -145,12 +145,12 @@ Namespace PWInspect
             End If
             Dim hklm As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
             Dim hkcu As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
-            Dim keyname As String = "" & t.GUID.ToString() & ""
+            Dim keyname As String = "SOFTWARE\SolidWorks\Addins\{" & t.GUID.ToString() & "}"
             Dim addinkey As Microsoft.Win32.RegistryKey = hklm.CreateSubKey(keyname)
             addinkey.SetValue(Nothing, 0)
-            addinkey.SetValue("", swAttr.Description)
-            addinkey.SetValue("", swAttr.Title)
-            keyname = "" & t.GUID.ToString() & ""
+            addinkey.SetValue("Description", swAttr.Description)
+            addinkey.SetValue("Title", swAttr.Title)
+            keyname = "Software\SolidWorks\AddInsStartup\{" & t.GUID.ToString() & "}"
             hkcu.CreateSubKey(keyname).SetValue(Nothing, swAttr.LoadAtStartup, Microsoft.Win32.RegistryValueKind.DWord)
         End Sub
 
@@ -162,9 +162,9 @@ Namespace PWInspect
         Public Shared Sub UnregisterFunction(ByVal t As Type)
             Dim hklm As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
             Dim hkcu As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
-            Dim keyname As String = "" & t.GUID.ToString() & ""
+            Dim keyname As String = "SOFTWARE\SolidWorks\Addins\{" & t.GUID.ToString() & "}"
             hklm.DeleteSubKey(keyname)
-            keyname = "" & t.GUID.ToString() & ""
+            keyname = "Software\SolidWorks\AddInsStartup\{" & t.GUID.ToString() & "}"
             hkcu.DeleteSubKey(keyname)
         End Sub
 #End Region

@@ -857,7 +857,7 @@ Public Class UserPMPage
         ' When no entry matches, genToll keeps whatever the linear lookup found, and the angular
         ' class list is filled from that table.
         For Each gt In tl
-            If gt.TolName.ToUpper() = Options.OptGenTolAngular.ToUpper + "(Ang" Then
+            If gt.TolName.ToUpper() = Options.OptGenTolAngular.ToUpper + "(ANG" Then
                 genToll = gt
             End If
         Next
@@ -869,7 +869,7 @@ Public Class UserPMPage
         ' As with the angular lookup, no match leaves genToll on the table found by the previous
         ' loop.
         For Each gt In tl
-            If gt.TolName.ToUpper() = Options.OptGenTolRadChamfer.ToUpper + "(Ang" Then
+            If gt.TolName.ToUpper() = Options.OptGenTolRadChamfer.ToUpper + "(RAD" Then
                 genToll = gt
             End If
         Next
@@ -1087,7 +1087,7 @@ Public Class UserPMPage
 
         'sort buttons
         nheight = 4
-        Me.m_GroupSort = CType(m_pmpage.AddGroupBox(PMPGROUP6ID, VersionEA.PMPGROUP5CAPTION, nheight), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
+        Me.m_GroupSort = CType(m_pmpage.AddGroupBox(PMPGROUP5ID, VersionEA.PMPGROUP5CAPTION, nheight), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
         nheight = 4
         Me.m_GroupLayer = CType(m_pmpage.AddGroupBox(PMPGROUP6ID, VersionEA.PMPGROUP6CAPTION, nheight), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)

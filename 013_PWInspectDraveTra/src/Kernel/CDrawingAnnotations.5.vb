@@ -508,7 +508,7 @@ ByVal tolFlag As Boolean)
 					For y As Integer = 0 To UBound(blocks)
 						block = blocks(y)
 						Dim text As String = block.GetAttributeValue(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(15940))
-						If UCase(Left(block.GetAttributeValue(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(15940)), 3) = eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(15954)) Then
+						If UCase(Left(block.GetAttributeValue(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(15940)), 3)) = eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(15954) Then
 							' Referenzmaß bei Wiederholungsmarkierung
 							text = text.Substring(3)
 							text = text.Replace(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16670), eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16036))

@@ -150,7 +150,7 @@ Partial Public Class CDrawingAnnotations
                         Dim swBlocks As Object = swSketch.GetSketchBlockInstances()
                         If Not IsNothing(swBlocks) Then
                             For kk = 0 To UBound(swBlocks)
-                                If UCase(Left(CType(swBlocks(kk), SketchBlockInstance).GetAttributeValue(INSPPROPERTYNAME), 3) = INSP_BLOCKNAME_PREFIX) Then
+                                If UCase(Left(CType(swBlocks(kk), SketchBlockInstance).GetAttributeValue(INSPPROPERTYNAME), 3)) = INSP_BLOCKNAME_PREFIX Then
                                     viewSymbolCount += 1
                                     symbolCount += 1
                                 End If

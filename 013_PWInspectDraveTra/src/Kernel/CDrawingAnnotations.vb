@@ -432,9 +432,8 @@ Namespace PWInspect.Kernel
                                     Dim swSketchBlock As SketchBlockInstance = vSketchBlocks(l)
 
                                     ' A block counts only if its SW-SymbolType attribute starts
-                                    ' with "INS". The comparison sits inside UCase, so it is made
-                                    ' on the text as stored.
-                                    If UCase(Left(swSketchBlock.GetAttributeValue("SW-SymbolType"), 3) = "INS") Then
+                                    ' with "INS", in any case.
+                                    If UCase(Left(swSketchBlock.GetAttributeValue("SW-SymbolType"), 3)) = "INS" Then
                                         Dim swMathPoint As MathPoint = swSketchBlock.InstancePosition
                                         Dim lSheetIndex As Integer
 

@@ -538,7 +538,7 @@ Namespace PWInspect.Kernel
                                     ' Only the first three characters of the attribute value are
                                     ' compared, case-insensitively, so any value with a matching
                                     ' prefix counts as an inspection block.
-                                    If UCase(Left(swBlock.GetAttributeValue(Protection.Tools.StringDecryption.StringDecrypt("0Jd0FrfchgRk+pZIvoUMTjgrzWiioQ==")), 3) = Protection.Tools.StringDecryption.StringDecrypt("Lpc1FtTz")) Then
+                                    If UCase(Left(swBlock.GetAttributeValue(Protection.Tools.StringDecryption.StringDecrypt("0Jd0FrfchgRk+pZIvoUMTjgrzWiioQ==")), 3)) = Protection.Tools.StringDecryption.StringDecrypt("Lpc1FtTz") Then
                                         lZaehler = lZaehler + 1
                                         GetCalloutCount = GetCalloutCount + 1
                                     End If

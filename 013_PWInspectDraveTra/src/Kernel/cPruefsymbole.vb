@@ -1659,7 +1659,7 @@ Namespace PWInspect.Kernel
                                 Dim swBlocks As SketchBlockInstance = DirectCast(item, SketchBlockInstance)
                                 Dim sAttributName As String = swBlocks.GetAttributeValue(BLOCK_DIM_PRUEF_ATTRIBUTE_NAME)
 
-                                If UCase(Left(sAttributName, 3) = BALLOON_NAME) Then
+                                If UCase(Left(sAttributName, 3)) = BALLOON_NAME Then
                                     Dim nBlkPos As String = swBlocks.GetAttributeValue(BLOCK_DIM_PRUEF_ATTRIBUTE_POSITION)
 
                                     sAttributName = sAttributName.Replace(BALLOON_NAME, "")

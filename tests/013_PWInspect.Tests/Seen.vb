@@ -1,0 +1,43 @@
+Imports System.Windows.Forms
+Imports Microsoft.Win32
+Imports PWInspect.DraveTra.PWInspect
+
+''' <summary>Faults seen in the add-in's own code and mended.</summary>
+<Collection("registry")>
+Public Class Seen
+
+    <Fact>
+    Public Sub RegistrationWritesTheAddinAndStartupKeysAndRemovesThem()
+        Dim guid As String = "{" & GetType(SwAddin).GUID.ToString() & "}"
+        SwAddin.RegisterFunction(GetType(SwAddin))
+        Try
+            Assert.Equal("PT Inspect", Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\SolidWorks\Addins\" & guid, "Title", Nothing))
+            Assert.Equal(1, Registry.GetValue("HKEY_CURRENT_USER\Software\SolidWorks\AddInsStartup\" & guid, "", Nothing))
+        Finally
+            SwAddin.UnregisterFunction(GetType(SwAddin))
+        End Try
+        Assert.Null(Registry.LocalMachine.OpenSubKey("SOFTWARE\SolidWorks\Addins\" & guid))
+    End Sub
+
+    <Fact>
+    Public Sub DatumTargetAndHoleTableFormatsJoinTheirLinesAsTheySplitThem()
+        Using host As New Host()
+            For Each dialog As Object In {New DialogDATUMTARGETFormat(False), New DialogHTFormat()}
+                dialog.rowtext = "A@B@C"
+                Assert.Equal(DialogResult.OK, CType(dialog, Form).ShowDialog())
+                Assert.Equal("A@B@C", dialog.rowtext)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SortGroupHasItsOwnId()
+        Using host As New Host()
+            host.Open(Host.Drawing())
+            host.Addin.ShowPMP()
+            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            Assert.Equal(5, page.Groups.Single(Function(g) g.Caption = "PMPGROUP5CAPTION").Id)
+            Assert.Single(page.Groups, Function(g) g.Id = 6)
+        End Using
+    End Sub
+End Class
