@@ -199,16 +199,37 @@ namespace SolidWorks.Interop.Impl
 
         public object ActiveView { get; set; }
         public object FirstFeature() { throw new System.NotImplementedException(); }
-        public bool GetSaveFlag() { throw new System.NotImplementedException(); }
+        public bool GetSaveFlag() => Dirty;
         public object InsertNote(string Text) { throw new System.NotImplementedException(); }
-        public object SketchManager { get; set; }
+        public object SketchManager => new SwSketchManager(this);
         public string SummaryInfo(int FieldId) { throw new System.NotImplementedException(); }
         public void ViewZoomToSelection() { throw new System.NotImplementedException(); }
         public void ViewZoomout() { throw new System.NotImplementedException(); }
-        public bool ActivateView(string ViewName) { throw new System.NotImplementedException(); }
-        public object ActiveDrawingView { get; set; }
-        public bool BreakView() { throw new System.NotImplementedException(); }
-        public object GetViews() { throw new System.NotImplementedException(); }
+        /// <summary>Makes a view of the current sheet (or the sheet itself) the active one.</summary>
+        public bool ActivateView(string ViewName)
+        {
+            SheetData sheet = CurrentSheet;
+            if (sheet == null || (ViewName != sheet.Name && !sheet.Views.Any(v => v.Name == ViewName)))
+                return false;
+            Data.ActiveView = ViewName;
+            return true;
+        }
+
+        /// <summary>The active view of the current sheet, none when the sheet itself is active.</summary>
+        public object ActiveDrawingView
+        {
+            get
+            {
+                ViewData view = CurrentSheet?.Views.FirstOrDefault(v => v.Name == Data.ActiveView);
+                return view == null ? null : new SwView(this, CurrentSheet, view);
+            }
+        }
+
+        /// <summary>Views here are never broken.</summary>
+        public bool BreakView() => false;
+
+        /// <summary>Per sheet an array of its views, the sheet's own view first.</summary>
+        public object GetViews() => Data.Sheets.Count == 0 ? null : Data.Sheets.Select(s => (object)new object[] { new SwView(this, s, s) }.Concat(s.Views.Select(v => (object)new SwView(this, s, v))).ToArray()).ToArray();
         public object LayerManager => new SwLayerMgr(this);
         public bool SetCurrentLayer(string LayerName)
         {
@@ -218,7 +239,7 @@ namespace SolidWorks.Interop.Impl
             Dirty = true;
             return true;
         }
-        public bool UnBreakView() { throw new System.NotImplementedException(); }
+        public bool UnBreakView() => false;
         public int ResolveAllLightWeightComponents(bool WarnUser) { throw new System.NotImplementedException(); }
 
         public object GetPartBox(bool NoConversion) { throw new System.NotImplementedException(); }

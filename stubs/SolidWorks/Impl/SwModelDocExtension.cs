@@ -57,6 +57,17 @@ namespace SolidWorks.Interop.Impl
                         }
                     }
                     return false;
+                case "SUBSKETCHINST":
+                    bool found = false;
+                    foreach (ViewData owner in new ViewData[] { sheet }.Concat(sheet.Views))
+                    {
+                        foreach (BlockData block in owner.Blocks.Where(b => b.Name == Name || b.Name + "@" + owner.Name == Name || System.IO.Path.GetFileNameWithoutExtension(b.Definition) == Name))
+                        {
+                            selection.Select(new SwSketchBlockInstance(document, sheet, owner, block), (int)swSelectType_e.swSelSUBSKETCHINST, Mark, new SwView(document, sheet, owner));
+                            found = true;
+                        }
+                    }
+                    return found;
                 default:
                     return false;
             }

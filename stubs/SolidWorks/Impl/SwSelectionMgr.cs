@@ -24,6 +24,8 @@ namespace SolidWorks.Interop.Impl
             {
                 if (entry.item is SwFeature feature)
                     deleted |= feature.Delete();
+                else if (entry.item is SwSketchBlockInstance block)
+                    deleted |= block.Remove();
             }
             selected.Clear();
             return deleted;

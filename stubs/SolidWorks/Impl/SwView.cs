@@ -65,7 +65,7 @@ namespace SolidWorks.Interop.Impl
         public string GetOrientationName() => "";
         public int GetSFSymbolCount() => 0;
         public object GetSFSymbols() => null;
-        public object GetSketch() => null;
+        public object GetSketch() => new SwSketch(document, sheet, Data);
         public object GetTableAnnotations() => Data.Tables.Count == 0 ? null : Data.Tables.Select(t => (object)new SwTableAnnotation(document, Data, t)).ToArray();
         public string GetUniqueName() => Data.Name;
         public int GetWeldSymbolCount() => 0;

@@ -10,6 +10,8 @@ namespace SolidWorks.Interop.Impl.Data
     {
         public string ActiveConfiguration { get; set; }
         public string ActiveSheet { get; set; }
+        /// <summary>The active view of the current sheet ("" or none: the sheet).</summary>
+        public string ActiveView { get; set; }
         [XmlElement("Configuration")]
         public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
         /// <summary>The file's own custom properties.</summary>

@@ -7,6 +7,8 @@ namespace SolidWorks.Interop.Impl.Data
 {
     public class ViewData
     {
+        [XmlElement("Block")]
+        public List<BlockData> Blocks { get; set; } = new List<BlockData>();
         [XmlElement("Dimension")]
         public List<DimensionData> Dimensions { get; set; } = new List<DimensionData>();
         [XmlAttribute]

@@ -1,0 +1,78 @@
+Imports Microsoft.Win32
+Imports PWInspect.DraveTra.PWInspect
+Imports SolidWorks.Interop.Impl
+Imports SolidWorks.Interop.Impl.Data
+Imports SolidWorks.Interop.swconst
+
+''' <summary>The jobs that do not go through the kernel's CProcessDocument, unlicensed.</summary>
+<Collection("registry")>
+Public Class Jobs
+
+    ''' <summary>A drawing whose view holds two inspection balloons with their arrow and a title block.</summary>
+    Private Shared Function DrawingWithBalloons() As DocumentData
+        Dim document = Host.Drawing()
+        Dim view = document.Sheets(0).Views(0)
+        For Each name In {"PS_B_Circle-1", "PS_B_Circle-2", "PS_A_Default-1", "Logo-1"}
+            Dim block As New BlockData With {.Name = name, .Definition = "/data/" & name.Split("-"c)(0) & ".SLDBLK"}
+            block.Attributes.Add(New AttributeData With {.Name = Cnames.Index, .Value = name.Split("-"c)(1)})
+            view.Blocks.Add(block)
+        Next
+        Return document
+    End Function
+
+    <Fact>
+    Public Sub DeleteRemovesTheBalloonsAndArrowsOfTheDrawingAfterAsking()
+        Using host As New Host()
+            Dim document = host.Open(DrawingWithBalloons())
+            host.Addin.deleteps()
+            Assert.Equal({"Logo-1"}, document.Data.Sheets(0).Views(0).Blocks.Select(Function(b) b.Name))
+            Assert.Contains(host.App.Messages, Function(m) m = "MSGDELETEBLOCKS")
+            Assert.True(document.Dirty)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InterfaceDeletesTheSymbolsWithoutAsking()
+        Using host As New Host()
+            Dim document = host.Open(DrawingWithBalloons())
+            Dim inspect As New [Interface].cPWInspect(host.App, True)
+            Assert.True(inspect.DeleteSymbols())
+            Assert.Single(document.Data.Sheets(0).Views(0).Blocks)
+            Assert.DoesNotContain(host.App.Messages, Function(m) m = "MSGDELETEBLOCKS")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub KeepNumbersTogglesAndIsStored()
+        Using host As New Host()
+            host.Open(Host.Drawing())
+            Dim before = host.Addin.pruefsym.GetOptions.OptKeepNr
+            host.Addin.KeepNrOption()
+            Assert.Equal(Not before, host.Addin.pruefsym.GetOptions.OptKeepNr)
+            Assert.Equal(If(before, 0, 1), Host.Stored("dimension\sort", "KeepNr"))
+            Assert.Equal(If(before, 1, 3), host.Addin.KeepNrOptionEnable())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditPageOpensForTheSelectedBalloon()
+        Using host As New Host()
+            Dim document = host.Open(DrawingWithBalloons())
+            Dim block As New SwSketchBlockInstance(document, document.Data.Sheets(0), document.Data.Sheets(0).Views(0), document.Data.Sheets(0).Views(0).Blocks(0))
+            block.Select(False, 0)
+            host.Addin.RMB_EditPSsymbol()
+            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            Assert.Equal("PMPageEAHandler", page.Handler.GetType().Name)
+            page.Close(False)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InsertStopsAtTheHiddenRevisionSeparator()
+        Using host As New Host()
+            host.Open(Host.Drawing())
+            host.Addin.insertps()
+            Assert.Contains(host.App.Messages, Function(m) m.StartsWith("MSGPRUEFPLAN") And m.Contains("Integer"))
+        End Using
+    End Sub
+End Class
