@@ -55,15 +55,23 @@ Public Class Jobs
     End Sub
 
     <Fact>
-    Public Sub EditPageOpensForTheSelectedBalloon()
+    Public Sub EditPageWritesTheBalloonsAttributesOnOk()
         Using host As New Host()
-            Dim document = host.Open(DrawingWithBalloons())
-            Dim block As New SwSketchBlockInstance(document, document.Data.Sheets(0), document.Data.Sheets(0).Views(0), document.Data.Sheets(0).Views(0).Blocks(0))
-            block.Select(False, 0)
+            Dim drawing = DrawingWithBalloons()
+            Dim data = drawing.Sheets(0).Views(0).Blocks(0)
+            data.Attributes.Add(New AttributeData With {.Name = "TB_SYMBOL"})
+            data.Attributes.Add(New AttributeData With {.Name = "TB_PRNT_FORMAT"})
+            Dim document = host.Open(drawing)
+            Dim block = document.Data.Sheets(0).Views(0).Blocks(0)
+            Call New SwSketchBlockInstance(document, document.Data.Sheets(0), document.Data.Sheets(0).Views(0), block).Select(False, 0)
             host.Addin.RMB_EditPSsymbol()
             Dim page = host.App.Pages.Single(Function(p) p.Shown)
             Assert.Equal("PMPageEAHandler", page.Handler.GetType().Name)
-            page.Close(False)
+            page.Control(251).Type(" 12 ")
+            page.Control(253).Type("@DIMTEXT")
+            page.Close(True)
+            Assert.Equal("12", block.Attributes.Single(Function(a) a.Name = "TB_SYMBOL").Value)
+            Assert.Equal("@DIMTEXT", block.Attributes.Single(Function(a) a.Name = "TB_PRNT_FORMAT").Value)
         End Using
     End Sub
 
