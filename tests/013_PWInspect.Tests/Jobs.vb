@@ -76,6 +76,31 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub SearchListsValidAndInvalidBalloonsAndDeletesTheInvalidOnes()
+        Using host As New Host()
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\SearchView", "SearchOnCurrentSheet", 1)
+            host.Addin.pruefsym.GetOptions.readsettings()
+            Dim drawing = Host.Drawing()
+            For Each target In {"D1@Sketch1", "D9@Sketch1"}
+                Dim block As New BlockData With {.Name = "PS_B_Circle-" & target(1), .Definition = "/data/PS_B_Circle.SLDBLK"}
+                block.Attributes.Add(New AttributeData With {.Name = "PSNAME", .Value = "PS_" & target})
+                block.Attributes.Add(New AttributeData With {.Name = "PSNUMMER", .Value = target(1)})
+                drawing.Sheets(0).Views(0).Blocks.Add(block)
+            Next
+            Dim document = host.Open(drawing)
+            host.Addin.searchps()
+            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            page.Control(12).Click()
+            Assert.Equal(1, page.Control(16).Items.Count)
+            Assert.StartsWith("1@", page.Control(16).Items(0))
+            Assert.Equal(1, page.Control(19).Items.Count)
+            page.Control(19).SetSelectedItem(0, True)
+            page.Control(20).Click()
+            Assert.Equal({"PS_B_Circle-1"}, document.Data.Sheets(0).Views(0).Blocks.Select(Function(b) b.Name))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InsertStopsAtTheHiddenRevisionSeparator()
         Using host As New Host()
             host.Open(Host.Drawing())

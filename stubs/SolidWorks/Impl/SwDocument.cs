@@ -197,7 +197,8 @@ namespace SolidWorks.Interop.Impl
                 Data.ActiveSheet = Data.Sheets[index].Name;
         }
 
-        public object ActiveView { get; set; }
+        /// <summary>A drawing's active view (the sheet's own view when none is active); a model's window.</summary>
+        public object ActiveView => Data.Type == (int)swDocumentTypes_e.swDocDRAWING ? ActiveDrawingView ?? GetFirstView() : modelView;
         public object FirstFeature() { throw new System.NotImplementedException(); }
         public bool GetSaveFlag() => Dirty;
         public object InsertNote(string Text) { throw new System.NotImplementedException(); }
