@@ -74,6 +74,17 @@ Public Class Options
     End Sub
 
     <Fact>
+    Public Sub OptionsPageListsTheGeneralToleranceTablesOfTheDataFolder()
+        Using host As New Host()
+            Dim page = ShowDrawingOptions(host)
+            Assert.Equal({"ISO2768DIM"}, page.Control(24).Items)
+            Assert.Equal({"ISO2768RAD"}, page.Control(26).Items)
+            Assert.Equal({"ISO2768ANG"}, page.Control(28).Items)
+            Assert.Equal({"f", "m"}, page.Control(25).Items)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OkSavesTheModelOptions()
         Using host As New Host()
             Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\FoldersAndFiles", "UseXLS", 0)

@@ -36,10 +36,10 @@ Public Class CGeneralTolTables
                                                                       FileIO.SearchOption.SearchAllSubDirectories, "*.txt")
 
                 ' Mid is 1-based and LastIndexOf is 0-based, so +2 starts just after the last
-                ' backslash: "C:\Data\lin.txt" gives "lin.txt". Table names therefore keep the
+                ' path separator: "C:\Data\lin.txt" gives "lin.txt". Table names therefore keep the
                 ' extension and drop the subfolder. Two files with the same name in different
                 ' subfolders both load, and the lookup takes the one found first.
-                Dim sTolName As String = Mid(tempdirectory, tempdirectory.LastIndexOf("\") + 2)
+                Dim sTolName As String = Mid(tempdirectory, tempdirectory.LastIndexOf(IO.Path.DirectorySeparatorChar) + 2)
                 addGenTol(sTolName, New CGeneralTol(tempdirectory, sTolName))
 
 
