@@ -3,7 +3,7 @@ using SolidWorks.Interop.sldworks;
 
 namespace DraveTraLibrary
 {
-    /// <summary>Lets the user place an inserted table with the mouse: MouseDown picks the table
+    /// <summary>Lets the user place an inserted table or block with the mouse: MouseDown picks it
     /// up, and it follows the mouse in the documents whose mouse events are attached until it is
     /// dropped or the mouse is reset.</summary>
     public class cDragSWXObject
@@ -15,6 +15,9 @@ namespace DraveTraLibrary
         {
             this.swApp = swApp;
         }
+
+        /// <summary>The block being placed, null when nothing is.</summary>
+        public SketchBlockInstance DraggedBlock { get; private set; }
 
         /// <summary>The table being placed, null when nothing is.</summary>
         public TableAnnotation DraggedTable { get; private set; }
@@ -29,11 +32,18 @@ namespace DraveTraLibrary
         {
             documents.Clear();
             DraggedTable = null;
+            DraggedBlock = null;
         }
 
         public void InitMouse()
         {
             DraggedTable = null;
+            DraggedBlock = null;
+        }
+
+        public void MouseDown(SketchBlockInstance block)
+        {
+            DraggedBlock = block;
         }
 
         public void MouseDown(TableAnnotation table)

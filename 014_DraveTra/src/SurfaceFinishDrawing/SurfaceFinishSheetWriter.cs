@@ -6,6 +6,7 @@ using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
 using DraveTra.QuaneRa;
 using DraveTra.QuaneRa.Models;
+using SFSymbol = DraveTra.QuaneRa.Models.SFSymbol;
 
 namespace SurfaceFinishDrawing
 {
@@ -1163,7 +1164,7 @@ namespace SurfaceFinishDrawing
                     {
                         aliasX = format.XPos;
                         aliasY = format.YPos;
-                        if (!mainSymbol.WhYXCTL5IQ(ref aliasX, aliasY))
+                        if (!mainSymbol.SetPosition(ref aliasX, aliasY))
                         {
                             errORANDfound = true;
                         }
@@ -1187,7 +1188,7 @@ namespace SurfaceFinishDrawing
                                     // after each.
                                     if (!sf.IsEqual(mainSymbol))
                                     {
-                                        if (!sf.WhYXCTL5IQ(ref aliasX, aliasY))
+                                        if (!sf.SetPosition(ref aliasX, aliasY))
                                         {
                                             errORANDfound = true;
                                             break;

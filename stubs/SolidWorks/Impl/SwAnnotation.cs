@@ -1,17 +1,139 @@
-// Stand-in for a SolidWorks Annotation: its position.
+// Stand-in for a SolidWorks Annotation: its position, and for the annotation of a note or a
+// surface-finish symbol of a view also its name, text format, selection and place in the
+// view's list of annotations.
+using System.Collections.Generic;
+using System.Linq;
+using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
     public class SwAnnotation : Annotation
     {
         private readonly double[] position;
+        private readonly SwDocument document;
+        private readonly ViewData view;
 
         public SwAnnotation(double[] position)
         {
             this.position = position;
         }
 
-        public object GetPosition() => position;
+        /// <summary>The annotation of a NoteData or SurfaceFinishSymbolData of the view.</summary>
+        public SwAnnotation(SwDocument document, ViewData view, object owner)
+        {
+            this.document = document;
+            this.view = view;
+            Owner = owner;
+        }
+
+        /// <summary>The NoteData or SurfaceFinishSymbolData it belongs to; null for a plain position.</summary>
+        public object Owner { get; }
+
+        /// <summary>The API object of the note or symbol (SwNote or SwSFSymbol).</summary>
+        internal object OwnerObject => Owner is NoteData note ? (object)new SwNote(document, view, note) : new SwSFSymbol(document, view, (SurfaceFinishSymbolData)Owner);
+
+        /// <summary>The notes and then the surface-finish symbols of the view.</summary>
+        internal static List<object> AnnotationsOf(ViewData view) => view.Notes.Cast<object>().Concat(view.SFSymbols).ToList();
+
+        public string GetName() => Owner is NoteData note ? note.Name : (Owner as SurfaceFinishSymbolData)?.Name ?? "";
+
+        public object GetNext3()
+        {
+            if (view == null)
+                return null;
+            List<object> all = AnnotationsOf(view);
+            int index = all.IndexOf(Owner) + 1;
+            return index > 0 && index < all.Count ? new SwAnnotation(document, view, all[index]) : null;
+        }
+
+        public object GetPosition()
+        {
+            if (Owner is NoteData note)
+                return new[] { note.X, note.Y, 0.0 };
+            if (Owner is SurfaceFinishSymbolData symbol)
+                return new[] { symbol.X, symbol.Y, 0.0 };
+            return position;
+        }
+
+        public object GetTextFormat(int Index)
+        {
+            if (Owner is NoteData note)
+                return new SwTextFormat { TypeFaceName = note.TypeFaceName, CharHeight = note.CharHeight };
+            if (Owner is SurfaceFinishSymbolData symbol)
+                return new SwTextFormat { TypeFaceName = symbol.TypeFaceName, CharHeight = symbol.CharHeight };
+            return null;
+        }
+
+        /// <summary>swAnnotationType_e: 6 note, 7 surface-finish symbol.</summary>
+        public new int GetType() => Owner is NoteData ? 6 : 7;
+
+        public bool Select(bool AppendFlag) => Select2(AppendFlag, 0);
+
+        public bool Select2(bool AppendFlag, int Mark)
+        {
+            if (Owner == null)
+                return false;
+            var selection = (SwSelectionMgr)document.SelectionManager;
+            if (!AppendFlag)
+                selection.Clear();
+            double[] point = (double[])GetPosition();
+            selection.Select(OwnerObject, (int)(Owner is NoteData ? swSelectType_e.swSelNOTES : swSelectType_e.swSelSFSYMBOLS), Mark, null, point);
+            return true;
+        }
+
+        public bool Select3(bool AppendFlag, object Data) => Select2(AppendFlag, 0);
+
+        public bool SetName(string NameIn)
+        {
+            if (Owner is NoteData note)
+                note.Name = NameIn;
+            else if (Owner is SurfaceFinishSymbolData symbol)
+                symbol.Name = NameIn;
+            else
+                return false;
+            document.Dirty = true;
+            return true;
+        }
+
+        public bool SetPosition(double X, double Y, double Z)
+        {
+            if (Owner is NoteData note)
+            {
+                note.X = X;
+                note.Y = Y;
+            }
+            else if (Owner is SurfaceFinishSymbolData symbol)
+            {
+                symbol.X = X;
+                symbol.Y = Y;
+            }
+            else
+                return false;
+            document.Dirty = true;
+            return true;
+        }
+
+        public bool SetTextFormat(int Index, bool UseDoc, object TextFormat)
+        {
+            var format = TextFormat as SwTextFormat;
+            if (format == null)
+                return false;
+            if (Owner is NoteData note)
+            {
+                note.TypeFaceName = format.TypeFaceName;
+                note.CharHeight = format.CharHeight;
+            }
+            else if (Owner is SurfaceFinishSymbolData symbol)
+            {
+                symbol.TypeFaceName = format.TypeFaceName;
+                symbol.CharHeight = format.CharHeight;
+            }
+            else
+                return false;
+            document.Dirty = true;
+            return true;
+        }
     }
 }

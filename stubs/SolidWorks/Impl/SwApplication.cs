@@ -113,11 +113,16 @@ namespace SolidWorks.Interop.Impl
             return "";
         }
 
+        public object GetMathUtility() => new SwMathUtility();
+
         public int GetUserPreferenceIntegerValue(int UserPreference) => UserPreferenceIntegers.TryGetValue(UserPreference, out int value) ? value : 0;
 
         public string GetUserPreferenceStringValue(int UserPreference) => UserPreferenceStrings.TryGetValue(UserPreference, out string value) ? value : "";
 
         public bool GetUserPreferenceToggle(int UserPreferenceValue) => UserPreferenceToggles.TryGetValue(UserPreferenceValue, out bool value) && value;
+
+        /// <summary>1 when both are the same object of a document, else 0.</summary>
+        public int IsSame(object Object1, object Object2) => Object1 != null && Object1.Equals(Object2) ? 1 : 0;
 
         internal SwDocument NextDocument(SwDocument document)
         {
@@ -175,6 +180,8 @@ namespace SolidWorks.Interop.Impl
                 default: return (int)swMessageBoxResult_e.swMbHitOk;
             }
         }
+
+        public void SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag) => UserPreferenceToggles[UserPreferenceValue] = OnFlag;
 
         public bool SetAddinCallbackInfo(int ModuleHandle, object AddinCallbacks, int Cookie)
         {

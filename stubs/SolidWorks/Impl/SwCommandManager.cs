@@ -11,7 +11,7 @@ namespace SolidWorks.Interop.Impl
 
         public List<SwCommandTab> Tabs { get; } = new List<SwCommandTab>();
 
-        public ICommandTab AddCommandTab(int DocType, string Name)
+        public CommandTab AddCommandTab(int DocType, string Name)
         {
             var tab = new SwCommandTab(DocType, Name);
             Tabs.Add(tab);
@@ -26,7 +26,7 @@ namespace SolidWorks.Interop.Impl
             return group;
         }
 
-        public ICommandTab GetCommandTab(int DocType, string Name) => Tabs.FirstOrDefault(t => t.DocType == DocType && t.Name == Name);
+        public CommandTab GetCommandTab(int DocType, string Name) => Tabs.FirstOrDefault(t => t.DocType == DocType && t.Name == Name);
 
         /// <summary>Nothing is kept between runs, so no earlier group is found.</summary>
         public bool GetGroupDataFromRegistry(int UserID, out object IdObject)

@@ -16,7 +16,7 @@ namespace SolidWorks.Interop.Impl
         public int DocType { get; }
         public string Name { get; set; }
 
-        public ICommandTabBox AddCommandTabBox()
+        public CommandTabBox AddCommandTabBox()
         {
             var box = new SwCommandTabBox();
             Boxes.Add(box);

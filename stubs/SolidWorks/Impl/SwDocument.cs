@@ -19,8 +19,10 @@ namespace SolidWorks.Interop.Impl
         private DAssemblyDocEvents_NewSelectionNotifyEventHandler assemblyNewSelection;
         private DDrawingDocEvents_DestroyNotifyEventHandler drawingDestroy;
         private DDrawingDocEvents_NewSelectionNotifyEventHandler drawingNewSelection;
+        private DDrawingDocEvents_RegenPostNotifyEventHandler drawingRegenPost;
         private DPartDocEvents_DestroyNotifyEventHandler partDestroy;
         private DPartDocEvents_NewSelectionNotifyEventHandler partNewSelection;
+        private readonly SwModelView modelView = new SwModelView();
         private readonly SwSelectionMgr selectionManager;
 
         public SwDocument(SwApplication application, string path, DocumentData data)
@@ -35,8 +37,11 @@ namespace SolidWorks.Interop.Impl
         event DAssemblyDocEvents_NewSelectionNotifyEventHandler DAssemblyDocEvents_Event.NewSelectionNotify { add { assemblyNewSelection += value; } remove { assemblyNewSelection -= value; } }
         event DDrawingDocEvents_DestroyNotifyEventHandler DDrawingDocEvents_Event.DestroyNotify { add { drawingDestroy += value; } remove { drawingDestroy -= value; } }
         event DDrawingDocEvents_NewSelectionNotifyEventHandler DDrawingDocEvents_Event.NewSelectionNotify { add { drawingNewSelection += value; } remove { drawingNewSelection -= value; } }
+        event DDrawingDocEvents_RegenPostNotifyEventHandler DDrawingDocEvents_Event.RegenPostNotify { add { drawingRegenPost += value; } remove { drawingRegenPost -= value; } }
         event DPartDocEvents_DestroyNotifyEventHandler DPartDocEvents_Event.DestroyNotify { add { partDestroy += value; } remove { partDestroy -= value; } }
         event DPartDocEvents_NewSelectionNotifyEventHandler DPartDocEvents_Event.NewSelectionNotify { add { partNewSelection += value; } remove { partNewSelection -= value; } }
+
+        public object ActiveView => modelView;
 
         public SwApplication Application { get; }
 
@@ -51,6 +56,8 @@ namespace SolidWorks.Interop.Impl
 
         public object SelectionManager => selectionManager;
 
+        public SketchManager SketchManager => new SwSketchManager(this);
+
         public bool ActivateSheet(string Name)
         {
             SheetData sheet = Data.Sheets.FirstOrDefault(s => s.Name == Name);
@@ -64,11 +71,34 @@ namespace SolidWorks.Interop.Impl
 
         public void ClearSelection2(bool All) => selectionManager.Clear();
 
+        /// <summary>Groups the selected annotations; the stand-in keeps no groups.</summary>
+        public bool CreateGroup() => selectionManager.GetSelectedObjectCount2(-1) > 0;
+
         public bool DeleteSelection(bool Confirm) => selectionManager.DeleteSelected();
 
-        public bool EditRebuild3() => true;
+        public void EditDelete() => selectionManager.DeleteSelected();
 
-        public bool ForceRebuild3(bool TopOnly) => true;
+        /// <summary>Rebuilds; a drawing tells of it afterwards (RegenPostNotify).</summary>
+        public bool EditRebuild3()
+        {
+            drawingRegenPost?.Invoke();
+            return true;
+        }
+
+        /// <summary>The feature of a block definition or a table by its name, null when none has it.</summary>
+        public Feature FeatureByName(string Name)
+        {
+            BlockData block = Data.BlockDefinitions.FirstOrDefault(b => b.Name == Name);
+            if (block != null)
+                return new SwBlockFeature(this, block);
+            foreach (SheetData sheet in Data.Sheets)
+                foreach (ViewData view in SwSketchBlockDefinition.ViewsOf(sheet))
+                    foreach (TableData table in view.Tables.Where(t => t.Name == Name))
+                        return new SwFeature(this, view, table);
+            return null;
+        }
+
+        public bool ForceRebuild3(bool TopOnly) => EditRebuild3();
 
         public object GetActiveConfiguration()
         {
@@ -86,6 +116,8 @@ namespace SolidWorks.Interop.Impl
             return properties?.FirstOrDefault(p => string.Equals(p.Name, FieldName, StringComparison.OrdinalIgnoreCase))?.Value ?? "";
         }
 
+        public object GetFirstModelView() => modelView;
+
         public object GetFirstView() => CurrentSheet == null ? null : new SwView(this, CurrentSheet, CurrentSheet);
 
         public object GetNext() => Application.NextDocument(this);
@@ -96,11 +128,26 @@ namespace SolidWorks.Interop.Impl
 
         public object GetSheetNames() => Data.Sheets.Select(s => s.Name).ToArray();
 
+        public object GetLayerManager() => new SwLayerMgr(this);
+
         public string GetTitle() => Path.GetFileName(PathName);
 
         public new int GetType() => Data.Type;
 
         public int GetUserPreferenceIntegerValue(int UserPreferenceValue) => 2;
+
+        /// <summary>The document's text format for the kind of annotation: the font of new notes.</summary>
+        public object GetUserPreferenceTextFormat(int UserPreferenceValue) => new SwTextFormat();
+
+        /// <summary>The document's option as set in the application's options.</summary>
+        public bool GetUserPreferenceToggle(int UserPreferenceValue) => Application.GetUserPreferenceToggle(UserPreferenceValue);
+
+        /// <summary>Per sheet an array of its sheet view and its views.</summary>
+        public object GetViews() => Data.Sheets.Select(s => (object)SwSketchBlockDefinition.ViewsOf(s).Select(v => (object)new SwView(this, s, v)).ToArray()).ToArray();
+
+        public void GraphicsRedraw2()
+        {
+        }
 
         public TableAnnotation InsertTableAnnotation2(bool UseAnchorPoint, double X, double Y, int AnchorType, string TableTemplate, int Rows, int Columns)
         {
@@ -132,7 +179,26 @@ namespace SolidWorks.Interop.Impl
             return new SwTableAnnotation(this, sheet, table);
         }
 
+        /// <summary>A note on the current sheet at the point last selected, on the current layer.</summary>
+        public object InsertNote(string Text)
+        {
+            SheetData sheet = CurrentSheet;
+            if (sheet == null)
+                return null;
+            double[] point = LastSelectionPoint();
+            var note = new NoteData { Text = Text, X = point[0], Y = point[1], Layer = Data.CurrentLayer };
+            sheet.Notes.Add(note);
+            Dirty = true;
+            return new SwNote(this, sheet, note);
+        }
+
         public bool IsOpenedViewOnly() => false;
+
+        internal double[] LastSelectionPoint()
+        {
+            int count = selectionManager.GetSelectedObjectCount2(-1);
+            return count == 0 ? new double[3] : (double[])selectionManager.GetSelectionPoint2(count, -1);
+        }
 
         public static SwDocument Load(SwApplication application, string path)
         {
@@ -142,6 +208,7 @@ namespace SolidWorks.Interop.Impl
 
         internal int RaiseDestroy()
         {
+            modelView.RaiseDestroy();
             partDestroy?.Invoke();
             assemblyDestroy?.Invoke();
             return drawingDestroy?.Invoke() ?? 0;
@@ -169,7 +236,41 @@ namespace SolidWorks.Interop.Impl
             Dirty = false;
         }
 
-        public bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z) => false;
+        public bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z) => SelectByName(SelectionString, X, Y, 0);
+
+        /// <summary>Selects (appending) a sheet by its name, or an annotation of a sheet by its
+        /// name, the separator and the sheet's name (the separator itself is not checked; the
+        /// longest name that fits wins). The object type is not checked either.</summary>
+        internal bool SelectByName(string name, double x, double y, int mark)
+        {
+            SheetData sheet = Data.Sheets.FirstOrDefault(s => s.Name == name);
+            if (sheet != null)
+            {
+                selectionManager.Select(new SwSheet(this, sheet), (int)swSelectType_e.swSelSHEETS, mark, null, new[] { x, y, 0 });
+                return true;
+            }
+            object best = null;
+            ViewData bestView = null;
+            int bestLength = 0;
+            foreach (SheetData candidate in Data.Sheets.Where(s => !string.IsNullOrEmpty(name) && name.EndsWith(s.Name)))
+            {
+                string head = name.Substring(0, name.Length - candidate.Name.Length);
+                foreach (ViewData view in SwSketchBlockDefinition.ViewsOf(candidate))
+                {
+                    foreach (object annotation in SwAnnotation.AnnotationsOf(view))
+                    {
+                        string annotationName = new SwAnnotation(this, view, annotation).GetName();
+                        if (annotationName != "" && head.StartsWith(annotationName) && annotationName.Length > bestLength)
+                        {
+                            best = annotation;
+                            bestView = view;
+                            bestLength = annotationName.Length;
+                        }
+                    }
+                }
+            }
+            return best != null && new SwAnnotation(this, bestView, best).Select2(true, mark);
+        }
 
         public void SetSaveFlag() => Dirty = true;
 

@@ -6,5 +6,7 @@ namespace SolidWorks.Interop.Impl
     public class SwFrame : Frame
     {
         public int GetHWnd() => 0;
+
+        public long GetHWndx64() => 0;
     }
 }

@@ -1,4 +1,6 @@
 // Stand-in for the SolidWorks ModelDocExtension of a document.
+using System.Linq;
+using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
@@ -12,6 +14,33 @@ namespace SolidWorks.Interop.Impl
             this.document = document;
         }
 
+        public IndexedPropertyByName<CustomPropertyManager> CustomPropertyManager => new IndexedPropertyByName<CustomPropertyManager>(configuration => new SwCustomPropertyManager(document, configuration));
+
         public bool DeleteSelection2(int Options) => document.DeleteSelection(false);
+
+        /// <summary>The document's option as set in the application's options (0 when not set).</summary>
+        public int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption) => document.Application.GetUserPreferenceIntegerValue(UserPreferenceValue);
+
+        /// <summary>Inserts the symbol on the current sheet at the point last selected (the
+        /// sheet picked with SelectByID), with its texts by swSurfaceFinishSymbolText_e index.</summary>
+        public SFSymbol InsertSurfaceFinishSymbol3(int SymType, int LeaderType, double LocX, double LocY, double LocZ, int LaySymbol, int ArrowType, string MachAllowance, string OtherVals, string ProdMethod, string SampleLen, string MaxRoughness, string MinRoughness, string RoughnessSpacing)
+        {
+            SheetData sheet = document.CurrentSheet;
+            if (sheet == null)
+                return null;
+            double[] point = document.LastSelectionPoint();
+            var symbol = new SurfaceFinishSymbolData { Symbol = SymType, DirectionOfLay = LaySymbol, X = point[0], Y = point[1], Layer = document.Data.CurrentLayer };
+            symbol.Texts.AddRange(new[] { MaxRoughness, MinRoughness, MachAllowance, ProdMethod, SampleLen, OtherVals, RoughnessSpacing, "", "", "", "" }.Select(t => t ?? ""));
+            sheet.SFSymbols.Add(symbol);
+            document.Dirty = true;
+            return new SwSFSymbol(document, sheet, symbol);
+        }
+
+        public bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, object Callout, int SelectOption)
+        {
+            if (!Append)
+                document.ClearSelection2(true);
+            return document.SelectByName(Name, X, Y, Mark);
+        }
     }
 }

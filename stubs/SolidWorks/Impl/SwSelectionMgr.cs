@@ -24,6 +24,14 @@ namespace SolidWorks.Interop.Impl
             {
                 if (entry.item is SwFeature feature)
                     deleted |= feature.Delete();
+                else if (entry.item is SwBlockFeature blockFeature)
+                    deleted |= blockFeature.Delete();
+                else if (entry.item is SwNote note)
+                    deleted |= note.Delete();
+                else if (entry.item is SwSFSymbol symbol)
+                    deleted |= symbol.Delete();
+                else if (entry.item is SwSketchBlockInstance block)
+                    deleted |= block.Delete();
             }
             selected.Clear();
             return deleted;
@@ -42,6 +50,8 @@ namespace SolidWorks.Interop.Impl
             }
             return null;
         }
+
+        public int GetSelectedObjectCount() => GetSelectedObjectCount2(-1);
 
         public int GetSelectedObjectCount2(int Mark) => selected.FindAll(e => Mark == -1 || e.mark == Mark).Count;
 

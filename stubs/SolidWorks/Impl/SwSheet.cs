@@ -1,4 +1,5 @@
 // Stand-in for a SolidWorks drawing Sheet.
+using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 
@@ -16,9 +17,20 @@ namespace SolidWorks.Interop.Impl
 
         public SheetData Data { get; }
 
+        /// <summary>Whether the sheet keeps the focus (nothing here depends on it).</summary>
+        public bool FocusLocked { get; set; }
+
         public string GetName() => Data.Name;
 
+        /// <summary>Paper size (swDwgPapersUserDefined), template, scale, first angle, width, height.</summary>
+        public object GetProperties() => new[] { 12, 12, 1, 1, 1, Data.Width, Data.Height };
+
+        /// <summary>As GetProperties, plus "same as parent".</summary>
+        public object GetProperties2() => new[] { 12, 12, 1, 1, 1, Data.Width, Data.Height, 0 };
+
         /// <summary>The sheet's width and height in metres; answers swDwgPapersUserDefined (12).</summary>
+        public object GetViews() => Data.Views.Count == 0 ? null : Data.Views.Select(v => (object)new SwView(document, Data, v)).ToArray();
+
         public int GetSize(ref double Width, ref double Height)
         {
             Width = Data.Width;

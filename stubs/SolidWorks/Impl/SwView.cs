@@ -20,6 +20,18 @@ namespace SolidWorks.Interop.Impl
 
         public ViewData Data { get; }
 
+        public string Name
+        {
+            get => Data.Name;
+            set { Data.Name = value; document.Dirty = true; }
+        }
+
+        public object GetFirstAnnotation3()
+        {
+            var all = SwAnnotation.AnnotationsOf(Data);
+            return all.Count == 0 ? null : new SwAnnotation(document, Data, all[0]);
+        }
+
         public ModelDoc2 ReferencedDocument
         {
             get
@@ -45,6 +57,12 @@ namespace SolidWorks.Interop.Impl
         }
 
         /// <summary>The view's box on the sheet; the sheet's own view covers the whole sheet.</summary>
+        public int GetSFSymbolCount() => Data.SFSymbols.Count;
+
+        public object GetSFSymbols() => Data.SFSymbols.Count == 0 ? null : Data.SFSymbols.Select(s => (object)new SwSFSymbol(document, Data, s)).ToArray();
+
+        public Sketch GetSketch() => new SwSketch(document, Data);
+
         public object GetOutline() => Data == sheet ? new[] { 0.0, 0.0, sheet.Width, sheet.Height } : Data.Outline ?? new double[4];
     }
 }

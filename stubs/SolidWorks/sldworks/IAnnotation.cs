@@ -3,6 +3,15 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IAnnotation
     {
+        string GetName();
+        object GetNext3();
         object GetPosition();
+        object GetTextFormat(int Index);
+        bool Select(bool AppendFlag);
+        bool Select2(bool AppendFlag, int Mark);
+        bool Select3(bool AppendFlag, object Data);
+        bool SetName(string NameIn);
+        bool SetPosition(double X, double Y, double Z);
+        bool SetTextFormat(int Index, bool UseDoc, object TextFormat);
     }
 }

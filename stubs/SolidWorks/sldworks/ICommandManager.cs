@@ -3,9 +3,9 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ICommandManager
     {
-        ICommandTab AddCommandTab(int DocType, string Name);
+        CommandTab AddCommandTab(int DocType, string Name);
         ICommandGroup CreateCommandGroup2(int UserID, string Title, string ToolTip, string Hint, int Position, bool IgnorePreviousVersion, ref int Errors);
-        ICommandTab GetCommandTab(int DocType, string Name);
+        CommandTab GetCommandTab(int DocType, string Name);
         bool GetGroupDataFromRegistry(int UserID, out object IdObject);
         bool RemoveCommandGroup(int UserID);
         bool RemoveCommandGroup2(int UserID, bool RuntimeOnly);

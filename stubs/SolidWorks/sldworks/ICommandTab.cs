@@ -3,7 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ICommandTab
     {
-        ICommandTabBox AddCommandTabBox();
+        CommandTabBox AddCommandTabBox();
         string Name { get; set; }
     }
 }

@@ -4,5 +4,6 @@ namespace SolidWorks.Interop.sldworks
     public interface IFrame
     {
         int GetHWnd();
+        long GetHWndx64();
     }
 }

@@ -3,22 +3,32 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IModelDoc2
     {
+        object ActiveView { get; }
         void ClearSelection2(bool All);
+        bool CreateGroup();
         bool DeleteSelection(bool Confirm);
+        void EditDelete();
         bool EditRebuild3();
         ModelDocExtension Extension { get; }
         bool ForceRebuild3(bool TopOnly);
         object GetActiveConfiguration();
         string GetCustomInfoValue(string Configuration, string FieldName);
+        object GetFirstModelView();
+        object GetLayerManager();
         object GetNext();
         string GetPathName();
         string GetTitle();
         int GetType();
         int GetUserPreferenceIntegerValue(int UserPreferenceValue);
+        object GetUserPreferenceTextFormat(int UserPreferenceValue);
+        bool GetUserPreferenceToggle(int UserPreferenceValue);
+        void GraphicsRedraw2();
+        object InsertNote(string Text);
         bool IsOpenedViewOnly();
         bool Save3(int Options, ref int Errors, ref int Warnings);
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
         object SelectionManager { get; }
         void SetSaveFlag();
+        SketchManager SketchManager { get; }
     }
 }

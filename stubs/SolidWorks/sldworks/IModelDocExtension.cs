@@ -3,6 +3,10 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IModelDocExtension
     {
+        IndexedPropertyByName<CustomPropertyManager> CustomPropertyManager { get; }
         bool DeleteSelection2(int Options);
+        int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption);
+        SFSymbol InsertSurfaceFinishSymbol3(int SymType, int LeaderType, double LocX, double LocY, double LocZ, int LaySymbol, int ArrowType, string MachAllowance, string OtherVals, string ProdMethod, string SampleLen, string MaxRoughness, string MinRoughness, string RoughnessSpacing);
+        bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, object Callout, int SelectOption);
     }
 }

@@ -4,7 +4,15 @@ namespace SolidWorks.Interop.sldworks
     public interface INote
     {
         Annotation GetAnnotation();
+        object GetExtent();
         object GetNext();
         string GetText();
+        double GetTextAngleAtIndex(int Index);
+        int GetTextCount();
+        double GetTextHeightAtIndex(int Index);
+        double GetTextLineSpacingAtIndex(int Index);
+        object GetTextPositionAtIndex(int Index);
+        bool SetText(string Text);
+        string TagName { get; set; }
     }
 }

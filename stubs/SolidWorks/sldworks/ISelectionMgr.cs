@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface ISelectionMgr
     {
         object GetSelectedObject6(int Index, int Mark);
+        int GetSelectedObjectCount();
         int GetSelectedObjectCount2(int Mark);
         View GetSelectedObjectsDrawingView2(int Index, int Mark);
         int GetSelectedObjectType3(int Index, int Mark);

@@ -3,7 +3,11 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISheet
     {
+        bool FocusLocked { get; set; }
         string GetName();
+        object GetProperties();
+        object GetProperties2();
         int GetSize(ref double Width, ref double Height);
+        object GetViews();
     }
 }

@@ -12,15 +12,18 @@ namespace SolidWorks.Interop.sldworks
         ICommandManager GetCommandManager(int Cookie);
         object GetFirstDocument();
         string GetLocalizedMenuName(int MenuId);
+        object GetMathUtility();
         string GetOpenFileName(string DialogTitle, string InitialFileName, string FileFilter, out int OpenOptions, out string ConfigName, out string DisplayName);
         int GetUserPreferenceIntegerValue(int UserPreference);
         string GetUserPreferenceStringValue(int UserPreference);
         bool GetUserPreferenceToggle(int UserPreferenceValue);
+        int IsSame(object Object1, object Object2);
         object OpenDoc6(string FileName, int Type, int Options, string Configuration, ref int Errors, ref int Warnings);
         bool RemoveMenu(int DocType, string MenuItemString, string CallbackFcnAndModule);
         string RevisionNumber();
         void SendMsgToUser(string Message);
         int SendMsgToUser2(string Message, int Icon, int Buttons);
         bool SetAddinCallbackInfo(int ModuleHandle, object AddinCallbacks, int Cookie);
+        void SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag);
     }
 }

@@ -3,12 +3,17 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IView
     {
+        object GetFirstAnnotation3();
         object GetFirstDisplayDimension5();
         object GetFirstNote();
         TableAnnotation GetFirstTableAnnotation();
         string GetName2();
         object GetNextView();
         object GetOutline();
+        int GetSFSymbolCount();
+        object GetSFSymbols();
+        Sketch GetSketch();
+        string Name { get; set; }
         ModelDoc2 ReferencedDocument { get; }
     }
 }

@@ -21,6 +21,20 @@ namespace DraveTra.QuaneRa
             parentDocument = doc;
         }
 
+        public bool AttachEventHandlers()
+        {
+            modelView.DestroyNotify2 += OnDestroy;
+            modelView.RepaintNotify += OnRepaint;
+            return true;
+        }
+
+        public bool DetachEventHandlers()
+        {
+            modelView.DestroyNotify2 -= OnDestroy;
+            modelView.RepaintNotify -= OnRepaint;
+            return true;
+        }
+
         public int OnDestroy(int destroyType)
         {
             return 0;

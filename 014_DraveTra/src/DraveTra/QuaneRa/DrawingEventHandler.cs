@@ -22,6 +22,25 @@ namespace DraveTra.QuaneRa
             drawingDoc = (SolidWorks.Interop.sldworks.DrawingDoc)document;
         }
 
+        public override bool AttachEventHandlers()
+        {
+            drawingDoc.DestroyNotify += OnDestroy;
+            drawingDoc.NewSelectionNotify += OnNewSelection;
+            drawingDoc.RegenPostNotify += OnRegenPost;
+            ConnectModelViews();
+            return true;
+        }
+
+        public override bool DetachEventHandlers()
+        {
+            drawingDoc.DestroyNotify -= OnDestroy;
+            drawingDoc.NewSelectionNotify -= OnNewSelection;
+            drawingDoc.RegenPostNotify -= OnRegenPost;
+            DisconnectModelViews();
+            moUserAddIn.DetachModelEventHandler(document);
+            return true;
+        }
+
         [MethodImpl(MethodImplOptions.NoInlining)]
         public int OnDestroy()
         {

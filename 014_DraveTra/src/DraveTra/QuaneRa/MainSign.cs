@@ -4,7 +4,7 @@ using System.IO;
 using System.Reflection;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
-using DraveTra.QuaneRa.Models.SFSymbol;
+using static DraveTra.QuaneRa.Models.SFSymbol;
 using SolidWorks.Interop.swconst;
 
 namespace DraveTra.QuaneRa

@@ -10,6 +10,7 @@ using IniParser;
 using IniParser.Model;
 using Microsoft.Win32;
 using DraveTra.QuaneRa.Models;
+using SFSymbol = DraveTra.QuaneRa.Models.SFSymbol;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
 

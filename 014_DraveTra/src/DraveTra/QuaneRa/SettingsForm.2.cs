@@ -3,10 +3,8 @@ using System.Linq;
 using System.Windows.Forms;
 using DraveTra.QuaneRa.Models;
 using System.IO;
-using DraveTra.QuaneRa.Models.SFSymbol;
-using DraveTra.QuaneRa.Core;
+using static DraveTra.QuaneRa.Models.SFSymbol;
 using SolidWorksTools;
-using DraveTra.DraveTraProperty;
 
 namespace DraveTra.QuaneRa
 {
@@ -86,13 +84,13 @@ namespace DraveTra.QuaneRa
             switch (addin.GetOptions().SortDirection)
             {
                 case 1:
-                    this.radioButton5.Checked = true;
+                    this.leftRadio.Checked = true;
                     break;
                 case 2:
-                    this.radioButton6.Checked = true;
+                    this.rightRadio.Checked = true;
                     break;
                 default:
-                    this.radioButton5.Checked = true;
+                    this.leftRadio.Checked = true;
                     break;
             }
 
@@ -142,7 +140,7 @@ namespace DraveTra.QuaneRa
             // options array. Both must have the same order and the array at least as many items as
             // the section has keys, otherwise the indexer throws. A missing section makes the
             // Sections lookup yield null and Select throw.
-            myTags = addin.GetOptions().ini.Sections["Max"].Select(k => k.KeyName).ToArray();
+            myTags = addin.GetOptions().iniData.Sections["Max"].Select(k => k.KeyName).ToArray();
             lubricationGrid.Rows.Clear();
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
@@ -157,7 +155,7 @@ namespace DraveTra.QuaneRa
             }
 
 
-            myTags = addin.GetOptions().ini.Sections["Min"].Select(k => k.KeyName).ToArray();
+            myTags = addin.GetOptions().iniData.Sections["Min"].Select(k => k.KeyName).ToArray();
             adhesionGrid.Rows.Clear();
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
@@ -169,7 +167,7 @@ namespace DraveTra.QuaneRa
 
             }
 
-            myTags = addin.GetOptions().ini.Sections["MaterialRemovalAllowance"].Select(k => k.KeyName).ToArray();
+            myTags = addin.GetOptions().iniData.Sections["MaterialRemovalAllowance"].Select(k => k.KeyName).ToArray();
             coatingGrid.Rows.Clear();
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
@@ -181,7 +179,7 @@ namespace DraveTra.QuaneRa
 
             }
 
-            myTags = addin.GetOptions().ini.Sections["ProductionMethod"].Select(k => k.KeyName).ToArray();
+            myTags = addin.GetOptions().iniData.Sections["ProductionMethod"].Select(k => k.KeyName).ToArray();
             fourthGrid.Rows.Clear();
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
@@ -194,7 +192,7 @@ namespace DraveTra.QuaneRa
             }
 
 
-            myTags = addin.GetOptions().ini.Sections["RoughnessValue"].Select(k => k.KeyName).ToArray();
+            myTags = addin.GetOptions().iniData.Sections["RoughnessValue"].Select(k => k.KeyName).ToArray();
             colorGrid.Rows.Clear();
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
@@ -208,7 +206,7 @@ namespace DraveTra.QuaneRa
 
             }
 
-            myTags = addin.GetOptions().ini.Sections["OtherRoughnessValue"].Select(k => k.KeyName).ToArray();
+            myTags = addin.GetOptions().iniData.Sections["OtherRoughnessValue"].Select(k => k.KeyName).ToArray();
             roughnessGrid.Rows.Clear();
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
@@ -220,7 +218,7 @@ namespace DraveTra.QuaneRa
 
             }
 
-            myTags = addin.GetOptions().ini.Sections["RoughnessSpacing"].Select(k => k.KeyName).ToArray();
+            myTags = addin.GetOptions().iniData.Sections["RoughnessSpacing"].Select(k => k.KeyName).ToArray();
             firstGrid.Rows.Clear();
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
@@ -235,7 +233,7 @@ namespace DraveTra.QuaneRa
             // The standard decides the picture and which groups are hidden. Groups are only ever
             // hidden here, never shown again, so a later call with another standard leaves them
             // hidden. An unknown standard changes neither the picture nor the groups.
-            switch (standardTypeOfSignPublic)
+            switch (_symbolStandard)
             {
                 case SFSymbolStandard.Standard_1302_1992:
                     MainSign.SetImage("DraveTra.QuaneRa.activesign_1302_1.bmp", logoBox);                    
@@ -257,7 +255,7 @@ namespace DraveTra.QuaneRa
 
 
 
-            myTags = addin.GetOptions().ini.Sections[Constants.KantenAngaben].Select(k => k.KeyName).ToArray();
+            myTags = addin.GetOptions().iniData.Sections[Constants.KantenAngaben].Select(k => k.KeyName).ToArray();
             exclusionsGrid.Rows.Clear();
 
             // When the edge-specification section has no keys, built-in names and values are shown
@@ -300,7 +298,7 @@ namespace DraveTra.QuaneRa
             bool writedefault = false;
             DataGridViewComboBoxCell comboBoxCell = null;
 
-            string[] liste = addin.GetOptions().ini.Sections.Select(m => m.SectionName).ToArray();
+            string[] liste = addin.GetOptions().iniData.Sections.Select(m => m.SectionName).ToArray();
 
             layersGrid.Rows.Clear();
 

@@ -9,8 +9,7 @@ using System.Resources;
 
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
-using DraveTra.QuaneRa.Models.SFSymbol;
-using DraveTra.QuaneRa.Models.SupportClass;
+using static DraveTra.QuaneRa.Models.SFSymbol;
 
 namespace DraveTra.QuaneRa
 {

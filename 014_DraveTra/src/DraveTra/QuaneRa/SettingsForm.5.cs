@@ -28,8 +28,8 @@ namespace DraveTra.QuaneRa
       toolTip = new ToolTip(components);
       topRadio = new RadioButton();
       bottomRadio = new RadioButton();
-      firstOptionRadio = new RadioButton();
-      secondOptionRadio = new RadioButton();
+      leftRadio = new RadioButton();
+      rightRadio = new RadioButton();
       disableGroupsBox = new CheckBox();
       countTextBox = new TextBox();
       firstGrid = new DataGridView();
@@ -62,7 +62,7 @@ namespace DraveTra.QuaneRa
       ruleNoteColumn = new DataGridViewTextBoxColumn();
       ruleSurfaceColumn = new DataGridViewComboBoxColumn();
       ruleEnabledColumn = new DataGridViewCheckBoxColumn();
-      ruleTextColumn = new DataGridViewTextBoxColumn();
+      ruleValueColumn = new DataGridViewTextBoxColumn();
       ruleActiveColumn = new DataGridViewCheckBoxColumn();
       pathTextBox = new TextBox();
       iniFileTextBox = new TextBox();
@@ -198,16 +198,16 @@ namespace DraveTra.QuaneRa
       bottomRadio.TabStop = true;
       toolTip.SetToolTip(bottomRadio, componentResourceManager.GetString("AbR7sq6SpM.ToolTip"));
       bottomRadio.UseVisualStyleBackColor = true;
-      componentResourceManager.ApplyResources(firstOptionRadio, "YSS77genfl");
-      firstOptionRadio.Name = "YSS77genfl";
-      firstOptionRadio.TabStop = true;
-      toolTip.SetToolTip(firstOptionRadio, componentResourceManager.GetString("YSS77genfl.ToolTip"));
-      firstOptionRadio.UseVisualStyleBackColor = true;
-      componentResourceManager.ApplyResources(secondOptionRadio, "s6c7CGLwad");
-      secondOptionRadio.Name = "s6c7CGLwad";
-      secondOptionRadio.TabStop = true;
-      toolTip.SetToolTip(secondOptionRadio, componentResourceManager.GetString("s6c7CGLwad.ToolTip"));
-      secondOptionRadio.UseVisualStyleBackColor = true;
+      componentResourceManager.ApplyResources(leftRadio, "YSS77genfl");
+      leftRadio.Name = "YSS77genfl";
+      leftRadio.TabStop = true;
+      toolTip.SetToolTip(leftRadio, componentResourceManager.GetString("YSS77genfl.ToolTip"));
+      leftRadio.UseVisualStyleBackColor = true;
+      componentResourceManager.ApplyResources(rightRadio, "s6c7CGLwad");
+      rightRadio.Name = "s6c7CGLwad";
+      rightRadio.TabStop = true;
+      toolTip.SetToolTip(rightRadio, componentResourceManager.GetString("s6c7CGLwad.ToolTip"));
+      rightRadio.UseVisualStyleBackColor = true;
       componentResourceManager.ApplyResources(disableGroupsBox, "A3n7XdlflF");
       disableGroupsBox.Name = "A3n7XdlflF";
       toolTip.SetToolTip(disableGroupsBox, componentResourceManager.GetString("A3n7XdlflF.ToolTip"));
@@ -450,7 +450,7 @@ namespace DraveTra.QuaneRa
         ruleNoteColumn,
         ruleSurfaceColumn,
         ruleEnabledColumn,
-        ruleTextColumn,
+        ruleValueColumn,
         ruleActiveColumn
       });
       layersGrid.Cursor = Cursors.Default;
@@ -512,9 +512,9 @@ namespace DraveTra.QuaneRa
       ruleEnabledColumn.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
       componentResourceManager.ApplyResources(ruleEnabledColumn, "eME7DfJIfy");
       ruleEnabledColumn.Name = "eME7DfJIfy";
-      ruleTextColumn.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
-      componentResourceManager.ApplyResources(ruleTextColumn, "Net70TQQ9H");
-      ruleTextColumn.Name = "Net70TQQ9H";
+      ruleValueColumn.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
+      componentResourceManager.ApplyResources(ruleValueColumn, "Net70TQQ9H");
+      ruleValueColumn.Name = "Net70TQQ9H";
       ruleActiveColumn.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
       componentResourceManager.ApplyResources(ruleActiveColumn, "abd7gB0CRj");
       ruleActiveColumn.Name = "abd7gB0CRj";
@@ -658,8 +658,8 @@ namespace DraveTra.QuaneRa
       sideRadioPanel.Controls.Add(bottomRadio);
       sideRadioPanel.Name = "JYW7PnQXEa";
       componentResourceManager.ApplyResources(optionsPanel, "gFG76A7hEw");
-      optionsPanel.Controls.Add(firstOptionRadio);
-      optionsPanel.Controls.Add(secondOptionRadio);
+      optionsPanel.Controls.Add(leftRadio);
+      optionsPanel.Controls.Add(rightRadio);
       optionsPanel.Name = "gFG76A7hEw";
       componentResourceManager.ApplyResources(sidesLabel, "IgE7Jj8Gim");
       sidesLabel.FlatStyle = FlatStyle.System;

@@ -5,7 +5,7 @@ using System.Runtime.InteropServices;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 
-using DraveTra.QuaneRa.Models.SFSymbol;
+using static DraveTra.QuaneRa.Models.SFSymbol;
 using System.Windows.Forms.VisualStyles;
 using DraveTraLibrary;
 

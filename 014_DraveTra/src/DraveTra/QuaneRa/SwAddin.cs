@@ -549,7 +549,7 @@ namespace DraveTra.QuaneRa
         public int EnablePMP()
         {
 
-            ModelDoc2 RequestedDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 RequestedDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (RequestedDoc != null && RequestedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
             {
@@ -571,7 +571,7 @@ namespace DraveTra.QuaneRa
 
         public int EnableUpdate()
         {
-            ModelDoc2 RequestedDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 RequestedDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (RequestedDoc != null && RequestedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
             {
@@ -596,7 +596,7 @@ namespace DraveTra.QuaneRa
 
         public int EnableWstRemove()
         {
-            ModelDoc2 RequestedDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 RequestedDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (RequestedDoc != null && RequestedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
             {
@@ -615,7 +615,7 @@ namespace DraveTra.QuaneRa
 
         public int EnableRefreshWKSammelangabe()
         {
-            ModelDoc2 RequestedDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 RequestedDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (RequestedDoc != null && RequestedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
             {
@@ -630,7 +630,7 @@ namespace DraveTra.QuaneRa
 
         public int EnableRemove()
         {
-            ModelDoc2 RequestedDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 RequestedDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (RequestedDoc != null && RequestedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
             {
@@ -647,7 +647,7 @@ namespace DraveTra.QuaneRa
         {
             // The current settings are read from the active document. ActiveDoc may be null here,
             // because the Settings button shares EnablePMP only on the toolbar.
-            SettingsForm dlgSettings = new SettingsForm(this, this.SFCore.HelpFile, this.m_SFCore.GetSettingsFromDocument(SwApp.ActiveDoc));
+            SettingsForm dlgSettings = new SettingsForm(this, this.SFCore.HelpFile, this.m_SFCore.GetCurrentSymbolStandard((IModelDoc2)SwApp.ActiveDoc));
             dlgSettings.ShowDialog();
         }
 
@@ -656,7 +656,7 @@ namespace DraveTra.QuaneRa
         {
             wstForm wf = new wstForm((SldWorks)this.SwApp, this, false);
 
-            Frame swframe = this.SwApp.Frame();
+            Frame swframe = (Frame)this.SwApp.Frame();
             // The form is modeless and owned by the host's main window, so it stays above the host
             // and closes with it.
             WindowHandle iwin = new WindowHandle(new IntPtr(swframe.GetHWndx64()));
@@ -665,7 +665,7 @@ namespace DraveTra.QuaneRa
 
         public int EnableWST()
         {
-            ModelDoc2 RequestedDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 RequestedDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (RequestedDoc != null && RequestedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
             {
@@ -685,12 +685,12 @@ namespace DraveTra.QuaneRa
 
         public int EnableEditWST()
         {
-            ModelDoc2 modDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 modDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (modDoc != null && modDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
             {
 
-                SelectionMgr swSelMgr = modDoc.SelectionManager;
+                SelectionMgr swSelMgr = (SelectionMgr)modDoc.SelectionManager;
                 // Enabled only when exactly one object is selected and that object has the
                 // selection type 114.
                 if (swSelMgr.GetSelectedObjectCount() == 1 && swSelMgr.GetSelectedObjectType3(1, -1) == 114)
@@ -742,7 +742,7 @@ namespace DraveTra.QuaneRa
 
         public void AttachEventsToAllDocuments()
         {
-            ModelDoc2 modDoc = this.m_SolidWorks.GetFirstDocument();
+            ModelDoc2 modDoc = (ModelDoc2)this.m_SolidWorks.GetFirstDocument();
             while (modDoc != null)
             {
                 // Documents already tracked are not attached again. Only their model views are
@@ -834,7 +834,7 @@ namespace DraveTra.QuaneRa
 
         public int OnDocChange()
         {
-            ModelDoc2 modDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 modDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (modDoc != null)
             {

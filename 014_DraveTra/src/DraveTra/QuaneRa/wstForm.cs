@@ -88,9 +88,9 @@ namespace DraveTra.QuaneRa {
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private void okButton_Click(object sender, System.EventArgs e) {
             int positionIndex;
-            ModelDoc2 ActiveModelDocument = swApp.ActiveDoc;
+            ModelDoc2 ActiveModelDocument = (ModelDoc2)swApp.ActiveDoc;
             SketchManager SketchManager = ActiveModelDocument.SketchManager;
-            MathUtility MathUtil = swApp.GetMathUtility();
+            MathUtility MathUtil = (MathUtility)swApp.GetMathUtility();
             // All inserts happen at the model origin; the block is positioned afterwards by
             // dragging or leader placement.
             originPoint = MathUtil.CreatePoint(new double[3] { 0.0, 0.0, 0.0 });
@@ -446,8 +446,8 @@ namespace DraveTra.QuaneRa {
         /// <param name="e">.</param>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private void wstForm_Load(object sender, System.EventArgs e) {
-            ModelDoc2 ActiveDoc = swApp.ActiveDoc;
-            SelectionMgr SelectionManger = ActiveDoc.SelectionManager;
+            ModelDoc2 ActiveDoc = (ModelDoc2)swApp.ActiveDoc;
+            SelectionMgr SelectionManger = (SelectionMgr)ActiveDoc.SelectionManager;
 
             // The configured value list replaces the designer items only when it has entries; with
             // an empty list the built-in items stay.
@@ -465,7 +465,7 @@ namespace DraveTra.QuaneRa {
                             && (SelectionManger.GetSelectedObjectType3(1, -1) == 114)))) {
                 // The edited instance is kept so that okButton_Click updates it instead of
                 // inserting a new block.
-                editedBlockInstance = SelectionManger.GetSelectedObject6(1, -1);
+                editedBlockInstance = (SketchBlockInstance)SelectionManger.GetSelectedObject6(1, -1);
                 SketchBlockDefinition sbd = editedBlockInstance.Definition;
                 // No entity is picked in edit mode, so okButton_Click attaches no leader.
                 selectedEntity = null;

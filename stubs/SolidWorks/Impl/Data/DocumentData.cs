@@ -10,8 +10,14 @@ namespace SolidWorks.Interop.Impl.Data
     {
         public string ActiveConfiguration { get; set; }
         public string ActiveSheet { get; set; }
+        [XmlElement("BlockDefinition")]
+        public List<BlockData> BlockDefinitions { get; set; } = new List<BlockData>();
         [XmlElement("Configuration")]
         public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
+        /// <summary>The drawing's current layer ("" none).</summary>
+        public string CurrentLayer { get; set; } = "";
+        [XmlElement("Layer")]
+        public List<string> Layers { get; set; } = new List<string>();
         /// <summary>The file's own custom properties.</summary>
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();

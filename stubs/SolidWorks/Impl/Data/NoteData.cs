@@ -8,10 +8,21 @@ namespace SolidWorks.Interop.Impl.Data
     public class NoteData
     {
         [XmlAttribute]
+        public double CharHeight { get; set; } = 0.0035;
+        [XmlAttribute]
+        public string Layer { get; set; } = "";
+        [XmlAttribute]
+        public string Name { get; set; } = "";
+        /// <summary>The attribute name of a note in a block.</summary>
+        [XmlAttribute]
+        public string TagName { get; set; } = "";
+        [XmlAttribute]
         public string Text { get; set; }
         [XmlAttribute]
         public double X { get; set; }
         [XmlAttribute]
         public double Y { get; set; }
+        [XmlAttribute]
+        public string TypeFaceName { get; set; } = "Arial";
     }
 }

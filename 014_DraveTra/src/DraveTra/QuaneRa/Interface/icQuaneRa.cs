@@ -57,7 +57,7 @@ namespace DraveTra.QuaneRa.Interface
             {
                 // The active document is fetched on every call rather than cached, so each call
                 // works on whichever model is active at that moment.
-                IModelDoc2 swmodeld = ((ISldWorks)(this.swApp)).ActiveDoc;
+                IModelDoc2 swmodeld = (IModelDoc2)((ISldWorks)(this.swApp)).ActiveDoc;
                 if ((swmodeld == null))
                 {
                     return false;
@@ -97,7 +97,7 @@ namespace DraveTra.QuaneRa.Interface
             {
                 // Update follows the same order as create: read settings, initialise options, then
                 // apply the sheet choice, so both calls see the same options.
-                IModelDoc2 swmodeld = ((ISldWorks)(this.swApp)).ActiveDoc;
+                IModelDoc2 swmodeld = (IModelDoc2)((ISldWorks)(this.swApp)).ActiveDoc;
                 if ((swmodeld == null))
                 {
                     return false;
@@ -127,7 +127,7 @@ namespace DraveTra.QuaneRa.Interface
             if (((this.QuaneRa != null) 
                         && (this.swApp != null)))
             {
-                IModelDoc2 swmodeld = ((ISldWorks)(this.swApp)).ActiveDoc;
+                IModelDoc2 swmodeld = (IModelDoc2)((ISldWorks)(this.swApp)).ActiveDoc;
                 if ((swmodeld == null))
                 {
                     return false;

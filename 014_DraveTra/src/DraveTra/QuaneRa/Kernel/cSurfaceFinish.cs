@@ -12,7 +12,7 @@ using System.Collections.Generic;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
 using DraveTra.QuaneRa.Models;
-using DraveTra.QuaneRa.Models.ModellingOptions;
+using SFSymbol = DraveTra.QuaneRa.Models.SFSymbol;
 using SurfaceFinishDrawing;
 
 namespace DraveTra.QuaneRa.Kernel
@@ -439,7 +439,7 @@ namespace DraveTra.QuaneRa.Kernel
 
             if (currentStandard == SFSymbol.SFSymbolStandard.Standard_1302_1992)
             {
-                SFSymbolData_1302_1992 data1992 = (object)sheetWriter.MainSymbol().SymbolDataValue as SFSymbolData_1302_1992;
+                SFSymbolData_1302_1992 data1992 = (object)sheetWriter.MainSymbol.SymbolDataValue as SFSymbolData_1302_1992;
                 if (data1992 != null)
                 {
                     symbolData = new SFSymbolData_1302_1992
@@ -457,7 +457,7 @@ namespace DraveTra.QuaneRa.Kernel
             }
             if (currentStandard == SFSymbol.SFSymbolStandard.Standard_1302_2002)
             {
-                SFSymbolData_1302_2002 data2002 = (object)sheetWriter.MainSymbol().SymbolDataValue as SFSymbolData_1302_2002;
+                SFSymbolData_1302_2002 data2002 = (object)sheetWriter.MainSymbol.SymbolDataValue as SFSymbolData_1302_2002;
                 if (data2002 != null)
                 {
                     symbolData = new SFSymbolData_1302_2002
@@ -475,7 +475,7 @@ namespace DraveTra.QuaneRa.Kernel
             }
             if (currentStandard == SFSymbol.SFSymbolStandard.Standard_21920_1)
             {
-                Iso21920SymbolData data21920 = (object)sheetWriter.MainSymbol().SymbolDataValue as Iso21920SymbolData;
+                Iso21920SymbolData data21920 = (object)sheetWriter.MainSymbol.SymbolDataValue as Iso21920SymbolData;
                 if (data21920 != null)
                 {
                     symbolData = new Iso21920SymbolData
@@ -498,8 +498,8 @@ namespace DraveTra.QuaneRa.Kernel
                 throw new ArgumentException();
             }
 
-            if (!sheetWriter.MainSymbol().Init(
-                sheetWriter.MainSymbol().SymbolTypeValue,
+            if (!sheetWriter.MainSymbol.Init(
+                sheetWriter.MainSymbol.SymbolTypeValue,
                 symbolData
             )) throw new ArgumentException();
         }
@@ -569,12 +569,12 @@ namespace DraveTra.QuaneRa.Kernel
             if (!lNotSilentModus_)
             {
                 MainSign main_dialog = new MainSign(
-                        insertMode: 0
-                      , input_pSFSymbolStandard: pSFStandard
-                      , input_setOptions: setOptions_
-                      , input_setSymbolData_Std_1302_1992: mainSymbolOption_
-                      , input_current_DIR: strCurrentDIR_
-                      , input_iSymbolCount: iSymbolCount);
+                        CurrentMainSymbolIndex: 0
+                      , symbolStandard: pSFStandard
+                      , poOption: setOptions_
+                      , poMainSymbolOption: mainSymbolOption_
+                      , psHelpPath: strCurrentDIR_
+                      , countSysmbols: iSymbolCount);
                 if (main_dialog == null)
                 {
                     return false;
@@ -602,7 +602,7 @@ namespace DraveTra.QuaneRa.Kernel
             if (setOptions_.UseAllSheets)
             {
                 int sheets = swDraw.GetSheetCount();
-                string sheetname = swDraw.GetCurrentSheet().GetName();
+                string sheetname = ((Sheet)swDraw.GetCurrentSheet()).GetName();
                 // Steps back once per sheet so that the loop below starts at the first sheet
                 // whatever sheet was active. The sheet that was active before is restored by name
                 // afterwards.
@@ -719,7 +719,7 @@ namespace DraveTra.QuaneRa.Kernel
             if (setOptions_.UseAllSheets && lNotSilentModus_)
             {
                 int sheets = swDraw.GetSheetCount();
-                string sheetname = swDraw.GetCurrentSheet().GetName();
+                string sheetname = ((Sheet)swDraw.GetCurrentSheet()).GetName();
                 for (int i = 0; i < sheets; i++)
                 {
                     swDraw.SheetPrevious();
@@ -779,7 +779,7 @@ namespace DraveTra.QuaneRa.Kernel
             if (setOptions_.UseAllSheets && lNotSilentModus_)
             {
                 int sheets = swDraw.GetSheetCount();
-                string sheetname = swDraw.GetCurrentSheet().GetName();
+                string sheetname = ((Sheet)swDraw.GetCurrentSheet()).GetName();
                 for (int i = 0; i < sheets; i++)
                 {
                     swDraw.SheetPrevious();
@@ -855,7 +855,7 @@ namespace DraveTra.QuaneRa.Kernel
             if (setOptions_.UseAllSheets)
             {
                 int sheets = swDraw.GetSheetCount();
-                string sheetname = swDraw.GetCurrentSheet().GetName();
+                string sheetname = ((Sheet)swDraw.GetCurrentSheet()).GetName();
                 for (int i = 0; i < sheets; i++)
                 {
                     swDraw.SheetPrevious();
@@ -894,7 +894,7 @@ namespace DraveTra.QuaneRa.Kernel
                 return true;
             }
             // A sheet without an existing main symbol is skipped as handled.
-            if (sheetWriter.MainSymbol().GetSWSFSymbol == null)
+            if (sheetWriter.MainSymbol.GetSWSFSymbol == null)
             {
                 return true;
             }
@@ -902,7 +902,7 @@ namespace DraveTra.QuaneRa.Kernel
             collectMainSymbolData(pSFStandard, ref sheetWriter);
 
             symbolCount = sheetWriter.SymbolCount;
-            Annotation annotation = sheetWriter.MainSymbol().GetSWSFSymbol.GetAnnotation();
+            Annotation annotation = sheetWriter.MainSymbol.GetSWSFSymbol.GetAnnotation();
             // The new symbols are placed at the position of the existing main symbol's annotation.
             double[] pos = (double[])annotation.GetPosition();
             int symbol_limit = -1;
@@ -1040,10 +1040,10 @@ namespace DraveTra.QuaneRa.Kernel
                 // Text index 2 is used for angle, position, spacing and height alike. Every note
                 // passed in is expected to expose at least that many text entries.
                 double angle = pTextBox.GetTextAngleAtIndex(2);
-                double[] xy_block = ann.GetPosition();
+                double[] xy_block = (double[])ann.GetPosition();
                 double x_temp_l = 10000; double y_temp_l = 10000;
                 double x_temp_r = -10000; double y_temp_r = -10000;
-                double[] xy_text = pTextBox.GetTextPositionAtIndex(2);
+                double[] xy_text = (double[])pTextBox.GetTextPositionAtIndex(2);
                 double rowspacing = pTextBox.GetTextLineSpacingAtIndex(2);
                 double xy_dif_x = xy_text[0] - xy_block[0];
                 double xy_dif_y = xy_text[1] - xy_block[1];
@@ -1076,7 +1076,7 @@ namespace DraveTra.QuaneRa.Kernel
                 SketchManager swSketch = ((ModelDoc2)swApp_.ActiveDoc).SketchManager;
                 swSketch.AddToDB = true;
 
-                double[] xy_block2 = swBlockInst.InstancePosition.ArrayData;
+                double[] xy_block2 = (double[])swBlockInst.InstancePosition.ArrayData;
                 swSketch.CreatePoint(xy_block2[0], xy_block2[1], 0);
                 left_bottom = new double[] { xy_block2[0] + x_temp_l, xy_block2[1] + y_temp_l, 0 };
                 right_top = new double[] { xy_block2[0] + x_temp_r, xy_block2[1] + y_temp_r, 0 };
@@ -1105,7 +1105,7 @@ namespace DraveTra.QuaneRa.Kernel
             }
 
             double angle = swBlockInst.Angle;
-            double[] xyz_block = swBlockInst.InstancePosition.ArrayData;
+            double[] xyz_block = (double[])swBlockInst.InstancePosition.ArrayData;
             object Lines = swBlockInst.Definition.GetLines();
             System.Collections.Generic.List<SketchSegment> lines = new System.Collections.Generic.List<SketchSegment>();
             // GetLines returns 12 doubles per line. Each segment's two corners are read from
@@ -1153,7 +1153,7 @@ namespace DraveTra.QuaneRa.Kernel
             // transform. The negated result then shifts the instance position so that the box
             // corners below are measured from the block origin.
             SketchToBlockTransform(swBlockInst, xyz_block[0], xyz_block[1], xyz_block[2], out xyz_block[0], out xyz_block[1], out xyz_block[2]);
-            double[] xyz_block2 = swBlockInst.InstancePosition.ArrayData;
+            double[] xyz_block2 = (double[])swBlockInst.InstancePosition.ArrayData;
             xyz_block2[0] += (xyz_block[0] * -1);  // x= 0
             xyz_block2[1] += (xyz_block[1] * -1);  // y= 0
 
@@ -1178,7 +1178,7 @@ namespace DraveTra.QuaneRa.Kernel
             }
             double[] point = new double[3];
             point[0] = x; point[1] = y; point[2] = z;
-            MathUtility swMathUtility = swApp_.GetMathUtility();
+            MathUtility swMathUtility = (MathUtility)swApp_.GetMathUtility();
             MathTransform swTransform = swBlockInst.BlockToSketchTransform;
             // The block-to-sketch transform is inverted here to map sketch coordinates into the
             // block frame. BlockToSketchTransform below applies the same transform without
@@ -1200,7 +1200,7 @@ namespace DraveTra.QuaneRa.Kernel
             }
             double[] point = new double[3];
             point[0] = x; point[1] = y; point[2] = z;
-            MathUtility swMathUtility = swApp_.GetMathUtility();
+            MathUtility swMathUtility = (MathUtility)swApp_.GetMathUtility();
             MathTransform swTransform = swBlockInst.BlockToSketchTransform;
             MathPoint swPoint = swMathUtility.CreatePoint(point);
             swPoint = swPoint.MultiplyTransform(swTransform);
@@ -1330,7 +1330,7 @@ namespace DraveTra.QuaneRa.Kernel
             }
             string txtAnnotationName = @"ALL_BEZUGSGES";
             DrawingDoc drawingDoc = (DrawingDoc)model;
-            Sheet currentSheet = drawingDoc.GetCurrentSheet();
+            Sheet currentSheet = (Sheet)drawingDoc.GetCurrentSheet();
             // An empty sheet name means the current sheet.
             if (sSheet == string.Empty)
             {
@@ -1352,10 +1352,10 @@ namespace DraveTra.QuaneRa.Kernel
             {
                 if (currentSheet != null)
                 {
-                    MathUtility swMathUtility = swApp_.GetMathUtility();
+                    MathUtility swMathUtility = (MathUtility)swApp_.GetMathUtility();
                     List<SketchBlockInstance> list = new List<SketchBlockInstance>();
                     double num = setOptions_.CharHeight / 2;
-                    Sheet activeSheet = drawingDoc.GetCurrentSheet();
+                    Sheet activeSheet = (Sheet)drawingDoc.GetCurrentSheet();
                     double[] attributes = (double[])activeSheet.GetProperties2();
                     Format format = null;
                     setOptions_.GetFormatProp((double[])attributes, ref format);

@@ -156,7 +156,7 @@ namespace DraveTra.QuaneRa.Models {
 			// ThenBy step is reversed. OrderBy is stable, so ties keep the list order.
 			IOrderedEnumerable<SFSymbol> sortedSymbol = symbolList.OrderBy(s =>
 				{
-					var prefix = VbWXXxcPox((getTextToProcess((SFSymbol_1302_1992)s))).Prefix;
+					var prefix = ParseSurfaceValue((getTextToProcess((SFSymbol_1302_1992)s))).Prefix;
 
 					if (sortByRa) {
 						return prefix == StringTable.OT6dmPHBZC(23450) ? 0 : 1;
@@ -166,8 +166,8 @@ namespace DraveTra.QuaneRa.Models {
 				});
 
 			// Within each prefix group, symbols are ordered by Wert.
-			return sortAscending ? sortedSymbol.ThenBy(i => VbWXXxcPox(getTextToProcess((SFSymbol_1302_1992)i)).Wert).Cast<SFSymbol>().ToList() :
-				sortedSymbol.ThenByDescending(i => VbWXXxcPox(getTextToProcess((SFSymbol_1302_1992)i)).Wert).Cast<SFSymbol>().ToList();
+			return sortAscending ? sortedSymbol.ThenBy(i => ParseSurfaceValue(getTextToProcess((SFSymbol_1302_1992)i)).Wert).Cast<SFSymbol>().ToList() :
+				sortedSymbol.ThenByDescending(i => ParseSurfaceValue(getTextToProcess((SFSymbol_1302_1992)i)).Wert).Cast<SFSymbol>().ToList();
 		}
 
 		/// <summary>
@@ -194,9 +194,9 @@ namespace DraveTra.QuaneRa.Models {
 					case swSFSymType_e.swSFBasic:
 					case swSFSymType_e.swSFMachining_Req:
 					case swSFSymType_e.swSFDont_Machine:
-						w1 = mxVX7uUfKI(poNote, deriveObj.MaximumRoughness);
-						ch2 = mxVX7uUfKI(poNote, deriveObj.MinimumRoughness);
-						ch4 = mxVX7uUfKI(poNote, deriveObj.MaterialRemovalAllowance);
+						w1 = MeasureTextWidth(poNote, deriveObj.MaximumRoughness);
+						ch2 = MeasureTextWidth(poNote, deriveObj.MinimumRoughness);
+						ch4 = MeasureTextWidth(poNote, deriveObj.MaterialRemovalAllowance);
 						ch1 = 1.0 * pdHeight + w1;
 						ch3 = 1.0 * pdHeight + ch2;
 						ch5 = 1.0 * pdHeight + ch4;
@@ -227,8 +227,8 @@ namespace DraveTra.QuaneRa.Models {
 						} else if (this.TextureTypeValue == swSFSymType_e.swSFJIS_Surface_Texture_4) {
 							factor = 4;
 						}
-						w1 = mxVX7uUfKI(poNote, deriveObj.MaximumRoughness);
-						ch2 = mxVX7uUfKI(poNote, deriveObj.MinimumRoughness);
+						w1 = MeasureTextWidth(poNote, deriveObj.MaximumRoughness);
+						ch2 = MeasureTextWidth(poNote, deriveObj.MinimumRoughness);
 						// JIS basic symbols count only half of each roughness text width. For
 						// example, pdHeight 2 and w1 6 give 2 + 3 = 5.
 						ch1 = 1.0 * pdHeight + (w1 / 2.0);
@@ -263,8 +263,8 @@ namespace DraveTra.QuaneRa.Models {
 						} else if (this.TextureTypeValue == swSFSymType_e.swSFJIS_Surface_Texture_4) {
 							factor = 4;
 						}
-						w1 = mxVX7uUfKI(poNote, deriveObj.MaximumRoughness);
-						ch2 = mxVX7uUfKI(poNote, deriveObj.MinimumRoughness);
+						w1 = MeasureTextWidth(poNote, deriveObj.MaximumRoughness);
+						ch2 = MeasureTextWidth(poNote, deriveObj.MinimumRoughness);
 						ch1 = 1.0 * pdHeight + w1;
 						ch3 = 1.0 * pdHeight + ch2;
 						ch5 = factor * pdHeight / 2;
@@ -290,10 +290,10 @@ namespace DraveTra.QuaneRa.Models {
 					case swSFSymType_e.swSFBasic:
 					case swSFSymType_e.swSFMachining_Req:
 					case swSFSymType_e.swSFDont_Machine:
-						space1 = mxVX7uUfKI(poNote, deriveObj.ProductionMethod);
-						space2 = mxVX7uUfKI(poNote, deriveObj.SamplingLength);
-						w1 = mxVX7uUfKI(poNote, deriveObj.OtherRoughnessValue);
-						charWidth = mxVX7uUfKI(poNote, deriveObj.RoughnessSpacing);
+						space1 = MeasureTextWidth(poNote, deriveObj.ProductionMethod);
+						space2 = MeasureTextWidth(poNote, deriveObj.SamplingLength);
+						w1 = MeasureTextWidth(poNote, deriveObj.OtherRoughnessValue);
+						charWidth = MeasureTextWidth(poNote, deriveObj.RoughnessSpacing);
 						ch1 = (2.0 * pdHeight) + space1;
 						ch3 = (2.0 * pdHeight) + space2 + w1;
 						// A non-empty other roughness value takes its own line, so it adds one
@@ -332,8 +332,8 @@ namespace DraveTra.QuaneRa.Models {
 						} else if (this.TextureTypeValue == swSFSymType_e.swSFJIS_Surface_Texture_4) {
 							factor = 4;
 						}
-						w1 = mxVX7uUfKI(poNote, deriveObj.MaximumRoughness);
-						ch2 = mxVX7uUfKI(poNote, deriveObj.MinimumRoughness);
+						w1 = MeasureTextWidth(poNote, deriveObj.MaximumRoughness);
+						ch2 = MeasureTextWidth(poNote, deriveObj.MinimumRoughness);
 						ch1 = (w1 / 2.0);
 						ch3 = (ch2 / 2.0);
 						ch5 = factor * pdHeight / 2;
@@ -369,8 +369,8 @@ namespace DraveTra.QuaneRa.Models {
 						} else if (this.TextureTypeValue == swSFSymType_e.swSFJIS_Surface_Texture_4) {
 							factor = 4;
 						}
-						w1 = mxVX7uUfKI(poNote, deriveObj.MaximumRoughness);
-						ch2 = mxVX7uUfKI(poNote, deriveObj.MinimumRoughness);
+						w1 = MeasureTextWidth(poNote, deriveObj.MaximumRoughness);
+						ch2 = MeasureTextWidth(poNote, deriveObj.MinimumRoughness);
 						ch1 = (2.0 * pdHeight) + (w1);
 						ch3 = (2.0 * pdHeight) + (ch2);
 						ch5 = (2.0 * pdHeight) + (factor * pdHeight);

@@ -126,9 +126,9 @@ namespace DraveTra.QuaneRa.Models
             // Every item is cast to SFSymbol_1302_2002 and its data to SFSymbolData_1302_2002, so
             // a list holding any other symbol or data type throws InvalidCastException.
             var list = symbolList
-                .OrderBy(s => ParseRoughnessValue(func((SFSymbol_1302_2002)s)).Prefix != (sortByRa ? "RA" : "RZ") ? 1 : 0);
-            return (sortAscending ? list.ThenBy(s => ParseRoughnessValue(func((SFSymbol_1302_2002)s)).Wert) 
-                : list.ThenByDescending(s => ParseRoughnessValue(func((SFSymbol_1302_2002)s)).Wert)).Cast<SFSymbol>().ToList();
+                .OrderBy(s => ParseSurfaceValue(func((SFSymbol_1302_2002)s)).Prefix != (sortByRa ? "RA" : "RZ") ? 1 : 0);
+            return (sortAscending ? list.ThenBy(s => ParseSurfaceValue(func((SFSymbol_1302_2002)s)).Wert) 
+                : list.ThenByDescending(s => ParseSurfaceValue(func((SFSymbol_1302_2002)s)).Wert)).Cast<SFSymbol>().ToList();
         }
 
         /// <summary>
@@ -156,7 +156,7 @@ namespace DraveTra.QuaneRa.Models
                     case swSFSymType_e.swSFDont_Machine:
 
                         // Material
-                        nMin = GetTextWidth(poNote, data.MaterialRemovalAllowance);
+                        nMin = MeasureTextWidth(poNote, data.MaterialRemovalAllowance);
                         nencoding = 1 * pdHeight + nMin;
                         // For the ISO types LeftMargin is reset, so it always becomes pdHeight
                         // plus the allowance text width; e.g. pdHeight 2.5 and a 4.0-wide text
@@ -181,12 +181,12 @@ namespace DraveTra.QuaneRa.Models
                             nFakt = 4;
 
                         // Max
-                        nR1 = GetTextWidth(poNote, data.MaximumRoughness);
+                        nR1 = MeasureTextWidth(poNote, data.MaximumRoughness);
                         // Texts in this branch are centred over the root, so only half their width
                         // counts; the machining-required branch below uses the full width.
                         nR1W = 1 * pdHeight + nR1 / 2;
                         // Min
-                        nR2 = GetTextWidth(poNote, data.MinimumRoughness);
+                        nR2 = MeasureTextWidth(poNote, data.MinimumRoughness);
                         nR2W = 1 * pdHeight + nR2 / 2;
 
                         // The JIS texture factor 1 to 4 gives half a text height per step; e.g.
@@ -213,10 +213,10 @@ namespace DraveTra.QuaneRa.Models
                             nFakt = 4;
 
                         // Max
-                        nR1 = GetTextWidth(poNote, data.MaximumRoughness);
+                        nR1 = MeasureTextWidth(poNote, data.MaximumRoughness);
                         nR1W = 1 * pdHeight + nR1;
                         // Min
-                        nR2 = GetTextWidth(poNote, data.MinimumRoughness);
+                        nR2 = MeasureTextWidth(poNote, data.MinimumRoughness);
                         nR2W = 1 * pdHeight + nR2;
 
                         nencoding = (nFakt * pdHeight) / 2;
@@ -233,14 +233,14 @@ namespace DraveTra.QuaneRa.Models
                     case swSFSymType_e.swSFDont_Machine:
 
                         // Prod
-                        nMin = GetTextWidth(poNote, data.ProductionMethod);
-                        nR1 = GetTextWidth(poNote, data.RoughnessValue1);
-                        nR2 = GetTextWidth(poNote, data.RoughnessValue2);
-                        nencoding = GetTextWidth(poNote, data.MaterialRemovalAllowance);
+                        nMin = MeasureTextWidth(poNote, data.ProductionMethod);
+                        nR1 = MeasureTextWidth(poNote, data.RoughnessValue1);
+                        nR2 = MeasureTextWidth(poNote, data.RoughnessValue2);
+                        nencoding = MeasureTextWidth(poNote, data.MaterialRemovalAllowance);
                         // The right side must fit the widest of the production method, roughness
                         // 1, 2 and 3 texts, each offset by two text heights. The allowance width
                         // read just before is not used in the result.
-                        nR33 = 2 * pdHeight + GetTextWidth(poNote, data.RoughnessValue3);
+                        nR33 = 2 * pdHeight + MeasureTextWidth(poNote, data.RoughnessValue3);
 
                         nR1W = 2 * pdHeight + nMin;
                         nR2W = 2 * pdHeight + nR1;
@@ -261,8 +261,8 @@ namespace DraveTra.QuaneRa.Models
                         else if (TextureTypeValue == swSFSymType_e.swSFJIS_Surface_Texture_4)
                             nFakt = 4;
 
-                        nR1 = GetTextWidth(poNote, data.MaximumRoughness);
-                        nR2 = GetTextWidth(poNote, data.MinimumRoughness);
+                        nR1 = MeasureTextWidth(poNote, data.MaximumRoughness);
+                        nR2 = MeasureTextWidth(poNote, data.MinimumRoughness);
 
                         nR1W = nR1 / 2;
                         nR2W = nR2 / 2;
@@ -296,8 +296,8 @@ namespace DraveTra.QuaneRa.Models
                         else if (TextureTypeValue == swSFSymType_e.swSFJIS_Surface_Texture_4)
                             nFakt = 4;
 
-                        nR1 = GetTextWidth(poNote, data.MaximumRoughness);
-                        nR2 = GetTextWidth(poNote, data.MinimumRoughness);
+                        nR1 = MeasureTextWidth(poNote, data.MaximumRoughness);
+                        nR2 = MeasureTextWidth(poNote, data.MinimumRoughness);
 
                         nR1W = 2 * pdHeight + nR1;
                         nR2W = 2 * pdHeight + nR2;

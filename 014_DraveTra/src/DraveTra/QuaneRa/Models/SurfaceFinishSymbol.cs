@@ -156,11 +156,11 @@ namespace DraveTra.QuaneRa.Models
             // false) get key 0 and always come before all others, whatever sortAscending says. The
             // direction only applies within each of the two groups. OrderBy is stable, so equal
             // keys keep their input order.
-            var r = symbolList.OrderBy(s => ParseRoughnessValue(abc((SurfaceFinishSymbol)s)).Prefix == (sortByRa ? "Ra" : Strings.ISO_SORT_PREFIX) ? 0 : 1);
+            var r = symbolList.OrderBy(s => ParseSurfaceValue(abc((SurfaceFinishSymbol)s)).Prefix == (sortByRa ? "Ra" : Strings.ISO_SORT_PREFIX) ? 0 : 1);
             // Every item must be a SurfaceFinishSymbol holding Iso21920SymbolData, or the casts
             // here and in the selectors throw. The field is re-parsed for each key, so
             // ParseRoughnessValue should stay free of side effects.
-            return (sortAscending ? r.ThenBy(s => ParseRoughnessValue(abc((SurfaceFinishSymbol)s)).Wert) : r.ThenByDescending(s => ParseRoughnessValue(abc((SurfaceFinishSymbol)s)).Wert)).Cast<SFSymbol>().ToList();
+            return (sortAscending ? r.ThenBy(s => ParseSurfaceValue(abc((SurfaceFinishSymbol)s)).Wert) : r.ThenByDescending(s => ParseSurfaceValue(abc((SurfaceFinishSymbol)s)).Wert)).Cast<SFSymbol>().ToList();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

@@ -1,0 +1,54 @@
+// Stand-in for the SolidWorks Feature of a block definition (name, selection, deletion with its
+// instances).
+using SolidWorks.Interop.Impl.Data;
+using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwBlockFeature : Feature
+    {
+        private readonly SwDocument document;
+        private readonly BlockData block;
+
+        public SwBlockFeature(SwDocument document, BlockData block)
+        {
+            this.document = document;
+            this.block = block;
+        }
+
+        public string Name
+        {
+            get { return block.Name; }
+            set
+            {
+                foreach (SheetData sheet in document.Data.Sheets)
+                    foreach (ViewData view in SwSketchBlockDefinition.ViewsOf(sheet))
+                        view.BlockInstances.FindAll(b => b.Block == block.Name).ForEach(b => b.Block = value);
+                block.Name = value;
+                document.Dirty = true;
+            }
+        }
+
+        internal bool Delete()
+        {
+            foreach (SheetData sheet in document.Data.Sheets)
+                foreach (ViewData view in SwSketchBlockDefinition.ViewsOf(sheet))
+                    view.BlockInstances.RemoveAll(b => b.Block == block.Name);
+            bool removed = document.Data.BlockDefinitions.Remove(block);
+            document.Dirty |= removed;
+            return removed;
+        }
+
+        public string GetTypeName2() => "SketchBlockDef";
+
+        public bool Select2(bool Append, int Mark)
+        {
+            var selection = (SwSelectionMgr)document.SelectionManager;
+            if (!Append)
+                selection.Clear();
+            selection.Select(this, (int)swSelectType_e.swSelNOTHING, Mark);
+            return true;
+        }
+    }
+}

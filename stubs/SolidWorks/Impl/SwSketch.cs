@@ -1,0 +1,21 @@
+// Stand-in for the SolidWorks Sketch of a drawing view: its block instances.
+using System.Linq;
+using SolidWorks.Interop.Impl.Data;
+using SolidWorks.Interop.sldworks;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwSketch : Sketch
+    {
+        private readonly SwDocument document;
+        private readonly ViewData view;
+
+        public SwSketch(SwDocument document, ViewData view)
+        {
+            this.document = document;
+            this.view = view;
+        }
+
+        public object GetSketchBlockInstances() => view.BlockInstances.Count == 0 ? null : view.BlockInstances.Select(b => (object)new SwSketchBlockInstance(document, view, b)).ToArray();
+    }
+}

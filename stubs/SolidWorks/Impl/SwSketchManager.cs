@@ -1,0 +1,92 @@
+// Stand-in for the SolidWorks SketchManager of a drawing: block definitions of the document and
+// block instances on the current sheet. A block file is a plain XML file holding one <Block>.
+using System.IO;
+using System.Linq;
+using System.Xml.Serialization;
+using SolidWorks.Interop.Impl.Data;
+using SolidWorks.Interop.sldworks;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwSketchManager : SketchManager
+    {
+        private readonly SwDocument document;
+
+        public SwSketchManager(SwDocument document)
+        {
+            this.document = document;
+        }
+
+        /// <summary>Whether sketch entities are added straight to the database (no snapping);
+        /// the stand-in does not snap either way.</summary>
+        public bool AddToDB { get; set; }
+
+        private SwSketchBlockDefinition AddDefinition(BlockData block, string name)
+        {
+            string unique = name;
+            for (int number = 1; document.Data.BlockDefinitions.Any(b => b.Name == unique); number++)
+                unique = name + "-" + number;
+            block.Name = unique;
+            document.Data.BlockDefinitions.Add(block);
+            document.Dirty = true;
+            return new SwSketchBlockDefinition(document, block);
+        }
+
+        /// <summary>A sketch point; the stand-in keeps no sketch geometry, so it is only the point.</summary>
+        public object CreatePoint(double X, double Y, double Z) => new SwMathPoint(new[] { X, Y, Z });
+
+        public object GetSketchBlockDefinitions() => document.Data.BlockDefinitions.Count == 0 ? null : document.Data.BlockDefinitions.Select(b => (object)new SwSketchBlockDefinition(document, b)).ToArray();
+
+        public SketchBlockInstance InsertSketchBlockInstance(SketchBlockDefinition Definition, MathPoint InsertionPoint, double Scale, double Angle)
+        {
+            SheetData sheet = document.CurrentSheet;
+            var definition = Definition as SwSketchBlockDefinition;
+            if (sheet == null || definition == null)
+                return null;
+            double[] p = (double[])InsertionPoint.ArrayData;
+            var instance = new BlockInstanceData { Block = definition.Data.Name, X = p[0], Y = p[1], Scale = Scale, Angle = Angle };
+            instance.Name = definition.Data.Name + "-" + (SwSketchBlockDefinition.ViewsOf(sheet).Sum(v => v.BlockInstances.Count(b => b.Block == definition.Data.Name)) + 1);
+            sheet.BlockInstances.Add(instance);
+            document.Dirty = true;
+            return new SwSketchBlockInstance(document, sheet, instance);
+        }
+
+        /// <summary>Loads the block from the file and places one instance of it.</summary>
+        public SketchBlockDefinition MakeSketchBlockFromFile(MathPoint InsertionPoint, string FileName, bool LinkToFile, double Scale, double Angle)
+        {
+            if (!File.Exists(FileName))
+                return null;
+            BlockData block;
+            using (var reader = File.OpenRead(FileName))
+                block = (BlockData)new XmlSerializer(typeof(BlockData)).Deserialize(reader);
+            block.FileName = FileName;
+            SwSketchBlockDefinition definition = AddDefinition(block, Path.GetFileNameWithoutExtension(FileName));
+            InsertSketchBlockInstance(definition, InsertionPoint, Scale, Angle);
+            return definition;
+        }
+
+        /// <summary>Makes one block of the selected block instances (their notes with their
+        /// attribute values, relative to the point), removes them and places the new block.</summary>
+        public SketchBlockDefinition MakeSketchBlockFromSelected(MathPoint InsertionPoint)
+        {
+            var selection = (SwSelectionMgr)document.SelectionManager;
+            double[] p = (double[])InsertionPoint.ArrayData;
+            var block = new BlockData();
+            var selected = Enumerable.Range(1, selection.GetSelectedObjectCount2(-1)).Select(i => selection.GetSelectedObject6(i, -1)).OfType<SwSketchBlockInstance>().ToList();
+            if (selected.Count == 0)
+                return null;
+            foreach (SwSketchBlockInstance instance in selected)
+            {
+                foreach (NoteData note in ((SwSketchBlockDefinition)instance.Definition).Data.Notes)
+                {
+                    string text = note.TagName == "" ? note.Text : instance.GetAttributeValue(note.TagName);
+                    block.Notes.Add(new NoteData { Text = text, X = instance.Data.X + note.X - p[0], Y = instance.Data.Y + note.Y - p[1], CharHeight = note.CharHeight, TypeFaceName = note.TypeFaceName });
+                }
+            }
+            selection.DeleteSelected();
+            SwSketchBlockDefinition definition = AddDefinition(block, "Block");
+            InsertSketchBlockInstance(definition, InsertionPoint, 1, 0);
+            return definition;
+        }
+    }
+}

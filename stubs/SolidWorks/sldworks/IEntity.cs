@@ -1,0 +1,8 @@
+// Stand-in for the SolidWorks API interface IEntity (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IEntity
+    {
+        bool Select2(bool Append, int Mark);
+    }
+}

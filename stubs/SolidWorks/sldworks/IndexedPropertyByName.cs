@@ -1,0 +1,18 @@
+// Stand-in for a COM property of the SolidWorks API that takes one text argument, such as
+// ModelDocExtension.CustomPropertyManager(configuration): C# reads it through the indexer.
+using System;
+
+namespace SolidWorks.Interop.sldworks
+{
+    public class IndexedPropertyByName<T>
+    {
+        private readonly Func<string, T> getter;
+
+        public IndexedPropertyByName(Func<string, T> getter)
+        {
+            this.getter = getter;
+        }
+
+        public T this[string name] => getter(name);
+    }
+}
