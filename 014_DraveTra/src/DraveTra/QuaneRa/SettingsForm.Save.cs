@@ -1,4 +1,4 @@
-using System.Globalization;
+using System.Linq;
 using System.Windows.Forms;
 using IniParser.Model;
 
@@ -31,32 +31,41 @@ namespace DraveTra.QuaneRa
             ini["Base"]["UseMainSymbolAsEmpty"] = this.verboseCheckBox.Checked ? "1" : "0";
             ini["Base"]["SymbolLayer"] = this.noteTextBox.Text;
             ini["Symbol"]["TypeFaceName"] = this.heightTextBox.Text;
-            ini["Symbol"]["CharHeight"] = StripPlaceholders(this.primaryFontSizeMm.Text).Replace(",", ".");
+            ini["Symbol"]["CharHeight"] = StripPlaceholders(this.primaryFontSizeMm.Text);
             ini["Symbol"]["SymbolCountPos"] = this.countTextBox.Text;
             ini["Chart"]["TypeFaceName"] = this.iniFileTextBox.Text;
-            ini["Chart"]["CharHeight"] = StripPlaceholders(this.pathTextBox.Text).Replace(",", ".");
-            SaveGrid(ini, "Max", lubricationGrid);
-            SaveGrid(ini, "Min", adhesionGrid);
-            SaveGrid(ini, "MaterialRemovalAllowance", coatingGrid);
-            SaveGrid(ini, "ProductionMethod", fourthGrid);
-            SaveGrid(ini, "RoughnessValue", colorGrid);
-            SaveGrid(ini, "OtherRoughnessValue", roughnessGrid);
-            SaveGrid(ini, "RoughnessSpacing", firstGrid);
+            ini["Chart"]["CharHeight"] = StripPlaceholders(this.pathTextBox.Text);
+            SaveGrid(ini, "MainSymbol_MaximumRoughness", lubricationGrid);
+            SaveGrid(ini, "MainSymbol_MinimumRoughness", adhesionGrid);
+            SaveGrid(ini, "MainSymbol_MaterialRemovalAllowance", coatingGrid);
+            SaveGrid(ini, "MainSymbol_ProductionMethod", fourthGrid);
+            SaveGrid(ini, "MainSymbol_SamplingLength", colorGrid);
+            SaveGrid(ini, "MainSymbol_OtherRoughnessValue", roughnessGrid);
+            SaveGrid(ini, "MainSymbol_RoughnessSpacing", firstGrid);
+            SaveGrid(ini, Constants.KantenAngaben, exclusionsGrid);
             options.savesettings();
             return true;
         }
 
         /// <summary>
-        /// A value grid: its rows (name, value) become the keys of the section.
+        /// A value grid: the value of its n-th row becomes the value of the section's n-th key
+        /// (LoadSettings shows them by position); rows past the section's keys add keys named
+        /// as the row.
         /// </summary>
         private void SaveGrid(IniData ini, string section, DataGridView grid)
         {
+            KeyData[] keys = ini[section].ToArray();
+            int index = 0;
             foreach (DataGridViewRow row in grid.Rows)
             {
-                if (!row.IsNewRow && row.Cells[0].Value != null && row.Cells[0].Value.ToString() != "")
+                if (row.IsNewRow || row.Cells[0].Value == null || row.Cells[0].Value.ToString() == "")
                 {
-                    ini[section][row.Cells[0].Value.ToString()] = row.Cells[1].Value == null ? "" : StripPlaceholders(row.Cells[1].Value.ToString()).Replace(",", ".");
+                    continue;
                 }
+                string value = row.Cells[1].Value == null ? "" : StripPlaceholders(row.Cells[1].Value.ToString());
+                string key = index < keys.Length ? keys[index].KeyName : row.Cells[0].Value.ToString();
+                ini[section][key] = value;
+                index++;
             }
         }
 

@@ -240,10 +240,10 @@ namespace DraveTra.QuaneRa
 
             if (m_SolidWorks != null)
             {
-                Marshal.ReleaseComObject(m_CmdMgr);
+                if (Marshal.IsComObject(m_CmdMgr)) Marshal.ReleaseComObject(m_CmdMgr);
                 m_CmdMgr = null;
 
-                Marshal.ReleaseComObject(m_SolidWorks);
+                if (Marshal.IsComObject(m_SolidWorks)) Marshal.ReleaseComObject(m_SolidWorks);
                 m_SolidWorks = null;
             }
 
