@@ -66,9 +66,25 @@ namespace QuaneRa.Tests
                     dialogAction(form);
                 else if (form.AcceptButton != null)
                     form.AcceptButton.PerformClick();
+                else if (OkButton(form) != null)
+                    OkButton(form).PerformClick();
                 else
                     form.Close();
             }
+        }
+
+        /// <summary>The dialog's button that closes it with OK.</summary>
+        public static Button OkButton(Control control)
+        {
+            foreach (Control child in control.Controls)
+            {
+                if (child is Button button && button.DialogResult == DialogResult.OK)
+                    return button;
+                Button inner = OkButton(child);
+                if (inner != null)
+                    return inner;
+            }
+            return null;
         }
 
         public SwDocument Open(DocumentData document)
@@ -90,7 +106,8 @@ namespace QuaneRa.Tests
             foreach (var (type, roughness) in symbols)
             {
                 var symbol = new SurfaceFinishSymbolData { Symbol = type, X = 0.1, Y = y += 0.02 };
-                symbol.Texts.Add(roughness);
+                // the maximum roughness (swSFSymbolMaximumRoughness)
+                symbol.Texts.AddRange(new[] { "", "", "", "", "", roughness });
                 view.SFSymbols.Add(symbol);
             }
             sheet.Views.Add(view);

@@ -30,7 +30,7 @@ namespace SolidWorks.Interop.Impl
                 return null;
             double[] point = document.LastSelectionPoint();
             var symbol = new SurfaceFinishSymbolData { Symbol = SymType, DirectionOfLay = LaySymbol, X = point[0], Y = point[1], Layer = document.Data.CurrentLayer };
-            symbol.Texts.AddRange(new[] { MaxRoughness, MinRoughness, MachAllowance, ProdMethod, SampleLen, OtherVals, RoughnessSpacing, "", "", "", "" }.Select(t => t ?? ""));
+            symbol.Texts.AddRange(new[] { "", MachAllowance, ProdMethod, SampleLen, OtherVals, MaxRoughness, MinRoughness, RoughnessSpacing, "", "", "" }.Select(t => t ?? ""));
             sheet.SFSymbols.Add(symbol);
             document.Dirty = true;
             return new SwSFSymbol(document, sheet, symbol);

@@ -3,15 +3,15 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swSurfaceFinishSymbolText_e
     {
-        swSFSymbolMaximumRoughness = 0,
-        swSFSymbolMinimumRoughness = 1,
-        swSFSymbolMaterialRemovalAllowance = 2,
-        swSFSymbolProductionMethod = 3,
-        swSFSymbolSamplingLength = 4,
-        swSFSymbolOtherRoughnessValue = 5,
-        swSFSymbolRoughnessSpacing = 6,
-        swSFSymbolRoughnessValue1 = 7,
-        swSFSymbolRoughnessValue2 = 8,
-        swSFSymbolRoughnessValue3 = 9,
+        swSFSymbolMaterialRemovalAllowance = 1,
+        swSFSymbolProductionMethod = 2,
+        swSFSymbolSamplingLength = 3,
+        swSFSymbolOtherRoughnessValue = 4,
+        swSFSymbolMaximumRoughness = 5,
+        swSFSymbolMinimumRoughness = 6,
+        swSFSymbolRoughnessSpacing = 7,
+        swSFSymbolRoughnessValue1 = 8,
+        swSFSymbolRoughnessValue2 = 9,
+        swSFSymbolRoughnessValue3 = 10,
     }
 }

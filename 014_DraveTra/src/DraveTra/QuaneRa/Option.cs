@@ -284,7 +284,7 @@ namespace DraveTra.QuaneRa
                     // Each qualifying section describes one placement format. If any Format.Init
                     // fails, the whole read returns false and the formats added so far stay in the
                     // list.
-                    if (config_section.Substring(0, 7) == "papersize")
+                    if (config_section.StartsWith("papersize"))
                     {
                         iPaperSize = GetIniInt(strSection, "sPaperSize", 12);
                         // Width and height are read only for user-defined paper. Standard sizes

@@ -1,0 +1,53 @@
+using System.Linq;
+using SolidWorks.Interop.Impl;
+using SolidWorks.Interop.Impl.Data;
+using Xunit;
+
+namespace QuaneRa.Tests
+{
+    /// <summary>
+    /// The add-in's jobs through its command callbacks on the stand-in application, unlicensed
+    /// (the licence server at 127.0.0.1 refuses). Surface-finish texts and names made from hidden
+    /// strings are their placeholders ("#" and the id).
+    /// </summary>
+    [Collection("registry")]
+    public class Jobs
+    {
+        private const int MachiningRequired = 1;
+
+        private static string Roughness(SurfaceFinishSymbolData symbol) => symbol.Texts[5];
+
+        [Fact]
+        public void CreateSymbolsWritesMainSymbolBracketsAndTheDistinctSymbolsSorted()
+        {
+            using (var host = new Host())
+            {
+                SwDocument document = host.Open(Host.Drawing((MachiningRequired, "6.3"), (MachiningRequired, "1.6"), (MachiningRequired, "6.3")));
+                host.Addin.CreateSymbols();
+                SheetData sheet = document.Data.Sheets[0];
+                // the main symbol of [MainSymbol1] at the A3 format's place, then the two others
+                var placed = sheet.SFSymbols.OrderBy(s => s.X).ToList();
+                Assert.Equal(new[] { "#2600", "#2601", "#2602" }, placed.Select(s => s.Name));
+                Assert.Equal(new[] { "3.2", "1.6", "6.3" }, placed.Select(Roughness));
+                Assert.All(placed, s => Assert.Equal(0.06, s.Y, 6));
+                Assert.InRange(placed[0].X, 0.32, 0.33);
+                // "(" and ")" (hidden strings) around the two symbols
+                Assert.Equal(new[] { "#15504", "#15510" }, sheet.Notes.OrderBy(n => n.X).Select(n => n.Text));
+                Assert.True(sheet.Notes.Min(n => n.X) < placed[1].X && sheet.Notes.Max(n => n.X) > placed[2].X);
+                Assert.Contains("Für Demozwecke wird temporär nur das erste Symbol bearbeitet.", host.App.Messages);
+            }
+        }
+
+        [Fact]
+        public void UnlicensedCreateTakesOnlyTheFirstTwoSymbols()
+        {
+            using (var host = new Host())
+            {
+                SwDocument document = host.Open(Host.Drawing((MachiningRequired, "6.3"), (MachiningRequired, "1.6"), (MachiningRequired, "0.8")));
+                host.Addin.CreateSymbols();
+                Assert.Equal(new[] { "3.2", "0.8", "1.6" }, document.Data.Sheets[0].SFSymbols.OrderBy(s => s.X).Select(Roughness));
+                Assert.Contains("#4534", host.Dialogs);
+            }
+        }
+    }
+}
