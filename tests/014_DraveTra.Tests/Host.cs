@@ -116,6 +116,25 @@ namespace QuaneRa.Tests
             return document;
         }
 
+        /// <summary>A Wst block placed on the drawing's sheet with one attribute set, its definition
+        /// read from the shipped block file.</summary>
+        public static void AddWstBlock(DocumentData drawing, string block, double x, double y, string tag, string value)
+        {
+            if (!drawing.BlockDefinitions.Any(b => b.Name == block))
+            {
+                string file = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Wst", block);
+                using (FileStream stream = File.OpenRead(file))
+                {
+                    var definition = (BlockData)new XmlSerializer(typeof(BlockData)).Deserialize(stream);
+                    definition.Name = block;
+                    drawing.BlockDefinitions.Add(definition);
+                }
+            }
+            var instance = new BlockInstanceData { Block = block, X = x, Y = y };
+            instance.Attributes.Add(new PropertyData { Name = tag, Value = value });
+            drawing.Sheets[0].BlockInstances.Add(instance);
+        }
+
         public void Dispose()
         {
             timer.Stop();

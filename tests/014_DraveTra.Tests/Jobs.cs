@@ -49,5 +49,50 @@ namespace QuaneRa.Tests
                 Assert.Contains("#4534", host.Dialogs);
             }
         }
+    
+        [Fact]
+        public void UpdateChangesNothingWhereItFindsNoCollectiveNoteOfItsOwn()
+        {
+            // It knows its own symbols by a name prefix and bracket characters that are hidden
+            // strings, so the placeholders never match and the note placed by Create is not found.
+            using (var host = new Host())
+            {
+                SwDocument document = host.Open(Host.Drawing((MachiningRequired, "6.3")));
+                host.Addin.Update();
+                Assert.Empty(document.Data.Sheets[0].SFSymbols);
+                Assert.DoesNotContain("Symbol nicht gefunden.", host.App.Messages);
+            }
+        }
+
+        [Fact]
+        public void RemoveAsksFirstAndKeepsTheDrawingsSymbols()
+        {
+            using (var host = new Host())
+            {
+                SwDocument document = host.Open(Host.Drawing((MachiningRequired, "6.3"), (MachiningRequired, "1.6")));
+                host.Addin.Remove();
+                Assert.Contains("Funktion entfernt die SolidWorks Symbole komplett. Wollen Sie fortsetzen?", host.App.Messages);
+                Assert.Equal(2, document.Data.Sheets[0].Views[0].SFSymbols.Count);
+            }
+        }
+
+        [Fact]
+        public void RefreshCopiesTheSheetsWstBlocksIntoOneBlockNamedAfterTheSheet()
+        {
+            using (var host = new Host())
+            {
+                DocumentData drawing = Host.Drawing();
+                Host.AddWstBlock(drawing, "#18942#19042", 0.05, 0.1, "#19060", "1x#159226.3");
+                Host.AddWstBlock(drawing, "#18942#19042", 0.15, 0.1, "#19090", "2x#159221.6");
+                SwDocument document = host.Open(drawing);
+                host.Addin.RefreshWKSammelangabe();
+                BlockData collective = document.Data.BlockDefinitions.Single(b => b.Name == "Sheet1BEZUGSGES");
+                Assert.Equal(new[] { "1x#159226.3", "2x#159221.6" }, collective.Notes.Where(n => n.Text != "").Select(n => n.Text));
+                BlockInstanceData placed = document.Data.Sheets[0].BlockInstances.Single(b => b.Block == "Sheet1BEZUGSGES");
+                Assert.Equal(0.233, placed.X, 6);
+                Assert.Equal(0.09, placed.Y, 6);
+                Assert.Equal(2, document.Data.Sheets[0].BlockInstances.Count(b => b.Block == "#18942#19042"));
+            }
+        }
     }
 }
