@@ -25,9 +25,8 @@ namespace DraveTra.QuaneRa
             string datapath = "";
 
             string ppath = "";
-            // The text box shows the library data path for "25", which can differ from the
-            // DataPath option that is actually used to locate the INI file below.
-            addin.SFCore.GetDraveTraLibrary.GetDataPath("25", ref ppath);
+            // The text box shows the library data path of the add-in, where the INI file is.
+            addin.SFCore.GetDraveTraLibrary.GetDataPath("QuaneRa", ref ppath);
 
             this.dataPathTextBox.Text = ppath;
 

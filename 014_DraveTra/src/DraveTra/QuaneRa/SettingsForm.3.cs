@@ -27,7 +27,7 @@ namespace DraveTra.QuaneRa
 					{
 						_ = fileSystemInfo.FullName;
 						string name = fileSystemInfo.Name;
-						if (fileSystemInfo.Extension.ToLower() == "ini")
+						if (fileSystemInfo.Extension.ToLower() == ".ini")
 						{
 							int index = iniFileCombo.Items.Add(name);
 							// This is a substring test against the stored INI path, so a file name

@@ -867,11 +867,11 @@ namespace DraveTra.QuaneRa
       componentResourceManager.ApplyResources(saveButton, "Wa274s7KCL");
       saveButton.Name = "Wa274s7KCL";
       saveButton.UseVisualStyleBackColor = true;
-      saveButton.Click += new EventHandler(OnCloseClicked);
+      saveButton.Click += new EventHandler(ReloadOptions);
       componentResourceManager.ApplyResources(cancelButton, "CL87fWC82D");
       cancelButton.Name = "CL87fWC82D";
       cancelButton.UseVisualStyleBackColor = true;
-      cancelButton.Click += new EventHandler(ReloadOptions);
+      cancelButton.Click += new EventHandler(OnCloseClicked);
       componentResourceManager.ApplyResources(statusLabel, "BaU7U52stA");
       statusLabel.BackColor = Color.WhiteSmoke;
       statusLabel.FlatStyle = FlatStyle.System;

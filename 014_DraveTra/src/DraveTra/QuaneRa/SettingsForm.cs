@@ -200,7 +200,7 @@ namespace DraveTra.QuaneRa
                 // Because of short-circuiting, SetDataPath is called only for a folder that
                 // exists. The options, the text box and the ini list change only when the library
                 // accepts the path. If it rejects the path, nothing on the form changes.
-                if (Directory.Exists(selectedPath) && this.addin.SFCore.GetDraveTraLibrary.SetDataPath("SURFFINISH", selectedPath))
+                if (Directory.Exists(selectedPath) && this.addin.SFCore.GetDraveTraLibrary.SetDataPath("QuaneRa", selectedPath))
                 {
                     this.addin.GetOptions().DataPath = selectedPath;
                     this.dataPathTextBox.Text = selectedPath;
@@ -218,11 +218,11 @@ namespace DraveTra.QuaneRa
         {
             if (this.SaveSettings())
             {
-                MessageBox.Show("Warning: Data path must be the same as SolidWorks Search File Locations in order to find file:\n", "PW Surface Finish", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                MessageBox.Show("Settings Saved!", "PW Surface Finish", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
             }
             else
             {
-                MessageBox.Show("Settings Saved!", "PW Surface Finish", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                MessageBox.Show("Warning: Data path must be the same as SolidWorks Search File Locations in order to find file:\n", "PW Surface Finish", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 return;
             }
             // This is reached only when SaveSettings() returns true. The ini file is resolved as

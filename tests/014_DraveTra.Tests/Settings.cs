@@ -1,0 +1,74 @@
+using System.IO;
+using System.Reflection;
+using System.Windows.Forms;
+using DraveTra.QuaneRa;
+using Xunit;
+
+namespace QuaneRa.Tests
+{
+    /// <summary>
+    /// The settings dialog (job 3) through its own buttons.
+    /// </summary>
+    [Collection("registry")]
+    public class Settings
+    {
+        private static T Field<T>(Form form, string name) => (T)form.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
+
+        [Fact]
+        public void SaveWritesTheDialogsValuesBackToTheIni()
+        {
+            using (var host = new Host())
+            {
+                host.Open(Host.Drawing());
+                bool changed = false;
+                host.OnDialog(form =>
+                {
+                    if (form is SettingsForm && !changed)
+                    {
+                        changed = true;
+                        Assert.Equal(host.Folder, Field<TextBox>(form, "dataPathTextBox").Text);
+                        Assert.Equal("QuaneRa.ini", Field<ComboBox>(form, "iniFileCombo").Text);
+                        Field<CheckBox>(form, "showPreviewCheckBox").Checked = true;
+                        Field<TextBox>(form, "countTextBox").Text = "7";
+                        // after this tick, so that the message box it shows is answered too
+                        form.BeginInvoke(new System.Action(() =>
+                        {
+                            Field<Button>(form, "saveButton").PerformClick();
+                            form.Close();
+                        }));
+                    }
+                    else if (!(form is SettingsForm))
+                        form.Close();
+                });
+                host.Addin.Settings();
+                string ini = File.ReadAllText(host.IniFile);
+                Assert.Contains("RegenUpdate=1", ini);
+                Assert.Contains("SymbolCountPos=7", ini);
+                Assert.Contains("PW Surface Finish", host.Dialogs);
+                Assert.True(host.Addin.GetOptions().RegenUpdate);
+            }
+        }
+
+        [Fact]
+        public void CancelLeavesTheIniAsItWas()
+        {
+            using (var host = new Host())
+            {
+                host.Open(Host.Drawing());
+                string before = File.ReadAllText(host.IniFile);
+                host.OnDialog(form =>
+                {
+                    if (form is SettingsForm)
+                    {
+                        Field<CheckBox>(form, "showPreviewCheckBox").Checked = true;
+                        Field<Button>(form, "cancelButton").PerformClick();
+                    }
+                    else
+                        form.Close();
+                });
+                host.Addin.Settings();
+                Assert.Equal(before, File.ReadAllText(host.IniFile));
+            }
+        }
+    }
+}
