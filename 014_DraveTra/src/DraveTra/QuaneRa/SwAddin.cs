@@ -660,7 +660,11 @@ namespace DraveTra.QuaneRa
             // The form is modeless and owned by the host's main window, so it stays above the host
             // and closes with it.
             WindowHandle iwin = new WindowHandle(new IntPtr(swframe.GetHWndx64()));
-            wf.Show(iwin);
+            // Mono can make a form the owner only when it is a window of this process.
+            if (Control.FromHandle(iwin.Handle) != null)
+                wf.Show(iwin);
+            else
+                wf.Show();
         }
 
         public int EnableWST()

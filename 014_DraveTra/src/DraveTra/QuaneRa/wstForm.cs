@@ -852,9 +852,21 @@ namespace DraveTra.QuaneRa {
             using (System.Drawing.Graphics graphics = System.Drawing.Graphics.FromHwnd(IntPtr.Zero)) {
                 IntPtr desktop = graphics.GetHdc();
 
-                int LogicalScreenHeight = GetDeviceCaps(desktop, (int)DeviceCap.VERTRES);
-                int PhysicalScreenHeight = GetDeviceCaps(desktop, (int)DeviceCap.DESKTOPVERTRES);
-                int LogicalPixelsY = GetDeviceCaps(desktop, (int)DeviceCap.LOGPIXELSY); // This is nessesary for the DPI setting
+                int LogicalScreenHeight, PhysicalScreenHeight, LogicalPixelsY;
+                try {
+                    LogicalScreenHeight = GetDeviceCaps(desktop, (int)DeviceCap.VERTRES);
+                    PhysicalScreenHeight = GetDeviceCaps(desktop, (int)DeviceCap.DESKTOPVERTRES);
+                    LogicalPixelsY = GetDeviceCaps(desktop, (int)DeviceCap.LOGPIXELSY); // This is nessesary for the DPI setting
+                }
+                catch (Exception ex) when (ex is DllNotFoundException || ex is EntryPointNotFoundException) {
+                    // GetDeviceCaps of gdi32 is there on Windows only; without it the default
+                    // scaling stays.
+                    return result;
+                }
+                finally {
+                    // Mono does not give the device context back when the Graphics is disposed.
+                    graphics.ReleaseHdc(desktop);
+                }
                 // The ratio of physical to logical height is above 1 when the process is not
                 // DPI-aware and Windows virtualises the screen, e.g. 2160 / 1440 = 1.5.
                 float ScreenScalingFactor = (float)PhysicalScreenHeight / (float)LogicalScreenHeight;

@@ -799,6 +799,17 @@ namespace DraveTra.QuaneRa.Kernel
 
         public void RemoveWstSymbols(IModelDoc2 oModelDoc)
         {
+            // The Wst copy is the block that RefreshWKSammelangabe builds from the sheet's Wst
+            // symbols; its feature carries the sheet's name in place of "ALL_".
+            DrawingDoc drawingDoc = (DrawingDoc)oModelDoc;
+            string sSheet = ((Sheet)drawingDoc.GetCurrentSheet()).GetName();
+            string realAnnotationName = @"ALL_BEZUGSGES".Replace(@"ALL_", sSheet);
+            Feature feature = drawingDoc.FeatureByName(realAnnotationName);
+            if (feature != null)
+            {
+                feature.Select2(false, -1);
+                oModelDoc.EditDelete();
+            }
         }
 
         private void removeSheetSymbols(IModelDoc2 pModelDoc)
