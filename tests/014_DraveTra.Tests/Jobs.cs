@@ -94,5 +94,21 @@ namespace QuaneRa.Tests
                 Assert.Equal(2, document.Data.Sheets[0].BlockInstances.Count(b => b.Block == "#18942#19042"));
             }
         }
+    
+        [Fact]
+        public void RebuildRunsUpdateOnlyWhenRegenUpdateIsSet()
+        {
+            using (var host = new Host())
+            {
+                SwDocument document = host.Open(Host.Drawing((MachiningRequired, "6.3")));
+                document.EditRebuild3();
+                Assert.DoesNotContain(host.App.Messages, m => m.StartsWith("Für Demozwecke"));
+                System.IO.File.WriteAllText(host.IniFile, System.IO.File.ReadAllText(host.IniFile).Replace("RegenUpdate=0", "RegenUpdate=1"));
+                host.Addin.GetOptions().Reload(host.IniFile, null);
+                document.EditRebuild3();
+                // Update has run: unlicensed, it says so before it looks for its note
+                Assert.Single(host.App.Messages, m => m.StartsWith("Für Demozwecke"));
+            }
+        }
     }
 }

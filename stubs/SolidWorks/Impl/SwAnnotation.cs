@@ -57,6 +57,9 @@ namespace SolidWorks.Interop.Impl
             return position;
         }
 
+        /// <summary>The note's text; for a surface-finish symbol its texts one after another.</summary>
+        public string GetText() => Owner is NoteData note ? note.Text : Owner is SurfaceFinishSymbolData symbol ? string.Join(" ", symbol.Texts.Where(t => t != "")) : "";
+
         public object GetTextFormat(int Index)
         {
             if (Owner is NoteData note)

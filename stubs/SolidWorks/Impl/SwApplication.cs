@@ -141,9 +141,9 @@ namespace SolidWorks.Interop.Impl
                     Errors = 2; // swFileNotFoundError
                     return null;
                 }
-                DocumentLoadNotify2?.Invoke(Path.GetFileName(FileName), FileName);
                 document = SwDocument.Load(this, Path.GetFullPath(FileName));
                 Documents.Add(document);
+                DocumentLoadNotify2?.Invoke(Path.GetFileName(FileName), FileName);
             }
             Errors = 0;
             activeDocument = document;
