@@ -313,11 +313,9 @@ namespace DraveTra.QuaneRa
 
             foreach (int doctype in docTypes)
             {
-                // This looks up the tab by "PTSFAV", while the tab is created below under "PT
-                // SurfaceFinish", so this cleanup only finds a tab stored under the other name.
-                // When one is found, the group is also removed before CreateCommandGroup2
-                // recreates it with the same ID.
-                CommandTab cmdTab = m_CmdMgr.GetCommandTab((int)doctype, "PTSFAV");
+                // A tab left from an earlier start is removed, and with it the group, before
+                // CreateCommandGroup2 recreates it with the same ID.
+                CommandTab cmdTab = m_CmdMgr.GetCommandTab((int)doctype, "PT SurfaceFinish");
 
                 if (cmdTab != null)
                 {
