@@ -124,11 +124,27 @@ namespace SwHost
                     Console.WriteLine("dialog " + form.Text + " answered with OK");
                     if (form.AcceptButton != null)
                         form.AcceptButton.PerformClick();
+                    else if (OkButton(form) != null)
+                        OkButton(form).PerformClick();
                     else
                         form.Close();
                 }
             };
             timer.Start();
+        }
+
+        /// <summary>A button of the dialog that closes it with OK, where it names none as its accept button.</summary>
+        private static Button OkButton(Control control)
+        {
+            foreach (Control child in control.Controls)
+            {
+                if (child is Button button && button.DialogResult == DialogResult.OK)
+                    return button;
+                Button inner = OkButton(child);
+                if (inner != null)
+                    return inner;
+            }
+            return null;
         }
 
         private static void PrintDocument(SwDocument document)
