@@ -70,5 +70,43 @@ namespace QuaneRa.Tests
                 Assert.Equal(before, File.ReadAllText(host.IniFile));
             }
         }
+    
+        [Fact]
+        public void TheMainSymbolEditedFromTheSettingsIsSavedToTheIni()
+        {
+            using (var host = new Host())
+            {
+                host.Open(Host.Drawing());
+                bool settingsOpen = false, mainSymbolOpen = false;
+                host.OnDialog(form =>
+                {
+                    if (form is SettingsForm && !settingsOpen)
+                    {
+                        settingsOpen = true;
+                        form.BeginInvoke(new System.Action(() =>
+                        {
+                            // the button cannot be selected on the unlaid-out form (no PerformClick), so its handler
+                            typeof(SettingsForm).GetMethod("OnEditMainSymbolClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { null, System.EventArgs.Empty });
+                            Field<Button>(form, "saveButton").PerformClick();
+                            form.Close();
+                        }));
+                    }
+                    else if (form is MainSign && !mainSymbolOpen)
+                    {
+                        mainSymbolOpen = true;
+                        form.BeginInvoke(new System.Action(() =>
+                        {
+                            Field<ComboBox>(form, "comboMaximumRoughness").Text = "0.8";
+                            Host.OkButton(form).PerformClick();
+                        }));
+                    }
+                    else if (!(form is SettingsForm) && !(form is MainSign))
+                        form.Close();
+                });
+                host.Addin.Settings();
+                Assert.True(mainSymbolOpen);
+                Assert.Contains("MainSymbol_MaximumRoughness=0.8", File.ReadAllText(host.IniFile));
+            }
+        }
     }
 }

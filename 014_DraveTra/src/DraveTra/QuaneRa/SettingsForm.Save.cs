@@ -1,3 +1,4 @@
+using System.Globalization;
 using System.Linq;
 using System.Windows.Forms;
 using IniParser.Model;
@@ -43,6 +44,7 @@ namespace DraveTra.QuaneRa
             SaveGrid(ini, "MainSymbol_OtherRoughnessValue", roughnessGrid);
             SaveGrid(ini, "MainSymbol_RoughnessSpacing", firstGrid);
             SaveGrid(ini, Constants.KantenAngaben, exclusionsGrid);
+            SaveMainSymbol(ini, options.GetMainSymbolOption);
             options.savesettings();
             return true;
         }
@@ -66,6 +68,29 @@ namespace DraveTra.QuaneRa
                 string key = index < keys.Length ? keys[index].KeyName : row.Cells[0].Value.ToString();
                 ini[section][key] = value;
                 index++;
+            }
+        }
+
+        /// <summary>
+        /// The main symbol (as edited with the main-symbol dialog) under the keys readsettings
+        /// reads it from.
+        /// </summary>
+        private void SaveMainSymbol(IniData ini, OptionMainSymbol mainSymbol)
+        {
+            for (int i = 0; i < OptionMainSymbol.NUMBER_MAINSYMBOL_DEF; i++)
+            {
+                KeyDataCollection section = ini["MainSymbol" + (i + 1)];
+                section["MainSymbol_Type"] = mainSymbol.MainSymbol_Type[i].ToString();
+                section["MainSymbol_DirectionOfLay"] = mainSymbol.MainSymbol_DirectionOfLay[i].ToString();
+                section["MainSymbol_MaximumRoughness"] = mainSymbol.MainSymbol_MaximumRoughness[i];
+                section["MainSymbol_MinimumRoughness"] = mainSymbol.MainSymbol_MinimumRoughness[i];
+                section["MainSymbol_MaterialRemovalAllowance"] = mainSymbol.MainSymbol_MaterialRemovalAllowance[i];
+                section["MainSymbol_ProductionMethod"] = mainSymbol.MainSymbol_ProductionMethod[i];
+                section["MainSymbol_SamplingLength"] = mainSymbol.MainSymbol_SamplingLength[i];
+                section["MainSymbol_OtherRoughnessValue"] = mainSymbol.MainSymbol_OtherRoughnessValue[i];
+                section["MainSymbol_RoughnessSpacing"] = mainSymbol.MainSymbol_RoughnessSpacing[i];
+                section["MainSymbol_ProfileDirection"] = mainSymbol.MainSymbol_ProfileDirection[i].ToString();
+                section["MainSymbol_ProfileAngle"] = mainSymbol.MainSymbol_ProfileAngle[i].ToString(CultureInfo.InvariantCulture);
             }
         }
 
