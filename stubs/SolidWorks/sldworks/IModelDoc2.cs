@@ -3,9 +3,12 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IModelDoc2
     {
+        object ActiveView { get; }
         void ClearSelection2(bool All);
         ConfigurationManager ConfigurationManager { get; }
+        bool CreateGroup();
         bool DeleteSelection(bool Confirm);
+        void EditDelete();
         bool EditRebuild3();
         ModelDocExtension Extension { get; }
         dynamic FirstFeature();
@@ -15,16 +18,23 @@ namespace SolidWorks.Interop.sldworks
         dynamic GetConfigurationByName(string Name);
         dynamic GetConfigurationNames();
         string GetCustomInfoValue(string Configuration, string FieldName);
+        object GetFirstModelView();
+        object GetLayerManager();
         object GetNext();
         string GetPathName();
         string GetTitle();
         int GetType();
         int GetUserPreferenceIntegerValue(int UserPreferenceValue);
+        object GetUserPreferenceTextFormat(int UserPreferenceValue);
+        bool GetUserPreferenceToggle(int UserPreferenceValue);
+        void GraphicsRedraw2();
+        object InsertNote(string Text);
         bool IsOpenedViewOnly();
         bool Save3(int Options, ref int Errors, ref int Warnings);
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
         object SelectionManager { get; }
         void SetSaveFlag();
         IndexedProperty<string> SummaryInfo { get; }
+        SketchManager SketchManager { get; }
     }
 }

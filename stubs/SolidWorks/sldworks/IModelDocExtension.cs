@@ -6,5 +6,8 @@ namespace SolidWorks.Interop.sldworks
         NamedProperty<CustomPropertyManager> CustomPropertyManager { get; }
         bool DeleteSelection2(int Options);
         CustomPropertyManager get_CustomPropertyManager(string ConfigName);
+        int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption);
+        SFSymbol InsertSurfaceFinishSymbol3(int SymType, int LeaderType, double LocX, double LocY, double LocZ, int LaySymbol, int ArrowType, string MachAllowance, string OtherVals, string ProdMethod, string SampleLen, string MaxRoughness, string MinRoughness, string RoughnessSpacing);
+        bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, object Callout, int SelectOption);
     }
 }

@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface ISelectionMgr
     {
         object GetSelectedObject6(int Index, int Mark);
+        int GetSelectedObjectCount();
         int GetSelectedObjectCount2(int Mark);
         dynamic GetSelectedObjectsComponent2(int Index);
         Component2 GetSelectedObjectsComponent4(int Index, int Mark);
