@@ -38,7 +38,9 @@ namespace QuaneRa.Tests
             Directory.CreateDirectory(BlockFolder);
             foreach (string block in Directory.GetFiles(Path.Combine(shipped, "Wst")))
                 File.Copy(block, Path.Combine(BlockFolder, Path.GetFileName(block)));
-            Registry.SetValue(@"HKEY_CURRENT_USER\Software\PWNetzlizenz\misc", "serverip", "127.0.0.1");
+            // The licence server on this machine (it refuses); a port set by a test running beside is kept.
+            if (!Convert.ToString(Registry.GetValue(@"HKEY_CURRENT_USER\Software\PWNetzlizenz\misc", "serverip", "")).StartsWith("127.0.0.1"))
+                Registry.SetValue(@"HKEY_CURRENT_USER\Software\PWNetzlizenz\misc", "serverip", "127.0.0.1");
             Registry.SetValue(@"HKEY_CURRENT_USER\Software\DraveTra", "iniFile", "QuaneRa.ini");
             Registry.SetValue(DataPaths, "QuaneRa", Folder);
             Registry.SetValue(DataPaths, "#7058", BlockFolder);
