@@ -24,7 +24,7 @@ Partial Public Class cOptions
             ' Each value has its own Try so a failing option or write still lets the remaining
             ' values be written; failures are not reported to the caller.
             Try '.eDrawingExportDefaultUseSettings
-                If options.useSWsettings() = True Then value = 1 Else value = 0
+                If options.useSWsettings = True Then value = 1 Else value = 0
                 ks.SetValue(s_reg_eDrawingExportDefaultUseSettings, value, Microsoft.Win32.RegistryValueKind.DWord)
             Catch
             End Try
@@ -94,7 +94,7 @@ Partial Public Class cOptions
 
 
             Try
-                If options.all_sheets() Then value = 1 Else value = 0
+                If options.all_sheets Then value = 1 Else value = 0
                 ks.SetValue(s_reg_drw_all_sheets, value, Microsoft.Win32.RegistryValueKind.DWord)
             Catch
             End Try

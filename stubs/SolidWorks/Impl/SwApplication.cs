@@ -45,6 +45,15 @@ namespace SolidWorks.Interop.Impl
 
         public List<SwPropertyManagerPage> Pages { get; } = new List<SwPropertyManagerPage>();
 
+        /// <summary>Whether the user controls the application (it was not started by a program).</summary>
+        public bool UserControl { get; set; } = true;
+
+        /// <summary>The user's double preferences (swUserPreferenceDoubleValue_e); a preference not set reads 0.</summary>
+        public Dictionary<int, double> UserPreferenceDoubles { get; } = new Dictionary<int, double>();
+
+        /// <summary>The user's string-list preferences (swUserPreferenceStringListValue_e).</summary>
+        public Dictionary<int, string> UserPreferenceStringLists { get; } = new Dictionary<int, string>();
+
         /// <summary>System options (swUserPreferenceStringValue_e): 46 decimal separator.</summary>
         public Dictionary<int, string> UserPreferenceStrings { get; } = new Dictionary<int, string> { [46] = "." };
 
@@ -53,6 +62,20 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>Major release counted from 1992 (31 = 2023), as RevisionNumber reports it.</summary>
         public string Revision { get; set; } = "31.1.0";
+
+        public object ActivateDoc2(string Name, bool Silent, ref int Errors) => ActivateDoc3(Name, false, 0, ref Errors);
+
+        /// <summary>Makes the open document of that path or file name the active one; null when it is not open.</summary>
+        public object ActivateDoc3(string Name, bool UseUserPreferences, int Option, ref int Errors)
+        {
+            SwDocument document = Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), Name, StringComparison.OrdinalIgnoreCase) || string.Equals(d.GetTitle(), Name, StringComparison.OrdinalIgnoreCase));
+            Errors = document == null ? 1 : 0;
+            if (document == null)
+                return null;
+            activeDocument = document;
+            ActiveDocChangeNotify?.Invoke();
+            return document;
+        }
 
         public bool AddMenuItem3(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName)
         {
@@ -85,6 +108,8 @@ namespace SolidWorks.Interop.Impl
             return page;
         }
 
+        public EnumDocuments2 EnumDocuments2() => new SwEnumDocuments(Documents.ToList());
+
         public object Frame() => new SwFrame();
 
         public ICommandManager GetCommandManager(int Cookie)
@@ -93,6 +118,8 @@ namespace SolidWorks.Interop.Impl
                 commandManagers[Cookie] = manager = new SwCommandManager();
             return manager;
         }
+
+        public object GetExportFileData(int FileType) => new SwExportPdfData();
 
         public object GetFirstDocument() => Documents.FirstOrDefault();
 
@@ -113,7 +140,11 @@ namespace SolidWorks.Interop.Impl
             return "";
         }
 
+        public double GetUserPreferenceDoubleValue(int UserPreferenceValue) => UserPreferenceDoubles.TryGetValue(UserPreferenceValue, out double value) ? value : 0;
+
         public int GetUserPreferenceIntegerValue(int UserPreference) => UserPreferenceIntegers.TryGetValue(UserPreference, out int value) ? value : 0;
+
+        public string GetUserPreferenceStringListValue(int UserPreference) => UserPreferenceStringLists.TryGetValue(UserPreference, out string value) ? value : "";
 
         public string GetUserPreferenceStringValue(int UserPreference) => UserPreferenceStrings.TryGetValue(UserPreference, out string value) ? value : "";
 
@@ -154,6 +185,22 @@ namespace SolidWorks.Interop.Impl
         }
 
         public string RevisionNumber() => Revision;
+
+        public bool SetUserPreferenceDoubleValue(int UserPreferenceValue, double Value)
+        {
+            UserPreferenceDoubles[UserPreferenceValue] = Value;
+            return true;
+        }
+
+        public bool SetUserPreferenceIntegerValue(int UserPreferenceValue, int Value)
+        {
+            UserPreferenceIntegers[UserPreferenceValue] = Value;
+            return true;
+        }
+
+        public void SetUserPreferenceStringListValue(int UserPreference, string Value) => UserPreferenceStringLists[UserPreference] = Value;
+
+        public void SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag) => UserPreferenceToggles[UserPreferenceValue] = OnFlag;
 
         /// <summary>The user's integer preferences (swUserPreferenceIntegerValue_e) as set in
         /// the options; a preference not set reads 0.</summary>

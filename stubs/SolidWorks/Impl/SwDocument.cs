@@ -15,11 +15,14 @@ namespace SolidWorks.Interop.Impl
     public class SwDocument : ModelDoc2, PartDoc, DrawingDoc, AssemblyDoc
     {
         private static readonly XmlSerializer Serializer = new XmlSerializer(typeof(DocumentData));
+        private DAssemblyDocEvents_ComponentStateChangeNotify2EventHandler assemblyComponentStateChange;
         private DAssemblyDocEvents_DestroyNotifyEventHandler assemblyDestroy;
+        private DAssemblyDocEvents_FileSavePostNotifyEventHandler assemblyFileSavePost;
         private DAssemblyDocEvents_NewSelectionNotifyEventHandler assemblyNewSelection;
         private DDrawingDocEvents_DestroyNotifyEventHandler drawingDestroy;
         private DDrawingDocEvents_NewSelectionNotifyEventHandler drawingNewSelection;
         private DPartDocEvents_DestroyNotifyEventHandler partDestroy;
+        private DPartDocEvents_FileSavePostNotifyEventHandler partFileSavePost;
         private DPartDocEvents_NewSelectionNotifyEventHandler partNewSelection;
         private readonly SwSelectionMgr selectionManager;
 
@@ -31,11 +34,14 @@ namespace SolidWorks.Interop.Impl
             selectionManager = new SwSelectionMgr(this);
         }
 
+        event DAssemblyDocEvents_ComponentStateChangeNotify2EventHandler DAssemblyDocEvents_Event.ComponentStateChangeNotify2 { add { assemblyComponentStateChange += value; } remove { assemblyComponentStateChange -= value; } }
         event DAssemblyDocEvents_DestroyNotifyEventHandler DAssemblyDocEvents_Event.DestroyNotify { add { assemblyDestroy += value; } remove { assemblyDestroy -= value; } }
+        event DAssemblyDocEvents_FileSavePostNotifyEventHandler DAssemblyDocEvents_Event.FileSavePostNotify { add { assemblyFileSavePost += value; } remove { assemblyFileSavePost -= value; } }
         event DAssemblyDocEvents_NewSelectionNotifyEventHandler DAssemblyDocEvents_Event.NewSelectionNotify { add { assemblyNewSelection += value; } remove { assemblyNewSelection -= value; } }
         event DDrawingDocEvents_DestroyNotifyEventHandler DDrawingDocEvents_Event.DestroyNotify { add { drawingDestroy += value; } remove { drawingDestroy -= value; } }
         event DDrawingDocEvents_NewSelectionNotifyEventHandler DDrawingDocEvents_Event.NewSelectionNotify { add { drawingNewSelection += value; } remove { drawingNewSelection -= value; } }
         event DPartDocEvents_DestroyNotifyEventHandler DPartDocEvents_Event.DestroyNotify { add { partDestroy += value; } remove { partDestroy -= value; } }
+        event DPartDocEvents_FileSavePostNotifyEventHandler DPartDocEvents_Event.FileSavePostNotify { add { partFileSavePost += value; } remove { partFileSavePost -= value; } }
         event DPartDocEvents_NewSelectionNotifyEventHandler DPartDocEvents_Event.NewSelectionNotify { add { partNewSelection += value; } remove { partNewSelection -= value; } }
 
         public SwApplication Application { get; }
@@ -47,9 +53,19 @@ namespace SolidWorks.Interop.Impl
 
         public ModelDocExtension Extension => new SwModelDocExtension(this);
 
+        public int FeatureManagerWidth { get; set; } = 200;
+
+        /// <summary>Views saved under a name (NameView), as the user's named views.</summary>
+        public HashSet<string> NamedViews { get; } = new HashSet<string>();
+
         public string PathName { get; private set; }
 
         public object SelectionManager => selectionManager;
+
+        /// <summary>The named view last shown (ShowNamedView2).</summary>
+        public string ShownView { get; private set; }
+
+        public bool Visible { get; set; } = true;
 
         public bool ActivateSheet(string Name)
         {
@@ -64,9 +80,20 @@ namespace SolidWorks.Interop.Impl
 
         public void ClearSelection2(bool All) => selectionManager.Clear();
 
+        public bool DeleteNamedView(string ViewName) => NamedViews.Remove(ViewName);
+
         public bool DeleteSelection(bool Confirm) => selectionManager.DeleteSelected();
 
         public bool EditRebuild3() => true;
+
+        /// <summary>Exports a part's views or flat pattern to DXF/DWG: a small text file naming the
+        /// format, the source, the configuration and the views.</summary>
+        public bool ExportToDWG2(string FilePath, string ModelName, int Action, bool ExportToSingleFile, object Alignment, bool IsXDirFlipped, bool IsYDirFlipped, int SheetMetalOptions, object Views)
+        {
+            string views = Action == 1 ? "flat pattern " + SheetMetalOptions : string.Join(", ", (Views as string[]) ?? new string[0]);
+            int errors = 0;
+            return WriteExport(FilePath, "views: " + views, ref errors);
+        }
 
         public bool ForceRebuild3(bool TopOnly) => true;
 
@@ -75,6 +102,15 @@ namespace SolidWorks.Interop.Impl
             ConfigurationData configuration = Data.Configurations.FirstOrDefault(c => c.Name == Data.ActiveConfiguration) ?? Data.Configurations.FirstOrDefault();
             return configuration == null ? null : new SwConfiguration(this, configuration);
         }
+
+        /// <summary>The stand-in keeps no sheet-metal features: every part is unbent (swSMBendStateNone).</summary>
+        public int GetBendState() => 0;
+
+        public int GetComponentCount(bool TopLevelOnly) => Data.Components.Count;
+
+        public object GetComponents(bool TopLevelOnly) => Data.Components.Select(c => (object)new SwComponent(this, c)).ToArray();
+
+        public object GetConfigurationNames() => Data.Configurations.Select(c => c.Name).ToArray();
 
         public object GetCurrentSheet() => CurrentSheet == null ? null : new SwSheet(this, CurrentSheet);
 
@@ -85,6 +121,8 @@ namespace SolidWorks.Interop.Impl
             List<PropertyData> properties = string.IsNullOrEmpty(Configuration) ? Data.Properties : Data.Configurations.FirstOrDefault(c => c.Name == Configuration)?.Properties;
             return properties?.FirstOrDefault(p => string.Equals(p.Name, FieldName, StringComparison.OrdinalIgnoreCase))?.Value ?? "";
         }
+
+        public int GetFeatureManagerWidth() => FeatureManagerWidth;
 
         public object GetFirstView() => CurrentSheet == null ? null : new SwView(this, CurrentSheet, CurrentSheet);
 
@@ -140,6 +178,8 @@ namespace SolidWorks.Interop.Impl
                 return new SwDocument(application, path, (DocumentData)Serializer.Deserialize(reader));
         }
 
+        public void NameView(string VName) => NamedViews.Add(VName);
+
         internal int RaiseDestroy()
         {
             partDestroy?.Invoke();
@@ -159,6 +199,8 @@ namespace SolidWorks.Interop.Impl
             Errors = 0;
             Warnings = 0;
             SaveTo(PathName);
+            partFileSavePost?.Invoke(1, PathName);
+            assemblyFileSavePost?.Invoke(1, PathName);
             return true;
         }
 
@@ -171,7 +213,20 @@ namespace SolidWorks.Interop.Impl
 
         public bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z) => false;
 
+        public int SetFeatureManagerWidth(int Width)
+        {
+            int old = FeatureManagerWidth;
+            FeatureManagerWidth = Width;
+            return old;
+        }
+
         public void SetSaveFlag() => Dirty = true;
+
+        public Sheet Sheet(string Name)
+        {
+            SheetData sheet = Data.Sheets.FirstOrDefault(s => s.Name == Name);
+            return sheet == null ? null : new SwSheet(this, sheet);
+        }
 
         public void SheetNext() => StepSheet(1);
 
@@ -182,6 +237,38 @@ namespace SolidWorks.Interop.Impl
             int index = Data.Sheets.IndexOf(CurrentSheet) + step;
             if (index >= 0 && index < Data.Sheets.Count)
                 Data.ActiveSheet = Data.Sheets[index].Name;
+        }
+
+        public bool ShowConfiguration2(string ConfigurationName)
+        {
+            if (!Data.Configurations.Any(c => c.Name == ConfigurationName))
+                return false;
+            Data.ActiveConfiguration = ConfigurationName;
+            return true;
+        }
+
+        /// <summary>Shows a named view (by name, or by its view id when the name is "").</summary>
+        public void ShowNamedView2(string VName, int ViewId) => ShownView = string.IsNullOrEmpty(VName) ? "#" + ViewId : VName;
+
+        public void ViewZoomtofit2()
+        {
+        }
+
+        /// <summary>What the stand-in writes for an export to another format (it is no renderer): a
+        /// small text file naming the format (the extension), the source document, its active
+        /// configuration and the given detail (sheets or views). A missing folder fails with
+        /// swGenericSaveError.</summary>
+        internal bool WriteExport(string path, string detail, ref int Errors)
+        {
+            path = path.Replace('\\', Path.DirectorySeparatorChar);
+            if (!Directory.Exists(Path.GetDirectoryName(Path.GetFullPath(path))))
+            {
+                Errors = 1;
+                return false;
+            }
+            File.WriteAllText(path, "format: " + Path.GetExtension(path).TrimStart('.').ToUpperInvariant() + "\nsource: " + PathName + "\nconfiguration: " + Data.ActiveConfiguration + "\n" + detail + "\n");
+            Errors = 0;
+            return true;
         }
     }
 }

@@ -1,4 +1,5 @@
-// Stand-in for the SolidWorks main window Frame; there is no window, so its handle is 0.
+// Stand-in for the SolidWorks main window Frame; there is no window, so its handle is 0; it keeps
+// the status bar's text.
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
@@ -6,5 +7,9 @@ namespace SolidWorks.Interop.Impl
     public class SwFrame : Frame
     {
         public int GetHWnd() => 0;
+
+        public void SetStatusBarText(string Text) => StatusBarText = Text;
+
+        public string StatusBarText { get; private set; }
     }
 }

@@ -43,6 +43,8 @@ namespace SolidWorks.Interop.Impl
             Raise(h => h.AfterClose(), h => h.AfterClose());
         }
 
+        public string Message { get; private set; }
+
         public SwPropertyManagerPageControl Control(int id) => Controls.FirstOrDefault(c => c.Id == id);
 
         /// <summary>Calls the page's handler through the handler interface it implements.</summary>
@@ -54,11 +56,19 @@ namespace SolidWorks.Interop.Impl
                 handler8(h8);
         }
 
+        public bool SetMessage3(string Message, int Visibility, int Expanded, string Caption)
+        {
+            this.Message = Message;
+            return true;
+        }
+
         public int Show()
         {
             Shown = true;
             Raise(h => h.AfterActivation(), h => h.AfterActivation());
             return 0;
         }
+
+        public int Show2(int Options) => Show();
     }
 }

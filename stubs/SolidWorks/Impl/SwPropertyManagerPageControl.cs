@@ -10,7 +10,7 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwPropertyManagerPageControl : PropertyManagerPageTextbox, PropertyManagerPageCheckbox, PropertyManagerPageOption,
         PropertyManagerPageButton, PropertyManagerPageBitmapButton, PropertyManagerPageLabel, PropertyManagerPageCombobox,
-        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox
+        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox, PropertyManagerPageWindowFromHandle, PropertyManagerPageControl
     {
         private readonly SwPropertyManagerPage page;
 
@@ -36,6 +36,7 @@ namespace SolidWorks.Interop.Impl
         public string Tip { get; }
         public double Value { get; set; }
         public short Width { get; set; }
+        public long WindowHandle { get; private set; }
 
         public void AddItems(object Texts) => Items.AddRange((string[])Texts);
 
@@ -74,6 +75,13 @@ namespace SolidWorks.Interop.Impl
         public bool SetLineTypeColorsByName2(string Bitmap, string MaskBitmap)
         {
             this.Bitmap = Bitmap;
+            return true;
+        }
+
+        /// <summary>A window-from-handle control shows the window with this handle.</summary>
+        public bool SetWindowHandlex64(long Handle)
+        {
+            WindowHandle = Handle;
             return true;
         }
 

@@ -16,6 +16,7 @@ namespace SolidWorks.Interop.Impl
         }
 
         public string Caption { get; }
+        public bool Checked { get; set; }
         public List<SwPropertyManagerPageControl> Controls { get; } = new List<SwPropertyManagerPageControl>();
         public int Id { get; }
 

@@ -1,4 +1,5 @@
 // Stand-in for a SolidWorks drawing Sheet.
+using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 
@@ -25,5 +26,7 @@ namespace SolidWorks.Interop.Impl
             Height = Data.Height;
             return 12;
         }
+
+        public object GetViews() => Data.Views.Select(v => (object)new SwView(document, Data, v)).ToArray();
     }
 }

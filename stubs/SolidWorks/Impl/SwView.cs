@@ -20,6 +20,8 @@ namespace SolidWorks.Interop.Impl
 
         public ViewData Data { get; }
 
+        public string ReferencedConfiguration => Data.ReferencedConfiguration;
+
         public ModelDoc2 ReferencedDocument
         {
             get
@@ -29,6 +31,10 @@ namespace SolidWorks.Interop.Impl
                 return document.Application.Documents.FirstOrDefault(d => d.GetPathName() == Data.ReferencedDocument);
             }
         }
+
+        /// <summary>The stand-in's views are model views of their own, never section views, so
+        /// they have no base view.</summary>
+        public object GetBaseView() => null;
 
         public object GetFirstDisplayDimension5() => Data.Dimensions.Count == 0 ? null : new SwDisplayDimension(document, Data, Data.Dimensions[0]);
 
@@ -46,5 +52,9 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>The view's box on the sheet; the sheet's own view covers the whole sheet.</summary>
         public object GetOutline() => Data == sheet ? new[] { 0.0, 0.0, sheet.Width, sheet.Height } : Data.Outline ?? new double[4];
+
+        /// <summary>swDrawingViewTypes_e: the sheet's own view is swDrawingSheet (1), every other a
+        /// named model view (7).</summary>
+        public int Type => Data == sheet ? 1 : 7;
     }
 }

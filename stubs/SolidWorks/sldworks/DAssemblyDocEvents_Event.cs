@@ -3,7 +3,9 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface DAssemblyDocEvents_Event
     {
+        event DAssemblyDocEvents_ComponentStateChangeNotify2EventHandler ComponentStateChangeNotify2;
         event DAssemblyDocEvents_DestroyNotifyEventHandler DestroyNotify;
+        event DAssemblyDocEvents_FileSavePostNotifyEventHandler FileSavePostNotify;
         event DAssemblyDocEvents_NewSelectionNotifyEventHandler NewSelectionNotify;
     }
 }

@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface DPartDocEvents_Event
     {
         event DPartDocEvents_DestroyNotifyEventHandler DestroyNotify;
+        event DPartDocEvents_FileSavePostNotifyEventHandler FileSavePostNotify;
         event DPartDocEvents_NewSelectionNotifyEventHandler NewSelectionNotify;
     }
 }

@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IAssemblyDoc
     {
+        int GetComponentCount(bool TopLevelOnly);
+        object GetComponents(bool TopLevelOnly);
     }
 }

@@ -9,6 +9,7 @@ namespace SolidWorks.Interop.sldworks
         int GetSheetCount();
         object GetSheetNames();
         TableAnnotation InsertTableAnnotation2(bool UseAnchorPoint, double X, double Y, int AnchorType, string TableTemplate, int Rows, int Columns);
+        Sheet Sheet(string Name);
         void SheetNext();
         void SheetPrevious();
     }

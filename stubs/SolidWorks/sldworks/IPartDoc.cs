@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPartDoc
     {
+        bool ExportToDWG2(string FilePath, string ModelName, int Action, bool ExportToSingleFile, object Alignment, bool IsXDirFlipped, bool IsYDirFlipped, int SheetMetalOptions, object Views);
     }
 }

@@ -5,5 +5,6 @@ namespace SolidWorks.Interop.sldworks
     {
         object AddControl(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip);
         object AddControl2(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip);
+        bool Checked { get; set; }
     }
 }

@@ -5,5 +5,6 @@ namespace SolidWorks.Interop.sldworks
     {
         string GetName();
         int GetSize(ref double Width, ref double Height);
+        object GetViews();
     }
 }

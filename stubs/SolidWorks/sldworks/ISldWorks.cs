@@ -3,17 +3,23 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISldWorks
     {
+        object ActivateDoc2(string Name, bool Silent, ref int Errors);
+        object ActivateDoc3(string Name, bool UseUserPreferences, int Option, ref int Errors);
         object ActiveDoc { get; }
         bool AddMenuItem3(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
         bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName);
         void CloseDoc(string Name);
         object CreatePropertyManagerPage(string Title, int Options, object Handler, ref int Errors);
+        EnumDocuments2 EnumDocuments2();
         object Frame();
         ICommandManager GetCommandManager(int Cookie);
+        object GetExportFileData(int FileType);
         object GetFirstDocument();
         string GetLocalizedMenuName(int MenuId);
         string GetOpenFileName(string DialogTitle, string InitialFileName, string FileFilter, out int OpenOptions, out string ConfigName, out string DisplayName);
+        double GetUserPreferenceDoubleValue(int UserPreferenceValue);
         int GetUserPreferenceIntegerValue(int UserPreference);
+        string GetUserPreferenceStringListValue(int UserPreference);
         string GetUserPreferenceStringValue(int UserPreference);
         bool GetUserPreferenceToggle(int UserPreferenceValue);
         object OpenDoc6(string FileName, int Type, int Options, string Configuration, ref int Errors, ref int Warnings);
@@ -22,5 +28,10 @@ namespace SolidWorks.Interop.sldworks
         void SendMsgToUser(string Message);
         int SendMsgToUser2(string Message, int Icon, int Buttons);
         bool SetAddinCallbackInfo(int ModuleHandle, object AddinCallbacks, int Cookie);
+        bool SetUserPreferenceDoubleValue(int UserPreferenceValue, double Value);
+        bool SetUserPreferenceIntegerValue(int UserPreferenceValue, int Value);
+        void SetUserPreferenceStringListValue(int UserPreference, string Value);
+        void SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag);
+        bool UserControl { get; set; }
     }
 }

@@ -3,12 +3,15 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IView
     {
+        object GetBaseView();
         object GetFirstDisplayDimension5();
         object GetFirstNote();
         TableAnnotation GetFirstTableAnnotation();
         string GetName2();
         object GetNextView();
         object GetOutline();
+        string ReferencedConfiguration { get; }
         ModelDoc2 ReferencedDocument { get; }
+        int Type { get; }
     }
 }

@@ -16,6 +16,8 @@ namespace SolidWorks.Interop.Impl.Data
         /// <summary>The view's box on the sheet: xmin, ymin, xmax, ymax in metres.</summary>
         public double[] Outline { get; set; }
         [XmlAttribute]
+        public string ReferencedConfiguration { get; set; }
+        [XmlAttribute]
         public string ReferencedDocument { get; set; }
         [XmlElement("Table")]
         public List<TableData> Tables { get; set; } = new List<TableData>();

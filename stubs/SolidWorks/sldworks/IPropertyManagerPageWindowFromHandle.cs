@@ -1,0 +1,8 @@
+// Stand-in for the SolidWorks API interface IPropertyManagerPageWindowFromHandle (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IPropertyManagerPageWindowFromHandle
+    {
+        bool SetWindowHandlex64(long Handle);
+    }
+}
