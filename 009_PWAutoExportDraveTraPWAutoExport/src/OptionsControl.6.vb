@@ -12,7 +12,7 @@ Partial Public Class OptionsControl
     Sub InitColumns(ByVal swDocType As SolidWorks.Interop.swconst.swDocumentTypes_e, ByVal DataGridView As DataGridView, ByVal DT As DataTable)
 
 
-        Dim resources As New System.Resources.ResourceManager("", GetType(SwAddin).Assembly)
+        Dim resources As New System.Resources.ResourceManager("PWAutoExport.Strings", GetType(SwAddin).Assembly)
 
         ' Kolumne zum Gridview hinzufügen
         Dim column As DataGridViewTextBoxColumn
@@ -213,7 +213,7 @@ Partial Public Class OptionsControl
     ''' </summary>
     Sub GetPartDatasource(ByVal swmajnum As Integer, ByRef DT As DataTable)
 
-        Dim resources As New System.Resources.ResourceManager("", GetType(SwAddin).Assembly)
+        Dim resources As New System.Resources.ResourceManager("PWAutoExport.Strings", GetType(SwAddin).Assembly)
 
 
         Dim str3D As String = resources.GetString("3dpart")

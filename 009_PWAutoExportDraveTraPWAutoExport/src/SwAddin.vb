@@ -97,8 +97,14 @@ Partial Public Class SwAddin
         AttachSWEvents()
         AttachEventsToAllDocuments()
 
+        ' The options control fills its grids through members whose names are hidden strings; where
+        ' that fails, the add-in still loads and exports with the stored options.
         m_pPage = New UserPMPage
-        m_pPage.Init(iSwApp, Me)
+        Try
+            m_pPage.Init(iSwApp, Me)
+        Catch ex As Exception
+            iSwApp.SendMsgToUser2(ex.Message, CInt(swMessageBoxIcon_e.swMbWarning), CInt(swMessageBoxBtn_e.swMbOk))
+        End Try
         Return True
     End Function
 

@@ -32,6 +32,7 @@ namespace SolidWorks.Interop.Impl
         public short Height { get; set; }
         public int Id { get; }
         public List<string> Items { get; } = new List<string>();
+        public int Style { get; set; }
         public string Text { get; set; } = "";
         public string Tip { get; }
         public double Value { get; set; }

@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageButton
     {
+        int Style { get; set; }
     }
 }

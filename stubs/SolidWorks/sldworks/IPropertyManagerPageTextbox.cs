@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageTextbox
     {
+        int Style { get; set; }
         string Text { get; set; }
     }
 }
