@@ -73,7 +73,7 @@ Partial Public Class AssemblyEventHandler
         If Not IsNothing(Me.userAddin) Then
             Try
                 If Me.userAddin.AllowDocSavingInEvent Then
-                    Me.userAddin.GetAutoExport.PrepareExport(saveType, FileName, "AssemblyDoc_FileSavePostNotify", SwValues.swDocTYPE_e.swDocASSEMBLY)
+                    Me.userAddin.GetAutoExport.PrepareExport(saveType, FileName, ".sldasm", SwValues.swDocTYPE_e.swDocASSEMBLY)
                 End If
             Catch ex As Exception
 

@@ -36,7 +36,7 @@ Partial Public Class PartEventHandler
         If Not IsNothing(Me.userAddin) Then
             Try
                 If Me.userAddin.AllowDocSavingInEvent Then
-                    Me.userAddin.GetAutoExport.PrepareExport(saveType, FileName, "PartDoc_FileSavePostNotify", SwValues.swDocTYPE_e.swDocPART)
+                    Me.userAddin.GetAutoExport.PrepareExport(saveType, FileName, ".sldprt", SwValues.swDocTYPE_e.swDocPART)
                 End If
             Catch ex As Exception
             End Try

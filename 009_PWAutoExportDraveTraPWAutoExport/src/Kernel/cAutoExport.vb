@@ -627,7 +627,7 @@ Public Class cAutoExport
       Dim ActivateExportProfile As Boolean = False
 
       ActivateExportProfile = False
-      If FileName.IndexOf(regname_template_ext, StringComparison.InvariantCultureIgnoreCase) > 0 Then
+      If FileName.IndexOf(regname_template_ext, StringComparison.InvariantCultureIgnoreCase) < 0 Then
          Return False
       End If
 
@@ -1066,7 +1066,7 @@ Public Class cAutoExport
       ' format. is_sldprt has no such switch, so its preference is always applied.
       is_dxf_dwg = String.Compare(strext, NativeHelper.DecodeEmbeddedString(2660), True) = 0 OrElse String.Compare(strext, NativeHelper.DecodeEmbeddedString(2670), True) = 0
       save_as_dxf_dwg = is_dxf_dwg And Not ExportArguments_dxf.dxfuseSWsettings
-      is_pdf = String.Compare(strext, ".pdf", True) = 0
+      is_pdf = String.Compare(strext, "pdf", True) = 0
       save_as_pdf_printsetup = is_pdf And Not ExportArguments_pdf.useSWsettings
       is_sldprt = String.Compare(strext, NativeHelper.DecodeEmbeddedString(2690), True) = 0
       is_img = String.Compare(strext, NativeHelper.DecodeEmbeddedString(2706), True) = 0 OrElse String.Compare(strext, NativeHelper.DecodeEmbeddedString(2716), True) = 0 OrElse String.Compare(strext, NativeHelper.DecodeEmbeddedString(2726), True) = 0 OrElse String.Compare(strext, NativeHelper.DecodeEmbeddedString(2736), True) = 0
@@ -1991,9 +1991,9 @@ Public Class cAutoExport
 
     ''' <summary>
     ''' Parses a profile extension entry. The first "." must be past position 0, and the text is cut
-    ''' before the last "{" when one exists past position 0. The result starts two characters after
-    ''' that first "." and is written back through extension without the dot. Example: "ab.cdef{g}"
-    ''' gives a point at index 2, a brace at index 7 and Substring(4, 3) = "def".
+    ''' before the last "{" when one exists past position 0. The result starts right after that
+    ''' first "." and is written back through extension without the dot. Example: "ab.cdef{g}"
+    ''' gives a point at index 2, a brace at index 7 and Substring(3, 4) = "cdef".
     ''' </summary>
     Public Shared Function GetExtension(ByRef extension As String, ByRef step_version As String, ByRef ifc_version As String) As Boolean
         Dim ext As String = extension.Trim
@@ -2017,7 +2017,7 @@ Public Class cAutoExport
             Return False
         End If
 
-        extension = ext.Substring(indexpoint + 2, lastindexbracket - indexpoint - 2)
+        extension = ext.Substring(indexpoint + 1, lastindexbracket - indexpoint - 1)
 
         ' For STEP, ".stp" anywhere past the start of the raw entry selects ".stp", otherwise
         ' "AP214". export_document turns ".stp" into preference value 203 and anything else into
