@@ -211,8 +211,15 @@ Partial Public Class SwAddin
 #End Region
 
 #Region "UI Callbacks"
+    ''' <summary>Exports the active document, then the documents it references where the options ask
+    ''' for them; what could not be exported is shown.</summary>
     Public Sub ExportNow()
         m_AutoExport.ExportNow()
+        Dim errorList As New List(Of String)
+        m_AutoExport.ExportAllRefDocuments(errorList)
+        If errorList.Count > 0 Then
+            iSwApp.SendMsgToUser2(String.Join(vbLf, errorList), CInt(swMessageBoxIcon_e.swMbWarning), CInt(swMessageBoxBtn_e.swMbOk))
+        End If
     End Sub
 
     Public Function ExportEnable() As Integer

@@ -34,4 +34,62 @@ Public Class Jobs
             Assert.Contains("DemoForm", host.Dialogs)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ExportNowOfAnAssemblyExportsItsPartsInTheirConfigurations()
+        Using host As New Host()
+            Dim out = Directory.CreateDirectory(Path.Combine(host.Folder, "out")).FullName
+            ExportPartsAs(host, Pdf, out, False)
+            host.Addin.GetOptions.AssAllRefComponents = True
+            Dim assembly = Host.Part("Default")
+            assembly.Type = 2
+            assembly.Components.Add(New ComponentData With {.Path = host.Write("Bolt.sldprt", Host.Part("Long", "Short")), .Configuration = "Short"})
+            assembly.Components.Add(New ComponentData With {.Path = host.Write("Nut.sldprt", Host.Part("Default")), .Configuration = "Default"})
+            assembly.Components.Add(New ComponentData With {.Path = host.Write("Washer.sldprt", Host.Part("Default")), .Configuration = "Default", .Suppressed = True})
+            host.Open("Joint.sldasm", assembly)
+            host.Addin.ExportNow()
+            Assert.Equal({"Bolt_Short", "Nut_Default"}, host.Exports(out).Keys.Select(Function(f) f.Substring(0, f.IndexOf("#"c))).OrderBy(Function(f) f))
+            ' the parts were opened for the export and closed again; the assembly is active again
+            Assert.Equal({"Joint.sldasm"}, host.App.Documents.Select(Function(d) d.GetTitle()))
+            Assert.Equal("Joint.sldasm", CType(host.App.ActiveDoc, SolidWorks.Interop.Impl.SwDocument).GetTitle())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SavingAPartExportsIt()
+        Using host As New Host()
+            Dim out = Directory.CreateDirectory(Path.Combine(host.Folder, "out")).FullName
+            ExportPartsAs(host, Pdf, out, False)
+            Dim part = host.Open("Bracket.sldprt", Host.Part("Default", "Welded"))
+            part.Save3(1, 0, 0)
+            Assert.Equal({"Bracket_Default"}, host.Exports(out).Keys.Select(Function(f) f.Substring(0, f.IndexOf("#"c))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SavingExportsNothingWhileTheAddinSavesItself()
+        Using host As New Host()
+            Dim out = Directory.CreateDirectory(Path.Combine(host.Folder, "out")).FullName
+            ExportPartsAs(host, Pdf, out, False)
+            host.Addin.AllowDocSavingInEvent = False
+            host.Open("Bracket.sldprt", Host.Part("Default")).Save3(1, 0, 0)
+            Assert.Empty(host.Exports(out))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OtherProgramsExportAsAnIniProfileSays()
+        Using host As New Host()
+            Dim out = Directory.CreateDirectory(Path.Combine(host.Folder, "out")).FullName
+            Dim profile = Path.Combine(host.Folder, "profile.ini")
+            File.WriteAllLines(profile, {"[DXF]", "IncludePart=1", "PartExtArr=" & Pdf,
+                                         "PartPathesArr=" & Pdf & "|" & out,
+                                         "PartExportFileDefArr=" & Pdf & "|" & NameAndConfiguration,
+                                         "PartAllConfigsArr=" & Pdf & "|True"})
+            host.Open("Bracket.sldprt", Host.Part("Default", "Welded"))
+            Dim exporter As New [Interface].cPWAutoExport(host.App, True)
+            exporter.Export(profile)
+            Assert.Equal({"Bracket_Default", "Bracket_Welded"}, host.Exports(out).Keys.Select(Function(f) f.Substring(0, f.IndexOf("#"c))).OrderBy(Function(f) f))
+        End Using
+    End Sub
 End Class
