@@ -92,4 +92,47 @@ Public Class Jobs
             Assert.Equal({"Bracket_Default", "Bracket_Welded"}, host.Exports(out).Keys.Select(Function(f) f.Substring(0, f.IndexOf("#"c))).OrderBy(Function(f) f))
         End Using
     End Sub
+
+    ''' <summary>Drawing profile: one format into one folder, named by the definition.</summary>
+    Private Shared Sub ExportDrawingsAs(host As Host, format As String, folder As String, allSheets As Boolean)
+        Dim options = host.Addin.GetOptions
+        options.DrwActive = True
+        options.drw_extarr = New List(Of String) From {format}
+        options.drw_pathes_arr = New List(Of String) From {format, folder}
+        options.DrwExportFileDefArr = New List(Of String) From {format, "$PRP:""SW-File Name""_$PRP:""SW-Sheet Name"""}
+        options.drw_allsheets_arr = New List(Of String) From {format, allSheets.ToString()}
+    End Sub
+
+    <Fact>
+    Public Sub ExportNowWritesTheDrawingSheetBySheet()
+        Using host As New Host()
+            Dim out = Directory.CreateDirectory(Path.Combine(host.Folder, "out")).FullName
+            ExportDrawingsAs(host, "AutoCAD DXF .dxf", out, True)
+            Dim drawing = host.Open("Plan.slddrw", Host.Drawing("Front", "Detail", "Parts"))
+            drawing.Data.ActiveSheet = "Detail"
+            host.Addin.ExportNow()
+            Dim files = host.Exports(out)
+            Assert.Equal({"Plan_Detail", "Plan_Front", "Plan_Parts"}, files.Keys.Select(Function(f) f.Substring(0, f.IndexOf("#"c))).OrderBy(Function(f) f))
+            Assert.Contains("sheets: Parts", files.Single(Function(f) f.Key.StartsWith("Plan_Parts")).Value)
+            ' the sheet that was active is active again
+            Assert.Equal("Detail", drawing.Data.ActiveSheet)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExportNowWritesTheDrawingIntoOnePdfLeavingOutTheExcludedSheets()
+        Using host As New Host()
+            Dim out = Directory.CreateDirectory(Path.Combine(host.Folder, "out")).FullName
+            ExportDrawingsAs(host, Pdf, out, True)
+            Dim pdfOptions = host.Addin.GetOptions.ex_args_pdf
+            pdfOptions.useSWsettings = False
+            pdfOptions.whichsheets = sheets_e.sheets_separate
+            pdfOptions.whichfiles = sheets_files_e.file_single
+            pdfOptions.use_exclude_list = True
+            pdfOptions.sheet_exclude_str = "2"
+            host.Open("Plan.slddrw", Host.Drawing("Front", "Detail", "Parts"))
+            host.Addin.ExportNow()
+            Assert.Contains("sheets: Front, Parts", host.Exports(out).Single().Value)
+        End Using
+    End Sub
 End Class
