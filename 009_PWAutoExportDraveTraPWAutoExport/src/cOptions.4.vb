@@ -18,7 +18,7 @@ Partial Public Class cOptions
         Dim valsS As String = ""
         ' CreateSubKey opens the key, creating it on first use. If it returns Nothing, every field
         ' of e keeps the value it came in with.
-        k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("software\DraveTraPC\PWAutoExport")
+        k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(REGPATH_AUTOEXPORT_OPTIONS_DXF)
         If k IsNot Nothing Then
 
             valsI = CType(k.GetValue("dxfuseSWsettings", -1), Integer)

@@ -364,7 +364,7 @@ Partial Public Class cOptions
                 ' MultiString requires a String array, which ToArray provides. An empty list
                 ' stores an empty multi-string. A Nothing list throws inside the Try, and that
                 ' value is skipped.
-                keysave.SetValue(NameOf(part_extarr), part_extarr.ToArray, RegistryValueKind.MultiString)
+                keysave.SetValue("PartExtArr", part_extarr.ToArray, RegistryValueKind.MultiString)
             Catch
             End Try
             Try
@@ -373,7 +373,7 @@ Partial Public Class cOptions
             End Try
 
             Try
-                keysave.SetValue(NameOf(ass_extarr), ass_extarr.ToArray, RegistryValueKind.MultiString)
+                keysave.SetValue("AssExtArr", ass_extarr.ToArray, RegistryValueKind.MultiString)
             Catch
             End Try
             Try
@@ -382,7 +382,7 @@ Partial Public Class cOptions
             End Try
 
             Try
-                keysave.SetValue(NameOf(drw_extarr), drw_extarr.ToArray, RegistryValueKind.MultiString)
+                keysave.SetValue("DrwExtArr", drw_extarr.ToArray, RegistryValueKind.MultiString)
             Catch
             End Try
             Try

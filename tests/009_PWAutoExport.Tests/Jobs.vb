@@ -135,4 +135,25 @@ Public Class Jobs
             Assert.Contains("sheets: Front, Parts", host.Exports(out).Single().Value)
         End Using
     End Sub
+    <Fact>
+    Public Sub SaveOptionsStoresThemAndWritesTheIniProfile()
+        Dim profile As String
+        Using host As New Host()
+            profile = Path.Combine(host.Folder, "profile.ini")
+            File.WriteAllText(profile, "")
+            host.Open("Bracket.sldprt", Host.Part("Default"))
+            Dim page = host.App.Pages.Single()
+            page.Control(3).Text = profile
+            page.Control(6).Click()
+            ' (key names as Mono's registry keeps them: lower case)
+            Dim ini = File.ReadAllText(profile)
+            Assert.Contains("[templatesettings]", ini)
+            Assert.Contains("template_file=" & profile, ini)
+            Assert.Contains("[exportsettings]", ini)
+            ' the next start reads the options where they were stored
+            Using again As New Host()
+                Assert.Equal(profile, again.Addin.GetOptions.template_file)
+            End Using
+        End Using
+    End Sub
 End Class
