@@ -47,13 +47,10 @@ Public Enum ExportFileTyp
     pwDWG
     pwDXF
     pwEDRW
-    pwIGES
     pwJPG
     pwPDF
     pwPNG
     pwSLDPRT
-    pwSTEP
-    pwSTL
     pwTIF
     filedef
     drwfiledef
@@ -71,10 +68,6 @@ Public Module ExportFileTypExtensions
                 Return cOptions.InitDrwExportFileDef
             Case ExportFileTyp.pwEDRW
                 Return "edrw"
-            Case ExportFileTyp.pwIGES
-                Return "igs"
-            Case ExportFileTyp.pwSTEP
-                Return "step"
             Case ExportFileTyp.pwTIF
                 Return "tif"
             Case Else

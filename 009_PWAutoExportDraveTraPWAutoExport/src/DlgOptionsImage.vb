@@ -192,9 +192,9 @@ Public Class DlgOptionsImage
                     idx = 6
                 Case ExportOrientationType.TopLeft
                     idx = 7
-                Case ExportOrientationType.RightMiddle
-                    idx = 8
                 Case ExportOrientationType.LeftMiddle
+                    idx = 8
+                Case ExportOrientationType.RightMiddle
                     idx = 9
                 Case Else
                     idx = 0

@@ -32,13 +32,13 @@ Partial Public Class OptionsControl
 
     ''' <summary>
     ''' Matches by substring with IndexOf, so the first branch whose type occurs in ext wins.
-    ''' eDrawings and DXF are tested before PDF, SLDPRT, image and STL/IGES/STEP, so keep that order
+    ''' DWG and DXF are tested before PDF, SLDPRT, image and eDrawings, so keep that order
     ''' when adding types. If nothing matches, no dialog opens. The grids pass ext lowercased and
     ''' IndexOf here is case-sensitive.
     ''' </summary>
     Private Sub ShowExportOptionsDialog(ByVal ext As String)
         Dim dlgdef As DlgOptionsDXFDWG
-        If ext.IndexOf(ExportFileTyp.pwEDRW.ToStr) > -1 Or ext.IndexOf(ExportFileTyp.pwDXF.ToStr) > -1 Then
+        If ext.IndexOf(ExportFileTyp.pwDWG.ToStr) > -1 Or ext.IndexOf(ExportFileTyp.pwDXF.ToStr) > -1 Then
             ' Open the form to set its properties
             dlgdef = New DlgOptionsDXFDWG(_currentOptions.ex_args_dxf)
             ' GetOptions writes into the shared options only on OK, so a cancelled dialog keeps
@@ -63,8 +63,7 @@ Partial Public Class OptionsControl
             If dlgimage.ShowDialog = DialogResult.OK Then
                 dlgimage.GetOptions(Me._currentOptions.ex_args_image)
             End If
-        ElseIf ext.IndexOf(ExportFileTyp.pwSTL.ToStr) > -1 Or ext.IndexOf(ExportFileTyp.pwIGES.ToStr) > -1 _
-            Or ext.IndexOf(ExportFileTyp.pwSTEP.ToStr) > -1 Then
+        ElseIf ext.IndexOf(ExportFileTyp.pwEDRW.ToStr) > -1 Then
             'Edrw-Exports
             Dim dlgdefedrw As New DlgOptionsEDRW(Me._currentOptions.ex_args_edrw)
             If dlgdefedrw.ShowDialog = DialogResult.OK Then
@@ -516,7 +515,7 @@ Public Class DataGridViewDisableCheckBoxCell
             ' Places the glyph 7 pixels left of and above the cell centre. For a cell at X = 0, Y
             ' = 0, 40 wide and 20 high, p = (13, 3).
             Dim p As Point = New Point(CInt(cellBounds.X + cellBounds.Width / 2 - 7), CInt(cellBounds.Y + cellBounds.Height / 2 - 7))
-            If _enabled Then
+            If CBool(formattedValue) Then
                 CheckBoxRenderer.DrawCheckBox(graphics, p, VisualStyles.CheckBoxState.CheckedDisabled)
             Else
                 CheckBoxRenderer.DrawCheckBox(graphics, p, VisualStyles.CheckBoxState.UncheckedDisabled)

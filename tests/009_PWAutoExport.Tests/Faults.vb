@@ -1,0 +1,44 @@
+Imports PWAutoExport.DraveTra.PWAutoExport
+Imports PWAutoExport.DraveTra.PWAutoExport.Kernel
+
+''' <summary>
+''' The rules the exports rest on: how a format entry is read, and options that must come back as
+''' they were stored.
+''' </summary>
+<Collection("registry")>
+Public Class Faults
+
+    <Fact>
+    Public Sub TheExtensionOfAFormatEntryStartsRightAfterItsDot()
+        Dim entry As String = "STEP AP203 .step{.stp}"
+        Dim stepVersion As String = ""
+        Assert.True(cAutoExport.GetExtension(entry, stepVersion, ""))
+        Assert.Equal("step", entry)
+        Assert.Equal(".stp", stepVersion)
+        Assert.False(cAutoExport.GetExtension("DXF", "", ""))
+    End Sub
+
+    <Fact>
+    Public Sub TheImageDialogKeepsTheMiddleOrientations()
+        For Each orientation In {ExportOrientationType.LeftMiddle, ExportOrientationType.RightMiddle}
+            Dim result As New ExportArgumentImage
+            Using dialog As New DlgOptionsImage(New ExportArgumentImage With {.Orientation = orientation})
+                dialog.GetOptions(result)
+            End Using
+            Assert.Equal(CInt(orientation), result.Orientation)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub EDrawingsOptionsComeBackAsStored()
+        Using host As New Host()
+            Dim options = host.Addin.GetOptions
+            options.WriteSettingsToRegistry_EDRW(New ExportArgumentEDRW With {.useSWsettings = False, .all_sheets = False, .EDrawingsSaveBOM = False})
+            Dim stored As New ExportArgumentEDRW
+            options.ReadSettingsFromRegistry_EDRW(stored)
+            Assert.False(stored.useSWsettings)
+            Assert.False(stored.all_sheets)
+            Assert.False(stored.EDrawingsSaveBOM)
+        End Using
+    End Sub
+End Class
