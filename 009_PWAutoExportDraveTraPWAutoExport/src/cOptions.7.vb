@@ -22,7 +22,7 @@ Partial Public Class cOptions
 
         ' CreateSubKey opens the subkey if it exists or creates it. Values written below replace
         ' the ones from earlier sessions, and any value not written here keeps its old data.
-        Dim OptionsRegistryKey As RegistryKey = Registry.CurrentUser.CreateSubKey(NativeHelper.DecodeEmbeddedString(9120))
+        Dim OptionsRegistryKey As RegistryKey = Registry.CurrentUser.CreateSubKey(REGPATH_AUTOEXPORT_OPTIONS_DXF)
         ' If no key comes back, nothing is saved and the method returns without error.
         If OptionsRegistryKey IsNot Nothing Then
 
@@ -283,7 +283,7 @@ Partial Public Class cOptions
 
         ' The value names for sheet and file selection below match the DXF ones, so this subkey
         ' must stay distinct from the DXF subkey for the two sets to be kept apart.
-        Dim OptionsRegistryKey As RegistryKey = Registry.CurrentUser.CreateSubKey(NativeHelper.DecodeEmbeddedString(9284))
+        Dim OptionsRegistryKey As RegistryKey = Registry.CurrentUser.CreateSubKey(REGPATH_AUTOEXPORT_OPTIONS_PDF)
         If OptionsRegistryKey IsNot Nothing Then
 
             Try
@@ -484,7 +484,7 @@ Partial Public Class cOptions
         ' Only one part setting is saved, so this subkey holds a single value.
         Dim rValue As Integer = -1 ' Hold return value
 
-        Dim OptionsRegistryKey As RegistryKey = Registry.CurrentUser.CreateSubKey(NativeHelper.DecodeEmbeddedString(9392))
+        Dim OptionsRegistryKey As RegistryKey = Registry.CurrentUser.CreateSubKey(REGPATH_AUTOEXPORT_OPTIONS_SLDPRT)
         If OptionsRegistryKey IsNot Nothing Then
 
             Try
@@ -507,7 +507,7 @@ Partial Public Class cOptions
 
         ' The image method reuses the PDF value name for the use-SW-settings flag. The two flags
         ' stay independent only while the image and PDF subkeys differ.
-        Dim OptionsRegistryKey As RegistryKey = Registry.CurrentUser.CreateSubKey(NativeHelper.DecodeEmbeddedString(9512))
+        Dim OptionsRegistryKey As RegistryKey = Registry.CurrentUser.CreateSubKey(REGPATH_AUTOEXPORT_OPTIONS_IMAGE)
         If OptionsRegistryKey IsNot Nothing Then
 
             Try
