@@ -21,6 +21,32 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub ConnectRegistersTheCommandsTheMenusAndThePage()
+        Using host As New Host()
+            Dim group = CType(host.App.GetCommandManager(1), SolidWorks.Interop.Impl.SwCommandManager).Groups.Values.Single()
+            Assert.Equal({"ExportNow", "ShowOptions", "ToggleLanguage"}, group.Items.Select(Function(i) i.callback))
+            Assert.Equal(4, host.App.MenuItems.Where(Function(m) m.EndsWith("|ShowLicense")).Count())
+            Assert.Equal(4, host.App.MenuItems.Where(Function(m) m.EndsWith("|ShowHelp")).Count())
+            Assert.Single(host.App.Pages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ToggleLanguageSwitchesBetweenGermanAndEnglish()
+        Dim culture = Threading.Thread.CurrentThread.CurrentUICulture
+        Try
+            Using host As New Host()
+                Dim before = Threading.Thread.CurrentThread.CurrentUICulture.TwoLetterISOLanguageName
+                host.Addin.ToggleLanguage()
+                Assert.Equal(If(before = "de", "en", "de"), Threading.Thread.CurrentThread.CurrentUICulture.TwoLetterISOLanguageName)
+                Assert.Equal(3, CType(host.App.GetCommandManager(1), SolidWorks.Interop.Impl.SwCommandManager).Groups.Values.Single().Items.Count)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentUICulture = culture
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ExportNowWritesEachConfigurationOfThePart()
         Using host As New Host()
             Dim out = Directory.CreateDirectory(Path.Combine(host.Folder, "out")).FullName
