@@ -26,7 +26,7 @@ Partial Public Class SwAddin
 
     Public Const mainCmdGroupID As Integer = 0
 
-    ''' <summary>Cleared while the add-in saves documents itself, so their save events export nothing.</summary>
+    ''' <summary>While False, saving a part or assembly exports nothing.</summary>
     Public Property AllowDocSavingInEvent As Boolean = True
 
     Public ReadOnly Property GetAutoExport As cAutoExport

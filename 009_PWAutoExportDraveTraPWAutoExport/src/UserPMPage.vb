@@ -132,7 +132,7 @@ Public Class UserPMPage
         Dim bBeta As Boolean = False
 
         Dim sBeta As String = ""
-        If m_SwAddin.GetAutoExport.GetDraveTraLibrary.IsBetaVersion(bBeta) Then
+        If m_SwAddin.GetAutoExport.GetDraveTraLibrary.IsBetaVersion(bBeta) AndAlso bBeta Then
             sBeta = "(Beta)"
         End If
         options = CInt(swPropertyManagerPageOptions_e.swPropertyManagerOptions_OkayButton Or swPropertyManagerPageOptions_e.swPropertyManagerOptions_CancelButton)

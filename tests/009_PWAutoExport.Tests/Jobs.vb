@@ -82,6 +82,23 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub ExportNowOfADrawingExportsTheModelsItsViewsShow()
+        Using host As New Host()
+            Dim out = Directory.CreateDirectory(Path.Combine(host.Folder, "out")).FullName
+            ExportPartsAs(host, Pdf, out, False)
+            host.Addin.GetOptions.DrwAllRefModells = True
+            Dim part = host.Open("Bolt.sldprt", Host.Part("Long", "Short"))
+            Dim drawing = Host.Drawing("Sheet1")
+            drawing.Sheets(0).Views.Add(New ViewData With {.Name = "Front", .ReferencedDocument = part.GetPathName(), .ReferencedConfiguration = "Short"})
+            host.Open("Bolt.slddrw", drawing)
+            host.Addin.ExportNow()
+            Assert.Equal({"Bolt_Short"}, host.Exports(out).Keys.Select(Function(f) f.Substring(0, f.IndexOf("#"c))))
+            ' the part was open before, so it stays open
+            Assert.Equal(2, host.App.Documents.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SavingAPartExportsIt()
         Using host As New Host()
             Dim out = Directory.CreateDirectory(Path.Combine(host.Folder, "out")).FullName
