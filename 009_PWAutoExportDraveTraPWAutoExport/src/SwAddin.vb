@@ -90,6 +90,7 @@ Partial Public Class SwAddin
             Return False
         End If
         m_AutoExport.GetDraveTraLibrary.ChangeCurrentLanguage()
+        ' Saving exports while the module is active, and the loaded add-in is.
         m_AutoExport.ModuleActive = True
 
         iCmdMgr = iSwApp.GetCommandManager(cookie)

@@ -41,4 +41,18 @@ Public Class Faults
             Assert.False(stored.EDrawingsSaveBOM)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub TheExportListsComeBackAsStored()
+        Using host As New Host()
+            Dim options = host.Addin.GetOptions
+            options.part_extarr = New List(Of String) From {"Adobe PDF .pdf", "STEP AP214 .step"}
+            options.drw_extarr = New List(Of String) From {"AutoCAD DXF .dxf"}
+            options.writesettings()
+            Using again As New Host()
+                Assert.Equal(options.part_extarr, again.Addin.GetOptions.part_extarr)
+                Assert.Equal(options.drw_extarr, again.Addin.GetOptions.drw_extarr)
+            End Using
+        End Using
+    End Sub
 End Class
