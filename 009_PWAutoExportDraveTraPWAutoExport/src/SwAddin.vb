@@ -227,8 +227,13 @@ Partial Public Class SwAddin
         Return If(iSwApp.ActiveDoc Is Nothing, 0, 1)
     End Function
 
+    ''' <summary>Shows the options page; where its grids can't be filled (hidden member names), says why.</summary>
     Public Sub ShowOptions()
-        m_pPage.Show()
+        Try
+            m_pPage.Show()
+        Catch ex As Exception
+            iSwApp.SendMsgToUser2(ex.Message, CInt(swMessageBoxIcon_e.swMbWarning), CInt(swMessageBoxBtn_e.swMbOk))
+        End Try
     End Sub
 
     ''' <summary>Switches the interface between German and English and builds the commands anew.</summary>

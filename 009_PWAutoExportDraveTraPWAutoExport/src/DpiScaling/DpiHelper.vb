@@ -13,6 +13,7 @@ Friend Class DpiHelper
         'Get the scaling factor using GDI
         Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromHwnd(IntPtr.Zero)
             Dim desktop As IntPtr = g.GetHdc
+            Try
             Dim VERTRES As Integer = 10
             Dim DESKTOPVERTRES As Integer = 117
             Dim LOGPIXELSY As Integer = 90
@@ -28,6 +29,9 @@ Friend Class DpiHelper
                     ScaleFactor = DpiScaleFactor
                 End If
             End If
+            Catch ex As TypeLoadException
+                ' Without gdi32 (Mono) the scaling can't be read, so none is assumed.
+            End Try
             'Cleanup
             g.ReleaseHdc(desktop)
         End Using
