@@ -1,3 +1,4 @@
+Imports System.Windows.Forms
 Imports PWAutoExport.DraveTra.PWAutoExport
 Imports PWAutoExport.DraveTra.PWAutoExport.Kernel
 
@@ -53,6 +54,23 @@ Public Class Faults
                 Assert.Equal(options.part_extarr, again.Addin.GetOptions.part_extarr)
                 Assert.Equal(options.drw_extarr, again.Addin.GetOptions.drw_extarr)
             End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheOptionsButtonOfAFormatOpensItsOwnDialog()
+        Using host As New Host()
+            Dim app As SolidWorks.Interop.sldworks.SldWorks = host.App
+            Using control As New OptionsControl(app, host.Addin)
+                Dim grid = control.PartDataGridView
+                Dim options = grid.Columns("numberbutton").Index
+                For Each name In {"DXF", "STL", "EPRT"}
+                    Dim row = grid.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Cells("filename").Value.ToString() = name)
+                    control.PartDataGridView_CellClick(grid, New DataGridViewCellEventArgs(options, row.Index))
+                Next
+            End Using
+            ' DXF has the DXF/DWG dialog; STL and the eDrawings part have none of these
+            Assert.Equal({"DlgOptionsDXFDWG"}, host.Dialogs)
         End Using
     End Sub
 End Class

@@ -19,8 +19,11 @@ Public Class Host
     Public ReadOnly Dialogs As New List(Of String)
     Private ReadOnly timer As New Timer With {.Interval = 50}
     Private ReadOnly hadOptions As Boolean
+    Private ReadOnly culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
+    ''' <summary>A user's locale (the dialogs read its language from the culture's name).</summary>
     Public Sub New()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
         Directory.CreateDirectory(Folder)
         Using key = Registry.CurrentUser.OpenSubKey(OptionsKey)
             hadOptions = key IsNot Nothing
@@ -85,5 +88,6 @@ Public Class Host
         Addin.DisconnectFromSW()
         If Not hadOptions Then Registry.CurrentUser.DeleteSubKeyTree(OptionsKey, False)
         Directory.Delete(Folder, True)
+        Threading.Thread.CurrentThread.CurrentCulture = culture
     End Sub
 End Class
