@@ -64,13 +64,13 @@ Public Class Faults
             Using control As New OptionsControl(app, host.Addin)
                 Dim grid = control.PartDataGridView
                 Dim options = grid.Columns("numberbutton").Index
-                For Each name In {"DXF", "STL", "EPRT"}
+                For Each name In {"DXF", "PDF_3D", "SLDPRT", "STL", "EPRT"}
                     Dim row = grid.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Cells("filename").Value.ToString() = name)
                     control.PartDataGridView_CellClick(grid, New DataGridViewCellEventArgs(options, row.Index))
                 Next
             End Using
-            ' DXF has the DXF/DWG dialog; STL and the eDrawings part have none of these
-            Assert.Equal({"DlgOptionsDXFDWG"}, host.Dialogs)
+            ' STL and the eDrawings part have none of these dialogs
+            Assert.Equal({"DlgOptionsDXFDWG", "DIALOG_OPTIONSPDF", "DlgOptionsSLDPRT"}, host.Dialogs)
         End Using
     End Sub
 End Class
