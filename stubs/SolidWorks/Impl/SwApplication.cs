@@ -45,6 +45,15 @@ namespace SolidWorks.Interop.Impl
 
         public List<SwPropertyManagerPage> Pages { get; } = new List<SwPropertyManagerPage>();
 
+        /// <summary>Whether the user controls the application (it was not started by a program).</summary>
+        public bool UserControl { get; set; } = true;
+
+        /// <summary>The user's double preferences (swUserPreferenceDoubleValue_e); a preference not set reads 0.</summary>
+        public Dictionary<int, double> UserPreferenceDoubles { get; } = new Dictionary<int, double>();
+
+        /// <summary>The user's string-list preferences (swUserPreferenceStringListValue_e).</summary>
+        public Dictionary<int, string> UserPreferenceStringLists { get; } = new Dictionary<int, string>();
+
         /// <summary>System options (swUserPreferenceStringValue_e): 46 decimal separator.</summary>
         public Dictionary<int, string> UserPreferenceStrings { get; } = new Dictionary<int, string> { [46] = "." };
 
@@ -53,6 +62,20 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>Major release counted from 1992 (31 = 2023), as RevisionNumber reports it.</summary>
         public string Revision { get; set; } = "31.1.0";
+
+        public object ActivateDoc2(string Name, bool Silent, ref int Errors) => ActivateDoc3(Name, false, 0, ref Errors);
+
+        /// <summary>Makes the open document of that path or file name the active one; null when it is not open.</summary>
+        public object ActivateDoc3(string Name, bool UseUserPreferences, int Option, ref int Errors)
+        {
+            SwDocument document = Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), Name, StringComparison.OrdinalIgnoreCase) || string.Equals(d.GetTitle(), Name, StringComparison.OrdinalIgnoreCase));
+            Errors = document == null ? 1 : 0;
+            if (document == null)
+                return null;
+            activeDocument = document;
+            ActiveDocChangeNotify?.Invoke();
+            return document;
+        }
 
         public bool AddMenuItem3(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName)
         {
@@ -86,6 +109,8 @@ namespace SolidWorks.Interop.Impl
         }
 
         public TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip) => new SwTaskpaneView(this, Bitmap, ToolTip);
+
+        public EnumDocuments2 EnumDocuments2() => new SwEnumDocuments(Documents.ToList());
 
         public object Frame() => new SwFrame();
 
@@ -125,6 +150,8 @@ namespace SolidWorks.Interop.Impl
             }
         }
 
+        public object GetExportFileData(int FileType) => new SwExportPdfData();
+
         public object GetFirstDocument() => Documents.FirstOrDefault();
 
         /// <summary>The file version of the release (2022 = 15000).</summary>
@@ -149,7 +176,11 @@ namespace SolidWorks.Interop.Impl
 
         public object GetMathUtility() => new SwMathUtility();
 
+        public double GetUserPreferenceDoubleValue(int UserPreferenceValue) => UserPreferenceDoubles.TryGetValue(UserPreferenceValue, out double value) ? value : 0;
+
         public int GetUserPreferenceIntegerValue(int UserPreference) => UserPreferenceIntegers.TryGetValue(UserPreference, out int value) ? value : 0;
+
+        public string GetUserPreferenceStringListValue(int UserPreference) => UserPreferenceStringLists.TryGetValue(UserPreference, out string value) ? value : "";
 
         public string GetUserPreferenceStringValue(int UserPreference) => UserPreferenceStrings.TryGetValue(UserPreference, out string value) ? value : "";
 
@@ -194,6 +225,22 @@ namespace SolidWorks.Interop.Impl
 
         public string RevisionNumber() => Revision;
 
+        public bool SetUserPreferenceDoubleValue(int UserPreferenceValue, double Value)
+        {
+            UserPreferenceDoubles[UserPreferenceValue] = Value;
+            return true;
+        }
+
+        public bool SetUserPreferenceIntegerValue(int UserPreferenceValue, int Value)
+        {
+            UserPreferenceIntegers[UserPreferenceValue] = Value;
+            return true;
+        }
+
+        public void SetUserPreferenceStringListValue(int UserPreference, string Value) => UserPreferenceStringLists[UserPreference] = Value;
+
+        public void SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag) => UserPreferenceToggles[UserPreferenceValue] = OnFlag;
+
         /// <summary>The user's integer preferences (swUserPreferenceIntegerValue_e) as set in
         /// the options; a preference not set reads 0.</summary>
         public Dictionary<int, int> UserPreferenceIntegers { get; } = new Dictionary<int, int>();
@@ -214,8 +261,6 @@ namespace SolidWorks.Interop.Impl
                 default: return (int)swMessageBoxResult_e.swMbHitOk;
             }
         }
-
-        public void SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag) => UserPreferenceToggles[UserPreferenceValue] = OnFlag;
 
         public bool SetAddinCallbackInfo(int ModuleHandle, object AddinCallbacks, int Cookie)
         {

@@ -32,6 +32,8 @@ namespace SolidWorks.Interop.Impl
             return all.Count == 0 ? null : new SwAnnotation(document, Data, all[0]);
         }
 
+        public string ReferencedConfiguration => Data.ReferencedConfiguration;
+
         public ModelDoc2 ReferencedDocument
         {
             get
@@ -44,6 +46,10 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>The view shows a whole model (a part or an assembly), not one component.</summary>
         public DrawingComponent RootDrawingComponent => new SwDrawingComponent(null);
+
+        /// <summary>The stand-in's views are model views of their own, never section views, so
+        /// they have no base view.</summary>
+        public object GetBaseView() => null;
 
         public object GetFirstDisplayDimension5() => Data.Dimensions.Count == 0 ? null : new SwDisplayDimension(document, Data, Data.Dimensions[0]);
 
@@ -67,5 +73,9 @@ namespace SolidWorks.Interop.Impl
         public Sketch GetSketch() => new SwSketch(document, Data);
 
         public object GetOutline() => Data == sheet ? new[] { 0.0, 0.0, sheet.Width, sheet.Height } : Data.Outline ?? new double[4];
+
+        /// <summary>swDrawingViewTypes_e: the sheet's own view is swDrawingSheet (1), every other a
+        /// named model view (7).</summary>
+        public int Type => Data == sheet ? 1 : 7;
     }
 }

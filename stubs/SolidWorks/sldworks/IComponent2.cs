@@ -5,6 +5,9 @@ namespace SolidWorks.Interop.sldworks
     {
         dynamic GetModelDoc();
         dynamic GetModelDoc2();
+        string GetPathName();
         int GetSuppression();
+        bool IsSuppressed();
+        string ReferencedConfiguration { get; set; }
     }
 }

@@ -11,6 +11,7 @@ namespace SolidWorks.Interop.sldworks
         object GetSheetNames();
         object GetViews();
         TableAnnotation InsertTableAnnotation2(bool UseAnchorPoint, double X, double Y, int AnchorType, string TableTemplate, int Rows, int Columns);
+        Sheet Sheet(string Name);
         void SheetNext();
         void SheetPrevious();
     }

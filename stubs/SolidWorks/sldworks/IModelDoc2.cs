@@ -7,6 +7,7 @@ namespace SolidWorks.Interop.sldworks
         void ClearSelection2(bool All);
         ConfigurationManager ConfigurationManager { get; }
         bool CreateGroup();
+        bool DeleteNamedView(string ViewName);
         bool DeleteSelection(bool Confirm);
         void EditDelete();
         bool EditRebuild3();
@@ -14,10 +15,12 @@ namespace SolidWorks.Interop.sldworks
         dynamic FirstFeature();
         bool ForceRebuild3(bool TopOnly);
         object GetActiveConfiguration();
+        int GetBendState();
         int GetBlockingState();
         dynamic GetConfigurationByName(string Name);
         dynamic GetConfigurationNames();
         string GetCustomInfoValue(string Configuration, string FieldName);
+        int GetFeatureManagerWidth();
         object GetFirstModelView();
         object GetLayerManager();
         object GetNext();
@@ -30,11 +33,17 @@ namespace SolidWorks.Interop.sldworks
         void GraphicsRedraw2();
         object InsertNote(string Text);
         bool IsOpenedViewOnly();
+        void NameView(string VName);
         bool Save3(int Options, ref int Errors, ref int Warnings);
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
         object SelectionManager { get; }
+        int SetFeatureManagerWidth(int Width);
         void SetSaveFlag();
-        IndexedProperty<string> SummaryInfo { get; }
+        bool ShowConfiguration2(string ConfigurationName);
+        void ShowNamedView2(string VName, int ViewId);
         SketchManager SketchManager { get; }
+        IndexedProperty<string> SummaryInfo { get; }
+        void ViewZoomtofit2();
+        bool Visible { get; set; }
     }
 }

@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IView
     {
+        object GetBaseView();
         object GetFirstAnnotation3();
         object GetFirstDisplayDimension5();
         object GetFirstNote();
@@ -14,7 +15,9 @@ namespace SolidWorks.Interop.sldworks
         object GetSFSymbols();
         Sketch GetSketch();
         string Name { get; set; }
+        string ReferencedConfiguration { get; }
         ModelDoc2 ReferencedDocument { get; }
         DrawingComponent RootDrawingComponent { get; }
+        int Type { get; }
     }
 }

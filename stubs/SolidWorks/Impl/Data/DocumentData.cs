@@ -12,6 +12,7 @@ namespace SolidWorks.Interop.Impl.Data
         public string ActiveSheet { get; set; }
         [XmlElement("BlockDefinition")]
         public List<BlockData> BlockDefinitions { get; set; } = new List<BlockData>();
+        /// <summary>The components of an assembly.</summary>
         [XmlElement("Component")]
         public List<ComponentData> Components { get; set; } = new List<ComponentData>();
         [XmlElement("Configuration")]
