@@ -11,21 +11,36 @@ Public Class Jobs
     ''' <summary>A drawing whose view holds two inspection balloons with their arrow and a title block.</summary>
     Private Shared Function DrawingWithBalloons() As DocumentData
         Dim document = Host.Drawing()
-        Dim view = document.Sheets(0).Views(0)
         For Each name In {"PS_B_Circle-1", "PS_B_Circle-2", "PS_A_Default-1", "Logo-1"}
-            Dim block As New BlockData With {.Name = name, .Definition = "/data/" & name.Split("-"c)(0) & ".SLDBLK"}
-            block.Attributes.Add(New AttributeData With {.Name = Cnames.Index, .Value = name.Split("-"c)(1)})
-            view.Blocks.Add(block)
+            PlaceBlock(document, name, Cnames.Index, name.Split("-"c)(1))
         Next
         Return document
     End Function
+
+    ''' <summary>Places block "file-n" of the block file /data/file.SLDBLK in the sheet's first view, with
+    ''' the attribute values (name, value, ...); its definition gets a note for each attribute.</summary>
+    Private Shared Sub PlaceBlock(document As DocumentData, name As String, ParamArray attributes As String())
+        Dim file = "/data/" & name.Split("-"c)(0) & ".SLDBLK"
+        Dim definition = document.BlockDefinitions.FirstOrDefault(Function(b) b.FileName = file)
+        If definition Is Nothing Then
+            definition = New BlockData With {.Name = name.Split("-"c)(0), .FileName = file}
+            document.BlockDefinitions.Add(definition)
+        End If
+        Dim block As New BlockInstanceData With {.Name = name, .Block = definition.Name}
+        For i = 0 To attributes.Length - 1 Step 2
+            Dim tag = attributes(i)
+            If Not definition.Notes.Any(Function(n) n.TagName = tag) Then definition.Notes.Add(New NoteData With {.TagName = tag, .Text = ""})
+            block.Attributes.Add(New PropertyData With {.Name = tag, .Value = attributes(i + 1)})
+        Next
+        document.Sheets(0).Views(0).BlockInstances.Add(block)
+    End Sub
 
     <Fact>
     Public Sub DeleteRemovesTheBalloonsAndArrowsOfTheDrawingAfterAsking()
         Using host As New Host()
             Dim document = host.Open(DrawingWithBalloons())
             host.Addin.deleteps()
-            Assert.Equal({"Logo-1"}, document.Data.Sheets(0).Views(0).Blocks.Select(Function(b) b.Name))
+            Assert.Equal({"Logo-1"}, document.Data.Sheets(0).Views(0).BlockInstances.Select(Function(b) b.Name))
             Assert.Contains(host.App.Messages, Function(m) m = "MSGDELETEBLOCKS")
             Assert.True(document.Dirty)
         End Using
@@ -37,7 +52,7 @@ Public Class Jobs
             Dim document = host.Open(DrawingWithBalloons())
             Dim inspect As New [Interface].cPWInspect(host.App, True)
             Assert.True(inspect.DeleteSymbols())
-            Assert.Single(document.Data.Sheets(0).Views(0).Blocks)
+            Assert.Single(document.Data.Sheets(0).Views(0).BlockInstances)
             Assert.DoesNotContain(host.App.Messages, Function(m) m = "MSGDELETEBLOCKS")
         End Using
     End Sub
@@ -58,12 +73,13 @@ Public Class Jobs
     Public Sub EditPageWritesTheBalloonsAttributesOnOk()
         Using host As New Host()
             Dim drawing = DrawingWithBalloons()
-            Dim data = drawing.Sheets(0).Views(0).Blocks(0)
-            data.Attributes.Add(New AttributeData With {.Name = "TB_SYMBOL"})
-            data.Attributes.Add(New AttributeData With {.Name = "TB_PRNT_FORMAT"})
+            Dim data = drawing.Sheets(0).Views(0).BlockInstances(0)
+            data.Attributes.Add(New PropertyData With {.Name = "TB_SYMBOL", .Value = ""})
+            data.Attributes.Add(New PropertyData With {.Name = "TB_PRNT_FORMAT", .Value = ""})
+            drawing.BlockDefinitions(0).Notes.AddRange({New NoteData With {.TagName = "TB_SYMBOL"}, New NoteData With {.TagName = "TB_PRNT_FORMAT"}})
             Dim document = host.Open(drawing)
-            Dim block = document.Data.Sheets(0).Views(0).Blocks(0)
-            Call New SwSketchBlockInstance(document, document.Data.Sheets(0), document.Data.Sheets(0).Views(0), block).Select(False, 0)
+            Dim block = document.Data.Sheets(0).Views(0).BlockInstances(0)
+            Call New SwSketchBlockInstance(document, document.Data.Sheets(0).Views(0), block).Select(False, 0)
             host.Addin.RMB_EditPSsymbol()
             Dim page = host.App.Pages.Single(Function(p) p.Shown)
             Assert.Equal("PMPageEAHandler", page.Handler.GetType().Name)
@@ -82,10 +98,7 @@ Public Class Jobs
             host.Addin.pruefsym.GetOptions.readsettings()
             Dim drawing = Host.Drawing()
             For Each target In {"D1@Sketch1", "D9@Sketch1"}
-                Dim block As New BlockData With {.Name = "PS_B_Circle-" & target(1), .Definition = "/data/PS_B_Circle.SLDBLK"}
-                block.Attributes.Add(New AttributeData With {.Name = "PSNAME", .Value = "PS_" & target})
-                block.Attributes.Add(New AttributeData With {.Name = "PSNUMMER", .Value = target(1)})
-                drawing.Sheets(0).Views(0).Blocks.Add(block)
+                PlaceBlock(drawing, "PS_B_Circle-" & target(1), "PSNAME", "PS_" & target, "PSNUMMER", target(1))
             Next
             Dim document = host.Open(drawing)
             host.Addin.searchps()
@@ -96,7 +109,7 @@ Public Class Jobs
             Assert.Equal(1, page.Control(19).Items.Count)
             page.Control(19).SetSelectedItem(0, True)
             page.Control(20).Click()
-            Assert.Equal({"PS_B_Circle-1"}, document.Data.Sheets(0).Views(0).Blocks.Select(Function(b) b.Name))
+            Assert.Equal({"PS_B_Circle-1"}, document.Data.Sheets(0).Views(0).BlockInstances.Select(Function(b) b.Name))
         End Using
     End Sub
 

@@ -179,10 +179,10 @@ Namespace PWInspect.Kernel
                             If at.Options().OptSurfaceFinish AndAlso swView.GetSFSymbolCount() > 0 Then
                                 Dim sfSymbols As Object = swView.GetSFSymbols()
                                 For Each sfSym As SFSymbol In sfSymbols
-                                    If at.IsInList(at.m_ListSelectedNames, sfSym.GetAnnotation.Name & swView.Name, ak) Then
+                                    If at.IsInList(at.m_ListSelectedNames, CType(sfSym.GetAnnotation, Object).Name & swView.Name, ak) Then
                                         ' Symbols whose names start with this prefix are skipped
                                         ' and not counted. Notes use the same test.
-                                        If Not sfSym.GetAnnotation.Name.ToString.StartsWith(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48358)) Then
+                                        If Not CType(sfSym.GetAnnotation, Object).Name.ToString.StartsWith(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48358)) Then
                                             annotationCount += 1
                                             If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
                                             at.ProcessSurfaceFinish(ap, at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, sfSym)

@@ -1,4 +1,5 @@
 // Stand-in for the SolidWorks ModelDocExtension of a document.
+using System.IO;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
@@ -15,39 +16,74 @@ namespace SolidWorks.Interop.Impl
             this.document = document;
         }
 
+        public int AnnotationViewCount { get; set; }
+
+        public object AnnotationViews { get; set; }
+
+        public NamedProperty<CustomPropertyManager> CustomPropertyManager => new NamedProperty<CustomPropertyManager>(get_CustomPropertyManager);
+
         public bool DeleteSelection2(int Options) => document.DeleteSelection(false);
 
-        public int AnnotationViewCount { get; set; }
-        public object AnnotationViews { get; set; }
-        public CustomPropertyManager CustomPropertyManager(string ConfigName) { throw new System.NotImplementedException(); }
-        public int GetAnnotationCount() { throw new System.NotImplementedException(); }
-        public object GetAnnotations() { throw new System.NotImplementedException(); }
-        public int GetOLEObjectCount(int Options) { throw new System.NotImplementedException(); }
-        public object GetOLEObjects(int Options) { throw new System.NotImplementedException(); }
-        public int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption) =>
-            document.UserPreferenceIntegers.TryGetValue(UserPreferenceValue, out int value) ? value : 0;
-        /// <summary>
-        /// Selects a drawing view ("DRAWINGVIEW", by its name or the sheet's) or a dimension
-        /// ("DIMENSION", "name@view") of the current sheet; other types are not found.
-        /// </summary>
-        public bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, Callout Callout, int SelectOption)
+        /// <summary>The file's own properties for "", else those of the named configuration
+        /// (null when there is none).</summary>
+        public CustomPropertyManager get_CustomPropertyManager(string ConfigName)
         {
-            SwSelectionMgr selection = (SwSelectionMgr)document.SelectionManager;
-            if (!Append)
-                selection.Clear();
+            if (string.IsNullOrEmpty(ConfigName))
+                return new SwCustomPropertyManager(document, document.Data.Properties);
+            ConfigurationData configuration = document.Data.Configurations.FirstOrDefault(c => c.Name == ConfigName);
+            return configuration == null ? null : new SwCustomPropertyManager(document, configuration.Properties);
+        }
+
+        public int GetAnnotationCount() { throw new System.NotImplementedException(); }
+
+        public object GetAnnotations() { throw new System.NotImplementedException(); }
+
+        public int GetOLEObjectCount(int Options) { throw new System.NotImplementedException(); }
+
+        public object GetOLEObjects(int Options) { throw new System.NotImplementedException(); }
+
+        /// <summary>The document's own option where it has one (SwDocument.UserPreferenceIntegers),
+        /// else as set in the application's options (0 when not set).</summary>
+        public int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption) =>
+            document.UserPreferenceIntegers.TryGetValue(UserPreferenceValue, out int value) ? value : document.Application.GetUserPreferenceIntegerValue(UserPreferenceValue);
+
+        /// <summary>Inserts the symbol on the current sheet at the point last selected (the
+        /// sheet picked with SelectByID), with its texts by swSurfaceFinishSymbolText_e index.</summary>
+        public SFSymbol InsertSurfaceFinishSymbol3(int SymType, int LeaderType, double LocX, double LocY, double LocZ, int LaySymbol, int ArrowType, string MachAllowance, string OtherVals, string ProdMethod, string SampleLen, string MaxRoughness, string MinRoughness, string RoughnessSpacing)
+        {
             SheetData sheet = document.CurrentSheet;
             if (sheet == null)
-                return false;
+                return null;
+            double[] point = document.LastSelectionPoint();
+            var symbol = new SurfaceFinishSymbolData { Symbol = SymType, DirectionOfLay = LaySymbol, X = point[0], Y = point[1], Layer = document.Data.CurrentLayer };
+            symbol.Texts.AddRange(new[] { "", MachAllowance, ProdMethod, SampleLen, OtherVals, MaxRoughness, MinRoughness, RoughnessSpacing, "", "", "" }.Select(t => t ?? ""));
+            sheet.SFSymbols.Add(symbol);
+            document.Dirty = true;
+            return new SwSFSymbol(document, sheet, symbol);
+        }
+
+        /// <summary>
+        /// Selects a drawing view ("DRAWINGVIEW", by its name or the sheet's), a dimension
+        /// ("DIMENSION", "name@view") or block instances ("SUBSKETCHINST", by name, "name@view" or
+        /// the name of the block's file) of the current sheet; any other type by name: a sheet or
+        /// an annotation ("name@sheet").
+        /// </summary>
+        public bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, object Callout, int SelectOption)
+        {
+            if (!Append)
+                document.ClearSelection2(true);
+            SwSelectionMgr selection = (SwSelectionMgr)document.SelectionManager;
+            SheetData sheet = document.CurrentSheet;
             switch (Type)
             {
                 case "DRAWINGVIEW":
-                    ViewData view = Name == sheet.Name ? sheet : sheet.Views.FirstOrDefault(v => v.Name == Name);
+                    ViewData view = sheet == null ? null : Name == sheet.Name ? sheet : sheet.Views.FirstOrDefault(v => v.Name == Name);
                     if (view == null)
                         return false;
                     selection.Select(new SwView(document, sheet, view), (int)swSelectType_e.swSelDRAWINGVIEWS, Mark);
                     return true;
                 case "DIMENSION":
-                    foreach (ViewData owner in sheet.Views)
+                    foreach (ViewData owner in sheet?.Views ?? new System.Collections.Generic.List<ViewData>())
                     {
                         DimensionData dimension = owner.Dimensions.FirstOrDefault(d => d.Name == Name || d.Name + "@" + owner.Name == Name);
                         if (dimension != null)
@@ -59,19 +95,44 @@ namespace SolidWorks.Interop.Impl
                     return false;
                 case "SUBSKETCHINST":
                     bool found = false;
-                    foreach (ViewData owner in new ViewData[] { sheet }.Concat(sheet.Views))
+                    foreach (ViewData owner in sheet == null ? new ViewData[0] : SwSketchBlockDefinition.ViewsOf(sheet))
                     {
-                        foreach (BlockData block in owner.Blocks.Where(b => b.Name == Name || b.Name + "@" + owner.Name == Name || System.IO.Path.GetFileNameWithoutExtension(b.Definition) == Name))
+                        foreach (BlockInstanceData block in owner.BlockInstances.Where(b => b.Name == Name || b.Name + "@" + owner.Name == Name || Path.GetFileNameWithoutExtension(document.Data.BlockDefinitions.FirstOrDefault(d => d.Name == b.Block)?.FileName ?? "") == Name))
                         {
-                            selection.Select(new SwSketchBlockInstance(document, sheet, owner, block), (int)swSelectType_e.swSelSUBSKETCHINST, Mark, new SwView(document, sheet, owner));
+                            selection.Select(new SwSketchBlockInstance(document, owner, block), (int)swSelectType_e.swSelSUBSKETCHINST, Mark, new SwView(document, sheet, owner));
                             found = true;
                         }
                     }
                     return found;
                 default:
-                    return false;
+                    return document.SelectByName(Name, X, Y, Mark);
             }
         }
+
+        /// <summary>Saves a copy: a document extension writes the document, any other format the
+        /// stand-in's export text (drawings: the sheets of the PDF export data, else for DXF/DWG
+        /// all sheets unless preference 253 is 0, else the active sheet).</summary>
+        public bool SaveAs(string Name, int Version, int Options, object ExportData, ref int Errors, ref int Warnings)
+        {
+            Warnings = 0;
+            string extension = Path.GetExtension(Name).ToLowerInvariant();
+            if (extension == ".sldprt" || extension == ".sldasm" || extension == ".slddrw")
+            {
+                document.SaveTo(Name.Replace('\\', Path.DirectorySeparatorChar));
+                Errors = 0;
+                return true;
+            }
+            string detail = "";
+            if (document.GetType() == 3)
+            {
+                var pdf = ExportData as SwExportPdfData;
+                bool all = pdf != null ? pdf.Which == 2 : (extension == ".dxf" || extension == ".dwg") && document.Application.GetUserPreferenceIntegerValue(253) != 0;
+                var sheets = pdf != null && pdf.Which == 3 ? pdf.SheetNames : all ? document.Data.Sheets.Select(s => s.Name).ToList() : new[] { document.Data.ActiveSheet }.ToList();
+                detail = "sheets: " + string.Join(", ", sheets);
+            }
+            return document.WriteExport(Name, detail, ref Errors);
+        }
+
         public bool SetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption, bool Value)
         {
             document.UserPreferenceToggles[UserPreferenceValue] = Value;

@@ -1,5 +1,6 @@
-// Stand-in for a SolidWorks ModelView: the one window of a document. Graphics redraw raises
-// GraphicsRenderPostNotify; closing the document raises DestroyNotify2.
+// Stand-in for the SolidWorks ModelView of a document: one view per document, nothing drawn.
+// Graphics redraw raises GraphicsRenderPostNotify; it tells of its end (DestroyNotify2) when the
+// document is closed.
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
@@ -10,14 +11,16 @@ namespace SolidWorks.Interop.Impl
 
         public event DModelViewEvents_GraphicsRenderPostNotifyEventHandler GraphicsRenderPostNotify;
 
+        public event DModelViewEvents_RepaintNotifyEventHandler RepaintNotify;
+
+        public bool EnableGraphicsUpdate { get; set; } = true;
+
         public object GetNext() => null;
 
-        public double Scale2 { get; set; } = 1;
-
-        internal void RaiseDestroy(int destroyType) => DestroyNotify2?.Invoke(destroyType);
+        internal void RaiseDestroy() => DestroyNotify2?.Invoke(0);
 
         internal void RaiseGraphicsRenderPost() => GraphicsRenderPostNotify?.Invoke();
 
-        public bool EnableGraphicsUpdate { get; set; }
+        public double Scale2 { get; set; } = 1;
     }
 }

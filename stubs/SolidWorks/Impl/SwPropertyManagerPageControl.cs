@@ -10,7 +10,7 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwPropertyManagerPageControl : PropertyManagerPageTextbox, PropertyManagerPageCheckbox, PropertyManagerPageOption,
         PropertyManagerPageButton, PropertyManagerPageBitmapButton, PropertyManagerPageLabel, PropertyManagerPageCombobox,
-        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox, PropertyManagerPageListbox, PropertyManagerPageBitmap, PropertyManagerPageControl
+        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox, PropertyManagerPageListbox, PropertyManagerPageBitmap, PropertyManagerPageWindowFromHandle, PropertyManagerPageControl
     {
         private readonly SwPropertyManagerPage page;
 
@@ -32,10 +32,12 @@ namespace SolidWorks.Interop.Impl
         public short Height { get; set; }
         public int Id { get; }
         public List<string> Items { get; } = new List<string>();
+        public int Style { get; set; }
         public string Text { get; set; } = "";
         public string Tip { get; }
         public double Value { get; set; }
         public short Width { get; set; }
+        public long WindowHandle { get; private set; }
 
         public void AddItems(object Texts) => Items.AddRange((string[])Texts);
 
@@ -77,6 +79,13 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
+        /// <summary>A window-from-handle control shows the window with this handle.</summary>
+        public bool SetWindowHandlex64(long Handle)
+        {
+            WindowHandle = Handle;
+            return true;
+        }
+
         /// <summary>The user types into a text box.</summary>
         public void Type(string text)
         {
@@ -99,7 +108,6 @@ namespace SolidWorks.Interop.Impl
         public int SetLastSeparator { get; set; }
         public bool SpaceAfter { get; set; }
         public short Top { get; set; }
-        public int Style { get; set; }
         string IPropertyManagerPageLabel.Value { get => Caption; set => Caption = value; }
         public bool Visible { get; set; } = true;
 

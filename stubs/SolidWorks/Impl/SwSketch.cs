@@ -1,4 +1,5 @@
-// Stand-in for the SolidWorks Sketch of a drawing view: its sketch block instances.
+// Stand-in for the SolidWorks Sketch of a drawing view: its block instances; it keeps no
+// sketch relations.
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
@@ -8,17 +9,15 @@ namespace SolidWorks.Interop.Impl
     public class SwSketch : Sketch
     {
         private readonly SwDocument document;
-        private readonly SheetData sheet;
         private readonly ViewData view;
 
-        public SwSketch(SwDocument document, SheetData sheet, ViewData view)
+        public SwSketch(SwDocument document, ViewData view)
         {
             this.document = document;
-            this.sheet = sheet;
             this.view = view;
         }
 
-        public object GetSketchBlockInstances() => view.Blocks.Count == 0 ? null : view.Blocks.Select(b => (object)new SwSketchBlockInstance(document, sheet, view, b)).ToArray();
+        public object GetSketchBlockInstances() => view.BlockInstances.Count == 0 ? null : view.BlockInstances.Select(b => (object)new SwSketchBlockInstance(document, view, b)).ToArray();
 
         /// <summary>No sketch relations are kept.</summary>
         public object RelationManager => null;

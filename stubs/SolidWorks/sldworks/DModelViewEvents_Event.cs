@@ -5,5 +5,6 @@ namespace SolidWorks.Interop.sldworks
     {
         event DModelViewEvents_DestroyNotify2EventHandler DestroyNotify2;
         event DModelViewEvents_GraphicsRenderPostNotifyEventHandler GraphicsRenderPostNotify;
+        event DModelViewEvents_RepaintNotifyEventHandler RepaintNotify;
     }
 }

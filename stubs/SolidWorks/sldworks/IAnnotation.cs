@@ -12,6 +12,7 @@ namespace SolidWorks.Interop.sldworks
         object GetLeaderPointsAtIndex(int Index);
         int GetLeaderStyle();
         string GetName();
+        object GetNext3();
         object GetPosition();
         object GetSpecificAnnotation();
         object GetTextFormat(int Index);
@@ -21,10 +22,14 @@ namespace SolidWorks.Interop.sldworks
         bool LoadStyle(string FileName);
         object Owner { get; }
         int OwnerType { get; }
+        bool Select(bool AppendFlag);
         bool Select2(bool AppendFlag, int Mark);
-        bool Select3(bool AppendFlag, SelectData Data);
+        bool Select3(bool AppendFlag, object Data);
+        bool SetName(string NameIn);
+        bool SetPosition(double X, double Y, double Z);
         bool SetPosition2(double X, double Y, double Z);
         bool SetStyleName(string StyleName);
+        bool SetTextFormat(int Index, bool UseDoc, object TextFormat);
         int Visible { get; set; }
     }
 }

@@ -8,6 +8,7 @@ namespace SolidWorks.Interop.sldworks
         object ActiveDrawingView { get; }
         bool BreakView();
         void ClearSelection2(bool All = false);
+        dynamic FeatureByName(string Name);
         object GetCurrentSheet();
         object GetFirstView();
         int GetSheetCount();
@@ -16,6 +17,7 @@ namespace SolidWorks.Interop.sldworks
         TableAnnotation InsertTableAnnotation2(bool UseAnchorPoint, double X, double Y, int AnchorType, string TableTemplate, int Rows, int Columns);
         object LayerManager { get; }
         bool SetCurrentLayer(string LayerName);
+        Sheet Sheet(string Name);
         void SheetNext();
         void SheetPrevious();
         bool UnBreakView();

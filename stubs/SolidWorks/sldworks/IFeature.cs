@@ -3,9 +3,12 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IFeature
     {
+        CustomPropertyManager CustomPropertyManager { get; }
         object GetFirstDisplayDimension();
+        dynamic GetFirstSubFeature();
         object GetNextDisplayDimension(object DisplayDimension);
-        object GetNextFeature();
+        dynamic GetNextFeature();
+        dynamic GetNextSubFeature();
         object GetSpecificFeature();
         object GetSpecificFeature2();
         string GetTypeName2();

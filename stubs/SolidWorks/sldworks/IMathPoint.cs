@@ -4,6 +4,6 @@ namespace SolidWorks.Interop.sldworks
     public interface IMathPoint
     {
         object ArrayData { get; set; }
-        object MultiplyTransform(MathTransform Transform);
+        MathPoint MultiplyTransform(MathTransform Transform);
     }
 }

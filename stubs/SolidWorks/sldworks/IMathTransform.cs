@@ -4,5 +4,6 @@ namespace SolidWorks.Interop.sldworks
     public interface IMathTransform
     {
         object ArrayData { get; set; }
+        MathTransform Inverse();
     }
 }

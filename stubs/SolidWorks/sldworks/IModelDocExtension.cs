@@ -5,14 +5,17 @@ namespace SolidWorks.Interop.sldworks
     {
         int AnnotationViewCount { get; }
         object AnnotationViews { get; }
-        CustomPropertyManager CustomPropertyManager(string ConfigName);
+        NamedProperty<CustomPropertyManager> CustomPropertyManager { get; }
         bool DeleteSelection2(int Options);
+        CustomPropertyManager get_CustomPropertyManager(string ConfigName);
         int GetAnnotationCount();
         object GetAnnotations();
         int GetOLEObjectCount(int Options);
         object GetOLEObjects(int Options);
         int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption);
-        bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, Callout Callout, int SelectOption);
+        SFSymbol InsertSurfaceFinishSymbol3(int SymType, int LeaderType, double LocX, double LocY, double LocZ, int LaySymbol, int ArrowType, string MachAllowance, string OtherVals, string ProdMethod, string SampleLen, string MaxRoughness, string MinRoughness, string RoughnessSpacing);
+        bool SaveAs(string Name, int Version, int Options, object ExportData, ref int Errors, ref int Warnings);
+        bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, object Callout, int SelectOption);
         bool SetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption, bool Value);
     }
 }

@@ -4,7 +4,8 @@ namespace SolidWorks.Interop.sldworks
     public interface ISFSymbol
     {
         double GetAngle();
-        object GetAnnotation();
+        Annotation GetAnnotation();
+        int GetDirectionOfLay();
         object GetLineAtIndex(int Index);
         int GetLineCount();
         int GetSymbol();
@@ -15,5 +16,9 @@ namespace SolidWorks.Interop.sldworks
         int GetTextCount();
         double GetTextHeightAtIndex(int Index);
         object GetTextPositionAtIndex(int Index);
+        double ProfileAngle { get; set; }
+        int ProfileDirection { get; set; }
+        bool SetSymbol(int Symbol, int SurfaceTexture, bool AllAround);
+        bool SetText(int WhichText, string Text);
     }
 }

@@ -4,6 +4,11 @@ namespace SolidWorks.Interop.sldworks
     public interface ISketchBlockDefinition
     {
         string FileName { get; }
+        Feature GetFeature();
+        int GetInstanceCount();
         object GetInstances();
+        int GetLineCount();
+        object GetLines();
+        object GetNotes();
     }
 }

@@ -4,14 +4,17 @@ namespace SolidWorks.Interop.sldworks
     public interface ISketchBlockInstance
     {
         double Angle { get; set; }
-        object Definition { get; }
-        string GetAttributeValue(string AttributeName);
+        MathTransform BlockToSketchTransform { get; }
+        SketchBlockDefinition Definition { get; }
+        object GetAttributes();
+        string GetAttributeValue(string TagName);
         object GetSketch();
-        object InstancePosition { get; set; }
+        MathPoint InstancePosition { get; set; }
         string Layer { get; set; }
         bool LockAngle { get; set; }
         string Name { get; set; }
-        bool Select(bool AppendFlag, int Mark);
-        bool SetAttributeValue(string AttributeName, string Value);
+        bool Select(bool Append, object Data);
+        bool SetAttributeValue(string TagName, string Value);
+        bool SetLeader(int LeaderType, int ArrowStyle);
     }
 }

@@ -14,6 +14,7 @@ namespace SolidWorks.Interop.sldworks
         object GetDimensionIds3();
         int GetDisplayDimensionCount();
         object GetDisplayDimensions();
+        object GetFirstAnnotation3();
         object GetFirstDisplayDimension5();
         object GetFirstNote();
         TableAnnotation GetFirstTableAnnotation();
@@ -26,7 +27,7 @@ namespace SolidWorks.Interop.sldworks
         object GetOutline();
         int GetSFSymbolCount();
         object GetSFSymbols();
-        object GetSketch();
+        Sketch GetSketch();
         object GetTableAnnotations();
         string GetUniqueName();
         int GetWeldSymbolCount();
@@ -36,6 +37,7 @@ namespace SolidWorks.Interop.sldworks
         object Position { get; set; }
         string ReferencedConfiguration { get; set; }
         ModelDoc2 ReferencedDocument { get; }
+        DrawingComponent RootDrawingComponent { get; }
         double ScaleDecimal { get; set; }
         int Type { get; }
     }

@@ -5,34 +5,19 @@ using System.Xml.Serialization;
 
 namespace SolidWorks.Interop.Impl.Data
 {
-    /// <summary>
-    /// A sketch block instance in a view: its name, the file of its definition, its insertion
-    /// point in the view's sketch (metres), angle (radians), layer and attribute values.
-    /// </summary>
+    /// <summary>A block definition; a block file holds one of these as its root. Its notes with
+    /// a TagName are the block's attributes.</summary>
+    [XmlRoot("Block")]
     public class BlockData
     {
+        /// <summary>The file the block was made from.</summary>
+        public string FileName { get; set; } = "";
+        /// <summary>Its sketch lines as x1, y1, x2, y2 in metres.</summary>
+        [XmlElement("Line")]
+        public List<string> Lines { get; set; } = new List<string>();
         [XmlAttribute]
-        public double Angle { get; set; }
-        [XmlElement("Attribute")]
-        public List<AttributeData> Attributes { get; set; } = new List<AttributeData>();
-        [XmlAttribute]
-        public string Definition { get; set; }
-        [XmlAttribute]
-        public string Layer { get; set; } = "";
-        [XmlAttribute]
-        public string Name { get; set; }
-        [XmlAttribute]
-        public double X { get; set; }
-        [XmlAttribute]
-        public double Y { get; set; }
-    }
-
-    /// <summary>An attribute of a block instance.</summary>
-    public class AttributeData
-    {
-        [XmlAttribute]
-        public string Name { get; set; }
-        [XmlAttribute]
-        public string Value { get; set; } = "";
+        public string Name { get; set; } = "";
+        [XmlElement("Note")]
+        public List<NoteData> Notes { get; set; } = new List<NoteData>();
     }
 }
