@@ -36,6 +36,22 @@ Partial Public Class main
             End If
         End If
     End Function
+    ''' <summary>
+    ''' Takes the next attribute name from reststring: the trimmed text before the next "=".
+    ''' reststring becomes the trimmed text after it, so extract_varinhalt then finds the value.
+    ''' With no "=" the result is "" and reststring stays as it is. Example: feldname = "abc"
+    ''' returns feldname and leaves "abc".
+    ''' </summary>
+    Function extract_varname() As String
+        Dim i As Integer
+        i = InStr(Me.reststring, "=")
+        If i Then
+            extract_varname = Trim(Microsoft.VisualBasic.Left(Me.reststring, i - 1))
+            Me.reststring = Trim(Microsoft.VisualBasic.Right(Me.reststring, Len(Me.reststring) - i))
+        Else
+            extract_varname = ""
+        End If
+    End Function
     Private Sub test2_Click(sender As Object, e As EventArgs)
         'Einen neuen Reiter erstellen
         TabControl1.TabPages.Add("Neuer Tab")
@@ -292,7 +308,7 @@ Partial Public Class main
 
     End Sub
 
-    Private Sub AktvienReiterLöschenToolStripMenuItem_MouseDown(sender As Object, e As MouseEventArgs)
+    Private Sub AktvienReiterLöschenToolStripMenuItem_MouseDown(sender As Object, e As MouseEventArgs) Handles löschen.MouseDown
         Dim Reiter_löschen As New löschen
         ' Only offered when more than one tab exists, so the last tab cannot be removed this way.
         If TabControl1.Controls.Count > 1 Then
@@ -304,7 +320,7 @@ Partial Public Class main
         End If
     End Sub
 
-    Private Sub NeuerReiterHinzufügenToolStripMenuItem_MouseDown(sender As Object, e As MouseEventArgs)
+    Private Sub NeuerReiterHinzufügenToolStripMenuItem_MouseDown(sender As Object, e As MouseEventArgs) Handles Neu.MouseDown
         Dim neuer_reiter_formular As New Neu
         neuer_reiter_formular.Show()
         ' The dialog is shown first and filled afterwards. It gets the index and caption of the
@@ -328,7 +344,7 @@ Partial Public Class main
 
     End Sub
 
-    Private Sub Button2_Click_1(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button2_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim pdfPfad As String = ""
         Dim exePfad As String
         exePfad = System.Windows.Forms.Application.StartupPath
@@ -373,16 +389,16 @@ Partial Public Class main
     Private Sub Addinfo2_1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Addinfo2_1.SelectedIndexChanged
         bol_change = True
     End Sub
-    Private Sub LNR1_TextChanged(sender As Object, e As EventArgs)
+    Private Sub LNR1_TextChanged(sender As Object, e As EventArgs) Handles LNR1.TextChanged
         bol_change = True
     End Sub
-    Private Sub LNR2_TextChanged(sender As Object, e As EventArgs)
+    Private Sub LNR2_TextChanged(sender As Object, e As EventArgs) Handles LNR2.TextChanged
         bol_change = True
     End Sub
-    Private Sub LNR3_TextChanged(sender As Object, e As EventArgs)
+    Private Sub LNR3_TextChanged(sender As Object, e As EventArgs) Handles LNR3.TextChanged
         bol_change = True
     End Sub
-    Private Sub LNR4_TextChanged(sender As Object, e As EventArgs)
+    Private Sub LNR4_TextChanged(sender As Object, e As EventArgs) Handles LNR4.TextChanged
         bol_change = True
     End Sub
 
@@ -430,19 +446,19 @@ Partial Public Class main
         bol_change = True
     End Sub
 
-    Private Sub Feldname4_TextChanged(sender As Object, e As EventArgs)
+    Private Sub Feldname4_TextChanged(sender As Object, e As EventArgs) Handles Feldname4.TextChanged
         bol_change = True
     End Sub
 
-    Private Sub Feldbezeichnung4_TextChanged(sender As Object, e As EventArgs)
+    Private Sub Feldbezeichnung4_TextChanged(sender As Object, e As EventArgs) Handles Feldbezeichnung4.TextChanged
         bol_change = True
     End Sub
 
-    Private Sub Feldtyp4_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Feldtyp4_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Feldtyp4.SelectedIndexChanged
         bol_change = True
     End Sub
 
-    Private Sub Addinfo1_4_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Addinfo1_4_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Addinfo1_4.SelectedIndexChanged
         bol_change = True
     End Sub
 
@@ -502,99 +518,99 @@ Partial Public Class main
         bol_change = True
     End Sub
 
-    Private Sub Feldname7_TextChanged(sender As Object, e As EventArgs)
+    Private Sub Feldname7_TextChanged(sender As Object, e As EventArgs) Handles Feldname7.TextChanged
         bol_change = True
     End Sub
 
-    Private Sub Feldbezeichnung7_TextChanged(sender As Object, e As EventArgs)
+    Private Sub Feldbezeichnung7_TextChanged(sender As Object, e As EventArgs) Handles Feldbezeichnung7.TextChanged
         bol_change = True
     End Sub
 
-    Private Sub Feldtyp7_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Feldtyp7_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Feldtyp7.SelectedIndexChanged
         bol_change = True
     End Sub
 
-    Private Sub Addinfo1_7_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Addinfo1_7_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Addinfo1_7.SelectedIndexChanged
         bol_change = True
     End Sub
 
-    Private Sub Addinfo2_7_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Addinfo2_7_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Addinfo2_7.SelectedIndexChanged
         bol_change = True
     End Sub
 
-    Private Sub List7_TextChanged(sender As Object, e As EventArgs)
+    Private Sub List7_TextChanged(sender As Object, e As EventArgs) Handles List7.TextChanged
         bol_change = True
     End Sub
 
-    Private Sub Feldname8_TextChanged(sender As Object, e As EventArgs)
+    Private Sub Feldname8_TextChanged(sender As Object, e As EventArgs) Handles Feldname8.TextChanged
         bol_change = True
     End Sub
 
-    Private Sub Feldbezeichnung8_TextChanged(sender As Object, e As EventArgs)
+    Private Sub Feldbezeichnung8_TextChanged(sender As Object, e As EventArgs) Handles Feldbezeichnung8.TextChanged
         bol_change = True
     End Sub
 
-    Private Sub Feldtyp8_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Feldtyp8_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Feldtyp8.SelectedIndexChanged
         bol_change = True
     End Sub
 
-    Private Sub Addinfo1_8_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Addinfo1_8_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Addinfo1_8.SelectedIndexChanged
         bol_change = True
     End Sub
 
-    Private Sub Addinfo2_8_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Addinfo2_8_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Addinfo2_8.SelectedIndexChanged
         bol_change = True
     End Sub
 
-    Private Sub List8_TextChanged(sender As Object, e As EventArgs)
+    Private Sub List8_TextChanged(sender As Object, e As EventArgs) Handles List8.TextChanged
         bol_change = True
     End Sub
 
-    Private Sub Feldname9_TextChanged(sender As Object, e As EventArgs)
+    Private Sub Feldname9_TextChanged(sender As Object, e As EventArgs) Handles Feldname9.TextChanged
         bol_change = True
     End Sub
 
-    Private Sub Feldbezeichnung9_TextChanged(sender As Object, e As EventArgs)
+    Private Sub Feldbezeichnung9_TextChanged(sender As Object, e As EventArgs) Handles Feldbezeichnung9.TextChanged
         bol_change = True
     End Sub
 
-    Private Sub Feldtyp9_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Feldtyp9_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Feldtyp9.SelectedIndexChanged
         bol_change = True
     End Sub
 
-    Private Sub Addinfo1_9_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Addinfo1_9_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Addinfo1_9.SelectedIndexChanged
         bol_change = True
     End Sub
 
-    Private Sub Addinfo2_9_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Addinfo2_9_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Addinfo2_9.SelectedIndexChanged
         bol_change = True
     End Sub
 
-    Private Sub List9_TextChanged(sender As Object, e As EventArgs)
+    Private Sub List9_TextChanged(sender As Object, e As EventArgs) Handles List9.TextChanged
         bol_change = True
     End Sub
 
-    Private Sub Feldname10_TextChanged(sender As Object, e As EventArgs)
+    Private Sub Feldname10_TextChanged(sender As Object, e As EventArgs) Handles Feldname10.TextChanged
         bol_change = True
     End Sub
 
-    Private Sub Feldbezeichnung10_TextChanged(sender As Object, e As EventArgs)
+    Private Sub Feldbezeichnung10_TextChanged(sender As Object, e As EventArgs) Handles Feldbezeichnung10.TextChanged
         bol_change = True
     End Sub
 
-    Private Sub Feldtyp10_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Feldtyp10_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Feldtyp10.SelectedIndexChanged
         bol_change = True
     End Sub
 
-    Private Sub Addinfo1_10_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Addinfo1_10_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Addinfo1_10.SelectedIndexChanged
         bol_change = True
     End Sub
 
-    Private Sub Addinfo2_10_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Addinfo2_10_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Addinfo2_10.SelectedIndexChanged
         bol_change = True
     End Sub
 
-    Private Sub List10_TextChanged(sender As Object, e As EventArgs)
+    Private Sub List10_TextChanged(sender As Object, e As EventArgs) Handles List10.TextChanged
         bol_change = True
     End Sub
 

@@ -550,6 +550,91 @@ Partial Public Class main
 
     End Sub
 
+    ''' <summary>
+    ''' Reverse of lade_Daten: writes the ten rows of controls back into the xmlarray rows of the
+    ''' sheet they show (reiter). A filled row past the sheet's stored fields takes the next free
+    ''' row. The list box gives one pulldown line per text line from column 6 on; on the first
+    ''' sheet of a part, assembly or drawing file, row 1 takes its lines from LNR1 to LNR4, as
+    ''' Button_speichern writes them.
+    ''' </summary>
+    Sub speichern_in_array()
+        Dim i, j, der As Integer
+        Dim zeilen() As String
+        Dim reihen As New List(Of Integer)
+
+        If reiter.Text = "" Then Exit Sub
+        For i = 1 To xmlarray_dim1
+            If xmlarray(i, 0) = reiter.Text Then reihen.Add(i)
+        Next
+        For j = 0 To Anzahl_Felder - 1
+            If j < reihen.Count Then
+                i = reihen(j)
+            ElseIf Feldname(j).Text <> "" Then
+                i = 1
+                Do While i < xmlarray_dim1 And xmlarray(i, 0) <> ""
+                    i = i + 1
+                Loop
+                If xmlarray(i, 0) <> "" Then Exit For
+                xmlarray(i, 0) = reiter.Text
+            Else
+                Continue For
+            End If
+            xmlarray(i, 1) = Feldname(j).Text
+            xmlarray(i, 2) = Feldbezeichnung(j).Text
+            xmlarray(i, 3) = Feldtyp(j).Text
+            xmlarray(i, 4) = Addinfo1(j).Text
+            xmlarray(i, 5) = Addinfo2(j).Text
+            If i = 1 And VorlageBlatt <> "laufnummer" Then
+                zeilen = New String() {LNR1.Text, LNR2.Text, LNR3.Text, LNR4.Text}
+            Else
+                zeilen = Split(Replace(Replace(list(j).Text, vbCrLf, vbLf), vbCr, vbLf), vbLf)
+            End If
+            For der = 6 To xmlarray_dim2
+                If der - 6 < zeilen.Length Then
+                    xmlarray(i, der) = zeilen(der - 6)
+                Else
+                    xmlarray(i, der) = Nothing
+                End If
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Empties the ten rows of controls. LNR1 to LNR4 keep their lines, because Button_speichern
+    ''' writes them for row 1 whatever sheet is shown.
+    ''' </summary>
+    Sub leere_alle_felder()
+        For i As Integer = 0 To Anzahl_Felder - 1
+            Feldname(i).Text = ""
+            Feldbezeichnung(i).Text = ""
+            Feldtyp(i).Text = ""
+            Addinfo1(i).Text = ""
+            Addinfo2(i).Text = ""
+            list(i).Text = ""
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' On the first sheet of a part, assembly or drawing file the first field's pulldown lines
+    ''' (row 1, columns 6 to 9) show in LNR1 to LNR4 instead of List1; on the other sheets List1
+    ''' shows. The running-number file keeps the layout of optik_laufnummer.
+    ''' </summary>
+    Sub LaufnummerFeld(ersterReiter As Boolean)
+        If VorlageBlatt = "laufnummer" Then Exit Sub
+        LNR1_info.Visible = ersterReiter
+        LNR1.Visible = ersterReiter
+        LNR2.Visible = ersterReiter
+        LNR3.Visible = ersterReiter
+        LNR4.Visible = ersterReiter
+        List1.Visible = Not ersterReiter
+        If ersterReiter Then
+            LNR1.Text = xmlarray(1, 6)
+            LNR2.Text = xmlarray(1, 7)
+            LNR3.Text = xmlarray(1, 8)
+            LNR4.Text = xmlarray(1, 9)
+        End If
+    End Sub
+
 #End Region
 
 End Class
