@@ -873,7 +873,7 @@ Partial Public Class main
         'ComboBox5
         '
         Me.ComboBox5.FormattingEnabled = True
-        Me.ComboBox5.Location = New System.Drawing.Point(12, 560)
+        Me.ComboBox5.Location = New System.Drawing.Point(12, 524)
         Me.ComboBox5.Name = "ComboBox5"
         Me.ComboBox5.Size = New System.Drawing.Size(120, 21)
         Me.ComboBox5.TabIndex = 84
@@ -882,7 +882,7 @@ Partial Public Class main
         'version
         '
         Me.version.AutoSize = False
-        Me.version.Location = New System.Drawing.Point(788, 566)
+        Me.version.Location = New System.Drawing.Point(788, 526)
         Me.version.Name = "version"
         Me.version.Size = New System.Drawing.Size(200, 18)
         Me.version.TabIndex = 85
@@ -911,7 +911,7 @@ Partial Public Class main
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(1000, 590)
+        Me.ClientSize = New System.Drawing.Size(1000, 550)
         Me.Controls.Add(Me.version)
         Me.Controls.Add(Me.ComboBox5)
         Me.Controls.Add(Me.LNR4_info)

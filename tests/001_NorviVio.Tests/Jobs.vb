@@ -88,9 +88,9 @@ Public Class Jobs
         Dim frage = Application.OpenForms.OfType(Of Speichern).Single()
         Assert.Equal("Teil", frage.Variante.Text)
         Assert.Equal("6", form.Feldname1.Text)
-        frage.Nein.PerformClick()
+        frage.Ja.PerformClick()
         Assert.Equal("Nummer", form.Feldname1.Text)
-        Assert.Contains("feldbreite = ""4""", File.ReadAllText(Path.Combine(folder, "Laufnummer.xml")))
+        Assert.Contains("<feld blattname =""Zähler"" feldbreite = ""6"" feldnummer = ""1"" feldtyp = ""Autonummer"">", File.ReadAllText(Path.Combine(folder, "Laufnummer.xml")))
     End Sub
 
     <Fact>
