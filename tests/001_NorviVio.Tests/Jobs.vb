@@ -169,6 +169,14 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub PickSheetWithoutItsFileSaysSoAndEmptiesTheFields()
+        form.Blatt_Bgr.PerformClick()
+        Assert.Single(messages, Function(m) m.StartsWith("Definitionsdatei nicht gefunden: ") And m.EndsWith("PropAssy.xml"))
+        Assert.Equal("", form.Feldname1.Text)
+        Assert.Equal(2, form.TabControl1.TabPages.Count)
+    End Sub
+
+    <Fact>
     Public Sub EditsInRowsFourToTenAndTheRunningNumberMarkTheSheetChanged()
         For Each box As Control In {form.Feldname4, form.List7, form.Feldbezeichnung8, form.List9, form.Feldname10, form.LNR2}
             form.bol_change = False
