@@ -15,7 +15,7 @@ Namespace PWInspect.Kernel
         ''' Writes the bounding box of a datum target in its text frame. pos must have room for two
         ''' values. On a False return, pos, width and height are left at zero.
         ''' </summary>
-        Private Shared Function GetDatumTargetSymBounds(ByRef symbol As DatumTargetSym, ByRef pos() As Double, ByRef width As Double, ByRef height As Double) As Boolean
+        Private Shared Function GetDatumTargetSymSymbolBounds(ByRef symbol As DatumTargetSym, ByRef pos() As Double, ByRef width As Double, ByRef height As Double) As Boolean
             pos(0) = 0
             pos(1) = 0
             width = 0
@@ -75,7 +75,7 @@ Namespace PWInspect.Kernel
                 ' Each line record holds a kind at index 0, start x,y,z at 1..3 and end x,y,z at
                 ' 4..6. So k takes 1 and 4, one pass per endpoint.
                 For k As Integer = 1 To 6 Step 3
-                    If Not IsLeaderPoint(CDbl(lineData(k)), CDbl(lineData(k + 1)), CDbl(lineData(k + 2)), leaderPts) Then
+                    If Not ContainsPoint(CDbl(lineData(k)), CDbl(lineData(k + 1)), CDbl(lineData(k + 2)), leaderPts) Then
                         Dim dx As Double = lineData(k) - position(0)
                         Dim dy As Double = lineData(k + 1) - position(1)
                         ' Rotating by -angle turns the offset into the text's frame, so the box is
@@ -105,7 +105,7 @@ Namespace PWInspect.Kernel
         ''' Same box as the datum target version. Leaders come from the weld symbol itself, and
         ''' unreadable lines are tolerated.
         ''' </summary>
-        Private Shared Function GetWeldSymbolBounds(ByRef symbol As WeldSymbol, ByRef pos() As Double, ByRef width As Double, ByRef height As Double) As Boolean
+        Private Shared Function GetWeldSymbolSymbolBounds(ByRef symbol As WeldSymbol, ByRef pos() As Double, ByRef width As Double, ByRef height As Double) As Boolean
             pos(0) = 0
             pos(1) = 0
             width = 0
@@ -157,7 +157,7 @@ Namespace PWInspect.Kernel
                     Dim lineData As Object = symbol.GetLineAtIndex(i)
                     Dim lineKind As Double = CDbl(lineData(0))
                     For k As Integer = 1 To 6 Step 3
-                        If Not IsLeaderPoint(CDbl(lineData(k)), CDbl(lineData(k + 1)), CDbl(lineData(k + 2)), leaderPts) Then
+                        If Not ContainsPoint(CDbl(lineData(k)), CDbl(lineData(k + 1)), CDbl(lineData(k + 2)), leaderPts) Then
                             Dim dx As Double = lineData(k) - position(0)
                             Dim dy As Double = lineData(k + 1) - position(1)
                             Dim rx As Object = dx * Math.Cos(-angle) - dy * Math.Sin(-angle)
@@ -217,7 +217,7 @@ Namespace PWInspect.Kernel
                 Dim lineData As Object = gtol.GetLineAtIndex(i)
                 Dim lineKind As Double = CDbl(lineData(0))
                 For k As Integer = 1 To 6 Step 3
-                    If Not IsLeaderPoint(CDbl(lineData(k)), CDbl(lineData(k + 1)), CDbl(lineData(k + 2)), leaderInfo) Then
+                    If Not ContainsPoint(CDbl(lineData(k)), CDbl(lineData(k + 1)), CDbl(lineData(k + 2)), leaderInfo) Then
                         Dim dx As Double = lineData(k) - position(0)
                         Dim dy As Double = lineData(k + 1) - position(1)
                         Dim rx As Object = dx * Math.Cos(-angle) - dy * Math.Sin(-angle)
@@ -277,7 +277,7 @@ Namespace PWInspect.Kernel
         ''' <summary>
         ''' Surface-finish box built from connected lines only. No leader filtering is done here.
         ''' </summary>
-        Private Shared Function GetSFSymbolBounds(ByRef symbol As SFSymbol, ByRef pos() As Double, ByRef width As Double, ByRef height As Double) As Boolean
+        Private Shared Function GetSFSymbolSymbolBounds(ByRef symbol As SFSymbol, ByRef pos() As Double, ByRef width As Double, ByRef height As Double) As Boolean
             pos(0) = 0
             pos(1) = 0
             width = 0
@@ -343,7 +343,7 @@ Namespace PWInspect.Kernel
                 Dim framePos(1) As Double
                 Dim frameWidth As Double = 0
                 Dim frameHeight As Double = 0
-                Dim hasFrame As Boolean = GetGtolFrameBounds(gtol, framePos, frameWidth, frameHeight)
+                Dim hasFrame As Boolean = GetGtolTextBounds(gtol, framePos, frameWidth, frameHeight)
                 Dim linePos(1) As Double
                 Dim lineWidth As Double = 0
                 Dim lineHeight As Double = 0

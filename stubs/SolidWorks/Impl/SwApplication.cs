@@ -45,6 +45,15 @@ namespace SolidWorks.Interop.Impl
 
         public List<SwPropertyManagerPage> Pages { get; } = new List<SwPropertyManagerPage>();
 
+        /// <summary>Whether the user controls the application (it was not started by a program).</summary>
+        public bool UserControl { get; set; } = true;
+
+        /// <summary>The user's double preferences (swUserPreferenceDoubleValue_e); a preference not set reads 0.</summary>
+        public Dictionary<int, double> UserPreferenceDoubles { get; } = new Dictionary<int, double>();
+
+        /// <summary>The user's string-list preferences (swUserPreferenceStringListValue_e).</summary>
+        public Dictionary<int, string> UserPreferenceStringLists { get; } = new Dictionary<int, string>();
+
         /// <summary>System options (swUserPreferenceStringValue_e): 46 decimal separator.</summary>
         public Dictionary<int, string> UserPreferenceStrings { get; } = new Dictionary<int, string> { [46] = "." };
 
@@ -54,11 +63,13 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Major release counted from 1992 (31 = 2023), as RevisionNumber reports it.</summary>
         public string Revision { get; set; } = "31.1.0";
 
-        /// <summary>Makes an open document the active one; null (error 2) when it is not open.</summary>
+        public object ActivateDoc2(string Name, bool Silent, ref int Errors) => ActivateDoc3(Name, false, 0, ref Errors);
+
+        /// <summary>Makes the open document of that path or file name the active one; null when it is not open.</summary>
         public object ActivateDoc3(string Name, bool UseUserPreferences, int Option, ref int Errors)
         {
-            SwDocument document = Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), Name, StringComparison.OrdinalIgnoreCase) || d.GetTitle() == Name);
-            Errors = document == null ? 2 : 0;
+            SwDocument document = Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), Name, StringComparison.OrdinalIgnoreCase) || string.Equals(d.GetTitle(), Name, StringComparison.OrdinalIgnoreCase));
+            Errors = document == null ? 1 : 0;
             if (document == null)
                 return null;
             activeDocument = document;
@@ -105,6 +116,8 @@ namespace SolidWorks.Interop.Impl
 
         public TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip) => new SwTaskpaneView(this, Bitmap, ToolTip);
 
+        public EnumDocuments2 EnumDocuments2() => new SwEnumDocuments(Documents.ToList());
+
         /// <summary>Closes every document and ends the application.</summary>
         public void ExitApp()
         {
@@ -115,7 +128,7 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Set by ExitApp.</summary>
         public bool Exited { get; private set; }
 
-        public object Frame() => new SwFrame();
+        public object Frame() => new SwFrame(StatusBar);
 
         public ICommandManager GetCommandManager(int Cookie)
         {
@@ -153,6 +166,8 @@ namespace SolidWorks.Interop.Impl
             }
         }
 
+        public object GetExportFileData(int FileType) => new SwExportPdfData();
+
         public object GetFirstDocument() => Documents.FirstOrDefault();
 
         /// <summary>The file version of the release (2022 = 15000).</summary>
@@ -175,11 +190,20 @@ namespace SolidWorks.Interop.Impl
             return "";
         }
 
+        public object GetMathUtility() => new SwMathUtility();
+
+        public double GetUserPreferenceDoubleValue(int UserPreferenceValue) => UserPreferenceDoubles.TryGetValue(UserPreferenceValue, out double value) ? value : 0;
+
         public int GetUserPreferenceIntegerValue(int UserPreference) => UserPreferenceIntegers.TryGetValue(UserPreference, out int value) ? value : 0;
+
+        public string GetUserPreferenceStringListValue(int UserPreference) => UserPreferenceStringLists.TryGetValue(UserPreference, out string value) ? value : "";
 
         public string GetUserPreferenceStringValue(int UserPreference) => UserPreferenceStrings.TryGetValue(UserPreference, out string value) ? value : "";
 
         public bool GetUserPreferenceToggle(int UserPreferenceValue) => UserPreferenceToggles.TryGetValue(UserPreferenceValue, out bool value) && value;
+
+        /// <summary>1 when both are the same object of a document, else 0.</summary>
+        public int IsSame(object Object1, object Object2) => Object1 != null && Object1.Equals(Object2) ? 1 : 0;
 
         internal SwDocument NextDocument(SwDocument document)
         {
@@ -198,9 +222,9 @@ namespace SolidWorks.Interop.Impl
                     Errors = 2; // swFileNotFoundError
                     return null;
                 }
-                DocumentLoadNotify2?.Invoke(Path.GetFileName(FileName), FileName);
                 document = SwDocument.Load(this, Path.GetFullPath(FileName));
                 Documents.Add(document);
+                DocumentLoadNotify2?.Invoke(Path.GetFileName(FileName), FileName);
             }
             Errors = 0;
             activeDocument = document;
@@ -217,7 +241,21 @@ namespace SolidWorks.Interop.Impl
 
         public string RevisionNumber() => Revision;
 
-        public bool UserControl { get; set; }
+        public bool SetUserPreferenceDoubleValue(int UserPreferenceValue, double Value)
+        {
+            UserPreferenceDoubles[UserPreferenceValue] = Value;
+            return true;
+        }
+
+        public bool SetUserPreferenceIntegerValue(int UserPreferenceValue, int Value)
+        {
+            UserPreferenceIntegers[UserPreferenceValue] = Value;
+            return true;
+        }
+
+        public void SetUserPreferenceStringListValue(int UserPreference, string Value) => UserPreferenceStringLists[UserPreference] = Value;
+
+        public void SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag) => UserPreferenceToggles[UserPreferenceValue] = OnFlag;
 
         /// <summary>The releases the file was saved in, from the document file.</summary>
         public dynamic VersionHistory(string FileName)
@@ -233,12 +271,6 @@ namespace SolidWorks.Interop.Impl
         /// <summary>The user's integer preferences (swUserPreferenceIntegerValue_e) as set in
         /// the options; a preference not set reads 0.</summary>
         public Dictionary<int, int> UserPreferenceIntegers { get; } = new Dictionary<int, int>();
-
-        public bool SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag)
-        {
-            UserPreferenceToggles[UserPreferenceValue] = OnFlag;
-            return true;
-        }
 
         public void SendMsgToUser(string Message) => SendMsgToUser2(Message, (int)swMessageBoxIcon_e.swMbInformation, (int)swMessageBoxBtn_e.swMbOk);
 
@@ -262,5 +294,26 @@ namespace SolidWorks.Interop.Impl
             this.AddinCallbacks[Cookie] = AddinCallbacks;
             return true;
         }
+
+        public bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName) => AddMenuItem3(DocumentType, Cookie, MenuItem, Position, MenuCallback, MenuEnableMethod, HintString, BitmapFileName);
+
+        /// <summary>Recorded as "document type|cookie|popup select type:item|callback|enable method".</summary>
+        public int AddMenuPopupItem3(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName)
+        {
+            MenuItems.Add(DocumentType + "|" + Cookie + "|popup " + SelectType + ":" + Item + "|" + CallbackFcnAndModule + "|" + EnableMethod);
+            return MenuItems.Count;
+        }
+
+        /// <summary>The user interface language, as SolidWorks names it ("english", "german", ...).</summary>
+        public string Language { get; set; } = "english";
+
+        public string GetCurrentLanguage() => Language;
+
+
+        /// <summary>The status bar pane the add-ins write to.</summary>
+        public SwStatusBarPane StatusBar { get; } = new SwStatusBarPane();
+
+        public bool RemoveMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName)
+            => MenuItems.Remove(DocumentType + "|" + Cookie + "|popup " + SelectType + ":" + Item + "|" + CallbackFcnAndModule + "|" + EnableMethod);
     }
 }

@@ -15,6 +15,9 @@ namespace SolidWorks.Interop.Impl
 
         public int GetFaceCount() => data.Faces;
 
+        /// <summary>The document keeps no face geometry (only the count), so there is no face to walk.</summary>
+        public object GetFirstFace() => null;
+
         public bool IsSheetMetal() => data.SheetMetal;
     }
 }

@@ -16,11 +16,20 @@ namespace SolidWorks.Interop.Impl
         public int DocType { get; }
         public string Name { get; set; }
 
-        public ICommandTabBox AddCommandTabBox()
+        public CommandTabBox AddCommandTabBox()
         {
             var box = new SwCommandTabBox();
             Boxes.Add(box);
             return box;
+        }
+
+        /// <summary>Command ids before which a separator stands.</summary>
+        public List<int> Separators { get; } = new List<int>();
+
+        public bool AddSeparator(CommandTabBox Box, int ID)
+        {
+            Separators.Add(ID);
+            return true;
         }
     }
 }

@@ -49,6 +49,9 @@ namespace SolidWorks.Interop.Impl
 
         private PropertyData Find(string name) => properties.FirstOrDefault(p => string.Equals(p.Name, name, StringComparison.OrdinalIgnoreCase));
 
+        /// <summary>As Get4.</summary>
+        public bool Get3(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut) => Get4(FieldName, UseCached, out ValOut, out ResolvedValOut);
+
         public bool Get4(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut)
         {
             PropertyData property = Find(FieldName);
@@ -63,6 +66,13 @@ namespace SolidWorks.Interop.Impl
             bool present = Get4(FieldName, UseCached, out ValOut, out ResolvedValOut);
             WasResolved = present && ValOut != ResolvedValOut;
             return present ? 1 : 2;
+        }
+
+        /// <summary>As Get5; no property here is linked to another.</summary>
+        public int Get6(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut, out bool WasResolved, out bool LinkToProperty)
+        {
+            LinkToProperty = false;
+            return Get5(FieldName, UseCached, out ValOut, out ResolvedValOut, out WasResolved);
         }
 
         /// <summary>The names in order, null when there are none (as SolidWorks answers).</summary>

@@ -16,6 +16,7 @@ namespace SolidWorks.Interop.Impl
         }
 
         public string Caption { get; }
+        public bool Checked { get; set; }
         public List<SwPropertyManagerPageControl> Controls { get; } = new List<SwPropertyManagerPageControl>();
         public int Id { get; }
 
@@ -27,5 +28,7 @@ namespace SolidWorks.Interop.Impl
         }
 
         public object AddControl2(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip) => AddControl(Id, ControlType, Caption, LeftAlign, Options, Tip);
+
+        public bool Visible { get; set; }
     }
 }

@@ -63,5 +63,15 @@ namespace SolidWorks.Interop.Impl
             selection.Select(this, Data.Type == "CutListFolder" || Data.Type == "SolidBodyFolder" ? 107 : 0, Mark);
             return true;
         }
+
+        public object GetFirstDisplayDimension() { throw new System.NotImplementedException(); }
+
+        public object GetNextDisplayDimension(object DisplayDimension) { throw new System.NotImplementedException(); }
+
+        public object GetSpecificFeature() { throw new System.NotImplementedException(); }
+
+        public object GetSpecificFeature2() { throw new System.NotImplementedException(); }
+
+        public bool IsSuppressed() { throw new System.NotImplementedException(); }
     }
 }

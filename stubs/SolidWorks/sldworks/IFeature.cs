@@ -9,11 +9,16 @@ namespace SolidWorks.Interop.sldworks
         string DateModified { get; }
         int GetCreatedVersion();
         dynamic GetDefinition();
+        object GetFirstDisplayDimension();
         dynamic GetFirstSubFeature();
         int GetModifiedVersion();
+        object GetNextDisplayDimension(object DisplayDimension);
         dynamic GetNextFeature();
         dynamic GetNextSubFeature();
+        object GetSpecificFeature();
+        object GetSpecificFeature2();
         string GetTypeName2();
+        bool IsSuppressed();
         string Name { get; set; }
         bool Select2(bool Append, int Mark);
     }

@@ -4,5 +4,8 @@ namespace SolidWorks.Interop.sldworks
     public interface IFrame
     {
         int GetHWnd();
+        long GetHWndx64();
+        void SetStatusBarText(string Text);
+        StatusBarPane StatusBar { get; }
     }
 }

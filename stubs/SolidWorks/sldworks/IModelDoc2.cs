@@ -3,34 +3,55 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IModelDoc2
     {
+        object ActiveView { get; }
+        void ClearSelection();
         void ClearSelection2(bool All);
         ConfigurationManager ConfigurationManager { get; }
+        bool CreateGroup();
+        bool DeleteNamedView(string ViewName);
         bool DeleteSelection(bool Confirm);
+        void EditDelete();
         bool EditRebuild3();
         ModelDocExtension Extension { get; }
         FeatureManager FeatureManager { get; }
         dynamic FirstFeature();
         bool ForceRebuild3(bool TopOnly);
         object GetActiveConfiguration();
+        int GetBendState();
         int GetBlockingState();
         dynamic GetConfigurationByName(string Name);
         int GetConfigurationCount();
         dynamic GetConfigurationNames();
         string GetCustomInfoValue(string Configuration, string FieldName);
+        int GetFeatureManagerWidth();
+        object GetFirstModelView();
+        object GetLayerManager();
         object GetNext();
         string GetPathName();
+        bool GetSaveFlag();
         int GetTessellationQuality();
         string GetTitle();
         int GetType();
         int GetUserPreferenceIntegerValue(int UserPreferenceValue);
+        object GetUserPreferenceTextFormat(int UserPreferenceValue);
+        bool GetUserPreferenceToggle(int UserPreferenceValue);
+        void GraphicsRedraw2();
+        object InsertNote(string Text);
         bool IsOpenedViewOnly();
         string this[int FieldId] { get; }
+        void NameView(string VName);
         bool Save3(int Options, ref int Errors, ref int Warnings);
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
         object SelectionManager { get; }
+        int SetFeatureManagerWidth(int Width);
         void SetSaveFlag();
-        bool ShowConfiguration2(string Name);
+        bool ShowConfiguration2(string ConfigurationName);
+        void ShowNamedView2(string VName, int ViewId);
+        SketchManager SketchManager { get; }
         IndexedProperty<string> SummaryInfo { get; }
+        void ViewZoomout();
         void ViewZoomtofit2();
+        void ViewZoomToSelection();
+        bool Visible { get; set; }
     }
 }

@@ -10,6 +10,7 @@ using IniParser;
 using IniParser.Model;
 using Microsoft.Win32;
 using DraveTra.QuaneRa.Models;
+using SFSymbol = DraveTra.QuaneRa.Models.SFSymbol;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
 
@@ -283,7 +284,7 @@ namespace DraveTra.QuaneRa
                     // Each qualifying section describes one placement format. If any Format.Init
                     // fails, the whole read returns false and the formats added so far stay in the
                     // list.
-                    if (config_section.Substring(0, 7) == "papersize")
+                    if (config_section.StartsWith("papersize"))
                     {
                         iPaperSize = GetIniInt(strSection, "sPaperSize", 12);
                         // Width and height are read only for user-defined paper. Standard sizes

@@ -88,9 +88,9 @@ namespace DraveTra.QuaneRa {
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private void okButton_Click(object sender, System.EventArgs e) {
             int positionIndex;
-            ModelDoc2 ActiveModelDocument = swApp.ActiveDoc;
+            ModelDoc2 ActiveModelDocument = (ModelDoc2)swApp.ActiveDoc;
             SketchManager SketchManager = ActiveModelDocument.SketchManager;
-            MathUtility MathUtil = swApp.GetMathUtility();
+            MathUtility MathUtil = (MathUtility)swApp.GetMathUtility();
             // All inserts happen at the model origin; the block is positioned afterwards by
             // dragging or leader placement.
             originPoint = MathUtil.CreatePoint(new double[3] { 0.0, 0.0, 0.0 });
@@ -446,8 +446,8 @@ namespace DraveTra.QuaneRa {
         /// <param name="e">.</param>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private void wstForm_Load(object sender, System.EventArgs e) {
-            ModelDoc2 ActiveDoc = swApp.ActiveDoc;
-            SelectionMgr SelectionManger = ActiveDoc.SelectionManager;
+            ModelDoc2 ActiveDoc = (ModelDoc2)swApp.ActiveDoc;
+            SelectionMgr SelectionManger = (SelectionMgr)ActiveDoc.SelectionManager;
 
             // The configured value list replaces the designer items only when it has entries; with
             // an empty list the built-in items stay.
@@ -465,7 +465,7 @@ namespace DraveTra.QuaneRa {
                             && (SelectionManger.GetSelectedObjectType3(1, -1) == 114)))) {
                 // The edited instance is kept so that okButton_Click updates it instead of
                 // inserting a new block.
-                editedBlockInstance = SelectionManger.GetSelectedObject6(1, -1);
+                editedBlockInstance = (SketchBlockInstance)SelectionManger.GetSelectedObject6(1, -1);
                 SketchBlockDefinition sbd = editedBlockInstance.Definition;
                 // No entity is picked in edit mode, so okButton_Click attaches no leader.
                 selectedEntity = null;
@@ -852,9 +852,21 @@ namespace DraveTra.QuaneRa {
             using (System.Drawing.Graphics graphics = System.Drawing.Graphics.FromHwnd(IntPtr.Zero)) {
                 IntPtr desktop = graphics.GetHdc();
 
-                int LogicalScreenHeight = GetDeviceCaps(desktop, (int)DeviceCap.VERTRES);
-                int PhysicalScreenHeight = GetDeviceCaps(desktop, (int)DeviceCap.DESKTOPVERTRES);
-                int LogicalPixelsY = GetDeviceCaps(desktop, (int)DeviceCap.LOGPIXELSY); // This is nessesary for the DPI setting
+                int LogicalScreenHeight, PhysicalScreenHeight, LogicalPixelsY;
+                try {
+                    LogicalScreenHeight = GetDeviceCaps(desktop, (int)DeviceCap.VERTRES);
+                    PhysicalScreenHeight = GetDeviceCaps(desktop, (int)DeviceCap.DESKTOPVERTRES);
+                    LogicalPixelsY = GetDeviceCaps(desktop, (int)DeviceCap.LOGPIXELSY); // This is nessesary for the DPI setting
+                }
+                catch (Exception ex) when (ex is DllNotFoundException || ex is EntryPointNotFoundException) {
+                    // GetDeviceCaps of gdi32 is there on Windows only; without it the default
+                    // scaling stays.
+                    return result;
+                }
+                finally {
+                    // Mono does not give the device context back when the Graphics is disposed.
+                    graphics.ReleaseHdc(desktop);
+                }
                 // The ratio of physical to logical height is above 1 when the process is not
                 // DPI-aware and Windows virtualises the screen, e.g. 2160 / 1440 = 1.5.
                 float ScreenScalingFactor = (float)PhysicalScreenHeight / (float)LogicalScreenHeight;

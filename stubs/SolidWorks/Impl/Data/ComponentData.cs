@@ -4,9 +4,11 @@ using System.Xml.Serialization;
 
 namespace SolidWorks.Interop.Impl.Data
 {
-    /// <summary>A component of an assembly: the document it places, under a name.</summary>
+    /// <summary>A component of an assembly: the document it places, in which configuration, under a name.</summary>
     public class ComponentData
     {
+        [XmlAttribute]
+        public string Configuration { get; set; }
         [XmlAttribute]
         public string Name { get; set; }
         [XmlAttribute]

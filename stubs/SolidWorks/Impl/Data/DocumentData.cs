@@ -10,16 +10,26 @@ namespace SolidWorks.Interop.Impl.Data
     {
         public string ActiveConfiguration { get; set; }
         public string ActiveSheet { get; set; }
+        /// <summary>The active view of the current sheet ("" or none: the sheet).</summary>
+        public string ActiveView { get; set; }
+        [XmlElement("BlockDefinition")]
+        public List<BlockData> BlockDefinitions { get; set; } = new List<BlockData>();
         [XmlElement("Body")]
         public List<BodyData> Bodies { get; set; } = new List<BodyData>();
+        /// <summary>The components of an assembly.</summary>
         [XmlElement("Component")]
         public List<ComponentData> Components { get; set; } = new List<ComponentData>();
         [XmlElement("Configuration")]
         public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
+        /// <summary>The drawing's current layer ("" none): new notes, symbols and sketch
+        /// entities go to it.</summary>
+        public string CurrentLayer { get; set; } = "";
         [XmlElement("Feature")]
         public List<FeatureData> Features { get; set; } = new List<FeatureData>();
         /// <summary>Saved by a later release than the one that opens it.</summary>
         public bool FutureVersion { get; set; }
+        [XmlElement("Layer")]
+        public List<LayerData> Layers { get; set; } = new List<LayerData>();
         public MassPropertiesData MassProperties { get; set; }
         /// <summary>The file's own custom properties.</summary>
         [XmlElement("Property")]
