@@ -318,9 +318,9 @@ namespace DraveTra.PWBom
 
         private void tvTransitions_AfterCheck(object sender, TreeViewEventArgs e)
         {
-            // Parent is null for a top-level node. This relies on workflow nodes having no
-            // checkbox after fnUncheckTreeViewNodes.
-            e.Node.Parent.Expand();
+            // Parent is null for a top-level node, whose checkbox Mono still shows after
+            // fnUncheckTreeViewNodes.
+            e.Node.Parent?.Expand();
         }
     }
 }

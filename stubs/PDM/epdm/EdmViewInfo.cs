@@ -1,0 +1,8 @@
+// Stand-in for EPDM.Interop.epdm.EdmViewInfo: one vault view of this machine.
+namespace EPDM.Interop.epdm
+{
+    public struct EdmViewInfo
+    {
+        public string mbsVaultName;
+    }
+}
