@@ -224,7 +224,7 @@ Partial Public Class SwAddin
 		' Remove all callbacks
 		DetachEventHandlers()
 
-		System.Runtime.InteropServices.Marshal.ReleaseComObject(m_SwApp)
+		If Marshal.IsComObject(m_SwApp) Then Marshal.ReleaseComObject(m_SwApp)
 		m_SwApp = Nothing
 		' The first collect queues finalizers and the wait runs them. The second collect frees
 		' what those finalizers released, so no runtime callable wrappers keep SOLIDWORKS
@@ -346,7 +346,7 @@ Partial Public Class SwAddin
 	Public Sub RemoveTaskPaneView()
 		If m_TaskpaneView IsNot Nothing Then
 			m_TaskpaneView.DeleteView()
-			System.Runtime.InteropServices.Marshal.ReleaseComObject(m_TaskpaneView)
+			If Marshal.IsComObject(m_TaskpaneView) Then Marshal.ReleaseComObject(m_TaskpaneView)
 		End If
 		m_TaskpaneView = Nothing
 		' Event handlers check this field for Nothing, so after removal they stop forwarding

@@ -26,21 +26,21 @@ Partial Public Class formConfigureFile
         ' type must convert to FileTypes_e.
         Select Case CType(cFile_IN.type, CFile.FileTypes_e)
             Case CFile.FileTypes_e.swp
-                mimikri = tabControl.TabPages("tabPage_SWP")
+                mimikri = tabControl.TabPages("tabSWP")
             Case CFile.FileTypes_e.exe
-                mimikri = tabControl.TabPages("tabPage_EXE_PRT")
+                mimikri = tabControl.TabPages("tabEXE")
             Case CFile.FileTypes_e.bat
-                mimikri = tabControl.TabPages("tabPage_BAT")
+                mimikri = tabControl.TabPages("tabBAT")
             ' pdf, docx and txt share the details tab. Only the matching group box is enabled
             ' here, and the other two are left as the designer set them.
             Case CFile.FileTypes_e.pdf
-                mimikri = tabControl.TabPages("tabPage_DÉTAILS")
+                mimikri = tabControl.TabPages("tabDOKU")
                 gb_pdf.Enabled = True
             Case CFile.FileTypes_e.docx
-                mimikri = tabControl.TabPages("tabPage_DÉTAILS")
+                mimikri = tabControl.TabPages("tabDOKU")
                 gb_docx.Enabled = True
             Case CFile.FileTypes_e.txt
-                mimikri = tabControl.TabPages("tabPage_DÉTAILS")
+                mimikri = tabControl.TabPages("tabDOKU")
                 gb_txt.Enabled = True
             ' Any other file type closes the dialog instead of choosing a tab.
             Case Else

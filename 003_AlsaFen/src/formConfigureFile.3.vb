@@ -11,8 +11,6 @@ Partial Public Class formConfigureFile
     ''' Dialog for one CFile. Each tab loads one file type's settings, and the writeToDoc methods
     ''' copy the SWP tab's choices into cFile and the XML settings.
     ''' </summary>
-    Private callingParent As Form1
-    Private m_swApp As SldWorks
     Dim IsFirstDocumentation As Boolean
 
 
@@ -27,7 +25,7 @@ Partial Public Class formConfigureFile
             ' Tabs are matched by Name, so a tab renamed without updating these cases falls into
             ' Case Else and closes the dialog.
             Select Case selectedTab.Name
-                Case tab_exe.Name
+                Case tabEXE.Name
                     If cFile IsNot Nothing Then
                         ' If the file no longer exists on disk, none of the controls are loaded
                         ' and they keep their designer defaults.
@@ -65,7 +63,7 @@ Partial Public Class formConfigureFile
 
                         End If
                     End If
-                Case tab_swp.Name
+                Case tabSWP.Name
                     If cFile IsNot Nothing Then
                         Dim swpFullpath As String = cFile.GetFullPathName
                         If IO.File.Exists(swpFullpath) Then
@@ -73,7 +71,7 @@ Partial Public Class formConfigureFile
                             ' Only methods that take no arguments are listed. If SOLIDWORKS
                             ' returns Nothing, cb_modul stays empty with no selection, and
                             ' writeToDoc2 then leaves the stored modulMethod untouched.
-                            Dim theArray As Array = m_swApp.GetMacroMethods(swpFullpath, swMacroMethods_e.swMethodsWithoutArguments)
+                            Dim theArray As Array = swApp.GetMacroMethods(swpFullpath, swMacroMethods_e.swMethodsWithoutArguments)
                             If theArray IsNot Nothing Then
 
                                 ' Selection priority is the stored ModulMethod, then the first
@@ -140,7 +138,7 @@ Partial Public Class formConfigureFile
 
                         End If
                     End If
-                Case tab_bat.Name
+                Case tabBAT.Name
                     If cFile IsNot Nothing Then
                         If IO.File.Exists(cFile.GetFullPathName) Then
                             cb_BAT_PRT_openPost.Checked = cFile.bat_Properties.PRT_EventProperties.OpenPost
@@ -173,11 +171,11 @@ Partial Public Class formConfigureFile
                             End If
                         End If
                     End If
-                Case tab_pdf.Name
+                Case tabDOKU.Name
 
                     ' Builds the "link with" list for a documentation file from every file in the
                     ' parent's work folder.
-                    For Each item In callingParent.dictWorkFolderFiles
+                    For Each item In formMain.dictWorkFolderFiles
 
                         Dim filepath As String = item.Key
                         Dim file As CFile = item.Value

@@ -7,10 +7,8 @@ Partial Public Class formConfigureFile
     Inherits Form
 
     ''' <summary>
-    ''' d_mainForm.dictWorkFolderFiles maps full paths to the CFile objects of the work folder.
+    ''' formMain.dictWorkFolderFiles maps full paths to the CFile objects of the work folder.
     ''' </summary>
-    Private d_mainForm As Form1
-    Private d_file As CWorkFolder
     ''' <summary>
     ''' When True, saving a batch file's or program's documentation first breaks its existing link.
     ''' </summary>
@@ -219,11 +217,11 @@ Partial Public Class formConfigureFile
         Dim linkedFile As CFile = Nothing
         Select Case eType
             ' Dictionary keys are full paths, so the combo box text, a name inside the work
-            ' folder, is joined to d_file.Path. For example, C:\Work and a.bat give C:\Work\a.bat.
+            ' folder, is joined to workFolder.Path. For example, C:\Work and a.bat give C:\Work\a.bat.
             ' A name with no entry leaves linkedFile Nothing and nothing is written.
-            Case CFile.FileTypes_e.pdf : d_mainForm.dictWorkFolderFiles.TryGetValue(Path.Combine(d_file.Path, cb_pdf_linkwith.Items(cb_pdf_linkwith.SelectedIndex).ToString), linkedFile)
-            Case CFile.FileTypes_e.docx : d_mainForm.dictWorkFolderFiles.TryGetValue(Path.Combine(d_file.Path, cb_doc_linkwith.Items(cb_doc_linkwith.SelectedIndex).ToString), linkedFile)
-            Case CFile.FileTypes_e.txt : d_mainForm.dictWorkFolderFiles.TryGetValue(Path.Combine(d_file.Path, cb_txt_linkwith.Items(cb_txt_linkwith.SelectedIndex).ToString), linkedFile)
+            Case CFile.FileTypes_e.pdf : formMain.dictWorkFolderFiles.TryGetValue(Path.Combine(workFolder.Path, cb_pdf_linkwith.Items(cb_pdf_linkwith.SelectedIndex).ToString), linkedFile)
+            Case CFile.FileTypes_e.docx : formMain.dictWorkFolderFiles.TryGetValue(Path.Combine(workFolder.Path, cb_doc_linkwith.Items(cb_doc_linkwith.SelectedIndex).ToString), linkedFile)
+            Case CFile.FileTypes_e.txt : formMain.dictWorkFolderFiles.TryGetValue(Path.Combine(workFolder.Path, cb_txt_linkwith.Items(cb_txt_linkwith.SelectedIndex).ToString), linkedFile)
         End Select
         If linkedFile IsNot Nothing Then
             ' The linked macro, batch file or program is looked up by full path under node. If it
@@ -234,11 +232,11 @@ Partial Public Class formConfigureFile
                 ' This path starts at the document root, so it finds the first WorkFile element no
                 ' matter where node sits.
                 Dim nodeWorkfolder As XmlNode = xmlDoc.SelectSingleNode("ConfigFile/Folders/WorkFile")
-                Dim nodeName As XmlNode = CHelperXML.ContainsNodeByName(d_file.Name, nodeWorkfolder)
+                Dim nodeName As XmlNode = CHelperXML.ContainsNodeByName(workFolder.Name, nodeWorkfolder)
                 Select Case linkedFile.Type
-                    Case CFile.FileTypes_e.swp : SetSwpConfiguration(xmlDoc, node, nodeName, False, linkedFile)
-                    Case CFile.FileTypes_e.bat : SetBatchConfiguration(xmlDoc, node, nodeName, False, linkedFile)
-                    Case CFile.FileTypes_e.exe : SetExeConfiguration(xmlDoc, node, nodeName, False, linkedFile)
+                    Case CFile.FileTypes_e.swp : appendCFile(xmlDoc, node, nodeName, False, linkedFile)
+                    Case CFile.FileTypes_e.bat : appendCFileBAT(xmlDoc, node, nodeName, False, linkedFile)
+                    Case CFile.FileTypes_e.exe : appendCFileEXE(xmlDoc, node, nodeName, False, linkedFile)
                 End Select
                 containsNode = CHelperXML.ContainsNodeByFullPath(linkedFile.FullPath, node)
             End If

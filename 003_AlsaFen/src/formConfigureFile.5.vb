@@ -5,16 +5,14 @@ Imports AlsaFen.AlsaFen
 Partial Public Class formConfigureFile
     Inherits Form
 
-    Private pwMain As Form1
-    Private _inWorkFolder As CWorkFolder
     Private _hasChangedFileSettings As Boolean
 
     Private Sub btn_save_SWP_Click(sender As Object, e As EventArgs) Handles btn_save_SWP.Click
         ' The edit goes to a sibling copy (for example "settings.xml" becomes "settings.xml.tmp"),
         ' so the real settings file is untouched until File.Replace succeeds.
-        Dim myNewFilePath = pwMain.fileSettings & ".tmp"
+        Dim myNewFilePath = formMain.fileSettings & ".tmp"
         'create new file
-        File.Copy(pwMain.fileSettings, myNewFilePath, True)
+        File.Copy(formMain.fileSettings, myNewFilePath, True)
         Dim settingsSWP As New XmlDocument
         settingsSWP.Load(myNewFilePath)
         Dim myXml = settingsSWP.InnerXml
@@ -28,7 +26,7 @@ Partial Public Class formConfigureFile
                 ' The folder node is looked up by the work folder's name under the
                 ' AlsaFenSettings root. If the lookup returns Nothing, the next line throws and
                 ' the Catch discards the copy.
-                Dim folderNode = CHelperXML.ContainsNodeByName(_inWorkFolder.Name, _node)
+                Dim folderNode = CHelperXML.ContainsNodeByName(workFolder.Name, _node)
                 Dim fileNode = folderNode.SelectSingleNode("Files")
                 appendCFile(settingsSWP, fileNode, folderNode, True)
                 fileStrm.Seek(0, SeekOrigin.Begin)
@@ -39,7 +37,7 @@ Partial Public Class formConfigureFile
             End Using
             ' The copy becomes the settings file, and the previous settings are kept as ".old". An
             ' existing ".old" is overwritten, so only one backup generation survives.
-            File.Replace(myNewFilePath, pwMain.fileSettings, pwMain.fileSettings & ".old")
+            File.Replace(myNewFilePath, formMain.fileSettings, formMain.fileSettings & ".old")
         Catch ex As Exception
             ' On any failure inside the Try, only the temporary copy is removed and the settings
             ' file keeps its old content. The dialog closes either way.
@@ -52,9 +50,9 @@ Partial Public Class formConfigureFile
     ''' Same copy, edit and replace sequence as the macro button, but it applies the batch handling.
     ''' </summary>
     Private Sub btn_save_BAT_Click(sender As Object, e As EventArgs) Handles btn_save_BAT.Click
-        Dim myNewFilePath = pwMain.fileSettings & ".tmp"
+        Dim myNewFilePath = formMain.fileSettings & ".tmp"
         'create new file
-        File.Copy(pwMain.fileSettings, myNewFilePath, True)
+        File.Copy(formMain.fileSettings, myNewFilePath, True)
         Dim settingsSWP As New XmlDocument
         settingsSWP.Load(myNewFilePath)
         Dim myXml = settingsSWP.InnerXml
@@ -62,7 +60,7 @@ Partial Public Class formConfigureFile
             Using fileStrm As New FileStream(myNewFilePath, FileMode.Truncate, FileAccess.ReadWrite, FileShare.None)
                 Dim l = settingsSWP.InnerXml.Length
                 Dim _node = settingsSWP.SelectSingleNode("AlsaFenSettings")
-                Dim folderNode = CHelperXML.ContainsNodeByName(_inWorkFolder.Name, _node)
+                Dim folderNode = CHelperXML.ContainsNodeByName(workFolder.Name, _node)
                 Dim fileNode = folderNode.SelectSingleNode("Files")
                 appendCFileBAT(settingsSWP, fileNode, folderNode, True)
                 fileStrm.Seek(0, SeekOrigin.Begin)
@@ -71,7 +69,7 @@ Partial Public Class formConfigureFile
                 settingsSWP = Nothing
                 fileStrm.Close()
             End Using
-            File.Replace(myNewFilePath, pwMain.fileSettings, pwMain.fileSettings & ".old")
+            File.Replace(myNewFilePath, formMain.fileSettings, formMain.fileSettings & ".old")
         Catch ex As Exception
             File.Delete(myNewFilePath)
         End Try
@@ -83,9 +81,9 @@ Partial Public Class formConfigureFile
     ''' handling.
     ''' </summary>
     Private Sub btn_save_EXE_Click(sender As Object, e As EventArgs) Handles btn_save_EXE.Click
-        Dim myNewFilePath = pwMain.fileSettings & ".tmp"
+        Dim myNewFilePath = formMain.fileSettings & ".tmp"
         'create new file
-        File.Copy(pwMain.fileSettings, myNewFilePath, True)
+        File.Copy(formMain.fileSettings, myNewFilePath, True)
         Dim settingsSWP As New XmlDocument
         settingsSWP.Load(myNewFilePath)
         Dim myXml = settingsSWP.InnerXml
@@ -93,7 +91,7 @@ Partial Public Class formConfigureFile
             Using fileStrm As New FileStream(myNewFilePath, FileMode.Truncate, FileAccess.ReadWrite, FileShare.None)
                 Dim l = settingsSWP.InnerXml.Length
                 Dim _node = settingsSWP.SelectSingleNode("AlsaFenSettings")
-                Dim folderNode = CHelperXML.ContainsNodeByName(_inWorkFolder.Name, _node)
+                Dim folderNode = CHelperXML.ContainsNodeByName(workFolder.Name, _node)
                 Dim fileNode = folderNode.SelectSingleNode("Files")
                 appendCFileEXE(settingsSWP, fileNode, folderNode, True)
                 fileStrm.Seek(0, SeekOrigin.Begin)
@@ -102,7 +100,7 @@ Partial Public Class formConfigureFile
                 settingsSWP = Nothing
                 fileStrm.Close()
             End Using
-            File.Replace(myNewFilePath, pwMain.fileSettings, pwMain.fileSettings & ".old")
+            File.Replace(myNewFilePath, formMain.fileSettings, formMain.fileSettings & ".old")
         Catch ex As Exception
             File.Delete(myNewFilePath)
         End Try
@@ -110,9 +108,9 @@ Partial Public Class formConfigureFile
     End Sub
 
     Private Sub btn_save_DOKU_Click(sender As Object, e As EventArgs) Handles btn_save_DOKU.Click
-        Dim myNewFilePath = pwMain.fileSettings & ".tmp"
+        Dim myNewFilePath = formMain.fileSettings & ".tmp"
         'create new file
-        File.Copy(pwMain.fileSettings, myNewFilePath, True)
+        File.Copy(formMain.fileSettings, myNewFilePath, True)
         Dim settingsSWP As New XmlDocument
         settingsSWP.Load(myNewFilePath)
         Dim myXml = settingsSWP.InnerXml
@@ -120,7 +118,7 @@ Partial Public Class formConfigureFile
             Using fileStrm As New FileStream(myNewFilePath, FileMode.Truncate, FileAccess.ReadWrite, FileShare.None)
                 Dim l = settingsSWP.InnerXml.Length
                 Dim _node = settingsSWP.SelectSingleNode("AlsaFenSettings")
-                Dim folderNode = CHelperXML.ContainsNodeByName(_inWorkFolder.Name, _node)
+                Dim folderNode = CHelperXML.ContainsNodeByName(workFolder.Name, _node)
                 Dim fileNode = folderNode.SelectSingleNode("Files")
                 ' There is one call per enabled group. Each call changes an existing node only
                 ' when the file's type equals the type passed in, so at most the matching group
@@ -140,7 +138,7 @@ Partial Public Class formConfigureFile
                 settingsSWP = Nothing
                 fileStrm.Close()
             End Using
-            File.Replace(myNewFilePath, pwMain.fileSettings, pwMain.fileSettings & ".old")
+            File.Replace(myNewFilePath, formMain.fileSettings, formMain.fileSettings & ".old")
         Catch ex As Exception
             File.Delete(myNewFilePath)
         End Try
@@ -162,7 +160,7 @@ Partial Public Class formConfigureFile
         Dim n As XmlNode = CHelperXML.ContainsNodeByFullPath(File.FullPath, folderNode.SelectSingleNode("Files"))
         If Not n Is Nothing Then
             If File.Type = _FileType Then
-                setDocuAttribut(swp, File, fileNode, n, _FileType)
+                SetConfigDocumentation(swp, File, fileNode, n, _FileType)
                 Return
             Else
                 'do nothing
@@ -171,7 +169,7 @@ Partial Public Class formConfigureFile
             If File.Type = _FileType Then
                 n = File.ToNode(swp)
                 If appendFolderNode Then
-                    setDocuAttribut(swp, File, fileNode, n, _FileType)
+                    SetConfigDocumentation(swp, File, fileNode, n, _FileType)
                     fileNode.AppendChild(n)
                 End If
                 fileNode.AppendChild(n)
@@ -194,8 +192,8 @@ Partial Public Class formConfigureFile
         If Not n Is Nothing Then
             Select Case File.Type
                 Case CFile.FileTypes_e.bat
-                    removeDocumentationFromCFileBAT(swp, File, fileNode, n)
-                    removeFileExtensionAttribut(swp, File, n)
+                    SetBatchDocumentation(swp, File, fileNode, n)
+                    SetEventProperties(swp, File, n)
                 Case Else
                     'do nothing
             End Select
@@ -204,8 +202,8 @@ Partial Public Class formConfigureFile
                 Case CFile.FileTypes_e.bat
                     n = File.ToNode(swp)
                     If appendFolderNode Then
-                        removeDocumentationFromCFileBAT(swp, File, fileNode, n)
-                        removeFileExtensionAttribut(swp, File, n)
+                        SetBatchDocumentation(swp, File, fileNode, n)
+                        SetEventProperties(swp, File, n)
                     Else
 
                     End If
@@ -229,8 +227,8 @@ Partial Public Class formConfigureFile
         If Not n Is Nothing Then
             Select Case File.Type
                 Case CFile.FileTypes_e.exe
-                    removeDocumentationFromCFileEXE(swp, File, fileNode, n)
-                    renameFileInCFileEXE(swp, File, n)
+                    SetProgrammeDocumentation(swp, File, fileNode, n)
+                    SetExeEventProperties(swp, File, n)
                 Case Else
                     'do nothing
             End Select
@@ -239,8 +237,8 @@ Partial Public Class formConfigureFile
                 Case CFile.FileTypes_e.exe
                     n = File.ToNode(swp)
                     If appendFolderNode Then
-                        removeDocumentationFromCFileEXE(swp, File, fileNode, n)
-                        renameFileInCFileEXE(swp, File, n)
+                        SetProgrammeDocumentation(swp, File, fileNode, n)
+                        SetExeEventProperties(swp, File, n)
                     Else
 
                     End If
@@ -263,19 +261,19 @@ Partial Public Class formConfigureFile
         Dim n As XmlNode = CHelperXML.ContainsNodeByFullPath(File.FullPath, folderNode.SelectSingleNode("Files"))
         If Not n Is Nothing Then
             Select Case File.Type
-                Case CFile.FileTypes_e.swkp
-                    removeDocumentationFromCFile(swp, File, fileNode, n)
-                    renameFileInCFile(swp, File, n)
+                Case CFile.FileTypes_e.swp
+                    writeToDoc2(swp, File, fileNode, n)
+                    writeToDoc(swp, File, n)
                 Case Else
                     'do nothing
             End Select
         Else
             Select Case File.Type
-                Case CFile.FileTypes_e.swkp
+                Case CFile.FileTypes_e.swp
                     n = File.ToNode(swp)
                     If appendFolderNode Then
-                        removeDocumentationFromCFile(swp, File, fileNode, n)
-                        renameFileInCFile(swp, File, n)
+                        writeToDoc2(swp, File, fileNode, n)
+                        writeToDoc(swp, File, n)
                     Else
 
                     End If

@@ -65,8 +65,6 @@ Partial Public Class formConfigureFile
     '           P R E D E F I N E D  V A R I A B L E S
     ' =======================================================
 
-    'main form
-    Private mainForm As Form1
     'instance of solid works
     Private swApp As SldWorks
     'file config

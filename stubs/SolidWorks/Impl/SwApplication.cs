@@ -6,6 +6,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Runtime.InteropServices;
+using System.Text.RegularExpressions;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
 
@@ -19,6 +20,8 @@ namespace SolidWorks.Interop.Impl
 
         public event DSldWorksEvents_ActiveDocChangeNotifyEventHandler ActiveDocChangeNotify;
         public event DSldWorksEvents_ActiveModelDocChangeNotifyEventHandler ActiveModelDocChangeNotify;
+        public event DSldWorksEvents_CommandCloseNotifyEventHandler CommandCloseNotify;
+        public event DSldWorksEvents_CommandOpenPreNotifyEventHandler CommandOpenPreNotify;
         public event DSldWorksEvents_DocumentLoadNotify2EventHandler DocumentLoadNotify2;
         public event DSldWorksEvents_FileNewNotify2EventHandler FileNewNotify2;
         public event DSldWorksEvents_FileOpenPostNotifyEventHandler FileOpenPostNotify;
@@ -37,13 +40,22 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Controls the add-ins handed to the host (task panes, windows from handles).</summary>
         public List<System.Windows.Forms.Control> HostedControls { get; } = new List<System.Windows.Forms.Control>();
 
+        /// <summary>The user interface language, as GetCurrentLanguage reports it.</summary>
+        public string Language { get; set; } = "english";
+
         /// <summary>Menu items as "document type|cookie|text|callback".</summary>
         public List<string> MenuItems { get; } = new List<string>();
+
+        /// <summary>Macros run with RunMacro2, as "file|module|procedure".</summary>
+        public List<string> MacroRuns { get; } = new List<string>();
 
         /// <summary>Messages shown to the user.</summary>
         public List<string> Messages { get; } = new List<string>();
 
         public List<SwPropertyManagerPage> Pages { get; } = new List<SwPropertyManagerPage>();
+
+        /// <summary>The task pane views the add-ins created.</summary>
+        public List<SwTaskpaneView> TaskpaneViews { get; } = new List<SwTaskpaneView>();
 
         /// <summary>System options (swUserPreferenceStringValue_e): 46 decimal separator.</summary>
         public Dictionary<int, string> UserPreferenceStrings { get; } = new Dictionary<int, string> { [46] = "." };
@@ -58,6 +70,12 @@ namespace SolidWorks.Interop.Impl
         {
             MenuItems.Add(DocumentType + "|" + Cookie + "|" + MenuItem + "|" + MenuCallback);
             return true;
+        }
+
+        public int AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName)
+        {
+            MenuItems.Add(DocumentType + "|" + Cookie + "|" + MenuItem + "|" + MenuCallback);
+            return MenuItems.Count - 1;
         }
 
         public bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName)
@@ -85,6 +103,17 @@ namespace SolidWorks.Interop.Impl
             return page;
         }
 
+        public TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip) => AddTaskpaneView(Bitmap, ToolTip);
+
+        public TaskpaneView CreateTaskpaneView3(object ImageList, string ToolTip) => AddTaskpaneView(ImageList, ToolTip);
+
+        private TaskpaneView AddTaskpaneView(object images, string toolTip)
+        {
+            var view = new SwTaskpaneView(this, images, toolTip);
+            TaskpaneViews.Add(view);
+            return view;
+        }
+
         public object Frame() => new SwFrame();
 
         public ICommandManager GetCommandManager(int Cookie)
@@ -93,6 +122,8 @@ namespace SolidWorks.Interop.Impl
                 commandManagers[Cookie] = manager = new SwCommandManager();
             return manager;
         }
+
+        public string GetCurrentLanguage() => Language;
 
         public object GetFirstDocument() => Documents.FirstOrDefault();
 
@@ -103,6 +134,32 @@ namespace SolidWorks.Interop.Impl
                 case 6: return "&Help";
                 default: return "Menu" + MenuId;
             }
+        }
+
+        /// <summary>The macro's methods as "Module.Method": a macro file here is the plain text of its
+        /// modules, each begun by an `Attribute VB_Name = "Module"` line (else the file's name);
+        /// Filter 0 (swMethodsWithoutArguments) lists the public Subs and Functions without
+        /// arguments, 1 those with. Null when the file is missing.</summary>
+        public object GetMacroMethods(string FilePathName, int Filter)
+        {
+            if (!File.Exists(FilePathName))
+                return null;
+            var methods = new List<string>();
+            string module = Path.GetFileNameWithoutExtension(FilePathName);
+            foreach (string line in File.ReadAllLines(FilePathName))
+            {
+                Match name = Regex.Match(line, @"^\s*Attribute\s+VB_Name\s*=\s*""([^""]+)""");
+                if (name.Success)
+                {
+                    module = name.Groups[1].Value;
+                    continue;
+                }
+                Match method = Regex.Match(line, @"^\s*(Public\s+|Private\s+)?(Sub|Function)\s+(\w+)\s*\(([^)]*)\)", RegexOptions.IgnoreCase);
+                if (method.Success && !method.Groups[1].Value.Trim().Equals("Private", StringComparison.OrdinalIgnoreCase)
+                    && (method.Groups[4].Value.Trim() == "") == (Filter == 0))
+                    methods.Add(module + "." + method.Groups[3].Value);
+            }
+            return methods.ToArray();
         }
 
         public string GetOpenFileName(string DialogTitle, string InitialFileName, string FileFilter, out int OpenOptions, out string ConfigName, out string DisplayName)
@@ -151,6 +208,36 @@ namespace SolidWorks.Interop.Impl
         public bool RemoveMenu(int DocType, string MenuItemString, string CallbackFcnAndModule)
         {
             return MenuItems.RemoveAll(m => m.StartsWith(DocType + "|") && m.EndsWith("|" + MenuItemString + "|" + CallbackFcnAndModule)) > 0;
+        }
+
+        /// <summary>Runs a command: the add-ins hear of it before (CommandOpenPreNotify) and after
+        /// (CommandCloseNotify, reason 0).</summary>
+        public bool RunCommand(int CommandID, string NewTitle)
+        {
+            CommandOpenPreNotify?.Invoke(CommandID, 0);
+            CommandCloseNotify?.Invoke(CommandID, 0);
+            return true;
+        }
+
+        /// <summary>Runs a macro's method as far as a stand-in can: recorded in MacroRuns when
+        /// GetMacroMethods lists it. Error (swRunMacroError_e): 1 invalid argument (no such file),
+        /// 6 invalid procedure name.</summary>
+        public bool RunMacro2(string FilePathName, string ModuleName, string ProcedureName, int Options, out int Error)
+        {
+            var methods = GetMacroMethods(FilePathName, 0) as string[];
+            if (methods == null)
+            {
+                Error = 1;
+                return false;
+            }
+            if (!methods.Contains(ModuleName + "." + ProcedureName, StringComparer.OrdinalIgnoreCase))
+            {
+                Error = 6;
+                return false;
+            }
+            Error = 0;
+            MacroRuns.Add(FilePathName + "|" + ModuleName + "|" + ProcedureName);
+            return true;
         }
 
         public string RevisionNumber() => Revision;

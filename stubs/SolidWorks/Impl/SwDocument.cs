@@ -16,10 +16,19 @@ namespace SolidWorks.Interop.Impl
     {
         private static readonly XmlSerializer Serializer = new XmlSerializer(typeof(DocumentData));
         private DAssemblyDocEvents_DestroyNotifyEventHandler assemblyDestroy;
+        private DAssemblyDocEvents_FileSaveAsNotify2EventHandler assemblySaveAs;
+        private DAssemblyDocEvents_FileSavePostNotifyEventHandler assemblySavePost;
+        private DAssemblyDocEvents_FileSavePreNotifyEventHandler assemblySavePre;
         private DAssemblyDocEvents_NewSelectionNotifyEventHandler assemblyNewSelection;
         private DDrawingDocEvents_DestroyNotifyEventHandler drawingDestroy;
+        private DDrawingDocEvents_FileSaveAsNotify2EventHandler drawingSaveAs;
+        private DDrawingDocEvents_FileSavePostNotifyEventHandler drawingSavePost;
+        private DDrawingDocEvents_FileSavePreNotifyEventHandler drawingSavePre;
         private DDrawingDocEvents_NewSelectionNotifyEventHandler drawingNewSelection;
         private DPartDocEvents_DestroyNotifyEventHandler partDestroy;
+        private DPartDocEvents_FileSaveAsNotify2EventHandler partSaveAs;
+        private DPartDocEvents_FileSavePostNotifyEventHandler partSavePost;
+        private DPartDocEvents_FileSavePreNotifyEventHandler partSavePre;
         private DPartDocEvents_NewSelectionNotifyEventHandler partNewSelection;
         private readonly SwSelectionMgr selectionManager;
 
@@ -32,10 +41,19 @@ namespace SolidWorks.Interop.Impl
         }
 
         event DAssemblyDocEvents_DestroyNotifyEventHandler DAssemblyDocEvents_Event.DestroyNotify { add { assemblyDestroy += value; } remove { assemblyDestroy -= value; } }
+        event DAssemblyDocEvents_FileSaveAsNotify2EventHandler DAssemblyDocEvents_Event.FileSaveAsNotify2 { add { assemblySaveAs += value; } remove { assemblySaveAs -= value; } }
+        event DAssemblyDocEvents_FileSavePostNotifyEventHandler DAssemblyDocEvents_Event.FileSavePostNotify { add { assemblySavePost += value; } remove { assemblySavePost -= value; } }
+        event DAssemblyDocEvents_FileSavePreNotifyEventHandler DAssemblyDocEvents_Event.FileSavePreNotify { add { assemblySavePre += value; } remove { assemblySavePre -= value; } }
         event DAssemblyDocEvents_NewSelectionNotifyEventHandler DAssemblyDocEvents_Event.NewSelectionNotify { add { assemblyNewSelection += value; } remove { assemblyNewSelection -= value; } }
         event DDrawingDocEvents_DestroyNotifyEventHandler DDrawingDocEvents_Event.DestroyNotify { add { drawingDestroy += value; } remove { drawingDestroy -= value; } }
+        event DDrawingDocEvents_FileSaveAsNotify2EventHandler DDrawingDocEvents_Event.FileSaveAsNotify2 { add { drawingSaveAs += value; } remove { drawingSaveAs -= value; } }
+        event DDrawingDocEvents_FileSavePostNotifyEventHandler DDrawingDocEvents_Event.FileSavePostNotify { add { drawingSavePost += value; } remove { drawingSavePost -= value; } }
+        event DDrawingDocEvents_FileSavePreNotifyEventHandler DDrawingDocEvents_Event.FileSavePreNotify { add { drawingSavePre += value; } remove { drawingSavePre -= value; } }
         event DDrawingDocEvents_NewSelectionNotifyEventHandler DDrawingDocEvents_Event.NewSelectionNotify { add { drawingNewSelection += value; } remove { drawingNewSelection -= value; } }
         event DPartDocEvents_DestroyNotifyEventHandler DPartDocEvents_Event.DestroyNotify { add { partDestroy += value; } remove { partDestroy -= value; } }
+        event DPartDocEvents_FileSaveAsNotify2EventHandler DPartDocEvents_Event.FileSaveAsNotify2 { add { partSaveAs += value; } remove { partSaveAs -= value; } }
+        event DPartDocEvents_FileSavePostNotifyEventHandler DPartDocEvents_Event.FileSavePostNotify { add { partSavePost += value; } remove { partSavePost -= value; } }
+        event DPartDocEvents_FileSavePreNotifyEventHandler DPartDocEvents_Event.FileSavePreNotify { add { partSavePre += value; } remove { partSavePre -= value; } }
         event DPartDocEvents_NewSelectionNotifyEventHandler DPartDocEvents_Event.NewSelectionNotify { add { partNewSelection += value; } remove { partNewSelection -= value; } }
 
         public SwApplication Application { get; }
@@ -67,6 +85,17 @@ namespace SolidWorks.Interop.Impl
         public bool DeleteSelection(bool Confirm) => selectionManager.DeleteSelected();
 
         public bool EditRebuild3() => true;
+
+        /// <summary>The feature of that name; here the features are the tables in the views.</summary>
+        public object FeatureByName(string Name)
+        {
+            foreach (SheetData sheet in Data.Sheets)
+                foreach (ViewData view in sheet.Views)
+                    foreach (TableData table in view.Tables)
+                        if (table.Name == Name)
+                            return new SwFeature(this, view, table);
+            return null;
+        }
 
         public bool ForceRebuild3(bool TopOnly) => true;
 
@@ -158,8 +187,31 @@ namespace SolidWorks.Interop.Impl
         {
             Errors = 0;
             Warnings = 0;
+            partSavePre?.Invoke(PathName);
+            assemblySavePre?.Invoke(PathName);
+            drawingSavePre?.Invoke(PathName);
             SaveTo(PathName);
+            RaiseSavePost(1);
             return true;
+        }
+
+        /// <summary>Saves under a new name (swFileSaveTypes_e: 2 save as), which the document then carries.</summary>
+        public int SaveAs3(string NewName, int SaveAsVersion, int Options)
+        {
+            partSaveAs?.Invoke(NewName);
+            assemblySaveAs?.Invoke(NewName);
+            drawingSaveAs?.Invoke(NewName);
+            SaveTo(NewName);
+            PathName = Path.GetFullPath(NewName);
+            RaiseSavePost(2);
+            return 0;
+        }
+
+        private void RaiseSavePost(int saveType)
+        {
+            partSavePost?.Invoke(saveType, PathName);
+            assemblySavePost?.Invoke(saveType, PathName);
+            drawingSavePost?.Invoke(saveType, PathName);
         }
 
         public void SaveTo(string path)

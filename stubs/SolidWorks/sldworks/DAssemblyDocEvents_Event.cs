@@ -4,6 +4,9 @@ namespace SolidWorks.Interop.sldworks
     public interface DAssemblyDocEvents_Event
     {
         event DAssemblyDocEvents_DestroyNotifyEventHandler DestroyNotify;
+        event DAssemblyDocEvents_FileSaveAsNotify2EventHandler FileSaveAsNotify2;
+        event DAssemblyDocEvents_FileSavePostNotifyEventHandler FileSavePostNotify;
+        event DAssemblyDocEvents_FileSavePreNotifyEventHandler FileSavePreNotify;
         event DAssemblyDocEvents_NewSelectionNotifyEventHandler NewSelectionNotify;
     }
 }

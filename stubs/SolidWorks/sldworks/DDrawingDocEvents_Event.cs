@@ -4,6 +4,9 @@ namespace SolidWorks.Interop.sldworks
     public interface DDrawingDocEvents_Event
     {
         event DDrawingDocEvents_DestroyNotifyEventHandler DestroyNotify;
+        event DDrawingDocEvents_FileSaveAsNotify2EventHandler FileSaveAsNotify2;
+        event DDrawingDocEvents_FileSavePostNotifyEventHandler FileSavePostNotify;
+        event DDrawingDocEvents_FileSavePreNotifyEventHandler FileSavePreNotify;
         event DDrawingDocEvents_NewSelectionNotifyEventHandler NewSelectionNotify;
     }
 }

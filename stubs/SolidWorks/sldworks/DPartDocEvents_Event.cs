@@ -4,6 +4,9 @@ namespace SolidWorks.Interop.sldworks
     public interface DPartDocEvents_Event
     {
         event DPartDocEvents_DestroyNotifyEventHandler DestroyNotify;
+        event DPartDocEvents_FileSaveAsNotify2EventHandler FileSaveAsNotify2;
+        event DPartDocEvents_FileSavePostNotifyEventHandler FileSavePostNotify;
+        event DPartDocEvents_FileSavePreNotifyEventHandler FileSavePreNotify;
         event DPartDocEvents_NewSelectionNotifyEventHandler NewSelectionNotify;
     }
 }

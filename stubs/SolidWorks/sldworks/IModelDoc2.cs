@@ -17,6 +17,7 @@ namespace SolidWorks.Interop.sldworks
         int GetUserPreferenceIntegerValue(int UserPreferenceValue);
         bool IsOpenedViewOnly();
         bool Save3(int Options, ref int Errors, ref int Warnings);
+        int SaveAs3(string NewName, int SaveAsVersion, int Options);
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
         object SelectionManager { get; }
         void SetSaveFlag();

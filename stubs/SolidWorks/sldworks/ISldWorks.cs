@@ -5,13 +5,18 @@ namespace SolidWorks.Interop.sldworks
     {
         object ActiveDoc { get; }
         bool AddMenuItem3(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
+        int AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
         bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName);
         void CloseDoc(string Name);
         object CreatePropertyManagerPage(string Title, int Options, object Handler, ref int Errors);
+        TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip);
+        TaskpaneView CreateTaskpaneView3(object ImageList, string ToolTip);
         object Frame();
         ICommandManager GetCommandManager(int Cookie);
+        string GetCurrentLanguage();
         object GetFirstDocument();
         string GetLocalizedMenuName(int MenuId);
+        object GetMacroMethods(string FilePathName, int Filter);
         string GetOpenFileName(string DialogTitle, string InitialFileName, string FileFilter, out int OpenOptions, out string ConfigName, out string DisplayName);
         int GetUserPreferenceIntegerValue(int UserPreference);
         string GetUserPreferenceStringValue(int UserPreference);
@@ -19,6 +24,8 @@ namespace SolidWorks.Interop.sldworks
         object OpenDoc6(string FileName, int Type, int Options, string Configuration, ref int Errors, ref int Warnings);
         bool RemoveMenu(int DocType, string MenuItemString, string CallbackFcnAndModule);
         string RevisionNumber();
+        bool RunCommand(int CommandID, string NewTitle);
+        bool RunMacro2(string FilePathName, string ModuleName, string ProcedureName, int Options, out int Error);
         void SendMsgToUser(string Message);
         int SendMsgToUser2(string Message, int Icon, int Buttons);
         bool SetAddinCallbackInfo(int ModuleHandle, object AddinCallbacks, int Cookie);

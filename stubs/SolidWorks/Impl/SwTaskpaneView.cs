@@ -1,0 +1,60 @@
+// Stand-in for a SolidWorks task pane view: the control whose window the add-in hands over with
+// DisplayWindowFromHandle goes to the application's HostedControls (SwHost --show shows them).
+using System;
+using System.Windows.Forms;
+using SolidWorks.Interop.sldworks;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwTaskpaneView : TaskpaneView
+    {
+        private readonly SwApplication application;
+        private Control hosted;
+
+        public SwTaskpaneView(SwApplication application, object images, string toolTip)
+        {
+            this.application = application;
+            Images = images;
+            ToolTip = toolTip;
+        }
+
+        /// <summary>The bitmap file (CreateTaskpaneView2) or list of files (CreateTaskpaneView3).</summary>
+        public object Images { get; }
+
+        public string ToolTip { get; }
+
+        public bool Visible { get; private set; }
+
+        public bool DeleteView()
+        {
+            if (hosted != null)
+                application.HostedControls.Remove(hosted);
+            hosted = null;
+            Visible = false;
+            return application.TaskpaneViews.Remove(this);
+        }
+
+        /// <summary>Hosts the control that owns the window handle; a top-level form becomes a child
+        /// control, as the pane makes it.</summary>
+        public bool DisplayWindowFromHandle(int Handle)
+        {
+            Control control = Control.FromHandle(new IntPtr(Handle));
+            if (control == null)
+                return false;
+            if (control is Form form)
+                form.TopLevel = false;
+            if (hosted != null)
+                application.HostedControls.Remove(hosted);
+            hosted = control;
+            application.HostedControls.Add(control);
+            control.Visible = true;
+            return true;
+        }
+
+        public bool ShowView()
+        {
+            Visible = true;
+            return true;
+        }
+    }
+}

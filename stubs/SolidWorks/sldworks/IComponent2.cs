@@ -1,0 +1,8 @@
+// Stand-in for the SolidWorks API interface IComponent2 (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IComponent2
+    {
+        object GetModelDoc();
+    }
+}
