@@ -56,10 +56,7 @@ namespace Subro.Controls
                 return;
             GroupOn = null;
             foreach (DataGridViewRow row in headers.Keys)
-            {
-                if (row.Index >= 0)
-                    row.Height = grid.RowTemplate.Height;
-            }
+                ResetRow(row);
             headers.Clear();
             groups.Clear();
             grid.AutoSizeRowsMode = savedAutoSizeRowsMode;
@@ -88,10 +85,7 @@ namespace Subro.Controls
                 if (Options.GroupSortOrder != SortOrder.None && GroupOn.DataGridView == grid)
                     grid.Sort(GroupOn, Options.GroupSortOrder == SortOrder.Descending ? ListSortDirection.Descending : ListSortDirection.Ascending);
                 foreach (DataGridViewRow row in headers.Keys)
-                {
-                    if (row.Index >= 0)
-                        row.Height = grid.RowTemplate.Height;
-                }
+                ResetRow(row);
                 headers.Clear();
                 groups.Clear();
                 Group current = null;
@@ -110,6 +104,7 @@ namespace Subro.Controls
                     var header = new GroupDisplayEventArgs(group, GroupOn.HeaderText + ": ", Convert.ToString(group.Value), "(" + group.Count + ")", grid.Font);
                     headers[group.FirstRow] = header;
                     group.FirstRow.Height = grid.RowTemplate.Height + HeaderHeight;
+                    group.FirstRow.DefaultCellStyle.Padding = new Padding(0, HeaderHeight, 0, 0);
                     DisplayGroup?.Invoke(this, header);
                 }
             }
@@ -137,6 +132,14 @@ namespace Subro.Controls
             using (var back = new SolidBrush(header.BackColor))
                 e.Graphics.FillRectangle(back, band);
             TextRenderer.DrawText(e.Graphics, header.Text, header.Font ?? grid.Font, band, header.ForeColor, TextFormatFlags.Left | TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis);
+        }
+
+        private void ResetRow(DataGridViewRow row)
+        {
+            if (row.Index < 0)
+                return;
+            row.Height = grid.RowTemplate.Height;
+            row.DefaultCellStyle.Padding = Padding.Empty;
         }
 
         private void Grid_Sorted(object sender, EventArgs e) => Regroup();

@@ -1,0 +1,44 @@
+Imports System.Windows.Forms
+Imports System.Xml
+Imports AlsaFen.AlsaFen
+
+''' <summary>
+''' The add-in's jobs through its task pane and dialogs, on the stand-in application, unlicensed.
+''' </summary>
+<Collection("registry")>
+Public Class Jobs
+
+    Private Shared ReadOnly MacroFiles As String(,) = {
+        {"Export.swp", "Attribute VB_Name = ""Module1""" & vbLf & "Sub main()" & vbLf & "End Sub"},
+        {"Tool.bat", "#!/bin/sh" & vbLf & "touch ""$(dirname ""$0"")/ran""" & vbLf},
+        {"Readme.txt", "Hinweise"},
+        {"alt/Old.swp", "Sub main()" & vbLf & "End Sub"},
+        {"sub/Check.swp", "Sub main()" & vbLf & "End Sub"}}
+
+    ''' <summary>A configured macro entry as the settings file keeps it; events: the flags set
+    ''' (e.g. "PART.OpenPost", "SLDWORKS.CommandPre"), ids: the command IDs.</summary>
+    Private Shared Function SwpEntry(name As String, method As String, Optional events As String = "", Optional ids As String = "") As String
+        Dim flags = events.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+        Dim element = Function(kind As String, names As String()) "<" & kind & String.Concat(names.Select(Function(n) " " & n & "=""" & flags.Contains(kind & "." & n).ToString() & """")) & "/>"
+        Dim document = {"OpenPost", "SavePost", "SaveAsPost", "ClosePre", "SavePre", "SaveAsPre"}
+        Return "<CFile Name=""" & name & """ FullPath=""{work}/" & name & ".swp""><Events>" &
+            element("PART", document) & element("ASSEMBLY", document) & element("DRAWING", document) &
+            element("SLDWORKS", {"CommandPost", "CommandPre"}).Replace("/>", " CommandPostIDs=""" & ids & """ CommandPreIDs=""" & ids & """/>") &
+            "</Events><Modul Method=""" & method & """ Documentation=""""/></CFile>"
+    End Function
+
+    <Fact>
+    Public Sub WorkFolderGridListsTheFolderGroupedByType()
+        Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main"))
+            Assert.Equal("Makros", host.Pane.cb_workfolders.Text)
+            Assert.Equal(host.WorkFolder, host.Pane.tb_workfolderPath.Text)
+            ' grouped on the type: bat, swp, txt; the hidden sub-folder "alt" is left out
+            Dim rows = host.Pane.dgv_work.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(Form1.ID_CELL_EXT).Value) & ":" & CStr(r.Cells(Form1.ID_CELL_NAME).Value)).ToList()
+            Assert.Equal({"bat:Tool", "swp:Export", "swp:Check", "txt:Readme"}, rows.OrderBy(Function(r) r.Split(":"c)(0)).ToArray())
+            Assert.Equal(rows.OrderBy(Function(r) r.Split(":"c)(0)).Select(Function(r) r.Split(":"c)(0)), rows.Select(Function(r) r.Split(":"c)(0)))
+            ' the configured entry is mode 1, a file found by scanning mode 0
+            Assert.Equal(1, CInt(host.Row("Export.swp").Cells(Form1.ID_CELL_MODE).Value))
+            Assert.Equal(0, CInt(host.Row("Tool.bat").Cells(Form1.ID_CELL_MODE).Value))
+        End Using
+    End Sub
+End Class
