@@ -47,6 +47,7 @@ Partial Public Class formConfigureFile
                 Me.Close()
         End Select
         FormProcessControls(mimikri)
+        prepareSelection()
         ' This runs after FormProcessControls, so the form is sized with only the remaining tab
         ' present.
         redim_form()

@@ -261,15 +261,15 @@ Partial Public Class formConfigureFile
     End Sub
 
     ''' <summary>
-    ''' Writes the SWP tab's event choices to the swEvents node under interfaceChildNode, creating
+    ''' Writes the SWP tab's event choices to the Events node under interfaceChildNode, creating
     ''' any missing nodes from configFile's current values.
     ''' </summary>
     Private Sub writeToDoc(ByRef xmlDoc As XmlDocument, ByRef configFile As CFile, ByRef interfaceChildNode As XmlNode)
 
         ' SWP EVENTS        -----------------------
-        Dim swEventsNode As XmlNode = interfaceChildNode.SelectSingleNode("swEvents")
+        Dim swEventsNode As XmlNode = interfaceChildNode.SelectSingleNode("Events")
         Dim hasAdded As Boolean
-        ' A newly built swEvents node is not attached yet. It is appended only at the end, after
+        ' A newly built Events node is not attached yet. It is appended only at the end, after
         ' all its values are set.
         If swEventsNode Is Nothing Then
             swEventsNode = configFile.swp_Properties.EventsToNode(xmlDoc)
@@ -281,10 +281,10 @@ Partial Public Class formConfigureFile
                 Exit Sub
             End If
         End If
-        Dim prtEventsNode As XmlNode = swEventsNode.SelectSingleNode("PrtEvents")
-        Dim asmEventsNode As XmlNode = swEventsNode.SelectSingleNode("AsmEvents")
-        Dim drwEventsNode As XmlNode = swEventsNode.SelectSingleNode("DrwEvents")
-        Dim swxEventsNode As XmlNode = swEventsNode.SelectSingleNode("SwxEvents")
+        Dim prtEventsNode As XmlNode = swEventsNode.SelectSingleNode("PART")
+        Dim asmEventsNode As XmlNode = swEventsNode.SelectSingleNode("ASSEMBLY")
+        Dim drwEventsNode As XmlNode = swEventsNode.SelectSingleNode("DRAWING")
+        Dim swxEventsNode As XmlNode = swEventsNode.SelectSingleNode("SLDWORKS")
 
         ' Each missing group is rebuilt from the model and appended, so an older settings file
         ' without some groups gains them here.
@@ -308,7 +308,7 @@ Partial Public Class formConfigureFile
         End If
 
         ' This guard runs before the checkboxes are copied. If it exits, configFile keeps its old
-        ' flags, and a new swEvents node is never attached.
+        ' flags, and a new Events node is never attached.
         If prtEventsNode Is Nothing Or asmEventsNode Is Nothing Or drwEventsNode Is Nothing Or swxEventsNode Is Nothing Then
             Exit Sub
         End If
@@ -342,32 +342,32 @@ Partial Public Class formConfigureFile
 
         ' Booleans go through CStr, so each element holds "True" or "False". SetValueOrAppend
         ' creates an element that is missing.
-        CHelperXML.SetValueOrAppend(xmlDoc, prtEventsNode, "openPost", CStr(configFile.swp_Properties.PRT_EventProperties.OpenPost))
-        CHelperXML.SetValueOrAppend(xmlDoc, prtEventsNode, "savePost", CStr(configFile.swp_Properties.PRT_EventProperties.SavePost))
-        CHelperXML.SetValueOrAppend(xmlDoc, prtEventsNode, "saveAsPost", CStr(configFile.swp_Properties.PRT_EventProperties.SaveAsPost))
-        CHelperXML.SetValueOrAppend(xmlDoc, prtEventsNode, "closePre", CStr(configFile.swp_Properties.PRT_EventProperties.ClosePre))
-        CHelperXML.SetValueOrAppend(xmlDoc, prtEventsNode, "savePre", CStr(configFile.swp_Properties.PRT_EventProperties.SavePre))
-        CHelperXML.SetValueOrAppend(xmlDoc, prtEventsNode, "saveAsPre", CStr(configFile.swp_Properties.PRT_EventProperties.SaveAsPre))
+        CHelperXML.SetValueOrAppend(xmlDoc, prtEventsNode, "OpenPost", CStr(configFile.swp_Properties.PRT_EventProperties.OpenPost))
+        CHelperXML.SetValueOrAppend(xmlDoc, prtEventsNode, "SavePost", CStr(configFile.swp_Properties.PRT_EventProperties.SavePost))
+        CHelperXML.SetValueOrAppend(xmlDoc, prtEventsNode, "SaveAsPost", CStr(configFile.swp_Properties.PRT_EventProperties.SaveAsPost))
+        CHelperXML.SetValueOrAppend(xmlDoc, prtEventsNode, "ClosePre", CStr(configFile.swp_Properties.PRT_EventProperties.ClosePre))
+        CHelperXML.SetValueOrAppend(xmlDoc, prtEventsNode, "SavePre", CStr(configFile.swp_Properties.PRT_EventProperties.SavePre))
+        CHelperXML.SetValueOrAppend(xmlDoc, prtEventsNode, "SaveAsPre", CStr(configFile.swp_Properties.PRT_EventProperties.SaveAsPre))
 
-        CHelperXML.SetValueOrAppend(xmlDoc, asmEventsNode, "openPost", CStr(configFile.swp_Properties.ASM_EventProperties.OpenPost))
-        CHelperXML.SetValueOrAppend(xmlDoc, asmEventsNode, "savePost", CStr(configFile.swp_Properties.ASM_EventProperties.SavePost))
-        CHelperXML.SetValueOrAppend(xmlDoc, asmEventsNode, "saveAsPost", CStr(configFile.swp_Properties.ASM_EventProperties.SaveAsPost))
-        CHelperXML.SetValueOrAppend(xmlDoc, asmEventsNode, "closePre", CStr(configFile.swp_Properties.ASM_EventProperties.ClosePre))
-        CHelperXML.SetValueOrAppend(xmlDoc, asmEventsNode, "savePre", CStr(configFile.swp_Properties.ASM_EventProperties.SavePre))
-        CHelperXML.SetValueOrAppend(xmlDoc, asmEventsNode, "saveAsPre", CStr(configFile.swp_Properties.ASM_EventProperties.SaveAsPre))
+        CHelperXML.SetValueOrAppend(xmlDoc, asmEventsNode, "OpenPost", CStr(configFile.swp_Properties.ASM_EventProperties.OpenPost))
+        CHelperXML.SetValueOrAppend(xmlDoc, asmEventsNode, "SavePost", CStr(configFile.swp_Properties.ASM_EventProperties.SavePost))
+        CHelperXML.SetValueOrAppend(xmlDoc, asmEventsNode, "SaveAsPost", CStr(configFile.swp_Properties.ASM_EventProperties.SaveAsPost))
+        CHelperXML.SetValueOrAppend(xmlDoc, asmEventsNode, "ClosePre", CStr(configFile.swp_Properties.ASM_EventProperties.ClosePre))
+        CHelperXML.SetValueOrAppend(xmlDoc, asmEventsNode, "SavePre", CStr(configFile.swp_Properties.ASM_EventProperties.SavePre))
+        CHelperXML.SetValueOrAppend(xmlDoc, asmEventsNode, "SaveAsPre", CStr(configFile.swp_Properties.ASM_EventProperties.SaveAsPre))
 
-        CHelperXML.SetValueOrAppend(xmlDoc, drwEventsNode, "openPost", CStr(configFile.swp_Properties.DRW_EventProperties.OpenPost))
-        CHelperXML.SetValueOrAppend(xmlDoc, drwEventsNode, "savePost", CStr(configFile.swp_Properties.DRW_EventProperties.SavePost))
-        CHelperXML.SetValueOrAppend(xmlDoc, drwEventsNode, "saveAsPost", CStr(configFile.swp_Properties.DRW_EventProperties.SaveAsPost))
-        CHelperXML.SetValueOrAppend(xmlDoc, drwEventsNode, "closePre", CStr(configFile.swp_Properties.DRW_EventProperties.ClosePre))
-        CHelperXML.SetValueOrAppend(xmlDoc, drwEventsNode, "savePre", CStr(configFile.swp_Properties.DRW_EventProperties.SavePre))
-        CHelperXML.SetValueOrAppend(xmlDoc, drwEventsNode, "saveAsPre", CStr(configFile.swp_Properties.DRW_EventProperties.SaveAsPre))
+        CHelperXML.SetValueOrAppend(xmlDoc, drwEventsNode, "OpenPost", CStr(configFile.swp_Properties.DRW_EventProperties.OpenPost))
+        CHelperXML.SetValueOrAppend(xmlDoc, drwEventsNode, "SavePost", CStr(configFile.swp_Properties.DRW_EventProperties.SavePost))
+        CHelperXML.SetValueOrAppend(xmlDoc, drwEventsNode, "SaveAsPost", CStr(configFile.swp_Properties.DRW_EventProperties.SaveAsPost))
+        CHelperXML.SetValueOrAppend(xmlDoc, drwEventsNode, "ClosePre", CStr(configFile.swp_Properties.DRW_EventProperties.ClosePre))
+        CHelperXML.SetValueOrAppend(xmlDoc, drwEventsNode, "SavePre", CStr(configFile.swp_Properties.DRW_EventProperties.SavePre))
+        CHelperXML.SetValueOrAppend(xmlDoc, drwEventsNode, "SaveAsPre", CStr(configFile.swp_Properties.DRW_EventProperties.SaveAsPre))
 
-        CHelperXML.SetValueOrAppend(xmlDoc, swxEventsNode, "commandPost", CStr(configFile.swp_Properties.SWX_EventProperties.CommandPost))
+        CHelperXML.SetValueOrAppend(xmlDoc, swxEventsNode, "CommandPost", CStr(configFile.swp_Properties.SWX_EventProperties.CommandPost))
         ' The ID lists are written as the raw text box content.
-        CHelperXML.SetValueOrAppend(xmlDoc, swxEventsNode, "commandPostIDs", configFile.swp_Properties.SWX_EventProperties.CommandPostIDs)
-        CHelperXML.SetValueOrAppend(xmlDoc, swxEventsNode, "commandPre", CStr(configFile.swp_Properties.SWX_EventProperties.CommandPre))
-        CHelperXML.SetValueOrAppend(xmlDoc, swxEventsNode, "commandPreIDs", configFile.swp_Properties.SWX_EventProperties.CommandPreIDs)
+        CHelperXML.SetValueOrAppend(xmlDoc, swxEventsNode, "CommandPostIDs", configFile.swp_Properties.SWX_EventProperties.CommandPostIDs)
+        CHelperXML.SetValueOrAppend(xmlDoc, swxEventsNode, "CommandPre", CStr(configFile.swp_Properties.SWX_EventProperties.CommandPre))
+        CHelperXML.SetValueOrAppend(xmlDoc, swxEventsNode, "CommandPreIDs", configFile.swp_Properties.SWX_EventProperties.CommandPreIDs)
         ' Only a node built in this call is appended. An existing node was edited in place and is
         ' already in the tree.
         If hasAdded Then
@@ -386,8 +386,8 @@ Partial Public Class formConfigureFile
         ' PROPERTIES        -----------------------
         Dim hasAdded As Boolean = False
 
-        Dim propertiesNode As XmlNode = interfaceChildNode.SelectSingleNode("properties")
-        ' Same deferred-append rule as swEvents. If no node can be built, nothing is written at
+        Dim propertiesNode As XmlNode = interfaceChildNode.SelectSingleNode("Modul")
+        ' Same deferred-append rule as Events. If no node can be built, nothing is written at
         ' all.
         If propertiesNode Is Nothing Then
             propertiesNode = configFile.swp_Properties.PropertiesToNode(xmlDoc)
@@ -402,7 +402,7 @@ Partial Public Class formConfigureFile
         ' value.
         If cb_modul.SelectedIndex <> -1 Then
             configFile.swp_Properties.ModulMethod = cb_modul.Items(cb_modul.SelectedIndex).ToString
-            CHelperXML.SetValueOrAppend(xmlDoc, propertiesNode, "modulMethod", configFile.swp_Properties.ModulMethod)
+            CHelperXML.SetValueOrAppend(xmlDoc, propertiesNode, "Method", configFile.swp_Properties.ModulMethod)
         End If
 
         If IsFirstDocumentation Then
@@ -410,7 +410,7 @@ Partial Public Class formConfigureFile
             ' Documentation, so this must run before Documentation is cleared below.
             Dim x As XmlNode = CHelperXML.ContainsNodeByFullPath(configFile.swp_Properties.Documentation, masterNode)
             If x IsNot Nothing Then
-                Dim docuNode As XmlNode = x.SelectSingleNode("documentation")
+                Dim docuNode As XmlNode = x.SelectSingleNode("LinkedFilePath")
                 If docuNode Is Nothing Then
                     ' A node created here is not attached to x. Only the clearing of Documentation
                     ' below affects the saved settings.
@@ -419,7 +419,7 @@ Partial Public Class formConfigureFile
                 If docuNode IsNot Nothing Then
                     ' Both sides of the link are cleared together: the documentation file's
                     ' LinkedFilePath and this macro's Documentation.
-                    CHelperXML.SetValueOrAppend(xmlDoc, docuNode, "LinkedFilePath", "")
+                    CHelperXML.SetValueOrAppend(xmlDoc, docuNode, "FilePath", "")
                     configFile.swp_Properties.Documentation = ""
                 End If
 

@@ -22,16 +22,16 @@ Partial Public Class formConfigureFile
         Dim bAppendEventProps As Boolean
         ' An existing EventProperties node is edited in place. A new one is attached to node only
         ' after all its values are filled in.
-        Dim nodeEventProperties As XmlNode = node.SelectSingleNode("EventProperties")
+        Dim nodeEventProperties As XmlNode = node.SelectSingleNode("Events")
         If nodeEventProperties Is Nothing Then
             nodeEventProperties = file.bat_Properties.EventsToNode(xmlDoc)
             ' If no node can be built, the checkbox state is not stored anywhere.
             If nodeEventProperties Is Nothing Then Exit Sub
             bAppendEventProps = True
         End If
-        Dim PRT_EventProperties As XmlNode = nodeEventProperties.SelectSingleNode("PRT")
-        Dim ASM_EventProperties As XmlNode = nodeEventProperties.SelectSingleNode("ASM")
-        Dim DRW_EventProperties As XmlNode = nodeEventProperties.SelectSingleNode("DRW")
+        Dim PRT_EventProperties As XmlNode = nodeEventProperties.SelectSingleNode("PART")
+        Dim ASM_EventProperties As XmlNode = nodeEventProperties.SelectSingleNode("ASSEMBLY")
+        Dim DRW_EventProperties As XmlNode = nodeEventProperties.SelectSingleNode("DRAWING")
         ' All three document types must be present. If any is missing, neither bat_Properties nor
         ' the XML changes, and the checkbox state is dropped.
         If PRT_EventProperties Is Nothing Or ASM_EventProperties Is Nothing Or DRW_EventProperties Is Nothing Then Exit Sub
@@ -81,33 +81,33 @@ Partial Public Class formConfigureFile
         If bAppendEventProps Then node.AppendChild(nodeEventProperties)
     End Sub
     ''' <summary>
-    ''' Writes the batch file's documentation path into the batPropertiesFile element under prop.
+    ''' Writes the batch file's documentation path into the Documentation element under prop.
     ''' Node is the tree searched for the documentation file's own entry.
     ''' </summary>
     Private Sub SetBatchDocumentation(ByRef xmlDoc As XmlDocument, ByRef file As CFile, ByRef node As XmlNode, ByRef prop As XmlNode)
         Dim bAppendDoku As Boolean
-        Dim nodeDoku As XmlNode = prop.SelectSingleNode("batPropertiesFile")
+        Dim nodeDoku As XmlNode = prop.SelectSingleNode("Documentation")
         If nodeDoku Is Nothing Then
             nodeDoku = file.bat_Properties.PropertiesToNode(xmlDoc)
             If nodeDoku Is Nothing Then Exit Sub
             bAppendDoku = True
         End If
         ' With bLinkWith set, an existing link is broken on both sides. The documentation file's
-        ' LinkedFile is blanked and Documentation is cleared, so Path below is written empty.
+        ' LinkedFilePath is blanked and Documentation is cleared, so FilePath below is written empty.
         If bLinkWith Then
             Dim containsNode As XmlNode = CHelperXML.ContainsNodeByFullPath(file.bat_Properties.Documentation, node)
             If containsNode IsNot Nothing Then
-                Dim nodeLink As XmlNode = containsNode.SelectSingleNode("Documentation")
+                Dim nodeLink As XmlNode = containsNode.SelectSingleNode("LinkedFilePath")
                 If nodeLink Is Nothing Then nodeLink = file.doku_Properties.PropertiesToNode(xmlDoc)
                 If nodeLink IsNot Nothing Then
-                    CHelperXML.SetValueOrAppend(xmlDoc, nodeLink, "LinkedFile", "")
+                    CHelperXML.SetValueOrAppend(xmlDoc, nodeLink, "FilePath", "")
                     file.bat_Properties.Documentation = ""
                 End If
             End If
         End If
         ' This runs on every call, so without a link Path holds the current Documentation value,
         ' which may be empty.
-        CHelperXML.SetValueOrAppend(xmlDoc, nodeDoku, "Path", file.bat_Properties.Documentation)
+        CHelperXML.SetValueOrAppend(xmlDoc, nodeDoku, "FilePath", file.bat_Properties.Documentation)
         ' The new element goes under prop, not under node.
         If bAppendDoku Then prop.AppendChild(nodeDoku)
     End Sub
@@ -117,15 +117,15 @@ Partial Public Class formConfigureFile
     ''' </summary>
     Private Sub SetExeEventProperties(ByRef xmlDoc As XmlDocument, ByRef file As CFile, ByRef node As XmlNode)
         Dim bAppendEventProps As Boolean
-        Dim nodeEventProperties As XmlNode = node.SelectSingleNode("EventProperties")
+        Dim nodeEventProperties As XmlNode = node.SelectSingleNode("Events")
         If nodeEventProperties Is Nothing Then
             nodeEventProperties = file.exe_Properties.EventsToNode(xmlDoc)
             If nodeEventProperties Is Nothing Then Exit Sub
             bAppendEventProps = True
         End If
-        Dim PRT_EventProperties As XmlNode = nodeEventProperties.SelectSingleNode("PRT")
-        Dim ASM_EventProperties As XmlNode = nodeEventProperties.SelectSingleNode("ASM")
-        Dim DRW_EventProperties As XmlNode = nodeEventProperties.SelectSingleNode("DRW")
+        Dim PRT_EventProperties As XmlNode = nodeEventProperties.SelectSingleNode("PART")
+        Dim ASM_EventProperties As XmlNode = nodeEventProperties.SelectSingleNode("ASSEMBLY")
+        Dim DRW_EventProperties As XmlNode = nodeEventProperties.SelectSingleNode("DRAWING")
         If PRT_EventProperties Is Nothing Or ASM_EventProperties Is Nothing Or DRW_EventProperties Is Nothing Then Exit Sub
         file.exe_Properties.PRT_EventProperties.OpenPost = cb_EXE_PRT_openPost.Checked
         file.exe_Properties.PRT_EventProperties.SavePost = cb_EXE_PRT_savePost.Checked
@@ -171,11 +171,11 @@ Partial Public Class formConfigureFile
         If bAppendEventProps Then node.AppendChild(nodeEventProperties)
     End Sub
     ''' <summary>
-    ''' Same steps as SetBatchDocumentation, using exe_Properties and exePropertiesFile.
+    ''' Same steps as SetBatchDocumentation, using exe_Properties.
     ''' </summary>
     Private Sub SetProgrammeDocumentation(ByRef xmlDoc As XmlDocument, ByRef file As CFile, ByRef node As XmlNode, ByRef prop As XmlNode)
         Dim bAppendDoku As Boolean
-        Dim nodeDoku As XmlNode = prop.SelectSingleNode("exePropertiesFile")
+        Dim nodeDoku As XmlNode = prop.SelectSingleNode("Documentation")
         If nodeDoku Is Nothing Then
             nodeDoku = file.exe_Properties.PropertiesToNode(xmlDoc)
             If nodeDoku Is Nothing Then Exit Sub
@@ -184,15 +184,15 @@ Partial Public Class formConfigureFile
         If bLinkWith Then
             Dim containsNode As XmlNode = CHelperXML.ContainsNodeByFullPath(file.exe_Properties.Documentation, node)
             If containsNode IsNot Nothing Then
-                Dim nodeLink As XmlNode = containsNode.SelectSingleNode("Documentation")
+                Dim nodeLink As XmlNode = containsNode.SelectSingleNode("LinkedFilePath")
                 If nodeLink Is Nothing Then nodeLink = file.doku_Properties.PropertiesToNode(xmlDoc)
                 If nodeLink IsNot Nothing Then
-                    CHelperXML.SetValueOrAppend(xmlDoc, nodeLink, "LinkedFile", "")
+                    CHelperXML.SetValueOrAppend(xmlDoc, nodeLink, "FilePath", "")
                     file.exe_Properties.Documentation = ""
                 End If
             End If
         End If
-        CHelperXML.SetValueOrAppend(xmlDoc, nodeDoku, "Path", file.exe_Properties.Documentation)
+        CHelperXML.SetValueOrAppend(xmlDoc, nodeDoku, "FilePath", file.exe_Properties.Documentation)
         If bAppendDoku Then prop.AppendChild(nodeDoku)
     End Sub
     ''' <summary>
@@ -208,7 +208,7 @@ Partial Public Class formConfigureFile
             Case CFile.FileTypes_e.docx : If cb_doc_linkwith.SelectedIndex = -1 Then Exit Sub
             Case CFile.FileTypes_e.txt : If cb_txt_linkwith.SelectedIndex = -1 Then Exit Sub
         End Select
-        Dim nodeDoku As XmlNode = prop.SelectSingleNode("Documentation")
+        Dim nodeDoku As XmlNode = prop.SelectSingleNode("LinkedFilePath")
         If nodeDoku Is Nothing Then
             nodeDoku = file.doku_Properties.PropertiesToNode(xmlDoc)
             If nodeDoku Is Nothing Then Exit Sub
@@ -231,7 +231,7 @@ Partial Public Class formConfigureFile
             If containsNode Is Nothing Then
                 ' This path starts at the document root, so it finds the first WorkFile element no
                 ' matter where node sits.
-                Dim nodeWorkfolder As XmlNode = xmlDoc.SelectSingleNode("ConfigFile/Folders/WorkFile")
+                Dim nodeWorkfolder As XmlNode = xmlDoc.SelectSingleNode(XML_BASE)
                 Dim nodeName As XmlNode = CHelperXML.ContainsNodeByName(workFolder.Name, nodeWorkfolder)
                 Select Case linkedFile.Type
                     Case CFile.FileTypes_e.swp : appendCFile(xmlDoc, node, nodeName, False, linkedFile)
@@ -245,7 +245,7 @@ Partial Public Class formConfigureFile
             If containsNode IsNot Nothing Then
                 Select Case linkedFile.Type
                     Case CFile.FileTypes_e.swp
-                        Dim nodePropertiesFile As XmlNode = containsNode.SelectSingleNode("swpPropertiesFile")
+                        Dim nodePropertiesFile As XmlNode = containsNode.SelectSingleNode("Modul")
                         If nodePropertiesFile Is Nothing Then
                             nodePropertiesFile = linkedFile.swp_Properties.PropertiesToNode(xmlDoc)
                             ' Leaving here also skips LinkedFile and the append of nodeDoku, so
@@ -256,29 +256,29 @@ Partial Public Class formConfigureFile
                         ' document, and this document's LinkedFile is set to the linked file
                         ' further down.
                         linkedFile.swp_Properties.Documentation = file.FullPath
-                        CHelperXML.SetValueOrAppend(xmlDoc, nodePropertiesFile, "Path", linkedFile.swp_Properties.Documentation)
+                        CHelperXML.SetValueOrAppend(xmlDoc, nodePropertiesFile, "Documentation", linkedFile.swp_Properties.Documentation)
                     Case CFile.FileTypes_e.bat
-                        Dim nodePropertiesFile As XmlNode = containsNode.SelectSingleNode("batPropertiesFile")
+                        Dim nodePropertiesFile As XmlNode = containsNode.SelectSingleNode("Documentation")
                         If nodePropertiesFile Is Nothing Then
                             nodePropertiesFile = linkedFile.bat_Properties.PropertiesToNode(xmlDoc)
                             If nodePropertiesFile Is Nothing Then Exit Sub
                         End If
                         linkedFile.bat_Properties.Documentation = file.FullPath
-                        CHelperXML.SetValueOrAppend(xmlDoc, nodePropertiesFile, "Path", linkedFile.bat_Properties.Documentation)
+                        CHelperXML.SetValueOrAppend(xmlDoc, nodePropertiesFile, "FilePath", linkedFile.bat_Properties.Documentation)
                     Case CFile.FileTypes_e.exe
-                        Dim nodePropertiesFile As XmlNode = containsNode.SelectSingleNode("exePropertiesFile")
+                        Dim nodePropertiesFile As XmlNode = containsNode.SelectSingleNode("Documentation")
                         If nodePropertiesFile Is Nothing Then
                             nodePropertiesFile = linkedFile.exe_Properties.PropertiesToNode(xmlDoc)
                             If nodePropertiesFile Is Nothing Then Exit Sub
                         End If
                         linkedFile.exe_Properties.Documentation = file.FullPath
-                        CHelperXML.SetValueOrAppend(xmlDoc, nodePropertiesFile, "Path", linkedFile.exe_Properties.Documentation)
+                        CHelperXML.SetValueOrAppend(xmlDoc, nodePropertiesFile, "FilePath", linkedFile.exe_Properties.Documentation)
                 End Select
             End If
             ' This runs whether or not the linked entry was found or created. LinkedFile can
             ' therefore point at a file that has no back-reference.
             file.doku_Properties.LinkedFilePath = linkedFile.FullPath
-            CHelperXML.SetValueOrAppend(xmlDoc, nodeDoku, "LinkedFile", file.doku_Properties.LinkedFilePath)
+            CHelperXML.SetValueOrAppend(xmlDoc, nodeDoku, "FilePath", file.doku_Properties.LinkedFilePath)
             If bAppendDoku Then prop.AppendChild(nodeDoku)
         End If
     End Sub

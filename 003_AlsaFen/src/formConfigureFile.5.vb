@@ -27,7 +27,7 @@ Partial Public Class formConfigureFile
                 ' AlsaFenSettings root. If the lookup returns Nothing, the next line throws and
                 ' the Catch discards the copy.
                 Dim folderNode = CHelperXML.ContainsNodeByName(workFolder.Name, _node)
-                Dim fileNode = folderNode.SelectSingleNode("Files")
+                Dim fileNode = folderNode.SelectSingleNode(XML_PATH)
                 appendCFile(settingsSWP, fileNode, folderNode, True)
                 fileStrm.Seek(0, SeekOrigin.Begin)
                 l = settingsSWP.InnerXml.Length
@@ -61,7 +61,7 @@ Partial Public Class formConfigureFile
                 Dim l = settingsSWP.InnerXml.Length
                 Dim _node = settingsSWP.SelectSingleNode("AlsaFenSettings")
                 Dim folderNode = CHelperXML.ContainsNodeByName(workFolder.Name, _node)
-                Dim fileNode = folderNode.SelectSingleNode("Files")
+                Dim fileNode = folderNode.SelectSingleNode(XML_PATH)
                 appendCFileBAT(settingsSWP, fileNode, folderNode, True)
                 fileStrm.Seek(0, SeekOrigin.Begin)
                 l = settingsSWP.InnerXml.Length
@@ -92,7 +92,7 @@ Partial Public Class formConfigureFile
                 Dim l = settingsSWP.InnerXml.Length
                 Dim _node = settingsSWP.SelectSingleNode("AlsaFenSettings")
                 Dim folderNode = CHelperXML.ContainsNodeByName(workFolder.Name, _node)
-                Dim fileNode = folderNode.SelectSingleNode("Files")
+                Dim fileNode = folderNode.SelectSingleNode(XML_PATH)
                 appendCFileEXE(settingsSWP, fileNode, folderNode, True)
                 fileStrm.Seek(0, SeekOrigin.Begin)
                 l = settingsSWP.InnerXml.Length
@@ -119,7 +119,7 @@ Partial Public Class formConfigureFile
                 Dim l = settingsSWP.InnerXml.Length
                 Dim _node = settingsSWP.SelectSingleNode("AlsaFenSettings")
                 Dim folderNode = CHelperXML.ContainsNodeByName(workFolder.Name, _node)
-                Dim fileNode = folderNode.SelectSingleNode("Files")
+                Dim fileNode = folderNode.SelectSingleNode(XML_PATH)
                 ' There is one call per enabled group. Each call changes an existing node only
                 ' when the file's type equals the type passed in, so at most the matching group
                 ' has an effect on an existing entry.
@@ -157,7 +157,7 @@ Partial Public Class formConfigureFile
 
         ' The entry is matched by full path within the folder's Files node, which is the same node
         ' the callers pass as fileNode.
-        Dim n As XmlNode = CHelperXML.ContainsNodeByFullPath(File.FullPath, folderNode.SelectSingleNode("Files"))
+        Dim n As XmlNode = CHelperXML.ContainsNodeByFullPath(File.FullPath, folderNode.SelectSingleNode(XML_PATH))
         If Not n Is Nothing Then
             If File.Type = _FileType Then
                 SetConfigDocumentation(swp, File, fileNode, n, _FileType)
@@ -188,7 +188,7 @@ Partial Public Class formConfigureFile
     Private Sub appendCFileBAT(ByRef swp As XmlDocument, ByRef fileNode As XmlNode, ByRef folderNode As XmlNode, appendFolderNode As Boolean, Optional File As CFile = Nothing)
         If IsNothing(File) Then File = Me.cFile
 
-        Dim n As XmlNode = CHelperXML.ContainsNodeByFullPath(File.FullPath, folderNode.SelectSingleNode("Files"))
+        Dim n As XmlNode = CHelperXML.ContainsNodeByFullPath(File.FullPath, folderNode.SelectSingleNode(XML_PATH))
         If Not n Is Nothing Then
             Select Case File.Type
                 Case CFile.FileTypes_e.bat
@@ -223,7 +223,7 @@ Partial Public Class formConfigureFile
     Private Sub appendCFileEXE(ByRef swp As XmlDocument, ByRef fileNode As XmlNode, ByRef folderNode As XmlNode, appendFolderNode As Boolean, Optional File As CFile = Nothing)
         If IsNothing(File) Then File = Me.cFile
 
-        Dim n As XmlNode = CHelperXML.ContainsNodeByFullPath(File.FullPath, folderNode.SelectSingleNode("Files"))
+        Dim n As XmlNode = CHelperXML.ContainsNodeByFullPath(File.FullPath, folderNode.SelectSingleNode(XML_PATH))
         If Not n Is Nothing Then
             Select Case File.Type
                 Case CFile.FileTypes_e.exe
@@ -258,7 +258,7 @@ Partial Public Class formConfigureFile
     Private Sub appendCFile(ByRef swp As XmlDocument, ByRef fileNode As XmlNode, ByRef folderNode As XmlNode, appendFolderNode As Boolean, Optional File As CFile = Nothing)
         If IsNothing(File) Then File = Me.cFile
 
-        Dim n As XmlNode = CHelperXML.ContainsNodeByFullPath(File.FullPath, folderNode.SelectSingleNode("Files"))
+        Dim n As XmlNode = CHelperXML.ContainsNodeByFullPath(File.FullPath, folderNode.SelectSingleNode(XML_PATH))
         If Not n Is Nothing Then
             Select Case File.Type
                 Case CFile.FileTypes_e.swp

@@ -41,4 +41,62 @@ Public Class Jobs
             Assert.Equal(0, CInt(host.Row("Tool.bat").Cells(Form1.ID_CELL_MODE).Value))
         End Using
     End Sub
+    <Fact>
+    Public Sub RunStartsTheMacroAfterTheDemoCountdown()
+        Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main"))
+            host.OnDialog(AddressOf Host.WaitOutDemo)
+            host.ClickCell(Form1.ID_CELL_RUN, "Export.swp")
+            Assert.Equal({Path.Combine(host.WorkFolder, "Export.swp") & "|Module1|main"}, host.App.MacroRuns)
+            Assert.False(host.Pane.bIsRunning)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RunDoesNothingWhenTheDemoFormIsClosed()
+        Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main"))
+            host.ClickCell(Form1.ID_CELL_RUN, "Export.swp")
+            Assert.Empty(host.App.MacroRuns)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RunStartsABatchFileAsAProcess()
+        Using host As New Host(MacroFiles)
+            Process.Start("chmod", "+x " & Path.Combine(host.WorkFolder, "Tool.bat")).WaitForExit()
+            host.OnDialog(AddressOf Host.WaitOutDemo)
+            host.ClickCell(Form1.ID_CELL_RUN, "Tool.bat")
+            Dim ran As String = Path.Combine(host.WorkFolder, "ran")
+            Dim waited As Integer = 0
+            While Not File.Exists(ran) AndAlso waited < 5000
+                Threading.Thread.Sleep(100)
+                waited += 100
+            End While
+            Assert.True(File.Exists(ran))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConfigureSavesTheEventsOfAMacroAndTheyComeBack()
+        Using host As New Host(MacroFiles)
+            host.OnDialog(Sub(form)
+                              Dim dialog = CType(form, formConfigureFile)
+                              Assert.Equal({"Module1.main"}, dialog.cb_modul.Items.Cast(Of String)())
+                              dialog.cb_SWP_PRT_openPost.Checked = True
+                              dialog.cb_SWP_DRW_savePost.Checked = True
+                              dialog.cb_SWP_PreCommand.Checked = True
+                              dialog.tb_SWP_preCommand.Text = "57 157"
+                              dialog.btn_save_SWP.PerformClick()
+                          End Sub)
+            host.ClickCell(Form1.ID_CELL_CONFIG, "Export.swp")
+            Dim entry As CFile = host.Pane.dictWorkFolders("Makros").dictFiles(Path.Combine(host.WorkFolder, "Export.swp"))
+            Assert.Equal("Module1.main", entry.swp_Properties.ModulMethod)
+            Assert.True(entry.swp_Properties.PRT_EventProperties.OpenPost)
+            Assert.False(entry.swp_Properties.PRT_EventProperties.SavePost)
+            Assert.True(entry.swp_Properties.DRW_EventProperties.SavePost)
+            Assert.True(entry.swp_Properties.SWX_EventProperties.CommandPre)
+            Assert.Equal("57 157", entry.swp_Properties.SWX_EventProperties.CommandPreIDs)
+            ' now a configured entry (mode 1)
+            Assert.Equal(1, CInt(host.Row("Export.swp").Cells(Form1.ID_CELL_MODE).Value))
+        End Using
+    End Sub
 End Class

@@ -33,33 +33,33 @@ Public Class CBAT_Properties
 
         Dim EventsNode As Xml.XmlNode = node.SelectSingleNode("Events")
         If Not EventsNode Is Nothing Then
-            Dim PRTEventNode As Xml.XmlNode = EventsNode.SelectSingleNode("PRT_Event")
-            Dim ASMEventNode As Xml.XmlNode = EventsNode.SelectSingleNode("ASM_Event")
-            Dim DRWEventNode As Xml.XmlNode = EventsNode.SelectSingleNode("DRW_Event")
+            Dim PRTEventNode As Xml.XmlNode = EventsNode.SelectSingleNode("PART")
+            Dim ASMEventNode As Xml.XmlNode = EventsNode.SelectSingleNode("ASSEMBLY")
+            Dim DRWEventNode As Xml.XmlNode = EventsNode.SelectSingleNode("DRAWING")
             ' All three event elements must be present; if any one is missing, none are read and
             ' all three types keep their defaults.
             If Not PRTEventNode Is Nothing And Not ASMEventNode Is Nothing And Not DRWEventNode Is Nothing Then
                 ' Attribute names here must match those written by EventProperties.ToNode.
-                Me.PRT_EventProperties.OpenPost = CHelperXML.GetAttributeValueByName(PRTEventNode, "Post-Open")
-                Me.PRT_EventProperties.SavePost = CHelperXML.GetAttributeValueByName(PRTEventNode, "Post-Save")
-                Me.PRT_EventProperties.SaveAsPost = CHelperXML.GetAttributeValueByName(PRTEventNode, "Post-SaveAs")
-                Me.PRT_EventProperties.ClosePre = CHelperXML.GetAttributeValueByName(PRTEventNode, "Pre-Close")
-                Me.PRT_EventProperties.SavePre = CHelperXML.GetAttributeValueByName(PRTEventNode, "Pre-Save")
-                Me.PRT_EventProperties.SaveAsPre = CHelperXML.GetAttributeValueByName(PRTEventNode, "Pre-SaveAs")
+                Me.PRT_EventProperties.OpenPost = CHelperXML.GetAttributeValueByName(PRTEventNode, "OpenPost")
+                Me.PRT_EventProperties.SavePost = CHelperXML.GetAttributeValueByName(PRTEventNode, "SavePost")
+                Me.PRT_EventProperties.SaveAsPost = CHelperXML.GetAttributeValueByName(PRTEventNode, "SaveAsPost")
+                Me.PRT_EventProperties.ClosePre = CHelperXML.GetAttributeValueByName(PRTEventNode, "ClosePre")
+                Me.PRT_EventProperties.SavePre = CHelperXML.GetAttributeValueByName(PRTEventNode, "SavePre")
+                Me.PRT_EventProperties.SaveAsPre = CHelperXML.GetAttributeValueByName(PRTEventNode, "SaveAsPre")
 
-                Me.ASM_EventProperties.OpenPost = CHelperXML.GetAttributeValueByName(ASMEventNode, "Post-Open")
-                Me.ASM_EventProperties.SavePost = CHelperXML.GetAttributeValueByName(ASMEventNode, "Post-Save")
-                Me.ASM_EventProperties.SaveAsPost = CHelperXML.GetAttributeValueByName(ASMEventNode, "Post-SaveAs")
-                Me.ASM_EventProperties.ClosePre = CHelperXML.GetAttributeValueByName(ASMEventNode, "Pre-Close")
-                Me.ASM_EventProperties.SavePre = CHelperXML.GetAttributeValueByName(ASMEventNode, "Pre-Save")
-                Me.ASM_EventProperties.SaveAsPre = CHelperXML.GetAttributeValueByName(ASMEventNode, "Pre-SaveAs")
+                Me.ASM_EventProperties.OpenPost = CHelperXML.GetAttributeValueByName(ASMEventNode, "OpenPost")
+                Me.ASM_EventProperties.SavePost = CHelperXML.GetAttributeValueByName(ASMEventNode, "SavePost")
+                Me.ASM_EventProperties.SaveAsPost = CHelperXML.GetAttributeValueByName(ASMEventNode, "SaveAsPost")
+                Me.ASM_EventProperties.ClosePre = CHelperXML.GetAttributeValueByName(ASMEventNode, "ClosePre")
+                Me.ASM_EventProperties.SavePre = CHelperXML.GetAttributeValueByName(ASMEventNode, "SavePre")
+                Me.ASM_EventProperties.SaveAsPre = CHelperXML.GetAttributeValueByName(ASMEventNode, "SaveAsPre")
 
-                Me.DRW_EventProperties.OpenPost = CHelperXML.GetAttributeValueByName(DRWEventNode, "Post-Open")
-                Me.DRW_EventProperties.SavePost = CHelperXML.GetAttributeValueByName(DRWEventNode, "Post-Save")
-                Me.DRW_EventProperties.SaveAsPost = CHelperXML.GetAttributeValueByName(DRWEventNode, "Post-SaveAs")
-                Me.DRW_EventProperties.ClosePre = CHelperXML.GetAttributeValueByName(DRWEventNode, "Pre-Close")
-                Me.DRW_EventProperties.SavePre = CHelperXML.GetAttributeValueByName(DRWEventNode, "Pre-Save")
-                Me.DRW_EventProperties.SaveAsPre = CHelperXML.GetAttributeValueByName(DRWEventNode, "Pre-SaveAs")
+                Me.DRW_EventProperties.OpenPost = CHelperXML.GetAttributeValueByName(DRWEventNode, "OpenPost")
+                Me.DRW_EventProperties.SavePost = CHelperXML.GetAttributeValueByName(DRWEventNode, "SavePost")
+                Me.DRW_EventProperties.SaveAsPost = CHelperXML.GetAttributeValueByName(DRWEventNode, "SaveAsPost")
+                Me.DRW_EventProperties.ClosePre = CHelperXML.GetAttributeValueByName(DRWEventNode, "ClosePre")
+                Me.DRW_EventProperties.SavePre = CHelperXML.GetAttributeValueByName(DRWEventNode, "SavePre")
+                Me.DRW_EventProperties.SaveAsPre = CHelperXML.GetAttributeValueByName(DRWEventNode, "SaveAsPre")
             End If
         End If
     End Sub
@@ -72,7 +72,7 @@ Public Class CBAT_Properties
         Dim PRTeventsNode As Xml.XmlNode = PRT_EventProperties.ToNode(doc)
         Dim ASMeventsNode As Xml.XmlNode = ASM_EventProperties.ToNode(doc)
         Dim DRWeventsNode As Xml.XmlNode = DRW_EventProperties.ToNode(doc)
-        ' The reader looks up PRT_Event, ASM_Event and DRW_Event by name, so the append order
+        ' The reader looks up PART, ASSEMBLY and DRAWING by name, so the append order
         ' below does not affect loading.
         Dim retNode As Xml.XmlNode = doc.CreateElement("Events")
         retNode.AppendChild(PRTeventsNode)
@@ -112,32 +112,32 @@ Public Class CEXE_Properties
 
         Dim EventsNode As Xml.XmlNode = node.SelectSingleNode("Events")
         If Not EventsNode Is Nothing Then
-            Dim PRTEventNode As Xml.XmlNode = EventsNode.SelectSingleNode("PRT_Event")
-            Dim ASMEventNode As Xml.XmlNode = EventsNode.SelectSingleNode("ASM_Event")
-            Dim DRWEventNode As Xml.XmlNode = EventsNode.SelectSingleNode("DRW_Event")
+            Dim PRTEventNode As Xml.XmlNode = EventsNode.SelectSingleNode("PART")
+            Dim ASMEventNode As Xml.XmlNode = EventsNode.SelectSingleNode("ASSEMBLY")
+            Dim DRWEventNode As Xml.XmlNode = EventsNode.SelectSingleNode("DRAWING")
             ' If any one of the three event elements is missing, none are read and all three types
             ' keep their defaults.
             If Not PRTEventNode Is Nothing And Not ASMEventNode Is Nothing And Not DRWEventNode Is Nothing Then
-                Me.PRT_EventProperties.OpenPost = CHelperXML.GetAttributeValueByName(PRTEventNode, "Post-Open")
-                Me.PRT_EventProperties.SavePost = CHelperXML.GetAttributeValueByName(PRTEventNode, "Post-Save")
-                Me.PRT_EventProperties.SaveAsPost = CHelperXML.GetAttributeValueByName(PRTEventNode, "Post-SaveAs")
-                Me.PRT_EventProperties.ClosePre = CHelperXML.GetAttributeValueByName(PRTEventNode, "Pre-Close")
-                Me.PRT_EventProperties.SavePre = CHelperXML.GetAttributeValueByName(PRTEventNode, "Pre-Save")
-                Me.PRT_EventProperties.SaveAsPre = CHelperXML.GetAttributeValueByName(PRTEventNode, "Pre-SaveAs")
+                Me.PRT_EventProperties.OpenPost = CHelperXML.GetAttributeValueByName(PRTEventNode, "OpenPost")
+                Me.PRT_EventProperties.SavePost = CHelperXML.GetAttributeValueByName(PRTEventNode, "SavePost")
+                Me.PRT_EventProperties.SaveAsPost = CHelperXML.GetAttributeValueByName(PRTEventNode, "SaveAsPost")
+                Me.PRT_EventProperties.ClosePre = CHelperXML.GetAttributeValueByName(PRTEventNode, "ClosePre")
+                Me.PRT_EventProperties.SavePre = CHelperXML.GetAttributeValueByName(PRTEventNode, "SavePre")
+                Me.PRT_EventProperties.SaveAsPre = CHelperXML.GetAttributeValueByName(PRTEventNode, "SaveAsPre")
 
-                Me.ASM_EventProperties.OpenPost = CHelperXML.GetAttributeValueByName(ASMEventNode, "Post-Open")
-                Me.ASM_EventProperties.SavePost = CHelperXML.GetAttributeValueByName(ASMEventNode, "Post-Save")
-                Me.ASM_EventProperties.SaveAsPost = CHelperXML.GetAttributeValueByName(ASMEventNode, "Post-SaveAs")
-                Me.ASM_EventProperties.ClosePre = CHelperXML.GetAttributeValueByName(ASMEventNode, "Pre-Close")
-                Me.ASM_EventProperties.SavePre = CHelperXML.GetAttributeValueByName(ASMEventNode, "Pre-Save")
-                Me.ASM_EventProperties.SaveAsPre = CHelperXML.GetAttributeValueByName(ASMEventNode, "Pre-SaveAs")
+                Me.ASM_EventProperties.OpenPost = CHelperXML.GetAttributeValueByName(ASMEventNode, "OpenPost")
+                Me.ASM_EventProperties.SavePost = CHelperXML.GetAttributeValueByName(ASMEventNode, "SavePost")
+                Me.ASM_EventProperties.SaveAsPost = CHelperXML.GetAttributeValueByName(ASMEventNode, "SaveAsPost")
+                Me.ASM_EventProperties.ClosePre = CHelperXML.GetAttributeValueByName(ASMEventNode, "ClosePre")
+                Me.ASM_EventProperties.SavePre = CHelperXML.GetAttributeValueByName(ASMEventNode, "SavePre")
+                Me.ASM_EventProperties.SaveAsPre = CHelperXML.GetAttributeValueByName(ASMEventNode, "SaveAsPre")
 
-                Me.DRW_EventProperties.OpenPost = CHelperXML.GetAttributeValueByName(DRWEventNode, "Post-Open")
-                Me.DRW_EventProperties.SavePost = CHelperXML.GetAttributeValueByName(DRWEventNode, "Post-Save")
-                Me.DRW_EventProperties.SaveAsPost = CHelperXML.GetAttributeValueByName(DRWEventNode, "Post-SaveAs")
-                Me.DRW_EventProperties.ClosePre = CHelperXML.GetAttributeValueByName(DRWEventNode, "Pre-Close")
-                Me.DRW_EventProperties.SavePre = CHelperXML.GetAttributeValueByName(DRWEventNode, "Pre-Save")
-                Me.DRW_EventProperties.SaveAsPre = CHelperXML.GetAttributeValueByName(DRWEventNode, "Pre-SaveAs")
+                Me.DRW_EventProperties.OpenPost = CHelperXML.GetAttributeValueByName(DRWEventNode, "OpenPost")
+                Me.DRW_EventProperties.SavePost = CHelperXML.GetAttributeValueByName(DRWEventNode, "SavePost")
+                Me.DRW_EventProperties.SaveAsPost = CHelperXML.GetAttributeValueByName(DRWEventNode, "SaveAsPost")
+                Me.DRW_EventProperties.ClosePre = CHelperXML.GetAttributeValueByName(DRWEventNode, "ClosePre")
+                Me.DRW_EventProperties.SavePre = CHelperXML.GetAttributeValueByName(DRWEventNode, "SavePre")
+                Me.DRW_EventProperties.SaveAsPre = CHelperXML.GetAttributeValueByName(DRWEventNode, "SaveAsPre")
             End If
         End If
     End Sub

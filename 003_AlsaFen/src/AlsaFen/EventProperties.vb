@@ -15,15 +15,14 @@ Namespace AlsaFen
         Public Property EventType() As EventTypes_e
 
         ''' <summary>
-        ''' Post-event flags, written as the "open", "save" and "saveas" attributes.
+        ''' Post-event flags, written as attributes of the same names.
         ''' </summary>
         Public Property OpenPost() As Boolean = False
         Public Property SavePost() As Boolean = False
         Public Property SaveAsPost() As Boolean = False
 
         ''' <summary>
-        ''' Pre-event flags. ClosePre is written as "close" with no "-pre" suffix, because close has
-        ''' only a pre variant here.
+        ''' Pre-event flags, written as attributes of the same names; close has only a pre variant.
         ''' </summary>
         Public Property ClosePre() As Boolean = False
         Public Property SavePre() As Boolean = False
@@ -54,21 +53,21 @@ Namespace AlsaFen
         Public Function ToNode(ByRef doc As Xml.XmlDocument) As Xml.XmlNode
             Select Case EventType
                 Case EventProperties.EventTypes_e.PART
-                    Dim xPart As Xml.XmlElement = doc.CreateElement("part")
-                    Dim xPart_openPost As Xml.XmlAttribute = doc.CreateAttribute("open")
+                    Dim xPart As Xml.XmlElement = doc.CreateElement("PART")
+                    Dim xPart_openPost As Xml.XmlAttribute = doc.CreateAttribute("OpenPost")
                     ' VB converts the Boolean implicitly, so the attribute text is "True" or
                     ' "False".
                     xPart_openPost.Value = OpenPost
-                    Dim xPart_savePost As Xml.XmlAttribute = doc.CreateAttribute("save")
+                    Dim xPart_savePost As Xml.XmlAttribute = doc.CreateAttribute("SavePost")
                     xPart_savePost.Value = SavePost
-                    Dim xPart_saveAsPost As Xml.XmlAttribute = doc.CreateAttribute("saveas")
+                    Dim xPart_saveAsPost As Xml.XmlAttribute = doc.CreateAttribute("SaveAsPost")
                     xPart_saveAsPost.Value = SaveAsPost
 
-                    Dim xPart_closePre As Xml.XmlAttribute = doc.CreateAttribute("close")
+                    Dim xPart_closePre As Xml.XmlAttribute = doc.CreateAttribute("ClosePre")
                     xPart_closePre.Value = ClosePre
-                    Dim xPart_savePre As Xml.XmlAttribute = doc.CreateAttribute("save-pre")
+                    Dim xPart_savePre As Xml.XmlAttribute = doc.CreateAttribute("SavePre")
                     xPart_savePre.Value = SavePre
-                    Dim xPart_saveAsPre As Xml.XmlAttribute = doc.CreateAttribute("saveas-pre")
+                    Dim xPart_saveAsPre As Xml.XmlAttribute = doc.CreateAttribute("SaveAsPre")
                     xPart_saveAsPre.Value = SaveAsPre
                     xPart.Attributes.Append(xPart_openPost)
                     xPart.Attributes.Append(xPart_savePost)
@@ -80,19 +79,19 @@ Namespace AlsaFen
                     Return xPart
 
                 Case EventProperties.EventTypes_e.ASSEMBLY
-                    Dim xPart As Xml.XmlElement = doc.CreateElement("assembly")
-                    Dim xPart_openPost As Xml.XmlAttribute = doc.CreateAttribute("open")
+                    Dim xPart As Xml.XmlElement = doc.CreateElement("ASSEMBLY")
+                    Dim xPart_openPost As Xml.XmlAttribute = doc.CreateAttribute("OpenPost")
                     xPart_openPost.Value = OpenPost
-                    Dim xPart_savePost As Xml.XmlAttribute = doc.CreateAttribute("save")
+                    Dim xPart_savePost As Xml.XmlAttribute = doc.CreateAttribute("SavePost")
                     xPart_savePost.Value = SavePost
-                    Dim xPart_saveAsPost As Xml.XmlAttribute = doc.CreateAttribute("saveas")
+                    Dim xPart_saveAsPost As Xml.XmlAttribute = doc.CreateAttribute("SaveAsPost")
                     xPart_saveAsPost.Value = SaveAsPost
 
-                    Dim xPart_closePre As Xml.XmlAttribute = doc.CreateAttribute("close")
+                    Dim xPart_closePre As Xml.XmlAttribute = doc.CreateAttribute("ClosePre")
                     xPart_closePre.Value = ClosePre
-                    Dim xPart_savePre As Xml.XmlAttribute = doc.CreateAttribute("save-pre")
+                    Dim xPart_savePre As Xml.XmlAttribute = doc.CreateAttribute("SavePre")
                     xPart_savePre.Value = SavePre
-                    Dim xPart_saveAsPre As Xml.XmlAttribute = doc.CreateAttribute("saveas-pre")
+                    Dim xPart_saveAsPre As Xml.XmlAttribute = doc.CreateAttribute("SaveAsPre")
                     xPart_saveAsPre.Value = SaveAsPre
                     xPart.Attributes.Append(xPart_openPost)
                     xPart.Attributes.Append(xPart_savePost)
@@ -104,19 +103,19 @@ Namespace AlsaFen
                     Return xPart
 
                 Case EventProperties.EventTypes_e.DRAWING
-                    Dim xPart As Xml.XmlElement = doc.CreateElement("drawing")
-                    Dim xPart_openPost As Xml.XmlAttribute = doc.CreateAttribute("open")
+                    Dim xPart As Xml.XmlElement = doc.CreateElement("DRAWING")
+                    Dim xPart_openPost As Xml.XmlAttribute = doc.CreateAttribute("OpenPost")
                     xPart_openPost.Value = OpenPost
-                    Dim xPart_savePost As Xml.XmlAttribute = doc.CreateAttribute("save")
+                    Dim xPart_savePost As Xml.XmlAttribute = doc.CreateAttribute("SavePost")
                     xPart_savePost.Value = SavePost
-                    Dim xPart_saveAsPost As Xml.XmlAttribute = doc.CreateAttribute("saveas")
+                    Dim xPart_saveAsPost As Xml.XmlAttribute = doc.CreateAttribute("SaveAsPost")
                     xPart_saveAsPost.Value = SaveAsPost
 
-                    Dim xPart_closePre As Xml.XmlAttribute = doc.CreateAttribute("close")
+                    Dim xPart_closePre As Xml.XmlAttribute = doc.CreateAttribute("ClosePre")
                     xPart_closePre.Value = ClosePre
-                    Dim xPart_savePre As Xml.XmlAttribute = doc.CreateAttribute("save-pre")
+                    Dim xPart_savePre As Xml.XmlAttribute = doc.CreateAttribute("SavePre")
                     xPart_savePre.Value = SavePre
-                    Dim xPart_saveAsPre As Xml.XmlAttribute = doc.CreateAttribute("saveas-pre")
+                    Dim xPart_saveAsPre As Xml.XmlAttribute = doc.CreateAttribute("SaveAsPre")
                     xPart_saveAsPre.Value = SaveAsPre
                     xPart.Attributes.Append(xPart_openPost)
                     xPart.Attributes.Append(xPart_savePost)
@@ -127,21 +126,21 @@ Namespace AlsaFen
 
                     Return xPart
 
-                ' Emits a "command" element instead of a document element, and none of the
+                ' Emits a "SLDWORKS" element instead of a document element, and none of the
                 ' document flags.
                 Case EventProperties.EventTypes_e.SLDWORKS
-                    Dim xPart As Xml.XmlElement = doc.CreateElement("command")
-                    Dim xPart_commandPost As Xml.XmlAttribute = doc.CreateAttribute("post")
+                    Dim xPart As Xml.XmlElement = doc.CreateElement("SLDWORKS")
+                    Dim xPart_commandPost As Xml.XmlAttribute = doc.CreateAttribute("CommandPost")
                     xPart_commandPost.Value = CommandPost
-                    Dim xPart_commandPre As Xml.XmlAttribute = doc.CreateAttribute("pre")
+                    Dim xPart_commandPre As Xml.XmlAttribute = doc.CreateAttribute("CommandPre")
                     xPart_commandPre.Value = CommandPre
-                    Dim xPart_commandPostIDs As Xml.XmlAttribute = doc.CreateAttribute("command-ids-post")
+                    Dim xPart_commandPostIDs As Xml.XmlAttribute = doc.CreateAttribute("CommandPostIDs")
                     xPart_commandPostIDs.Value = CommandPostIDs
-                    Dim xPart_commandPreIDs As Xml.XmlAttribute = doc.CreateAttribute("command-ids-pre")
+                    Dim xPart_commandPreIDs As Xml.XmlAttribute = doc.CreateAttribute("CommandPreIDs")
                     xPart_commandPreIDs.Value = CommandPreIDs
 
-                    ' Append order, not creation order, fixes the output order: post,
-                    ' command-ids-post, pre, command-ids-pre.
+                    ' Append order, not creation order, fixes the output order: CommandPost,
+                    ' CommandPostIDs, CommandPre, CommandPreIDs.
                     xPart.Attributes.Append(xPart_commandPost)
                     xPart.Attributes.Append(xPart_commandPostIDs)
                     xPart.Attributes.Append(xPart_commandPre)
