@@ -99,4 +99,52 @@ Public Class Jobs
             Assert.Equal(1, CInt(host.Row("Export.swp").Cells(Form1.ID_CELL_MODE).Value))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub DocumentationLinkedToAMacroOpensFromItsHelpButton()
+        Using host As New Host(MacroFiles)
+            host.OnDialog(Sub(form)
+                              Dim dialog = CType(form, formConfigureFile)
+                              dialog.cb_txt_linkwith.SelectedItem = "Export.swp"
+                              dialog.btn_save_DOKU.PerformClick()
+                          End Sub)
+            host.ClickCell(Form1.ID_CELL_CONFIG, "Readme.txt")
+            Dim files = host.Pane.dictWorkFolders("Makros").dictFiles
+            Dim readme As String = Path.Combine(host.WorkFolder, "Readme.txt")
+            Assert.Equal(readme, files(Path.Combine(host.WorkFolder, "Export.swp")).swp_Properties.Documentation)
+            Assert.Equal(Path.Combine(host.WorkFolder, "Export.swp"), files(readme).doku_Properties.LinkedFilePath)
+            ' the linked document has no row of its own; the macro's help button opens it
+            Assert.DoesNotContain(host.Pane.dgv_work.Rows.Cast(Of DataGridViewRow)(), Function(r) CStr(r.Cells(Form1.ID_CELL_PATH).Value) = readme)
+            Assert.True(CType(host.Row("Export.swp").Cells(Form1.ID_CELL_HELP), ImageHelpCell).Enabled)
+            host.ClickCell(Form1.ID_CELL_HELP, "Export.swp")
+            ' no viewer for text files here: the attempt to open it is reported
+            Assert.All(host.App.Messages.Where(Function(m) m.StartsWith("Datei nicht")), Sub(m) Assert.EndsWith(readme, m))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IniButtonEditsTheIniFileBesideTheMacro()
+        Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main"))
+            Dim ini As String = Path.Combine(host.WorkFolder, "Export.ini")
+            File.WriteAllText(ini, "[Main]" & vbLf & "Key=1")
+            host.Pane.ReloadWorkFolders()
+            host.OnDialog(Sub(form)
+                              Dim dialog = CType(form, FormIniDialog)
+                              dialog.tb_content.Text = "[Main]" & vbLf & "Key=2"
+                              dialog.btn_save.PerformClick()
+                          End Sub)
+            host.ClickCell(Form1.ID_CELL_INI, "Export.swp")
+            Assert.Equal("[Main]" & vbLf & "Key=2", File.ReadAllText(ini))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RemoveTakesTheEntryOutOfTheSettingsButLeavesTheFile()
+        Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main"))
+            host.ClickCell(Form1.ID_CELL_REMOVE, "Export.swp")
+            Assert.Empty(host.Pane.dictWorkFolders("Makros").dictFiles)
+            Assert.DoesNotContain("Export.swp", File.ReadAllText(host.SettingsFile))
+            Assert.Equal(0, CInt(host.Row("Export.swp").Cells(Form1.ID_CELL_MODE).Value))
+        End Using
+    End Sub
 End Class
