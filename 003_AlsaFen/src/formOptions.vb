@@ -31,7 +31,7 @@ Public Class formOptions
         dataColumn_.DefaultValue = False
         ' Grid columns 0 to 4 must match the table columns in this order. The rest of the form
         ' reads Cells(0) active, (1) name, (2) subfolders, (3) path and (4) hidden list.
-        Dim IsactiveColum As New DataGridViewCheckBoxColumn With {.HeaderText = Language.get_string("wfisactive"), .Name = constApplicationName, .AutoSizeMode = DataGridViewAutoSizeColumnMode.None, .ReadOnly = False, .Width = 40, .DataPropertyName = IsactiveColum.Name}
+        Dim IsactiveColum As New DataGridViewCheckBoxColumn With {.HeaderText = Language.get_string("wfisactive"), .Name = constApplicationName, .AutoSizeMode = DataGridViewAutoSizeColumnMode.None, .ReadOnly = False, .Width = 40, .DataPropertyName = constApplicationName}
         dgv_workfolders.Columns.Insert(0, IsactiveColum)
 
         datatable_.Columns.Add(dataColumn_)
@@ -42,7 +42,7 @@ Public Class formOptions
         dataColumn_.DefaultValue = ""
         datatable_.Columns.Add(dataColumn_)
         'Workfolder Name
-        Dim dcString As New DataGridViewTextBoxColumn With {.HeaderText = Language.get_string("caption_folder"), .Name = constWorkFolderName, .ReadOnly = True, .DataPropertyName = dcString.Name, .SortMode = DataGridViewColumnSortMode.Automatic}
+        Dim dcString As New DataGridViewTextBoxColumn With {.HeaderText = Language.get_string("caption_folder"), .Name = constWorkFolderName, .ReadOnly = True, .DataPropertyName = constWorkFolderName, .SortMode = DataGridViewColumnSortMode.Automatic}
         dgv_workfolders.Columns.Insert(1, dcString)
 
         'Sub Folder
@@ -51,7 +51,7 @@ Public Class formOptions
         dataColumn_.DataType = GetType(Boolean)
         dataColumn_.DefaultValue = False
         datatable_.Columns.Add(dataColumn_)
-        Dim isSub As New DataGridViewCheckBoxColumn With {.HeaderText = Language.get_string("caption_icludedsubdir"), .Name = constSubWorkFolder, .AutoSizeMode = DataGridViewAutoSizeColumnMode.None, .ReadOnly = False, .Width = 100, .DataPropertyName = isSub.Name}
+        Dim isSub As New DataGridViewCheckBoxColumn With {.HeaderText = Language.get_string("caption_icludedsubdir"), .Name = constSubWorkFolder, .AutoSizeMode = DataGridViewAutoSizeColumnMode.None, .ReadOnly = False, .Width = 100, .DataPropertyName = constSubWorkFolder}
         dgv_workfolders.Columns.Insert(2, isSub)
 
         'Path
@@ -60,7 +60,7 @@ Public Class formOptions
         dataColumn_.DataType = GetType(String)
         dataColumn_.DefaultValue = ""
         datatable_.Columns.Add(dataColumn_)
-        Dim dcFilePath As New DataGridViewTextBoxColumn With {.HeaderText = Language.get_string("Path"), .Name = constWorkFolderPath, .ReadOnly = True, .DataPropertyName = dcFilePath.Name, .SortMode = DataGridViewColumnSortMode.Automatic, .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill}
+        Dim dcFilePath As New DataGridViewTextBoxColumn With {.HeaderText = Language.get_string("Path"), .Name = constWorkFolderPath, .ReadOnly = True, .DataPropertyName = constWorkFolderPath, .SortMode = DataGridViewColumnSortMode.Automatic, .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill}
         dgv_workfolders.Columns.Insert(3, dcFilePath)
 
         'Hidden Dirs Array zusammenfassen
@@ -69,7 +69,7 @@ Public Class formOptions
         dataColumn_.DataType = GetType(String)
         dataColumn_.DefaultValue = ""
         datatable_.Columns.Add(dataColumn_)
-        Dim dcHiddenSubDir As New DataGridViewTextBoxColumn With {.HeaderText = "", .Name = constHideDirectorys, .ReadOnly = True, .Visible = False, .DataPropertyName = dcHiddenSubDir.Name}
+        Dim dcHiddenSubDir As New DataGridViewTextBoxColumn With {.HeaderText = "", .Name = constHideDirectorys, .ReadOnly = True, .Visible = False, .DataPropertyName = constHideDirectorys}
         dgv_workfolders.Columns.Insert(4, dcHiddenSubDir)
 
         ' Rows are filled only when the settings were parsed. Otherwise the grid starts empty.
@@ -279,7 +279,7 @@ Public Class formOptions
                                 ' file, which the loop below appends as new entries. Only the
                                 ' first row with a given name is consumed; a second row with the
                                 ' same name stays and is appended.
-                                dgv_workfolders.Rows.RemoveAt(i)
+                                CType(dgRow.DataBoundItem, DataRowView).Delete()
                                 Exit For
                             End If
                         Next
@@ -293,6 +293,7 @@ Public Class formOptions
                                 wfNew.Name = .Cells(1).Value
                                 wfNew.Path = .Cells(3).Value
                                 wfNew.UseSubDirectory = (If(CBool(.Cells(2).Value), True, False))
+                                wfNew.Active = (If(CBool(.Cells(0).Value), True, False))
                                 wfNew.HiddenDirectories = CWorkFolder.ToArrayList(CType(.Cells(4).Value, String))
                                 RootNode.AppendChild(wfNew.ToNode(xDocumentSettings))
                             End With
@@ -359,7 +360,7 @@ Public Class formOptions
             If Not workfolder Is Nothing Then
                 dictArchivedWorkFolders.Add(workfolder.Name, workfolder)
             End If
-            iGrid.Rows.RemoveAt(e.RowIndex)
+            CType(iGrid.Rows(e.RowIndex).DataBoundItem, DataRowView).Delete()
         End If
 
         If TypeOf iGrid.Columns(e.ColumnIndex) Is System.Windows.Forms.DataGridViewCheckBoxColumn And e.ColumnIndex = 2 Then

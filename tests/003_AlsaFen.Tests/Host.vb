@@ -21,6 +21,7 @@ Public Class Host
     Public ReadOnly WorkFolder As String = Path.Combine(Folder, "work")
     Private ReadOnly timer As New Timer With {.Interval = 100}
     Private dialogAction As Action(Of Form)
+    Private ReadOnly answered As New HashSet(Of Form)
     Private ReadOnly savedDataPath As Object = Registry.GetValue("HKEY_CURRENT_USER\" & DataPathKey, "PTMacros", Nothing)
     Private ReadOnly savedRunAtEvents As Object = Registry.GetValue("HKEY_CURRENT_USER\" & SettingsKey, "RunAtEvents", Nothing)
 
@@ -59,18 +60,17 @@ Public Class Host
         End Get
     End Property
 
-    ''' <summary>Modal dialogs go to the action (default: closed, as with the window's close box).</summary>
+    ''' <summary>Modal dialogs go to the action (default: closed, as with the window's close box),
+    ''' once each, posted to the dialog so that a dialog it opens gets its turn too.</summary>
     Public Sub OnDialog(action As Action(Of Form))
         dialogAction = action
     End Sub
 
     Private Sub AnswerDialogs(sender As Object, e As EventArgs)
         For Each form As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
-            If dialogAction IsNot Nothing Then
-                dialogAction(form)
-            Else
-                form.Close()
-            End If
+            If Not answered.Add(form) Then Continue For
+            Dim action = If(dialogAction, Sub(f As Form) f.Close())
+            form.BeginInvoke(Sub() action(form))
         Next
     End Sub
 
@@ -94,7 +94,10 @@ Public Class Host
         Dim demo = TryCast(form, DemoForm)
         If demo Is Nothing Then Return
         demo.time.Interval = 1
-        If demo.Button1.Enabled Then demo.Button1.PerformClick()
+        While Not demo.Button1.Enabled
+            Application.DoEvents()
+        End While
+        demo.Button1.PerformClick()
     End Sub
 
     Public Function Open(name As String, type As Integer) As SwDocument

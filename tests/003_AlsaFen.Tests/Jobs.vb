@@ -147,4 +147,46 @@ Public Class Jobs
             Assert.Equal(0, CInt(host.Row("Export.swp").Cells(Form1.ID_CELL_MODE).Value))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub OptionsAddAnActiveWorkFolderAndHideASubFolder()
+        Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main"))
+            Dim second As String = Path.Combine(host.Folder, "Vorlagen")
+            Directory.CreateDirectory(second)
+            host.OnDialog(Sub(form)
+                              Dim subState = TryCast(form, formWorkFolderSubState)
+                              If subState IsNot Nothing Then
+                                  subState.lb_folders_visible.SelectedItem = "sub"
+                                  subState.btn_hide.PerformClick()
+                                  subState.btn_save.PerformClick()
+                                  Return
+                              End If
+                              Dim options = TryCast(form, formOptions)
+                              If options Is Nothing Then
+                                  form.Close()
+                                  Return
+                              End If
+                              options.tb_workfolderName.Text = "Vorlagen"
+                              options.tb_workFolder.Text = second
+                              options.btn_add.PerformClick()
+                              Dim added = options.dgv_workfolders.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(1).Value) = "Vorlagen")
+                              added.Cells(0).Value = True
+                              Host.Invoke(options, "dgv_workfolders_CellContentClick", options.dgv_workfolders, New DataGridViewCellEventArgs(0, added.Index))
+                              options.dgv_workfolders.Rows(0).Selected = True
+                              options.btnShowHide.PerformClick()
+                              options.btn_save.PerformClick()
+                          End Sub)
+            Host.Invoke(host.Pane, "button_settings_Click", host.Pane.button_settings, EventArgs.Empty)
+            Dim folders = host.Pane.dictWorkFolders
+            Assert.Equal({"Makros", "Vorlagen"}, folders.Keys.OrderBy(Function(k) k).ToArray())
+            Assert.Equal(second, folders("Vorlagen").Path)
+            ' the new folder is the active one now
+            Assert.True(folders("Vorlagen").Active)
+            Assert.False(folders("Makros").Active)
+            Assert.Equal({"alt", "sub"}, folders("Makros").HiddenDirectories.Cast(Of String)().ToArray())
+            ' the configured entry stays; the hidden sub-folder's macro leaves the grid
+            Assert.Single(folders("Makros").dictFiles)
+            Assert.DoesNotContain(host.Pane.dgv_work.Rows.Cast(Of DataGridViewRow)(), Function(r) CStr(r.Cells(Form1.ID_CELL_NAME).Value) = "Check")
+        End Using
+    End Sub
 End Class
