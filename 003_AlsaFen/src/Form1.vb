@@ -1237,6 +1237,7 @@ Partial Public Class Form1
                 bIsRunning = False
             End If
         Catch ex As Exception
+            bIsRunning = False
             swApp.SendMsgToUser("Datei nicht ausführbar: " & file.FullPath)
         End Try
 

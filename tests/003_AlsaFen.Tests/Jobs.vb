@@ -189,4 +189,55 @@ Public Class Jobs
             Assert.DoesNotContain(host.Pane.dgv_work.Rows.Cast(Of DataGridViewRow)(), Function(r) CStr(r.Cells(Form1.ID_CELL_NAME).Value) = "Check")
         End Using
     End Sub
+
+    <Fact>
+    Public Sub DocumentEventsRunTheMacrosConfiguredForThem()
+        Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main", "PART.OpenPost PART.SavePost DRAWING.ClosePre"))
+            Dim run As String = Path.Combine(host.WorkFolder, "Export.swp") & "|Module1|main"
+            Dim part = host.Open("Part1.sldprt", 1)
+            Assert.Equal({run}, host.App.MacroRuns)
+            part.Save3(1, 0, 0)
+            Assert.Equal(2, host.App.MacroRuns.Count)
+            ' the part has no close event configured; a drawing has
+            host.App.CloseDoc(part.GetPathName())
+            Assert.Equal(2, host.App.MacroRuns.Count)
+            Dim drawing = host.Open("Drawing1.slddrw", 3)
+            host.App.CloseDoc(drawing.GetPathName())
+            Assert.Equal(3, host.App.MacroRuns.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CommandEventsRunOnlyForTheConfiguredCommandIDs()
+        Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main", "SLDWORKS.CommandPre", "57 157"))
+            host.Open("Part1.sldprt", 1)
+            host.App.RunCommand(15, "")
+            Assert.Empty(host.App.MacroRuns)
+            host.App.RunCommand(157, "")
+            Assert.Single(host.App.MacroRuns)
+            Assert.StartsWith("Command pre ID: 157", host.Pane.lb_commandID.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EventModeOffRunsNothingAtEvents()
+        Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main", "PART.OpenPost"))
+            Host.Invoke(host.Pane, "btn_eventmodus_Click", host.Pane.btn_eventmodus, EventArgs.Empty)
+            Assert.False(host.Pane.bRunAtEvents)
+            Assert.Equal("Ausführen an Events: Aus", host.Pane.btn_eventmodus.Text)
+            host.Open("Part1.sldprt", 1)
+            Assert.Empty(host.App.MacroRuns)
+            Host.Invoke(host.Pane, "btn_eventmodus_Click", host.Pane.btn_eventmodus, EventArgs.Empty)
+            Assert.True(host.Pane.bRunAtEvents)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AMacroThatFailsToRunDoesNotStopLaterEvents()
+        Using host As New Host(MacroFiles, SwpEntry("Export", "main", "PART.OpenPost"))
+            host.Open("Part1.sldprt", 1)
+            Assert.Equal({"Datei nicht ausführbar: " & Path.Combine(host.WorkFolder, "Export.swp")}, host.App.Messages.Where(Function(m) m.StartsWith("Datei")))
+            Assert.False(host.Pane.bIsRunning)
+        End Using
+    End Sub
 End Class
