@@ -240,4 +240,22 @@ Public Class Jobs
             Assert.False(host.Pane.bIsRunning)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub HelpReportsAMissingHelpFile()
+        Using host As New Host(MacroFiles)
+            host.Addin.btnConvLibFilesClicked()
+            Assert.Contains(host.App.Messages, Function(m) m.StartsWith("Die Hilfsdatei ist nicht vorhanden") AndAlso m.EndsWith("PT Macros.chm"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LicenceFormRefusesAndThenShowsThePane()
+        Using host As New Host(MacroFiles)
+            Assert.False(host.Pane.panel_ppv2.Visible)
+            host.Addin.ShowLicense()
+            Assert.False(host.Addin.IsLicensed)
+            Assert.True(host.Pane.panel_ppv2.Visible)
+        End Using
+    End Sub
 End Class
