@@ -55,7 +55,7 @@ Public Class Form_Configs2SingleFile
             PrtCurrentConfig = prt.GetPathName()
 
             'Create an Assembly Path variable so the code can see where the original assembly is saved
-            Part_InputPath = PrtCurrentConfig.Substring(0, InStrRev(PrtCurrentConfig, "\"))
+            Part_InputPath = PrtCurrentConfig.Substring(0, InStrRev(PrtCurrentConfig, IO.Path.DirectorySeparatorChar))
             TextBox2.Text = Part_InputPath
         End If
         button1.Select()
@@ -65,6 +65,7 @@ Public Class Form_Configs2SingleFile
     Public Function SetOwner(ByVal hWndToUse As IntPtr, ByVal hWndOwner As UInteger) As Long
         ' Passes -8 (GWL_HWNDPARENT) so the owner is the SolidWorks frame and this form stays
         ' above the SolidWorks window.
+        If hWndOwner = 0 Then Return 0
         Return SetWindowLong(hWndToUse, -8, hWndOwner)
     End Function
 
@@ -104,7 +105,7 @@ Public Class Form_Configs2SingleFile
 
 
                         'Get just the file name ex box.SLDPART
-                        FileName = PrtCurrentConfig.Substring(InStrRev(PrtCurrentConfig, "\"))
+                        FileName = PrtCurrentConfig.Substring(InStrRev(PrtCurrentConfig, IO.Path.DirectorySeparatorChar))
 
 
                         'Remove extention from file name
@@ -158,7 +159,7 @@ Public Class Form_Configs2SingleFile
                             ' Output name is folder, base name, "_", configuration and original
                             ' extension, for example "C:\out\" & "box" & "_" & "Default" &
                             ' ".SLDPRT" gives "C:\out\box_Default.SLDPRT". The folder text must
-                            ' end in "\" for this to work.
+                            ' end in the directory separator for this to work.
                             NewPartConfigListString = outputPath2path & FileName & "_" & aConfig & PartExtention
                             ' The configuration is shown before saving so that the copy opens in
                             ' it.
@@ -233,8 +234,8 @@ Public Class Form_Configs2SingleFile
             TextBox2.Text = FolderBrowserDialog1.SelectedPath
 
             ' Adds the trailing backslash that the output file name relies on.
-            If Not TextBox2.Text.EndsWith("\") Then
-                TextBox2.Text = TextBox2.Text & "\"
+            If Not TextBox2.Text.EndsWith(IO.Path.DirectorySeparatorChar) Then
+                TextBox2.Text = TextBox2.Text & IO.Path.DirectorySeparatorChar
             End If
         End If
     End Sub

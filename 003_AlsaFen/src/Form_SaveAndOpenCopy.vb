@@ -35,6 +35,7 @@ Public Class Form_SaveAndOpenCopy
         ' -8 is GWL_HWNDPARENT, which sets the owner window. With the SOLIDWORKS frame as owner,
         ' the dialog stays above that frame and is hidden when the frame is minimized.
         nIndex = -8 ' GWL_HWNDPARENT
+        If hWndOwner = 0 Then Return 0
         SetOwner = SetWindowLong(hWndToUse, nIndex, hWndOwner)
 
     End Function
@@ -58,7 +59,7 @@ Public Class Form_SaveAndOpenCopy
                 ' The split keeps the trailing backslash in the folder and splits the file name at
                 ' its last dot. For example, "C:\Parts\Bracket.SLDPRT" gives lengath 9, lengphad
                 ' "C:\Parts\", modellename "Bracket" and dateiende "SLDPRT".
-                lengath = AktuellerPfad.LastIndexOf("\"c) + 1
+                lengath = AktuellerPfad.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1
                 lengphad = AktuellerPfad.Substring(0, lengath)
 
                 Dim dateiname As String = AktuellerPfad.Substring(lengath)

@@ -61,7 +61,8 @@ Public Class Host
     End Property
 
     ''' <summary>Modal dialogs go to the action (default: closed, as with the window's close box),
-    ''' once each, posted to the dialog so that a dialog it opens gets its turn too.</summary>
+    ''' once each, posted to the dialog so that a dialog it opens gets its turn too; a dialog the
+    ''' action leaves open is closed.</summary>
     Public Sub OnDialog(action As Action(Of Form))
         dialogAction = action
     End Sub
@@ -70,7 +71,10 @@ Public Class Host
         For Each form As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
             If Not answered.Add(form) Then Continue For
             Dim action = If(dialogAction, Sub(f As Form) f.Close())
-            form.BeginInvoke(Sub() action(form))
+            form.BeginInvoke(Sub()
+                                 action(form)
+                                 If Not form.IsDisposed AndAlso form.Visible Then form.Close()
+                             End Sub)
         Next
     End Sub
 

@@ -182,6 +182,13 @@ namespace SolidWorks.Interop.Impl
             return index >= 0 && index + 1 < Documents.Count ? Documents[index + 1] : null;
         }
 
+        /// <summary>Opens a document without showing it (here: as OpenDoc6 does).</summary>
+        public object OpenDocSilent(string FileName, int Type, ref int Errors)
+        {
+            int warnings = 0;
+            return OpenDoc6(FileName, Type, 0, "", ref Errors, ref warnings);
+        }
+
         public object OpenDoc6(string FileName, int Type, int Options, string Configuration, ref int Errors, ref int Warnings)
         {
             Warnings = 0;

@@ -82,6 +82,16 @@ namespace SolidWorks.Interop.Impl
 
         public void ClearSelection2(bool All) => selectionManager.Clear();
 
+        /// <summary>Removes a configuration other than the active one.</summary>
+        public bool DeleteConfiguration(string ConfigName)
+        {
+            if (ConfigName == Data.ActiveConfiguration)
+                return false;
+            bool removed = Data.Configurations.RemoveAll(c => c.Name == ConfigName) > 0;
+            Dirty |= removed;
+            return removed;
+        }
+
         public bool DeleteSelection(bool Confirm) => selectionManager.DeleteSelected();
 
         public bool EditRebuild3() => true;
@@ -104,6 +114,10 @@ namespace SolidWorks.Interop.Impl
             ConfigurationData configuration = Data.Configurations.FirstOrDefault(c => c.Name == Data.ActiveConfiguration) ?? Data.Configurations.FirstOrDefault();
             return configuration == null ? null : new SwConfiguration(this, configuration);
         }
+
+        public int GetConfigurationCount() => Data.Configurations.Count;
+
+        public object GetConfigurationNames() => Data.Configurations.Select(c => (object)c.Name).ToArray();
 
         public object GetCurrentSheet() => CurrentSheet == null ? null : new SwSheet(this, CurrentSheet);
 
@@ -183,6 +197,13 @@ namespace SolidWorks.Interop.Impl
             drawingNewSelection?.Invoke();
         }
 
+        public int Save2(bool Silent)
+        {
+            int errors = 0, warnings = 0;
+            Save3(Silent ? 1 : 0, ref errors, ref warnings);
+            return errors;
+        }
+
         public bool Save3(int Options, ref int Errors, ref int Warnings)
         {
             Errors = 0;
@@ -224,6 +245,15 @@ namespace SolidWorks.Interop.Impl
         public bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z) => false;
 
         public void SetSaveFlag() => Dirty = true;
+
+        /// <summary>Makes the configuration the active one.</summary>
+        public bool ShowConfiguration(string ConfigurationName)
+        {
+            if (!Data.Configurations.Any(c => c.Name == ConfigurationName))
+                return false;
+            Data.ActiveConfiguration = ConfigurationName;
+            return true;
+        }
 
         public void SheetNext() => StepSheet(1);
 

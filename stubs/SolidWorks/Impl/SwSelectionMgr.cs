@@ -43,6 +43,13 @@ namespace SolidWorks.Interop.Impl
             return null;
         }
 
+        /// <summary>The older selection calls: index from 1, any mark.</summary>
+        public object GetSelectedObject(int AtIndex) => GetSelectedObject6(AtIndex, -1);
+
+        public int GetSelectedObjectCount() => GetSelectedObjectCount2(-1);
+
+        public int GetSelectedObjectType(int AtIndex) => GetSelectedObjectType3(AtIndex, -1);
+
         public int GetSelectedObjectCount2(int Mark) => selected.FindAll(e => Mark == -1 || e.mark == Mark).Count;
 
         public object GetSelectedObject6(int Index, int Mark) => Entry(Index, Mark)?.item;

@@ -3,9 +3,12 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISelectionMgr
     {
+        object GetSelectedObject(int AtIndex);
         object GetSelectedObject6(int Index, int Mark);
+        int GetSelectedObjectCount();
         int GetSelectedObjectCount2(int Mark);
         View GetSelectedObjectsDrawingView2(int Index, int Mark);
+        int GetSelectedObjectType(int AtIndex);
         int GetSelectedObjectType3(int Index, int Mark);
         object GetSelectionPoint2(int Index, int Mark);
     }

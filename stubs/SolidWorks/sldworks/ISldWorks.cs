@@ -22,6 +22,7 @@ namespace SolidWorks.Interop.sldworks
         string GetUserPreferenceStringValue(int UserPreference);
         bool GetUserPreferenceToggle(int UserPreferenceValue);
         object OpenDoc6(string FileName, int Type, int Options, string Configuration, ref int Errors, ref int Warnings);
+        object OpenDocSilent(string FileName, int Type, ref int Errors);
         bool RemoveMenu(int DocType, string MenuItemString, string CallbackFcnAndModule);
         string RevisionNumber();
         bool RunCommand(int CommandID, string NewTitle);

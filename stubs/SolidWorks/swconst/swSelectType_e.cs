@@ -12,5 +12,6 @@ namespace SolidWorks.Interop.swconst
         swSelDATUMTAGS = 36,
         swSelWELDS = 38,
         swSelDTMTARGS = 40,
+        swSelCONFIGURATIONS = 47,
     }
 }
