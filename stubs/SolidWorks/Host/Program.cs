@@ -101,6 +101,8 @@ namespace SwHost
                 PrintDocument(document);
             foreach (string message in app.Messages)
                 Console.WriteLine("message: " + message);
+            foreach (string macro in app.MacroRuns)
+                Console.WriteLine("macro run: " + macro);
             try
             {
                 Console.WriteLine("DisconnectFromSW: " + addin.DisconnectFromSW());
