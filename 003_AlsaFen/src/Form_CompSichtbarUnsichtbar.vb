@@ -59,6 +59,7 @@ Public Class Form_CompSichtbarUnsichtbar
         Dim lngRetVal As Integer
 
         ' Returns the previous owner handle, or 0 if the call failed.
+        If hWndOwner = 0 Then Return 0
         lngRetVal = SetWindowLong(hWndToUse, GWL_HWNDPARENT, hWndOwner)
 
         Return lngRetVal

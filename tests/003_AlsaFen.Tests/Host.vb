@@ -105,12 +105,17 @@ Public Class Host
     End Sub
 
     Public Function Open(name As String, type As Integer) As SwDocument
+        Return Open(name, New DocumentData With {.Type = type})
+    End Function
+
+    ''' <summary>Writes the document into the test's folder and opens it.</summary>
+    Public Function Open(name As String, document As DocumentData) As SwDocument
         Dim file As String = Path.Combine(Folder, name)
         Using stream = IO.File.Create(file)
             Dim serializer As New XmlSerializer(GetType(DocumentData))
-            serializer.Serialize(stream, New DocumentData With {.Type = type})
+            serializer.Serialize(stream, document)
         End Using
-        Return CType(App.OpenDoc6(file, type, 0, "", 0, 0), SwDocument)
+        Return CType(App.OpenDoc6(file, document.Type, 0, "", 0, 0), SwDocument)
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -36,4 +36,19 @@ Public Class PlusPaket
             Assert.Contains("2 part files for configurations have been created.", host.App.Messages)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CompSichtbarUnsichtbarTogglesTheVisibilityOfTheComponents()
+        Using host As New Host(NoFiles)
+            Dim data As New DocumentData With {.Type = 2, .ActiveConfiguration = "Default"}
+            data.Configurations.Add(New ConfigurationData With {.Name = "Default"})
+            data.Components.Add(New ComponentData With {.Name = "Plate-1"})
+            data.Components.Add(New ComponentData With {.Name = "Bolt-1", .Hidden = True})
+            Dim assembly = host.Open("Frame.sldasm", data)
+            Assert.Equal(0, New Class_CompSichtbarUnsichtbar().main(host.App, host.Pane))
+            host.OnDialog(Sub(form) Host.Invoke(form, "button1_Click", form, EventArgs.Empty))
+            host.Pane.RunningMacro.ShowDialog()
+            Assert.Equal({True, False}, assembly.Data.Components.Select(Function(c) c.Hidden))
+        End Using
+    End Sub
 End Class

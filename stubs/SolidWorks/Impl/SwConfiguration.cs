@@ -16,6 +16,9 @@ namespace SolidWorks.Interop.Impl
 
         public ConfigurationData Data { get; }
 
+        /// <summary>The assembly's root component (whose children are its components).</summary>
+        public object GetRootComponent() => new SwComponent(document, null);
+
         public string Name
         {
             get => Data.Name;

@@ -63,6 +63,8 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Set by every change through the API and by SetSaveFlag; cleared by saving.</summary>
         public bool Dirty { get; set; }
 
+        public ConfigurationManager ConfigurationManager => new SwConfigurationManager(this);
+
         public ModelDocExtension Extension => new SwModelDocExtension(this);
 
         public string PathName { get; private set; }
@@ -105,6 +107,25 @@ namespace SolidWorks.Interop.Impl
                         if (table.Name == Name)
                             return new SwFeature(this, view, table);
             return null;
+        }
+
+        /// <summary>Hides the selected components.</summary>
+        public bool HideComponent() => SetSelectedHidden(true);
+
+        private bool SetSelectedHidden(bool hidden)
+        {
+            var selection = (SwSelectionMgr)SelectionManager;
+            bool changed = false;
+            for (int index = 1; index <= selection.GetSelectedObjectCount2(-1); index++)
+            {
+                if (selection.GetSelectedObject6(index, -1) is SwComponent component && component.Data != null)
+                {
+                    component.Data.Hidden = hidden;
+                    changed = true;
+                }
+            }
+            Dirty |= changed;
+            return changed;
         }
 
         public bool ForceRebuild3(bool TopOnly) => true;
@@ -254,6 +275,9 @@ namespace SolidWorks.Interop.Impl
             Data.ActiveConfiguration = ConfigurationName;
             return true;
         }
+
+        /// <summary>Shows the selected components.</summary>
+        public bool ShowComponent() => SetSelectedHidden(false);
 
         public void SheetNext() => StepSheet(1);
 

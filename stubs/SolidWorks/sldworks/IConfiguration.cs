@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IConfiguration
     {
+        object GetRootComponent();
         string Name { get; set; }
     }
 }

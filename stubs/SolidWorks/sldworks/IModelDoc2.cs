@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IModelDoc2
     {
         void ClearSelection2(bool All);
+        ConfigurationManager ConfigurationManager { get; }
         bool DeleteConfiguration(string ConfigName);
         bool DeleteSelection(bool Confirm);
         bool EditRebuild3();

@@ -8,6 +8,7 @@ namespace SolidWorks.Interop.swconst
         swSelDIMENSIONS = 14,
         swSelNOTES = 15,
         swSelSHEETS = 19,
+        swSelCOMPONENTS = 20,
         swSelSFSYMBOLS = 35,
         swSelDATUMTAGS = 36,
         swSelWELDS = 38,

@@ -10,6 +10,9 @@ namespace SolidWorks.Interop.Impl.Data
     {
         public string ActiveConfiguration { get; set; }
         public string ActiveSheet { get; set; }
+        /// <summary>An assembly's components (its root component's children).</summary>
+        [XmlElement("Component")]
+        public List<ComponentData> Components { get; set; } = new List<ComponentData>();
         [XmlElement("Configuration")]
         public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
         /// <summary>The file's own custom properties.</summary>
