@@ -47,6 +47,7 @@ Public Class Form_MainUpdateCutList
     End Sub
     Public Function SetOwner(ByVal hWndToUse As IntPtr, ByVal hWndOwner As UInteger) As Long
         Const GWL_HWNDPARENT As Integer = (-8)
+        If hWndOwner = 0 Then Return 0
         Return SetWindowLong(hWndToUse, GWL_HWNDPARENT, hWndOwner)
     End Function
 
@@ -366,8 +367,8 @@ Errorhandler:
 
     Public Function GetIniLong(ByVal section As String, ByVal Name As String, ByVal defaultvalue As Long, ByRef value As Long, ByVal inifile As String) As Boolean
         GetIniLong = False
-        ' GetPrivateProfileInt returns the default when the key or file is missing.
-        value = GetPrivateProfileInt(section, Name, defaultvalue, inifile)
+        ' ReadIniInteger returns the default when the key or file is missing.
+        value = ReadIniInteger(section, Name, defaultvalue, inifile)
         Return True
     End Function
 

@@ -51,4 +51,46 @@ Public Class PlusPaket
             Assert.Equal({True, False}, assembly.Data.Components.Select(Function(c) c.Hidden))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub UpdateCutListTakesTheItemPropertiesFromTheSkeletonConfiguration()
+        Using host As New Host(NoFiles)
+            Const Key As String = "C:\ProgramData\CAMWorks"
+            Dim controlFolder As String = Path.Combine(host.Folder, "control")
+            Directory.CreateDirectory(controlFolder)
+            File.WriteAllText(Path.Combine(controlFolder, "005 Weld Statement Update Cutlist VR-2021.ini"), "[Configuration]" & vbLf & "Option=2")
+            Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\DraveTra\DataPath", Key, controlFolder)
+            Try
+                Dim skeleton As New DocumentData With {.Type = 1, .ActiveConfiguration = "Default"}
+                skeleton.Configurations.Add(New ConfigurationData With {.Name = "Default"})
+                Dim long500 As New ConfigurationData With {.Name = "L500"}
+                long500.Properties.Add(New PropertyData With {.Name = "Material", .Value = "S235"})
+                long500.Properties.Add(New PropertyData With {.Name = "Length", .Value = "500"})
+                skeleton.Configurations.Add(long500)
+                Dim skeletonPath As String = Path.Combine(host.Folder, "Skeleton.sldprt")
+                host.Open("Skeleton.sldprt", skeleton)
+                host.App.CloseDoc(skeletonPath)
+                Dim item As New FeatureData With {.Name = "Cut-List-Item1", .Type = "CutListFolder"}
+                item.Bodies.Add("Skeleton-1")
+                item.Properties.Add(New PropertyData With {.Name = "Material", .Value = "old"})
+                Dim frame As New DocumentData With {.Type = 1}
+                frame.Features.Add(New FeatureData With {.Name = "Structural Member1", .Type = "WeldMemberFeat"})
+                Dim bodies As New FeatureData With {.Name = "Cut list", .Type = "SolidBodyFolder"}
+                bodies.Features.Add(item)
+                frame.Features.Add(bodies)
+                frame.Features.Add(New FeatureData With {.Name = "Skeleton-1", .Type = "PartFolder", .Reference = skeletonPath, .ReferenceConfiguration = "L500"})
+                Dim weldment = host.Open("Frame.sldprt", frame)
+                host.OnDialog(Sub(form)
+                                  If TypeOf form Is Form_MainUpdateCutList Then Host.Invoke(form, "Run_Click", form, EventArgs.Empty)
+                              End Sub)
+                Assert.Equal(0, New Class_UpdateCutList().main(host.App, host.Pane))
+                Dim updated = weldment.Data.Features(1).Features(0).Properties
+                Assert.Equal({"Material=S235", "Length=500"}, updated.Select(Function(p) p.Name & "=" & p.Value))
+            Finally
+                Using regKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\DraveTra\DataPath", True)
+                    regKey.DeleteValue(Key, False)
+                End Using
+            End Try
+        End Using
+    End Sub
 End Class

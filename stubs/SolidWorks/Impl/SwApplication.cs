@@ -114,6 +114,11 @@ namespace SolidWorks.Interop.Impl
             return view;
         }
 
+        /// <summary>Whether documents opened from now on get a window; the stand-in has none.</summary>
+        public void DocumentVisible(bool Visible, int Type)
+        {
+        }
+
         public object Frame() => new SwFrame();
 
         public ICommandManager GetCommandManager(int Cookie)

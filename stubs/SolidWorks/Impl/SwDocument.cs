@@ -128,6 +128,8 @@ namespace SolidWorks.Interop.Impl
             return changed;
         }
 
+        public object FirstFeature() => Data.Features.Count == 0 ? null : new SwTreeFeature(this, Data.Features, Data.Features[0]);
+
         public bool ForceRebuild3(bool TopOnly) => true;
 
         public object GetActiveConfiguration()
@@ -141,6 +143,20 @@ namespace SolidWorks.Interop.Impl
         public object GetConfigurationNames() => Data.Configurations.Select(c => (object)c.Name).ToArray();
 
         public object GetCurrentSheet() => CurrentSheet == null ? null : new SwSheet(this, CurrentSheet);
+
+        /// <summary>The names of the configuration's properties (the file's own where Configuration is "").</summary>
+        public object GetCustomInfoNames2(string Configuration)
+        {
+            List<PropertyData> properties = string.IsNullOrEmpty(Configuration) ? Data.Properties : Data.Configurations.FirstOrDefault(c => c.Name == Configuration)?.Properties;
+            return properties?.Select(p => (object)p.Name).ToArray();
+        }
+
+        /// <summary>swCustomInfoType_e: 30 text (every property here), 0 unknown.</summary>
+        public int GetCustomInfoType3(string Configuration, string FieldName)
+        {
+            object names = GetCustomInfoNames2(Configuration);
+            return names is object[] list && list.Any(n => string.Equals((string)n, FieldName, StringComparison.OrdinalIgnoreCase)) ? 30 : 0;
+        }
 
         /// <summary>The property of the configuration (the file's own where Configuration is ""),
         /// "" when it has none.</summary>
@@ -195,6 +211,9 @@ namespace SolidWorks.Interop.Impl
             Dirty = true;
             return new SwTableAnnotation(this, sheet, table);
         }
+
+        /// <summary>A weldment part holds a weld member feature ("WeldMemberFeat").</summary>
+        public bool IsWeldment() => Data.Features.Any(f => f.Type == "WeldMemberFeat");
 
         public bool IsOpenedViewOnly() => false;
 

@@ -32,6 +32,27 @@ namespace SolidWorks.Interop.Impl
             return removed;
         }
 
+        public CustomPropertyManager CustomPropertyManager => new SwCustomPropertyManager(document, new System.Collections.Generic.List<PropertyData>());
+
+        public object GetFirstSubFeature() => null;
+
+        public object GetNextFeature() => null;
+
+        public object GetNextSubFeature() => null;
+
+        public object GetSpecificFeature2() => null;
+
+        public string GetTypeName() => GetTypeName2();
+
+        public void ListExternalFileReferences2(out object ModelPathName, out object ComponentPathName, out object Feature, out object DataType, out object Status, out object RefEntity, out object FeatComp, out int ConfigOption, out string ConfigName)
+        {
+            ModelPathName = ComponentPathName = Feature = DataType = Status = RefEntity = FeatComp = null;
+            ConfigOption = 0;
+            ConfigName = "";
+        }
+
+        public int ListExternalFileReferencesCount() => 0;
+
         public string GetTypeName2() => "GeneralTableFeature";
 
         public bool Select2(bool Append, int Mark)

@@ -3,7 +3,15 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IFeature
     {
+        CustomPropertyManager CustomPropertyManager { get; }
+        object GetFirstSubFeature();
+        object GetNextFeature();
+        object GetNextSubFeature();
+        object GetSpecificFeature2();
+        string GetTypeName();
         string GetTypeName2();
+        void ListExternalFileReferences2(out object ModelPathName, out object ComponentPathName, out object Feature, out object DataType, out object Status, out object RefEntity, out object FeatComp, out int ConfigOption, out string ConfigName);
+        int ListExternalFileReferencesCount();
         string Name { get; set; }
         bool Select2(bool Append, int Mark);
     }

@@ -9,10 +9,13 @@ namespace SolidWorks.Interop.sldworks
         bool DeleteSelection(bool Confirm);
         bool EditRebuild3();
         ModelDocExtension Extension { get; }
+        object FirstFeature();
         bool ForceRebuild3(bool TopOnly);
         object GetActiveConfiguration();
         int GetConfigurationCount();
         object GetConfigurationNames();
+        object GetCustomInfoNames2(string Configuration);
+        int GetCustomInfoType3(string Configuration, string FieldName);
         string GetCustomInfoValue(string Configuration, string FieldName);
         object GetNext();
         string GetPathName();

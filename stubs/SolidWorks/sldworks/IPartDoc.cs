@@ -4,5 +4,6 @@ namespace SolidWorks.Interop.sldworks
     public interface IPartDoc
     {
         object FeatureByName(string Name);
+        bool IsWeldment();
     }
 }

@@ -11,6 +11,7 @@ namespace SolidWorks.Interop.sldworks
         object CreatePropertyManagerPage(string Title, int Options, object Handler, ref int Errors);
         TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip);
         TaskpaneView CreateTaskpaneView3(object ImageList, string ToolTip);
+        void DocumentVisible(bool Visible, int Type);
         object Frame();
         ICommandManager GetCommandManager(int Cookie);
         string GetCurrentLanguage();

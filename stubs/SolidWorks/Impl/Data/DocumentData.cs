@@ -15,6 +15,9 @@ namespace SolidWorks.Interop.Impl.Data
         public List<ComponentData> Components { get; set; } = new List<ComponentData>();
         [XmlElement("Configuration")]
         public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
+        /// <summary>The feature tree (a part's features with their sub-features).</summary>
+        [XmlElement("Feature")]
+        public List<FeatureData> Features { get; set; } = new List<FeatureData>();
         /// <summary>The file's own custom properties.</summary>
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();

@@ -1,0 +1,29 @@
+// Stand-in data: part of the plain XML form in which the SolidWorks stand-in keeps a document
+// (see README.md: stubs/SolidWorks). Read and written with XmlSerializer.
+using System.Collections.Generic;
+using System.Xml.Serialization;
+
+namespace SolidWorks.Interop.Impl.Data
+{
+    /// <summary>A feature of the feature tree: its type name (e.g. "WeldMemberFeat",
+    /// "CutListFolder", "PartFolder"), sub-features, the bodies of a body folder (each named by the
+    /// feature of its first face), the custom properties of a cut-list item and the document a
+    /// derived feature refers to (with that document's configuration).</summary>
+    public class FeatureData
+    {
+        [XmlElement("Body")]
+        public List<string> Bodies { get; set; } = new List<string>();
+        [XmlElement("Feature")]
+        public List<FeatureData> Features { get; set; } = new List<FeatureData>();
+        [XmlAttribute]
+        public string Name { get; set; }
+        [XmlElement("Property")]
+        public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
+        [XmlAttribute]
+        public string Reference { get; set; }
+        [XmlAttribute]
+        public string ReferenceConfiguration { get; set; }
+        [XmlAttribute]
+        public string Type { get; set; }
+    }
+}

@@ -1,0 +1,101 @@
+// Stand-in for a SolidWorks Feature of the feature tree (FeatureData): navigation to the next
+// feature and the sub-features, the body folder of a cut-list folder, the cut-list item's custom
+// properties and the document a derived feature refers to.
+using System.Collections.Generic;
+using System.Linq;
+using SolidWorks.Interop.Impl.Data;
+using SolidWorks.Interop.sldworks;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwTreeFeature : Feature, BodyFolder
+    {
+        private readonly SwDocument document;
+        private readonly List<FeatureData> siblings;
+
+        public SwTreeFeature(SwDocument document, List<FeatureData> siblings, FeatureData data)
+        {
+            this.document = document;
+            this.siblings = siblings;
+            Data = data;
+        }
+
+        public FeatureData Data { get; }
+
+        public CustomPropertyManager CustomPropertyManager => new SwCustomPropertyManager(document, Data.Properties);
+
+        public string Name
+        {
+            get => Data.Name;
+            set
+            {
+                Data.Name = value;
+                document.Dirty = true;
+            }
+        }
+
+        /// <summary>The feature of that name anywhere in the document's tree, or null.</summary>
+        internal static SwTreeFeature Find(SwDocument document, List<FeatureData> features, string name)
+        {
+            foreach (FeatureData feature in features)
+            {
+                if (feature.Name == name)
+                    return new SwTreeFeature(document, features, feature);
+                SwTreeFeature found = Find(document, feature.Features, name);
+                if (found != null)
+                    return found;
+            }
+            return null;
+        }
+
+        /// <summary>The bodies of a body folder, each as its first face's feature.</summary>
+        public object GetBodies() => Data.Bodies.Select(b => (object)new SwBody(document, b)).ToArray();
+
+        public int GetBodyCount() => Data.Bodies.Count;
+
+        public object GetFirstSubFeature() => Data.Features.Count == 0 ? null : new SwTreeFeature(document, Data.Features, Data.Features[0]);
+
+        public object GetNextFeature() => Next();
+
+        public object GetNextSubFeature() => Next();
+
+        private SwTreeFeature Next()
+        {
+            int index = siblings.IndexOf(Data) + 1;
+            return index < siblings.Count ? new SwTreeFeature(document, siblings, siblings[index]) : null;
+        }
+
+        /// <summary>The feature's own object: a cut-list folder is its body folder.</summary>
+        public object GetSpecificFeature2() => this;
+
+        public string GetTypeName() => Data.Type;
+
+        public string GetTypeName2() => Data.Type;
+
+        /// <summary>The referred document (one entry) and its configuration.</summary>
+        public void ListExternalFileReferences2(out object ModelPathName, out object ComponentPathName, out object Feature, out object DataType, out object Status, out object RefEntity, out object FeatComp, out int ConfigOption, out string ConfigName)
+        {
+            bool referred = !string.IsNullOrEmpty(Data.Reference);
+            ModelPathName = referred ? new object[] { Data.Reference } : null;
+            ComponentPathName = referred ? new object[] { "" } : null;
+            Feature = referred ? new object[] { Data.Name } : null;
+            DataType = referred ? new object[] { "" } : null;
+            Status = referred ? new object[] { 0 } : null;
+            RefEntity = referred ? new object[] { "" } : null;
+            FeatComp = referred ? new object[] { "" } : null;
+            ConfigOption = 0;
+            ConfigName = Data.ReferenceConfiguration ?? "";
+        }
+
+        public int ListExternalFileReferencesCount() => string.IsNullOrEmpty(Data.Reference) ? 0 : 1;
+
+        public bool Select2(bool Append, int Mark)
+        {
+            var selection = (SwSelectionMgr)document.SelectionManager;
+            if (!Append)
+                selection.Clear();
+            selection.Select(this, 22, Mark);
+            return true;
+        }
+    }
+}

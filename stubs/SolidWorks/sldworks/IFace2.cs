@@ -1,0 +1,8 @@
+// Stand-in for the SolidWorks API interface IFace2 (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IFace2
+    {
+        object GetFeature();
+    }
+}
