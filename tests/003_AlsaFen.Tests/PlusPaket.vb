@@ -76,7 +76,7 @@ Public Class PlusPaket
                 Dim frame As New DocumentData With {.Type = 1}
                 frame.Features.Add(New FeatureData With {.Name = "Structural Member1", .Type = "WeldMemberFeat"})
                 Dim bodies As New FeatureData With {.Name = "Cut list", .Type = "SolidBodyFolder"}
-                bodies.Features.Add(item)
+                bodies.SubFeatures.Add(item)
                 frame.Features.Add(bodies)
                 frame.Features.Add(New FeatureData With {.Name = "Skeleton-1", .Type = "PartFolder", .Reference = skeletonPath, .ReferenceConfiguration = "L500"})
                 Dim weldment = host.Open("Frame.sldprt", frame)
@@ -84,7 +84,7 @@ Public Class PlusPaket
                                   If TypeOf form Is Form_MainUpdateCutList Then Host.Invoke(form, "Run_Click", form, EventArgs.Empty)
                               End Sub)
                 Assert.Equal(0, New Class_UpdateCutList().main(host.App, host.Pane))
-                Dim updated = weldment.Data.Features(1).Features(0).Properties
+                Dim updated = weldment.Data.Features(1).SubFeatures(0).Properties
                 Assert.Equal({"Material=S235", "Length=500"}, updated.Select(Function(p) p.Name & "=" & p.Value))
             Finally
                 Using regKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\DraveTra\DataPath", True)

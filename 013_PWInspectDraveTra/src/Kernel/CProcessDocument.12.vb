@@ -18,7 +18,7 @@ Namespace PWInspect.Kernel
             holeFit = ""
             fitText = ""
             If Not IsNothing(callout) Then
-                Dim dimType As swDimensionType_e = GetDimensionType(CType(callout.VariableType, swCalloutVariable_e))
+                Dim dimType As swDimensionType_e = GetCalloutDimensionType(CType(callout.VariableType, swCalloutVariable_e))
                 Dim toleranceType As Integer = callout.ToleranceType
                 Dim isZeroTol As Boolean = False
                 ' For tolerance types 0, 1, 5 and 6 the callout limits are never read, and both
@@ -48,42 +48,42 @@ Namespace PWInspect.Kernel
                         tolText = ""
                         ' A general tolerance is looked up only when the license table reports
                         ' isBasic. Otherwise the method returns with empty text and zero limits.
-                        If Not CBool(GetLicenseTable().isBasic) Then
+                        If Not CBool(CurrentOptions().OptUseGenTol) Then
                             Return
                         End If
                         Try
                             ' The looked-up general tolerance is symmetric. The parsed value
                             ' becomes maxTol, and its negative becomes minTol.
-                            tolText = Me.GeneralTolTables.gettolvalue(GetLicenseTable().isAdvanced, dimItem, Nothing, CInt(dimType), nominal)
+                            tolText = Me.GeneralTolTables.gettolvalue(CurrentOptions().OptTableonly, dimItem, Nothing, CInt(dimType), nominal)
                             If Not String.IsNullOrEmpty(tolText) Then
                                 If isAngular Then
                                     If angleUnit = swAngleUnit_e.swDEGREES Then
                                         Dim valueText As String = tolText
-                                        valueText = CleanToleranceValue(tolText)
+                                        valueText = ConvertAngleToDecimal(tolText)
                                         valueText = valueText.Replace(".", ",")
                                         maxTol = Convert.ToDouble(valueText, CultureInfo.InvariantCulture)
                                         minTol = -maxTol
                                         tolText = " (" & tolText
-                                        tolText = Replace(tolText, ",", Me.z9amL1aJpG)
+                                        tolText = Replace(tolText, ",", Me.s_DCd)
                                     Else
                                         ' For angle units other than degrees, degrees-minutes or
                                         ' degrees-minutes-seconds, the looked-up text is kept as
                                         ' returned, and the limits are left as set above.
                                         If angleUnit = swAngleUnit_e.swDEG_MIN Or angleUnit = swAngleUnit_e.swDEG_MIN_SEC Then
                                             Dim degText As String = tolText
-                                            degText = CleanToleranceValue(tolText)
+                                            degText = ConvertAngleToDecimal(tolText)
                                             degText = degText.Replace(".", ",")
                                             maxTol = Convert.ToDouble(degText, CultureInfo.InvariantCulture)
                                             minTol = -maxTol
                                             tolText = " (" & tolText
-                                            tolText = Replace(tolText, ",", Me.z9amL1aJpG)
+                                            tolText = Replace(tolText, ",", Me.s_DCd)
                                         End If
                                     End If
                                 Else
                                     maxTol = Convert.ToDouble(tolText, CultureInfo.InvariantCulture)
                                     minTol = -maxTol
                                     tolText = " (" & tolText
-                                    tolText = Replace(tolText, ",", Me.z9amL1aJpG)
+                                    tolText = Replace(tolText, ",", Me.s_DCd)
                                 End If
                             End If
                             Return
@@ -91,13 +91,13 @@ Namespace PWInspect.Kernel
                             maxTol = 0.0#
                             minTol = 0.0#
                             tolText = " (" & tolText & ") Format Exception"
-                            tolText = Replace(tolText, ",", Me.z9amL1aJpG)
+                            tolText = Replace(tolText, ",", Me.s_DCd)
                             Return
                         Catch ex As OverflowException
                             maxTol = 0.0#
                             minTol = 0.0#
                             tolText = " (" & tolText & ") OverFlow Exception"
-                            tolText = Replace(tolText, ",", Me.z9amL1aJpG)
+                            tolText = Replace(tolText, ",", Me.s_DCd)
                         End Try
                     Case swTolType_e.swTolBASIC
                         tolText = ""
@@ -107,7 +107,7 @@ Namespace PWInspect.Kernel
                         Else
                             tolText = "+" & minTol.ToString & ") +/-" & maxTol.ToString
                         End If
-                        tolText = Replace(tolText, Me.BH2mw98Tep, Me.z9amL1aJpG)
+                        tolText = Replace(tolText, Me.s_Dcu, Me.s_DCd)
                     Case swTolType_e.swTolLIMIT
                         If isAngular Then
                             ' Limit tolerances show the absolute bounds, not the offsets. For
@@ -117,7 +117,7 @@ Namespace PWInspect.Kernel
                         Else
                             tolText = CStr(nominal + minTol) & ",/," & CStr(nominal + maxTol)
                         End If
-                        tolText = Replace(tolText, Me.BH2mw98Tep, Me.z9amL1aJpG)
+                        tolText = Replace(tolText, Me.s_Dcu, Me.s_DCd)
                     Case swTolType_e.swTolSYMMETRIC
                         If isAngular Then
                             ' Only ToleranceMax is used for a symmetric tolerance. minTol is
@@ -128,7 +128,7 @@ Namespace PWInspect.Kernel
                             minTol = -maxTol
                             tolText = " (" & CStr(maxTol)
                         End If
-                        tolText = Replace(tolText, Me.BH2mw98Tep, Me.z9amL1aJpG)
+                        tolText = Replace(tolText, Me.s_Dcu, Me.s_DCd)
                     Case swTolType_e.swTolMIN
                         tolText = " (MIN)"
                     Case swTolType_e.swTolMAX
@@ -153,7 +153,7 @@ Namespace PWInspect.Kernel
                         Else
                             tolText = fitText
                         End If
-                        tolText = Replace(tolText, Me.BH2mw98Tep, Me.z9amL1aJpG)
+                        tolText = Replace(tolText, Me.s_Dcu, Me.s_DCd)
                     Case swTolType_e.swTolFIT
                         fitText = ""
                         holeFit = Trim(callout.HoleFit)
@@ -173,7 +173,7 @@ Namespace PWInspect.Kernel
                         Else
                             tolText = fitText
                         End If
-                        tolText = Replace(tolText, Me.BH2mw98Tep, Me.z9amL1aJpG)
+                        tolText = Replace(tolText, Me.s_Dcu, Me.s_DCd)
                     Case Else
                         tolText = ""
                 End Select

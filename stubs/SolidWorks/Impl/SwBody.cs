@@ -1,5 +1,5 @@
 // Stand-in for a SolidWorks Body2 and its first Face2: here a body knows only the feature its
-// first face belongs to.
+// first face belongs to (one face, no geometry: no tessellation).
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
@@ -18,5 +18,9 @@ namespace SolidWorks.Interop.Impl
         public object GetFeature() => SwTreeFeature.Find(document, document.Data.Features, featureName);
 
         public object GetFirstFace() => this;
+
+        public object GetNextFace() => null;
+
+        public object GetTessTriangles(bool NoConversion) => null;
     }
 }

@@ -1,24 +1,60 @@
 // Stand-in for a SolidWorks Component2 of an assembly: the root component (no data, its children
-// are the assembly's components) or one component with its visibility and suppression state.
+// are the assembly's components) or one component: the document it places and its configuration
+// (loaded, not activated, when asked for), its visibility and suppression state.
 using System.Collections.Generic;
+using System.IO;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
     public class SwComponent : Component2
     {
-        private readonly SwDocument document;
+        private readonly SwDocument assembly;
 
-        public SwComponent(SwDocument document, ComponentData data)
+        public SwComponent(SwDocument assembly, ComponentData data)
         {
-            this.document = document;
+            this.assembly = assembly;
             Data = data;
         }
 
         /// <summary>The component's data; null for the root component.</summary>
         public ComponentData Data { get; }
+
+        private string FullPath => Data?.Path == null ? null : Path.GetFullPath(Path.Combine(Path.GetDirectoryName(assembly.PathName), Data.Path));
+
+        public object GetChildren()
+        {
+            List<ComponentData> children = Data == null ? assembly.Data.Components : Data.Components;
+            return children.Select(c => (object)new SwComponent(assembly, c)).ToArray();
+        }
+
+        /// <summary>The component's document when it is open, else null (not loaded); the
+        /// assembly for the root component.</summary>
+        public dynamic GetModelDoc() => Data == null ? assembly : assembly.Application.Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), FullPath, System.StringComparison.OrdinalIgnoreCase));
+
+        /// <summary>The placed document, null for a suppressed component or a missing file.</summary>
+        public dynamic GetModelDoc2()
+        {
+            if (Data.Suppressed)
+                return null;
+            string path = FullPath;
+            SwDocument document = assembly.Application.Documents.FirstOrDefault(d => d.GetPathName() == path);
+            if (document == null && File.Exists(path))
+            {
+                document = SwDocument.Load(assembly.Application, path);
+                assembly.Application.Documents.Add(document);
+            }
+            return document;
+        }
+
+        public string GetPathName() => Data.Path;
+
+        public int GetSuppression() => (int)(Data.Suppressed ? swComponentSuppressionState_e.swComponentSuppressed : swComponentSuppressionState_e.swComponentFullyResolved);
+
+        public bool IsSuppressed() => Data != null && Data.Suppressed;
 
         public string Name2
         {
@@ -28,37 +64,19 @@ namespace SolidWorks.Interop.Impl
                 if (Data == null)
                     return;
                 Data.Name = value;
-                document.Dirty = true;
+                assembly.Dirty = true;
             }
         }
 
-        /// <summary>swComponentVisibilityState_e: 0 hidden, 1 visible.</summary>
-        public int Visible
+        public string ReferencedConfiguration
         {
-            get => Data != null && Data.Hidden ? 0 : 1;
-            set
-            {
-                if (Data == null)
-                    return;
-                Data.Hidden = value == 0;
-                document.Dirty = true;
-            }
+            get => Data.Configuration;
+            set => Data.Configuration = value;
         }
-
-        public object GetChildren()
-        {
-            List<ComponentData> children = Data == null ? document.Data.Components : Data.Components;
-            return children.Select(c => (object)new SwComponent(document, c)).ToArray();
-        }
-
-        /// <summary>The open document the component shows, or null.</summary>
-        public object GetModelDoc() => Data == null ? document : document.Application.Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), Data.Path, System.StringComparison.OrdinalIgnoreCase));
-
-        public bool IsSuppressed() => Data != null && Data.Suppressed;
 
         public bool Select(bool Append)
         {
-            var selection = (SwSelectionMgr)document.SelectionManager;
+            var selection = (SwSelectionMgr)assembly.SelectionManager;
             if (!Append)
                 selection.Clear();
             selection.Select(this, 20);
@@ -71,8 +89,21 @@ namespace SolidWorks.Interop.Impl
             if (Data == null)
                 return 0;
             Data.Suppressed = State == 0;
-            document.Dirty = true;
+            assembly.Dirty = true;
             return 1;
+        }
+
+        /// <summary>swComponentVisibilityState_e: 0 hidden, 1 visible.</summary>
+        public int Visible
+        {
+            get => Data != null && Data.Hidden ? 0 : 1;
+            set
+            {
+                if (Data == null)
+                    return;
+                Data.Hidden = value == 0;
+                assembly.Dirty = true;
+            }
         }
     }
 }

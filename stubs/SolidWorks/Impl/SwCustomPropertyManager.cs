@@ -1,6 +1,10 @@
-// Stand-in for a SolidWorks CustomPropertyManager over a list of custom properties (all text).
+// Stand-in for a SolidWorks CustomPropertyManager: the custom properties of a file, of one of its
+// configurations or of a cut-list item, kept in the document's data (all text). Values are evaluated
+// as SolidWorks shows them: $PRP:"name" and $PRPSHEET:"name" stand for the file's own property.
+using System;
 using System.Collections.Generic;
 using System.Linq;
+using System.Text.RegularExpressions;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 
@@ -8,6 +12,7 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwCustomPropertyManager : CustomPropertyManager
     {
+        private static readonly Regex Link = new Regex("\\$(?:PRP|PRPSHEET):\"([^\"]*)\"");
         private readonly SwDocument document;
         private readonly List<PropertyData> properties;
 
@@ -17,9 +22,9 @@ namespace SolidWorks.Interop.Impl
             this.properties = properties;
         }
 
-        private PropertyData Find(string name) => properties.FirstOrDefault(p => string.Equals(p.Name, name, System.StringComparison.OrdinalIgnoreCase));
+        public int Count => properties.Count;
 
-        /// <summary>1 added, 0 when the property is there already.</summary>
+        /// <summary>1 when added, 0 when a property of that name is there already.</summary>
         public int Add2(string FieldName, int FieldType, string FieldValue)
         {
             if (Find(FieldName) != null)
@@ -40,11 +45,41 @@ namespace SolidWorks.Interop.Impl
             return 0;
         }
 
-        public void Get2(string FieldName, out string ValOut, out string ResolvedValOut)
+        private string Evaluate(string value) => Link.Replace(value ?? "", m => document.GetCustomInfoValue("", m.Groups[1].Value));
+
+        private PropertyData Find(string name) => properties.FirstOrDefault(p => string.Equals(p.Name, name, StringComparison.OrdinalIgnoreCase));
+
+        /// <summary>As Get4.</summary>
+        public void Get2(string FieldName, out string ValOut, out string ResolvedValOut) => Get4(FieldName, false, out ValOut, out ResolvedValOut);
+
+        /// <summary>As Get4.</summary>
+        public bool Get3(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut) => Get4(FieldName, UseCached, out ValOut, out ResolvedValOut);
+
+        public bool Get4(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut)
         {
-            ValOut = Find(FieldName)?.Value ?? "";
-            ResolvedValOut = ValOut;
+            PropertyData property = Find(FieldName);
+            ValOut = property?.Value ?? "";
+            ResolvedValOut = Evaluate(ValOut);
+            return property != null;
         }
+
+        /// <summary>swCustomInfoGetResult_e: 1 resolved value, 2 not present.</summary>
+        public int Get5(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut, out bool WasResolved)
+        {
+            bool present = Get4(FieldName, UseCached, out ValOut, out ResolvedValOut);
+            WasResolved = present && ValOut != ResolvedValOut;
+            return present ? 1 : 2;
+        }
+
+        /// <summary>As Get5; no property here is linked to another.</summary>
+        public int Get6(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut, out bool WasResolved, out bool LinkToProperty)
+        {
+            LinkToProperty = false;
+            return Get5(FieldName, UseCached, out ValOut, out ResolvedValOut, out WasResolved);
+        }
+
+        /// <summary>The names in order, null when there are none (as SolidWorks answers).</summary>
+        public object GetNames() => properties.Count == 0 ? null : properties.Select(p => p.Name).ToArray();
 
         /// <summary>swCustomInfoType_e: 30 text, 0 unknown (no such property).</summary>
         public int GetType2(string FieldName) => Find(FieldName) == null ? 0 : 30;

@@ -19,6 +19,9 @@ namespace SolidWorks.Interop.Impl
             this.table = table;
         }
 
+        /// <summary>A table feature holds no custom properties.</summary>
+        public CustomPropertyManager CustomPropertyManager => null;
+
         public string Name
         {
             get { return table.Name; }
@@ -32,17 +35,17 @@ namespace SolidWorks.Interop.Impl
             return removed;
         }
 
-        public CustomPropertyManager CustomPropertyManager => new SwCustomPropertyManager(document, new System.Collections.Generic.List<PropertyData>());
+        public dynamic GetFirstSubFeature() => null;
 
-        public object GetFirstSubFeature() => null;
+        public dynamic GetNextFeature() => null;
 
-        public object GetNextFeature() => null;
-
-        public object GetNextSubFeature() => null;
+        public dynamic GetNextSubFeature() => null;
 
         public object GetSpecificFeature2() => null;
 
         public string GetTypeName() => GetTypeName2();
+
+        public string GetTypeName2() => "GeneralTableFeature";
 
         public void ListExternalFileReferences2(out object ModelPathName, out object ComponentPathName, out object Feature, out object DataType, out object Status, out object RefEntity, out object FeatComp, out int ConfigOption, out string ConfigName)
         {
@@ -53,8 +56,6 @@ namespace SolidWorks.Interop.Impl
 
         public int ListExternalFileReferencesCount() => 0;
 
-        public string GetTypeName2() => "GeneralTableFeature";
-
         public bool Select2(bool Append, int Mark)
         {
             var selection = (SwSelectionMgr)document.SelectionManager;
@@ -63,5 +64,11 @@ namespace SolidWorks.Interop.Impl
             selection.Select(this, (int)swSelectType_e.swSelNOTHING, Mark);
             return true;
         }
+
+        public object GetFirstDisplayDimension() { throw new System.NotImplementedException(); }
+        public object GetNextDisplayDimension(object DisplayDimension) { throw new System.NotImplementedException(); }
+        public bool IsSuppressed() { throw new System.NotImplementedException(); }
+
+        public object GetSpecificFeature() { throw new System.NotImplementedException(); }
     }
 }

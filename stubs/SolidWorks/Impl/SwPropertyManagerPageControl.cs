@@ -10,7 +10,7 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwPropertyManagerPageControl : PropertyManagerPageTextbox, PropertyManagerPageCheckbox, PropertyManagerPageOption,
         PropertyManagerPageButton, PropertyManagerPageBitmapButton, PropertyManagerPageLabel, PropertyManagerPageCombobox,
-        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox
+        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox, PropertyManagerPageListbox, PropertyManagerPageBitmap, PropertyManagerPageWindowFromHandle, PropertyManagerPageControl
     {
         private readonly SwPropertyManagerPage page;
 
@@ -32,10 +32,12 @@ namespace SolidWorks.Interop.Impl
         public short Height { get; set; }
         public int Id { get; }
         public List<string> Items { get; } = new List<string>();
+        public int Style { get; set; }
         public string Text { get; set; } = "";
         public string Tip { get; }
         public double Value { get; set; }
         public short Width { get; set; }
+        public long WindowHandle { get; private set; }
 
         public void AddItems(object Texts) => Items.AddRange((string[])Texts);
 
@@ -77,11 +79,79 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
+        /// <summary>A window-from-handle control shows the window with this handle.</summary>
+        public bool SetWindowHandlex64(long Handle)
+        {
+            WindowHandle = Handle;
+            return true;
+        }
+
         /// <summary>The user types into a text box.</summary>
         public void Type(string text)
         {
             Text = text;
             page.Raise(h => h.OnTextboxChanged(Id, text), h => h.OnTextboxChanged(Id, text));
         }
+
+        public bool AllowMultipleSelectOfSameEntity { get; set; }
+        public string EditText { get; set; } = "";
+        public short ItemCount => (short)Items.Count;
+        int IPropertyManagerPageSelectionbox.ItemCount => Selections.Count;
+        public int Mark { get; set; }
+        public object Maximum { get; private set; }
+        public object Minimum { get; private set; }
+        public List<short> SelectedItems { get; } = new List<short>();
+        public object SelectionFilters { get; private set; }
+        public List<object> Selections { get; } = new List<object>();
+        public short Left { get; set; }
+        public int OptionsForResize { get; set; }
+        public int SetLastSeparator { get; set; }
+        public bool SpaceAfter { get; set; }
+        public short Top { get; set; }
+        string IPropertyManagerPageLabel.Value { get => Caption; set => Caption = value; }
+        public bool Visible { get; set; } = true;
+
+        public void Clear()
+        {
+            Items.Clear();
+            SelectedItems.Clear();
+            CurrentSelection = -1;
+        }
+
+        public object GetSelectedItems() => SelectedItems.ToArray();
+
+        public short GetSelectedItemsCount() => (short)SelectedItems.Count;
+
+        [System.Runtime.CompilerServices.IndexerName("Entry")]
+        public string this[short Index] => Item(Index);
+
+        public string Item(short Index) => Index >= 0 && Index < Items.Count ? Items[Index] : "";
+
+        public string ItemText(short Index) => Item(Index);
+
+        public bool SetBitmapByName(string ColorBitmap, string MaskBitmap)
+        {
+            Bitmap = ColorBitmap;
+            return true;
+        }
+
+        public bool SetRange2(int Units, double Minimum, double Maximum, bool Inclusive, double Increment, double fastIncrement, double slowIncrement)
+        {
+            this.Minimum = Minimum;
+            this.Maximum = Maximum;
+            return true;
+        }
+
+        public void SetSelectedItem(short Item, bool Selected)
+        {
+            SelectedItems.Remove(Item);
+            if (Selected)
+                SelectedItems.Add(Item);
+            CurrentSelection = Selected ? Item : CurrentSelection;
+        }
+
+        public void SetSelectionFilters(object Filters) => SelectionFilters = Filters;
+
+        public void SetSelectionFocus() => page.FocusedSelectionbox = this;
     }
 }

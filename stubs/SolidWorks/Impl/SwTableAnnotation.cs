@@ -87,5 +87,10 @@ namespace SolidWorks.Interop.Impl
             cells[column] = value;
             Changed();
         }
+
+        public string DisplayedText(int Row, int Column) => GetCell(Row, Column);
+        public string this[int Row, int Column] => GetCell(Row, Column);
+        public int GetColumnType(int Index) { throw new System.NotImplementedException(); }
+        public int Type { get; set; }
     }
 }

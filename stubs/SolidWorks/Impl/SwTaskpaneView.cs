@@ -1,5 +1,5 @@
 // Stand-in for a SolidWorks task pane view: the control whose window the add-in hands over with
-// DisplayWindowFromHandle goes to the application's HostedControls (SwHost --show shows them).
+// DisplayWindowFromHandle(x64) goes to the application's HostedControls (SwHost --show shows them).
 using System;
 using System.Windows.Forms;
 using SolidWorks.Interop.sldworks;
@@ -34,11 +34,15 @@ namespace SolidWorks.Interop.Impl
             return application.TaskpaneViews.Remove(this);
         }
 
+        public bool DisplayWindowFromHandle(int Handle) => Host(new IntPtr(Handle));
+
+        public bool DisplayWindowFromHandlex64(long Handle) => Host(new IntPtr(Handle));
+
         /// <summary>Hosts the control that owns the window handle; a top-level form becomes a child
         /// control, as the pane makes it.</summary>
-        public bool DisplayWindowFromHandle(int Handle)
+        private bool Host(IntPtr handle)
         {
-            Control control = Control.FromHandle(new IntPtr(Handle));
+            Control control = Control.FromHandle(handle);
             if (control == null)
                 return false;
             if (control is Form form)

@@ -1,6 +1,7 @@
 // Stand-in for a SolidWorks Feature of the feature tree (FeatureData): navigation to the next
-// feature and the sub-features, the body folder of a cut-list folder, the cut-list item's custom
-// properties and the document a derived feature refers to.
+// feature and the sub-features (GetNextFeature / GetFirstSubFeature / GetNextSubFeature), the body
+// folder of a cut-list folder, the cut-list item's custom properties and the document a derived
+// feature refers to.
 using System.Collections.Generic;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
@@ -20,9 +21,9 @@ namespace SolidWorks.Interop.Impl
             Data = data;
         }
 
-        public FeatureData Data { get; }
-
         public CustomPropertyManager CustomPropertyManager => new SwCustomPropertyManager(document, Data.Properties);
+
+        public FeatureData Data { get; }
 
         public string Name
         {
@@ -41,7 +42,7 @@ namespace SolidWorks.Interop.Impl
             {
                 if (feature.Name == name)
                     return new SwTreeFeature(document, features, feature);
-                SwTreeFeature found = Find(document, feature.Features, name);
+                SwTreeFeature found = Find(document, feature.SubFeatures, name);
                 if (found != null)
                     return found;
             }
@@ -53,17 +54,17 @@ namespace SolidWorks.Interop.Impl
 
         public int GetBodyCount() => Data.Bodies.Count;
 
-        public object GetFirstSubFeature() => Data.Features.Count == 0 ? null : new SwTreeFeature(document, Data.Features, Data.Features[0]);
+        public object GetFirstDisplayDimension() { throw new System.NotImplementedException(); }
 
-        public object GetNextFeature() => Next();
+        public dynamic GetFirstSubFeature() => Data.SubFeatures.Count == 0 ? null : new SwTreeFeature(document, Data.SubFeatures, Data.SubFeatures[0]);
 
-        public object GetNextSubFeature() => Next();
+        public object GetNextDisplayDimension(object DisplayDimension) { throw new System.NotImplementedException(); }
 
-        private SwTreeFeature Next()
-        {
-            int index = siblings.IndexOf(Data) + 1;
-            return index < siblings.Count ? new SwTreeFeature(document, siblings, siblings[index]) : null;
-        }
+        public dynamic GetNextFeature() => Next();
+
+        public dynamic GetNextSubFeature() => Next();
+
+        public object GetSpecificFeature() { throw new System.NotImplementedException(); }
 
         /// <summary>The feature's own object: a cut-list folder is its body folder.</summary>
         public object GetSpecificFeature2() => this;
@@ -71,6 +72,8 @@ namespace SolidWorks.Interop.Impl
         public string GetTypeName() => Data.Type;
 
         public string GetTypeName2() => Data.Type;
+
+        public bool IsSuppressed() { throw new System.NotImplementedException(); }
 
         /// <summary>The referred document (one entry) and its configuration.</summary>
         public void ListExternalFileReferences2(out object ModelPathName, out object ComponentPathName, out object Feature, out object DataType, out object Status, out object RefEntity, out object FeatComp, out int ConfigOption, out string ConfigName)
@@ -89,12 +92,18 @@ namespace SolidWorks.Interop.Impl
 
         public int ListExternalFileReferencesCount() => string.IsNullOrEmpty(Data.Reference) ? 0 : 1;
 
+        private SwTreeFeature Next()
+        {
+            int index = siblings.IndexOf(Data) + 1;
+            return index < siblings.Count ? new SwTreeFeature(document, siblings, siblings[index]) : null;
+        }
+
         public bool Select2(bool Append, int Mark)
         {
             var selection = (SwSelectionMgr)document.SelectionManager;
             if (!Append)
                 selection.Clear();
-            selection.Select(this, 22, Mark);
+            selection.Select(this, Data.Type == "CutListFolder" || Data.Type == "SolidBodyFolder" ? 107 : 0, Mark);
             return true;
         }
     }

@@ -8,5 +8,6 @@ namespace SolidWorks.Interop.sldworks
         event DDrawingDocEvents_FileSavePostNotifyEventHandler FileSavePostNotify;
         event DDrawingDocEvents_FileSavePreNotifyEventHandler FileSavePreNotify;
         event DDrawingDocEvents_NewSelectionNotifyEventHandler NewSelectionNotify;
+        event DDrawingDocEvents_RegenPostNotifyEventHandler RegenPostNotify;
     }
 }

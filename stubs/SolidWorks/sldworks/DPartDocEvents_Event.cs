@@ -8,5 +8,6 @@ namespace SolidWorks.Interop.sldworks
         event DPartDocEvents_FileSavePostNotifyEventHandler FileSavePostNotify;
         event DPartDocEvents_FileSavePreNotifyEventHandler FileSavePreNotify;
         event DPartDocEvents_NewSelectionNotifyEventHandler NewSelectionNotify;
+        event DPartDocEvents_ActiveConfigChangePostNotifyEventHandler ActiveConfigChangePostNotify;
     }
 }

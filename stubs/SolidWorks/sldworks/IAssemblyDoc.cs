@@ -3,7 +3,11 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IAssemblyDoc
     {
+        dynamic FeatureByName(string Name);
+        int GetComponentCount(bool TopLevelOnly);
+        object GetComponents(bool TopLevelOnly);
         bool HideComponent();
+        int ResolveAllLightWeightComponents(bool WarnUser);
         bool ShowComponent();
     }
 }

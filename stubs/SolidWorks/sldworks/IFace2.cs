@@ -4,5 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IFace2
     {
         object GetFeature();
+        object GetNextFace();
+        object GetTessTriangles(bool NoConversion);
     }
 }

@@ -4,12 +4,16 @@ namespace SolidWorks.Interop.sldworks
     public interface IFeature
     {
         CustomPropertyManager CustomPropertyManager { get; }
-        object GetFirstSubFeature();
-        object GetNextFeature();
-        object GetNextSubFeature();
+        object GetFirstDisplayDimension();
+        dynamic GetFirstSubFeature();
+        object GetNextDisplayDimension(object DisplayDimension);
+        dynamic GetNextFeature();
+        dynamic GetNextSubFeature();
+        object GetSpecificFeature();
         object GetSpecificFeature2();
         string GetTypeName();
         string GetTypeName2();
+        bool IsSuppressed();
         void ListExternalFileReferences2(out object ModelPathName, out object ComponentPathName, out object Feature, out object DataType, out object Status, out object RefEntity, out object FeatComp, out int ConfigOption, out string ConfigName);
         int ListExternalFileReferencesCount();
         string Name { get; set; }

@@ -3,7 +3,9 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPartDoc
     {
-        object FeatureByName(string Name);
+        bool ExportToDWG2(string FilePath, string ModelName, int Action, bool ExportToSingleFile, object Alignment, bool IsXDirFlipped, bool IsYDirFlipped, int SheetMetalOptions, object Views);
+        dynamic FeatureByName(string Name);
+        object GetPartBox(bool NoConversion);
         bool IsWeldment();
     }
 }

@@ -4,5 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IPropertyManagerPageCheckbox
     {
         bool Checked { get; set; }
+        int SetLastSeparator { get; set; }
+        bool SpaceAfter { get; set; }
     }
 }

@@ -3,6 +3,9 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageTextbox
     {
+        int SetLastSeparator { get; set; }
+        bool SpaceAfter { get; set; }
+        int Style { get; set; }
         string Text { get; set; }
     }
 }

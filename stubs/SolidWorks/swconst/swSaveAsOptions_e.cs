@@ -5,5 +5,6 @@ namespace SolidWorks.Interop.swconst
     {
         swSaveAsOptions_Silent = 1,
         swSaveAsOptions_Copy = 2,
+        swSaveAsOptions_AvoidRebuildOnSave = 256,
     }
 }

@@ -4,6 +4,11 @@ namespace SolidWorks.Interop.swconst
     public enum swSelectType_e
     {
         swSelNOTHING = 0,
+        swSelEDGES = 1,
+        swSelFACES = 2,
+        swSelVERTICES = 3,
+        swSelSKETCHSEGS = 9,
+        swSelDRAWINGVIEWS = 12,
         swSelGTOLS = 13,
         swSelDIMENSIONS = 14,
         swSelNOTES = 15,
@@ -14,5 +19,12 @@ namespace SolidWorks.Interop.swconst
         swSelWELDS = 38,
         swSelDTMTARGS = 40,
         swSelCONFIGURATIONS = 47,
+        swSelOLEITEMS = 48,
+        swSelCUSTOMSYMBOLS = 60,
+        swSelCTHREADS = 71,
+        swSelBLOCKINST = 93,
+        swSelHOLETABLEAXES = 98,
+        swSelANNOTATIONTABLES = 99,
+        swSelSUBSKETCHINST = 114,
     }
 }

@@ -5,11 +5,14 @@ using System.Xml.Serialization;
 
 namespace SolidWorks.Interop.Impl.Data
 {
-    /// <summary>A component of an assembly: the document it shows, its state and its own components.</summary>
+    /// <summary>A component of an assembly: the document it places, in which configuration, under a
+    /// name, its state and its own components.</summary>
     public class ComponentData
     {
         [XmlElement("Component")]
         public List<ComponentData> Components { get; set; } = new List<ComponentData>();
+        [XmlAttribute]
+        public string Configuration { get; set; }
         [XmlAttribute]
         public bool Hidden { get; set; }
         [XmlAttribute]

@@ -1,0 +1,11 @@
+// Stand-in for the SolidWorks API interface ISwOLEObject (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface ISwOLEObject
+    {
+        object Boundaries { get; }
+        object Clsid { get; }
+        string FileName { get; }
+        bool Select(bool AppendFlag);
+    }
+}
