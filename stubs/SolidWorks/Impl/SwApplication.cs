@@ -6,6 +6,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Runtime.InteropServices;
+using System.Text.RegularExpressions;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
 
@@ -19,6 +20,8 @@ namespace SolidWorks.Interop.Impl
 
         public event DSldWorksEvents_ActiveDocChangeNotifyEventHandler ActiveDocChangeNotify;
         public event DSldWorksEvents_ActiveModelDocChangeNotifyEventHandler ActiveModelDocChangeNotify;
+        public event DSldWorksEvents_CommandCloseNotifyEventHandler CommandCloseNotify;
+        public event DSldWorksEvents_CommandOpenPreNotifyEventHandler CommandOpenPreNotify;
         public event DSldWorksEvents_DocumentLoadNotify2EventHandler DocumentLoadNotify2;
         public event DSldWorksEvents_FileNewNotify2EventHandler FileNewNotify2;
         public event DSldWorksEvents_FileOpenPostNotifyEventHandler FileOpenPostNotify;
@@ -37,13 +40,22 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Controls the add-ins handed to the host (task panes, windows from handles).</summary>
         public List<System.Windows.Forms.Control> HostedControls { get; } = new List<System.Windows.Forms.Control>();
 
+        /// <summary>The user interface language, as SolidWorks names it ("english", "german", ...).</summary>
+        public string Language { get; set; } = "english";
+
         /// <summary>Menu items as "document type|cookie|text|callback".</summary>
         public List<string> MenuItems { get; } = new List<string>();
+
+        /// <summary>Macros run with RunMacro2, as "file|module|procedure".</summary>
+        public List<string> MacroRuns { get; } = new List<string>();
 
         /// <summary>Messages shown to the user.</summary>
         public List<string> Messages { get; } = new List<string>();
 
         public List<SwPropertyManagerPage> Pages { get; } = new List<SwPropertyManagerPage>();
+
+        /// <summary>The task pane views the add-ins created.</summary>
+        public List<SwTaskpaneView> TaskpaneViews { get; } = new List<SwTaskpaneView>();
 
         /// <summary>Whether the user controls the application (it was not started by a program).</summary>
         public bool UserControl { get; set; } = true;
@@ -83,6 +95,12 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
+        public int AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName)
+        {
+            MenuItems.Add(DocumentType + "|" + Cookie + "|" + MenuItem + "|" + MenuCallback);
+            return MenuItems.Count - 1;
+        }
+
         public bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName)
         {
             MenuItems.Add(DocumentType + "|" + Cookie + "|popup " + SelectType + ":" + Item + "|" + CallbackFcnAndModule);
@@ -114,7 +132,21 @@ namespace SolidWorks.Interop.Impl
             return page;
         }
 
-        public TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip) => new SwTaskpaneView(this, Bitmap, ToolTip);
+        public TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip) => AddTaskpaneView(Bitmap, ToolTip);
+
+        public TaskpaneView CreateTaskpaneView3(object ImageList, string ToolTip) => AddTaskpaneView(ImageList, ToolTip);
+
+        private TaskpaneView AddTaskpaneView(object images, string toolTip)
+        {
+            var view = new SwTaskpaneView(this, images, toolTip);
+            TaskpaneViews.Add(view);
+            return view;
+        }
+
+        /// <summary>Whether documents opened from now on get a window; the stand-in has none.</summary>
+        public void DocumentVisible(bool Visible, int Type)
+        {
+        }
 
         public EnumDocuments2 EnumDocuments2() => new SwEnumDocuments(Documents.ToList());
 
@@ -136,6 +168,8 @@ namespace SolidWorks.Interop.Impl
                 commandManagers[Cookie] = manager = new SwCommandManager();
             return manager;
         }
+
+        public string GetCurrentLanguage() => Language;
 
         /// <summary>The documents a document references (components, the models of drawing
         /// views), as (file name, path, read-only) triples; null when it references none.</summary>
@@ -182,6 +216,32 @@ namespace SolidWorks.Interop.Impl
             }
         }
 
+        /// <summary>The macro's methods as "Module.Method": a macro file here is the plain text of its
+        /// modules, each begun by an `Attribute VB_Name = "Module"` line (else the file's name);
+        /// Filter 0 (swMethodsWithoutArguments) lists the public Subs and Functions without
+        /// arguments, 1 those with. Null when the file is missing.</summary>
+        public object GetMacroMethods(string FilePathName, int Filter)
+        {
+            if (!File.Exists(FilePathName))
+                return null;
+            var methods = new List<string>();
+            string module = Path.GetFileNameWithoutExtension(FilePathName);
+            foreach (string line in File.ReadAllLines(FilePathName))
+            {
+                Match name = Regex.Match(line, @"^\s*Attribute\s+VB_Name\s*=\s*""([^""]+)""");
+                if (name.Success)
+                {
+                    module = name.Groups[1].Value;
+                    continue;
+                }
+                Match method = Regex.Match(line, @"^\s*(Public\s+|Private\s+)?(Sub|Function)\s+(\w+)\s*\(([^)]*)\)", RegexOptions.IgnoreCase);
+                if (method.Success && !method.Groups[1].Value.Trim().Equals("Private", StringComparison.OrdinalIgnoreCase)
+                    && (method.Groups[4].Value.Trim() == "") == (Filter == 0))
+                    methods.Add(module + "." + method.Groups[3].Value);
+            }
+            return methods.ToArray();
+        }
+
         public string GetOpenFileName(string DialogTitle, string InitialFileName, string FileFilter, out int OpenOptions, out string ConfigName, out string DisplayName)
         {
             OpenOptions = 0;
@@ -211,6 +271,13 @@ namespace SolidWorks.Interop.Impl
             return index >= 0 && index + 1 < Documents.Count ? Documents[index + 1] : null;
         }
 
+        /// <summary>Opens a document without showing it (here: as OpenDoc6 does).</summary>
+        public object OpenDocSilent(string FileName, int Type, ref int Errors)
+        {
+            int warnings = 0;
+            return OpenDoc6(FileName, Type, 0, "", ref Errors, ref warnings);
+        }
+
         public object OpenDoc6(string FileName, int Type, int Options, string Configuration, ref int Errors, ref int Warnings)
         {
             Warnings = 0;
@@ -237,6 +304,36 @@ namespace SolidWorks.Interop.Impl
         public bool RemoveMenu(int DocType, string MenuItemString, string CallbackFcnAndModule)
         {
             return MenuItems.RemoveAll(m => m.StartsWith(DocType + "|") && m.EndsWith("|" + MenuItemString + "|" + CallbackFcnAndModule)) > 0;
+        }
+
+        /// <summary>Runs a command: the add-ins hear of it before (CommandOpenPreNotify) and after
+        /// (CommandCloseNotify, reason 0).</summary>
+        public bool RunCommand(int CommandID, string NewTitle)
+        {
+            CommandOpenPreNotify?.Invoke(CommandID, 0);
+            CommandCloseNotify?.Invoke(CommandID, 0);
+            return true;
+        }
+
+        /// <summary>Runs a macro's method as far as a stand-in can: recorded in MacroRuns when
+        /// GetMacroMethods lists it. Error (swRunMacroError_e): 1 invalid argument (no such file),
+        /// 6 invalid procedure name.</summary>
+        public bool RunMacro2(string FilePathName, string ModuleName, string ProcedureName, int Options, out int Error)
+        {
+            var methods = GetMacroMethods(FilePathName, 0) as string[];
+            if (methods == null)
+            {
+                Error = 1;
+                return false;
+            }
+            if (!methods.Contains(ModuleName + "." + ProcedureName, StringComparer.OrdinalIgnoreCase))
+            {
+                Error = 6;
+                return false;
+            }
+            Error = 0;
+            MacroRuns.Add(FilePathName + "|" + ModuleName + "|" + ProcedureName);
+            return true;
         }
 
         public string RevisionNumber() => Revision;
@@ -295,20 +392,12 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
-        public bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName) => AddMenuItem3(DocumentType, Cookie, MenuItem, Position, MenuCallback, MenuEnableMethod, HintString, BitmapFileName);
-
         /// <summary>Recorded as "document type|cookie|popup select type:item|callback|enable method".</summary>
         public int AddMenuPopupItem3(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName)
         {
             MenuItems.Add(DocumentType + "|" + Cookie + "|popup " + SelectType + ":" + Item + "|" + CallbackFcnAndModule + "|" + EnableMethod);
             return MenuItems.Count;
         }
-
-        /// <summary>The user interface language, as SolidWorks names it ("english", "german", ...).</summary>
-        public string Language { get; set; } = "english";
-
-        public string GetCurrentLanguage() => Language;
-
 
         /// <summary>The status bar pane the add-ins write to.</summary>
         public SwStatusBarPane StatusBar { get; } = new SwStatusBarPane();

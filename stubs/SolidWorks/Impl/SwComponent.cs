@@ -1,5 +1,7 @@
-// Stand-in for a SolidWorks Component2 of an assembly: the document it places and its
-// configuration, loaded (not activated) when asked for.
+// Stand-in for a SolidWorks Component2 of an assembly: the root component (no data, its children
+// are the assembly's components) or one component: the document it places and its configuration
+// (loaded, not activated, when asked for), its visibility and suppression state.
+using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
@@ -18,10 +20,20 @@ namespace SolidWorks.Interop.Impl
             Data = data;
         }
 
+        /// <summary>The component's data; null for the root component.</summary>
         public ComponentData Data { get; }
 
-        /// <summary>The component's document when it is open, else null (not loaded).</summary>
-        public dynamic GetModelDoc() => assembly.Application.Documents.FirstOrDefault(d => d.GetPathName() == FullPath);
+        private string FullPath => Data?.Path == null ? null : Path.GetFullPath(Path.Combine(Path.GetDirectoryName(assembly.PathName), Data.Path));
+
+        public object GetChildren()
+        {
+            List<ComponentData> children = Data == null ? assembly.Data.Components : Data.Components;
+            return children.Select(c => (object)new SwComponent(assembly, c)).ToArray();
+        }
+
+        /// <summary>The component's document when it is open, else null (not loaded); the
+        /// assembly for the root component.</summary>
+        public dynamic GetModelDoc() => Data == null ? assembly : assembly.Application.Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), FullPath, System.StringComparison.OrdinalIgnoreCase));
 
         /// <summary>The placed document, null for a suppressed component or a missing file.</summary>
         public dynamic GetModelDoc2()
@@ -38,18 +50,60 @@ namespace SolidWorks.Interop.Impl
             return document;
         }
 
-        private string FullPath => Path.GetFullPath(Path.Combine(Path.GetDirectoryName(assembly.PathName), Data.Path));
-
         public string GetPathName() => Data.Path;
 
         public int GetSuppression() => (int)(Data.Suppressed ? swComponentSuppressionState_e.swComponentSuppressed : swComponentSuppressionState_e.swComponentFullyResolved);
 
-        public bool IsSuppressed() => Data.Suppressed;
+        public bool IsSuppressed() => Data != null && Data.Suppressed;
+
+        public string Name2
+        {
+            get => Data?.Name ?? "";
+            set
+            {
+                if (Data == null)
+                    return;
+                Data.Name = value;
+                assembly.Dirty = true;
+            }
+        }
 
         public string ReferencedConfiguration
         {
             get => Data.Configuration;
             set => Data.Configuration = value;
+        }
+
+        public bool Select(bool Append)
+        {
+            var selection = (SwSelectionMgr)assembly.SelectionManager;
+            if (!Append)
+                selection.Clear();
+            selection.Select(this, 20);
+            return true;
+        }
+
+        /// <summary>swComponentSuppressionState_e: 0 suppressed, any other state resolves it.</summary>
+        public int SetSuppression(int State)
+        {
+            if (Data == null)
+                return 0;
+            Data.Suppressed = State == 0;
+            assembly.Dirty = true;
+            return 1;
+        }
+
+        /// <summary>swComponentVisibilityState_e: 0 hidden, 1 visible.</summary>
+        public int Visible
+        {
+            get => Data != null && Data.Hidden ? 0 : 1;
+            set
+            {
+                if (Data == null)
+                    return;
+                Data.Hidden = value == 0;
+                assembly.Dirty = true;
+            }
         }
     }
 }

@@ -54,7 +54,20 @@ namespace SolidWorks.Interop.Impl
 
         public dynamic GetNextSubFeature() => null;
 
+        public object GetSpecificFeature2() => null;
+
+        public string GetTypeName() => GetTypeName2();
+
         public string GetTypeName2() => "GeneralTableFeature";
+
+        public void ListExternalFileReferences2(out object ModelPathName, out object ComponentPathName, out object Feature, out object DataType, out object Status, out object RefEntity, out object FeatComp, out int ConfigOption, out string ConfigName)
+        {
+            ModelPathName = ComponentPathName = Feature = DataType = Status = RefEntity = FeatComp = null;
+            ConfigOption = 0;
+            ConfigName = "";
+        }
+
+        public int ListExternalFileReferencesCount() => 0;
 
         public bool Select2(bool Append, int Mark)
         {
@@ -67,7 +80,6 @@ namespace SolidWorks.Interop.Impl
 
         public object GetFirstDisplayDimension() { throw new System.NotImplementedException(); }
         public object GetNextDisplayDimension(object DisplayDimension) { throw new System.NotImplementedException(); }
-        public object GetSpecificFeature2() { throw new System.NotImplementedException(); }
         public bool IsSuppressed() { throw new System.NotImplementedException(); }
 
         public object GetSpecificFeature() { throw new System.NotImplementedException(); }

@@ -3,11 +3,16 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IComponent2
     {
+        object GetChildren();
         dynamic GetModelDoc();
         dynamic GetModelDoc2();
         string GetPathName();
         int GetSuppression();
         bool IsSuppressed();
+        string Name2 { get; set; }
         string ReferencedConfiguration { get; set; }
+        bool Select(bool Append);
+        int SetSuppression(int State);
+        int Visible { get; set; }
     }
 }

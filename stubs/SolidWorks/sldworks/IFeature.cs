@@ -17,8 +17,11 @@ namespace SolidWorks.Interop.sldworks
         dynamic GetNextSubFeature();
         object GetSpecificFeature();
         object GetSpecificFeature2();
+        string GetTypeName();
         string GetTypeName2();
         bool IsSuppressed();
+        void ListExternalFileReferences2(out object ModelPathName, out object ComponentPathName, out object Feature, out object DataType, out object Status, out object RefEntity, out object FeatComp, out int ConfigOption, out string ConfigName);
+        int ListExternalFileReferencesCount();
         string Name { get; set; }
         bool Select2(bool Append, int Mark);
     }

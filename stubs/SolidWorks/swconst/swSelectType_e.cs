@@ -18,6 +18,7 @@ namespace SolidWorks.Interop.swconst
         swSelDATUMTAGS = 36,
         swSelWELDS = 38,
         swSelDTMTARGS = 40,
+        swSelCONFIGURATIONS = 47,
         swSelOLEITEMS = 48,
         swSelCUSTOMSYMBOLS = 60,
         swSelCTHREADS = 71,
