@@ -11,6 +11,7 @@ Imports System.Reflection
 Partial Public Class ControlStateTreeView
     Inherits System.Windows.Forms.UserControl
     Dim swApp_local As SolidWorks.Interop.sldworks.SldWorks
+    Dim swAddin As SwAddin
     Dim sw_ex As System.Exception
     Public WithEvents TreeViewControl As New ThreeStateTreeView.ThreeStateTreeview(swApp_local)
     Dim img_preview As New PictureBox()
@@ -116,7 +117,7 @@ Partial Public Class ControlStateTreeView
                 Dim cmp2 As String = ""
                 Dim bBoolGet5Value As Boolean   '--- used to return bool data from method
 
-                retval = swModel.Extension("").Get5("State of ToolboxComponent", False, cmp1, cmp2, bBoolGet5Value)
+                retval = swModel.Extension.CustomPropertyManager("").Get5("State of ToolboxComponent", False, cmp1, cmp2, bBoolGet5Value)
                 ' VB And does not short-circuit, so every operand is evaluated. Icon 3 needs the
                 ' exact text "1 - Fully Defined" and a Get5 result of 2. Otherwise types 1 or 2
                 ' get icon 2 and type 0 gets icon 1. Assemblies keep icon 0.

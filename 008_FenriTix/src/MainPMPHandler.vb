@@ -76,7 +76,7 @@ Public Class MainPMPHandler
         doprompt = False
         If reason = swPropertyManagerPageCloseReasons_e.swPropertyManagerPageClose_Okay Then
             Try
-                Dim val = addin.ppage_main.MyUserControl.GetSelectedNodeText(addin.ppage_main.MyUserControl.TreeViewControl.Nodes(0))
+                addin.ppage_main.MyUserControl.GetSelectedNodeText(addin.ppage_main.MyUserControl.TreeViewControl.Nodes(0))
 
             Catch ex As Exception
                 swApp.SendMsgToUser2("Export failed, " & ex.Message, swMessageBoxIcon_e.swMbStop, swMessageBoxBtn_e.swMbOk)

@@ -7,6 +7,7 @@ Imports System.Windows.Forms
 Partial Public Class MainPMPage
 
     Private m_SWApp As SolidWorks.Interop.sldworks.SldWorks
+    Private m_Addin As SwAddin
 
     'PMP Handler 
     Private m_PMPHandler As MainPMPHandler
@@ -100,7 +101,7 @@ Partial Public Class MainPMPage
             modelDoc = m_SWApp.ActiveDoc
 
             Dim path As String = ""
-            m_Addin.GetDataPath(swFileNameData.swSaveNotModified_LocalCADWorksPath, path)
+            m_Addin.GetDataPath(DraveTraLibrary.eDataPath.eTemplate, path)
 
             Dim filePath As String = modelDoc.GetPathName
 

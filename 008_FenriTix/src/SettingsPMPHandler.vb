@@ -11,6 +11,7 @@ Public Class SettingsPMPHandler
     Implements SolidWorks.Interop.swpublished.IPropertyManagerPage2Handler9
 
     Private swApp As SolidWorks.Interop.sldworks.SldWorks
+    Private m_addin As SwAddin
 
     ''' <summary>
     ''' Stores the host application and the add-in for the handlers. There is no Return, so the

@@ -15,6 +15,7 @@ Partial Public Class SettingsPMPage
     ''' methods write single changes back into those settings.
     ''' </summary>
     Dim m_SwApp As SldWorks
+    Dim swAddin As SwAddin
     Dim m_Handler As SettingsPMPHandler
     Dim m_pPage As PropertyManagerPage2
     Private m_PageCntrl As PropertyManagerPageControl
@@ -858,12 +859,13 @@ Partial Public Class SettingsPMPage
     ''' has the same length as Objects, so an empty input gives an empty result.
     ''' </summary>
     Public Function ObjectArrayToDispatchWrapperArray(ByVal Objects() As Object) As DispatchWrapper()
-        ObjectArrayToDispatchWrapperArray = New DispatchWrapper((Objects.GetUpperBound(0))) {}
+        Dim wrappers As DispatchWrapper() = New DispatchWrapper((Objects.GetUpperBound(0))) {}
 
         Dim i As Integer
         For i = 0 To Objects.GetUpperBound(0)
-            ObjectArrayToDispatchWrapperArray(i) = New DispatchWrapper(Objects(i))
+            wrappers(i) = New DispatchWrapper(Objects(i))
         Next i
+        Return wrappers
     End Function
 
 #End Region
@@ -936,7 +938,7 @@ Partial Public Class SettingsPMPage
 #End Region
 #Region "Export settings"
         Dim controlType As Integer = swPropertyManagerPageControlType_e.swControlType_Option
-        Dim alignment As Integer = swPropertyManagerPageAlign_e.swControlAlign_Indent
+        Dim alignment As Integer = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         Dim options2 As Integer = swAddControlOptions_e.swControlOptions_Enabled + swAddControlOptions_e.swControlOptions_Visible
 
         opt_saveToDocument = DirectCast(m_Group1.AddControl2(opt_saveToDocumentID, controlType, "save export files to...", alignment, options2, "Save files to the directory the 3d model is saved in, store all exports in one directory."), PropertyManagerPageOption)
@@ -948,7 +950,7 @@ Partial Public Class SettingsPMPage
         End If
 
         controlType = swPropertyManagerPageControlType_e.swControlType_Option
-        alignment = swPropertyManagerPageAlign_e.swControlAlign_Indent
+        alignment = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options2 = swAddControlOptions_e.swControlOptions_Enabled + swAddControlOptions_e.swControlOptions_Visible
 
         opt_saveToFolderWithStructure = DirectCast(m_Group1.AddControl2(opt_saveToFolderWithStructureID, controlType, "Export to directory and add 3d model directory structure to export directory.", alignment, options2, "Select a export directory and store all exports of one 3D model in one separate directory. Mirror the 3D model directory structure below export directory."), PropertyManagerPageOption)
@@ -957,7 +959,7 @@ Partial Public Class SettingsPMPage
         End If
 
         controlType = swPropertyManagerPageControlType_e.swControlType_Option
-        alignment = swPropertyManagerPageAlign_e.swControlAlign_Indent
+        alignment = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options2 = swAddControlOptions_e.swControlOptions_Enabled + swAddControlOptions_e.swControlOptions_Visible
 
         opt_saveToFolder = DirectCast(m_Group1.AddControl2(opt_saveToFolderID, controlType, "Export to directory", alignment, options2, "Export all exports to the directory selected below. Files with the same name will be overwritten, even from different 3D models."), PropertyManagerPageOption)
@@ -970,40 +972,40 @@ Partial Public Class SettingsPMPage
         Dim spacing As Integer = 1
         ' The fifth AddControl2 argument is the control options bit mask, so the value in spacing
         ' is read as swAddControlOptions_e flags. This empty label takes up a row of its own.
-        label_dummy1 = (DirectCast(m_Group1.AddControl2(label_dummy1ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel))
+        label_dummy1 = (DirectCast(m_Group1.AddControl2(label_dummy1ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel))
 
         height = 1
         width = 1
         spacing = 3
-        label_exportPath = DirectCast(m_Group1.AddControl2(label_exportPathID, swPropertyManagerPageControlType_e.swControlType_Label, "export destination", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Export Destination"), PropertyManagerPageLabel)
+        label_exportPath = DirectCast(m_Group1.AddControl2(label_exportPathID, swPropertyManagerPageControlType_e.swControlType_Label, "export destination", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Export Destination"), PropertyManagerPageLabel)
 
         height = 5
         width = 1
         spacing = 7
-        tb_exportPath = DirectCast(m_Group1.AddControl2(tb_exportPathID, swPropertyManagerPageControlType_e.swControlType_Textbox, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageTextbox)
+        tb_exportPath = DirectCast(m_Group1.AddControl2(tb_exportPathID, swPropertyManagerPageControlType_e.swControlType_Textbox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageTextbox)
         ' Read-only, so the export path cannot be typed into the text box.
         tb_exportPath.Style = swPropMgrPageTextBoxStyle_e.swPropMgrPageTextBoxStyle_ReadOnly
 
         height = 2
         width = 1
         spacing = 3
-        cb_openExportPath = DirectCast(m_Group1.AddControl2(cb_openExportPathID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "open export folder after 3d model export ", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Open export folder automatically in windows explorer after the export of the 3D models."), PropertyManagerPageCheckbox)
+        cb_openExportPath = DirectCast(m_Group1.AddControl2(cb_openExportPathID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "open export folder after 3d model export ", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Open export folder automatically in windows explorer after the export of the 3D models."), PropertyManagerPageCheckbox)
 
 
         height = 3
         width = 2
         spacing = 3
-        btn_changeDataPath = DirectCast(m_Group1.AddControl2(btn_changeDataPathID, swPropertyManagerPageControlType_e.swControlType_Button, "Select Path", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "Select the directory data will be exported."), PropertyManagerPageButton)
+        btn_changeDataPath = DirectCast(m_Group1.AddControl2(btn_changeDataPathID, swPropertyManagerPageControlType_e.swControlType_Button, "Select Path", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Select the directory data will be exported."), PropertyManagerPageButton)
 
         height = 3
         width = 2
         spacing = 3
-        btn_openExportPath = DirectCast(m_Group1.AddControl2(btn_openExportPathID, swPropertyManagerPageControlType_e.swControlType_Button, "Open Path", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "Open the export directory in a windows explorer window."), PropertyManagerPageButton)
+        btn_openExportPath = DirectCast(m_Group1.AddControl2(btn_openExportPathID, swPropertyManagerPageControlType_e.swControlType_Button, "Open Path", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Open the export directory in a windows explorer window."), PropertyManagerPageButton)
 
         height = 1
         width = 1
         spacing = 1
-        label_dummy2 = DirectCast(m_Group1.AddControl2(label_dummy2ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel)
+        label_dummy2 = DirectCast(m_Group1.AddControl2(label_dummy2ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel)
 
         'add label
         height = 3
@@ -1013,12 +1015,12 @@ Partial Public Class SettingsPMPage
         height = 1
         width = 1
         spacing = 1
-        label_dummy3 = (DirectCast(m_Group1.AddControl2(label_dummy3ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel))
+        label_dummy3 = (DirectCast(m_Group1.AddControl2(label_dummy3ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel))
 
         height = 4
         width = 2
         spacing = 7
-        opt_exportOnlyActive = DirectCast(m_Group3.AddControl2(opt_exportOnlyActiveID, swPropertyManagerPageControlType_e.swControlType_Option, "Export only active document", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "Export only active document."), PropertyManagerPageOption)
+        opt_exportOnlyActive = DirectCast(m_Group3.AddControl2(opt_exportOnlyActiveID, swPropertyManagerPageControlType_e.swControlType_Option, "Export only active document", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Export only active document."), PropertyManagerPageOption)
         If opt_exportOnlyActive IsNot Nothing Then
             opt_exportOnlyActive.Checked = True
             ' Starts a second option set, separate from the save-to options.
@@ -1028,7 +1030,7 @@ Partial Public Class SettingsPMPage
         height = 4
         width = 2
         spacing = 7
-        opt_exportConfigsToSheets = DirectCast(m_Group3.AddControl2(opt_exportConfigsToSheetsID, swPropertyManagerPageControlType_e.swControlType_Option, "Export configurations as sheets in one drawing", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "Export all configurations of one 3D model as sheets in one drawing."), PropertyManagerPageOption)
+        opt_exportConfigsToSheets = DirectCast(m_Group3.AddControl2(opt_exportConfigsToSheetsID, swPropertyManagerPageControlType_e.swControlType_Option, "Export configurations as sheets in one drawing", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Export all configurations of one 3D model as sheets in one drawing."), PropertyManagerPageOption)
         If opt_exportConfigsToSheets IsNot Nothing Then
             opt_exportConfigsToSheets.Checked = True
         End If
@@ -1037,7 +1039,7 @@ Partial Public Class SettingsPMPage
         height = 4
         width = 2
         spacing = 3
-        opt_exportConfigsToDrawings = DirectCast(m_Group3.AddControl2(opt_exportConfigsToDrawingsID, swPropertyManagerPageControlType_e.swControlType_Option, "Export configurations as separate drawings", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "Export every configuration of a 3D model in a separate drawing."), PropertyManagerPageOption)
+        opt_exportConfigsToDrawings = DirectCast(m_Group3.AddControl2(opt_exportConfigsToDrawingsID, swPropertyManagerPageControlType_e.swControlType_Option, "Export configurations as separate drawings", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Export every configuration of a 3D model in a separate drawing."), PropertyManagerPageOption)
         If opt_exportConfigsToDrawings IsNot Nothing Then
             opt_exportConfigsToDrawings.Checked = False
         End If
@@ -1045,22 +1047,22 @@ Partial Public Class SettingsPMPage
         height = 2
         width = 1
         spacing = 3
-        cb_overwrite = DirectCast(m_Group3.AddControl(cb_overwriteID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Overwrite existing export files", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Overwrite existing export files without warning the user."), PropertyManagerPageCheckbox)
+        cb_overwrite = DirectCast(m_Group3.AddControl(cb_overwriteID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Overwrite existing export files", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Overwrite existing export files without warning the user."), PropertyManagerPageCheckbox)
 
         height = 2
         width = 1
         spacing = 3
-        cb_exportOnlyAsm = DirectCast(m_Group3.AddControl(cb_exportOnlyAsmID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Export only assemblies", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "This option will help you to export only assemblies, opens and closes files too, which saves memory. Suppressed and excluded parts won't be exported."), PropertyManagerPageCheckbox)
+        cb_exportOnlyAsm = DirectCast(m_Group3.AddControl(cb_exportOnlyAsmID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Export only assemblies", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "This option will help you to export only assemblies, opens and closes files too, which saves memory. Suppressed and excluded parts won't be exported."), PropertyManagerPageCheckbox)
 
         height = 1
         width = 1
         spacing = 3
-        label_fileExt = DirectCast(m_Group3.AddControl2(label_fileExtID, swPropertyManagerPageControlType_e.swControlType_Label, "export filetype", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Export Filetype"), PropertyManagerPageLabel)
+        label_fileExt = DirectCast(m_Group3.AddControl2(label_fileExtID, swPropertyManagerPageControlType_e.swControlType_Label, "export filetype", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Export Filetype"), PropertyManagerPageLabel)
 
         height = 7
         width = 1
         spacing = 7
-        cmb_fileType = DirectCast(m_Group3.AddControl2(cmb_fileTypeID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Export Filetype"), PropertyManagerPageCombobox)
+        cmb_fileType = DirectCast(m_Group3.AddControl2(cmb_fileTypeID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Export Filetype"), PropertyManagerPageCombobox)
         Dim pass As Integer
         If cmb_fileType IsNot Nothing Then
             ' This item order defines the indexes that Show and setValueFileExt rely on.
@@ -1076,19 +1078,19 @@ Partial Public Class SettingsPMPage
         height = 1
         width = 1
         spacing = 3
-        lb_insertDimensionsPRT = DirectCast(m_Group4.AddControl2(lb_insertDimensionsPRTID, swPropertyManagerPageControlType_e.swControlType_Label, "model annotations", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Dimensions and annotations settings."), PropertyManagerPageLabel)
+        lb_insertDimensionsPRT = DirectCast(m_Group4.AddControl2(lb_insertDimensionsPRTID, swPropertyManagerPageControlType_e.swControlType_Label, "model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Dimensions and annotations settings."), PropertyManagerPageLabel)
 
         height = 2
         width = 1
         spacing = 3
-        cb_addAnnotations = DirectCast(m_Group4.AddControl2(cb_addAnnotationsID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Add model annotations", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Auto add model annotations/dimensions for parts."), PropertyManagerPageCheckbox)
+        cb_addAnnotations = DirectCast(m_Group4.AddControl2(cb_addAnnotationsID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Add model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Auto add model annotations/dimensions for parts."), PropertyManagerPageCheckbox)
 
         pass = 80
         'add part insert model annotation bitmap buttons
         height = 12
         width = 1
         spacing = 3
-        bitmapButton_part_markedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_part_markedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Display item(s) as used for drawing."), PropertyManagerPageBitmapButton)
+        bitmapButton_part_markedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_part_markedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Display item(s) as used for drawing."), PropertyManagerPageBitmapButton)
         ' CreateFileFromResourceBitmap writes the embedded bitmap to a file and returns its path.
         ' The name must match the full resource name inside m_Assembly. The ?. skips the call when
         ' AddControl2 returned Nothing.
@@ -1102,7 +1104,7 @@ Partial Public Class SettingsPMPage
         height = 12
         width = 1
         spacing = 3
-        bitmapButton_part_notMarkedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_part_notMarkedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Display item(s) as not used for drawing."), PropertyManagerPageBitmapButton)
+        bitmapButton_part_notMarkedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_part_notMarkedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Display item(s) as not used for drawing."), PropertyManagerPageBitmapButton)
         bitmapButton_part_notMarkedForDrawing?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_notMarkedForDrawing.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_notMarkedForDrawing, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_notMarkedForDrawing, PropertyManagerPageControl).Left = 40
@@ -1110,7 +1112,7 @@ Partial Public Class SettingsPMPage
         height = 12
         width = 1
         spacing = 3
-        bitmapButton_part_revolutionCounts = DirectCast(m_Group4.AddControl2(bitmapButton_part_revolutionCountsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Add instance and revolution counts."), PropertyManagerPageBitmapButton)
+        bitmapButton_part_revolutionCounts = DirectCast(m_Group4.AddControl2(bitmapButton_part_revolutionCountsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Add instance and revolution counts."), PropertyManagerPageBitmapButton)
         bitmapButton_part_revolutionCounts?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_revolutionCounts.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_revolutionCounts, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_revolutionCounts, PropertyManagerPageControl).Left = 60
@@ -1118,7 +1120,7 @@ Partial Public Class SettingsPMPage
         height = 12
         width = 1
         spacing = 3
-        bitmapButton_part_toleranced = DirectCast(m_Group4.AddControl2(bitmapButton_part_tolerancedID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Include toleranced dimensions."), PropertyManagerPageBitmapButton)
+        bitmapButton_part_toleranced = DirectCast(m_Group4.AddControl2(bitmapButton_part_tolerancedID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include toleranced dimensions."), PropertyManagerPageBitmapButton)
         bitmapButton_part_toleranced?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_toleranced.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_toleranced, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_toleranced, PropertyManagerPageControl).Left = 80
@@ -1129,7 +1131,7 @@ Partial Public Class SettingsPMPage
         height = 12
         width = 1
         spacing = 3
-        bitmapButton_part_holeWizardProfiles = DirectCast(m_Group4.AddControl2(bitmapButton_part_holeWizardProfilesID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Include Hole Wizard hole profiles."), PropertyManagerPageBitmapButton)
+        bitmapButton_part_holeWizardProfiles = DirectCast(m_Group4.AddControl2(bitmapButton_part_holeWizardProfilesID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include Hole Wizard hole profiles."), PropertyManagerPageBitmapButton)
         bitmapButton_part_holeWizardProfiles?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeWizardProfiles.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_holeWizardProfiles, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_holeWizardProfiles, PropertyManagerPageControl).Left = 20
@@ -1137,7 +1139,7 @@ Partial Public Class SettingsPMPage
         height = 12
         width = 1
         spacing = 3
-        bitmapButton_part_holeWizardLocations = DirectCast(m_Group4.AddControl2(bitmapButton_part_holeWizardLocationsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Include Hole Wizard location dimensions."), PropertyManagerPageBitmapButton)
+        bitmapButton_part_holeWizardLocations = DirectCast(m_Group4.AddControl2(bitmapButton_part_holeWizardLocationsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include Hole Wizard location dimensions."), PropertyManagerPageBitmapButton)
         bitmapButton_part_holeWizardLocations?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeWizardLocations.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_holeWizardLocations, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_holeWizardLocations, PropertyManagerPageControl).Left = 40
@@ -1145,7 +1147,7 @@ Partial Public Class SettingsPMPage
         height = 12
         width = 1
         spacing = 3
-        bitmapButton_part_holeCallout = DirectCast(m_Group4.AddControl2(bitmapButton_part_holeCalloutID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Include hole callouts from Hole Wizard holes."), PropertyManagerPageBitmapButton)
+        bitmapButton_part_holeCallout = DirectCast(m_Group4.AddControl2(bitmapButton_part_holeCalloutID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include hole callouts from Hole Wizard holes."), PropertyManagerPageBitmapButton)
         bitmapButton_part_holeCallout?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeCallout.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_holeCallout, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_holeCallout, PropertyManagerPageControl).Left = 60
@@ -1155,33 +1157,33 @@ Partial Public Class SettingsPMPage
         height = 2
         width = 2
         spacing = 3
-        cb_part_eliminateDuplicates = DirectCast(m_Group4.AddControl2(cb_part_eliminateDuplicatesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Eliminate duplicates", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "Eliminate duplicate dimensions."), PropertyManagerPageCheckbox)
+        cb_part_eliminateDuplicates = DirectCast(m_Group4.AddControl2(cb_part_eliminateDuplicatesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Eliminate duplicates", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Eliminate duplicate dimensions."), PropertyManagerPageCheckbox)
 
         height = 2
         width = 2
         spacing = 3
-        cb_part_includeFromHiddenFeatures = DirectCast(m_Group4.AddControl2(cb_part_includeFromHiddenFeaturesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Include dimentions for hidden features", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "Insert dimensions for hidden features. This selection applies to both drawing insertion and for documenting a model item by item."), PropertyManagerPageCheckbox)
+        cb_part_includeFromHiddenFeatures = DirectCast(m_Group4.AddControl2(cb_part_includeFromHiddenFeaturesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Include dimentions for hidden features", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Insert dimensions for hidden features. This selection applies to both drawing insertion and for documenting a model item by item."), PropertyManagerPageCheckbox)
 
         height = 2
         width = 2
         spacing = 3
-        cb_part_usePlacementInSketch = DirectCast(m_Group4.AddControl2(cb_part_usePlacementInSketchID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "UseComponent placement in sketch", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "Insert dimensions relative to the component origin for dimensions in sketches of components. When this option is not checked, the dimensions are relative to the main origin."), PropertyManagerPageCheckbox)
+        cb_part_usePlacementInSketch = DirectCast(m_Group4.AddControl2(cb_part_usePlacementInSketchID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "UseComponent placement in sketch", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Insert dimensions relative to the component origin for dimensions in sketches of components. When this option is not checked, the dimensions are relative to the main origin."), PropertyManagerPageCheckbox)
 
         height = 2
         width = 2
         spacing = 3
-        cb_PRTdimensionAutoArrange = DirectCast(m_Group4.AddControl2(cb_PRTdimensionAutoArrangeID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Dimension auto arrange", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "Dimensions are automatically arranged in a horizontal and vertical set when inserted."), PropertyManagerPageCheckbox)
+        cb_PRTdimensionAutoArrange = DirectCast(m_Group4.AddControl2(cb_PRTdimensionAutoArrangeID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Dimension auto arrange", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Dimensions are automatically arranged in a horizontal and vertical set when inserted."), PropertyManagerPageCheckbox)
 
         'assembly annotations
         height = 1
         width = 1
         spacing = 3
-        lb_insertDimensionsASM = DirectCast(m_Group4.AddControl2(lb_insertDimensionsASMID, swPropertyManagerPageControlType_e.swControlType_Label, "model annotations", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Dimensions and annotations for assemblies."), PropertyManagerPageLabel)
+        lb_insertDimensionsASM = DirectCast(m_Group4.AddControl2(lb_insertDimensionsASMID, swPropertyManagerPageControlType_e.swControlType_Label, "model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Dimensions and annotations for assemblies."), PropertyManagerPageLabel)
 
         height = 2
         width = 1
         spacing = 3
-        cb_ASMaddAnnotations = DirectCast(m_Group4.AddControl2(cb_ASMaddAnnotationsID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Add model annotations", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Auto add model annotations/dimensions for assemblies."), PropertyManagerPageCheckbox)
+        cb_ASMaddAnnotations = DirectCast(m_Group4.AddControl2(cb_ASMaddAnnotationsID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Add model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Auto add model annotations/dimensions for assemblies."), PropertyManagerPageCheckbox)
 
         ' The assembly buttons use rows 300 and 320 with the same columns as the part set.
         pass = 300
@@ -1189,7 +1191,7 @@ Partial Public Class SettingsPMPage
         height = 12
         width = 1
         spacing = 3
-        bitmapButton_assembly_markedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_markedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Display item(s) as used for drawing."), PropertyManagerPageBitmapButton)
+        bitmapButton_assembly_markedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_markedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Display item(s) as used for drawing."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_markedForDrawing?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_markedForDrawing.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_markedForDrawing, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_markedForDrawing, PropertyManagerPageControl).Left = 20
@@ -1197,7 +1199,7 @@ Partial Public Class SettingsPMPage
         height = 12
         width = 1
         spacing = 3
-        bitmapButton_assembly_notMarkedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_notMarkedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Display item(s) as not used for drawing."), PropertyManagerPageBitmapButton)
+        bitmapButton_assembly_notMarkedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_notMarkedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Display item(s) as not used for drawing."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_notMarkedForDrawing?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_notMarkedForDrawing.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_notMarkedForDrawing, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_notMarkedForDrawing, PropertyManagerPageControl).Left = 40
@@ -1205,7 +1207,7 @@ Partial Public Class SettingsPMPage
         height = 12
         width = 1
         spacing = 3
-        bitmapButton_assembly_revolutionCounts = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_revolutionCountsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Add instance and revolution counts."), PropertyManagerPageBitmapButton)
+        bitmapButton_assembly_revolutionCounts = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_revolutionCountsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Add instance and revolution counts."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_revolutionCounts?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_revolutionCounts.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_revolutionCounts, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_revolutionCounts, PropertyManagerPageControl).Left = 60
@@ -1213,7 +1215,7 @@ Partial Public Class SettingsPMPage
         height = 12
         width = 1
         spacing = 3
-        bitmapButton_assembly_toleranced = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_tolerancedID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Include toleranced dimensions."), PropertyManagerPageBitmapButton)
+        bitmapButton_assembly_toleranced = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_tolerancedID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include toleranced dimensions."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_toleranced?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_toleranced.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_toleranced, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_toleranced, PropertyManagerPageControl).Left = 80
@@ -1223,7 +1225,7 @@ Partial Public Class SettingsPMPage
         height = 12
         width = 1
         spacing = 3
-        bitmapButton_assembly_holeWizardProfiles = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_holeWizardProfilesID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Include Hole Wizard hole profiles."), PropertyManagerPageBitmapButton)
+        bitmapButton_assembly_holeWizardProfiles = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_holeWizardProfilesID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include Hole Wizard hole profiles."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_holeWizardProfiles?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeWizardProfiles.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_holeWizardProfiles, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_holeWizardProfiles, PropertyManagerPageControl).Left = 20
@@ -1231,7 +1233,7 @@ Partial Public Class SettingsPMPage
         height = 12
         width = 1
         spacing = 3
-        bitmapButton_assembly_holeWizardLocations = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_holeWizardLocationsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Include Hole Wizard location dimensions."), PropertyManagerPageBitmapButton)
+        bitmapButton_assembly_holeWizardLocations = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_holeWizardLocationsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include Hole Wizard location dimensions."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_holeWizardLocations?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeWizardLocations.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_holeWizardLocations, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_holeWizardLocations, PropertyManagerPageControl).Left = 40
@@ -1239,7 +1241,7 @@ Partial Public Class SettingsPMPage
         height = 12
         width = 1
         spacing = 3
-        bitmapButton_assembly_holeCallout = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_holeCalloutID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Include hole callouts from Hole Wizard holes."), PropertyManagerPageBitmapButton)
+        bitmapButton_assembly_holeCallout = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_holeCalloutID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include hole callouts from Hole Wizard holes."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_holeCallout?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeCallout.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_holeCallout, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_holeCallout, PropertyManagerPageControl).Left = 60
@@ -1247,22 +1249,22 @@ Partial Public Class SettingsPMPage
         height = 2
         width = 2
         spacing = 3
-        cb_assembly_eliminateDuplicates = DirectCast(m_Group4.AddControl2(cb_assembly_eliminateDuplicatesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Eliminate duplicates", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "Eliminate duplicate dimensions."), PropertyManagerPageCheckbox)
+        cb_assembly_eliminateDuplicates = DirectCast(m_Group4.AddControl2(cb_assembly_eliminateDuplicatesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Eliminate duplicates", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Eliminate duplicate dimensions."), PropertyManagerPageCheckbox)
 
         height = 2
         width = 2
         spacing = 3
-        cb_assembly_includeFromHiddenFeatures = DirectCast(m_Group4.AddControl2(cb_assembly_includeFromHiddenFeaturesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Include dimentions for hidden features", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "Insert dimensions for hidden features. This selection applies to both drawing insertion and for documenting a model item by item."), PropertyManagerPageCheckbox)
+        cb_assembly_includeFromHiddenFeatures = DirectCast(m_Group4.AddControl2(cb_assembly_includeFromHiddenFeaturesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Include dimentions for hidden features", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Insert dimensions for hidden features. This selection applies to both drawing insertion and for documenting a model item by item."), PropertyManagerPageCheckbox)
 
         height = 2
         width = 2
         spacing = 3
-        cb_assembly_usePlacementInSketch = DirectCast(m_Group4.AddControl2(cb_assembly_usePlacementInSketchID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "UseComponent placement in sketch", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "Insert dimensions relative to the component origin for dimensions in sketches of components. When this option is not checked, the dimensions are relative to the main origin."), PropertyManagerPageCheckbox)
+        cb_assembly_usePlacementInSketch = DirectCast(m_Group4.AddControl2(cb_assembly_usePlacementInSketchID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "UseComponent placement in sketch", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Insert dimensions relative to the component origin for dimensions in sketches of components. When this option is not checked, the dimensions are relative to the main origin."), PropertyManagerPageCheckbox)
 
         height = 2
         width = 2
         spacing = 3
-        cb_ASMdimensionAutoArrange = DirectCast(m_Group4.AddControl2(cb_ASMdimensionAutoArrangeID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Dimension auto arrange", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "Dimensions are automatically arranged in a horizontal and vertical set when inserted."), PropertyManagerPageCheckbox)
+        cb_ASMdimensionAutoArrange = DirectCast(m_Group4.AddControl2(cb_ASMdimensionAutoArrangeID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Dimension auto arrange", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Dimensions are automatically arranged in a horizontal and vertical set when inserted."), PropertyManagerPageCheckbox)
 
 #End Region
 
@@ -1270,7 +1272,7 @@ Partial Public Class SettingsPMPage
         height = 3
         width = 2
         spacing = 3
-        btn_bomTableSettings = DirectCast(m_Group5.AddControl(btn_bomTableSettingsID, swPropertyManagerPageControlType_e.swControlType_Button, "bill of material table settings", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "Change bill of material table settings."), PropertyManagerPageButton)
+        btn_bomTableSettings = DirectCast(m_Group5.AddControl(btn_bomTableSettingsID, swPropertyManagerPageControlType_e.swControlType_Button, "bill of material table settings", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Change bill of material table settings."), PropertyManagerPageButton)
         If btn_bomTableSettings IsNot Nothing Then
             CType(btn_bomTableSettings, PropertyManagerPageControl).Width = 300
         End If
@@ -1279,12 +1281,12 @@ Partial Public Class SettingsPMPage
         height = 1
         width = 1
         spacing = 3
-        label_paperSize = DirectCast(m_Group5.AddControl2(label_paperSizeID, swPropertyManagerPageControlType_e.swControlType_Label, "paper size", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Paper size"), PropertyManagerPageLabel)
+        label_paperSize = DirectCast(m_Group5.AddControl2(label_paperSizeID, swPropertyManagerPageControlType_e.swControlType_Label, "paper size", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Paper size"), PropertyManagerPageLabel)
 
         height = 7
         width = 1
         spacing = 7
-        cmb_paperSize = DirectCast(m_Group5.AddControl2(cmb_paperSizeID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Paper size settings."), PropertyManagerPageCombobox)
+        cmb_paperSize = DirectCast(m_Group5.AddControl2(cmb_paperSizeID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Paper size settings."), PropertyManagerPageCombobox)
         If cmb_paperSize IsNot Nothing Then
             ' This order defines the indexes Show maps paper sizes to.
             Dim paperSizeContent As String() = New String() {"Custom", "A4", "A3", "A2", "A1", "A0"}
@@ -1296,17 +1298,17 @@ Partial Public Class SettingsPMPage
         height = 1
         width = 1
         spacing = 1
-        label_dummy5 = (DirectCast(m_Group5.AddControl2(label_dummy5ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel))
+        label_dummy5 = (DirectCast(m_Group5.AddControl2(label_dummy5ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel))
 
         height = 1
         width = 1
         spacing = 3
-        label_drw_default_template = DirectCast(m_Group5.AddControl2(label_drw_default_templateID, swPropertyManagerPageControlType_e.swControlType_Label, "drawing default template", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Drawing default template"), PropertyManagerPageLabel)
+        label_drw_default_template = DirectCast(m_Group5.AddControl2(label_drw_default_templateID, swPropertyManagerPageControlType_e.swControlType_Label, "drawing default template", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Drawing default template"), PropertyManagerPageLabel)
 
         height = 7
         width = 1
         spacing = 7
-        cmb_drw_default_template = DirectCast(m_Group5.AddControl2(cmb_drw_default_templateID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "Drawing default template"), PropertyManagerPageCombobox)
+        cmb_drw_default_template = DirectCast(m_Group5.AddControl2(cmb_drw_default_templateID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Drawing default template"), PropertyManagerPageCombobox)
         If cmb_drw_default_template IsNot Nothing Then
             cmb_drw_default_template.Height = 20
             cmb_drw_default_template.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
@@ -1315,19 +1317,19 @@ Partial Public Class SettingsPMPage
         height = 3
         width = 2
         spacing = 3
-        btn_drw_select_default_template = DirectCast(m_Group5.AddControl2(btn_drw_select_default_templateID, swPropertyManagerPageControlType_e.swControlType_Button, "select default drawing template", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "default drawing template"), PropertyManagerPageButton)
+        btn_drw_select_default_template = DirectCast(m_Group5.AddControl2(btn_drw_select_default_templateID, swPropertyManagerPageControlType_e.swControlType_Button, "select default drawing template", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "default drawing template"), PropertyManagerPageButton)
 #End Region
 #Region "Layer and sheetformat settings"
         'template folder
         height = 1
         width = 1
         spacing = 3
-        label_sheetFormatFolder = DirectCast(m_Group2.AddControl2(label_sheetFormatFolderID, swPropertyManagerPageControlType_e.swControlType_Label, "drawing template folder", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "drawing template folder"), PropertyManagerPageLabel)
+        label_sheetFormatFolder = DirectCast(m_Group2.AddControl2(label_sheetFormatFolderID, swPropertyManagerPageControlType_e.swControlType_Label, "drawing template folder", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "drawing template folder"), PropertyManagerPageLabel)
 
         height = 7
         width = 1
         spacing = 7
-        cmb_sheetFormatFolder = DirectCast(m_Group2.AddControl2(cmb_sheetFormatFolderID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, "drawing template folder"), PropertyManagerPageCombobox)
+        cmb_sheetFormatFolder = DirectCast(m_Group2.AddControl2(cmb_sheetFormatFolderID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "drawing template folder"), PropertyManagerPageCombobox)
         If cmb_sheetFormatFolder IsNot Nothing Then
             cmb_sheetFormatFolder.Height = 50
             cmb_sheetFormatFolder.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
@@ -1336,7 +1338,7 @@ Partial Public Class SettingsPMPage
         height = 3
         width = 2
         spacing = 3
-        btn_select_sheetformat_folder = DirectCast(m_Group2.AddControl2(btn_select_sheetformat_folderID, swPropertyManagerPageControlType_e.swControlType_Button, "change default folder", swPropertyManagerPageAlign_e.swControlAlign_Indent, spacing, "change default standard drawing template folder"), PropertyManagerPageButton)
+        btn_select_sheetformat_folder = DirectCast(m_Group2.AddControl2(btn_select_sheetformat_folderID, swPropertyManagerPageControlType_e.swControlType_Button, "change default folder", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "change default standard drawing template folder"), PropertyManagerPageButton)
 
 #End Region
 #Region "Paper Sizes"
@@ -1344,12 +1346,12 @@ Partial Public Class SettingsPMPage
         height = 1
         width = 1
         spacing = 3
-        label_a4v = (DirectCast(m_Group2.AddControl2(label_a4vID, swPropertyManagerPageControlType_e.swControlType_Label, "portrait A4", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel))
+        label_a4v = (DirectCast(m_Group2.AddControl2(label_a4vID, swPropertyManagerPageControlType_e.swControlType_Label, "portrait A4", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel))
 
         height = 7
         width = 1
         spacing = 7
-        cmb_a4v = DirectCast(m_Group2.AddControl2(cmb_a4vID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
+        cmb_a4v = DirectCast(m_Group2.AddControl2(cmb_a4vID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
         If cmb_a4v IsNot Nothing Then
             cmb_a4v.Height = 50
             cmb_a4v.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
@@ -1358,12 +1360,12 @@ Partial Public Class SettingsPMPage
         height = 1
         width = 1
         spacing = 3
-        label_a4h = (DirectCast(m_Group2.AddControl2(label_a4hID, swPropertyManagerPageControlType_e.swControlType_Label, "landscape A4", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel))
+        label_a4h = (DirectCast(m_Group2.AddControl2(label_a4hID, swPropertyManagerPageControlType_e.swControlType_Label, "landscape A4", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel))
 
         height = 7
         width = 1
         spacing = 7
-        cmb_a4h = DirectCast(m_Group2.AddControl2(cmb_a4hID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
+        cmb_a4h = DirectCast(m_Group2.AddControl2(cmb_a4hID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
         If cmb_a4v IsNot Nothing Then
             cmb_a4h.Height = 50
             cmb_a4h.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
@@ -1372,12 +1374,12 @@ Partial Public Class SettingsPMPage
         height = 1
         width = 1
         spacing = 3
-        label_a3 = DirectCast(m_Group2.AddControl2(label_a3ID, swPropertyManagerPageControlType_e.swControlType_Label, "A3", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel)
+        label_a3 = DirectCast(m_Group2.AddControl2(label_a3ID, swPropertyManagerPageControlType_e.swControlType_Label, "A3", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel)
 
         height = 7
         width = 1
         spacing = 7
-        cmb_a3 = DirectCast(m_Group2.AddControl2(cmb_a3ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
+        cmb_a3 = DirectCast(m_Group2.AddControl2(cmb_a3ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
         If cmb_a3 IsNot Nothing Then
             cmb_a3.Height = 50
             cmb_a3.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
@@ -1387,12 +1389,12 @@ Partial Public Class SettingsPMPage
         height = 1
         width = 1
         spacing = 3
-        label_a2 = DirectCast(m_Group2.AddControl2(label_a2ID, swPropertyManagerPageControlType_e.swControlType_Label, "A2", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel)
+        label_a2 = DirectCast(m_Group2.AddControl2(label_a2ID, swPropertyManagerPageControlType_e.swControlType_Label, "A2", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel)
 
         height = 7
         width = 1
         spacing = 7
-        cmb_a2 = DirectCast(m_Group2.AddControl2(cmb_a2ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
+        cmb_a2 = DirectCast(m_Group2.AddControl2(cmb_a2ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
         If cmb_a2 IsNot Nothing Then
             cmb_a2.Height = 50
             cmb_a2.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
@@ -1401,12 +1403,12 @@ Partial Public Class SettingsPMPage
         height = 1
         width = 1
         spacing = 3
-        label_a1 = DirectCast(m_Group2.AddControl2(label_a1ID, swPropertyManagerPageControlType_e.swControlType_Label, "A1", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel)
+        label_a1 = DirectCast(m_Group2.AddControl2(label_a1ID, swPropertyManagerPageControlType_e.swControlType_Label, "A1", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel)
 
         height = 7
         width = 1
         spacing = 7
-        cmb_a1 = DirectCast(m_Group2.AddControl2(cmb_a1ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
+        cmb_a1 = DirectCast(m_Group2.AddControl2(cmb_a1ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
         If cmb_a1 IsNot Nothing Then
             cmb_a1.Height = 50
             cmb_a1.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
@@ -1415,12 +1417,12 @@ Partial Public Class SettingsPMPage
         height = 1
         width = 1
         spacing = 3
-        label_a0 = DirectCast(m_Group2.AddControl2(label_a0ID, swPropertyManagerPageControlType_e.swControlType_Label, "A0", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel)
+        label_a0 = DirectCast(m_Group2.AddControl2(label_a0ID, swPropertyManagerPageControlType_e.swControlType_Label, "A0", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel)
 
         height = 7
         width = 1
         spacing = 7
-        cmb_a0 = DirectCast(m_Group2.AddControl2(cmb_a0ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
+        cmb_a0 = DirectCast(m_Group2.AddControl2(cmb_a0ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
         If cmb_a0 IsNot Nothing Then
             cmb_a0.Height = 50
             cmb_a0.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly

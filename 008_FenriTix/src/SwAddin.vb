@@ -458,7 +458,7 @@ Public Class SwAddin
 
     End Sub
 
-    Private ppage_main As MainPMPage
+    Friend ppage_main As MainPMPage
 
     Public Function AddPMP() As Boolean
         ppage_main = New MainPMPage()
@@ -470,7 +470,7 @@ Public Class SwAddin
         ppage_main = Nothing
     End Function
 
-    Private ppage_settings As SettingsPMPage
+    Friend ppage_settings As SettingsPMPage
 
     Public Function AddPMPSettings() As Boolean
         ppage_settings = New SettingsPMPage()

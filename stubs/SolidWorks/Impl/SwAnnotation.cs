@@ -37,6 +37,9 @@ namespace SolidWorks.Interop.Impl
         /// <summary>The notes and then the surface-finish symbols of the view.</summary>
         internal static List<object> AnnotationsOf(ViewData view) => view.Notes.Cast<object>().Concat(view.SFSymbols).ToList();
 
+        /// <summary>The stand-in draws nothing: no display data.</summary>
+        public DisplayData GetDisplayData() => null;
+
         public string GetName() => Owner is NoteData note ? note.Name : (Owner as SurfaceFinishSymbolData)?.Name ?? "";
 
         public object GetNext3()
@@ -59,6 +62,8 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>The note's text; for a surface-finish symbol its texts one after another.</summary>
         public string GetText() => Owner is NoteData note ? note.Text : Owner is SurfaceFinishSymbolData symbol ? string.Join(" ", symbol.Texts.Where(t => t != "")) : "";
+
+        public dynamic GetSpecificAnnotation() => OwnerObject;
 
         public object GetTextFormat(int Index)
         {
@@ -138,5 +143,7 @@ namespace SolidWorks.Interop.Impl
             document.Dirty = true;
             return true;
         }
+
+        public bool Visible { get; set; } = true;
     }
 }

@@ -6,6 +6,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Runtime.InteropServices;
+using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
 
@@ -63,6 +64,13 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Major release counted from 1992 (31 = 2023), as RevisionNumber reports it.</summary>
         public string Revision { get; set; } = "31.1.0";
 
+        /// <summary>Makes the open document of that title or path the active one (null when it is not open).</summary>
+        public object ActivateDoc(string Name)
+        {
+            int errors = 0;
+            return ActivateDoc3(Name, false, 0, ref errors);
+        }
+
         public object ActivateDoc2(string Name, bool Silent, ref int Errors) => ActivateDoc3(Name, false, 0, ref Errors);
 
         /// <summary>Makes the open document of that path or file name the active one; null when it is not open.</summary>
@@ -82,6 +90,8 @@ namespace SolidWorks.Interop.Impl
             MenuItems.Add(DocumentType + "|" + Cookie + "|" + MenuItem + "|" + MenuCallback);
             return true;
         }
+
+        public bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName) => AddMenuItem3(DocumentType, Cookie, MenuItem, Position, MenuCallback, MenuEnableMethod, HintString, BitmapFileName);
 
         public bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName)
         {
@@ -176,6 +186,9 @@ namespace SolidWorks.Interop.Impl
 
         public object GetMathUtility() => new SwMathUtility();
 
+        /// <summary>The stand-in renders no previews: no picture.</summary>
+        public object GetPreviewBitmap(string FilePathName, string ConfigName) => null;
+
         public double GetUserPreferenceDoubleValue(int UserPreferenceValue) => UserPreferenceDoubles.TryGetValue(UserPreferenceValue, out double value) ? value : 0;
 
         public int GetUserPreferenceIntegerValue(int UserPreference) => UserPreferenceIntegers.TryGetValue(UserPreference, out int value) ? value : 0;
@@ -193,6 +206,36 @@ namespace SolidWorks.Interop.Impl
         {
             int index = Documents.IndexOf(document);
             return index >= 0 && index + 1 < Documents.Count ? Documents[index + 1] : null;
+        }
+
+        /// <summary>A new, unsaved document from a template (a document file of the stand-in's
+        /// form; a drawing with one empty sheet of the given size when the template is no such
+        /// file), named as SolidWorks names new documents (Draw1, Part1, Assem1).</summary>
+        public object NewDocument(string TemplateName, int PaperSize, double Width, double Height)
+        {
+            DocumentData data;
+            try
+            {
+                data = SwDocument.Load(this, TemplateName).Data;
+            }
+            catch (Exception)
+            {
+                data = new DocumentData { Type = 3 };
+            }
+            if (data.Type == 3 && data.Sheets.Count == 0)
+                data.Sheets.Add(new SheetData { Name = "Sheet1" });
+            if (data.Type == 3 && string.IsNullOrEmpty(data.ActiveSheet))
+                data.ActiveSheet = data.Sheets[0].Name;
+            string stem = data.Type == 1 ? "Part" : data.Type == 2 ? "Assem" : "Draw";
+            int number = 1;
+            while (Documents.Any(d => d.GetTitle() == stem + number))
+                number++;
+            var document = new SwDocument(this, stem + number, data);
+            Documents.Add(document);
+            activeDocument = document;
+            FileNewNotify2?.Invoke(document, data.Type, TemplateName);
+            ActiveDocChangeNotify?.Invoke();
+            return document;
         }
 
         public object OpenDoc6(string FileName, int Type, int Options, string Configuration, ref int Errors, ref int Warnings)

@@ -1,4 +1,5 @@
 // Stand-in for a SolidWorks Configuration of a document.
+using System.IO;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 
@@ -17,6 +18,9 @@ namespace SolidWorks.Interop.Impl
         public CustomPropertyManager CustomPropertyManager => new SwCustomPropertyManager(document, Data.Properties);
 
         public ConfigurationData Data { get; }
+
+        /// <summary>The root component: the document itself, whose children are its components.</summary>
+        public dynamic GetRootComponent3(bool Resolve) => new SwComponent(document, new ComponentData { Path = document.PathName, Name = Path.GetFileNameWithoutExtension(document.PathName), Configuration = Data.Name }, null);
 
         public string Name
         {

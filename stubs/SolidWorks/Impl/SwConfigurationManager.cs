@@ -11,5 +11,7 @@ namespace SolidWorks.Interop.Impl
         {
             this.document = document;
         }
+
+        public Configuration ActiveConfiguration => (Configuration)document.GetActiveConfiguration();
     }
 }

@@ -80,6 +80,9 @@ namespace SolidWorks.Interop.Impl
 
         public bool Visible { get; set; } = true;
 
+        /// <summary>Activates a view of the current sheet by its name.</summary>
+        public bool ActivateView(string ViewName) => CurrentSheet != null && CurrentSheet.Views.Any(v => v.Name == ViewName);
+
         public bool ActivateSheet(string Name)
         {
             SheetData sheet = Data.Sheets.FirstOrDefault(s => s.Name == Name);
@@ -87,6 +90,70 @@ namespace SolidWorks.Interop.Impl
                 return false;
             Data.ActiveSheet = Name;
             return true;
+        }
+
+        /// <summary>A balloon (a note holding its item number) per kind of component of the
+        /// assembly shown in each view of the current sheet, numbered in the assembly's order.</summary>
+        public object AutoBalloon5(AutoBalloonOptions BalloonOptions)
+        {
+            var balloons = new List<object>();
+            foreach (ViewData view in CurrentSheet?.Views ?? new List<ViewData>())
+            {
+                var assembly = new SwView(this, CurrentSheet, view).ReferencedDocument as SwDocument;
+                if (assembly == null || assembly.GetType() != 2)
+                    continue;
+                var kinds = SwView.BomComponents(assembly, false).Select(c => Path.GetFileNameWithoutExtension(c.Path) + "|" + c.Configuration).Distinct().ToList();
+                for (int item = 0; item < kinds.Count; item++)
+                {
+                    var note = new NoteData { Name = "Balloon" + (item + 1), Text = (item + 1).ToString(), X = view.Position?[0] ?? 0, Y = view.Position?[1] ?? 0 };
+                    view.Notes.Add(note);
+                    balloons.Add(new SwNote(this, view, note));
+                }
+            }
+            Dirty |= balloons.Count > 0;
+            return balloons.Count == 0 ? null : balloons.ToArray();
+        }
+
+        /// <summary>The front, top and right views of a model (first-angle projection) on the
+        /// current sheet; the top and right views are projected from the front view.</summary>
+        public bool Create1stAngleViews2(string ModelName)
+        {
+            SheetData sheet = CurrentSheet;
+            SwDocument model = Application.Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), ModelName, StringComparison.OrdinalIgnoreCase));
+            if (sheet == null || model == null)
+                return false;
+            ViewData front = AddView(sheet, model, "", 0.25, 0.65);
+            AddView(sheet, model, front.Name, 0.25, 0.25);
+            AddView(sheet, model, front.Name, 0.7, 0.65);
+            return true;
+        }
+
+        private ViewData AddView(SheetData sheet, SwDocument model, string baseView, double x, double y)
+        {
+            int number = 1;
+            while (Data.Sheets.SelectMany(s => s.Views).Any(v => v.Name == "Drawing View" + number))
+                number++;
+            double px = sheet.Width * x, py = sheet.Height * y, half = sheet.Width * 0.1;
+            var view = new ViewData { Name = "Drawing View" + number, BaseView = baseView, ReferencedDocument = model.GetPathName(), ReferencedConfiguration = model.Data.ActiveConfiguration, Position = new[] { px, py }, Outline = new[] { px - half, py - half, px + half, py + half } };
+            sheet.Views.Add(view);
+            Dirty = true;
+            return view;
+        }
+
+        public AutoBalloonOptions CreateAutoBalloonOptions() => new SwAutoBalloonOptions();
+
+        /// <summary>A view of a model (open in the session) on the current sheet; the stand-in
+        /// keeps no orientations, so every named view ("*Front", ...) is a view of its own.</summary>
+        public View CreateDrawViewFromModelView3(string ModelName, string ViewName, double LocX, double LocY, double LocZ)
+        {
+            SheetData sheet = CurrentSheet;
+            SwDocument model = Application.Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), ModelName, StringComparison.OrdinalIgnoreCase));
+            if (sheet == null || model == null)
+                return null;
+            ViewData view = AddView(sheet, model, "", 0.5, 0.5);
+            if (LocX != 0 || LocY != 0)
+                new SwView(this, sheet, view).Position = new[] { LocX, LocY };
+            return new SwView(this, sheet, view);
         }
 
         internal SheetData CurrentSheet => Data.Sheets.FirstOrDefault(s => s.Name == Data.ActiveSheet) ?? Data.Sheets.FirstOrDefault();
@@ -148,6 +215,8 @@ namespace SolidWorks.Interop.Impl
             return WriteExport(FilePath, "views: " + views, ref errors);
         }
 
+        public void ForceRebuild() => EditRebuild3();
+
         public bool ForceRebuild3(bool TopOnly) => EditRebuild3();
 
         public object GetActiveConfiguration()
@@ -164,6 +233,9 @@ namespace SolidWorks.Interop.Impl
             ConfigurationData configuration = Data.Configurations.FirstOrDefault(c => c.Name == Name);
             return configuration == null ? null : new SwConfiguration(this, configuration);
         }
+
+        /// <summary>The stand-in loads every component fully: nothing to resolve.</summary>
+        public int ResolveAllLightWeightComponents(bool WarnUser) => 0;
 
         public dynamic GetConfigurationNames() => Data.Configurations.Select(c => c.Name).ToArray();
 
@@ -250,6 +322,27 @@ namespace SolidWorks.Interop.Impl
             return new SwTableAnnotation(this, sheet, table);
         }
 
+        /// <summary>The model's annotations in the drawing's views: the stand-in's models hold
+        /// none, so nothing is inserted (null).</summary>
+        public object InsertModelAnnotations3(int Option, int Types, bool AllViews, bool DuplicateDims, bool HiddenFeatureDims, bool UsePlacementInSketch) => null;
+
+        /// <summary>Fills the views of the current sheet that show no model yet (the predefined
+        /// views of a template) with the model.</summary>
+        public bool InsertModelInPredefinedView(string ModelName)
+        {
+            SwDocument model = Application.Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), ModelName, StringComparison.OrdinalIgnoreCase));
+            var empty = CurrentSheet?.Views.Where(v => string.IsNullOrEmpty(v.ReferencedDocument)).ToList();
+            if (model == null || empty == null || empty.Count == 0)
+                return false;
+            foreach (ViewData view in empty)
+            {
+                view.ReferencedDocument = model.GetPathName();
+                view.ReferencedConfiguration = model.Data.ActiveConfiguration;
+            }
+            Dirty = true;
+            return true;
+        }
+
         /// <summary>A note on the current sheet at the point last selected, on the current layer.</summary>
         public object InsertNote(string Text)
         {
@@ -275,6 +368,19 @@ namespace SolidWorks.Interop.Impl
         {
             using (var reader = File.OpenRead(path))
                 return new SwDocument(application, path, (DocumentData)Serializer.Deserialize(reader));
+        }
+
+        /// <summary>Adds a sheet and makes it the current one; false when the name is taken.</summary>
+        public bool NewSheet(string Name, int PaperSize, int TemplateIn, double Scale1, double Scale2)
+        {
+            if (Data.Sheets.Any(s => s.Name == Name))
+                return false;
+            var sheet = new SheetData { Name = Name };
+            SetPaper(sheet, PaperSize, 0, 0);
+            Data.Sheets.Add(sheet);
+            Data.ActiveSheet = Name;
+            Dirty = true;
+            return true;
         }
 
         public void NameView(string VName) => NamedViews.Add(VName);
@@ -312,6 +418,23 @@ namespace SolidWorks.Interop.Impl
             SaveTo(PathName);
             partFileSavePost?.Invoke(1, PathName);
             assemblyFileSavePost?.Invoke(1, PathName);
+            return true;
+        }
+
+        /// <summary>Saves the document under another path (a '\\' is taken as the folder
+        /// separator), which becomes its path; a missing folder fails with swGenericSaveError.</summary>
+        public bool SaveAs4(string Name, int Version, int Options, ref int Errors, ref int Warnings)
+        {
+            Warnings = 0;
+            string path = Path.GetFullPath(Name.Replace('\\', Path.DirectorySeparatorChar));
+            if (!Directory.Exists(Path.GetDirectoryName(path)))
+            {
+                Errors = 1;
+                return false;
+            }
+            SaveTo(path);
+            PathName = path;
+            Errors = 0;
             return true;
         }
 
@@ -363,6 +486,38 @@ namespace SolidWorks.Interop.Impl
             int old = FeatureManagerWidth;
             FeatureManagerWidth = Width;
             return old;
+        }
+
+        private static void SetPaper(SheetData sheet, int paperSize, double width, double height)
+        {
+            double[][] sizes = { new[] { 0.2794, 0.2159 }, new[] { 0.2159, 0.2794 }, new[] { 0.4318, 0.2794 }, new[] { 0.5588, 0.4318 }, new[] { 0.8636, 0.5588 }, new[] { 1.1176, 0.8636 },
+                new[] { 0.297, 0.21 }, new[] { 0.21, 0.297 }, new[] { 0.42, 0.297 }, new[] { 0.594, 0.42 }, new[] { 0.841, 0.594 }, new[] { 1.189, 0.841 } };
+            sheet.PaperSize = paperSize;
+            if (paperSize >= 0 && paperSize < sizes.Length)
+            {
+                sheet.Width = sizes[paperSize][0];
+                sheet.Height = sizes[paperSize][1];
+            }
+            else if (width > 0 && height > 0)
+            {
+                sheet.Width = width;
+                sheet.Height = height;
+            }
+        }
+
+        /// <summary>Sets a sheet's paper size and sheet format (swDwgTemplates_e 12 custom: the
+        /// given file, which must exist; 13 none).</summary>
+        public bool SetupSheet5(string Name, int PaperSize, int TemplateIn, double Scale1, double Scale2, bool FirstAngle, string TemplateName, double Width, double Height, string PropertyViewName, bool RemoveModifiedNotes)
+        {
+            SheetData sheet = Data.Sheets.FirstOrDefault(s => s.Name == Name) ?? CurrentSheet;
+            if (sheet == null || (TemplateIn == 12 && !File.Exists(TemplateName)))
+                return false;
+            sheet.Name = Name;
+            Data.ActiveSheet = Name;
+            SetPaper(sheet, PaperSize, Width, Height);
+            sheet.Template = TemplateIn == 12 ? TemplateName : "";
+            Dirty = true;
+            return true;
         }
 
         public void SetSaveFlag() => Dirty = true;

@@ -77,5 +77,12 @@ namespace SolidWorks.Interop.Impl
             }
             return document.WriteExport(Name, detail, ref Errors);
         }
+
+        /// <summary>swToolBoxPartType_e of the document (0 no toolbox part), as kept in its file.</summary>
+        public int ToolboxPartType
+        {
+            get => document.Data.ToolboxPartType;
+            set { document.Data.ToolboxPartType = value; document.Dirty = true; }
+        }
     }
 }

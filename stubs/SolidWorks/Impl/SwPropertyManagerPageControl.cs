@@ -23,6 +23,7 @@ namespace SolidWorks.Interop.Impl
             Tip = tip;
         }
 
+        public int BackgroundColor { get; set; }
         public string Bitmap { get; private set; }
         public string Caption { get; set; }
         public bool Checked { get; set; }
@@ -32,20 +33,32 @@ namespace SolidWorks.Interop.Impl
         public short Height { get; set; }
         public int Id { get; }
         public List<string> Items { get; } = new List<string>();
+        public short Left { get; set; }
         public int Style { get; set; }
         public string Text { get; set; } = "";
         public string Tip { get; }
+        public short Top { get; set; }
         public double Value { get; set; }
         public short Width { get; set; }
         public long WindowHandle { get; private set; }
 
-        public void AddItems(object Texts) => Items.AddRange((string[])Texts);
+        public void AddItems(object Texts) => Items.AddRange(Texts is string text ? new[] { text } : (string[])Texts);
+
+        /// <summary>A combo box's item text; "" past its items.</summary>
+        [System.Runtime.CompilerServices.IndexerName("ItemText")]
+        public string this[short Item] => Item >= 0 && Item < Items.Count ? Items[Item] : "";
 
         /// <summary>The user chooses an item of a combo box.</summary>
         public void Choose(int item)
         {
             CurrentSelection = (short)item;
             page.Raise(h => h.OnComboboxSelectionChanged(Id, item), h => h.OnComboboxSelectionChanged(Id, item));
+        }
+
+        public void Clear()
+        {
+            Items.Clear();
+            CurrentSelection = -1;
         }
 
         /// <summary>The user clicks the control: a check box toggles, an option is set, a button is pressed.</summary>
@@ -78,6 +91,8 @@ namespace SolidWorks.Interop.Impl
             this.Bitmap = Bitmap;
             return true;
         }
+
+        public bool SetWindowHandle(long Handle) => SetWindowHandlex64(Handle);
 
         /// <summary>A window-from-handle control shows the window with this handle.</summary>
         public bool SetWindowHandlex64(long Handle)

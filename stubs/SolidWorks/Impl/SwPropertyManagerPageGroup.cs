@@ -15,10 +15,12 @@ namespace SolidWorks.Interop.Impl
             Caption = caption;
         }
 
+        public int BackgroundColor { get; set; }
         public string Caption { get; }
         public bool Checked { get; set; }
         public List<SwPropertyManagerPageControl> Controls { get; } = new List<SwPropertyManagerPageControl>();
         public int Id { get; }
+        public bool Visible { get; set; } = true;
 
         public object AddControl(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip)
         {

@@ -1,5 +1,6 @@
 // Stand-in for a SolidWorks drawing View. As in SolidWorks, the first view of a drawing is the
 // sheet itself; GetNextView walks on through the sheet's views.
+using System.Collections.Generic;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
@@ -26,10 +27,31 @@ namespace SolidWorks.Interop.Impl
             set { Data.Name = value; document.Dirty = true; }
         }
 
+        /// <summary>The view's annotations (notes, symbols), null when it has none.</summary>
+        public object GetAnnotations()
+        {
+            var all = SwAnnotation.AnnotationsOf(Data);
+            return all.Count == 0 ? null : all.Select(a => (object)new SwAnnotation(document, Data, a)).ToArray();
+        }
+
         public object GetFirstAnnotation3()
         {
             var all = SwAnnotation.AnnotationsOf(Data);
             return all.Count == 0 ? null : new SwAnnotation(document, Data, all[0]);
+        }
+
+        /// <summary>The view's centre on the sheet; moving it moves its outline.</summary>
+        public object Position
+        {
+            get => Data.Position ?? new double[2];
+            set
+            {
+                var position = (double[])value;
+                if (Data.Outline != null && Data.Position != null)
+                    Data.Outline = new[] { Data.Outline[0] + position[0] - Data.Position[0], Data.Outline[1] + position[1] - Data.Position[1], Data.Outline[2] + position[0] - Data.Position[0], Data.Outline[3] + position[1] - Data.Position[1] };
+                Data.Position = new[] { position[0], position[1] };
+                document.Dirty = true;
+            }
         }
 
         public string ReferencedConfiguration => Data.ReferencedConfiguration;
@@ -44,12 +66,102 @@ namespace SolidWorks.Interop.Impl
             }
         }
 
+        /// <summary>A bill of materials of the view's assembly: a header row, then per component
+        /// (per kind: same file and configuration) its item number, file name and quantity;
+        /// swBomType_e 1 lists the top level, 2 the parts of every level.</summary>
+        public BomTableAnnotation InsertBomTable4(bool UseAnchorPoint, double X, double Y, int AnchorType, int BomType, string Configuration, string TableTemplate, bool Hidden, int IndentedNumberingType, bool DetailedCutList)
+        {
+            var assembly = ReferencedDocument as SwDocument;
+            if (assembly == null || assembly.GetType() != 2)
+                return null;
+            var table = new TableData { Name = "Bill of Materials" + (Data.Tables.Count + 1), Anchored = UseAnchorPoint, AnchorType = AnchorType, X = X, Y = Y };
+            table.Rows.Add(new TableRowData { Cells = new List<string> { "ITEM NO.", "PART NUMBER", "QTY." } });
+            var kinds = new List<ComponentData>();
+            var counts = new Dictionary<string, int>();
+            foreach (var component in BomComponents(assembly, BomType == 2))
+            {
+                string key = System.IO.Path.GetFileNameWithoutExtension(component.Path) + "|" + component.Configuration;
+                if (!counts.ContainsKey(key))
+                {
+                    counts[key] = 0;
+                    kinds.Add(component);
+                }
+                counts[key]++;
+            }
+            foreach (var kind in kinds)
+            {
+                string key = System.IO.Path.GetFileNameWithoutExtension(kind.Path) + "|" + kind.Configuration;
+                table.Rows.Add(new TableRowData { Cells = new List<string> { (table.Rows.Count).ToString(), System.IO.Path.GetFileNameWithoutExtension(kind.Path), counts[key].ToString() } });
+            }
+            Data.Tables.Add(table);
+            document.Dirty = true;
+            return new SwBomTableAnnotation(document, Data, table, BomType);
+        }
+
+        public BomTableAnnotation InsertBomTable5(bool UseAnchorPoint, double X, double Y, int AnchorType, int BomType, string Configuration, string TableTemplate, bool Hidden, int IndentedNumberingType, bool DetailedCutList, bool DissolvePartLevelRows) =>
+            InsertBomTable4(UseAnchorPoint, X, Y, AnchorType, BomType, Configuration, TableTemplate, Hidden, IndentedNumberingType, DetailedCutList);
+
+        public BomTableAnnotation InsertBomTable6(bool UseAnchorPoint, double X, double Y, int AnchorType, int BomType, string Configuration, string TableTemplate, bool Hidden, int IndentedNumberingType, bool DetailedCutList, bool DissolvePartLevelRows, bool DisplayAsOneItem) =>
+            InsertBomTable4(UseAnchorPoint, X, Y, AnchorType, BomType, Configuration, TableTemplate, Hidden, IndentedNumberingType, DetailedCutList);
+
+        /// <summary>The unsuppressed components of an assembly; with partsOnly those of its
+        /// sub-assemblies in their place.</summary>
+        internal static IEnumerable<ComponentData> BomComponents(SwDocument assembly, bool partsOnly)
+        {
+            foreach (var component in assembly.Data.Components.Where(c => !c.Suppressed))
+            {
+                var child = new SwComponent(assembly, component).GetModelDoc2() as SwDocument;
+                if (partsOnly && child != null && child.GetType() == 2)
+                    foreach (var part in BomComponents(child, true))
+                        yield return part;
+                else
+                    yield return component;
+            }
+        }
+
         /// <summary>The view shows a whole model (a part or an assembly), not one component.</summary>
         public DrawingComponent RootDrawingComponent => new SwDrawingComponent(null);
+
+        public object ScaleRatio
+        {
+            get => Data.Scale ?? new[] { 1.0, 1.0 };
+            set { Data.Scale = (double[])value; document.Dirty = true; }
+        }
+
+        public bool SetDisplayMode3(bool UseParent, int Mode, bool Facetted, bool Edges)
+        {
+            Data.DisplayMode = Mode;
+            return true;
+        }
+
+        public bool SetDisplayMode4(bool UseParent, int Mode, bool Facetted, bool Edges, bool UseDefault) => SetDisplayMode3(UseParent, Mode, Facetted, Edges);
+
+        /// <summary>Renames the view; false when another view of the sheet has that name.</summary>
+        public bool SetName2(string NewName)
+        {
+            if (sheet.Views.Any(v => v != Data && v.Name == NewName))
+                return false;
+            foreach (ViewData dependent in sheet.Views.Where(v => v.BaseView == Data.Name))
+                dependent.BaseView = NewName;
+            Data.Name = NewName;
+            document.Dirty = true;
+            return true;
+        }
 
         /// <summary>The stand-in's views are model views of their own, never section views, so
         /// they have no base view.</summary>
         public object GetBaseView() => null;
+
+        /// <summary>The views projected from this one.</summary>
+        public int GetDependentViewCount(bool TopLevelOnly, int ViewType) => sheet.Views.Count(v => v.BaseView == Data.Name);
+
+        public object GetDependentViews(bool TopLevelOnly, int ViewType)
+        {
+            var views = sheet.Views.Where(v => v.BaseView == Data.Name).Select(v => (object)new SwView(document, sheet, v)).ToArray();
+            return views.Length == 0 ? null : views;
+        }
+
+        public int GetDisplayMode2() => Data.DisplayMode;
 
         public object GetFirstDisplayDimension5() => Data.Dimensions.Count == 0 ? null : new SwDisplayDimension(document, Data, Data.Dimensions[0]);
 
@@ -77,5 +189,11 @@ namespace SolidWorks.Interop.Impl
         /// <summary>swDrawingViewTypes_e: the sheet's own view is swDrawingSheet (1), every other a
         /// named model view (7).</summary>
         public int Type => Data == sheet ? 1 : 7;
+
+        public int UseSheetScale
+        {
+            get => Data.UseSheetScale;
+            set { Data.UseSheetScale = value; document.Dirty = true; }
+        }
     }
 }

@@ -3,15 +3,19 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IAnnotation
     {
+        DisplayData GetDisplayData();
         string GetName();
         object GetNext3();
         object GetPosition();
+        dynamic GetSpecificAnnotation();
         object GetTextFormat(int Index);
+        int GetType();
         bool Select(bool AppendFlag);
         bool Select2(bool AppendFlag, int Mark);
         bool Select3(bool AppendFlag, object Data);
         bool SetName(string NameIn);
         bool SetPosition(double X, double Y, double Z);
         bool SetTextFormat(int Index, bool UseDoc, object TextFormat);
+        bool Visible { get; set; }
     }
 }

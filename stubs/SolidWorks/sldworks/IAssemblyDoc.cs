@@ -6,5 +6,6 @@ namespace SolidWorks.Interop.sldworks
         dynamic FeatureByName(string Name);
         int GetComponentCount(bool TopLevelOnly);
         object GetComponents(bool TopLevelOnly);
+        int ResolveAllLightWeightComponents(bool WarnUser);
     }
 }

@@ -3,11 +3,15 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IComponent2
     {
+        dynamic GetBodies2(int BodyType);
+        dynamic GetChildren();
         dynamic GetModelDoc();
         dynamic GetModelDoc2();
         string GetPathName();
         int GetSuppression();
         bool IsSuppressed();
+        string Name2 { get; set; }
         string ReferencedConfiguration { get; set; }
+        bool Select(bool AppendFlag);
     }
 }

@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IConfiguration
     {
         CustomPropertyManager CustomPropertyManager { get; }
+        dynamic GetRootComponent3(bool Resolve);
         string Name { get; set; }
     }
 }

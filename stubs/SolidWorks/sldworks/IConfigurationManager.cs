@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IConfigurationManager
     {
+        Configuration ActiveConfiguration { get; }
     }
 }

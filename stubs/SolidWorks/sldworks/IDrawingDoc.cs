@@ -4,13 +4,23 @@ namespace SolidWorks.Interop.sldworks
     public interface IDrawingDoc
     {
         bool ActivateSheet(string Name);
+        bool ActivateView(string ViewName);
+        object AutoBalloon5(AutoBalloonOptions BalloonOptions);
+        bool Create1stAngleViews2(string ModelName);
+        AutoBalloonOptions CreateAutoBalloonOptions();
+        View CreateDrawViewFromModelView3(string ModelName, string ViewName, double LocX, double LocY, double LocZ);
         dynamic FeatureByName(string Name);
+        void ForceRebuild();
         object GetCurrentSheet();
         object GetFirstView();
         int GetSheetCount();
         object GetSheetNames();
         object GetViews();
+        object InsertModelAnnotations3(int Option, int Types, bool AllViews, bool DuplicateDims, bool HiddenFeatureDims, bool UsePlacementInSketch);
+        bool InsertModelInPredefinedView(string ModelName);
         TableAnnotation InsertTableAnnotation2(bool UseAnchorPoint, double X, double Y, int AnchorType, string TableTemplate, int Rows, int Columns);
+        bool NewSheet(string Name, int PaperSize, int TemplateIn, double Scale1, double Scale2);
+        bool SetupSheet5(string Name, int PaperSize, int TemplateIn, double Scale1, double Scale2, bool FirstAngle, string TemplateName, double Width, double Height, string PropertyViewName, bool RemoveModifiedNotes);
         Sheet Sheet(string Name);
         void SheetNext();
         void SheetPrevious();

@@ -35,6 +35,7 @@ namespace SolidWorks.Interop.sldworks
         bool IsOpenedViewOnly();
         void NameView(string VName);
         bool Save3(int Options, ref int Errors, ref int Warnings);
+        bool SaveAs4(string Name, int Version, int Options, ref int Errors, ref int Warnings);
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
         object SelectionManager { get; }
         int SetFeatureManagerWidth(int Width);

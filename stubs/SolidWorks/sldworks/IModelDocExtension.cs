@@ -10,5 +10,6 @@ namespace SolidWorks.Interop.sldworks
         SFSymbol InsertSurfaceFinishSymbol3(int SymType, int LeaderType, double LocX, double LocY, double LocZ, int LaySymbol, int ArrowType, string MachAllowance, string OtherVals, string ProdMethod, string SampleLen, string MaxRoughness, string MinRoughness, string RoughnessSpacing);
         bool SaveAs(string Name, int Version, int Options, object ExportData, ref int Errors, ref int Warnings);
         bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, object Callout, int SelectOption);
+        int ToolboxPartType { get; set; }
     }
 }

@@ -4,6 +4,9 @@ namespace SolidWorks.Interop.sldworks
     public interface IPropertyManagerPageCombobox
     {
         void AddItems(object Texts);
+        void Clear();
         short CurrentSelection { get; set; }
+        int Style { get; set; }
+        [System.Runtime.CompilerServices.IndexerName("ItemText")] string this[short Item] { get; }
     }
 }

@@ -6,6 +6,8 @@ namespace SolidWorks.Interop.sldworks
         bool Enabled { get; set; }
         short Height { get; set; }
         int Id { get; }
+        short Left { get; set; }
+        short Top { get; set; }
         short Width { get; set; }
     }
 }

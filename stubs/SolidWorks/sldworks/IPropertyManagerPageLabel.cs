@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageLabel
     {
+        int BackgroundColor { get; set; }
         string Caption { get; set; }
         bool SetLineTypeColorsByName2(string Bitmap, string MaskBitmap);
     }

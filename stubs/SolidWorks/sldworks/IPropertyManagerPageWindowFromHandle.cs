@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageWindowFromHandle
     {
+        bool SetWindowHandle(long Handle);
         bool SetWindowHandlex64(long Handle);
     }
 }

@@ -3,10 +3,12 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISldWorks
     {
+        object ActivateDoc(string Name);
         object ActivateDoc2(string Name, bool Silent, ref int Errors);
         object ActivateDoc3(string Name, bool UseUserPreferences, int Option, ref int Errors);
         object ActiveDoc { get; }
         bool AddMenuItem3(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
+        bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
         bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName);
         void CloseDoc(string Name);
         object CreatePropertyManagerPage(string Title, int Options, object Handler, ref int Errors);
@@ -21,12 +23,14 @@ namespace SolidWorks.Interop.sldworks
         string GetLocalizedMenuName(int MenuId);
         object GetMathUtility();
         string GetOpenFileName(string DialogTitle, string InitialFileName, string FileFilter, out int OpenOptions, out string ConfigName, out string DisplayName);
+        object GetPreviewBitmap(string FilePathName, string ConfigName);
         double GetUserPreferenceDoubleValue(int UserPreferenceValue);
         int GetUserPreferenceIntegerValue(int UserPreference);
         string GetUserPreferenceStringListValue(int UserPreference);
         string GetUserPreferenceStringValue(int UserPreference);
         bool GetUserPreferenceToggle(int UserPreferenceValue);
         int IsSame(object Object1, object Object2);
+        object NewDocument(string TemplateName, int PaperSize, double Width, double Height);
         object OpenDoc6(string FileName, int Type, int Options, string Configuration, ref int Errors, ref int Warnings);
         bool RemoveMenu(int DocType, string MenuItemString, string CallbackFcnAndModule);
         string RevisionNumber();

@@ -32,6 +32,8 @@ namespace SolidWorks.Interop.Impl.Data
         /// keywords, comment, saved by, created, saved.</summary>
         [XmlElement("Summary")]
         public List<string> SummaryInfo { get; set; } = new List<string>();
+        /// <summary>swToolBoxPartType_e: 0 no toolbox part, 1 a toolbox part, 2 a copied one.</summary>
+        public int ToolboxPartType { get; set; }
         /// <summary>swDocumentTypes_e: 1 part, 2 assembly, 3 drawing.</summary>
         public int Type { get; set; }
     }

@@ -9,6 +9,10 @@ namespace SolidWorks.Interop.Impl.Data
     public class SheetData : ViewData
     {
         public double Height { get; set; } = 0.297;
+        /// <summary>swDwgPaperSizes_e.</summary>
+        public int PaperSize { get; set; } = 12;
+        /// <summary>The sheet format file ("" none).</summary>
+        public string Template { get; set; } = "";
         [XmlElement("View")]
         public List<ViewData> Views { get; set; } = new List<ViewData>();
         public double Width { get; set; } = 0.42;

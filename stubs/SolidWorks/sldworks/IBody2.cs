@@ -1,0 +1,8 @@
+// Stand-in for the SolidWorks API interface IBody2 (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IBody2
+    {
+        bool Select(bool Append, int Mark);
+    }
+}
