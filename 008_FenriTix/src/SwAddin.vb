@@ -211,8 +211,8 @@ Public Class SwAddin
         ' drawing, so the entries appear in every frame type. DisconnectFromSW removes exactly
         ' these names, so both places must build the strings the same way.
         For i As Integer = 0 To 3
-            iSwApp.AddMenuItem4(i, mCookie1, $"openPMP| {itemText}", -1, $"openPMP", $"", $"", "")
-            iSwApp.AddMenuItem4(i, mCookie1, $"openPMPSettings| {itemText}", 0, $"openPMPSettings", "", "", "")
+            iSwApp.AddMenuItem4(i, mCookie1, $"openPMP| {itemText}", -1, $"ShowPMP", $"PMPEnable", $"", "")
+            iSwApp.AddMenuItem4(i, mCookie1, $"openPMPSettings| {itemText}", 0, $"ShowPMPSettings", "PMPSettingsEnable", "", "")
         Next
 
         'Setup the command manager
@@ -243,8 +243,8 @@ Public Class SwAddin
         Dim itemType As String = iSwApp.GetLocalizedMenuName(6)
         For i As Integer = 0 To 3
             ' Must match the names built in ConnectToSW, or the entries stay in the menus.
-            iSwApp.RemoveMenu(i, $"openPMP| {itemType}", $"openPMP")
-            iSwApp.RemoveMenu(i, $"openPMPSettings| {itemType}", $"openPMPSettings")
+            iSwApp.RemoveMenu(i, $"openPMP| {itemType}", $"ShowPMP")
+            iSwApp.RemoveMenu(i, $"openPMPSettings| {itemType}", $"ShowPMPSettings")
         Next
 
         ' Runs before iCmdMgr is released below, because it still calls into it.
@@ -255,11 +255,11 @@ Public Class SwAddin
         DetachEventHandlers()
 
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(iCmdMgr)
+        If System.Runtime.InteropServices.Marshal.IsComObject(iCmdMgr) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(iCmdMgr)
         iCmdMgr = Nothing
 
         ' Released last, after every step that calls into the application.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(iSwApp)
+        If System.Runtime.InteropServices.Marshal.IsComObject(iSwApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(iSwApp)
         iSwApp = Nothing
 
         'The addin _must_ call GC.Collect() here in order to retrieve all managed code pointers 
@@ -381,11 +381,11 @@ Public Class SwAddin
 
             ' Returns an index, not a command ID; it is turned into an ID with CommandID when
             ' the tab is filled. The callback name must match the one used for the menu items.
-            Dim cmdIndex1 As Integer = thisCmd.AddCommandItem2(title, -1, "Öffnet das Hauptformular öffnen/schließen", title, 0, "openPMP", "", 0, itemID1)
+            Dim cmdIndex1 As Integer = thisCmd.AddCommandItem2(title, -1, "Öffnet das Hauptformular öffnen/schließen", title, 0, "ShowPMP", "PMPEnable", 0, itemID1)
 
             Dim itemID2 As Integer = swCommandItemType_e.swToolbarItem
 
-            Dim cmdIndex2 As Integer = thisCmd.AddCommandItem2("openPMPSettings", -1, "openPMPSettings", "openPMPSettings", 1, "openPMPSettings", "", 1, itemID2)
+            Dim cmdIndex2 As Integer = thisCmd.AddCommandItem2("openPMPSettings", -1, "openPMPSettings", "openPMPSettings", 1, "ShowPMPSettings", "PMPSettingsEnable", 1, itemID2)
 
 
             ' set to show in documents
