@@ -447,7 +447,7 @@ namespace SolidWorks.Interop.Impl
 
         public bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z) => SelectByName(SelectionString, X, Y, 0);
 
-        /// <summary>Selects (appending) a sheet by its name, or an annotation of a sheet by its
+        /// <summary>Selects (appending) a sheet or a drawing view by its name, or an annotation of a sheet by its
         /// name, the separator and the sheet's name (the separator itself is not checked; the
         /// longest name that fits wins). The object type is not checked either.</summary>
         internal bool SelectByName(string name, double x, double y, int mark)
@@ -457,6 +457,16 @@ namespace SolidWorks.Interop.Impl
             {
                 selectionManager.Select(new SwSheet(this, sheet), (int)swSelectType_e.swSelSHEETS, mark, null, new[] { x, y, 0 });
                 return true;
+            }
+            foreach (SheetData candidate in Data.Sheets)
+            {
+                ViewData view = candidate.Views.FirstOrDefault(v => v.Name == name);
+                if (view != null)
+                {
+                    var selectedView = new SwView(this, candidate, view);
+                    selectionManager.Select(selectedView, (int)swSelectType_e.swSelDRAWINGVIEWS, mark, selectedView, new[] { x, y, 0 });
+                    return true;
+                }
             }
             object best = null;
             ViewData bestView = null;

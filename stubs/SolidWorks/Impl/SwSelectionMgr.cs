@@ -30,6 +30,8 @@ namespace SolidWorks.Interop.Impl
                     deleted |= note.Delete();
                 else if (entry.item is SwSFSymbol symbol)
                     deleted |= symbol.Delete();
+                else if (entry.item is SwView view)
+                    deleted |= view.Delete();
                 else if (entry.item is SwSketchBlockInstance block)
                     deleted |= block.Delete();
             }

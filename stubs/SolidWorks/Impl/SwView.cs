@@ -152,6 +152,15 @@ namespace SolidWorks.Interop.Impl
         /// they have no base view.</summary>
         public object GetBaseView() => null;
 
+        /// <summary>Deletes the view from its sheet (the sheet's own view stays).</summary>
+        public bool Delete()
+        {
+            if (Data == sheet || !sheet.Views.Remove(Data))
+                return false;
+            document.Dirty = true;
+            return true;
+        }
+
         /// <summary>The views projected from this one.</summary>
         public int GetDependentViewCount(bool TopLevelOnly, int ViewType) => sheet.Views.Count(v => v.BaseView == Data.Name);
 

@@ -842,7 +842,7 @@ Public Class CFenriTix
             EDrawingDoc.ForceRebuild()
 
             'maximize drawing window
-            ShowWindow(sw.GetHWnd(), 3)
+            If sw.GetHWnd() <> 0 Then ShowWindow(sw.GetHWnd(), 3)
 
             Dim sOriginalPartFolder As String = Replace(SwModel.GetPathName(), sPartOriginalFileName, "", 1, -1, CompareMethod.Text)
 
@@ -1329,7 +1329,7 @@ Public Class CFenriTix
 
             ' The file name comes from the model path, and sOriginalPartName is the part before
             ' its last "."; "C:\Parts\Bracket.SLDPRT" gives "Bracket".
-            Dim sEDrawingFileName As String = sPartModelTitle.Substring(sPartModelTitle.LastIndexOf("\"c) + 1)
+            Dim sEDrawingFileName As String = Path.GetFileName(sPartModelTitle)
             sOriginalPartName = sEDrawingFileName.Substring(0, sEDrawingFileName.LastIndexOf("."c))
 
             ' Option 2 writes one file per configuration, so the configuration name joins the file
@@ -1353,7 +1353,7 @@ Public Class CFenriTix
             End If
 
             ' The paths below are built by plain concatenation, so the folder has to end with "\".
-            If Not sSheetFormatFileName.EndsWith("\") Then sSheetFormatFileName = sSheetFormatFileName & "\"
+            If Not sSheetFormatFileName.EndsWith(Path.DirectorySeparatorChar) Then sSheetFormatFileName = sSheetFormatFileName & Path.DirectorySeparatorChar
 
             'gestione file duplicati
             If InStr(1, sOriginalPartName, "^", CompareMethod.Text) <> 0 Then
