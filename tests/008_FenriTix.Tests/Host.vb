@@ -76,11 +76,17 @@ Public Class Host
         Return document
     End Function
 
-    ''' <summary>An assembly of the files named (full paths), each once in configuration Default.</summary>
+    ''' <summary>An assembly of the files named (full paths) in configuration Default, named and
+    ''' listed in its design tree as SolidWorks does (Bolt-1, Bolt-2).</summary>
     Public Shared Function Assembly(ParamArray components As String()) As DocumentData
         Dim document = Part("Default")
         document.Type = 2
-        document.Components.AddRange(components.Select(Function(c) New ComponentData With {.Path = c, .Configuration = "Default"}))
+        For Each component In components
+            Dim stem = Path.GetFileNameWithoutExtension(component)
+            Dim name = stem & "-" & (document.Components.Where(Function(c) Path.GetFileNameWithoutExtension(c.Path) = stem).Count() + 1)
+            document.Components.Add(New ComponentData With {.Path = component, .Configuration = "Default", .Name = name})
+            document.Features.Add(New FeatureData With {.Name = name, .Type = "Reference"})
+        Next
         Return document
     End Function
 

@@ -16,4 +16,25 @@ Public Class Jobs
             Assert.Contains(host.App.Messages, Function(m) m.StartsWith("Doc created successfully"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub MainCommandOnAnAssemblyMakesDrawingsOfTheCheckedComponents()
+        Using host As New Host()
+            Dim bolt = host.Write("Bolt.sldprt", Host.Part("Default"))
+            Dim plate = host.Write("Plate.sldprt", Host.Part("Default"))
+            host.Open("Frame.sldasm", Host.Assembly(bolt, bolt, plate))
+            host.Addin.ShowPMP()
+            Dim tree = host.Addin.ppage_main.MyUserControl.TreeViewControl
+            Assert.Equal({"Bolt-1-Default", "Bolt-2-Default", "Plate-1-Default"}, tree.Nodes(0).Nodes.Cast(Of Windows.Forms.TreeNode)().Select(Function(n) n.Text))
+            tree.Nodes(0).Checked = True
+            host.App.Pages.Single(Function(p) p.Shown).Close(True)
+            Dim sheet = Host.Read(Path.Combine(host.Folder, "out", "Frame.slddrw")).Sheets.Single()
+            Dim bom = sheet.Views.Single().Tables.Single()
+            Assert.Equal({"1|Bolt|2", "2|Plate|1"}, bom.Rows.Skip(1).Select(Function(r) String.Join("|", r.Cells)))
+            Assert.Equal({"1", "2"}, sheet.Views.Single().Notes.Select(Function(n) n.Text))
+            Assert.Equal(3, Host.Read(Path.Combine(host.Folder, "out", "Bolt.slddrw")).Sheets.Single().Views.Count)
+            Assert.True(File.Exists(Path.Combine(host.Folder, "out", "Plate.slddrw")))
+            Assert.Contains("4 file(s) created successfully.", host.App.Messages)
+        End Using
+    End Sub
 End Class

@@ -1551,7 +1551,7 @@ Public Class CFenriTix
     ''' Walks the children of swComp depth first, with nLevel growing by one per level.
     ''' </summary>
     Public Sub TraverseComponent(ByVal swComp As Component2, ByVal nLevel As Integer, Optional ByVal RootTreeNode As System.Windows.Forms.TreeNode = Nothing)
-        Dim CHK_INS As String = "string"
+        Dim CHK_INS As String = "Reference"
         Dim painTab As String = ""
         For i As Long = 0 To nLevel - 1
             painTab &= "¬·"
