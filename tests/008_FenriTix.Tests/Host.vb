@@ -20,8 +20,9 @@ Public Class Host
     Private ReadOnly timer As New Timer With {.Interval = 50}
     Private ReadOnly savedSettings As Dictionary(Of String, Object) = ReadSettings()
 
-    ''' <summary>Drawings of A3 with its sheet format, as .slddrw, into the export folder.</summary>
-    Public Sub New()
+    ''' <summary>Drawings of A3 with its sheet format, as .slddrw, into the export folder; other
+    ''' settings as "name=value".</summary>
+    Public Sub New(ParamArray settings As String())
         Directory.CreateDirectory(Path.Combine(Folder, "formats"))
         Directory.CreateDirectory(Path.Combine(Folder, "out"))
         Registry.SetValue("HKEY_CURRENT_USER\Software\PWNetzlizenz\misc", "serverip", "127.0.0.1")
@@ -37,6 +38,9 @@ Public Class Host
         Setting("SaveToFormat", "2")
         Setting("FileExtension", ".slddrw")
         Setting("Overwrite", "True")
+        For Each pair In settings
+            Setting(pair.Split("="c)(0), pair.Split("="c)(1))
+        Next
         AddHandler timer.Tick, AddressOf AnswerDialogs
         timer.Start()
         Assert.True(Addin.ConnectToSW(App, 1))

@@ -37,4 +37,15 @@ Public Class Jobs
             Assert.Contains("4 file(s) created successfully.", host.App.Messages)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ConfigurationsAsSheetsExportOnePdf()
+        Using host As New Host("ExportOption=1", "FileExtension=.pdf")
+            host.Open("Bracket.sldprt", Host.Part("Default", "Welded"))
+            host.Addin.ShowPMP()
+            Dim pdf = File.ReadAllLines(Path.Combine(host.Folder, "out", "Bracket.pdf"))
+            Assert.Equal("format: PDF", pdf(0))
+            Assert.Contains("sheets: Default, Welded", pdf)
+        End Using
+    End Sub
 End Class
