@@ -48,4 +48,14 @@ Public Class Jobs
             Assert.Contains("sheets: Default, Welded", pdf)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub DwgGoesIntoTheExportFolderOfItsPaperSize()
+        Using host As New Host("SaveToFormat=1", "FileExtension=.dwg")
+            host.Open("Bracket.sldprt", Host.Part("Default"))
+            host.Addin.ShowPMP()
+            Dim dwg = File.ReadAllLines(Path.Combine(host.Folder, "out", "3", "Bracket.dwg"))
+            Assert.Equal({"format: DWG", "sheets: EDrawing1"}, {dwg(0), dwg(3)})
+        End Using
+    End Sub
 End Class
