@@ -58,4 +58,21 @@ Public Class Jobs
             Assert.Equal({"format: DWG", "sheets: EDrawing1"}, {dwg(0), dwg(3)})
         End Using
     End Sub
+
+    <Fact>
+    Public Sub SettingsPageSavesItsChoicesOnOk()
+        Using host As New Host()
+            host.Open("Bracket.sldprt", Host.Part("Default"))
+            host.Addin.ShowPMPSettings()
+            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            Dim settings = host.Addin.ppage_settings
+            page.Control(settings.cmb_fileTypeID).Choose(2)
+            page.Control(settings.opt_exportConfigsToDrawingsID).Click()
+            page.Control(settings.tb_exportPathID).Type(Path.Combine(host.Folder, "drawings"))
+            page.Close(True)
+            Using key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(Host.SettingsKey)
+                Assert.Equal({".pdf", "2", Path.Combine(host.Folder, "drawings")}, {key.GetValue("FileExtension"), key.GetValue("ExportOption").ToString(), key.GetValue("PathExport")})
+            End Using
+        End Using
+    End Sub
 End Class
