@@ -17,6 +17,8 @@ Public Class Host
     Public ReadOnly Addin As New SwAddin()
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "FenriTix.Tests", Guid.NewGuid().ToString("N"))
     Public ReadOnly Dialogs As New List(Of String)
+    ''' <summary>What the user does in a dialog (default: closes it).</summary>
+    Public DialogAction As Action(Of Form) = Sub(form) form.Close()
     Private ReadOnly timer As New Timer With {.Interval = 50}
     Private ReadOnly savedSettings As Dictionary(Of String, Object) = ReadSettings()
 
@@ -54,7 +56,7 @@ Public Class Host
     Private Sub AnswerDialogs(sender As Object, e As EventArgs)
         For Each form As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso Not TypeOf f Is DraveTraLibrary.FormProgress).ToList()
             Dialogs.Add(form.GetType().Name)
-            form.Close()
+            DialogAction(form)
         Next
     End Sub
 

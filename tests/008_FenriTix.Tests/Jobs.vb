@@ -75,4 +75,21 @@ Public Class Jobs
             End Using
         End Using
     End Sub
+
+    <Fact>
+    Public Sub BomSettingsDialogHandsItsChoicesToTheSettings()
+        Using host As New Host()
+            host.Open("Bracket.sldprt", Host.Part("Default"))
+            host.Addin.ShowPMPSettings()
+            host.DialogAction = Sub(form)
+                                    Dim bom = CType(form, FormSettingsBom)
+                                    bom.cmb_AnchorType.SelectedItem = "bottom right"
+                                    bom.cmb_Type.SelectedItem = "parts only"
+                                    bom.btn_Save.PerformClick()
+                                End Sub
+            host.App.Pages.Single(Function(p) p.Shown).Control(host.Addin.ppage_settings.btn_bomTableSettingsID).Click()
+            Assert.Equal({"FormSettingsBom"}, host.Dialogs)
+            Assert.Equal({4, 1}, {host.Addin.fenriTix.Settings.BomAnchorType, host.Addin.fenriTix.Settings.BomType})
+        End Using
+    End Sub
 End Class
