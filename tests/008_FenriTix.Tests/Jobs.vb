@@ -92,4 +92,21 @@ Public Class Jobs
             Assert.Equal({4, 1}, {host.Addin.fenriTix.Settings.BomAnchorType, host.Addin.fenriTix.Settings.BomType})
         End Using
     End Sub
+
+    <Fact>
+    Public Sub OtherProgramsExportAnAssemblyAsAnIniDescribes()
+        Using host As New Host()
+            Dim bolt = host.Write("Bolt.sldprt", Host.Part("Default"))
+            host.Open("Frame.sldasm", Host.Assembly(bolt))
+            Dim ini = Path.Combine(host.Folder, "AutoDraw.ini")
+            File.WriteAllLines(ini, {"[" & Host.SettingsKey & "]",
+                "PathDefaultDrawingTemplate=" & Path.Combine(host.Folder, "Drawing.drwdot"),
+                "PathTemplateFolder=" & Path.Combine(host.Folder, "formats"), "PaperSize=A3", "A3=3.slddrt",
+                "PathExport=" & Path.Combine(host.Folder, "ini"), "SaveToFormat=2", "FileExtension=.pdf", "Overwrite=True"})
+            Directory.CreateDirectory(Path.Combine(host.Folder, "ini"))
+            Dim autoDraw As New DraveTra.FenriTix.Interface.icFenriTix(host.App, True)
+            Assert.True(autoDraw.ExportDrawing(ini))
+            Assert.Equal({"Bolt.pdf", "Frame.pdf", "Prog_.log"}, Directory.GetFiles(Path.Combine(host.Folder, "ini")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+        End Using
+    End Sub
 End Class
