@@ -18,14 +18,14 @@ Public Class Settings
     <LegacyRegistryNameAttribute("tempFolder")>
     Public Property PathTemplateFolder As String = ""
     ''' <summary>
-    ''' The extension is stored without a leading dot.
+    ''' The extension is stored with its leading dot.
     ''' </summary>
     <LegacyRegistryNameAttribute("fileExt")>
-    Public Property FileExtension As String = "jpg"
+    Public Property FileExtension As String = ".pdf"
     <LegacyRegistryNameAttribute("OpenFolder")>
     Public Property OpenExportFolder As Boolean = False
 
-    Public Property PaperSize As String = "A0y"
+    Public Property PaperSize As String = "A0"
     ''' <summary>
     ''' The sheet templates are fixed absolute paths. Neither constructor moves them under dataPath.
     ''' </summary>

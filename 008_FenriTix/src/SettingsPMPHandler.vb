@@ -328,7 +328,7 @@ Public Class SettingsPMPHandler
                     End If
                     int += 1
                 Loop
-                m_addin.ppage_settings.setValueTempFolder(int)
+                m_addin.ppage_settings.setValueTempFolder(CInt(m_addin.ppage_settings.cmb_sheetFormatFolder.CurrentSelection))
             End If
         End If
     End Sub
@@ -397,7 +397,7 @@ Public Class SettingsPMPHandler
             index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a3, "tesz1.semdesz_a3*:rahmen.drwdot", m_addin.fenriTix.Settings.A3)
             m_addin.ppage_settings.cmb_a3.CurrentSelection = index
 
-            index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a4h, "tesz1.semdesz_a4_hochformat*:rahmen.drwdot", m_addin.fenriTix.Settings.A4H)
+            index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a4h, "tesz1.semdesz_a4_querformat*:rahmen.drwdot", m_addin.fenriTix.Settings.A4H)
             m_addin.ppage_settings.cmb_a4h.CurrentSelection = index
 
             index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a4v, "tesz1.semdesz_a4_hochformat*:rahmen.drwdot", m_addin.fenriTix.Settings.A4V)

@@ -89,10 +89,10 @@ Partial Public Class SettingsPMPage
 
     Public label_exportID As Integer = 39
     Public label_dummy1ID As Integer = 40
-    Public label_dummy2ID As Integer = 40
-    Public label_dummy3ID As Integer = 40
-    Public label_dummy4ID As Integer = 40
-    Public label_dummy5ID As Integer = 40
+    Public label_dummy2ID As Integer = 66
+    Public label_dummy3ID As Integer = 67
+    Public label_dummy4ID As Integer = 68
+    Public label_dummy5ID As Integer = 69
     Public cb_overwriteID As Integer = 41
     Public cb_exportOnlyAsmID As Integer = 42
     Public btn_bomTableSettingsID As Integer = 43
@@ -115,7 +115,7 @@ Partial Public Class SettingsPMPage
     Public bitmapButton_assembly_revolutionCountsID As Integer = 57
     Public bitmapButton_assembly_tolerancedID As Integer = 58
     Public bitmapButton_assembly_holeWizardProfilesID As Integer = 59
-    Public bitmapButton_assembly_holeWizardLocationsID As Integer = 60
+    Public bitmapButton_assembly_holeWizardLocationsID As Integer = 65
     Public bitmapButton_assembly_holeCalloutID As Integer = 61
     Public cb_assembly_eliminateDuplicatesID As Integer = 62
     Public cb_assembly_includeFromHiddenFeaturesID As Integer = 63
@@ -317,10 +317,10 @@ Partial Public Class SettingsPMPage
             If sheetFormatFolderList <> "" Then
                 sheetFormatFolderArr = sheetFormatFolderList.Split(";"c)
                 For Each tmpPath As String In sheetFormatFolderArr
-                    ' Every folder gets a trailing backslash, so the same folder written with and
+                    ' Every folder gets a trailing separator, so the same folder written with and
                     ' without one gives a single key.
-                    If tmpPath.EndsWith("\") = False Then
-                        tmpPath = tmpPath + "\"
+                    If tmpPath.EndsWith(Path.DirectorySeparatorChar) = False Then
+                        tmpPath = tmpPath + Path.DirectorySeparatorChar
                     End If
                     If Directory.Exists(tmpPath) Then
                         ' The path is both the item and its key, and Contains looks up the key, so
@@ -335,8 +335,8 @@ Partial Public Class SettingsPMPage
             ' The folder from the settings is added after the system list, so it is listed last
             ' unless the system list already holds it.
             If helpString <> "" Then
-                If helpString.EndsWith("\") = False Then
-                    helpString = helpString + "\"
+                If helpString.EndsWith(Path.DirectorySeparatorChar) = False Then
+                    helpString = helpString + Path.DirectorySeparatorChar
                 End If
                 If Directory.Exists(helpString) Then
                     If sheetFormatFolders.Contains(helpString) = False Then
@@ -578,9 +578,7 @@ Partial Public Class SettingsPMPage
     ''' </summary>
     Public Sub openHelp()
         Dim helpPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
-        If helpPath.EndsWith("\") = False Then
-            helpPath += "\Readme.html"
-        End If
+        helpPath = System.IO.Path.Combine(helpPath, "Readme.html")
         If System.IO.File.Exists(helpPath) Then
             System.Diagnostics.Process.Start(helpPath)
         Else

@@ -23,7 +23,7 @@ Public Class Host
     Private ReadOnly savedSettings As Dictionary(Of String, Object) = ReadSettings()
 
     ''' <summary>Drawings of A3 with its sheet format, as .slddrw, into the export folder; other
-    ''' settings as "name=value".</summary>
+    ''' settings as "name=value" ("name=" leaves the setting unset).</summary>
     Public Sub New(ParamArray settings As String())
         Directory.CreateDirectory(Path.Combine(Folder, "formats"))
         Directory.CreateDirectory(Path.Combine(Folder, "out"))
@@ -41,7 +41,12 @@ Public Class Host
         Setting("FileExtension", ".slddrw")
         Setting("Overwrite", "True")
         For Each pair In settings
-            Setting(pair.Split("="c)(0), pair.Split("="c)(1))
+            Dim name = pair.Split("="c)(0), value = pair.Split("="c)(1)
+            If value = "" Then
+                Registry.CurrentUser.OpenSubKey(SettingsKey, True).DeleteValue(name)
+            Else
+                Setting(name, value)
+            End If
         Next
         AddHandler timer.Tick, AddressOf AnswerDialogs
         timer.Start()

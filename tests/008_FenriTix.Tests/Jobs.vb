@@ -1,6 +1,7 @@
 Imports SolidWorks.Interop.Impl.Data
 
 ''' <summary>The add-in's jobs, through its own command callbacks and page handlers.</summary>
+<Collection("registry")>
 Public Class Jobs
     <Fact>
     Public Sub MainCommandOnAPartMakesItsDrawing()

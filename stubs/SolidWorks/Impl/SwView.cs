@@ -136,10 +136,10 @@ namespace SolidWorks.Interop.Impl
 
         public bool SetDisplayMode4(bool UseParent, int Mode, bool Facetted, bool Edges, bool UseDefault) => SetDisplayMode3(UseParent, Mode, Facetted, Edges);
 
-        /// <summary>Renames the view; false when another view of the sheet has that name.</summary>
+        /// <summary>Renames the view; false for an empty name or one another view of the sheet has.</summary>
         public bool SetName2(string NewName)
         {
-            if (sheet.Views.Any(v => v != Data && v.Name == NewName))
+            if (string.IsNullOrEmpty(NewName) || sheet.Views.Any(v => v != Data && v.Name == NewName))
                 return false;
             foreach (ViewData dependent in sheet.Views.Where(v => v.BaseView == Data.Name))
                 dependent.BaseView = NewName;

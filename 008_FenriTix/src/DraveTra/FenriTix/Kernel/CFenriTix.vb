@@ -1241,6 +1241,7 @@ Public Class CFenriTix
                                 If ix = 0 Then
                                     strNewViewName = oView.Key
                                 End If
+                                ix += 1
                             Next
                             swView.SetName2(strNewViewName)
                             _ListOrthoViews(strNewViewName) = swView
@@ -1252,6 +1253,7 @@ Public Class CFenriTix
                                 If ix = 1 Then
                                     strNewViewName = oView.Key
                                 End If
+                                ix += 1
                             Next
                             swView.SetName2(strNewViewName)
                             _ListOrthoViews(strNewViewName) = swView
@@ -1263,6 +1265,7 @@ Public Class CFenriTix
                                 If ix = 2 Then
                                     strNewViewName = oView.Key
                                 End If
+                                ix += 1
                             Next
                             swView.SetName2(strNewViewName)
                             _ListOrthoViews(strNewViewName) = swView
@@ -1427,7 +1430,7 @@ Public Class CFenriTix
                     Else
                         'ho piu di uno sheet
                         Dim _objSheetsNames As String() = CType(EDrawingDoc.GetSheetNames(), String())
-                        _objSheets = New Object(_objSheetsNames.Length) {}
+                        _objSheets = New Object(_objSheetsNames.Length - 1) {}
 
                         For iSheet As Integer = 0 To _objSheetsNames.Length - 1
                             issheetActive = EDrawingDoc.ActivateSheet(_objSheetsNames(iSheet))
