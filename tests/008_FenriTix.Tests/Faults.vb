@@ -38,4 +38,17 @@ Public Class Faults
             Assert.Equal({"tesz1.semdesz_a4_hochformat*:rahmen.drwdot.pdf"}, page.Control(settings.cmb_a4vID).Items)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub UnlicensedAssemblyExportStopsAfterSixComponents()
+        Using host As New Host()
+            Dim parts = Enumerable.Range(1, 8).Select(Function(i) host.Write("Part" & i & ".sldprt", Host.Part("Default"))).ToArray()
+            host.Open("Frame.sldasm", Host.Assembly(parts))
+            host.Addin.ShowPMP()
+            host.Addin.ppage_main.MyUserControl.TreeViewControl.Nodes(0).Checked = True
+            host.App.Pages.Single(Function(p) p.Shown).Close(True)
+            Assert.Contains("No valid license: the export has been limited to the first files.", host.App.Messages)
+            Assert.Equal(6, Directory.GetFiles(Path.Combine(host.Folder, "out"), "*.slddrw").Length)
+        End Using
+    End Sub
 End Class

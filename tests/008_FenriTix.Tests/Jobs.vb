@@ -110,4 +110,16 @@ Public Class Jobs
             Assert.Equal({"Bolt.pdf", "Frame.pdf", "Prog_.log"}, Directory.GetFiles(Path.Combine(host.Folder, "ini")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub OneDrawingPerConfiguration()
+        Using host As New Host("ExportOption=2")
+            host.Open("Bracket.sldprt", Host.Part("Default", "Welded"))
+            host.Addin.ShowPMP()
+            For Each configurationName In {"Default", "Welded"}
+                Dim drawing = Host.Read(Path.Combine(host.Folder, "out", "Bracket_" & configurationName & ".slddrw"))
+                Assert.Equal(configurationName, drawing.Sheets.Single().Name)
+            Next
+        End Using
+    End Sub
 End Class
