@@ -21,73 +21,101 @@ namespace SolidWorks.Interop.Impl
         }
 
         /// <summary>The annotation of a NoteData or SurfaceFinishSymbolData of the view.</summary>
-        public SwAnnotation(SwDocument document, ViewData view, object owner)
+        public SwAnnotation(SwDocument document, ViewData view, object item)
         {
             this.document = document;
             this.view = view;
-            Owner = owner;
+            Item = item;
         }
 
+        /// <summary>The kind (swAnnotationType_e) of a plain annotation, given by its owner.</summary>
+        public int AnnotationType { get; set; }
+
+        public object AnnotationView { get; set; }
+
         /// <summary>The NoteData or SurfaceFinishSymbolData it belongs to; null for a plain position.</summary>
-        public object Owner { get; }
+        public object Item { get; }
 
         /// <summary>The API object of the note or symbol (SwNote or SwSFSymbol).</summary>
-        internal object OwnerObject => Owner is NoteData note ? (object)new SwNote(document, view, note) : new SwSFSymbol(document, view, (SurfaceFinishSymbolData)Owner);
+        internal object ItemObject => Item is NoteData note ? (object)new SwNote(document, view, note) : new SwSFSymbol(document, view, (SurfaceFinishSymbolData)Item);
 
         /// <summary>The notes and then the surface-finish symbols of the view.</summary>
         internal static List<object> AnnotationsOf(ViewData view) => view.Notes.Cast<object>().Concat(view.SFSymbols).ToList();
 
-        /// <summary>The stand-in draws nothing: no display data.</summary>
-        public DisplayData GetDisplayData() => null;
+        public object GetAttachedEntities3() { throw new System.NotImplementedException(); }
 
-        public string GetName() => Owner is NoteData note ? note.Name : (Owner as SurfaceFinishSymbolData)?.Name ?? "";
+        public int GetAttachedEntityCount3() { throw new System.NotImplementedException(); }
+
+        public object GetAttachedEntityTypes() { throw new System.NotImplementedException(); }
+
+        public object GetDisplayData() { throw new System.NotImplementedException(); }
+
+        public int GetLeaderCount() { throw new System.NotImplementedException(); }
+
+        public object GetLeaderPointsAtIndex(int Index) { throw new System.NotImplementedException(); }
+
+        public int GetLeaderStyle() { throw new System.NotImplementedException(); }
+
+        public string GetName() => Item is NoteData note ? note.Name : (Item as SurfaceFinishSymbolData)?.Name ?? "";
 
         public object GetNext3()
         {
             if (view == null)
                 return null;
             List<object> all = AnnotationsOf(view);
-            int index = all.IndexOf(Owner) + 1;
+            int index = all.IndexOf(Item) + 1;
             return index > 0 && index < all.Count ? new SwAnnotation(document, view, all[index]) : null;
         }
 
         public object GetPosition()
         {
-            if (Owner is NoteData note)
+            if (Item is NoteData note)
                 return new[] { note.X, note.Y, 0.0 };
-            if (Owner is SurfaceFinishSymbolData symbol)
+            if (Item is SurfaceFinishSymbolData symbol)
                 return new[] { symbol.X, symbol.Y, 0.0 };
             return position;
         }
 
-        /// <summary>The note's text; for a surface-finish symbol its texts one after another.</summary>
-        public string GetText() => Owner is NoteData note ? note.Text : Owner is SurfaceFinishSymbolData symbol ? string.Join(" ", symbol.Texts.Where(t => t != "")) : "";
+        /// <summary>The note or surface-finish symbol; null for a plain position.</summary>
+        public object GetSpecificAnnotation() => Item == null ? null : ItemObject;
 
-        public dynamic GetSpecificAnnotation() => OwnerObject;
+        /// <summary>The note's text; for a surface-finish symbol its texts one after another.</summary>
+        public string GetText() => Item is NoteData note ? note.Text : Item is SurfaceFinishSymbolData symbol ? string.Join(" ", symbol.Texts.Where(t => t != "")) : "";
 
         public object GetTextFormat(int Index)
         {
-            if (Owner is NoteData note)
+            if (Item is NoteData note)
                 return new SwTextFormat { TypeFaceName = note.TypeFaceName, CharHeight = note.CharHeight };
-            if (Owner is SurfaceFinishSymbolData symbol)
+            if (Item is SurfaceFinishSymbolData symbol)
                 return new SwTextFormat { TypeFaceName = symbol.TypeFaceName, CharHeight = symbol.CharHeight };
             return null;
         }
 
-        /// <summary>swAnnotationType_e: 6 note, 7 surface-finish symbol.</summary>
-        public new int GetType() => Owner is NoteData ? 6 : 7;
+        public int GetTextFormatCount() { throw new System.NotImplementedException(); }
+
+        /// <summary>swAnnotationType_e: 6 note, 7 surface-finish symbol; else as given.</summary>
+        public new int GetType() => Item is NoteData ? 6 : Item is SurfaceFinishSymbolData ? 7 : AnnotationType;
+
+        public bool IsDangling() { throw new System.NotImplementedException(); }
+
+        public bool LoadStyle(string FileName) { throw new System.NotImplementedException(); }
+
+        /// <summary>The annotation's owner (sheet or view) as the API gives it; not kept.</summary>
+        public object Owner { get; set; }
+
+        public int OwnerType { get; set; }
 
         public bool Select(bool AppendFlag) => Select2(AppendFlag, 0);
 
         public bool Select2(bool AppendFlag, int Mark)
         {
-            if (Owner == null)
+            if (Item == null)
                 return false;
             var selection = (SwSelectionMgr)document.SelectionManager;
             if (!AppendFlag)
                 selection.Clear();
             double[] point = (double[])GetPosition();
-            selection.Select(OwnerObject, (int)(Owner is NoteData ? swSelectType_e.swSelNOTES : swSelectType_e.swSelSFSYMBOLS), Mark, null, point);
+            selection.Select(ItemObject, (int)(Item is NoteData ? swSelectType_e.swSelNOTES : swSelectType_e.swSelSFSYMBOLS), Mark, null, point);
             return true;
         }
 
@@ -95,9 +123,9 @@ namespace SolidWorks.Interop.Impl
 
         public bool SetName(string NameIn)
         {
-            if (Owner is NoteData note)
+            if (Item is NoteData note)
                 note.Name = NameIn;
-            else if (Owner is SurfaceFinishSymbolData symbol)
+            else if (Item is SurfaceFinishSymbolData symbol)
                 symbol.Name = NameIn;
             else
                 return false;
@@ -107,12 +135,12 @@ namespace SolidWorks.Interop.Impl
 
         public bool SetPosition(double X, double Y, double Z)
         {
-            if (Owner is NoteData note)
+            if (Item is NoteData note)
             {
                 note.X = X;
                 note.Y = Y;
             }
-            else if (Owner is SurfaceFinishSymbolData symbol)
+            else if (Item is SurfaceFinishSymbolData symbol)
             {
                 symbol.X = X;
                 symbol.Y = Y;
@@ -123,17 +151,21 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
+        public bool SetPosition2(double X, double Y, double Z) { throw new System.NotImplementedException(); }
+
+        public bool SetStyleName(string StyleName) { throw new System.NotImplementedException(); }
+
         public bool SetTextFormat(int Index, bool UseDoc, object TextFormat)
         {
             var format = TextFormat as SwTextFormat;
             if (format == null)
                 return false;
-            if (Owner is NoteData note)
+            if (Item is NoteData note)
             {
                 note.TypeFaceName = format.TypeFaceName;
                 note.CharHeight = format.CharHeight;
             }
-            else if (Owner is SurfaceFinishSymbolData symbol)
+            else if (Item is SurfaceFinishSymbolData symbol)
             {
                 symbol.TypeFaceName = format.TypeFaceName;
                 symbol.CharHeight = format.CharHeight;
@@ -144,6 +176,6 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
-        public bool Visible { get; set; } = true;
+        public int Visible { get; set; }
     }
 }

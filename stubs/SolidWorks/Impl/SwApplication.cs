@@ -91,8 +91,6 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
-        public bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName) => AddMenuItem3(DocumentType, Cookie, MenuItem, Position, MenuCallback, MenuEnableMethod, HintString, BitmapFileName);
-
         public bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName)
         {
             MenuItems.Add(DocumentType + "|" + Cookie + "|popup " + SelectType + ":" + Item + "|" + CallbackFcnAndModule);
@@ -122,7 +120,7 @@ namespace SolidWorks.Interop.Impl
 
         public EnumDocuments2 EnumDocuments2() => new SwEnumDocuments(Documents.ToList());
 
-        public object Frame() => new SwFrame();
+        public object Frame() => new SwFrame(StatusBar);
 
         public ICommandManager GetCommandManager(int Cookie)
         {
@@ -310,5 +308,26 @@ namespace SolidWorks.Interop.Impl
             this.AddinCallbacks[Cookie] = AddinCallbacks;
             return true;
         }
+
+        public bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName) => AddMenuItem3(DocumentType, Cookie, MenuItem, Position, MenuCallback, MenuEnableMethod, HintString, BitmapFileName);
+
+        /// <summary>Recorded as "document type|cookie|popup select type:item|callback|enable method".</summary>
+        public int AddMenuPopupItem3(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName)
+        {
+            MenuItems.Add(DocumentType + "|" + Cookie + "|popup " + SelectType + ":" + Item + "|" + CallbackFcnAndModule + "|" + EnableMethod);
+            return MenuItems.Count;
+        }
+
+        /// <summary>The user interface language, as SolidWorks names it ("english", "german", ...).</summary>
+        public string Language { get; set; } = "english";
+
+        public string GetCurrentLanguage() => Language;
+
+
+        /// <summary>The status bar pane the add-ins write to.</summary>
+        public SwStatusBarPane StatusBar { get; } = new SwStatusBarPane();
+
+        public bool RemoveMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName)
+            => MenuItems.Remove(DocumentType + "|" + Cookie + "|popup " + SelectType + ":" + Item + "|" + CallbackFcnAndModule + "|" + EnableMethod);
     }
 }

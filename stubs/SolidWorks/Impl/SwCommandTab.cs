@@ -22,5 +22,14 @@ namespace SolidWorks.Interop.Impl
             Boxes.Add(box);
             return box;
         }
+
+        /// <summary>Command ids before which a separator stands.</summary>
+        public List<int> Separators { get; } = new List<int>();
+
+        public bool AddSeparator(CommandTabBox Box, int ID)
+        {
+            Separators.Add(ID);
+            return true;
+        }
     }
 }

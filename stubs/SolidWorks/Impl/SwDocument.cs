@@ -51,7 +51,19 @@ namespace SolidWorks.Interop.Impl
         event DPartDocEvents_FileSavePostNotifyEventHandler DPartDocEvents_Event.FileSavePostNotify { add { partFileSavePost += value; } remove { partFileSavePost -= value; } }
         event DPartDocEvents_NewSelectionNotifyEventHandler DPartDocEvents_Event.NewSelectionNotify { add { partNewSelection += value; } remove { partNewSelection -= value; } }
 
-        public object ActiveView => modelView;
+        /// <summary>A drawing's active view (the sheet's own view when none is active), which is
+        /// also the document's window; a model's window.</summary>
+        public object ActiveView
+        {
+            get
+            {
+                if (Data.Type != (int)swDocumentTypes_e.swDocDRAWING || CurrentSheet == null)
+                    return modelView;
+                SheetData sheet = CurrentSheet;
+                ViewData view = sheet.Views.FirstOrDefault(v => v.Name == Data.ActiveView) ?? sheet;
+                return new SwActiveView(this, sheet, view, modelView);
+            }
+        }
 
         public SwApplication Application { get; }
 
@@ -80,8 +92,11 @@ namespace SolidWorks.Interop.Impl
 
         public bool Visible { get; set; } = true;
 
-        /// <summary>Activates a view of the current sheet by its name.</summary>
-        public bool ActivateView(string ViewName) => CurrentSheet != null && CurrentSheet.Views.Any(v => v.Name == ViewName);
+        /// <summary>Document options (swUserPreferenceIntegerValue_e): 26 angular unit (1 degrees), 29-32 precisions.</summary>
+        public Dictionary<int, int> UserPreferenceIntegers { get; } = new Dictionary<int, int> { [26] = 1, [29] = 2, [30] = 2, [31] = 0, [32] = 0 };
+
+        /// <summary>Document options (swUserPreferenceToggle_e) set by the add-ins.</summary>
+        public Dictionary<int, bool> UserPreferenceToggles { get; } = new Dictionary<int, bool>();
 
         public bool ActivateSheet(string Name)
         {
@@ -158,7 +173,9 @@ namespace SolidWorks.Interop.Impl
 
         internal SheetData CurrentSheet => Data.Sheets.FirstOrDefault(s => s.Name == Data.ActiveSheet) ?? Data.Sheets.FirstOrDefault();
 
-        public void ClearSelection2(bool All) => selectionManager.Clear();
+        public void ClearSelection() => selectionManager.Clear();
+
+        public void ClearSelection2(bool All = false) => selectionManager.Clear();
 
         /// <summary>Groups the selected annotations; the stand-in keeps no groups.</summary>
         public bool CreateGroup() => selectionManager.GetSelectedObjectCount2(-1) > 0;
@@ -558,6 +575,43 @@ namespace SolidWorks.Interop.Impl
             if (index >= 0 && index < Data.Sheets.Count)
                 Data.ActiveSheet = Data.Sheets[index].Name;
         }
+
+        /// <summary>Makes a view of the current sheet (or the sheet itself) the active one.</summary>
+        public bool ActivateView(string ViewName)
+        {
+            SheetData sheet = CurrentSheet;
+            if (sheet == null || (ViewName != sheet.Name && !sheet.Views.Any(v => v.Name == ViewName)))
+                return false;
+            Data.ActiveView = ViewName;
+            return true;
+        }
+
+        /// <summary>The active view of the current sheet, none when the sheet itself is active.</summary>
+        public object ActiveDrawingView
+        {
+            get
+            {
+                ViewData view = CurrentSheet?.Views.FirstOrDefault(v => v.Name == Data.ActiveView);
+                return view == null ? null : new SwView(this, CurrentSheet, view);
+            }
+        }
+
+        /// <summary>Views here are never broken.</summary>
+        public bool BreakView() => false;
+
+        public bool GetSaveFlag() => Dirty;
+
+        public object GetPartBox(bool NoConversion) { throw new System.NotImplementedException(); }
+
+        public object LayerManager => new SwLayerMgr(this);
+
+        public bool SetCurrentLayer(string LayerName) => new SwLayerMgr(this).SetCurrentLayer(LayerName);
+
+        public bool UnBreakView() => false;
+
+        public void ViewZoomToSelection() { throw new System.NotImplementedException(); }
+
+        public void ViewZoomout() { throw new System.NotImplementedException(); }
 
         /// <summary>Shows a named view (by name, or by its view id when the name is "").</summary>
         public void ShowNamedView2(string VName, int ViewId) => ShownView = string.IsNullOrEmpty(VName) ? "#" + ViewId : VName;

@@ -6,12 +6,19 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwFrame : Frame
     {
+        public SwFrame(StatusBarPane statusBar = null)
+        {
+            StatusBar = statusBar ?? new SwStatusBarPane();
+        }
+
         public int GetHWnd() => 0;
 
         public long GetHWndx64() => 0;
 
-        public void SetStatusBarText(string Text) => StatusBarText = Text;
+        public void SetStatusBarText(string Text) => StatusBar.Text = Text;
 
-        public string StatusBarText { get; private set; }
+        public StatusBarPane StatusBar { get; }
+
+        public string StatusBarText => StatusBar.Text;
     }
 }

@@ -1,4 +1,4 @@
-// Stand-in for a SolidWorks MathPoint: three coordinates, moved by a MathTransform.
+// Stand-in for a SolidWorks MathPoint: x, y, z; a MathTransform turns, scales and moves it.
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
@@ -13,7 +13,7 @@ namespace SolidWorks.Interop.Impl
         public object ArrayData { get; set; }
 
         /// <summary>Rotation (the first nine values, row by row), scale (value 13), then translation
-        /// (values 10 to 12), as the API lays out a transform's array.</summary>
+        /// (values 10 to 12), as the API lays out a transform's array: p' = scale * (p x R) + t.</summary>
         public MathPoint MultiplyTransform(MathTransform Transform)
         {
             double[] p = (double[])ArrayData;

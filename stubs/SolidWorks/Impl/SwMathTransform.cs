@@ -1,4 +1,4 @@
-// Stand-in for a SolidWorks MathTransform: its 16 values (rotation, translation, scale).
+// Stand-in for a SolidWorks MathTransform: its 16 values (3x3 rotation, translation, scale).
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
@@ -10,6 +10,12 @@ namespace SolidWorks.Interop.Impl
         {
             double c = System.Math.Cos(angle), s = System.Math.Sin(angle);
             ArrayData = new[] { c, s, 0, -s, c, 0, 0, 0, 1, x, y, 0, scale, 0, 0, 0 };
+        }
+
+        /// <summary>A transform of its 16 values.</summary>
+        public SwMathTransform(double[] values)
+        {
+            ArrayData = (double[])values.Clone();
         }
 
         public object ArrayData { get; set; }

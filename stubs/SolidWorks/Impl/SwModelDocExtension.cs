@@ -3,6 +3,7 @@ using System.IO;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
@@ -14,6 +15,10 @@ namespace SolidWorks.Interop.Impl
         {
             this.document = document;
         }
+
+        public int AnnotationViewCount { get; set; }
+
+        public object AnnotationViews { get; set; }
 
         public NamedProperty<CustomPropertyManager> CustomPropertyManager => new NamedProperty<CustomPropertyManager>(get_CustomPropertyManager);
 
@@ -29,8 +34,18 @@ namespace SolidWorks.Interop.Impl
             return configuration == null ? null : new SwCustomPropertyManager(document, configuration.Properties);
         }
 
-        /// <summary>The document's option as set in the application's options (0 when not set).</summary>
-        public int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption) => document.Application.GetUserPreferenceIntegerValue(UserPreferenceValue);
+        public int GetAnnotationCount() { throw new System.NotImplementedException(); }
+
+        public object GetAnnotations() { throw new System.NotImplementedException(); }
+
+        public int GetOLEObjectCount(int Options) { throw new System.NotImplementedException(); }
+
+        public object GetOLEObjects(int Options) { throw new System.NotImplementedException(); }
+
+        /// <summary>The document's own option where it has one (SwDocument.UserPreferenceIntegers),
+        /// else as set in the application's options (0 when not set).</summary>
+        public int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption) =>
+            document.UserPreferenceIntegers.TryGetValue(UserPreferenceValue, out int value) ? value : document.Application.GetUserPreferenceIntegerValue(UserPreferenceValue);
 
         /// <summary>Inserts the symbol on the current sheet at the point last selected (the
         /// sheet picked with SelectByID), with its texts by swSurfaceFinishSymbolText_e index.</summary>
@@ -47,11 +62,51 @@ namespace SolidWorks.Interop.Impl
             return new SwSFSymbol(document, sheet, symbol);
         }
 
+        /// <summary>
+        /// Selects a drawing view ("DRAWINGVIEW", by its name or the sheet's), a dimension
+        /// ("DIMENSION", "name@view") or block instances ("SUBSKETCHINST", by name, "name@view" or
+        /// the name of the block's file) of the current sheet; any other type by name: a sheet or
+        /// an annotation ("name@sheet").
+        /// </summary>
         public bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, object Callout, int SelectOption)
         {
             if (!Append)
                 document.ClearSelection2(true);
-            return document.SelectByName(Name, X, Y, Mark);
+            SwSelectionMgr selection = (SwSelectionMgr)document.SelectionManager;
+            SheetData sheet = document.CurrentSheet;
+            switch (Type)
+            {
+                case "DRAWINGVIEW":
+                    ViewData view = sheet == null ? null : Name == sheet.Name ? sheet : sheet.Views.FirstOrDefault(v => v.Name == Name);
+                    if (view == null)
+                        return false;
+                    selection.Select(new SwView(document, sheet, view), (int)swSelectType_e.swSelDRAWINGVIEWS, Mark);
+                    return true;
+                case "DIMENSION":
+                    foreach (ViewData owner in sheet?.Views ?? new System.Collections.Generic.List<ViewData>())
+                    {
+                        DimensionData dimension = owner.Dimensions.FirstOrDefault(d => d.Name == Name || d.Name + "@" + owner.Name == Name);
+                        if (dimension != null)
+                        {
+                            selection.Select(new SwDisplayDimension(document, owner, dimension), (int)swSelectType_e.swSelDIMENSIONS, Mark, new SwView(document, sheet, owner));
+                            return true;
+                        }
+                    }
+                    return false;
+                case "SUBSKETCHINST":
+                    bool found = false;
+                    foreach (ViewData owner in sheet == null ? new ViewData[0] : SwSketchBlockDefinition.ViewsOf(sheet))
+                    {
+                        foreach (BlockInstanceData block in owner.BlockInstances.Where(b => b.Name == Name || b.Name + "@" + owner.Name == Name || Path.GetFileNameWithoutExtension(document.Data.BlockDefinitions.FirstOrDefault(d => d.Name == b.Block)?.FileName ?? "") == Name))
+                        {
+                            selection.Select(new SwSketchBlockInstance(document, owner, block), (int)swSelectType_e.swSelSUBSKETCHINST, Mark, new SwView(document, sheet, owner));
+                            found = true;
+                        }
+                    }
+                    return found;
+                default:
+                    return document.SelectByName(Name, X, Y, Mark);
+            }
         }
 
         /// <summary>Saves a copy: a document extension writes the document, any other format the
@@ -76,6 +131,12 @@ namespace SolidWorks.Interop.Impl
                 detail = "sheets: " + string.Join(", ", sheets);
             }
             return document.WriteExport(Name, detail, ref Errors);
+        }
+
+        public bool SetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption, bool Value)
+        {
+            document.UserPreferenceToggles[UserPreferenceValue] = Value;
+            return true;
         }
 
         /// <summary>swToolBoxPartType_e of the document (0 no toolbox part), as kept in its file.</summary>

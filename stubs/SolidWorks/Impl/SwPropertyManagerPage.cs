@@ -39,11 +39,22 @@ namespace SolidWorks.Interop.Impl
                 return;
             Shown = false;
             int reason = (int)(okay ? swPropertyManagerPageClose_e.swPropertyManagerPageClose_Okay : swPropertyManagerPageClose_e.swPropertyManagerPageClose_Cancel);
-            Raise(h => h.OnClose(reason), h => h.OnClose(reason));
+            try
+            {
+                Raise(h => h.OnClose(reason), h => h.OnClose(reason));
+            }
+            catch (Exception error)
+            {
+                // As in SolidWorks, an error raised by OnClose keeps the page open.
+                Shown = true;
+                CloseError = error.Message;
+                return;
+            }
             Raise(h => h.AfterClose(), h => h.AfterClose());
         }
 
-        public string Message { get; private set; }
+        /// <summary>The error the handler raised to keep the page open at the last Close.</summary>
+        public string CloseError { get; private set; }
 
         public SwPropertyManagerPageControl Control(int id) => Controls.FirstOrDefault(c => c.Id == id);
 
@@ -55,6 +66,10 @@ namespace SolidWorks.Interop.Impl
             else if (Handler is IPropertyManagerPage2Handler8 h8)
                 handler8(h8);
         }
+
+        public SwPropertyManagerPageControl FocusedSelectionbox { get; set; }
+
+        public string Message { get; private set; }
 
         public bool SetMessage3(string Message, int Visibility, int Expanded, string Caption)
         {

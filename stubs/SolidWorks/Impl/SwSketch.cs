@@ -1,4 +1,5 @@
-// Stand-in for the SolidWorks Sketch of a drawing view: its block instances.
+// Stand-in for the SolidWorks Sketch of a drawing view: its block instances; it keeps no
+// sketch relations.
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
@@ -17,5 +18,8 @@ namespace SolidWorks.Interop.Impl
         }
 
         public object GetSketchBlockInstances() => view.BlockInstances.Count == 0 ? null : view.BlockInstances.Select(b => (object)new SwSketchBlockInstance(document, view, b)).ToArray();
+
+        /// <summary>No sketch relations are kept.</summary>
+        public object RelationManager => null;
     }
 }

@@ -1,5 +1,6 @@
 // Stand-in for the SolidWorks SketchManager of a drawing: block definitions of the document and
-// block instances on the current sheet. A block file is a plain XML file holding one <Block>.
+// block instances in the active view of the current sheet (or the sheet itself). A block file is
+// a plain XML file holding one <Block>.
 using System.IO;
 using System.Linq;
 using System.Xml.Serialization;
@@ -32,6 +33,8 @@ namespace SolidWorks.Interop.Impl
             return new SwSketchBlockDefinition(document, block);
         }
 
+        public bool AutoSolve { get; set; }
+
         /// <summary>A sketch point; the stand-in keeps no sketch geometry, so it is only the point.</summary>
         public object CreatePoint(double X, double Y, double Z) => new SwMathPoint(new[] { X, Y, Z });
 
@@ -43,12 +46,13 @@ namespace SolidWorks.Interop.Impl
             var definition = Definition as SwSketchBlockDefinition;
             if (sheet == null || definition == null)
                 return null;
+            ViewData view = sheet.Views.FirstOrDefault(v => v.Name == document.Data.ActiveView) ?? sheet;
             double[] p = (double[])InsertionPoint.ArrayData;
-            var instance = new BlockInstanceData { Block = definition.Data.Name, X = p[0], Y = p[1], Scale = Scale, Angle = Angle };
+            var instance = new BlockInstanceData { Block = definition.Data.Name, X = p[0], Y = p[1], Scale = Scale, Angle = Angle, Layer = document.Data.CurrentLayer ?? "" };
             instance.Name = definition.Data.Name + "-" + (SwSketchBlockDefinition.ViewsOf(sheet).Sum(v => v.BlockInstances.Count(b => b.Block == definition.Data.Name)) + 1);
-            sheet.BlockInstances.Add(instance);
+            view.BlockInstances.Add(instance);
             document.Dirty = true;
-            return new SwSketchBlockInstance(document, sheet, instance);
+            return new SwSketchBlockInstance(document, view, instance);
         }
 
         /// <summary>Loads the block from the file and places one instance of it.</summary>

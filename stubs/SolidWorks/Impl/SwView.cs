@@ -21,10 +21,15 @@ namespace SolidWorks.Interop.Impl
 
         public ViewData Data { get; }
 
-        public string Name
+        public double Angle { get; set; }
+
+        /// <summary>Deletes the view from its sheet (the sheet's own view stays).</summary>
+        public bool Delete()
         {
-            get => Data.Name;
-            set { Data.Name = value; document.Dirty = true; }
+            if (Data == sheet || !sheet.Views.Remove(Data))
+                return false;
+            document.Dirty = true;
+            return true;
         }
 
         /// <summary>The view's annotations (notes, symbols), null when it has none.</summary>
@@ -34,37 +39,84 @@ namespace SolidWorks.Interop.Impl
             return all.Count == 0 ? null : all.Select(a => (object)new SwAnnotation(document, Data, a)).ToArray();
         }
 
+        /// <summary>The stand-in's views are model views of their own, never section views, so
+        /// they have no base view.</summary>
+        public object GetBaseView() => null;
+
+        /// <summary>Views here are never broken.</summary>
+        public int GetBreakLineCount2(out int Number) { Number = 0; return 0; }
+
+        public object GetBreakLines() => null;
+
+        public int GetDatumTagCount() => 0;
+
+        public object GetDatumTags() => null;
+
+        public int GetDatumTargetSymCount() => 0;
+
+        public object GetDatumTargetSyms() => null;
+
+        /// <summary>The views projected from this one.</summary>
+        public int GetDependentViewCount(bool TopLevelOnly, int ViewType) => sheet.Views.Count(v => v.BaseView == Data.Name);
+
+        public object GetDependentViews(bool TopLevelOnly, int ViewType)
+        {
+            var views = sheet.Views.Where(v => v.BaseView == Data.Name).Select(v => (object)new SwView(document, sheet, v)).ToArray();
+            return views.Length == 0 ? null : views;
+        }
+
+        public object GetDimensionIds3() => Data.Dimensions.Count == 0 ? null : Data.Dimensions.Select(d => d.Name).ToArray();
+
+        public int GetDisplayDimensionCount() => Data.Dimensions.Count;
+
+        public object GetDisplayDimensions() => Data.Dimensions.Count == 0 ? null : Data.Dimensions.Select(d => (object)new SwDisplayDimension(document, Data, d)).ToArray();
+
+        public int GetDisplayMode2() => Data.DisplayMode;
+
         public object GetFirstAnnotation3()
         {
             var all = SwAnnotation.AnnotationsOf(Data);
             return all.Count == 0 ? null : new SwAnnotation(document, Data, all[0]);
         }
 
-        /// <summary>The view's centre on the sheet; moving it moves its outline.</summary>
-        public object Position
+        public object GetFirstDisplayDimension5() => Data.Dimensions.Count == 0 ? null : new SwDisplayDimension(document, Data, Data.Dimensions[0]);
+
+        public object GetFirstNote() => Data.Notes.Count == 0 ? null : new SwNote(document, Data, Data.Notes[0]);
+
+        public TableAnnotation GetFirstTableAnnotation() => Data.Tables.Count == 0 ? null : new SwTableAnnotation(document, Data, Data.Tables[0]);
+
+        public int GetGTolCount() => 0;
+
+        public object GetGTols() => null;
+
+        public string GetName2() => Data.Name;
+
+        public object GetNextView()
         {
-            get => Data.Position ?? new double[2];
-            set
-            {
-                var position = (double[])value;
-                if (Data.Outline != null && Data.Position != null)
-                    Data.Outline = new[] { Data.Outline[0] + position[0] - Data.Position[0], Data.Outline[1] + position[1] - Data.Position[1], Data.Outline[2] + position[0] - Data.Position[0], Data.Outline[3] + position[1] - Data.Position[1] };
-                Data.Position = new[] { position[0], position[1] };
-                document.Dirty = true;
-            }
+            int index = Data == sheet ? 0 : sheet.Views.IndexOf((ViewData)Data) + 1;
+            return index < sheet.Views.Count ? new SwView(document, sheet, sheet.Views[index]) : null;
         }
 
-        public string ReferencedConfiguration => Data.ReferencedConfiguration;
+        public object GetNotes() => Data.Notes.Count == 0 ? null : Data.Notes.Select(n => (object)new SwNote(document, Data, n)).ToArray();
 
-        public ModelDoc2 ReferencedDocument
-        {
-            get
-            {
-                if (string.IsNullOrEmpty(Data.ReferencedDocument))
-                    return null;
-                return document.Application.Documents.FirstOrDefault(d => d.GetPathName() == Data.ReferencedDocument);
-            }
-        }
+        public string GetOrientationName() => "";
+
+        /// <summary>The view's box on the sheet; the sheet's own view covers the whole sheet.</summary>
+        public object GetOutline() => Data == sheet ? new[] { 0.0, 0.0, sheet.Width, sheet.Height } : Data.Outline ?? new double[4];
+
+        public int GetSFSymbolCount() => Data.SFSymbols.Count;
+
+        public object GetSFSymbols() => Data.SFSymbols.Count == 0 ? null : Data.SFSymbols.Select(s => (object)new SwSFSymbol(document, Data, s)).ToArray();
+
+        public Sketch GetSketch() => new SwSketch(document, Data);
+
+        public object GetTableAnnotations() => Data.Tables.Count == 0 ? null : Data.Tables.Select(t => (object)new SwTableAnnotation(document, Data, t)).ToArray();
+
+        public string GetUniqueName() => Data.Name;
+
+        public int GetWeldSymbolCount() => 0;
+
+        public object GetWeldSymbols() => null;
 
         /// <summary>A bill of materials of the view's assembly: a header row, then per component
         /// (per kind: same file and configuration) its item number, file name and quantity;
@@ -119,8 +171,55 @@ namespace SolidWorks.Interop.Impl
             }
         }
 
+        public bool IsBroken() => false;
+
+        public string Name
+        {
+            get => Data.Name;
+            set { Data.Name = value; document.Dirty = true; }
+        }
+
+        /// <summary>The view's centre on the sheet (the middle of its box unless set); moving it
+        /// moves its box.</summary>
+        public object Position
+        {
+            get
+            {
+                if (Data.Position != null)
+                    return Data.Position;
+                double[] box = (double[])GetOutline();
+                return new[] { (box[0] + box[2]) / 2, (box[1] + box[3]) / 2 };
+            }
+            set
+            {
+                var position = (double[])value;
+                if (Data.Outline != null && Data.Position != null)
+                    Data.Outline = new[] { Data.Outline[0] + position[0] - Data.Position[0], Data.Outline[1] + position[1] - Data.Position[1], Data.Outline[2] + position[0] - Data.Position[0], Data.Outline[3] + position[1] - Data.Position[1] };
+                Data.Position = new[] { position[0], position[1] };
+                document.Dirty = true;
+            }
+        }
+
+        public string ReferencedConfiguration
+        {
+            get => Data.ReferencedConfiguration;
+            set { Data.ReferencedConfiguration = value; document.Dirty = true; }
+        }
+
+        public ModelDoc2 ReferencedDocument
+        {
+            get
+            {
+                if (string.IsNullOrEmpty(Data.ReferencedDocument))
+                    return null;
+                return document.Application.Documents.FirstOrDefault(d => d.GetPathName() == Data.ReferencedDocument);
+            }
+        }
+
         /// <summary>The view shows a whole model (a part or an assembly), not one component.</summary>
         public DrawingComponent RootDrawingComponent => new SwDrawingComponent(null);
+
+        public double ScaleDecimal { get; set; } = 1;
 
         public object ScaleRatio
         {
@@ -147,53 +246,6 @@ namespace SolidWorks.Interop.Impl
             document.Dirty = true;
             return true;
         }
-
-        /// <summary>The stand-in's views are model views of their own, never section views, so
-        /// they have no base view.</summary>
-        public object GetBaseView() => null;
-
-        /// <summary>Deletes the view from its sheet (the sheet's own view stays).</summary>
-        public bool Delete()
-        {
-            if (Data == sheet || !sheet.Views.Remove(Data))
-                return false;
-            document.Dirty = true;
-            return true;
-        }
-
-        /// <summary>The views projected from this one.</summary>
-        public int GetDependentViewCount(bool TopLevelOnly, int ViewType) => sheet.Views.Count(v => v.BaseView == Data.Name);
-
-        public object GetDependentViews(bool TopLevelOnly, int ViewType)
-        {
-            var views = sheet.Views.Where(v => v.BaseView == Data.Name).Select(v => (object)new SwView(document, sheet, v)).ToArray();
-            return views.Length == 0 ? null : views;
-        }
-
-        public int GetDisplayMode2() => Data.DisplayMode;
-
-        public object GetFirstDisplayDimension5() => Data.Dimensions.Count == 0 ? null : new SwDisplayDimension(document, Data, Data.Dimensions[0]);
-
-        public object GetFirstNote() => Data.Notes.Count == 0 ? null : new SwNote(document, Data, Data.Notes[0]);
-
-        public TableAnnotation GetFirstTableAnnotation() => Data.Tables.Count == 0 ? null : new SwTableAnnotation(document, Data, Data.Tables[0]);
-
-        public string GetName2() => Data.Name;
-
-        public object GetNextView()
-        {
-            int index = Data == sheet ? 0 : sheet.Views.IndexOf((ViewData)Data) + 1;
-            return index < sheet.Views.Count ? new SwView(document, sheet, sheet.Views[index]) : null;
-        }
-
-        /// <summary>The view's box on the sheet; the sheet's own view covers the whole sheet.</summary>
-        public int GetSFSymbolCount() => Data.SFSymbols.Count;
-
-        public object GetSFSymbols() => Data.SFSymbols.Count == 0 ? null : Data.SFSymbols.Select(s => (object)new SwSFSymbol(document, Data, s)).ToArray();
-
-        public Sketch GetSketch() => new SwSketch(document, Data);
-
-        public object GetOutline() => Data == sheet ? new[] { 0.0, 0.0, sheet.Width, sheet.Height } : Data.Outline ?? new double[4];
 
         /// <summary>swDrawingViewTypes_e: the sheet's own view is swDrawingSheet (1), every other a
         /// named model view (7).</summary>

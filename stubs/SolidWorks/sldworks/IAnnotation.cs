@@ -3,19 +3,33 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IAnnotation
     {
-        DisplayData GetDisplayData();
+        object AnnotationView { get; }
+        object GetAttachedEntities3();
+        int GetAttachedEntityCount3();
+        object GetAttachedEntityTypes();
+        object GetDisplayData();
+        int GetLeaderCount();
+        object GetLeaderPointsAtIndex(int Index);
+        int GetLeaderStyle();
         string GetName();
         object GetNext3();
         object GetPosition();
-        dynamic GetSpecificAnnotation();
+        object GetSpecificAnnotation();
         object GetTextFormat(int Index);
-        int GetType();
+        int GetTextFormatCount();
+        new int GetType();
+        bool IsDangling();
+        bool LoadStyle(string FileName);
+        object Owner { get; }
+        int OwnerType { get; }
         bool Select(bool AppendFlag);
         bool Select2(bool AppendFlag, int Mark);
         bool Select3(bool AppendFlag, object Data);
         bool SetName(string NameIn);
         bool SetPosition(double X, double Y, double Z);
+        bool SetPosition2(double X, double Y, double Z);
+        bool SetStyleName(string StyleName);
         bool SetTextFormat(int Index, bool UseDoc, object TextFormat);
-        bool Visible { get; set; }
+        int Visible { get; set; }
     }
 }

@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IBody2
     {
+        object GetFirstFace();
         bool Select(bool Append, int Mark);
     }
 }

@@ -6,5 +6,6 @@ namespace SolidWorks.Interop.sldworks
         int GetHWnd();
         long GetHWndx64();
         void SetStatusBarText(string Text);
+        StatusBarPane StatusBar { get; }
     }
 }

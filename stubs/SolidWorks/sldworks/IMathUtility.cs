@@ -4,5 +4,6 @@ namespace SolidWorks.Interop.sldworks
     public interface IMathUtility
     {
         MathPoint CreatePoint(object ArrayDataIn);
+        object CreateTransform(object ArrayDataIn);
     }
 }

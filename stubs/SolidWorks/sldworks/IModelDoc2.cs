@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IModelDoc2
     {
         object ActiveView { get; }
+        void ClearSelection();
         void ClearSelection2(bool All);
         ConfigurationManager ConfigurationManager { get; }
         bool CreateGroup();
@@ -25,6 +26,7 @@ namespace SolidWorks.Interop.sldworks
         object GetLayerManager();
         object GetNext();
         string GetPathName();
+        bool GetSaveFlag();
         string GetTitle();
         int GetType();
         int GetUserPreferenceIntegerValue(int UserPreferenceValue);
@@ -44,7 +46,9 @@ namespace SolidWorks.Interop.sldworks
         void ShowNamedView2(string VName, int ViewId);
         SketchManager SketchManager { get; }
         IndexedProperty<string> SummaryInfo { get; }
+        void ViewZoomout();
         void ViewZoomtofit2();
+        void ViewZoomToSelection();
         bool Visible { get; set; }
     }
 }

@@ -5,5 +5,6 @@ namespace SolidWorks.Interop.sldworks
     {
         bool ExportToDWG2(string FilePath, string ModelName, int Action, bool ExportToSingleFile, object Alignment, bool IsXDirFlipped, bool IsYDirFlipped, int SheetMetalOptions, object Views);
         dynamic FeatureByName(string Name);
+        object GetPartBox(bool NoConversion);
     }
 }

@@ -6,7 +6,10 @@ namespace SolidWorks.Interop.sldworks
         void AddItems(object Texts);
         void Clear();
         short CurrentSelection { get; set; }
+        string EditText { get; set; }
+        string Item(short Index);
         int Style { get; set; }
-        [System.Runtime.CompilerServices.IndexerName("ItemText")] string this[short Item] { get; }
+        [System.Runtime.CompilerServices.IndexerName("Entry")]
+        string this[short Index] { get; }
     }
 }

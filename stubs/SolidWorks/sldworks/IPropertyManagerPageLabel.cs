@@ -6,5 +6,6 @@ namespace SolidWorks.Interop.sldworks
         int BackgroundColor { get; set; }
         string Caption { get; set; }
         bool SetLineTypeColorsByName2(string Bitmap, string MaskBitmap);
+        string Value { get; set; }
     }
 }

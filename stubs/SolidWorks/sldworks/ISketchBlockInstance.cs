@@ -8,7 +8,11 @@ namespace SolidWorks.Interop.sldworks
         SketchBlockDefinition Definition { get; }
         object GetAttributes();
         string GetAttributeValue(string TagName);
+        object GetSketch();
         MathPoint InstancePosition { get; set; }
+        string Layer { get; set; }
+        bool LockAngle { get; set; }
+        string Name { get; set; }
         bool Select(bool Append, object Data);
         bool SetAttributeValue(string TagName, string Value);
         bool SetLeader(int LeaderType, int ArrowStyle);

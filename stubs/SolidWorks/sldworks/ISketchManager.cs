@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface ISketchManager
     {
         bool AddToDB { get; set; }
+        bool AutoSolve { get; set; }
         object CreatePoint(double X, double Y, double Z);
         object GetSketchBlockDefinitions();
         SketchBlockInstance InsertSketchBlockInstance(SketchBlockDefinition Definition, MathPoint InsertionPoint, double Scale, double Angle);

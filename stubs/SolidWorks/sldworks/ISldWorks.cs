@@ -10,12 +10,14 @@ namespace SolidWorks.Interop.sldworks
         bool AddMenuItem3(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
         bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
         bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName);
+        int AddMenuPopupItem3(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName);
         void CloseDoc(string Name);
         object CreatePropertyManagerPage(string Title, int Options, object Handler, ref int Errors);
         TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip);
         EnumDocuments2 EnumDocuments2();
         object Frame();
         ICommandManager GetCommandManager(int Cookie);
+        string GetCurrentLanguage();
         dynamic GetDocumentDependencies2(string Document, bool Traverseflag, bool Searchflag, bool AddReadOnlyInfo);
         object GetExportFileData(int FileType);
         object GetFirstDocument();
@@ -33,6 +35,7 @@ namespace SolidWorks.Interop.sldworks
         object NewDocument(string TemplateName, int PaperSize, double Width, double Height);
         object OpenDoc6(string FileName, int Type, int Options, string Configuration, ref int Errors, ref int Warnings);
         bool RemoveMenu(int DocType, string MenuItemString, string CallbackFcnAndModule);
+        bool RemoveMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName);
         string RevisionNumber();
         void SendMsgToUser(string Message);
         int SendMsgToUser2(string Message, int Icon, int Buttons);

@@ -3,7 +3,9 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swDocTemplateTypes_e
     {
-        swDocTemplateTypeASSEMBLY = 4,
-        swDocTemplateTypePART = 2,
+        swDocTemplateTypeNONE = 0,
+        swDocTemplateTypePART = 1,
+        swDocTemplateTypeASSEMBLY = 2,
+        swDocTemplateTypeDRAWING = 4,
     }
 }

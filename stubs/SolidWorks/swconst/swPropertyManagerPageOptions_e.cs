@@ -5,5 +5,6 @@ namespace SolidWorks.Interop.swconst
     {
         swPropertyManagerOptions_OkayButton = 1,
         swPropertyManagerOptions_CancelButton = 2,
+        swPropertyManagerOptions_LockedPage = 4,
     }
 }

@@ -7,6 +7,7 @@ namespace SolidWorks.Interop.swconst
         swSelEDGES = 1,
         swSelFACES = 2,
         swSelVERTICES = 3,
+        swSelSKETCHSEGS = 9,
         swSelDRAWINGVIEWS = 12,
         swSelGTOLS = 13,
         swSelDIMENSIONS = 14,
@@ -17,5 +18,12 @@ namespace SolidWorks.Interop.swconst
         swSelDATUMTAGS = 36,
         swSelWELDS = 38,
         swSelDTMTARGS = 40,
+        swSelOLEITEMS = 48,
+        swSelCUSTOMSYMBOLS = 60,
+        swSelCTHREADS = 71,
+        swSelBLOCKINST = 93,
+        swSelHOLETABLEAXES = 98,
+        swSelANNOTATIONTABLES = 99,
+        swSelSUBSKETCHINST = 114,
     }
 }

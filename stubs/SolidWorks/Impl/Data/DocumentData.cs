@@ -10,6 +10,8 @@ namespace SolidWorks.Interop.Impl.Data
     {
         public string ActiveConfiguration { get; set; }
         public string ActiveSheet { get; set; }
+        /// <summary>The active view of the current sheet ("" or none: the sheet).</summary>
+        public string ActiveView { get; set; }
         [XmlElement("BlockDefinition")]
         public List<BlockData> BlockDefinitions { get; set; } = new List<BlockData>();
         /// <summary>The components of an assembly.</summary>
@@ -19,10 +21,11 @@ namespace SolidWorks.Interop.Impl.Data
         public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
         [XmlElement("Feature")]
         public List<FeatureData> Features { get; set; } = new List<FeatureData>();
-        /// <summary>The drawing's current layer ("" none).</summary>
+        /// <summary>The drawing's current layer ("" none): new notes, symbols and sketch
+        /// entities go to it.</summary>
         public string CurrentLayer { get; set; } = "";
         [XmlElement("Layer")]
-        public List<string> Layers { get; set; } = new List<string>();
+        public List<LayerData> Layers { get; set; } = new List<LayerData>();
         /// <summary>The file's own custom properties.</summary>
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();

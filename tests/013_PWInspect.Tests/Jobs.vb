@@ -1,0 +1,124 @@
+Imports Microsoft.Win32
+Imports PWInspect.DraveTra.PWInspect
+Imports SolidWorks.Interop.Impl
+Imports SolidWorks.Interop.Impl.Data
+Imports SolidWorks.Interop.swconst
+
+''' <summary>The jobs that do not go through the kernel's CProcessDocument, unlicensed.</summary>
+<Collection("registry")>
+Public Class Jobs
+
+    ''' <summary>A drawing whose view holds two inspection balloons with their arrow and a title block.</summary>
+    Private Shared Function DrawingWithBalloons() As DocumentData
+        Dim document = Host.Drawing()
+        For Each name In {"PS_B_Circle-1", "PS_B_Circle-2", "PS_A_Default-1", "Logo-1"}
+            PlaceBlock(document, name, Cnames.Index, name.Split("-"c)(1))
+        Next
+        Return document
+    End Function
+
+    ''' <summary>Places block "file-n" of the block file /data/file.SLDBLK in the sheet's first view, with
+    ''' the attribute values (name, value, ...); its definition gets a note for each attribute.</summary>
+    Private Shared Sub PlaceBlock(document As DocumentData, name As String, ParamArray attributes As String())
+        Dim file = "/data/" & name.Split("-"c)(0) & ".SLDBLK"
+        Dim definition = document.BlockDefinitions.FirstOrDefault(Function(b) b.FileName = file)
+        If definition Is Nothing Then
+            definition = New BlockData With {.Name = name.Split("-"c)(0), .FileName = file}
+            document.BlockDefinitions.Add(definition)
+        End If
+        Dim block As New BlockInstanceData With {.Name = name, .Block = definition.Name}
+        For i = 0 To attributes.Length - 1 Step 2
+            Dim tag = attributes(i)
+            If Not definition.Notes.Any(Function(n) n.TagName = tag) Then definition.Notes.Add(New NoteData With {.TagName = tag, .Text = ""})
+            block.Attributes.Add(New PropertyData With {.Name = tag, .Value = attributes(i + 1)})
+        Next
+        document.Sheets(0).Views(0).BlockInstances.Add(block)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesTheBalloonsAndArrowsOfTheDrawingAfterAsking()
+        Using host As New Host()
+            Dim document = host.Open(DrawingWithBalloons())
+            host.Addin.deleteps()
+            Assert.Equal({"Logo-1"}, document.Data.Sheets(0).Views(0).BlockInstances.Select(Function(b) b.Name))
+            Assert.Contains(host.App.Messages, Function(m) m = "MSGDELETEBLOCKS")
+            Assert.True(document.Dirty)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InterfaceDeletesTheSymbolsWithoutAsking()
+        Using host As New Host()
+            Dim document = host.Open(DrawingWithBalloons())
+            Dim inspect As New [Interface].cPWInspect(host.App, True)
+            Assert.True(inspect.DeleteSymbols())
+            Assert.Single(document.Data.Sheets(0).Views(0).BlockInstances)
+            Assert.DoesNotContain(host.App.Messages, Function(m) m = "MSGDELETEBLOCKS")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub KeepNumbersTogglesAndIsStored()
+        Using host As New Host()
+            host.Open(Host.Drawing())
+            Dim before = host.Addin.pruefsym.GetOptions.OptKeepNr
+            host.Addin.KeepNrOption()
+            Assert.Equal(Not before, host.Addin.pruefsym.GetOptions.OptKeepNr)
+            Assert.Equal(If(before, 0, 1), Host.Stored("dimension\sort", "KeepNr"))
+            Assert.Equal(If(before, 1, 3), host.Addin.KeepNrOptionEnable())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditPageWritesTheBalloonsAttributesOnOk()
+        Using host As New Host()
+            Dim drawing = DrawingWithBalloons()
+            Dim data = drawing.Sheets(0).Views(0).BlockInstances(0)
+            data.Attributes.Add(New PropertyData With {.Name = "TB_SYMBOL", .Value = ""})
+            data.Attributes.Add(New PropertyData With {.Name = "TB_PRNT_FORMAT", .Value = ""})
+            drawing.BlockDefinitions(0).Notes.AddRange({New NoteData With {.TagName = "TB_SYMBOL"}, New NoteData With {.TagName = "TB_PRNT_FORMAT"}})
+            Dim document = host.Open(drawing)
+            Dim block = document.Data.Sheets(0).Views(0).BlockInstances(0)
+            Call New SwSketchBlockInstance(document, document.Data.Sheets(0).Views(0), block).Select(False, 0)
+            host.Addin.RMB_EditPSsymbol()
+            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            Assert.Equal("PMPageEAHandler", page.Handler.GetType().Name)
+            page.Control(251).Type(" 12 ")
+            page.Control(253).Type("@DIMTEXT")
+            page.Close(True)
+            Assert.Equal("12", block.Attributes.Single(Function(a) a.Name = "TB_SYMBOL").Value)
+            Assert.Equal("@DIMTEXT", block.Attributes.Single(Function(a) a.Name = "TB_PRNT_FORMAT").Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SearchListsValidAndInvalidBalloonsAndDeletesTheInvalidOnes()
+        Using host As New Host()
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\SearchView", "SearchOnCurrentSheet", 1)
+            host.Addin.pruefsym.GetOptions.readsettings()
+            Dim drawing = Host.Drawing()
+            For Each target In {"D1@Sketch1", "D9@Sketch1"}
+                PlaceBlock(drawing, "PS_B_Circle-" & target(1), "PSNAME", "PS_" & target, "PSNUMMER", target(1))
+            Next
+            Dim document = host.Open(drawing)
+            host.Addin.searchps()
+            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            page.Control(12).Click()
+            Assert.Equal(1, page.Control(16).Items.Count)
+            Assert.StartsWith("1@", page.Control(16).Items(0))
+            Assert.Equal(1, page.Control(19).Items.Count)
+            page.Control(19).SetSelectedItem(0, True)
+            page.Control(20).Click()
+            Assert.Equal({"PS_B_Circle-1"}, document.Data.Sheets(0).Views(0).BlockInstances.Select(Function(b) b.Name))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InsertStopsAtTheHiddenRevisionSeparator()
+        Using host As New Host()
+            host.Open(Host.Drawing())
+            host.Addin.insertps()
+            Assert.Contains(host.App.Messages, Function(m) m.StartsWith("MSGPRUEFPLAN") And m.Contains("Integer"))
+        End Using
+    End Sub
+End Class
