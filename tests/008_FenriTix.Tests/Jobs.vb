@@ -122,4 +122,17 @@ Public Class Jobs
             Next
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ModelDimensionsMarkedForTheDrawingGoIntoItsViews()
+        Using host As New Host("AssemblyAddAnnotations=True", "AssemblyModelAnnotationsFilter=8", "AssemblyDimensionAutoArrange=True")
+            Dim part = Host.Part("Default")
+            part.Dimensions.Add(New DimensionData With {.Name = "D1@Sketch1", .Value = 0.04})
+            part.Dimensions.Add(New DimensionData With {.Name = "D2@Sketch1", .Value = 0.02, .MarkedForDrawing = False})
+            host.Open("Bracket.sldprt", part)
+            host.Addin.ShowPMP()
+            Dim views = Host.Read(Path.Combine(host.Folder, "out", "Bracket.slddrw")).Sheets.Single().Views
+            Assert.Equal({"D1@Sketch1"}, views.SelectMany(Function(v) v.Dimensions).Select(Function(d) d.Name))
+        End Using
+    End Sub
 End Class

@@ -339,9 +339,38 @@ namespace SolidWorks.Interop.Impl
             return new SwTableAnnotation(this, sheet, table);
         }
 
-        /// <summary>The model's annotations in the drawing's views: the stand-in's models hold
-        /// none, so nothing is inserted (null).</summary>
-        public object InsertModelAnnotations3(int Option, int Types, bool AllViews, bool DuplicateDims, bool HiddenFeatureDims, bool UsePlacementInSketch) => null;
+        /// <summary>The model dimensions (swInsertAnnotation_e: 8 those marked for drawing, 0x80000
+        /// those not marked) in the views of the current sheet that show a model; a dimension goes
+        /// into the first view only unless DuplicateDims. The inserted annotations, null for none.</summary>
+        public object InsertModelAnnotations3(int Option, int Types, bool AllViews, bool DuplicateDims, bool HiddenFeatureDims, bool UsePlacementInSketch)
+        {
+            var inserted = new List<object>();
+            var done = new HashSet<string>();
+            foreach (ViewData view in CurrentSheet?.Views ?? new List<ViewData>())
+            {
+                var model = new SwView(this, CurrentSheet, view).ReferencedDocument as SwDocument;
+                foreach (DimensionData dimension in model?.Data.Dimensions ?? new List<DimensionData>())
+                {
+                    bool wanted = (dimension.MarkedForDrawing && (Types & 0x8) != 0) || (!dimension.MarkedForDrawing && (Types & 0x80000) != 0);
+                    if (!wanted || view.Dimensions.Any(d => d.Name == dimension.Name) || (!DuplicateDims && !done.Add(model.PathName + "|" + dimension.Name)))
+                        continue;
+                    var copy = (DimensionData)new XmlSerializer(typeof(DimensionData)).Deserialize(new StringReader(Serialize(dimension)));
+                    copy.X = view.Position?[0] ?? 0;
+                    copy.Y = view.Outline?[3] ?? 0;
+                    view.Dimensions.Add(copy);
+                    inserted.Add(new SwDisplayDimension(this, view, copy).GetAnnotation());
+                }
+            }
+            Dirty |= inserted.Count > 0;
+            return inserted.Count == 0 ? null : inserted.ToArray();
+        }
+
+        private static string Serialize(DimensionData dimension)
+        {
+            var writer = new StringWriter();
+            new XmlSerializer(typeof(DimensionData)).Serialize(writer, dimension);
+            return writer.ToString();
+        }
 
         /// <summary>Fills the views of the current sheet that show no model yet (the predefined
         /// views of a template) with the model.</summary>

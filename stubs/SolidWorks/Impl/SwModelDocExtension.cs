@@ -16,6 +16,10 @@ namespace SolidWorks.Interop.Impl
             this.document = document;
         }
 
+        /// <summary>Arranges the selected dimensions; the stand-in lays nothing out and answers
+        /// whether anything was selected.</summary>
+        public bool AlignDimensions(int ArrangeOption, double Spacing) => ((SwSelectionMgr)document.SelectionManager).GetSelectedObjectCount2(-1) > 0;
+
         public int AnnotationViewCount { get; set; }
 
         public object AnnotationViews { get; set; }

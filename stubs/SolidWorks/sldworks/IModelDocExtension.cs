@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IModelDocExtension
     {
+        bool AlignDimensions(int ArrangeOption, double Spacing);
         int AnnotationViewCount { get; }
         object AnnotationViews { get; }
         NamedProperty<CustomPropertyManager> CustomPropertyManager { get; }

@@ -14,6 +14,8 @@ namespace SolidWorks.Interop.Impl.Data
         public int DimensionType { get; set; } = 2;
         public string HoleFit { get; set; } = "";
         public bool IsHoleCallout { get; set; }
+        /// <summary>A model dimension marked to be inserted into drawings.</summary>
+        public bool MarkedForDrawing { get; set; } = true;
         [XmlAttribute]
         public string Name { get; set; }
         public int Precision { get; set; } = 2;

@@ -19,6 +19,9 @@ namespace SolidWorks.Interop.Impl.Data
         public List<ComponentData> Components { get; set; } = new List<ComponentData>();
         [XmlElement("Configuration")]
         public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
+        /// <summary>A model's dimensions, which a drawing's views take over as model annotations.</summary>
+        [XmlElement("Dimension")]
+        public List<DimensionData> Dimensions { get; set; } = new List<DimensionData>();
         [XmlElement("Feature")]
         public List<FeatureData> Features { get; set; } = new List<FeatureData>();
         /// <summary>The drawing's current layer ("" none): new notes, symbols and sketch
