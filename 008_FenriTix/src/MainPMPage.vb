@@ -338,9 +338,7 @@ Partial Public Class MainPMPage
     Public Sub openHelp()
         Dim z As String = System.IO.Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
 
-        If Not z.EndsWith("\") Then
-            z += "\"
-        End If
+        z = System.IO.Path.Combine(z, "PT AutoDraw.pdf")
 
         If System.IO.File.Exists(z) Then
             Process.Start(z)

@@ -135,4 +135,34 @@ Public Class Jobs
             Assert.Equal({"D1@Sketch1"}, views.SelectMany(Function(v) v.Dimensions).Select(Function(d) d.Name))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub FilterChecksTheComponentsNamedLikeIt()
+        Using host As New Host()
+            Dim bolt = host.Write("Bolt.sldprt", Host.Part("Default"))
+            Dim plate = host.Write("Plate.sldprt", Host.Part("Default"))
+            host.Open("Frame.sldasm", Host.Assembly(bolt, plate))
+            host.Addin.ShowPMP()
+            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            page.Control(host.Addin.ppage_main.tb_filterID).Type("plate")
+            page.Control(host.Addin.ppage_main.btn_useFilterID).Click()
+            page.Close(True)
+            Assert.Equal({"Plate.slddrw"}, Directory.GetFiles(Path.Combine(host.Folder, "out"), "*.slddrw").Select(Function(f) Path.GetFileName(f)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ToolboxButtonChecksTheToolboxParts()
+        Using host As New Host()
+            Dim boltPart = Host.Part("Default")
+            boltPart.ToolboxPartType = 1
+            Dim bolt = host.Write("Bolt.sldprt", boltPart)
+            Dim plate = host.Write("Plate.sldprt", Host.Part("Default"))
+            host.Open("Frame.sldasm", Host.Assembly(bolt, plate, bolt))
+            host.Addin.ShowPMP()
+            host.App.Pages.Single(Function(p) p.Shown).Control(host.Addin.ppage_main.btn_toolboxID).Click()
+            Dim checkedNodes = host.Addin.ppage_main.MyUserControl.TreeViewControl.Nodes(0).Nodes.Cast(Of Windows.Forms.TreeNode)().Where(Function(n) n.Checked)
+            Assert.Equal({"Bolt-1-Default", "Bolt-2-Default"}, checkedNodes.Select(Function(n) n.Text))
+        End Using
+    End Sub
 End Class

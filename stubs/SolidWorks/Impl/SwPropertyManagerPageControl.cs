@@ -49,7 +49,8 @@ namespace SolidWorks.Interop.Impl
             page.Raise(h => h.OnComboboxSelectionChanged(Id, item), h => h.OnComboboxSelectionChanged(Id, item));
         }
 
-        /// <summary>The user clicks the control: a check box toggles, an option is set, a button is pressed.</summary>
+        /// <summary>The user clicks the control: a check box or checkable bitmap button toggles, an
+        /// option is set, a button is pressed.</summary>
         public void Click()
         {
             switch ((swPropertyManagerPageControlType_e)ControlType)
@@ -57,6 +58,10 @@ namespace SolidWorks.Interop.Impl
                 case swPropertyManagerPageControlType_e.swControlType_Checkbox:
                     Checked = !Checked;
                     page.Raise(h => h.OnCheckboxCheck(Id, Checked), h => h.OnCheckboxCheck(Id, Checked));
+                    break;
+                case swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton:
+                    Checked = !Checked;
+                    page.Raise(h => h.OnButtonPress(Id), h => h.OnButtonPress(Id));
                     break;
                 case swPropertyManagerPageControlType_e.swControlType_Option:
                     Checked = true;
