@@ -207,6 +207,8 @@ namespace SolidWorks.Interop.Impl
             return FindFeature(Data.Features, Name);
         }
 
+        public FeatureManager FeatureManager => new SwFeatureManager();
+
         private SwTreeFeature FindFeature(List<FeatureData> features, string name)
         {
             foreach (FeatureData feature in features)
@@ -242,6 +244,13 @@ namespace SolidWorks.Interop.Impl
             return configuration == null ? null : new SwConfiguration(this, configuration);
         }
 
+        /// <summary>The bodies of the type (swBodyType_e, -1 all); null when there is none.</summary>
+        public dynamic GetBodies2(int BodyType, bool BVisibleOnly)
+        {
+            object[] bodies = Data.Bodies.Where(b => (BodyType == -1 || b.Type == BodyType) && (b.Visible || !BVisibleOnly)).Select(b => (object)new SwBody(b)).ToArray();
+            return bodies.Length == 0 ? null : bodies;
+        }
+
         /// <summary>swBlockingStates_e: nothing blocks the stand-in's documents.</summary>
         public int GetBlockingState() => 0;
 
@@ -250,6 +259,8 @@ namespace SolidWorks.Interop.Impl
             ConfigurationData configuration = Data.Configurations.FirstOrDefault(c => c.Name == Name);
             return configuration == null ? null : new SwConfiguration(this, configuration);
         }
+
+        public int GetConfigurationCount() => Data.Configurations.Count;
 
         /// <summary>The stand-in loads every component fully: nothing to resolve.</summary>
         public int ResolveAllLightWeightComponents(bool WarnUser) => 0;
@@ -289,6 +300,8 @@ namespace SolidWorks.Interop.Impl
         public object GetSheetNames() => Data.Sheets.Select(s => s.Name).ToArray();
 
         public object GetLayerManager() => new SwLayerMgr(this);
+
+        public int GetTessellationQuality() => Data.TessellationQuality;
 
         public string GetTitle() => Path.GetFileName(PathName);
 
@@ -403,6 +416,11 @@ namespace SolidWorks.Interop.Impl
         }
 
         public bool IsOpenedViewOnly() => false;
+
+        public bool IsWeldment() => Data.Weldment;
+
+        /// <summary>The summary information field (swSummInfoField_e), as Model(n) reads it.</summary>
+        public string this[int FieldId] => SummaryInfo[FieldId];
 
         internal double[] LastSelectionPoint()
         {

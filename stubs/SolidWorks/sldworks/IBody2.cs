@@ -3,7 +3,9 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IBody2
     {
+        int GetFaceCount();
         object GetFirstFace();
+        bool IsSheetMetal();
         bool Select(bool Append, int Mark);
     }
 }

@@ -3,9 +3,15 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IFeature
     {
+        string CreatedBy { get; }
         CustomPropertyManager CustomPropertyManager { get; }
+        string DateCreated { get; }
+        string DateModified { get; }
+        int GetCreatedVersion();
+        dynamic GetDefinition();
         object GetFirstDisplayDimension();
         dynamic GetFirstSubFeature();
+        int GetModifiedVersion();
         object GetNextDisplayDimension(object DisplayDimension);
         dynamic GetNextFeature();
         dynamic GetNextSubFeature();

@@ -13,12 +13,14 @@ namespace SolidWorks.Interop.sldworks
         void EditDelete();
         bool EditRebuild3();
         ModelDocExtension Extension { get; }
+        FeatureManager FeatureManager { get; }
         dynamic FirstFeature();
         bool ForceRebuild3(bool TopOnly);
         object GetActiveConfiguration();
         int GetBendState();
         int GetBlockingState();
         dynamic GetConfigurationByName(string Name);
+        int GetConfigurationCount();
         dynamic GetConfigurationNames();
         string GetCustomInfoValue(string Configuration, string FieldName);
         int GetFeatureManagerWidth();
@@ -27,6 +29,7 @@ namespace SolidWorks.Interop.sldworks
         object GetNext();
         string GetPathName();
         bool GetSaveFlag();
+        int GetTessellationQuality();
         string GetTitle();
         int GetType();
         int GetUserPreferenceIntegerValue(int UserPreferenceValue);
@@ -35,6 +38,7 @@ namespace SolidWorks.Interop.sldworks
         void GraphicsRedraw2();
         object InsertNote(string Text);
         bool IsOpenedViewOnly();
+        string this[int FieldId] { get; }
         void NameView(string VName);
         bool Save3(int Options, ref int Errors, ref int Warnings);
         bool SaveAs4(string Name, int Version, int Options, ref int Errors, ref int Warnings);

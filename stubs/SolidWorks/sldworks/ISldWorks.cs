@@ -11,10 +11,12 @@ namespace SolidWorks.Interop.sldworks
         bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
         bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName);
         int AddMenuPopupItem3(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName);
+        void CloseAllDocuments(bool IncludeUnsaved);
         void CloseDoc(string Name);
         object CreatePropertyManagerPage(string Title, int Options, object Handler, ref int Errors);
         TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip);
         EnumDocuments2 EnumDocuments2();
+        void ExitApp();
         object Frame();
         ICommandManager GetCommandManager(int Cookie);
         string GetCurrentLanguage();
@@ -45,5 +47,7 @@ namespace SolidWorks.Interop.sldworks
         void SetUserPreferenceStringListValue(int UserPreference, string Value);
         void SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag);
         bool UserControl { get; set; }
+        dynamic VersionHistory(string FileName);
+        bool Visible { get; set; }
     }
 }
