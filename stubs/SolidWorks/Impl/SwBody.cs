@@ -36,5 +36,8 @@ namespace SolidWorks.Interop.Impl
         public object GetTessTriangles(bool NoConversion) => null;
 
         public bool IsSheetMetal() => data?.SheetMetal ?? false;
+
+        /// <summary>Selecting a body highlights it; the stand-in keeps no body selection.</summary>
+        public bool Select(bool Append, int Mark) => true;
     }
 }

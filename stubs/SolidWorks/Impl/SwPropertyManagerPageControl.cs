@@ -23,6 +23,7 @@ namespace SolidWorks.Interop.Impl
             Tip = tip;
         }
 
+        public int BackgroundColor { get; set; }
         public string Bitmap { get; private set; }
         public string Caption { get; set; }
         public bool Checked { get; set; }
@@ -39,7 +40,7 @@ namespace SolidWorks.Interop.Impl
         public short Width { get; set; }
         public long WindowHandle { get; private set; }
 
-        public void AddItems(object Texts) => Items.AddRange((string[])Texts);
+        public void AddItems(object Texts) => Items.AddRange(Texts is string text ? new[] { text } : (string[])Texts);
 
         /// <summary>The user chooses an item of a combo box.</summary>
         public void Choose(int item)
@@ -48,7 +49,8 @@ namespace SolidWorks.Interop.Impl
             page.Raise(h => h.OnComboboxSelectionChanged(Id, item), h => h.OnComboboxSelectionChanged(Id, item));
         }
 
-        /// <summary>The user clicks the control: a check box toggles, an option is set, a button is pressed.</summary>
+        /// <summary>The user clicks the control: a check box or checkable bitmap button toggles, an
+        /// option is set, a button is pressed.</summary>
         public void Click()
         {
             switch ((swPropertyManagerPageControlType_e)ControlType)
@@ -56,6 +58,10 @@ namespace SolidWorks.Interop.Impl
                 case swPropertyManagerPageControlType_e.swControlType_Checkbox:
                     Checked = !Checked;
                     page.Raise(h => h.OnCheckboxCheck(Id, Checked), h => h.OnCheckboxCheck(Id, Checked));
+                    break;
+                case swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton:
+                    Checked = !Checked;
+                    page.Raise(h => h.OnButtonPress(Id), h => h.OnButtonPress(Id));
                     break;
                 case swPropertyManagerPageControlType_e.swControlType_Option:
                     Checked = true;
@@ -78,6 +84,8 @@ namespace SolidWorks.Interop.Impl
             this.Bitmap = Bitmap;
             return true;
         }
+
+        public bool SetWindowHandle(long Handle) => SetWindowHandlex64(Handle);
 
         /// <summary>A window-from-handle control shows the window with this handle.</summary>
         public bool SetWindowHandlex64(long Handle)

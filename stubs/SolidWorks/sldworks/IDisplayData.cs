@@ -3,9 +3,11 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IDisplayData
     {
+        object GetArcAtIndex2(int Index);
         int GetArcCount();
         int GetArrowHeadCount();
         int GetEllipseCount();
+        object GetLineAtIndex3(int Index);
         int GetLineCount();
         int GetParabolaCount();
         int GetPolygonCount();

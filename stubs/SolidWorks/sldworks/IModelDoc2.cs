@@ -46,6 +46,7 @@ namespace SolidWorks.Interop.sldworks
         int Save2(bool Silent);
         bool Save3(int Options, ref int Errors, ref int Warnings);
         int SaveAs3(string NewName, int SaveAsVersion, int Options);
+        bool SaveAs4(string Name, int Version, int Options, ref int Errors, ref int Warnings);
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
         object SelectionManager { get; }
         int SetFeatureManagerWidth(int Width);

@@ -24,6 +24,9 @@ namespace SolidWorks.Interop.Impl.Data
         /// <summary>The drawing's current layer ("" none): new notes, symbols and sketch
         /// entities go to it.</summary>
         public string CurrentLayer { get; set; } = "";
+        /// <summary>A model's dimensions, which a drawing's views take over as model annotations.</summary>
+        [XmlElement("Dimension")]
+        public List<DimensionData> Dimensions { get; set; } = new List<DimensionData>();
         [XmlElement("Feature")]
         public List<FeatureData> Features { get; set; } = new List<FeatureData>();
         /// <summary>Saved by a later release than the one that opens it.</summary>
@@ -42,6 +45,8 @@ namespace SolidWorks.Interop.Impl.Data
         public List<string> SummaryInfo { get; set; } = new List<string>();
         /// <summary>The image quality of shaded display (swImageQualityShaded...).</summary>
         public int TessellationQuality { get; set; }
+        /// <summary>swToolBoxPartType_e: 0 no toolbox part, 1 a toolbox part, 2 a copied one.</summary>
+        public int ToolboxPartType { get; set; }
         /// <summary>swDocumentTypes_e: 1 part, 2 assembly, 3 drawing.</summary>
         public int Type { get; set; }
         /// <summary>The releases the file was saved in, as VersionHistory gives them:

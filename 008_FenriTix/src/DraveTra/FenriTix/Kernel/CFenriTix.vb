@@ -842,7 +842,7 @@ Public Class CFenriTix
             EDrawingDoc.ForceRebuild()
 
             'maximize drawing window
-            ShowWindow(sw.GetHWnd(), 3)
+            If sw.GetHWnd() <> 0 Then ShowWindow(sw.GetHWnd(), 3)
 
             Dim sOriginalPartFolder As String = Replace(SwModel.GetPathName(), sPartOriginalFileName, "", 1, -1, CompareMethod.Text)
 
@@ -1241,6 +1241,7 @@ Public Class CFenriTix
                                 If ix = 0 Then
                                     strNewViewName = oView.Key
                                 End If
+                                ix += 1
                             Next
                             swView.SetName2(strNewViewName)
                             _ListOrthoViews(strNewViewName) = swView
@@ -1252,6 +1253,7 @@ Public Class CFenriTix
                                 If ix = 1 Then
                                     strNewViewName = oView.Key
                                 End If
+                                ix += 1
                             Next
                             swView.SetName2(strNewViewName)
                             _ListOrthoViews(strNewViewName) = swView
@@ -1263,6 +1265,7 @@ Public Class CFenriTix
                                 If ix = 2 Then
                                     strNewViewName = oView.Key
                                 End If
+                                ix += 1
                             Next
                             swView.SetName2(strNewViewName)
                             _ListOrthoViews(strNewViewName) = swView
@@ -1329,7 +1332,7 @@ Public Class CFenriTix
 
             ' The file name comes from the model path, and sOriginalPartName is the part before
             ' its last "."; "C:\Parts\Bracket.SLDPRT" gives "Bracket".
-            Dim sEDrawingFileName As String = sPartModelTitle.Substring(sPartModelTitle.LastIndexOf("\"c) + 1)
+            Dim sEDrawingFileName As String = Path.GetFileName(sPartModelTitle)
             sOriginalPartName = sEDrawingFileName.Substring(0, sEDrawingFileName.LastIndexOf("."c))
 
             ' Option 2 writes one file per configuration, so the configuration name joins the file
@@ -1353,7 +1356,7 @@ Public Class CFenriTix
             End If
 
             ' The paths below are built by plain concatenation, so the folder has to end with "\".
-            If Not sSheetFormatFileName.EndsWith("\") Then sSheetFormatFileName = sSheetFormatFileName & "\"
+            If Not sSheetFormatFileName.EndsWith(Path.DirectorySeparatorChar) Then sSheetFormatFileName = sSheetFormatFileName & Path.DirectorySeparatorChar
 
             'gestione file duplicati
             If InStr(1, sOriginalPartName, "^", CompareMethod.Text) <> 0 Then
@@ -1427,7 +1430,7 @@ Public Class CFenriTix
                     Else
                         'ho piu di uno sheet
                         Dim _objSheetsNames As String() = CType(EDrawingDoc.GetSheetNames(), String())
-                        _objSheets = New Object(_objSheetsNames.Length) {}
+                        _objSheets = New Object(_objSheetsNames.Length - 1) {}
 
                         For iSheet As Integer = 0 To _objSheetsNames.Length - 1
                             issheetActive = EDrawingDoc.ActivateSheet(_objSheetsNames(iSheet))
@@ -1551,7 +1554,7 @@ Public Class CFenriTix
     ''' Walks the children of swComp depth first, with nLevel growing by one per level.
     ''' </summary>
     Public Sub TraverseComponent(ByVal swComp As Component2, ByVal nLevel As Integer, Optional ByVal RootTreeNode As System.Windows.Forms.TreeNode = Nothing)
-        Dim CHK_INS As String = "string"
+        Dim CHK_INS As String = "Reference"
         Dim painTab As String = ""
         For i As Long = 0 To nLevel - 1
             painTab &= "¬·"
