@@ -662,7 +662,7 @@ Public Class PMPageHandler
 			Case mySwAddin.userppage.pmpCBTolLinID
 				' The table ID is the combobox text plus ".xml". TolName must carry the same
 				' extension to match, so item "A" is compared as "A.xml".
-				mySwAddin.gettoltool.GetOptions.OptGenTolLinear = mySwAddin.userppage.pmpCBTolLin(mySwAddin.userppage.pmpCBTolLin.CurrentSelection) + ".xml"
+				mySwAddin.gettoltool.GetOptions.OptGenTolLinear = mySwAddin.userppage.pmpCBTolLin.ItemText(mySwAddin.userppage.pmpCBTolLin.CurrentSelection) + ".xml"
 
 				If Not updateGetOptionsGenTolComboBVox(mySwAddin.gettoltool.GetOptions.OptGenTolLinear, mySwAddin.userppage.pmpCBTolLinClass) Then
 					' not found tolID in current table
@@ -670,14 +670,14 @@ Public Class PMPageHandler
 
 
 			Case mySwAddin.userppage.pmpCBTolRadChamferID
-				mySwAddin.gettoltool.GetOptions.OptGenTolRadChamfer = mySwAddin.userppage.pmpCBTolRadChamfer(mySwAddin.userppage.pmpCBTolRadChamfer.CurrentSelection) + ".xml"
+				mySwAddin.gettoltool.GetOptions.OptGenTolRadChamfer = mySwAddin.userppage.pmpCBTolRadChamfer.ItemText(mySwAddin.userppage.pmpCBTolRadChamfer.CurrentSelection) + ".xml"
 
 				If Not updateGetOptionsGenTolComboBVox(mySwAddin.gettoltool.GetOptions.OptGenTolRadChamfer, mySwAddin.userppage.pmpCBTolRadChamferClass) Then
 					' not found tolID in current table
 				End If
 
 			Case mySwAddin.userppage.pmpCBTolAngularID
-				mySwAddin.gettoltool.GetOptions.OptGenTolAngular = mySwAddin.userppage.pmpCBTolAngular(mySwAddin.userppage.pmpCBTolAngular.CurrentSelection) + ".xml"
+				mySwAddin.gettoltool.GetOptions.OptGenTolAngular = mySwAddin.userppage.pmpCBTolAngular.ItemText(mySwAddin.userppage.pmpCBTolAngular.CurrentSelection) + ".xml"
 
 				If Not updateGetOptionsGenTolComboBVox(mySwAddin.gettoltool.GetOptions.OptGenTolAngular, mySwAddin.userppage.pmpCBTolAngularClass) Then
 					' not found tolID in current table
@@ -838,6 +838,10 @@ Public Class PMPageHandler
 		'------------------------------------
 		OnPreviousPage = True
 	End Function
+
+	Sub OnSelectionboxCalloutCreated(ByVal id As Integer) Implements _
+	 PropertyManagerPage2Handler9.OnSelectionboxCalloutCreated
+	End Sub
 
 	Sub OnSelectionboxCalloutDestroyed(ByVal id As Integer) Implements _
 	 PropertyManagerPage2Handler9.OnSelectionboxCalloutDestroyed

@@ -28,6 +28,9 @@ namespace SolidWorks.Interop.Impl
             Owner = owner;
         }
 
+        /// <summary>The dimension it belongs to (its visibility is stored there); null for others.</summary>
+        public DimensionData Dimension { get; set; }
+
         /// <summary>The NoteData or SurfaceFinishSymbolData it belongs to; null for a plain position.</summary>
         public object Owner { get; }
 
@@ -36,6 +39,13 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>The notes and then the surface-finish symbols of the view.</summary>
         internal static List<object> AnnotationsOf(ViewData view) => view.Notes.Cast<object>().Concat(view.SFSymbols).ToList();
+
+        /// <summary>The model's entities are not stored: nothing is attached.</summary>
+        public object GetAttachedEntities3() => null;
+
+        public int GetAttachedEntityCount3() => 0;
+
+        public object GetAttachedEntityTypes() => null;
 
         public string GetName() => Owner is NoteData note ? note.Name : (Owner as SurfaceFinishSymbolData)?.Name ?? "";
 
@@ -138,5 +148,14 @@ namespace SolidWorks.Interop.Impl
             document.Dirty = true;
             return true;
         }
+
+        /// <summary>swAnnotationVisibilityState_e; kept for the annotation of a dimension.</summary>
+        public int Visible
+        {
+            get { return Dimension?.Visible ?? visible; }
+            set { if (Dimension != null) { Dimension.Visible = value; document?.SetSaveFlag(); } else visible = value; }
+        }
+
+        private int visible = 1;
     }
 }

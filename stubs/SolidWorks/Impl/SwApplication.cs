@@ -60,6 +60,8 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
+        public bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName) => AddMenuItem3(DocumentType, Cookie, MenuItem, Position, MenuCallback, MenuEnableMethod, HintString, BitmapFileName);
+
         public bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName)
         {
             MenuItems.Add(DocumentType + "|" + Cookie + "|popup " + SelectType + ":" + Item + "|" + CallbackFcnAndModule);

@@ -18,6 +18,9 @@ namespace SolidWorks.Interop.Impl
 
         public ConfigurationData Data { get; }
 
+        /// <summary>The stand-in's configurations are plain ones (0).</summary>
+        public int Get3DExperienceType() => 0;
+
         public string Name
         {
             get => Data.Name;
@@ -28,6 +31,15 @@ namespace SolidWorks.Interop.Impl
                 Data.Name = value;
                 document.Dirty = true;
             }
+        }
+
+        public bool Select2(bool Append, object Data)
+        {
+            var selection = (SwSelectionMgr)document.SelectionManager;
+            if (!Append)
+                selection.Clear();
+            selection.Select(this, 0);
+            return true;
         }
     }
 }

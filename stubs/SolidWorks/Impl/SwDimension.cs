@@ -1,31 +1,73 @@
 // Stand-in for a SolidWorks Dimension: value and tolerance (type, fits, limits) are stored in
-// the document.
+// the document; in a part the value may differ per configuration.
+using System.Globalization;
+using System.IO;
+using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
     public class SwDimension : Dimension
     {
         private readonly SwDocument document;
+        private readonly string featureName;
 
-        public SwDimension(SwDocument document, DimensionData data)
+        /// <summary>featureName: the feature of a part that owns it (null in a drawing).</summary>
+        public SwDimension(SwDocument document, DimensionData data, string featureName = null)
         {
             this.document = document;
             Data = data;
+            this.featureName = featureName;
         }
 
         public DimensionData Data { get; }
 
+        /// <summary>swDimensionDrivenState_e: 1 driven, 2 driving.</summary>
+        public int DrivenState => Data.Driven ? 1 : 2;
+
+        /// <summary>"D1@Sketch1@Part.sldprt".</summary>
+        public string FullName => GetNameForSelection() + Path.GetExtension(document.PathName);
+
+        /// <summary>"D1@Sketch1@Part", as SelectByID2 finds it.</summary>
+        public string GetNameForSelection() => Name + "@" + featureName + "@" + Path.GetFileNameWithoutExtension(document.PathName);
+
+        public string Name
+        {
+            get { return Data.Name; }
+            set { Data.Name = value; document.Dirty = true; }
+        }
+
+        public bool ReadOnly
+        {
+            get { return Data.ReadOnly; }
+            set { Data.ReadOnly = value; document.Dirty = true; }
+        }
+
+        /// <summary>The value in the active configuration.</summary>
         public double SystemValue
         {
-            get { return Data.Value; }
-            set { Data.Value = value; document.Dirty = true; }
+            get { return GetSystemValue2(""); }
+            set { Data.Value = value; Data.ConfigurationValues.Clear(); document.Dirty = true; }
         }
 
         public object Tolerance => new SwDimensionTolerance(document, Data);
 
-        public double GetSystemValue2(string Config_name) => Data.Value;
+        /// <summary>The value in the named configuration ("" the active one): its own, else that of
+        /// the configuration it was derived from, else the dimension's value.</summary>
+        public double GetSystemValue2(string Config_name)
+        {
+            string name = string.IsNullOrEmpty(Config_name) ? document.Data.ActiveConfiguration : Config_name;
+            while (!string.IsNullOrEmpty(name))
+            {
+                PropertyData value = Data.ConfigurationValues.FirstOrDefault(v => v.Name == name);
+                if (value != null)
+                    return double.Parse(value.Value, CultureInfo.InvariantCulture);
+                name = document.Data.Configurations.FirstOrDefault(c => c.Name == name)?.Parent;
+            }
+            return Data.Value;
+        }
 
         /// <summary>The fits as one text "shaft/hole" (lower/upper); "" without a fit.</summary>
         public string GetToleranceFitValues()
@@ -36,5 +78,25 @@ namespace SolidWorks.Interop.Impl
         }
 
         public int GetToleranceType() => Data.ToleranceType;
+
+        /// <summary>The lower and upper deviation.</summary>
+        public object GetToleranceValues() => new[] { Data.ToleranceMin, Data.ToleranceMax };
+
+        /// <summary>swSetValueInConfiguration_e: 1 the active configuration only, else all;
+        /// returns swSetValueReturnStatus_e.</summary>
+        public int SetSystemValue3(double NewValue, int WhichConfigurations, object Config_names)
+        {
+            if (Data.ReadOnly || Data.Driven)
+                return (int)swSetValueReturnStatus_e.swSetValue_Failure;
+            if (WhichConfigurations == (int)swSetValueInConfiguration_e.swSetValue_InThisConfiguration && !string.IsNullOrEmpty(document.Data.ActiveConfiguration))
+            {
+                Data.ConfigurationValues.RemoveAll(v => v.Name == document.Data.ActiveConfiguration);
+                Data.ConfigurationValues.Add(new PropertyData { Name = document.Data.ActiveConfiguration, Value = NewValue.ToString("R", CultureInfo.InvariantCulture) });
+                document.Dirty = true;
+            }
+            else
+                SystemValue = NewValue;
+            return (int)swSetValueReturnStatus_e.swSetValue_Successful;
+        }
     }
 }

@@ -21,6 +21,14 @@ namespace SolidWorks.Interop.Impl
             set { data.ToleranceType = value; document.Dirty = true; }
         }
 
+        public string GetHoleFitValue() => data.HoleFit;
+
+        public double GetMaxValue() => data.ToleranceMax;
+
+        public double GetMinValue() => data.ToleranceMin;
+
+        public string GetShaftFitValue() => data.ShaftFit;
+
         public bool SetFitValues(string HoleFit, string ShaftFit)
         {
             data.HoleFit = HoleFit ?? "";

@@ -26,6 +26,7 @@ namespace SolidWorks.Interop.Impl
         private DPartDocEvents_NewSelectionNotifyEventHandler partNewSelection;
         private readonly SwModelView modelView = new SwModelView();
         private readonly SwSelectionMgr selectionManager;
+        private readonly Dictionary<int, bool> userPreferenceToggles = new Dictionary<int, bool>();
 
         public SwDocument(SwApplication application, string path, DocumentData data)
         {
@@ -83,6 +84,27 @@ namespace SolidWorks.Interop.Impl
         public bool DeleteSelection(bool Confirm) => selectionManager.DeleteSelected();
 
         public void EditDelete() => selectionManager.DeleteSelected();
+
+        /// <summary>The dimensions of the features and their sub-features.</summary>
+        internal static IEnumerable<DimensionData> DimensionsOf(List<FeatureData> features) => features.SelectMany(f => f.Dimensions.Concat(DimensionsOf(f.SubFeatures)));
+
+        /// <summary>The display dimension of a part's feature by "D1@Sketch1" or "D1@Sketch1@Part".</summary>
+        private SwDisplayDimension FindDimension(List<FeatureData> features, string name)
+        {
+            foreach (FeatureData feature in features)
+            {
+                foreach (DimensionData dimension in feature.Dimensions)
+                {
+                    var found = new SwDimension(this, dimension, feature.Name);
+                    if (name == dimension.Name + "@" + feature.Name || name == found.GetNameForSelection())
+                        return new SwDisplayDimension(this, feature, dimension);
+                }
+                SwDisplayDimension inSubFeature = FindDimension(feature.SubFeatures, name);
+                if (inSubFeature != null)
+                    return inSubFeature;
+            }
+            return null;
+        }
 
         /// <summary>Rebuilds; a drawing tells of it afterwards (RegenPostNotify).</summary>
         public bool EditRebuild3()
@@ -227,6 +249,17 @@ namespace SolidWorks.Interop.Impl
 
         public bool IsOpenedViewOnly() => false;
 
+        public bool IsWeldment() => Data.Features.Any(f => f.Type == "WeldMemberFeat");
+
+        public ModelViewManager ModelViewManager => modelView;
+
+        /// <summary>The dimension named "D1@Sketch1" (null when none has that name).</summary>
+        public object Parameter(string StringIn) => FindDimension(Data.Features, StringIn)?.GetDimension();
+
+        internal bool GetDocumentToggle(int UserPreferenceValue) => userPreferenceToggles.TryGetValue(UserPreferenceValue, out bool value) && value;
+
+        internal void SetDocumentToggle(int UserPreferenceValue, bool Value) => userPreferenceToggles[UserPreferenceValue] = Value;
+
         internal double[] LastSelectionPoint()
         {
             int count = selectionManager.GetSelectedObjectCount2(-1);
@@ -282,7 +315,7 @@ namespace SolidWorks.Interop.Impl
 
         public bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z) => SelectByName(SelectionString, X, Y, 0);
 
-        /// <summary>Selects (appending) a sheet by its name, or an annotation of a sheet by its
+        /// <summary>Selects (appending) a dimension of a part by its name for selection, a sheet by its name, or an annotation of a sheet by its
         /// name, the separator and the sheet's name (the separator itself is not checked; the
         /// longest name that fits wins). The object type is not checked either.</summary>
         internal bool SelectByName(string name, double x, double y, int mark)
@@ -291,6 +324,12 @@ namespace SolidWorks.Interop.Impl
             if (sheet != null)
             {
                 selectionManager.Select(new SwSheet(this, sheet), (int)swSelectType_e.swSelSHEETS, mark, null, new[] { x, y, 0 });
+                return true;
+            }
+            SwDisplayDimension dimension = FindDimension(Data.Features, name ?? "");
+            if (dimension != null)
+            {
+                selectionManager.Select(dimension, (int)swSelectType_e.swSelDIMENSIONS, mark);
                 return true;
             }
             object best = null;

@@ -35,11 +35,19 @@ namespace SolidWorks.Interop.Impl
             return removed;
         }
 
+        public object GetFirstDisplayDimension() => null;
+
         public dynamic GetFirstSubFeature() => null;
+
+        public object GetNextDisplayDimension(object DispDim) => null;
 
         public dynamic GetNextFeature() => null;
 
         public dynamic GetNextSubFeature() => null;
+
+        public object GetOwnerFeature() => null;
+
+        public object GetSpecificFeature2() => null;
 
         public string GetTypeName2() => "GeneralTableFeature";
 

@@ -18,6 +18,18 @@ namespace SolidWorks.Interop.Impl
 
         public bool DeleteSelection2(int Options) => document.DeleteSelection(false);
 
+        /// <summary>Sets the tolerance (swTolType_e and limits) of the selected display dimension.</summary>
+        public bool EditDimensionProperties(int TolType, double TolMax, double TolMin, string TolMaxFit, string TolMinFit, bool UseDocPrec, int Precision, int ArrowsIn, bool UseDocArrows, int Arrow1, int Arrow2, string PrefixText, string SuffixText, bool ShowValue, string CalloutText1, string CalloutText2, string CenterText, bool CloseToDim, int WhichConfigurations, object Config_names)
+        {
+            if (!(((SwSelectionMgr)document.SelectionManager).GetSelectedObject6(1, -1) is SwDisplayDimension dimension))
+                return false;
+            dimension.Data.ToleranceType = TolType;
+            dimension.Data.ToleranceMax = TolMax;
+            dimension.Data.ToleranceMin = TolMin;
+            document.Dirty = true;
+            return true;
+        }
+
         /// <summary>The file's own properties for "", else those of the named configuration
         /// (null when there is none).</summary>
         public CustomPropertyManager get_CustomPropertyManager(string ConfigName)
@@ -30,6 +42,9 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>The document's option as set in the application's options (0 when not set).</summary>
         public int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption) => document.Application.GetUserPreferenceIntegerValue(UserPreferenceValue);
+
+        /// <summary>The document's own option (false when not set).</summary>
+        public bool GetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption) => document.GetDocumentToggle(UserPreferenceValue);
 
         /// <summary>Inserts the symbol on the current sheet at the point last selected (the
         /// sheet picked with SelectByID), with its texts by swSurfaceFinishSymbolText_e index.</summary>
@@ -51,6 +66,12 @@ namespace SolidWorks.Interop.Impl
             if (!Append)
                 document.ClearSelection2(true);
             return document.SelectByName(Name, X, Y, Mark);
+        }
+
+        public bool SetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption, bool Value)
+        {
+            document.SetDocumentToggle(UserPreferenceValue, Value);
+            return true;
         }
     }
 }

@@ -22,6 +22,7 @@ namespace SolidWorks.Interop.Impl
         public IEnumerable<SwPropertyManagerPageControl> Controls => Groups.SelectMany(g => g.Controls);
         public List<SwPropertyManagerPageGroup> Groups { get; } = new List<SwPropertyManagerPageGroup>();
         public object Handler { get; }
+        public string Message { get; private set; }
         public int Options { get; }
         public bool Shown { get; private set; }
         public string Title { get; }
@@ -52,6 +53,12 @@ namespace SolidWorks.Interop.Impl
                 handler9(h9);
             else if (Handler is IPropertyManagerPage2Handler8 h8)
                 handler8(h8);
+        }
+
+        public bool SetMessage3(string Message, int Visibility, int Expanded, string Caption)
+        {
+            this.Message = Message;
+            return true;
         }
 
         public int Show()

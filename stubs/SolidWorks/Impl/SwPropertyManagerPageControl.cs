@@ -1,6 +1,7 @@
 // Stand-in for the controls of a SolidWorks PropertyManager page (text box, check box, option,
 // button, bitmap button, label, combo box, selection box, number box): their state. Setting a
-// value as the user does (Click, Type, Choose) calls the page handler as SolidWorks would.
+// value as the user does (Click, Type, Choose) calls the page handler as SolidWorks would. A
+// selection box holds what the user picked into it (Selection).
 using System.Collections.Generic;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
@@ -10,7 +11,7 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwPropertyManagerPageControl : PropertyManagerPageTextbox, PropertyManagerPageCheckbox, PropertyManagerPageOption,
         PropertyManagerPageButton, PropertyManagerPageBitmapButton, PropertyManagerPageLabel, PropertyManagerPageCombobox,
-        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox
+        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox, PropertyManagerPageControl, PropertyManagerPageBitmap
     {
         private readonly SwPropertyManagerPage page;
 
@@ -23,21 +24,74 @@ namespace SolidWorks.Interop.Impl
             Tip = tip;
         }
 
+        public bool AllowMultipleSelectOfSameEntity { get; set; }
         public string Bitmap { get; private set; }
+        public object Callout { get; set; }
+        public string CalloutLabel { get; private set; }
         public string Caption { get; set; }
         public bool Checked { get; set; }
         public short ControlType { get; }
         public short CurrentSelection { get; set; } = -1;
         public bool Enabled { get; set; } = true;
         public short Height { get; set; }
+        public double Maximum { get; private set; }
+        public double Minimum { get; private set; }
+        public bool Focused { get; private set; }
         public int Id { get; }
+        public int ItemCount => Selection.Count;
         public List<string> Items { get; } = new List<string>();
+        public int Mark { get; set; }
+        public object SelectionFilters { get; private set; }
+        public List<object> Selection { get; } = new List<object>();
+        public bool SingleEntityOnly { get; set; }
+        public int Style { get; set; }
         public string Text { get; set; } = "";
         public string Tip { get; }
         public double Value { get; set; }
         public short Width { get; set; }
 
         public void AddItems(object Texts) => Items.AddRange((string[])Texts);
+
+        public void Clear()
+        {
+            Items.Clear();
+            CurrentSelection = -1;
+        }
+
+        public object GetSelectedItems() => Selection.ToArray();
+
+        public string ItemText(short Item) => Item >= 0 && Item < Items.Count ? Items[Item] : "";
+
+        public bool SetBitmapByName(string ColorBitmap, string MaskBitmap) => SetBitmapsByName2(ColorBitmap, MaskBitmap);
+
+        public bool SetCalloutLabel(string Label)
+        {
+            CalloutLabel = Label;
+            return true;
+        }
+
+        public bool SetRange2(int Units, double Minimum, double Maximum, bool Inclusive, double Increment, double FastIncrement, double SlowIncrement)
+        {
+            this.Minimum = Minimum;
+            this.Maximum = Maximum;
+            return true;
+        }
+
+        public bool SetSelectionFilters(object Filters)
+        {
+            SelectionFilters = Filters;
+            return true;
+        }
+
+        public bool SetSelectionFocus()
+        {
+            Focused = true;
+            return true;
+        }
+
+        public void SetSliderParameters(int PageIncrement, int TickFrequency)
+        {
+        }
 
         /// <summary>The user chooses an item of a combo box.</summary>
         public void Choose(int item)

@@ -16,6 +16,9 @@ namespace SolidWorks.Interop.Impl
             this.view = view;
         }
 
+        /// <summary>A view's sketch lies in the model's plane at its origin.</summary>
+        public MathTransform ModelToSketchTransform => new SwMathTransform(0, 1, 0, 0);
+
         public object GetSketchBlockInstances() => view.BlockInstances.Count == 0 ? null : view.BlockInstances.Select(b => (object)new SwSketchBlockInstance(document, view, b)).ToArray();
     }
 }

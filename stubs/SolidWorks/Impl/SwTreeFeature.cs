@@ -6,7 +6,7 @@ using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
 {
-    public class SwTreeFeature : Feature
+    public class SwTreeFeature : Feature, BodyFolder
     {
         private readonly SwDocument document;
         private readonly List<FeatureData> siblings;
@@ -28,11 +28,34 @@ namespace SolidWorks.Interop.Impl
             set { Data.Name = value; document.Dirty = true; }
         }
 
+        public object GetFirstDisplayDimension() => Data.Dimensions.Count == 0 ? null : new SwDisplayDimension(document, Data, Data.Dimensions[0]);
+
         public dynamic GetFirstSubFeature() => Data.SubFeatures.Count == 0 ? null : new SwTreeFeature(document, Data.SubFeatures, Data.SubFeatures[0]);
+
+        public object GetNextDisplayDimension(object DispDim) => ((DisplayDimension)DispDim).GetNext3();
 
         public dynamic GetNextFeature() => Next();
 
         public dynamic GetNextSubFeature() => Next();
+
+        /// <summary>The feature whose sub-feature this is (null at the top of the tree).</summary>
+        public object GetOwnerFeature() => Owner(document.Data.Features, null);
+
+        private SwTreeFeature Owner(System.Collections.Generic.List<FeatureData> features, FeatureData parent)
+        {
+            foreach (FeatureData feature in features)
+            {
+                if (feature == Data)
+                    return parent == null ? null : new SwTreeFeature(document, features, parent);
+                SwTreeFeature found = Owner(feature.SubFeatures, feature);
+                if (found != null)
+                    return found;
+            }
+            return null;
+        }
+
+        /// <summary>A cut-list folder is its own body folder.</summary>
+        public object GetSpecificFeature2() => Data.Type == "CutListFolder" ? this : null;
 
         public string GetTypeName2() => Data.Type;
 
@@ -41,6 +64,8 @@ namespace SolidWorks.Interop.Impl
             int index = siblings.IndexOf(Data) + 1;
             return index < siblings.Count ? new SwTreeFeature(document, siblings, siblings[index]) : null;
         }
+
+        public bool UpdateCutList() => true;
 
         public bool Select2(bool Append, int Mark)
         {

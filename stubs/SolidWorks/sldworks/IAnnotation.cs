@@ -3,6 +3,9 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IAnnotation
     {
+        object GetAttachedEntities3();
+        int GetAttachedEntityCount3();
+        object GetAttachedEntityTypes();
         string GetName();
         object GetNext3();
         object GetPosition();
@@ -13,5 +16,6 @@ namespace SolidWorks.Interop.sldworks
         bool SetName(string NameIn);
         bool SetPosition(double X, double Y, double Z);
         bool SetTextFormat(int Index, bool UseDoc, object TextFormat);
+        int Visible { get; set; }
     }
 }

@@ -4,6 +4,8 @@ namespace SolidWorks.Interop.sldworks
     public interface IConfiguration
     {
         CustomPropertyManager CustomPropertyManager { get; }
+        int Get3DExperienceType();
         string Name { get; set; }
+        bool Select2(bool Append, object Data);
     }
 }

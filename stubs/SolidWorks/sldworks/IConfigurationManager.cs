@@ -3,5 +3,8 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IConfigurationManager
     {
+        Configuration ActiveConfiguration { get; }
+        Configuration AddCADFamilyConfiguration(string Name, string Comment, bool UseAlternateName, string ParentConfigName, int Options, int DisplayStateOption, bool Rebuild);
+        Configuration AddConfiguration2(string Name, string Comment, string AlternateName, int Options, string ParentConfigName, string Description, bool Rebuild);
     }
 }

@@ -3,9 +3,16 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IDimension
     {
+        int DrivenState { get; }
+        string FullName { get; }
+        string GetNameForSelection();
         double GetSystemValue2(string Config_name);
         string GetToleranceFitValues();
         int GetToleranceType();
+        object GetToleranceValues();
+        string Name { get; set; }
+        bool ReadOnly { get; set; }
+        int SetSystemValue3(double NewValue, int WhichConfigurations, object Config_names);
         double SystemValue { get; set; }
         object Tolerance { get; }
     }

@@ -3,6 +3,10 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IDimensionTolerance
     {
+        string GetHoleFitValue();
+        double GetMaxValue();
+        double GetMinValue();
+        string GetShaftFitValue();
         bool SetFitValues(string HoleFit, string ShaftFit);
         int Type { get; set; }
     }

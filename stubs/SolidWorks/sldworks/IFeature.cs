@@ -4,9 +4,13 @@ namespace SolidWorks.Interop.sldworks
     public interface IFeature
     {
         CustomPropertyManager CustomPropertyManager { get; }
+        object GetFirstDisplayDimension();
         dynamic GetFirstSubFeature();
+        object GetNextDisplayDimension(object DispDim);
         dynamic GetNextFeature();
         dynamic GetNextSubFeature();
+        object GetOwnerFeature();
+        object GetSpecificFeature2();
         string GetTypeName2();
         string Name { get; set; }
         bool Select2(bool Append, int Mark);

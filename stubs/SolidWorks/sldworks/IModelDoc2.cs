@@ -30,10 +30,13 @@ namespace SolidWorks.Interop.sldworks
         void GraphicsRedraw2();
         object InsertNote(string Text);
         bool IsOpenedViewOnly();
+        ModelViewManager ModelViewManager { get; }
+        object Parameter(string StringIn);
         bool Save3(int Options, ref int Errors, ref int Warnings);
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
         object SelectionManager { get; }
         void SetSaveFlag();
+        bool ShowConfiguration2(string ConfigurationName);
         IndexedProperty<string> SummaryInfo { get; }
         SketchManager SketchManager { get; }
     }

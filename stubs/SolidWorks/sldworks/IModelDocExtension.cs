@@ -5,9 +5,12 @@ namespace SolidWorks.Interop.sldworks
     {
         NamedProperty<CustomPropertyManager> CustomPropertyManager { get; }
         bool DeleteSelection2(int Options);
+        bool EditDimensionProperties(int TolType, double TolMax, double TolMin, string TolMaxFit, string TolMinFit, bool UseDocPrec, int Precision, int ArrowsIn, bool UseDocArrows, int Arrow1, int Arrow2, string PrefixText, string SuffixText, bool ShowValue, string CalloutText1, string CalloutText2, string CenterText, bool CloseToDim, int WhichConfigurations, object Config_names);
         CustomPropertyManager get_CustomPropertyManager(string ConfigName);
         int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption);
+        bool GetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption);
         SFSymbol InsertSurfaceFinishSymbol3(int SymType, int LeaderType, double LocX, double LocY, double LocZ, int LaySymbol, int ArrowType, string MachAllowance, string OtherVals, string ProdMethod, string SampleLen, string MaxRoughness, string MinRoughness, string RoughnessSpacing);
         bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, object Callout, int SelectOption);
+        bool SetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption, bool Value);
     }
 }

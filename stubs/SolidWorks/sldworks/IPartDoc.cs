@@ -4,5 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IPartDoc
     {
         dynamic FeatureByName(string Name);
+        dynamic FirstFeature();
+        bool IsWeldment();
     }
 }

@@ -3,6 +3,9 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageNumberbox
     {
+        bool SetRange2(int Units, double Minimum, double Maximum, bool Inclusive, double Increment, double FastIncrement, double SlowIncrement);
+        void SetSliderParameters(int PageIncrement, int TickFrequency);
+        int Style { get; set; }
         double Value { get; set; }
     }
 }

@@ -3,5 +3,15 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageSelectionbox
     {
+        bool AllowMultipleSelectOfSameEntity { get; set; }
+        object Callout { get; set; }
+        object GetSelectedItems();
+        int ItemCount { get; }
+        int Mark { get; set; }
+        bool SetCalloutLabel(string Label);
+        bool SetSelectionFilters(object Filters);
+        bool SetSelectionFocus();
+        bool SingleEntityOnly { get; set; }
+        int Style { get; set; }
     }
 }

@@ -4,5 +4,6 @@ namespace SolidWorks.Interop.sldworks
     public interface ISketch
     {
         object GetSketchBlockInstances();
+        MathTransform ModelToSketchTransform { get; }
     }
 }

@@ -10,5 +10,6 @@ namespace SolidWorks.Interop.swconst
         swArcLengthDimension = 4,
         swRadialDimension = 5,
         swDiameterDimension = 6,
+        swChamferDimension = 10,
     }
 }

@@ -7,6 +7,8 @@ namespace SolidWorks.Interop.swconst
         swSelEDGES = 1,
         swSelFACES = 2,
         swSelVERTICES = 3,
+        swSelSKETCHSEGS = 10,
+        swSelSKETCHPOINTS = 11,
         swSelDRAWINGVIEWS = 12,
         swSelGTOLS = 13,
         swSelDIMENSIONS = 14,

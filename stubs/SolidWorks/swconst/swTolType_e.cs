@@ -14,5 +14,6 @@ namespace SolidWorks.Interop.swconst
         swTolFIT = 8,
         swTolFITWITHTOL = 9,
         swTolFITTOLONLY = 10,
+        swTolBLOCK = 11,
     }
 }

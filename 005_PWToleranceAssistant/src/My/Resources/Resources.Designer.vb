@@ -1274,5 +1274,371 @@ Namespace My.Resources
                 Return ResourceManager.GetString("TXTXLSTEMPLATES", resourceCulture)
             End Get
         End Property
+
+        Friend ReadOnly Property Dimname() As String
+            Get
+                Return ResourceManager.GetString("Dimname", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Featurename() As String
+            Get
+                Return ResourceManager.GetString("Featurename", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Lower_deviation() As String
+            Get
+                Return ResourceManager.GetString("Lower_deviation", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Maximvalue() As String
+            Get
+                Return ResourceManager.GetString("Maximvalue", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Minimalvalue() As String
+            Get
+                Return ResourceManager.GetString("Minimalvalue", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property New_Line() As String
+            Get
+                Return ResourceManager.GetString("New_Line", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Nominal_Value() As String
+            Get
+                Return ResourceManager.GetString("Nominal_Value", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Profiletolerance() As String
+            Get
+                Return ResourceManager.GetString("Profiletolerance", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Set_value() As String
+            Get
+                Return ResourceManager.GetString("Set_value", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Tabulator() As String
+            Get
+                Return ResourceManager.GetString("Tabulator", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property TolTyp() As String
+            Get
+                Return ResourceManager.GetString("TolTyp", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Upper_Deviation() As String
+            Get
+                Return ResourceManager.GetString("Upper_Deviation", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property actions() As String
+            Get
+                Return ResourceManager.GetString("actions", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property all_linked_elements_selectedandmodified() As String
+            Get
+                Return ResourceManager.GetString("all_linked_elements_selectedandmodified", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property at_feature() As String
+            Get
+                Return ResourceManager.GetString("at_feature", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property dimension() As String
+            Get
+                Return ResourceManager.GetString("dimension", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property dimension_can_not_processed() As String
+            Get
+                Return ResourceManager.GetString("dimension_can_not_processed", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property error_file() As String
+            Get
+                Return ResourceManager.GetString("error_file", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property loadpart_as_view_only() As String
+            Get
+                Return ResourceManager.GetString("loadpart_as_view_only", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property loadpart_name() As String
+            Get
+                Return ResourceManager.GetString("loadpart_name", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property logfile_ending() As String
+            Get
+                Return ResourceManager.GetString("logfile_ending", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property logfilesuffix_cust() As String
+            Get
+                Return ResourceManager.GetString("logfilesuffix_cust", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property logfilesuffix_cust_end() As String
+            Get
+                Return ResourceManager.GetString("logfilesuffix_cust_end", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property logfilesuffix_max() As String
+            Get
+                Return ResourceManager.GetString("logfilesuffix_max", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property logfilesuffix_mid() As String
+            Get
+                Return ResourceManager.GetString("logfilesuffix_mid", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property logfilesuffix_min() As String
+            Get
+                Return ResourceManager.GetString("logfilesuffix_min", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property message_busy() As String
+            Get
+                Return ResourceManager.GetString("message_busy", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property message_busy2() As String
+            Get
+                Return ResourceManager.GetString("message_busy2", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property no_config_tolerance_available() As String
+            Get
+                Return ResourceManager.GetString("no_config_tolerance_available", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property no_new_tolerance_found() As String
+            Get
+                Return ResourceManager.GetString("no_new_tolerance_found", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property no_valid_path_selected() As String
+            Get
+                Return ResourceManager.GetString("no_valid_path_selected", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property please_check_this_dimension() As String
+            Get
+                Return ResourceManager.GetString("please_check_this_dimension", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_info_beta_5() As String
+            Get
+                Return ResourceManager.GetString("str_info_beta_5", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_CONFIGNAME() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_CONFIGNAME", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_DATETIME() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_DATETIME", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_DIMNAME() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_DIMNAME", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_FEATNAME() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_FEATNAME", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_MARTPARTPATH() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_MARTPARTPATH", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_NEWV() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_NEWV", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_NEWVMAX() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_NEWVMAX", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_NEWVMID() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_NEWVMID", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_NEWVMIN() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_NEWVMIN", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_NEWVVARMAX() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_NEWVVARMAX", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_NEWVVARMIN() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_NEWVVARMIN", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_OLDV() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_OLDV", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_PARTPATH() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_PARTPATH", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_PWSOLVERSION() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_PWSOLVERSION", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_SOLIDWORKSVERSION() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_SOLIDWORKSVERSION", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_TOLTYP() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_TOLTYP", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_message_text_replace_USERNAME() As String
+            Get
+                Return ResourceManager.GetString("str_message_text_replace_USERNAME", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_no_change_at_this_dimension() As String
+            Get
+                Return ResourceManager.GetString("str_no_change_at_this_dimension", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_replace_check_template_configname() As String
+            Get
+                Return ResourceManager.GetString("str_replace_check_template_configname", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_short_tolerance_from_general_table() As String
+            Get
+                Return ResourceManager.GetString("str_short_tolerance_from_general_table", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_tol_value_to_set() As String
+            Get
+                Return ResourceManager.GetString("str_tol_value_to_set", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_tol_value_to_set_custom() As String
+            Get
+                Return ResourceManager.GetString("str_tol_value_to_set_custom", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_tol_value_to_set_max() As String
+            Get
+                Return ResourceManager.GetString("str_tol_value_to_set_max", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_tol_value_to_set_mid() As String
+            Get
+                Return ResourceManager.GetString("str_tol_value_to_set_mid", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_tol_value_to_set_min() As String
+            Get
+                Return ResourceManager.GetString("str_tol_value_to_set_min", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_tolerance_invalid_issue01() As String
+            Get
+                Return ResourceManager.GetString("str_tolerance_invalid_issue01", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_tolerance_invalid_issue02() As String
+            Get
+                Return ResourceManager.GetString("str_tolerance_invalid_issue02", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property str_tolerance_mid_is_zero_no_tolerance_set() As String
+            Get
+                Return ResourceManager.GetString("str_tolerance_mid_is_zero_no_tolerance_set", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace

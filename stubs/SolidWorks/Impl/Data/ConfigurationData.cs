@@ -10,6 +10,9 @@ namespace SolidWorks.Interop.Impl.Data
     {
         [XmlAttribute]
         public string Name { get; set; }
+        /// <summary>The configuration it was derived from ("" none).</summary>
+        [XmlAttribute]
+        public string Parent { get; set; } = "";
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
     }

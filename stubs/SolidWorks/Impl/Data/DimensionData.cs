@@ -9,15 +9,22 @@ namespace SolidWorks.Interop.Impl.Data
     {
         [XmlElement("Callout")]
         public List<CalloutVariableData> Callouts { get; set; } = new List<CalloutVariableData>();
+        /// <summary>The value in configurations where it differs from Value (name, value in
+        /// the invariant culture).</summary>
+        [XmlElement("ConfigurationValue")]
+        public List<PropertyData> ConfigurationValues { get; set; } = new List<PropertyData>();
         public bool Diametric { get; set; }
         /// <summary>swDimensionType_e.</summary>
         public int DimensionType { get; set; } = 2;
+        /// <summary>A driven (reference) dimension.</summary>
+        public bool Driven { get; set; }
         public string HoleFit { get; set; } = "";
         public bool IsHoleCallout { get; set; }
         [XmlAttribute]
         public string Name { get; set; }
         public int Precision { get; set; } = 2;
         public string Prefix { get; set; } = "";
+        public bool ReadOnly { get; set; }
         public string ShaftFit { get; set; } = "";
         public double ToleranceMax { get; set; }
         public double ToleranceMin { get; set; }
@@ -25,6 +32,8 @@ namespace SolidWorks.Interop.Impl.Data
         public int ToleranceType { get; set; }
         /// <summary>In metres (angles in radians), as the system value.</summary>
         public double Value { get; set; }
+        /// <summary>swAnnotationVisibilityState_e of its annotation.</summary>
+        public int Visible { get; set; } = 1;
         /// <summary>The dimension text's position on the sheet in metres.</summary>
         public double X { get; set; }
         public double Y { get; set; }

@@ -9,6 +9,9 @@ namespace SolidWorks.Interop.Impl.Data
     /// sub-features), with the custom properties it holds (cut-list items).</summary>
     public class FeatureData
     {
+        /// <summary>The feature's display dimensions (in a part).</summary>
+        [XmlElement("Dimension")]
+        public List<DimensionData> Dimensions { get; set; } = new List<DimensionData>();
         [XmlAttribute]
         public string Name { get; set; }
         [XmlElement("Property")]

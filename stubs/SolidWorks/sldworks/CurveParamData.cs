@@ -1,0 +1,9 @@
+// Stand-in for the SolidWorks API interface CurveParamData (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface CurveParamData
+    {
+        double UMaxValue { get; }
+        double UMinValue { get; }
+    }
+}

@@ -1,0 +1,11 @@
+// Stand-in for the SolidWorks API interface Face2 (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface Face2
+    {
+        bool FaceInSurfaceSense();
+        object GetFirstLoop();
+        object GetSurface();
+        bool IsSame(object FaceIn);
+    }
+}

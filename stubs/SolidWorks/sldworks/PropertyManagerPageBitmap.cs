@@ -1,0 +1,8 @@
+// Stand-in for the SolidWorks API interface PropertyManagerPageBitmap (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface PropertyManagerPageBitmap
+    {
+        bool SetBitmapByName(string ColorBitmap, string MaskBitmap);
+    }
+}

@@ -1,0 +1,11 @@
+// Stand-in for the SolidWorks API interface SketchSegment (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface SketchSegment
+    {
+        object GetCurve();
+        double GetLength();
+        object GetSketch();
+        int GetType();
+    }
+}
