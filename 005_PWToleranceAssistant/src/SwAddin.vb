@@ -168,7 +168,7 @@ Partial Public Class SwAddin
             Return False
         End Try
         m_tooltool.GetDraveTraLibrary.PWAddinManagerMarkReload()
-        Dim output() As String = Nothing
+        Dim output() As Object = Nothing
         ' A failed version check ends the connection silently, before the language, license
         ' and UI setup.
         If (m_tooltool.GetDraveTraLibrary().IsValidSWXVersion(output, "<YOUR_LICENSE_KEY>", False, 2) = False) Then
@@ -215,12 +215,12 @@ Partial Public Class SwAddin
         DetachEventHandlers()
 
         ' Released only after RemoveCommandMgr has made its last use of m_iCmdMgr.
-        Marshal.ReleaseComObject(m_iCmdMgr)
+        If Marshal.IsComObject(m_iCmdMgr) Then Marshal.ReleaseComObject(m_iCmdMgr)
         m_iCmdMgr = Nothing
 
         'The addin Is responsible for releasing the com reference to
         ' the Sldworks Object.
-        Marshal.ReleaseComObject(iSwApp)
+        If Marshal.IsComObject(iSwApp) Then Marshal.ReleaseComObject(iSwApp)
         iSwApp = Nothing
 
         m_OpenDocumentsTable.Clear()
@@ -328,8 +328,8 @@ Partial Public Class SwAddin
         cmdIndex0 = iCmdGroup.AddCommandItem2("Collect Dimensions", -1, "Collect parameters dimension", "Collect Dimensions", 0, "CollectDimensions", "", mainItemID1, menuToolbarOption)
         cmdIndex1 = iCmdGroup.AddCommandItem2("Intialize parameters", -1, "Initalize parameters", "Intialize parameters", 1, "DeleteConfigurations", "", mainItemID2, menuToolbarOption)
 
-        ' The group is offered only in assembly documents.
-        iCmdGroup.ShowInDocumentType = CInt(swDocTemplateTypes_e.swDocTemplateTypeASSEMBLY)
+        ' The group is offered in part documents, the documents the tool works on.
+        iCmdGroup.ShowInDocumentType = CInt(swDocTemplateTypes_e.swDocTemplateTypePART)
         iCmdGroup.HasToolbar = True
         iCmdGroup.HasMenu = False
         iCmdGroup.Activate()

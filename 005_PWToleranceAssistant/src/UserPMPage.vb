@@ -541,7 +541,7 @@ Public Class UserPMPage
         pmpCBTolLinClass.AddItems(NewGenTolClasses)
         ' The stored class index is assigned directly, with no check against the number of classes
         ' just added.
-        pmpCBTolLinClass.CurrentSelection = m_SwAddin.gettoltool.GetOptions.OptGenTolLinClass
+        pmpCBTolLinClass.CurrentSelection = CShort(Val(m_SwAddin.gettoltool.GetOptions.OptGenTolLinClass))
 
         'angular class combobox
         For Each aktGenTol In aktcTols
@@ -556,7 +556,7 @@ Public Class UserPMPage
         pmpCBTolAngularClass.Clear()
         pmpCBTolAngularClass.AddItems(NewGenTolClasses)
         ' Stored index used as is, without a range check against the class list.
-        pmpCBTolAngularClass.CurrentSelection = m_SwAddin.gettoltool.GetOptions.OptGenTolAngClass
+        pmpCBTolAngularClass.CurrentSelection = CShort(Val(m_SwAddin.gettoltool.GetOptions.OptGenTolAngClass))
 
         'radius and chamfer class combobox
         For Each aktGenTol In aktcTols
@@ -570,7 +570,7 @@ Public Class UserPMPage
         pmpCBTolRadChamferClass.Clear()
         pmpCBTolRadChamferClass.AddItems(NewGenTolClasses)
         ' Stored index used as is, without a range check against the class list.
-        pmpCBTolRadChamferClass.CurrentSelection = m_SwAddin.gettoltool.GetOptions.OptGenTolRadChamferClass
+        pmpCBTolRadChamferClass.CurrentSelection = CShort(Val(m_SwAddin.gettoltool.GetOptions.OptGenTolRadChamferClass))
 
 
         ' *******************************************************************************

@@ -88,7 +88,7 @@ namespace SolidWorks.Interop.Impl
         /// <summary>The dimensions of the features and their sub-features.</summary>
         internal static IEnumerable<DimensionData> DimensionsOf(List<FeatureData> features) => features.SelectMany(f => f.Dimensions.Concat(DimensionsOf(f.SubFeatures)));
 
-        /// <summary>The display dimension of a part's feature by "D1@Sketch1" or "D1@Sketch1@Part".</summary>
+        /// <summary>The display dimension of a part's feature by "D1@Sketch1", "D1@Sketch1@Part" or its full name.</summary>
         private SwDisplayDimension FindDimension(List<FeatureData> features, string name)
         {
             foreach (FeatureData feature in features)
@@ -96,7 +96,7 @@ namespace SolidWorks.Interop.Impl
                 foreach (DimensionData dimension in feature.Dimensions)
                 {
                     var found = new SwDimension(this, dimension, feature.Name);
-                    if (name == dimension.Name + "@" + feature.Name || name == found.GetNameForSelection())
+                    if (name == dimension.Name + "@" + feature.Name || name == found.GetNameForSelection() || name == found.FullName)
                         return new SwDisplayDimension(this, feature, dimension);
                 }
                 SwDisplayDimension inSubFeature = FindDimension(feature.SubFeatures, name);

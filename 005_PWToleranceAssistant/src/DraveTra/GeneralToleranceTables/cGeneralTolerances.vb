@@ -351,10 +351,8 @@ Public Class cGeneralTolTables
             ' caller.
             For Each akttoldat In My.Computer.FileSystem.GetFiles(dataOrdner, FileIO.SearchOption.SearchAllSubDirectories,
                      "PWGeneralTol*.xml")
-                ' Mid is 1-based and LastIndexOf is 0-based, so +2 starts just past the last "\".
-                ' For example, "x\PWGeneralTolA.xml" gives "PWGeneralTolA.xml", and a path without
-                ' "\" is kept whole.
-                Dim name As String = Mid(akttoldat, akttoldat.LastIndexOf("\") + 2)
+                ' The file name: "x\PWGeneralTolA.xml" gives "PWGeneralTolA.xml".
+                Dim name As String = IO.Path.GetFileName(akttoldat)
                 addgentol(name, New cGeneralTol(akttoldat, name))
             Next
         Catch ex As Exception
