@@ -858,14 +858,14 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
             If InStr(logfile_header_text, Resources.str_message_text_replace_MARTPARTPATH) > 0 And Not str_part_name = "" Then
                 Dim filepath As String = str_part_name
                 ' The file-name placeholder gets only the name after the last backslash.
-                filepath = Mid(filepath, InStrRev(filepath, "\") + 1)
+                filepath = Mid(filepath, InStrRev(filepath, IO.Path.DirectorySeparatorChar) + 1)
                 logfile_header_text = logfile_header_text.Replace(Resources.str_message_text_replace_MARTPARTPATH, filepath)
             End If
 
             If InStr(logfile_header_text, Resources.str_message_text_replace_PARTPATH) > 0 And Not str_part_name = "" Then
                 Dim filepath As String = str_part_name
                 ' The path placeholder gets the folder without the trailing backslash.
-                filepath = Left(filepath, InStrRev(filepath, "\") - 1)
+                filepath = Left(filepath, InStrRev(filepath, IO.Path.DirectorySeparatorChar) - 1)
                 logfile_header_text = logfile_header_text.Replace(Resources.str_message_text_replace_PARTPATH, filepath)
             End If
 
@@ -1039,13 +1039,13 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
             Else
                 ' For a part file Bracket.SLDPRT the stem is Bracket. The log name is folder +
                 ' stem + logfile_default_filename + ending, so each mode gets its own file.
-                Dim directoryname As String = Left(chktmp, InStrRev(chktmp, "\") - 1)
-                Dim filename As String = Mid(chktmp, InStrRev(chktmp, "\") + 1)
+                Dim directoryname As String = Left(chktmp, InStrRev(chktmp, IO.Path.DirectorySeparatorChar) - 1)
+                Dim filename As String = Mid(chktmp, InStrRev(chktmp, IO.Path.DirectorySeparatorChar) + 1)
                 filename = Left(filename, InStrRev(filename, ".") - 1)
                 Dim directoryname_final As String
                 If useDocumentfolder Then
                     directoryname_final = chktmp
-                    directoryname_final = Left(directoryname_final, InStrRev(directoryname_final, "\"))
+                    directoryname_final = Left(directoryname_final, InStrRev(directoryname_final, IO.Path.DirectorySeparatorChar))
                 Else
                     directoryname_final = str_log_file_folder
 
@@ -1056,8 +1056,8 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
                     directoryname_final = directoryname
                 End If
 
-                If Not Right(directoryname_final, 1) = "\" Then
-                    directoryname_final = directoryname_final & "\"
+                If Not Right(directoryname_final, 1) = IO.Path.DirectorySeparatorChar Then
+                    directoryname_final = directoryname_final & IO.Path.DirectorySeparatorChar
                 End If
                 Dim finalfilename As String = directoryname_final & filename & logfile_default_filename & Resources.logfile_ending
                 Try
