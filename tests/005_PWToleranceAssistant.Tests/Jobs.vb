@@ -42,4 +42,32 @@ Public Class Jobs
             Assert.Equal({"D1@Sketch1 50 50.1", "D2@Sketch1 20 20"}, log.Skip(4).Take(2))
         End Using
     End Sub
+    <Fact>
+    Public Sub UnlicensedSixDimensionsAreSetThenTheBusyMessageStops()
+        Using host As New Host()
+            Dim part = Host.Part()
+            Dim dimensions = part.Features(0).Dimensions
+            dimensions.Clear()
+            For i = 1 To 8
+                dimensions.Add(New DimensionData With {.Name = "D" & i, .Value = 0.01 * i, .ToleranceType = 2, .ToleranceMin = 0, .ToleranceMax = 0.0002})
+            Next
+            Dim document = host.Open(part)
+            host.Addin.CollectDimensions()
+            host.App.Pages.Single().Close(True)
+            Dim changed = document.Data.Features(0).Dimensions.Select(Function(d) New SwDimension(document, d, "Sketch1").GetSystemValue2("Default_MID-tol") <> d.Value)
+            Assert.Equal({True, True, True, True, True, True, False, False}, changed)
+            Assert.Equal("The demo version processes only 5 dimensions.", host.App.Messages.Last())
+        End Using
+    End Sub
+    <Fact>
+    Public Sub MaxTakesAnUntolerancedDimensionFromTheGeneralToleranceTable()
+        Using host As New Host({"GENERAL TOL", "WORK WITH GEN TOL", "1"}, {"FILTER OPTIONS", "TOLERANCE DIM MID", "0"}, {"FILTER OPTIONS", "TOLERANCE DIM MAX", "1"})
+            Dim document = host.Open(Host.Part())
+            host.Addin.CollectDimensions()
+            host.App.Pages.Single().Close(True)
+            ' 10 mm in ISO 2768-m (class 1): +-0.2
+            Dim d3 = New SwDimension(document, document.Data.Features(0).Dimensions(2), "Sketch1")
+            Assert.Equal(0.0102, d3.GetSystemValue2("Default_MAX-TolInfo"), 9)
+        End Using
+    End Sub
 End Class
