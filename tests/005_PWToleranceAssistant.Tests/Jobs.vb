@@ -70,4 +70,18 @@ Public Class Jobs
             Assert.Equal(0.0102, d3.GetSystemValue2("Default_MAX-TolInfo"), 9)
         End Using
     End Sub
+    <Fact>
+    Public Sub DeleteConfigurationsRemovesTheToleranceConfigurationsAfterLeavingThem()
+        Using host As New Host({"FILTER OPTIONS", "CONFIGURATION SUFFIX", "-tol"})
+            Dim part = Host.Part()
+            part.Configurations.Add(New ConfigurationData With {.Name = "Default_MIN-tol"})
+            part.Configurations.Add(New ConfigurationData With {.Name = "Default_MAX-tol"})
+            part.Configurations.Add(New ConfigurationData With {.Name = "Variant"})
+            part.ActiveConfiguration = "Default_MAX-tol"
+            Dim document = host.Open(part)
+            host.Addin.DeleteConfigurations()
+            Assert.Equal({"Default", "Variant"}, document.Data.Configurations.Select(Function(c) c.Name))
+            Assert.Equal("Default", document.Data.ActiveConfiguration)
+        End Using
+    End Sub
 End Class

@@ -18,6 +18,17 @@ namespace SolidWorks.Interop.Impl
 
         public ConfigurationData Data { get; }
 
+        /// <summary>Removes it with its dimension values; the active configuration stays.</summary>
+        internal bool Delete()
+        {
+            if (document.Data.ActiveConfiguration == Data.Name || !document.Data.Configurations.Remove(Data))
+                return false;
+            foreach (DimensionData dimension in SwDocument.DimensionsOf(document.Data.Features))
+                dimension.ConfigurationValues.RemoveAll(v => v.Name == Data.Name);
+            document.Dirty = true;
+            return true;
+        }
+
         /// <summary>The stand-in's configurations are plain ones (0).</summary>
         public int Get3DExperienceType() => 0;
 

@@ -24,6 +24,8 @@ namespace SolidWorks.Interop.Impl
             {
                 if (entry.item is SwFeature feature)
                     deleted |= feature.Delete();
+                else if (entry.item is SwConfiguration configuration)
+                    deleted |= configuration.Delete();
                 else if (entry.item is SwBlockFeature blockFeature)
                     deleted |= blockFeature.Delete();
                 else if (entry.item is SwNote note)
