@@ -84,4 +84,32 @@ Public Class Jobs
             Assert.Equal("Default", document.Data.ActiveConfiguration)
         End Using
     End Sub
+    <Fact>
+    Public Sub HeaderFormatDialogPutsItsPlaceholderIntoTheHeaderThatTheLogResolves()
+        Using host As New Host({"LOG FILE OPTION", "WRITE LOG", "yes"}, {"LOG FILE OPTION", "LOG FILE HEADER", "Part "})
+            Dim document = host.Open(Host.Part())
+            host.Addin.CollectDimensions()
+            Dim page = host.App.Pages.Single()
+            host.OnDialog(Sub(form)
+                              Dim dialog = DirectCast(form, DialogHeaderFormat)
+                              dialog.TextBox1.SelectionStart = dialog.TextBox1.Text.Length
+                              dialog.Dateiname.PerformClick()
+                              dialog.OK_Button.PerformClick()
+                          End Sub)
+            page.Control(host.Addin.userppage.headerformatButtonID).Click()
+            Assert.Equal("Part {Dateiname}", host.Addin.userppage.headertext.Text)
+            page.Close(True)
+            Assert.Contains("Part Part0.sldprt", File.ReadAllLines(Directory.GetFiles(host.Folder, "*.log").Single()))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HelpReportsAMissingHelpFile()
+        Using host As New Host()
+            host.Open(Host.Part())
+            host.Addin.CollectDimensions()
+            Assert.True(DirectCast(host.App.Pages.Single().Handler, SolidWorks.Interop.swpublished.IPropertyManagerPage2Handler9).OnHelp())
+            Assert.Contains("PWToleranceAssistant.chm", host.App.Messages.Last())
+        End Using
+    End Sub
 End Class
