@@ -1,4 +1,5 @@
 Imports System.Windows.Forms
+Imports PWToleranceAssistant.DraveTra.PWToleranceAssistant.Interface
 Imports SolidWorks.Interop.Impl
 Imports SolidWorks.Interop.Impl.Data
 Imports SolidWorks.Interop.swconst
@@ -110,6 +111,18 @@ Public Class Jobs
             host.Addin.CollectDimensions()
             Assert.True(DirectCast(host.App.Pages.Single().Handler, SolidWorks.Interop.swpublished.IPropertyManagerPage2Handler9).OnHelp())
             Assert.Contains("PWToleranceAssistant.chm", host.App.Messages.Last())
+        End Using
+    End Sub
+    <Fact>
+    Public Sub ProcessDimensionSetsTheActiveConfigurationToMinAsTheIniFileSays()
+        Using host As New Host()
+            Dim document = host.Open(Host.Part())
+            Dim ini = Path.Combine(host.Folder, "tolerance.ini")
+            File.WriteAllLines(ini, {"[CONFIGURATION OPTIONSFILTER OPTIONS]", "CONFIGURATION SUFFIX=-api", "[CONFIGURATION OPTIONSLOG FILE OPTION]", "WRITE LOG=no"})
+            Dim api As IPWToleranceAssistant = New cPWToleranceAssistant(host.App, False)
+            Assert.True(api.ProcessDimension(ini, 1, 0, 0, 1, 0))
+            Dim d1 = New SwDimension(document, document.Data.Features(0).Dimensions(0), "Sketch1")
+            Assert.Equal(0.0499, d1.GetSystemValue2("Default_MIN-api"), 9)
         End Using
     End Sub
 End Class
