@@ -253,8 +253,8 @@ Public Class PMPageHandler
 				End If
 
 				' reset userprefs
-                mySw.SetUserPreferenceToggle(swUserPreferenceToggle_e.swEdgesHiddenEdgeSelectionInHLR, mySwAddin.oldEdgeSelectionInHLR)
-                mySw.SetUserPreferenceToggle(swUserPreferenceToggle_e.swEdgesHiddenEdgeSelectionInWireframe, mySwAddin.oldEdgeSelectionInWireframe)
+                mySw.SetUserPreferenceToggle(swUserPreferenceToggle_e.swHLRDimensionsMeasurableEdge, mySwAddin.oldEdgeSelectionInHLR)
+                mySw.SetUserPreferenceToggle(swUserPreferenceToggle_e.swWireframeDimensionsMeasurableEdge, mySwAddin.oldEdgeSelectionInWireframe)
 
             End If
 

@@ -84,9 +84,9 @@ Public Class Host
     Private Function WriteTables() As String
         Dim tables As String = Path.Combine(Folder, "Tolerances")
         Directory.CreateDirectory(tables)
-        File.WriteAllLines(Path.Combine(tables, "PWGeneralTolISO2768-LIN-1.xml"), {"' linear sizes", """Description ISO 2768 linear", "f;m;c;v", "0.5 3: 0.05;0.1;0.2;0", ">3 6: 0.05;0.1;0.3;0.5", ">6 30: 0.1;0.2;0.5;1", ">30 120: 0.15;0.3;0.8;1.5"})
+        File.WriteAllLines(Path.Combine(tables, "PWGeneralTolISO2768-LIN-1.xml"), {"' linear sizes", """Description ISO 2768 linear", "f;m;c;v", "0.5 3: 0.05;0.1;0.2;0", ">3 6: 0.05;0.1;0.3;0.5", ">6 <=30: 0.1;0.2;0.5;1", ">30 120: 0.15;0.3;0.8;1.5"})
         File.WriteAllLines(Path.Combine(tables, "PWGeneralTolISO2768-RAD-1.xml"), {"""Description ISO 2768 radii and chamfers", "f;m;c;v", "0.5 3: 0.2;0.2;0.4;0.4", ">3 6: 0.5;0.5;1;1", ">6 1000: 1;1;2;2"})
-        File.WriteAllLines(Path.Combine(tables, "PWGeneralTolISO2768-ANG-1.xml"), {"""Description ISO 2768 angles", "f;m;c;v", "0 10: 1°;1°;1°30';3°", ">10 50: 0°30';0°30';1°;2°", ">50 1000: 0°20';0°20';0°30';1°"})
+        File.WriteAllLines(Path.Combine(tables, "PWGeneralTolISO2768-ANG-1.xml"), {"""Description ISO 2768 angles", "f;m;c;v", "0 10: 1°;1°;1°30';3°", ">10 50: 0.5°;0.5°;1°;2°", ">50 1000: 0°20';0°20';0°30';1°"})
         Return tables
     End Function
 

@@ -66,9 +66,23 @@ Public Class Jobs
             Dim document = host.Open(Host.Part())
             host.Addin.CollectDimensions()
             host.App.Pages.Single().Close(True)
-            ' 10 mm in ISO 2768-m (class 1): +-0.2
+            ' 10 mm in ISO 2768-m (class 1, a row up to "<=30"): +-0.2
             Dim d3 = New SwDimension(document, document.Data.Features(0).Dimensions(2), "Sketch1")
             Assert.Equal(0.0102, d3.GetSystemValue2("Default_MAX-TolInfo"), 9)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnAngleTakesItsGeneralToleranceInDegrees()
+        Using host As New Host({"GENERAL TOL", "WORK WITH GEN TOL", "1"}, {"FILTER OPTIONS", "TOLERANCE DIM MID", "0"}, {"FILTER OPTIONS", "TOLERANCE DIM MAX", "1"})
+            Dim part = Host.Part()
+            part.Features(0).Dimensions.Add(New DimensionData With {.Name = "D4", .Value = Math.PI / 6, .DimensionType = 3})
+            Dim document = host.Open(part)
+            host.Addin.CollectDimensions()
+            host.App.Pages.Single().Close(True)
+            ' 30 degrees in the angular table, class 1: +-0.5 degrees
+            Dim d4 = New SwDimension(document, document.Data.Features(0).Dimensions(3), "Sketch1")
+            Assert.Equal(30.5, d4.GetSystemValue2("Default_MAX-TolInfo") * 180 / Math.PI, 9)
         End Using
     End Sub
     <Fact>
@@ -123,6 +137,32 @@ Public Class Jobs
             Assert.True(api.ProcessDimension(ini, 1, 0, 0, 1, 0))
             Dim d1 = New SwDimension(document, document.Data.Features(0).Dimensions(0), "Sketch1")
             Assert.Equal(0.0499, d1.GetSystemValue2("Default_MIN-api"), 9)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub ProcessDimensionRunsOnlyTheGivenType()
+        Using host As New Host()
+            Dim document = host.Open(Host.Part())
+            Dim ini = Path.Combine(host.Folder, "tolerance.ini")
+            File.WriteAllLines(ini, {"[CONFIGURATION OPTIONSFILTER OPTIONS]", "CONFIGURATION SUFFIX=-api", "[CONFIGURATION OPTIONSLOG FILE OPTION]", "WRITE LOG=no"})
+            Dim api As IPWToleranceAssistant = New cPWToleranceAssistant(host.App, False)
+            Assert.True(api.ProcessDimension(ini, 0, 0, 0, 1, 0))
+            document.ShowConfiguration2("Default")
+            Assert.True(api.ProcessDimension(ini, 3, 25, 0, 1, 0))
+            Assert.Equal({"Default", "Default_MID-api", "Default_MIN25_MID-api"}, document.Data.Configurations.Select(Function(c) c.Name))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PageOkLeavesTheEdgeSelectionOptionsAsTheUserHadThem()
+        Using host As New Host()
+            host.App.SetUserPreferenceToggle(swUserPreferenceToggle_e.swHLRDimensionsMeasurableEdge, True)
+            host.App.SetUserPreferenceToggle(swUserPreferenceToggle_e.swEdgesHiddenEdgeSelectionInHLR, False)
+            host.Open(Host.Part())
+            host.Addin.CollectDimensions()
+            host.App.Pages.Single().Close(True)
+            Assert.True(host.App.GetUserPreferenceToggle(swUserPreferenceToggle_e.swHLRDimensionsMeasurableEdge))
+            Assert.False(host.App.GetUserPreferenceToggle(swUserPreferenceToggle_e.swEdgesHiddenEdgeSelectionInHLR))
         End Using
     End Sub
 End Class

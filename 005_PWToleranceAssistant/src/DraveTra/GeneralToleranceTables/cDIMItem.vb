@@ -30,7 +30,7 @@ Namespace DraveTra.GeneralToleranceTables
                 Return mFit
             End Get
             Set(ByVal Value As String)
-                mFit = ""
+                mFit = Value
             End Set
         End Property
         ''' <summary>

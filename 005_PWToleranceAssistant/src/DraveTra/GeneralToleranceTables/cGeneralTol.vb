@@ -52,7 +52,7 @@ Namespace DraveTra.GeneralToleranceTables
             Dim compopdone As Boolean
             compopdone = True
             tempstring = tolrangesegments(0).Trim
-            If (tempstring.Replace(" ", "")).StartsWith("<") Then
+            If (tempstring.Replace(" ", "")).StartsWith("<") AndAlso Not (tempstring.Replace(" ", "")).StartsWith("<=") Then
                 compopdone = False
                 crowitem.LowCompOp = cGenTolRow.CompOP.less
                 Dim substr As String
@@ -71,7 +71,7 @@ Namespace DraveTra.GeneralToleranceTables
                 crowitem.LowBound = Convert.ToDouble(substr, CultureInfo.InvariantCulture)
             End If
 
-            If (tempstring.Replace(" ", "")).StartsWith(">") Then
+            If (tempstring.Replace(" ", "")).StartsWith(">") AndAlso Not (tempstring.Replace(" ", "")).StartsWith(">=") Then
                 compopdone = False
                 crowitem.LowCompOp = cGenTolRow.CompOP.greater
                 Dim substr As String
@@ -99,7 +99,7 @@ Namespace DraveTra.GeneralToleranceTables
             End If
             compopdone = True
             tempstring = tolrangesegments(1).Trim
-            If (tempstring.Replace(" ", "")).StartsWith("<") Then
+            If (tempstring.Replace(" ", "")).StartsWith("<") AndAlso Not (tempstring.Replace(" ", "")).StartsWith("<=") Then
                 compopdone = False
                 crowitem.HighCompOp = cGenTolRow.CompOP.less
                 Dim substr As String
@@ -115,7 +115,7 @@ Namespace DraveTra.GeneralToleranceTables
                 crowitem.HighBound = Convert.ToDouble(substr, CultureInfo.InvariantCulture)
             End If
 
-            If (tempstring.Replace(" ", "")).StartsWith(">") Then
+            If (tempstring.Replace(" ", "")).StartsWith(">") AndAlso Not (tempstring.Replace(" ", "")).StartsWith(">=") Then
                 compopdone = False
                 crowitem.HighCompOp = cGenTolRow.CompOP.greater
                 Dim substr As String

@@ -62,8 +62,8 @@ Namespace DraveTra.PWToleranceAssistant.Interface
             ' Check for invalid values for ToleranceTypeValue
             If Not IsNothing(_tolerance) Then
 
-                ' Zero from an omitted argument falls in this range and is replaced by MID.
-                If ToleranceTypeValue < 1 Or ToleranceTypeValue > 15 Then
+                ' A value outside TOLERANCE_TYPE_VALUE is replaced by MID.
+                If ToleranceTypeValue < cTolTool.TOLERANCE_TYPE_VALUE.MID Or ToleranceTypeValue > cTolTool.TOLERANCE_TYPE_VALUE.CUSTOM Then
 
                     ' Values out of range (missing NULL values are interpreted as ZERO), use default value instead
                     ToleranceTypeValue = cTolTool.TOLERANCE_TYPE_VALUE.MID
@@ -149,17 +149,15 @@ Namespace DraveTra.PWToleranceAssistant.Interface
                             _tolerance.ClearAllIgnoreFlags()
                         End If
 
-                        ' ToleranceTypeValue is a set of flags. Each flag present runs its own
-                        ' pass, in the order MID, MIN, MAX, CUSTOM, and the result is True if any
-                        ' pass returned True.
-                        If (ToleranceTypeValue And cTolTool.TOLERANCE_TYPE_VALUE.MID) Then bStatus = bStatus Or _tolerance.SetDimensionToToleranceValues(cTolTool.TOLERANCE_TYPE_VALUE.MID, True, 0)
+                        ' ToleranceTypeValue is one TOLERANCE_TYPE_VALUE, and its pass runs.
+                        If ToleranceTypeValue = cTolTool.TOLERANCE_TYPE_VALUE.MID Then bStatus = bStatus Or _tolerance.SetDimensionToToleranceValues(cTolTool.TOLERANCE_TYPE_VALUE.MID, True, 0)
 
-                        If (ToleranceTypeValue And cTolTool.TOLERANCE_TYPE_VALUE.MIN) Then bStatus = bStatus Or _tolerance.SetDimensionToToleranceValues(cTolTool.TOLERANCE_TYPE_VALUE.MIN, True, 0)
+                        If ToleranceTypeValue = cTolTool.TOLERANCE_TYPE_VALUE.MIN Then bStatus = bStatus Or _tolerance.SetDimensionToToleranceValues(cTolTool.TOLERANCE_TYPE_VALUE.MIN, True, 0)
 
-                        If (ToleranceTypeValue And cTolTool.TOLERANCE_TYPE_VALUE.MAX) Then bStatus = bStatus Or _tolerance.SetDimensionToToleranceValues(cTolTool.TOLERANCE_TYPE_VALUE.MAX, True, 0)
+                        If ToleranceTypeValue = cTolTool.TOLERANCE_TYPE_VALUE.MAX Then bStatus = bStatus Or _tolerance.SetDimensionToToleranceValues(cTolTool.TOLERANCE_TYPE_VALUE.MAX, True, 0)
 
                         ' ToleranceCustomPercent is used only for the CUSTOM pass.
-                        If (ToleranceTypeValue And cTolTool.TOLERANCE_TYPE_VALUE.CUSTOM) Then bStatus = bStatus Or _tolerance.SetDimensionToToleranceValues(cTolTool.TOLERANCE_TYPE_VALUE.CUSTOM, True, ToleranceCustomPercent)
+                        If ToleranceTypeValue = cTolTool.TOLERANCE_TYPE_VALUE.CUSTOM Then bStatus = bStatus Or _tolerance.SetDimensionToToleranceValues(cTolTool.TOLERANCE_TYPE_VALUE.CUSTOM, True, ToleranceCustomPercent)
 
                     Next
 

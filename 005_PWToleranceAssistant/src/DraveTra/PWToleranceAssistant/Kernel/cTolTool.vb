@@ -644,23 +644,23 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
             Dim minutes As Double
             Dim sec As Double
             If Not firstpart Is Nothing AndAlso firstpart(0) <> inputstr Then
-                degrees = CStr(firstpart(0).Replace(".", ","))
+                degrees = Convert.ToDouble(firstpart(0), CultureInfo.InvariantCulture)
                 part1only = inputstr.Replace(CStr(firstpart(0)), "")
             End If
             array_toleranceparams(0) = "'"c
             firstpart = part1only.Split(array_toleranceparams, StringSplitOptions.None)
             If Not firstpart Is Nothing AndAlso firstpart(0) <> part1only Then
-                sec = CStr(firstpart(0).Replace(".", ",")) / 360.0
+                sec = Convert.ToDouble(firstpart(0), CultureInfo.InvariantCulture) / 3600.0
                 part1only = part1only.Replace(CStr(firstpart(0)), "")
             End If
 
             firstpart = part1only.Split("'"c)
             If Not firstpart Is Nothing AndAlso firstpart(0) <> part1only Then
-                minutes = CStr(firstpart(0).Replace(".", ",")) / 60.0
+                minutes = Convert.ToDouble(firstpart(0), CultureInfo.InvariantCulture) / 60.0
                 part1only = part1only.Replace(CStr(firstpart(0)), "")
             End If
 
-            getFirstNumberFromString = CStr(degrees + minutes + sec)
+            getFirstNumberFromString = (degrees + minutes + sec).ToString(CultureInfo.InvariantCulture)
 
         End Function
 
@@ -1397,7 +1397,6 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
                                                                 'Bite ohne Leerzeichen, 08.04.2020
                                                                 pp = getFirstNumberFromString(value)
 
-                                                                pp = pp.Replace(".", ",")
                                                                 ' The degree result is converted back to radians, so
                                                                 ' 0.5 degrees gives about 0.008727. The band is
                                                                 ' always symmetric.
@@ -1407,7 +1406,6 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
                                                                 value = Resources.str_short_tolerance_from_general_table & value
                                                             ElseIf (iNumFormat = 1 Or iNumFormat = 2) Then 'angular format DD.dddd", Correctur zu INT_2 bei DD.MM'SS.ss"
                                                                 pp = getFirstNumberFromString(value)
-                                                                pp = pp.Replace(".", ",")
 
                                                                 dimensionpara.ValMax = Convert.ToDouble(pp, CultureInfo.InvariantCulture) / 180 * Math.PI
                                                                 dimensionpara.ValMin = -dimensionpara.ValMax
