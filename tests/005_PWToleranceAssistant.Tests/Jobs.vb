@@ -165,4 +165,34 @@ Public Class Jobs
             Assert.False(host.App.GetUserPreferenceToggle(swUserPreferenceToggle_e.swEdgesHiddenEdgeSelectionInHLR))
         End Using
     End Sub
+    <Fact>
+    Public Sub TheCommandsAreOfferedInParts()
+        Using host As New Host()
+            Dim group = CType(host.App.GetCommandManager(1), SwCommandManager).Groups.Values.Single()
+            Assert.Equal({"CollectDimensions", "DeleteConfigurations"}, group.Items.Select(Function(item) item.callback))
+            Assert.Equal(CInt(swDocTemplateTypes_e.swDocTemplateTypePART), group.ShowInDocumentType)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingALinearTableTakesItsNameFromTheComboBox()
+        Using host As New Host()
+            host.Open(Host.Part())
+            host.Addin.CollectDimensions()
+            host.App.Pages.Single().Control(host.Addin.userppage.pmpCBTolLinID).Choose(0)
+            Assert.Equal("PWGeneralTolISO2768-LIN.xml", host.Addin.gettoltool.GetOptions.OptGenTolLinear)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BrowseTakesTheLogFolderChosenInThePicker()
+        Using host As New Host()
+            host.Open(Host.Part())
+            host.Addin.CollectDimensions()
+            Dim page = host.App.Pages.Single()
+            ' no folder yet: the picker starts in the documents folder, and OK takes it
+            page.Control(host.Addin.userppage.LogFilePathBrowseID).Click()
+            Assert.Equal(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), host.Addin.userppage.LogFilePath.Text)
+        End Using
+    End Sub
 End Class
