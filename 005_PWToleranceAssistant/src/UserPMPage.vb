@@ -464,10 +464,10 @@ Public Class UserPMPage
 
         aktGenTolBase = m_SwAddin.gettoltool.GetOptions.OptGenTolLinear
 
-        ' The stored option must contain a dash; otherwise LastIndexOf returns -1 and Substring
-        ' throws. The remaining base, for example "ABC-LIN" from "ABC-LIN-UTOL", is what gets
+        ' An option without a dash (none stored yet) gives an empty base. The remaining base,
+        ' for example "ABC-LIN" from "ABC-LIN-UTOL", is what gets
         ' compared with the listed names.
-        aktGenTolBase = aktGenTolBase.Substring(0, aktGenTolBase.LastIndexOf("-"))
+        aktGenTolBase = aktGenTolBase.Substring(0, Math.Max(0, aktGenTolBase.LastIndexOf("-")))
         aktIndex = -1
         For aktstdcount = 0 To NewGenTolClasses.GetUpperBound(0)
             ' Comparison ignores case, and the loop stops at the first matching entry.
@@ -491,7 +491,7 @@ Public Class UserPMPage
 
         aktGenTolBase = m_SwAddin.gettoltool.GetOptions.OptGenTolRadChamfer
 
-        aktGenTolBase = aktGenTolBase.Substring(0, aktGenTolBase.LastIndexOf("-"))
+        aktGenTolBase = aktGenTolBase.Substring(0, Math.Max(0, aktGenTolBase.LastIndexOf("-")))
         aktIndex = -1
         For aktstdcount = 0 To NewGenTolClasses.GetUpperBound(0)
             If aktGenTolBase.ToUpper = NewGenTolClasses(aktstdcount).ToUpper Then
@@ -512,7 +512,7 @@ Public Class UserPMPage
 
         aktGenTolBase = m_SwAddin.gettoltool.GetOptions.OptGenTolAngular
 
-        aktGenTolBase = aktGenTolBase.Substring(0, aktGenTolBase.LastIndexOf("-"))
+        aktGenTolBase = aktGenTolBase.Substring(0, Math.Max(0, aktGenTolBase.LastIndexOf("-")))
         aktIndex = -1
         For aktstdcount = 0 To NewGenTolClasses.GetUpperBound(0)
             If aktGenTolBase.ToUpper = NewGenTolClasses(aktstdcount).ToUpper Then

@@ -195,4 +195,13 @@ Public Class Jobs
             Assert.Equal(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), host.Addin.userppage.LogFilePath.Text)
         End Using
     End Sub
+    <Fact>
+    Public Sub ThePageOpensBeforeAnyGeneralToleranceTableWasChosen()
+        Using host As New Host({"GENERAL TOL", "GEN TOL LIN", ""}, {"GENERAL TOL", "GEN TOL RADCHAMFER", ""}, {"GENERAL TOL", "GEN TOL ANG", ""})
+            host.Open(Host.Part())
+            host.Addin.CollectDimensions()
+            Assert.True(host.App.Pages.Single().Shown)
+            Assert.Equal(0, host.Addin.userppage.pmpCBTolLin.CurrentSelection)
+        End Using
+    End Sub
 End Class
