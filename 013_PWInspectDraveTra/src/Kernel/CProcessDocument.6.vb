@@ -19,7 +19,6 @@ Partial Public Class CProcessDocument
     ''' column 1 the English one, and rows 10 and 11 are suffixes for the all-around flag.
     ''' </summary>
     Private SFarray(,) As String
-    Private Decseparator, Othersign As String
 
 
 
@@ -108,7 +107,7 @@ Partial Public Class CProcessDocument
         SFItemx.TolText = SFItemx.TolText.Trim()
 
         ' This runs after every symbol field is set, so it gets the complete item.
-        GetSFFromSOEx(sheetname, viewname, SFItemx)
+        prepareSFFormat(sheetname, viewname, SFItemx)
 
         Return SFInfoName
 
@@ -216,40 +215,40 @@ Partial Public Class CProcessDocument
                 Select Case DimType
                     Case swDimensionType_e.swDimensionTypeUnknown
                         DimItemX.K2009 = DimItemType.Rohform
-                        ' The value is formatted as text, and then Decseparator is swapped for
-                        ' Othersign. With "," and "." respectively, 12.5 shown as "12,5" becomes
+                        ' The value is formatted as text, and then s_Dcu is swapped for
+                        ' s_DCd. With "," and "." respectively, 12.5 shown as "12,5" becomes
                         ' "12.5".
-                        TolText = Replace(dimvalue, Decseparator, Othersign)
+                        TolText = Replace(dimvalue, s_Dcu, s_DCd)
                     Case swDimensionType_e.swOrdinateDimension
                         If IsAngle Then
                             DimItemX.Unit = DimItemUnit.degree
                             DimItemX.K2009 = DimItemType.ANGLE
-                            TolText = Replace(dimvalue & Chr(176), Decseparator, Othersign)
+                            TolText = Replace(dimvalue & Chr(176), s_Dcu, s_DCd)
                         Else
                             DimItemX.K2009 = DimItemType.Rohform
-                            TolText = Replace(dimvalue, Decseparator, Othersign)
+                            TolText = Replace(dimvalue, s_Dcu, s_DCd)
                         End If
 
                     Case swDimensionType_e.swLinearDimension
                         DimItemX.K2009 = DimItemType.Rohform
                         ' A statistical dimension supplies the whole text. The prefix is cleared
                         ' so it is not added a second time at the join below.
-                        CheckDimForStatistical = CheckForStatisticalDimension(swApp, swdispdim, DimResult)
+                        CheckDimForStatistical = GetThreadCalloutText(swApp, swdispdim, DimResult)
                         If CheckDimForStatistical Then
                             TolText = DimResult
                             TempPrefix = ""
                         Else
-                            TolText = Replace(dimvalue, Decseparator, Othersign)
+                            TolText = Replace(dimvalue, s_Dcu, s_DCd)
                         End If
                     Case swDimensionType_e.swAngularDimension
                         DimItemX.Unit = DimItemUnit.degree
                         DimItemX.K2009 = DimItemType.ANGLE
-                        TolText = Replace(dimvalue & Chr(176), Decseparator, Othersign)
+                        TolText = Replace(dimvalue & Chr(176), s_Dcu, s_DCd)
                     Case swDimensionType_e.swArcLengthDimension
                         DimItemX.K2009 = DimItemType.Rohform
-                        TolText = Replace(dimvalue, Decseparator, Othersign)
+                        TolText = Replace(dimvalue, s_Dcu, s_DCd)
                     Case swDimensionType_e.swRadialDimension, swDimensionType_e.swDiameterDimension
-                        CheckDimForStatistical = CheckForStatisticalDimension(swApp, swdispdim, DimResult)
+                        CheckDimForStatistical = GetThreadCalloutText(swApp, swdispdim, DimResult)
                         If CheckDimForStatistical Then
                             DimItemX.K2009 = DraveTra.GeneralToleranceTables.DimItemType.Rohform
                             TolText = DimResult
@@ -257,14 +256,14 @@ Partial Public Class CProcessDocument
                         Else
                             If swdispdim.Diametric Then
                                 DimItemX.K2009 = DraveTra.GeneralToleranceTables.DimItemType.Durchmesser
-                                TolText = "R" + Replace(dimvalue, Decseparator, Othersign)
+                                TolText = "R" + Replace(dimvalue, s_Dcu, s_DCd)
                             Else
                                 DimItemX.K2009 = DraveTra.GeneralToleranceTables.DimItemType.Radius
                                 ' "SW" is added only when the dimension has no prefix of its own.
                                 If TempPrefix = "" Then
-                                    TolText = "SW" + Replace(dimvalue, Decseparator, Othersign)
+                                    TolText = "SW" + Replace(dimvalue, s_Dcu, s_DCd)
                                 Else
-                                    TolText = Replace(dimvalue, Decseparator, Othersign)
+                                    TolText = Replace(dimvalue, s_Dcu, s_DCd)
                                 End If
                             End If
                         End If
@@ -278,12 +277,12 @@ Partial Public Class CProcessDocument
                             ' "1x45°". If the call fails, TolText stays empty and dimvalue keeps
                             ' the rounded GetValue2 value.
                             dimvalue = Round(dimvalue1 * 1000, GeneralTolAccuracy)
-                            TolText = Replace(dimvalue, Decseparator, Othersign) + "x" + Replace(Round(dimvalue2 * 180 / PI, FitAccuracy), Decseparator, Othersign) & Chr(176)
+                            TolText = Replace(dimvalue, s_Dcu, s_DCd) + "x" + Replace(Round(dimvalue2 * 180 / PI, FitAccuracy), s_Dcu, s_DCd) & Chr(176)
 
                         End If
                     Case Else
                         DimItemX.K2009 = DraveTra.GeneralToleranceTables.DimItemType.Rohform
-                        TolText = Replace(dimvalue, Decseparator, Othersign)
+                        TolText = Replace(dimvalue, s_Dcu, s_DCd)
 
                 End Select
 
@@ -318,7 +317,7 @@ Partial Public Class CProcessDocument
             ' This flag is reset before each call, so a value from an earlier dimension is not
             ' carried over.
             ValuesFromNeutralFile = False
-            GetSOTypeAndTol(swdispdim, IsAngle, UnitType, FitAccuracy, DimItemX, dimvalue, TolText2, lowertol, uppertol, ShaftFit, HoleFit, Fit, ValuesFromNeutralFile)
+            GetDimensionTolerance(swdispdim, IsAngle, UnitType, FitAccuracy, DimItemX, dimvalue, TolText2, lowertol, uppertol, ShaftFit, HoleFit, Fit, ValuesFromNeutralFile)
 
             If GeneralTol Then
                 TolText = ""
@@ -388,13 +387,13 @@ Partial Public Class CProcessDocument
                     Case 1
 
                         swCalloutLengthVariable = swCalloutVariable
-                        TolText = TolText + Replace(swCalloutLengthVariable.Length * 1000, Decseparator, Othersign)
+                        TolText = TolText + Replace(swCalloutLengthVariable.Length * 1000, s_Dcu, s_DCd)
                         ' Only a tolerance variable at index 0 writes dimvalue, lowertol, uppertol
                         ' and the fits. The other calls pass throwaway locals.
                         If toladded Then
                             Dim textofseason As String = ""
                             dimvalue = swCalloutLengthVariable.Length * 1000
-                            GetSOTypeAndTol(swCalloutVariable, False, UnitType, FitAccuracy, DimItemX, dimvalue, textofseason, lowertol, uppertol, ShaftFit, HoleFit, Fit)
+                            GetToleranceText(swCalloutVariable, False, UnitType, FitAccuracy, DimItemX, dimvalue, textofseason, lowertol, uppertol, ShaftFit, HoleFit, Fit)
                             ' The placeholder keeps TolText2 aligned with TolText when no
                             ' tolerance text is found.
                             If textofseason = "" Then textofseason = "<TOL+-CALLOUT>"
@@ -406,7 +405,7 @@ Partial Public Class CProcessDocument
                             Dim nameoft As String = ""
                             Dim TypeName As String = ""
                             Dim Designation As String = ""
-                            GetSOTypeAndTol(swCalloutVariable, False, UnitType, FitAccuracy, DimItemX, swCalloutLengthVariable.Length * 1000, textofseason, dimval, unitofval, nameoft, TypeName, Designation)
+                            GetToleranceText(swCalloutVariable, False, UnitType, FitAccuracy, DimItemX, swCalloutLengthVariable.Length * 1000, textofseason, dimval, unitofval, nameoft, TypeName, Designation)
                             If textofseason = "" Then textofseason = "<TOL+-CALLOUT>"
                             TolText2 = TolText2 + textofseason
                         End If
@@ -414,14 +413,14 @@ Partial Public Class CProcessDocument
                         swCalloutAngleVariable = swCalloutVariable
                         ' The angle is shown in degrees, but GetSOTypeAndTol below receives the
                         ' raw Angle value.
-                        TolText = TolText + Replace((swCalloutAngleVariable.Angle * 180 / PI) & Chr(176), Decseparator, Othersign)
+                        TolText = TolText + Replace((swCalloutAngleVariable.Angle * 180 / PI) & Chr(176), s_Dcu, s_DCd)
                         Dim textofseason As String = ""
                         Dim dimval As Double = 0.0
                         Dim unitofval As Double = 0.0
                         Dim nameoft As String = ""
                         Dim TypeName As String = ""
                         Dim Designation As String = ""
-                        GetSOTypeAndTol(swCalloutVariable, True, UnitType, FitAccuracy, DimItemX, swCalloutAngleVariable.Angle, textofseason, dimval, unitofval, nameoft, TypeName, Designation)
+                        GetToleranceText(swCalloutVariable, True, UnitType, FitAccuracy, DimItemX, swCalloutAngleVariable.Angle, textofseason, dimval, unitofval, nameoft, TypeName, Designation)
                         If textofseason = "" Then textofseason = "<TOL+-CALLOUT>"
                         TolText2 = TolText2 + textofseason
                     Case 3
@@ -441,19 +440,19 @@ Partial Public Class CProcessDocument
         ' swap.
         DimItemX.MinTol = lowertol
         DimItemX.MaxTol = uppertol
-        DimItemX.DimMidVal = Replace(dimvalue + (uppertol + lowertol) / 2, Decseparator, Othersign)
-        DimItemX.DimAbsMin = Replace(dimvalue + lowertol, Decseparator, Othersign)
-        DimItemX.DimAbsMax = Replace(dimvalue + uppertol, Decseparator, Othersign)
+        DimItemX.DimMidVal = Replace(dimvalue + (uppertol + lowertol) / 2, s_Dcu, s_DCd)
+        DimItemX.DimAbsMin = Replace(dimvalue + lowertol, s_Dcu, s_DCd)
+        DimItemX.DimAbsMax = Replace(dimvalue + uppertol, s_Dcu, s_DCd)
         DimItemX.HoleFit = HoleFit
         DimItemX.ShaftFit = ShaftFit
         DimItemX.Fit = Fit
-        DimItemX.DimNom = Replace(dimvalue, Decseparator, Othersign)
+        DimItemX.DimNom = Replace(dimvalue, s_Dcu, s_DCd)
         DimItemX.Text = TolText
         DimItemX.TolText = TolText2
         DimItemX.Tol2Text = ""
 
         ' This runs last, so it sees the complete DimItemX.
-        GetDimFromSOEx(sheetname, viewname, DimItemX)
+        ApplyFormatTemplate(sheetname, viewname, DimItemX)
     End Sub 'GetTolInfo
 
 
@@ -492,7 +491,7 @@ Partial Public Class CProcessDocument
             Dim pointxy() As Double = {0.0, 0.0}
 
 
-            GetPosSF(swSF, pointxy, posx, posy)
+            GetSFSymbolBounds(swSF, pointxy, posx, posy)
 
             CalculateSymbolPosition(False, psalign, scale, balloontype, bRotate, pointxy, posx, posy, offsetx, offsety, x, y, z, angle)
             b = True

@@ -66,5 +66,9 @@ namespace SolidWorks.Interop.Impl
             selection.Select(this, (int)swSelectType_e.swSelNOTHING, Mark);
             return true;
         }
+
+        public object GetSpecificFeature() { throw new System.NotImplementedException(); }
+
+        public bool IsSuppressed() { throw new System.NotImplementedException(); }
     }
 }

@@ -1,5 +1,5 @@
-// Stand-in for a SolidWorks Component2 of an assembly: the document it places, loaded (not
-// activated) when asked for.
+// Stand-in for a SolidWorks Component2 of an assembly: the document it places and its
+// configuration, loaded (not activated) when asked for.
 using System.IO;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
@@ -20,14 +20,15 @@ namespace SolidWorks.Interop.Impl
 
         public ComponentData Data { get; }
 
-        public dynamic GetModelDoc() => GetModelDoc2();
+        /// <summary>The component's document when it is open, else null (not loaded).</summary>
+        public dynamic GetModelDoc() => assembly.Application.Documents.FirstOrDefault(d => d.GetPathName() == FullPath);
 
         /// <summary>The placed document, null for a suppressed component or a missing file.</summary>
         public dynamic GetModelDoc2()
         {
             if (Data.Suppressed)
                 return null;
-            string path = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(assembly.PathName), Data.Path));
+            string path = FullPath;
             SwDocument document = assembly.Application.Documents.FirstOrDefault(d => d.GetPathName() == path);
             if (document == null && File.Exists(path))
             {
@@ -37,6 +38,18 @@ namespace SolidWorks.Interop.Impl
             return document;
         }
 
+        private string FullPath => Path.GetFullPath(Path.Combine(Path.GetDirectoryName(assembly.PathName), Data.Path));
+
+        public string GetPathName() => Data.Path;
+
         public int GetSuppression() => (int)(Data.Suppressed ? swComponentSuppressionState_e.swComponentSuppressed : swComponentSuppressionState_e.swComponentFullyResolved);
+
+        public bool IsSuppressed() => Data.Suppressed;
+
+        public string ReferencedConfiguration
+        {
+            get => Data.Configuration;
+            set => Data.Configuration = value;
+        }
     }
 }

@@ -27,8 +27,8 @@ namespace SolidWorks.Interop.Impl
         /// <summary>swDimensionDrivenState_e: 1 driven, 2 driving.</summary>
         public int DrivenState => Data.Driven ? 1 : 2;
 
-        /// <summary>"D1@Sketch1@Part.sldprt".</summary>
-        public string FullName => GetNameForSelection() + Path.GetExtension(document.PathName);
+        /// <summary>In a part "D1@Sketch1@Part.sldprt", in a drawing its name.</summary>
+        public string FullName => featureName == null ? Data.Name : GetNameForSelection() + Path.GetExtension(document.PathName);
 
         /// <summary>"D1@Sketch1@Part", as SelectByID2 finds it.</summary>
         public string GetNameForSelection() => Name + "@" + featureName + "@" + Path.GetFileNameWithoutExtension(document.PathName);
@@ -98,5 +98,9 @@ namespace SolidWorks.Interop.Impl
                 SystemValue = NewValue;
             return (int)swSetValueReturnStatus_e.swSetValue_Successful;
         }
+
+        public new int GetType() => Data.DimensionType;
+        public bool GetSystemChamferValues(ref double Length, ref double Angle) { throw new System.NotImplementedException(); }
+        public double GetValue2(string ConfigName) { throw new System.NotImplementedException(); }
     }
 }

@@ -76,5 +76,11 @@ namespace SolidWorks.Interop.Impl
         public bool IsHoleCallout() => Data.IsHoleCallout;
 
         public bool ShowDimensionValue { get; set; } = true;
+        public Dimension GetDimension2(int Index) => (Dimension)GetDimension();
+        public object GetDisplayData() { throw new System.NotImplementedException(); }
+        public bool GetOverride() { throw new System.NotImplementedException(); }
+        public int GetPrimaryTolPrecision2() { throw new System.NotImplementedException(); }
+        public bool Inspection { get; set; }
+        public bool IsReferenceDim() { throw new System.NotImplementedException(); }
     }
 }

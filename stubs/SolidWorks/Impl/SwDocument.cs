@@ -16,17 +16,19 @@ namespace SolidWorks.Interop.Impl
     {
         private static readonly XmlSerializer Serializer = new XmlSerializer(typeof(DocumentData));
         private DAssemblyDocEvents_ActiveConfigChangePostNotifyEventHandler assemblyActiveConfigChange;
+        private DAssemblyDocEvents_ComponentStateChangeNotify2EventHandler assemblyComponentStateChange;
         private DAssemblyDocEvents_DestroyNotifyEventHandler assemblyDestroy;
+        private DAssemblyDocEvents_FileSavePostNotifyEventHandler assemblyFileSavePost;
         private DAssemblyDocEvents_NewSelectionNotifyEventHandler assemblyNewSelection;
         private DDrawingDocEvents_DestroyNotifyEventHandler drawingDestroy;
         private DDrawingDocEvents_NewSelectionNotifyEventHandler drawingNewSelection;
         private DPartDocEvents_ActiveConfigChangePostNotifyEventHandler partActiveConfigChange;
         private DDrawingDocEvents_RegenPostNotifyEventHandler drawingRegenPost;
         private DPartDocEvents_DestroyNotifyEventHandler partDestroy;
+        private DPartDocEvents_FileSavePostNotifyEventHandler partFileSavePost;
         private DPartDocEvents_NewSelectionNotifyEventHandler partNewSelection;
         private readonly SwModelView modelView = new SwModelView();
         private readonly SwSelectionMgr selectionManager;
-        private readonly Dictionary<int, bool> userPreferenceToggles = new Dictionary<int, bool>();
 
         public SwDocument(SwApplication application, string path, DocumentData data)
         {
@@ -37,16 +39,31 @@ namespace SolidWorks.Interop.Impl
         }
 
         event DAssemblyDocEvents_ActiveConfigChangePostNotifyEventHandler DAssemblyDocEvents_Event.ActiveConfigChangePostNotify { add { assemblyActiveConfigChange += value; } remove { assemblyActiveConfigChange -= value; } }
+        event DAssemblyDocEvents_ComponentStateChangeNotify2EventHandler DAssemblyDocEvents_Event.ComponentStateChangeNotify2 { add { assemblyComponentStateChange += value; } remove { assemblyComponentStateChange -= value; } }
         event DAssemblyDocEvents_DestroyNotifyEventHandler DAssemblyDocEvents_Event.DestroyNotify { add { assemblyDestroy += value; } remove { assemblyDestroy -= value; } }
+        event DAssemblyDocEvents_FileSavePostNotifyEventHandler DAssemblyDocEvents_Event.FileSavePostNotify { add { assemblyFileSavePost += value; } remove { assemblyFileSavePost -= value; } }
         event DAssemblyDocEvents_NewSelectionNotifyEventHandler DAssemblyDocEvents_Event.NewSelectionNotify { add { assemblyNewSelection += value; } remove { assemblyNewSelection -= value; } }
         event DDrawingDocEvents_DestroyNotifyEventHandler DDrawingDocEvents_Event.DestroyNotify { add { drawingDestroy += value; } remove { drawingDestroy -= value; } }
         event DDrawingDocEvents_NewSelectionNotifyEventHandler DDrawingDocEvents_Event.NewSelectionNotify { add { drawingNewSelection += value; } remove { drawingNewSelection -= value; } }
         event DPartDocEvents_ActiveConfigChangePostNotifyEventHandler DPartDocEvents_Event.ActiveConfigChangePostNotify { add { partActiveConfigChange += value; } remove { partActiveConfigChange -= value; } }
         event DDrawingDocEvents_RegenPostNotifyEventHandler DDrawingDocEvents_Event.RegenPostNotify { add { drawingRegenPost += value; } remove { drawingRegenPost -= value; } }
         event DPartDocEvents_DestroyNotifyEventHandler DPartDocEvents_Event.DestroyNotify { add { partDestroy += value; } remove { partDestroy -= value; } }
+        event DPartDocEvents_FileSavePostNotifyEventHandler DPartDocEvents_Event.FileSavePostNotify { add { partFileSavePost += value; } remove { partFileSavePost -= value; } }
         event DPartDocEvents_NewSelectionNotifyEventHandler DPartDocEvents_Event.NewSelectionNotify { add { partNewSelection += value; } remove { partNewSelection -= value; } }
 
-        public object ActiveView => modelView;
+        /// <summary>A drawing's active view (the sheet's own view when none is active), which is
+        /// also the document's window; a model's window.</summary>
+        public object ActiveView
+        {
+            get
+            {
+                if (Data.Type != (int)swDocumentTypes_e.swDocDRAWING || CurrentSheet == null)
+                    return modelView;
+                SheetData sheet = CurrentSheet;
+                ViewData view = sheet.Views.FirstOrDefault(v => v.Name == Data.ActiveView) ?? sheet;
+                return new SwActiveView(this, sheet, view, modelView);
+            }
+        }
 
         public SwApplication Application { get; }
 
@@ -59,11 +76,27 @@ namespace SolidWorks.Interop.Impl
 
         public ModelDocExtension Extension => new SwModelDocExtension(this);
 
+        public int FeatureManagerWidth { get; set; } = 200;
+
+        /// <summary>Views saved under a name (NameView), as the user's named views.</summary>
+        public HashSet<string> NamedViews { get; } = new HashSet<string>();
+
         public string PathName { get; private set; }
 
         public object SelectionManager => selectionManager;
 
         public SketchManager SketchManager => new SwSketchManager(this);
+
+        /// <summary>The named view last shown (ShowNamedView2).</summary>
+        public string ShownView { get; private set; }
+
+        public bool Visible { get; set; } = true;
+
+        /// <summary>Document options (swUserPreferenceIntegerValue_e): 26 angular unit (1 degrees), 29-32 precisions.</summary>
+        public Dictionary<int, int> UserPreferenceIntegers { get; } = new Dictionary<int, int> { [26] = 1, [29] = 2, [30] = 2, [31] = 0, [32] = 0 };
+
+        /// <summary>Document options (swUserPreferenceToggle_e) set by the add-ins.</summary>
+        public Dictionary<int, bool> UserPreferenceToggles { get; } = new Dictionary<int, bool>();
 
         public bool ActivateSheet(string Name)
         {
@@ -76,10 +109,14 @@ namespace SolidWorks.Interop.Impl
 
         internal SheetData CurrentSheet => Data.Sheets.FirstOrDefault(s => s.Name == Data.ActiveSheet) ?? Data.Sheets.FirstOrDefault();
 
-        public void ClearSelection2(bool All) => selectionManager.Clear();
+        public void ClearSelection() => selectionManager.Clear();
+
+        public void ClearSelection2(bool All = false) => selectionManager.Clear();
 
         /// <summary>Groups the selected annotations; the stand-in keeps no groups.</summary>
         public bool CreateGroup() => selectionManager.GetSelectedObjectCount2(-1) > 0;
+
+        public bool DeleteNamedView(string ViewName) => NamedViews.Remove(ViewName);
 
         public bool DeleteSelection(bool Confirm) => selectionManager.DeleteSelected();
 
@@ -142,6 +179,16 @@ namespace SolidWorks.Interop.Impl
 
         public dynamic FirstFeature() => Data.Features.Count == 0 ? null : new SwTreeFeature(this, Data.Features, Data.Features[0]);
 
+
+        /// <summary>Exports a part's views or flat pattern to DXF/DWG: a small text file naming the
+        /// format, the source, the configuration and the views.</summary>
+        public bool ExportToDWG2(string FilePath, string ModelName, int Action, bool ExportToSingleFile, object Alignment, bool IsXDirFlipped, bool IsYDirFlipped, int SheetMetalOptions, object Views)
+        {
+            string views = Action == 1 ? "flat pattern " + SheetMetalOptions : string.Join(", ", (Views as string[]) ?? new string[0]);
+            int errors = 0;
+            return WriteExport(FilePath, "views: " + views, ref errors);
+        }
+
         public bool ForceRebuild3(bool TopOnly) => EditRebuild3();
 
         public object GetActiveConfiguration()
@@ -161,6 +208,14 @@ namespace SolidWorks.Interop.Impl
 
         public dynamic GetConfigurationNames() => Data.Configurations.Select(c => c.Name).ToArray();
 
+        /// <summary>The stand-in keeps no sheet-metal features: every part is unbent (swSMBendStateNone).</summary>
+        public int GetBendState() => 0;
+
+        public int GetComponentCount(bool TopLevelOnly) => Data.Components.Count;
+
+        public object GetComponents(bool TopLevelOnly) => Data.Components.Select(c => (object)new SwComponent(this, c)).ToArray();
+
+
         public object GetCurrentSheet() => CurrentSheet == null ? null : new SwSheet(this, CurrentSheet);
 
         /// <summary>The property of the configuration (the file's own where Configuration is ""),
@@ -172,6 +227,8 @@ namespace SolidWorks.Interop.Impl
         }
 
         public object GetFirstModelView() => modelView;
+
+        public int GetFeatureManagerWidth() => FeatureManagerWidth;
 
         public object GetFirstView() => CurrentSheet == null ? null : new SwView(this, CurrentSheet, CurrentSheet);
 
@@ -256,9 +313,6 @@ namespace SolidWorks.Interop.Impl
         /// <summary>The dimension named "D1@Sketch1" (null when none has that name).</summary>
         public object Parameter(string StringIn) => FindDimension(Data.Features, StringIn)?.GetDimension();
 
-        internal bool GetDocumentToggle(int UserPreferenceValue) => userPreferenceToggles.TryGetValue(UserPreferenceValue, out bool value) && value;
-
-        internal void SetDocumentToggle(int UserPreferenceValue, bool Value) => userPreferenceToggles[UserPreferenceValue] = Value;
 
         internal double[] LastSelectionPoint()
         {
@@ -271,6 +325,8 @@ namespace SolidWorks.Interop.Impl
             using (var reader = File.OpenRead(path))
                 return new SwDocument(application, path, (DocumentData)Serializer.Deserialize(reader));
         }
+
+        public void NameView(string VName) => NamedViews.Add(VName);
 
         internal int RaiseDestroy()
         {
@@ -303,6 +359,8 @@ namespace SolidWorks.Interop.Impl
             Errors = 0;
             Warnings = 0;
             SaveTo(PathName);
+            partFileSavePost?.Invoke(1, PathName);
+            assemblyFileSavePost?.Invoke(1, PathName);
             return true;
         }
 
@@ -355,6 +413,13 @@ namespace SolidWorks.Interop.Impl
             return best != null && new SwAnnotation(this, bestView, best).Select2(true, mark);
         }
 
+        public int SetFeatureManagerWidth(int Width)
+        {
+            int old = FeatureManagerWidth;
+            FeatureManagerWidth = Width;
+            return old;
+        }
+
         public void SetSaveFlag() => Dirty = true;
 
         public IndexedProperty<string> SummaryInfo => new IndexedProperty<string>(
@@ -367,6 +432,12 @@ namespace SolidWorks.Interop.Impl
                 Dirty = true;
             });
 
+        public Sheet Sheet(string Name)
+        {
+            SheetData sheet = Data.Sheets.FirstOrDefault(s => s.Name == Name);
+            return sheet == null ? null : new SwSheet(this, sheet);
+        }
+
         public void SheetNext() => StepSheet(1);
 
         public void SheetPrevious() => StepSheet(-1);
@@ -376,6 +447,69 @@ namespace SolidWorks.Interop.Impl
             int index = Data.Sheets.IndexOf(CurrentSheet) + step;
             if (index >= 0 && index < Data.Sheets.Count)
                 Data.ActiveSheet = Data.Sheets[index].Name;
+        }
+
+        /// <summary>Makes a view of the current sheet (or the sheet itself) the active one.</summary>
+        public bool ActivateView(string ViewName)
+        {
+            SheetData sheet = CurrentSheet;
+            if (sheet == null || (ViewName != sheet.Name && !sheet.Views.Any(v => v.Name == ViewName)))
+                return false;
+            Data.ActiveView = ViewName;
+            return true;
+        }
+
+        /// <summary>The active view of the current sheet, none when the sheet itself is active.</summary>
+        public object ActiveDrawingView
+        {
+            get
+            {
+                ViewData view = CurrentSheet?.Views.FirstOrDefault(v => v.Name == Data.ActiveView);
+                return view == null ? null : new SwView(this, CurrentSheet, view);
+            }
+        }
+
+        /// <summary>Views here are never broken.</summary>
+        public bool BreakView() => false;
+
+        public bool GetSaveFlag() => Dirty;
+
+        public object GetPartBox(bool NoConversion) { throw new System.NotImplementedException(); }
+
+        public object LayerManager => new SwLayerMgr(this);
+
+        public int ResolveAllLightWeightComponents(bool WarnUser) { throw new System.NotImplementedException(); }
+
+        public bool SetCurrentLayer(string LayerName) => new SwLayerMgr(this).SetCurrentLayer(LayerName);
+
+        public bool UnBreakView() => false;
+
+        public void ViewZoomToSelection() { throw new System.NotImplementedException(); }
+
+        public void ViewZoomout() { throw new System.NotImplementedException(); }
+
+        /// <summary>Shows a named view (by name, or by its view id when the name is "").</summary>
+        public void ShowNamedView2(string VName, int ViewId) => ShownView = string.IsNullOrEmpty(VName) ? "#" + ViewId : VName;
+
+        public void ViewZoomtofit2()
+        {
+        }
+
+        /// <summary>What the stand-in writes for an export to another format (it is no renderer): a
+        /// small text file naming the format (the extension), the source document, its active
+        /// configuration and the given detail (sheets or views). A missing folder fails with
+        /// swGenericSaveError.</summary>
+        internal bool WriteExport(string path, string detail, ref int Errors)
+        {
+            path = path.Replace('\\', Path.DirectorySeparatorChar);
+            if (!Directory.Exists(Path.GetDirectoryName(Path.GetFullPath(path))))
+            {
+                Errors = 1;
+                return false;
+            }
+            File.WriteAllText(path, "format: " + Path.GetExtension(path).TrimStart('.').ToUpperInvariant() + "\nsource: " + PathName + "\nconfiguration: " + Data.ActiveConfiguration + "\n" + detail + "\n");
+            Errors = 0;
+            return true;
         }
     }
 }

@@ -59,5 +59,8 @@ namespace SolidWorks.Interop.Impl
             selection.Select(this, (int)swSelectType_e.swSelNOTHING, Mark);
             return true;
         }
+        public bool IsSuppressed() { throw new System.NotImplementedException(); }
+
+        public object GetSpecificFeature() { throw new System.NotImplementedException(); }
     }
 }

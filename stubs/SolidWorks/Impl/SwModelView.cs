@@ -1,6 +1,7 @@
-// Stand-in for the SolidWorks ModelView of a document: one view per document, nothing drawn;
-// it tells of its end when the document is closed. It also stands for the document's
-// ModelViewManager (the tabs of the FeatureManager: 0 features, 1 properties, 2 configurations).
+// Stand-in for the SolidWorks ModelView of a document: one view per document, nothing drawn.
+// Graphics redraw raises GraphicsRenderPostNotify; it tells of its end (DestroyNotify2) when the
+// document is closed. It also stands for the document's ModelViewManager (the tabs of the
+// FeatureManager: 0 features, 1 properties, 2 configurations).
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
@@ -8,6 +9,9 @@ namespace SolidWorks.Interop.Impl
     public class SwModelView : ModelView, ModelViewManager
     {
         public event DModelViewEvents_DestroyNotify2EventHandler DestroyNotify2;
+
+        public event DModelViewEvents_GraphicsRenderPostNotifyEventHandler GraphicsRenderPostNotify;
+
         public event DModelViewEvents_RepaintNotifyEventHandler RepaintNotify;
 
         public int ActiveFeatureManagerTabIndex { get; set; }
@@ -19,5 +23,9 @@ namespace SolidWorks.Interop.Impl
         public object GetNext() => null;
 
         internal void RaiseDestroy() => DestroyNotify2?.Invoke(0);
+
+        internal void RaiseGraphicsRenderPost() => GraphicsRenderPostNotify?.Invoke();
+
+        public double Scale2 { get; set; } = 1;
     }
 }

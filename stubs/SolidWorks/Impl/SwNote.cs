@@ -61,7 +61,12 @@ namespace SolidWorks.Interop.Impl
 
         public string GetText() => Data.Text;
 
+        public string GetName() => Data.Name;
+
         public double GetTextAngleAtIndex(int Index) => 0;
+
+        /// <summary>Line Index (from 1) of the text.</summary>
+        public string GetTextAtIndex(int Index) => Index >= 1 && Index <= Lines.Length ? Lines[Index - 1] : "";
 
         /// <summary>The number of lines of text (0 for an empty note).</summary>
         public int GetTextCount() => string.IsNullOrEmpty(Data.Text) ? 0 : Lines.Length;
@@ -72,6 +77,15 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>The text point of line Index (from 1).</summary>
         public object GetTextPositionAtIndex(int Index) => new[] { Data.X, Data.Y - (Math.Max(Index, 1) - 1) * Data.CharHeight * 1.3, 0 };
+
+        public bool PropertyLinkedText { get; set; }
+
+        public bool SetName(string NameIn)
+        {
+            Data.Name = NameIn;
+            document.Dirty = true;
+            return true;
+        }
 
         public bool SetText(string Text)
         {

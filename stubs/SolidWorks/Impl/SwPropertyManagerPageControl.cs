@@ -1,7 +1,6 @@
 // Stand-in for the controls of a SolidWorks PropertyManager page (text box, check box, option,
 // button, bitmap button, label, combo box, selection box, number box): their state. Setting a
-// value as the user does (Click, Type, Choose) calls the page handler as SolidWorks would. A
-// selection box holds what the user picked into it (Selection).
+// value as the user does (Click, Type, Choose) calls the page handler as SolidWorks would.
 using System.Collections.Generic;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
@@ -11,7 +10,7 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwPropertyManagerPageControl : PropertyManagerPageTextbox, PropertyManagerPageCheckbox, PropertyManagerPageOption,
         PropertyManagerPageButton, PropertyManagerPageBitmapButton, PropertyManagerPageLabel, PropertyManagerPageCombobox,
-        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox, PropertyManagerPageControl, PropertyManagerPageBitmap
+        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox, PropertyManagerPageListbox, PropertyManagerPageBitmap, PropertyManagerPageWindowFromHandle, PropertyManagerPageControl
     {
         private readonly SwPropertyManagerPage page;
 
@@ -24,7 +23,6 @@ namespace SolidWorks.Interop.Impl
             Tip = tip;
         }
 
-        public bool AllowMultipleSelectOfSameEntity { get; set; }
         public string Bitmap { get; private set; }
         public object Callout { get; set; }
         public string CalloutLabel { get; private set; }
@@ -34,64 +32,16 @@ namespace SolidWorks.Interop.Impl
         public short CurrentSelection { get; set; } = -1;
         public bool Enabled { get; set; } = true;
         public short Height { get; set; }
-        public double Maximum { get; private set; }
-        public double Minimum { get; private set; }
-        public bool Focused { get; private set; }
         public int Id { get; }
-        public int ItemCount => Selection.Count;
         public List<string> Items { get; } = new List<string>();
-        public int Mark { get; set; }
-        public object SelectionFilters { get; private set; }
-        public List<object> Selection { get; } = new List<object>();
-        public bool SingleEntityOnly { get; set; }
         public int Style { get; set; }
         public string Text { get; set; } = "";
         public string Tip { get; }
         public double Value { get; set; }
         public short Width { get; set; }
+        public long WindowHandle { get; private set; }
 
         public void AddItems(object Texts) => Items.AddRange((string[])Texts);
-
-        public void Clear()
-        {
-            Items.Clear();
-            CurrentSelection = -1;
-        }
-
-        public object GetSelectedItems() => Selection.ToArray();
-
-        public string ItemText(short Item) => Item >= 0 && Item < Items.Count ? Items[Item] : "";
-
-        public bool SetBitmapByName(string ColorBitmap, string MaskBitmap) => SetBitmapsByName2(ColorBitmap, MaskBitmap);
-
-        public bool SetCalloutLabel(string Label)
-        {
-            CalloutLabel = Label;
-            return true;
-        }
-
-        public bool SetRange2(int Units, double Minimum, double Maximum, bool Inclusive, double Increment, double FastIncrement, double SlowIncrement)
-        {
-            this.Minimum = Minimum;
-            this.Maximum = Maximum;
-            return true;
-        }
-
-        public bool SetSelectionFilters(object Filters)
-        {
-            SelectionFilters = Filters;
-            return true;
-        }
-
-        public bool SetSelectionFocus()
-        {
-            Focused = true;
-            return true;
-        }
-
-        public void SetSliderParameters(int PageIncrement, int TickFrequency)
-        {
-        }
 
         /// <summary>The user chooses an item of a combo box.</summary>
         public void Choose(int item)
@@ -131,11 +81,90 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
+        /// <summary>A window-from-handle control shows the window with this handle.</summary>
+        public bool SetWindowHandlex64(long Handle)
+        {
+            WindowHandle = Handle;
+            return true;
+        }
+
         /// <summary>The user types into a text box.</summary>
         public void Type(string text)
         {
             Text = text;
             page.Raise(h => h.OnTextboxChanged(Id, text), h => h.OnTextboxChanged(Id, text));
         }
+
+        public bool AllowMultipleSelectOfSameEntity { get; set; }
+        public string EditText { get; set; } = "";
+        public short ItemCount => (short)Items.Count;
+        int IPropertyManagerPageSelectionbox.ItemCount => Selections.Count;
+        public int Mark { get; set; }
+        public object Maximum { get; private set; }
+        public object Minimum { get; private set; }
+        public List<short> SelectedItems { get; } = new List<short>();
+        public object SelectionFilters { get; private set; }
+        public List<object> Selections { get; } = new List<object>();
+        public short Left { get; set; }
+        public int OptionsForResize { get; set; }
+        public int SetLastSeparator { get; set; }
+        public bool SingleEntityOnly { get; set; }
+        public bool SpaceAfter { get; set; }
+        public short Top { get; set; }
+        string IPropertyManagerPageLabel.Value { get => Caption; set => Caption = value; }
+        public bool Visible { get; set; } = true;
+
+        public void Clear()
+        {
+            Items.Clear();
+            SelectedItems.Clear();
+            CurrentSelection = -1;
+        }
+
+        public object GetSelectedItems() => SelectedItems.ToArray();
+
+        public short GetSelectedItemsCount() => (short)SelectedItems.Count;
+
+        [System.Runtime.CompilerServices.IndexerName("Entry")]
+        public string this[short Index] => Item(Index);
+
+        public string Item(short Index) => Index >= 0 && Index < Items.Count ? Items[Index] : "";
+
+        public string ItemText(short Index) => Item(Index);
+
+        public bool SetCalloutLabel(string Label)
+        {
+            CalloutLabel = Label;
+            return true;
+        }
+
+        public bool SetBitmapByName(string ColorBitmap, string MaskBitmap)
+        {
+            Bitmap = ColorBitmap;
+            return true;
+        }
+
+        public bool SetRange2(int Units, double Minimum, double Maximum, bool Inclusive, double Increment, double fastIncrement, double slowIncrement)
+        {
+            this.Minimum = Minimum;
+            this.Maximum = Maximum;
+            return true;
+        }
+
+        public void SetSelectedItem(short Item, bool Selected)
+        {
+            SelectedItems.Remove(Item);
+            if (Selected)
+                SelectedItems.Add(Item);
+            CurrentSelection = Selected ? Item : CurrentSelection;
+        }
+
+        public void SetSliderParameters(int PageIncrement, int TickFrequency)
+        {
+        }
+
+        public void SetSelectionFilters(object Filters) => SelectionFilters = Filters;
+
+        public void SetSelectionFocus() => page.FocusedSelectionbox = this;
     }
 }

@@ -20,7 +20,6 @@ namespace SolidWorks.Interop.Impl
         public List<SwPropertyManagerPageControl> Controls { get; } = new List<SwPropertyManagerPageControl>();
         public bool Expanded { get; set; } = true;
         public int Id { get; }
-        public bool Visible { get; set; } = true;
 
         public object AddControl(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip)
         {
@@ -30,5 +29,7 @@ namespace SolidWorks.Interop.Impl
         }
 
         public object AddControl2(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip) => AddControl(Id, ControlType, Caption, LeftAlign, Options, Tip);
+
+        public bool Visible { get; set; }
     }
 }

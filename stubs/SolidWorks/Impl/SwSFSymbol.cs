@@ -70,5 +70,21 @@ namespace SolidWorks.Interop.Impl
             document.Dirty = true;
             return true;
         }
+
+        public double GetAngle() { throw new System.NotImplementedException(); }
+
+        public object GetLineAtIndex(int Index) { throw new System.NotImplementedException(); }
+
+        public int GetLineCount() { throw new System.NotImplementedException(); }
+
+        public bool GetSymbolAllAround() { throw new System.NotImplementedException(); }
+
+        public string GetTextAtIndex(int Index) { throw new System.NotImplementedException(); }
+
+        public int GetTextCount() { throw new System.NotImplementedException(); }
+
+        public double GetTextHeightAtIndex(int Index) { throw new System.NotImplementedException(); }
+
+        public object GetTextPositionAtIndex(int Index) { throw new System.NotImplementedException(); }
     }
 }

@@ -37,5 +37,8 @@ namespace SolidWorks.Interop.Impl
             Height = Data.Height;
             return 12;
         }
+
+        public object CustomPropertyView { get; set; }
+        public string GetDrawingZone(double X, double Y) { throw new System.NotImplementedException(); }
     }
 }

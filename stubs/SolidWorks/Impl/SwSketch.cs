@@ -1,4 +1,5 @@
-// Stand-in for the SolidWorks Sketch of a drawing view: its block instances.
+// Stand-in for the SolidWorks Sketch of a drawing view: its block instances; it keeps no
+// sketch relations.
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
@@ -20,5 +21,8 @@ namespace SolidWorks.Interop.Impl
         public MathTransform ModelToSketchTransform => new SwMathTransform(0, 1, 0, 0);
 
         public object GetSketchBlockInstances() => view.BlockInstances.Count == 0 ? null : view.BlockInstances.Select(b => (object)new SwSketchBlockInstance(document, view, b)).ToArray();
+
+        /// <summary>No sketch relations are kept.</summary>
+        public object RelationManager => null;
     }
 }

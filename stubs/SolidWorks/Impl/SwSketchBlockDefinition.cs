@@ -1,5 +1,5 @@
-// Stand-in for a SolidWorks SketchBlockDefinition of a drawing: its notes (the attributes),
-// lines, feature and instances.
+// Stand-in for a SolidWorks SketchBlockDefinition of a drawing: the block file it was made
+// from, its notes (the attributes), lines, feature and instances.
 using System.Collections.Generic;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
@@ -19,7 +19,13 @@ namespace SolidWorks.Interop.Impl
 
         public BlockData Data { get; }
 
+        public override bool Equals(object obj) => obj is SwSketchBlockDefinition other && other.Data == Data;
+
+        public string FileName => Data.FileName;
+
         public Feature GetFeature() => new SwBlockFeature(document, Data);
+
+        public override int GetHashCode() => Data.GetHashCode();
 
         public int GetInstanceCount() => Instances().Count;
 

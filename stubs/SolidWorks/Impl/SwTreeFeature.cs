@@ -75,5 +75,9 @@ namespace SolidWorks.Interop.Impl
             selection.Select(this, Data.Type == "CutListFolder" || Data.Type == "SolidBodyFolder" ? 107 : 0, Mark);
             return true;
         }
+
+        public object GetSpecificFeature() { throw new System.NotImplementedException(); }
+
+        public bool IsSuppressed() { throw new System.NotImplementedException(); }
     }
 }

@@ -1,9 +1,7 @@
 // Stand-in for the SolidWorks API interface CurveParamData (see README.md: stubs/SolidWorks).
 namespace SolidWorks.Interop.sldworks
 {
-    public interface CurveParamData
+    public interface CurveParamData : ICurveParamData
     {
-        double UMaxValue { get; }
-        double UMinValue { get; }
     }
 }

@@ -4,5 +4,8 @@ namespace SolidWorks.Interop.sldworks
     public interface IAssemblyDoc
     {
         dynamic FeatureByName(string Name);
+        int GetComponentCount(bool TopLevelOnly);
+        object GetComponents(bool TopLevelOnly);
+        int ResolveAllLightWeightComponents(bool WarnUser);
     }
 }

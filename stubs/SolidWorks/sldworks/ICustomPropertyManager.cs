@@ -6,8 +6,10 @@ namespace SolidWorks.Interop.sldworks
         int Add2(string FieldName, int FieldType, string FieldValue);
         int Count { get; }
         int Delete(string FieldName);
+        bool Get3(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut);
         bool Get4(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut);
         int Get5(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut, out bool WasResolved);
+        int Get6(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut, out bool WasResolved, out bool LinkToProperty);
         object GetNames();
         int Set(string FieldName, string FieldValue);
     }

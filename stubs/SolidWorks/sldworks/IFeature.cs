@@ -6,12 +6,14 @@ namespace SolidWorks.Interop.sldworks
         CustomPropertyManager CustomPropertyManager { get; }
         object GetFirstDisplayDimension();
         dynamic GetFirstSubFeature();
-        object GetNextDisplayDimension(object DispDim);
+        object GetNextDisplayDimension(object DisplayDimension);
         dynamic GetNextFeature();
         dynamic GetNextSubFeature();
         object GetOwnerFeature();
+        object GetSpecificFeature();
         object GetSpecificFeature2();
         string GetTypeName2();
+        bool IsSuppressed();
         string Name { get; set; }
         bool Select2(bool Append, int Mark);
     }

@@ -5,5 +5,7 @@ namespace SolidWorks.Interop.sldworks
     {
         int GetHWnd();
         long GetHWndx64();
+        void SetStatusBarText(string Text);
+        StatusBarPane StatusBar { get; }
     }
 }

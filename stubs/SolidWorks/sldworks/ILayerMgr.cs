@@ -6,6 +6,7 @@ namespace SolidWorks.Interop.sldworks
         int AddLayer(string Name, string Desc, int Color, int Style, int Width);
         string GetCurrentLayer();
         object GetLayer(string Name);
+        object GetLayerList();
         bool SetCurrentLayer(string Name);
     }
 }

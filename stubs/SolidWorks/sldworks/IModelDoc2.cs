@@ -4,9 +4,11 @@ namespace SolidWorks.Interop.sldworks
     public interface IModelDoc2
     {
         object ActiveView { get; }
+        void ClearSelection();
         void ClearSelection2(bool All);
         ConfigurationManager ConfigurationManager { get; }
         bool CreateGroup();
+        bool DeleteNamedView(string ViewName);
         bool DeleteSelection(bool Confirm);
         void EditDelete();
         bool EditRebuild3();
@@ -14,14 +16,17 @@ namespace SolidWorks.Interop.sldworks
         dynamic FirstFeature();
         bool ForceRebuild3(bool TopOnly);
         object GetActiveConfiguration();
+        int GetBendState();
         int GetBlockingState();
         dynamic GetConfigurationByName(string Name);
         dynamic GetConfigurationNames();
         string GetCustomInfoValue(string Configuration, string FieldName);
+        int GetFeatureManagerWidth();
         object GetFirstModelView();
         object GetLayerManager();
         object GetNext();
         string GetPathName();
+        bool GetSaveFlag();
         string GetTitle();
         int GetType();
         int GetUserPreferenceIntegerValue(int UserPreferenceValue);
@@ -31,13 +36,20 @@ namespace SolidWorks.Interop.sldworks
         object InsertNote(string Text);
         bool IsOpenedViewOnly();
         ModelViewManager ModelViewManager { get; }
+        void NameView(string VName);
         object Parameter(string StringIn);
         bool Save3(int Options, ref int Errors, ref int Warnings);
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
         object SelectionManager { get; }
+        int SetFeatureManagerWidth(int Width);
         void SetSaveFlag();
         bool ShowConfiguration2(string ConfigurationName);
-        IndexedProperty<string> SummaryInfo { get; }
+        void ShowNamedView2(string VName, int ViewId);
         SketchManager SketchManager { get; }
+        IndexedProperty<string> SummaryInfo { get; }
+        void ViewZoomout();
+        void ViewZoomtofit2();
+        void ViewZoomToSelection();
+        bool Visible { get; set; }
     }
 }

@@ -3,8 +3,10 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPartDoc
     {
+        bool ExportToDWG2(string FilePath, string ModelName, int Action, bool ExportToSingleFile, object Alignment, bool IsXDirFlipped, bool IsYDirFlipped, int SheetMetalOptions, object Views);
         dynamic FeatureByName(string Name);
         dynamic FirstFeature();
+        object GetPartBox(bool NoConversion);
         bool IsWeldment();
     }
 }

@@ -6,6 +6,11 @@ namespace SolidWorks.Interop.sldworks
         void AddItems(object Texts);
         void Clear();
         short CurrentSelection { get; set; }
+        string EditText { get; set; }
+        string Item(short Index);
         string ItemText(short Item);
+        int Style { get; set; }
+        [System.Runtime.CompilerServices.IndexerName("Entry")]
+        string this[short Index] { get; }
     }
 }

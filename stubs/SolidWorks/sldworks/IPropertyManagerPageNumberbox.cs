@@ -3,9 +3,10 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageNumberbox
     {
-        bool SetRange2(int Units, double Minimum, double Maximum, bool Inclusive, double Increment, double FastIncrement, double SlowIncrement);
+        bool SetRange2(int Units, double Minimum, double Maximum, bool Inclusive, double Increment, double fastIncrement, double slowIncrement);
         void SetSliderParameters(int PageIncrement, int TickFrequency);
         int Style { get; set; }
+        string Text { get; set; }
         double Value { get; set; }
     }
 }

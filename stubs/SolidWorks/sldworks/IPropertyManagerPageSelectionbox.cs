@@ -9,8 +9,8 @@ namespace SolidWorks.Interop.sldworks
         int ItemCount { get; }
         int Mark { get; set; }
         bool SetCalloutLabel(string Label);
-        bool SetSelectionFilters(object Filters);
-        bool SetSelectionFocus();
+        void SetSelectionFilters(object Filters);
+        void SetSelectionFocus();
         bool SingleEntityOnly { get; set; }
         int Style { get; set; }
     }

@@ -5,5 +5,6 @@ namespace SolidWorks.Interop.sldworks
     {
         object GetSketchBlockInstances();
         MathTransform ModelToSketchTransform { get; }
+        object RelationManager { get; }
     }
 }

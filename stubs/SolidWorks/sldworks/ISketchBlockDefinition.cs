@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISketchBlockDefinition
     {
+        string FileName { get; }
         Feature GetFeature();
         int GetInstanceCount();
         object GetInstances();

@@ -1,8 +1,7 @@
 // Stand-in for the SolidWorks API interface PropertyManagerPageBitmap (see README.md: stubs/SolidWorks).
 namespace SolidWorks.Interop.sldworks
 {
-    public interface PropertyManagerPageBitmap
+    public interface PropertyManagerPageBitmap : IPropertyManagerPageBitmap, IPropertyManagerPageControl
     {
-        bool SetBitmapByName(string ColorBitmap, string MaskBitmap);
     }
 }

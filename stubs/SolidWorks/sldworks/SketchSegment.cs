@@ -1,11 +1,7 @@
 // Stand-in for the SolidWorks API interface SketchSegment (see README.md: stubs/SolidWorks).
 namespace SolidWorks.Interop.sldworks
 {
-    public interface SketchSegment
+    public interface SketchSegment : ISketchSegment
     {
-        object GetCurve();
-        double GetLength();
-        object GetSketch();
-        int GetType();
     }
 }

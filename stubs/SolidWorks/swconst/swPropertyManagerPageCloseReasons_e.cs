@@ -6,8 +6,5 @@ namespace SolidWorks.Interop.swconst
         swPropertyManagerPageClose_UnknownReason = 0,
         swPropertyManagerPageClose_Okay = 1,
         swPropertyManagerPageClose_Cancel = 2,
-        swPropertyManagerPageClose_ParentClosed = 3,
-        swPropertyManagerPageClose_Closed = 4,
-        swPropertyManagerPageClose_UserEscape = 5,
     }
 }

@@ -7,7 +7,7 @@ namespace SolidWorks.Interop.swconst
         swSelEDGES = 1,
         swSelFACES = 2,
         swSelVERTICES = 3,
-        swSelSKETCHSEGS = 10,
+        swSelSKETCHSEGS = 9,
         swSelSKETCHPOINTS = 11,
         swSelDRAWINGVIEWS = 12,
         swSelGTOLS = 13,
@@ -19,5 +19,12 @@ namespace SolidWorks.Interop.swconst
         swSelDATUMTAGS = 36,
         swSelWELDS = 38,
         swSelDTMTARGS = 40,
+        swSelOLEITEMS = 48,
+        swSelCUSTOMSYMBOLS = 60,
+        swSelCTHREADS = 71,
+        swSelBLOCKINST = 93,
+        swSelHOLETABLEAXES = 98,
+        swSelANNOTATIONTABLES = 99,
+        swSelSUBSKETCHINST = 114,
     }
 }

@@ -5,9 +5,5 @@ namespace SolidWorks.Interop.swconst
     {
         swSketchLINE = 0,
         swSketchARC = 1,
-        swSketchELLIPSE = 2,
-        swSketchSPLINE = 3,
-        swSketchTEXT = 4,
-        swSketchPARABOLA = 5,
     }
 }

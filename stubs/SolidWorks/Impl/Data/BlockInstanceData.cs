@@ -5,8 +5,8 @@ using System.Xml.Serialization;
 
 namespace SolidWorks.Interop.Impl.Data
 {
-    /// <summary>A placed block: its definition's name, position, angle, scale and attribute
-    /// values.</summary>
+    /// <summary>A placed block: its definition's name, position, angle, scale, layer and
+    /// attribute values.</summary>
     public class BlockInstanceData
     {
         public double Angle { get; set; }
@@ -14,6 +14,8 @@ namespace SolidWorks.Interop.Impl.Data
         public List<PropertyData> Attributes { get; set; } = new List<PropertyData>();
         [XmlAttribute]
         public string Block { get; set; } = "";
+        [XmlAttribute]
+        public string Layer { get; set; } = "";
         public bool Leader { get; set; }
         [XmlAttribute]
         public string Name { get; set; } = "";
