@@ -15,8 +15,9 @@ Namespace ModelBatchProcessing
 Friend Class DocumentBatchWorker
 
     ''' <summary>
-    ''' Open counters by extension: .PRT adds to PartOpenCount, .SLDPRT to OtherOpenCount, .ASM to
-    ''' AssemblyOpenCount and .DRW to ReadOnlyOpenCount. Opens of referenced files are not counted.
+    ''' Open counters by extension: .PRT adds to PartOpenCount, .SLDPRT and .SLDLFP to
+    ''' OtherOpenCount, .ASM and .SLDASM to AssemblyOpenCount and .DRW and .SLDDRW to
+    ''' ReadOnlyOpenCount. Opens of referenced files are not counted.
     ''' </summary>
     Private PartOpenCount As Integer
     Private PartFileSizeTotal As Integer
@@ -264,7 +265,7 @@ Friend Class DocumentBatchWorker
             Case 18
                 str_ErrorDesc = "Rebuild error 18"
             Case 19
-                str_ErrorDesc = "Rebuild error 18"
+                str_ErrorDesc = "Rebuild error 19"
             Case 30
                 str_ErrorDesc = "Rebuild error 30"
             Case 31
@@ -370,10 +371,9 @@ Friend Class DocumentBatchWorker
         str_FileExt = Right(str_FileDestination, str_FileDestination.Length - p + 1)
         str_FileExt = str_FileExt.ToUpper
 
-        ' For any other extension, i_DocType keeps the value passed in, which may be left over
-        ' from the previous call.
+        ' For any other extension, i_DocType keeps the value passed in.
         Select Case str_FileExt
-            Case ".SLDPRT"
+            Case ".SLDPRT", ".SLDLFP"
                 i_DocType = swDocumentTypes_e.swDocPART
                 If bl_Repair = False Then
                     OtherOpenCount += 1
@@ -385,13 +385,13 @@ Friend Class DocumentBatchWorker
                     PartOpenCount += 1
                 End If
 
-            Case ".ASM"
+            Case ".ASM", ".SLDASM"
                 i_DocType = swDocumentTypes_e.swDocASSEMBLY
                 If bl_Repair = False Then
                     AssemblyOpenCount += 1
                 End If
 
-            Case ".DRW"
+            Case ".DRW", ".SLDDRW"
                 i_DocType = swDocumentTypes_e.swDocDRAWING
                 If bl_Repair = False Then
                     ReadOnlyOpenCount += 1

@@ -17,7 +17,14 @@ namespace SolidWorks.Interop.Impl
             this.block = block;
         }
 
+        /// <summary>A block feature keeps no history.</summary>
+        public string CreatedBy => "";
+
         public CustomPropertyManager CustomPropertyManager => null;
+
+        public string DateCreated => "";
+
+        public string DateModified => "";
 
         public string Name
         {
@@ -42,9 +49,15 @@ namespace SolidWorks.Interop.Impl
             return removed;
         }
 
+        public int GetCreatedVersion() => 0;
+
+        public dynamic GetDefinition() => null;
+
         public object GetFirstDisplayDimension() => null;
 
         public dynamic GetFirstSubFeature() => null;
+
+        public int GetModifiedVersion() => 0;
 
         public object GetNextDisplayDimension(object DispDim) => null;
 

@@ -164,6 +164,8 @@ namespace SolidWorks.Interop.Impl
             return FindFeature(Data.Features, Name);
         }
 
+        public FeatureManager FeatureManager => new SwFeatureManager();
+
         private SwTreeFeature FindFeature(List<FeatureData> features, string name)
         {
             foreach (FeatureData feature in features)
@@ -197,6 +199,13 @@ namespace SolidWorks.Interop.Impl
             return configuration == null ? null : new SwConfiguration(this, configuration);
         }
 
+        /// <summary>The bodies of the type (swBodyType_e, -1 all); null when there is none.</summary>
+        public dynamic GetBodies2(int BodyType, bool BVisibleOnly)
+        {
+            object[] bodies = Data.Bodies.Where(b => (BodyType == -1 || b.Type == BodyType) && (b.Visible || !BVisibleOnly)).Select(b => (object)new SwBody(b)).ToArray();
+            return bodies.Length == 0 ? null : bodies;
+        }
+
         /// <summary>swBlockingStates_e: nothing blocks the stand-in's documents.</summary>
         public int GetBlockingState() => 0;
 
@@ -206,6 +215,7 @@ namespace SolidWorks.Interop.Impl
             return configuration == null ? null : new SwConfiguration(this, configuration);
         }
 
+        public int GetConfigurationCount() => Data.Configurations.Count;
         public dynamic GetConfigurationNames() => Data.Configurations.Select(c => c.Name).ToArray();
 
         /// <summary>The stand-in keeps no sheet-metal features: every part is unbent (swSMBendStateNone).</summary>
@@ -241,6 +251,8 @@ namespace SolidWorks.Interop.Impl
         public object GetSheetNames() => Data.Sheets.Select(s => s.Name).ToArray();
 
         public object GetLayerManager() => new SwLayerMgr(this);
+
+        public int GetTessellationQuality() => Data.TessellationQuality;
 
         public string GetTitle() => Path.GetFileName(PathName);
 
@@ -306,13 +318,15 @@ namespace SolidWorks.Interop.Impl
 
         public bool IsOpenedViewOnly() => false;
 
-        public bool IsWeldment() => Data.Features.Any(f => f.Type == "WeldMemberFeat");
+        public bool IsWeldment() => Data.Weldment;
 
         public ModelViewManager ModelViewManager => modelView;
 
         /// <summary>The dimension named "D1@Sketch1" (null when none has that name).</summary>
         public object Parameter(string StringIn) => FindDimension(Data.Features, StringIn)?.GetDimension();
 
+        /// <summary>The summary information field (swSummInfoField_e), as Model(n) reads it.</summary>
+        public string this[int FieldId] => SummaryInfo[FieldId];
 
         internal double[] LastSelectionPoint()
         {

@@ -20,6 +20,9 @@ namespace SolidWorks.Interop.Impl
 
         public object AnnotationViews { get; set; }
 
+        /// <summary>The mass properties stored in the document file (zero when none is).</summary>
+        public MassProperty CreateMassProperty() => new SwMassProperty(document.Data.MassProperties ?? new MassPropertiesData());
+
         public NamedProperty<CustomPropertyManager> CustomPropertyManager => new NamedProperty<CustomPropertyManager>(get_CustomPropertyManager);
 
         public bool DeleteSelection2(int Options) => document.DeleteSelection(false);
@@ -62,6 +65,21 @@ namespace SolidWorks.Interop.Impl
         /// <summary>The document's own option (false when not set).</summary>
         public bool GetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption) => document.UserPreferenceToggles.TryGetValue(UserPreferenceValue, out bool value) && value;
 
+        /// <summary>The rebuild problems of the active configuration: features, error codes and
+        /// whether each is only a warning.</summary>
+        public bool GetWhatsWrong(out object Features, out object ErrorCodes, out object Warnings)
+        {
+            var problems = ActiveConfiguration?.WhatsWrong ?? new System.Collections.Generic.List<WhatsWrongData>();
+            Features = problems.Select(p => document.FeatureByName(p.Feature)).ToArray();
+            ErrorCodes = problems.Select(p => p.Code).ToArray();
+            Warnings = problems.Select(p => p.Warning).ToArray();
+            return problems.Count > 0;
+        }
+
+        public int GetWhatsWrongCount() => ActiveConfiguration?.WhatsWrong.Count ?? 0;
+
+        private ConfigurationData ActiveConfiguration => document.Data.Configurations.FirstOrDefault(c => c.Name == document.Data.ActiveConfiguration) ?? document.Data.Configurations.FirstOrDefault();
+
         /// <summary>Inserts the symbol on the current sheet at the point last selected (the
         /// sheet picked with SelectByID), with its texts by swSurfaceFinishSymbolText_e index.</summary>
         public SFSymbol InsertSurfaceFinishSymbol3(int SymType, int LeaderType, double LocX, double LocY, double LocZ, int LaySymbol, int ArrowType, string MachAllowance, string OtherVals, string ProdMethod, string SampleLen, string MaxRoughness, string MinRoughness, string RoughnessSpacing)
@@ -75,6 +93,32 @@ namespace SolidWorks.Interop.Impl
             sheet.SFSymbols.Add(symbol);
             document.Dirty = true;
             return new SwSFSymbol(document, sheet, symbol);
+        }
+
+        public bool IsFutureVersion() => document.Data.FutureVersion;
+
+        /// <summary>Saves a copy: a document extension writes the document, any other format the
+        /// stand-in's export text (drawings: the sheets of the PDF export data, else for DXF/DWG
+        /// all sheets unless preference 253 is 0, else the active sheet).</summary>
+        public bool SaveAs(string Name, int Version, int Options, object ExportData, ref int Errors, ref int Warnings)
+        {
+            Warnings = 0;
+            string extension = Path.GetExtension(Name).ToLowerInvariant();
+            if (extension == ".sldprt" || extension == ".sldasm" || extension == ".slddrw")
+            {
+                document.SaveTo(Name.Replace('\\', Path.DirectorySeparatorChar));
+                Errors = 0;
+                return true;
+            }
+            string detail = "";
+            if (document.GetType() == 3)
+            {
+                var pdf = ExportData as SwExportPdfData;
+                bool all = pdf != null ? pdf.Which == 2 : (extension == ".dxf" || extension == ".dwg") && document.Application.GetUserPreferenceIntegerValue(253) != 0;
+                var sheets = pdf != null && pdf.Which == 3 ? pdf.SheetNames : all ? document.Data.Sheets.Select(s => s.Name).ToList() : new[] { document.Data.ActiveSheet }.ToList();
+                detail = "sheets: " + string.Join(", ", sheets);
+            }
+            return document.WriteExport(Name, detail, ref Errors);
         }
 
         /// <summary>
@@ -122,30 +166,6 @@ namespace SolidWorks.Interop.Impl
                 default:
                     return document.SelectByName(Name, X, Y, Mark);
             }
-        }
-
-        /// <summary>Saves a copy: a document extension writes the document, any other format the
-        /// stand-in's export text (drawings: the sheets of the PDF export data, else for DXF/DWG
-        /// all sheets unless preference 253 is 0, else the active sheet).</summary>
-        public bool SaveAs(string Name, int Version, int Options, object ExportData, ref int Errors, ref int Warnings)
-        {
-            Warnings = 0;
-            string extension = Path.GetExtension(Name).ToLowerInvariant();
-            if (extension == ".sldprt" || extension == ".sldasm" || extension == ".slddrw")
-            {
-                document.SaveTo(Name.Replace('\\', Path.DirectorySeparatorChar));
-                Errors = 0;
-                return true;
-            }
-            string detail = "";
-            if (document.GetType() == 3)
-            {
-                var pdf = ExportData as SwExportPdfData;
-                bool all = pdf != null ? pdf.Which == 2 : (extension == ".dxf" || extension == ".dwg") && document.Application.GetUserPreferenceIntegerValue(253) != 0;
-                var sheets = pdf != null && pdf.Which == 3 ? pdf.SheetNames : all ? document.Data.Sheets.Select(s => s.Name).ToList() : new[] { document.Data.ActiveSheet }.ToList();
-                detail = "sheets: " + string.Join(", ", sheets);
-            }
-            return document.WriteExport(Name, detail, ref Errors);
         }
 
         public bool SetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption, bool Value)

@@ -18,7 +18,13 @@ namespace SolidWorks.Interop.Impl
             Data = data;
         }
 
+        public string CreatedBy => Data.CreatedBy ?? "";
+
         public CustomPropertyManager CustomPropertyManager => new SwCustomPropertyManager(document, Data.Properties);
+
+        public string DateCreated => Data.Created ?? "";
+
+        public string DateModified => Data.Modified ?? "";
 
         public FeatureData Data { get; }
 
@@ -28,9 +34,16 @@ namespace SolidWorks.Interop.Impl
             set { Data.Name = value; document.Dirty = true; }
         }
 
+        public int GetCreatedVersion() => Data.CreatedVersion;
+
+        /// <summary>The definition of a "SheetMetal" feature; null for other features.</summary>
+        public dynamic GetDefinition() => Data.Type == "SheetMetal" ? new SwSheetMetalFeatureData(Data) : null;
+
         public object GetFirstDisplayDimension() => Data.Dimensions.Count == 0 ? null : new SwDisplayDimension(document, Data, Data.Dimensions[0]);
 
         public dynamic GetFirstSubFeature() => Data.SubFeatures.Count == 0 ? null : new SwTreeFeature(document, Data.SubFeatures, Data.SubFeatures[0]);
+
+        public int GetModifiedVersion() => Data.ModifiedVersion;
 
         public object GetNextDisplayDimension(object DispDim) => ((DisplayDimension)DispDim).GetNext3();
 

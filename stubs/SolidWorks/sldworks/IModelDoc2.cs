@@ -13,12 +13,14 @@ namespace SolidWorks.Interop.sldworks
         void EditDelete();
         bool EditRebuild3();
         ModelDocExtension Extension { get; }
+        FeatureManager FeatureManager { get; }
         dynamic FirstFeature();
         bool ForceRebuild3(bool TopOnly);
         object GetActiveConfiguration();
         int GetBendState();
         int GetBlockingState();
         dynamic GetConfigurationByName(string Name);
+        int GetConfigurationCount();
         dynamic GetConfigurationNames();
         string GetCustomInfoValue(string Configuration, string FieldName);
         int GetFeatureManagerWidth();
@@ -27,6 +29,7 @@ namespace SolidWorks.Interop.sldworks
         object GetNext();
         string GetPathName();
         bool GetSaveFlag();
+        int GetTessellationQuality();
         string GetTitle();
         int GetType();
         int GetUserPreferenceIntegerValue(int UserPreferenceValue);
@@ -36,8 +39,9 @@ namespace SolidWorks.Interop.sldworks
         object InsertNote(string Text);
         bool IsOpenedViewOnly();
         ModelViewManager ModelViewManager { get; }
-        void NameView(string VName);
         object Parameter(string StringIn);
+        string this[int FieldId] { get; }
+        void NameView(string VName);
         bool Save3(int Options, ref int Errors, ref int Warnings);
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
         object SelectionManager { get; }

@@ -9,5 +9,9 @@ namespace SolidWorks.Interop.swconst
         swDetailingAngularDimPrecision = 31,
         swDetailingAngularTolPrecision = 32,
         swSystemColorsViewportBackground = 99,
+        swUnitsMassPropDecimalPlaces = 168,
+        swUnitsMassPropLength = 169,
+        swUnitsMassPropMass = 170,
+        swUnitsMassPropVolume = 171,
     }
 }
