@@ -3,8 +3,12 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IFace2
     {
+        bool FaceInSurfaceSense();
         object GetFeature();
+        object GetFirstLoop();
         object GetNextFace();
+        object GetSurface();
         object GetTessTriangles(bool NoConversion);
+        bool IsSame(object FaceIn);
     }
 }

@@ -15,6 +15,7 @@ namespace SolidWorks.Interop.sldworks
         object GetNextDisplayDimension(object DisplayDimension);
         dynamic GetNextFeature();
         dynamic GetNextSubFeature();
+        object GetOwnerFeature();
         object GetSpecificFeature();
         object GetSpecificFeature2();
         string GetTypeName();

@@ -3,8 +3,10 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISketchSegment
     {
+        object GetCurve();
         double GetLength();
         string GetName();
+        object GetSketch();
         new int GetType();
     }
 }
