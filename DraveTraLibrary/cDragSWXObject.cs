@@ -34,16 +34,16 @@ namespace DraveTraLibrary
         public void DetachEvents()
         {
             documents.Clear();
-            DraggedBlock = null;
             DraggedNote = null;
             DraggedTable = null;
+            DraggedBlock = null;
         }
 
         public void InitMouse()
         {
-            DraggedBlock = null;
             DraggedNote = null;
             DraggedTable = null;
+            DraggedBlock = null;
         }
 
         public void MouseDown(SketchBlockInstance block)

@@ -464,10 +464,10 @@ Public Class UserPMPage
 
         aktGenTolBase = m_SwAddin.gettoltool.GetOptions.OptGenTolLinear
 
-        ' The stored option must contain a dash; otherwise LastIndexOf returns -1 and Substring
-        ' throws. The remaining base, for example "ABC-LIN" from "ABC-LIN-UTOL", is what gets
+        ' An option without a dash (none stored yet) gives an empty base. The remaining base,
+        ' for example "ABC-LIN" from "ABC-LIN-UTOL", is what gets
         ' compared with the listed names.
-        aktGenTolBase = aktGenTolBase.Substring(0, aktGenTolBase.LastIndexOf("-"))
+        aktGenTolBase = aktGenTolBase.Substring(0, Math.Max(0, aktGenTolBase.LastIndexOf("-")))
         aktIndex = -1
         For aktstdcount = 0 To NewGenTolClasses.GetUpperBound(0)
             ' Comparison ignores case, and the loop stops at the first matching entry.
@@ -491,7 +491,7 @@ Public Class UserPMPage
 
         aktGenTolBase = m_SwAddin.gettoltool.GetOptions.OptGenTolRadChamfer
 
-        aktGenTolBase = aktGenTolBase.Substring(0, aktGenTolBase.LastIndexOf("-"))
+        aktGenTolBase = aktGenTolBase.Substring(0, Math.Max(0, aktGenTolBase.LastIndexOf("-")))
         aktIndex = -1
         For aktstdcount = 0 To NewGenTolClasses.GetUpperBound(0)
             If aktGenTolBase.ToUpper = NewGenTolClasses(aktstdcount).ToUpper Then
@@ -512,7 +512,7 @@ Public Class UserPMPage
 
         aktGenTolBase = m_SwAddin.gettoltool.GetOptions.OptGenTolAngular
 
-        aktGenTolBase = aktGenTolBase.Substring(0, aktGenTolBase.LastIndexOf("-"))
+        aktGenTolBase = aktGenTolBase.Substring(0, Math.Max(0, aktGenTolBase.LastIndexOf("-")))
         aktIndex = -1
         For aktstdcount = 0 To NewGenTolClasses.GetUpperBound(0)
             If aktGenTolBase.ToUpper = NewGenTolClasses(aktstdcount).ToUpper Then
@@ -541,7 +541,7 @@ Public Class UserPMPage
         pmpCBTolLinClass.AddItems(NewGenTolClasses)
         ' The stored class index is assigned directly, with no check against the number of classes
         ' just added.
-        pmpCBTolLinClass.CurrentSelection = m_SwAddin.gettoltool.GetOptions.OptGenTolLinClass
+        pmpCBTolLinClass.CurrentSelection = CShort(Val(m_SwAddin.gettoltool.GetOptions.OptGenTolLinClass))
 
         'angular class combobox
         For Each aktGenTol In aktcTols
@@ -556,7 +556,7 @@ Public Class UserPMPage
         pmpCBTolAngularClass.Clear()
         pmpCBTolAngularClass.AddItems(NewGenTolClasses)
         ' Stored index used as is, without a range check against the class list.
-        pmpCBTolAngularClass.CurrentSelection = m_SwAddin.gettoltool.GetOptions.OptGenTolAngClass
+        pmpCBTolAngularClass.CurrentSelection = CShort(Val(m_SwAddin.gettoltool.GetOptions.OptGenTolAngClass))
 
         'radius and chamfer class combobox
         For Each aktGenTol In aktcTols
@@ -570,7 +570,7 @@ Public Class UserPMPage
         pmpCBTolRadChamferClass.Clear()
         pmpCBTolRadChamferClass.AddItems(NewGenTolClasses)
         ' Stored index used as is, without a range check against the class list.
-        pmpCBTolRadChamferClass.CurrentSelection = m_SwAddin.gettoltool.GetOptions.OptGenTolRadChamferClass
+        pmpCBTolRadChamferClass.CurrentSelection = CShort(Val(m_SwAddin.gettoltool.GetOptions.OptGenTolRadChamferClass))
 
 
         ' *******************************************************************************

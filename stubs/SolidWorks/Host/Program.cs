@@ -101,6 +101,8 @@ namespace SwHost
                 PrintDocument(document);
             foreach (string message in app.Messages)
                 Console.WriteLine("message: " + message);
+            foreach (string macro in app.MacroRuns)
+                Console.WriteLine("macro run: " + macro);
             try
             {
                 Console.WriteLine("DisconnectFromSW: " + addin.DisconnectFromSW());
@@ -124,11 +126,27 @@ namespace SwHost
                     Console.WriteLine("dialog " + form.Text + " answered with OK");
                     if (form.AcceptButton != null)
                         form.AcceptButton.PerformClick();
+                    else if (OkButton(form) != null)
+                        OkButton(form).PerformClick();
                     else
                         form.Close();
                 }
             };
             timer.Start();
+        }
+
+        /// <summary>A button of the dialog that closes it with OK, where it names none as its accept button.</summary>
+        private static Button OkButton(Control control)
+        {
+            foreach (Control child in control.Controls)
+            {
+                if (child is Button button && button.DialogResult == DialogResult.OK)
+                    return button;
+                Button inner = OkButton(child);
+                if (inner != null)
+                    return inner;
+            }
+            return null;
         }
 
         private static void PrintDocument(SwDocument document)
@@ -180,6 +198,8 @@ namespace SwHost
                 key.SetValue("SolidWorks Folder", AppDomain.CurrentDomain.BaseDirectory);
             using (RegistryKey key = Registry.CurrentUser.CreateSubKey(@"Software\SolidWorks\SldWorks.Application." + major))
                 key.SetValue("", "SldWorks.Application");
+            using (RegistryKey key = Registry.ClassesRoot.CreateSubKey(@"SldWorks.Application." + major + @"\CLSID"))
+                key.SetValue("", typeof(SwApplication).GUID.ToString("B"));
             Console.WriteLine("registered SOLIDWORKS " + year + " (" + app.RevisionNumber() + ")");
             return 0;
         }

@@ -1,15 +1,20 @@
-// Stand-in for a SolidWorks Annotation: its position and, for a note, its name, layer, owner
-// (the drawing view or sheet it stands on), visibility and selection.
+// Stand-in for a SolidWorks Annotation: its position, and for the annotation of a note or a
+// surface-finish symbol of a view also its name, text format, selection and place in the
+// view's list of annotations; for a note also its layer, owner (the drawing view or sheet it
+// stands on) and visibility.
+using System.Collections.Generic;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
     public class SwAnnotation : Annotation
     {
         private readonly SwDocument document;
-        private readonly NoteData note;
+        private object owner;
+        private int? ownerType;
         private readonly double[] position;
         private readonly ViewData view;
 
@@ -18,94 +23,223 @@ namespace SolidWorks.Interop.Impl
             this.position = position;
         }
 
-        public SwAnnotation(SwDocument document, ViewData view, NoteData note) : this(new[] { note.X, note.Y, 0.0 })
+        /// <summary>The annotation of a NoteData or SurfaceFinishSymbolData of the view.</summary>
+        public SwAnnotation(SwDocument document, ViewData view, object item)
         {
             this.document = document;
             this.view = view;
-            this.note = note;
+            Item = item;
         }
+
+        /// <summary>The dimension it belongs to (its visibility is stored there); null for others.</summary>
+        public DimensionData Dimension { get; set; }
+
+        /// <summary>The kind (swAnnotationType_e) of a plain annotation, given by its owner.</summary>
+        public int AnnotationType { get; set; }
+
+        public object AnnotationView { get; set; }
+
+        /// <summary>The NoteData or SurfaceFinishSymbolData it belongs to; null for a plain position.</summary>
+        public object Item { get; }
+
+        /// <summary>The API object of the note or symbol (SwNote or SwSFSymbol).</summary>
+        internal object ItemObject => Item is NoteData note ? (object)new SwNote(document, view, note) : new SwSFSymbol(document, view, (SurfaceFinishSymbolData)Item);
+
+        /// <summary>The notes and then the surface-finish symbols of the view.</summary>
+        internal static List<object> AnnotationsOf(ViewData view) => view.Notes.Cast<object>().Concat(view.SFSymbols).ToList();
+
+        /// <summary>The model's entities are not stored: nothing is attached.</summary>
+        public object GetAttachedEntities3() => null;
+
+        public int GetAttachedEntityCount3() => 0;
+
+        public object GetAttachedEntityTypes() => null;
 
         public int GetArrowHeadStyleAtIndex(int Index) => 0;
 
-        /// <summary>The stand-in's notes have no leaders.</summary>
+        public object GetDisplayData() { throw new System.NotImplementedException(); }
+
+        public int GetLeaderCount() { throw new System.NotImplementedException(); }
+
+        /// <summary>The stand-in's annotations have no leaders.</summary>
         public dynamic GetLeaderPointsAtIndex(int Index) => null;
 
         public int GetLeaderStyle() => 0;
 
-        public string GetName() => note?.Name ?? "";
+        public string GetName() => Item is NoteData note ? note.Name : (Item as SurfaceFinishSymbolData)?.Name ?? "";
 
-        public object GetPosition() => position;
+        public object GetNext3()
+        {
+            if (view == null)
+                return null;
+            List<object> all = AnnotationsOf(view);
+            int index = all.IndexOf(Item) + 1;
+            return index > 0 && index < all.Count ? new SwAnnotation(document, view, all[index]) : null;
+        }
 
-        public dynamic GetTextFormat(int Index) => note == null ? new SwTextFormat() : new SwTextFormat { TypeFaceName = note.Font, CharHeightInPts = note.FontSize };
+        public object GetPosition()
+        {
+            if (Item is NoteData note)
+                return new[] { note.X, note.Y, 0.0 };
+            if (Item is SurfaceFinishSymbolData symbol)
+                return new[] { symbol.X, symbol.Y, 0.0 };
+            return position;
+        }
 
-        /// <summary>swAnnotationType_e: 6 for a note, 0 for the others.</summary>
-        public new int GetType() => note != null ? 6 : 0;
+        /// <summary>The note or surface-finish symbol; null for a plain position.</summary>
+        public object GetSpecificAnnotation() => Item == null ? null : ItemObject;
 
-        public bool GetUseDocTextFormat(int Index) => note == null || note.UseDocTextFormat;
+        /// <summary>The note's text; for a surface-finish symbol its texts one after another.</summary>
+        public string GetText() => Item is NoteData note ? note.Text : Item is SurfaceFinishSymbolData symbol ? string.Join(" ", symbol.Texts.Where(t => t != "")) : "";
+
+        public dynamic GetTextFormat(int Index)
+        {
+            if (Item is NoteData note)
+                return new SwTextFormat { TypeFaceName = note.TypeFaceName, CharHeight = note.CharHeight };
+            if (Item is SurfaceFinishSymbolData symbol)
+                return new SwTextFormat { TypeFaceName = symbol.TypeFaceName, CharHeight = symbol.CharHeight };
+            return null;
+        }
+
+        public int GetTextFormatCount() { throw new System.NotImplementedException(); }
+
+        /// <summary>swAnnotationType_e: 6 note, 7 surface-finish symbol; else as given.</summary>
+        public new int GetType() => Item is NoteData ? 6 : Item is SurfaceFinishSymbolData ? 7 : AnnotationType;
+
+        public bool GetUseDocTextFormat(int Index) => !(Item is NoteData note) || note.UseDocTextFormat;
+
+        public bool IsDangling() { throw new System.NotImplementedException(); }
+
+        public bool LoadStyle(string FileName) { throw new System.NotImplementedException(); }
 
         public string Layer
         {
-            get { return note?.Layer ?? ""; }
-            set { if (note != null) { note.Layer = value; document.Dirty = true; } }
+            get { return (Item as NoteData)?.Layer ?? ""; }
+            set { if (Item is NoteData note) { note.Layer = value; document.Dirty = true; } }
         }
 
-        /// <summary>The sheet (Sheet) for a note on the sheet itself, else its drawing view (View).</summary>
+        /// <summary>The owner as given; else for a note of the document the sheet (Sheet) when it
+        /// stands on the sheet itself, else its drawing view (View).</summary>
         public dynamic Owner
         {
             get
             {
-                SheetData sheet = document?.Data.Sheets.FirstOrDefault(s => s == view || s.Views.Contains(view));
+                if (owner != null || document == null || view == null)
+                    return owner;
+                SheetData sheet = document.Data.Sheets.FirstOrDefault(s => s == view || s.Views.Contains(view));
                 if (sheet == null)
                     return null;
                 if (sheet == view)
                     return new SwSheet(document, sheet);
                 return new SwView(document, sheet, view);
             }
+            set { owner = value; }
         }
 
-        /// <summary>swAnnotationOwner_e: 1 a drawing view, 2 the sheet, 0 unknown.</summary>
-        public int OwnerType => document == null ? 0 : document.Data.Sheets.Contains(view as SheetData) ? 2 : 1;
+        /// <summary>swAnnotationOwner_e as given; else 1 a drawing view, 2 the sheet, 0 unknown.</summary>
+        public int OwnerType
+        {
+            get { return ownerType ?? (document == null || view == null ? 0 : document.Data.Sheets.Contains(view as SheetData) ? 2 : 1); }
+            set { ownerType = value; }
+        }
+
+        public bool Select(bool AppendFlag) => Select2(AppendFlag, 0);
 
         public bool Select2(bool AppendFlag, int Mark)
         {
-            if (document == null)
+            if (Item == null)
                 return false;
             var selection = (SwSelectionMgr)document.SelectionManager;
             if (!AppendFlag)
                 selection.Clear();
-            selection.Select(new SwNote(document, view, note), 15, Mark);
+            double[] point = (double[])GetPosition();
+            selection.Select(ItemObject, (int)(Item is NoteData ? swSelectType_e.swSelNOTES : swSelectType_e.swSelSFSYMBOLS), Mark, null, point);
+            return true;
+        }
+
+        public bool Select3(bool AppendFlag, object Data) => Select2(AppendFlag, 0);
+
+        public bool SetName(string NameIn)
+        {
+            if (Item is NoteData note)
+                note.Name = NameIn;
+            else if (Item is SurfaceFinishSymbolData symbol)
+                symbol.Name = NameIn;
+            else
+                return false;
+            document.Dirty = true;
             return true;
         }
 
         public bool SetPosition(double X, double Y, double Z)
         {
-            if (note == null)
+            if (Item is NoteData note)
+            {
+                note.X = X;
+                note.Y = Y;
+            }
+            else if (Item is SurfaceFinishSymbolData symbol)
+            {
+                symbol.X = X;
+                symbol.Y = Y;
+            }
+            else
                 return false;
-            note.X = X;
-            note.Y = Y;
             document.Dirty = true;
             return true;
         }
+
+        public bool SetPosition2(double X, double Y, double Z) { throw new System.NotImplementedException(); }
+
+        public bool SetStyleName(string StyleName) { throw new System.NotImplementedException(); }
 
         public bool SetTextFormat(int Index, bool UseDoc, object TextFormat)
         {
-            if (note == null)
-                return false;
-            note.UseDocTextFormat = UseDoc;
-            if (TextFormat is SwTextFormat format)
+            var format = TextFormat as SwTextFormat;
+            if (Item is NoteData note)
             {
-                note.Font = format.TypeFaceName;
-                note.FontSize = format.CharHeightInPts;
+                note.UseDocTextFormat = UseDoc;
+                if (format == null)
+                {
+                    document.Dirty = true;
+                    return true;
+                }
+                note.TypeFaceName = format.TypeFaceName;
+                note.CharHeight = format.CharHeight;
             }
+            else if (Item is SurfaceFinishSymbolData symbol && format != null)
+            {
+                symbol.TypeFaceName = format.TypeFaceName;
+                symbol.CharHeight = format.CharHeight;
+            }
+            else
+                return false;
             document.Dirty = true;
             return true;
         }
 
-        /// <summary>swAnnotationVisibilityState_e: 1 visible, 2 hidden.</summary>
+        /// <summary>swAnnotationVisibilityState_e; that of a dimension is kept with the dimension,
+        /// that of a note with the note.</summary>
         public int Visible
         {
-            get { return note == null || !note.Hidden ? 1 : 2; }
-            set { if (note != null) { note.Hidden = value == 2; document.Dirty = true; } }
+            get
+            {
+                if (Item is NoteData note)
+                    return (int)(note.Hidden ? swAnnotationVisibilityState_e.swAnnotationHidden : swAnnotationVisibilityState_e.swAnnotationVisible);
+                return Dimension?.Visible ?? visible;
+            }
+            set
+            {
+                if (Item is NoteData note)
+                {
+                    note.Hidden = value == (int)swAnnotationVisibilityState_e.swAnnotationHidden;
+                    document.Dirty = true;
+                }
+                else if (Dimension != null) { Dimension.Visible = value; document?.SetSaveFlag(); }
+                else visible = value;
+            }
         }
+
+        private int visible;
     }
 }

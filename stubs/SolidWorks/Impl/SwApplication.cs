@@ -6,6 +6,8 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Runtime.InteropServices;
+using SolidWorks.Interop.Impl.Data;
+using System.Text.RegularExpressions;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
 
@@ -17,28 +19,13 @@ namespace SolidWorks.Interop.Impl
         private SwDocument activeDocument;
         private readonly Dictionary<int, SwCommandManager> commandManagers = new Dictionary<int, SwCommandManager>();
 
-        public dynamic ActivateDoc2(string Name, bool Silent, ref int Errors)
-        {
-            SwDocument document = Documents.FirstOrDefault(d => string.Equals(d.GetTitle(), Name, StringComparison.OrdinalIgnoreCase) || string.Equals(d.GetPathName(), Name, StringComparison.OrdinalIgnoreCase));
-            Errors = document == null ? 2 : 0;
-            if (document == null)
-                return null;
-            activeDocument = document;
-            ActiveDocChangeNotify?.Invoke();
-            return document;
-        }
-
         public event DSldWorksEvents_ActiveDocChangeNotifyEventHandler ActiveDocChangeNotify;
         public event DSldWorksEvents_ActiveModelDocChangeNotifyEventHandler ActiveModelDocChangeNotify;
-        public TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip)
-        {
-            var view = new SwTaskpaneView(this, ToolTip);
-            TaskpaneViews.Add(view);
-            return view;
-        }
 
         public dynamic DefineAttribute(string Name) => new SwAttributeDef(Name);
 
+        public event DSldWorksEvents_CommandCloseNotifyEventHandler CommandCloseNotify;
+        public event DSldWorksEvents_CommandOpenPreNotifyEventHandler CommandOpenPreNotify;
         public event DSldWorksEvents_DocumentLoadNotify2EventHandler DocumentLoadNotify2;
         public event DSldWorksEvents_FileNewNotify2EventHandler FileNewNotify2;
         public event DSldWorksEvents_FileOpenPostNotifyEventHandler FileOpenPostNotify;
@@ -54,29 +41,34 @@ namespace SolidWorks.Interop.Impl
 
         public List<SwDocument> Documents { get; } = new List<SwDocument>();
 
-        /// <summary>Export settings for PDF (swExportPdfData, 1); other kinds have none.</summary>
-        public dynamic GetExportFileData(int FileType) => FileType == 1 ? new SwExportPdfData() : null;
-
-        public dynamic GetMathUtility() => new SwMathUtility();
-
         /// <summary>Controls the add-ins handed to the host (task panes, windows from handles).</summary>
         public List<System.Windows.Forms.Control> HostedControls { get; } = new List<System.Windows.Forms.Control>();
 
+        /// <summary>The user interface language, as SolidWorks names it ("english", "german", ...).</summary>
+        public string Language { get; set; } = "english";
+
         /// <summary>Menu items as "document type|cookie|text|callback".</summary>
         public List<string> MenuItems { get; } = new List<string>();
+
+        /// <summary>Macros run with RunMacro2, as "file|module|procedure".</summary>
+        public List<string> MacroRuns { get; } = new List<string>();
 
         /// <summary>Messages shown to the user.</summary>
         public List<string> Messages { get; } = new List<string>();
 
         public List<SwPropertyManagerPage> Pages { get; } = new List<SwPropertyManagerPage>();
 
-        public bool SetUserPreferenceIntegerValue(int UserPreferenceValue, int Value)
-        {
-            UserPreferenceIntegers[UserPreferenceValue] = Value;
-            return true;
-        }
-
+        /// <summary>The task pane views the add-ins created.</summary>
         public List<SwTaskpaneView> TaskpaneViews { get; } = new List<SwTaskpaneView>();
+
+        /// <summary>Whether the user controls the application (it was not started by a program).</summary>
+        public bool UserControl { get; set; } = true;
+
+        /// <summary>The user's double preferences (swUserPreferenceDoubleValue_e); a preference not set reads 0.</summary>
+        public Dictionary<int, double> UserPreferenceDoubles { get; } = new Dictionary<int, double>();
+
+        /// <summary>The user's string-list preferences (swUserPreferenceStringListValue_e).</summary>
+        public Dictionary<int, string> UserPreferenceStringLists { get; } = new Dictionary<int, string>();
 
         /// <summary>System options (swUserPreferenceStringValue_e): 46 decimal separator.</summary>
         public Dictionary<int, string> UserPreferenceStrings { get; } = new Dictionary<int, string> { [46] = "." };
@@ -87,10 +79,37 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Major release counted from 1992 (31 = 2023), as RevisionNumber reports it.</summary>
         public string Revision { get; set; } = "31.1.0";
 
+        /// <summary>Makes the open document of that title or path the active one (null when it is not open).</summary>
+        public object ActivateDoc(string Name)
+        {
+            int errors = 0;
+            return ActivateDoc3(Name, false, 0, ref errors);
+        }
+
+        public dynamic ActivateDoc2(string Name, bool Silent, ref int Errors) => ActivateDoc3(Name, false, 0, ref Errors);
+
+        /// <summary>Makes the open document of that path or file name the active one; null when it is not open.</summary>
+        public object ActivateDoc3(string Name, bool UseUserPreferences, int Option, ref int Errors)
+        {
+            SwDocument document = Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), Name, StringComparison.OrdinalIgnoreCase) || string.Equals(d.GetTitle(), Name, StringComparison.OrdinalIgnoreCase));
+            Errors = document == null ? 1 : 0;
+            if (document == null)
+                return null;
+            activeDocument = document;
+            ActiveDocChangeNotify?.Invoke();
+            return document;
+        }
+
         public bool AddMenuItem3(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName)
         {
             MenuItems.Add(DocumentType + "|" + Cookie + "|" + MenuItem + "|" + MenuCallback);
             return true;
+        }
+
+        public int AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName)
+        {
+            MenuItems.Add(DocumentType + "|" + Cookie + "|" + MenuItem + "|" + MenuCallback);
+            return MenuItems.Count - 1;
         }
 
         public bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName)
@@ -110,6 +129,12 @@ namespace SolidWorks.Interop.Impl
             ActiveDocChangeNotify?.Invoke();
         }
 
+        public void CloseAllDocuments(bool IncludeUnsaved)
+        {
+            foreach (SwDocument document in Documents.ToList())
+                CloseDoc(document.GetPathName());
+        }
+
         public object CreatePropertyManagerPage(string Title, int Options, object Handler, ref int Errors)
         {
             var page = new SwPropertyManagerPage(Title, Options, Handler);
@@ -118,7 +143,35 @@ namespace SolidWorks.Interop.Impl
             return page;
         }
 
-        public object Frame() => new SwFrame();
+        public TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip) => AddTaskpaneView(Bitmap, ToolTip);
+
+        public TaskpaneView CreateTaskpaneView3(object ImageList, string ToolTip) => AddTaskpaneView(ImageList, ToolTip);
+
+        private TaskpaneView AddTaskpaneView(object images, string toolTip)
+        {
+            var view = new SwTaskpaneView(this, images, toolTip);
+            TaskpaneViews.Add(view);
+            return view;
+        }
+
+        /// <summary>Whether documents opened from now on get a window; the stand-in has none.</summary>
+        public void DocumentVisible(bool Visible, int Type)
+        {
+        }
+
+        public EnumDocuments2 EnumDocuments2() => new SwEnumDocuments(Documents.ToList());
+
+        /// <summary>Closes every document and ends the application.</summary>
+        public void ExitApp()
+        {
+            CloseAllDocuments(true);
+            Exited = true;
+        }
+
+        /// <summary>Set by ExitApp.</summary>
+        public bool Exited { get; private set; }
+
+        public object Frame() => new SwFrame(StatusBar);
 
         public ICommandManager GetCommandManager(int Cookie)
         {
@@ -127,7 +180,43 @@ namespace SolidWorks.Interop.Impl
             return manager;
         }
 
+        public string GetCurrentLanguage() => Language;
+
+        /// <summary>The documents a document references (components, the models of drawing
+        /// views), as (file name, path, read-only) triples; null when it references none.</summary>
+        public dynamic GetDocumentDependencies2(string Document, bool Traverseflag, bool Searchflag, bool AddReadOnlyInfo)
+        {
+            var found = new List<string>();
+            CollectDependencies(Path.GetFullPath(Document), Traverseflag, found);
+            if (found.Count == 0)
+                return null;
+            return found.SelectMany(path => AddReadOnlyInfo ? new object[] { Path.GetFileName(path), path, false } : new object[] { Path.GetFileName(path), path }).ToArray();
+        }
+
+        private void CollectDependencies(string document, bool traverse, List<string> found)
+        {
+            if (!File.Exists(document))
+                return;
+            SwDocument source = Documents.FirstOrDefault(d => d.GetPathName() == document) ?? SwDocument.Load(this, document);
+            string folder = Path.GetDirectoryName(document);
+            IEnumerable<string> references = source.Data.Components.Select(c => c.Path)
+                .Concat(source.Data.Sheets.SelectMany(s => s.Views).Select(v => v.ReferencedDocument).Where(p => !string.IsNullOrEmpty(p)));
+            foreach (string reference in references.Select(p => Path.GetFullPath(Path.Combine(folder, p))).Distinct())
+            {
+                if (found.Contains(reference))
+                    continue;
+                found.Add(reference);
+                if (traverse)
+                    CollectDependencies(reference, true, found);
+            }
+        }
+
+        public dynamic GetExportFileData(int FileType) => new SwExportPdfData();
+
         public object GetFirstDocument() => Documents.FirstOrDefault();
+
+        /// <summary>The file version of the release (2022 = 15000).</summary>
+        public int GetLatestSupportedFileVersion() => (int.Parse(Revision.Split('.')[0]) - 15) * 1000;
 
         public string GetLocalizedMenuName(int MenuId)
         {
@@ -138,6 +227,32 @@ namespace SolidWorks.Interop.Impl
             }
         }
 
+        /// <summary>The macro's methods as "Module.Method": a macro file here is the plain text of its
+        /// modules, each begun by an `Attribute VB_Name = "Module"` line (else the file's name);
+        /// Filter 0 (swMethodsWithoutArguments) lists the public Subs and Functions without
+        /// arguments, 1 those with. Null when the file is missing.</summary>
+        public object GetMacroMethods(string FilePathName, int Filter)
+        {
+            if (!File.Exists(FilePathName))
+                return null;
+            var methods = new List<string>();
+            string module = Path.GetFileNameWithoutExtension(FilePathName);
+            foreach (string line in File.ReadAllLines(FilePathName))
+            {
+                Match name = Regex.Match(line, @"^\s*Attribute\s+VB_Name\s*=\s*""([^""]+)""");
+                if (name.Success)
+                {
+                    module = name.Groups[1].Value;
+                    continue;
+                }
+                Match method = Regex.Match(line, @"^\s*(Public\s+|Private\s+)?(Sub|Function)\s+(\w+)\s*\(([^)]*)\)", RegexOptions.IgnoreCase);
+                if (method.Success && !method.Groups[1].Value.Trim().Equals("Private", StringComparison.OrdinalIgnoreCase)
+                    && (method.Groups[4].Value.Trim() == "") == (Filter == 0))
+                    methods.Add(module + "." + method.Groups[3].Value);
+            }
+            return methods.ToArray();
+        }
+
         public string GetOpenFileName(string DialogTitle, string InitialFileName, string FileFilter, out int OpenOptions, out string ConfigName, out string DisplayName)
         {
             OpenOptions = 0;
@@ -146,16 +261,65 @@ namespace SolidWorks.Interop.Impl
             return "";
         }
 
+        public dynamic GetMathUtility() => new SwMathUtility();
+
+        /// <summary>The stand-in renders no previews: no picture.</summary>
+        public object GetPreviewBitmap(string FilePathName, string ConfigName) => null;
+
+        public double GetUserPreferenceDoubleValue(int UserPreferenceValue) => UserPreferenceDoubles.TryGetValue(UserPreferenceValue, out double value) ? value : 0;
+
         public int GetUserPreferenceIntegerValue(int UserPreference) => UserPreferenceIntegers.TryGetValue(UserPreference, out int value) ? value : 0;
+
+        public string GetUserPreferenceStringListValue(int UserPreference) => UserPreferenceStringLists.TryGetValue(UserPreference, out string value) ? value : "";
 
         public string GetUserPreferenceStringValue(int UserPreference) => UserPreferenceStrings.TryGetValue(UserPreference, out string value) ? value : "";
 
         public bool GetUserPreferenceToggle(int UserPreferenceValue) => UserPreferenceToggles.TryGetValue(UserPreferenceValue, out bool value) && value;
 
+        /// <summary>1 when both are the same object of a document, else 0.</summary>
+        public int IsSame(object Object1, object Object2) => Object1 != null && Object1.Equals(Object2) ? 1 : 0;
+
         internal SwDocument NextDocument(SwDocument document)
         {
             int index = Documents.IndexOf(document);
             return index >= 0 && index + 1 < Documents.Count ? Documents[index + 1] : null;
+        }
+
+        /// <summary>Opens a document without showing it (here: as OpenDoc6 does).</summary>
+        public object OpenDocSilent(string FileName, int Type, ref int Errors)
+        {
+            int warnings = 0;
+            return OpenDoc6(FileName, Type, 0, "", ref Errors, ref warnings);
+        }
+
+        /// <summary>A new, unsaved document from a template (a document file of the stand-in's
+        /// form; a drawing with one empty sheet of the given size when the template is no such
+        /// file), named as SolidWorks names new documents (Draw1, Part1, Assem1).</summary>
+        public object NewDocument(string TemplateName, int PaperSize, double Width, double Height)
+        {
+            DocumentData data;
+            try
+            {
+                data = SwDocument.Load(this, TemplateName).Data;
+            }
+            catch (Exception)
+            {
+                data = new DocumentData { Type = 3 };
+            }
+            if (data.Type == 3 && data.Sheets.Count == 0)
+                data.Sheets.Add(new SheetData { Name = "Sheet1" });
+            if (data.Type == 3 && string.IsNullOrEmpty(data.ActiveSheet))
+                data.ActiveSheet = data.Sheets[0].Name;
+            string stem = data.Type == 1 ? "Part" : data.Type == 2 ? "Assem" : "Draw";
+            int number = 1;
+            while (Documents.Any(d => d.GetTitle() == stem + number))
+                number++;
+            var document = new SwDocument(this, stem + number, data);
+            Documents.Add(document);
+            activeDocument = document;
+            FileNewNotify2?.Invoke(document, data.Type, TemplateName);
+            ActiveDocChangeNotify?.Invoke();
+            return document;
         }
 
         public object OpenDoc6(string FileName, int Type, int Options, string Configuration, ref int Errors, ref int Warnings)
@@ -169,9 +333,9 @@ namespace SolidWorks.Interop.Impl
                     Errors = 2; // swFileNotFoundError
                     return null;
                 }
-                DocumentLoadNotify2?.Invoke(Path.GetFileName(FileName), FileName);
                 document = SwDocument.Load(this, Path.GetFullPath(FileName));
                 Documents.Add(document);
+                DocumentLoadNotify2?.Invoke(Path.GetFileName(FileName), FileName);
             }
             Errors = 0;
             activeDocument = document;
@@ -186,7 +350,64 @@ namespace SolidWorks.Interop.Impl
             return MenuItems.RemoveAll(m => m.StartsWith(DocType + "|") && m.EndsWith("|" + MenuItemString + "|" + CallbackFcnAndModule)) > 0;
         }
 
+        /// <summary>Runs a command: the add-ins hear of it before (CommandOpenPreNotify) and after
+        /// (CommandCloseNotify, reason 0).</summary>
+        public bool RunCommand(int CommandID, string NewTitle)
+        {
+            CommandOpenPreNotify?.Invoke(CommandID, 0);
+            CommandCloseNotify?.Invoke(CommandID, 0);
+            return true;
+        }
+
+        /// <summary>Runs a macro's method as far as a stand-in can: recorded in MacroRuns when
+        /// GetMacroMethods lists it. Error (swRunMacroError_e): 1 invalid argument (no such file),
+        /// 6 invalid procedure name.</summary>
+        public bool RunMacro2(string FilePathName, string ModuleName, string ProcedureName, int Options, out int Error)
+        {
+            var methods = GetMacroMethods(FilePathName, 0) as string[];
+            if (methods == null)
+            {
+                Error = 1;
+                return false;
+            }
+            if (!methods.Contains(ModuleName + "." + ProcedureName, StringComparer.OrdinalIgnoreCase))
+            {
+                Error = 6;
+                return false;
+            }
+            Error = 0;
+            MacroRuns.Add(FilePathName + "|" + ModuleName + "|" + ProcedureName);
+            return true;
+        }
+
         public string RevisionNumber() => Revision;
+
+        public bool SetUserPreferenceDoubleValue(int UserPreferenceValue, double Value)
+        {
+            UserPreferenceDoubles[UserPreferenceValue] = Value;
+            return true;
+        }
+
+        public bool SetUserPreferenceIntegerValue(int UserPreferenceValue, int Value)
+        {
+            UserPreferenceIntegers[UserPreferenceValue] = Value;
+            return true;
+        }
+
+        public void SetUserPreferenceStringListValue(int UserPreference, string Value) => UserPreferenceStringLists[UserPreference] = Value;
+
+        public void SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag) => UserPreferenceToggles[UserPreferenceValue] = OnFlag;
+
+        /// <summary>The releases the file was saved in, from the document file.</summary>
+        public dynamic VersionHistory(string FileName)
+        {
+            SwDocument document = Documents.FirstOrDefault(d => d.GetPathName() == Path.GetFullPath(FileName));
+            if (document == null && !File.Exists(FileName))
+                return null;
+            return (document ?? SwDocument.Load(this, Path.GetFullPath(FileName))).Data.VersionHistory.ToArray();
+        }
+
+        public bool Visible { get; set; }
 
         /// <summary>The user's integer preferences (swUserPreferenceIntegerValue_e) as set in
         /// the options; a preference not set reads 0.</summary>
@@ -214,5 +435,18 @@ namespace SolidWorks.Interop.Impl
             this.AddinCallbacks[Cookie] = AddinCallbacks;
             return true;
         }
+
+        /// <summary>Recorded as "document type|cookie|popup select type:item|callback|enable method".</summary>
+        public int AddMenuPopupItem3(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName)
+        {
+            MenuItems.Add(DocumentType + "|" + Cookie + "|popup " + SelectType + ":" + Item + "|" + CallbackFcnAndModule + "|" + EnableMethod);
+            return MenuItems.Count;
+        }
+
+        /// <summary>The status bar pane the add-ins write to.</summary>
+        public SwStatusBarPane StatusBar { get; } = new SwStatusBarPane();
+
+        public bool RemoveMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName)
+            => MenuItems.Remove(DocumentType + "|" + Cookie + "|popup " + SelectType + ":" + Item + "|" + CallbackFcnAndModule + "|" + EnableMethod);
     }
 }

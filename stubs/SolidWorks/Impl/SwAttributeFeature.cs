@@ -1,5 +1,5 @@
-// Stand-in for the Feature of an attribute in the feature tree; the stand-in's feature tree
-// holds the document's attributes only.
+// Stand-in for the Feature of an attribute in the feature tree; the attributes follow the
+// document's features there. An attribute's feature keeps no history, properties or references.
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
@@ -17,13 +17,25 @@ namespace SolidWorks.Interop.Impl
             this.data = data;
         }
 
-        public string Name
-        {
-            get { return data.Name; }
-            set { data.Name = value; document.Dirty = true; }
-        }
+        public string CreatedBy => "";
+
+        public CustomPropertyManager CustomPropertyManager => null;
+
+        public string DateCreated => "";
+
+        public string DateModified => "";
+
+        public int GetCreatedVersion() => 0;
+
+        public dynamic GetDefinition() => null;
+
+        public object GetFirstDisplayDimension() => null;
 
         public dynamic GetFirstSubFeature() => null;
+
+        public int GetModifiedVersion() => 0;
+
+        public object GetNextDisplayDimension(object DisplayDimension) => null;
 
         public dynamic GetNextFeature()
         {
@@ -33,9 +45,32 @@ namespace SolidWorks.Interop.Impl
 
         public dynamic GetNextSubFeature() => null;
 
+        public object GetOwnerFeature() => null;
+
+        public object GetSpecificFeature() => GetSpecificFeature2();
+
         public dynamic GetSpecificFeature2() => new SwAttribute(document, data);
 
+        public string GetTypeName() => GetTypeName2();
+
         public string GetTypeName2() => "Attribute";
+
+        public bool IsSuppressed() => false;
+
+        public void ListExternalFileReferences2(out object ModelPathName, out object ComponentPathName, out object Feature, out object DataType, out object Status, out object RefEntity, out object FeatComp, out int ConfigOption, out string ConfigName)
+        {
+            ModelPathName = ComponentPathName = Feature = DataType = Status = RefEntity = FeatComp = null;
+            ConfigOption = 0;
+            ConfigName = "";
+        }
+
+        public int ListExternalFileReferencesCount() => 0;
+
+        public string Name
+        {
+            get { return data.Name; }
+            set { data.Name = value; document.Dirty = true; }
+        }
 
         public bool Select2(bool Append, int Mark)
         {

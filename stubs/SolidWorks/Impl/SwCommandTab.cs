@@ -12,8 +12,6 @@ namespace SolidWorks.Interop.Impl
             Name = name;
         }
 
-        public bool AddSeparator(CommandTabBox Box, int ID) => Boxes.Contains(Box as SwCommandTabBox);
-
         public List<SwCommandTabBox> Boxes { get; } = new List<SwCommandTabBox>();
         public int DocType { get; }
         public string Name { get; set; }
@@ -23,6 +21,15 @@ namespace SolidWorks.Interop.Impl
             var box = new SwCommandTabBox();
             Boxes.Add(box);
             return box;
+        }
+
+        /// <summary>Command ids before which a separator stands.</summary>
+        public List<int> Separators { get; } = new List<int>();
+
+        public bool AddSeparator(CommandTabBox Box, int ID)
+        {
+            Separators.Add(ID);
+            return true;
         }
     }
 }

@@ -27,6 +27,11 @@ namespace SolidWorks.Interop.Impl
         public dynamic GetNextSubFeature() => null;
 
         public dynamic GetSpecificFeature2() => new SwGeneralTableFeature(document, view, table);
+        /// <summary>A table feature keeps no history.</summary>
+        public string CreatedBy => "";
+
+        /// <summary>A table feature holds no custom properties.</summary>
+        public CustomPropertyManager CustomPropertyManager => null;
 
         public string Name
         {
@@ -41,7 +46,34 @@ namespace SolidWorks.Interop.Impl
             return removed;
         }
 
+        public string DateCreated => "";
+
+        public string DateModified => "";
+
+        public int GetCreatedVersion() => 0;
+
+        public dynamic GetDefinition() => null;
+
+        public object GetFirstDisplayDimension() => null;
+
+        public int GetModifiedVersion() => 0;
+
+        public object GetNextDisplayDimension(object DispDim) => null;
+
+        public object GetOwnerFeature() => null;
+
+        public string GetTypeName() => GetTypeName2();
+
         public string GetTypeName2() => "GeneralTableFeature";
+
+        public void ListExternalFileReferences2(out object ModelPathName, out object ComponentPathName, out object Feature, out object DataType, out object Status, out object RefEntity, out object FeatComp, out int ConfigOption, out string ConfigName)
+        {
+            ModelPathName = ComponentPathName = Feature = DataType = Status = RefEntity = FeatComp = null;
+            ConfigOption = 0;
+            ConfigName = "";
+        }
+
+        public int ListExternalFileReferencesCount() => 0;
 
         public bool Select2(bool Append, int Mark)
         {
@@ -51,5 +83,9 @@ namespace SolidWorks.Interop.Impl
             selection.Select(this, (int)swSelectType_e.swSelNOTHING, Mark);
             return true;
         }
+
+        public bool IsSuppressed() { throw new System.NotImplementedException(); }
+
+        public object GetSpecificFeature() { throw new System.NotImplementedException(); }
     }
 }

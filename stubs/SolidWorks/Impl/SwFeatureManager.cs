@@ -1,5 +1,5 @@
 // Stand-in for the SolidWorks FeatureManager of a document: the stand-in's feature tree holds
-// the document's attributes.
+// the document's features, then its attributes.
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
@@ -13,6 +13,6 @@ namespace SolidWorks.Interop.Impl
             this.document = document;
         }
 
-        public int GetFeatureCount(bool TopLevelOnly) => document.Data.Attributes.Count;
+        public int GetFeatureCount(bool TopLevelOnly) => document.Data.Features.Count + document.Data.Attributes.Count;
     }
 }

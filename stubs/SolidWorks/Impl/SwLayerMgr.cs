@@ -1,5 +1,5 @@
-// Stand-in for the SolidWorks LayerMgr of a drawing: its layers and the current layer.
-using System;
+// Stand-in for the SolidWorks LayerMgr of a drawing: the document's layers (name, description,
+// colour) and the current one; new notes, symbols and blocks are put on the current layer.
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
@@ -15,25 +15,35 @@ namespace SolidWorks.Interop.Impl
             this.document = document;
         }
 
-        /// <summary>Adds the layer and makes it the current one (0 = done, 1 = the name exists).</summary>
+        /// <summary>1 when added (the new layer becomes the current one), 0 when a layer of that
+        /// name exists already.</summary>
         public int AddLayer(string Name, string Desc, int Color, int Style, int Width)
         {
-            if (document.Data.Layers.Any(l => string.Equals(l.Name, Name, StringComparison.OrdinalIgnoreCase)))
-                return 1;
+            if (document.Data.Layers.Any(l => l.Name == Name))
+                return 0;
             document.Data.Layers.Add(new LayerData { Name = Name, Description = Desc ?? "", Color = Color, Style = Style, Width = Width });
             document.Data.CurrentLayer = Name;
             document.Dirty = true;
-            return 0;
+            return 1;
         }
 
-        public string GetCurrentLayer() => document.Data.CurrentLayer ?? "";
+        public string GetCurrentLayer() => document.Data.CurrentLayer;
 
         public dynamic GetLayer(string Name)
         {
-            LayerData layer = document.Data.Layers.FirstOrDefault(l => string.Equals(l.Name, Name, StringComparison.OrdinalIgnoreCase));
+            LayerData layer = document.Data.Layers.FirstOrDefault(l => l.Name == Name);
             return layer == null ? null : new SwLayer(document, layer);
         }
 
         public dynamic GetLayerList() => document.Data.Layers.Count == 0 ? null : document.Data.Layers.Select(l => l.Name).ToArray();
+
+        public bool SetCurrentLayer(string Name)
+        {
+            if (Name != "" && !document.Data.Layers.Any(l => l.Name == Name))
+                return false;
+            document.Data.CurrentLayer = Name;
+            document.Dirty = true;
+            return true;
+        }
     }
 }

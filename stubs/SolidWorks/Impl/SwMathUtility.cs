@@ -1,10 +1,12 @@
-// Stand-in for the SolidWorks MathUtility: points from coordinates.
+// Stand-in for the SolidWorks MathUtility: makes points and transforms from plain arrays.
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
 {
     public class SwMathUtility : MathUtility
     {
-        public dynamic CreatePoint(object ArrayDataIn) => new SwMathPoint((double[])ArrayDataIn);
+        public MathPoint CreatePoint(object ArrayDataIn) => new SwMathPoint((double[])ArrayDataIn);
+
+        public object CreateTransform(object ArrayDataIn) => new SwMathTransform((double[])ArrayDataIn);
     }
 }

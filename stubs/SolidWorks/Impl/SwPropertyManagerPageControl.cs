@@ -11,8 +11,7 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwPropertyManagerPageControl : PropertyManagerPageTextbox, PropertyManagerPageCheckbox, PropertyManagerPageOption,
         PropertyManagerPageButton, PropertyManagerPageBitmapButton, PropertyManagerPageLabel, PropertyManagerPageCombobox,
-        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox, PropertyManagerPageListbox, PropertyManagerPageWindowFromHandle,
-        PropertyManagerPageControl
+        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox, PropertyManagerPageListbox, PropertyManagerPageBitmap, PropertyManagerPageWindowFromHandle, PropertyManagerPageControl
     {
         private readonly SwPropertyManagerPage page;
 
@@ -25,18 +24,14 @@ namespace SolidWorks.Interop.Impl
             Tip = tip;
         }
 
-        public bool AllowMultipleSelectOfSameEntity { get; set; }
-
         public bool AllowSelectInMultipleBoxes { get; set; }
 
+        public int BackgroundColor { get; set; }
         public string Bitmap { get; private set; }
+        public object Callout { get; set; }
+        public string CalloutLabel { get; private set; }
         public string Caption { get; set; }
         public bool Checked { get; set; }
-        public void Clear()
-        {
-            Items.Clear();
-            CurrentSelection = -1;
-        }
 
         public short ControlType { get; }
         public short CurrentSelection { get; set; } = -1;
@@ -50,18 +45,11 @@ namespace SolidWorks.Interop.Impl
         }
 
         public bool Enabled { get; set; } = true;
-        /// <summary>The selected list items (the current selection), null when none is.</summary>
-        public dynamic GetSelectedItems() => CurrentSelection < 0 ? null : new short[] { CurrentSelection };
 
         public short Height { get; set; }
         public int Id { get; }
-        public int ItemCount => Items.Count;
 
         public List<string> Items { get; } = new List<string>();
-        public int Mark { get; set; }
-
-        public int[] SelectionFilters { get; private set; }
-
         public bool SetPictureLabelByName(string ColorBitmap, string MaskBitmap)
         {
             Bitmap = ColorBitmap;
@@ -72,42 +60,15 @@ namespace SolidWorks.Interop.Impl
         {
         }
 
-        public bool SetSelectionFilters(object Filters)
-        {
-            SelectionFilters = (int[])Filters;
-            return true;
-        }
-
-        public void SetSelectionFocus()
-        {
-        }
-
-        /// <summary>Shows the window of the handle in the control (the host lists it).</summary>
-        public bool SetWindowHandlex64(long Handle)
-        {
-            WindowHandle = Handle;
-            return true;
-        }
-
-        public bool SingleEntityOnly { get; set; }
-
         public int Style { get; set; }
-
         public string Text { get; set; } = "";
-        /// <summary>The text of a combo box item.</summary>
-        public string this[short Item] => Item >= 0 && Item < Items.Count ? Items[Item] : "";
 
         public string Tip { get; set; }
         public double Value { get; set; }
         public short Width { get; set; }
+        public long WindowHandle { get; private set; }
 
-        public void AddItems(object Texts) => Items.AddRange(Texts as string[] ?? new[] { (string)Texts });
-
-        int IPropertyManagerPageListbox.AddItems(object Texts)
-        {
-            AddItems(Texts);
-            return Items.Count;
-        }
+        public void AddItems(object Texts) => Items.AddRange(Texts is string text ? new[] { text } : (string[])Texts);
 
         /// <summary>The user chooses an item of a combo box.</summary>
         public void Choose(int item)
@@ -116,7 +77,8 @@ namespace SolidWorks.Interop.Impl
             page.Raise(h => h.OnComboboxSelectionChanged(Id, item), h => h.OnComboboxSelectionChanged(Id, item), h => h.OnComboboxSelectionChanged(Id, item));
         }
 
-        /// <summary>The user clicks the control: a check box toggles, an option is set, a button is pressed.</summary>
+        /// <summary>The user clicks the control: a check box or checkable bitmap button toggles, an
+        /// option is set, a button is pressed.</summary>
         public void Click()
         {
             switch ((swPropertyManagerPageControlType_e)ControlType)
@@ -124,6 +86,10 @@ namespace SolidWorks.Interop.Impl
                 case swPropertyManagerPageControlType_e.swControlType_Checkbox:
                     Checked = !Checked;
                     page.Raise(h => h.OnCheckboxCheck(Id, Checked), h => h.OnCheckboxCheck(Id, Checked), h => h.OnCheckboxCheck(Id, Checked));
+                    break;
+                case swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton:
+                    Checked = !Checked;
+                    page.Raise(h => h.OnButtonPress(Id), h => h.OnButtonPress(Id));
                     break;
                 case swPropertyManagerPageControlType_e.swControlType_Option:
                     Checked = true;
@@ -147,6 +113,15 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
+        public bool SetWindowHandle(long Handle) => SetWindowHandlex64(Handle);
+
+        /// <summary>A window-from-handle control shows the window with this handle.</summary>
+        public bool SetWindowHandlex64(long Handle)
+        {
+            WindowHandle = Handle;
+            return true;
+        }
+
         /// <summary>The user types into a text box.</summary>
         public void Type(string text)
         {
@@ -154,6 +129,76 @@ namespace SolidWorks.Interop.Impl
             page.Raise(h => h.OnTextboxChanged(Id, text), h => h.OnTextboxChanged(Id, text), h => h.OnTextboxChanged(Id, text));
         }
 
-        public long WindowHandle { get; private set; }
+        public bool AllowMultipleSelectOfSameEntity { get; set; }
+        public string EditText { get; set; } = "";
+        public short ItemCount => (short)Items.Count;
+        int IPropertyManagerPageSelectionbox.ItemCount => Selections.Count;
+        public int Mark { get; set; }
+        public object Maximum { get; private set; }
+        public object Minimum { get; private set; }
+        public List<short> SelectedItems { get; } = new List<short>();
+        public object SelectionFilters { get; private set; }
+        public List<object> Selections { get; } = new List<object>();
+        public short Left { get; set; }
+        public int OptionsForResize { get; set; }
+        public int SetLastSeparator { get; set; }
+        public bool SingleEntityOnly { get; set; }
+        public bool SpaceAfter { get; set; }
+        public short Top { get; set; }
+        string IPropertyManagerPageLabel.Value { get => Caption; set => Caption = value; }
+        public bool Visible { get; set; } = true;
+
+        public void Clear()
+        {
+            Items.Clear();
+            SelectedItems.Clear();
+            CurrentSelection = -1;
+        }
+
+        public dynamic GetSelectedItems() => SelectedItems.ToArray();
+
+        public short GetSelectedItemsCount() => (short)SelectedItems.Count;
+
+        [System.Runtime.CompilerServices.IndexerName("Entry")]
+        public string this[short Index] => Item(Index);
+
+        public string Item(short Index) => Index >= 0 && Index < Items.Count ? Items[Index] : "";
+
+        public string ItemText(short Index) => Item(Index);
+
+        public bool SetCalloutLabel(string Label)
+        {
+            CalloutLabel = Label;
+            return true;
+        }
+
+        public bool SetBitmapByName(string ColorBitmap, string MaskBitmap)
+        {
+            Bitmap = ColorBitmap;
+            return true;
+        }
+
+        public bool SetRange2(int Units, double Minimum, double Maximum, bool Inclusive, double Increment, double fastIncrement, double slowIncrement)
+        {
+            this.Minimum = Minimum;
+            this.Maximum = Maximum;
+            return true;
+        }
+
+        public void SetSelectedItem(short Item, bool Selected)
+        {
+            SelectedItems.Remove(Item);
+            if (Selected)
+                SelectedItems.Add(Item);
+            CurrentSelection = Selected ? Item : CurrentSelection;
+        }
+
+        public void SetSliderParameters(int PageIncrement, int TickFrequency)
+        {
+        }
+
+        public void SetSelectionFilters(object Filters) => SelectionFilters = Filters;
+
+        public void SetSelectionFocus() => page.FocusedSelectionbox = this;
     }
 }

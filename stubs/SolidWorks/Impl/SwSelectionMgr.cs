@@ -24,6 +24,18 @@ namespace SolidWorks.Interop.Impl
             {
                 if (entry.item is SwFeature feature)
                     deleted |= feature.Delete();
+                else if (entry.item is SwConfiguration configuration)
+                    deleted |= configuration.Delete();
+                else if (entry.item is SwBlockFeature blockFeature)
+                    deleted |= blockFeature.Delete();
+                else if (entry.item is SwNote note)
+                    deleted |= note.Delete();
+                else if (entry.item is SwSFSymbol symbol)
+                    deleted |= symbol.Delete();
+                else if (entry.item is SwView view)
+                    deleted |= view.Delete();
+                else if (entry.item is SwSketchBlockInstance block)
+                    deleted |= block.Delete();
             }
             selected.Clear();
             return deleted;
@@ -55,13 +67,25 @@ namespace SolidWorks.Interop.Impl
 
         public int GetSelectedObjectCount() => GetSelectedObjectCount2(-1);
 
+        /// <summary>The older selection calls: index from 1, any mark.</summary>
+        public object GetSelectedObject(int AtIndex) => GetSelectedObject6(AtIndex, -1);
+
+        public int GetSelectedObjectType(int AtIndex) => GetSelectedObjectType3(AtIndex, -1);
+
         public int GetSelectedObjectCount2(int Mark) => selected.FindAll(e => Mark == -1 || e.mark == Mark).Count;
 
         public object GetSelectedObject6(int Index, int Mark) => Entry(Index, Mark)?.item;
 
-        public View GetSelectedObjectsDrawingView2(int Index, int Mark) => Entry(Index, Mark)?.view;
+        public dynamic GetSelectedObjectsComponent2(int Index) => GetSelectedObjectsComponent4(Index, -1);
 
-        public int GetSelectedObjectType(int AtIndex) => GetSelectedObjectType3(AtIndex, -1);
+        /// <summary>The component selected, or the component of a selected drawing component.</summary>
+        public Component2 GetSelectedObjectsComponent4(int Index, int Mark)
+        {
+            object item = Entry(Index, Mark)?.item;
+            return item as Component2 ?? (item as DrawingComponent)?.Component;
+        }
+
+        public View GetSelectedObjectsDrawingView2(int Index, int Mark) => Entry(Index, Mark)?.view;
 
         public int GetSelectedObjectType3(int Index, int Mark) => Entry(Index, Mark)?.type ?? 0;
 
@@ -73,5 +97,9 @@ namespace SolidWorks.Interop.Impl
             selected.Add((item, type, mark, view, point ?? new double[] { 0, 0, 0 }));
             document.RaiseNewSelection();
         }
+
+        public object CreateSelectData() { throw new System.NotImplementedException(); }
+        public int GetSelectByIdSpecification(object SelectionObject, out string SelectByString, out string ObjectTypeStr, out int Type) { SelectByString = default; ObjectTypeStr = default; Type = default; throw new System.NotImplementedException(); }
+        public object GetSelectedObject3(int AtIndex) { throw new System.NotImplementedException(); }
     }
 }

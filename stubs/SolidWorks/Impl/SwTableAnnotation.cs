@@ -111,7 +111,8 @@ namespace SolidWorks.Interop.Impl
             Changed();
         }
 
-        /// <summary>swTableAnnotationType_e: 0, a general table.</summary>
-        public int Type => 0;
+        public string DisplayedText(int Row, int Column) => GetCell(Row, Column);
+        public int GetColumnType(int Index) { throw new System.NotImplementedException(); }
+        public int Type { get; set; }
     }
 }

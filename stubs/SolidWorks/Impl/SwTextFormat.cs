@@ -1,4 +1,4 @@
-// Stand-in for a SolidWorks TextFormat: font name, height and style.
+// Stand-in for a SolidWorks TextFormat: font, character height (metres) and style.
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
@@ -7,7 +7,14 @@ namespace SolidWorks.Interop.Impl
     {
         public bool Bold { get; set; }
 
-        public int CharHeightInPts { get; set; } = 10;
+        public double CharHeight { get; set; } = 0.0035;
+
+        /// <summary>The character height in points (1 pt = 0.000352778 m).</summary>
+        public int CharHeightInPts
+        {
+            get => (int)System.Math.Round(CharHeight / 0.000352778);
+            set => CharHeight = value * 0.000352778;
+        }
 
         public bool Italic { get; set; }
 

@@ -4,5 +4,6 @@ namespace SolidWorks.Interop.sldworks
     public interface IBomTableAnnotation
     {
         BomFeature BomFeature { get; }
+        int BomFeature_Type { get; }
     }
 }

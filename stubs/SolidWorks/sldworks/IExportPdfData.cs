@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IExportPdfData
     {
+        bool ExportAs3D { get; set; }
         bool SetSheets(int Which, object Sheets);
     }
 }

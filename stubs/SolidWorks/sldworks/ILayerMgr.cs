@@ -7,5 +7,6 @@ namespace SolidWorks.Interop.sldworks
         string GetCurrentLayer();
         dynamic GetLayer(string Name);
         dynamic GetLayerList();
+        bool SetCurrentLayer(string Name);
     }
 }

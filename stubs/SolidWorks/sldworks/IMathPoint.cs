@@ -4,5 +4,6 @@ namespace SolidWorks.Interop.sldworks
     public interface IMathPoint
     {
         dynamic ArrayData { get; set; }
+        MathPoint MultiplyTransform(MathTransform Transform);
     }
 }

@@ -9,9 +9,16 @@ namespace SolidWorks.Interop.sldworks
         string GetName();
         dynamic GetNext();
         string GetText();
+        double GetTextAngleAtIndex(int Index);
+        string GetTextAtIndex(int Index);
+        int GetTextCount();
+        double GetTextHeightAtIndex(int Index);
+        double GetTextLineSpacingAtIndex(int Index);
+        object GetTextPositionAtIndex(int Index);
         bool IsAttached();
         string PropertyLinkedText { get; set; }
         bool SetName(string NameIn);
+        bool SetText(string Text);
         string TagName { get; set; }
     }
 }

@@ -7,6 +7,11 @@ namespace SolidWorks.Interop.sldworks
         void Clear();
         short CurrentSelection { get; set; }
         int DeleteItem(short Item);
-        string this[short Item] { get; }
+        string EditText { get; set; }
+        string Item(short Index);
+        string ItemText(short Item);
+        int Style { get; set; }
+        [System.Runtime.CompilerServices.IndexerName("Entry")]
+        string this[short Index] { get; }
     }
 }

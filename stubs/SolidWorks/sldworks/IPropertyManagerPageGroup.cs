@@ -5,5 +5,9 @@ namespace SolidWorks.Interop.sldworks
     {
         dynamic AddControl(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip);
         dynamic AddControl2(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip);
+        int BackgroundColor { get; set; }
+        bool Checked { get; set; }
+        bool Expanded { get; set; }
+        bool Visible { get; set; }
     }
 }

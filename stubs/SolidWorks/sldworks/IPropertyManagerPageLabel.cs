@@ -3,7 +3,9 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageLabel
     {
+        int BackgroundColor { get; set; }
         string Caption { get; set; }
         bool SetLineTypeColorsByName2(string Bitmap, string MaskBitmap);
+        string Value { get; set; }
     }
 }

@@ -3,12 +3,18 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageListbox
     {
-        int AddItems(object Texts);
+        void AddItems(object Texts);
         void Clear();
+        short CurrentSelection { get; set; }
         dynamic GetSelectedItems();
+        short GetSelectedItemsCount();
         short Height { get; set; }
-        int ItemCount { get; }
+        string Item(short Index);
+        short ItemCount { get; }
+        string ItemText(short Index);
+        void SetSelectedItem(short Item, bool Selected);
         int Style { get; set; }
+        [System.Runtime.CompilerServices.IndexerName("Entry")]
         string this[short Item] { get; }
     }
 }

@@ -5,12 +5,16 @@ namespace SolidWorks.Interop.sldworks
     {
         bool AllowMultipleSelectOfSameEntity { get; set; }
         bool AllowSelectInMultipleBoxes { get; set; }
+        object Callout { get; set; }
+        object GetSelectedItems();
         short Height { get; set; }
         int ItemCount { get; }
         int Mark { get; set; }
+        bool SetCalloutLabel(string Label);
         void SetSelectionColor(bool UseSystemDefault, int Color);
-        bool SetSelectionFilters(object Filters);
+        void SetSelectionFilters(object Filters);
         void SetSelectionFocus();
         bool SingleEntityOnly { get; set; }
+        int Style { get; set; }
     }
 }

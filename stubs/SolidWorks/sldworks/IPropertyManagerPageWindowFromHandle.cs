@@ -3,7 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageWindowFromHandle
     {
-        short Height { get; set; }
+        bool SetWindowHandle(long Handle);
         bool SetWindowHandlex64(long Handle);
     }
 }

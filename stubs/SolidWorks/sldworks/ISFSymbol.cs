@@ -3,9 +3,23 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISFSymbol
     {
+        double GetAngle();
+        Annotation GetAnnotation();
+        int GetDirectionOfLay();
+        object GetLineAtIndex(int Index);
+        int GetLineCount();
         dynamic GetNext();
-        string GetText(int Index);
+        int GetSymbol();
+        bool GetSymbolAllAround();
+        int GetSymbolSurfaceTexture();
+        string GetText(int WhichText);
+        string GetTextAtIndex(int Index);
         int GetTextCount();
-        bool SetText(int Index, string Text);
+        double GetTextHeightAtIndex(int Index);
+        object GetTextPositionAtIndex(int Index);
+        double ProfileAngle { get; set; }
+        int ProfileDirection { get; set; }
+        bool SetSymbol(int Symbol, int SurfaceTexture, bool AllAround);
+        bool SetText(int WhichText, string Text);
     }
 }

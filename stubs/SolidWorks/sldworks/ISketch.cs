@@ -5,5 +5,7 @@ namespace SolidWorks.Interop.sldworks
     {
         int GetSketchBlockInstanceCount();
         dynamic GetSketchBlockInstances();
+        MathTransform ModelToSketchTransform { get; }
+        object RelationManager { get; }
     }
 }

@@ -3,9 +3,13 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISketchBlockDefinition
     {
+        string FileName { get; }
         dynamic GetDisplayDimensions();
         Feature GetFeature();
+        int GetInstanceCount();
         dynamic GetInstances();
+        int GetLineCount();
+        object GetLines();
         dynamic GetNotes();
         MathPoint InsertionPoint { get; set; }
     }

@@ -3,15 +3,20 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISketchBlockInstance
     {
+        double Angle { get; set; }
+        MathTransform BlockToSketchTransform { get; }
         SketchBlockDefinition Definition { get; }
         int GetAttributeCount();
         dynamic GetAttributes();
         string GetAttributeValue(string TagName);
+        object GetSketch();
         MathPoint InstancePosition { get; set; }
+        string Layer { get; set; }
+        bool LockAngle { get; set; }
         string Name { get; set; }
         double Scale2 { get; set; }
-        bool Select(bool AppendFlag, object Data);
+        bool Select(bool Append, object Data);
         bool SetAttributeValue(string TagName, string Value);
-        bool SetLeader(int LeaderStyle, int ArrowStyle);
+        bool SetLeader(int LeaderType, int ArrowStyle);
     }
 }

@@ -4,8 +4,13 @@ namespace SolidWorks.Interop.sldworks
     public interface ISketchManager
     {
         bool AddToDB { get; set; }
+        bool AutoSolve { get; set; }
+        object CreatePoint(double X, double Y, double Z);
         bool EditSketchBlock();
         bool EndEditSketchBlock(bool Rebuild);
-        dynamic MakeSketchBlockFromSelected(object InsertionPoint);
+        object GetSketchBlockDefinitions();
+        SketchBlockInstance InsertSketchBlockInstance(SketchBlockDefinition Definition, MathPoint InsertionPoint, double Scale, double Angle);
+        SketchBlockDefinition MakeSketchBlockFromFile(MathPoint InsertionPoint, string FileName, bool LinkToFile, double Scale, double Angle);
+        SketchBlockDefinition MakeSketchBlockFromSelected(MathPoint InsertionPoint);
     }
 }

@@ -7,10 +7,12 @@ namespace SolidWorks.Interop.sldworks
         int AnchorType { get; set; }
         int BorderLineWeight { get; set; }
         int ColumnCount { get; }
+        string DisplayedText(int Row, int Column);
         GeneralTableFeature GeneralTableFeature { get; }
         string get_DisplayedText(int Row, int Column);
         Annotation GetAnnotation();
         string GetColumnTitle(int Index);
+        int GetColumnType(int Index);
         int GetHeaderCount();
         int GetHeaderStyle();
         TableAnnotation GetNext();

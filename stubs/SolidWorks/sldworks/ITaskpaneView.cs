@@ -5,5 +5,7 @@ namespace SolidWorks.Interop.sldworks
     {
         bool DeleteView();
         bool DisplayWindowFromHandle(int Handle);
+        bool DisplayWindowFromHandlex64(long Handle);
+        bool ShowView();
     }
 }

@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface ITextFormat
     {
         bool Bold { get; set; }
+        double CharHeight { get; set; }
         int CharHeightInPts { get; set; }
         bool Italic { get; set; }
         bool Strikeout { get; set; }

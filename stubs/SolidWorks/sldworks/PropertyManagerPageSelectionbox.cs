@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface PropertyManagerPageSelectionbox : IPropertyManagerPageSelectionbox, IPropertyManagerPageControl
     {
+        new short Height { get; set; }
     }
 }

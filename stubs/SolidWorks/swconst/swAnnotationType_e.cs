@@ -11,5 +11,15 @@ namespace SolidWorks.Interop.swconst
         swNote = 6,
         swSFSymbol = 7,
         swWeldSymbol = 8,
+        swCustomSymbol = 9,
+        swDowelSym = 10,
+        swLeader = 11,
+        swBlock = 12,
+        swCenterMarkSym = 13,
+        swTableAnnotation = 14,
+        swCenterLine = 15,
+        swDatumOrigin = 16,
+        swWeldBeadSymbol = 17,
+        swRevisionCloud = 18,
     }
 }

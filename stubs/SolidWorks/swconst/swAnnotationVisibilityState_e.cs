@@ -3,8 +3,8 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swAnnotationVisibilityState_e
     {
-        swAnnotationVisibilityUnknown = 0,
+        swAnnotationVisibilityUnknown = -1,
+        swAnnotationHidden = 0,
         swAnnotationVisible = 1,
-        swAnnotationHidden = 2,
     }
 }

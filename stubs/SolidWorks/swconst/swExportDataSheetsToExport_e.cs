@@ -3,8 +3,8 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swExportDataSheetsToExport_e
     {
-        swExportData_ExportAllSheets = 1,
-        swExportData_ExportCurrentSheet = 2,
+        swExportData_ExportCurrentSheet = 1,
+        swExportData_ExportAllSheets = 2,
         swExportData_ExportSpecifiedSheets = 3,
     }
 }

@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swInConfigurationOpts_e
     {
+        swConfigPropertySuppressFeatures = 0,
         swThisConfiguration = 1,
         swAllConfiguration = 2,
         swSpecifyConfiguration = 3,

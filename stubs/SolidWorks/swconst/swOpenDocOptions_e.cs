@@ -4,5 +4,6 @@ namespace SolidWorks.Interop.swconst
     public enum swOpenDocOptions_e
     {
         swOpenDocOptions_Silent = 1,
+        swOpenDocOptions_ReadOnly = 2,
     }
 }

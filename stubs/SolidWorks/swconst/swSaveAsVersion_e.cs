@@ -4,5 +4,6 @@ namespace SolidWorks.Interop.swconst
     public enum swSaveAsVersion_e
     {
         swSaveAsCurrentVersion = 0,
+        swSaveAsFormatProE = 2,
     }
 }

@@ -240,10 +240,10 @@ namespace DraveTra.QuaneRa
 
             if (m_SolidWorks != null)
             {
-                Marshal.ReleaseComObject(m_CmdMgr);
+                if (Marshal.IsComObject(m_CmdMgr)) Marshal.ReleaseComObject(m_CmdMgr);
                 m_CmdMgr = null;
 
-                Marshal.ReleaseComObject(m_SolidWorks);
+                if (Marshal.IsComObject(m_SolidWorks)) Marshal.ReleaseComObject(m_SolidWorks);
                 m_SolidWorks = null;
             }
 
@@ -313,11 +313,9 @@ namespace DraveTra.QuaneRa
 
             foreach (int doctype in docTypes)
             {
-                // This looks up the tab by "PTSFAV", while the tab is created below under "PT
-                // SurfaceFinish", so this cleanup only finds a tab stored under the other name.
-                // When one is found, the group is also removed before CreateCommandGroup2
-                // recreates it with the same ID.
-                CommandTab cmdTab = m_CmdMgr.GetCommandTab((int)doctype, "PTSFAV");
+                // A tab left from an earlier start is removed, and with it the group, before
+                // CreateCommandGroup2 recreates it with the same ID.
+                CommandTab cmdTab = m_CmdMgr.GetCommandTab((int)doctype, "PT SurfaceFinish");
 
                 if (cmdTab != null)
                 {
@@ -549,7 +547,7 @@ namespace DraveTra.QuaneRa
         public int EnablePMP()
         {
 
-            ModelDoc2 RequestedDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 RequestedDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (RequestedDoc != null && RequestedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
             {
@@ -571,7 +569,7 @@ namespace DraveTra.QuaneRa
 
         public int EnableUpdate()
         {
-            ModelDoc2 RequestedDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 RequestedDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (RequestedDoc != null && RequestedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
             {
@@ -596,7 +594,7 @@ namespace DraveTra.QuaneRa
 
         public int EnableWstRemove()
         {
-            ModelDoc2 RequestedDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 RequestedDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (RequestedDoc != null && RequestedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
             {
@@ -615,7 +613,7 @@ namespace DraveTra.QuaneRa
 
         public int EnableRefreshWKSammelangabe()
         {
-            ModelDoc2 RequestedDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 RequestedDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (RequestedDoc != null && RequestedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
             {
@@ -630,7 +628,7 @@ namespace DraveTra.QuaneRa
 
         public int EnableRemove()
         {
-            ModelDoc2 RequestedDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 RequestedDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (RequestedDoc != null && RequestedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
             {
@@ -647,7 +645,7 @@ namespace DraveTra.QuaneRa
         {
             // The current settings are read from the active document. ActiveDoc may be null here,
             // because the Settings button shares EnablePMP only on the toolbar.
-            SettingsForm dlgSettings = new SettingsForm(this, this.SFCore.HelpFile, this.m_SFCore.GetSettingsFromDocument(SwApp.ActiveDoc));
+            SettingsForm dlgSettings = new SettingsForm(this, this.SFCore.HelpFile, this.m_SFCore.GetCurrentSymbolStandard((IModelDoc2)SwApp.ActiveDoc));
             dlgSettings.ShowDialog();
         }
 
@@ -656,16 +654,20 @@ namespace DraveTra.QuaneRa
         {
             wstForm wf = new wstForm((SldWorks)this.SwApp, this, false);
 
-            Frame swframe = this.SwApp.Frame();
+            Frame swframe = (Frame)this.SwApp.Frame();
             // The form is modeless and owned by the host's main window, so it stays above the host
             // and closes with it.
             WindowHandle iwin = new WindowHandle(new IntPtr(swframe.GetHWndx64()));
-            wf.Show(iwin);
+            // Mono can make a form the owner only when it is a window of this process.
+            if (Control.FromHandle(iwin.Handle) != null)
+                wf.Show(iwin);
+            else
+                wf.Show();
         }
 
         public int EnableWST()
         {
-            ModelDoc2 RequestedDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 RequestedDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (RequestedDoc != null && RequestedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
             {
@@ -685,12 +687,12 @@ namespace DraveTra.QuaneRa
 
         public int EnableEditWST()
         {
-            ModelDoc2 modDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 modDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (modDoc != null && modDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
             {
 
-                SelectionMgr swSelMgr = modDoc.SelectionManager;
+                SelectionMgr swSelMgr = (SelectionMgr)modDoc.SelectionManager;
                 // Enabled only when exactly one object is selected and that object has the
                 // selection type 114.
                 if (swSelMgr.GetSelectedObjectCount() == 1 && swSelMgr.GetSelectedObjectType3(1, -1) == 114)
@@ -742,7 +744,7 @@ namespace DraveTra.QuaneRa
 
         public void AttachEventsToAllDocuments()
         {
-            ModelDoc2 modDoc = this.m_SolidWorks.GetFirstDocument();
+            ModelDoc2 modDoc = (ModelDoc2)this.m_SolidWorks.GetFirstDocument();
             while (modDoc != null)
             {
                 // Documents already tracked are not attached again. Only their model views are
@@ -834,7 +836,7 @@ namespace DraveTra.QuaneRa
 
         public int OnDocChange()
         {
-            ModelDoc2 modDoc = this.m_SolidWorks.ActiveDoc;
+            ModelDoc2 modDoc = (ModelDoc2)this.m_SolidWorks.ActiveDoc;
 
             if (modDoc != null)
             {

@@ -10,7 +10,12 @@ namespace SolidWorks.Interop.Impl.Data
     {
         [XmlAttribute]
         public string Name { get; set; }
+        /// <summary>The configuration it was derived from ("" none).</summary>
+        [XmlAttribute]
+        public string Parent { get; set; } = "";
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
+        [XmlElement("WhatsWrong")]
+        public List<WhatsWrongData> WhatsWrong { get; set; } = new List<WhatsWrongData>();
     }
 }

@@ -7,26 +7,22 @@ namespace SolidWorks.Interop.Impl.Data
     /// <summary>A note; X and Y: its text point on the sheet in metres.</summary>
     public class NoteData
     {
-        /// <summary>The note's own font when it does not use the document's text format.</summary>
         [XmlAttribute]
-        public string Font { get; set; } = "Arial";
-
-        [XmlAttribute]
-        public int FontSize { get; set; } = 10;
-
+        public double CharHeight { get; set; } = 0.0035;
         [XmlAttribute]
         public bool Hidden { get; set; }
-
-        /// <summary>The layer the note is on, "" for none.</summary>
         [XmlAttribute]
         public string Layer { get; set; } = "";
-
         [XmlAttribute]
-        public string Name { get; set; }
-
+        public string Name { get; set; } = "";
+        /// <summary>The attribute name of a note in a block.</summary>
+        [XmlAttribute]
+        public string TagName { get; set; } = "";
         [XmlAttribute]
         public string Text { get; set; }
-
+        [XmlAttribute]
+        public string TypeFaceName { get; set; } = "Arial";
+        /// <summary>Whether the note uses the document's text format, not its own font.</summary>
         [XmlAttribute]
         public bool UseDocTextFormat { get; set; } = true;
         [XmlAttribute]

@@ -644,23 +644,23 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
             Dim minutes As Double
             Dim sec As Double
             If Not firstpart Is Nothing AndAlso firstpart(0) <> inputstr Then
-                degrees = CStr(firstpart(0).Replace(".", ","))
+                degrees = Convert.ToDouble(firstpart(0), CultureInfo.InvariantCulture)
                 part1only = inputstr.Replace(CStr(firstpart(0)), "")
             End If
             array_toleranceparams(0) = "'"c
             firstpart = part1only.Split(array_toleranceparams, StringSplitOptions.None)
             If Not firstpart Is Nothing AndAlso firstpart(0) <> part1only Then
-                sec = CStr(firstpart(0).Replace(".", ",")) / 360.0
+                sec = Convert.ToDouble(firstpart(0), CultureInfo.InvariantCulture) / 3600.0
                 part1only = part1only.Replace(CStr(firstpart(0)), "")
             End If
 
             firstpart = part1only.Split("'"c)
             If Not firstpart Is Nothing AndAlso firstpart(0) <> part1only Then
-                minutes = CStr(firstpart(0).Replace(".", ",")) / 60.0
+                minutes = Convert.ToDouble(firstpart(0), CultureInfo.InvariantCulture) / 60.0
                 part1only = part1only.Replace(CStr(firstpart(0)), "")
             End If
 
-            getFirstNumberFromString = CStr(degrees + minutes + sec)
+            getFirstNumberFromString = (degrees + minutes + sec).ToString(CultureInfo.InvariantCulture)
 
         End Function
 
@@ -858,14 +858,14 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
             If InStr(logfile_header_text, Resources.str_message_text_replace_MARTPARTPATH) > 0 And Not str_part_name = "" Then
                 Dim filepath As String = str_part_name
                 ' The file-name placeholder gets only the name after the last backslash.
-                filepath = Mid(filepath, InStrRev(filepath, "\") + 1)
+                filepath = Mid(filepath, InStrRev(filepath, IO.Path.DirectorySeparatorChar) + 1)
                 logfile_header_text = logfile_header_text.Replace(Resources.str_message_text_replace_MARTPARTPATH, filepath)
             End If
 
             If InStr(logfile_header_text, Resources.str_message_text_replace_PARTPATH) > 0 And Not str_part_name = "" Then
                 Dim filepath As String = str_part_name
                 ' The path placeholder gets the folder without the trailing backslash.
-                filepath = Left(filepath, InStrRev(filepath, "\") - 1)
+                filepath = Left(filepath, InStrRev(filepath, IO.Path.DirectorySeparatorChar) - 1)
                 logfile_header_text = logfile_header_text.Replace(Resources.str_message_text_replace_PARTPATH, filepath)
             End If
 
@@ -1039,13 +1039,13 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
             Else
                 ' For a part file Bracket.SLDPRT the stem is Bracket. The log name is folder +
                 ' stem + logfile_default_filename + ending, so each mode gets its own file.
-                Dim directoryname As String = Left(chktmp, InStrRev(chktmp, "\") - 1)
-                Dim filename As String = Mid(chktmp, InStrRev(chktmp, "\") + 1)
+                Dim directoryname As String = Left(chktmp, InStrRev(chktmp, IO.Path.DirectorySeparatorChar) - 1)
+                Dim filename As String = Mid(chktmp, InStrRev(chktmp, IO.Path.DirectorySeparatorChar) + 1)
                 filename = Left(filename, InStrRev(filename, ".") - 1)
                 Dim directoryname_final As String
                 If useDocumentfolder Then
                     directoryname_final = chktmp
-                    directoryname_final = Left(directoryname_final, InStrRev(directoryname_final, "\"))
+                    directoryname_final = Left(directoryname_final, InStrRev(directoryname_final, IO.Path.DirectorySeparatorChar))
                 Else
                     directoryname_final = str_log_file_folder
 
@@ -1056,8 +1056,8 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
                     directoryname_final = directoryname
                 End If
 
-                If Not Right(directoryname_final, 1) = "\" Then
-                    directoryname_final = directoryname_final & "\"
+                If Not Right(directoryname_final, 1) = IO.Path.DirectorySeparatorChar Then
+                    directoryname_final = directoryname_final & IO.Path.DirectorySeparatorChar
                 End If
                 Dim finalfilename As String = directoryname_final & filename & logfile_default_filename & Resources.logfile_ending
                 Try
@@ -1397,7 +1397,6 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
                                                                 'Bite ohne Leerzeichen, 08.04.2020
                                                                 pp = getFirstNumberFromString(value)
 
-                                                                pp = pp.Replace(".", ",")
                                                                 ' The degree result is converted back to radians, so
                                                                 ' 0.5 degrees gives about 0.008727. The band is
                                                                 ' always symmetric.
@@ -1407,7 +1406,6 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
                                                                 value = Resources.str_short_tolerance_from_general_table & value
                                                             ElseIf (iNumFormat = 1 Or iNumFormat = 2) Then 'angular format DD.dddd", Correctur zu INT_2 bei DD.MM'SS.ss"
                                                                 pp = getFirstNumberFromString(value)
-                                                                pp = pp.Replace(".", ",")
 
                                                                 dimensionpara.ValMax = Convert.ToDouble(pp, CultureInfo.InvariantCulture) / 180 * Math.PI
                                                                 dimensionpara.ValMin = -dimensionpara.ValMax
