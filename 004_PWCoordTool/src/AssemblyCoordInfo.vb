@@ -142,7 +142,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
 
             ' GetMidPoint adds its own row for the midpoint; this row's X, Y and Z are not changed
             ' by it.
-            If coordInfo.RV.bEdgeMidpoint Then
+            If coordInfo.Settings.bEdgeMidpoint Then
                 coordInfo.GetMidPoint(oEdge, dSelPointCoords)
             End If
 
@@ -603,7 +603,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
             oEdgePoint = swSelMgr.GetSelectedObject6(1, -1)
             If oEdgePoint IsNot Nothing Then
                 ' regular compinfo
-                Dim rtInfo As New AssemblyCoordInfo(oSwApp, swModel, RV, New CoordTool.ColData(oEdge, swSelectType_e.swSelPOINTREFS, dSelectionPoint, Component, Nothing, oEdgePoint, Nothing), swCoordSysFeat, ColCoords)
+                Dim rtInfo As New AssemblyCoordInfo(oSwApp, swModel, Settings, New CoordTool.ColData(oEdge, swSelectType_e.swSelPOINTREFS, dSelectionPoint, Component, Nothing, oEdgePoint, Nothing), swCoordSysFeat, ColCoords)
                 rtInfo.Init(bAdd)
             End If
         End If
@@ -742,10 +742,10 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
         End If
         GetNearestCalc(CurveParams, bUsePoints, SPointXYZ, EPointXYZ, RawSXYZ, RawEXYZ, SXYZ, EXYZ, dSelectionPoint, ESD, SED)
 
-        ' With RV.bExtEdge, this row takes the nearer end and a second row is added for the other
+        ' With Settings.bExtEdge, this row takes the nearer end and a second row is added for the other
         ' end. Without it, this row takes the end opposite the nearer one.
         If SED <= ESD Then
-            If RV.bExtEdge Then
+            If Settings.bExtEdge Then
                 oVertexInfo.oEntity = swSVrtx
                 oVertexInfo.iType = swSelectType_e.swSelVERTICES
                 oVertexInfo.sType = sVxt
@@ -757,7 +757,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                 Depth = 0
                 ' The extra row is a plain vertex read, which never calls GetNearestVertex, so
                 ' nothing recurses further.
-                Dim rtInfo As New AssemblyCoordInfo(oSwApp, swModel, RV, New CoordTool.ColData(swEVrtx, swSelectType_e.swSelVERTICES, dSelectionPoint, Component, Nothing, Nothing, Nothing), swCoordSysFeat, ColCoords)
+                Dim rtInfo As New AssemblyCoordInfo(oSwApp, swModel, Settings, New CoordTool.ColData(swEVrtx, swSelectType_e.swSelVERTICES, dSelectionPoint, Component, Nothing, Nothing, Nothing), swCoordSysFeat, ColCoords)
                 rtInfo.Init(bAdd)
             Else
                 If swEVrtx IsNot Nothing Then
@@ -787,7 +787,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
         ' On equal distances both blocks run, and the assignments of this second block are the
         ' ones that remain.
         If ESD <= SED Then
-            If RV.bExtEdge Then
+            If Settings.bExtEdge Then
                 oVertexInfo.oEntity = swEVrtx
                 oVertexInfo.iType = swSelectType_e.swSelVERTICES
                 oVertexInfo.sType = sVxt
@@ -797,7 +797,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                 Y = EXYZ(1)
                 Z = EXYZ(2)
                 Depth = 0
-                Dim rtInfo As New AssemblyCoordInfo(oSwApp, swModel, RV, New CoordTool.ColData(swSVrtx, swSelectType_e.swSelVERTICES, dSelectionPoint, Component, Nothing, Nothing, Nothing), swCoordSysFeat, ColCoords)
+                Dim rtInfo As New AssemblyCoordInfo(oSwApp, swModel, Settings, New CoordTool.ColData(swSVrtx, swSelectType_e.swSelVERTICES, dSelectionPoint, Component, Nothing, Nothing, Nothing), swCoordSysFeat, ColCoords)
                 rtInfo.Init(bAdd)
             Else
                 If swSVrtx IsNot Nothing Then
@@ -926,7 +926,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                 GetNearestCalc(CurveParams, bUsePoints, SPointXYZ, EPointXYZ, RawSXYZ, RawEXYZ, SXYZ, EXYZ, dSelectionPoint, ESD, SED)
 
                 If SED <= ESD Then
-                    If RV.bExtEdge Then
+                    If Settings.bExtEdge Then
                         oSketchpointInfo.oSketchpoint = SPoint
                         oSketchpointInfo.iType = swSelectType_e.swSelSKETCHPOINTS
                         oSketchpointInfo.sType = sVxt
@@ -938,7 +938,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                         Depth = 0
                         ' The other endpoint becomes its own sketch point row. Sketch point reads
                         ' never call this method, so nothing recurses further.
-                        Dim rtInfo As New AssemblyCoordInfo(oSwApp, swModel, RV, New CoordTool.ColData(EPoint, swSelectType_e.swSelSKETCHPOINTS, dSelectionPoint, Component, Nothing, Nothing, Nothing), swCoordSysFeat, ColCoords)
+                        Dim rtInfo As New AssemblyCoordInfo(oSwApp, swModel, Settings, New CoordTool.ColData(EPoint, swSelectType_e.swSelSKETCHPOINTS, dSelectionPoint, Component, Nothing, Nothing, Nothing), swCoordSysFeat, ColCoords)
                         rtInfo.Init(bAdd)
                     Else
                         If EPoint IsNot Nothing Then
@@ -966,7 +966,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                 End If
 
                 If ESD <= SED Then
-                    If RV.bExtEdge Then
+                    If Settings.bExtEdge Then
                         oSketchpointInfo.oSketchpoint = EPoint
                         oSketchpointInfo.iType = swSelectType_e.swSelSKETCHPOINTS
                         oSketchpointInfo.sType = sVxt
@@ -976,7 +976,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                         Y = EXYZ(1)
                         Z = EXYZ(2)
                         Depth = 0
-                        Dim rtInfo As New AssemblyCoordInfo(oSwApp, swModel, RV, New CoordTool.ColData(SPoint, swSelectType_e.swSelSKETCHPOINTS, dSelectionPoint, Component, Nothing, Nothing, Nothing), swCoordSysFeat, ColCoords)
+                        Dim rtInfo As New AssemblyCoordInfo(oSwApp, swModel, Settings, New CoordTool.ColData(SPoint, swSelectType_e.swSelSKETCHPOINTS, dSelectionPoint, Component, Nothing, Nothing, Nothing), swCoordSysFeat, ColCoords)
                         rtInfo.Init(bAdd)
                     Else
                         If SPoint IsNot Nothing Then
@@ -1114,7 +1114,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                 GetNearestCalc(CurveParams, bUsePoints, SPointXYZ, EPointXYZ, RawSXYZ, RawEXYZ, SXYZ, EXYZ, dSelectionPoint, ESD, SED)
 
                 If SED <= ESD Then
-                    If RV.bExtEdge Then
+                    If Settings.bExtEdge Then
                         oSketchpointInfo.oSketchpoint = SPoint
                         oSketchpointInfo.iType = swSelectType_e.swSelSKETCHPOINTS
                         oSketchpointInfo.sType = sVxt
@@ -1126,7 +1126,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                         Depth = 0
                         ' The other endpoint becomes its own sketch point row. Sketch point reads
                         ' never call this method, so nothing recurses further.
-                        Dim rtInfo As New AssemblyCoordInfo(oSwApp, swModel, RV, New CoordTool.ColData(EPoint, swSelectType_e.swSelSKETCHPOINTS, dSelectionPoint, Component, Nothing, Nothing, Nothing), swCoordSysFeat, ColCoords)
+                        Dim rtInfo As New AssemblyCoordInfo(oSwApp, swModel, Settings, New CoordTool.ColData(EPoint, swSelectType_e.swSelSKETCHPOINTS, dSelectionPoint, Component, Nothing, Nothing, Nothing), swCoordSysFeat, ColCoords)
                         rtInfo.Init(bAdd)
                     Else
                         If EPoint IsNot Nothing Then
@@ -1154,7 +1154,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                 End If
 
                 If ESD <= SED Then
-                    If RV.bExtEdge Then
+                    If Settings.bExtEdge Then
                         oSketchpointInfo.oSketchpoint = EPoint
                         oSketchpointInfo.iType = swSelectType_e.swSelSKETCHPOINTS
                         oSketchpointInfo.sType = sVxt
@@ -1164,7 +1164,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                         Y = EXYZ(1)
                         Z = EXYZ(2)
                         Depth = 0
-                        Dim rtInfo As New AssemblyCoordInfo(oSwApp, swModel, RV, New CoordTool.ColData(SPoint, swSelectType_e.swSelSKETCHPOINTS, dSelectionPoint, Component, Nothing, Nothing, Nothing), swCoordSysFeat, ColCoords)
+                        Dim rtInfo As New AssemblyCoordInfo(oSwApp, swModel, Settings, New CoordTool.ColData(SPoint, swSelectType_e.swSelSKETCHPOINTS, dSelectionPoint, Component, Nothing, Nothing, Nothing), swCoordSysFeat, ColCoords)
                         rtInfo.Init(bAdd)
                     Else
                         If SPoint IsNot Nothing Then

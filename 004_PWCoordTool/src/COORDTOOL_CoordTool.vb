@@ -198,7 +198,7 @@ Partial Public Class CoordTool
                         Else
                             _solidWorksApp.SendMsgToUser(StringResources.StringLookup.GetString(3420))
                         End If
-                        sFormat = BuildDrawingLabel(coord, _noteIndex, 1)
+                        sFormat = BuildCoordinateText(coord, _noteIndex, 1)
                     ElseIf coord.oEntityInfo.iType = DrawingCoordInfo.EntityType.RefSketchpointType Or coord.oEntityInfo.iType = DrawingCoordInfo.EntityType.SketchpointType Then
                         Dim SPInfo As DrawingCoordInfo.SketchpointInfo = CType(coord.oEntityInfo, DrawingCoordInfo.SketchpointInfo)
                         If Not SPInfo.oSketchpoint Is Nothing Then
@@ -206,7 +206,7 @@ Partial Public Class CoordTool
                         Else
                             _solidWorksApp.SendMsgToUser(StringResources.StringLookup.GetString(3538))
                         End If
-                        sFormat = BuildDrawingLabel(coord, _noteIndex, 1)
+                        sFormat = BuildCoordinateText(coord, _noteIndex, 1)
                     ElseIf coord.oEntityInfo.iType = DrawingCoordInfo.EntityType.RefSketchsegmentType Or coord.oEntityInfo.iType = DrawingCoordInfo.EntityType.SketchsegmentType Then
                         Dim SEInfo As DrawingCoordInfo.SketchsegmentInfo = CType(coord.oEntityInfo, DrawingCoordInfo.SketchsegmentInfo)
                         If Not SEInfo.oSketchsegment Is Nothing Then
@@ -216,7 +216,7 @@ Partial Public Class CoordTool
                         Else
                             _solidWorksApp.SendMsgToUser(StringResources.StringLookup.GetString(3538))
                         End If
-                        sFormat = BuildDrawingLabel(coord, _noteIndex, 1)
+                        sFormat = BuildCoordinateText(coord, _noteIndex, 1)
                     ElseIf coord.oEntityInfo.iType = DrawingCoordInfo.EntityType.RefpointType Then
                         Dim SEInfo As DrawingCoordInfo.RefpointInfo = CType(coord.oEntityInfo, DrawingCoordInfo.RefpointInfo)
                         If Not SEInfo.oRefpoint Is Nothing Then
@@ -224,7 +224,7 @@ Partial Public Class CoordTool
                         Else
                             _solidWorksApp.SendMsgToUser(StringResources.StringLookup.GetString(3420))
                         End If
-                        sFormat = BuildDrawingLabel(coord, _noteIndex, 1)
+                        sFormat = BuildCoordinateText(coord, _noteIndex, 1)
                     ElseIf coord.oEntityInfo.iType = DrawingCoordInfo.EntityType.EntityPointType Then
                         Dim SEInfo As DrawingCoordInfo.EdgeInfo = CType(coord.oEntityInfo, DrawingCoordInfo.EdgeInfo)
                         If Not SEInfo.oEdge Is Nothing And Not SEInfo.oEdgePoint Is Nothing Then
@@ -236,7 +236,7 @@ Partial Public Class CoordTool
                         Else
                             _solidWorksApp.SendMsgToUser(StringResources.StringLookup.GetString(3420))
                         End If
-                        sFormat = BuildDrawingLabel(coord, _noteIndex, 1)
+                        sFormat = BuildCoordinateText(coord, _noteIndex, 1)
                     End If
                     ' The view is passed so CreateAnnotation skips its position-nudging scan.
                     ' Drawings are spaced by the cell grid instead.

@@ -7,7 +7,6 @@ Partial Public Class CoordTool
 
     Private oSelectedView As View
 
-    Public Property ctRegKey As RegistryKey
 
     Public Enum NumberFormats_e
         NUMBER

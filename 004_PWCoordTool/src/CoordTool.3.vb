@@ -109,7 +109,7 @@ Partial Public Class CoordTool
 
             ' Free users stop once i plus the stored rows exceeds 10, e.g. with 4 stored rows
             ' entries 0 to 6 are processed and entry 7 shows the message.
-            If Not IsLicensed AndAlso i + dblList.Count > maxListCount Then
+            If Not AddinState.IsLicensed AndAlso i + dblList.Count > maxListCount Then
                 _solidWorksApp.SendMsgToUser(DraveTra_FreeUserCoords)
                 Exit For
             End If
@@ -135,7 +135,7 @@ Partial Public Class CoordTool
             RemoveDuplicateCoordinates()
             RemoveMatchingCoordinates()
         End If
-        If bClickRefresh = False AndAlso Settings.bExcel Then
+        If AddinState.bClickRefresh = False AndAlso Settings.bExcel Then
             ' The file name replaces swT2D with the document name between the last swSeparator and
             ' the last swTSLDRW, and swTable with ctDocument.
             Dim excelFileName As String = Settings.sOutputFileFormat.Replace(swT2D, ctModelDoc.GetPathName.Substring(ctModelDoc.GetPathName.LastIndexOf(swSeparator) + 1, ctModelDoc.GetPathName.LastIndexOf(swTSLDRW) - ctModelDoc.GetPathName.LastIndexOf(swSeparator) - 1)).Replace(swTable, ctDocument)
@@ -177,7 +177,7 @@ Partial Public Class CoordTool
             End If
             If Settings.bExcel = True Then
                 ExportToExcel(dblList2)
-                If Not bClickRefresh AndAlso File.Exists(_cachedText) Then
+                If Not AddinState.bClickRefresh AndAlso File.Exists(_cachedText) Then
                     xlprocess = Process.Start(_cachedText)
                     Try
                         'Excel-Objekt freigeben

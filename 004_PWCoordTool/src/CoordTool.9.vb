@@ -30,7 +30,7 @@ Partial Public Class CoordTool
                 End If
                 If ByVal_E1 = True Then
                     Dim ta As TableAnnotation
-                    Dim selectionMgr As SelectionMgr = ctSelMgr
+                    Dim selectionMgr As SelectionMgr = SelectionManager
                     ta = selectionMgr.GetSelectedObject6(1, -1)
                     ctModelDoc.EditDelete()
                 End If
@@ -276,7 +276,7 @@ Partial Public Class CoordTool
                 ' The previous table is removed first, so only one coordinate table exists in the
                 ' model.
                 If ByVal_E1 = True Then
-                    Dim selectionMgr As SelectionMgr = ctSelMgr
+                    Dim selectionMgr As SelectionMgr = SelectionManager
                     Dim ta As TableAnnotation
                     ta = selectionMgr.GetSelectedObject6(1, -1)
                     Dim TableAnn As Annotation

@@ -23,6 +23,9 @@ Partial Public Class CoordTool
 #Region " Variables "
     'addin's variables
     Dim _solidWorksApp As SldWorks 'caller app
+    Friend AddinState As SwAddin 'caller add-in
+    Private CellGrid As DraveTraLibrary.DrawingRaster.cDrawingRaster 'free cells of the drawing for the notes
+    Private xlprocess As Process 'Excel started on the export
     Public oPPage As UserPMPage 'caller pmpage
     Dim _optionsPage As OptionsPMPage 'caller options pmpage
     Dim _regKey As RegistryKey 'registry key 

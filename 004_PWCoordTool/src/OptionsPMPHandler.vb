@@ -7,6 +7,7 @@ Partial Public Class OptionsPMPHandler
     Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler8
 
     Private swApp As SolidWorks.Interop.sldworks.SldWorks
+    Friend addinRef As SwAddin
     Private pageState As Integer
     Private isActive As Boolean = False
     Private pageControl As SolidWorks.Interop.sldworks.PropertyManagerPageControl
@@ -146,10 +147,10 @@ Partial Public Class OptionsPMPHandler
         ' group2 and id 2 drives group3.
         Select Case id
             Case 1
-                addinRef.oCT.RV.bExcel = addinRef.options_ppage.group2.Checked
+                addinRef.oCT.Settings.bExcel = addinRef.options_ppage.group2.Checked
                 addinRef.oCT.saveSettings(id)
             Case 2 'group Tabellenerzeugung
-                addinRef.oCT.RV.bTable = addinRef.options_ppage.group3.Checked
+                addinRef.oCT.Settings.bTable = addinRef.options_ppage.group3.Checked
                 addinRef.oCT.saveSettings(id)
         End Select
 
@@ -199,7 +200,7 @@ Partial Public Class OptionsPMPHandler
         ' Option ids map to display modes: 5 gives 0, 6 gives 1, 20 gives 2. Only mode 1 enables
         ' textbox1. The matching option is set to checked explicitly before saving.
         If (id = 5) Then
-            addinRef.oCT.RV.iAnzeige = 0
+            addinRef.oCT.Settings.iAnzeige = 0
             addinRef.options_ppage.option1.Checked = True
             pageControl = CType(addinRef.options_ppage.textbox1, PropertyManagerPageControl)
             pageControl.Enabled = False
@@ -207,7 +208,7 @@ Partial Public Class OptionsPMPHandler
         End If
 
         If (id = 6) Then
-            addinRef.oCT.RV.iAnzeige = 1
+            addinRef.oCT.Settings.iAnzeige = 1
             addinRef.options_ppage.option2.Checked = True
             pageControl = CType(addinRef.options_ppage.textbox1, PropertyManagerPageControl)
             pageControl.Enabled = True
@@ -215,7 +216,7 @@ Partial Public Class OptionsPMPHandler
         End If
 
         If (id = 20) Then
-            addinRef.oCT.RV.iAnzeige = 2
+            addinRef.oCT.Settings.iAnzeige = 2
             addinRef.options_ppage.option3.Checked = True
             pageControl = CType(addinRef.options_ppage.textbox1, PropertyManagerPageControl)
             pageControl.Enabled = False
@@ -224,12 +225,12 @@ Partial Public Class OptionsPMPHandler
         ' Ids 22 and 23 both set bColWiseTable, but each reads a different control. Choosing
         ' row-wise (22) gives Not True = False, and choosing column-wise (23) gives True.
         If (id = 22) Then
-            addinRef.oCT.RV.bColWiseTable = Not addinRef.options_ppage.op_rowWise.Checked
+            addinRef.oCT.Settings.bColWiseTable = Not addinRef.options_ppage.op_rowWise.Checked
             addinRef.oCT.saveSettings(22)
         End If
 
         If (id = 23) Then
-            addinRef.oCT.RV.bColWiseTable = addinRef.options_ppage.op_colWise.Checked
+            addinRef.oCT.Settings.bColWiseTable = addinRef.options_ppage.op_colWise.Checked
             addinRef.oCT.saveSettings(23)
         End If
 
@@ -267,18 +268,18 @@ Partial Public Class OptionsPMPHandler
         ' The stored value is read from the control's Text, not from the text argument. Ids 3, 15
         ' and 17 map to textbox1, textbox3 and textbox4.
         If (id = 3) Then
-            addinRef.oCT.RV.sFormat = addinRef.options_ppage.textbox1.Text
+            addinRef.oCT.Settings.sFormat = addinRef.options_ppage.textbox1.Text
             addinRef.oCT.saveSettings(id)
         End If
 
         If (id = 15) Then
-            addinRef.oCT.RV.sExcelVorlage =
+            addinRef.oCT.Settings.sExcelVorlage =
                     addinRef.options_ppage.textbox3.Text
             addinRef.oCT.saveSettings(id)
         End If
 
         If (id = 17) Then
-            addinRef.oCT.RV.sOutputFileFormat =
+            addinRef.oCT.Settings.sOutputFileFormat =
                     addinRef.options_ppage.textbox4.Text
             addinRef.oCT.saveSettings(id)
         End If

@@ -9,6 +9,7 @@ Imports SolidWorksTools
 ''' </summary>
 Public Class OptionsPMPage
     Dim swApp As SldWorks
+    Dim DLS As SwAddin
     Dim handler As OptionsPMPHandler
     Dim mPage As PropertyManagerPage2
     Dim group1 As PropertyManagerPageGroup

@@ -4,6 +4,7 @@ Imports SolidWorks.Interop.swpublished
 Partial Public Class PMPageHandler
     Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler8
     Dim swApp As SolidWorks.Interop.sldworks.SldWorks
+    Dim swAddin As SwAddin
     Dim _OperationCancelled As Integer
     Dim PMPageControl As SolidWorks.Interop.sldworks.PropertyManagerPageControl
     Private COriginSelected As SolidWorks.Interop.sldworks.Feature = Nothing

@@ -26,9 +26,9 @@ Partial Public Class SwAddin
     Private SwEventPtr As SldWorks
     Private AddinID As Integer
     Private pictureBox As BitmapHandler
-    Private ppage As UserPMPage
-    Private options_ppage As OptionsPMPage
-    Private oCT As CoordTool
+    Friend ppage As UserPMPage
+    Friend options_ppage As OptionsPMPage
+    Friend oCT As CoordTool
     Private xlprocess As Process = Nothing
     ''' <summary>
     ''' The help file is looked up next to the add-in assembly, not in the working directory.
@@ -38,8 +38,8 @@ Partial Public Class SwAddin
     Private bEnglishErrors As Boolean = True
     Private bIsLicensed_ As Boolean = False
     'dialog window on/off
-    Private bDisplayed As Boolean = False
-    Private bClickRefresh As Boolean = False
+    Friend bDisplayed As Boolean = False
+    Friend bClickRefresh As Boolean = False
 
 #End Region
 

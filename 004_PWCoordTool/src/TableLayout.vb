@@ -3,6 +3,7 @@ Imports SolidWorks.Interop.sldworks
 Imports SolidWorks.Interop.swconst
 Partial Public Class TableLayout
     Private swApp As SolidWorks.Interop.sldworks.SldWorks
+    Private YJic0B1ged As SwAddin
     Private swModel As SolidWorks.Interop.sldworks.ModelDoc2
     Private bUseTmeplateModified As Boolean
     ''' <summary>

@@ -5,6 +5,7 @@ Public Class UserPMPage
 
 #Region "Variables"
     Dim swApp As SldWorks
+    Dim xAddin As SwAddin
     Dim pmHandler As PMPageHandler
     Dim pmPage As PropertyManagerPage2
     Public bIgnoreSelection As Boolean = False
@@ -112,8 +113,8 @@ Public Class UserPMPage
             ' The blocking state is reset above and only then set to swModifyBlock, so an earlier
             ' block is cleared before the new one is applied.
             xAddin.oCT.ctModelDoc.SetBlockingState(swUserBlockingState_e.swModifyBlock)
-            xAddin.oCT.ctModelDoc.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayCoordinateSystems, xAddin.oCT.RV.bDisplayCoordSystems)
-            xAddin.oCT.ctModelDoc.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayReferencePoints, xAddin.oCT.RV.bDisplayRefPoints)
+            xAddin.oCT.ctModelDoc.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayCoordinateSystems, xAddin.oCT.Settings.bDisplayCoordSystems)
+            xAddin.oCT.ctModelDoc.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayReferencePoints, xAddin.oCT.Settings.bDisplayRefPoints)
 
             ' Parts, assemblies and drawings show group3; any other document type leaves its
             ' visibility as it was.
@@ -130,12 +131,12 @@ Public Class UserPMPage
 
             xAddin.oCT.dictObjCol.Clear()
 
-            button4.Checked = xAddin.oCT.RV.bDisplayCoordSystems
-            button5.Checked = xAddin.oCT.RV.bDisplayRefPoints
+            button4.Checked = xAddin.oCT.Settings.bDisplayCoordSystems
+            button5.Checked = xAddin.oCT.Settings.bDisplayRefPoints
 
             ' The filter from the saved settings replaces the one set in AddControls on every
             ' Show.
-            Dim selTyped As New OptionsPMPage.CSelectTypeFilter(xAddin.oCT.RV.sSelectionFilter)
+            Dim selTyped As New OptionsPMPage.CSelectTypeFilter(xAddin.oCT.Settings.sSelectionFilter)
 
             ' The filter list is passed as an Object because SetSelectionFilters takes a variant.
             selection1.SetSelectionFilters(CType(selTyped.ToIntArray, Object))

@@ -1,5 +1,6 @@
 // Stand-in for a SolidWorks CommandGroup: the command items (name, callback, enable method)
 // that an add-in registers.
+using System;
 using System.Collections.Generic;
 using SolidWorks.Interop.sldworks;
 
@@ -26,6 +27,8 @@ namespace SolidWorks.Interop.Impl
         public string SmallIconList { get; set; }
         public string SmallMainIcon { get; set; }
         public string Title { get; }
+        public int ToolbarId { get { throw new NotImplementedException(); } }
+
         public int UserId { get; }
 
         public bool Activate()

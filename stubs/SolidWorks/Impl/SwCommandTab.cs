@@ -1,4 +1,5 @@
 // Stand-in for a SolidWorks CommandTab of the command manager.
+using System;
 using System.Collections.Generic;
 using SolidWorks.Interop.sldworks;
 
@@ -11,6 +12,8 @@ namespace SolidWorks.Interop.Impl
             DocType = docType;
             Name = name;
         }
+
+        public bool AddSeparator(CommandTabBox Box, int Id) => throw new NotImplementedException();
 
         public List<SwCommandTabBox> Boxes { get; } = new List<SwCommandTabBox>();
         public int DocType { get; }

@@ -21,6 +21,9 @@ namespace SolidWorks.Interop.Impl
         private DDrawingDocEvents_NewSelectionNotifyEventHandler drawingNewSelection;
         private DPartDocEvents_DestroyNotifyEventHandler partDestroy;
         private DPartDocEvents_NewSelectionNotifyEventHandler partNewSelection;
+        private DPartDocEvents_UserSelectionPostNotifyEventHandler partUserSelectionPost;
+        private DAssemblyDocEvents_UserSelectionPostNotifyEventHandler assemblyUserSelectionPost;
+        private DDrawingDocEvents_UserSelectionPostNotifyEventHandler drawingUserSelectionPost;
         private readonly SwSelectionMgr selectionManager;
 
         public SwDocument(SwApplication application, string path, DocumentData data)
@@ -37,17 +40,59 @@ namespace SolidWorks.Interop.Impl
         event DDrawingDocEvents_NewSelectionNotifyEventHandler DDrawingDocEvents_Event.NewSelectionNotify { add { drawingNewSelection += value; } remove { drawingNewSelection -= value; } }
         event DPartDocEvents_DestroyNotifyEventHandler DPartDocEvents_Event.DestroyNotify { add { partDestroy += value; } remove { partDestroy -= value; } }
         event DPartDocEvents_NewSelectionNotifyEventHandler DPartDocEvents_Event.NewSelectionNotify { add { partNewSelection += value; } remove { partNewSelection -= value; } }
+        event DPartDocEvents_UserSelectionPostNotifyEventHandler DPartDocEvents_Event.UserSelectionPostNotify { add { partUserSelectionPost += value; } remove { partUserSelectionPost -= value; } }
+        event DAssemblyDocEvents_UserSelectionPostNotifyEventHandler DAssemblyDocEvents_Event.UserSelectionPostNotify { add { assemblyUserSelectionPost += value; } remove { assemblyUserSelectionPost -= value; } }
+        event DDrawingDocEvents_UserSelectionPostNotifyEventHandler DDrawingDocEvents_Event.UserSelectionPostNotify { add { drawingUserSelectionPost += value; } remove { drawingUserSelectionPost -= value; } }
+
+        public bool ActivateView(string ViewName) => throw new NotImplementedException();
 
         public SwApplication Application { get; }
+
+        public object ConfigurationManager { get { throw new NotImplementedException(); } }
 
         public DocumentData Data { get; }
 
         /// <summary>Set by every change through the API and by SetSaveFlag; cleared by saving.</summary>
         public bool Dirty { get; set; }
 
+        public bool EditAssembly() => throw new NotImplementedException();
+
+        public void EditDelete() => throw new NotImplementedException();
+
+        public void EditSketch() => throw new NotImplementedException();
+
         public ModelDocExtension Extension => new SwModelDocExtension(this);
 
+        public object FeatureManager { get { throw new NotImplementedException(); } }
+
+        public object FirstFeature() => throw new NotImplementedException();
+
+        public object GetActiveSketch2() => throw new NotImplementedException();
+
+        public object GetBox(int Options) => throw new NotImplementedException();
+
+        public object GetFirstAnnotation() => throw new NotImplementedException();
+
+        public object GetFirstAnnotation2() => throw new NotImplementedException();
+
+        public object GetPartBox(bool NoUpdate) => throw new NotImplementedException();
+
+        public bool GetUserPreferenceToggle(int UserPreferenceToggle) => throw new NotImplementedException();
+
+        public object GetViews() => throw new NotImplementedException();
+
+        public void Insert3DSketch() => throw new NotImplementedException();
+
+        public object InsertNote(string Text) => throw new NotImplementedException();
+
+        public void InsertSketch() => throw new NotImplementedException();
+
         public string PathName { get; private set; }
+
+        /// <summary>swUserBlockingState_e the add-in set: the user may not change the model while it is set.</summary>
+        public int BlockingState { get; private set; }
+
+        public void ResetBlockingState() => BlockingState = 0;
 
         public object SelectionManager => selectionManager;
 
@@ -154,6 +199,13 @@ namespace SolidWorks.Interop.Impl
             drawingNewSelection?.Invoke();
         }
 
+        internal void RaiseUserSelectionPost()
+        {
+            partUserSelectionPost?.Invoke();
+            assemblyUserSelectionPost?.Invoke();
+            drawingUserSelectionPost?.Invoke();
+        }
+
         public bool Save3(int Options, ref int Errors, ref int Warnings)
         {
             Errors = 0;
@@ -171,7 +223,18 @@ namespace SolidWorks.Interop.Impl
 
         public bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z) => false;
 
+        public bool SelectMidpoint() => throw new NotImplementedException();
+
+        public void SetAddToDB(bool Setting) => AddToDB = Setting;
+
+        /// <summary>Sketch entities are added straight to the model, without snapping.</summary>
+        public bool AddToDB { get; private set; }
+
+        public void SetBlockingState(int StateIn) => BlockingState = StateIn;
+
         public void SetSaveFlag() => Dirty = true;
+
+        public bool SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag) => throw new NotImplementedException();
 
         public void SheetNext() => StepSheet(1);
 
@@ -183,5 +246,7 @@ namespace SolidWorks.Interop.Impl
             if (index >= 0 && index < Data.Sheets.Count)
                 Data.ActiveSheet = Data.Sheets[index].Name;
         }
+
+        public object SketchManager { get { throw new NotImplementedException(); } }
     }
 }

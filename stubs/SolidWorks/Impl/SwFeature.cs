@@ -1,5 +1,6 @@
 // Stand-in for a SolidWorks Feature; here the feature of a general table (name, selection,
 // deletion).
+using System;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
@@ -19,6 +20,12 @@ namespace SolidWorks.Interop.Impl
             this.table = table;
         }
 
+        public object GetDefinition() => throw new NotImplementedException();
+
+        public object GetNextFeature() => throw new NotImplementedException();
+
+        public object GetSpecificFeature2() => throw new NotImplementedException();
+
         public string Name
         {
             get { return table.Name; }
@@ -31,6 +38,9 @@ namespace SolidWorks.Interop.Impl
             document.Dirty |= removed;
             return removed;
         }
+
+        /// <summary>swFeatureNameID_e of the feature: a table feature has none of those the callers ask for.</summary>
+        int IFeature.GetType() => 0;
 
         public string GetTypeName2() => "GeneralTableFeature";
 

@@ -1,6 +1,7 @@
 // Stand-in for the controls of a SolidWorks PropertyManager page (text box, check box, option,
 // button, bitmap button, label, combo box, selection box, number box): their state. Setting a
 // value as the user does (Click, Type, Choose) calls the page handler as SolidWorks would.
+using System;
 using System.Collections.Generic;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
@@ -23,19 +24,47 @@ namespace SolidWorks.Interop.Impl
             Tip = tip;
         }
 
+        public bool AllowMultipleSelectOfSameEntity { get; set; }
+        public bool AllowSelectInMultipleBoxes { get; set; }
         public string Bitmap { get; private set; }
         public string Caption { get; set; }
         public bool Checked { get; set; }
+        public void Clear() => Items.Clear();
         public short ControlType { get; }
         public short CurrentSelection { get; set; } = -1;
         public bool Enabled { get; set; } = true;
         public short Height { get; set; }
         public int Id { get; }
+        /// <summary>Selection box: the entities the user selected into it, in order.</summary>
+        public List<object> Selection { get; } = new List<object>();
+        public int ItemCount => Selection.Count;
         public List<string> Items { get; } = new List<string>();
+        public int Mark { get; set; }
+
+        public bool SetRange(int Units, double Minimum, double Maximum, double Increment, bool Inclusive)
+        {
+            Range = new[] { Minimum, Maximum, Increment };
+            return true;
+        }
+
+        public double[] Range { get; private set; }
+        public void SetSelectionFilters(object Filters) => SelectionFilters = Filters;
+
+        public object SelectionFilters { get; private set; }
+        public void SetSelectionFocus() { }
+        public bool SingleEntityOnly { get; set; }
+        public int Style { get; set; }
         public string Text { get; set; } = "";
         public string Tip { get; }
         public double Value { get; set; }
+        public bool Visible { get; set; } = true;
         public short Width { get; set; }
+
+        /// <summary>Combo box: the text of an item.</summary>
+        string IPropertyManagerPageCombobox.this[short Index] => Index >= 0 && Index < Items.Count ? Items[Index] : "";
+
+        /// <summary>Selection box: the entity selected at the index.</summary>
+        object IPropertyManagerPageSelectionbox.this[int Index] => Index >= 0 && Index < Selection.Count ? Selection[Index] : null;
 
         public void AddItems(object Texts) => Items.AddRange((string[])Texts);
 

@@ -16,8 +16,11 @@ namespace SolidWorks.Interop.Impl
         }
 
         public string Caption { get; }
+        public bool Checked { get; set; }
         public List<SwPropertyManagerPageControl> Controls { get; } = new List<SwPropertyManagerPageControl>();
+        public bool Expanded { get; set; } = true;
         public int Id { get; }
+        public bool Visible { get; set; } = true;
 
         public object AddControl(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip)
         {

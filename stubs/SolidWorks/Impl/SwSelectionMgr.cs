@@ -1,5 +1,6 @@
 // Stand-in for the SolidWorks SelectionMgr of one document: the objects selected, each with its
 // selection type, mark, drawing view and pick point.
+using System;
 using System.Collections.Generic;
 using SolidWorks.Interop.sldworks;
 
@@ -43,15 +44,39 @@ namespace SolidWorks.Interop.Impl
             return null;
         }
 
+        public object CreateSelectData() => throw new NotImplementedException();
+
+        public bool DeSelect2(object IndexArray, int Mark) => throw new NotImplementedException();
+
+        public object GetSelectByIdSpecification(object SelObj, ref string SelectByString, ref string ObjectType, ref int Type) => throw new NotImplementedException();
+
+        public object GetSelectedObject(int AtIndex) => throw new NotImplementedException();
+
         public int GetSelectedObjectCount2(int Mark) => selected.FindAll(e => Mark == -1 || e.mark == Mark).Count;
 
         public object GetSelectedObject6(int Index, int Mark) => Entry(Index, Mark)?.item;
 
+        public object GetSelectedObjectsComponent3(int Index, int Mark) => throw new NotImplementedException();
+
+        public object GetSelectedObjectsComponent4(int Index, int Mark) => throw new NotImplementedException();
+
         public View GetSelectedObjectsDrawingView2(int Index, int Mark) => Entry(Index, Mark)?.view;
+
+        public int GetSelectedObjectType(int AtIndex) => throw new NotImplementedException();
 
         public int GetSelectedObjectType3(int Index, int Mark) => Entry(Index, Mark)?.type ?? 0;
 
         public object GetSelectionPoint2(int Index, int Mark) => Entry(Index, Mark)?.point;
+
+        public object GetSelectionSpecification(int Index, ref int Type, ref string Name, ref int Mark, ref double X, ref double Y, ref double Z) => throw new NotImplementedException();
+
+        /// <summary>Selects an object as the user does with the mouse: raises NewSelectionNotify, then
+        /// UserSelectionPostNotify.</summary>
+        public void Pick(object item, int type, int mark = 0, View view = null, double[] point = null)
+        {
+            Select(item, type, mark, view, point);
+            document.RaiseUserSelectionPost();
+        }
 
         /// <summary>Selects an object as the user does by picking it (raises NewSelectionNotify).</summary>
         public void Select(object item, int type, int mark = 0, View view = null, double[] point = null)
@@ -59,5 +84,7 @@ namespace SolidWorks.Interop.Impl
             selected.Add((item, type, mark, view, point ?? new double[] { 0, 0, 0 }));
             document.RaiseNewSelection();
         }
+
+        public bool SetSelectionPoint2(int Index, int Mark, double X, double Y, double Z) => throw new NotImplementedException();
     }
 }

@@ -1,4 +1,5 @@
 // Stand-in for a SolidWorks drawing Sheet.
+using System;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 
@@ -17,6 +18,8 @@ namespace SolidWorks.Interop.Impl
         public SheetData Data { get; }
 
         public string GetName() => Data.Name;
+
+        public object GetProperties() => throw new NotImplementedException();
 
         /// <summary>The sheet's width and height in metres; answers swDwgPapersUserDefined (12).</summary>
         public int GetSize(ref double Width, ref double Height)

@@ -1,5 +1,6 @@
 // Stand-in for a SolidWorks general TableAnnotation: rows of text cells with hidden flags,
 // header, line weights and position, kept in the document.
+using System;
 using System.Collections.Generic;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
@@ -20,6 +21,10 @@ namespace SolidWorks.Interop.Impl
             Data = data;
         }
 
+        /// <summary>The text of a cell (the default property).</summary>
+        [System.Runtime.CompilerServices.IndexerName("Item")]
+        public string this[int Row, int Column] { get { return Text[Row, Column]; } set { Text[Row, Column] = value; } }
+
         public bool Anchored { get { return Data.Anchored; } set { Data.Anchored = value; Changed(); } }
 
         public int AnchorType { get { return Data.AnchorType; } set { Data.AnchorType = value; Changed(); } }
@@ -28,20 +33,42 @@ namespace SolidWorks.Interop.Impl
 
         public int ColumnCount => Data.Rows.Count == 0 ? 0 : Data.Rows.Max(r => r.Cells.Count);
 
+        public IndexedProperty<bool> ColumnHidden { get { throw new NotImplementedException(); } }
+
         public TableData Data { get; }
 
         public GeneralTableFeature GeneralTableFeature => new SwGeneralTableFeature(document, view, Data);
 
+        public void GetCellRange(ref int TopRow, ref int BottomRow, ref int LeftColumn, ref int RightColumn) => throw new NotImplementedException();
+
+        public object GetTextFormat() => throw new NotImplementedException();
+
         public int GridLineWeight { get { return Data.GridLineWeight; } set { Data.GridLineWeight = value; Changed(); } }
+
+        public bool InsertColumn(int Where, int Index, int Count) => throw new NotImplementedException();
 
         public IndexedProperty<bool> RowHidden => new IndexedProperty<bool>((row, unused) => Data.Rows[row].Hidden, (row, unused, value) => { Data.Rows[row].Hidden = value; Changed(); });
 
         /// <summary>Rows shown (hidden rows left out).</summary>
         public int RowCount => Data.Rows.Count(r => !r.Hidden);
 
+        public bool SetCellTextFormat(int Row, int Column, bool UseDoc, object TextFormat) => throw new NotImplementedException();
+
+        public bool SetColumnTitle(int Index, string Title) => throw new NotImplementedException();
+
+        public bool SetColumnWidth(int Index, double Width, int Options) => throw new NotImplementedException();
+
+        public bool SetHeader(int HeaderStyle, int HeaderCount) => throw new NotImplementedException();
+
+        public bool SetRowHeight(int Index, double Height, int Options) => throw new NotImplementedException();
+
+        public bool SetTextFormat(bool UseDoc, object TextFormat) => throw new NotImplementedException();
+
         public IndexedProperty<string> Text => new IndexedProperty<string>(GetCell, SetCell);
 
         public IndexedProperty3<string> Text2 => new IndexedProperty3<string>((row, column, useText) => GetCell(row, column), (row, column, useText, value) => SetCell(row, column, value));
+
+        public bool TitleVisible { get { throw new NotImplementedException(); } set { throw new NotImplementedException(); } }
 
         public int TotalRowCount => Data.Rows.Count;
 

@@ -1,5 +1,6 @@
 // Stand-in for a SolidWorks drawing View. As in SolidWorks, the first view of a drawing is the
 // sheet itself; GetNextView walks on through the sheet's views.
+using System;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
@@ -19,6 +20,28 @@ namespace SolidWorks.Interop.Impl
         }
 
         public ViewData Data { get; }
+
+        public object GetBaseView() => throw new NotImplementedException();
+
+        public object GetDisplayDimensions() => throw new NotImplementedException();
+
+        public object GetFirstAnnotation() => throw new NotImplementedException();
+
+        public object GetFirstAnnotation3() => throw new NotImplementedException();
+
+        public int GetNoteCount() => throw new NotImplementedException();
+
+        public object GetNotes() => throw new NotImplementedException();
+
+        public object GetPolylines(short Options = 0) => throw new NotImplementedException();
+
+        public object GetSketch() => throw new NotImplementedException();
+
+        public object ModelToViewTransform { get { throw new NotImplementedException(); } }
+
+        public string Name { get { throw new NotImplementedException(); } set { throw new NotImplementedException(); } }
+
+        public object Position { get { throw new NotImplementedException(); } set { throw new NotImplementedException(); } }
 
         public ModelDoc2 ReferencedDocument
         {
@@ -46,5 +69,9 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>The view's box on the sheet; the sheet's own view covers the whole sheet.</summary>
         public object GetOutline() => Data == sheet ? new[] { 0.0, 0.0, sheet.Width, sheet.Height } : Data.Outline ?? new double[4];
+
+        public double ScaleDecimal { get { throw new NotImplementedException(); } set { throw new NotImplementedException(); } }
+
+        public int Type { get { throw new NotImplementedException(); } }
     }
 }

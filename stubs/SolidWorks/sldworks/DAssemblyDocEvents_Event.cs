@@ -5,5 +5,6 @@ namespace SolidWorks.Interop.sldworks
     {
         event DAssemblyDocEvents_DestroyNotifyEventHandler DestroyNotify;
         event DAssemblyDocEvents_NewSelectionNotifyEventHandler NewSelectionNotify;
+        event DAssemblyDocEvents_UserSelectionPostNotifyEventHandler UserSelectionPostNotify;
     }
 }

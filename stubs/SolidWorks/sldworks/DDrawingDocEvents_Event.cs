@@ -5,5 +5,6 @@ namespace SolidWorks.Interop.sldworks
     {
         event DDrawingDocEvents_DestroyNotifyEventHandler DestroyNotify;
         event DDrawingDocEvents_NewSelectionNotifyEventHandler NewSelectionNotify;
+        event DDrawingDocEvents_UserSelectionPostNotifyEventHandler UserSelectionPostNotify;
     }
 }

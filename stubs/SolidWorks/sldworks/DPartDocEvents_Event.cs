@@ -5,5 +5,6 @@ namespace SolidWorks.Interop.sldworks
     {
         event DPartDocEvents_DestroyNotifyEventHandler DestroyNotify;
         event DPartDocEvents_NewSelectionNotifyEventHandler NewSelectionNotify;
+        event DPartDocEvents_UserSelectionPostNotifyEventHandler UserSelectionPostNotify;
     }
 }

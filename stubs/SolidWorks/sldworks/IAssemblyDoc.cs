@@ -3,5 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IAssemblyDoc
     {
+        bool EditAssembly();
+        object GetBox(int Options);
     }
 }

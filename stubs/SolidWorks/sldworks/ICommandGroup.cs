@@ -16,5 +16,6 @@ namespace SolidWorks.Interop.sldworks
         int ShowInDocumentType { get; set; }
         string SmallIconList { get; set; }
         string SmallMainIcon { get; set; }
+        int ToolbarId { get; }
     }
 }

@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface ICommandTab
     {
         ICommandTabBox AddCommandTabBox();
+        bool AddSeparator(CommandTabBox Box, int Id);
         string Name { get; set; }
     }
 }

@@ -4,5 +4,6 @@ namespace SolidWorks.Interop.sldworks
     public interface IFrame
     {
         int GetHWnd();
+        void SetStatusBarText(string Text);
     }
 }

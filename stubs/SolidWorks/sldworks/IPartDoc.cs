@@ -3,5 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPartDoc
     {
+        object GetPartBox(bool NoUpdate);
     }
 }

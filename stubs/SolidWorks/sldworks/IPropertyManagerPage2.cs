@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IPropertyManagerPage2
     {
         object AddGroupBox(int Id, string Caption, int Options);
+        void Close(bool Okay);
         int Show();
     }
 }

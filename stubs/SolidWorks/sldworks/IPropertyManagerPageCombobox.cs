@@ -4,6 +4,8 @@ namespace SolidWorks.Interop.sldworks
     public interface IPropertyManagerPageCombobox
     {
         void AddItems(object Texts);
+        void Clear();
         short CurrentSelection { get; set; }
+        [System.Runtime.CompilerServices.IndexerName("Item")] string this[short Index] { get; }
     }
 }

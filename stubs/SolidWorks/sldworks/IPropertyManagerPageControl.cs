@@ -6,6 +6,7 @@ namespace SolidWorks.Interop.sldworks
         bool Enabled { get; set; }
         short Height { get; set; }
         int Id { get; }
+        bool Visible { get; set; }
         short Width { get; set; }
     }
 }

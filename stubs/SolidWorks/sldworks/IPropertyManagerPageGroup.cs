@@ -5,5 +5,8 @@ namespace SolidWorks.Interop.sldworks
     {
         object AddControl(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip);
         object AddControl2(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip);
+        bool Checked { get; set; }
+        bool Expanded { get; set; }
+        bool Visible { get; set; }
     }
 }

@@ -3,6 +3,8 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageNumberbox
     {
+        void AddItems(object Texts);
+        bool SetRange(int Units, double Minimum, double Maximum, double Increment, bool Inclusive);
         double Value { get; set; }
     }
 }

@@ -4,5 +4,6 @@ namespace SolidWorks.Interop.sldworks
     public interface IPropertyManagerPageOption
     {
         bool Checked { get; set; }
+        int Style { get; set; }
     }
 }

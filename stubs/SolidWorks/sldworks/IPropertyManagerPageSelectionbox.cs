@@ -3,5 +3,14 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPropertyManagerPageSelectionbox
     {
+        bool AllowMultipleSelectOfSameEntity { get; set; }
+        bool AllowSelectInMultipleBoxes { get; set; }
+        [System.Runtime.CompilerServices.IndexerName("Item")] object this[int Index] { get; }
+        int ItemCount { get; }
+        int Mark { get; set; }
+        void SetSelectionFilters(object Filters);
+        void SetSelectionFocus();
+        bool SingleEntityOnly { get; set; }
+        int Style { get; set; }
     }
 }

@@ -3,10 +3,19 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISelectionMgr
     {
+        object CreateSelectData();
+        bool DeSelect2(object IndexArray, int Mark);
+        object GetSelectByIdSpecification(object SelObj, ref string SelectByString, ref string ObjectType, ref int Type);
+        object GetSelectedObject(int AtIndex);
         object GetSelectedObject6(int Index, int Mark);
         int GetSelectedObjectCount2(int Mark);
+        object GetSelectedObjectsComponent3(int Index, int Mark);
+        object GetSelectedObjectsComponent4(int Index, int Mark);
         View GetSelectedObjectsDrawingView2(int Index, int Mark);
+        int GetSelectedObjectType(int AtIndex);
         int GetSelectedObjectType3(int Index, int Mark);
         object GetSelectionPoint2(int Index, int Mark);
+        object GetSelectionSpecification(int Index, ref int Type, ref string Name, ref int Mark, ref double X, ref double Y, ref double Z);
+        bool SetSelectionPoint2(int Index, int Mark, double X, double Y, double Z);
     }
 }

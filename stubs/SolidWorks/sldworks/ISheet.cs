@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface ISheet
     {
         string GetName();
+        object GetProperties();
         int GetSize(ref double Width, ref double Height);
     }
 }

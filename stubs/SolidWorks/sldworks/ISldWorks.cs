@@ -5,6 +5,7 @@ namespace SolidWorks.Interop.sldworks
     {
         object ActiveDoc { get; }
         bool AddMenuItem3(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
+        bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
         bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName);
         void CloseDoc(string Name);
         object CreatePropertyManagerPage(string Title, int Options, object Handler, ref int Errors);
@@ -12,6 +13,7 @@ namespace SolidWorks.Interop.sldworks
         ICommandManager GetCommandManager(int Cookie);
         object GetFirstDocument();
         string GetLocalizedMenuName(int MenuId);
+        object GetMathUtility();
         string GetOpenFileName(string DialogTitle, string InitialFileName, string FileFilter, out int OpenOptions, out string ConfigName, out string DisplayName);
         int GetUserPreferenceIntegerValue(int UserPreference);
         string GetUserPreferenceStringValue(int UserPreference);

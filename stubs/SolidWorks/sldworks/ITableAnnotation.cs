@@ -7,17 +7,29 @@ namespace SolidWorks.Interop.sldworks
         int AnchorType { get; set; }
         int BorderLineWeight { get; set; }
         int ColumnCount { get; }
+        IndexedProperty<bool> ColumnHidden { get; }
         GeneralTableFeature GeneralTableFeature { get; }
         Annotation GetAnnotation();
+        void GetCellRange(ref int TopRow, ref int BottomRow, ref int LeftColumn, ref int RightColumn);
         int GetHeaderCount();
         int GetHeaderStyle();
         TableAnnotation GetNext();
+        object GetTextFormat();
         int GridLineWeight { get; set; }
+        [System.Runtime.CompilerServices.IndexerName("Item")] string this[int Row, int Column] { get; set; }
+        bool InsertColumn(int Where, int Index, int Count);
         bool InsertRow(int Where, int Index);
         int RowCount { get; }
         IndexedProperty<bool> RowHidden { get; }
+        bool SetCellTextFormat(int Row, int Column, bool UseDoc, object TextFormat);
+        bool SetColumnTitle(int Index, string Title);
+        bool SetColumnWidth(int Index, double Width, int Options);
+        bool SetHeader(int HeaderStyle, int HeaderCount);
+        bool SetRowHeight(int Index, double Height, int Options);
+        bool SetTextFormat(bool UseDoc, object TextFormat);
         IndexedProperty<string> Text { get; }
         IndexedProperty3<string> Text2 { get; }
+        bool TitleVisible { get; set; }
         int TotalRowCount { get; }
     }
 }

@@ -3,6 +3,8 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swUserPreferenceIntegerValue_e
     {
+        swDetailingNoOfDigits = 49,
+        swUnitsLinearDecimalPlaces = 50,
         swSystemColorsViewportBackground = 99,
     }
 }

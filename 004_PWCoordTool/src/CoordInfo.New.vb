@@ -1,0 +1,15 @@
+Imports SolidWorks.Interop.sldworks
+
+Partial Public Class AssemblyCoordInfo
+    Public Sub New(oSwApp As SldWorks, swModel As ModelDoc2, Settings As CoordTool.RegValues, data As CoordTool.ColData, swCoordSysFeat As Feature, ColCoords As ArrayList)
+        MyBase.New(oSwApp, swModel, Settings, data, swCoordSysFeat, ColCoords)
+        Component = data.oComponent
+    End Sub
+End Class
+
+Partial Public Class DrawingCoordInfo
+    Public Sub New(oSwApp As SldWorks, swModel As ModelDoc2, Settings As CoordTool.RegValues, data As CoordTool.ColData, swCoordSysFeat As Feature, ColCoords As ArrayList)
+        MyBase.New(oSwApp, swModel, Settings, data, swCoordSysFeat, ColCoords)
+        View = data.oView
+    End Sub
+End Class

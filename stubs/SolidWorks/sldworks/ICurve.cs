@@ -1,0 +1,16 @@
+// Stand-in for the SolidWorks API interface ICurve (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface ICurve
+    {
+        object CircleParams { get; }
+        object GetEllipseParams();
+        int Identity();
+        bool IsBcurve();
+        bool IsCircle();
+        bool IsEllipse();
+        bool IsLine();
+        bool IsTrimmedCurve();
+        object LineParams { get; }
+    }
+}

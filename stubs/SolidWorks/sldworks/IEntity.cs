@@ -1,0 +1,9 @@
+// Stand-in for the SolidWorks API interface IEntity (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IEntity
+    {
+        bool DeSelect();
+        bool Select2(bool Append, int Mark);
+    }
+}

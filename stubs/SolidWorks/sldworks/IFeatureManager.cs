@@ -1,0 +1,8 @@
+// Stand-in for the SolidWorks API interface IFeatureManager (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IFeatureManager
+    {
+        object GetFeatures(bool TopLevelOnly);
+    }
+}

@@ -1,0 +1,8 @@
+// Stand-in for the SolidWorks API interface IMathUtility (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface IMathUtility
+    {
+        object CreatePoint(object ArrayDataIn);
+    }
+}

@@ -1,0 +1,8 @@
+// Stand-in for the SolidWorks API interface ISelectData (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface ISelectData
+    {
+        View View { get; set; }
+    }
+}

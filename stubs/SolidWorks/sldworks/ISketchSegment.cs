@@ -1,0 +1,11 @@
+// Stand-in for the SolidWorks API interface ISketchSegment (see README.md: stubs/SolidWorks).
+namespace SolidWorks.Interop.sldworks
+{
+    public interface ISketchSegment
+    {
+        object GetCurve();
+        object GetSketch();
+        int GetType();
+        bool Select2(bool Append, int Mark);
+    }
+}
