@@ -154,19 +154,19 @@ Partial Public Class CoordTool
     Catch swExp As Exception
     Finally
       Try
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(swXLsWorkSheet)
+        If System.Runtime.InteropServices.Marshal.IsComObject(swXLsWorkSheet) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(swXLsWorkSheet)
         swXLsWorkSheet = Nothing
       Catch Exp1 As Exception
         swXLsWorkSheet = Nothing
       End Try
       Try
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(swXLsWorkBook)
+        If System.Runtime.InteropServices.Marshal.IsComObject(swXLsWorkBook) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(swXLsWorkBook)
         swXLsWorkBook = Nothing
       Catch Exp2 As Exception
         swXLsWorkBook = Nothing
       End Try
       Try
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(swXLsApp)
+        If System.Runtime.InteropServices.Marshal.IsComObject(swXLsApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(swXLsApp)
         swXLsApp = Nothing
       Catch Exp3 As Exception
         swXLsApp = Nothing

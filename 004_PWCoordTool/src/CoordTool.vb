@@ -240,6 +240,7 @@ Partial Public Class CoordTool
         oPPage = oPPage_IN
         _optionsPage = oOptionsPPage_IN
         AddinState = oUAddin_IN
+        title = "DraveTra\" & Reflection.Assembly.GetExecutingAssembly.GetName.Name
 
         'create a new subkey
         Dim regKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\" & title & "\General", True)

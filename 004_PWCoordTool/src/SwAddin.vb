@@ -274,11 +274,11 @@ Partial Public Class SwAddin
         DetachEventHandlers()
 
         'Release SldWorks
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(_iCmdMgr)
+        If System.Runtime.InteropServices.Marshal.IsComObject(_iCmdMgr) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(_iCmdMgr)
         _iCmdMgr = Nothing
         ' After this iSwApp is Nothing. Any member that still touches SwApp, iSwApp or oMDoc
         ' fails from here on.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(iSwApp)
+        If System.Runtime.InteropServices.Marshal.IsComObject(iSwApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(iSwApp)
         iSwApp = Nothing
 
         'The addin _must_ call GC.Collect() here in order to retrieve all managed code pointers

@@ -17,10 +17,6 @@ namespace SolidWorks.Interop.Impl
         private SwDocument activeDocument;
         private readonly Dictionary<int, SwCommandManager> commandManagers = new Dictionary<int, SwCommandManager>();
 
-        public bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName) => throw new NotImplementedException();
-
-        public object GetMathUtility() => throw new NotImplementedException();
-
         public event DSldWorksEvents_ActiveDocChangeNotifyEventHandler ActiveDocChangeNotify;
         public event DSldWorksEvents_ActiveModelDocChangeNotifyEventHandler ActiveModelDocChangeNotify;
         public event DSldWorksEvents_DocumentLoadNotify2EventHandler DocumentLoadNotify2;
@@ -63,6 +59,9 @@ namespace SolidWorks.Interop.Impl
             MenuItems.Add(DocumentType + "|" + Cookie + "|" + MenuItem + "|" + MenuCallback);
             return true;
         }
+
+        public bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName) =>
+            AddMenuItem3(DocumentType, Cookie, MenuItem, Position, MenuCallback, MenuEnableMethod, HintString, BitmapFileName);
 
         public bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName)
         {
@@ -108,6 +107,8 @@ namespace SolidWorks.Interop.Impl
                 default: return "Menu" + MenuId;
             }
         }
+
+        public object GetMathUtility() => new SwMathUtility();
 
         public string GetOpenFileName(string DialogTitle, string InitialFileName, string FileFilter, out int OpenOptions, out string ConfigName, out string DisplayName)
         {

@@ -1,6 +1,5 @@
 // Stand-in for a SolidWorks CommandGroup: the command items (name, callback, enable method)
 // that an add-in registers.
-using System;
 using System.Collections.Generic;
 using SolidWorks.Interop.sldworks;
 
@@ -27,8 +26,8 @@ namespace SolidWorks.Interop.Impl
         public string SmallIconList { get; set; }
         public string SmallMainIcon { get; set; }
         public string Title { get; }
-        public int ToolbarId { get { throw new NotImplementedException(); } }
-
+        /// <summary>The group's toolbar: its user id.</summary>
+        public int ToolbarId => UserId;
         public int UserId { get; }
 
         public bool Activate()

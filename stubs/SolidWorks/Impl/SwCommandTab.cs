@@ -1,5 +1,4 @@
 // Stand-in for a SolidWorks CommandTab of the command manager.
-using System;
 using System.Collections.Generic;
 using SolidWorks.Interop.sldworks;
 
@@ -13,9 +12,16 @@ namespace SolidWorks.Interop.Impl
             Name = name;
         }
 
-        public bool AddSeparator(CommandTabBox Box, int Id) => throw new NotImplementedException();
+        public bool AddSeparator(CommandTabBox Box, int Id)
+        {
+            Separators.Add(Id);
+            return true;
+        }
 
         public List<SwCommandTabBox> Boxes { get; } = new List<SwCommandTabBox>();
+
+        /// <summary>Separators added, by the toolbar id they stand before.</summary>
+        public List<int> Separators { get; } = new List<int>();
         public int DocType { get; }
         public string Name { get; set; }
 
