@@ -437,7 +437,7 @@ Partial Public Class CoordTool
 
 
 				If Not ctModelDoc.GetPathName = "" Then
-					Dim strNoteRefData = ctModelDoc.GetPathName.Substring(0, ctModelDoc.GetPathName.LastIndexOf("\")) & "\$$$$" & ctDocument & ".swnote"
+					Dim strNoteRefData = ctModelDoc.GetPathName.Substring(0, ctModelDoc.GetPathName.LastIndexOf(Path.DirectorySeparatorChar)) & "\$$$$" & ctDocument & ".swnote"
 				End If
 
 			End If

@@ -39,30 +39,17 @@ Partial Public Class CoordTool
             Dim strbldr As New StringBuilder
 
             '--先寫入標題行
-            strbldr.AppendLine("Point#,X,Y,Z,auxX,auxY,auxZ")            '標題行
-            strbldr.AppendLine("#NAME:" & selectedOriginName)    '坐標來源名稱
-            strbldr.AppendLine("#UNIT:mm")                       '使用單位
+            strbldr.AppendLine("**START_HEADER**")
+            strbldr.AppendLine("REFERENCE_ORIGIN_NAME=" & selectedOriginName)
+            strbldr.AppendLine(sHEADER_DEVICES)
 
             '--寫入資料
             Dim decpn As Integer = ctModelDoc.GetUserPreferenceIntegerValue(49)     '目前小數位數
             For i As Integer = 0 To DataCol.Count - 1  '執行迴圈
                 Dim index As Integer = i + 1
-                Dim pointX, pointY, pointZ, auxX As Double
-
-                ' Math.Round rounds half to even by default, so with decpn 2 the value 0.125
-                ' becomes 0.12, not 0.13.
-                pointX = Math.Round(DataCol(i).pointX, decpn)  '四捨五入
-                pointY = Math.Round(DataCol(i).pointY, decpn)  '四捨五入
-                pointZ = Math.Round(DataCol(i).pointZ, decpn)  '四捨五入
-                auxX = Math.Round(DataCol(i).auxX, decpn)  '四捨五入
-
-                Dim GCode As String = DataCol(i).GCode.Value  '取得G碼
-                Dim MCode As String = DataCol(i).MCode
-
-                ' Fields are joined with commas and no quoting, so a G or M code holding a comma
-                ' would add a column.
-                strbldr.AppendLine(CStr(index) & "," & CStr(pointX) & "," & CStr(pointY) & "," & CStr(pointZ) _
-                                   & "," & CStr(auxX) & "," & GCode & "," & MCode)
+                Dim point As Object = DataCol(i)
+                strbldr.AppendLine(CStr(index) & ";" & CStr(Math.Round(point.X, decpn)) & ";" & CStr(Math.Round(point.Y, decpn)) & ";" & CStr(Math.Round(point.Z, decpn)) _
+                                   & ";" & CStr(Math.Round(point.Depth, decpn)) & ";" & point.oEntityInfo.sType & ";" & point.sCoordSysName)
             Next
 
             '--寫入文字檔
@@ -82,7 +69,7 @@ Partial Public Class CoordTool
             If attachmentlist.Count > 0 Then
                 If Not selectedOriginName = String.Empty Then attachmenthead.Replace("#NAME:", "#NAME:" & selectedOriginName)
 
-                strbldr.AppendLine(attachmenthead)                  '標題行
+                strbldr.Append(attachmenthead)                  '標題行
 
                 '--寫入資料
                 Dim decpn As Integer = ctModelDoc.GetUserPreferenceIntegerValue(49)     '目前小數位數
@@ -93,18 +80,9 @@ Partial Public Class CoordTool
                     ' therefore be numeric.
                     Dim index As Integer = attachmentlist(attachmentlist.Count - 1)(0) + (i + 1)
 
-                    Dim pointX, pointY, pointZ, auxX As Double
-
-                    pointX = Math.Round(DataCol(i).pointX, decpn)  '四捨五入
-                    pointY = Math.Round(DataCol(i).pointY, decpn)  '四捨五入
-                    pointZ = Math.Round(DataCol(i).pointZ, decpn)  '四捨五入
-                    auxX = Math.Round(DataCol(i).auxX, decpn)  '四捨五入
-
-                    Dim GCode As String = DataCol(i).GCode.Value  '取得G碼
-                    Dim MCode As String = DataCol(i).MCode
-
-                    strbldr.AppendLine(CStr(index) & "," & CStr(pointX) & "," & CStr(pointY) & "," & CStr(pointZ) _
-                                       & "," & CStr(auxX) & "," & GCode & "," & MCode)
+                    Dim point As Object = DataCol(i)
+                    strbldr.AppendLine(CStr(index) & ";" & CStr(Math.Round(point.X, decpn)) & ";" & CStr(Math.Round(point.Y, decpn)) & ";" & CStr(Math.Round(point.Z, decpn)) _
+                                       & ";" & CStr(Math.Round(point.Depth, decpn)) & ";" & point.oEntityInfo.sType & ";" & point.sCoordSysName)
                 Next
             End If
 
@@ -209,9 +187,9 @@ skiprecord:
     Private Sub WriteCoordFile(ByVal pathname As String, ByVal attachmentdatacollinsert As List(Of String()))
         Dim strbld As New StringBuilder
         ' This header matches the one in AppendCoordData so both writers give the same layout.
-        strbld.AppendLine("Point#,X,Y,Z,auxX,auxY,auxZ")            '標題行
-        strbld.AppendLine("#NAME:" & selectedOriginName)    '坐標來源名稱
-        strbld.AppendLine("#UNIT:mm")
+        strbld.AppendLine("**START_HEADER**")
+        strbld.AppendLine("REFERENCE_ORIGIN_NAME=" & selectedOriginName)
+        strbld.AppendLine(sHEADER_DEVICES)
 
         ' Rows are sorted only when every point number is numeric, so "9", "10", "11" order as
         ' numbers rather than as text. Otherwise the given order is kept.
@@ -229,7 +207,7 @@ skiprecord:
             Dim auxx As Double = attachmentdatacollinsert(index)(4)
             Dim Gcode As String = attachmentdatacollinsert(index)(5)
             Dim Mcode As String = attachmentdatacollinsert(index)(6)
-            strbld.AppendLine(CStr(i) & "," & CStr(X) & "," & CStr(Y) & "," & CStr(Z) & "," & CStr(auxx) & "," & Gcode & "," & Mcode)
+            strbld.AppendLine(CStr(i) & ";" & CStr(X) & ";" & CStr(Y) & ";" & CStr(Z) & ";" & CStr(auxx) & ";" & Gcode & ";" & Mcode)
         Next
 
         ' WriteAllText replaces the whole file and does not append.

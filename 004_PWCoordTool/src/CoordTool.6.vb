@@ -111,11 +111,11 @@ Partial Public Class CoordTool
             oOleObject = Nothing
         Else
             'get meta.ocm
-            If File.Exists(ctPathstring(ctModelDoc)) Then
+            If File.Exists(dataFileName) Then
                 Try
-                    ' fileContent comes from the model's meta file, while the points are read from
-                    ' dataFileName.
-                    fileContent = File.ReadAllText(ctPathstring(ctModelDoc))
+                    ' fileContent comes from the model's meta file where there is one (else from
+                    ' dataFileName), while the points are read from dataFileName.
+                    fileContent = File.ReadAllText(If(File.Exists(ctPathstring(ctModelDoc)), ctPathstring(ctModelDoc), dataFileName))
                     Dim fReadPoints As New FileStream(dataFileName, FileMode.Open)
                     Dim sReadPoints As New StreamReader(fReadPoints)
                     Dim Zeile = ""

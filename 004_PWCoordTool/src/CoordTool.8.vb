@@ -11,11 +11,11 @@ Partial Public Class CoordTool
 
       ' The file name comes from the output pattern, e.g. "C:\p\Teil1.SLDPRT" turns
       ' "[Dokument]_Liste" into "Teil1_Liste".
-      Dim fileName As String = Me.Settings.sOutputFileFormat.Replace("[Dokument]", Me.ctModelDoc.GetPathName.Substring(Me.ctModelDoc.GetPathName.LastIndexOf("\") + 1, Me.ctModelDoc.GetPathName.LastIndexOf(".") - Me.ctModelDoc.GetPathName.LastIndexOf("\") - 1)).Replace("[Model]", Me.ctDocument)
+      Dim fileName As String = Me.Settings.sOutputFileFormat.Replace("[Dokument]", Me.ctModelDoc.GetPathName.Substring(Me.ctModelDoc.GetPathName.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1, Me.ctModelDoc.GetPathName.LastIndexOf(".") - Me.ctModelDoc.GetPathName.LastIndexOf(IO.Path.DirectorySeparatorChar) - 1)).Replace("[Model]", Me.ctDocument)
 
       ' The extension is taken from the template name, e.g. "Vorlage.xlsm" gives ".xlsm", so the
       ' saved file matches the template format.
-      Me._cachedText = IO.Path.Combine(Me.ctModelDoc.GetPathName.Substring(0, Me.ctModelDoc.GetPathName.LastIndexOf("\")), fileName + Settings.sExcelVorlage.Substring(Settings.sExcelVorlage.LastIndexOf("."), Settings.sExcelVorlage.Length - Settings.sExcelVorlage.LastIndexOf(".")))
+      Me._cachedText = IO.Path.Combine(Me.ctModelDoc.GetPathName.Substring(0, Me.ctModelDoc.GetPathName.LastIndexOf(IO.Path.DirectorySeparatorChar)), fileName + Settings.sExcelVorlage.Substring(Settings.sExcelVorlage.LastIndexOf("."), Settings.sExcelVorlage.Length - Settings.sExcelVorlage.LastIndexOf(".")))
     End If
 
     Dim swXLsApp As Microsoft.Office.Interop.Excel.Application = CreateObject("Excel.Application")

@@ -138,11 +138,11 @@ Partial Public Class CoordTool
             ' e.g. C:\Work\Bracket.SLDPRT gives Bracket; with the format "Filename_Document" a
             ' part then yields Bracket_Part.
             Dim Pathstring As String = Settings.sOutputFileFormat.Replace("Filename",
-                         swModelDoc.GetPathName.Substring(swModelDoc.GetPathName.LastIndexOf("\") + 1, swModelDoc.GetPathName.LastIndexOf(".") - swModelDoc.GetPathName.LastIndexOf("\") - 1))
+                         swModelDoc.GetPathName.Substring(swModelDoc.GetPathName.LastIndexOf(Path.DirectorySeparatorChar) + 1, swModelDoc.GetPathName.LastIndexOf(".") - swModelDoc.GetPathName.LastIndexOf(Path.DirectorySeparatorChar) - 1))
             Pathstring = Pathstring.Replace("Document", ctDocument)
             ' The output sits beside the document, e.g. C:\Work\Bracket_Part.raw for the example
             ' above.
-            Return Path.Combine(swModelDoc.GetPathName.Substring(0, swModelDoc.GetPathName.LastIndexOf("\")), Pathstring & ".raw")
+            Return Path.Combine(swModelDoc.GetPathName.Substring(0, swModelDoc.GetPathName.LastIndexOf(Path.DirectorySeparatorChar)), Pathstring & ".raw")
         End Get
     End Property
 

@@ -8,6 +8,25 @@ Imports SolidWorks.Interop.Impl.Data
 <Collection("registry")>
 Public Class Jobs
 
+    ''' <summary>A part with two vertices, in metres.</summary>
+    Public Shared Function Part() As DocumentData
+        Dim document As New DocumentData With {.Type = 1}
+        document.Vertices.Add(New VertexData With {.Name = "Vertex1", .X = 0.12, .Y = 0.34, .Z = 0.56})
+        document.Vertices.Add(New VertexData With {.Name = "Vertex2", .X = -0.07, .Y = 0, .Z = 0.9})
+        Return document
+    End Function
+
+    ''' <summary>Opens the coordinate page, picks the vertices into its selection box, closes it with OK.</summary>
+    Public Shared Sub PickOnCoordinatePage(host As Host, document As SwDocument, ParamArray vertices As String())
+        host.Addin.ShowCT()
+        Dim page = host.App.Pages.First(Function(p) p.Shown)
+        Dim box = page.Control(2)
+        For Each name In vertices
+            box.Pick(CType(document.SelectionManager, SwSelectionMgr), New SwVertex(document, document.Data.Vertices.Single(Function(v) v.Name = name)), 3)
+        Next
+        page.Close(True)
+    End Sub
+
     <Fact>
     Public Sub ConnectRegistersCommandsMenusAndBothPages()
         Using host As New Host()
@@ -15,6 +34,26 @@ Public Class Jobs
             Assert.Equal(6, manager.Groups.Values.Single().Items.Count)
             Assert.Equal(8, host.App.MenuItems.Count)
             Assert.Equal(2, host.App.Pages.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CoordinatePageNotesThePickedVerticesAndStoresTheirRows()
+        Using host As New Host()
+            Dim messages As New List(Of String)
+            host.OnDialog(Sub(form)
+                              messages.Add(String.Join("|", form.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(form)))))
+                              form.Close()
+                          End Sub)
+            Dim document = host.Open(Part())
+            AddHandler AppDomain.CurrentDomain.FirstChanceException, Sub(s, e) IO.File.AppendAllText("/tmp/p004/first.txt", e.Exception.GetType().Name & ": " & e.Exception.Message & vbLf & New Diagnostics.StackTrace(True).ToString() & vbLf)
+            PickOnCoordinatePage(host, document, "Vertex1", "Vertex2")
+            IO.File.WriteAllLines("/tmp/p004/messages.txt", messages)
+            Assert.Empty(messages)
+            Assert.Equal({"Vertex1", "Vertex2"}, document.Data.Notes.Select(Function(n) n.Attached))
+            Assert.Single(document.Data.Attachments)
+            Dim rows = document.Data.Attachments(0).Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Contains("1;0.12;0.34;0.56;0;Vertex;", rows)
         End Using
     End Sub
 End Class

@@ -1,57 +1,98 @@
-// Stand-in for a SolidWorks Annotation: its position.
+// Stand-in for a SolidWorks Annotation: its position; for a note's annotation also its name, the
+// entity it is attached to, its selection and the next note.
 using System;
 using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
     public class SwAnnotation : Annotation
     {
         private readonly double[] position;
+        private readonly SwNote note;
 
         public SwAnnotation(double[] position)
         {
             this.position = position;
         }
 
-        public bool DeSelect() => throw new NotImplementedException();
+        public SwAnnotation(SwNote note)
+        {
+            this.note = note;
+        }
 
-        public object GetAttachedEntities3() => throw new NotImplementedException();
+        /// <summary>The note this annotation belongs to (null for other annotations).</summary>
+        public SwNote Note => note;
 
-        public int GetAttachedEntityCount3() => throw new NotImplementedException();
+        /// <summary>Leader style set last (SetLeader3).</summary>
+        public int Leader { get; private set; }
 
-        public object GetAttachedEntityTypes() => throw new NotImplementedException();
+        public string StyleName { get; private set; }
 
-        public string GetName() => throw new NotImplementedException();
+        private SwSelectionMgr Selection => (SwSelectionMgr)note.Document.SelectionManager;
 
-        public object GetNext() => throw new NotImplementedException();
+        public bool DeSelect() => note != null && Selection.Remove(this);
 
-        public object GetNext3() => throw new NotImplementedException();
+        public override bool Equals(object obj) => obj is SwAnnotation other && (note == null ? ReferenceEquals(this, other) : other.note?.Data == note.Data);
 
-        public object GetPosition() => position;
+        public override int GetHashCode() => note?.Data.GetHashCode() ?? base.GetHashCode();
 
-        public object GetSpecificAnnotation() => throw new NotImplementedException();
+        public object GetAttachedEntities3() => note?.Document.Entity(note.Data.Attached) is object entity ? new[] { entity } : new object[] { null };
+
+        public int GetAttachedEntityCount3() => note?.Document.Entity(note.Data.Attached) != null ? 1 : 0;
+
+        public object GetAttachedEntityTypes() => GetAttachedEntityCount3() == 1 ? new[] { (int)swSelectType_e.swSelVERTICES } : new int[0];
+
+        public string GetName() => note?.Data.Name ?? "";
+
+        public object GetNext() => (note?.GetNext() as SwNote)?.GetAnnotation();
+
+        public object GetNext3() => GetNext();
+
+        public object GetPosition() => note == null ? position : new[] { note.Data.X, note.Data.Y, note.Data.Z };
+
+        public object GetSpecificAnnotation() => note;
 
         public object GetTextFormat(int Index) => throw new NotImplementedException();
 
-        public bool IsDangling() => throw new NotImplementedException();
+        /// <summary>A note is dangling when the entity it was attached to is gone.</summary>
+        public bool IsDangling() => note?.Data.Attached != null && note.Document.Entity(note.Data.Attached) == null;
 
-        public bool LoadStyle(string StyleName) => throw new NotImplementedException();
+        /// <summary>An annotation style is loaded from its file when the file exists.</summary>
+        public bool LoadStyle(string StyleName) => System.IO.File.Exists(StyleName);
 
-        public object Owner { get { throw new NotImplementedException(); } }
+        public object Owner => note?.View == null ? null : note.Document.ViewOf(note.View);
 
-        public int OwnerType { get { throw new NotImplementedException(); } }
+        /// <summary>swAnnotationOwner_e: 0 none (a model), 2 a drawing view.</summary>
+        public int OwnerType => note?.View == null ? 0 : 2;
 
-        public bool Select2(bool AllowMultiSelect, int Mark) => throw new NotImplementedException();
+        public bool Select2(bool AllowMultiSelect, int Mark)
+        {
+            if (note == null)
+                return false;
+            if (!AllowMultiSelect)
+                Selection.Clear();
+            Selection.Select(this, (int)swSelectType_e.swSelNOTES, Mark);
+            return true;
+        }
 
-        public bool Select3(bool AllowMultiSelect, object Data) => throw new NotImplementedException();
+        public bool Select3(bool AllowMultiSelect, object Data) => Select2(AllowMultiSelect, 0);
 
-        public object SetLeader3(int LeaderStyle, int LeaderSide, bool SmartArrowHeadStyle, bool Perpendicular, bool AllAttached, bool Bent) => throw new NotImplementedException();
+        public object SetLeader3(int LeaderStyle, int LeaderSide, bool SmartArrowHeadStyle, bool Perpendicular, bool AllAttached, bool Bent)
+        {
+            Leader = LeaderStyle;
+            return true;
+        }
 
-        public bool SetName(string NameIn) => throw new NotImplementedException();
+        public bool SetName(string NameIn) => note != null && note.SetName(NameIn);
 
-        public bool SetPosition(double X, double Y, double Z) => throw new NotImplementedException();
+        public bool SetPosition(double X, double Y, double Z) => note != null && note.SetTextPoint(X, Y, Z);
 
-        public bool SetStyleName(string StyleName) => throw new NotImplementedException();
+        public bool SetStyleName(string StyleName)
+        {
+            this.StyleName = StyleName;
+            return true;
+        }
 
         public bool SetTextFormat(int Index, bool UseDoc, object TextFormat) => throw new NotImplementedException();
     }

@@ -57,33 +57,61 @@ namespace SolidWorks.Interop.Impl
 
         public bool EditAssembly() => throw new NotImplementedException();
 
-        public void EditDelete() => throw new NotImplementedException();
+        public void EditDelete() => DeleteSelection(false);
+
+        /// <summary>An entity of the model by its name (a vertex), or null when there is none.</summary>
+        internal object Entity(string name)
+        {
+            VertexData vertex = name == null ? null : Data.Vertices.FirstOrDefault(v => v.Name == name);
+            return vertex == null ? null : new SwVertex(this, vertex);
+        }
+
+        /// <summary>The point of an entity of the model by its name, or null.</summary>
+        internal double[] EntityPoint(string name) => (double[])(Entity(name) as SwVertex)?.GetPoint();
 
         public void EditSketch() => throw new NotImplementedException();
 
         public ModelDocExtension Extension => new SwModelDocExtension(this);
 
-        public object FeatureManager { get { throw new NotImplementedException(); } }
+        public object FeatureManager => new SwFeatureManager(this);
 
-        public object FirstFeature() => throw new NotImplementedException();
+        /// <summary>The document holds no features that the tree walk would find.</summary>
+        public object FirstFeature() => null;
 
         public object GetActiveSketch2() => throw new NotImplementedException();
 
         public object GetBox(int Options) => throw new NotImplementedException();
 
-        public object GetFirstAnnotation() => throw new NotImplementedException();
+        /// <summary>The first note of a part or assembly.</summary>
+        public object GetFirstAnnotation() => Data.Notes.Count == 0 ? null : new SwNote(this, null, Data.Notes[0]).GetAnnotation();
 
-        public object GetFirstAnnotation2() => throw new NotImplementedException();
+        public object GetFirstAnnotation2() => GetFirstAnnotation();
 
         public object GetPartBox(bool NoUpdate) => throw new NotImplementedException();
 
-        public bool GetUserPreferenceToggle(int UserPreferenceToggle) => throw new NotImplementedException();
+        public bool GetUserPreferenceToggle(int UserPreferenceToggle) => UserPreferenceToggles.TryGetValue(UserPreferenceToggle, out bool value) ? value : Application.GetUserPreferenceToggle(UserPreferenceToggle);
 
         public object GetViews() => throw new NotImplementedException();
 
         public void Insert3DSketch() => throw new NotImplementedException();
 
-        public object InsertNote(string Text) => throw new NotImplementedException();
+        /// <summary>A note with the text; attached to the entity selected first (at its point), if any.</summary>
+        public object InsertNote(string Text)
+        {
+            var note = new NoteData { Text = Text, Name = "DetailItem" + (Data.Notes.Count + Data.Sheets.Sum(s => s.Notes.Count) + 1) };
+            object entity = selectionManager.Items.FirstOrDefault();
+            if (entity is SwVertex vertex)
+            {
+                note.Attached = vertex.Data.Name;
+                note.X = vertex.Data.X;
+                note.Y = vertex.Data.Y;
+                note.Z = vertex.Data.Z;
+            }
+            ViewData view = Data.Type == (int)swDocumentTypes_e.swDocDRAWING ? CurrentSheet : null;
+            (view?.Notes ?? Data.Notes).Add(note);
+            Dirty = true;
+            return new SwNote(this, view, note);
+        }
 
         public void InsertSketch() => throw new NotImplementedException();
 
@@ -234,7 +262,17 @@ namespace SolidWorks.Interop.Impl
 
         public void SetSaveFlag() => Dirty = true;
 
-        public bool SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag) => throw new NotImplementedException();
+        public bool SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag)
+        {
+            UserPreferenceToggles[UserPreferenceValue] = OnFlag;
+            return true;
+        }
+
+        /// <summary>The document's own settings (swUserPreferenceToggle_e); the others come from the application.</summary>
+        public Dictionary<int, bool> UserPreferenceToggles { get; } = new Dictionary<int, bool>();
+
+        /// <summary>A drawing view of this document.</summary>
+        internal SwView ViewOf(ViewData view) => new SwView(this, Data.Sheets.FirstOrDefault(s => s == view || s.Views.Contains(view)), view);
 
         public void SheetNext() => StepSheet(1);
 
@@ -247,6 +285,6 @@ namespace SolidWorks.Interop.Impl
                 Data.ActiveSheet = Data.Sheets[index].Name;
         }
 
-        public object SketchManager { get { throw new NotImplementedException(); } }
+        public object SketchManager => new SwSketchManager(this);
     }
 }

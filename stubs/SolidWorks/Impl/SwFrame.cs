@@ -1,5 +1,4 @@
 // Stand-in for the SolidWorks main window Frame; there is no window, so its handle is 0.
-using System;
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
@@ -8,6 +7,9 @@ namespace SolidWorks.Interop.Impl
     {
         public int GetHWnd() => 0;
 
-        public void SetStatusBarText(string Text) => throw new NotImplementedException();
+        public void SetStatusBarText(string Text) => StatusBarText = Text;
+
+        /// <summary>The text shown in the status bar last.</summary>
+        public string StatusBarText { get; private set; }
     }
 }

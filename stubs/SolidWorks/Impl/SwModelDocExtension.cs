@@ -1,5 +1,7 @@
 // Stand-in for the SolidWorks ModelDocExtension of a document.
 using System;
+using System.Linq;
+using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
@@ -13,21 +15,48 @@ namespace SolidWorks.Interop.Impl
             this.document = document;
         }
 
-        public bool DeleteAttachment(string FileName) => throw new NotImplementedException();
+        public bool DeleteAttachment(string FileName)
+        {
+            bool removed = document.Data.Attachments.RemoveAll(a => string.Equals(System.IO.Path.GetFileName(a.Path), System.IO.Path.GetFileName(FileName), StringComparison.OrdinalIgnoreCase)) > 0;
+            document.Dirty |= removed;
+            return removed;
+        }
 
         public bool DeleteSelection2(int Options) => document.DeleteSelection(false);
 
-        public int GetAttachmentCount() => throw new NotImplementedException();
+        public int GetAttachmentCount() => document.Data.Attachments.Count;
 
-        public object GetAttachments(ref object Attachments) => throw new NotImplementedException();
+        /// <summary>The attached files' paths (also handed back in Attachments). The document holds
+        /// their text: a file no longer on disk is written there again from it.</summary>
+        public object GetAttachments(ref object Attachments)
+        {
+            foreach (AttachmentData attachment in document.Data.Attachments)
+            {
+                if (!System.IO.File.Exists(attachment.Path))
+                {
+                    System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(attachment.Path));
+                    System.IO.File.WriteAllText(attachment.Path, attachment.Content);
+                }
+            }
+            Attachments = document.Data.Attachments.Select(a => a.Path).ToArray();
+            return Attachments;
+        }
 
         public object GetCoordinateSystemTransformByName(string NameIn) => throw new NotImplementedException();
 
         public object GetLastFeatureAdded() => throw new NotImplementedException();
 
-        public object GetOLEObjects(int Options) => throw new NotImplementedException();
+        /// <summary>The document holds no OLE objects; attached files are no OLE packages here.</summary>
+        public object GetOLEObjects(int Options) => new object[0];
 
-        public bool InsertAttachment(string FileName, bool Link) => throw new NotImplementedException();
+        public bool InsertAttachment(string FileName, bool Link)
+        {
+            if (!System.IO.File.Exists(FileName))
+                return false;
+            document.Data.Attachments.Add(new AttachmentData { Path = FileName, Content = System.IO.File.ReadAllText(FileName) });
+            document.Dirty = true;
+            return true;
+        }
 
         public TableAnnotation InsertGeneralTableAnnotation(bool UseAnchorPoint, double X, double Y, int AnchorType, string TableTemplate, int Rows, int Columns) => throw new NotImplementedException();
 

@@ -1,5 +1,7 @@
-// Stand-in for a SolidWorks Note in a drawing view: its text and position.
+// Stand-in for a SolidWorks Note in a drawing view or a model: its name, text, position, balloon
+// and the entity it is attached to.
 using System;
+using System.Collections.Generic;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 
@@ -9,48 +11,87 @@ namespace SolidWorks.Interop.Impl
     {
         private readonly SwDocument document;
         private readonly ViewData view;
+        private readonly List<NoteData> notes;
 
         public SwNote(SwDocument document, ViewData view, NoteData data)
         {
             this.document = document;
             this.view = view;
+            notes = view?.Notes ?? document.Data.Notes;
             Data = data;
         }
 
         public NoteData Data { get; }
 
-        public Annotation GetAnnotation() => new SwAnnotation(new[] { Data.X, Data.Y, 0.0 });
+        internal SwDocument Document => document;
 
-        public object GetAttachPos() => throw new NotImplementedException();
+        /// <summary>The list the note is kept in (of its view, or of the model).</summary>
+        internal List<NoteData> Notes => notes;
+
+        internal ViewData View => view;
+
+        public Annotation GetAnnotation() => new SwAnnotation(this);
+
+        /// <summary>Where the leader ends: the attached entity's point, else the note's own.</summary>
+        public object GetAttachPos() => document.EntityPoint(Data.Attached) ?? (object)new[] { Data.X, Data.Y, Data.Z };
 
         public object GetExtent() => throw new NotImplementedException();
 
         public object GetLeaderInfo() => throw new NotImplementedException();
 
-        public string GetName() => throw new NotImplementedException();
+        public string GetName() => Data.Name;
 
         public object GetNext()
         {
-            int index = view.Notes.IndexOf(Data) + 1;
-            return index < view.Notes.Count ? new SwNote(document, view, view.Notes[index]) : null;
+            int index = notes.IndexOf(Data) + 1;
+            return index < notes.Count ? new SwNote(document, view, notes[index]) : null;
         }
 
         public string GetText() => Data.Text;
 
-        public object GetTextPoint() => throw new NotImplementedException();
+        public object GetTextPoint() => new[] { Data.X, Data.Y, Data.Z };
 
-        public object GetTextPoint2() => throw new NotImplementedException();
+        public object GetTextPoint2() => GetTextPoint();
 
-        public bool SetBalloon(int Style, int Size) => throw new NotImplementedException();
+        public bool SetBalloon(int Style, int Size)
+        {
+            Data.Balloon = Style;
+            document.Dirty = true;
+            return true;
+        }
 
-        public bool SetName(string NameIn) => throw new NotImplementedException();
+        public bool SetName(string NameIn)
+        {
+            Data.Name = NameIn;
+            document.Dirty = true;
+            return true;
+        }
 
-        public bool SetText(string TextIn) => throw new NotImplementedException();
+        public bool SetText(string TextIn)
+        {
+            Data.Text = TextIn;
+            document.Dirty = true;
+            return true;
+        }
 
-        public bool SetTextJustification(int Justification) => throw new NotImplementedException();
+        public bool SetTextJustification(int Justification)
+        {
+            this.Justification = Justification;
+            return true;
+        }
 
-        public bool SetTextPoint(double X, double Y, double Z) => throw new NotImplementedException();
+        /// <summary>swTextJustification_e set last.</summary>
+        public int Justification { get; private set; }
 
-        public bool TextRightToLeft { get { throw new NotImplementedException(); } set { throw new NotImplementedException(); } }
+        public bool SetTextPoint(double X, double Y, double Z)
+        {
+            Data.X = X;
+            Data.Y = Y;
+            Data.Z = Z;
+            document.Dirty = true;
+            return true;
+        }
+
+        public bool TextRightToLeft { get; set; }
     }
 }

@@ -40,6 +40,8 @@ namespace SolidWorks.Interop.Impl
             Shown = false;
             int reason = (int)(okay ? swPropertyManagerPageClose_e.swPropertyManagerPageClose_Okay : swPropertyManagerPageClose_e.swPropertyManagerPageClose_Cancel);
             Raise(h => h.OnClose(reason), h => h.OnClose(reason));
+            foreach (var control in Controls)
+                control.ClearSelection();
             Raise(h => h.AfterClose(), h => h.AfterClose());
         }
 

@@ -11,7 +11,7 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwPropertyManagerPageControl : PropertyManagerPageTextbox, PropertyManagerPageCheckbox, PropertyManagerPageOption,
         PropertyManagerPageButton, PropertyManagerPageBitmapButton, PropertyManagerPageLabel, PropertyManagerPageCombobox,
-        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox
+        PropertyManagerPageSelectionbox, PropertyManagerPageNumberbox, PropertyManagerPageControl
     {
         private readonly SwPropertyManagerPage page;
 
@@ -35,8 +35,9 @@ namespace SolidWorks.Interop.Impl
         public bool Enabled { get; set; } = true;
         public short Height { get; set; }
         public int Id { get; }
-        /// <summary>Selection box: the entities the user selected into it, in order.</summary>
-        public List<object> Selection { get; } = new List<object>();
+        /// <summary>Selection box: the names of the entities the user selected into it, in order.</summary>
+        public List<string> Selection { get; } = new List<string>();
+        private readonly List<(SwSelectionMgr manager, object item)> selected = new List<(SwSelectionMgr, object)>();
         public int ItemCount => Selection.Count;
         public List<string> Items { get; } = new List<string>();
         public int Mark { get; set; }
@@ -66,7 +67,30 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Selection box: the entity selected at the index.</summary>
         object IPropertyManagerPageSelectionbox.this[int Index] => Index >= 0 && Index < Selection.Count ? Selection[Index] : null;
 
-        public void AddItems(object Texts) => Items.AddRange((string[])Texts);
+        /// <summary>Selection box: the page closes, its entities leave the document's selection.</summary>
+        internal void ClearSelection()
+        {
+            selected.ForEach(s => s.manager.Remove(s.item));
+            selected.Clear();
+            Selection.Clear();
+        }
+
+        /// <summary>Selection box: the user picks an entity while the box has the focus. The handler
+        /// may refuse it (OnSubmitSelection); else it is selected with the box's mark and listed.</summary>
+        public void Pick(SwSelectionMgr selection, object item, int type, double[] point = null, View view = null)
+        {
+            bool accepted = true;
+            string text = "";
+            page.Raise(h => accepted = h.OnSubmitSelection(Id, item, type, ref text), h => accepted = h.OnSubmitSelection(Id, item, type, ref text));
+            if (!accepted)
+                return;
+            selection.Select(item, type, Mark, view, point);
+            selected.Add((selection, item));
+            Selection.Add(SwSelectionMgr.NameOf(item));
+            page.Raise(h => h.OnSelectionboxListChanged(Id, Selection.Count), h => h.OnSelectionboxListChanged(Id, Selection.Count));
+        }
+
+        public void AddItems(object Texts) => Items.AddRange(Texts as string[] ?? new[] { (string)Texts });
 
         /// <summary>The user chooses an item of a combo box.</summary>
         public void Choose(int item)

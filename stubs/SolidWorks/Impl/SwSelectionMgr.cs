@@ -1,8 +1,9 @@
 // Stand-in for the SolidWorks SelectionMgr of one document: the objects selected, each with its
 // selection type, mark, drawing view and pick point.
-using System;
 using System.Collections.Generic;
+using System.Linq;
 using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
@@ -25,8 +26,11 @@ namespace SolidWorks.Interop.Impl
             {
                 if (entry.item is SwFeature feature)
                     deleted |= feature.Delete();
+                if (entry.item is SwAnnotation annotation && annotation.Note != null)
+                    deleted |= annotation.Note.Notes.Remove(annotation.Note.Data);
             }
             selected.Clear();
+            document.Dirty |= deleted;
             return deleted;
         }
 
@@ -44,31 +48,69 @@ namespace SolidWorks.Interop.Impl
             return null;
         }
 
-        public object CreateSelectData() => throw new NotImplementedException();
+        public object CreateSelectData() => new SwSelectData();
 
-        public bool DeSelect2(object IndexArray, int Mark) => throw new NotImplementedException();
+        public bool DeSelect2(object IndexArray, int Mark)
+        {
+            var indices = IndexArray as int[] ?? new[] { System.Convert.ToInt32(IndexArray) };
+            var entries = indices.Select(i => Entry(i, Mark)).Where(e => e != null).Select(e => e.Value).ToList();
+            entries.ForEach(e => selected.Remove(e));
+            return entries.Count > 0;
+        }
 
-        public object GetSelectByIdSpecification(object SelObj, ref string SelectByString, ref string ObjectType, ref int Type) => throw new NotImplementedException();
+        public object GetSelectByIdSpecification(object SelObj, ref string SelectByString, ref string ObjectType, ref int Type)
+        {
+            var entry = selected.FirstOrDefault(e => Equals(e.item, SelObj));
+            SelectByString = NameOf(SelObj);
+            ObjectType = ((swSelectType_e)entry.type).ToString();
+            Type = entry.type;
+            return SelectByString != "";
+        }
 
-        public object GetSelectedObject(int AtIndex) => throw new NotImplementedException();
+        public object GetSelectedObject(int AtIndex) => GetSelectedObject6(AtIndex, -1);
 
         public int GetSelectedObjectCount2(int Mark) => selected.FindAll(e => Mark == -1 || e.mark == Mark).Count;
 
         public object GetSelectedObject6(int Index, int Mark) => Entry(Index, Mark)?.item;
 
-        public object GetSelectedObjectsComponent3(int Index, int Mark) => throw new NotImplementedException();
+        /// <summary>Entities of parts and drawings belong to no component.</summary>
+        public object GetSelectedObjectsComponent3(int Index, int Mark) => null;
 
-        public object GetSelectedObjectsComponent4(int Index, int Mark) => throw new NotImplementedException();
+        public object GetSelectedObjectsComponent4(int Index, int Mark) => null;
 
         public View GetSelectedObjectsDrawingView2(int Index, int Mark) => Entry(Index, Mark)?.view;
 
-        public int GetSelectedObjectType(int AtIndex) => throw new NotImplementedException();
+        public int GetSelectedObjectType(int AtIndex) => GetSelectedObjectType3(AtIndex, -1);
 
         public int GetSelectedObjectType3(int Index, int Mark) => Entry(Index, Mark)?.type ?? 0;
 
         public object GetSelectionPoint2(int Index, int Mark) => Entry(Index, Mark)?.point;
 
-        public object GetSelectionSpecification(int Index, ref int Type, ref string Name, ref int Mark, ref double X, ref double Y, ref double Z) => throw new NotImplementedException();
+        public object GetSelectionSpecification(int Index, ref string SelectByString, ref string ObjectType, ref int Mark, ref double X, ref double Y, ref double Z)
+        {
+            var entry = Entry(Index, -1);
+            if (entry == null)
+                return false;
+            SelectByString = NameOf(entry.Value.item);
+            ObjectType = ((swSelectType_e)entry.Value.type).ToString();
+            Mark = entry.Value.mark;
+            X = entry.Value.point[0];
+            Y = entry.Value.point[1];
+            Z = entry.Value.point[2];
+            return true;
+        }
+
+        /// <summary>The name an entity is selected by (SelectByID2).</summary>
+        internal static string NameOf(object item)
+        {
+            switch (item)
+            {
+                case SwVertex vertex: return vertex.Data.Name;
+                case SwNote note: return note.Data.Name;
+                case Feature feature: return feature.Name;
+                default: return "";
+            }
+        }
 
         /// <summary>Selects an object as the user does with the mouse: raises NewSelectionNotify, then
         /// UserSelectionPostNotify.</summary>
@@ -78,6 +120,12 @@ namespace SolidWorks.Interop.Impl
             document.RaiseUserSelectionPost();
         }
 
+        /// <summary>Takes an object out of the selection.</summary>
+        internal bool Remove(object item) => selected.RemoveAll(e => Equals(e.item, item)) > 0;
+
+        /// <summary>The selected objects, in order.</summary>
+        internal IEnumerable<object> Items => selected.Select(e => e.item);
+
         /// <summary>Selects an object as the user does by picking it (raises NewSelectionNotify).</summary>
         public void Select(object item, int type, int mark = 0, View view = null, double[] point = null)
         {
@@ -85,6 +133,13 @@ namespace SolidWorks.Interop.Impl
             document.RaiseNewSelection();
         }
 
-        public bool SetSelectionPoint2(int Index, int Mark, double X, double Y, double Z) => throw new NotImplementedException();
+        public bool SetSelectionPoint2(int Index, int Mark, double X, double Y, double Z)
+        {
+            var entry = Entry(Index, Mark);
+            if (entry == null)
+                return false;
+            selected[selected.IndexOf(entry.Value)] = (entry.Value.item, entry.Value.type, entry.Value.mark, entry.Value.view, new[] { X, Y, Z });
+            return true;
+        }
     }
 }

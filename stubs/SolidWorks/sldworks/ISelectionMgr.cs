@@ -15,7 +15,7 @@ namespace SolidWorks.Interop.sldworks
         int GetSelectedObjectType(int AtIndex);
         int GetSelectedObjectType3(int Index, int Mark);
         object GetSelectionPoint2(int Index, int Mark);
-        object GetSelectionSpecification(int Index, ref int Type, ref string Name, ref int Mark, ref double X, ref double Y, ref double Z);
+        object GetSelectionSpecification(int Index, ref string SelectByString, ref string ObjectType, ref int Mark, ref double X, ref double Y, ref double Z);
         bool SetSelectionPoint2(int Index, int Mark, double X, double Y, double Z);
     }
 }

@@ -10,14 +10,23 @@ namespace SolidWorks.Interop.Impl.Data
     {
         public string ActiveConfiguration { get; set; }
         public string ActiveSheet { get; set; }
+        /// <summary>Files attached to (embedded in) the document.</summary>
+        [XmlElement("Attachment")]
+        public List<AttachmentData> Attachments { get; set; } = new List<AttachmentData>();
         [XmlElement("Configuration")]
         public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
         /// <summary>The file's own custom properties.</summary>
+        /// <summary>Notes of a part or assembly (a drawing keeps them in its views).</summary>
+        [XmlElement("Note")]
+        public List<NoteData> Notes { get; set; } = new List<NoteData>();
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
         [XmlElement("Sheet")]
         public List<SheetData> Sheets { get; set; } = new List<SheetData>();
         /// <summary>swDocumentTypes_e: 1 part, 2 assembly, 3 drawing.</summary>
         public int Type { get; set; }
+        /// <summary>Vertices of the model's bodies, with their coordinates (no geometry kernel).</summary>
+        [XmlElement("Vertex")]
+        public List<VertexData> Vertices { get; set; } = new List<VertexData>();
     }
 }

@@ -4,14 +4,24 @@ using System.Xml.Serialization;
 
 namespace SolidWorks.Interop.Impl.Data
 {
-    /// <summary>A note; X and Y: its text point on the sheet in metres.</summary>
+    /// <summary>A note; X and Y: its text point on the sheet in metres (Z in a model).</summary>
     public class NoteData
     {
+        /// <summary>Name of the entity the note is attached to (its leader points there).</summary>
+        [XmlAttribute]
+        public string Attached { get; set; }
+        /// <summary>swBalloonStyle_e when shown as a balloon, else 0.</summary>
+        [XmlAttribute]
+        public int Balloon { get; set; }
+        [XmlAttribute]
+        public string Name { get; set; }
         [XmlAttribute]
         public string Text { get; set; }
         [XmlAttribute]
         public double X { get; set; }
         [XmlAttribute]
         public double Y { get; set; }
+        [XmlAttribute]
+        public double Z { get; set; }
     }
 }

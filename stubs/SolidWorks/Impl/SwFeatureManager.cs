@@ -1,0 +1,18 @@
+// Stand-in for the SolidWorks FeatureManager of a document: its features (the document file
+// holds none that the callers list).
+using SolidWorks.Interop.sldworks;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwFeatureManager : FeatureManager
+    {
+        private readonly SwDocument document;
+
+        public SwFeatureManager(SwDocument document)
+        {
+            this.document = document;
+        }
+
+        public object GetFeatures(bool TopLevelOnly) => new object[0];
+    }
+}
