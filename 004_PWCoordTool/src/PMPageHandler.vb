@@ -71,7 +71,7 @@ Partial Public Class PMPageHandler
                     Next
                     swAddin.oCT.main()
                 Catch excep As Exception
-                    MsgBox([excep].ToString())
+                    MsgBox([excep].Message.ToString())
                     ctModelDoc.ResetBlockingState()
                     swAddin.bDisplayed = False
                     ctModelDoc.SetUserPreferenceToggle(13, swAddin.ppage.bCoordSysState)

@@ -46,14 +46,15 @@ Public Class Jobs
                               form.Close()
                           End Sub)
             Dim document = host.Open(Part())
-            AddHandler AppDomain.CurrentDomain.FirstChanceException, Sub(s, e) IO.File.AppendAllText("/tmp/p004/first.txt", e.Exception.GetType().Name & ": " & e.Exception.Message & vbLf & New Diagnostics.StackTrace(True).ToString() & vbLf)
             PickOnCoordinatePage(host, document, "Vertex1", "Vertex2")
-            IO.File.WriteAllLines("/tmp/p004/messages.txt", messages)
+            If Environment.GetEnvironmentVariable("P004_DEBUG") IsNot Nothing Then IO.File.WriteAllLines("/tmp/p004/messages.txt", messages)
             Assert.Empty(messages)
             Assert.Equal({"Vertex1", "Vertex2"}, document.Data.Notes.Select(Function(n) n.Attached))
             Assert.Single(document.Data.Attachments)
             Dim rows = document.Data.Attachments(0).Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
             Assert.Contains("1;0.12;0.34;0.56;0;Vertex;", rows)
+            Dim table = document.Data.Tables.Single()
+            Assert.Equal({"1", "0.12", "0.34", "0.56"}, table.Rows(1).Cells.Take(4))
         End Using
     End Sub
 End Class

@@ -1,6 +1,5 @@
 // Stand-in for a SolidWorks Annotation: its position; for a note's annotation also its name, the
 // entity it is attached to, its selection and the next note.
-using System;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
 
@@ -53,7 +52,7 @@ namespace SolidWorks.Interop.Impl
 
         public object GetSpecificAnnotation() => note;
 
-        public object GetTextFormat(int Index) => throw new NotImplementedException();
+        public object GetTextFormat(int Index) => new SwTextFormat { CharHeightInPts = note?.Data.CharHeight > 0 ? note.Data.CharHeight : 10, TypeFaceName = note?.Data.Font };
 
         /// <summary>A note is dangling when the entity it was attached to is gone.</summary>
         public bool IsDangling() => note?.Data.Attached != null && note.Document.Entity(note.Data.Attached) == null;
@@ -94,6 +93,15 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
-        public bool SetTextFormat(int Index, bool UseDoc, object TextFormat) => throw new NotImplementedException();
+        public bool SetTextFormat(int Index, bool UseDoc, object TextFormat)
+        {
+            if (note == null)
+                return false;
+            var format = (SwTextFormat)TextFormat;
+            note.Data.CharHeight = UseDoc ? 0 : format.CharHeightInPts;
+            note.Data.Font = UseDoc ? null : format.TypeFaceName;
+            note.Document.Dirty = true;
+            return true;
+        }
     }
 }

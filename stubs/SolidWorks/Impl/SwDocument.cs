@@ -80,14 +80,20 @@ namespace SolidWorks.Interop.Impl
 
         public object GetActiveSketch2() => throw new NotImplementedException();
 
-        public object GetBox(int Options) => throw new NotImplementedException();
+        /// <summary>The box around the model's vertices: xmin, ymin, zmin, xmax, ymax, zmax.</summary>
+        public object GetBox(int Options)
+        {
+            if (Data.Vertices.Count == 0)
+                return new double[6];
+            return new[] { Data.Vertices.Min(v => v.X), Data.Vertices.Min(v => v.Y), Data.Vertices.Min(v => v.Z), Data.Vertices.Max(v => v.X), Data.Vertices.Max(v => v.Y), Data.Vertices.Max(v => v.Z) };
+        }
 
         /// <summary>The first note of a part or assembly.</summary>
         public object GetFirstAnnotation() => Data.Notes.Count == 0 ? null : new SwNote(this, null, Data.Notes[0]).GetAnnotation();
 
         public object GetFirstAnnotation2() => GetFirstAnnotation();
 
-        public object GetPartBox(bool NoUpdate) => throw new NotImplementedException();
+        public object GetPartBox(bool NoUpdate) => GetBox(0);
 
         public bool GetUserPreferenceToggle(int UserPreferenceToggle) => UserPreferenceToggles.TryGetValue(UserPreferenceToggle, out bool value) ? value : Application.GetUserPreferenceToggle(UserPreferenceToggle);
 
@@ -177,7 +183,7 @@ namespace SolidWorks.Interop.Impl
 
         public TableAnnotation InsertTableAnnotation2(bool UseAnchorPoint, double X, double Y, int AnchorType, string TableTemplate, int Rows, int Columns)
         {
-            SheetData sheet = CurrentSheet;
+            ViewData sheet = Data.Type == (int)swDocumentTypes_e.swDocDRAWING ? CurrentSheet : ModelView;
             if (sheet == null)
                 return null;
             TableData table;
@@ -206,6 +212,9 @@ namespace SolidWorks.Interop.Impl
         }
 
         public bool IsOpenedViewOnly() => false;
+
+        /// <summary>The notes and tables of a part or assembly, as a view holds those of a drawing.</summary>
+        internal ViewData ModelView => new ViewData { Notes = Data.Notes, Tables = Data.Tables };
 
         public static SwDocument Load(SwApplication application, string path)
         {

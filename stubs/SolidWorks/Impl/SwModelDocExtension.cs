@@ -58,7 +58,8 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
-        public TableAnnotation InsertGeneralTableAnnotation(bool UseAnchorPoint, double X, double Y, int AnchorType, string TableTemplate, int Rows, int Columns) => throw new NotImplementedException();
+        /// <summary>A general table on the current sheet of a drawing, or in a part or assembly.</summary>
+        public TableAnnotation InsertGeneralTableAnnotation(bool UseAnchorPoint, double X, double Y, int AnchorType, string TableTemplate, int Rows, int Columns) => document.InsertTableAnnotation2(UseAnchorPoint, X, Y, AnchorType, TableTemplate, Rows, Columns);
 
         public bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, object Callout, int SelectOption) => throw new NotImplementedException();
     }

@@ -35,7 +35,14 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Where the leader ends: the attached entity's point, else the note's own.</summary>
         public object GetAttachPos() => document.EntityPoint(Data.Attached) ?? (object)new[] { Data.X, Data.Y, Data.Z };
 
-        public object GetExtent() => throw new NotImplementedException();
+        /// <summary>The box of the text from its text point: one line, characters 0.6 of their height
+        /// wide (no font metrics here).</summary>
+        public object GetExtent()
+        {
+            double height = (Data.CharHeight > 0 ? Data.CharHeight : 10) * 0.0254 / 72;
+            double width = (Data.Text ?? "").Length * height * 0.6;
+            return new[] { Data.X, Data.Y - height, Data.Z, Data.X + width, Data.Y, Data.Z };
+        }
 
         public object GetLeaderInfo() => throw new NotImplementedException();
 

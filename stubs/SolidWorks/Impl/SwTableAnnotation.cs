@@ -33,42 +33,104 @@ namespace SolidWorks.Interop.Impl
 
         public int ColumnCount => Data.Rows.Count == 0 ? 0 : Data.Rows.Max(r => r.Cells.Count);
 
-        public IndexedProperty<bool> ColumnHidden { get { throw new NotImplementedException(); } }
+        public IndexedProperty<bool> ColumnHidden => new IndexedProperty<bool>((column, unused) => Data.HiddenColumns.Contains(column), (column, unused, value) =>
+        {
+            Data.HiddenColumns.Remove(column);
+            if (value)
+                Data.HiddenColumns.Add(column);
+            Changed();
+        });
 
         public TableData Data { get; }
 
         public GeneralTableFeature GeneralTableFeature => new SwGeneralTableFeature(document, view, Data);
 
-        public void GetCellRange(ref int TopRow, ref int BottomRow, ref int LeftColumn, ref int RightColumn) => throw new NotImplementedException();
+        /// <summary>The cells selected in the table: the whole table.</summary>
+        public void GetCellRange(ref int TopRow, ref int BottomRow, ref int LeftColumn, ref int RightColumn)
+        {
+            TopRow = 0;
+            BottomRow = Data.Rows.Count - 1;
+            LeftColumn = 0;
+            RightColumn = ColumnCount - 1;
+        }
 
-        public object GetTextFormat() => throw new NotImplementedException();
+        public object GetTextFormat() => new SwTextFormat { CharHeightInPts = Data.CharHeight, TypeFaceName = Data.Font };
 
         public int GridLineWeight { get { return Data.GridLineWeight; } set { Data.GridLineWeight = value; Changed(); } }
 
-        public bool InsertColumn(int Where, int Index, int Count) => throw new NotImplementedException();
+        public bool InsertColumn(int Where, int Index, int Count)
+        {
+            foreach (TableRowData row in Data.Rows)
+            {
+                switch ((swTableItemInsertPosition_e)Where)
+                {
+                    case swTableItemInsertPosition_e.swTableItemInsertPosition_First: row.Cells.Insert(0, ""); break;
+                    case swTableItemInsertPosition_e.swTableItemInsertPosition_Before: row.Cells.Insert(Math.Min(Index, row.Cells.Count), ""); break;
+                    case swTableItemInsertPosition_e.swTableItemInsertPosition_After: row.Cells.Insert(Math.Min(Index + 1, row.Cells.Count), ""); break;
+                    default: row.Cells.Add(""); break;
+                }
+            }
+            Changed();
+            return true;
+        }
 
         public IndexedProperty<bool> RowHidden => new IndexedProperty<bool>((row, unused) => Data.Rows[row].Hidden, (row, unused, value) => { Data.Rows[row].Hidden = value; Changed(); });
 
         /// <summary>Rows shown (hidden rows left out).</summary>
         public int RowCount => Data.Rows.Count(r => !r.Hidden);
 
-        public bool SetCellTextFormat(int Row, int Column, bool UseDoc, object TextFormat) => throw new NotImplementedException();
+        /// <summary>The stand-in keeps one text format per table: a cell's format is the table's.</summary>
+        public bool SetCellTextFormat(int Row, int Column, bool UseDoc, object TextFormat) => SetTextFormat(UseDoc, TextFormat);
 
-        public bool SetColumnTitle(int Index, string Title) => throw new NotImplementedException();
+        /// <summary>The title of a column: its cell in the header row (the first row).</summary>
+        public bool SetColumnTitle(int Index, string Title)
+        {
+            if (Data.Rows.Count == 0)
+                return false;
+            SetCell(0, Index, Title);
+            return true;
+        }
 
-        public bool SetColumnWidth(int Index, double Width, int Options) => throw new NotImplementedException();
+        public bool SetColumnWidth(int Index, double Width, int Options)
+        {
+            while (Data.ColumnWidths.Count <= Index)
+                Data.ColumnWidths.Add(0);
+            Data.ColumnWidths[Index] = Width;
+            Changed();
+            return true;
+        }
 
-        public bool SetHeader(int HeaderStyle, int HeaderCount) => throw new NotImplementedException();
+        public bool SetHeader(int HeaderStyle, int HeaderCount)
+        {
+            Data.HeaderStyle = HeaderStyle;
+            Data.HeaderCount = HeaderCount;
+            Changed();
+            return true;
+        }
 
-        public bool SetRowHeight(int Index, double Height, int Options) => throw new NotImplementedException();
+        public bool SetRowHeight(int Index, double Height, int Options)
+        {
+            if (Index >= Data.Rows.Count)
+                return false;
+            Data.Rows[Index].Height = Height;
+            Changed();
+            return true;
+        }
 
-        public bool SetTextFormat(bool UseDoc, object TextFormat) => throw new NotImplementedException();
+        public bool SetTextFormat(bool UseDoc, object TextFormat)
+        {
+            var format = (SwTextFormat)TextFormat;
+            Data.CharHeight = UseDoc ? 0 : format.CharHeightInPts;
+            Data.Font = UseDoc ? null : format.TypeFaceName;
+            Changed();
+            return true;
+        }
 
         public IndexedProperty<string> Text => new IndexedProperty<string>(GetCell, SetCell);
 
         public IndexedProperty3<string> Text2 => new IndexedProperty3<string>((row, column, useText) => GetCell(row, column), (row, column, useText, value) => SetCell(row, column, value));
 
-        public bool TitleVisible { get { throw new NotImplementedException(); } set { throw new NotImplementedException(); } }
+        public bool TitleVisible { get { return Data.TitleVisible; } set { Data.TitleVisible = value; Changed(); } }
 
         public int TotalRowCount => Data.Rows.Count;
 
@@ -98,8 +160,8 @@ namespace SolidWorks.Interop.Impl
             switch ((swTableItemInsertPosition_e)Where)
             {
                 case swTableItemInsertPosition_e.swTableItemInsertPosition_First: Data.Rows.Insert(0, row); break;
-                case swTableItemInsertPosition_e.swTableItemInsertPosition_Before: Data.Rows.Insert(Index, row); break;
-                case swTableItemInsertPosition_e.swTableItemInsertPosition_After: Data.Rows.Insert(Index + 1, row); break;
+                case swTableItemInsertPosition_e.swTableItemInsertPosition_Before: Data.Rows.Insert(Math.Min(Index, Data.Rows.Count), row); break;
+                case swTableItemInsertPosition_e.swTableItemInsertPosition_After: Data.Rows.Insert(Math.Min(Index + 1, Data.Rows.Count), row); break;
                 default: Data.Rows.Add(row); break;
             }
             Changed();

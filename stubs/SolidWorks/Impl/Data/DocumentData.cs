@@ -23,6 +23,9 @@ namespace SolidWorks.Interop.Impl.Data
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
         [XmlElement("Sheet")]
         public List<SheetData> Sheets { get; set; } = new List<SheetData>();
+        /// <summary>General tables of a part or assembly (a drawing keeps them in its sheets).</summary>
+        [XmlElement("Table")]
+        public List<TableData> Tables { get; set; } = new List<TableData>();
         /// <summary>swDocumentTypes_e: 1 part, 2 assembly, 3 drawing.</summary>
         public int Type { get; set; }
         /// <summary>Vertices of the model's bodies, with their coordinates (no geometry kernel).</summary>

@@ -13,6 +13,11 @@ namespace SolidWorks.Interop.Impl.Data
         /// <summary>swBalloonStyle_e when shown as a balloon, else 0.</summary>
         [XmlAttribute]
         public int Balloon { get; set; }
+        /// <summary>Character height in points (0: the document's, 10 points).</summary>
+        [XmlAttribute]
+        public double CharHeight { get; set; }
+        [XmlAttribute]
+        public string Font { get; set; }
         [XmlAttribute]
         public string Name { get; set; }
         [XmlAttribute]

@@ -10,6 +10,8 @@ namespace SolidWorks.Interop.Impl.Data
         [XmlElement("Cell")]
         public List<string> Cells { get; set; } = new List<string>();
         [XmlAttribute]
+        /// <summary>Height of the row in metres (0: not set).</summary>
+        public double Height { get; set; }
         public bool Hidden { get; set; }
     }
 }
