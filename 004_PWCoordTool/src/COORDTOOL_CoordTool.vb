@@ -329,8 +329,8 @@ Partial Public Class CoordTool
 
             ' Both the annotation and the note get the same "coord" plus index name. The lookup
             ' below relies on that prefix.
-            swAnnotation.SetName("coord" & _noteIndex)
-            swNote.SetName("coord" & _noteIndex)
+            swAnnotation.SetName(ePW.cAnnoName & _noteIndex)
+            swNote.SetName(ePW.cAnnoName & _noteIndex)
             swAnnotation.SetLeader3(1, sEnd, True, False, False, False)
 
             ' Outside drawings there is no cell grid, so overlap is handled by scanning every
@@ -359,7 +359,7 @@ Partial Public Class CoordTool
             Dim noteEntry As Object() = New Object(1) {}
             ' The index is recovered by stripping the "coord" prefix set above, so "coord7" is
             ' stored as "7". This only works while both names keep that prefix.
-            noteEntry(0) = swNote.GetName.Replace("coord", "")
+            noteEntry(0) = swNote.GetName.Replace(ePW.cAnnoName, "")
             noteEntry(1) = swAnnotation
             NoteCol.Add(noteEntry, Nothing, Nothing, Nothing)
         End If

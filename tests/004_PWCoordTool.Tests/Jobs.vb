@@ -1,3 +1,5 @@
+Imports Microsoft.Win32
+Imports PWCoordTool
 Imports SolidWorks.Interop.Impl
 Imports SolidWorks.Interop.Impl.Data
 
@@ -55,6 +57,76 @@ Public Class Jobs
             Assert.Contains("1;0.12;0.34;0.56;0;Vertex;", rows)
             Dim table = document.Data.Tables.Single()
             Assert.Equal({"1", "0.12", "0.34", "0.56"}, table.Rows(1).Cells.Take(4))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OptionsPageSavesEachChange()
+        Using host As New Host()
+            host.Open(Part())
+            host.Addin.ShowOptions()
+            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            Dim numbering = page.Control(7)
+            Dim wasChecked = numbering.Checked
+            numbering.Click()
+            page.Control(3).Type("%nsystem: %xx/%yy/%zz")
+            page.Control(6).Click()
+            Assert.Equal((Not wasChecked).ToString(), Registry.GetValue(Host.Settings, "#1132", Nothing))
+            Assert.Equal("%nsystem: %xx/%yy/%zz", Registry.GetValue(Host.Settings, "#1996", Nothing))
+            Assert.Equal(1, Registry.GetValue(Host.Settings, "#1272", Nothing))
+            Assert.Equal(1, host.Addin.oCT.Settings.iAnzeige)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RefreshTableDropsTheNoteOfAVanishedVertex()
+        Using host As New Host()
+            Dim document = host.Open(Part())
+            PickOnCoordinatePage(host, document, "Vertex1", "Vertex2")
+            document.Data.Vertices.RemoveAt(0)
+            host.Addin.RefreshTable()
+            Assert.Equal({"Vertex2"}, document.Data.Notes.Select(Function(n) n.Attached))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditTableStoresTheColumnNamesTheTableIsDrawnWith()
+        Using host As New Host()
+            host.Open(Part())
+            host.OnDialog(Sub(form)
+                              Dim layout = CType(form, TableLayout)
+                              layout.TextBox1.Text = "Nr"
+                              layout.Button2.PerformClick()
+                          End Sub)
+            host.Addin.EditTable()
+            Assert.Equal("Nr", Registry.GetValue(Host.Settings, "#1364", Nothing))
+            Assert.Equal("Nr", host.Addin.oCT.Settings.sTableC1)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeleteAnnotationsRemovesTheCoordinateNotesAndTheStoredFile()
+        Using host As New Host()
+            Dim document = host.Open(Part())
+            PickOnCoordinatePage(host, document, "Vertex1", "Vertex2")
+            host.Addin.DeleteAnnotations()
+            Assert.Contains(ePW.cQ_DLT_ALL_COORDS, host.App.Messages)
+            Assert.Empty(document.Data.Notes)
+            Assert.Empty(document.Data.Attachments)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AdoptFormatRewritesTheNotesInTheFormat()
+        Using host As New Host()
+            Dim document = host.Open(Part())
+            PickOnCoordinatePage(host, document, "Vertex1")
+            host.Addin.ShowOptions()
+            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            page.Control(3).Type("P%nsystem %xx/%yy/%zz")
+            page.Close(True)
+            host.Addin.AdoptFormat()
+            Assert.Equal("p1 0.12/0.34/0.56", document.Data.Notes.Single().Text)
         End Using
     End Sub
 End Class

@@ -30,7 +30,7 @@ namespace SolidWorks.Interop.Impl
 
         private SwSelectionMgr Selection => (SwSelectionMgr)note.Document.SelectionManager;
 
-        public bool DeSelect() => note != null && Selection.Remove(this);
+        public bool DeSelect() => note != null && Selection.Remove(note);
 
         public override bool Equals(object obj) => obj is SwAnnotation other && (note == null ? ReferenceEquals(this, other) : other.note?.Data == note.Data);
 
@@ -65,13 +65,14 @@ namespace SolidWorks.Interop.Impl
         /// <summary>swAnnotationOwner_e: 0 none (a model), 2 a drawing view.</summary>
         public int OwnerType => note?.View == null ? 0 : 2;
 
+        /// <summary>Selects the note (the selection hands back the Note, as for a picked note).</summary>
         public bool Select2(bool AllowMultiSelect, int Mark)
         {
             if (note == null)
                 return false;
             if (!AllowMultiSelect)
                 Selection.Clear();
-            Selection.Select(this, (int)swSelectType_e.swSelNOTES, Mark);
+            Selection.Select(note, (int)swSelectType_e.swSelNOTES, Mark);
             return true;
         }
 

@@ -30,6 +30,8 @@ namespace SolidWorks.Interop.Impl
 
         internal ViewData View => view;
 
+        public override bool Equals(object obj) => obj is SwNote other && other.Data == Data;
+
         public Annotation GetAnnotation() => new SwAnnotation(this);
 
         /// <summary>Where the leader ends: the attached entity's point, else the note's own.</summary>
@@ -45,6 +47,8 @@ namespace SolidWorks.Interop.Impl
         }
 
         public object GetLeaderInfo() => throw new NotImplementedException();
+
+        public override int GetHashCode() => Data.GetHashCode();
 
         public string GetName() => Data.Name;
 

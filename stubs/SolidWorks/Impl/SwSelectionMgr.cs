@@ -26,8 +26,8 @@ namespace SolidWorks.Interop.Impl
             {
                 if (entry.item is SwFeature feature)
                     deleted |= feature.Delete();
-                if (entry.item is SwAnnotation annotation && annotation.Note != null)
-                    deleted |= annotation.Note.Notes.Remove(annotation.Note.Data);
+                if (entry.item is SwNote note)
+                    deleted |= note.Notes.Remove(note.Data);
             }
             selected.Clear();
             document.Dirty |= deleted;
