@@ -94,8 +94,7 @@ Public Class Read3DCloud
                                             row = Table1.NewRow
                                             For j = 0 To Linelist.GetUpperBound(0)
                                                 If j < row.ItemArray.Length Then
-                                                    ' Dots are shown as commas in the grid.
-                                                    row(j) = Linelist(j).ToString.Replace(".", ",")
+                                                    row(j) = Linelist(j).ToString
                                                 End If
                                             Next
                                             Table1.Rows.Add(row)

@@ -129,4 +129,28 @@ Public Class Jobs
             Assert.Equal("p1 0.12/0.34/0.56", document.Data.Notes.Single().Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ReadPointCloudFindsTheDelimiterAndDrawsThePointsInA3DSketch()
+        Using host As New Host()
+            Dim document = host.Open(Part())
+            Dim cloud = Path.Combine(host.Folder, "cloud.txt")
+            File.WriteAllLines(cloud, {"X,Y,Z", "1.5,2,3", "4,5.25,-6"})
+            host.OnDialog(Sub(form)
+                              Dim reader = CType(form, Read3DCloud)
+                              reader.TextBox1.Text = cloud
+                              reader.Button2.PerformClick()
+                              reader.tb_x.Text = "1"
+                              reader.tb_y.Text = "2"
+                              reader.tb_z.Text = "3"
+                              reader.Button3.PerformClick()
+                              reader.Close()
+                          End Sub)
+            host.Addin.ShowRead3DCloud()
+            Dim points = document.Data.Sketches.Single().Points
+            Assert.Equal({0.0015, 0.004}, points.Select(Function(p) p.X))
+            Assert.Equal({0.002, 0.00525}, points.Select(Function(p) p.Y))
+            Assert.Equal({0.003, -0.006}, points.Select(Function(p) p.Z))
+        End Using
+    End Sub
 End Class

@@ -78,7 +78,10 @@ namespace SolidWorks.Interop.Impl
         /// <summary>The document holds no features that the tree walk would find.</summary>
         public object FirstFeature() => null;
 
-        public object GetActiveSketch2() => throw new NotImplementedException();
+        /// <summary>The sketch open for editing (Insert3DSketch opens and closes one), or null.</summary>
+        internal SketchData ActiveSketch { get; private set; }
+
+        public object GetActiveSketch2() => ActiveSketch == null ? null : new SwSketch(this, ActiveSketch);
 
         /// <summary>The box around the model's vertices: xmin, ymin, zmin, xmax, ymax, zmax.</summary>
         public object GetBox(int Options)
@@ -99,7 +102,18 @@ namespace SolidWorks.Interop.Impl
 
         public object GetViews() => throw new NotImplementedException();
 
-        public void Insert3DSketch() => throw new NotImplementedException();
+        /// <summary>Opens a new 3D sketch, or closes the one open.</summary>
+        public void Insert3DSketch()
+        {
+            if (ActiveSketch != null)
+            {
+                ActiveSketch = null;
+                return;
+            }
+            ActiveSketch = new SketchData { Is3D = true, Name = "3DSketch" + (Data.Sketches.Count + 1) };
+            Data.Sketches.Add(ActiveSketch);
+            Dirty = true;
+        }
 
         /// <summary>A note with the text; attached to the entity selected first (at its point), if any.</summary>
         public object InsertNote(string Text)
@@ -119,7 +133,8 @@ namespace SolidWorks.Interop.Impl
             return new SwNote(this, view, note);
         }
 
-        public void InsertSketch() => throw new NotImplementedException();
+        /// <summary>Closes the sketch open for editing (the stand-in opens no 2D sketches).</summary>
+        public void InsertSketch() => ActiveSketch = null;
 
         public string PathName { get; private set; }
 

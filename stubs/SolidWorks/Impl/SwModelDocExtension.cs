@@ -44,7 +44,8 @@ namespace SolidWorks.Interop.Impl
 
         public object GetCoordinateSystemTransformByName(string NameIn) => throw new NotImplementedException();
 
-        public object GetLastFeatureAdded() => throw new NotImplementedException();
+        /// <summary>The feature made last: the newest sketch.</summary>
+        public object GetLastFeatureAdded() => document.Data.Sketches.Count == 0 ? null : new SwSketch(document, document.Data.Sketches.Last());
 
         /// <summary>The document holds no OLE objects; attached files are no OLE packages here.</summary>
         public object GetOLEObjects(int Options) => new object[0];

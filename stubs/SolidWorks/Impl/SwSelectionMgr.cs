@@ -106,6 +106,7 @@ namespace SolidWorks.Interop.Impl
             switch (item)
             {
                 case SwVertex vertex: return vertex.Data.Name;
+                case SwSketchPoint point: return point.Data.Name;
                 case SwNote note: return note.Data.Name;
                 case Feature feature: return feature.Name;
                 default: return "";

@@ -21,6 +21,8 @@ namespace SolidWorks.Interop.Impl.Data
         public List<NoteData> Notes { get; set; } = new List<NoteData>();
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
+        [XmlElement("Sketch")]
+        public List<SketchData> Sketches { get; set; } = new List<SketchData>();
         [XmlElement("Sheet")]
         public List<SheetData> Sheets { get; set; } = new List<SheetData>();
         /// <summary>General tables of a part or assembly (a drawing keeps them in its sheets).</summary>
