@@ -153,4 +153,51 @@ Public Class Jobs
             Assert.Equal({0.003, -0.006}, points.Select(Function(p) p.Z))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub PickingTableRowsSelectsTheirNotes()
+        Using host As New Host()
+            Dim part = Jobs.Part()
+            ' the coordinate table and notes as the add-in names them (hidden-string placeholders)
+            Dim table As New TableData With {.Name = "#3778 coordinates"}
+            table.Rows.Add(New TableRowData With {.Cells = {"No.", "X"}.ToList()})
+            table.Rows.Add(New TableRowData With {.Cells = {"1", "0.12"}.ToList()})
+            table.Rows.Add(New TableRowData With {.Cells = {"2", "-0.07"}.ToList()})
+            part.Tables.Add(table)
+            part.Notes.Add(New NoteData With {.Name = "#710_1", .Text = "1"})
+            part.Notes.Add(New NoteData With {.Name = "#710_3", .Text = "3"})
+            part.Notes.Add(New NoteData With {.Name = "#710_2", .Text = "2"})
+            Dim document = host.Open(part)
+            Dim selection = CType(document.SelectionManager, SwSelectionMgr)
+            selection.Pick(New SwTableAnnotation(document, New ViewData With {.Tables = part.Tables}, table), 98)
+            Dim selected = Enumerable.Range(1, selection.GetSelectedObjectCount2(-1)).Select(Function(i) selection.GetSelectedObject6(i, -1)).OfType(Of SwNote)()
+            Assert.Equal({"#710_1", "#710_2"}, selected.Select(Function(n) n.Data.Name))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnlicensedTakesAtMostTenCoordinates()
+        Using host As New Host()
+            Dim part As New DocumentData With {.Type = 1}
+            For i As Integer = 1 To 12
+                part.Vertices.Add(New VertexData With {.Name = "Vertex" & i, .X = i / 100})
+            Next
+            Dim document = host.Open(part)
+            PickOnCoordinatePage(host, document, part.Vertices.Select(Function(v) v.Name).ToArray())
+            Assert.False(host.Addin.IsLicensed)
+            Assert.Contains(ctGlobal.DraveTra_FreeUserCoords, host.App.Messages)
+            Assert.Equal(11, document.Data.Notes.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HelpNamesTheMissingHelpFileAndLicenceStaysRefused()
+        Using host As New Host()
+            host.Open(Part())
+            host.Addin.Help()
+            Assert.Contains(host.App.Messages, Function(m) m.StartsWith("#7978") AndAlso m.EndsWith("#16154"))
+            host.Addin.ShowLicense()
+            Assert.False(host.Addin.IsLicensed)
+        End Using
+    End Sub
 End Class

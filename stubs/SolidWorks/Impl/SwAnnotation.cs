@@ -9,10 +9,18 @@ namespace SolidWorks.Interop.Impl
     {
         private readonly double[] position;
         private readonly SwNote note;
+        private readonly Data.TableData table;
 
         public SwAnnotation(double[] position)
         {
             this.position = position;
+        }
+
+        /// <summary>The annotation of a table: named as the table.</summary>
+        public SwAnnotation(double[] position, Data.TableData table)
+        {
+            this.position = position;
+            this.table = table;
         }
 
         public SwAnnotation(SwNote note)
@@ -42,7 +50,7 @@ namespace SolidWorks.Interop.Impl
 
         public object GetAttachedEntityTypes() => GetAttachedEntityCount3() == 1 ? new[] { (int)swSelectType_e.swSelVERTICES } : new int[0];
 
-        public string GetName() => note?.Data.Name ?? "";
+        public string GetName() => note?.Data.Name ?? table?.Name ?? "";
 
         public object GetNext() => (note?.GetNext() as SwNote)?.GetAnnotation();
 
@@ -84,7 +92,12 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
-        public bool SetName(string NameIn) => note != null && note.SetName(NameIn);
+        public bool SetName(string NameIn)
+        {
+            if (table != null)
+                table.Name = NameIn;
+            return table != null || (note != null && note.SetName(NameIn));
+        }
 
         public bool SetPosition(double X, double Y, double Z) => note != null && note.SetTextPoint(X, Y, Z);
 

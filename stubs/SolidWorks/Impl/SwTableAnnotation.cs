@@ -136,7 +136,7 @@ namespace SolidWorks.Interop.Impl
 
         private void Changed() => document.Dirty = true;
 
-        public Annotation GetAnnotation() => new SwAnnotation(new[] { Data.X, Data.Y, 0.0 });
+        public Annotation GetAnnotation() => new SwAnnotation(new[] { Data.X, Data.Y, 0.0 }, Data);
 
         private string GetCell(int row, int column)
         {
