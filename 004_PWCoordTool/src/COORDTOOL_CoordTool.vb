@@ -126,7 +126,7 @@ Partial Public Class CoordTool
                             b = VertexInfo.oEntity.Select2(False, -1)
                             'Select specific vertex
                             If VertexInfo.iType = AssemblyCoordInfo.RefVertextType.SelectPoint Then
-                                b = b = SelectionManager.SetSelectionPoint2(1, -1, VertexInfo.dSelPointCoords(0), VertexInfo.dSelPointCoords(1), VertexInfo.dSelPointCoords(2))
+                                b = SelectionManager.SetSelectionPoint2(1, -1, VertexInfo.dSelPointCoords(0), VertexInfo.dSelPointCoords(1), VertexInfo.dSelPointCoords(2))
                             End If
                         Else
                             _solidWorksApp.SendMsgToUser(StringResources.StringLookup.GetString(3420))

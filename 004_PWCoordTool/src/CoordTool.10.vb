@@ -16,7 +16,7 @@ Partial Public Class CoordTool
         If DataCol.Count > 250 Then
             TooBig = _solidWorksApp.SendMsgToUser2("The selected components have " & DataCol.Count & " locations. The table may not fit in the drawing sheet. Press 'Yes' to continue anyway.", swMessageBoxIcon_e.swMbQuestion, swMessageBoxBtn_e.swMbYesNo)
         End If
-        If TooBig = swMessageBoxResult_e.swMbHitYes Then Exit Sub
+        If TooBig = swMessageBoxResult_e.swMbHitNo Then Exit Sub
         Dim NumDecs As Integer = ctModelDoc.GetUserPreferenceIntegerValue(49)
         Dim TableExists As Boolean
         ' Select2 succeeds only while the previous table still exists. A successful select lets

@@ -200,4 +200,19 @@ Public Class Jobs
             Assert.False(host.Addin.IsLicensed)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ATableOfMoreThan250RowsIsDrawnAfterYes()
+        Using host As New Host()
+            Dim part = Jobs.Part()
+            Dim document = host.Open(part)
+            Dim stored = host.Addin.oCT.ctPathstringTemp()
+            Dim rows = Enumerable.Range(1, 251).Select(Function(i) i & ";0.1;0.2;0.3;0;Vertex;")
+            document.Data.Attachments.Add(New AttachmentData With {.Path = stored, .Content = "**START_HEADER**" & vbLf & "REFERENCE_ORIGIN_NAME=" & vbLf & ctGlobal.sHEADER_DEVICES & vbLf & String.Join(vbLf, rows) & vbLf})
+            File.Delete(stored)
+            PickOnCoordinatePage(host, document, "Vertex1")
+            Assert.Contains(host.App.Messages, Function(m) m.Contains("251 locations"))
+            Assert.Equal(252, document.Data.Tables.Single().Rows.Count)
+        End Using
+    End Sub
 End Class
