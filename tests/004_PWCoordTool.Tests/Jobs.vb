@@ -215,4 +215,25 @@ Public Class Jobs
             Assert.Equal(252, document.Data.Tables.Single().Rows.Count)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CoordinatePageExportsTheRowsIntoTheExcelTemplate()
+        Using host As New Host("#942", "True", "#1160", "False", "#2104", "coords.xlsx", "#2186", "Filename_Document")
+            Dim templates As String = ""
+            host.Addin.GetDataPath("PWCoordToolTemplates", templates)
+            Directory.CreateDirectory(templates)
+            Dim template = Path.Combine(templates, "coords.xlsx")
+            File.WriteAllLines(template, {"[PWCoordToolSheet]", "Coordinates", "", "[:Names]", "PWCoordToolStartCell" & vbTab & "PWCoordToolSheet!$A$3"})
+            Try
+                Dim document = host.Open(Part())
+                PickOnCoordinatePage(host, document, "Vertex1")
+                Dim workbook = File.ReadAllLines(Path.Combine(host.Folder, "Part_Part.xlsx"))
+                Assert.Equal("#1384", workbook(3).Split(ControlChars.Tab)(0))
+                Assert.StartsWith("1" & vbTab & "0.12" & vbTab & "0.34" & vbTab & "0.56", workbook(4))
+                Assert.Empty(document.Data.Tables)
+            Finally
+                File.Delete(template)
+            End Try
+        End Using
+    End Sub
 End Class
