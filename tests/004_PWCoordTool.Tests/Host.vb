@@ -17,6 +17,8 @@ Public Class Host
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "PWCoordTool.Tests", Guid.NewGuid().ToString("N"))
     Private ReadOnly timer As New Timer With {.Interval = 100}
     Private dialogAction As Action(Of Form)
+    ''' <summary>The texts of the message boxes answered by default.</summary>
+    Public ReadOnly Dialogs As New List(Of String)
     Private ReadOnly savedSettings As Dictionary(Of String, Object) = ReadSettings()
 
     ''' <summary>Options as given (value name = hidden-string placeholder); the licence server at 127.0.0.1 (it refuses).</summary>
@@ -41,6 +43,9 @@ Public Class Host
         For Each form As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
             If dialogAction IsNot Nothing Then
                 dialogAction(form)
+            ElseIf form.GetType().Name = "MessageBoxForm" Then
+                Dialogs.Add(String.Join("|", form.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(form)))))
+                form.Close()
             ElseIf form.AcceptButton IsNot Nothing Then
                 form.AcceptButton.PerformClick()
             Else

@@ -236,4 +236,27 @@ Public Class Jobs
             End Try
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CoordinatePageNotesAVertexOfADrawingViewInAFreeCell()
+        Using host As New Host()
+            Dim model = host.Open(Part())
+            Dim drawing As New DocumentData With {.Type = 3, .ActiveSheet = "Sheet1"}
+            Dim sheet As New SheetData With {.Name = "Sheet1"}
+            sheet.Views.Add(New ViewData With {.Name = "Drawing View1", .ReferencedDocument = model.GetPathName(), .Outline = {0.1, 0.1, 0.3, 0.3}, .Scale = 0.5})
+            drawing.Sheets.Add(sheet)
+            Dim document = host.Open(drawing, "Drawing.slddrw")
+            Dim view As New SwView(document, document.Data.Sheets(0), document.Data.Sheets(0).Views(0))
+            host.Addin.ShowCT()
+            Dim page = host.App.Pages.First(Function(p) p.Shown)
+            ' Vertex1 (0.12, 0.34, 0.56) at half scale from the view's centre (0.2, 0.2)
+            page.Control(2).Pick(CType(document.SelectionManager, SwSelectionMgr), New SwVertex(document, model.Data.Vertices(0)), 3, {0.26, 0.37, 0}, view)
+            page.Close(True)
+            Dim note = document.Data.Sheets(0).Views(0).Notes.Single()
+            Assert.Equal("Vertex1", note.Attached)
+            Assert.NotEqual({0.26, 0.37}, {note.X, note.Y})
+            Dim rows = document.Data.Attachments.Single().Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Contains("1;0.12;0.34;0.56;0;swSelVERTICES;", rows)
+        End Using
+    End Sub
 End Class

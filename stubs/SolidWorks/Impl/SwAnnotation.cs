@@ -99,7 +99,16 @@ namespace SolidWorks.Interop.Impl
             return table != null || (note != null && note.SetName(NameIn));
         }
 
-        public bool SetPosition(double X, double Y, double Z) => note != null && note.SetTextPoint(X, Y, Z);
+        public bool SetPosition(double X, double Y, double Z)
+        {
+            if (table != null)
+            {
+                table.X = X;
+                table.Y = Y;
+                return true;
+            }
+            return note != null && note.SetTextPoint(X, Y, Z);
+        }
 
         public bool SetStyleName(string StyleName)
         {

@@ -12,7 +12,7 @@ using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
-    public class SwDocument : ModelDoc2, PartDoc, DrawingDoc, AssemblyDoc
+    public class SwDocument : ModelDoc2, PartDoc, DrawingDoc, AssemblyDoc, ModelDoc
     {
         private static readonly XmlSerializer Serializer = new XmlSerializer(typeof(DocumentData));
         private DAssemblyDocEvents_DestroyNotifyEventHandler assemblyDestroy;
@@ -44,7 +44,17 @@ namespace SolidWorks.Interop.Impl
         event DAssemblyDocEvents_UserSelectionPostNotifyEventHandler DAssemblyDocEvents_Event.UserSelectionPostNotify { add { assemblyUserSelectionPost += value; } remove { assemblyUserSelectionPost -= value; } }
         event DDrawingDocEvents_UserSelectionPostNotifyEventHandler DDrawingDocEvents_Event.UserSelectionPostNotify { add { drawingUserSelectionPost += value; } remove { drawingUserSelectionPost -= value; } }
 
-        public bool ActivateView(string ViewName) => throw new NotImplementedException();
+        public bool ActivateView(string ViewName)
+        {
+            ViewData view = CurrentSheet?.Views.FirstOrDefault(v => v.Name == ViewName);
+            if (view == null)
+                return false;
+            ActiveView = view;
+            return true;
+        }
+
+        /// <summary>The drawing view activated last (new notes go there when nothing picked names a view).</summary>
+        internal ViewData ActiveView { get; private set; }
 
         public SwApplication Application { get; }
 
@@ -59,15 +69,16 @@ namespace SolidWorks.Interop.Impl
 
         public void EditDelete() => DeleteSelection(false);
 
-        /// <summary>An entity of the model by its name (a vertex), or null when there is none.</summary>
+        /// <summary>An entity of the model (or of a model a drawing view shows) by its name (a vertex),
+        /// or null when there is none.</summary>
         internal object Entity(string name)
         {
             VertexData vertex = name == null ? null : Data.Vertices.FirstOrDefault(v => v.Name == name);
-            return vertex == null ? null : new SwVertex(this, vertex);
+            if (vertex != null)
+                return new SwVertex(this, vertex);
+            var models = Data.Sheets.SelectMany(s => s.Views).Select(v => ViewOf(v).ReferencedDocument as SwDocument).Where(d => d != null && d != this);
+            return name == null ? null : models.Select(d => d.Entity(name)).FirstOrDefault(e => e != null);
         }
-
-        /// <summary>The point of an entity of the model by its name, or null.</summary>
-        internal double[] EntityPoint(string name) => (double[])(Entity(name) as SwVertex)?.GetPoint();
 
         public void EditSketch() => throw new NotImplementedException();
 
@@ -100,7 +111,8 @@ namespace SolidWorks.Interop.Impl
 
         public bool GetUserPreferenceToggle(int UserPreferenceToggle) => UserPreferenceToggles.TryGetValue(UserPreferenceToggle, out bool value) ? value : Application.GetUserPreferenceToggle(UserPreferenceToggle);
 
-        public object GetViews() => throw new NotImplementedException();
+        /// <summary>Per sheet: the sheet's own view, then its views.</summary>
+        public object GetViews() => Data.Sheets.Select(s => (object)new[] { new SwView(this, s, s) }.Concat(s.Views.Select(v => new SwView(this, s, v))).Cast<object>().ToArray()).ToArray();
 
         /// <summary>Opens a new 3D sketch, or closes the one open.</summary>
         public void Insert3DSketch()
@@ -118,16 +130,24 @@ namespace SolidWorks.Interop.Impl
         /// <summary>A note with the text; attached to the entity selected first (at its point), if any.</summary>
         public object InsertNote(string Text)
         {
-            var note = new NoteData { Text = Text, Name = "DetailItem" + (Data.Notes.Count + Data.Sheets.Sum(s => s.Notes.Count) + 1) };
-            object entity = selectionManager.Items.FirstOrDefault();
-            if (entity is SwVertex vertex)
+            var note = new NoteData { Text = Text, Name = "DetailItem" + (Data.Notes.Count + Data.Sheets.Sum(s => s.Notes.Count + s.Views.Sum(v => v.Notes.Count)) + 1) };
+            var entry = selectionManager.First();
+            ViewData view = Data.Type == (int)swDocumentTypes_e.swDocDRAWING ? (entry?.view as SwView)?.Data ?? ActiveView ?? CurrentSheet : null;
+            if (entry?.item is SwVertex vertex)
             {
+                // in a drawing the note stands where the vertex was picked on the sheet, or where the
+                // active view shows it
+                double[] point = (double[])vertex.GetPoint();
+                if (entry.Value.view != null)
+                    point = entry.Value.point;
+                else if (view != null && view != CurrentSheet)
+                    point = ((SwMathTransform)ViewOf(view).ModelToViewTransform).Apply(point);
                 note.Attached = vertex.Data.Name;
-                note.X = vertex.Data.X;
-                note.Y = vertex.Data.Y;
-                note.Z = vertex.Data.Z;
+                note.Leader = point;
+                note.X = point[0];
+                note.Y = point[1];
+                note.Z = point[2];
             }
-            ViewData view = Data.Type == (int)swDocumentTypes_e.swDocDRAWING ? CurrentSheet : null;
             (view?.Notes ?? Data.Notes).Add(note);
             Dirty = true;
             return new SwNote(this, view, note);

@@ -35,7 +35,7 @@ namespace SolidWorks.Interop.Impl
         public Annotation GetAnnotation() => new SwAnnotation(this);
 
         /// <summary>Where the leader ends: the attached entity's point, else the note's own.</summary>
-        public object GetAttachPos() => document.EntityPoint(Data.Attached) ?? (object)new[] { Data.X, Data.Y, Data.Z };
+        public object GetAttachPos() => Data.Leader ?? new[] { Data.X, Data.Y, Data.Z };
 
         /// <summary>The box of the text from its text point: one line, characters 0.6 of their height
         /// wide (no font metrics here).</summary>
@@ -46,7 +46,12 @@ namespace SolidWorks.Interop.Impl
             return new[] { Data.X, Data.Y - height, Data.Z, Data.X + width, Data.Y, Data.Z };
         }
 
-        public object GetLeaderInfo() => throw new NotImplementedException();
+        /// <summary>One leader with its two points: the attach point and the text point.</summary>
+        public object GetLeaderInfo()
+        {
+            var attach = (double[])GetAttachPos();
+            return new[] { 1.0, 2.0, attach[0], attach[1], attach[2], Data.X, Data.Y, Data.Z };
+        }
 
         public override int GetHashCode() => Data.GetHashCode();
 

@@ -124,6 +124,9 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Takes an object out of the selection.</summary>
         internal bool Remove(object item) => selected.RemoveAll(e => Equals(e.item, item)) > 0;
 
+        /// <summary>The object selected first, with its view and pick point.</summary>
+        internal (object item, int type, int mark, View view, double[] point)? First() => selected.Count == 0 ? null : selected[0];
+
         /// <summary>The selected objects, in order.</summary>
         internal IEnumerable<object> Items => selected.Select(e => e.item);
 

@@ -19,7 +19,8 @@ namespace SolidWorks.Interop.Impl
 
         public string GetName() => Data.Name;
 
-        public object GetProperties() => throw new NotImplementedException();
+        /// <summary>Paper size, template, scale numerator and denominator, first angle, width, height, 0.</summary>
+        public object GetProperties() => new[] { 0, 0, 1, 1, 1, Data.Width, Data.Height, 0 };
 
         /// <summary>The sheet's width and height in metres; answers swDwgPapersUserDefined (12).</summary>
         public int GetSize(ref double Width, ref double Height)

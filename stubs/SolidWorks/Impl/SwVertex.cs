@@ -21,6 +21,9 @@ namespace SolidWorks.Interop.Impl
 
         public override bool Equals(object obj) => obj is SwVertex other && other.Data == Data;
 
+        /// <summary>Vertices of parts belong to no component.</summary>
+        public object GetComponent() => null;
+
         public override int GetHashCode() => Data.GetHashCode();
 
         public object GetPoint() => new[] { Data.X, Data.Y, Data.Z };

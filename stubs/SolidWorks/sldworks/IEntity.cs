@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IEntity
     {
         bool DeSelect();
+        object GetComponent();
         bool Select2(bool Append, int Mark);
     }
 }

@@ -18,6 +18,8 @@ namespace SolidWorks.Interop.Impl.Data
         public double CharHeight { get; set; }
         [XmlAttribute]
         public string Font { get; set; }
+        /// <summary>Where the note's leader ends (its attach point), on the sheet or in the model.</summary>
+        public double[] Leader { get; set; }
         [XmlAttribute]
         public string Name { get; set; }
         [XmlAttribute]

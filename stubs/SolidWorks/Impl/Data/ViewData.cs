@@ -17,6 +17,9 @@ namespace SolidWorks.Interop.Impl.Data
         public double[] Outline { get; set; }
         [XmlAttribute]
         public string ReferencedDocument { get; set; }
+        /// <summary>The view's scale; the model's origin lies at the centre of the view's box.</summary>
+        [XmlAttribute]
+        public double Scale { get; set; } = 1;
         [XmlElement("Table")]
         public List<TableData> Tables { get; set; } = new List<TableData>();
     }
