@@ -42,15 +42,9 @@ Public Class Jobs
     <Fact>
     Public Sub CoordinatePageNotesThePickedVerticesAndStoresTheirRows()
         Using host As New Host()
-            Dim messages As New List(Of String)
-            host.OnDialog(Sub(form)
-                              messages.Add(String.Join("|", form.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(form)))))
-                              form.Close()
-                          End Sub)
             Dim document = host.Open(Part())
             PickOnCoordinatePage(host, document, "Vertex1", "Vertex2")
-            If Environment.GetEnvironmentVariable("P004_DEBUG") IsNot Nothing Then IO.File.WriteAllLines("/tmp/p004/messages.txt", messages)
-            Assert.Empty(messages)
+            Assert.Empty(host.Dialogs)
             Assert.Equal({"Vertex1", "Vertex2"}, document.Data.Notes.Select(Function(n) n.Attached))
             Assert.Single(document.Data.Attachments)
             Dim rows = document.Data.Attachments(0).Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
@@ -257,6 +251,19 @@ Public Class Jobs
             Assert.NotEqual({0.26, 0.37}, {note.X, note.Y})
             Dim rows = document.Data.Attachments.Single().Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
             Assert.Contains("1;0.12;0.34;0.56;0;swSelVERTICES;", rows)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CoordinatePageWithNothingPickedRenumbersAndDropsBrokenNotes()
+        Using host As New Host()
+            Dim document = host.Open(Part())
+            PickOnCoordinatePage(host, document, "Vertex1", "Vertex2")
+            document.Data.Vertices.RemoveAt(0)
+            PickOnCoordinatePage(host, document)
+            Dim note = document.Data.Notes.Single()
+            Assert.Equal("Vertex2", note.Attached)
+            Assert.Equal("1", note.Text)
         End Using
     End Sub
 End Class
