@@ -576,7 +576,7 @@ Partial Public Class CoordTool
 	End Function
 	'Zurückgegeben wird das Feature Objekt
 	Private Function FindFeatureByName(ByVal d As String) As Feature
-		' Returns the sketch ("ProfileFeature") with exactly this name, or Nothing when there is
+		' Returns the coordinate system ("CoordSys") with exactly this name, or Nothing when there is
 		' no feature manager or no match.
 		Dim ret As Feature
 		Dim swModelDoc As Object
@@ -606,7 +606,7 @@ Partial Public Class CoordTool
 		Else
 			For Each swFeature In swFeatMngr.GetFeatures(True)
 
-				If swFeature.GetTypeName2 = "ProfileFeature" And _
+				If swFeature.GetTypeName2 = "CoordSys" And _
 					swFeature.Name = d Then
 					ret = swFeature
 					Exit For

@@ -266,4 +266,22 @@ Public Class Jobs
             Assert.Equal("1", note.Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CoordinatesAreTakenInTheChosenCoordinateSystem()
+        Using host As New Host()
+            Dim part = Jobs.Part()
+            ' origin at (0.1, 0.2, 0.3), its X axis along the model's Y, its Y axis along the model's -X
+            part.CoordinateSystems.Add(New CoordinateSystemData With {.Name = "Origin1", .Transform = {0, 1, 0, -1, 0, 0, 0, 0, 1, 0.1, 0.2, 0.3, 1, 0, 0, 0}})
+            Dim document = host.Open(part)
+            host.Addin.ShowCT()
+            Dim page = host.App.Pages.First(Function(p) p.Shown)
+            Dim systems = page.Control(40)
+            systems.Choose(systems.Items.IndexOf("Origin1"))
+            page.Control(2).Pick(CType(document.SelectionManager, SwSelectionMgr), New SwVertex(document, document.Data.Vertices(0)), 3)
+            page.Close(True)
+            Dim rows = document.Data.Attachments.Single().Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Contains("1;0.14;-0.02;0.26;0;Vertex;Origin1", rows)
+        End Using
+    End Sub
 End Class

@@ -86,8 +86,17 @@ namespace SolidWorks.Interop.Impl
 
         public object FeatureManager => new SwFeatureManager(this);
 
-        /// <summary>The document holds no features that the tree walk would find.</summary>
-        public object FirstFeature() => null;
+        /// <summary>The features of the tree the document file holds: its coordinate systems, then its sketches.</summary>
+        internal System.Collections.Generic.List<Feature> Features => Data.CoordinateSystems.Select(c => (Feature)new SwCoordinateSystem(this, c)).Concat(Data.Sketches.Select(s => new SwSketch(this, s))).ToList();
+
+        public object FirstFeature() => Features.FirstOrDefault();
+
+        internal object NextFeature(Feature feature)
+        {
+            var features = Features;
+            int index = features.IndexOf(feature) + 1;
+            return index > 0 && index < features.Count ? features[index] : null;
+        }
 
         /// <summary>The sketch open for editing (Insert3DSketch opens and closes one), or null.</summary>
         internal SketchData ActiveSketch { get; private set; }

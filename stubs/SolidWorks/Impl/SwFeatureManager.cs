@@ -1,5 +1,5 @@
-// Stand-in for the SolidWorks FeatureManager of a document: its features (the document file
-// holds none that the callers list).
+// Stand-in for the SolidWorks FeatureManager of a document: its features.
+using System.Linq;
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
@@ -13,6 +13,6 @@ namespace SolidWorks.Interop.Impl
             this.document = document;
         }
 
-        public object GetFeatures(bool TopLevelOnly) => new object[0];
+        public object GetFeatures(bool TopLevelOnly) => document.Features.Cast<object>().ToArray();
     }
 }

@@ -42,7 +42,11 @@ namespace SolidWorks.Interop.Impl
             return Attachments;
         }
 
-        public object GetCoordinateSystemTransformByName(string NameIn) => throw new NotImplementedException();
+        public object GetCoordinateSystemTransformByName(string NameIn)
+        {
+            CoordinateSystemData system = document.Data.CoordinateSystems.FirstOrDefault(c => c.Name == NameIn);
+            return system == null ? null : new SwMathTransform(system.Transform);
+        }
 
         /// <summary>The feature made last: the newest sketch.</summary>
         public object GetLastFeatureAdded() => document.Data.Sketches.Count == 0 ? null : new SwSketch(document, document.Data.Sketches.Last());

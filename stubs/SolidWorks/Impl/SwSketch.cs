@@ -38,7 +38,7 @@ namespace SolidWorks.Interop.Impl
 
         public override int GetHashCode() => Data.GetHashCode();
 
-        public object GetNextFeature() => null;
+        public object GetNextFeature() => document.NextFeature(this);
 
         public object GetSketchPoints2() => Data.Points.Select(p => (object)new SwSketchPoint(document, this, p)).ToArray();
 

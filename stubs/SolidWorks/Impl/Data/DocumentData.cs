@@ -13,6 +13,8 @@ namespace SolidWorks.Interop.Impl.Data
         /// <summary>Files attached to (embedded in) the document.</summary>
         [XmlElement("Attachment")]
         public List<AttachmentData> Attachments { get; set; } = new List<AttachmentData>();
+        [XmlElement("CoordinateSystem")]
+        public List<CoordinateSystemData> CoordinateSystems { get; set; } = new List<CoordinateSystemData>();
         [XmlElement("Configuration")]
         public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
         /// <summary>The file's own custom properties.</summary>

@@ -1,0 +1,50 @@
+// Stand-in for a SolidWorks coordinate system feature of a part or assembly.
+using SolidWorks.Interop.Impl.Data;
+using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwCoordinateSystem : Feature
+    {
+        private readonly SwDocument document;
+
+        public SwCoordinateSystem(SwDocument document, CoordinateSystemData data)
+        {
+            this.document = document;
+            Data = data;
+        }
+
+        public CoordinateSystemData Data { get; }
+
+        public string Name
+        {
+            get { return Data.Name; }
+            set { Data.Name = value; document.Dirty = true; }
+        }
+
+        public override bool Equals(object obj) => obj is SwCoordinateSystem other && other.Data == Data;
+
+        public object GetDefinition() => null;
+
+        public override int GetHashCode() => Data.GetHashCode();
+
+        /// <summary>The next feature of the tree (see SwDocument.Features).</summary>
+        public object GetNextFeature() => document.NextFeature(this);
+
+        public object GetSpecificFeature2() => this;
+
+        int IFeature.GetType() => 0;
+
+        public string GetTypeName2() => "CoordSys";
+
+        public bool Select2(bool Append, int Mark)
+        {
+            var selection = (SwSelectionMgr)document.SelectionManager;
+            if (!Append)
+                selection.Clear();
+            selection.Select(this, (int)swSelectType_e.swSelCOORDSYS, Mark);
+            return true;
+        }
+    }
+}
