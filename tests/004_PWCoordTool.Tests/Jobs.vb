@@ -284,4 +284,23 @@ Public Class Jobs
             Assert.Contains("1;0.14;-0.02;0.26;0;Vertex;Origin1", rows)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AssemblyCoordinatesGoThroughTheComponentsTransform()
+        Using host As New Host()
+            Dim model = host.Open(Part())
+            Dim assembly As New DocumentData With {.Type = 2}
+            ' the part turned a quarter about Z (its X along the assembly's Y) and moved by (1, 0, 0)
+            assembly.Components.Add(New ComponentData With {.Name = "Part-1", .Path = model.GetPathName(), .Transform = {0, 1, 0, -1, 0, 0, 0, 0, 1, 1, 0, 0, 1, 0, 0, 0}})
+            Dim document = host.Open(assembly, "Assembly.sldasm")
+            Dim component As New SwComponent(document, document.Data.Components(0))
+            host.Addin.ShowCT()
+            Dim page = host.App.Pages.First(Function(p) p.Shown)
+            page.Control(2).Pick(CType(document.SelectionManager, SwSelectionMgr), New SwVertex(document, model.Data.Vertices(0), component), 3)
+            page.Close(True)
+            Assert.Equal("Vertex1@Part-1", document.Data.Notes.Single().Attached)
+            Dim rows = document.Data.Attachments.Single().Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Contains("1;0.66;0.12;0.56;0;Vertex;", rows)
+        End Using
+    End Sub
 End Class

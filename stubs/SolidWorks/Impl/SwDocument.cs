@@ -76,6 +76,14 @@ namespace SolidWorks.Interop.Impl
             VertexData vertex = name == null ? null : Data.Vertices.FirstOrDefault(v => v.Name == name);
             if (vertex != null)
                 return new SwVertex(this, vertex);
+            string[] parts = name?.Split('@');
+            ComponentData component = parts?.Length == 2 ? Data.Components.FirstOrDefault(c => c.Name == parts[1]) : null;
+            if (component != null)
+            {
+                var swComponent = new SwComponent(this, component);
+                VertexData componentVertex = (swComponent.GetModelDoc() as SwDocument)?.Data.Vertices.FirstOrDefault(v => v.Name == parts[0]);
+                return componentVertex == null ? null : new SwVertex(this, componentVertex, swComponent);
+            }
             var models = Data.Sheets.SelectMany(s => s.Views).Select(v => ViewOf(v).ReferencedDocument as SwDocument).Where(d => d != null && d != this);
             return name == null ? null : models.Select(d => d.Entity(name)).FirstOrDefault(e => e != null);
         }
@@ -147,11 +155,13 @@ namespace SolidWorks.Interop.Impl
                 // in a drawing the note stands where the vertex was picked on the sheet, or where the
                 // active view shows it
                 double[] point = (double[])vertex.GetPoint();
+                if (vertex.Component != null)
+                    point = ((SwMathTransform)vertex.Component.Transform2).Apply(point);
                 if (entry.Value.view != null)
                     point = entry.Value.point;
                 else if (view != null && view != CurrentSheet)
                     point = ((SwMathTransform)ViewOf(view).ModelToViewTransform).Apply(point);
-                note.Attached = vertex.Data.Name;
+                note.Attached = vertex.SelectName;
                 note.Leader = point;
                 note.X = point[0];
                 note.Y = point[1];

@@ -73,10 +73,10 @@ namespace SolidWorks.Interop.Impl
 
         public object GetSelectedObject6(int Index, int Mark) => Entry(Index, Mark)?.item;
 
-        /// <summary>Entities of parts and drawings belong to no component.</summary>
-        public object GetSelectedObjectsComponent3(int Index, int Mark) => null;
+        /// <summary>The component the selected entity belongs to (entities of parts and drawings: none).</summary>
+        public object GetSelectedObjectsComponent3(int Index, int Mark) => (Entry(Index, Mark)?.item as SwVertex)?.Component;
 
-        public object GetSelectedObjectsComponent4(int Index, int Mark) => null;
+        public object GetSelectedObjectsComponent4(int Index, int Mark) => GetSelectedObjectsComponent3(Index, Mark);
 
         public View GetSelectedObjectsDrawingView2(int Index, int Mark) => Entry(Index, Mark)?.view;
 
@@ -105,7 +105,7 @@ namespace SolidWorks.Interop.Impl
         {
             switch (item)
             {
-                case SwVertex vertex: return vertex.Data.Name;
+                case SwVertex vertex: return vertex.SelectName;
                 case SwSketchPoint point: return point.Data.Name;
                 case SwNote note: return note.Data.Name;
                 case Feature feature: return feature.Name;

@@ -9,20 +9,28 @@ namespace SolidWorks.Interop.Impl
     {
         private readonly SwDocument document;
 
-        public SwVertex(SwDocument document, VertexData data)
+        public SwVertex(SwDocument document, VertexData data, SwComponent component = null)
         {
             this.document = document;
             Data = data;
+            Component = component;
         }
+
+        /// <summary>The component of the assembly the vertex is picked in (null in a part or drawing).</summary>
+        public SwComponent Component { get; }
 
         public VertexData Data { get; }
 
+        /// <summary>The name it is selected by: in an assembly with its component (Vertex1@Part1-1).</summary>
+        public string SelectName => Component == null ? Data.Name : Data.Name + "@" + Component.Data.Name;
+
         public bool DeSelect() => ((SwSelectionMgr)document.SelectionManager).Remove(this);
 
-        public override bool Equals(object obj) => obj is SwVertex other && other.Data == Data;
+        public override bool Equals(object obj) => obj is SwVertex other && other.Data == Data && Equals(other.Component, Component);
 
-        /// <summary>Vertices of parts belong to no component.</summary>
-        public object GetComponent() => null;
+        public object GetComponent() => Component;
+
+        public object GetComponent2() => Component;
 
         public override int GetHashCode() => Data.GetHashCode();
 
@@ -33,7 +41,7 @@ namespace SolidWorks.Interop.Impl
             var selection = (SwSelectionMgr)document.SelectionManager;
             if (!Append)
                 selection.Clear();
-            selection.Select(this, (int)swSelectType_e.swSelVERTICES, Mark, null, (double[])GetPoint());
+            selection.Select(this, (int)swSelectType_e.swSelVERTICES, Mark, null, Component == null ? (double[])GetPoint() : ((SwMathTransform)Component.Transform2).Apply((double[])GetPoint()));
             return true;
         }
     }

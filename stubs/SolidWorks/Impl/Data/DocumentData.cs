@@ -15,6 +15,9 @@ namespace SolidWorks.Interop.Impl.Data
         public List<AttachmentData> Attachments { get; set; } = new List<AttachmentData>();
         [XmlElement("CoordinateSystem")]
         public List<CoordinateSystemData> CoordinateSystems { get; set; } = new List<CoordinateSystemData>();
+        /// <summary>Components of an assembly.</summary>
+        [XmlElement("Component")]
+        public List<ComponentData> Components { get; set; } = new List<ComponentData>();
         [XmlElement("Configuration")]
         public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
         /// <summary>The file's own custom properties.</summary>
