@@ -65,7 +65,8 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Set by every change through the API and by SetSaveFlag; cleared by saving.</summary>
         public bool Dirty { get; set; }
 
-        public bool EditAssembly() => throw new NotImplementedException();
+        /// <summary>Back to editing the assembly itself: the stand-in edits no components in place.</summary>
+        public bool EditAssembly() => true;
 
         public void EditDelete() => DeleteSelection(false);
 
@@ -88,7 +89,12 @@ namespace SolidWorks.Interop.Impl
             return name == null ? null : models.Select(d => d.Entity(name)).FirstOrDefault(e => e != null);
         }
 
-        public void EditSketch() => throw new NotImplementedException();
+        /// <summary>Opens the selected sketch for editing.</summary>
+        public void EditSketch()
+        {
+            if (selectionManager.First()?.item is SwSketch sketch)
+                ActiveSketch = sketch.Data;
+        }
 
         public ModelDocExtension Extension => new SwModelDocExtension(this);
 

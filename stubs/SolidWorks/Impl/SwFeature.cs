@@ -1,6 +1,5 @@
 // Stand-in for a SolidWorks Feature; here the feature of a general table (name, selection,
 // deletion).
-using System;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
@@ -20,11 +19,12 @@ namespace SolidWorks.Interop.Impl
             this.table = table;
         }
 
-        public object GetDefinition() => throw new NotImplementedException();
+        public object GetDefinition() => null;
 
-        public object GetNextFeature() => throw new NotImplementedException();
+        /// <summary>A table feature is not in the feature tree the stand-in walks.</summary>
+        public object GetNextFeature() => null;
 
-        public object GetSpecificFeature2() => throw new NotImplementedException();
+        public object GetSpecificFeature2() => new SwGeneralTableFeature(document, view, table);
 
         public string Name
         {

@@ -1,8 +1,8 @@
 // Stand-in for the SolidWorks ModelDocExtension of a document.
-using System;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
@@ -17,7 +17,7 @@ namespace SolidWorks.Interop.Impl
 
         public bool DeleteAttachment(string FileName)
         {
-            bool removed = document.Data.Attachments.RemoveAll(a => string.Equals(System.IO.Path.GetFileName(a.Path), System.IO.Path.GetFileName(FileName), StringComparison.OrdinalIgnoreCase)) > 0;
+            bool removed = document.Data.Attachments.RemoveAll(a => string.Equals(System.IO.Path.GetFileName(a.Path), System.IO.Path.GetFileName(FileName), System.StringComparison.OrdinalIgnoreCase)) > 0;
             document.Dirty |= removed;
             return removed;
         }
@@ -66,6 +66,19 @@ namespace SolidWorks.Interop.Impl
         /// <summary>A general table on the current sheet of a drawing, or in a part or assembly.</summary>
         public TableAnnotation InsertGeneralTableAnnotation(bool UseAnchorPoint, double X, double Y, int AnchorType, string TableTemplate, int Rows, int Columns) => document.InsertTableAnnotation2(UseAnchorPoint, X, Y, AnchorType, TableTemplate, Rows, Columns);
 
-        public bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, object Callout, int SelectOption) => throw new NotImplementedException();
+        /// <summary>Selects an entity (vertex), feature or component of the document by its name.</summary>
+        public bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, object Callout, int SelectOption)
+        {
+            var selection = (SwSelectionMgr)document.SelectionManager;
+            object item = document.Entity(Name) ?? document.Features.FirstOrDefault(f => f.Name == Name)
+                ?? (object)document.Data.Components.Where(c => c.Name == Name).Select(c => new SwComponent(document, c)).FirstOrDefault();
+            if (item == null)
+                return false;
+            if (!Append)
+                selection.Clear();
+            int type = item is SwVertex ? (int)swSelectType_e.swSelVERTICES : item is SwComponent ? (int)swSelectType_e.swSelCOMPONENTS : (int)swSelectType_e.swSelNOTHING;
+            selection.Select(item, type, Mark, null, new[] { X, Y, Z });
+            return true;
+        }
     }
 }
