@@ -303,4 +303,20 @@ Public Class Jobs
             Assert.Contains("1;0.66;0.12;0.56;0;Vertex;", rows)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ACircularEdgeGivesItsCentreAndDiameter()
+        Using host As New Host()
+            Dim part = Jobs.Part()
+            part.Edges.Add(New EdgeData With {.Name = "Edge1", .Center = {0.2, 0.3, 0}, .Radius = 0.05})
+            Dim document = host.Open(part)
+            host.Addin.ShowCT()
+            Dim page = host.App.Pages.First(Function(p) p.Shown)
+            page.Control(2).Pick(CType(document.SelectionManager, SwSelectionMgr), New SwEdge(document, document.Data.Edges(0)), 1, {0.25, 0.3, 0})
+            page.Close(True)
+            Assert.Equal("Edge1", document.Data.Notes.Single().Attached)
+            Dim rows = document.Data.Attachments.Single().Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Contains("1;0.2;0.3;0;0.1;Circle;", rows)
+        End Using
+    End Sub
 End Class

@@ -77,6 +77,9 @@ namespace SolidWorks.Interop.Impl
             VertexData vertex = name == null ? null : Data.Vertices.FirstOrDefault(v => v.Name == name);
             if (vertex != null)
                 return new SwVertex(this, vertex);
+            EdgeData edge = name == null ? null : Data.Edges.FirstOrDefault(e => e.Name == name);
+            if (edge != null)
+                return new SwEdge(this, edge);
             string[] parts = name?.Split('@');
             ComponentData component = parts?.Length == 2 ? Data.Components.FirstOrDefault(c => c.Name == parts[1]) : null;
             if (component != null)
@@ -156,6 +159,15 @@ namespace SolidWorks.Interop.Impl
             var note = new NoteData { Text = Text, Name = "DetailItem" + (Data.Notes.Count + Data.Sheets.Sum(s => s.Notes.Count + s.Views.Sum(v => v.Notes.Count)) + 1) };
             var entry = selectionManager.First();
             ViewData view = Data.Type == (int)swDocumentTypes_e.swDocDRAWING ? (entry?.view as SwView)?.Data ?? ActiveView ?? CurrentSheet : null;
+            if (entry?.item is SwEdge edge)
+            {
+                // a note on an edge stands where the edge was picked
+                note.Attached = edge.Data.Name;
+                note.Leader = entry.Value.point;
+                note.X = entry.Value.point[0];
+                note.Y = entry.Value.point[1];
+                note.Z = entry.Value.point[2];
+            }
             if (entry?.item is SwVertex vertex)
             {
                 // in a drawing the note stands where the vertex was picked on the sheet, or where the

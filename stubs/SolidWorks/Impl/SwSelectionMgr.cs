@@ -107,6 +107,7 @@ namespace SolidWorks.Interop.Impl
             {
                 case SwVertex vertex: return vertex.SelectName;
                 case SwSketchPoint point: return point.Data.Name;
+                case SwEdge edge: return edge.Data.Name;
                 case SwNote note: return note.Data.Name;
                 case Feature feature: return feature.Name;
                 default: return "";

@@ -22,6 +22,9 @@ namespace SolidWorks.Interop.Impl.Data
         public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
         /// <summary>The file's own custom properties.</summary>
         /// <summary>Notes of a part or assembly (a drawing keeps them in its views).</summary>
+        /// <summary>Edges of the model's bodies (no geometry kernel).</summary>
+        [XmlElement("Edge")]
+        public List<EdgeData> Edges { get; set; } = new List<EdgeData>();
         [XmlElement("Note")]
         public List<NoteData> Notes { get; set; } = new List<NoteData>();
         [XmlElement("Property")]
