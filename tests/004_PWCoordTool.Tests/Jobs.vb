@@ -319,4 +319,23 @@ Public Class Jobs
             Assert.Contains("1;0.2;0.3;0;0.1;Circle;", rows)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ASketchPointOfA3DSketchGivesItsPoint()
+        Using host As New Host()
+            Dim part = Jobs.Part()
+            Dim sketch As New SketchData With {.Name = "3DSketch1", .Is3D = True}
+            sketch.Points.Add(New VertexData With {.Name = "Point1", .X = 0.4, .Y = -0.2, .Z = 0.1})
+            part.Sketches.Add(sketch)
+            Dim document = host.Open(part)
+            Dim swSketch As New SwSketch(document, document.Data.Sketches(0))
+            host.Addin.ShowCT()
+            Dim page = host.App.Pages.First(Function(p) p.Shown)
+            page.Control(2).Pick(CType(document.SelectionManager, SwSelectionMgr), New SwSketchPoint(document, swSketch, document.Data.Sketches(0).Points(0)), 11)
+            page.Close(True)
+            Dim rows = document.Data.Attachments.Single().Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Contains("1;0.4;-0.2;0.1;0;Sketch point;", rows)
+            Assert.Equal("Point1@3DSketch1", document.Data.Notes.Single().Attached)
+        End Using
+    End Sub
 End Class

@@ -48,7 +48,7 @@ namespace SolidWorks.Interop.Impl
 
         public int GetAttachedEntityCount3() => note?.Document.Entity(note.Data.Attached) != null ? 1 : 0;
 
-        public object GetAttachedEntityTypes() => GetAttachedEntityCount3() == 1 ? new[] { (int)(note.Document.Entity(note.Data.Attached) is SwEdge ? swSelectType_e.swSelEDGES : swSelectType_e.swSelVERTICES) } : new int[0];
+        public object GetAttachedEntityTypes() => GetAttachedEntityCount3() == 1 ? new[] { (int)(note.Document.Entity(note.Data.Attached) is SwEdge ? swSelectType_e.swSelEDGES : note.Document.Entity(note.Data.Attached) is SwSketchPoint ? swSelectType_e.swSelSKETCHPOINTS : swSelectType_e.swSelVERTICES) } : new int[0];
 
         public string GetName() => note?.Data.Name ?? table?.Name ?? "";
 

@@ -80,6 +80,9 @@ namespace SolidWorks.Interop.Impl
             EdgeData edge = name == null ? null : Data.Edges.FirstOrDefault(e => e.Name == name);
             if (edge != null)
                 return new SwEdge(this, edge);
+            SketchData sketch = name == null ? null : Data.Sketches.FirstOrDefault(s => s.Points.Any(p => p.Name + "@" + s.Name == name));
+            if (sketch != null)
+                return new SwSketchPoint(this, new SwSketch(this, sketch), sketch.Points.First(p => p.Name + "@" + sketch.Name == name));
             string[] parts = name?.Split('@');
             ComponentData component = parts?.Length == 2 ? Data.Components.FirstOrDefault(c => c.Name == parts[1]) : null;
             if (component != null)
@@ -159,6 +162,14 @@ namespace SolidWorks.Interop.Impl
             var note = new NoteData { Text = Text, Name = "DetailItem" + (Data.Notes.Count + Data.Sheets.Sum(s => s.Notes.Count + s.Views.Sum(v => v.Notes.Count)) + 1) };
             var entry = selectionManager.First();
             ViewData view = Data.Type == (int)swDocumentTypes_e.swDocDRAWING ? (entry?.view as SwView)?.Data ?? ActiveView ?? CurrentSheet : null;
+            if (entry?.item is SwSketchPoint sketchPoint)
+            {
+                note.Attached = SwSelectionMgr.NameOf(sketchPoint);
+                note.Leader = new[] { sketchPoint.X, sketchPoint.Y, sketchPoint.Z };
+                note.X = sketchPoint.X;
+                note.Y = sketchPoint.Y;
+                note.Z = sketchPoint.Z;
+            }
             if (entry?.item is SwEdge edge)
             {
                 // a note on an edge stands where the edge was picked

@@ -106,7 +106,7 @@ namespace SolidWorks.Interop.Impl
             switch (item)
             {
                 case SwVertex vertex: return vertex.SelectName;
-                case SwSketchPoint point: return point.Data.Name;
+                case SwSketchPoint point: return point.Data.Name + "@" + ((SwSketch)point.GetSketch()).Name;
                 case SwEdge edge: return edge.Data.Name;
                 case SwNote note: return note.Data.Name;
                 case Feature feature: return feature.Name;
