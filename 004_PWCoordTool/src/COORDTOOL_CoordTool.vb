@@ -327,8 +327,8 @@ Partial Public Class CoordTool
                 swNote.SetBalloon(iBalloontype, iBalloonStyle)
             End If
 
-            ' Both the annotation and the note get the same "coord" plus index name. The lookup
-            ' below relies on that prefix.
+            ' Both the annotation and the note get the same ePW.cAnnoName plus index name, the name
+            ' the refresh and the delete look for. The lookup below relies on that prefix.
             swAnnotation.SetName(ePW.cAnnoName & _noteIndex)
             swNote.SetName(ePW.cAnnoName & _noteIndex)
             swAnnotation.SetLeader3(1, sEnd, True, False, False, False)
@@ -357,7 +357,7 @@ Partial Public Class CoordTool
             ' Each NoteCol entry is a two-element array of the index text and the Annotation,
             ' added without a key.
             Dim noteEntry As Object() = New Object(1) {}
-            ' The index is recovered by stripping the "coord" prefix set above, so "coord7" is
+            ' The index is recovered by stripping the prefix set above, so "#CoordNote7" is
             ' stored as "7". This only works while both names keep that prefix.
             noteEntry(0) = swNote.GetName.Replace(ePW.cAnnoName, "")
             noteEntry(1) = swAnnotation

@@ -9,7 +9,7 @@ Partial Public Class CoordTool
 
     ''' <summary>
     ''' Returns the rows of the devices section, each split on ";". The table comes from an embedded
-    ''' OLE object when a matching attachment exists, otherwise from the meta file on disk.
+    ''' OLE object when a matching attachment exists, otherwise from dataFileName on disk.
     ''' originName and fileContent are only set when the corresponding data is found.
     ''' </summary>
     Private Function ReadAttachmentRows(ByVal dataFileName As String, ByRef fileContent As String) As List(Of String())
