@@ -338,4 +338,17 @@ Public Class Jobs
             Assert.Equal("Point1@3DSketch1", document.Data.Notes.Single().Attached)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ASecondPickAppendsToTheStoredRows()
+        Using host As New Host()
+            Dim document = host.Open(Part())
+            PickOnCoordinatePage(host, document, "Vertex1")
+            PickOnCoordinatePage(host, document, "Vertex2")
+            Dim rows = document.Data.Attachments.Single().Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Equal({"1;0.12;0.34;0.56;0;Vertex;", "2;-0.07;0;0.9;0;Vertex;"}, rows.Skip(3))
+            Assert.Equal({"1", "2"}, document.Data.Notes.Select(Function(n) n.Text))
+            Assert.Equal(3, document.Data.Tables.Single().Rows.Count)
+        End Using
+    End Sub
 End Class

@@ -9,7 +9,7 @@ namespace SolidWorks.Interop.Impl
     {
         private readonly double[] position;
         private readonly SwNote note;
-        private readonly Data.TableData table;
+        private readonly SwTableAnnotation tableAnnotation;
 
         public SwAnnotation(double[] position)
         {
@@ -17,11 +17,13 @@ namespace SolidWorks.Interop.Impl
         }
 
         /// <summary>The annotation of a table: named as the table.</summary>
-        public SwAnnotation(double[] position, Data.TableData table)
+        public SwAnnotation(double[] position, SwTableAnnotation table)
         {
             this.position = position;
-            this.table = table;
+            tableAnnotation = table;
         }
+
+        private Data.TableData table => tableAnnotation?.Data;
 
         public SwAnnotation(SwNote note)
         {
@@ -76,6 +78,8 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Selects the note (the selection hands back the Note, as for a picked note).</summary>
         public bool Select2(bool AllowMultiSelect, int Mark)
         {
+            if (tableAnnotation != null)
+                return tableAnnotation.Select(AllowMultiSelect, Mark);
             if (note == null)
                 return false;
             if (!AllowMultiSelect)

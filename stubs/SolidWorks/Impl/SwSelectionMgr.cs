@@ -26,6 +26,8 @@ namespace SolidWorks.Interop.Impl
             {
                 if (entry.item is SwFeature feature)
                     deleted |= feature.Delete();
+                if (entry.item is SwTableAnnotation table)
+                    deleted |= table.Delete();
                 if (entry.item is SwNote note)
                     deleted |= note.Notes.Remove(note.Data);
             }

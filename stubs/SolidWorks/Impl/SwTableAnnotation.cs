@@ -58,6 +58,27 @@ namespace SolidWorks.Interop.Impl
 
         public int GridLineWeight { get { return Data.GridLineWeight; } set { Data.GridLineWeight = value; Changed(); } }
 
+        internal bool Delete()
+        {
+            bool removed = view.Tables.Remove(Data);
+            document.Dirty |= removed;
+            return removed;
+        }
+
+        public override bool Equals(object obj) => obj is SwTableAnnotation other && other.Data == Data;
+
+        public override int GetHashCode() => Data.GetHashCode();
+
+        /// <summary>Selects the table (its annotation's Select2).</summary>
+        internal bool Select(bool append, int mark)
+        {
+            var selection = (SwSelectionMgr)document.SelectionManager;
+            if (!append)
+                selection.Clear();
+            selection.Select(this, (int)swSelectType_e.swSelANNOTATIONTABLE, mark);
+            return true;
+        }
+
         public bool InsertColumn(int Where, int Index, int Count)
         {
             foreach (TableRowData row in Data.Rows)
@@ -136,7 +157,7 @@ namespace SolidWorks.Interop.Impl
 
         private void Changed() => document.Dirty = true;
 
-        public Annotation GetAnnotation() => new SwAnnotation(new[] { Data.X, Data.Y, 0.0 }, Data);
+        public Annotation GetAnnotation() => new SwAnnotation(new[] { Data.X, Data.Y, 0.0 }, this);
 
         private string GetCell(int row, int column)
         {
