@@ -351,4 +351,19 @@ Public Class Jobs
             Assert.Equal(3, document.Data.Tables.Single().Rows.Count)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AStraightEdgeWithBothEndsGivesBothVertices()
+        Using host As New Host("#974", "True")
+            Dim part = Jobs.Part()
+            part.Edges.Add(New EdgeData With {.Name = "Edge1", .Start = "Vertex1", .End = "Vertex2"})
+            Dim document = host.Open(part)
+            host.Addin.ShowCT()
+            Dim page = host.App.Pages.First(Function(p) p.Shown)
+            page.Control(2).Pick(CType(document.SelectionManager, SwSelectionMgr), New SwEdge(document, document.Data.Edges(0)), 1, {-0.05, 0, 0.85})
+            page.Close(True)
+            Dim rows = document.Data.Attachments.Single().Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Equal({"1;0.12;0.34;0.56;0;Vertex;", "2;-0.07;0;0.9;0;Vertex;"}, rows.Skip(3))
+        End Using
+    End Sub
 End Class
