@@ -366,4 +366,21 @@ Public Class Jobs
             Assert.Equal({"1;0.12;0.34;0.56;0;Vertex;", "2;-0.07;0;0.9;0;Vertex;"}, rows.Skip(3))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AnEdgeWithItsMidpointAddsTheMidpoint()
+        Using host As New Host("#2404", "True")
+            Dim part = Jobs.Part()
+            part.Vertices.Add(New VertexData With {.Name = "Vertex3", .X = 0.3, .Y = 0.4, .Z = 0.56})
+            part.Edges.Add(New EdgeData With {.Name = "Edge1", .Start = "Vertex1", .End = "Vertex3"})
+            Dim document = host.Open(part)
+            host.Addin.ShowCT()
+            Dim page = host.App.Pages.First(Function(p) p.Shown)
+            page.Control(2).Pick(CType(document.SelectionManager, SwSelectionMgr), New SwEdge(document, document.Data.Edges(0)), 1, {0.13, 0.34, 0.56})
+            page.Close(True)
+            Dim rows = document.Data.Attachments.Single().Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Contains(rows, Function(r) r.StartsWith("1;0.21;0.37;0.56;0;"))
+            Assert.Equal(5, rows.Length)
+        End Using
+    End Sub
 End Class

@@ -343,7 +343,16 @@ namespace SolidWorks.Interop.Impl
 
         public bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z) => false;
 
-        public bool SelectMidpoint() => throw new NotImplementedException();
+        /// <summary>Replaces a selected edge with its midpoint.</summary>
+        public bool SelectMidpoint()
+        {
+            if (!(selectionManager.First()?.item is SwEdge edge))
+                return false;
+            selectionManager.Clear();
+            double[] point = edge.MidPoint();
+            selectionManager.Select(new SwEdgePoint(edge, point), (int)swSelectType_e.swSelPOINTREFS, 0, null, point);
+            return true;
+        }
 
         public void SetAddToDB(bool Setting) => AddToDB = Setting;
 

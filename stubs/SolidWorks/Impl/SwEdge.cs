@@ -44,6 +44,15 @@ namespace SolidWorks.Interop.Impl
 
         public object GetStartVertex() => Vertex(Data.Start);
 
+        /// <summary>The middle of a line; of a circle, its point along the circle's start direction (X).</summary>
+        internal double[] MidPoint()
+        {
+            if (Data.Center != null)
+                return new[] { Data.Center[0] + Data.Radius, Data.Center[1], Data.Center[2] };
+            var line = (double[])GetCurveParams2();
+            return new[] { (line[0] + line[3]) / 2, (line[1] + line[4]) / 2, (line[2] + line[5]) / 2 };
+        }
+
         public bool Select2(bool Append, int Mark)
         {
             var selection = (SwSelectionMgr)document.SelectionManager;
@@ -52,6 +61,9 @@ namespace SolidWorks.Interop.Impl
             selection.Select(this, (int)swSelectType_e.swSelEDGES, Mark, null, Data.Center ?? (double[])GetCurveParams2());
             return true;
         }
+
+        /// <summary>Select4 with SelectData: as Select2 with mark 0 (the data's view is not needed here).</summary>
+        public bool Select4(bool Append, object Data) => Select2(Append, Data is int mark ? mark : 0);
 
         private SwVertex Vertex(string name)
         {

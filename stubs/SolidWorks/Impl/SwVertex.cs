@@ -44,5 +44,7 @@ namespace SolidWorks.Interop.Impl
             selection.Select(this, (int)swSelectType_e.swSelVERTICES, Mark, null, Component == null ? (double[])GetPoint() : ((SwMathTransform)Component.Transform2).Apply((double[])GetPoint()));
             return true;
         }
+
+        public bool Select4(bool Append, object Data) => Select2(Append, Data is int mark ? mark : 0);
     }
 }

@@ -6,5 +6,6 @@ namespace SolidWorks.Interop.sldworks
         bool DeSelect();
         object GetComponent();
         bool Select2(bool Append, int Mark);
+        bool Select4(bool Append, object Data);
     }
 }
