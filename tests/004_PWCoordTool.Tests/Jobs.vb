@@ -383,4 +383,20 @@ Public Class Jobs
             Assert.Equal(5, rows.Length)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AReferencePointGivesItsPoint()
+        Using host As New Host()
+            Dim part = Jobs.Part()
+            part.ReferencePoints.Add(New VertexData With {.Name = "Point1", .X = 0.05, .Y = 0.06, .Z = 0.07})
+            Dim document = host.Open(part)
+            host.Addin.ShowCT()
+            Dim page = host.App.Pages.First(Function(p) p.Shown)
+            page.Control(2).Pick(CType(document.SelectionManager, SwSelectionMgr), New SwRefPoint(document, document.Data.ReferencePoints(0)), 6)
+            page.Close(True)
+            Assert.Equal("Point1", document.Data.Notes.Single().Attached)
+            Dim rows = document.Data.Attachments.Single().Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Contains("1;0.05;0.06;0.07;0;Reference point;", rows)
+        End Using
+    End Sub
 End Class

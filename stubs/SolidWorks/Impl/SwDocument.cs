@@ -80,6 +80,9 @@ namespace SolidWorks.Interop.Impl
             EdgeData edge = name == null ? null : Data.Edges.FirstOrDefault(e => e.Name == name);
             if (edge != null)
                 return new SwEdge(this, edge);
+            VertexData refPoint = name == null ? null : Data.ReferencePoints.FirstOrDefault(p => p.Name == name);
+            if (refPoint != null)
+                return new SwRefPoint(this, refPoint);
             SketchData sketch = name == null ? null : Data.Sketches.FirstOrDefault(s => s.Points.Any(p => p.Name + "@" + s.Name == name));
             if (sketch != null)
                 return new SwSketchPoint(this, new SwSketch(this, sketch), sketch.Points.First(p => p.Name + "@" + sketch.Name == name));
@@ -107,7 +110,8 @@ namespace SolidWorks.Interop.Impl
         public object FeatureManager => new SwFeatureManager(this);
 
         /// <summary>The features of the tree the document file holds: its coordinate systems, then its sketches.</summary>
-        internal System.Collections.Generic.List<Feature> Features => Data.CoordinateSystems.Select(c => (Feature)new SwCoordinateSystem(this, c)).Concat(Data.Sketches.Select(s => new SwSketch(this, s))).ToList();
+        internal System.Collections.Generic.List<Feature> Features => Data.CoordinateSystems.Select(c => (Feature)new SwCoordinateSystem(this, c))
+            .Concat(Data.ReferencePoints.Select(p => new SwRefPoint(this, p))).Concat(Data.Sketches.Select(s => new SwSketch(this, s))).ToList();
 
         public object FirstFeature() => Features.FirstOrDefault();
 
@@ -169,6 +173,14 @@ namespace SolidWorks.Interop.Impl
                 note.X = sketchPoint.X;
                 note.Y = sketchPoint.Y;
                 note.Z = sketchPoint.Z;
+            }
+            if (entry?.item is SwRefPoint refPoint)
+            {
+                note.Attached = refPoint.Name;
+                note.Leader = new[] { refPoint.Data.X, refPoint.Data.Y, refPoint.Data.Z };
+                note.X = refPoint.Data.X;
+                note.Y = refPoint.Data.Y;
+                note.Z = refPoint.Data.Z;
             }
             if (entry?.item is SwEdge edge)
             {

@@ -29,6 +29,9 @@ namespace SolidWorks.Interop.Impl.Data
         public List<NoteData> Notes { get; set; } = new List<NoteData>();
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
+        /// <summary>Reference point features with their points.</summary>
+        [XmlElement("ReferencePoint")]
+        public List<VertexData> ReferencePoints { get; set; } = new List<VertexData>();
         [XmlElement("Sketch")]
         public List<SketchData> Sketches { get; set; } = new List<SketchData>();
         [XmlElement("Sheet")]

@@ -1,0 +1,51 @@
+// Stand-in for a SolidWorks reference point feature: its point, as the document file holds it.
+using SolidWorks.Interop.Impl.Data;
+using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
+
+namespace SolidWorks.Interop.Impl
+{
+    public class SwRefPoint : RefPoint, Feature
+    {
+        private readonly SwDocument document;
+
+        public SwRefPoint(SwDocument document, VertexData data)
+        {
+            this.document = document;
+            Data = data;
+        }
+
+        public VertexData Data { get; }
+
+        public string Name
+        {
+            get { return Data.Name; }
+            set { Data.Name = value; document.Dirty = true; }
+        }
+
+        public override bool Equals(object obj) => obj is SwRefPoint other && other.Data == Data;
+
+        public object GetDefinition() => null;
+
+        public override int GetHashCode() => Data.GetHashCode();
+
+        public object GetNextFeature() => document.NextFeature(this);
+
+        public object GetRefPoint() => new SwMathPoint(new[] { Data.X, Data.Y, Data.Z });
+
+        public object GetSpecificFeature2() => this;
+
+        int IFeature.GetType() => 0;
+
+        public string GetTypeName2() => "RefPoint";
+
+        public bool Select2(bool Append, int Mark)
+        {
+            var selection = (SwSelectionMgr)document.SelectionManager;
+            if (!Append)
+                selection.Clear();
+            selection.Select(this, (int)swSelectType_e.swSelDATUMPOINTS, Mark, null, new[] { Data.X, Data.Y, Data.Z });
+            return true;
+        }
+    }
+}
