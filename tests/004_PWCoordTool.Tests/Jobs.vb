@@ -399,4 +399,23 @@ Public Class Jobs
             Assert.Contains("1;0.05;0.06;0.07;0;Reference point;", rows)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ASketchCircleGivesItsCentreAndDiameter()
+        Using host As New Host()
+            Dim part = Jobs.Part()
+            Dim sketch As New SketchData With {.Name = "3DSketch1", .Is3D = True}
+            sketch.Segments.Add(New EdgeData With {.Name = "Arc1", .Center = {0.1, 0.2, 0.3}, .Radius = 0.02})
+            part.Sketches.Add(sketch)
+            Dim document = host.Open(part)
+            host.Addin.ShowCT()
+            Dim page = host.App.Pages.First(Function(p) p.Shown)
+            Dim segment As New SwSketchSegment(document, New SwSketch(document, document.Data.Sketches(0)), document.Data.Sketches(0).Segments(0))
+            page.Control(2).Pick(CType(document.SelectionManager, SwSelectionMgr), segment, 10, {0.12, 0.2, 0.3})
+            page.Close(True)
+            Dim rows = document.Data.Attachments.Single().Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Contains("1;0.1;0.2;0.3;0.04;Sketch centre point;", rows)
+            Assert.Equal("Arc1@3DSketch1", document.Data.Notes.Single().Attached)
+        End Using
+    End Sub
 End Class

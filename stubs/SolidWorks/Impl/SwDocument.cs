@@ -86,6 +86,9 @@ namespace SolidWorks.Interop.Impl
             SketchData sketch = name == null ? null : Data.Sketches.FirstOrDefault(s => s.Points.Any(p => p.Name + "@" + s.Name == name));
             if (sketch != null)
                 return new SwSketchPoint(this, new SwSketch(this, sketch), sketch.Points.First(p => p.Name + "@" + sketch.Name == name));
+            sketch = name == null ? null : Data.Sketches.FirstOrDefault(s => s.Segments.Any(g => g.Name + "@" + s.Name == name));
+            if (sketch != null)
+                return new SwSketchSegment(this, new SwSketch(this, sketch), sketch.Segments.First(g => g.Name + "@" + sketch.Name == name));
             string[] parts = name?.Split('@');
             ComponentData component = parts?.Length == 2 ? Data.Components.FirstOrDefault(c => c.Name == parts[1]) : null;
             if (component != null)
@@ -182,10 +185,10 @@ namespace SolidWorks.Interop.Impl
                 note.Y = refPoint.Data.Y;
                 note.Z = refPoint.Data.Z;
             }
-            if (entry?.item is SwEdge edge)
+            if (entry?.item is SwEdge || entry?.item is SwSketchSegment)
             {
-                // a note on an edge stands where the edge was picked
-                note.Attached = edge.Data.Name;
+                // a note on an edge or sketch segment stands where it was picked
+                note.Attached = SwSelectionMgr.NameOf(entry.Value.item);
                 note.Leader = entry.Value.point;
                 note.X = entry.Value.point[0];
                 note.Y = entry.Value.point[1];

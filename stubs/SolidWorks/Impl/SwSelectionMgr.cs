@@ -110,6 +110,7 @@ namespace SolidWorks.Interop.Impl
                 case SwVertex vertex: return vertex.SelectName;
                 case SwSketchPoint point: return point.Data.Name + "@" + ((SwSketch)point.GetSketch()).Name;
                 case SwEdge edge: return edge.Data.Name;
+                case SwSketchSegment segment: return segment.Data.Name + "@" + ((SwSketch)segment.GetSketch()).Name;
                 case SwNote note: return note.Data.Name;
                 case Feature feature: return feature.Name;
                 default: return "";

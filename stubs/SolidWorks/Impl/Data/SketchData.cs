@@ -5,7 +5,7 @@ using System.Xml.Serialization;
 
 namespace SolidWorks.Interop.Impl.Data
 {
-    /// <summary>A sketch feature with its points (a 3D sketch: in the model's space, in metres).</summary>
+    /// <summary>A sketch feature with its points and segments (a 3D sketch: in the model's space, in metres).</summary>
     public class SketchData
     {
         [XmlAttribute]
@@ -14,5 +14,8 @@ namespace SolidWorks.Interop.Impl.Data
         public string Name { get; set; }
         [XmlElement("Point")]
         public List<VertexData> Points { get; set; } = new List<VertexData>();
+        /// <summary>Its segments: lines between two of its points (by name) or circles.</summary>
+        [XmlElement("Segment")]
+        public List<EdgeData> Segments { get; set; } = new List<EdgeData>();
     }
 }
