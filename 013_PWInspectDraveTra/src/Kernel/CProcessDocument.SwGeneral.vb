@@ -5,6 +5,7 @@ Imports PWInspect.DraveTra.PWSwOle
 Namespace PWInspect.Kernel
 Partial Public Class CProcessDocument
 
+#If OTHER_VARIANT Then
     ''' <summary>
     ''' Returns True only when refMsg stays empty. A null or empty dictionary returns False and
     ''' leaves refMsg empty. Row i of every column array belongs to the i-th key in the dictionary's
@@ -114,6 +115,7 @@ Partial Public Class CProcessDocument
         Return String.IsNullOrEmpty(refMsg)
 
     End Function
+#End If
 
     ''' <summary>
     ''' A part or assembly is processed once. A drawing is processed sheet by sheet or only on the
@@ -121,21 +123,21 @@ Partial Public Class CProcessDocument
     ''' </summary>
     Public Sub BeginProcessing()
 
-        If Not Me.GetModelType() = SolidWorks.Interop.swconst.swDocumentTypes_e.swDocDRAWING Then
+        If Not Me.DocType() = SolidWorks.Interop.swconst.swDocumentTypes_e.swDocDRAWING Then
 
             PrimaryView()
 
         Else
 
-            Dim swDraw As SolidWorks.Interop.sldworks.DrawingDoc = Me.modelDoc
+            Dim swDraw As SolidWorks.Interop.sldworks.DrawingDoc = Me.swDoc
             ' The sheet is remembered by name because SheetNext changes the active sheet.
             Dim orgSheetname As String = swDraw.GetCurrentSheet.GetName
 
             ' Every sheet is walked only in the several-plans mode with SHOT_ONE_INSPECTIONPLAN
             ' off. Every other setting processes just the current sheet.
-            If gPowerPack.CAL_ALLSHEETSTYPE = ALLSHEETSTYPE.ALL_SHEETS_SEVERAL_INSPECTIONPLANS And gPowerPack.SHOT_ONE_INSPECTIONPLAN = False Then
+            If CurrentOptions().OptAllSheets = ALLSHEETSTYPE.ALL_SHEETS_SEVERAL_INSPECTIONPLANS And (CurrentOptions().OptAllSheets = ALLSHEETSTYPE.ALL_SHEETS_SINGLE_INSPECTIONPLAN) = False Then
 
-                BeginPercentOverAllSheets(swDraw)
+                ActivateFirstSheet(swDraw)
 
                 ' The loop runs GetSheetCount times. It starts at whichever sheet is active and
                 ' calls PrimaryView before moving to the next sheet.
@@ -202,9 +204,9 @@ Partial Public Class CProcessDocument
                     GTOLText = New cGTOLData
                     ' Text uses the caller's language index. GERText and ENText always use indexes
                     ' 0 and 1.
-                    GTOLText.Text = GetTolFromText(mystring, langindex, GTOLText.K2009)
-                    GTOLText.GERText = GetTolFromText(mystring, 0, GTOLText.K2009)
-                    GTOLText.ENText = GetTolFromText(mystring, 1, GTOLText.K2009)
+                    GTOLText.Text = TranslatePlaceholder(mystring, langindex, GTOLText.K2009)
+                    GTOLText.GERText = TranslatePlaceholder(mystring, 0, GTOLText.K2009)
+                    GTOLText.ENText = TranslatePlaceholder(mystring, 1, GTOLText.K2009)
                     GTOLText.TextExt = ""
 
                 Else
@@ -225,7 +227,7 @@ Partial Public Class CProcessDocument
             GTOLItem.GenTol = ""
             GTOLItem.GenTolClass = ""
 
-            GetSelectedPosition(sheetname, viewname, GTOLItem)
+            FormatGTOLItemText(sheetname, viewname, GTOLItem)
 
         End If
 
@@ -258,7 +260,7 @@ Partial Public Class CProcessDocument
         DatumItemx.GenTol = ""
         DatumItemx.GenTolClass = ""
 
-        GetSelectedPosition(sheetname, viewname, DatumItemx)
+        FormatDatumItemText(sheetname, viewname, DatumItemx)
 
     End Sub
 
@@ -325,7 +327,7 @@ Partial Public Class CProcessDocument
         oDatumTargetItem.GenTol = ""
         oDatumTargetItem.GenTolClass = ""
 
-        GetSelectedPosition(sheetname, viewname, oDatumTargetItem)
+        FormatDatumTargetText(sheetname, viewname, oDatumTargetItem)
 
     End Sub
 
@@ -474,7 +476,7 @@ Partial Public Class CProcessDocument
         oWeld.GenTol = ""
         oWeld.GenTolClass = ""
 
-        GetSelectedPosition(sheetname, viewname, oWeld)
+        FormatWeldText(sheetname, viewname, oWeld)
 
     End Sub
 
@@ -564,7 +566,7 @@ Partial Public Class CProcessDocument
         If Annotype = swAnnotationType_e.swNote Then
 
             swNote = annox.GetSpecificAnnotation()
-            _IsDrivenNote = GetNoteText(swNote, PureString)
+            _IsDrivenNote = ModifyBalloonText(swNote, PureString)
 
             If ignore_driven_notes And _IsDrivenNote Then
                 Return False
@@ -586,7 +588,7 @@ Partial Public Class CProcessDocument
         TextItemx.GenTol = ""
         TextItemx.GenTolClass = ""
 
-        GetSelectedPosition(sheetname, viewname, TextItemx)
+        FormatText(sheetname, viewname, TextItemx)
 
         Return True
 

@@ -1,5 +1,9 @@
-// Stand-in for a SolidWorks Annotation: its position; for a note's annotation also its name, the
-// entity it is attached to, its selection and the next note.
+// Stand-in for a SolidWorks Annotation: its position; for the annotation of a note (of a view or
+// a model) or a surface-finish symbol of a view also its name, text format, selection, the entity
+// it is attached to and its place in the list of annotations; for a table's annotation its name.
+using System.Collections.Generic;
+using System.Linq;
+using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
 
@@ -8,8 +12,11 @@ namespace SolidWorks.Interop.Impl
     public class SwAnnotation : Annotation
     {
         private readonly double[] position;
-        private readonly SwNote note;
+        private readonly SwDocument document;
+        private readonly ViewData view;
         private readonly SwTableAnnotation tableAnnotation;
+        private object owner;
+        private int? ownerType;
 
         public SwAnnotation(double[] position)
         {
@@ -23,72 +30,145 @@ namespace SolidWorks.Interop.Impl
             tableAnnotation = table;
         }
 
-        private Data.TableData table => tableAnnotation?.Data;
-
-        public SwAnnotation(SwNote note)
+        /// <summary>The annotation of a NoteData (of the view, or of the model when view is null) or
+        /// a SurfaceFinishSymbolData of the view.</summary>
+        public SwAnnotation(SwDocument document, ViewData view, object item)
         {
-            this.note = note;
+            this.document = document;
+            this.view = view;
+            Item = item;
         }
 
-        /// <summary>The note this annotation belongs to (null for other annotations).</summary>
-        public SwNote Note => note;
+        /// <summary>The kind (swAnnotationType_e) of a plain annotation, given by its owner.</summary>
+        public int AnnotationType { get; set; }
+
+        public object AnnotationView { get; set; }
+
+        /// <summary>The NoteData or SurfaceFinishSymbolData it belongs to; null for a plain position.</summary>
+        public object Item { get; }
+
+        /// <summary>The API object of the note or symbol (SwNote or SwSFSymbol).</summary>
+        internal object ItemObject => Item is NoteData note ? (object)new SwNote(document, view, note) : new SwSFSymbol(document, view, (SurfaceFinishSymbolData)Item);
 
         /// <summary>Leader style set last (SetLeader3).</summary>
         public int Leader { get; private set; }
 
+        /// <summary>The note this annotation belongs to (null for other annotations).</summary>
+        public SwNote Note => Item is NoteData data ? new SwNote(document, view, data) : null;
+
+        private SwSelectionMgr Selection => (SwSelectionMgr)document.SelectionManager;
+
         public string StyleName { get; private set; }
 
-        private SwSelectionMgr Selection => (SwSelectionMgr)note.Document.SelectionManager;
+        private TableData table => tableAnnotation?.Data;
 
-        public bool DeSelect() => note != null && Selection.Remove(note);
+        /// <summary>The notes and then the surface-finish symbols of the view.</summary>
+        internal static List<object> AnnotationsOf(ViewData view) => view.Notes.Cast<object>().Concat(view.SFSymbols).ToList();
 
-        public override bool Equals(object obj) => obj is SwAnnotation other && (note == null ? ReferenceEquals(this, other) : other.note?.Data == note.Data);
+        public bool DeSelect() => Item != null && Selection.Remove(ItemObject);
 
-        public override int GetHashCode() => note?.Data.GetHashCode() ?? base.GetHashCode();
+        public override bool Equals(object obj) => obj is SwAnnotation other && (Item == null ? ReferenceEquals(this, other) : other.Item == Item);
 
-        public object GetAttachedEntities3() => note?.Document.Entity(note.Data.Attached) is object entity ? new[] { entity } : new object[] { null };
+        public object GetAttachedEntities3() => Note?.Document.Entity(Note.Data.Attached) is object entity ? new[] { entity } : new object[] { null };
 
-        public int GetAttachedEntityCount3() => note?.Document.Entity(note.Data.Attached) != null ? 1 : 0;
+        public int GetAttachedEntityCount3() => Note?.Document.Entity(Note.Data.Attached) != null ? 1 : 0;
 
-        public object GetAttachedEntityTypes() => GetAttachedEntityCount3() == 1 ? new[] { (int)(note.Document.Entity(note.Data.Attached) is SwEdge ? swSelectType_e.swSelEDGES : note.Document.Entity(note.Data.Attached) is SwSketchPoint ? swSelectType_e.swSelSKETCHPOINTS : swSelectType_e.swSelVERTICES) } : new int[0];
+        public object GetAttachedEntityTypes() => GetAttachedEntityCount3() == 1 ? new[] { (int)(document.Entity(Note.Data.Attached) is SwEdge ? swSelectType_e.swSelEDGES : document.Entity(Note.Data.Attached) is SwSketchPoint ? swSelectType_e.swSelSKETCHPOINTS : swSelectType_e.swSelVERTICES) } : new int[0];
 
-        public string GetName() => note?.Data.Name ?? table?.Name ?? "";
+        public object GetDisplayData() { throw new System.NotImplementedException(); }
 
-        public object GetNext() => (note?.GetNext() as SwNote)?.GetAnnotation();
+        public override int GetHashCode() => Item?.GetHashCode() ?? base.GetHashCode();
 
-        public object GetNext3() => GetNext();
+        public int GetLeaderCount() { throw new System.NotImplementedException(); }
 
-        public object GetPosition() => note == null ? position : new[] { note.Data.X, note.Data.Y, note.Data.Z };
+        public object GetLeaderPointsAtIndex(int Index) { throw new System.NotImplementedException(); }
 
-        public object GetSpecificAnnotation() => note;
+        public int GetLeaderStyle() { throw new System.NotImplementedException(); }
 
-        public object GetTextFormat(int Index) => new SwTextFormat { CharHeightInPts = note?.Data.CharHeight > 0 ? note.Data.CharHeight : 10, TypeFaceName = note?.Data.Font };
+        public string GetName() => Item is NoteData note ? note.Name : (Item as SurfaceFinishSymbolData)?.Name ?? table?.Name ?? "";
+
+        /// <summary>The annotation of the next note (of the view, or of the model).</summary>
+        public object GetNext() => (Note?.GetNext() as SwNote)?.GetAnnotation();
+
+        /// <summary>In a view the next of its notes and then surface-finish symbols; in a model the next note.</summary>
+        public object GetNext3()
+        {
+            if (view == null)
+                return GetNext();
+            List<object> all = AnnotationsOf(view);
+            int index = all.IndexOf(Item) + 1;
+            return index > 0 && index < all.Count ? new SwAnnotation(document, view, all[index]) : null;
+        }
+
+        public object GetPosition()
+        {
+            if (Item is NoteData note)
+                return new[] { note.X, note.Y, note.Z };
+            if (Item is SurfaceFinishSymbolData symbol)
+                return new[] { symbol.X, symbol.Y, 0.0 };
+            return position;
+        }
+
+        /// <summary>The note or surface-finish symbol; null for a plain position.</summary>
+        public object GetSpecificAnnotation() => Item == null ? null : ItemObject;
+
+        /// <summary>The note's text; for a surface-finish symbol its texts one after another.</summary>
+        public string GetText() => Item is NoteData note ? note.Text : Item is SurfaceFinishSymbolData symbol ? string.Join(" ", symbol.Texts.Where(t => t != "")) : "";
+
+        /// <summary>The format of a note or symbol; a table's annotation answers the document's.</summary>
+        public object GetTextFormat(int Index)
+        {
+            if (Item is NoteData note)
+                return new SwTextFormat { TypeFaceName = note.TypeFaceName, CharHeight = note.CharHeight };
+            if (Item is SurfaceFinishSymbolData symbol)
+                return new SwTextFormat { TypeFaceName = symbol.TypeFaceName, CharHeight = symbol.CharHeight };
+            return tableAnnotation != null ? new SwTextFormat() : null;
+        }
+
+        public int GetTextFormatCount() { throw new System.NotImplementedException(); }
+
+        /// <summary>swAnnotationType_e: 6 note, 7 surface-finish symbol; else as given.</summary>
+        public new int GetType() => Item is NoteData ? 6 : Item is SurfaceFinishSymbolData ? 7 : AnnotationType;
 
         /// <summary>A note is dangling when the entity it was attached to is gone.</summary>
-        public bool IsDangling() => note?.Data.Attached != null && note.Document.Entity(note.Data.Attached) == null;
+        public bool IsDangling() => Note?.Data.Attached != null && document.Entity(Note.Data.Attached) == null;
 
         /// <summary>An annotation style is loaded from its file when the file exists.</summary>
-        public bool LoadStyle(string StyleName) => System.IO.File.Exists(StyleName);
+        public bool LoadStyle(string FileName) => System.IO.File.Exists(FileName);
 
-        public object Owner => note?.View == null ? null : note.Document.ViewOf(note.View);
+        /// <summary>The annotation's owner as the API gives it: as set, else for a note of a drawing
+        /// view that view.</summary>
+        public object Owner
+        {
+            get => owner ?? (Item is NoteData && view != null ? document.ViewOf(view) : null);
+            set => owner = value;
+        }
 
-        /// <summary>swAnnotationOwner_e: 0 none (a model), 2 a drawing view.</summary>
-        public int OwnerType => note?.View == null ? 0 : 2;
+        /// <summary>swAnnotationOwner_e: as set, else 2 (a drawing view) for a note of a view, 0 (none) otherwise.</summary>
+        public int OwnerType
+        {
+            get => ownerType ?? (Item is NoteData && view != null ? 2 : 0);
+            set => ownerType = value;
+        }
 
-        /// <summary>Selects the note (the selection hands back the Note, as for a picked note).</summary>
-        public bool Select2(bool AllowMultiSelect, int Mark)
+        public bool Select(bool AppendFlag) => Select2(AppendFlag, 0);
+
+        /// <summary>Selects the note or symbol (the selection hands back the Note or SFSymbol, as
+        /// for a picked one), or the table.</summary>
+        public bool Select2(bool AppendFlag, int Mark)
         {
             if (tableAnnotation != null)
-                return tableAnnotation.Select(AllowMultiSelect, Mark);
-            if (note == null)
+                return tableAnnotation.Select(AppendFlag, Mark);
+            if (Item == null)
                 return false;
-            if (!AllowMultiSelect)
+            if (!AppendFlag)
                 Selection.Clear();
-            Selection.Select(note, (int)swSelectType_e.swSelNOTES, Mark);
+            double[] point = (double[])GetPosition();
+            Selection.Select(ItemObject, (int)(Item is NoteData ? swSelectType_e.swSelNOTES : swSelectType_e.swSelSFSYMBOLS), Mark, null, point);
             return true;
         }
 
-        public bool Select3(bool AllowMultiSelect, object Data) => Select2(AllowMultiSelect, 0);
+        public bool Select3(bool AppendFlag, object Data) => Select2(AppendFlag, 0);
 
         public object SetLeader3(int LeaderStyle, int LeaderSide, bool SmartArrowHeadStyle, bool Perpendicular, bool AllAttached, bool Bent)
         {
@@ -99,8 +179,18 @@ namespace SolidWorks.Interop.Impl
         public bool SetName(string NameIn)
         {
             if (table != null)
+            {
                 table.Name = NameIn;
-            return table != null || (note != null && note.SetName(NameIn));
+                return true;
+            }
+            if (Item is NoteData note)
+                note.Name = NameIn;
+            else if (Item is SurfaceFinishSymbolData symbol)
+                symbol.Name = NameIn;
+            else
+                return false;
+            document.Dirty = true;
+            return true;
         }
 
         public bool SetPosition(double X, double Y, double Z)
@@ -111,8 +201,24 @@ namespace SolidWorks.Interop.Impl
                 table.Y = Y;
                 return true;
             }
-            return note != null && note.SetTextPoint(X, Y, Z);
+            if (Item is NoteData note)
+            {
+                note.X = X;
+                note.Y = Y;
+                note.Z = Z;
+            }
+            else if (Item is SurfaceFinishSymbolData symbol)
+            {
+                symbol.X = X;
+                symbol.Y = Y;
+            }
+            else
+                return false;
+            document.Dirty = true;
+            return true;
         }
+
+        public bool SetPosition2(double X, double Y, double Z) { throw new System.NotImplementedException(); }
 
         public bool SetStyleName(string StyleName)
         {
@@ -120,15 +226,28 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
+        /// <summary>Sets the font and height of a note or symbol (UseDoc: the document's defaults).</summary>
         public bool SetTextFormat(int Index, bool UseDoc, object TextFormat)
         {
-            if (note == null)
+            var format = UseDoc ? new SwTextFormat() : TextFormat as SwTextFormat;
+            if (format == null)
                 return false;
-            var format = (SwTextFormat)TextFormat;
-            note.Data.CharHeight = UseDoc ? 0 : format.CharHeightInPts;
-            note.Data.Font = UseDoc ? null : format.TypeFaceName;
-            note.Document.Dirty = true;
+            if (Item is NoteData note)
+            {
+                note.TypeFaceName = format.TypeFaceName;
+                note.CharHeight = format.CharHeight;
+            }
+            else if (Item is SurfaceFinishSymbolData symbol)
+            {
+                symbol.TypeFaceName = format.TypeFaceName;
+                symbol.CharHeight = format.CharHeight;
+            }
+            else
+                return false;
+            document.Dirty = true;
             return true;
         }
+
+        public int Visible { get; set; }
     }
 }

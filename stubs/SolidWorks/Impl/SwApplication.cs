@@ -45,6 +45,15 @@ namespace SolidWorks.Interop.Impl
 
         public List<SwPropertyManagerPage> Pages { get; } = new List<SwPropertyManagerPage>();
 
+        /// <summary>Whether the user controls the application (it was not started by a program).</summary>
+        public bool UserControl { get; set; } = true;
+
+        /// <summary>The user's double preferences (swUserPreferenceDoubleValue_e); a preference not set reads 0.</summary>
+        public Dictionary<int, double> UserPreferenceDoubles { get; } = new Dictionary<int, double>();
+
+        /// <summary>The user's string-list preferences (swUserPreferenceStringListValue_e).</summary>
+        public Dictionary<int, string> UserPreferenceStringLists { get; } = new Dictionary<int, string>();
+
         /// <summary>System options (swUserPreferenceStringValue_e): 46 decimal separator.</summary>
         public Dictionary<int, string> UserPreferenceStrings { get; } = new Dictionary<int, string> { [46] = "." };
 
@@ -53,6 +62,20 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>Major release counted from 1992 (31 = 2023), as RevisionNumber reports it.</summary>
         public string Revision { get; set; } = "31.1.0";
+
+        public object ActivateDoc2(string Name, bool Silent, ref int Errors) => ActivateDoc3(Name, false, 0, ref Errors);
+
+        /// <summary>Makes the open document of that path or file name the active one; null when it is not open.</summary>
+        public object ActivateDoc3(string Name, bool UseUserPreferences, int Option, ref int Errors)
+        {
+            SwDocument document = Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), Name, StringComparison.OrdinalIgnoreCase) || string.Equals(d.GetTitle(), Name, StringComparison.OrdinalIgnoreCase));
+            Errors = document == null ? 1 : 0;
+            if (document == null)
+                return null;
+            activeDocument = document;
+            ActiveDocChangeNotify?.Invoke();
+            return document;
+        }
 
         public bool AddMenuItem3(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName)
         {
@@ -88,7 +111,11 @@ namespace SolidWorks.Interop.Impl
             return page;
         }
 
-        public object Frame() => new SwFrame();
+        public TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip) => new SwTaskpaneView(this, Bitmap, ToolTip);
+
+        public EnumDocuments2 EnumDocuments2() => new SwEnumDocuments(Documents.ToList());
+
+        public object Frame() => new SwFrame(StatusBar);
 
         public ICommandManager GetCommandManager(int Cookie)
         {
@@ -97,7 +124,41 @@ namespace SolidWorks.Interop.Impl
             return manager;
         }
 
+        /// <summary>The documents a document references (components, the models of drawing
+        /// views), as (file name, path, read-only) triples; null when it references none.</summary>
+        public dynamic GetDocumentDependencies2(string Document, bool Traverseflag, bool Searchflag, bool AddReadOnlyInfo)
+        {
+            var found = new List<string>();
+            CollectDependencies(Path.GetFullPath(Document), Traverseflag, found);
+            if (found.Count == 0)
+                return null;
+            return found.SelectMany(path => AddReadOnlyInfo ? new object[] { Path.GetFileName(path), path, false } : new object[] { Path.GetFileName(path), path }).ToArray();
+        }
+
+        private void CollectDependencies(string document, bool traverse, List<string> found)
+        {
+            if (!File.Exists(document))
+                return;
+            SwDocument source = Documents.FirstOrDefault(d => d.GetPathName() == document) ?? SwDocument.Load(this, document);
+            string folder = Path.GetDirectoryName(document);
+            IEnumerable<string> references = source.Data.Components.Select(c => c.Path)
+                .Concat(source.Data.Sheets.SelectMany(s => s.Views).Select(v => v.ReferencedDocument).Where(p => !string.IsNullOrEmpty(p)));
+            foreach (string reference in references.Select(p => Path.GetFullPath(Path.Combine(folder, p))).Distinct())
+            {
+                if (found.Contains(reference))
+                    continue;
+                found.Add(reference);
+                if (traverse)
+                    CollectDependencies(reference, true, found);
+            }
+        }
+
+        public object GetExportFileData(int FileType) => new SwExportPdfData();
+
         public object GetFirstDocument() => Documents.FirstOrDefault();
+
+        /// <summary>The file version of the release (2022 = 15000).</summary>
+        public int GetLatestSupportedFileVersion() => (int.Parse(Revision.Split('.')[0]) - 15) * 1000;
 
         public string GetLocalizedMenuName(int MenuId)
         {
@@ -118,11 +179,18 @@ namespace SolidWorks.Interop.Impl
             return "";
         }
 
+        public double GetUserPreferenceDoubleValue(int UserPreferenceValue) => UserPreferenceDoubles.TryGetValue(UserPreferenceValue, out double value) ? value : 0;
+
         public int GetUserPreferenceIntegerValue(int UserPreference) => UserPreferenceIntegers.TryGetValue(UserPreference, out int value) ? value : 0;
+
+        public string GetUserPreferenceStringListValue(int UserPreference) => UserPreferenceStringLists.TryGetValue(UserPreference, out string value) ? value : "";
 
         public string GetUserPreferenceStringValue(int UserPreference) => UserPreferenceStrings.TryGetValue(UserPreference, out string value) ? value : "";
 
         public bool GetUserPreferenceToggle(int UserPreferenceValue) => UserPreferenceToggles.TryGetValue(UserPreferenceValue, out bool value) && value;
+
+        /// <summary>1 when both are the same object of a document, else 0.</summary>
+        public int IsSame(object Object1, object Object2) => Object1 != null && Object1.Equals(Object2) ? 1 : 0;
 
         internal SwDocument NextDocument(SwDocument document)
         {
@@ -141,9 +209,9 @@ namespace SolidWorks.Interop.Impl
                     Errors = 2; // swFileNotFoundError
                     return null;
                 }
-                DocumentLoadNotify2?.Invoke(Path.GetFileName(FileName), FileName);
                 document = SwDocument.Load(this, Path.GetFullPath(FileName));
                 Documents.Add(document);
+                DocumentLoadNotify2?.Invoke(Path.GetFileName(FileName), FileName);
             }
             Errors = 0;
             activeDocument = document;
@@ -159,6 +227,22 @@ namespace SolidWorks.Interop.Impl
         }
 
         public string RevisionNumber() => Revision;
+
+        public bool SetUserPreferenceDoubleValue(int UserPreferenceValue, double Value)
+        {
+            UserPreferenceDoubles[UserPreferenceValue] = Value;
+            return true;
+        }
+
+        public bool SetUserPreferenceIntegerValue(int UserPreferenceValue, int Value)
+        {
+            UserPreferenceIntegers[UserPreferenceValue] = Value;
+            return true;
+        }
+
+        public void SetUserPreferenceStringListValue(int UserPreference, string Value) => UserPreferenceStringLists[UserPreference] = Value;
+
+        public void SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag) => UserPreferenceToggles[UserPreferenceValue] = OnFlag;
 
         /// <summary>The user's integer preferences (swUserPreferenceIntegerValue_e) as set in
         /// the options; a preference not set reads 0.</summary>
@@ -186,5 +270,24 @@ namespace SolidWorks.Interop.Impl
             this.AddinCallbacks[Cookie] = AddinCallbacks;
             return true;
         }
+
+        /// <summary>Recorded as "document type|cookie|popup select type:item|callback|enable method".</summary>
+        public int AddMenuPopupItem3(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName)
+        {
+            MenuItems.Add(DocumentType + "|" + Cookie + "|popup " + SelectType + ":" + Item + "|" + CallbackFcnAndModule + "|" + EnableMethod);
+            return MenuItems.Count;
+        }
+
+        /// <summary>The user interface language, as SolidWorks names it ("english", "german", ...).</summary>
+        public string Language { get; set; } = "english";
+
+        public string GetCurrentLanguage() => Language;
+
+
+        /// <summary>The status bar pane the add-ins write to.</summary>
+        public SwStatusBarPane StatusBar { get; } = new SwStatusBarPane();
+
+        public bool RemoveMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName)
+            => MenuItems.Remove(DocumentType + "|" + Cookie + "|popup " + SelectType + ":" + Item + "|" + CallbackFcnAndModule + "|" + EnableMethod);
     }
 }

@@ -1,7 +1,10 @@
-// Stand-in for a SolidWorks component of an assembly: its model and its transform.
+// Stand-in for a SolidWorks Component2 of an assembly: the document it places and its
+// configuration, loaded (not activated) when asked for, and its transform.
+using System.IO;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
@@ -17,23 +20,46 @@ namespace SolidWorks.Interop.Impl
 
         public ComponentData Data { get; }
 
-        public MathTransform Transform2
-        {
-            get { return new SwMathTransform(Data.Transform); }
-            set { Data.Transform = (double[])value.ArrayData; assembly.Dirty = true; }
-        }
-
         public override bool Equals(object obj) => obj is SwComponent other && other.Data == Data;
 
         public override int GetHashCode() => Data.GetHashCode();
 
-        /// <summary>The component's model: the open document of its file, else opened from it.</summary>
-        public object GetModelDoc()
+        /// <summary>The component's document when it is open, else null (not loaded).</summary>
+        public dynamic GetModelDoc() => assembly.Application.Documents.FirstOrDefault(d => d.GetPathName() == FullPath);
+
+        /// <summary>The placed document, null for a suppressed component or a missing file.</summary>
+        public dynamic GetModelDoc2()
         {
-            SwDocument model = assembly.Application.Documents.FirstOrDefault(d => d.GetPathName() == Data.Path);
-            if (model == null && System.IO.File.Exists(Data.Path))
-                model = SwDocument.Load(assembly.Application, Data.Path);
-            return model;
+            if (Data.Suppressed)
+                return null;
+            string path = FullPath;
+            SwDocument document = assembly.Application.Documents.FirstOrDefault(d => d.GetPathName() == path);
+            if (document == null && File.Exists(path))
+            {
+                document = SwDocument.Load(assembly.Application, path);
+                assembly.Application.Documents.Add(document);
+            }
+            return document;
+        }
+
+        private string FullPath => Path.GetFullPath(Path.Combine(Path.GetDirectoryName(assembly.PathName), Data.Path));
+
+        public string GetPathName() => Data.Path;
+
+        public int GetSuppression() => (int)(Data.Suppressed ? swComponentSuppressionState_e.swComponentSuppressed : swComponentSuppressionState_e.swComponentFullyResolved);
+
+        public bool IsSuppressed() => Data.Suppressed;
+
+        public string ReferencedConfiguration
+        {
+            get => Data.Configuration;
+            set => Data.Configuration = value;
+        }
+
+        public MathTransform Transform2
+        {
+            get { return new SwMathTransform(Data.Transform); }
+            set { Data.Transform = (double[])value.ArrayData; assembly.Dirty = true; }
         }
     }
 }

@@ -17,6 +17,8 @@ namespace SolidWorks.Interop.Impl
 
         public CoordinateSystemData Data { get; }
 
+        public CustomPropertyManager CustomPropertyManager => null;
+
         public string Name
         {
             get { return Data.Name; }
@@ -30,13 +32,25 @@ namespace SolidWorks.Interop.Impl
         public override int GetHashCode() => Data.GetHashCode();
 
         /// <summary>The next feature of the tree (see SwDocument.Features).</summary>
-        public object GetNextFeature() => document.NextFeature(this);
+        public object GetFirstDisplayDimension() => null;
+
+        public dynamic GetFirstSubFeature() => null;
+
+        public dynamic GetNextFeature() => document.NextFeature(this);
+
+        public object GetNextDisplayDimension(object DisplayDimension) => null;
+
+        public dynamic GetNextSubFeature() => null;
+
+        public object GetSpecificFeature() => this;
 
         public object GetSpecificFeature2() => this;
 
         int IFeature.GetType() => 0;
 
         public string GetTypeName2() => "CoordSys";
+
+        public bool IsSuppressed() => false;
 
         public bool Select2(bool Append, int Mark)
         {

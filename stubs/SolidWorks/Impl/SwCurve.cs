@@ -32,6 +32,8 @@ namespace SolidWorks.Interop.Impl
 
         public object GetEllipseParams() => null;
 
+        public double GetLength3(double StartParam, double EndParam) { throw new System.NotImplementedException(); }
+
         public int Identity() => (int)(IsCircle() ? swCurveTypes_e.CIRCLE_TYPE : swCurveTypes_e.LINE_TYPE);
 
         public bool IsBcurve() => false;

@@ -38,6 +38,8 @@ namespace SolidWorks.Interop.Impl
             return new[] { start[0], start[1], start[2], end[0], end[1], end[2], 0, 1 };
         }
 
+        public object GetCurveParams3() { throw new System.NotImplementedException(); }
+
         public object GetEndVertex() => Vertex(Data.End);
 
         public override int GetHashCode() => Data.GetHashCode();

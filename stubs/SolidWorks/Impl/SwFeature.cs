@@ -19,10 +19,10 @@ namespace SolidWorks.Interop.Impl
             this.table = table;
         }
 
-        public object GetDefinition() => null;
+        /// <summary>A table feature holds no custom properties.</summary>
+        public CustomPropertyManager CustomPropertyManager => null;
 
-        /// <summary>A table feature is not in the feature tree the stand-in walks.</summary>
-        public object GetNextFeature() => null;
+        public object GetDefinition() => null;
 
         public object GetSpecificFeature2() => new SwGeneralTableFeature(document, view, table);
 
@@ -42,6 +42,13 @@ namespace SolidWorks.Interop.Impl
         /// <summary>swFeatureNameID_e of the feature: a table feature has none of those the callers ask for.</summary>
         int IFeature.GetType() => 0;
 
+        public dynamic GetFirstSubFeature() => null;
+
+        /// <summary>A table feature is not in the feature tree the stand-in walks.</summary>
+        public dynamic GetNextFeature() => null;
+
+        public dynamic GetNextSubFeature() => null;
+
         public string GetTypeName2() => "GeneralTableFeature";
 
         public bool Select2(bool Append, int Mark)
@@ -52,5 +59,11 @@ namespace SolidWorks.Interop.Impl
             selection.Select(this, (int)swSelectType_e.swSelNOTHING, Mark);
             return true;
         }
+
+        public object GetFirstDisplayDimension() { throw new System.NotImplementedException(); }
+        public object GetNextDisplayDimension(object DisplayDimension) { throw new System.NotImplementedException(); }
+        public bool IsSuppressed() { throw new System.NotImplementedException(); }
+
+        public object GetSpecificFeature() { throw new System.NotImplementedException(); }
     }
 }

@@ -1,15 +1,24 @@
-// Stand-in for the SolidWorks main window Frame; there is no window, so its handle is 0.
+// Stand-in for the SolidWorks main window Frame; there is no window, so its handle is 0; it keeps
+// the status bar's text.
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
 {
     public class SwFrame : Frame
     {
+        public SwFrame(StatusBarPane statusBar = null)
+        {
+            StatusBar = statusBar ?? new SwStatusBarPane();
+        }
+
         public int GetHWnd() => 0;
 
-        public void SetStatusBarText(string Text) => StatusBarText = Text;
+        public long GetHWndx64() => 0;
 
-        /// <summary>The text shown in the status bar last.</summary>
-        public string StatusBarText { get; private set; }
+        public void SetStatusBarText(string Text) => StatusBar.Text = Text;
+
+        public StatusBarPane StatusBar { get; }
+
+        public string StatusBarText => StatusBar.Text;
     }
 }

@@ -6,39 +6,40 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwMathTransform : MathTransform
     {
-        private double[] data;
-
-        public SwMathTransform(double[] data)
+        /// <summary>A rotation by angle (radians) about z, a scale and a move by x and y.</summary>
+        public SwMathTransform(double angle, double scale, double x, double y)
         {
-            this.data = (double[])data.Clone();
+            double c = System.Math.Cos(angle), s = System.Math.Sin(angle);
+            ArrayData = new[] { c, s, 0, -s, c, 0, 0, 0, 1, x, y, 0, scale, 0, 0, 0 };
+        }
+
+        /// <summary>A transform of its 16 values.</summary>
+        public SwMathTransform(double[] values)
+        {
+            ArrayData = (double[])values.Clone();
         }
 
         /// <summary>The transform that changes nothing.</summary>
         public static SwMathTransform Identity => new SwMathTransform(new double[] { 1, 0, 0, 0, 1, 0, 0, 0, 1, 0, 0, 0, 1, 0, 0, 0 });
 
-        public object ArrayData { get { return (double[])data.Clone(); } set { data = (double[])value; } }
+        public object ArrayData { get; set; }
 
-        internal double[] Apply(double[] p)
-        {
-            double s = data[12];
-            var result = new double[3];
-            for (int j = 0; j < 3; j++)
-                result[j] = (p[0] * data[j] + p[1] * data[3 + j] + p[2] * data[6 + j]) * s + data[9 + j];
-            return result;
-        }
+        /// <summary>The point p moved: p * R * scale + t.</summary>
+        internal double[] Apply(double[] p) => (double[])new SwMathPoint(p).MultiplyTransform(this).ArrayData;
 
-        /// <summary>The inverse: R transposed, scale 1/s, translation -t * R^T / s.</summary>
-        public object Inverse()
+        /// <summary>The transform back: transposed rotation, inverse scale, moved back.</summary>
+        public MathTransform Inverse()
         {
-            double s = data[12];
-            var inverse = new double[16];
+            double[] t = (double[])ArrayData;
+            double scale = 1 / t[12];
+            var inverse = new SwMathTransform(0, scale, 0, 0);
+            double[] r = (double[])inverse.ArrayData;
             for (int i = 0; i < 3; i++)
                 for (int j = 0; j < 3; j++)
-                    inverse[i * 3 + j] = data[j * 3 + i];
-            inverse[12] = 1 / s;
-            for (int j = 0; j < 3; j++)
-                inverse[9 + j] = -(data[9] * inverse[j] + data[10] * inverse[3 + j] + data[11] * inverse[6 + j]) / s;
-            return new SwMathTransform(inverse);
+                    r[3 * i + j] = t[3 * j + i];
+            for (int i = 0; i < 3; i++)
+                r[9 + i] = -(t[9] * r[i] + t[10] * r[3 + i] + t[11] * r[6 + i]) * scale;
+            return inverse;
         }
     }
 }

@@ -1,7 +1,10 @@
-// Stand-in for a SolidWorks Note in a drawing view or a model: its name, text, position, balloon
-// and the entity it is attached to.
+// Stand-in for a SolidWorks Note in a drawing view, a model or a block: its name, text, attribute
+// name, position, balloon and the entity it is attached to. Its extent is worked out from the
+// text: 0.6 of the character height per character, one character height (and 0.3 of one between)
+// per line.
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 
@@ -25,26 +28,49 @@ namespace SolidWorks.Interop.Impl
 
         internal SwDocument Document => document;
 
+        /// <summary>swTextJustification_e set last.</summary>
+        public int Justification { get; private set; }
+
+        private string[] Lines => (Data.Text ?? "").Split('\n');
+
         /// <summary>The list the note is kept in (of its view, or of the model).</summary>
         internal List<NoteData> Notes => notes;
 
+        public bool PropertyLinkedText { get; set; }
+
+        public string TagName
+        {
+            get => Data.TagName;
+            set { Data.TagName = value; document.Dirty = true; }
+        }
+
+        public bool TextRightToLeft { get; set; }
+
         internal ViewData View => view;
+
+        internal bool Delete()
+        {
+            bool removed = notes.Remove(Data);
+            document.Dirty |= removed;
+            return removed;
+        }
 
         public override bool Equals(object obj) => obj is SwNote other && other.Data == Data;
 
-        public Annotation GetAnnotation() => new SwAnnotation(this);
+        public Annotation GetAnnotation() => new SwAnnotation(document, view, Data);
 
         /// <summary>Where the leader ends: the attached entity's point, else the note's own.</summary>
         public object GetAttachPos() => Data.Leader ?? new[] { Data.X, Data.Y, Data.Z };
 
-        /// <summary>The box of the text from its text point: one line, characters 0.6 of their height
-        /// wide (no font metrics here).</summary>
+        /// <summary>Lower left and upper right corner (x, y, z each).</summary>
         public object GetExtent()
         {
-            double height = (Data.CharHeight > 0 ? Data.CharHeight : 10) * 0.0254 / 72;
-            double width = (Data.Text ?? "").Length * height * 0.6;
+            double width = Lines.Max(l => l.Length) * Data.CharHeight * 0.6;
+            double height = Lines.Length * Data.CharHeight + (Lines.Length - 1) * Data.CharHeight * 0.3;
             return new[] { Data.X, Data.Y - height, Data.Z, Data.X + width, Data.Y, Data.Z };
         }
+
+        public override int GetHashCode() => Data.GetHashCode();
 
         /// <summary>One leader with its two points: the attach point and the text point.</summary>
         public object GetLeaderInfo()
@@ -53,21 +79,35 @@ namespace SolidWorks.Interop.Impl
             return new[] { 1.0, 2.0, attach[0], attach[1], attach[2], Data.X, Data.Y, Data.Z };
         }
 
-        public override int GetHashCode() => Data.GetHashCode();
-
         public string GetName() => Data.Name;
 
+        /// <summary>The next note of its view (or of the model); none for a note of a block.</summary>
         public object GetNext()
         {
             int index = notes.IndexOf(Data) + 1;
-            return index < notes.Count ? new SwNote(document, view, notes[index]) : null;
+            return index > 0 && index < notes.Count ? new SwNote(document, view, notes[index]) : null;
         }
 
         public string GetText() => Data.Text;
 
+        public double GetTextAngleAtIndex(int Index) => 0;
+
+        /// <summary>Line Index (from 1) of the text.</summary>
+        public string GetTextAtIndex(int Index) => Index >= 1 && Index <= Lines.Length ? Lines[Index - 1] : "";
+
+        /// <summary>The number of lines of text (0 for an empty note).</summary>
+        public int GetTextCount() => string.IsNullOrEmpty(Data.Text) ? 0 : Lines.Length;
+
+        public double GetTextHeightAtIndex(int Index) => Data.CharHeight;
+
+        public double GetTextLineSpacingAtIndex(int Index) => Data.CharHeight * 0.3;
+
         public object GetTextPoint() => new[] { Data.X, Data.Y, Data.Z };
 
         public object GetTextPoint2() => GetTextPoint();
+
+        /// <summary>The text point of line Index (from 1).</summary>
+        public object GetTextPositionAtIndex(int Index) => new[] { Data.X, Data.Y - (Math.Max(Index, 1) - 1) * Data.CharHeight * 1.3, 0 };
 
         public bool SetBalloon(int Style, int Size)
         {
@@ -83,9 +123,9 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
-        public bool SetText(string TextIn)
+        public bool SetText(string Text)
         {
-            Data.Text = TextIn;
+            Data.Text = Text;
             document.Dirty = true;
             return true;
         }
@@ -96,9 +136,6 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
-        /// <summary>swTextJustification_e set last.</summary>
-        public int Justification { get; private set; }
-
         public bool SetTextPoint(double X, double Y, double Z)
         {
             Data.X = X;
@@ -107,7 +144,5 @@ namespace SolidWorks.Interop.Impl
             document.Dirty = true;
             return true;
         }
-
-        public bool TextRightToLeft { get; set; }
     }
 }

@@ -39,11 +39,24 @@ namespace SolidWorks.Interop.Impl
                 return;
             Shown = false;
             int reason = (int)(okay ? swPropertyManagerPageClose_e.swPropertyManagerPageClose_Okay : swPropertyManagerPageClose_e.swPropertyManagerPageClose_Cancel);
-            Raise(h => h.OnClose(reason), h => h.OnClose(reason));
+            try
+            {
+                Raise(h => h.OnClose(reason), h => h.OnClose(reason));
+            }
+            catch (Exception error)
+            {
+                // As in SolidWorks, an error raised by OnClose keeps the page open.
+                Shown = true;
+                CloseError = error.Message;
+                return;
+            }
             foreach (var control in Controls)
                 control.ClearSelection();
             Raise(h => h.AfterClose(), h => h.AfterClose());
         }
+
+        /// <summary>The error the handler raised to keep the page open at the last Close.</summary>
+        public string CloseError { get; private set; }
 
         public SwPropertyManagerPageControl Control(int id) => Controls.FirstOrDefault(c => c.Id == id);
 
@@ -56,11 +69,23 @@ namespace SolidWorks.Interop.Impl
                 handler8(h8);
         }
 
+        public SwPropertyManagerPageControl FocusedSelectionbox { get; set; }
+
+        public string Message { get; private set; }
+
+        public bool SetMessage3(string Message, int Visibility, int Expanded, string Caption)
+        {
+            this.Message = Message;
+            return true;
+        }
+
         public int Show()
         {
             Shown = true;
             Raise(h => h.AfterActivation(), h => h.AfterActivation());
             return 0;
         }
+
+        public int Show2(int Options) => Show();
     }
 }

@@ -17,6 +17,8 @@ namespace SolidWorks.Interop.Impl
 
         public VertexData Data { get; }
 
+        public CustomPropertyManager CustomPropertyManager => null;
+
         public string Name
         {
             get { return Data.Name; }
@@ -29,15 +31,27 @@ namespace SolidWorks.Interop.Impl
 
         public override int GetHashCode() => Data.GetHashCode();
 
-        public object GetNextFeature() => document.NextFeature(this);
+        public object GetFirstDisplayDimension() => null;
+
+        public dynamic GetFirstSubFeature() => null;
+
+        public dynamic GetNextFeature() => document.NextFeature(this);
+
+        public object GetNextDisplayDimension(object DisplayDimension) => null;
+
+        public dynamic GetNextSubFeature() => null;
 
         public object GetRefPoint() => new SwMathPoint(new[] { Data.X, Data.Y, Data.Z });
+
+        public object GetSpecificFeature() => this;
 
         public object GetSpecificFeature2() => this;
 
         int IFeature.GetType() => 0;
 
         public string GetTypeName2() => "RefPoint";
+
+        public bool IsSuppressed() => false;
 
         public bool Select2(bool Append, int Mark)
         {

@@ -5,6 +5,6 @@ namespace SolidWorks.Interop.Impl
 {
     public class SwSelectData : SelectData
     {
-        public View View { get; set; }
+        public object View { get; set; }
     }
 }

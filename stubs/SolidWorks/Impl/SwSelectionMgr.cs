@@ -26,10 +26,16 @@ namespace SolidWorks.Interop.Impl
             {
                 if (entry.item is SwFeature feature)
                     deleted |= feature.Delete();
-                if (entry.item is SwTableAnnotation table)
+                else if (entry.item is SwTableAnnotation table)
                     deleted |= table.Delete();
-                if (entry.item is SwNote note)
-                    deleted |= note.Notes.Remove(note.Data);
+                else if (entry.item is SwBlockFeature blockFeature)
+                    deleted |= blockFeature.Delete();
+                else if (entry.item is SwNote note)
+                    deleted |= note.Delete();
+                else if (entry.item is SwSFSymbol symbol)
+                    deleted |= symbol.Delete();
+                else if (entry.item is SwSketchBlockInstance block)
+                    deleted |= block.Delete();
             }
             selected.Clear();
             document.Dirty |= deleted;
@@ -60,25 +66,37 @@ namespace SolidWorks.Interop.Impl
             return entries.Count > 0;
         }
 
-        public object GetSelectByIdSpecification(object SelObj, ref string SelectByString, ref string ObjectType, ref int Type)
+        /// <summary>The name and type an object is selected by (1 when it has a name, else 0).</summary>
+        public int GetSelectByIdSpecification(object SelectionObject, out string SelectByString, out string ObjectTypeStr, out int Type)
         {
-            var entry = selected.FirstOrDefault(e => Equals(e.item, SelObj));
-            SelectByString = NameOf(SelObj);
-            ObjectType = ((swSelectType_e)entry.type).ToString();
+            var entry = selected.FirstOrDefault(e => Equals(e.item, SelectionObject));
+            SelectByString = NameOf(SelectionObject);
+            ObjectTypeStr = ((swSelectType_e)entry.type).ToString();
             Type = entry.type;
-            return SelectByString != "";
+            return SelectByString != "" ? 1 : 0;
         }
 
         public object GetSelectedObject(int AtIndex) => GetSelectedObject6(AtIndex, -1);
+
+        public object GetSelectedObject3(int AtIndex) { throw new System.NotImplementedException(); }
+
+        public int GetSelectedObjectCount() => GetSelectedObjectCount2(-1);
 
         public int GetSelectedObjectCount2(int Mark) => selected.FindAll(e => Mark == -1 || e.mark == Mark).Count;
 
         public object GetSelectedObject6(int Index, int Mark) => Entry(Index, Mark)?.item;
 
-        /// <summary>The component the selected entity belongs to (entities of parts and drawings: none).</summary>
-        public object GetSelectedObjectsComponent3(int Index, int Mark) => (Entry(Index, Mark)?.item as SwVertex)?.Component;
+        public dynamic GetSelectedObjectsComponent2(int Index) => GetSelectedObjectsComponent4(Index, -1);
 
-        public object GetSelectedObjectsComponent4(int Index, int Mark) => GetSelectedObjectsComponent3(Index, Mark);
+        public object GetSelectedObjectsComponent3(int Index, int Mark) => GetSelectedObjectsComponent4(Index, Mark);
+
+        /// <summary>The component selected, the component of a selected drawing component, or the
+        /// component the selected entity belongs to (entities of parts and drawings: none).</summary>
+        public Component2 GetSelectedObjectsComponent4(int Index, int Mark)
+        {
+            object item = Entry(Index, Mark)?.item;
+            return item as Component2 ?? (item as DrawingComponent)?.Component ?? (item as SwVertex)?.Component;
+        }
 
         public View GetSelectedObjectsDrawingView2(int Index, int Mark) => Entry(Index, Mark)?.view;
 

@@ -1,5 +1,5 @@
 // Stand-in for a SolidWorks drawing Sheet.
-using System;
+using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 
@@ -17,10 +17,16 @@ namespace SolidWorks.Interop.Impl
 
         public SheetData Data { get; }
 
+        /// <summary>Whether the sheet keeps the focus (nothing here depends on it).</summary>
+        public bool FocusLocked { get; set; }
+
         public string GetName() => Data.Name;
 
-        /// <summary>Paper size, template, scale numerator and denominator, first angle, width, height, 0.</summary>
-        public object GetProperties() => new[] { 0, 0, 1, 1, 1, Data.Width, Data.Height, 0 };
+        /// <summary>Paper size (swDwgPapersUserDefined), template, scale, first angle, width, height.</summary>
+        public object GetProperties() => new[] { 12, 12, 1, 1, 1, Data.Width, Data.Height };
+
+        /// <summary>As GetProperties, plus "same as parent".</summary>
+        public object GetProperties2() => new[] { 12, 12, 1, 1, 1, Data.Width, Data.Height, 0 };
 
         /// <summary>The sheet's width and height in metres; answers swDwgPapersUserDefined (12).</summary>
         public int GetSize(ref double Width, ref double Height)
@@ -29,5 +35,10 @@ namespace SolidWorks.Interop.Impl
             Height = Data.Height;
             return 12;
         }
+
+        public object GetViews() => Data.Views.Count == 0 ? null : Data.Views.Select(v => (object)new SwView(document, Data, v)).ToArray();
+
+        public object CustomPropertyView { get; set; }
+        public string GetDrawingZone(double X, double Y) { throw new System.NotImplementedException(); }
     }
 }

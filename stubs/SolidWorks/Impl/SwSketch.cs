@@ -1,4 +1,6 @@
-// Stand-in for a SolidWorks sketch (its feature and its Sketch object): its points.
+// Stand-in for a SolidWorks sketch (its feature and its Sketch object): the points of a 3D sketch
+// of a model, or the block instances of the sketch of a drawing view; it keeps no sketch
+// relations.
 using System;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
@@ -10,20 +12,25 @@ namespace SolidWorks.Interop.Impl
     public class SwSketch : Sketch, Feature
     {
         private readonly SwDocument document;
+        private readonly ViewData view;
 
+        /// <summary>A sketch of the model, as the document file holds it.</summary>
         public SwSketch(SwDocument document, SketchData data)
         {
             this.document = document;
             Data = data;
         }
 
-        public SketchData Data { get; }
-
-        public string Name
+        /// <summary>The sketch of a drawing view.</summary>
+        public SwSketch(SwDocument document, ViewData view)
         {
-            get { return Data.Name; }
-            set { Data.Name = value; document.Dirty = true; }
+            this.document = document;
+            this.view = view;
         }
+
+        public CustomPropertyManager CustomPropertyManager => null;
+
+        public SketchData Data { get; }
 
         /// <summary>A 3D sketch lies in the model's space.</summary>
         public object ModelToSketchTransform
@@ -32,17 +39,38 @@ namespace SolidWorks.Interop.Impl
             set { throw new NotSupportedException("the stand-in keeps 3D sketches only"); }
         }
 
-        public override bool Equals(object obj) => obj is SwSketch other && other.Data == Data;
+        public string Name
+        {
+            get { return Data.Name; }
+            set { Data.Name = value; document.Dirty = true; }
+        }
+
+        /// <summary>No sketch relations are kept.</summary>
+        public object RelationManager => null;
+
+        public override bool Equals(object obj) => obj is SwSketch other && (Data != null ? other.Data == Data : other.view != null && other.view == view);
 
         public object GetDefinition() => null;
 
-        public override int GetHashCode() => Data.GetHashCode();
+        public object GetFirstDisplayDimension() => null;
 
-        public object GetNextFeature() => document.NextFeature(this);
+        public dynamic GetFirstSubFeature() => null;
+
+        public override int GetHashCode() => Data?.GetHashCode() ?? view.GetHashCode();
+
+        public object GetNextDisplayDimension(object DisplayDimension) => null;
+
+        public dynamic GetNextFeature() => document.NextFeature(this);
+
+        public dynamic GetNextSubFeature() => null;
+
+        public object GetSketchBlockInstances() => view == null || view.BlockInstances.Count == 0 ? null : view.BlockInstances.Select(b => (object)new SwSketchBlockInstance(document, view, b)).ToArray();
 
         public object GetSketchPoints2() => Data.Points.Select(p => (object)new SwSketchPoint(document, this, p)).ToArray();
 
         public int GetSketchPointsCount2() => Data.Points.Count;
+
+        public object GetSpecificFeature() => this;
 
         public object GetSpecificFeature2() => this;
 
@@ -51,6 +79,8 @@ namespace SolidWorks.Interop.Impl
         public string GetTypeName2() => Data.Is3D ? "3DProfileFeature" : "ProfileFeature";
 
         public bool Is3D() => Data.Is3D;
+
+        public bool IsSuppressed() => false;
 
         public bool Select2(bool Append, int Mark)
         {

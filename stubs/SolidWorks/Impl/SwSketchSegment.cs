@@ -29,6 +29,10 @@ namespace SolidWorks.Interop.Impl
 
         public override int GetHashCode() => Data.GetHashCode();
 
+        public double GetLength() { throw new System.NotImplementedException(); }
+
+        public string GetName() => Data.Name;
+
         public object GetSketch() => sketch;
 
         public object GetStartPoint2() => Point(Data.Start);

@@ -54,7 +54,7 @@ namespace SolidWorks.Interop.Impl
             RightColumn = ColumnCount - 1;
         }
 
-        public object GetTextFormat() => new SwTextFormat { CharHeightInPts = Data.CharHeight, TypeFaceName = Data.Font };
+        public object GetTextFormat() => new SwTextFormat { CharHeightInPts = (int)System.Math.Round(Data.CharHeight), TypeFaceName = Data.Font };
 
         public int GridLineWeight { get { return Data.GridLineWeight; } set { Data.GridLineWeight = value; Changed(); } }
 
@@ -197,5 +197,9 @@ namespace SolidWorks.Interop.Impl
             cells[column] = value;
             Changed();
         }
+
+        public string DisplayedText(int Row, int Column) => GetCell(Row, Column);
+        public int GetColumnType(int Index) { throw new System.NotImplementedException(); }
+        public int Type { get; set; }
     }
 }

@@ -5,6 +5,7 @@ namespace SolidWorks.Interop.sldworks
     {
         event DDrawingDocEvents_DestroyNotifyEventHandler DestroyNotify;
         event DDrawingDocEvents_NewSelectionNotifyEventHandler NewSelectionNotify;
+        event DDrawingDocEvents_RegenPostNotifyEventHandler RegenPostNotify;
         event DDrawingDocEvents_UserSelectionPostNotifyEventHandler UserSelectionPostNotify;
     }
 }

@@ -4,6 +4,10 @@ namespace SolidWorks.Interop.sldworks
     public interface IAssemblyDoc
     {
         bool EditAssembly();
+        dynamic FeatureByName(string Name);
         object GetBox(int Options);
+        int GetComponentCount(bool TopLevelOnly);
+        object GetComponents(bool TopLevelOnly);
+        int ResolveAllLightWeightComponents(bool WarnUser);
     }
 }

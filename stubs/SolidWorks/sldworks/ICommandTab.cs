@@ -3,8 +3,8 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ICommandTab
     {
-        ICommandTabBox AddCommandTabBox();
-        bool AddSeparator(CommandTabBox Box, int Id);
+        CommandTabBox AddCommandTabBox();
+        bool AddSeparator(CommandTabBox Box, int ID);
         string Name { get; set; }
     }
 }

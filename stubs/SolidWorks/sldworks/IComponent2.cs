@@ -3,7 +3,12 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IComponent2
     {
-        object GetModelDoc();
+        dynamic GetModelDoc();
+        dynamic GetModelDoc2();
+        string GetPathName();
+        int GetSuppression();
+        bool IsSuppressed();
+        string ReferencedConfiguration { get; set; }
         MathTransform Transform2 { get; set; }
     }
 }

@@ -5,6 +5,7 @@ namespace SolidWorks.Interop.sldworks
     {
         object CircleParams { get; }
         object GetEllipseParams();
+        double GetLength3(double StartParam, double EndParam);
         int Identity();
         bool IsBcurve();
         bool IsCircle();

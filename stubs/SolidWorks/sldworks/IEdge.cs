@@ -5,6 +5,7 @@ namespace SolidWorks.Interop.sldworks
     {
         object GetCurve();
         object GetCurveParams2();
+        object GetCurveParams3();
         object GetEndVertex();
         object GetStartVertex();
         bool Select2(bool Append, int Mark);

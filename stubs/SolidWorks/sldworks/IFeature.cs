@@ -3,11 +3,18 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IFeature
     {
+        CustomPropertyManager CustomPropertyManager { get; }
         object GetDefinition();
-        object GetNextFeature();
+        object GetFirstDisplayDimension();
+        dynamic GetFirstSubFeature();
+        object GetNextDisplayDimension(object DisplayDimension);
+        dynamic GetNextFeature();
+        dynamic GetNextSubFeature();
+        object GetSpecificFeature();
         object GetSpecificFeature2();
         int GetType();
         string GetTypeName2();
+        bool IsSuppressed();
         string Name { get; set; }
         bool Select2(bool Append, int Mark);
     }

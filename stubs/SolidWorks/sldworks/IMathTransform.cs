@@ -4,6 +4,6 @@ namespace SolidWorks.Interop.sldworks
     public interface IMathTransform
     {
         object ArrayData { get; set; }
-        object Inverse();
+        MathTransform Inverse();
     }
 }

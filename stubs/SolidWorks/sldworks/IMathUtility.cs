@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IMathUtility
     {
-        object CreatePoint(object ArrayDataIn);
+        MathPoint CreatePoint(object ArrayDataIn);
+        object CreateTransform(object ArrayDataIn);
     }
 }

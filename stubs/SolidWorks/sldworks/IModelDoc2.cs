@@ -3,31 +3,46 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IModelDoc2
     {
+        object ActiveView { get; }
+        void ClearSelection();
         void ClearSelection2(bool All);
-        object ConfigurationManager { get; }
+        ConfigurationManager ConfigurationManager { get; }
+        bool CreateGroup();
+        bool DeleteNamedView(string ViewName);
         bool DeleteSelection(bool Confirm);
         void EditDelete();
         bool EditRebuild3();
         void EditSketch();
         ModelDocExtension Extension { get; }
         object FeatureManager { get; }
-        object FirstFeature();
+        dynamic FirstFeature();
         bool ForceRebuild3(bool TopOnly);
         object GetActiveConfiguration();
         object GetActiveSketch2();
+        int GetBendState();
+        int GetBlockingState();
+        dynamic GetConfigurationByName(string Name);
+        dynamic GetConfigurationNames();
         string GetCustomInfoValue(string Configuration, string FieldName);
+        int GetFeatureManagerWidth();
         object GetFirstAnnotation();
         object GetFirstAnnotation2();
+        object GetFirstModelView();
+        object GetLayerManager();
         object GetNext();
         string GetPathName();
+        bool GetSaveFlag();
         string GetTitle();
         int GetType();
         int GetUserPreferenceIntegerValue(int UserPreferenceValue);
-        bool GetUserPreferenceToggle(int UserPreferenceToggle);
+        object GetUserPreferenceTextFormat(int UserPreferenceValue);
+        bool GetUserPreferenceToggle(int UserPreferenceValue);
+        void GraphicsRedraw2();
         void Insert3DSketch();
         object InsertNote(string Text);
         void InsertSketch();
         bool IsOpenedViewOnly();
+        void NameView(string VName);
         void ResetBlockingState();
         bool Save3(int Options, ref int Errors, ref int Warnings);
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
@@ -35,8 +50,16 @@ namespace SolidWorks.Interop.sldworks
         bool SelectMidpoint();
         void SetAddToDB(bool Setting);
         void SetBlockingState(int StateIn);
+        int SetFeatureManagerWidth(int Width);
         void SetSaveFlag();
         bool SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag);
-        object SketchManager { get; }
+        bool ShowConfiguration2(string ConfigurationName);
+        void ShowNamedView2(string VName, int ViewId);
+        SketchManager SketchManager { get; }
+        IndexedProperty<string> SummaryInfo { get; }
+        void ViewZoomout();
+        void ViewZoomtofit2();
+        void ViewZoomToSelection();
+        bool Visible { get; set; }
     }
 }

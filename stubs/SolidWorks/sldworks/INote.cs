@@ -10,13 +10,21 @@ namespace SolidWorks.Interop.sldworks
         string GetName();
         object GetNext();
         string GetText();
+        double GetTextAngleAtIndex(int Index);
+        string GetTextAtIndex(int Index);
+        int GetTextCount();
+        double GetTextHeightAtIndex(int Index);
+        double GetTextLineSpacingAtIndex(int Index);
         object GetTextPoint();
         object GetTextPoint2();
+        object GetTextPositionAtIndex(int Index);
+        bool PropertyLinkedText { get; set; }
         bool SetBalloon(int Style, int Size);
         bool SetName(string NameIn);
-        bool SetText(string TextIn);
+        bool SetText(string Text);
         bool SetTextJustification(int Justification);
         bool SetTextPoint(double X, double Y, double Z);
+        string TagName { get; set; }
         bool TextRightToLeft { get; set; }
     }
 }

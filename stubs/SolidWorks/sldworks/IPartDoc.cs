@@ -3,6 +3,8 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IPartDoc
     {
-        object GetPartBox(bool NoUpdate);
+        bool ExportToDWG2(string FilePath, string ModelName, int Action, bool ExportToSingleFile, object Alignment, bool IsXDirFlipped, bool IsYDirFlipped, int SheetMetalOptions, object Views);
+        dynamic FeatureByName(string Name);
+        object GetPartBox(bool NoConversion);
     }
 }

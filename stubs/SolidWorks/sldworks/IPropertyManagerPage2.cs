@@ -5,6 +5,8 @@ namespace SolidWorks.Interop.sldworks
     {
         object AddGroupBox(int Id, string Caption, int Options);
         void Close(bool Okay);
+        bool SetMessage3(string Message, int Visibility, int Expanded, string Caption);
         int Show();
+        int Show2(int Options);
     }
 }

@@ -6,6 +6,10 @@ namespace SolidWorks.Interop.sldworks
         void AddItems(object Texts);
         void Clear();
         short CurrentSelection { get; set; }
-        [System.Runtime.CompilerServices.IndexerName("Item")] string this[short Index] { get; }
+        string EditText { get; set; }
+        [System.Runtime.CompilerServices.IndexerName("Entry")]
+        string this[short Index] { get; }
+        string Item(short Index);
+        int Style { get; set; }
     }
 }

@@ -5,6 +5,8 @@ namespace SolidWorks.Interop.sldworks
     {
         void AddItems(object Texts);
         bool SetRange(int Units, double Minimum, double Maximum, double Increment, bool Inclusive);
+        bool SetRange2(int Units, double Minimum, double Maximum, bool Inclusive, double Increment, double fastIncrement, double slowIncrement);
+        string Text { get; set; }
         double Value { get; set; }
     }
 }

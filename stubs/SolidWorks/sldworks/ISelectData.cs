@@ -3,6 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISelectData
     {
-        View View { get; set; }
+        object View { get; set; }
     }
 }

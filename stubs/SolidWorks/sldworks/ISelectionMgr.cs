@@ -5,12 +5,15 @@ namespace SolidWorks.Interop.sldworks
     {
         object CreateSelectData();
         bool DeSelect2(object IndexArray, int Mark);
-        object GetSelectByIdSpecification(object SelObj, ref string SelectByString, ref string ObjectType, ref int Type);
+        int GetSelectByIdSpecification(object SelectionObject, out string SelectByString, out string ObjectTypeStr, out int Type);
         object GetSelectedObject(int AtIndex);
+        object GetSelectedObject3(int AtIndex);
         object GetSelectedObject6(int Index, int Mark);
+        int GetSelectedObjectCount();
         int GetSelectedObjectCount2(int Mark);
+        dynamic GetSelectedObjectsComponent2(int Index);
         object GetSelectedObjectsComponent3(int Index, int Mark);
-        object GetSelectedObjectsComponent4(int Index, int Mark);
+        Component2 GetSelectedObjectsComponent4(int Index, int Mark);
         View GetSelectedObjectsDrawingView2(int Index, int Mark);
         int GetSelectedObjectType(int AtIndex);
         int GetSelectedObjectType3(int Index, int Mark);

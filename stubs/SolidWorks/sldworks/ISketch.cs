@@ -3,9 +3,11 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISketch
     {
+        object GetSketchBlockInstances();
         object GetSketchPoints2();
         int GetSketchPointsCount2();
         bool Is3D();
         object ModelToSketchTransform { get; set; }
+        object RelationManager { get; }
     }
 }

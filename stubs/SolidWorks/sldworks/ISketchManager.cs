@@ -4,7 +4,13 @@ namespace SolidWorks.Interop.sldworks
     public interface ISketchManager
     {
         object ActiveSketch { get; }
+        bool AddToDB { get; set; }
+        bool AutoSolve { get; set; }
         SketchPoint CreatePoint(double X, double Y, double Z);
         bool DisplayWhenAdded { get; set; }
+        object GetSketchBlockDefinitions();
+        SketchBlockInstance InsertSketchBlockInstance(SketchBlockDefinition Definition, MathPoint InsertionPoint, double Scale, double Angle);
+        SketchBlockDefinition MakeSketchBlockFromFile(MathPoint InsertionPoint, string FileName, bool LinkToFile, double Scale, double Angle);
+        SketchBlockDefinition MakeSketchBlockFromSelected(MathPoint InsertionPoint);
     }
 }

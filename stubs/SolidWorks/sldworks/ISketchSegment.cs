@@ -4,8 +4,10 @@ namespace SolidWorks.Interop.sldworks
     public interface ISketchSegment
     {
         object GetCurve();
+        double GetLength();
+        string GetName();
         object GetSketch();
-        int GetType();
+        new int GetType();
         bool Select2(bool Append, int Mark);
     }
 }

@@ -3,26 +3,44 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISldWorks
     {
+        object ActivateDoc2(string Name, bool Silent, ref int Errors);
+        object ActivateDoc3(string Name, bool UseUserPreferences, int Option, ref int Errors);
         object ActiveDoc { get; }
         bool AddMenuItem3(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
         bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
         bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName);
+        int AddMenuPopupItem3(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName);
         void CloseDoc(string Name);
         object CreatePropertyManagerPage(string Title, int Options, object Handler, ref int Errors);
+        TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip);
+        EnumDocuments2 EnumDocuments2();
         object Frame();
         ICommandManager GetCommandManager(int Cookie);
+        string GetCurrentLanguage();
+        dynamic GetDocumentDependencies2(string Document, bool Traverseflag, bool Searchflag, bool AddReadOnlyInfo);
+        object GetExportFileData(int FileType);
         object GetFirstDocument();
+        int GetLatestSupportedFileVersion();
         string GetLocalizedMenuName(int MenuId);
         object GetMathUtility();
         string GetOpenFileName(string DialogTitle, string InitialFileName, string FileFilter, out int OpenOptions, out string ConfigName, out string DisplayName);
+        double GetUserPreferenceDoubleValue(int UserPreferenceValue);
         int GetUserPreferenceIntegerValue(int UserPreference);
+        string GetUserPreferenceStringListValue(int UserPreference);
         string GetUserPreferenceStringValue(int UserPreference);
         bool GetUserPreferenceToggle(int UserPreferenceValue);
+        int IsSame(object Object1, object Object2);
         object OpenDoc6(string FileName, int Type, int Options, string Configuration, ref int Errors, ref int Warnings);
         bool RemoveMenu(int DocType, string MenuItemString, string CallbackFcnAndModule);
+        bool RemoveMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName);
         string RevisionNumber();
         void SendMsgToUser(string Message);
         int SendMsgToUser2(string Message, int Icon, int Buttons);
         bool SetAddinCallbackInfo(int ModuleHandle, object AddinCallbacks, int Cookie);
+        bool SetUserPreferenceDoubleValue(int UserPreferenceValue, double Value);
+        bool SetUserPreferenceIntegerValue(int UserPreferenceValue, int Value);
+        void SetUserPreferenceStringListValue(int UserPreference, string Value);
+        void SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag);
+        bool UserControl { get; set; }
     }
 }

@@ -8,9 +8,11 @@ namespace SolidWorks.Interop.sldworks
         int BorderLineWeight { get; set; }
         int ColumnCount { get; }
         IndexedProperty<bool> ColumnHidden { get; }
+        string DisplayedText(int Row, int Column);
         GeneralTableFeature GeneralTableFeature { get; }
         Annotation GetAnnotation();
         void GetCellRange(ref int TopRow, ref int BottomRow, ref int LeftColumn, ref int RightColumn);
+        int GetColumnType(int Index);
         int GetHeaderCount();
         int GetHeaderStyle();
         TableAnnotation GetNext();
@@ -31,5 +33,6 @@ namespace SolidWorks.Interop.sldworks
         IndexedProperty3<string> Text2 { get; }
         bool TitleVisible { get; set; }
         int TotalRowCount { get; }
+        int Type { get; }
     }
 }

@@ -7,5 +7,7 @@ namespace SolidWorks.Interop.swconst
         swComponentLightweight = 1,
         swComponentFullyResolved = 2,
         swComponentResolved = 3,
+        swComponentFullyLightweight = 4,
+        swComponentInternalIdMismatch = 5,
     }
 }

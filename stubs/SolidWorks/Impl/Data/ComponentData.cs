@@ -4,15 +4,19 @@ using System.Xml.Serialization;
 
 namespace SolidWorks.Interop.Impl.Data
 {
-    /// <summary>A component of an assembly: its name, its model's file and its transform into the
-    /// assembly's space as the API gives it (9 values of the rotation, 3 of the translation, the
-    /// scale, 3 unused).</summary>
+    /// <summary>A component of an assembly: the document it places (its file), in which
+    /// configuration, under a name, and its transform into the assembly's space as the API gives
+    /// it (9 values of the rotation, 3 of the translation, the scale, 3 unused).</summary>
     public class ComponentData
     {
+        [XmlAttribute]
+        public string Configuration { get; set; }
         [XmlAttribute]
         public string Name { get; set; }
         [XmlAttribute]
         public string Path { get; set; }
+        [XmlAttribute]
+        public bool Suppressed { get; set; }
         public double[] Transform { get; set; } = { 1, 0, 0, 0, 1, 0, 0, 0, 1, 0, 0, 0, 1, 0, 0, 0 };
     }
 }

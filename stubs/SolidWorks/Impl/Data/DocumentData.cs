@@ -10,23 +10,34 @@ namespace SolidWorks.Interop.Impl.Data
     {
         public string ActiveConfiguration { get; set; }
         public string ActiveSheet { get; set; }
+        /// <summary>The active view of the current sheet ("" or none: the sheet).</summary>
+        public string ActiveView { get; set; }
         /// <summary>Files attached to (embedded in) the document.</summary>
         [XmlElement("Attachment")]
         public List<AttachmentData> Attachments { get; set; } = new List<AttachmentData>();
-        [XmlElement("CoordinateSystem")]
-        public List<CoordinateSystemData> CoordinateSystems { get; set; } = new List<CoordinateSystemData>();
-        /// <summary>Components of an assembly.</summary>
+        [XmlElement("BlockDefinition")]
+        public List<BlockData> BlockDefinitions { get; set; } = new List<BlockData>();
+        /// <summary>The components of an assembly.</summary>
         [XmlElement("Component")]
         public List<ComponentData> Components { get; set; } = new List<ComponentData>();
         [XmlElement("Configuration")]
         public List<ConfigurationData> Configurations { get; set; } = new List<ConfigurationData>();
-        /// <summary>The file's own custom properties.</summary>
-        /// <summary>Notes of a part or assembly (a drawing keeps them in its views).</summary>
+        [XmlElement("CoordinateSystem")]
+        public List<CoordinateSystemData> CoordinateSystems { get; set; } = new List<CoordinateSystemData>();
+        /// <summary>The drawing's current layer ("" none): new notes, symbols and sketch
+        /// entities go to it.</summary>
+        public string CurrentLayer { get; set; } = "";
         /// <summary>Edges of the model's bodies (no geometry kernel).</summary>
         [XmlElement("Edge")]
         public List<EdgeData> Edges { get; set; } = new List<EdgeData>();
+        [XmlElement("Feature")]
+        public List<FeatureData> Features { get; set; } = new List<FeatureData>();
+        [XmlElement("Layer")]
+        public List<LayerData> Layers { get; set; } = new List<LayerData>();
+        /// <summary>Notes of a part or assembly (a drawing keeps them in its views).</summary>
         [XmlElement("Note")]
         public List<NoteData> Notes { get; set; } = new List<NoteData>();
+        /// <summary>The file's own custom properties.</summary>
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
         /// <summary>Reference point features with their points.</summary>
@@ -36,6 +47,10 @@ namespace SolidWorks.Interop.Impl.Data
         public List<SketchData> Sketches { get; set; } = new List<SketchData>();
         [XmlElement("Sheet")]
         public List<SheetData> Sheets { get; set; } = new List<SheetData>();
+        /// <summary>The summary information by swSummInfoField_e: title, subject, author,
+        /// keywords, comment, saved by, created, saved.</summary>
+        [XmlElement("Summary")]
+        public List<string> SummaryInfo { get; set; } = new List<string>();
         /// <summary>General tables of a part or assembly (a drawing keeps them in its sheets).</summary>
         [XmlElement("Table")]
         public List<TableData> Tables { get; set; } = new List<TableData>();

@@ -13,17 +13,21 @@ namespace SolidWorks.Interop.Impl.Data
         /// <summary>swBalloonStyle_e when shown as a balloon, else 0.</summary>
         [XmlAttribute]
         public int Balloon { get; set; }
-        /// <summary>Character height in points (0: the document's, 10 points).</summary>
         [XmlAttribute]
-        public double CharHeight { get; set; }
+        public double CharHeight { get; set; } = 0.0035;
         [XmlAttribute]
-        public string Font { get; set; }
+        public string Layer { get; set; } = "";
         /// <summary>Where the note's leader ends (its attach point), on the sheet or in the model.</summary>
         public double[] Leader { get; set; }
         [XmlAttribute]
-        public string Name { get; set; }
+        public string Name { get; set; } = "";
+        /// <summary>The attribute name of a note in a block.</summary>
+        [XmlAttribute]
+        public string TagName { get; set; } = "";
         [XmlAttribute]
         public string Text { get; set; }
+        [XmlAttribute]
+        public string TypeFaceName { get; set; } = "Arial";
         [XmlAttribute]
         public double X { get; set; }
         [XmlAttribute]
