@@ -123,8 +123,6 @@ namespace SolidWorks.Interop.Impl
 
         public ModelDocExtension Extension => new SwModelDocExtension(this);
 
-        public object FeatureManager => new SwFeatureManager(this);
-
         /// <summary>The features of the tree the document file holds: its coordinate systems, reference
         /// points and sketches, then the top level of its other features (which walk on by themselves).</summary>
         internal System.Collections.Generic.List<Feature> Features => Data.CoordinateSystems.Select(c => (Feature)new SwCoordinateSystem(this, c))
@@ -317,6 +315,8 @@ namespace SolidWorks.Interop.Impl
             return FindFeature(Data.Features, Name);
         }
 
+        public FeatureManager FeatureManager => new SwFeatureManager(this);
+
         private SwTreeFeature FindFeature(List<FeatureData> features, string name)
         {
             foreach (FeatureData feature in features)
@@ -348,6 +348,13 @@ namespace SolidWorks.Interop.Impl
             return configuration == null ? null : new SwConfiguration(this, configuration);
         }
 
+        /// <summary>The bodies of the type (swBodyType_e, -1 all); null when there is none.</summary>
+        public dynamic GetBodies2(int BodyType, bool BVisibleOnly)
+        {
+            object[] bodies = Data.Bodies.Where(b => (BodyType == -1 || b.Type == BodyType) && (b.Visible || !BVisibleOnly)).Select(b => (object)new SwBody(b)).ToArray();
+            return bodies.Length == 0 ? null : bodies;
+        }
+
         /// <summary>swBlockingStates_e: nothing blocks the stand-in's documents.</summary>
         public int GetBlockingState() => 0;
 
@@ -357,6 +364,7 @@ namespace SolidWorks.Interop.Impl
             return configuration == null ? null : new SwConfiguration(this, configuration);
         }
 
+        public int GetConfigurationCount() => Data.Configurations.Count;
         public dynamic GetConfigurationNames() => Data.Configurations.Select(c => c.Name).ToArray();
 
         /// <summary>The stand-in keeps no sheet-metal features: every part is unbent (swSMBendStateNone).</summary>
@@ -392,6 +400,8 @@ namespace SolidWorks.Interop.Impl
         public object GetSheetNames() => Data.Sheets.Select(s => s.Name).ToArray();
 
         public object GetLayerManager() => new SwLayerMgr(this);
+
+        public int GetTessellationQuality() => Data.TessellationQuality;
 
         public string GetTitle() => Path.GetFileName(PathName);
 
@@ -440,6 +450,11 @@ namespace SolidWorks.Interop.Impl
         }
 
         public bool IsOpenedViewOnly() => false;
+
+        public bool IsWeldment() => Data.Weldment;
+
+        /// <summary>The summary information field (swSummInfoField_e), as Model(n) reads it.</summary>
+        public string this[int FieldId] => SummaryInfo[FieldId];
 
         /// <summary>The notes and tables of a part or assembly, as a view holds those of a drawing.</summary>
         internal ViewData ModelView => new ViewData { Notes = Data.Notes, Tables = Data.Tables };

@@ -19,10 +19,11 @@ namespace SolidWorks.Interop.Impl
             this.table = table;
         }
 
+        /// <summary>A table feature keeps no history.</summary>
+        public string CreatedBy => "";
+
         /// <summary>A table feature holds no custom properties.</summary>
         public CustomPropertyManager CustomPropertyManager => null;
-
-        public object GetDefinition() => null;
 
         public object GetSpecificFeature2() => new SwGeneralTableFeature(document, view, table);
 
@@ -39,10 +40,20 @@ namespace SolidWorks.Interop.Impl
             return removed;
         }
 
-        /// <summary>swFeatureNameID_e of the feature: a table feature has none of those the callers ask for.</summary>
-        int IFeature.GetType() => 0;
+        public string DateCreated => "";
+
+        public string DateModified => "";
+
+        public int GetCreatedVersion() => 0;
+
+        public dynamic GetDefinition() => null;
 
         public dynamic GetFirstSubFeature() => null;
+
+        public int GetModifiedVersion() => 0;
+
+        /// <summary>swFeatureNameID_e of the feature: a table feature has none of those the callers ask for.</summary>
+        int IFeature.GetType() => 0;
 
         /// <summary>A table feature is not in the feature tree the stand-in walks.</summary>
         public dynamic GetNextFeature() => null;

@@ -20,6 +20,9 @@ namespace SolidWorks.Interop.Impl
 
         public object AnnotationViews { get; set; }
 
+        /// <summary>The mass properties stored in the document file (zero when none is).</summary>
+        public MassProperty CreateMassProperty() => new SwMassProperty(document.Data.MassProperties ?? new MassPropertiesData());
+
         public NamedProperty<CustomPropertyManager> CustomPropertyManager => new NamedProperty<CustomPropertyManager>(get_CustomPropertyManager);
 
         public bool DeleteAttachment(string FileName)
@@ -82,6 +85,21 @@ namespace SolidWorks.Interop.Impl
         public int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption) =>
             document.UserPreferenceIntegers.TryGetValue(UserPreferenceValue, out int value) ? value : document.Application.GetUserPreferenceIntegerValue(UserPreferenceValue);
 
+        /// <summary>The rebuild problems of the active configuration: features, error codes and
+        /// whether each is only a warning.</summary>
+        public bool GetWhatsWrong(out object Features, out object ErrorCodes, out object Warnings)
+        {
+            var problems = ActiveConfiguration?.WhatsWrong ?? new System.Collections.Generic.List<WhatsWrongData>();
+            Features = problems.Select(p => document.FeatureByName(p.Feature)).ToArray();
+            ErrorCodes = problems.Select(p => p.Code).ToArray();
+            Warnings = problems.Select(p => p.Warning).ToArray();
+            return problems.Count > 0;
+        }
+
+        public int GetWhatsWrongCount() => ActiveConfiguration?.WhatsWrong.Count ?? 0;
+
+        private ConfigurationData ActiveConfiguration => document.Data.Configurations.FirstOrDefault(c => c.Name == document.Data.ActiveConfiguration) ?? document.Data.Configurations.FirstOrDefault();
+
         public bool InsertAttachment(string FileName, bool Link)
         {
             if (!System.IO.File.Exists(FileName))
@@ -107,6 +125,32 @@ namespace SolidWorks.Interop.Impl
             sheet.SFSymbols.Add(symbol);
             document.Dirty = true;
             return new SwSFSymbol(document, sheet, symbol);
+        }
+
+        public bool IsFutureVersion() => document.Data.FutureVersion;
+
+        /// <summary>Saves a copy: a document extension writes the document, any other format the
+        /// stand-in's export text (drawings: the sheets of the PDF export data, else for DXF/DWG
+        /// all sheets unless preference 253 is 0, else the active sheet).</summary>
+        public bool SaveAs(string Name, int Version, int Options, object ExportData, ref int Errors, ref int Warnings)
+        {
+            Warnings = 0;
+            string extension = Path.GetExtension(Name).ToLowerInvariant();
+            if (extension == ".sldprt" || extension == ".sldasm" || extension == ".slddrw")
+            {
+                document.SaveTo(Name.Replace('\\', Path.DirectorySeparatorChar));
+                Errors = 0;
+                return true;
+            }
+            string detail = "";
+            if (document.GetType() == 3)
+            {
+                var pdf = ExportData as SwExportPdfData;
+                bool all = pdf != null ? pdf.Which == 2 : (extension == ".dxf" || extension == ".dwg") && document.Application.GetUserPreferenceIntegerValue(253) != 0;
+                var sheets = pdf != null && pdf.Which == 3 ? pdf.SheetNames : all ? document.Data.Sheets.Select(s => s.Name).ToList() : new[] { document.Data.ActiveSheet }.ToList();
+                detail = "sheets: " + string.Join(", ", sheets);
+            }
+            return document.WriteExport(Name, detail, ref Errors);
         }
 
         /// <summary>
@@ -161,30 +205,6 @@ namespace SolidWorks.Interop.Impl
                     selection.Select(item, type, Mark, null, new[] { X, Y, Z });
                     return true;
             }
-        }
-
-        /// <summary>Saves a copy: a document extension writes the document, any other format the
-        /// stand-in's export text (drawings: the sheets of the PDF export data, else for DXF/DWG
-        /// all sheets unless preference 253 is 0, else the active sheet).</summary>
-        public bool SaveAs(string Name, int Version, int Options, object ExportData, ref int Errors, ref int Warnings)
-        {
-            Warnings = 0;
-            string extension = Path.GetExtension(Name).ToLowerInvariant();
-            if (extension == ".sldprt" || extension == ".sldasm" || extension == ".slddrw")
-            {
-                document.SaveTo(Name.Replace('\\', Path.DirectorySeparatorChar));
-                Errors = 0;
-                return true;
-            }
-            string detail = "";
-            if (document.GetType() == 3)
-            {
-                var pdf = ExportData as SwExportPdfData;
-                bool all = pdf != null ? pdf.Which == 2 : (extension == ".dxf" || extension == ".dwg") && document.Application.GetUserPreferenceIntegerValue(253) != 0;
-                var sheets = pdf != null && pdf.Which == 3 ? pdf.SheetNames : all ? document.Data.Sheets.Select(s => s.Name).ToList() : new[] { document.Data.ActiveSheet }.ToList();
-                detail = "sheets: " + string.Join(", ", sheets);
-            }
-            return document.WriteExport(Name, detail, ref Errors);
         }
 
         public bool SetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption, bool Value)

@@ -17,6 +17,9 @@ namespace SolidWorks.Interop.Impl
 
         public VertexData Data { get; }
 
+        /// <summary>The stand-in keeps no feature history for these features.</summary>
+        public string CreatedBy => "";
+
         public CustomPropertyManager CustomPropertyManager => null;
 
         public string Name
@@ -27,15 +30,23 @@ namespace SolidWorks.Interop.Impl
 
         public override bool Equals(object obj) => obj is SwRefPoint other && other.Data == Data;
 
+        public string DateCreated => "";
+
+        public string DateModified => "";
+
         public object GetDefinition() => null;
 
         public override int GetHashCode() => Data.GetHashCode();
+
+        public int GetCreatedVersion() => 0;
 
         public object GetFirstDisplayDimension() => null;
 
         public dynamic GetFirstSubFeature() => null;
 
         public dynamic GetNextFeature() => document.NextFeature(this);
+
+        public int GetModifiedVersion() => 0;
 
         public object GetNextDisplayDimension(object DisplayDimension) => null;
 

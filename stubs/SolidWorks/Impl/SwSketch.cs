@@ -28,6 +28,9 @@ namespace SolidWorks.Interop.Impl
             this.view = view;
         }
 
+        /// <summary>The stand-in keeps no feature history for these features.</summary>
+        public string CreatedBy => "";
+
         public CustomPropertyManager CustomPropertyManager => null;
 
         public SketchData Data { get; }
@@ -50,13 +53,21 @@ namespace SolidWorks.Interop.Impl
 
         public override bool Equals(object obj) => obj is SwSketch other && (Data != null ? other.Data == Data : other.view != null && other.view == view);
 
+        public string DateCreated => "";
+
+        public string DateModified => "";
+
         public object GetDefinition() => null;
+
+        public int GetCreatedVersion() => 0;
 
         public object GetFirstDisplayDimension() => null;
 
         public dynamic GetFirstSubFeature() => null;
 
         public override int GetHashCode() => Data?.GetHashCode() ?? view.GetHashCode();
+
+        public int GetModifiedVersion() => 0;
 
         public object GetNextDisplayDimension(object DisplayDimension) => null;
 

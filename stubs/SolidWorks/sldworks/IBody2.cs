@@ -3,6 +3,8 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IBody2
     {
+        int GetFaceCount();
         object GetFirstFace();
+        bool IsSheetMetal();
     }
 }

@@ -14,7 +14,7 @@ namespace SolidWorks.Interop.sldworks
         bool EditRebuild3();
         void EditSketch();
         ModelDocExtension Extension { get; }
-        object FeatureManager { get; }
+        FeatureManager FeatureManager { get; }
         dynamic FirstFeature();
         bool ForceRebuild3(bool TopOnly);
         object GetActiveConfiguration();
@@ -22,6 +22,7 @@ namespace SolidWorks.Interop.sldworks
         int GetBendState();
         int GetBlockingState();
         dynamic GetConfigurationByName(string Name);
+        int GetConfigurationCount();
         dynamic GetConfigurationNames();
         string GetCustomInfoValue(string Configuration, string FieldName);
         int GetFeatureManagerWidth();
@@ -32,6 +33,7 @@ namespace SolidWorks.Interop.sldworks
         object GetNext();
         string GetPathName();
         bool GetSaveFlag();
+        int GetTessellationQuality();
         string GetTitle();
         int GetType();
         int GetUserPreferenceIntegerValue(int UserPreferenceValue);
@@ -42,6 +44,7 @@ namespace SolidWorks.Interop.sldworks
         object InsertNote(string Text);
         void InsertSketch();
         bool IsOpenedViewOnly();
+        string this[int FieldId] { get; }
         void NameView(string VName);
         void ResetBlockingState();
         bool Save3(int Options, ref int Errors, ref int Warnings);

@@ -11,5 +11,9 @@ namespace SolidWorks.Interop.swconst
         swDetailingNoOfDigits = 49,
         swUnitsLinearDecimalPlaces = 50,
         swSystemColorsViewportBackground = 99,
+        swUnitsMassPropDecimalPlaces = 168,
+        swUnitsMassPropLength = 169,
+        swUnitsMassPropMass = 170,
+        swUnitsMassPropVolume = 171,
     }
 }

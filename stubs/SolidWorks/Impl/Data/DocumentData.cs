@@ -17,6 +17,8 @@ namespace SolidWorks.Interop.Impl.Data
         public List<AttachmentData> Attachments { get; set; } = new List<AttachmentData>();
         [XmlElement("BlockDefinition")]
         public List<BlockData> BlockDefinitions { get; set; } = new List<BlockData>();
+        [XmlElement("Body")]
+        public List<BodyData> Bodies { get; set; } = new List<BodyData>();
         /// <summary>The components of an assembly.</summary>
         [XmlElement("Component")]
         public List<ComponentData> Components { get; set; } = new List<ComponentData>();
@@ -32,8 +34,11 @@ namespace SolidWorks.Interop.Impl.Data
         public List<EdgeData> Edges { get; set; } = new List<EdgeData>();
         [XmlElement("Feature")]
         public List<FeatureData> Features { get; set; } = new List<FeatureData>();
+        /// <summary>Saved by a later release than the one that opens it.</summary>
+        public bool FutureVersion { get; set; }
         [XmlElement("Layer")]
         public List<LayerData> Layers { get; set; } = new List<LayerData>();
+        public MassPropertiesData MassProperties { get; set; }
         /// <summary>Notes of a part or assembly (a drawing keeps them in its views).</summary>
         [XmlElement("Note")]
         public List<NoteData> Notes { get; set; } = new List<NoteData>();
@@ -54,10 +59,21 @@ namespace SolidWorks.Interop.Impl.Data
         /// <summary>General tables of a part or assembly (a drawing keeps them in its sheets).</summary>
         [XmlElement("Table")]
         public List<TableData> Tables { get; set; } = new List<TableData>();
+        /// <summary>The image quality of shaded display (swImageQualityShaded...).</summary>
+        public int TessellationQuality { get; set; }
         /// <summary>swDocumentTypes_e: 1 part, 2 assembly, 3 drawing.</summary>
         public int Type { get; set; }
+        /// <summary>The releases the file was saved in, as VersionHistory gives them:
+        /// "file version&amp;service pack codesBuild...".</summary>
+        [XmlElement("Version")]
+        public List<string> VersionHistory { get; set; } = new List<string>();
         /// <summary>Vertices of the model's bodies, with their coordinates (no geometry kernel).</summary>
         [XmlElement("Vertex")]
         public List<VertexData> Vertices { get; set; } = new List<VertexData>();
+        public bool Weldment { get; set; }
+
+        public bool ShouldSerializeFutureVersion() => FutureVersion;
+        public bool ShouldSerializeTessellationQuality() => TessellationQuality != 0;
+        public bool ShouldSerializeWeldment() => Weldment;
     }
 }
