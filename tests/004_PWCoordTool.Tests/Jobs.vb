@@ -237,7 +237,7 @@ Public Class Jobs
             Dim model = host.Open(Part())
             Dim drawing As New DocumentData With {.Type = 3, .ActiveSheet = "Sheet1"}
             Dim sheet As New SheetData With {.Name = "Sheet1"}
-            sheet.Views.Add(New ViewData With {.Name = "Drawing View1", .ReferencedDocument = model.GetPathName(), .Outline = {0.1, 0.1, 0.3, 0.3}, .Scale = 0.5})
+            sheet.Views.Add(New ViewData With {.Name = "Drawing View1", .ReferencedDocument = model.GetPathName(), .Outline = {0.1, 0.1, 0.3, 0.3}, .Scale = {1, 2}})
             drawing.Sheets.Add(sheet)
             Dim document = host.Open(drawing, "Drawing.slddrw")
             Dim view As New SwView(document, document.Data.Sheets(0), document.Data.Sheets(0).Views(0))

@@ -64,7 +64,18 @@ namespace SolidWorks.Interop.Impl
         /// <summary>swFeatureNameID_e: none of those the callers ask for.</summary>
         int IFeature.GetType() => 0;
 
+        public string GetTypeName() => GetTypeName2();
+
         public string GetTypeName2() => "SketchBlockDef";
+
+        public void ListExternalFileReferences2(out object ModelPathName, out object ComponentPathName, out object Feature, out object DataType, out object Status, out object RefEntity, out object FeatComp, out int ConfigOption, out string ConfigName)
+        {
+            ModelPathName = ComponentPathName = Feature = DataType = Status = RefEntity = FeatComp = null;
+            ConfigOption = 0;
+            ConfigName = "";
+        }
+
+        public int ListExternalFileReferencesCount() => 0;
 
         public bool Select2(bool Append, int Mark)
         {

@@ -12,7 +12,6 @@ namespace SolidWorks.Interop.Impl
             this.document = document;
         }
 
-        /// <summary>The document's active configuration.</summary>
-        public object ActiveConfiguration => document.GetActiveConfiguration();
+        public Configuration ActiveConfiguration => (Configuration)document.GetActiveConfiguration();
     }
 }

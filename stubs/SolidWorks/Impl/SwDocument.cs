@@ -18,14 +18,21 @@ namespace SolidWorks.Interop.Impl
         private DAssemblyDocEvents_ActiveConfigChangePostNotifyEventHandler assemblyActiveConfigChange;
         private DAssemblyDocEvents_ComponentStateChangeNotify2EventHandler assemblyComponentStateChange;
         private DAssemblyDocEvents_DestroyNotifyEventHandler assemblyDestroy;
-        private DAssemblyDocEvents_FileSavePostNotifyEventHandler assemblyFileSavePost;
+        private DAssemblyDocEvents_FileSaveAsNotify2EventHandler assemblySaveAs;
+        private DAssemblyDocEvents_FileSavePostNotifyEventHandler assemblySavePost;
+        private DAssemblyDocEvents_FileSavePreNotifyEventHandler assemblySavePre;
         private DAssemblyDocEvents_NewSelectionNotifyEventHandler assemblyNewSelection;
         private DDrawingDocEvents_DestroyNotifyEventHandler drawingDestroy;
+        private DDrawingDocEvents_FileSaveAsNotify2EventHandler drawingSaveAs;
+        private DDrawingDocEvents_FileSavePostNotifyEventHandler drawingSavePost;
+        private DDrawingDocEvents_FileSavePreNotifyEventHandler drawingSavePre;
         private DDrawingDocEvents_NewSelectionNotifyEventHandler drawingNewSelection;
         private DPartDocEvents_ActiveConfigChangePostNotifyEventHandler partActiveConfigChange;
         private DDrawingDocEvents_RegenPostNotifyEventHandler drawingRegenPost;
         private DPartDocEvents_DestroyNotifyEventHandler partDestroy;
-        private DPartDocEvents_FileSavePostNotifyEventHandler partFileSavePost;
+        private DPartDocEvents_FileSaveAsNotify2EventHandler partSaveAs;
+        private DPartDocEvents_FileSavePostNotifyEventHandler partSavePost;
+        private DPartDocEvents_FileSavePreNotifyEventHandler partSavePre;
         private DPartDocEvents_NewSelectionNotifyEventHandler partNewSelection;
         private DPartDocEvents_UserSelectionPostNotifyEventHandler partUserSelectionPost;
         private DAssemblyDocEvents_UserSelectionPostNotifyEventHandler assemblyUserSelectionPost;
@@ -44,14 +51,21 @@ namespace SolidWorks.Interop.Impl
         event DAssemblyDocEvents_ActiveConfigChangePostNotifyEventHandler DAssemblyDocEvents_Event.ActiveConfigChangePostNotify { add { assemblyActiveConfigChange += value; } remove { assemblyActiveConfigChange -= value; } }
         event DAssemblyDocEvents_ComponentStateChangeNotify2EventHandler DAssemblyDocEvents_Event.ComponentStateChangeNotify2 { add { assemblyComponentStateChange += value; } remove { assemblyComponentStateChange -= value; } }
         event DAssemblyDocEvents_DestroyNotifyEventHandler DAssemblyDocEvents_Event.DestroyNotify { add { assemblyDestroy += value; } remove { assemblyDestroy -= value; } }
-        event DAssemblyDocEvents_FileSavePostNotifyEventHandler DAssemblyDocEvents_Event.FileSavePostNotify { add { assemblyFileSavePost += value; } remove { assemblyFileSavePost -= value; } }
+        event DAssemblyDocEvents_FileSaveAsNotify2EventHandler DAssemblyDocEvents_Event.FileSaveAsNotify2 { add { assemblySaveAs += value; } remove { assemblySaveAs -= value; } }
+        event DAssemblyDocEvents_FileSavePostNotifyEventHandler DAssemblyDocEvents_Event.FileSavePostNotify { add { assemblySavePost += value; } remove { assemblySavePost -= value; } }
+        event DAssemblyDocEvents_FileSavePreNotifyEventHandler DAssemblyDocEvents_Event.FileSavePreNotify { add { assemblySavePre += value; } remove { assemblySavePre -= value; } }
         event DAssemblyDocEvents_NewSelectionNotifyEventHandler DAssemblyDocEvents_Event.NewSelectionNotify { add { assemblyNewSelection += value; } remove { assemblyNewSelection -= value; } }
         event DDrawingDocEvents_DestroyNotifyEventHandler DDrawingDocEvents_Event.DestroyNotify { add { drawingDestroy += value; } remove { drawingDestroy -= value; } }
+        event DDrawingDocEvents_FileSaveAsNotify2EventHandler DDrawingDocEvents_Event.FileSaveAsNotify2 { add { drawingSaveAs += value; } remove { drawingSaveAs -= value; } }
+        event DDrawingDocEvents_FileSavePostNotifyEventHandler DDrawingDocEvents_Event.FileSavePostNotify { add { drawingSavePost += value; } remove { drawingSavePost -= value; } }
+        event DDrawingDocEvents_FileSavePreNotifyEventHandler DDrawingDocEvents_Event.FileSavePreNotify { add { drawingSavePre += value; } remove { drawingSavePre -= value; } }
         event DDrawingDocEvents_NewSelectionNotifyEventHandler DDrawingDocEvents_Event.NewSelectionNotify { add { drawingNewSelection += value; } remove { drawingNewSelection -= value; } }
         event DPartDocEvents_ActiveConfigChangePostNotifyEventHandler DPartDocEvents_Event.ActiveConfigChangePostNotify { add { partActiveConfigChange += value; } remove { partActiveConfigChange -= value; } }
         event DDrawingDocEvents_RegenPostNotifyEventHandler DDrawingDocEvents_Event.RegenPostNotify { add { drawingRegenPost += value; } remove { drawingRegenPost -= value; } }
         event DPartDocEvents_DestroyNotifyEventHandler DPartDocEvents_Event.DestroyNotify { add { partDestroy += value; } remove { partDestroy -= value; } }
-        event DPartDocEvents_FileSavePostNotifyEventHandler DPartDocEvents_Event.FileSavePostNotify { add { partFileSavePost += value; } remove { partFileSavePost -= value; } }
+        event DPartDocEvents_FileSaveAsNotify2EventHandler DPartDocEvents_Event.FileSaveAsNotify2 { add { partSaveAs += value; } remove { partSaveAs -= value; } }
+        event DPartDocEvents_FileSavePostNotifyEventHandler DPartDocEvents_Event.FileSavePostNotify { add { partSavePost += value; } remove { partSavePost -= value; } }
+        event DPartDocEvents_FileSavePreNotifyEventHandler DPartDocEvents_Event.FileSavePreNotify { add { partSavePre += value; } remove { partSavePre -= value; } }
         event DPartDocEvents_NewSelectionNotifyEventHandler DPartDocEvents_Event.NewSelectionNotify { add { partNewSelection += value; } remove { partNewSelection -= value; } }
         event DPartDocEvents_UserSelectionPostNotifyEventHandler DPartDocEvents_Event.UserSelectionPostNotify { add { partUserSelectionPost += value; } remove { partUserSelectionPost -= value; } }
         event DAssemblyDocEvents_UserSelectionPostNotifyEventHandler DAssemblyDocEvents_Event.UserSelectionPostNotify { add { assemblyUserSelectionPost += value; } remove { assemblyUserSelectionPost -= value; } }
@@ -279,6 +293,70 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
+        /// <summary>A balloon (a note holding its item number) per kind of component of the
+        /// assembly shown in each view of the current sheet, numbered in the assembly's order.</summary>
+        public object AutoBalloon5(AutoBalloonOptions BalloonOptions)
+        {
+            var balloons = new List<object>();
+            foreach (ViewData view in CurrentSheet?.Views ?? new List<ViewData>())
+            {
+                var assembly = new SwView(this, CurrentSheet, view).ReferencedDocument as SwDocument;
+                if (assembly == null || assembly.GetType() != 2)
+                    continue;
+                var kinds = SwView.BomComponents(assembly, false).Select(c => Path.GetFileNameWithoutExtension(c.Path) + "|" + c.Configuration).Distinct().ToList();
+                for (int item = 0; item < kinds.Count; item++)
+                {
+                    var note = new NoteData { Name = "Balloon" + (item + 1), Text = (item + 1).ToString(), X = view.Position?[0] ?? 0, Y = view.Position?[1] ?? 0 };
+                    view.Notes.Add(note);
+                    balloons.Add(new SwNote(this, view, note));
+                }
+            }
+            Dirty |= balloons.Count > 0;
+            return balloons.Count == 0 ? null : balloons.ToArray();
+        }
+
+        /// <summary>The front, top and right views of a model (first-angle projection) on the
+        /// current sheet; the top and right views are projected from the front view.</summary>
+        public bool Create1stAngleViews2(string ModelName)
+        {
+            SheetData sheet = CurrentSheet;
+            SwDocument model = Application.Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), ModelName, StringComparison.OrdinalIgnoreCase));
+            if (sheet == null || model == null)
+                return false;
+            ViewData front = AddView(sheet, model, "", 0.25, 0.65);
+            AddView(sheet, model, front.Name, 0.25, 0.25);
+            AddView(sheet, model, front.Name, 0.7, 0.65);
+            return true;
+        }
+
+        private ViewData AddView(SheetData sheet, SwDocument model, string baseView, double x, double y)
+        {
+            int number = 1;
+            while (Data.Sheets.SelectMany(s => s.Views).Any(v => v.Name == "Drawing View" + number))
+                number++;
+            double px = sheet.Width * x, py = sheet.Height * y, half = sheet.Width * 0.1;
+            var view = new ViewData { Name = "Drawing View" + number, BaseView = baseView, ReferencedDocument = model.GetPathName(), ReferencedConfiguration = model.Data.ActiveConfiguration, Position = new[] { px, py }, Outline = new[] { px - half, py - half, px + half, py + half } };
+            sheet.Views.Add(view);
+            Dirty = true;
+            return view;
+        }
+
+        public AutoBalloonOptions CreateAutoBalloonOptions() => new SwAutoBalloonOptions();
+
+        /// <summary>A view of a model (open in the session) on the current sheet; the stand-in
+        /// keeps no orientations, so every named view ("*Front", ...) is a view of its own.</summary>
+        public View CreateDrawViewFromModelView3(string ModelName, string ViewName, double LocX, double LocY, double LocZ)
+        {
+            SheetData sheet = CurrentSheet;
+            SwDocument model = Application.Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), ModelName, StringComparison.OrdinalIgnoreCase));
+            if (sheet == null || model == null)
+                return null;
+            ViewData view = AddView(sheet, model, "", 0.5, 0.5);
+            if (LocX != 0 || LocY != 0)
+                new SwView(this, sheet, view).Position = new[] { LocX, LocY };
+            return new SwView(this, sheet, view);
+        }
+
         internal SheetData CurrentSheet => Data.Sheets.FirstOrDefault(s => s.Name == Data.ActiveSheet) ?? Data.Sheets.FirstOrDefault();
 
         public void ClearSelection() => selectionManager.Clear();
@@ -289,6 +367,16 @@ namespace SolidWorks.Interop.Impl
         public bool CreateGroup() => selectionManager.GetSelectedObjectCount2(-1) > 0;
 
         public bool DeleteNamedView(string ViewName) => NamedViews.Remove(ViewName);
+
+        /// <summary>Removes a configuration other than the active one.</summary>
+        public bool DeleteConfiguration(string ConfigName)
+        {
+            if (ConfigName == Data.ActiveConfiguration)
+                return false;
+            bool removed = Data.Configurations.RemoveAll(c => c.Name == ConfigName) > 0;
+            Dirty |= removed;
+            return removed;
+        }
 
         public bool DeleteSelection(bool Confirm) => selectionManager.DeleteSelected();
 
@@ -312,7 +400,7 @@ namespace SolidWorks.Interop.Impl
                 foreach (ViewData view in SwSketchBlockDefinition.ViewsOf(sheet))
                     foreach (TableData table in view.Tables.Where(t => t.Name == Name))
                         return new SwFeature(this, view, table);
-            return FindFeature(Data.Features, Name);
+            return SwTreeFeature.Find(this, Data.Features, Name);
         }
 
         public FeatureManager FeatureManager => new SwFeatureManager(this);
@@ -340,7 +428,28 @@ namespace SolidWorks.Interop.Impl
             return WriteExport(FilePath, "views: " + views, ref errors);
         }
 
+        public void ForceRebuild() => EditRebuild3();
+
         public bool ForceRebuild3(bool TopOnly) => EditRebuild3();
+
+        /// <summary>Hides the selected components.</summary>
+        public bool HideComponent() => SetSelectedHidden(true);
+
+        private bool SetSelectedHidden(bool hidden)
+        {
+            var selection = (SwSelectionMgr)SelectionManager;
+            bool changed = false;
+            for (int index = 1; index <= selection.GetSelectedObjectCount2(-1); index++)
+            {
+                if (selection.GetSelectedObject6(index, -1) is SwComponent component && component.Data != null)
+                {
+                    component.Data.Hidden = hidden;
+                    changed = true;
+                }
+            }
+            Dirty |= changed;
+            return changed;
+        }
 
         public object GetActiveConfiguration()
         {
@@ -365,6 +474,10 @@ namespace SolidWorks.Interop.Impl
         }
 
         public int GetConfigurationCount() => Data.Configurations.Count;
+
+        /// <summary>The stand-in loads every component fully: nothing to resolve.</summary>
+        public int ResolveAllLightWeightComponents(bool WarnUser) => 0;
+
         public dynamic GetConfigurationNames() => Data.Configurations.Select(c => c.Name).ToArray();
 
         /// <summary>The stand-in keeps no sheet-metal features: every part is unbent (swSMBendStateNone).</summary>
@@ -374,8 +487,21 @@ namespace SolidWorks.Interop.Impl
 
         public object GetComponents(bool TopLevelOnly) => Data.Components.Select(c => (object)new SwComponent(this, c)).ToArray();
 
-
         public object GetCurrentSheet() => CurrentSheet == null ? null : new SwSheet(this, CurrentSheet);
+
+        /// <summary>The names of the configuration's properties (the file's own where Configuration is "").</summary>
+        public object GetCustomInfoNames2(string Configuration)
+        {
+            List<PropertyData> properties = string.IsNullOrEmpty(Configuration) ? Data.Properties : Data.Configurations.FirstOrDefault(c => c.Name == Configuration)?.Properties;
+            return properties?.Select(p => (object)p.Name).ToArray();
+        }
+
+        /// <summary>swCustomInfoType_e: 30 text (every property here), 0 unknown.</summary>
+        public int GetCustomInfoType3(string Configuration, string FieldName)
+        {
+            object names = GetCustomInfoNames2(Configuration);
+            return names is object[] list && list.Any(n => string.Equals((string)n, FieldName, StringComparison.OrdinalIgnoreCase)) ? 30 : 0;
+        }
 
         /// <summary>The property of the configuration (the file's own where Configuration is ""),
         /// "" when it has none.</summary>
@@ -451,7 +577,58 @@ namespace SolidWorks.Interop.Impl
 
         public bool IsOpenedViewOnly() => false;
 
-        public bool IsWeldment() => Data.Weldment;
+        /// <summary>The model dimensions (swInsertAnnotation_e: 8 those marked for drawing, 0x80000
+        /// those not marked) in the views of the current sheet that show a model; a dimension goes
+        /// into the first view only unless DuplicateDims. The inserted annotations, null for none.</summary>
+        public object InsertModelAnnotations3(int Option, int Types, bool AllViews, bool DuplicateDims, bool HiddenFeatureDims, bool UsePlacementInSketch)
+        {
+            var inserted = new List<object>();
+            var done = new HashSet<string>();
+            foreach (ViewData view in CurrentSheet?.Views ?? new List<ViewData>())
+            {
+                var model = new SwView(this, CurrentSheet, view).ReferencedDocument as SwDocument;
+                foreach (DimensionData dimension in model?.Data.Dimensions ?? new List<DimensionData>())
+                {
+                    bool wanted = (dimension.MarkedForDrawing && (Types & 0x8) != 0) || (!dimension.MarkedForDrawing && (Types & 0x80000) != 0);
+                    if (!wanted || view.Dimensions.Any(d => d.Name == dimension.Name) || (!DuplicateDims && !done.Add(model.PathName + "|" + dimension.Name)))
+                        continue;
+                    var copy = (DimensionData)new XmlSerializer(typeof(DimensionData)).Deserialize(new StringReader(Serialize(dimension)));
+                    copy.X = view.Position?[0] ?? 0;
+                    copy.Y = view.Outline?[3] ?? 0;
+                    view.Dimensions.Add(copy);
+                    inserted.Add(new SwDisplayDimension(this, view, copy).GetAnnotation());
+                }
+            }
+            Dirty |= inserted.Count > 0;
+            return inserted.Count == 0 ? null : inserted.ToArray();
+        }
+
+        private static string Serialize(DimensionData dimension)
+        {
+            var writer = new StringWriter();
+            new XmlSerializer(typeof(DimensionData)).Serialize(writer, dimension);
+            return writer.ToString();
+        }
+
+        /// <summary>Fills the views of the current sheet that show no model yet (the predefined
+        /// views of a template) with the model.</summary>
+        public bool InsertModelInPredefinedView(string ModelName)
+        {
+            SwDocument model = Application.Documents.FirstOrDefault(d => string.Equals(d.GetPathName(), ModelName, StringComparison.OrdinalIgnoreCase));
+            var empty = CurrentSheet?.Views.Where(v => string.IsNullOrEmpty(v.ReferencedDocument)).ToList();
+            if (model == null || empty == null || empty.Count == 0)
+                return false;
+            foreach (ViewData view in empty)
+            {
+                view.ReferencedDocument = model.GetPathName();
+                view.ReferencedConfiguration = model.Data.ActiveConfiguration;
+            }
+            Dirty = true;
+            return true;
+        }
+
+        /// <summary>A weldment part holds a weld member feature ("WeldMemberFeat").</summary>
+        public bool IsWeldment() => Data.Weldment || Data.Features.Any(f => f.Type == "WeldMemberFeat");
 
         /// <summary>The summary information field (swSummInfoField_e), as Model(n) reads it.</summary>
         public string this[int FieldId] => SummaryInfo[FieldId];
@@ -469,6 +646,19 @@ namespace SolidWorks.Interop.Impl
         {
             using (var reader = File.OpenRead(path))
                 return new SwDocument(application, path, (DocumentData)Serializer.Deserialize(reader));
+        }
+
+        /// <summary>Adds a sheet and makes it the current one; false when the name is taken.</summary>
+        public bool NewSheet(string Name, int PaperSize, int TemplateIn, double Scale1, double Scale2)
+        {
+            if (Data.Sheets.Any(s => s.Name == Name))
+                return false;
+            var sheet = new SheetData { Name = Name };
+            SetPaper(sheet, PaperSize, 0, 0);
+            Data.Sheets.Add(sheet);
+            Data.ActiveSheet = Name;
+            Dirty = true;
+            return true;
         }
 
         public void NameView(string VName) => NamedViews.Add(VName);
@@ -495,24 +685,58 @@ namespace SolidWorks.Interop.Impl
             drawingUserSelectionPost?.Invoke();
         }
 
-        /// <summary>Activates a configuration as the user does (raises ActiveConfigChangePostNotify).</summary>
-        public bool ShowConfiguration2(string Name)
+        public int Save2(bool Silent)
         {
-            if (Data.Configurations.All(c => c.Name != Name))
-                return false;
-            Data.ActiveConfiguration = Name;
-            partActiveConfigChange?.Invoke();
-            assemblyActiveConfigChange?.Invoke();
-            return true;
+            int errors = 0, warnings = 0;
+            Save3(Silent ? 1 : 0, ref errors, ref warnings);
+            return errors;
         }
 
         public bool Save3(int Options, ref int Errors, ref int Warnings)
         {
             Errors = 0;
             Warnings = 0;
+            partSavePre?.Invoke(PathName);
+            assemblySavePre?.Invoke(PathName);
+            drawingSavePre?.Invoke(PathName);
             SaveTo(PathName);
-            partFileSavePost?.Invoke(1, PathName);
-            assemblyFileSavePost?.Invoke(1, PathName);
+            RaiseSavePost(1);
+            return true;
+        }
+
+        /// <summary>Saves under a new name (swFileSaveTypes_e: 2 save as), which the document then carries.</summary>
+        public int SaveAs3(string NewName, int SaveAsVersion, int Options)
+        {
+            partSaveAs?.Invoke(NewName);
+            assemblySaveAs?.Invoke(NewName);
+            drawingSaveAs?.Invoke(NewName);
+            SaveTo(NewName);
+            PathName = Path.GetFullPath(NewName);
+            RaiseSavePost(2);
+            return 0;
+        }
+
+        private void RaiseSavePost(int saveType)
+        {
+            partSavePost?.Invoke(saveType, PathName);
+            assemblySavePost?.Invoke(saveType, PathName);
+            drawingSavePost?.Invoke(saveType, PathName);
+        }
+
+        /// <summary>Saves the document under another path (a '\\' is taken as the folder
+        /// separator), which becomes its path; a missing folder fails with swGenericSaveError.</summary>
+        public bool SaveAs4(string Name, int Version, int Options, ref int Errors, ref int Warnings)
+        {
+            Warnings = 0;
+            string path = Path.GetFullPath(Name.Replace('\\', Path.DirectorySeparatorChar));
+            if (!Directory.Exists(Path.GetDirectoryName(path)))
+            {
+                Errors = 1;
+                return false;
+            }
+            SaveTo(path);
+            PathName = path;
+            Errors = 0;
             return true;
         }
 
@@ -525,7 +749,7 @@ namespace SolidWorks.Interop.Impl
 
         public bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z) => SelectByName(SelectionString, X, Y, 0);
 
-        /// <summary>Selects (appending) a sheet by its name, or an annotation of a sheet by its
+        /// <summary>Selects (appending) a sheet or a drawing view by its name, or an annotation of a sheet by its
         /// name, the separator and the sheet's name (the separator itself is not checked; the
         /// longest name that fits wins). The object type is not checked either.</summary>
         internal bool SelectByName(string name, double x, double y, int mark)
@@ -535,6 +759,16 @@ namespace SolidWorks.Interop.Impl
             {
                 selectionManager.Select(new SwSheet(this, sheet), (int)swSelectType_e.swSelSHEETS, mark, null, new[] { x, y, 0 });
                 return true;
+            }
+            foreach (SheetData candidate in Data.Sheets)
+            {
+                ViewData view = candidate.Views.FirstOrDefault(v => v.Name == name);
+                if (view != null)
+                {
+                    var selectedView = new SwView(this, candidate, view);
+                    selectionManager.Select(selectedView, (int)swSelectType_e.swSelDRAWINGVIEWS, mark, selectedView, new[] { x, y, 0 });
+                    return true;
+                }
             }
             object best = null;
             ViewData bestView = null;
@@ -584,8 +818,6 @@ namespace SolidWorks.Interop.Impl
 
         public void SetBlockingState(int StateIn) => BlockingState = StateIn;
 
-        public void SetSaveFlag() => Dirty = true;
-
         public bool SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag)
         {
             UserPreferenceToggles[UserPreferenceValue] = OnFlag;
@@ -594,6 +826,57 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>A drawing view of this document.</summary>
         internal SwView ViewOf(ViewData view) => new SwView(this, Data.Sheets.FirstOrDefault(s => s == view || s.Views.Contains(view)), view);
+
+        private static void SetPaper(SheetData sheet, int paperSize, double width, double height)
+        {
+            double[][] sizes = { new[] { 0.2794, 0.2159 }, new[] { 0.2159, 0.2794 }, new[] { 0.4318, 0.2794 }, new[] { 0.5588, 0.4318 }, new[] { 0.8636, 0.5588 }, new[] { 1.1176, 0.8636 },
+                new[] { 0.297, 0.21 }, new[] { 0.21, 0.297 }, new[] { 0.42, 0.297 }, new[] { 0.594, 0.42 }, new[] { 0.841, 0.594 }, new[] { 1.189, 0.841 } };
+            sheet.PaperSize = paperSize;
+            if (paperSize >= 0 && paperSize < sizes.Length)
+            {
+                sheet.Width = sizes[paperSize][0];
+                sheet.Height = sizes[paperSize][1];
+            }
+            else if (width > 0 && height > 0)
+            {
+                sheet.Width = width;
+                sheet.Height = height;
+            }
+        }
+
+        /// <summary>Sets a sheet's paper size and sheet format (swDwgTemplates_e 12 custom: the
+        /// given file, which must exist; 13 none).</summary>
+        public bool SetupSheet5(string Name, int PaperSize, int TemplateIn, double Scale1, double Scale2, bool FirstAngle, string TemplateName, double Width, double Height, string PropertyViewName, bool RemoveModifiedNotes)
+        {
+            SheetData sheet = Data.Sheets.FirstOrDefault(s => s.Name == Name) ?? CurrentSheet;
+            if (sheet == null || (TemplateIn == 12 && !File.Exists(TemplateName)))
+                return false;
+            sheet.Name = Name;
+            Data.ActiveSheet = Name;
+            SetPaper(sheet, PaperSize, Width, Height);
+            sheet.Template = TemplateIn == 12 ? TemplateName : "";
+            Dirty = true;
+            return true;
+        }
+
+        public void SetSaveFlag() => Dirty = true;
+
+        /// <summary>Shows the selected components.</summary>
+        public bool ShowComponent() => SetSelectedHidden(false);
+
+        /// <summary>Makes the configuration the active one (as ShowConfiguration2).</summary>
+        public bool ShowConfiguration(string ConfigurationName) => ShowConfiguration2(ConfigurationName);
+
+        /// <summary>Activates a configuration as the user does (raises ActiveConfigChangePostNotify).</summary>
+        public bool ShowConfiguration2(string Name)
+        {
+            if (Data.Configurations.All(c => c.Name != Name))
+                return false;
+            Data.ActiveConfiguration = Name;
+            partActiveConfigChange?.Invoke();
+            assemblyActiveConfigChange?.Invoke();
+            return true;
+        }
 
         public IndexedProperty<string> SummaryInfo => new IndexedProperty<string>(
             (index, unused) => index < Data.SummaryInfo.Count ? Data.SummaryInfo[index] ?? "" : "",
@@ -648,8 +931,6 @@ namespace SolidWorks.Interop.Impl
         public bool GetSaveFlag() => Dirty;
 
         public object LayerManager => new SwLayerMgr(this);
-
-        public int ResolveAllLightWeightComponents(bool WarnUser) { throw new System.NotImplementedException(); }
 
         public bool SetCurrentLayer(string LayerName) => new SwLayerMgr(this).SetCurrentLayer(LayerName);
 

@@ -15,6 +15,7 @@ namespace SolidWorks.Interop.Impl
             Caption = caption;
         }
 
+        public int BackgroundColor { get; set; }
         public string Caption { get; }
         public bool Checked { get; set; }
         public List<SwPropertyManagerPageControl> Controls { get; } = new List<SwPropertyManagerPageControl>();

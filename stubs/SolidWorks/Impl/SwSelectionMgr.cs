@@ -34,6 +34,8 @@ namespace SolidWorks.Interop.Impl
                     deleted |= note.Delete();
                 else if (entry.item is SwSFSymbol symbol)
                     deleted |= symbol.Delete();
+                else if (entry.item is SwView view)
+                    deleted |= view.Delete();
                 else if (entry.item is SwSketchBlockInstance block)
                     deleted |= block.Delete();
             }
@@ -76,11 +78,14 @@ namespace SolidWorks.Interop.Impl
             return SelectByString != "" ? 1 : 0;
         }
 
+        /// <summary>The older selection calls: index from 1, any mark.</summary>
         public object GetSelectedObject(int AtIndex) => GetSelectedObject6(AtIndex, -1);
 
         public object GetSelectedObject3(int AtIndex) { throw new System.NotImplementedException(); }
 
         public int GetSelectedObjectCount() => GetSelectedObjectCount2(-1);
+
+        public int GetSelectedObjectType(int AtIndex) => GetSelectedObjectType3(AtIndex, -1);
 
         public int GetSelectedObjectCount2(int Mark) => selected.FindAll(e => Mark == -1 || e.mark == Mark).Count;
 
@@ -99,8 +104,6 @@ namespace SolidWorks.Interop.Impl
         }
 
         public View GetSelectedObjectsDrawingView2(int Index, int Mark) => Entry(Index, Mark)?.view;
-
-        public int GetSelectedObjectType(int AtIndex) => GetSelectedObjectType3(AtIndex, -1);
 
         public int GetSelectedObjectType3(int Index, int Mark) => Entry(Index, Mark)?.type ?? 0;
 

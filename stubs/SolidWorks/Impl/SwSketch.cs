@@ -87,11 +87,22 @@ namespace SolidWorks.Interop.Impl
 
         int IFeature.GetType() => (int)swFeatureNameID_e.swTnPSketch;
 
+        public string GetTypeName() => GetTypeName2();
+
         public string GetTypeName2() => Data.Is3D ? "3DProfileFeature" : "ProfileFeature";
 
         public bool Is3D() => Data.Is3D;
 
         public bool IsSuppressed() => false;
+
+        public void ListExternalFileReferences2(out object ModelPathName, out object ComponentPathName, out object Feature, out object DataType, out object Status, out object RefEntity, out object FeatComp, out int ConfigOption, out string ConfigName)
+        {
+            ModelPathName = ComponentPathName = Feature = DataType = Status = RefEntity = FeatComp = null;
+            ConfigOption = 0;
+            ConfigName = "";
+        }
+
+        public int ListExternalFileReferencesCount() => 0;
 
         public bool Select2(bool Append, int Mark)
         {

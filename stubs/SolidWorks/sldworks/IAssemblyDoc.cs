@@ -8,6 +8,8 @@ namespace SolidWorks.Interop.sldworks
         object GetBox(int Options);
         int GetComponentCount(bool TopLevelOnly);
         object GetComponents(bool TopLevelOnly);
+        bool HideComponent();
         int ResolveAllLightWeightComponents(bool WarnUser);
+        bool ShowComponent();
     }
 }

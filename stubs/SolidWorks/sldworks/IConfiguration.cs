@@ -4,6 +4,8 @@ namespace SolidWorks.Interop.sldworks
     public interface IConfiguration
     {
         CustomPropertyManager CustomPropertyManager { get; }
+        object GetRootComponent();
+        dynamic GetRootComponent3(bool Resolve);
         string Name { get; set; }
     }
 }

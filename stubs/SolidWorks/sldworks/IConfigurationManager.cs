@@ -3,6 +3,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IConfigurationManager
     {
-        object ActiveConfiguration { get; }
+        Configuration ActiveConfiguration { get; }
     }
 }

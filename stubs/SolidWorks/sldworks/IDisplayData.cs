@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IDisplayData
     {
+        object GetArcAtIndex2(int Index);
         int GetArcCount();
         int GetArrowHeadCount();
         int GetEllipseCount();

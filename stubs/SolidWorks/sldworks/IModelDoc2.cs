@@ -8,6 +8,7 @@ namespace SolidWorks.Interop.sldworks
         void ClearSelection2(bool All);
         ConfigurationManager ConfigurationManager { get; }
         bool CreateGroup();
+        bool DeleteConfiguration(string ConfigName);
         bool DeleteNamedView(string ViewName);
         bool DeleteSelection(bool Confirm);
         void EditDelete();
@@ -24,6 +25,8 @@ namespace SolidWorks.Interop.sldworks
         dynamic GetConfigurationByName(string Name);
         int GetConfigurationCount();
         dynamic GetConfigurationNames();
+        object GetCustomInfoNames2(string Configuration);
+        int GetCustomInfoType3(string Configuration, string FieldName);
         string GetCustomInfoValue(string Configuration, string FieldName);
         int GetFeatureManagerWidth();
         object GetFirstAnnotation();
@@ -47,7 +50,10 @@ namespace SolidWorks.Interop.sldworks
         string this[int FieldId] { get; }
         void NameView(string VName);
         void ResetBlockingState();
+        int Save2(bool Silent);
         bool Save3(int Options, ref int Errors, ref int Warnings);
+        int SaveAs3(string NewName, int SaveAsVersion, int Options);
+        bool SaveAs4(string Name, int Version, int Options, ref int Errors, ref int Warnings);
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
         object SelectionManager { get; }
         bool SelectMidpoint();
@@ -56,6 +62,7 @@ namespace SolidWorks.Interop.sldworks
         int SetFeatureManagerWidth(int Width);
         void SetSaveFlag();
         bool SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag);
+        bool ShowConfiguration(string ConfigurationName);
         bool ShowConfiguration2(string ConfigurationName);
         void ShowNamedView2(string VName, int ViewId);
         SketchManager SketchManager { get; }

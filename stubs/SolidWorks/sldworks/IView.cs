@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IView
     {
         double Angle { get; set; }
+        object GetAnnotations();
         object GetBaseView();
         int GetBreakLineCount2(out int Number);
         object GetBreakLines();
@@ -11,10 +12,13 @@ namespace SolidWorks.Interop.sldworks
         object GetDatumTags();
         int GetDatumTargetSymCount();
         object GetDatumTargetSyms();
+        int GetDependentViewCount(bool TopLevelOnly, int ViewType);
+        object GetDependentViews(bool TopLevelOnly, int ViewType);
         object GetDimensionIds3();
         int GetDisplayDimensionCount();
         object GetDisplayDimensions();
         object GetFirstAnnotation();
+        int GetDisplayMode2();
         object GetFirstAnnotation3();
         object GetFirstDisplayDimension5();
         object GetFirstNote();
@@ -35,6 +39,9 @@ namespace SolidWorks.Interop.sldworks
         string GetUniqueName();
         int GetWeldSymbolCount();
         object GetWeldSymbols();
+        BomTableAnnotation InsertBomTable4(bool UseAnchorPoint, double X, double Y, int AnchorType, int BomType, string Configuration, string TableTemplate, bool Hidden, int IndentedNumberingType, bool DetailedCutList);
+        BomTableAnnotation InsertBomTable5(bool UseAnchorPoint, double X, double Y, int AnchorType, int BomType, string Configuration, string TableTemplate, bool Hidden, int IndentedNumberingType, bool DetailedCutList, bool DissolvePartLevelRows);
+        BomTableAnnotation InsertBomTable6(bool UseAnchorPoint, double X, double Y, int AnchorType, int BomType, string Configuration, string TableTemplate, bool Hidden, int IndentedNumberingType, bool DetailedCutList, bool DissolvePartLevelRows, bool DisplayAsOneItem);
         bool IsBroken();
         object ModelToViewTransform { get; }
         string Name { get; set; }
@@ -43,6 +50,11 @@ namespace SolidWorks.Interop.sldworks
         ModelDoc2 ReferencedDocument { get; }
         DrawingComponent RootDrawingComponent { get; }
         double ScaleDecimal { get; set; }
+        object ScaleRatio { get; set; }
+        bool SetDisplayMode3(bool UseParent, int Mode, bool Facetted, bool Edges);
+        bool SetDisplayMode4(bool UseParent, int Mode, bool Facetted, bool Edges, bool UseDefault);
+        bool SetName2(string NewName);
         int Type { get; }
+        int UseSheetScale { get; set; }
     }
 }

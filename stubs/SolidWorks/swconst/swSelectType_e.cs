@@ -24,6 +24,7 @@ namespace SolidWorks.Interop.swconst
         swSelWELDS = 38,
         swSelDTMTARGS = 40,
         swSelPOINTREFS = 41,
+        swSelCONFIGURATIONS = 47,
         swSelOLEITEMS = 48,
         swSelREFEDGES = 51,
         swSelCUSTOMSYMBOLS = 60,

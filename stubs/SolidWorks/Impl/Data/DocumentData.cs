@@ -19,7 +19,7 @@ namespace SolidWorks.Interop.Impl.Data
         public List<BlockData> BlockDefinitions { get; set; } = new List<BlockData>();
         [XmlElement("Body")]
         public List<BodyData> Bodies { get; set; } = new List<BodyData>();
-        /// <summary>The components of an assembly.</summary>
+        /// <summary>An assembly's components (its root component's children).</summary>
         [XmlElement("Component")]
         public List<ComponentData> Components { get; set; } = new List<ComponentData>();
         [XmlElement("Configuration")]
@@ -29,6 +29,9 @@ namespace SolidWorks.Interop.Impl.Data
         /// <summary>The drawing's current layer ("" none): new notes, symbols and sketch
         /// entities go to it.</summary>
         public string CurrentLayer { get; set; } = "";
+        /// <summary>A model's dimensions, which a drawing's views take over as model annotations.</summary>
+        [XmlElement("Dimension")]
+        public List<DimensionData> Dimensions { get; set; } = new List<DimensionData>();
         /// <summary>Edges of the model's bodies (no geometry kernel).</summary>
         [XmlElement("Edge")]
         public List<EdgeData> Edges { get; set; } = new List<EdgeData>();
@@ -61,6 +64,8 @@ namespace SolidWorks.Interop.Impl.Data
         public List<TableData> Tables { get; set; } = new List<TableData>();
         /// <summary>The image quality of shaded display (swImageQualityShaded...).</summary>
         public int TessellationQuality { get; set; }
+        /// <summary>swToolBoxPartType_e: 0 no toolbox part, 1 a toolbox part, 2 a copied one.</summary>
+        public int ToolboxPartType { get; set; }
         /// <summary>swDocumentTypes_e: 1 part, 2 assembly, 3 drawing.</summary>
         public int Type { get; set; }
         /// <summary>The releases the file was saved in, as VersionHistory gives them:
