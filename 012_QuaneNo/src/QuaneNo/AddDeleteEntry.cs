@@ -1,7 +1,7 @@
 namespace QuaneNo
 {
     using DraveTraLibrary.UI;
-    using PropertyControl;
+    using static QuaneNo.PropertyControl;
     using System;
     using System.Collections.Generic;
     using System.ComponentModel;

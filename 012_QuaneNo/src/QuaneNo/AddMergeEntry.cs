@@ -5,7 +5,7 @@ using System.Linq;
 using System.Text;
 using System.Windows.Forms;
 using System.Drawing;
-using PropertyControl;
+using static QuaneNo.PropertyControl;
 
 namespace QuaneNo
 {

@@ -3,12 +3,8 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
-using DraveTraLibrary.Functions;
-using DraveTraLibrary.GraphicsPath;
-using DraveTraLibrary.String;
 using DraveTraLibrary.UI;
-using sldworks_swconst;
-using PropertyControl;
+using static QuaneNo.PropertyControl;
 using DraveTraLibrary;
 
 namespace QuaneNo

@@ -22,15 +22,15 @@ namespace QuaneNo
             {
                 foreach (var file in openPropsDialog.FileNames)
                 {
-                    if (!ctlListOfFilesToProcess.Items.Contains(file))
+                    if (!fileListBox.Items.Contains(file))
                     {
                         {
-                            ctlListOfFilesToProcess.Items.Add(file);
+                            fileListBox.Items.Add(file);
                         }
                     }
                 }
                 // Scrolls so the last item is in view, making the newly added files visible.
-                ctlListOfFilesToProcess.TopIndex = ctlListOfFilesToProcess.Items.Count - 1;
+                fileListBox.TopIndex = fileListBox.Items.Count - 1;
             }
         }
 
@@ -67,11 +67,11 @@ namespace QuaneNo
             // "C:\work\". Patterns such as "*.sldprt" are kept as typed. Duplicates are checked
             // only after trimming.
             strPattern = strPattern.Replace(@"*.*", string.Empty).Trim();
-            if (!ctlListOfFilesToProcess.Items.Contains(strPattern))
+            if (!fileListBox.Items.Contains(strPattern))
             {
                 {
-                    ctlListOfFilesToProcess.Items.Add(strPattern);
-                    ctlListOfFilesToProcess.TopIndex = ctlListOfFilesToProcess.Items.Count - 1;
+                    fileListBox.Items.Add(strPattern);
+                    fileListBox.TopIndex = fileListBox.Items.Count - 1;
                 }
             }
         }
@@ -80,7 +80,7 @@ namespace QuaneNo
         {
             if (e.KeyCode == Keys.Delete)
             {
-                RemoveSelectedListItems(ctlListOfFilesToProcess);
+                RemoveSelectedListItems(fileListBox);
             }
         }
 
@@ -97,9 +97,9 @@ namespace QuaneNo
                 if (extension == ".sldprt" | extension == ".asm" | extension == ".sldasm" | extension == ".slddrw" | extension == ".sldlfp" | extension == ".pdf" | extension == ".dwg" | extension == ".dxf" )
                 {
                 {
-                        if (!ctlListOfFilesToProcess.Items.Contains(arquivo))
+                        if (!fileListBox.Items.Contains(arquivo))
                         {
-                            ctlListOfFilesToProcess.Items.Add(arquivo);
+                            fileListBox.Items.Add(arquivo);
                         }
                     }
                 }
@@ -411,9 +411,9 @@ namespace QuaneNo
         {
             // The selected entry is copied back into the path box so it can be edited and added
             // again.
-            if (ctlListOfFilesToProcess.SelectedItem != null)
+            if (fileListBox.SelectedItem != null)
             {
-                string item = ctlListOfFilesToProcess.SelectedItem.ToString();
+                string item = fileListBox.SelectedItem.ToString();
                 filePathTextBox.Text = item;
             }
         }

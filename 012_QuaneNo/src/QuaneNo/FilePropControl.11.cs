@@ -51,13 +51,13 @@ namespace QuaneNo
             {
                 // The list box items are copied as strings; the CopyTo into a string array relies
                 // on every item being a string.
-                sel_files = new string[this.LClkiWY7L1.SelectedItems.Count];
-                this.LClkiWY7L1.SelectedItems.CopyTo(sel_files, 0);
+                sel_files = new string[this.fileListBox.SelectedItems.Count];
+                this.fileListBox.SelectedItems.CopyTo(sel_files, 0);
             }
             else //load all
             {
-                sel_files = new string[this.LClkiWY7L1.Items.Count];
-                ListBox.ObjectCollection listitems = this.LClkiWY7L1.Items;
+                sel_files = new string[this.fileListBox.Items.Count];
+                ListBox.ObjectCollection listitems = this.fileListBox.Items;
                 Object[] arr = sel_files;
                 listitems.CopyTo(arr, 0);
             }

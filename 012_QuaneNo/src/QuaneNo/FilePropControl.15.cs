@@ -281,7 +281,7 @@ namespace QuaneNo
         {
             // Only an OK answer clears the list; Cancel leaves it unchanged.
             if (MessageBox.Show("This will rebuild all File Properties, Continue?", "Rebuild confirmation", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) == DialogResult.OK)
-                LClkiWY7L1.Items.Clear();
+                fileListBox.Items.Clear();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

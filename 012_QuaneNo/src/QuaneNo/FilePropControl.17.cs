@@ -9,7 +9,6 @@ namespace QuaneNo
 
     using QuaneNo.Properties;
 
-    using DraveTra.Standard;
 
     using SolidWorksPropertySync;
 

@@ -278,7 +278,7 @@ namespace QuaneNo
 				// Every entry, including the last, is followed by the separator. An empty
 				// selection leaves the clipboard untouched, because Clipboard.SetText rejects an
 				// empty string.
-				foreach (var i in fileList.SelectedItems)
+				foreach (var i in fileListBox.SelectedItems)
 					s += i.ToString() + StringTable.LookupString(13248);
 				if (!string.IsNullOrEmpty(s))
 					Clipboard.SetText(s);
@@ -314,7 +314,7 @@ namespace QuaneNo
 					if (e.ClickedItem.Name == StringTable.LookupString(18232))
 					{
 						string s = "";
-						foreach (var i in fileList.SelectedItems)
+						foreach (var i in fileListBox.SelectedItems)
 							s += i.ToString() + StringTable.LookupString(13248);
 						if (!string.IsNullOrEmpty(s))
 							Clipboard.SetText(s);
@@ -324,7 +324,7 @@ namespace QuaneNo
 					// alone.
 					if (e.ClickedItem.Name == StringTable.LookupString(18272))
 					{
-						RemoveSelectedListItems(fileList);
+						RemoveSelectedListItems(fileListBox);
 						return;
 					}
 				}

@@ -4,7 +4,7 @@ using System.Data;
 using System.Linq;
 using System.Windows.Forms;
 using DraveTraLibrary;
-using FilePropControl;
+using static QuaneNo.FilePropControl;
 using SolidWorksPropertySync;
 
 namespace QuaneNo

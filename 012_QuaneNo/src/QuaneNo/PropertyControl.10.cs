@@ -102,9 +102,9 @@ namespace QuaneNo
 							if (checkCutList && this.FindKeyIndices(this.cutListSection, currentName, propertyWildcards, ref indices) > 0 && this.ContainsValueAtIndices(this.cutListSection, configName, configWildcards, ref indices))
 							{
 								string existsMessage = "Exists in Cutlist Item: " + cutListItemName + " - Custom Property: '" + currentName + "'";
-								if (this.thyoroh1Lv != null)
+								if (this.statusListBox != null)
 								{
-									this.thyoroh1Lv.Items.Add(existsMessage);
+									this.statusListBox.Items.Add(existsMessage);
 								}
 								if (this.UseLogFile)
 								{
@@ -174,9 +174,9 @@ namespace QuaneNo
 										deletedNote = " (Deleted)";
 									}
 									string addedMessage = "Cutlist Item: " + cutListItemName + " - Custom Property: '" + currentName + "'" + deletedNote + " added to Cutlist";
-									if (this.thyoroh1Lv != null)
+									if (this.statusListBox != null)
 									{
-										this.thyoroh1Lv.Items.Add(addedMessage);
+										this.statusListBox.Items.Add(addedMessage);
 									}
 									if (this.UseLogFile)
 									{
@@ -195,9 +195,9 @@ namespace QuaneNo
 										skippedNote = " (Already NOT in Cutlist)";
 									}
 									string notAddedMessage = "Cutlist Item: " + cutListItemName + " - Custom Property: '" + currentName + "'" + skippedNote + " NOT added to Cutlist";
-									if (this.thyoroh1Lv != null)
+									if (this.statusListBox != null)
 									{
-										this.thyoroh1Lv.Items.Add(notAddedMessage);
+										this.statusListBox.Items.Add(notAddedMessage);
 									}
 									if (this.UseLogFile)
 									{
@@ -233,9 +233,9 @@ namespace QuaneNo
 			if (!updateExisting && this.propertyType != PropertyControl.PropertyType_e.CutList && checkCutList && this.HasMatchingEntry(section, configName, configWildcards, false))
 			{
 				string message = "Found in cutlist - will only add to cutlist if 'Add property to cutlist' is checked: '" + configName + "'";
-				if (this.thyoroh1Lv != null)
+				if (this.statusListBox != null)
 				{
-					this.thyoroh1Lv.Items.Add(message);
+					this.statusListBox.Items.Add(message);
 				}
 				if (this.UseLogFile)
 				{
@@ -330,9 +330,9 @@ namespace QuaneNo
 				if (checkCutList && this.FindKeyIndices(section, propertyName, propertyWildcards, ref indices) > 0)
 				{
 					string foundMessage = "Found in cutlist - will only add to cutlist if 'Add property to cutlist' is checked: '" + propertyName + "'";
-					if (this.thyoroh1Lv != null)
+					if (this.statusListBox != null)
 					{
-						this.thyoroh1Lv.Items.Add(foundMessage);
+						this.statusListBox.Items.Add(foundMessage);
 					}
 					if (this.UseLogFile)
 					{
@@ -368,9 +368,9 @@ namespace QuaneNo
 				if (added)
 				{
 					string addedMessage = "Custom Property " + propertyName + " saved to document";
-					if (this.thyoroh1Lv != null)
+					if (this.statusListBox != null)
 					{
-						this.thyoroh1Lv.Items.Add(addedMessage);
+						this.statusListBox.Items.Add(addedMessage);
 					}
 					if (this.UseLogFile)
 					{
@@ -382,9 +382,9 @@ namespace QuaneNo
 				else
 				{
 					string notAddedMessage = "Custom Property " + propertyName + " NOT Added to document";
-					if (this.thyoroh1Lv != null)
+					if (this.statusListBox != null)
 					{
-						this.thyoroh1Lv.Items.Add(notAddedMessage);
+						this.statusListBox.Items.Add(notAddedMessage);
 					}
 					if (this.UseLogFile)
 					{
@@ -440,9 +440,9 @@ namespace QuaneNo
 							if (this.ContainsValueAtIndices(section, configName, configWildcards, ref cutListIndices))
 							{
 								string configFoundMessage = "Found in cutlist - will only add to cutlist if 'Add property to cutlist' is checked: '" + currentName + "'";
-								if (this.thyoroh1Lv != null)
+								if (this.statusListBox != null)
 								{
-									this.thyoroh1Lv.Items.Add(configFoundMessage);
+									this.statusListBox.Items.Add(configFoundMessage);
 								}
 								if (this.UseLogFile)
 								{
@@ -454,9 +454,9 @@ namespace QuaneNo
 						else
 						{
 							string foundMessage = "Found in cutlist - will only add to cutlist if 'Add property to cutlist' is checked: '" + currentName + "'";
-							if (this.thyoroh1Lv != null)
+							if (this.statusListBox != null)
 							{
-								this.thyoroh1Lv.Items.Add(foundMessage);
+								this.statusListBox.Items.Add(foundMessage);
 							}
 							if (this.UseLogFile)
 							{
@@ -510,9 +510,9 @@ namespace QuaneNo
 							if (updated)
 							{
 								string setMessage = "Custom Property: " + currentName + " saved to document";
-								if (this.thyoroh1Lv != null)
+								if (this.statusListBox != null)
 								{
-									this.thyoroh1Lv.Items.Add(setMessage);
+									this.statusListBox.Items.Add(setMessage);
 								}
 								if (this.UseLogFile)
 								{
@@ -522,9 +522,9 @@ namespace QuaneNo
 								continue;
 							}
 							string notSetMessage = "Custom Property: " + currentName + " NOT Set on document";
-							if (this.thyoroh1Lv != null)
+							if (this.statusListBox != null)
 							{
-								this.thyoroh1Lv.Items.Add(notSetMessage);
+								this.statusListBox.Items.Add(notSetMessage);
 							}
 							if (this.UseLogFile)
 							{
@@ -536,9 +536,9 @@ namespace QuaneNo
 						else
 						{
 							string notFoundMessage = "Custom Property: " + currentName + " NOT Found in Document";
-							if (this.thyoroh1Lv != null)
+							if (this.statusListBox != null)
 							{
-								this.thyoroh1Lv.Items.Add(notFoundMessage);
+								this.statusListBox.Items.Add(notFoundMessage);
 							}
 							if (this.UseLogFile)
 							{

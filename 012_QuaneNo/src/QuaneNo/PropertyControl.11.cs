@@ -90,9 +90,9 @@ namespace QuaneNo
                         HasMatchingEntry(iniSection, cutListName, allCutListItems, false))
                     {
                         string msg = "Specified in file but specific property processing is not enabled:(" + cutListName + ")";
-                        if (thyoroh1Lv != null)
+                        if (statusListBox != null)
                         {
-                            thyoroh1Lv.Items.Add(msg);
+                            statusListBox.Items.Add(msg);
                         }
                         if (UseLogFile)
                         {
@@ -148,9 +148,9 @@ namespace QuaneNo
                         if (success2)
                         {
                             string msg = "CutList Item:(" + cutListName + "), adding property:(" + propertyName + ") in current configuration";
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(msg);
+                                statusListBox.Items.Add(msg);
                             }
                             if (UseLogFile)
                             {
@@ -165,9 +165,9 @@ namespace QuaneNo
                         } else
                         {
                             string msg = "CutList Item:(" + cutListName + "), adding property:(" + propertyName + ") failed";
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(msg);
+                                statusListBox.Items.Add(msg);
                             }
                             if (UseLogFile)
                             {
@@ -255,9 +255,9 @@ namespace QuaneNo
                         if (ContainsValueAtIndices(iniSection, n, allCutListItems, ref keyIndices))
                         {
                             string msg = "Specified in file but specific configuration property processing is not enabled, Configuration:(" + n + "), Property:(" + key + ")";
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(msg);
+                                statusListBox.Items.Add(msg);
                             }
                             if (UseLogFile)
                             {
@@ -306,9 +306,9 @@ namespace QuaneNo
                         if (success3)
                         {
                             string msg = "Configuration:(" + n + "), Property:(" + key + ") in current configuration";
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(msg);
+                                statusListBox.Items.Add(msg);
                             }
                             if (UseLogFile)
                             {
@@ -318,9 +318,9 @@ namespace QuaneNo
                         } else
                         {
                             string msg = "Configuration:(" + n + "), Property:(" + key + ") failed in current configuration";
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(msg);
+                                statusListBox.Items.Add(msg);
                             }
                             if (UseLogFile)
                             {
@@ -395,9 +395,9 @@ namespace QuaneNo
                 HasMatchingEntry(fourthSection, configName, allConfigurations, false))
             {
                 string msg = "Specified in file but specific property processing is not enabled:(" + configName + ")";
-                if (thyoroh1Lv != null)
+                if (statusListBox != null)
                 {
-                    thyoroh1Lv.Items.Add(msg);
+                    statusListBox.Items.Add(msg);
                 }
                 if (UseLogFile)
                 {
@@ -534,9 +534,9 @@ namespace QuaneNo
                 if (specificCutListItem && HasMatchingEntry(fourthSection, itemName, allCutListItems, false))
                 {
                     string msg = "Specified in file but specific property processing is not enabled:(" + itemName + ")";
-                    if (thyoroh1Lv != null)
+                    if (statusListBox != null)
                     {
-                        thyoroh1Lv.Items.Add(msg);
+                        statusListBox.Items.Add(msg);
                     }
                     if (UseLogFile)
                     {
@@ -557,9 +557,9 @@ namespace QuaneNo
                         {
                             success = true;
                             string msg = "CutList Item:(" + itemName + "), Property:(" + propertyName + ") no properties found in current configuration";
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(msg);
+                                statusListBox.Items.Add(msg);
                             }
                             if (UseLogFile)
                             {
@@ -575,9 +575,9 @@ namespace QuaneNo
                             if (!oldNameFound)
                             {
                                 string msg = "CutList Item:(" + itemName + "), Property:(" + propertyName + ") not found in current configuration";
-                                if (thyoroh1Lv != null)
+                                if (statusListBox != null)
                                 {
-                                    thyoroh1Lv.Items.Add(msg);
+                                    statusListBox.Items.Add(msg);
                                 }
                                 if (UseLogFile)
                                 {
@@ -587,9 +587,9 @@ namespace QuaneNo
                             else if (newNameFound)
                             {
                                 string msg = "CutList Item:(" + itemName + "), Property:(" + propertyName + ") not renamed, #(" + newPropertyName + ") already exists in current configuration";
-                                if (thyoroh1Lv != null)
+                                if (statusListBox != null)
                                 {
-                                    thyoroh1Lv.Items.Add(msg);
+                                    statusListBox.Items.Add(msg);
                                 }
                                 if (UseLogFile)
                                 {
@@ -609,9 +609,9 @@ namespace QuaneNo
                                 {
                                     ((SwDMCutListItem2)cutListItem).DeleteCustomProperty(propertyName);
                                     string msg = "CutList Item:(" + itemName + "), Property:(" + propertyName + ") renamed to (" + newPropertyName + ")";
-                                    if (thyoroh1Lv != null)
+                                    if (statusListBox != null)
                                     {
-                                        thyoroh1Lv.Items.Add(msg);
+                                        statusListBox.Items.Add(msg);
                                     }
                                     if (UseLogFile)
                                     {
@@ -622,9 +622,9 @@ namespace QuaneNo
                                 else
                                 {
                                     string msg = "CutList Item:(" + itemName + "), Property:(" + newPropertyName + ") couldn't be renamed";
-                                    if (thyoroh1Lv != null)
+                                    if (statusListBox != null)
                                     {
-                                        thyoroh1Lv.Items.Add(msg);
+                                        statusListBox.Items.Add(msg);
                                     }
                                     if (UseLogFile)
                                     {
@@ -674,9 +674,9 @@ namespace QuaneNo
             {
                 success = true;
                 string msg = "#(" + _propertyName + ") not found, no properties in current configuration";
-                if (thyoroh1Lv != null)
+                if (statusListBox != null)
                 {
-                    thyoroh1Lv.Items.Add(msg);
+                    statusListBox.Items.Add(msg);
                 }
                 if (UseLogFile)
                 {
@@ -692,9 +692,9 @@ namespace QuaneNo
             if (!oldNameFound)
             {
                 string msg = "#(" + _propertyName + ") not found in current configuration";
-                if (thyoroh1Lv != null)
+                if (statusListBox != null)
                 {
-                    thyoroh1Lv.Items.Add(msg);
+                    statusListBox.Items.Add(msg);
                 }
                 if (UseLogFile)
                 {
@@ -704,9 +704,9 @@ namespace QuaneNo
             } else if (newNameFound)
             {
                 string msg = "#(" + _propertyName + ") not renamed, #(" + _propertyValue + ") already exists in current configuration";
-                if (thyoroh1Lv != null)
+                if (statusListBox != null)
                 {
-                    thyoroh1Lv.Items.Add(msg);
+                    statusListBox.Items.Add(msg);
                 }
                 if (UseLogFile)
                 {
@@ -764,9 +764,9 @@ namespace QuaneNo
             if (success)
             {
                 string msg = "#(" + _propertyName + ") rename to (" + _propertyValue + ")";
-                if (thyoroh1Lv != null)
+                if (statusListBox != null)
                 {
-                    thyoroh1Lv.Items.Add(msg);
+                    statusListBox.Items.Add(msg);
                 }
                 if (UseLogFile)
                 {
@@ -777,9 +777,9 @@ namespace QuaneNo
                 // Every failure after the existence checks ends here, including a failed add or a
                 // missing configuration.
                 string msg = "#(" + _propertyValue + ") couldn't find property";
-                if (thyoroh1Lv != null)
+                if (statusListBox != null)
                 {
-                    thyoroh1Lv.Items.Add(msg);
+                    statusListBox.Items.Add(msg);
                 }
                 if (UseLogFile)
                 {

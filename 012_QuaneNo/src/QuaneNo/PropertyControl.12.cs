@@ -74,9 +74,9 @@ namespace QuaneNo
 				{
 					flag = true;
 					string text2 = StringResources.StringTable.LookupString(49184) + configurationName2 + StringResources.StringTable.LookupString(50206);
-					if (thyoroh1Lv != null)
+					if (statusListBox != null)
 					{
-						thyoroh1Lv.Items.Add(text2);
+						statusListBox.Items.Add(text2);
 					}
 					if (UseLogFile)
 					{
@@ -102,9 +102,9 @@ namespace QuaneNo
 							propertyToAdd,
 							StringResources.StringTable.LookupString(50434)
 						});
-						if (thyoroh1Lv != null)
+						if (statusListBox != null)
 						{
-							thyoroh1Lv.Items.Add(text4);
+							statusListBox.Items.Add(text4);
 						}
 						if (UseLogFile)
 						{
@@ -145,9 +145,9 @@ namespace QuaneNo
 								propertyToAdd,
 								StringResources.StringTable.LookupString(50542)
 							});
-							if (thyoroh1Lv != null)
+							if (statusListBox != null)
 							{
-								thyoroh1Lv.Items.Add(text7);
+								statusListBox.Items.Add(text7);
 							}
 							if (UseLogFile)
 							{
@@ -166,9 +166,9 @@ namespace QuaneNo
 								propertyToAdd,
 								StringResources.StringTable.LookupString(50680)
 							});
-							if (thyoroh1Lv != null)
+							if (statusListBox != null)
 							{
-								thyoroh1Lv.Items.Add(text8);
+								statusListBox.Items.Add(text8);
 							}
 							if (UseLogFile)
 							{
@@ -206,9 +206,9 @@ namespace QuaneNo
 											mergeNames[k],
 											StringResources.StringTable.LookupString(50776)
 										});
-										if (thyoroh1Lv != null)
+										if (statusListBox != null)
 										{
-											thyoroh1Lv.Items.Add(text9);
+											statusListBox.Items.Add(text9);
 										}
 										if (UseLogFile)
 										{
@@ -230,9 +230,9 @@ namespace QuaneNo
 										mergeNames[k],
 										StringResources.StringTable.LookupString(50918)
 									});
-									if (thyoroh1Lv != null)
+									if (statusListBox != null)
 									{
-										thyoroh1Lv.Items.Add(text10);
+										statusListBox.Items.Add(text10);
 									}
 									if (UseLogFile)
 									{
@@ -278,9 +278,9 @@ namespace QuaneNo
 			{
 				flag = true;
 				string text0 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(51096);
-				if (thyoroh1Lv != null)
+				if (statusListBox != null)
 				{
-					thyoroh1Lv.Items.Add(text0);
+					statusListBox.Items.Add(text0);
 				}
 				if (UseLogFile)
 				{
@@ -292,9 +292,9 @@ namespace QuaneNo
 			{
 				flag = true;
 				string text = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(50434);
-				if (thyoroh1Lv != null)
+				if (statusListBox != null)
 				{
-					thyoroh1Lv.Items.Add(text);
+					statusListBox.Items.Add(text);
 				}
 				if (UseLogFile)
 				{
@@ -357,9 +357,9 @@ namespace QuaneNo
 					if (swDocMgrDoc.AddCustomProperty(propertyToAdd, SwDmCustomInfoType.swDmCustomInfoText, text2))
 					{
 						string text3 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(50542);
-						if (thyoroh1Lv != null)
+						if (statusListBox != null)
 						{
-							thyoroh1Lv.Items.Add(text3);
+							statusListBox.Items.Add(text3);
 						}
 						if (UseLogFile)
 						{
@@ -371,9 +371,9 @@ namespace QuaneNo
 					else
 					{
 						string text4 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(50680);
-						if (thyoroh1Lv != null)
+						if (statusListBox != null)
 						{
-							thyoroh1Lv.Items.Add(text4);
+							statusListBox.Items.Add(text4);
 						}
 						if (UseLogFile)
 						{
@@ -398,9 +398,9 @@ namespace QuaneNo
 								if (swDMConfiguration2.AddCustomProperty(propertyToAdd, SwDmCustomInfoType.swDmCustomInfoText, text2))
 								{
 									string text5 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(50542);
-									if (thyoroh1Lv != null)
+									if (statusListBox != null)
 									{
-										thyoroh1Lv.Items.Add(text5);
+										statusListBox.Items.Add(text5);
 									}
 									if (UseLogFile)
 									{
@@ -412,9 +412,9 @@ namespace QuaneNo
 								else
 								{
 									string text6 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(50680);
-									if (thyoroh1Lv != null)
+									if (statusListBox != null)
 									{
-										thyoroh1Lv.Items.Add(text6);
+										statusListBox.Items.Add(text6);
 									}
 									if (UseLogFile)
 									{
@@ -444,9 +444,9 @@ namespace QuaneNo
 							if (swDocMgrDoc.AddCustomProperty(propertyToAdd, type3, text7))
 							{
 								string text8 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[num2] + StringResources.StringTable.LookupString(50776);
-								if (thyoroh1Lv != null)
+								if (statusListBox != null)
 								{
-									thyoroh1Lv.Items.Add(text8);
+									statusListBox.Items.Add(text8);
 								}
 								if (UseLogFile)
 								{
@@ -457,9 +457,9 @@ namespace QuaneNo
 								break;
 							}
 							string text9 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[num2] + StringResources.StringTable.LookupString(50918);
-							if (thyoroh1Lv != null)
+							if (statusListBox != null)
 							{
-								thyoroh1Lv.Items.Add(text9);
+								statusListBox.Items.Add(text9);
 							}
 							if (UseLogFile)
 							{
@@ -486,9 +486,9 @@ namespace QuaneNo
 										if (swDMConfiguration3.AddCustomProperty(propertyToAdd, type3, text7))
 										{
 											string text10 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[num2] + StringResources.StringTable.LookupString(50776);
-											if (thyoroh1Lv != null)
+											if (statusListBox != null)
 											{
-												thyoroh1Lv.Items.Add(text10);
+												statusListBox.Items.Add(text10);
 											}
 											if (UseLogFile)
 											{
@@ -499,9 +499,9 @@ namespace QuaneNo
 											break;
 										}
 										string text11 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[num2] + StringResources.StringTable.LookupString(50918);
-										if (thyoroh1Lv != null)
+										if (statusListBox != null)
 										{
-											thyoroh1Lv.Items.Add(text11);
+											statusListBox.Items.Add(text11);
 										}
 										if (UseLogFile)
 										{

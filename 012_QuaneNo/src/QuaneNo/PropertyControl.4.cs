@@ -340,11 +340,11 @@ namespace QuaneNo
                 string bDataLogMessage = "*** ERROR *** Ini File: " + this.iniFile.INIFilename + " Error: The ini file was not read correctly: " + bErrorMessage;
                 // The list is optional. Without it, the message is only shown and, when enabled,
                 // logged.
-                if (this.thyoroh1Lv != null)
+                if (this.statusListBox != null)
                 {
                     // Items.Add returns the new item's index, so this scrolls the list to show the
                     // latest message.
-                    this.thyoroh1Lv.TopIndex = this.thyoroh1Lv.Items.Add(bDataLogMessage);
+                    this.statusListBox.TopIndex = this.statusListBox.Items.Add(bDataLogMessage);
                 }
 
                 if (this.logEnabled == true)
@@ -358,9 +358,9 @@ namespace QuaneNo
                 // Error - the section was not read        
                 MessageBox.Show(bErrorMessage, "PW File Properties Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 string bDataLogMessage = "*** ERROR *** Ini File: " + this.iniFile.INIFilename + " Error: The ini file was not read correctly: " + bErrorMessage;
-                if (this.thyoroh1Lv != null)
+                if (this.statusListBox != null)
                 {
-                    this.thyoroh1Lv.TopIndex = this.thyoroh1Lv.Items.Add(bDataLogMessage);
+                    this.statusListBox.TopIndex = this.statusListBox.Items.Add(bDataLogMessage);
                 }
 
                 if (this.logEnabled == true)
@@ -374,9 +374,9 @@ namespace QuaneNo
                 // Error - the section was not read        
                 MessageBox.Show(bErrorMessage, "PW File Properties Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 string bDataLogMessage = "*** ERROR *** Ini File: " + this.iniFile.INIFilename + " Error: The ini file was not read correctly: " + bErrorMessage;
-                if (this.thyoroh1Lv != null)
+                if (this.statusListBox != null)
                 {
-                    this.thyoroh1Lv.TopIndex = this.thyoroh1Lv.Items.Add(bDataLogMessage);
+                    this.statusListBox.TopIndex = this.statusListBox.Items.Add(bDataLogMessage);
                 }
 
                 if (this.logEnabled == true)
@@ -390,9 +390,9 @@ namespace QuaneNo
                 // Error - the section was not read        
                 MessageBox.Show(bErrorMessage, "PW File Properties Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 string bDataLogMessage = "*** ERROR *** Ini File: " + this.iniFile.INIFilename + " Error: The ini file was not read correctly: " + bErrorMessage;
-                if (this.thyoroh1Lv != null)
+                if (this.statusListBox != null)
                 {
-                    this.thyoroh1Lv.TopIndex = this.thyoroh1Lv.Items.Add(bDataLogMessage);
+                    this.statusListBox.TopIndex = this.statusListBox.Items.Add(bDataLogMessage);
                 }
 
                 if (this.logEnabled == true)
@@ -406,9 +406,9 @@ namespace QuaneNo
                 // Error - the section was not read        
                 MessageBox.Show(bErrorMessage, "PW File Properties Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 string bDataLogMessage = "*** ERROR *** Ini File: " + this.iniFile.INIFilename + " Error: The ini file was not read correctly: " + bErrorMessage;
-                if (this.thyoroh1Lv != null)
+                if (this.statusListBox != null)
                 {
-                    this.thyoroh1Lv.TopIndex = this.thyoroh1Lv.Items.Add(bDataLogMessage);
+                    this.statusListBox.TopIndex = this.statusListBox.Items.Add(bDataLogMessage);
                 }
 
                 if (this.logEnabled == true)
@@ -422,9 +422,9 @@ namespace QuaneNo
                 // Error - the section was not read        
                 MessageBox.Show(bErrorMessage, "PW File Properties Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 string bDataLogMessage = "*** ERROR *** Ini File: " + this.iniFile.INIFilename + " Error: The ini file was not read correctly: " + bErrorMessage;
-                if (this.thyoroh1Lv != null)
+                if (this.statusListBox != null)
                 {
-                    this.thyoroh1Lv.TopIndex = this.thyoroh1Lv.Items.Add(bDataLogMessage);
+                    this.statusListBox.TopIndex = this.statusListBox.Items.Add(bDataLogMessage);
                 }
 
                 if (this.logEnabled == true)
@@ -439,9 +439,9 @@ namespace QuaneNo
                 // Error - the section was not read        
                 MessageBox.Show(bErrorMessage, "PW File Properties Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 string bDataLogMessage = "*** ERROR *** Ini File: " + this.iniFile.INIFilename + " Error: The ini file was not read correctly: " + bErrorMessage;
-                if (this.thyoroh1Lv != null)
+                if (this.statusListBox != null)
                 {
-                    this.thyoroh1Lv.TopIndex = this.thyoroh1Lv.Items.Add(bDataLogMessage);
+                    this.statusListBox.TopIndex = this.statusListBox.Items.Add(bDataLogMessage);
                 }
 
                 if (this.logEnabled == true)

@@ -3,8 +3,6 @@ using System.Data;
 using System.Linq;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
-using BaseUtils;
-using QuickType;
 
 namespace QuaneNo
 {

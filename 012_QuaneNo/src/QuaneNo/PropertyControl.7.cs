@@ -7,12 +7,8 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 
-using DraveTra;
-using DraveTra.PropertyObjects;
 using System.IO;
 
-using static DraveTra.Extensions;
-using DraveTraMethod.Library;
 using StringTable = global::StringResources.StringTable;
 
 namespace QuaneNo
@@ -91,9 +87,9 @@ namespace QuaneNo
                 case PropertyType_e.Custom:
 
                     sAction = "Custom Properties";
-                    if (thyoroh1Lv != null)
+                    if (statusListBox != null)
                     {
-                        thyoroh1Lv.TopIndex = thyoroh1Lv.Items.Add(sAction);
+                        statusListBox.TopIndex = statusListBox.Items.Add(sAction);
                     }
                     if (UseLogFile)
                     {
@@ -104,9 +100,9 @@ namespace QuaneNo
                 case PropertyType_e.AllConfigs:
 
                     sAction = "All Configurations";
-                    if (thyoroh1Lv != null)
+                    if (statusListBox != null)
                     {
-                        thyoroh1Lv.TopIndex = thyoroh1Lv.Items.Add(sAction);
+                        statusListBox.TopIndex = statusListBox.Items.Add(sAction);
                     }
                     if (UseLogFile)
                     {
@@ -117,9 +113,9 @@ namespace QuaneNo
                 case PropertyType_e.Config:
 
                     sAction = "Individual Configurations";
-                    if (thyoroh1Lv != null)
+                    if (statusListBox != null)
                     {
-                        thyoroh1Lv.TopIndex = thyoroh1Lv.Items.Add(sAction);
+                        statusListBox.TopIndex = statusListBox.Items.Add(sAction);
                     }
                     if (UseLogFile)
                     {
@@ -130,9 +126,9 @@ namespace QuaneNo
                 case PropertyType_e.CutList:
 
                     sAction = "Cut-List Properties";
-                    if (thyoroh1Lv != null)
+                    if (statusListBox != null)
                     {
-                        thyoroh1Lv.TopIndex = thyoroh1Lv.Items.Add(sAction);
+                        statusListBox.TopIndex = statusListBox.Items.Add(sAction);
                     }
                     if (UseLogFile)
                     {
@@ -173,9 +169,9 @@ namespace QuaneNo
 
                     // bApplyToConfigs is always true inside this branch, so the extra test never
                     // changes the result.
-                    if (bApplyToConfigs && thyoroh1Lv != null)
+                    if (bApplyToConfigs && statusListBox != null)
                     {
-                        thyoroh1Lv.Items.Add(sAction);
+                        statusListBox.Items.Add(sAction);
                     }
                     if (bApplyToConfigs && UseLogFile)
                     {
@@ -199,9 +195,9 @@ namespace QuaneNo
             // This reused variable holds log text here, not a configuration name. The header and
             // the per-configuration lines are shown only in configuration mode.
             sConfigName = "Update Properties";
-            if (bApplyToConfigs && thyoroh1Lv != null)
+            if (bApplyToConfigs && statusListBox != null)
             {
-                thyoroh1Lv.Items.Add(sConfigName);
+                statusListBox.Items.Add(sConfigName);
             }
             if (bApplyToConfigs && UseLogFile)
             {
@@ -216,9 +212,9 @@ namespace QuaneNo
                 // Logs the configuration name between arrows so leading or trailing spaces stay
                 // visible. An empty name prints as "=><=".
                 sConfigName = @"     Configuration Name=>" + objConfigurationName + "<=";
-                if (bApplyToConfigs && thyoroh1Lv != null)
+                if (bApplyToConfigs && statusListBox != null)
                 {
-                    thyoroh1Lv.Items.Add(sConfigName);
+                    statusListBox.Items.Add(sConfigName);
                 }
                 if (bApplyToConfigs && UseLogFile)
                 {
@@ -272,9 +268,9 @@ namespace QuaneNo
                             // of the remaining rows for this configuration. Rows below it are
                             // never applied.
                             sAction = "Unknown Table Layout Panel";
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(sAction);
+                                statusListBox.Items.Add(sAction);
                             }
                             if (UseLogFile)
                             {
@@ -329,9 +325,9 @@ namespace QuaneNo
                                 sAction = @"Failed to update " + sAppendFill + " properties as shown in File->Properties Dialog";
                             }
 
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(sAction);
+                                statusListBox.Items.Add(sAction);
                             }
                             if (UseLogFile)
                             {
@@ -378,9 +374,9 @@ namespace QuaneNo
                                 sAction = @"Failed to update " + sAppendFill + StringTable.LookupString(46656);
                             }
 
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(sAction);
+                                statusListBox.Items.Add(sAction);
                             }
                             if (UseLogFile)
                             {
@@ -424,9 +420,9 @@ namespace QuaneNo
                                 sAction = @"Failed to update " + sAppendFill + " properties as shown in File->Properties Dialog";
                             }
 
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(sAction);
+                                statusListBox.Items.Add(sAction);
                             }
                             if (UseLogFile)
                             {
@@ -470,9 +466,9 @@ namespace QuaneNo
                                 sAction = @"Failed to update " + sAppendFill + StringTable.LookupString(47004);
                             }
 
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(sAction);
+                                statusListBox.Items.Add(sAction);
                             }
                             if (UseLogFile)
                             {
@@ -516,9 +512,9 @@ namespace QuaneNo
                                 sAction = @"Failed to update " + sAppendFill + StringTable.LookupString(47204);
                             }
 
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(sAction);
+                                statusListBox.Items.Add(sAction);
                             }
                             if (UseLogFile)
                             {
@@ -561,9 +557,9 @@ namespace QuaneNo
                                 {
                                     sAction = @"Sub-Properties updated as shown in File->Properties Dialog->configuration specific properties, but NO properties were changed";
                                 }
-                                if (thyoroh1Lv != null)
+                                if (statusListBox != null)
                                 {
-                                    thyoroh1Lv.Items.Add(sAction);
+                                    statusListBox.Items.Add(sAction);
                                 }
                                 if (UseLogFile)
                                 {
@@ -580,9 +576,9 @@ namespace QuaneNo
                                 {
                                     sAction = @"Failed to update sub-properties as shown in File->Properties Dialog->configuration specific properties";
                                 }
-                                if (thyoroh1Lv != null)
+                                if (statusListBox != null)
                                 {
-                                    thyoroh1Lv.Items.Add(sAction);
+                                    statusListBox.Items.Add(sAction);
                                 }
                                 if (UseLogFile)
                                 {
@@ -621,9 +617,9 @@ namespace QuaneNo
                                 {
                                     sAction = @"Sub-Properties updated as shown in File->Properties Dialog->configuration specific properties, but NO properties were changed";
                                 }
-                                if (thyoroh1Lv != null)
+                                if (statusListBox != null)
                                 {
-                                    thyoroh1Lv.Items.Add(sAction);
+                                    statusListBox.Items.Add(sAction);
                                 }
                                 if (UseLogFile)
                                 {
@@ -640,9 +636,9 @@ namespace QuaneNo
                                 {
                                     sAction = @"Failed to update sub-properties as shown in File->Properties Dialog->configuration specific properties";
                                 }
-                                if (thyoroh1Lv != null)
+                                if (statusListBox != null)
                                 {
-                                    thyoroh1Lv.Items.Add(sAction);
+                                    statusListBox.Items.Add(sAction);
                                 }
                                 if (UseLogFile)
                                 {
@@ -659,9 +655,9 @@ namespace QuaneNo
             if (bApplyToConfigs)
             {
                 sConfigName = @"     Number of Configurations =" + objConfigurationNames.Length.ToString() + "<=";
-                if (thyoroh1Lv != null)
+                if (statusListBox != null)
                 {
-                    thyoroh1Lv.TopIndex = thyoroh1Lv.Items.Add(sConfigName);
+                    statusListBox.TopIndex = statusListBox.Items.Add(sConfigName);
                 }
                 if (UseLogFile)
                 {

@@ -95,9 +95,9 @@ namespace QuaneNo
                             var message = global::StringResources.StringTable.LookupString(48010) + currentCutList +
                                           global::StringResources.StringTable.LookupString(48068) + currentPropertyName +
                                           global::StringResources.StringTable.LookupString(9888);
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(message);
+                                statusListBox.Items.Add(message);
                             }
                             if (UseLogFile)
                             {
@@ -152,9 +152,9 @@ namespace QuaneNo
                             var message = global::StringResources.StringTable.LookupString(48080) + currentCutList +
                                           global::StringResources.StringTable.LookupString(48068) + currentPropertyName +
                                           global::StringResources.StringTable.LookupString(48136);
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(message);
+                                statusListBox.Items.Add(message);
                             }
                             if (UseLogFile)
                             {
@@ -167,9 +167,9 @@ namespace QuaneNo
                             var message = global::StringResources.StringTable.LookupString(48080) + currentCutList +
                                           global::StringResources.StringTable.LookupString(48068) + currentPropertyName +
                                           global::StringResources.StringTable.LookupString(48148);
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(message);
+                                statusListBox.Items.Add(message);
                             }
                             if (UseLogFile)
                             {
@@ -232,9 +232,9 @@ namespace QuaneNo
                         {
                             var message = global::StringResources.StringTable.LookupString(48234) + currentPropertyName +
                                           global::StringResources.StringTable.LookupString(9888);
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(message);
+                                statusListBox.Items.Add(message);
                             }
                             if (UseLogFile)
                             {
@@ -251,9 +251,9 @@ namespace QuaneNo
                     {
                         var message = global::StringResources.StringTable.LookupString(48234) + currentPropertyName +
                                       global::StringResources.StringTable.LookupString(9888);
-                        if (thyoroh1Lv != null)
+                        if (statusListBox != null)
                         {
-                            thyoroh1Lv.Items.Add(message);
+                            statusListBox.Items.Add(message);
                         }
                         if (UseLogFile)
                         {
@@ -294,9 +294,9 @@ namespace QuaneNo
                     {
                         var message = global::StringResources.StringTable.LookupString(48270) + currentPropertyName +
                                       global::StringResources.StringTable.LookupString(48136);
-                        if (thyoroh1Lv != null)
+                        if (statusListBox != null)
                         {
-                            thyoroh1Lv.Items.Add(message);
+                            statusListBox.Items.Add(message);
                         }
                         if (UseLogFile)
                         {
@@ -308,9 +308,9 @@ namespace QuaneNo
                     {
                         var message = global::StringResources.StringTable.LookupString(48270) + currentPropertyName +
                                       global::StringResources.StringTable.LookupString(48304);
-                        if (thyoroh1Lv != null)
+                        if (statusListBox != null)
                         {
-                            thyoroh1Lv.Items.Add(message);
+                            statusListBox.Items.Add(message);
                         }
                         if (UseLogFile)
                         {
@@ -489,9 +489,9 @@ namespace QuaneNo
                         var message = global::StringResources.StringTable.LookupString(48342) + currentCutList +
                                       global::StringResources.StringTable.LookupString(48068) + cName +
                                       global::StringResources.StringTable.LookupString(9888);
-                        if (thyoroh1Lv != null)
+                        if (statusListBox != null)
                         {
-                            thyoroh1Lv.Items.Add(message);
+                            statusListBox.Items.Add(message);
                         }
                         if (UseLogFile)
                         {
@@ -560,9 +560,9 @@ namespace QuaneNo
                                           global::StringResources.StringTable.LookupString(48068) + cName +
                                           global::StringResources.StringTable.LookupString(48488) + deleted +
                                           global::StringResources.StringTable.LookupString(48540);
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(message);
+                                statusListBox.Items.Add(message);
                             }
                             if (UseLogFile)
                             {
@@ -581,9 +581,9 @@ namespace QuaneNo
                                           global::StringResources.StringTable.LookupString(48068) + cName +
                                           global::StringResources.StringTable.LookupString(48488) + exists +
                                           global::StringResources.StringTable.LookupString(48594);
-                            if (thyoroh1Lv != null)
+                            if (statusListBox != null)
                             {
-                                thyoroh1Lv.Items.Add(message);
+                                statusListBox.Items.Add(message);
                             }
                             if (UseLogFile)
                             {

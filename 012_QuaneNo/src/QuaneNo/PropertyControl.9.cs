@@ -86,9 +86,9 @@ namespace QuaneNo
                         if (this.ContainsValueAtIndices(this.sixthSection, configName, configWildcard, ref indexHolder))
                         {
                             string output2 = "Custom Property '" + prop + "' setting is 'None'. Hence skipping ...";
-                            if (this.thyoroh1Lv != null)
+                            if (this.statusListBox != null)
                             {
-                                this.thyoroh1Lv.Items.Add(output2);
+                                this.statusListBox.Items.Add(output2);
                             }
                             if (this.UseLogFile)
                             {
@@ -104,9 +104,9 @@ namespace QuaneNo
                     else
                     {
                         string output3 = "Custom Property '" + prop + "' is available in the Variable Table and hence skipping ...";
-                        if (this.thyoroh1Lv != null)
+                        if (this.statusListBox != null)
                         {
-                            this.thyoroh1Lv.Items.Add(output3);
+                            this.statusListBox.Items.Add(output3);
                         }
                         if (this.UseLogFile)
                         {
@@ -235,9 +235,9 @@ namespace QuaneNo
                         output4,
                         " updated to the document"
                     });
-                    if (this.thyoroh1Lv != null)
+                    if (this.statusListBox != null)
                     {
-                        this.thyoroh1Lv.Items.Add(output5);
+                        this.statusListBox.Items.Add(output5);
                     }
                     if (this.UseLogFile)
                     {
@@ -271,9 +271,9 @@ namespace QuaneNo
                         output6,
                         "' document"
                     });
-                    if (this.thyoroh1Lv != null)
+                    if (this.statusListBox != null)
                     {
-                        this.thyoroh1Lv.Items.Add(output7);
+                        this.statusListBox.Items.Add(output7);
                     }
                     if (this.UseLogFile)
                     {
@@ -442,9 +442,9 @@ namespace QuaneNo
                                     prop,
                                     "' setting is 'None'. Hence skipping ..."
                                 });
-                                if (this.thyoroh1Lv != null)
+                                if (this.statusListBox != null)
                                 {
-                                    this.thyoroh1Lv.Items.Add(output2);
+                                    this.statusListBox.Items.Add(output2);
                                 }
                                 if (this.UseLogFile)
                                 {
@@ -456,9 +456,9 @@ namespace QuaneNo
                         else
                         {
                             string output3 = "Custom Property '" + prop + "' is in Variable Table and hence skipping ...";
-                            if (this.thyoroh1Lv != null)
+                            if (this.statusListBox != null)
                             {
-                                this.thyoroh1Lv.Items.Add(output3);
+                                this.statusListBox.Items.Add(output3);
                             }
                             if (this.UseLogFile)
                             {
@@ -579,9 +579,9 @@ namespace QuaneNo
                                     output4,
                                     " updated to the document"
                                 });
-                                if (this.thyoroh1Lv != null)
+                                if (this.statusListBox != null)
                                 {
-                                    this.thyoroh1Lv.Items.Add(output5);
+                                    this.statusListBox.Items.Add(output5);
                                 }
                                 if (this.UseLogFile)
                                 {
@@ -608,9 +608,9 @@ namespace QuaneNo
                                     output6,
                                     "' document"
                                 });
-                                if (this.thyoroh1Lv != null)
+                                if (this.statusListBox != null)
                                 {
-                                    this.thyoroh1Lv.Items.Add(output7);
+                                    this.statusListBox.Items.Add(output7);
                                 }
                                 if (this.UseLogFile)
                                 {

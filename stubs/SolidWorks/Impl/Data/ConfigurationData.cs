@@ -8,6 +8,8 @@ namespace SolidWorks.Interop.Impl.Data
     /// <summary>A configuration with its own custom properties.</summary>
     public class ConfigurationData
     {
+        [XmlElement("CutListItem")]
+        public List<CutListItemData> CutListItems { get; set; } = new List<CutListItemData>();
         [XmlAttribute]
         public string Name { get; set; }
         [XmlElement("Property")]
