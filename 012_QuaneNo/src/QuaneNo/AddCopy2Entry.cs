@@ -79,7 +79,7 @@ namespace QuaneNo
             m_ActivateExcludeList = ActivateExcludeList;
 
 
-            if (this.m_PropertyType == PropertyControl.PropertyType_e.Global)
+            if (this.m_PropertyType == PropertyControl.PropertyType_e.Custom)
             {
                 this.DescriptionLabel.Text = Global.Static.Resource_Instance.GetString("strFormText_AllPropertiesNoCfg");
                 this.CustomControlTab.TabPages.Remove(this.tabPage_Cfgs);
@@ -206,7 +206,7 @@ namespace QuaneNo
             // that case the entry counts as a pure exclude-list entry and is accepted as long as
             // the exclude list is filled.
             if ((PropertyName_is_empty == true) &&
-                ((m_PropertyType == PropertyControl.PropertyType_e.Global || m_PropertyType == PropertyControl.PropertyType_e.AllConfigs) == false || CutListName_is_empty == true) &&
+                ((m_PropertyType == PropertyControl.PropertyType_e.Custom || m_PropertyType == PropertyControl.PropertyType_e.AllConfigs) == false || CutListName_is_empty == true) &&
                 ((m_PropertyType == PropertyControl.PropertyType_e.Config || m_PropertyType == PropertyControl.PropertyType_e.CutList) == false || (CutListName_is_empty == true && ConfigName_is_empty == true)))
             {
                 if (ExcludeList_is_empty == true)

@@ -11,7 +11,7 @@ namespace QuaneNo
     public partial class AddCopyEntry : Form
     {
         #region Fields
-        private PropertyControl.PropertyType_e _PropertyType = PropertyControl.PropertyType_e.All;
+        private PropertyControl.PropertyType_e _PropertyType = PropertyControl.PropertyType_e.Custom;
         private bool _ActivateWildcardsInPropertyName = false;
         private bool _ActivateWildcardsInConfigName = false;
         private bool _ActivateExcludeList = false;
@@ -35,7 +35,7 @@ namespace QuaneNo
             #region PropertyType
 
             // Einstellungen für All-Property (Element)
-            if (_PropertyType == PropertyControl.PropertyType_e.All)
+            if (_PropertyType == PropertyControl.PropertyType_e.Custom)
             {
                 this.headerLabel.Text = Language.Get(1574);
                 this.tabPageProperty.Text = Language.Get(1575);
@@ -159,7 +159,7 @@ namespace QuaneNo
             Boolean emptyConfigName = String.IsNullOrEmpty(ConfigName);
             Boolean emptyExcludeList = (ExcludeList == null ? true : ExcludeList.Count() == 0);
 
-            Boolean isAllOrConfig = this._PropertyType == PropertyControl.PropertyType_e.All || this._PropertyType == PropertyControl.PropertyType_e.Config;
+            Boolean isAllOrConfig = this._PropertyType == PropertyControl.PropertyType_e.Custom || this._PropertyType == PropertyControl.PropertyType_e.Config;
 
             // Nur Ausschlussliste angegeben
             Boolean onlyExcludeList = emptyPropertyName == true && (isAllOrConfig == false || emptyConfigName == true);
@@ -237,7 +237,7 @@ namespace QuaneNo
 
             // ConfigName comes from the configuration box for All and Config and from the cut-list
             // box for CutList. Any other type leaves it as an empty string.
-            if (this._PropertyType == PropertyControl.PropertyType_e.All || this._PropertyType == PropertyControl.PropertyType_e.Config)
+            if (this._PropertyType == PropertyControl.PropertyType_e.Custom || this._PropertyType == PropertyControl.PropertyType_e.Config)
             {
                 if (String.IsNullOrEmpty(textBoxConfigName.Text.Trim()) == true)
                 {

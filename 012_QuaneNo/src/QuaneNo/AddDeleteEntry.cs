@@ -63,7 +63,7 @@ namespace QuaneNo
             // Drops the pages that do not apply to this entry type. Property and AllConfigs keep
             // only the property page and the exclude page. Config keeps the config page, and any
             // other type keeps the cut-list page.
-            if ((this.PropertyType == PropertyType_e.Property) || (this.PropertyType == PropertyType_e.AllConfigs))
+            if ((this.PropertyType == PropertyType_e.Custom) || (this.PropertyType == PropertyType_e.AllConfigs))
             {
                 this.MainTabControl.TabPages.Remove(this.AddConfigPage);
                 this.MainTabControl.TabPages.Remove(this.AddCutListPage);

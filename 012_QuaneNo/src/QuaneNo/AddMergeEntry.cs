@@ -37,7 +37,7 @@ namespace QuaneNo
             // The visible page order depends on these removals. With both optional pages removed,
             // the names page is at index 1. With one removed, it is at index 2. InputCheck selects
             // pages by these indices.
-            if (moPropertyType == PropertyType_e.All || moPropertyType == PropertyType_e.AllConfigs)
+            if (moPropertyType == PropertyType_e.Custom || moPropertyType == PropertyType_e.AllConfigs)
             {
                 // file-properties and configuration specific properties are not transferred 
                 tabControl_MergeOptions.TabPages.Remove(tabPage_ConfigName);

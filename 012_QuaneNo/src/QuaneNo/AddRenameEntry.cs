@@ -38,7 +38,7 @@ namespace QuaneNo
             // Pages are removed rather than hidden so that the remaining order (name, optional
             // config or cut-list name, value, optional exclude page) matches the indices used in
             // ValidateInput.
-            if (this._PropertyType == PropertyType_e.Component || this._PropertyType == PropertyType_e.AllConfigs)
+            if (this._PropertyType == PropertyType_e.Custom || this._PropertyType == PropertyType_e.AllConfigs)
             {
                 this.tabControl.TabPages.Remove(this.configNameTabPage);
                 this.tabControl.TabPages.Remove(this.cutListNameTabPage);
@@ -54,7 +54,7 @@ namespace QuaneNo
             // Exclude pages stay only when the list is switched on and the type is Config or
             // CutList; then only the page matching that type remains.
             if (!this._ActivateExcludeList ||
-                this._PropertyType == PropertyType_e.Component || this._PropertyType == PropertyType_e.AllConfigs)
+                this._PropertyType == PropertyType_e.Custom || this._PropertyType == PropertyType_e.AllConfigs)
             {
                 this.tabControl.TabPages.Remove(this.excludeConfigTabPage);
                 this.tabControl.TabPages.Remove(this.excludeCutListTabPage);

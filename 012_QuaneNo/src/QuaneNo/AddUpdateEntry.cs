@@ -30,7 +30,7 @@ namespace QuaneNo
             // Pages are removed before the exclude tab is handled, and this changes the tab
             // indices that IsDataValid selects later. FileProperty and AllConfigs end up with only
             // the Name and Value tabs, plus Exclude when it is active.
-            if (PTYPE_TO_ADD == PropertyControl.PropertyType_e.FileProperty ||
+            if (PTYPE_TO_ADD == PropertyControl.PropertyType_e.Custom ||
                 PTYPE_TO_ADD == PropertyControl.PropertyType_e.AllConfigs)
             {
                 this.tabControl.TabPages.Remove(this.tabPageConfigOrCutList);

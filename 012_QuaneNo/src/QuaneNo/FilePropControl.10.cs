@@ -342,7 +342,7 @@ namespace QuaneNo
             {
                 if (AutoApplyRadio.Checked)
                 {
-                    TestMode(ListOfFiles, true, true, true, true);
+                    RecognizeProperties(ListOfFiles, true, true, true, true);
                 }
                 else
                 {
@@ -436,7 +436,7 @@ namespace QuaneNo
         {
             String rMsg = "";
             string newTitle = "";
-            IsDemoMode = GetLicenseLibrary().ShowLicenseForm(ref rMsg);
+            licensed = GetLicenseLibrary().ShowLicenseForm(ref rMsg);
             if (rMsg != "")
             {
                 var strVersion = Assembly.GetExecutingAssembly().GetName().Version.ToString();
@@ -474,13 +474,13 @@ namespace QuaneNo
             // dialog closes. The result is read only after that, so Matches and Cancelled must be
             // final by then.
             FileSearchWorkArgs search = new FileSearchWorkArgs();
-            search.Paths = paths;
+            search.SearchPatterns = paths;
             search.Recursive = recursive;
             search.IncludeReadOnly = includeReadOnly;
             userAborted = false;
             // A null path array returns null with userAborted false. Callers must tell this apart
             // from an empty list.
-            if (search.Paths == null)
+            if (search.SearchPatterns == null)
             {
                 return null;
             }

@@ -382,9 +382,9 @@ namespace QuaneNo
             message = "";
             try
             {
-                // The CLSID is passed directly so Excel is started through COM without a typed
-                // ProgID lookup; a null result ends the import with no message set.
-                Excel.Application excelApplication = (Excel.Application)Activator.CreateInstance(Type.GetTypeFromCLSID(new Guid("00024500-0000-0000-C000-000000000046")));
+                // Excel is started through COM by its ProgID; a null result ends the import with
+                // no message set.
+                Excel.Application excelApplication = (Excel.Application)Microsoft.VisualBasic.Interaction.CreateObject("Excel.Application");
                 Excel.Workbook wBook = null;
                 Excel.Worksheet wSheet = null;
 

@@ -130,7 +130,7 @@ namespace QuaneNo
                         // different set of reserved, config and cutlist columns.
                         if (grid.Tag.ToString() == "jHr7fxzsg")
                         {
-                            if (column.Index == DocumentPropertyHelpers.FirstReservedColumn || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn || column.Index == DocumentPropertyHelpers.ConfigColumnIndex)
+                            if (column.Index == DocumentPropertyHelpers.FilePathColumnIndex || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn || column.Index == DocumentPropertyHelpers.ConfigColumnIndex)
                             {
                                 continue;
                             }
@@ -142,7 +142,7 @@ namespace QuaneNo
                         }
                         else if (grid.Tag.ToString() == "vSK7u1CBT")
                         {
-                            if (column.Index == DocumentPropertyHelpers.FirstReservedColumn || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn)
+                            if (column.Index == DocumentPropertyHelpers.FilePathColumnIndex || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn)
                             {
                                 continue;
                             }
@@ -152,7 +152,7 @@ namespace QuaneNo
                                 continue;
                             }
                         }
-                        else if (grid.Tag.ToString() == "JlT7AT929v" && (column.Index == DocumentPropertyHelpers.FirstReservedColumn || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn))
+                        else if (grid.Tag.ToString() == "JlT7AT929v" && (column.Index == DocumentPropertyHelpers.FilePathColumnIndex || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn))
                         {
                             continue;
                         }
@@ -230,7 +230,7 @@ namespace QuaneNo
             {
                 if (dgvGrid.Tag.ToString() == "jHr7fxzsg")
                 {
-                    if (column.Index == DocumentPropertyHelpers.FirstReservedColumn || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn || column.Index == DocumentPropertyHelpers.ConfigColumnIndex)
+                    if (column.Index == DocumentPropertyHelpers.FilePathColumnIndex || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn || column.Index == DocumentPropertyHelpers.ConfigColumnIndex)
                     {
                         continue;
                     }
@@ -242,7 +242,7 @@ namespace QuaneNo
                 }
                 else if (dgvGrid.Tag.ToString() == "vSK7u1CBT")
                 {
-                    if (column.Index == DocumentPropertyHelpers.FirstReservedColumn || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn)
+                    if (column.Index == DocumentPropertyHelpers.FilePathColumnIndex || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn)
                     {
                         continue;
                     }
@@ -252,7 +252,7 @@ namespace QuaneNo
                         continue;
                     }
                 }
-                else if (dgvGrid.Tag.ToString() == "JlT7AT929v" && (column.Index == DocumentPropertyHelpers.FirstReservedColumn || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn))
+                else if (dgvGrid.Tag.ToString() == "JlT7AT929v" && (column.Index == DocumentPropertyHelpers.FilePathColumnIndex || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn))
                 {
                     continue;
                 }
@@ -394,7 +394,7 @@ namespace QuaneNo
                 var list = new List<bool>();
                 foreach (DataGridViewColumn dataGridViewColumn in grid.Columns)
                 {
-                    if (dataGridViewColumn.Index == DocumentPropertyHelpers.SecondReservedColumn || dataGridViewColumn.Index == DocumentPropertyHelpers.FirstReservedColumn)
+                    if (dataGridViewColumn.Index == DocumentPropertyHelpers.SecondReservedColumn || dataGridViewColumn.Index == DocumentPropertyHelpers.FilePathColumnIndex)
                     {
                         continue;
                     }
@@ -589,7 +589,7 @@ namespace QuaneNo
             }
 
             // The grid is reloaded so the new preview state takes effect immediately.
-            DgvReload(MainDataGrid, customEditValues, exclusive: true, isCompare: false, isLast: false, adjustCells: true);
+            DgvReload(MainDataGrid, customEditValues, true, false, false, true);
         }
 
         private void OnToggleSecondHideClick(object sender, EventArgs e)
@@ -604,7 +604,7 @@ namespace QuaneNo
                 previewItem.Image = Resources.show;
             }
 
-            DgvReload(configGrid, configDeletedProperties, exclusive: false, isCompare: true, isLast: false, adjustCells: true);
+            DgvReload(configGrid, configDeletedProperties, false, true, false, true);
         }
 
         private void OnToggleThirdHideClick(object sender, EventArgs e)
@@ -619,7 +619,7 @@ namespace QuaneNo
                 cutlistPreviewItem.Image = Resources.show;
             }
 
-            DgvReload(cutlistGrid, columnNames, exclusive: false, isCompare: false, isLast: true, adjustCells: true);
+            DgvReload(cutlistGrid, columnNames, false, false, true, true);
         }
 
         private void OpenMainFilterForm(object sender, EventArgs e)
@@ -627,31 +627,31 @@ namespace QuaneNo
             // Filter candidates are the keys of all FilterItems, deduplicated case-insensitively.
             // The form is non-modal and opens at the bottom-right corner of the menu item. Each OK
             // click filters again with the values selected at that moment.
-            FormGridFilter formGridFilter = new FormGridFilter(MainDataGrid, FilterItems.SelectMany((ProjectDocument x) => x.Keys).Distinct(StringComparer.CurrentCultureIgnoreCase).ToList(), customHeaders.ToArray(), customMenuStrip.PointToScreen(new Point(listPasteItem.Bounds.Right, listPasteItem.Bounds.Bottom)), settings.max_custom_properties_columns);
-            formGridFilter.btnOk.Click += delegate
-            {
-                FilterRows(MainDataGrid, formGridFilter.GetSelectedValues());
-            };
+            FormGridFilter formGridFilter = new FormGridFilter(MainDataGrid, FilterItems.SelectMany((ProjectDocument x) => x.PropertyNames).Distinct(StringComparer.CurrentCultureIgnoreCase).ToList(), customHeaders.ToArray(), customMenuStrip.PointToScreen(new Point(listPasteItem.Bounds.Right, listPasteItem.Bounds.Bottom)), settings.max_custom_properties_columns);
+            FilterClosedHandler closedHandler = new FilterClosedHandler();
+            closedHandler.Dialog = formGridFilter;
+            closedHandler.Owner = this;
+            formGridFilter.btnOk.Click += closedHandler.OnFilterClosed;
             formGridFilter.Show();
         }
 
         private void OpenSecondFilterForm(object sender, EventArgs e)
         {
-            FormGridFilter formGridFilter = new FormGridFilter(configGrid, FilterItems.SelectMany((ProjectDocument x) => x.Keys).Distinct(StringComparer.CurrentCultureIgnoreCase).ToList(), configHeaders.ToArray(), configMenuStrip.PointToScreen(new Point(listDeleteItem.Bounds.Right, listDeleteItem.Bounds.Bottom)), settings.max_config_properties_columns);
-            formGridFilter.btnOk.Click += delegate
-            {
-                FilterRows(configGrid, formGridFilter.GetSelectedValues());
-            };
+            FormGridFilter formGridFilter = new FormGridFilter(configGrid, FilterItems.SelectMany((ProjectDocument x) => x.PropertyNames).Distinct(StringComparer.CurrentCultureIgnoreCase).ToList(), configHeaders.ToArray(), configMenuStrip.PointToScreen(new Point(listDeleteItem.Bounds.Right, listDeleteItem.Bounds.Bottom)), settings.max_config_properties_columns);
+            SecondFilterClosedHandler closedHandler = new SecondFilterClosedHandler();
+            closedHandler.Dialog = formGridFilter;
+            closedHandler.Owner = this;
+            formGridFilter.btnOk.Click += closedHandler.OnSecondFilterClosed;
             formGridFilter.Show();
         }
 
         private void OpenThirdFilterForm(object sender, EventArgs e)
         {
-            FormGridFilter formGridFilter = new FormGridFilter(cutlistGrid, FilterItems.SelectMany((ProjectDocument x) => x.Keys).Distinct(StringComparer.CurrentCultureIgnoreCase).ToList(), cutlistHeaders.ToArray(), cutlistMenuStrip.PointToScreen(new Point(cutlistSortItem.Bounds.Right, cutlistSortItem.Bounds.Bottom)), settings.max_cutlist_properties_columns);
-            formGridFilter.btnOk.Click += delegate
-            {
-                FilterRows(cutlistGrid, formGridFilter.GetSelectedValues());
-            };
+            FormGridFilter formGridFilter = new FormGridFilter(cutlistGrid, FilterItems.SelectMany((ProjectDocument x) => x.PropertyNames).Distinct(StringComparer.CurrentCultureIgnoreCase).ToList(), cutlistHeaders.ToArray(), cutlistMenuStrip.PointToScreen(new Point(cutlistSortItem.Bounds.Right, cutlistSortItem.Bounds.Bottom)), settings.max_cutlist_properties_columns);
+            ThirdFilterClosedHandler closedHandler = new ThirdFilterClosedHandler();
+            closedHandler.Dialog = formGridFilter;
+            closedHandler.Owner = this;
+            formGridFilter.btnOk.Click += closedHandler.OnThirdFilterClosed;
             formGridFilter.Show();
         }
 

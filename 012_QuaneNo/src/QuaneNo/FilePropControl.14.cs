@@ -154,12 +154,12 @@ namespace QuaneNo
             // File existence is checked again here. Distinct keeps each referenced file once, even
             // when it contributed several property entries.
             referencedFilenamesWithEmptyLines = FileEntries.
-                                                Where(x => File.Exists(x.FullFilenameWithExtension)).
-                                                Select(a => a.FullFilenameWithExtension).Distinct().ToList();
+                                                Where(x => File.Exists(x.GetName2())).
+                                                Select(a => a.GetName2()).Distinct().ToList();
 
             if (AutoApplyRadio.Checked)
             {
-                KYGA9BbHxI(
+                RecognizeProperties(
                     referencedFilenamesWithEmptyLines,
                     !Q12,
                     Q12 ? true : false,
@@ -173,7 +173,7 @@ namespace QuaneNo
         private void OnMainLoadClicked(object sender, EventArgs e)
         {
             LoadFileProperties(new string[] { Convert.ToChar(9).ToString() }, false, false);
-            MarkModifiedRows(MainDataGrid, mainMenuItem, j6JQzEnocB);
+            MarkModifiedRows(MainDataGrid, mainMenuItem, MainSaveAsMenuItem);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -325,7 +325,7 @@ namespace QuaneNo
             switch (dgView.Name)
             {
                 case "dgvMainPreview":
-                    UpdateDirtyMarkers(dgView, mainMenuItem, j6JQzEnocB, mainUndoManager, MainUndoMenuItem, MainRedoMenuItem, IsDgvMainPreviewMode);
+                    UpdateDirtyMarkers(dgView, mainMenuItem, MainSaveAsMenuItem, mainUndoManager, MainUndoMenuItem, MainRedoMenuItem, IsDgvMainPreviewMode);
                     break;
                 case "dgvTableConfiguration":
                     UpdateDirtyMarkers(dgView, configMenuItem, ConfigSaveAsMenuItem, configUndoManager, ConfigUndoMenuItem, ConfigRedoMenuItem, IsDgvConfigPreviewMode);
@@ -364,13 +364,13 @@ namespace QuaneNo
         private void ToggleLayoutRowHeight()
         {
             // The row height switches between exactly 30 and 280. Any other height is set to 30.
-            if (TL1ktRgebA.RowStyles[1].Height == 30f)
+            if (layoutTable.RowStyles[1].Height == 30f)
             {
-                TL1ktRgebA.RowStyles[1].Height = 280f;
+                layoutTable.RowStyles[1].Height = 280f;
             }
             else
             {
-                TL1ktRgebA.RowStyles[1].Height = 30f;
+                layoutTable.RowStyles[1].Height = 30f;
             }
         }
 
@@ -426,7 +426,7 @@ namespace QuaneNo
         private void CollapseConfigPane()
         {
             isRestoringSplitters = true;
-            if (!zDyPlivp9m.Checked)
+            if (!ConfigPaneToggleMenuItem.Checked)
             {
                 splitContainer_Properties.SplitterDistance = ClampToZero(splitContainer_Properties.Panel1MinSize);
                 configPaneCollapsed = true;

@@ -48,7 +48,7 @@ namespace QuaneNo
                         dictColumnsData.Add(col.HeaderText, new FormData() { Values = values, Configurations = configurations, CutlistItems = cutlistItems });
                 }
                 Dictionary<string, string> dictSourceProps = new Dictionary<string, string>();
-                FormTransferProperty frm = new FormTransferProperty(dgv, dictColumnsData, MainDataGrid, MainPaneToggleMenuItem, configGrid, zDyPlivp9m, cutlistGrid, CutlistToggleMenuItem);
+                FormTransferProperty frm = new FormTransferProperty(dgv, dictColumnsData, MainDataGrid, MainPaneToggleMenuItem, configGrid, ConfigPaneToggleMenuItem, cutlistGrid, CutlistToggleMenuItem);
                 if (frm.ShowDialog() == DialogResult.OK)
                 {
                     if (frm.cmbTarget.Text != string.Empty)
@@ -140,7 +140,7 @@ namespace QuaneNo
             }
             else if (dgv.SelectedCells.Count > 0)
             {
-                FormTransferProperty frm = new FormTransferProperty(dgv, null, MainDataGrid, MainPaneToggleMenuItem, configGrid, zDyPlivp9m, cutlistGrid, CutlistToggleMenuItem);
+                FormTransferProperty frm = new FormTransferProperty(dgv, null, MainDataGrid, MainPaneToggleMenuItem, configGrid, ConfigPaneToggleMenuItem, cutlistGrid, CutlistToggleMenuItem);
                 if (frm.ShowDialog() == DialogResult.OK)
                 {
                     if (frm.cmbTarget.Text != string.Empty)
@@ -166,7 +166,7 @@ namespace QuaneNo
                     foreach (DataGridViewCell cell in dgv.SelectedCells)
                     {
                         string colHeaderName = dgv.Columns[cell.ColumnIndex].HeaderText;
-                        string refConfigurationName = dgv.Rows[cell.RowIndex].Cells[DocumentPropertyHelpers.ReferenceColumnIndex].Value.ToString();
+                        string refConfigurationName = dgv.Rows[cell.RowIndex].Cells[DocumentPropertyHelpers.ConfigColumnIndex].Value.ToString();
                         string value = cell.Value.ToString();
                         DataColumn col = new DataColumn(colHeaderName);
                         dtWorkTable = ((DataView)dgvTarget.DataSource).Table;
@@ -186,7 +186,7 @@ namespace QuaneNo
                             // The ordinal is taken from the source grid but used against the
                             // target table, so both tables must place the reference column at the
                             // same ordinal.
-                            int referenceColumnOrdinal = DocumentPropertyHelpers.GetColumnOrdinal(dgv, DocumentPropertyHelpers.ReferenceColumnIndex);
+                            int referenceColumnOrdinal = DocumentPropertyHelpers.GetColumnOrdinal(dgv, DocumentPropertyHelpers.ConfigColumnIndex);
                             // In cell mode a value is written only to target rows whose reference
                             // column matches the source row's reference value, so one selected
                             // cell can fill several rows with that reference.
@@ -223,7 +223,7 @@ namespace QuaneNo
                 if (dgvTarget.Tag.ToString() == "MDGVMAIN")
                 {
                     mnuPrv = mainMenuItem;
-                    mnuAlt = j6JQzEnocB;
+                    mnuAlt = MainSaveAsMenuItem;
                 }
                 if (dgvTarget.Tag.ToString() == "MDGVCONFIG")
                 {

@@ -33,13 +33,13 @@ namespace QuaneNo
 
                 // These four reserved columns are styled the same way. They are frozen so they
                 // stay in view when the grid scrolls sideways.
-                if (Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.FirstReservedColumn || Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.SecondReservedColumn ||
+                if (Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.FilePathColumnIndex || Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.SecondReservedColumn ||
                     Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.ConfigColumnIndex || Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.CutlistColumnIndex)
                 {
                     // The first reserved column is always hidden. The config column is hidden only
                     // while sorting is enabled, and the cut-list column only while a filter is
                     // active.
-                    if (Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.FirstReservedColumn ||
+                    if (Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.FilePathColumnIndex ||
                         (Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.ConfigColumnIndex && Context.IsSortEnabled) ||
                         (Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.CutlistColumnIndex && Context.IsFilterActive))
                     {
@@ -57,7 +57,7 @@ namespace QuaneNo
 
                 // The first and second reserved columns never get header buttons. Everything below
                 // skips them.
-                if (Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.FirstReservedColumn &&
+                if (Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.FilePathColumnIndex &&
                     Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.SecondReservedColumn)
                 {
                     // The grid's Tag decides which property family this grid shows. Only one of
@@ -65,7 +65,7 @@ namespace QuaneNo
                     // different looked-up strings. If Tag is null, ToString throws here.
                     if (Context.Grid.Tag.ToString() == COLUMN_SELECT &&
                         Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.SecondReservedColumn && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ThirdReservedColumn &&
-                        Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.FirstReservedColumn && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ConfigColumnIndex &&
+                        Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.FilePathColumnIndex && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ConfigColumnIndex &&
                         Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.CutlistColumnIndex)
                     {
                         // StartIndex counts the columns already made visible, and it goes up only
@@ -107,7 +107,7 @@ namespace QuaneNo
                     // limit, configHeaders and configDeletedProperties.
                     if (Context.Grid.Tag.ToString() == COLUMN_REFER &&
                         Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.SecondReservedColumn && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ThirdReservedColumn &&
-                        Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.FirstReservedColumn && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ConfigColumnIndex &&
+                        Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.FilePathColumnIndex && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ConfigColumnIndex &&
                         Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.CutlistColumnIndex)
                     {
                         if (StartIndex >= Context.Owner.settings.max_config_properties_columns)
@@ -138,7 +138,7 @@ namespace QuaneNo
                     // cut-list limit, cutlistHeaders and columnNames.
                     if (Context.Grid.Tag.ToString() == COLUMN_BOM &&
                         Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.SecondReservedColumn && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ThirdReservedColumn &&
-                        Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.FirstReservedColumn && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ConfigColumnIndex &&
+                        Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.FilePathColumnIndex && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ConfigColumnIndex &&
                         Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.CutlistColumnIndex)
                     {
                         if (StartIndex >= Context.Owner.settings.max_cutlist_properties_columns)

@@ -39,7 +39,7 @@ namespace QuaneNo
                 gridContext.Owner.FilterRowsByColumnTags(gridContext.Grid);
                 // Rows are shown again only when no column is filtered at all, so rows still
                 // hidden by another column's filter stay hidden.
-                if (gridContext.Grid.Columns.Cast<DataGridViewColumn>().Where(gridContext.IsColumnFiltered).Count() == 0)
+                if (gridContext.Grid.Columns.Cast<DataGridViewColumn>().Where(gridContext.HasFilterTag).Count() == 0)
                 {
                     List<DataGridViewRow> hiddenRows = gridContext.Grid.Rows.Cast<DataGridViewRow>().Where(DelegateCache2.Instance.IsRowHidden).ToList();
                     hiddenRows.ForEach(DelegateCache2.Instance.ShowRow);
@@ -111,12 +111,12 @@ namespace QuaneNo
             {
                 // Compares against the path column of the cell's row, whichever column the cell
                 // itself is in.
-                return p.FilePath == Holder.Grid.Rows[Cell.RowIndex].Cells[DocumentPropertyHelpers.DocPathColumnName].Value.ToString();
+                return p.FilePath == Holder.Grid.Rows[Cell.RowIndex].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
             }
 
             internal bool IsRowCellValueEqual(ProjectDocument p)
             {
-                return p.FilePath == Holder.Grid.Rows[Cell.RowIndex].Cells[DocumentPropertyHelpers.DocPathColumnName].Value.ToString();
+                return p.FilePath == Holder.Grid.Rows[Cell.RowIndex].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
             }
         }
 
@@ -132,12 +132,12 @@ namespace QuaneNo
 
             internal bool IsCellRowMatch(ProjectDocument p)
             {
-                return p.FilePath == Owner.Grid.Rows[Cell.RowIndex].Cells[DocumentPropertyHelpers.DocPathColumnName].Value.ToString();
+                return p.FilePath == Owner.Grid.Rows[Cell.RowIndex].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
             }
 
             internal bool IsCellRowEqual(ProjectDocument p)
             {
-                return p.FilePath == Owner.Grid.Rows[Cell.RowIndex].Cells[DocumentPropertyHelpers.DocPathColumnName].Value.ToString();
+                return p.FilePath == Owner.Grid.Rows[Cell.RowIndex].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
             }
         }
 
@@ -179,7 +179,7 @@ namespace QuaneNo
                         // The status label belongs to the UI thread, so it is updated through
                         // Invoke, which blocks this background thread until the text is set.
                         Progress.status.Invoke(new MethodInvoker(report.UpdateStatus));
-                        string filePath = row.ItemArray[DocumentPropertyHelpers.GetColumnOrdinal(State.Grid, DocumentPropertyHelpers.DocPathColumnName)].ToString();
+                        string filePath = row.ItemArray[DocumentPropertyHelpers.GetColumnOrdinal(State.Grid, DocumentPropertyHelpers.FilePathColumnIndex)].ToString();
                         SwDmDocumentType docType = SwDmDocumentType.swDmDocumentUnknown;
                         string extension = Path.GetExtension(filePath).ToLower();
                         if (extension == StringTable.LookupString(18474) || extension == StringTable.LookupString(18420) || extension == StringTable.LookupString(18366) || extension == StringTable.LookupString(18456))

@@ -38,7 +38,7 @@ namespace QuaneNo
                         // object carries the percent so the UI code does not recompute it.
                         Progress.status.Invoke(new MethodInvoker(update.UpdateStatusText));
 
-                        string fileName = row.Cells[DocumentPropertyHelpers.KeyLine].Value.ToString();
+                        string fileName = row.Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
                         SwDmDocumentType docType = SwDmDocumentType.swDmDocumentUnknown;
                         string extension = Path.GetExtension(fileName).ToLower();
                         if (extension == StringResources.StringTable.LookupString(18366)
@@ -230,12 +230,12 @@ namespace QuaneNo
             {
                 // Documents are matched to a row by exact, case sensitive equality of the path
                 // held in the key column; a path differing only in case does not match.
-                return document.FilePath == owner.grid.Rows[row.Index].Cells[DocumentPropertyHelpers.KeyLine].Value.ToString();
+                return document.FilePath == owner.grid.Rows[row.Index].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
             }
 
             internal bool MatchesTargetRow(ProjectDocument document)
             {
-                return document.FilePath == owner.grid.Rows[row.Index].Cells[DocumentPropertyHelpers.KeyLine].Value.ToString();
+                return document.FilePath == owner.grid.Rows[row.Index].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
             }
         }
 
@@ -318,12 +318,12 @@ namespace QuaneNo
 
             internal bool MatchesFileRow(ProjectDocument document)
             {
-                return document.FilePath == gridHolder.grid.Rows[row.Index].Cells[DocumentPropertyHelpers.KeyLine].Value.ToString();
+                return document.FilePath == gridHolder.grid.Rows[row.Index].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
             }
 
             internal bool MatchesFileKey(ProjectDocument document)
             {
-                return document.FilePath == gridHolder.grid.Rows[row.Index].Cells[DocumentPropertyHelpers.KeyLine].Value.ToString();
+                return document.FilePath == gridHolder.grid.Rows[row.Index].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
             }
         }
 
@@ -336,12 +336,12 @@ namespace QuaneNo
             {
                 // The row is looked up through the validating event's row index, so this must run
                 // while that event's arguments still refer to the row being edited.
-                return document.FilePath == grid.Rows[validatingArgs.RowIndex].Cells[DocumentPropertyHelpers.KeyLine].Value.ToString();
+                return document.FilePath == grid.Rows[validatingArgs.RowIndex].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
             }
 
             internal bool MatchesValidatedRowKey(ProjectDocument document)
             {
-                return document.FilePath == grid.Rows[validatingArgs.RowIndex].Cells[DocumentPropertyHelpers.KeyLine].Value.ToString();
+                return document.FilePath == grid.Rows[validatingArgs.RowIndex].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
             }
         }
 
@@ -373,12 +373,12 @@ namespace QuaneNo
             {
                 // Reads the key column straight from the captured row, so it follows the row even
                 // if the grid is re-sorted after capture.
-                return document.FilePath == row.Cells[DocumentPropertyHelpers.KeyLine].Value.ToString();
+                return document.FilePath == row.Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
             }
 
             internal bool MatchesCellValueAlt(ProjectDocument document)
             {
-                return document.FilePath == row.Cells[DocumentPropertyHelpers.KeyLine].Value.ToString();
+                return document.FilePath == row.Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
             }
         }
 
@@ -391,12 +391,12 @@ namespace QuaneNo
             {
                 // Uses the cell's current row index, so a sort between capture and call picks
                 // whichever row now sits at that index.
-                return document.FilePath == gridHolder.grid.Rows[cell.RowIndex].Cells[DocumentPropertyHelpers.KeyLine].Value.ToString();
+                return document.FilePath == gridHolder.grid.Rows[cell.RowIndex].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
             }
 
             internal bool MatchesRowInGridAlt(ProjectDocument document)
             {
-                return document.FilePath == gridHolder.grid.Rows[cell.RowIndex].Cells[DocumentPropertyHelpers.KeyLine].Value.ToString();
+                return document.FilePath == gridHolder.grid.Rows[cell.RowIndex].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
             }
         }
     }

@@ -18,7 +18,7 @@ namespace QuaneNo
         /// <summary>
         /// Флажок: Останавливать перед запись конфигурирования
         /// </summary>
-        private ToolStripMenuItem ConfigToggleMenuItem;
+        private ToolStripMenuItem ConfigPaneToggleMenuItem;
 
         /// <summary>
         /// Переносим данные из объекта настроек в элементы управления
@@ -57,7 +57,7 @@ namespace QuaneNo
 
             // Each menu item shows the inverse of its pause flag.
             this.MainPaneToggleMenuItem.Checked = !source.custom_properties_pause;
-            this.ConfigToggleMenuItem.Checked = !source.config_properties_pause;
+            this.ConfigPaneToggleMenuItem.Checked = !source.config_properties_pause;
             this.CutlistToggleMenuItem.Checked = !source.cutlist_properties_pause;
         }
 
@@ -87,7 +87,7 @@ namespace QuaneNo
             target.use_logfile = outputFileCheck.Checked;
 
             target.custom_properties_pause = this.MainPaneToggleMenuItem.Checked;
-            target.config_properties_pause = this.ConfigToggleMenuItem.Checked;
+            target.config_properties_pause = this.ConfigPaneToggleMenuItem.Checked;
             target.cutlist_properties_pause = this.CutlistToggleMenuItem.Checked;
         }
 
@@ -195,9 +195,9 @@ namespace QuaneNo
                 // Entries match a document by path, after normalizing and lowercasing both sides,
                 // so "C:\A\x.sev" and "c:/a/X.SEV" can match if NormalizeWinPath unifies
                 // separators.
-                if (FileEntries.Cast<FileEntry>().Where(entry => entry.FilePath.NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower())).Any())
+                if (FileEntries.Cast<FileEntry>().Where(entry => entry.GetName2().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower())).Any())
                 {
-                    foreach (string configName in FileEntries.Cast<FileEntry>().Where(entry => entry.FilePath.NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower())).Select(entry => entry.ConfigName).Distinct().ToList())
+                    foreach (string configName in FileEntries.Cast<FileEntry>().Where(entry => entry.GetName2().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower())).Select(entry => entry.GetCaption()).Distinct().ToList())
                     {
                         cConfig configuration = null;
                         // configuration stays null when the document has no configuration of that
@@ -209,20 +209,19 @@ namespace QuaneNo
                             document.ConfigNames.Add(configName);
 
 
-                        foreach (string itemName in FileEntries.Cast<FileEntry>().Where(entry => entry.FilePath.NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower()) && entry.ConfigName.Equals(configName)).Select(entry => entry.CutlistItemName).Distinct().ToList())
+                        foreach (string itemName in FileEntries.Cast<FileEntry>().Where(entry => entry.GetName2().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower()) && entry.GetCaption().Equals(configName)).Select(entry => entry.GetPath()).Distinct().ToList())
                         {
                             cCutlistItem cutlistItem = null;
 
                             // First match by display name. This comparison is case-sensitive.
-                            if (configuration!=null && configuration.CutlistItemValues.Where(item => item.DisplayName.Equals(itemName)).Any())
-                                cutlistItem = configuration.CutlistItemValues.Where(item => item.DisplayName.Equals(itemName)).First();
+                            if (configuration!=null && configuration.CutlistItemValues.Where(item => item.Name.Equals(itemName)).Any())
+                                cutlistItem = configuration.CutlistItemValues.Where(item => item.Name.Equals(itemName)).First();
 
                             if ((config & cutlist) && configuration!=null && (!configuration.CutlistItemNames.Where(name => name.Equals(itemName)).Any()))
                                 configuration.CutlistItemNames.Add(itemName);
 
-                            // Each entry Property is "name?value". For example, "Width?20" gives
-                            // name Width and value 20. A Property without '?' has no pair[1].
-                            foreach (string[] pair in FileEntries.Cast<FileEntry>().Where(entry => entry.FilePath.NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower()) && entry.ConfigName.Equals(configName) && entry.CutlistItemName.Equals(itemName)).Select(entry => entry.Property.Split('?')).ToList())
+                            // Each entry's items are the property's name and value.
+                            foreach (string[] pair in FileEntries.Cast<FileEntry>().Where(entry => entry.GetName2().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower()) && entry.GetCaption().Equals(configName) && entry.GetPath().Equals(itemName)).Select(entry => entry.GetItems()).ToList())
                             {
                                 string propertyName = pair[0];
                                 // The same text is passed as both constructor arguments.
@@ -349,7 +348,7 @@ namespace QuaneNo
         private void LoadProjectDocuments(List<string> fileNames, int fileCount)
         {
             // Распознавание файлов
-            if (MainPaneToggleMenuItem.Checked && ConfigToggleMenuItem.Checked && CutlistToggleMenuItem.Checked) // не распознаем
+            if (MainPaneToggleMenuItem.Checked && ConfigPaneToggleMenuItem.Checked && CutlistToggleMenuItem.Checked) // не распознаем
                 return;
 
             //Все файлы не для пропуска
@@ -357,7 +356,7 @@ namespace QuaneNo
             // Only names ending in SEV in any letter case become documents. Each name must be at
             // least three characters long, and names must be distinct, because ToDictionary keys
             // on the full name.
-            Dictionary<string, SessionModels.ProjectDocument> documentsByName = fileNames.Where(name => name.ToUpper().Substring(name.Length - 3, 3).Equals("SEV")).ToDictionary(name => name, name => new SessionModels.ProjectDocument(name));
+            Dictionary<string, SessionModels.ProjectDocument> documentsByName = fileNames.Where(name => name.ToUpper().Substring(name.Length - 3, 3).Equals("SEV")).ToDictionary(name => name, name => new SessionModels.ProjectDocument(name, false, false));
 
             //Бегунок в MessageBox
             using (FormProgress progressForm = new FormProgress())

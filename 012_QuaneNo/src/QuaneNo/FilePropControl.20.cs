@@ -196,7 +196,7 @@ namespace QuaneNo
                     // isFirstRow is cleared only when a visible row is reached, so the header
                     // comes from the first visible row's column set.
                     bool isFirstRow = true;
-                    IEnumerator rows = this.Grid.Rows.GetEnumerator();
+                    IEnumerator rows = ((IEnumerable)this.Grid.Rows).GetEnumerator();
                     try
                     {
                         while (rows.MoveNext())
@@ -225,7 +225,7 @@ namespace QuaneNo
                                     // The file name begins each line with no leading separator,
                                     // and every later field is prefixed with Separator, so the
                                     // header's leading text stands in the file-name column.
-                                    fileName = row.Cells[DocumentPropertyHelpers.GetColumnOrdinal(this.Grid, DocumentPropertyHelpers.FileColumn)].Value.ToString();
+                                    fileName = row.Cells[DocumentPropertyHelpers.GetColumnOrdinal(this.Grid, DocumentPropertyHelpers.FilePathColumnIndex)].Value.ToString();
                                     StringCollection headers = null;
                                     StringCollection values = null;
                                     this.Owner.CollectExportColumns(true, row, this.Grid, out headers, out values);
@@ -376,7 +376,7 @@ namespace QuaneNo
             {
                 // Names are compared after ToLower using the current culture; a null name in the
                 // row throws.
-                return entry.GetName2().ToLower().Equals(this.Row.Field<string>(DocumentPropertyHelpers.NameColumn).ToLower());
+                return entry.GetName2().ToLower().Equals(this.Row.Field<string>(DocumentPropertyHelpers.FilePathColumnIndex).ToLower());
             }
         }
 

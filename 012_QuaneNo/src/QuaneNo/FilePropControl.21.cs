@@ -100,7 +100,7 @@ namespace QuaneNo
 						// Any failure creating the Document Manager is swallowed, and swdocMgr
 						// stays null. The file is still handed to LoadDocumentInfoConcurrent with
 						// that null value.
-						swDMClassFactory = (SwDMClassFactory)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid("52DC20CD-75F5-4b79-84E6-6D3C5F326B70")));
+						swDMClassFactory = (SwDMClassFactory)Microsoft.VisualBasic.Interaction.CreateObject("SwDocumentMgr.SwDMClassFactory");
 						SwDocumentMgr.GetSWDocMgr(true, swDMClassFactory, ref swdocMgr, ref exceptionMsg);
 					}
 					catch

@@ -215,7 +215,7 @@ namespace QuaneNo
                                 {
                                     ColumnNameMatcher2 columnMatcher = new ColumnNameMatcher2();
                                     // Now check for all of the file properties first as these are configuration independent
-                                    if (i != SolidWorksPropertySync.DocumentPropertyHelpers.FirstReservedColumn && i != SolidWorksPropertySync.DocumentPropertyHelpers.SecondReservedColumn && i != SolidWorksPropertySync.DocumentPropertyHelpers.ThirdReservedColumn && i != SolidWorksPropertySync.DocumentPropertyHelpers.ConfigColumnIndex && i != SolidWorksPropertySync.DocumentPropertyHelpers.CutlistColumnIndex)
+                                    if (i != SolidWorksPropertySync.DocumentPropertyHelpers.FilePathColumnIndex && i != SolidWorksPropertySync.DocumentPropertyHelpers.SecondReservedColumn && i != SolidWorksPropertySync.DocumentPropertyHelpers.ThirdReservedColumn && i != SolidWorksPropertySync.DocumentPropertyHelpers.ConfigColumnIndex && i != SolidWorksPropertySync.DocumentPropertyHelpers.CutlistColumnIndex)
                                     {
                                         columnMatcher.Column = Table.Columns[i];
                                         if (columnMatcher.Column != null)
@@ -235,7 +235,7 @@ namespace QuaneNo
                                             }
                                             else if (Enumerable.Count(ExcludedNames) > 0 && ExcludedNames.Contains(columnMatcher.Column.ColumnName))
                                             {
-                                                int propertyIndex = document.PropertyNames.FindIndex(columnMatcher.MatchesColumnName);
+                                                int propertyIndex = document.PropertyNames.FindIndex(columnMatcher.MatchesColumn);
                                                 cProperty property = null;
                                                 if (propertyIndex != -1) property = document.PropertyValues[propertyIndex];
                                                 rowState.Row[columnMatcher.Column.ColumnName] = property != null ? (!UseEvaluated ? property.RawValue : property.EvaluatedValue) : null;
@@ -250,7 +250,7 @@ namespace QuaneNo
                                 for (int i = 0; i < Table.Columns.Count; i++)
                                 {
                                     ConfigColumnState columnState = new ConfigColumnState();
-                                    if (i != SolidWorksPropertySync.DocumentPropertyHelpers.FirstReservedColumn && i != SolidWorksPropertySync.DocumentPropertyHelpers.SecondReservedColumn && i != SolidWorksPropertySync.DocumentPropertyHelpers.ThirdReservedColumn && i != SolidWorksPropertySync.DocumentPropertyHelpers.ConfigColumnIndex && i != SolidWorksPropertySync.DocumentPropertyHelpers.CutlistColumnIndex)
+                                    if (i != SolidWorksPropertySync.DocumentPropertyHelpers.FilePathColumnIndex && i != SolidWorksPropertySync.DocumentPropertyHelpers.SecondReservedColumn && i != SolidWorksPropertySync.DocumentPropertyHelpers.ThirdReservedColumn && i != SolidWorksPropertySync.DocumentPropertyHelpers.ConfigColumnIndex && i != SolidWorksPropertySync.DocumentPropertyHelpers.CutlistColumnIndex)
                                     {
                                         columnState.TargetColumn = Table.Columns[i];
                                         if (columnState.TargetColumn != null)

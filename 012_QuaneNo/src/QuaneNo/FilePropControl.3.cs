@@ -41,13 +41,13 @@ namespace QuaneNo
 
             // All three tables share the same five leading columns, and the second column holds a
             // Bitmap. Adding a leading column means changing all three tables together.
-            context.CustomTable = new DataTable(StringResources.StringTable.LookupString(13360));
-            context.CustomTable.Columns.Add(StringResources.StringTable.LookupString(13380));
-            context.CustomTable.Columns.Add(StringResources.StringTable.LookupString(13394));
-            context.CustomTable.Columns[StringResources.StringTable.LookupString(13394)].DataType = typeof(Bitmap);
-            context.CustomTable.Columns.Add(StringResources.StringTable.LookupString(13414));
-            context.CustomTable.Columns.Add(StringResources.StringTable.LookupString(13426));
-            context.CustomTable.Columns.Add(StringResources.StringTable.LookupString(13458));
+            context.MainTable = new DataTable(StringResources.StringTable.LookupString(13360));
+            context.MainTable.Columns.Add(StringResources.StringTable.LookupString(13380));
+            context.MainTable.Columns.Add(StringResources.StringTable.LookupString(13394));
+            context.MainTable.Columns[StringResources.StringTable.LookupString(13394)].DataType = typeof(Bitmap);
+            context.MainTable.Columns.Add(StringResources.StringTable.LookupString(13414));
+            context.MainTable.Columns.Add(StringResources.StringTable.LookupString(13426));
+            context.MainTable.Columns.Add(StringResources.StringTable.LookupString(13458));
 
             context.ValueTable = new DataTable(StringResources.StringTable.LookupString(13492));
             context.ValueTable.Columns.Add(StringResources.StringTable.LookupString(13380));
@@ -92,7 +92,7 @@ namespace QuaneNo
 
                 // The grid gets a copy of the loaded table, so later edits leave the context table
                 // untouched.
-                customData = context.CustomTable.Copy();
+                customData = context.MainTable.Copy();
                 LoadPropertyValues(customData, FilterItems, customHeaders, mainPreviewItem.Checked);
 
                 // Accepting changes after loading marks every loaded value as unchanged. Only user
@@ -271,7 +271,7 @@ namespace QuaneNo
         }
         void HandleMainKeyDown(object sender, KeyEventArgs e)
         {
-            HandleKeyDown((DataGridView)sender, e, mainUndoManager, MainUndoMenuItem, MainRedoMenuItem, mainMenuItem, mainSaveAsMenuItem, IsDgvMainPreviewMode);
+            HandleKeyDown((DataGridView)sender, e, mainUndoManager, MainUndoMenuItem, MainRedoMenuItem, mainMenuItem, MainSaveAsMenuItem, IsDgvMainPreviewMode);
         }
         void PaintMainCell(object sender, DataGridViewCellPaintingEventArgs e)
         {
@@ -289,7 +289,7 @@ namespace QuaneNo
         void HandleMainSelectionChanged(object sender, EventArgs e)
         {
             DgvSelectionChanged((DataGridView)sender, e);
-            SetMenuEnabledStates((DataGridView)sender, IsDgvMainPreviewMode, mainSaveAsMenuItem, pasteItem, selectAllItem, cutItem, deleteItem, boldItem, italicItem);
+            SetMenuEnabledStates((DataGridView)sender, IsDgvMainPreviewMode, MainSaveAsMenuItem, pasteItem, selectAllItem, cutItem, deleteItem, boldItem, italicItem);
         }
         void HandleMainColumnHeaderClick(object sender, DataGridViewCellMouseEventArgs e)
         {
@@ -329,7 +329,7 @@ namespace QuaneNo
         }
         void HandleMainCellContent(object sender, DataGridViewCellEventArgs e)
         {
-            RefreshDirtyState((DataGridView)sender, e, IsDgvMainPreviewMode, mainMenuItem, mainSaveAsMenuItem);
+            RefreshDirtyState((DataGridView)sender, e, IsDgvMainPreviewMode, mainMenuItem, MainSaveAsMenuItem);
         }
         void OnMainReloadClicked(object sender, EventArgs e)
         {
@@ -343,7 +343,7 @@ namespace QuaneNo
             // above.
             if (!MainPaneToggleMenuItem.Checked)
             {
-                DgvSave(MainDataGrid, customEditValues, IsDgvMainPreviewMode, mainMenuItem, mainSaveAsMenuItem, true, false);
+                DgvSave(MainDataGrid, customEditValues, IsDgvMainPreviewMode, mainMenuItem, MainSaveAsMenuItem, true, false);
             }
         }
         void OnMainUndoClicked(object sender, EventArgs e)
@@ -374,7 +374,7 @@ namespace QuaneNo
         }
         void HandleMainColumnStateChanged(object sender, DataGridViewColumnEventArgs e)
         {
-            UpdateColumnState((DataGridView)sender, e);
+            dgvFileList_ColumnWidthChanged((DataGridView)sender, e);
         }
         void FormatConfigCell(object sender, DataGridViewCellFormattingEventArgs e)
         {
@@ -487,7 +487,7 @@ namespace QuaneNo
         }
         void HandleCutlistColumnStateChanged(object sender, DataGridViewColumnEventArgs e)
         {
-            UpdateColumnState((DataGridView)sender, e);
+            dgvFileList_ColumnWidthChanged((DataGridView)sender, e);
         }
         void FormatCutlistCell(object sender, DataGridViewCellFormattingEventArgs e)
         {

@@ -145,7 +145,7 @@ namespace QuaneNo
 
         private void HandleColumnWidthChanged(object c, DataGridViewColumnEventArgs e)
         {
-            StoreColumnWidth((DataGridView)c, e);
+            dgvFileList_ColumnWidthChanged((DataGridView)c, e);
         }
 
         /// <summary>
@@ -245,9 +245,9 @@ namespace QuaneNo
         /// </summary>
         private void FormatCellStyle(DataGridView dgv, DataGridViewCellFormattingEventArgs e, bool forceWarning)
         {
-            if (dgv.Columns[e.ColumnIndex].Index != DocumentPropertyHelpers.FirstReservedColumn &&
+            if (dgv.Columns[e.ColumnIndex].Index != DocumentPropertyHelpers.FilePathColumnIndex &&
                 dgv.Columns[e.ColumnIndex].Index != DocumentPropertyHelpers.SecondReservedColumn &&
-                dgv.Columns[e.ColumnIndex].Index != DocumentPropertyHelpers.TooltipColumnIndex &&
+                dgv.Columns[e.ColumnIndex].Index != DocumentPropertyHelpers.ThirdReservedColumn &&
                 dgv.Columns[e.ColumnIndex].Index != DocumentPropertyHelpers.ConfigColumnIndex &&
                 dgv.Columns[e.ColumnIndex].Index != DocumentPropertyHelpers.CutlistColumnIndex)
             {
@@ -300,7 +300,7 @@ namespace QuaneNo
                 }
             }
 
-            if (e.ColumnIndex == DocumentPropertyHelpers.TooltipColumnIndex)
+            if (e.ColumnIndex == DocumentPropertyHelpers.ThirdReservedColumn)
             {
                 CellValueMatcher matcher = new CellValueMatcher();
                 DataGridViewCell valueCell = dgv.Rows[e.RowIndex].Cells[e.ColumnIndex];
@@ -345,9 +345,9 @@ namespace QuaneNo
                 return;
             }
             // Bypass the columns that have no arrow expansion markers
-            if (e.ColumnIndex == DocumentPropertyHelpers.FirstReservedColumn ||
+            if (e.ColumnIndex == DocumentPropertyHelpers.FilePathColumnIndex ||
                 e.ColumnIndex == DocumentPropertyHelpers.SecondReservedColumn ||
-                e.ColumnIndex == DocumentPropertyHelpers.TooltipColumnIndex ||
+                e.ColumnIndex == DocumentPropertyHelpers.ThirdReservedColumn ||
                 e.ColumnIndex == DocumentPropertyHelpers.ConfigColumnIndex ||
                 e.ColumnIndex == DocumentPropertyHelpers.CutlistColumnIndex)
             {
@@ -401,9 +401,9 @@ namespace QuaneNo
                 if (dgv.CurrentCell.RowIndex == e.RowIndex && dgv.CurrentCell.ColumnIndex == e.ColumnIndex)
                 {
                     DataGridViewCell currentCell = dgv.CurrentCell;
-                    if (currentCell.ColumnIndex == DocumentPropertyHelpers.FirstReservedColumn ||
+                    if (currentCell.ColumnIndex == DocumentPropertyHelpers.FilePathColumnIndex ||
                         currentCell.ColumnIndex == DocumentPropertyHelpers.SecondReservedColumn ||
-                        currentCell.ColumnIndex == DocumentPropertyHelpers.TooltipColumnIndex ||
+                        currentCell.ColumnIndex == DocumentPropertyHelpers.ThirdReservedColumn ||
                         currentCell.ColumnIndex == DocumentPropertyHelpers.ConfigColumnIndex ||
                         currentCell.ColumnIndex == DocumentPropertyHelpers.CutlistColumnIndex)
                     {

@@ -45,26 +45,21 @@ namespace QuaneNo
                 {
                     // Delete never touches the reserved columns (file, configuration, cut list and
                     // the other two), whatever else is selected.
-                    if (cell.ColumnIndex != FileColumnIndex && cell.ColumnIndex != SecondReservedColumn && cell.ColumnIndex != ThirdReservedColumn && cell.ColumnIndex != ConfigColumnIndex && cell.ColumnIndex != CutlistColumnIndex)
+                    if (cell.ColumnIndex != FilePathColumnIndex && cell.ColumnIndex != SecondReservedColumn && cell.ColumnIndex != ThirdReservedColumn && cell.ColumnIndex != ConfigColumnIndex && cell.ColumnIndex != CutlistColumnIndex)
                     {
                         var row = value.Rows[cell.RowIndex];//DataGridViewRow
                         var column = value.Columns[cell.ColumnIndex];//DataGridViewColumn
                         ProjectDocument item = null;
                         // A cell is cleared only if a ProjectDocument matches its file name and
-                        // its column on both ColumnIndex and GridColumnIndex, and that document
-                        // has IsEditable false. The grid must also be out of preview mode, and
+                        // that document has IsEditable false. The grid must also be out of preview mode, and
                         // neither the row nor the column may be read-only.
                         if (FilterItems
                              .AsParallel()
-                             .Any(doc => doc.FileName == value.Rows[cell.RowIndex].Cells[FileColumnIndex].Value.ToString()
-                                 && doc.ColumnIndex == cell.ColumnIndex
-                                 && doc.GridColumnIndex == cell.ColumnIndex))
+                             .Any(doc => doc.FilePath == value.Rows[cell.RowIndex].Cells[FilePathColumnIndex].Value.ToString()))
                         {
                             item = FilterItems
                                  .AsParallel()
-                                 .First(doc => doc.FileName == value.Rows[cell.RowIndex].Cells[FileColumnIndex].Value.ToString()
-                                     && doc.ColumnIndex == cell.ColumnIndex
-                                     && doc.GridColumnIndex == cell.ColumnIndex);
+                                 .First(doc => doc.FilePath == value.Rows[cell.RowIndex].Cells[FilePathColumnIndex].Value.ToString());
                         }
                         if (item != null && item.IsEditable == false && previewMode == false && row.ReadOnly == false && column.ReadOnly == false)
                         {
@@ -173,12 +168,12 @@ namespace QuaneNo
             }
 
             // Separator line below the last row of a file group
-            if (e.RowIndex + 1 < grid.Rows.Count && grid == configGrid && !grid.Rows[e.RowIndex + 1].Cells[FileColumnIndex].FormattedValue.ToString().Equals(grid.Rows[e.RowIndex].Cells[FileColumnIndex].FormattedValue.ToString()))
+            if (e.RowIndex + 1 < grid.Rows.Count && grid == configGrid && !grid.Rows[e.RowIndex + 1].Cells[FilePathColumnIndex].FormattedValue.ToString().Equals(grid.Rows[e.RowIndex].Cells[FilePathColumnIndex].FormattedValue.ToString()))
             {
                 // The separator is drawn only when at least one file has more than one row. Every
                 // row is grouped on each paint of a boundary cell, so this cost grows with the row
                 // count.
-                if (grid.Rows.Cast<DataGridViewRow>().GroupBy(row => row.Cells[FileColumnIndex].Value.ToString()).Where(g => g.Count() > 1).Any())//Only when some file has more than one row
+                if (grid.Rows.Cast<DataGridViewRow>().GroupBy(row => row.Cells[FilePathColumnIndex].Value.ToString()).Where(g => g.Count() > 1).Any())//Only when some file has more than one row
                 {
                     e.Paint(e.ClipBounds, DataGridViewPaintParts.All);
                     // This is a 2-pixel bar along the bottom of the cell. For Y=40 and Height=22
@@ -192,7 +187,7 @@ namespace QuaneNo
             }
 
             // The reserved columns get no further custom painting.
-            if (e.ColumnIndex == FileColumnIndex || e.ColumnIndex == SecondReservedColumn || e.ColumnIndex == ThirdReservedColumn || e.ColumnIndex == ConfigColumnIndex || e.ColumnIndex == CutlistColumnIndex)
+            if (e.ColumnIndex == FilePathColumnIndex || e.ColumnIndex == SecondReservedColumn || e.ColumnIndex == ThirdReservedColumn || e.ColumnIndex == ConfigColumnIndex || e.ColumnIndex == CutlistColumnIndex)
             {
                 return;
             }
@@ -249,7 +244,7 @@ namespace QuaneNo
                 if (hit.Type == DataGridViewHitTestType.ColumnHeader)
                 {
                     // Reserved column headers get no context menu.
-                    if (hit.ColumnIndex == FileColumnIndex
+                    if (hit.ColumnIndex == FilePathColumnIndex
                         || hit.ColumnIndex == SecondReservedColumn
                         || hit.ColumnIndex == ThirdReservedColumn
                         || hit.ColumnIndex == ConfigColumnIndex
@@ -311,7 +306,7 @@ namespace QuaneNo
                 //----------------------------------------------------------------
                 if (hit.Type == DataGridViewHitTestType.RowHeader)
                 {
-                    if (hit.ColumnIndex == FileColumnIndex
+                    if (hit.ColumnIndex == FilePathColumnIndex
                         || hit.ColumnIndex == SecondReservedColumn
                         || hit.ColumnIndex == ThirdReservedColumn
                         || hit.ColumnIndex == ConfigColumnIndex

@@ -39,14 +39,14 @@ namespace QuaneNo
                 {
                     if (MessageBox.Show(StringResources.StringTable.LookupString(14328), StringResources.StringTable.LookupString(14804), MessageBoxButtons.YesNo) == DialogResult.Yes)
                     {
-                        KYGA9BbHxI(list, bRefreshMainTable, bRefreshConfigTable, bRefreshCutlistTable, bReloadFileProperties);
+                        RecognizeProperties(list, bRefreshMainTable, bRefreshConfigTable, bRefreshCutlistTable, bReloadFileProperties);
                         if (bRefreshMainTable)
                         {
                             // Reloading discards unsaved state, so the marker text that flags
                             // unsaved changes is stripped from both captions of each table that
                             // was refreshed.
                             mainMenuItem.Text = mainMenuItem.Text.Replace(StringResources.StringTable.LookupString(14320), "");
-                            j6JQzEnocB.Text = j6JQzEnocB.Text.Replace(StringResources.StringTable.LookupString(14320), "");
+                            MainSaveAsMenuItem.Text = MainSaveAsMenuItem.Text.Replace(StringResources.StringTable.LookupString(14320), "");
                         }
                         if (bRefreshConfigTable)
                         {
@@ -64,11 +64,11 @@ namespace QuaneNo
                 {
                     // With nothing unsaved the reload runs without asking; this branch clears the
                     // same captions as the confirmed branch above.
-                    KYGA9BbHxI(list, bRefreshMainTable, bRefreshConfigTable, bRefreshCutlistTable, bReloadFileProperties);
+                    RecognizeProperties(list, bRefreshMainTable, bRefreshConfigTable, bRefreshCutlistTable, bReloadFileProperties);
                     if (bRefreshMainTable)
                     {
                         mainMenuItem.Text = mainMenuItem.Text.Replace(StringResources.StringTable.LookupString(14320), "");
-                        j6JQzEnocB.Text = j6JQzEnocB.Text.Replace(StringResources.StringTable.LookupString(14320), "");
+                        MainSaveAsMenuItem.Text = MainSaveAsMenuItem.Text.Replace(StringResources.StringTable.LookupString(14320), "");
                     }
                     if (bRefreshConfigTable)
                     {
@@ -345,7 +345,7 @@ namespace QuaneNo
                         }
                         formInput.selectedColumns.Sort();
                     }
-                    formInput.button1.Click += new EventHandler(searchState.OSKY8vSkel);
+                    formInput.button1.Click += new EventHandler(searchState.OnSearchReplaceClick);
                     // The form opens without blocking; replacing happens in the button handler,
                     // which works through searchState and the undo manager and menu items it
                     // carries.
@@ -365,7 +365,7 @@ namespace QuaneNo
                     // from that cell's row.
                     if (c.SelectedCells.Count == 1)
                     {
-                        string text = c.Rows[c.SelectedCells[0].RowIndex].Cells[SolidWorksPropertySync.DocumentPropertyHelpers.afB2Orour1].Value.ToString();
+                        string text = c.Rows[c.SelectedCells[0].RowIndex].Cells[SolidWorksPropertySync.DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
                         // A path that is not an existing file is skipped with no message; a
                         // failure to start the associated program is shown along with the path.
                         if (File.Exists(text))

@@ -54,8 +54,8 @@ namespace QuaneNo
                             var col = dgv.Columns[colIdx];
                             // File name, configuration, cut-list and the reserved columns are
                             // never changed, even when they are selected.
-                            if (col.Index != DocumentPropertyHelpers.FileNameColumnIndex
-                                && col.Index != DocumentPropertyHelpers.FirstReservedColumn
+                            if (col.Index != DocumentPropertyHelpers.FilePathColumnIndex
+                                && col.Index != DocumentPropertyHelpers.FilePathColumnIndex
                                 && col.Index != DocumentPropertyHelpers.SecondReservedColumn
                                 && col.Index != DocumentPropertyHelpers.ConfigColumnIndex
                                 && col.Index != DocumentPropertyHelpers.CutlistColumnIndex) // fileName column.
@@ -65,10 +65,10 @@ namespace QuaneNo
                                 // document has that name, foundDef stays null and the row is
                                 // skipped.
                                 if (FilterItems.AsParallel()
-                                    .Where(doc => doc.FileName == Convert.ToString(matchRow.Cells[DocumentPropertyHelpers.GetColumnOrdinal(dgv, DocumentPropertyHelpers.FileNameColumnIndex)].Value))
+                                    .Where(doc => doc.FilePath == Convert.ToString(matchRow.Cells[DocumentPropertyHelpers.GetColumnOrdinal(dgv, DocumentPropertyHelpers.FilePathColumnIndex)].Value))
                                     .Any())
                                     foundDef = FilterItems.AsParallel()
-                                        .First(doc => doc.FileName == Convert.ToString(matchRow.Cells[DocumentPropertyHelpers.GetColumnOrdinal(dgv, DocumentPropertyHelpers.FileNameColumnIndex)].Value));
+                                        .First(doc => doc.FilePath == Convert.ToString(matchRow.Cells[DocumentPropertyHelpers.GetColumnOrdinal(dgv, DocumentPropertyHelpers.FilePathColumnIndex)].Value));
                                 if (foundDef != null && !foundDef.IsEditable && !bIsPreviewMode && !matchRow.ReadOnly && !col.ReadOnly)
                                 {
                                     // Grid row indexes can differ from the underlying table's rows
@@ -149,8 +149,8 @@ namespace QuaneNo
                         {
                             // The same columns excluded from replacement are skipped when stepping
                             // through hits.
-                            if (col != DocumentPropertyHelpers.FileNameColumnIndex
-                                && col != DocumentPropertyHelpers.FirstReservedColumn
+                            if (col != DocumentPropertyHelpers.FilePathColumnIndex
+                                && col != DocumentPropertyHelpers.FilePathColumnIndex
                                 && col != DocumentPropertyHelpers.SecondReservedColumn
                                 && col != DocumentPropertyHelpers.ConfigColumnIndex
                                 && col != DocumentPropertyHelpers.CutlistColumnIndex)   // fileName column is not select-able. 
@@ -229,7 +229,7 @@ namespace QuaneNo
             }
 
             // A fresh form each time means that values typed earlier do not carry over.
-            var formInput = new FormInput(FormInput.Reason_e.Search, null);             // Need to create new instance each time or there'll be residual textbox value from before.
+            var formInput = new FormInput(2, null);             // Need to create new instance each time or there'll be residual textbox value from before.
             formInput.Text = StringTable.LookupString(16642);
             formInput.label1.Text = StringTable.LookupString(16806);
             formInput.button1.Text = StringTable.LookupString(16642);

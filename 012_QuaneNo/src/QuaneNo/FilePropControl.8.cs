@@ -35,7 +35,7 @@ namespace QuaneNo
                     foreach (DataGridViewColumn column in dgv.SelectedColumns)
                     {
                         // Don't remove these columns
-                        if ((column.Index == DocumentPropertyHelpers.FirstReservedColumn) ||
+                        if ((column.Index == DocumentPropertyHelpers.FilePathColumnIndex) ||
                             (column.Index == DocumentPropertyHelpers.SecondReservedColumn) ||
                             (column.Index == DocumentPropertyHelpers.ThirdReservedColumn) ||
                             (column.Index == DocumentPropertyHelpers.ConfigColumnIndex) ||
@@ -44,12 +44,11 @@ namespace QuaneNo
 
                         // Check if column is a file property
                         ProjectDocument property = null;
-                        // A column counts as a file property only when its grid name matches a
-                        // FilterItems Display; otherwise property stays null and no cell in that
-                        // column is cleared. The match is evaluated twice, once for Any and once
+                        // A cell counts as a file property only when its row's file is one of the
+                        // FilterItems; otherwise property stays null and the cell is not cleared. The match is evaluated twice, once for Any and once
                         // for First.
-                        if (FilterItems.AsParallel().Where(p => p.Display == dgv.Columns[column.Index].Name).Any())
-                            property = FilterItems.AsParallel().Where(p => p.Display == dgv.Columns[column.Index].Name).First();
+                        if (FilterItems.AsParallel().Where(p => p.FilePath == Convert.ToString(row.Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value)).Any())
+                            property = FilterItems.AsParallel().Where(p => p.FilePath == Convert.ToString(row.Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value)).First();
 
                         // If it's a file property
                         if (property != null && !property.IsEditable && !bIsPreviewMode && !row.ReadOnly && !column.ReadOnly)
@@ -76,7 +75,7 @@ namespace QuaneNo
                 if (dgv.Tag.ToString() == "File")
                 {
                     menuToolUndo = mainMenuItem;
-                    menuEditUndo = j6JQzEnocB;
+                    menuEditUndo = MainSaveAsMenuItem;
                 }
                 else if (dgv.Tag.ToString() == "Zip")
                 {
@@ -211,8 +210,8 @@ namespace QuaneNo
             {
                 // Check if column is a file property
                 ProjectDocument genericProperty = null;
-                if (FilterItems.AsParallel().Where(p => p.Display == dgv.Columns[e.ColumnIndex].Name).Any())
-                    genericProperty = FilterItems.AsParallel().Where(p => p.Display == dgv.Columns[e.ColumnIndex].Name).First();
+                if (FilterItems.AsParallel().Where(p => p.FilePath == Convert.ToString(dgv.Rows[e.RowIndex].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value)).Any())
+                    genericProperty = FilterItems.AsParallel().Where(p => p.FilePath == Convert.ToString(dgv.Rows[e.RowIndex].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value)).First();
 
                 // Edits are refused when the property is flagged IsEditable or the grid is in
                 // preview mode; this is the inverse of the condition under which DgvRemoveProperty

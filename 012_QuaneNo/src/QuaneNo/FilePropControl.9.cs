@@ -121,7 +121,7 @@ namespace QuaneNo
 								// Because valueIndex only advances inside this check, a skipped
 								// column does not use up a pasted value. The value shifts to the
 								// next writable column.
-								if (columnIndex != DocumentPropertyHelpers.FirstReservedColumn &&
+								if (columnIndex != DocumentPropertyHelpers.FilePathColumnIndex &&
 									columnIndex != DocumentPropertyHelpers.SecondReservedColumn &&
 									columnIndex != DocumentPropertyHelpers.ThirdReservedColumn &&
 									columnIndex != DocumentPropertyHelpers.ConfigColumnIndex &&
@@ -132,9 +132,9 @@ namespace QuaneNo
 									// The row is matched to its project document by comparing file
 									// paths against the first reserved column. A row with no
 									// matching document is left unchanged.
-									if ((from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, row.Cells[DocumentPropertyHelpers.FirstReservedColumn].Value.ToString()) select item).Any())
+									if ((from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, row.Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString()) select item).Any())
 									{
-										document = (from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, row.Cells[DocumentPropertyHelpers.FirstReservedColumn].Value.ToString()) select item).First();
+										document = (from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, row.Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString()) select item).First();
 									}
 									if (document != null && !document.IsEditable && !previewMode && !row.ReadOnly && !col.ReadOnly)
 									{
@@ -178,12 +178,12 @@ namespace QuaneNo
 				var columnIndices = new List<int>();
 				foreach (DataGridViewCell cell in grid.SelectedCells)
 				{
-					if (cell.ColumnIndex != DocumentPropertyHelpers.FirstReservedColumn && cell.ColumnIndex != DocumentPropertyHelpers.SecondReservedColumn && cell.ColumnIndex != DocumentPropertyHelpers.ThirdReservedColumn && cell.ColumnIndex != DocumentPropertyHelpers.ConfigColumnIndex && cell.ColumnIndex != DocumentPropertyHelpers.CutlistColumnIndex)
+					if (cell.ColumnIndex != DocumentPropertyHelpers.FilePathColumnIndex && cell.ColumnIndex != DocumentPropertyHelpers.SecondReservedColumn && cell.ColumnIndex != DocumentPropertyHelpers.ThirdReservedColumn && cell.ColumnIndex != DocumentPropertyHelpers.ConfigColumnIndex && cell.ColumnIndex != DocumentPropertyHelpers.CutlistColumnIndex)
 					{
 						ProjectDocument document = null;
-						if ((from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, cell.OwningRow.Cells[DocumentPropertyHelpers.FirstReservedColumn].Value.ToString()) select item).Any())
+						if ((from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, cell.OwningRow.Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString()) select item).Any())
 						{
-							document = (from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, cell.OwningRow.Cells[DocumentPropertyHelpers.FirstReservedColumn].Value.ToString()) select item).First();
+							document = (from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, cell.OwningRow.Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString()) select item).First();
 						}
 						if (document != null && !document.IsEditable && !previewMode && !cell.ReadOnly)
 						{

@@ -61,7 +61,7 @@ namespace QuaneNo
 						DataRow dataRow = null;
 						if (!Owner.MainPaneToggleMenuItem.Checked)
 						{
-							dataRow = CustomTable.NewRow();
+							dataRow = MainTable.NewRow();
 							dataRow[StringTable.LookupString(13380)] = file.FilePath;
 							dataRow[StringTable.LookupString(13394)] = config_File_Icon;
 							string columnName = StringTable.LookupString(13414);
@@ -111,7 +111,7 @@ namespace QuaneNo
 									}
 									if (flag)
 									{
-										CustomTable.Rows.Add(dataRow);
+										MainTable.Rows.Add(dataRow);
 									}
 								}
 							}
@@ -128,24 +128,24 @@ namespace QuaneNo
 								}
 								if (flag2)
 								{
-									CustomTable.Rows.Add(dataRow);
+									MainTable.Rows.Add(dataRow);
 								}
 							}
 							else if (!Owner.listCutItem.Checked && Owner.customSortItem.Checked)
 							{
 								if (file.PropertyValues.Count != 0)
 								{
-									CustomTable.Rows.Add(dataRow);
+									MainTable.Rows.Add(dataRow);
 								}
 							}
 							else
 							{
-								CustomTable.Rows.Add(dataRow);
+								MainTable.Rows.Add(dataRow);
 							}
 							// The last argument is true only while the column count is at or below
 							// the limit. At exactly the limit, columns are still collected and the
 							// pages menu is also shown, because the check below uses >=.
-							Owner.CollectMissingColumns(ref CustomTable, file, string.Empty, string.Empty, Owner.configNames.Count <= Owner.settings.max_custom_properties_columns);
+							Owner.CollectMissingColumns(ref MainTable, file, string.Empty, string.Empty, Owner.configNames.Count <= Owner.settings.max_custom_properties_columns);
 							if (Owner.configNames.Count >= Owner.settings.max_custom_properties_columns)
 							{
 								// Invoke is used for the same reason: this code runs off the UI
@@ -218,7 +218,7 @@ namespace QuaneNo
 								}
 								else if (Owner.listSelectAllItem.Checked && !Owner.customFilterItem.Checked)
 								{
-									int num2 = file.ConfigNames.FindIndex(new Predicate<string>(nameFilter.NameEqualsExact));
+									int num2 = file.ConfigNames.FindIndex(new Predicate<string>(nameFilter.NameEqualsRaw));
 									if (num2 != -1)
 									{
 										bool flag4 = false;
@@ -421,7 +421,7 @@ namespace QuaneNo
 						orderby z
 						select z)
 						{
-							CustomTable.Columns.Add(item);
+							MainTable.Columns.Add(item);
 						}
 					}
 					else if (Owner.italicItem.Checked)
@@ -430,14 +430,14 @@ namespace QuaneNo
 						orderby z descending
 						select z)
 						{
-							CustomTable.Columns.Add(item2);
+							MainTable.Columns.Add(item2);
 						}
 					}
 					else
 					{
 						foreach (string columnName4 in Owner.configNames)
 						{
-							CustomTable.Columns.Add(columnName4);
+							MainTable.Columns.Add(columnName4);
 						}
 					}
 				}

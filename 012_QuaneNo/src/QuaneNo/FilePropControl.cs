@@ -84,6 +84,9 @@ namespace QuaneNo
 
         private FormMain mainForm;
 
+        // Removed from the first cell of an imported row before it is taken as a file path.
+        private const string Question4Ugly = "\"";
+
         string installPath = "";
 
         private cSettings settings;
@@ -494,10 +497,10 @@ namespace QuaneNo
 
             try
             {
-                // The class factory is created from a fixed COM CLSID; any failure here or in
+                // The class factory is created from its COM ProgID; any failure here or in
                 // GetSWDocMgr is swallowed so the null check below reports it with the build info
                 // instead.
-                SwDocMgrFactory = (SwDMClassFactory)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid("52BA3700-96A6-11D1-8599-000021CD0AFA")));
+                SwDocMgrFactory = (SwDMClassFactory)Microsoft.VisualBasic.Interaction.CreateObject("SwDocumentMgr.SwDMClassFactory");
                 SwDocumentMgr.GetSWDocMgr(true, SwDocMgrFactory, ref docManager, ref buildinfo);
             }
             catch (Exception) { }
@@ -645,7 +648,7 @@ namespace QuaneNo
         {
             // Settings are applied before the property controls are created so the UI state they
             // read is already in place.
-            ApplySettings(settings);
+            LoadSettingsToControls(settings);
 
             // Set Toolstrip Renderer to Custom Coloring
             customMenuStrip.Renderer = new ToolStripProfessionalRenderer(new DocumentPropertyHelpers.RedMenuColorTable());

@@ -161,7 +161,7 @@ namespace QuaneNo
             {
                 // FormattedValue is the text the grid displays, while GetRawCellText reads Value.
                 // The two can differ when the column formats its values.
-                return x.Cells[SolidWorksPropertySync.DocumentPropertyHelpers.FileNameColumnIndex].FormattedValue.ToString();
+                return x.Cells[SolidWorksPropertySync.DocumentPropertyHelpers.FilePathColumnIndex].FormattedValue.ToString();
             }
 
             internal bool HasDuplicateGroup(IGrouping<string, DataGridViewRow> y)
@@ -192,7 +192,7 @@ namespace QuaneNo
 
             internal string GetRawCellText(DataGridViewRow x)
             {
-                return x.Cells[SolidWorksPropertySync.DocumentPropertyHelpers.FileNameColumnIndex].Value.ToString();
+                return x.Cells[SolidWorksPropertySync.DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
             }
 
             internal int GetCellColumnIndex(DataGridViewCell c)
@@ -408,7 +408,7 @@ namespace QuaneNo
                 foreach (DataGridViewRow dataGridViewRow in this.Grid
                              .Rows)
                 {
-                    RowValueMatch rowValueMatch = new RowValueMatch();
+                    ExpectedPathMatcher rowValueMatch = new ExpectedPathMatcher();
                     rowValueMatch.Counters = progressState;
                     // The expected value is reset before the try, so an error raised before the
                     // cell is read is logged with an empty file name.
@@ -424,7 +424,7 @@ namespace QuaneNo
                         // A row with a null file name cell throws here. The catch below logs it
                         // and the loop goes on to the next row.
                         rowProgressStep.Matcher.ExpectedValue = dataGridViewRow
-                            .Cells[SolidWorksPropertySync.DocumentPropertyHelpers.FileNameColumnIndex].Value.ToString();
+                            .Cells[SolidWorksPropertySync.DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString();
                         SessionModels.ProjectDocument document = null;
                         // Any is run first so First is only called when a match exists, because
                         // First throws when nothing matches. The two calls use different matcher
@@ -446,7 +446,7 @@ namespace QuaneNo
                             {
                                 // Only the file name, path, configuration and cutlist cells are
                                 // banded. Other property cells keep their own style.
-                                dataGridViewRow.Cells[SolidWorksPropertySync.DocumentPropertyHelpers.FileNameColumnIndex].Style.BackColor =
+                                dataGridViewRow.Cells[SolidWorksPropertySync.DocumentPropertyHelpers.FilePathColumnIndex].Style.BackColor =
                                     SolidWorksPropertySync.DocumentPropertyHelpers.ArgbToColor(SolidWorksPropertySync.DocumentPropertyHelpers
                                         .LightBandArgb);
                                 dataGridViewRow.Cells[SolidWorksPropertySync.DocumentPropertyHelpers.FilePathColumnIndex].Style.BackColor =

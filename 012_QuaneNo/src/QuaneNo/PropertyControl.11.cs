@@ -359,7 +359,7 @@ namespace QuaneNo
             // flag set to true.
             return ApplyIniSection(swDoc, thirdSection,
                 configName, cutListItemName, true, specificConfiguration, specificCutListItem,
-                BreowT2N83,
+                secondOptionEnabled,
                 copyDocumentProperties,
                 out propertyProcessed);
         }

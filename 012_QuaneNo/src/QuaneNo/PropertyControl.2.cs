@@ -19,9 +19,9 @@ namespace QuaneNo
       logFile = "";
 
       toolTipGeneral = new ToolTip();
-      toolTipDelete = new ToolTip();
+      toolTipSearch = new ToolTip();
       toolTipFilter = new ToolTip();
-      toolTipNewPart = new ToolTip();
+      toolTipSort = new ToolTip();
       toolTipExport = new ToolTip();
       toolTipOptions = new ToolTip();
       toolTipLanguage = new ToolTip();
@@ -30,12 +30,12 @@ namespace QuaneNo
       toolTipRemove = new ToolTip();
       toolTipMoveUp = new ToolTip();
       toolTipMoveDown = new ToolTip();
-      toolTipNote = new ToolTip();
-      toolTipAllConfigs = new ToolTip();
+      toolTipCopy = new ToolTip();
+      toolTipPaste = new ToolTip();
       toolTipLoad = new ToolTip();
       toolTipPreview = new ToolTip();
       toolTipHelp = new ToolTip();
-      toolTipDeprecated = new ToolTip();
+      toolTipSave = new ToolTip();
       toolTipApply = new ToolTip();
       toolTipDefault = new ToolTip();
 
@@ -84,15 +84,15 @@ namespace QuaneNo
       toolTipGeneral.ShowAlways = true;
       toolTipGeneral.AutoPopDelay = 30000;
       toolTipGeneral.SetToolTip(firstCheckBox, "Add a configuration.");
-      toolTipDelete.ShowAlways = true;
-      toolTipDelete.AutoPopDelay = 30000;
-      toolTipDelete.SetToolTip(ludCheck, "Delete configuration.");
+      toolTipSearch.ShowAlways = true;
+      toolTipSearch.AutoPopDelay = 30000;
+      toolTipSearch.SetToolTip(ludCheck, "Delete configuration.");
       toolTipFilter.ShowAlways = true;
       toolTipFilter.AutoPopDelay = 30000;
       toolTipFilter.SetToolTip(baWoaCheck, "Rename selected configuration.");
-      toolTipNewPart.ShowAlways = true;
-      toolTipNewPart.AutoPopDelay = 30000;
-      toolTipNewPart.SetToolTip(newPartButton, "Open a New Part to set Thickness.");
+      toolTipSort.ShowAlways = true;
+      toolTipSort.AutoPopDelay = 30000;
+      toolTipSort.SetToolTip(loadButton, "Open a New Part to set Thickness.");
       toolTipExport.ShowAlways = true;
       toolTipExport.AutoPopDelay = 30000;
       toolTipExport.SetToolTip(iconPictureBox, "Update/Re-Evaluate Default Nest.");
@@ -111,12 +111,12 @@ namespace QuaneNo
       toolTipMoveUp.SetToolTip(this.checkBoxDimension, "Edit Model Symmetry.");
       toolTipMoveDown.ShowAlways = true;
       toolTipMoveDown.SetToolTip(this.bottomCheck, "Edit Model Symmetry.");
-      toolTipNote.ShowAlways = true;
-      toolTipNote.SetToolTip(this.b3eCheck, "Edit Model Symmetry.");
-      toolTipAllConfigs.ShowAlways = true;
-      toolTipAllConfigs.AutoPopDelay = 30000;
-      toolTipAllConfigs.IsBalloon = true;
-      toolTipAllConfigs.SetToolTip(this.frontButton, "Changes Apply to all\nConfigurations.");
+      toolTipCopy.ShowAlways = true;
+      toolTipCopy.SetToolTip(this.b3eCheck, "Edit Model Symmetry.");
+      toolTipPaste.ShowAlways = true;
+      toolTipPaste.AutoPopDelay = 30000;
+      toolTipPaste.IsBalloon = true;
+      toolTipPaste.SetToolTip(this.frontButton, "Changes Apply to all\nConfigurations.");
       toolTipLoad.ShowAlways = true;
       toolTipLoad.AutoPopDelay = 30000;
       toolTipLoad.IsBalloon = true;
@@ -129,10 +129,10 @@ namespace QuaneNo
       toolTipHelp.AutoPopDelay = 30000;
       toolTipHelp.IsBalloon = true;
       toolTipHelp.SetToolTip(browseButton, "New Cut List Processing\nsettings ONLY.");
-      toolTipDeprecated.ShowAlways = true;
-      toolTipDeprecated.AutoPopDelay = 30000;
-      toolTipDeprecated.IsBalloon = true;
-      toolTipDeprecated.SetToolTip(cancelButton, "Depreciated; will be removed.");
+      toolTipSave.ShowAlways = true;
+      toolTipSave.AutoPopDelay = 30000;
+      toolTipSave.IsBalloon = true;
+      toolTipSave.SetToolTip(cancelButton, "Depreciated; will be removed.");
       toolTipApply.ShowAlways = true;
       toolTipApply.AutoPopDelay = 30000;
       toolTipApply.IsBalloon = true;
@@ -314,7 +314,7 @@ namespace QuaneNo
       OnBackCheckChanged(null, null);
       OnLeftCheckChanged(null, null);
       OnRightCheckChanged(null, null);
-      OnTopCheckChanged(null, null);
+      OnDimensionCheckChanged(null, null);
       OnBottomCheckChanged(null, null);
       OnCutCheckChanged(null, null);
     }

@@ -13,7 +13,7 @@ namespace QuaneNo
         {
             // This mirrors the checkbox into the field that ReadIniFile also sets from
             // OverwriteExistingProperties.
-            this.copyDocumentProperties = this.dboo6GW4g2.Checked;
+            this.copyDocumentProperties = this.checkBoxSection.Checked;
         }
 
         void OnFrontRowDeleting(object c, DataGridViewRowCancelEventArgs e)
@@ -144,7 +144,7 @@ namespace QuaneNo
             {
                 colCalc = Color.MediumAquamarine;
             }
-            if (this.BreowT2N83 == true)
+            if (this.secondOptionEnabled == true)
             {
                 colCutList = Color.LightSteelBlue;
             }
@@ -216,14 +216,14 @@ namespace QuaneNo
         }
 
         /// <summary>
-        /// Unknown types fall back to the Document label, the same as PropertyType_e.Document.
+        /// Unknown types fall back to the Document label, the same as PropertyType_e.Custom.
         /// </summary>
         private string GetPropertyTypeLabel(PropertyType_e eConfigType)
         {
             string strIniSetting = global::StringResources.StringTable.LookupString(44704);
             switch (eConfigType)
             {
-                case PropertyType_e.Document:
+                case PropertyType_e.Custom:
                     strIniSetting = global::StringResources.StringTable.LookupString(44704);
                     break;
                 case PropertyType_e.Config:
@@ -265,7 +265,7 @@ namespace QuaneNo
             {
                 bool.TryParse(this.iniFile.IniReadValue(PWFiniteString.zINISETTINGSFILE, "CutlistReadonly"), out bFieldAsBool);
             }
-            this.BreowT2N83 = bFieldAsBool;
+            this.secondOptionEnabled = bFieldAsBool;
 
             // ConfigspecificReadonly={TRUE/FALSE}
             if (bool.TryParse(this.iniFile.IniReadValue(PWFiniteString.zINISETTINGSFILE, "ConfigspecificReadonly" + this.keySuffix), out bFieldAsBool) == false)
@@ -283,7 +283,7 @@ namespace QuaneNo
 
             // Read Dimension Replacement Values [Cut List]
             //
-            this.Mpdo3AhsOu = new string[]
+            this.propertyNames = new string[]
             {
                 PWFiniteString.zVARIABLENAME1DEFAULT,
                 PWFiniteString.zVARIABLENAME2DEFAULT,
@@ -315,7 +315,7 @@ namespace QuaneNo
                     }
                     if (valid)
                     {
-                        this.Mpdo3AhsOu = astrValues;
+                        this.propertyNames = astrValues;
                     }
                 }
             }

@@ -18,7 +18,7 @@ namespace QuaneNo
         {
             if(iniFile==null) return;
             iniFile.IniWriteValue("Settings", "_AutoCopyProperties" + keySuffix, firstOptionEnabled.ToString());
-            iniFile.IniWriteValue("Settings", "_AutoCreateCustomPropertyFromConfiguration" + keySuffix, BreowT2N83.ToString());
+            iniFile.IniWriteValue("Settings", "_AutoCreateCustomPropertyFromConfiguration" + keySuffix, secondOptionEnabled.ToString());
             iniFile.IniWriteValue("Settings", "_AutoCreateConfigurations" + keySuffix, baWoaCheckedState.ToString());
             iniFile.IniWriteValue("Settings", "_AutoCreateCutListProperties" + keySuffix, copyDocumentProperties.ToString());
 
@@ -27,10 +27,10 @@ namespace QuaneNo
             // An empty array writes an empty string. The entry order is kept, because LoadControls
             // uses it to order the checkbox rows.
             string value = "";
-            for (int n = 0; n < Mpdo3AhsOu.Length; n++)
+            for (int n = 0; n < propertyNames.Length; n++)
             {
-                value = value + Mpdo3AhsOu[n];
-                if (n < Mpdo3AhsOu.Length - 1)
+                value = value + propertyNames[n];
+                if (n < propertyNames.Length - 1)
                     value = value + "|";
             }
 
@@ -111,9 +111,9 @@ namespace QuaneNo
         {
             layoutPanel.SuspendLayout();
             firstCheckBox.Checked = firstOptionEnabled;
-            ludCheck.Checked = BreowT2N83;
+            ludCheck.Checked = secondOptionEnabled;
             baWoaCheck.Checked = baWoaCheckedState;
-            dboo6GW4g2.Checked = copyDocumentProperties;
+            checkBoxSection.Checked = copyDocumentProperties;
 
             // This is a snapshot of the panel's children taken once. Their row numbers are still
             // read live through GetCellPosition, so swaps made earlier in the loop are seen by
@@ -123,41 +123,41 @@ namespace QuaneNo
             // Each exclusion entry is matched to its checkbox by name prefix, and that checkbox's
             // row is moved to row n. The stored list order therefore becomes the row order on
             // screen. Entries with an unknown prefix are skipped and do not take a row.
-            for (int n = 0; n < Mpdo3AhsOu.Length; n++)
+            for (int n = 0; n < propertyNames.Length; n++)
             {
                 CheckBox  cb = null;
-                bool c = IsLineEnabled(Mpdo3AhsOu[n]);
-                if (Mpdo3AhsOu[n].IndexOf("Lengths") == 0)
+                bool c = IsLineEnabled(propertyNames[n]);
+                if (propertyNames[n].IndexOf("Lengths") == 0)
                 {
                     cb = checkBoxDocument;
                     checkBoxDocument.Checked = c;
                 }
-                else if (Mpdo3AhsOu[n].IndexOf("MassProperties") == 0)
+                else if (propertyNames[n].IndexOf("MassProperties") == 0)
                 {
                     cb = backCheck;
                     backCheck.Checked = c;
                 }
-                else if (Mpdo3AhsOu[n].IndexOf("DocCustomProperties") == 0)
+                else if (propertyNames[n].IndexOf("DocCustomProperties") == 0)
                 {
                     cb = checkBoxPath;
                     checkBoxPath.Checked = c;
                 }
-                else if (Mpdo3AhsOu[n].IndexOf("DocConfigCustomProperties") == 0)
+                else if (propertyNames[n].IndexOf("DocConfigCustomProperties") == 0)
                 {
                     cb = checkBoxRevision;
                     checkBoxRevision.Checked = c;
                 }
-                else if (Mpdo3AhsOu[n].IndexOf("DocProperties") == 0)
+                else if (propertyNames[n].IndexOf("DocProperties") == 0)
                 {
                     cb = checkBoxDimension;
                     checkBoxDimension.Checked = c;
                 }
-                else if (Mpdo3AhsOu[n].IndexOf("DocMultipleConfigurations") == 0)
+                else if (propertyNames[n].IndexOf("DocMultipleConfigurations") == 0)
                 {
                     cb = bottomCheck;
                     bottomCheck.Checked = c;
                 }
-                else if (Mpdo3AhsOu[n].IndexOf("ModelObjectProperties") == 0)
+                else if (propertyNames[n].IndexOf("ModelObjectProperties") == 0)
                 {
                     cb = b3eCheck;
                     b3eCheck.Checked = c;
@@ -375,7 +375,7 @@ namespace QuaneNo
                 FindOrAddRow(sixthGrid, "DocPropertyName", keys[i]);
                 // Unlike the other sections, the Part type also gets a value column here, while
                 // AllConfigs gets only the property name.
-                if (propertyType == PropertyType_e.Part || propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
+                if (propertyType == PropertyType_e.Custom || propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
                     FindOrAddRow(sixthGrid, "ValueConfigValue", values[i]);
                 }
@@ -412,7 +412,7 @@ namespace QuaneNo
                     FindOrAddRow(seventhGrid, "DocMultipleConfigProp", keys[i]);
                 }
 
-                if (propertyType == PropertyType_e.Part || propertyType == PropertyType_e.AllConfigs)
+                if (propertyType == PropertyType_e.Custom || propertyType == PropertyType_e.AllConfigs)
                 {
                     FindOrAddRow(seventhGrid, "SWProperty", values[i]);
                 }

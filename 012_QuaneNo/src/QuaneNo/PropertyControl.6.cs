@@ -46,13 +46,13 @@ namespace QuaneNo
                 return false;
             }
             firstOptionEnabled = firstCheckBox.Checked;
-            BreowT2N83 = ludCheck.Checked;
+            secondOptionEnabled = ludCheck.Checked;
             baWoaCheckedState = baWoaCheck.Checked;
-            copyDocumentProperties = dboo6GW4g2.Checked;
+            copyDocumentProperties = checkBoxSection.Checked;
             int tableLayoutRows = layoutPanel.RowCount;
             // A new array is made on each call. Any row with no group panel keeps a null slot
             // instead of a name left from an earlier call.
-            Mpdo3AhsOu = new string[7];
+            propertyNames = new string[7];
             string groupName = "";
             // Grab the current group selection status from the checkboxes
             for (int tableLayoutRow = 0; tableLayoutRow < tableLayoutRows; tableLayoutRow++)
@@ -126,7 +126,7 @@ namespace QuaneNo
                     else
                     {
                         // Unknown group, fall back to the default names
-                        Mpdo3AhsOu = new string[] {
+                        propertyNames = new string[] {
                             StringTable.LookupString(34528),
                             StringTable.LookupString(34548),
                             StringTable.LookupString(34562),
@@ -142,7 +142,7 @@ namespace QuaneNo
                     // The slot is indexed by layout row, not by how many groups have been seen.
                     // Group panels must sit in rows 0 to 6, because a group panel in a later row
                     // would index past the seven slots.
-                    Mpdo3AhsOu[tableLayoutRow] = groupName;
+                    propertyNames[tableLayoutRow] = groupName;
                 }
             }
 

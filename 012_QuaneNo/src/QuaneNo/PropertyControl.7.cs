@@ -289,12 +289,12 @@ namespace QuaneNo
                         if (propertyType == PropertyType_e.Custom)
                         {
                             // At the Custom level the specific-configuration flag is always false.
-                            // BreowT2N83 takes effect only at the configuration levels.
+                            // secondOptionEnabled takes effect only at the configuration levels.
                             bOK = ApplyCustomProperties(swDoc, objConfigurationName, baWoaCheckedState, firstOptionEnabled, false, out bCurrentChangeOK);
                         }
                         else
                         {
-                            bOK = ApplyCustomProperties(swDoc, objConfigurationName, baWoaCheckedState, firstOptionEnabled, BreowT2N83, out bCurrentChangeOK);
+                            bOK = ApplyCustomProperties(swDoc, objConfigurationName, baWoaCheckedState, firstOptionEnabled, secondOptionEnabled, out bCurrentChangeOK);
                         }
                         // Adds at most 1 for this section, however many properties the handler
                         // changed.
@@ -347,7 +347,7 @@ namespace QuaneNo
                         }
                         else
                         {
-                            bOK = ApplyIniSection(swDoc, secondSection, objFile, objConfigurationName, false, baWoaCheckedState, false, BreowT2N83, copyDocumentProperties, out bChangeOK);
+                            bOK = ApplyIniSection(swDoc, secondSection, objFile, objConfigurationName, false, baWoaCheckedState, false, secondOptionEnabled, copyDocumentProperties, out bChangeOK);
                         }
                         objNumberPropertiesAdded = objNumberPropertiesAdded + (bChangeOK ? 1 : 0);
 
@@ -389,11 +389,11 @@ namespace QuaneNo
                         bool bChangeOK = false;
                         if (propertyType == PropertyType_e.Custom)
                         {
-                            bOK = ApplyPathProperties(swDoc, objFile, objConfigurationName, baWoaCheckedState, firstOptionEnabled, false, copyDocumentProperties, out bChangeOK);
+                            bOK = ApplyIniSection(swDoc, thirdSection, objFile, objConfigurationName, true, baWoaCheckedState, firstOptionEnabled, false, copyDocumentProperties, out bChangeOK);
                         }
                         else
                         {
-                            bOK = ApplyPathProperties(swDoc, objFile, objConfigurationName, baWoaCheckedState, firstOptionEnabled, BreowT2N83, copyDocumentProperties, out bChangeOK);
+                            bOK = ApplyIniSection(swDoc, thirdSection, objFile, objConfigurationName, true, baWoaCheckedState, firstOptionEnabled, secondOptionEnabled, copyDocumentProperties, out bChangeOK);
                         }
                         objNumberPropertiesAdded = objNumberPropertiesAdded + (bChangeOK ? 1 : 0);
 
@@ -439,7 +439,7 @@ namespace QuaneNo
                         }
                         else
                         {
-                            bOK = ApplyIniValues(swDoc, objConfigurationName, baWoaCheckedState, BreowT2N83, out bCurrentChangeOK);
+                            bOK = ApplyIniValues(swDoc, objConfigurationName, baWoaCheckedState, secondOptionEnabled, out bCurrentChangeOK);
                         }
                         objNumberPropertiesAdded = objNumberPropertiesAdded + (bCurrentChangeOK ? 1 : 0);
 
@@ -485,7 +485,7 @@ namespace QuaneNo
                         }
                         else
                         {
-                            bOK = ApplyDocumentProperties(swDoc, objConfigurationName, BreowT2N83, out bCurrentChangeOK);
+                            bOK = ApplyDocumentProperties(swDoc, objConfigurationName, secondOptionEnabled, out bCurrentChangeOK);
                         }
                         objNumberPropertiesAdded = objNumberPropertiesAdded + (bCurrentChangeOK ? 1 : 0);
 
@@ -528,14 +528,14 @@ namespace QuaneNo
 
                         // Unlike the other sections, AllConfigs also forces the
                         // specific-configuration flag to false here. Only Config and CutList pass
-                        // BreowT2N83.
+                        // secondOptionEnabled.
                         if (propertyType == PropertyType_e.Custom || propertyType == PropertyType_e.AllConfigs)
                         {
                             bOK = ApplyPropertySection(propertyType, copySettings.CopyOverwriteExistingProperties, swDoc, objConfigurationName, baWoaCheckedState, firstOptionEnabled, false, out bCurrentChangeOK);
                         }
                         else
                         {
-                            bOK = ApplyPropertySection(propertyType, copySettings.CopyOverwriteExistingProperties, swDoc, objConfigurationName, baWoaCheckedState, firstOptionEnabled, BreowT2N83, out bCurrentChangeOK);
+                            bOK = ApplyPropertySection(propertyType, copySettings.CopyOverwriteExistingProperties, swDoc, objConfigurationName, baWoaCheckedState, firstOptionEnabled, secondOptionEnabled, out bCurrentChangeOK);
                         }
                         objNumberPropertiesAdded = objNumberPropertiesAdded + (bCurrentChangeOK ? 1 : 0);
 
@@ -592,14 +592,14 @@ namespace QuaneNo
                         bool bCurrentChangeOK = false;
 
                         // Uses the same flag rule as the sixth section: Custom and AllConfigs pass
-                        // false, and the other levels pass BreowT2N83.
+                        // false, and the other levels pass secondOptionEnabled.
                         if (propertyType == PropertyType_e.Custom || propertyType == PropertyType_e.AllConfigs)
                         {
                             bOK = ApplyToSections(propertyType, copySettings.CopyOverwriteExistingProperties, swDoc, objConfigurationName, baWoaCheckedState, firstOptionEnabled, false, out bCurrentChangeOK);
                         }
                         else
                         {
-                            bOK = ApplyToSections(propertyType, copySettings.CopyOverwriteExistingProperties, swDoc, objConfigurationName, baWoaCheckedState, firstOptionEnabled, BreowT2N83, out bCurrentChangeOK);
+                            bOK = ApplyToSections(propertyType, copySettings.CopyOverwriteExistingProperties, swDoc, objConfigurationName, baWoaCheckedState, firstOptionEnabled, secondOptionEnabled, out bCurrentChangeOK);
                         }
                         objNumberPropertiesAdded = objNumberPropertiesAdded + (bCurrentChangeOK ? 1 : 0);
 

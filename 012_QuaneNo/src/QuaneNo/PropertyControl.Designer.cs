@@ -20,7 +20,7 @@ namespace QuaneNo
             this.descriptionColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.thirdGrid = new System.Windows.Forms.DataGridView();
             this.keyColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
-            this.expectedOutputType = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this.valueColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.nameColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.pathColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.fourthGrid = new System.Windows.Forms.DataGridView();
@@ -66,7 +66,7 @@ namespace QuaneNo
             this.firstCheckBox = new System.Windows.Forms.CheckBox();
             this.ludCheck = new System.Windows.Forms.CheckBox();
             this.baWoaCheck = new System.Windows.Forms.CheckBox();
-            this.ThemeTemplate = new System.Windows.Forms.CheckBox();
+            this.checkBoxSection = new System.Windows.Forms.CheckBox();
             this.logoPictureBox = new System.Windows.Forms.PictureBox();
             this.iconPictureBox = new System.Windows.Forms.PictureBox();
             this.resetButton = new System.Windows.Forms.Button();
@@ -123,7 +123,7 @@ namespace QuaneNo
             this.visibleColumn});
             resources.ApplyResources(this.mainGrid, "expectedInputGrid");
             this.mainGrid.Name = "expectedInputGrid";
-            this.mainGrid.CellPainting += new System.Windows.Forms.DataGridViewCellPaintingEventHandler(this.expectedInputGrid_CellPainting);
+            this.mainGrid.CellPainting += new System.Windows.Forms.DataGridViewCellPaintingEventHandler(this.OnDeleteGridCellPainting);
             this.mainGrid.UserDeletingRow += new System.Windows.Forms.DataGridViewRowCancelEventHandler(this.OnFrontRowDeleting);
             // 
             // heightColumn
@@ -186,7 +186,7 @@ namespace QuaneNo
             this.thirdGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize;
             this.thirdGrid.Columns.AddRange(new System.Windows.Forms.DataGridViewColumn[] {
             this.keyColumn,
-            this.expectedOutputType,
+            this.valueColumn,
             this.nameColumn,
             this.pathColumn});
             resources.ApplyResources(this.thirdGrid, "expectedOutputGrid");
@@ -202,9 +202,9 @@ namespace QuaneNo
             // 
             // expectedOutputType
             // 
-            resources.ApplyResources(this.expectedOutputType, "expectedOutputType");
-            this.expectedOutputType.Name = "expectedOutputType";
-            this.expectedOutputType.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
+            resources.ApplyResources(this.valueColumn, "expectedOutputType");
+            this.valueColumn.Name = "expectedOutputType";
+            this.valueColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // nameColumn
             // 
@@ -401,7 +401,7 @@ namespace QuaneNo
             this.backCheck.Image = global::QuaneNo.Properties.Resources.StepArrow_16x;
             this.backCheck.Name = "chkInput";
             this.backCheck.UseVisualStyleBackColor = true;
-            this.backCheck.CheckedChanged += new System.EventHandler(this.enableInputCBX_CheckedChanged);
+            this.backCheck.CheckedChanged += new System.EventHandler(this.OnBackCheckChanged);
             this.backCheck.MouseDown += new System.Windows.Forms.MouseEventHandler(this.OnHandle1MouseDown);
             this.backCheck.MouseMove += new System.Windows.Forms.MouseEventHandler(this.OnHandle2MouseMove);
             // 
@@ -451,8 +451,8 @@ namespace QuaneNo
             this.checkBoxRevision.Image = global::QuaneNo.Properties.Resources.StepArrow_16x;
             this.checkBoxRevision.Name = "chkConstraints";
             this.checkBoxRevision.UseVisualStyleBackColor = true;
-            this.checkBoxRevision.CheckedChanged += new System.EventHandler(this.enableConstraintCBX_CheckedChanged);
-            this.checkBoxRevision.MouseDown += new System.Windows.Forms.MouseEventHandler(this.enableConstraintCBX_MouseDown);
+            this.checkBoxRevision.CheckedChanged += new System.EventHandler(this.OnRightCheckChanged);
+            this.checkBoxRevision.MouseDown += new System.Windows.Forms.MouseEventHandler(this.OnHandle3MouseDown);
             this.checkBoxRevision.MouseMove += new System.Windows.Forms.MouseEventHandler(this.OnHandle4MouseMove);
             // 
             // footerLayoutPanel
@@ -476,7 +476,7 @@ namespace QuaneNo
             this.checkBoxDimension.Image = global::QuaneNo.Properties.Resources.StepArrow_16x;
             this.checkBoxDimension.Name = "chkSpecification";
             this.checkBoxDimension.UseVisualStyleBackColor = true;
-            this.checkBoxDimension.CheckedChanged += new System.EventHandler(this.enableSpecificationCBX_CheckedChanged);
+            this.checkBoxDimension.CheckedChanged += new System.EventHandler(this.OnDimensionCheckChanged);
             this.checkBoxDimension.MouseDown += new System.Windows.Forms.MouseEventHandler(this.OnHandle4MouseDown);
             this.checkBoxDimension.MouseMove += new System.Windows.Forms.MouseEventHandler(this.OnHandle5MouseMove);
             // 
@@ -556,10 +556,10 @@ namespace QuaneNo
             // 
             // ThemeTemplate
             // 
-            resources.ApplyResources(this.ThemeTemplate, "ThemeTemplate");
-            this.ThemeTemplate.Name = "ThemeTemplate";
-            this.ThemeTemplate.UseVisualStyleBackColor = true;
-            this.ThemeTemplate.CheckedChanged += new System.EventHandler(this.OnOptionCheckChanged);
+            resources.ApplyResources(this.checkBoxSection, "ThemeTemplate");
+            this.checkBoxSection.Name = "ThemeTemplate";
+            this.checkBoxSection.UseVisualStyleBackColor = true;
+            this.checkBoxSection.CheckedChanged += new System.EventHandler(this.OnOptionCheckChanged);
             // 
             // logoPictureBox
             // 
@@ -598,7 +598,7 @@ namespace QuaneNo
             this.Controls.Add(this.resetButton);
             this.Controls.Add(this.iconPictureBox);
             this.Controls.Add(this.logoPictureBox);
-            this.Controls.Add(this.ThemeTemplate);
+            this.Controls.Add(this.checkBoxSection);
             this.Controls.Add(this.baWoaCheck);
             this.Controls.Add(this.ludCheck);
             this.Controls.Add(this.firstCheckBox);

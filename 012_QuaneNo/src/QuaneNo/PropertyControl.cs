@@ -49,6 +49,7 @@ namespace QuaneNo
 		private bool baWoaCheckedState;
 		private bool copyDocumentProperties;
 		private string[] propertyNames;
+		private string[] sKnownLevels;
 		private OptionsPropertyControlSettings copySettings;
 		private ListBox statusListBox;
 		private IContainer components;

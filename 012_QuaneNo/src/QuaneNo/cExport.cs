@@ -6,6 +6,12 @@ namespace QuaneNo
 {
     public partial class cExport : Form
     {
+        // The suffixes of the files written for the three grids (file, configuration and cut-list
+        // properties) from one chosen export file name.
+        public const string _files_string = "_files";
+        public const string _configuration_string = "_configurations";
+        public const string _summary_string = "_cutlists";
+
         private cSettings m_Options;
         private string m_ExportFilename;
 

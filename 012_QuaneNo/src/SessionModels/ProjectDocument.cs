@@ -42,5 +42,13 @@ namespace SessionModels {
             IsEditable = isEditable;
             IsLocked = isLocked;
         }
+
+        /// <summary>
+        /// True where two paths name the same file: the same text with either separator, in any
+        /// letter case (as Windows compares paths).
+        /// </summary>
+        public static bool PathEquals(string first, string second) {
+            return string.Equals(first?.Replace('/', '\\'), second?.Replace('/', '\\'), StringComparison.OrdinalIgnoreCase);
+        }
     }
 } // End Namespace

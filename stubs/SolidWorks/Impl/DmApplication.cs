@@ -35,7 +35,7 @@ namespace SolidWorks.Interop.Impl
                 return null;
             }
             result = SwDmDocumentOpenError.swDmDocumentOpenErrorNone;
-            return new DmDocument(document, readOnly);
+            return new DmDocument(this, document, readOnly);
         }
 
         public int GetLatestSupportedFileVersion() => Revision;

@@ -38,7 +38,7 @@ namespace SolidWorks.Interop.Impl
 
         public int GetCustomPropertyCount() => properties.Count;
 
-        public object GetCustomPropertyNames() => properties.Names();
+        public dynamic GetCustomPropertyNames() => properties.Names();
 
         public string GetCustomPropertyValues(string FieldName, out SwDmCustomInfoType FieldType, out string linkedTo)
         {

@@ -43,6 +43,6 @@ namespace SolidWorks.Interop.Impl
             return GetConfigurationCount();
         }
 
-        public object GetConfigurationNames() => document.Document.Data.Configurations.Select(c => c.Name).ToArray();
+        public dynamic GetConfigurationNames() => document.Document.Data.Configurations.Select(c => c.Name).ToArray();
     }
 }

@@ -22,7 +22,7 @@ namespace SolidWorks.Interop.Impl
 
         public bool DeleteCustomProperty(string FieldName) => properties.Delete(FieldName);
 
-        public object GetCustomPropertyNames() => properties.Names();
+        public dynamic GetCustomPropertyNames() => properties.Names();
 
         public string GetCustomPropertyValue(string FieldName, out SwDmCustomInfoType FieldType, out string linkedTo)
         {

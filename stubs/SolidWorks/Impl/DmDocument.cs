@@ -8,12 +8,15 @@ namespace SolidWorks.Interop.Impl
     {
         private readonly DmProperties properties;
 
-        public DmDocument(SwDocument document, bool readOnly)
+        public DmDocument(DmApplication application, SwDocument document, bool readOnly)
         {
+            Application = application;
             Document = document;
             ReadOnly = readOnly;
             properties = new DmProperties(this, document.Data.Properties);
         }
+
+        public DmApplication Application { get; }
 
         public SwDMConfigurationMgr ConfigurationManager => new DmConfigurationMgr(this);
 
@@ -43,13 +46,17 @@ namespace SolidWorks.Interop.Impl
 
         public int GetCustomPropertyCount() => properties.Count;
 
-        public object GetCustomPropertyNames() => properties.Names();
+        public dynamic GetCustomPropertyNames() => properties.Names();
 
         public string GetCustomPropertyValues(string FieldName, out SwDmCustomInfoType FieldType, out string linkedTo)
         {
             linkedTo = properties.Get(FieldName, out FieldType);
             return linkedTo;
         }
+
+        /// <summary>The stand-in's files are in the format of the release the Document Manager
+        /// stands for: 1000 a major release.</summary>
+        public int GetVersion() => Application.Revision * 1000;
 
         public SwDmDocumentSaveError Save()
         {

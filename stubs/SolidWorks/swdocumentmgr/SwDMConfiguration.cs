@@ -8,7 +8,7 @@ namespace SolidWorks.Interop.swdocumentmgr
         bool DeleteCustomProperty(string FieldName);
         string GetCustomProperty(string FieldName, out SwDmCustomInfoType FieldType);
         int GetCustomPropertyCount();
-        object GetCustomPropertyNames();
+        dynamic GetCustomPropertyNames();
         void SetCustomProperty(string FieldName, string FieldValue);
     }
 }

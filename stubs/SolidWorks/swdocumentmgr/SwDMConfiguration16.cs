@@ -1,9 +1,8 @@
 // Stand-in for the SolidWorks Document Manager API (SolidWorks.Interop.swdocumentmgr), see README.md: stubs/SolidWorks.
 namespace SolidWorks.Interop.swdocumentmgr
 {
-    public interface SwDMConfiguration16 : SwDMConfiguration4
+    public interface SwDMConfiguration16 : SwDMConfiguration14
     {
-        string GetCustomProperty2(string FieldName, out SwDmCustomInfoType FieldType);
         string GetCustomPropertyValues(string FieldName, out SwDmCustomInfoType FieldType, out string linkedTo);
         object[] GetCutListItems();
     }

@@ -6,6 +6,6 @@ namespace SolidWorks.Interop.swdocumentmgr
         string GetActiveConfigurationName();
         SwDMConfiguration GetConfigurationByName(string ConfigName);
         int GetConfigurationCount();
-        object GetConfigurationNames();
+        dynamic GetConfigurationNames();
     }
 }

@@ -6,7 +6,7 @@ namespace SolidWorks.Interop.swdocumentmgr
         string Name { get; }
         bool AddCustomProperty(string FieldName, SwDmCustomInfoType FieldType, string FieldValue);
         bool DeleteCustomProperty(string FieldName);
-        object GetCustomPropertyNames();
+        dynamic GetCustomPropertyNames();
         string GetCustomPropertyValue(string FieldName, out SwDmCustomInfoType FieldType, out string linkedTo);
         bool SetCustomProperty(string FieldName, string FieldValue);
     }

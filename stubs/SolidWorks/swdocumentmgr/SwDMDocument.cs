@@ -10,7 +10,8 @@ namespace SolidWorks.Interop.swdocumentmgr
         bool DeleteCustomProperty(string FieldName);
         string GetCustomProperty(string FieldName, out SwDmCustomInfoType FieldType);
         int GetCustomPropertyCount();
-        object GetCustomPropertyNames();
+        dynamic GetCustomPropertyNames();
+        int GetVersion();
         SwDmDocumentSaveError Save();
         void SetCustomProperty(string FieldName, string FieldValue);
     }
