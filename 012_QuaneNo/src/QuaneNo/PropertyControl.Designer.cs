@@ -36,12 +36,16 @@ namespace QuaneNo
             this.nameColumnCheck = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.pathColumnCheck = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.sizeColumnCheck = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this.copyNameColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this.copyValueColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this.copyCurrentColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.seventhGrid = new System.Windows.Forms.DataGridView();
             this.summaryKeyColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.summaryValueColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.summaryTypeColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.summarySizeColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.summaryNoteColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this.summaryExcludeColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.buttonLayoutPanel = new System.Windows.Forms.TableLayoutPanel();
             this.checkBoxDocument = new System.Windows.Forms.CheckBox();
             this.frontButton = new System.Windows.Forms.Button();
@@ -129,19 +133,19 @@ namespace QuaneNo
             // heightColumn
             // 
             resources.ApplyResources(this.heightColumn, "expectedInputName");
-            this.heightColumn.Name = "expectedInputName";
+            this.heightColumn.Name = "Property Name";
             this.heightColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // orderColumn
             // 
             resources.ApplyResources(this.orderColumn, "expectedInputType");
-            this.orderColumn.Name = "expectedInputType";
+            this.orderColumn.Name = "Config Name";
             this.orderColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // visibleColumn
             // 
             resources.ApplyResources(this.visibleColumn, "expectedInputDescription");
-            this.visibleColumn.Name = "expectedInputDescription";
+            this.visibleColumn.Name = "Current Value";
             this.visibleColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // secondGrid
@@ -160,25 +164,25 @@ namespace QuaneNo
             // nodeColumn
             // 
             resources.ApplyResources(this.nodeColumn, "outputFileName");
-            this.nodeColumn.Name = "outputFileName";
+            this.nodeColumn.Name = "Property Name";
             this.nodeColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // valueTypeColumn
             // 
             resources.ApplyResources(this.valueTypeColumn, "outputFileSinkType");
-            this.valueTypeColumn.Name = "outputFileSinkType";
+            this.valueTypeColumn.Name = "Config Name";
             this.valueTypeColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // defaultColumn
             // 
             resources.ApplyResources(this.defaultColumn, "outputFileVariableName");
-            this.defaultColumn.Name = "outputFileVariableName";
+            this.defaultColumn.Name = "Value to Add";
             this.defaultColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // descriptionColumn
             // 
             resources.ApplyResources(this.descriptionColumn, "sampleproteinmodelfilenameDataGridViewTextBoxColumn4");
-            this.descriptionColumn.Name = "sampleproteinmodelfilenameDataGridViewTextBoxColumn4";
+            this.descriptionColumn.Name = "Current Value";
             this.descriptionColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // thirdGrid
@@ -197,25 +201,25 @@ namespace QuaneNo
             // keyColumn
             // 
             resources.ApplyResources(this.keyColumn, "expectedOutputName");
-            this.keyColumn.Name = "expectedOutputName";
+            this.keyColumn.Name = "Property Name";
             this.keyColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // expectedOutputType
             // 
             resources.ApplyResources(this.valueColumn, "expectedOutputType");
-            this.valueColumn.Name = "expectedOutputType";
+            this.valueColumn.Name = "Config Name";
             this.valueColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // nameColumn
             // 
             resources.ApplyResources(this.nameColumn, "expectedOutputDescription");
-            this.nameColumn.Name = "expectedOutputDescription";
+            this.nameColumn.Name = "Value to Update";
             this.nameColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // pathColumn
             // 
             resources.ApplyResources(this.pathColumn, "expectedOutputTargetType");
-            this.pathColumn.Name = "expectedOutputTargetType";
+            this.pathColumn.Name = "Current Value";
             this.pathColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // fourthGrid
@@ -234,25 +238,25 @@ namespace QuaneNo
             // typeColumn
             // 
             resources.ApplyResources(this.typeColumn, "PcaCategory");
-            this.typeColumn.Name = "PcaCategory";
+            this.typeColumn.Name = "Property Name";
             this.typeColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // sizeColumn
             // 
             resources.ApplyResources(this.sizeColumn, "PcaName");
-            this.sizeColumn.Name = "PcaName";
+            this.sizeColumn.Name = "Config Name";
             this.sizeColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // dateColumn
             // 
             resources.ApplyResources(this.dateColumn, "PcaOperator");
-            this.dateColumn.Name = "PcaOperator";
+            this.dateColumn.Name = "Value to Rename";
             this.dateColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // commentColumn
             // 
             resources.ApplyResources(this.commentColumn, "PcaValue");
-            this.commentColumn.Name = "PcaValue";
+            this.commentColumn.Name = "Current Value";
             this.commentColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // fifthGrid
@@ -268,19 +272,19 @@ namespace QuaneNo
             // fileColumn
             // 
             resources.ApplyResources(this.fileColumn, "derivedAttributeName");
-            this.fileColumn.Name = "derivedAttributeName";
+            this.fileColumn.Name = "Property Name";
             this.fileColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // formatColumn
             // 
             resources.ApplyResources(this.formatColumn, "derivedAttributeType");
-            this.formatColumn.Name = "derivedAttributeType";
+            this.formatColumn.Name = "Config Name";
             this.formatColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // widthColumn
             // 
             resources.ApplyResources(this.widthColumn, "derivedAttributeFormat");
-            this.widthColumn.Name = "derivedAttributeFormat";
+            this.widthColumn.Name = "Value to Merge";
             this.widthColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // sixthGrid
@@ -289,7 +293,10 @@ namespace QuaneNo
             this.sixthGrid.Columns.AddRange(new System.Windows.Forms.DataGridViewColumn[] {
             this.nameColumnCheck,
             this.pathColumnCheck,
-            this.sizeColumnCheck});
+            this.sizeColumnCheck,
+            this.copyNameColumn,
+            this.copyValueColumn,
+            this.copyCurrentColumn});
             resources.ApplyResources(this.sixthGrid, "explanatoryMessageGrid");
             this.sixthGrid.Name = "explanatoryMessageGrid";
             this.sixthGrid.CellPainting += new System.Windows.Forms.DataGridViewCellPaintingEventHandler(this.OnCopyGridCellPainting);
@@ -298,20 +305,29 @@ namespace QuaneNo
             // nameColumnCheck
             // 
             resources.ApplyResources(this.nameColumnCheck, "MessageCategory");
-            this.nameColumnCheck.Name = "MessageCategory";
+            this.nameColumnCheck.Name = "Property Name";
             this.nameColumnCheck.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // pathColumnCheck
             // 
             resources.ApplyResources(this.pathColumnCheck, "choiceValue");
-            this.pathColumnCheck.Name = "choiceValue";
+            this.pathColumnCheck.Name = "Destination Name";
             this.pathColumnCheck.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // sizeColumnCheck
             // 
             resources.ApplyResources(this.sizeColumnCheck, "message");
-            this.sizeColumnCheck.Name = "message";
+            this.sizeColumnCheck.Name = "Current Value";
             this.sizeColumnCheck.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
+            // 
+            // copyNameColumn, copyValueColumn, copyCurrentColumn
+            // 
+            this.copyNameColumn.Name = global::StringResources.StringTable.LookupString(43356);
+            this.copyNameColumn.Visible = false;
+            this.copyValueColumn.Name = global::StringResources.StringTable.LookupString(43400);
+            this.copyValueColumn.Visible = false;
+            this.copyCurrentColumn.Name = global::StringResources.StringTable.LookupString(43440);
+            this.copyCurrentColumn.Visible = false;
             // 
             // seventhGrid
             // 
@@ -321,7 +337,8 @@ namespace QuaneNo
             this.summaryValueColumn,
             this.summaryTypeColumn,
             this.summarySizeColumn,
-            this.summaryNoteColumn});
+            this.summaryNoteColumn,
+            this.summaryExcludeColumn});
             resources.ApplyResources(this.seventhGrid, "warningsGrid");
             this.seventhGrid.Name = "warningsGrid";
             this.seventhGrid.CellPainting += new System.Windows.Forms.DataGridViewCellPaintingEventHandler(this.OnCopy2GridCellPainting);
@@ -330,30 +347,36 @@ namespace QuaneNo
             // summaryKeyColumn
             // 
             resources.ApplyResources(this.summaryKeyColumn, "WarningRule");
-            this.summaryKeyColumn.Name = "WarningRule";
+            this.summaryKeyColumn.Name = "Property Name";
             this.summaryKeyColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // summaryValueColumn
             // 
             resources.ApplyResources(this.summaryValueColumn, "WarningMessage");
-            this.summaryValueColumn.Name = "WarningMessage";
+            this.summaryValueColumn.Name = "Destination Name";
             this.summaryValueColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // summaryTypeColumn
             // 
             resources.ApplyResources(this.summaryTypeColumn, "WarningOperation");
-            this.summaryTypeColumn.Name = "WarningOperation";
+            this.summaryTypeColumn.Name = "Current Value";
             // 
             // summarySizeColumn
             // 
             resources.ApplyResources(this.summarySizeColumn, "TheWarningColor");
-            this.summarySizeColumn.Name = "TheWarningColor";
+            this.summarySizeColumn.Name = "Weight Property Name";
             // 
             // summaryNoteColumn
             // 
             resources.ApplyResources(this.summaryNoteColumn, "summaryNoteColumn");
-            this.summaryNoteColumn.Name = "summaryNoteColumn";
+            this.summaryNoteColumn.Name = "Quantity Name";
             this.summaryNoteColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
+            // 
+            // summaryExcludeColumn
+            // 
+            resources.ApplyResources(this.summaryExcludeColumn, "summaryExcludeColumn");
+            this.summaryExcludeColumn.Name = "Exclude Name";
+            this.summaryExcludeColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // buttonLayoutPanel
             // 

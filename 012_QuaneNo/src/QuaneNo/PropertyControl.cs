@@ -48,7 +48,7 @@ namespace QuaneNo
 		private bool secondOptionEnabled;
 		private bool baWoaCheckedState;
 		private bool copyDocumentProperties;
-		private string[] propertyNames;
+		private string[] propertyNames = new string[0];
 		private string[] sKnownLevels;
 		private OptionsPropertyControlSettings copySettings;
 		private ListBox statusListBox;
@@ -106,6 +106,9 @@ namespace QuaneNo
 		private DataGridViewTextBoxColumn nameColumnCheck;
 		private DataGridViewTextBoxColumn pathColumnCheck;
 		private DataGridViewTextBoxColumn sizeColumnCheck;
+		private DataGridViewTextBoxColumn copyNameColumn;
+		private DataGridViewTextBoxColumn copyValueColumn;
+		private DataGridViewTextBoxColumn copyCurrentColumn;
 		private Button loadButton;
 		private TableLayoutPanel bottomLayoutPanel;
 		private Button cutButton;
@@ -116,6 +119,7 @@ namespace QuaneNo
 		private DataGridViewTextBoxColumn summaryTypeColumn;
 		private DataGridViewTextBoxColumn summarySizeColumn;
 		private DataGridViewTextBoxColumn summaryNoteColumn;
+		private DataGridViewTextBoxColumn summaryExcludeColumn;
 
 		public string INIFilename
 		{

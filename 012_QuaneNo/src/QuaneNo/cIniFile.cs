@@ -12,23 +12,11 @@ namespace QuaneNo
     /// <summary>
     /// an INI file encapsulation class
     /// </summary>
-    public class cIniFile
+    public partial class cIniFile
     {
 
-        /// <summary>
-        /// some useful API's that are needed
-        /// </summary>
-        [DllImport("kernel32")]
-        static extern long WritePrivateProfileString(string section, string key, string val, string filePath);
-
-        [DllImport("kernel32")]
-        static extern int GetPrivateProfileString(string section, string key, string def, StringBuilder retVal, int size, string filePath);
-
-        [DllImport("kernel32")]
-        static extern int GetPrivateProfileSection(string lpAppName, IntPtr lpszReturnBuffer, int nSize, string lpFileName);
-
-        [DllImport("kernel32")]
-        static extern bool WritePrivateProfileSection(string lpAppName, string lpString, string lpFileName);
+        // The profile API's that are needed (WritePrivateProfileString, GetPrivateProfileString,
+        // GetPrivateProfileSection, WritePrivateProfileSection) are in cIniFile.Profile.cs.
 
         private string filename;
 

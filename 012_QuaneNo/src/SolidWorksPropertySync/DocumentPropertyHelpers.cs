@@ -1283,7 +1283,17 @@ namespace SolidWorksPropertySync
         /// </summary>
         public static void HideTextBoxCaret(TextBox textBox)
         {
-            HideCaret(textBox.Handle);
+            // Where the system has no Win32 caret API (Mono on Linux) the caret stays shown.
+            try
+            {
+                HideCaret(textBox.Handle);
+            }
+            catch (EntryPointNotFoundException)
+            {
+            }
+            catch (DllNotFoundException)
+            {
+            }
         }
 
         [DllImport("user32.dll")]
