@@ -353,10 +353,8 @@ namespace QuaneNo
 
             //Все файлы не для пропуска
             ConcurrentDictionary<string, SessionModels.ProjectDocument> scannedDocuments = new ConcurrentDictionary<string, SessionModels.ProjectDocument>();
-            // Only names ending in SEV in any letter case become documents. Each name must be at
-            // least three characters long, and names must be distinct, because ToDictionary keys
-            // on the full name.
-            Dictionary<string, SessionModels.ProjectDocument> documentsByName = fileNames.Where(name => name.ToUpper().Substring(name.Length - 3, 3).Equals("SEV")).ToDictionary(name => name, name => new SessionModels.ProjectDocument(name, false, false));
+            // Every listed file becomes a document to read (a file listed twice is read once).
+            Dictionary<string, SessionModels.ProjectDocument> documentsByName = fileNames.Distinct().ToDictionary(name => name, name => new SessionModels.ProjectDocument(name, false, false));
 
             //Бегунок в MessageBox
             using (FormProgress progressForm = new FormProgress())
@@ -364,40 +362,14 @@ namespace QuaneNo
                 progressForm.Text = "Выбор файлов для свойств..";
                 progressForm.status2.Visible = true;
 
-                // Событие, которое происходит при запуске асинхронной операции
-                progressForm.bw.DoWork += new DoWorkEventHandler(delegate (object sender, DoWorkEventArgs args)
-                {                    
-                    BackgroundWorker worker = sender as BackgroundWorker;
-
-                    for (int i = 0; i < fileCount; i++)
-                    {
-                        // Проверяем, не отменил-ли пользователь асинхронную операцию
-                        if (worker.CancellationPending)
-                        {
-                            // если да, то выставляем значение Cancel = True и выходим из метода
-                            args.Cancel = true;
-                            // On cancel, the documents added so far stay in scannedDocuments, so
-                            // FilterItems below holds only the files reached before the stop.
-                            return;
-                        }
-                        else
-                        {
-                            // если нет, просто выполняем асинхронную операцию
-                            string fileName = fileNames[i];
-                            SessionModels.ProjectDocument document;
-                            if (documentsByName.TryGetValue(fileName, out document))
-                                scannedDocuments.TryAdd(fileName, document);
-                            // Percent done after each file, rounded. For example, with 3 files the
-                            // steps are 33, 67 and 100.
-                            worker.ReportProgress(Convert.ToInt32(((double)(i + 1) / fileCount) * 100));
-                        }
-                    }
-                });
-
-                // Событие, которое происходит после завершения асинхронной операции
-                progressForm.bw.RunWorkerCompleted += new RunWorkerCompletedEventHandler(delegate (object sender, RunWorkerCompletedEventArgs args)
-                {
-                });
+                // The files are read through the Document Manager on the dialog's worker; the
+                // documents read go to scannedDocuments.
+                ScanContext scan = new ScanContext();
+                scan.FileEntries = documentsByName;
+                scan.ProgressForm = progressForm;
+                scan.ScannedEntries = scannedDocuments;
+                scan.Owner = this;
+                progressForm.bw.DoWork += new DoWorkEventHandler(scan.ScanFiles);
 
                 // отображаем форму с прогрессбаром
                 progressForm.ShowDialog(this);

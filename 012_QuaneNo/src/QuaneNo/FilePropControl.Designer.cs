@@ -562,19 +562,19 @@ namespace QuaneNo
             this.splitContainer_Config_Cutlist.SplitterMoved += new System.Windows.Forms.SplitterEventHandler(this.OnCutlistSplitterMoved);
 
             // 
-            // optionsGroup: grid mode
-            // 
-            this.optionsGroup.Name = "optionsGroup";
-            this.optionsGroup.Text = "File properties";
-            this.optionsGroup.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.optionsGroup.Controls.Add(this.splitContainer_Properties);
-
-            // 
-            // propertiesGroup: rule mode (INI rules, log file, the four rule tabs)
+            // propertiesGroup: grid mode
             // 
             this.propertiesGroup.Name = "propertiesGroup";
-            this.propertiesGroup.Text = "Rules";
+            this.propertiesGroup.Text = "File properties";
             this.propertiesGroup.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.propertiesGroup.Controls.Add(this.splitContainer_Properties);
+
+            // 
+            // optionsGroup: rule mode (INI rules, log file, the four rule tabs)
+            // 
+            this.optionsGroup.Name = "optionsGroup";
+            this.optionsGroup.Text = "Rules";
+            this.optionsGroup.Dock = System.Windows.Forms.DockStyle.Fill;
             this.customTab.Name = "Ru4kGgtPgF";
             this.customTab.Text = "Custom";
             this.customTab.AutoScroll = true;
@@ -625,10 +625,6 @@ namespace QuaneNo
             this.previewCheck.Text = "No questions";
             this.previewCheck.Location = new System.Drawing.Point(670, 8); this.previewCheck.Size = new System.Drawing.Size(120, 22);
             this.previewCheck.CheckedChanged += new System.EventHandler(this.OnColorCheckChanged);
-            this.resetButton.Name = "resetButton";
-            this.resetButton.Text = "Start";
-            this.resetButton.Location = new System.Drawing.Point(670, 34); this.resetButton.Size = new System.Drawing.Size(120, 26);
-            this.resetButton.Click += new System.EventHandler(this.RunUpdate);
             this.toolbarPanel.Controls.Add(this.iniPathLabel);
             this.toolbarPanel.Controls.Add(this.iniFileTextBox);
             this.toolbarPanel.Controls.Add(this.iniBrowseButton);
@@ -638,9 +634,8 @@ namespace QuaneNo
             this.toolbarPanel.Controls.Add(this.logBrowseButton);
             this.toolbarPanel.Controls.Add(this.applyButton);
             this.toolbarPanel.Controls.Add(this.previewCheck);
-            this.toolbarPanel.Controls.Add(this.resetButton);
-            this.propertiesGroup.Controls.Add(this.propertyTabs);
-            this.propertiesGroup.Controls.Add(this.toolbarPanel);
+            this.optionsGroup.Controls.Add(this.propertyTabs);
+            this.optionsGroup.Controls.Add(this.toolbarPanel);
 
             // 
             // headerPanel: the mode (grids or rules)
@@ -652,18 +647,23 @@ namespace QuaneNo
             this.oldFormatGroup.Text = "Mode";
             this.oldFormatGroup.Location = new System.Drawing.Point(4, 0); this.oldFormatGroup.Size = new System.Drawing.Size(420, 44);
             this.oldFormatYesRadio.Name = "oldFormatYesRadio";
-            this.oldFormatYesRadio.Text = "Edit properties in grids";
+            this.oldFormatYesRadio.Text = "Apply INI rules";
             this.oldFormatYesRadio.Location = new System.Drawing.Point(8, 16); this.oldFormatYesRadio.Size = new System.Drawing.Size(190, 22);
             this.oldFormatYesRadio.Checked = true;
             this.AutoApplyRadio.Name = "AutoApplyRadio";
-            this.AutoApplyRadio.Text = "Apply INI rules";
+            this.AutoApplyRadio.Text = "Edit properties in grids";
             this.AutoApplyRadio.Location = new System.Drawing.Point(210, 16); this.AutoApplyRadio.Size = new System.Drawing.Size(190, 22);
             this.AutoApplyRadio.CheckedChanged += new System.EventHandler(this.OnModeChanged);
             this.oldFormatGroup.Controls.Add(this.oldFormatYesRadio);
             this.oldFormatGroup.Controls.Add(this.AutoApplyRadio);
+            this.resetButton.Name = "resetButton";
+            this.resetButton.Text = "Start";
+            this.resetButton.Location = new System.Drawing.Point(440, 12); this.resetButton.Size = new System.Drawing.Size(180, 28);
+            this.resetButton.Click += new System.EventHandler(this.RunUpdate);
             this.infoLabel.Name = "infoLabel";
-            this.infoLabel.Location = new System.Drawing.Point(440, 16); this.infoLabel.Size = new System.Drawing.Size(400, 22);
+            this.infoLabel.Location = new System.Drawing.Point(640, 16); this.infoLabel.Size = new System.Drawing.Size(400, 22);
             this.headerPanel.Controls.Add(this.oldFormatGroup);
+            this.headerPanel.Controls.Add(this.resetButton);
             this.headerPanel.Controls.Add(this.infoLabel);
 
             // 
@@ -684,8 +684,8 @@ namespace QuaneNo
             this.footerPanel.Controls.Add(this.loadProgress);
             this.gridPanel.Name = "gridPanel";
             this.gridPanel.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.gridPanel.Controls.Add(this.propertiesGroup);
             this.gridPanel.Controls.Add(this.optionsGroup);
+            this.gridPanel.Controls.Add(this.propertiesGroup);
 
             // 
             // layoutTable: the work area above the status list (30 px, 280 px when opened)

@@ -1,0 +1,124 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using System.Xml.Serialization;
+using DraveTraLibrary;
+using Microsoft.Win32;
+using SolidWorks.Interop.Impl.Data;
+
+namespace QuaneNo.Tests
+{
+    /// <summary>
+    /// Starts the program's main form as Program.Main does (unlicensed: the licence server at
+    /// 127.0.0.1 is not running), answers its message boxes with their first button, and writes
+    /// the SolidWorks documents the tests work on.
+    /// </summary>
+    public sealed class Program : IDisposable
+    {
+        public const string SettingsKey = @"SOFTWARE\DraveTra\GPP\FileManager\Settings";
+        public readonly string Folder = Path.Combine(Path.GetTempPath(), "QuaneNo.Tests", Guid.NewGuid().ToString("N"));
+        public readonly List<string> Messages = new List<string>();
+        public FormMain Form;
+        public FilePropControl Control;
+        private readonly Timer timer = new Timer { Interval = 100 };
+
+        /// <summary>The settings as a first start leaves them (grid mode or rule mode).</summary>
+        public Program(bool gridMode = true, params string[] args)
+        {
+            Directory.CreateDirectory(Folder);
+            Registry.SetValue(@"HKEY_CURRENT_USER\Software\PWNetzlizenz\misc", "serverip", "127.0.0.1");
+            Registry.CurrentUser.DeleteSubKeyTree(SettingsKey, false);
+            using (RegistryKey key = Registry.CurrentUser.CreateSubKey(SettingsKey))
+                key.SetValue("mode_user", gridMode ? 1 : 0, RegistryValueKind.DWord);
+            timer.Tick += AnswerDialogs;
+            timer.Start();
+            Form = new FormMain(args);
+            Control = Get<FilePropControl>(Form, "_wcFileProp");
+        }
+
+        public void Dispose()
+        {
+            timer.Stop();
+            Form.Dispose();
+            Registry.CurrentUser.DeleteSubKeyTree(SettingsKey, false);
+            foreach (string file in Directory.GetFiles(Folder, "*", SearchOption.AllDirectories))
+                File.SetAttributes(file, FileAttributes.Normal);
+            Directory.Delete(Folder, true);
+        }
+
+        /// <summary>Modal message boxes are answered with their first button; the progress
+        /// dialogs close themselves when their work is done.</summary>
+        private void AnswerDialogs(object sender, EventArgs e)
+        {
+            foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal && !(f is FormProgress)).ToList())
+            {
+                Messages.Add(string.Join(" ", form.Controls.Cast<Control>().Select(c => c.Text)));
+                Button first = form.Controls.OfType<Button>().OrderBy(b => b.Left).FirstOrDefault();
+                if (first != null)
+                    first.PerformClick();
+                else
+                    form.Close();
+            }
+        }
+
+        public T Get<T>(string name) => Get<T>(Control, name);
+
+        public static T Get<T>(object owner, string name)
+        {
+            return (T)owner.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(owner);
+        }
+
+        /// <summary>Calls a handler or method of the control by name.</summary>
+        public object Call(string name, params object[] args)
+        {
+            MethodInfo method = typeof(FilePropControl).GetMethods(BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public)
+                .First(m => m.Name == name && m.GetParameters().Length == args.Length);
+            try
+            {
+                return method.Invoke(Control, args);
+            }
+            catch (TargetInvocationException ex)
+            {
+                throw ex.InnerException;
+            }
+        }
+
+        public void Click(string handler) => Call(handler, null, EventArgs.Empty);
+
+        /// <summary>A part with file properties, two configurations (with their own properties)
+        /// and a cut-list item in the first.</summary>
+        public string Part(string name, string material = "Steel")
+        {
+            DocumentData data = new DocumentData { Type = 1, ActiveConfiguration = "Default" };
+            data.Properties.Add(new PropertyData { Name = "Material", Value = material });
+            data.Properties.Add(new PropertyData { Name = "Description", Value = "Plate " + name });
+            ConfigurationData first = new ConfigurationData { Name = "Default" };
+            first.Properties.Add(new PropertyData { Name = "PartNo", Value = name + "-1" });
+            CutListItemData item = new CutListItemData { Name = "Cut-List-Item1", Quantity = 2 };
+            item.Properties.Add(new PropertyData { Name = "LENGTH", Value = "100" });
+            first.CutListItems.Add(item);
+            ConfigurationData second = new ConfigurationData { Name = "Long" };
+            second.Properties.Add(new PropertyData { Name = "PartNo", Value = name + "-2" });
+            data.Configurations.Add(first);
+            data.Configurations.Add(second);
+            return Write(Path.Combine(Folder, name + ".sldprt"), data);
+        }
+
+        public static string Write(string file, DocumentData data)
+        {
+            Directory.CreateDirectory(Path.GetDirectoryName(file));
+            using (FileStream stream = File.Create(file))
+                new XmlSerializer(typeof(DocumentData)).Serialize(stream, data);
+            return file;
+        }
+
+        public static DocumentData Read(string file)
+        {
+            using (FileStream stream = File.OpenRead(file))
+                return (DocumentData)new XmlSerializer(typeof(DocumentData)).Deserialize(stream);
+        }
+    }
+}
