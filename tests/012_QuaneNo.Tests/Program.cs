@@ -9,6 +9,9 @@ using DraveTraLibrary;
 using Microsoft.Win32;
 using SolidWorks.Interop.Impl.Data;
 
+// The tests share the program's registry settings, so they run one after the other.
+[assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
+
 namespace QuaneNo.Tests
 {
     /// <summary>
@@ -32,7 +35,14 @@ namespace QuaneNo.Tests
             Registry.SetValue(@"HKEY_CURRENT_USER\Software\PWNetzlizenz\misc", "serverip", "127.0.0.1");
             Registry.CurrentUser.DeleteSubKeyTree(SettingsKey, false);
             using (RegistryKey key = Registry.CurrentUser.CreateSubKey(SettingsKey))
+            {
                 key.SetValue("mode_user", gridMode ? 1 : 0, RegistryValueKind.DWord);
+                // All three grids are loaded (the configuration and cut-list panes start paused).
+                key.SetValue("config_properties_pause", 0, RegistryValueKind.DWord);
+                key.SetValue("cutlist_properties_pause", 0, RegistryValueKind.DWord);
+                // Edits are allowed and asked for (the preview mode starts on).
+                key.SetValue("preview_mode", 0, RegistryValueKind.DWord);
+            }
             timer.Tick += AnswerDialogs;
             timer.Start();
             Form = new FormMain(args);
@@ -55,7 +65,9 @@ namespace QuaneNo.Tests
         {
             foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal && !(f is FormProgress)).ToList())
             {
-                Messages.Add(string.Join(" ", form.Controls.Cast<Control>().Select(c => c.Text)));
+                // Mono's message box keeps its text in a field (it draws it itself).
+                FieldInfo text = form.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic);
+                Messages.Add(text != null ? (string)text.GetValue(form) : form.Text);
                 Button first = form.Controls.OfType<Button>().OrderBy(b => b.Left).FirstOrDefault();
                 if (first != null)
                     first.PerformClick();

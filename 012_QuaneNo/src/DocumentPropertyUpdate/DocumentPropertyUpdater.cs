@@ -191,7 +191,7 @@ namespace DocumentPropertyUpdate
                     // opens. Without this, each file would keep a Document Manager handle and
                     // possibly a file lock for the rest of the run.
                     doc.CloseDoc();
-                    Marshal.ReleaseComObject(doc);
+                    if (Marshal.IsComObject(doc)) Marshal.ReleaseComObject(doc);
                     doc = null;
 
                     // The two collect and finalizer passes clear COM wrappers that earlier passes

@@ -527,16 +527,16 @@ namespace QuaneNo
 
                 // Each COM reference is released and Excel quits, then the double collect clears
                 // runtime wrappers so no hidden Excel process stays alive.
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(xlCellTop);
+                if (System.Runtime.InteropServices.Marshal.IsComObject(xlCellTop)) System.Runtime.InteropServices.Marshal.ReleaseComObject(xlCellTop);
                 xlCellTop = null;
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(wSheet);
+                if (System.Runtime.InteropServices.Marshal.IsComObject(wSheet)) System.Runtime.InteropServices.Marshal.ReleaseComObject(wSheet);
                 wSheet = null;
                 wBook.Close(Type.Missing, Type.Missing, Type.Missing);
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(wBook);
+                if (System.Runtime.InteropServices.Marshal.IsComObject(wBook)) System.Runtime.InteropServices.Marshal.ReleaseComObject(wBook);
                 wBook = null;
                 excelApplication.DisplayAlerts = true;
                 excelApplication.Quit();
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(excelApplication);
+                if (System.Runtime.InteropServices.Marshal.IsComObject(excelApplication)) System.Runtime.InteropServices.Marshal.ReleaseComObject(excelApplication);
                 excelApplication = null;
                 GC.Collect();
                 GC.WaitForPendingFinalizers();

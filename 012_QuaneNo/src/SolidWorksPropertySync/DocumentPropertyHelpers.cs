@@ -553,7 +553,7 @@ namespace SolidWorksPropertySync
             // and this step keeps them from piling up.
             _doc.CloseDoc();
 
-            Marshal.ReleaseComObject(_doc);
+            if (Marshal.IsComObject(_doc)) Marshal.ReleaseComObject(_doc);
             _doc = null;
             GC.Collect();
             GC.WaitForPendingFinalizers();
@@ -1027,7 +1027,7 @@ namespace SolidWorksPropertySync
             // file is opened.
             _doc.CloseDoc();
 
-            Marshal.ReleaseComObject(_doc);
+            if (Marshal.IsComObject(_doc)) Marshal.ReleaseComObject(_doc);
             _doc = null;
             GC.Collect();
             GC.WaitForPendingFinalizers();
@@ -1149,7 +1149,7 @@ namespace SolidWorksPropertySync
 
                 _doc.CloseDoc();
 
-                Marshal.ReleaseComObject(_doc);
+                if (Marshal.IsComObject(_doc)) Marshal.ReleaseComObject(_doc);
                 _doc = null;
                 GC.Collect();
                 GC.WaitForPendingFinalizers();
@@ -1268,7 +1268,7 @@ namespace SolidWorksPropertySync
 
                 _doc.CloseDoc();
 
-                Marshal.ReleaseComObject(_doc);
+                if (Marshal.IsComObject(_doc)) Marshal.ReleaseComObject(_doc);
                 _doc = null;
                 GC.Collect();
                 GC.WaitForPendingFinalizers();

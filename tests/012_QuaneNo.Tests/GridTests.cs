@@ -1,0 +1,57 @@
+using System;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using Xunit;
+
+namespace QuaneNo.Tests
+{
+    public class GridTests
+    {
+        /// <summary>Loads the files of the list into the three grids (Start in grid mode).</summary>
+        internal static Program Loaded(params string[] names)
+        {
+            Program program = new Program(true);
+            foreach (string name in names)
+                program.Part(name, "Steel " + name);
+            program.Get<ListBox>("fileListBox").Items.Add(Path.Combine(program.Folder, "*.sldprt"));
+            program.Click("RunUpdate");
+            return program;
+        }
+
+        /// <summary>The grid row of a file (and configuration), found by its path cell.</summary>
+        internal static DataGridViewRow Row(DataGridView grid, string file, string configuration = null)
+        {
+            return grid.Rows.Cast<DataGridViewRow>().First(r => Convert.ToString(r.Cells[0].Value) == file && (configuration == null || Convert.ToString(r.Cells[3].Value) == configuration));
+        }
+
+        /// <summary>Types a value into a cell and leaves the row, as the user does.</summary>
+        internal static void Edit(DataGridView grid, DataGridViewRow row, string column, string value)
+        {
+            row.Cells[column].Value = value;
+            ((DataRowView)row.DataBoundItem).EndEdit();
+        }
+
+        [Fact]
+        public void LoadsTheThreeTablesEditsAndSavesBack()
+        {
+            using (Program program = Loaded("A", "B"))
+            {
+                DataGridView main = program.Get<DataGridView>("MainDataGrid");
+                DataGridView config = program.Get<DataGridView>("configGrid");
+                DataGridView cutlist = program.Get<DataGridView>("cutlistGrid");
+                Assert.True(main.Columns.Contains("Material"), string.Join(",", main.Columns.Cast<DataGridViewColumn>().Select(c => c.Name)) + " / " + string.Join(";", program.Messages));
+                string a = Path.Combine(program.Folder, "A.sldprt");
+                Assert.Equal(2, main.Rows.Count);
+                Assert.Equal("Steel A", Row(main, a).Cells["Material"].Value);
+                Assert.Equal("A-2", Row(config, a, "Long").Cells["PartNo"].Value);
+                Assert.Equal("100", Row(cutlist, a).Cells["LENGTH"].Value);
+
+                Edit(main, Row(main, a), "Material", "Brass");
+                program.Click("OnMainSaveClicked");
+                Assert.Equal("Brass", Program.Read(a).Properties.Single(p => p.Name == "Material").Value);
+            }
+        }
+    }
+}
