@@ -24,6 +24,8 @@ namespace QuaneNo.Tests
         public const string SettingsKey = @"SOFTWARE\DraveTra\GPP\FileManager\Settings";
         public readonly string Folder = Path.Combine(Path.GetTempPath(), "QuaneNo.Tests", Guid.NewGuid().ToString("N"));
         public readonly List<string> Messages = new List<string>();
+        /// <summary>The files the next open/save dialogs are answered with.</summary>
+        public readonly Queue<string> FileAnswers = new Queue<string>();
         public FormMain Form;
         public FilePropControl Control;
         private readonly Timer timer = new Timer { Interval = 100 };
@@ -65,6 +67,14 @@ namespace QuaneNo.Tests
         {
             foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal && !(f is FormProgress)).ToList())
             {
+                // Mono's file dialogs: the file name is typed and Open/Save pressed.
+                FieldInfo owner = form.GetType().GetFields(BindingFlags.Instance | BindingFlags.NonPublic).FirstOrDefault(f => typeof(FileDialog).IsAssignableFrom(f.FieldType) || f.FieldType == typeof(CommonDialog));
+                if (owner?.GetValue(form) is FileDialog dialog && FileAnswers.Count > 0)
+                {
+                    Get<ComboBox>(dialog, "fileNameComboBox").Text = FileAnswers.Dequeue();
+                    Get<Button>(dialog, "openSaveButton").PerformClick();
+                    continue;
+                }
                 // Mono's message box keeps its text in a field (it draws it itself).
                 FieldInfo text = form.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic);
                 Messages.Add(text != null ? (string)text.GetValue(form) : form.Text);
@@ -80,7 +90,13 @@ namespace QuaneNo.Tests
 
         public static T Get<T>(object owner, string name)
         {
-            return (T)owner.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(owner);
+            for (Type type = owner.GetType(); type != null; type = type.BaseType)
+            {
+                FieldInfo field = type.GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public);
+                if (field != null)
+                    return (T)field.GetValue(owner);
+            }
+            throw new MissingFieldException(owner.GetType().Name, name);
         }
 
         /// <summary>Calls a handler or method of the control by name.</summary>

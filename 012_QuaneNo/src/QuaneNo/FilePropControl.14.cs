@@ -106,10 +106,10 @@ namespace QuaneNo
                     continue;
                 }
 
-                // The reference is the first cell with every match of the pattern removed and then
-                // lower-cased. Entries are keyed by this lower-cased path, and the path must exist
-                // on disk for the row to be used.
-                string reference = Regex.Replace(cells[0], Question4Ugly, "").ToLower();
+                // The reference is the first cell with every match of the pattern removed. Entries
+                // are matched to documents by this path in any letter case, and the path must exist
+                // on disk (as written, for case-sensitive file systems) for the row to be used.
+                string reference = Regex.Replace(cells[0], Question4Ugly, "");
                 // When Q12 is set, every data row must have at least two cells, and when R12 is
                 // set at least three. This is read before the header-count check.
                 string rotate = Q12 ? cells[1] : string.Empty;
