@@ -53,8 +53,8 @@ namespace DocumentPropertyUpdate
             if (fileList == null) return false;
 
             string message = "";
-            if (checkOnly) message = "Updating file properties";
-            else message = "Checking file properties";
+            if (checkOnly) message = "Checking file properties";
+            else message = "Updating file properties";
             if (IsLicensed == false) message = "DEMO - " + message;
             if (statusList != null)
                 statusList.TopIndex = statusList.Items.Add(message);
@@ -100,8 +100,8 @@ namespace DocumentPropertyUpdate
                 i++;
 
                 string errorText = "";
-                if (checkOnly) message = "Updating file properties";
-                else message = "Checking file properties";
+                if (checkOnly) message = "Checking file properties";
+                else message = "Updating file properties";
                 if (IsLicensed == false) message = "DEMO - " + message;
                 if (statusList != null)
                     statusList.TopIndex = statusList.Items.Add(message);
@@ -218,8 +218,8 @@ namespace DocumentPropertyUpdate
                 }
             }
 
-            if (checkOnly) message = "Updating file properties";
-            else message = "Checking file properties";
+            if (checkOnly) message = "Checking file properties";
+            else message = "Updating file properties";
             if (IsLicensed == false) message = "DEMO - " + message;
             if (statusList != null)
                 statusList.TopIndex = statusList.Items.Add(message);
@@ -252,7 +252,7 @@ namespace DocumentPropertyUpdate
                 statusList.TopIndex = statusList.Items.Add(message);
             QuaneNo.LogWriter.LogWrite(logFilePath, message, true, true);
 
-            message = "Start Time   " + EndTime.ToString("yyyy-MM-dd_hh:mm:ss.fff tt");
+            message = "End Time     " + EndTime.ToString("yyyy-MM-dd_hh:mm:ss.fff tt");
             if (statusList != null)
                 statusList.TopIndex = statusList.Items.Add(message);
             // The format shows hours under one day only; whole days are not displayed.

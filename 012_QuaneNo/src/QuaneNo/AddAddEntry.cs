@@ -17,7 +17,7 @@ namespace QuaneNo
         {
             this.ePropertyType = PropertyType;
             this.dActivateWildcardsInPropertyName = ActivateWildcardsInPropertyName;
-            this.dActivateWildcardsInConfigName = ActivateWildcardsInPropertyName;
+            this.dActivateWildcardsInConfigName = ActivateWildcardsInConfigName;
             this.dActivateExcludeList = ActivateExcludeList;
 
             // This call is required by the designer.

@@ -56,7 +56,7 @@ namespace QuaneNo
             // Set before InitializeComponent and the page removal, because both the page removal
             // and the checks read it.
             this.PropertyType = PropertyType;
-            this.ActivateWildcardsInConfigName = ActivateWildcardsInPropertyName;
+            this.ActivateWildcardsInConfigName = ActivateWildcardsInConfigName;
             this.ActivateWildcardsInPropertyName = ActivateWildcardsInPropertyName;
             this.ActivateExcludeList = ActivateExcludeList;
             this.InitializeComponent();

@@ -31,7 +31,7 @@ namespace QuaneNo
 
             moPropertyType = PropertyType;
             mbActivateWildcardsInPropertyName = ActivateWildcardsInPropertyName;
-            mbActivateWildcardsInConfigName = ActivateWildcardsInPropertyName;
+            mbActivateWildcardsInConfigName = ActivateWildcardsInConfigName;
             mbActivateExcludeList = ActivateExcludeList;
 
             // The visible page order depends on these removals. With both optional pages removed,

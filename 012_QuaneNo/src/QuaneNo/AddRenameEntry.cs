@@ -32,7 +32,7 @@ namespace QuaneNo
 
             this._PropertyType = PropertyType;
             this._ActivateWildcardsInPropertyName = ActivateWildcardsInPropertyName;
-            this._ActivateWildcardsInConfigName = ActivateWildcardsInPropertyName;
+            this._ActivateWildcardsInConfigName = ActivateWildcardsInConfigName;
             this._ActivateExcludeList = ActivateExcludeList;
 
             // Pages are removed rather than hidden so that the remaining order (name, optional

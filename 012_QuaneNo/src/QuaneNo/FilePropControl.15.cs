@@ -57,13 +57,13 @@ namespace QuaneNo
                         // must match the combo box items exactly.
                         switch (frm.cmbTarget.Text)
                         {
-                            case "Custom Properties":
+                            case "Cutlists":
                                 dgvTarget = MainDataGrid;
                                 break;
-                            case "Configuration Properties":
+                            case "Configurations":
                                 dgvTarget = configGrid;
                                 break;
-                            case "Cut List Properties":
+                            case "Values":
                                 dgvTarget = cutlistGrid;
                                 break;
                         }
@@ -147,13 +147,13 @@ namespace QuaneNo
                     {
                         switch (frm.cmbTarget.Text)
                         {
-                            case "Custom Properties":
+                            case "Cutlists":
                                 dgvTarget = MainDataGrid;
                                 break;
-                            case "Configuration Properties":
+                            case "Configurations":
                                 dgvTarget = configGrid;
                                 break;
-                            case "Cut List Properties":
+                            case "Values":
                                 dgvTarget = cutlistGrid;
                                 break;
                         }

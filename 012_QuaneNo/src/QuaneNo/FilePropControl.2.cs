@@ -38,13 +38,14 @@ namespace QuaneNo
             fileListBox.Items.Clear();
             foreach (string fileName in settings.file_list)
             {
-                // A leading space in a stored name marks it as selected. An empty name is never
+                // A leading "|" in a stored name marks it as selected. An empty name is never
                 // selected.
                 bool selected = false;
                 if (fileName.Length > 0)
-                    selected = fileName[0]==' ';
-                // The name is trimmed before display. Add returns the new item's index.
-                int index = fileListBox.Items.Add(fileName.Trim());
+                    selected = fileName[0]=='|';
+                // The marker is dropped and the name trimmed before display. Add returns the new
+                // item's index.
+                int index = fileListBox.Items.Add((selected ? fileName.Substring(1) : fileName).Trim());
                 if (index>-1)
                 { 
                     fileListBox.SetSelected(index, selected);

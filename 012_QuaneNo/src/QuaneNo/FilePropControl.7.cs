@@ -34,7 +34,7 @@ namespace QuaneNo
                             .ToList();
                 else
                     formInput.matchingRows = dgv.Rows.OfType<DataGridViewRow>().Where(chgRow => chgRow.Cells.OfType<DataGridViewCell>()
-                            .Any(cell => cell.Value?.ToString().Contains(sChgFind) ?? false && formInput.selectedRows.Contains(chgRow.Index)))
+                            .Any(cell => (cell.Value?.ToString().Contains(sChgFind) ?? false) && formInput.selectedRows.Contains(chgRow.Index)))
                             .ToList();
                 // The total counts matching cells, not rows. A row with two matching cells adds 2.
                 formInput.countMatches = 0;        // Reset previous match count before counting matches again

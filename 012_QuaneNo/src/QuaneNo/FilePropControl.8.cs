@@ -129,7 +129,10 @@ namespace QuaneNo
 
                 // Do the undo
                 // Restore old values
-                DocumentPropertyHelpers.PushRedoEntry(dgv, undoRedoManager, undoMenuItem, redoMenuItem, action.RowIndex, action.ColIndex, action.Value, UndoRedoManager.Action.ChangeMode.Modify);
+                // The action holds table rows and columns (not grid ones, which sorting moves), so
+                // the redo entry takes the current values of the same table cells.
+                DataTable undoTable = ((DataView)dgv.DataSource).Table;
+                undoRedoManager.Push(new UndoRedoManager.Action(action.RowIndex.Select((row, i) => undoTable.Rows[row][action.ColIndex[i]]).ToList(), action.RowIndex, action.ColIndex, UndoRedoManager.Action.ChangeMode.Modify), UndoRedoManager.StackType_e.REDO);
 
                 // Restore old filelist item value
                 for (int i = 0; i < action.Value.Count(); i++)
@@ -157,7 +160,8 @@ namespace QuaneNo
 
                 // Do the redo
                 // Restore old values
-                DocumentPropertyHelpers.PushUndoEntry(dgv, undoRedoManager, undoMenuItem, redoMenuItem, redoAction.RowIndex, redoAction.ColIndex, redoAction.Value, UndoRedoManager.Action.ChangeMode.Modify);
+                DataTable redoTable = ((DataView)dgv.DataSource).Table;
+                undoRedoManager.Push(new UndoRedoManager.Action(redoAction.RowIndex.Select((row, i) => redoTable.Rows[row][redoAction.ColIndex[i]]).ToList(), redoAction.RowIndex, redoAction.ColIndex, UndoRedoManager.Action.ChangeMode.Modify), UndoRedoManager.StackType_e.UNDO);
 
                 // Restore old filelist item value
                 for (int i = 0; i < redoAction.Value.Count(); i++)

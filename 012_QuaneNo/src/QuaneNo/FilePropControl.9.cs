@@ -199,8 +199,8 @@ namespace QuaneNo
 				DocumentPropertyHelpers.PushUndoEntry(grid, undoManager, undoMenuItem, redoMenuItem, rowIndices, columnIndices, oldValues, mode);
 				// With no eligible cell, nothing is written. The undo entry above is still pushed
 				// with empty lists.
-				if (rowIndices.Count > 0)
-					DataRowExtensions.SetField<string>(((DataView)grid.DataSource).Table.Rows[DocumentPropertyHelpers.GetRowIndex(grid, rowIndices[0])], DocumentPropertyHelpers.GetColumnOrdinal(grid, columnIndices[0]), pastedValue);
+				for (int i = 0; i < rowIndices.Count; i++)
+					DataRowExtensions.SetField<string>(((DataView)grid.DataSource).Table.Rows[DocumentPropertyHelpers.GetRowIndex(grid, rowIndices[i])], DocumentPropertyHelpers.GetColumnOrdinal(grid, columnIndices[i]), pastedValue);
 			}
 		}
 

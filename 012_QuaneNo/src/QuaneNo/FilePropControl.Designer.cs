@@ -461,11 +461,11 @@ namespace QuaneNo
             // 
             // MainDataGrid
             // 
-            this.MainDataGrid.Name = "MainDataGrid";
+            this.MainDataGrid.Name = "dgv1";
             this.MainDataGrid.Dock = System.Windows.Forms.DockStyle.Fill;
             this.MainDataGrid.AllowUserToAddRows = false; this.MainDataGrid.AllowUserToDeleteRows = false; this.MainDataGrid.BackgroundColor = System.Drawing.SystemColors.Window;
             this.MainDataGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize;
-            this.MainDataGrid.ContextMenuStrip = null; this.MainDataGrid.Tag = "MainDataGrid";
+            this.MainDataGrid.ContextMenuStrip = null;
             this.MainDataGrid.CellFormatting += new System.Windows.Forms.DataGridViewCellFormattingEventHandler(this.FormatMainCell);
             this.MainDataGrid.CellMouseDown += new System.Windows.Forms.DataGridViewCellMouseEventHandler(this.HandleMainCellMouseDown);
             this.MainDataGrid.CellMouseUp += new System.Windows.Forms.DataGridViewCellMouseEventHandler(this.HandleMainCellMouseUp);
@@ -489,11 +489,11 @@ namespace QuaneNo
             // 
             // configGrid
             // 
-            this.configGrid.Name = "configGrid";
+            this.configGrid.Name = "dgv2";
             this.configGrid.Dock = System.Windows.Forms.DockStyle.Fill;
             this.configGrid.AllowUserToAddRows = false; this.configGrid.AllowUserToDeleteRows = false; this.configGrid.BackgroundColor = System.Drawing.SystemColors.Window;
             this.configGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize;
-            this.configGrid.ContextMenuStrip = null; this.configGrid.Tag = "configGrid";
+            this.configGrid.ContextMenuStrip = null;
             this.configGrid.CellFormatting += new System.Windows.Forms.DataGridViewCellFormattingEventHandler(this.FormatConfigCell);
             this.configGrid.CellMouseDown += new System.Windows.Forms.DataGridViewCellMouseEventHandler(this.HandleConfigCellMouseDown);
             this.configGrid.CellMouseUp += new System.Windows.Forms.DataGridViewCellMouseEventHandler(this.HandleConfigCellMouseUp);
@@ -516,11 +516,11 @@ namespace QuaneNo
             // 
             // cutlistGrid
             // 
-            this.cutlistGrid.Name = "cutlistGrid";
+            this.cutlistGrid.Name = "dgv3";
             this.cutlistGrid.Dock = System.Windows.Forms.DockStyle.Fill;
             this.cutlistGrid.AllowUserToAddRows = false; this.cutlistGrid.AllowUserToDeleteRows = false; this.cutlistGrid.BackgroundColor = System.Drawing.SystemColors.Window;
             this.cutlistGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize;
-            this.cutlistGrid.ContextMenuStrip = null; this.cutlistGrid.Tag = "cutlistGrid";
+            this.cutlistGrid.ContextMenuStrip = null;
             this.cutlistGrid.CellFormatting += new System.Windows.Forms.DataGridViewCellFormattingEventHandler(this.FormatCutlistCell);
             this.cutlistGrid.CellMouseDown += new System.Windows.Forms.DataGridViewCellMouseEventHandler(this.HandleCutlistCellMouseDown);
             this.cutlistGrid.CellMouseUp += new System.Windows.Forms.DataGridViewCellMouseEventHandler(this.HandleCellMouseDown);

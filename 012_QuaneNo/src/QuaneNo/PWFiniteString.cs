@@ -21,7 +21,7 @@ namespace QuaneNo
         internal const string zCUSTOMPROPSIECTION = "Delete";
         internal const string zCUSTOMPROPSVALUE = "Current Value";
         internal const string zCUSTOMPROPVALUE = "Config Name";
-        internal const string zCUTLISTDIMNAMECONFIGURABLE = "_CopyPropertiesExclude";
+        internal const string zCUTLISTDIMNAMECONFIGURABLE = "CopyPropertiesExclude";
         internal const string zCUTLISTFILE = "_CutList";
         internal const string zCUTLISTITEMSECTION = "Copy";
         internal const string zCUTLISTSECTION = "Merge";

@@ -17,13 +17,13 @@ namespace QuaneNo
         public void WriteIniFile()
         {
             if(iniFile==null) return;
-            iniFile.IniWriteValue("Settings", "_AutoCopyProperties" + keySuffix, firstOptionEnabled.ToString());
-            iniFile.IniWriteValue("Settings", "_AutoCreateCustomPropertyFromConfiguration" + keySuffix, secondOptionEnabled.ToString());
-            iniFile.IniWriteValue("Settings", "_AutoCreateConfigurations" + keySuffix, baWoaCheckedState.ToString());
-            iniFile.IniWriteValue("Settings", "_AutoCreateCutListProperties" + keySuffix, copyDocumentProperties.ToString());
+            iniFile.IniWriteValue(PWFiniteString.zINISETTINGSFILE, "CalculatedReadonly" + keySuffix, firstOptionEnabled.ToString());
+            iniFile.IniWriteValue(PWFiniteString.zINISETTINGSFILE, "CutlistReadonly" + keySuffix, secondOptionEnabled.ToString());
+            iniFile.IniWriteValue(PWFiniteString.zINISETTINGSFILE, "ConfigspecificReadonly" + keySuffix, baWoaCheckedState.ToString());
+            iniFile.IniWriteValue(PWFiniteString.zINISETTINGSFILE, "OverwriteExistingProperties" + keySuffix, copyDocumentProperties.ToString());
 
-            // Joins the exclusion entries with "|" and no trailing separator, e.g.
-            // {"Lengths=True", "MassProperties=False"} gives "Lengths=True|MassProperties=False".
+            // Joins the exclusion entries with ";" and no trailing separator, e.g.
+            // {"Lengths=True", "MassProperties=False"} gives "Lengths=True;MassProperties=False".
             // An empty array writes an empty string. The entry order is kept, because LoadControls
             // uses it to order the checkbox rows.
             string value = "";
@@ -31,12 +31,12 @@ namespace QuaneNo
             {
                 value = value + propertyNames[n];
                 if (n < propertyNames.Length - 1)
-                    value = value + "|";
+                    value = value + ";";
             }
 
-            iniFile.IniWriteValue("Settings", "_CopyPropertiesExclude" + keySuffix, value);
+            iniFile.IniWriteValue(PWFiniteString.zINISETTINGSFILE, PWFiniteString.zCUTLISTDIMNAMECONFIGURABLE + keySuffix, value);
 
-            iniFile.IniWriteValue("Settings", "_CopyOverwriteExistingProperties" + keySuffix, copySettings.CopyOverwriteExistingProperties.ToString());
+            iniFile.IniWriteValue(PWFiniteString.zINISETTINGSFILE, "AllowConversionToMultibody" + keySuffix, copySettings.CopyOverwriteExistingProperties.ToString());
             
             // The sections are written in a fixed order, and the first one that fails shows its
             // error and stops. Sections after the failing one are not written in that call.
