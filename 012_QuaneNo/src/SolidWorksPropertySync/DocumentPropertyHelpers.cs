@@ -477,9 +477,9 @@ namespace SolidWorksPropertySync
                     }
                 }
 
-                // The configuration branch is tested before the cut-list branch, so a row that
-                // names both an existing configuration and a cut-list item is handled at
-                // configuration level.
+                // A row that names both an existing configuration and one of its cut-list items is
+                // handled at cut-list level; one that names only a configuration at configuration
+                // level.
                 if (_currCfgExists == false && _currCutlistItemExists == false)
                 {
                     string[] arr = _doc.GetCustomPropertyNames();
@@ -498,7 +498,7 @@ namespace SolidWorksPropertySync
                         }
                     }
                 }
-                else if (_currCfgExists == true)
+                else if (_currCfgExists == true && _currCutlistItemExists == false)
                 {
                     if (_targetCfg != null)
                     {
