@@ -31,7 +31,12 @@ namespace QuaneNo.Tests
         private readonly Timer timer = new Timer { Interval = 100 };
 
         /// <summary>The settings as a first start leaves them (grid mode or rule mode).</summary>
-        public Program(bool gridMode = true, params string[] args)
+        public Program(bool gridMode = true, params string[] args) : this(gridMode, null, args)
+        {
+        }
+
+        /// <summary>Starts with the given INI file as the rule file (rule mode).</summary>
+        public Program(bool gridMode, string iniFile, params string[] args)
         {
             Directory.CreateDirectory(Folder);
             Registry.SetValue(@"HKEY_CURRENT_USER\Software\PWNetzlizenz\misc", "serverip", "127.0.0.1");
@@ -44,6 +49,8 @@ namespace QuaneNo.Tests
                 key.SetValue("cutlist_properties_pause", 0, RegistryValueKind.DWord);
                 // Edits are allowed and asked for (the preview mode starts on).
                 key.SetValue("preview_mode", 0, RegistryValueKind.DWord);
+                if (iniFile != null)
+                    key.SetValue("INIFile", iniFile);
             }
             timer.Tick += AnswerDialogs;
             timer.Start();
@@ -56,6 +63,8 @@ namespace QuaneNo.Tests
             timer.Stop();
             Form.Dispose();
             Registry.CurrentUser.DeleteSubKeyTree(SettingsKey, false);
+            if (!Directory.Exists(Folder))
+                return;
             foreach (string file in Directory.GetFiles(Folder, "*", SearchOption.AllDirectories))
                 File.SetAttributes(file, FileAttributes.Normal);
             Directory.Delete(Folder, true);

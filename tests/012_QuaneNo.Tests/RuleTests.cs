@@ -1,0 +1,64 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using Xunit;
+
+namespace QuaneNo.Tests
+{
+    public class RuleTests
+    {
+        [Fact]
+        public void RunUpdatesFiveFilesUnlicensedAndReportsItsTimes()
+        {
+            using (Program program = new Program(false))
+            {
+                for (int i = 1; i <= 7; i++)
+                    program.Part("P" + i);
+                program.Get<ListBox>("fileListBox").Items.Add(Path.Combine(program.Folder, "*.sldprt"));
+                program.Click("RunUpdate");
+
+                string[] status = program.Get<ListBox>("cutlistList").Items.Cast<string>().ToArray();
+                Assert.Equal("DEMO - Updating file properties", status[0]);
+                Assert.Equal(5, status.Count(s => s.StartsWith("  " + program.Folder)));
+                Assert.Contains(status, s => s.StartsWith("Note : Documents processed Limited to :5"));
+                Assert.Contains(status, s => s.StartsWith("End Time"));
+            }
+        }
+
+        [Fact]
+        public void RuleOptionsAreSavedToTheIniFileAndReadBack()
+        {
+            // The rule pages write to the INI file they were opened with (an installation
+            // brings an empty one).
+            string folder = Path.Combine(Path.GetTempPath(), "QuaneNo.Tests");
+            string empty = Path.Combine(folder, Guid.NewGuid().ToString("N") + ".ini");
+            string ini = Path.Combine(folder, Guid.NewGuid().ToString("N") + ".ini");
+            File.WriteAllText(empty, "");
+            using (Program program = new Program(false, empty))
+            {
+                PropertyControl custom = program.Get<PropertyControl>("customPropertyControl");
+                Program.Get<CheckBox>(custom, "firstCheckBox").Checked = true;
+                Program.Get<CheckBox>(custom, "checkBoxSection").Checked = true;
+                program.FileAnswers.Enqueue(ini);
+                program.Click("SaveConfigFiles");
+                Assert.Equal(ini, program.Get<TextBox>("iniFileTextBox").Text);
+            }
+            try
+            {
+                using (Program program = new Program(false, ini))
+                {
+                    PropertyControl custom = program.Get<PropertyControl>("customPropertyControl");
+                    Assert.True(Program.Get<CheckBox>(custom, "firstCheckBox").Checked);
+                    Assert.True(Program.Get<CheckBox>(custom, "checkBoxSection").Checked);
+                    Assert.False(Program.Get<CheckBox>(custom, "ludCheck").Checked);
+                }
+            }
+            finally
+            {
+                File.Delete(ini);
+                File.Delete(empty);
+            }
+        }
+    }
+}
