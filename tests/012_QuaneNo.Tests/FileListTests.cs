@@ -47,7 +47,7 @@ namespace QuaneNo.Tests
         [Fact]
         public void FileListArgumentNamesTheStoredList()
         {
-            using (Program program = new Program(true, "/file_list", "Project7"))
+            using (Program program = new Program(true, null, "/file_list", "Project7"))
                 Assert.Equal("project7", program.Get<cSettings>("settings").file_list_alternative);
         }
     }

@@ -30,5 +30,30 @@ namespace QuaneNo.Tests
                 Assert.Equal("Painted", Program.Read(a).Properties.Single(p => p.Name == "Finish").Value);
             }
         }
+    
+
+        [Fact]
+        public void ExportsTheGridsAsTabDelimitedText()
+        {
+            using (Program program = GridTests.Loaded("A", "B"))
+            {
+                string export = Path.Combine(program.Folder, "export.txt");
+                program.OnDialog = form =>
+                {
+                    if (!(form is cExport))
+                        return false;
+                    Program.Get<RadioButton>(form, "checkBox_Separator_Tabstop").Checked = true;
+                    program.FileAnswers.Enqueue(export);
+                    // Pressed after this tick, so that the timer answers the save dialog it opens.
+                    form.BeginInvoke(new Action(Program.Get<Button>(form, "button_ok").PerformClick));
+                    return true;
+                };
+                program.Click("OnCheckExportMenuClick");
+
+                string[] lines = File.ReadAllLines(Path.Combine(program.Folder, "export" + cExport._files_string + ".txt"));
+                Assert.Contains(lines, l => l.Split('\t').Contains("Steel A"));
+                Assert.True(File.Exists(Path.Combine(program.Folder, "export" + cExport._configuration_string + ".txt")));
+            }
+        }
     }
 }

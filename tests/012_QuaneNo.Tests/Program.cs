@@ -26,6 +26,9 @@ namespace QuaneNo.Tests
         public readonly List<string> Messages = new List<string>();
         /// <summary>The files the next open/save dialogs are answered with.</summary>
         public readonly Queue<string> FileAnswers = new Queue<string>();
+        /// <summary>Answers a dialog of the program's own (true when it did); each dialog once.</summary>
+        public Func<Form, bool> OnDialog;
+        private readonly HashSet<Form> answered = new HashSet<Form>();
         public FormMain Form;
         public FilePropControl Control;
         private readonly Timer timer = new Timer { Interval = 100 };
@@ -76,6 +79,13 @@ namespace QuaneNo.Tests
         {
             foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal && !(f is FormProgress)).ToList())
             {
+                if (answered.Contains(form))
+                    continue;
+                if (OnDialog != null && OnDialog(form))
+                {
+                    answered.Add(form);
+                    continue;
+                }
                 // Mono's file dialogs: the file name is typed and Open/Save pressed.
                 FieldInfo owner = form.GetType().GetFields(BindingFlags.Instance | BindingFlags.NonPublic).FirstOrDefault(f => typeof(FileDialog).IsAssignableFrom(f.FieldType) || f.FieldType == typeof(CommonDialog));
                 if (owner?.GetValue(form) is FileDialog dialog && FileAnswers.Count > 0)
@@ -119,7 +129,8 @@ namespace QuaneNo.Tests
             }
             catch (TargetInvocationException ex)
             {
-                throw ex.InnerException;
+                System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw();
+                throw;
             }
         }
 

@@ -229,7 +229,7 @@ namespace QuaneNo
 
                     if (property1 && MainDataGrid.Rows.Count > 0) //export file propeties
                     {
-                        string filename_full = dir_path + @"\" + filename_noext + cExport._files_string + filename_ext;
+                        string filename_full = Path.Combine(dir_path, filename_noext + cExport._files_string + filename_ext);
                         string error = String.Empty;
                         string excel_file = String.Empty;
                         if (first)
@@ -258,7 +258,7 @@ namespace QuaneNo
                     }
                     if (property2 && configGrid.Rows.Count > 0) //export configurations
                     {
-                        string filename_full = dir_path + @"\" + filename_noext + cExport._configuration_string + filename_ext;
+                        string filename_full = Path.Combine(dir_path, filename_noext + cExport._configuration_string + filename_ext);
                         string error2 = String.Empty;
                         string excel_file = String.Empty;
                         if (first)
@@ -284,7 +284,7 @@ namespace QuaneNo
                     }
                     if (property3 && cutlistGrid.Rows.Count > 0) //export summary information
                     {
-                        string filename_full = dir_path + @"\" + filename_noext + cExport._summary_string + filename_ext;
+                        string filename_full = Path.Combine(dir_path, filename_noext + cExport._summary_string + filename_ext);
                         string error3 = String.Empty;
                         string excel_file = String.Empty;
                         if (first)

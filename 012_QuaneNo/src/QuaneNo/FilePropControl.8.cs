@@ -72,17 +72,17 @@ namespace QuaneNo
                 // The grid Tag selects which pair of menu items shows the unsaved-changes
                 // asterisk; a Tag other than these three leaves both items null and the asterisk
                 // update below throws.
-                if (dgv.Tag.ToString() == "File")
+                if (dgv.Tag.ToString() == "MDGVMAIN")
                 {
                     menuToolUndo = mainMenuItem;
                     menuEditUndo = MainSaveAsMenuItem;
                 }
-                else if (dgv.Tag.ToString() == "Zip")
+                else if (dgv.Tag.ToString() == "MDGVCONFIG")
                 {
                     menuToolUndo = configMenuItem;
                     menuEditUndo = ConfigSaveAsMenuItem;
                 }
-                else if (dgv.Tag.ToString() == "SevenZip")
+                else if (dgv.Tag.ToString() == "MDGVCUTLIST")
                 {
                     menuToolUndo = cutlistMenuItem;
                     menuEditUndo = CutlistAutoMenuItem;

@@ -466,6 +466,7 @@ namespace QuaneNo
             this.MainDataGrid.AllowUserToAddRows = false; this.MainDataGrid.AllowUserToDeleteRows = false; this.MainDataGrid.BackgroundColor = System.Drawing.SystemColors.Window;
             this.MainDataGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize;
             this.MainDataGrid.ContextMenuStrip = null;
+            this.MainDataGrid.Tag = "MDGVMAIN";
             this.MainDataGrid.CellFormatting += new System.Windows.Forms.DataGridViewCellFormattingEventHandler(this.FormatMainCell);
             this.MainDataGrid.CellMouseDown += new System.Windows.Forms.DataGridViewCellMouseEventHandler(this.HandleMainCellMouseDown);
             this.MainDataGrid.CellMouseUp += new System.Windows.Forms.DataGridViewCellMouseEventHandler(this.HandleMainCellMouseUp);
@@ -494,6 +495,7 @@ namespace QuaneNo
             this.configGrid.AllowUserToAddRows = false; this.configGrid.AllowUserToDeleteRows = false; this.configGrid.BackgroundColor = System.Drawing.SystemColors.Window;
             this.configGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize;
             this.configGrid.ContextMenuStrip = null;
+            this.configGrid.Tag = "MDGVCONFIG";
             this.configGrid.CellFormatting += new System.Windows.Forms.DataGridViewCellFormattingEventHandler(this.FormatConfigCell);
             this.configGrid.CellMouseDown += new System.Windows.Forms.DataGridViewCellMouseEventHandler(this.HandleConfigCellMouseDown);
             this.configGrid.CellMouseUp += new System.Windows.Forms.DataGridViewCellMouseEventHandler(this.HandleConfigCellMouseUp);
@@ -521,6 +523,7 @@ namespace QuaneNo
             this.cutlistGrid.AllowUserToAddRows = false; this.cutlistGrid.AllowUserToDeleteRows = false; this.cutlistGrid.BackgroundColor = System.Drawing.SystemColors.Window;
             this.cutlistGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize;
             this.cutlistGrid.ContextMenuStrip = null;
+            this.cutlistGrid.Tag = "MDGVCUTLIST";
             this.cutlistGrid.CellFormatting += new System.Windows.Forms.DataGridViewCellFormattingEventHandler(this.FormatCutlistCell);
             this.cutlistGrid.CellMouseDown += new System.Windows.Forms.DataGridViewCellMouseEventHandler(this.HandleCutlistCellMouseDown);
             this.cutlistGrid.CellMouseUp += new System.Windows.Forms.DataGridViewCellMouseEventHandler(this.HandleCellMouseDown);
