@@ -43,18 +43,18 @@ namespace SolidWorks.Interop.Impl
 
         public PropertyData Find(string name) => properties.FirstOrDefault(p => string.Equals(p.Name, name, StringComparison.OrdinalIgnoreCase));
 
-        public void GetAll(out object names, out object types, out object values)
-        {
-            names = properties.Select(p => p.Name).ToArray();
-            types = properties.Select(p => (int)SwDmCustomInfoType.swDmCustomInfoText).ToArray();
-            values = properties.Select(p => p.Value ?? "").ToArray();
-        }
-
         public string Get(string name, out SwDmCustomInfoType type)
         {
             PropertyData property = Find(name);
             type = property == null ? SwDmCustomInfoType.swDmCustomInfoUnknown : SwDmCustomInfoType.swDmCustomInfoText;
             return property?.Value ?? "";
+        }
+
+        public void GetAll(out object names, out object types, out object values)
+        {
+            names = properties.Select(p => p.Name).ToArray();
+            types = properties.Select(p => (int)SwDmCustomInfoType.swDmCustomInfoText).ToArray();
+            values = properties.Select(p => p.Value ?? "").ToArray();
         }
 
         public object Names() => properties.Count == 0 ? null : properties.Select(p => p.Name).ToArray();
