@@ -53,5 +53,30 @@ namespace QuaneNo.Tests
                 Assert.Equal("Brass", Program.Read(a).Properties.Single(p => p.Name == "Material").Value);
             }
         }
+    
+
+        [Fact]
+        public void AddsAPropertyColumnFillsItAndSaves()
+        {
+            using (Program program = Loaded("A"))
+            {
+                program.OnDialog = form =>
+                {
+                    if (!(form is QuaneNoStandalone.FormInput input))
+                        return false;
+                    input.comboBox1.Text = "Finish";
+                    form.BeginInvoke(new Action(input.button1.PerformClick));
+                    return true;
+                };
+                program.Click("AddMainProperty");
+                DataGridView main = program.Get<DataGridView>("MainDataGrid");
+                Assert.True(main.Columns.Contains("Finish"));
+
+                string a = Path.Combine(program.Folder, "A.sldprt");
+                Edit(main, Row(main, a), "Finish", "Painted");
+                program.Click("OnMainSaveClicked");
+                Assert.Equal("Painted", Program.Read(a).Properties.Single(p => p.Name == "Finish").Value);
+            }
+        }
     }
 }
