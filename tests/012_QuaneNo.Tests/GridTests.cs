@@ -78,5 +78,28 @@ namespace QuaneNo.Tests
                 Assert.Equal("Painted", Program.Read(a).Properties.Single(p => p.Name == "Finish").Value);
             }
         }
+    
+
+        [Fact]
+        public void ReplaceInTheSelectedRowsCountsAndChangesOnlyThose()
+        {
+            using (Program program = Loaded("A", "B"))
+            {
+                DataGridView main = program.Get<DataGridView>("MainDataGrid");
+                DataGridViewRow a = Row(main, Path.Combine(program.Folder, "A.sldprt"));
+                DataGridViewRow b = Row(main, Path.Combine(program.Folder, "B.sldprt"));
+                using (QuaneNoStandalone.FormInput input = new QuaneNoStandalone.FormInput(1, null))
+                {
+                    input.comboBox1.Text = "Steel";
+                    input.textBox2.Text = "Iron";
+                    input.selectedRows.Add(a.Index);
+                    input.selectedColumns.Add(main.Columns["Material"].Index);
+                    program.Call("ExecuteSearchAndReplace", input, main, program.Get<QuaneNoStandalone.UndoRedoManager>("mainUndoManager"), program.Get<ToolStripMenuItem>("MainUndoMenuItem"), program.Get<ToolStripMenuItem>("MainRedoMenuItem"), false);
+                    Assert.Equal(1, input.countMatches);
+                }
+                Assert.Equal("Iron A", a.Cells["Material"].Value);
+                Assert.Equal("Steel B", b.Cells["Material"].Value);
+            }
+        }
     }
 }
