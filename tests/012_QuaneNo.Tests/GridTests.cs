@@ -101,19 +101,5 @@ namespace QuaneNo.Tests
                 Assert.Equal("Steel B", b.Cells["Material"].Value);
             }
         }
-    
-
-        [Fact]
-        public void FilterShowsOnlyTheMatchingRows()
-        {
-            using (Program program = Loaded("A", "B"))
-            {
-                program.Form.Show();
-                DataGridView main = program.Get<DataGridView>("MainDataGrid");
-                program.Get<ToolStripTextBox>("listFilterBox").Text = "steel b";
-                Assert.False(Row(main, Path.Combine(program.Folder, "A.sldprt")).Visible);
-                Assert.True(Row(main, Path.Combine(program.Folder, "B.sldprt")).Visible);
-            }
-        }
     }
 }

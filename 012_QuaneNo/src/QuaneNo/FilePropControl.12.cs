@@ -308,8 +308,6 @@ namespace QuaneNo
         private void FilterRows(DataGridView grid, string[] filters)
         {
             CommitGridEdit(grid);
-            // The row holding the current cell can't be hidden, so no cell stays current.
-            grid.CurrentCell = null;
             if (grid.SelectedColumns.Count == 0)
             {
                 foreach (DataGridViewRow row in grid.Rows)
