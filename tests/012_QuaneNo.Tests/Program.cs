@@ -137,7 +137,7 @@ namespace QuaneNo.Tests
         public void Click(string handler) => Call(handler, null, EventArgs.Empty);
 
         /// <summary>A part with file properties, two configurations (with their own properties)
-        /// and a cut-list item in the first.</summary>
+        /// and a cut-list item.</summary>
         public string Part(string name, string material = "Steel")
         {
             DocumentData data = new DocumentData { Type = 1, ActiveConfiguration = "Default" };
@@ -145,13 +145,13 @@ namespace QuaneNo.Tests
             data.Properties.Add(new PropertyData { Name = "Description", Value = "Plate " + name });
             ConfigurationData first = new ConfigurationData { Name = "Default" };
             first.Properties.Add(new PropertyData { Name = "PartNo", Value = name + "-1" });
-            CutListItemData item = new CutListItemData { Name = "Cut-List-Item1", Quantity = 2 };
-            item.Properties.Add(new PropertyData { Name = "LENGTH", Value = "100" });
-            first.CutListItems.Add(item);
             ConfigurationData second = new ConfigurationData { Name = "Long" };
             second.Properties.Add(new PropertyData { Name = "PartNo", Value = name + "-2" });
             data.Configurations.Add(first);
             data.Configurations.Add(second);
+            FeatureData item = new FeatureData { Name = "Cut-List-Item1", Type = "SolidBodyFolder" };
+            item.Properties.Add(new PropertyData { Name = "LENGTH", Value = "100" });
+            data.Features.Add(new FeatureData { Name = "Cut list", Type = "CutListFolder", SubFeatures = { item } });
             return Write(Path.Combine(Folder, name + ".sldprt"), data);
         }
 

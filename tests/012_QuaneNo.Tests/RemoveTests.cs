@@ -23,7 +23,7 @@ namespace QuaneNo.Tests
                 program.Click("HandleSaveRequested");
 
                 var data = Program.Read(Path.Combine(program.Folder, "A.sldprt"));
-                Assert.Empty(data.Configurations[0].CutListItems[0].Properties);
+                Assert.Empty(data.Features[0].SubFeatures[0].Properties);
                 Assert.Equal("A-1", data.Configurations[0].Properties.Single(p => p.Name == "PartNo").Value);
             }
         }

@@ -46,7 +46,15 @@ namespace SolidWorks.Interop.Impl
             return linkedTo;
         }
 
-        public object[] GetCutListItems() => Data.CutListItems.Count == 0 ? null : Data.CutListItems.Select(item => (object)new DmCutListItem(document, item)).ToArray();
+        /// <summary>The body folders of the document's cut-list folders (the same for every
+        /// configuration); null when there are none.</summary>
+        public object[] GetCutListItems()
+        {
+            object[] items = document.Document.Data.Features.Where(feature => feature.Type == "CutListFolder")
+                .SelectMany(folder => folder.SubFeatures).Where(feature => feature.Type == "SolidBodyFolder")
+                .Select(item => (object)new DmCutListItem(document, item)).ToArray();
+            return items.Length == 0 ? null : items;
+        }
 
         public void SetCustomProperty(string FieldName, string FieldValue) => properties.Set(FieldName, FieldValue);
     }

@@ -1,4 +1,5 @@
-// Stand-in for a cut-list item of a configuration, read through the SolidWorks Document Manager.
+// Stand-in for a cut-list item of a configuration, read through the SolidWorks Document Manager:
+// a body folder ("SolidBodyFolder") of a cut-list folder in the document's feature tree.
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.swdocumentmgr;
 
@@ -8,13 +9,13 @@ namespace SolidWorks.Interop.Impl
     {
         private readonly DmProperties properties;
 
-        public DmCutListItem(DmDocument document, CutListItemData data)
+        public DmCutListItem(DmDocument document, FeatureData data)
         {
             Data = data;
             properties = new DmProperties(document, data.Properties);
         }
 
-        public CutListItemData Data { get; }
+        public FeatureData Data { get; }
 
         public string Name => Data.Name;
 

@@ -36,5 +36,10 @@ namespace SolidWorks.Interop.Impl
         }
 
         public int GetToleranceType() => Data.ToleranceType;
+
+        public string FullName => Data.Name;
+        public new int GetType() => Data.DimensionType;
+        public bool GetSystemChamferValues(ref double Length, ref double Angle) { throw new System.NotImplementedException(); }
+        public double GetValue2(string ConfigName) { throw new System.NotImplementedException(); }
     }
 }

@@ -15,12 +15,19 @@ namespace SolidWorks.Interop.Impl
     public class SwDocument : ModelDoc2, PartDoc, DrawingDoc, AssemblyDoc
     {
         private static readonly XmlSerializer Serializer = new XmlSerializer(typeof(DocumentData));
+        private DAssemblyDocEvents_ActiveConfigChangePostNotifyEventHandler assemblyActiveConfigChange;
+        private DAssemblyDocEvents_ComponentStateChangeNotify2EventHandler assemblyComponentStateChange;
         private DAssemblyDocEvents_DestroyNotifyEventHandler assemblyDestroy;
+        private DAssemblyDocEvents_FileSavePostNotifyEventHandler assemblyFileSavePost;
         private DAssemblyDocEvents_NewSelectionNotifyEventHandler assemblyNewSelection;
         private DDrawingDocEvents_DestroyNotifyEventHandler drawingDestroy;
         private DDrawingDocEvents_NewSelectionNotifyEventHandler drawingNewSelection;
+        private DPartDocEvents_ActiveConfigChangePostNotifyEventHandler partActiveConfigChange;
+        private DDrawingDocEvents_RegenPostNotifyEventHandler drawingRegenPost;
         private DPartDocEvents_DestroyNotifyEventHandler partDestroy;
+        private DPartDocEvents_FileSavePostNotifyEventHandler partFileSavePost;
         private DPartDocEvents_NewSelectionNotifyEventHandler partNewSelection;
+        private readonly SwModelView modelView = new SwModelView();
         private readonly SwSelectionMgr selectionManager;
 
         public SwDocument(SwApplication application, string path, DocumentData data)
@@ -31,14 +38,36 @@ namespace SolidWorks.Interop.Impl
             selectionManager = new SwSelectionMgr(this);
         }
 
+        event DAssemblyDocEvents_ActiveConfigChangePostNotifyEventHandler DAssemblyDocEvents_Event.ActiveConfigChangePostNotify { add { assemblyActiveConfigChange += value; } remove { assemblyActiveConfigChange -= value; } }
+        event DAssemblyDocEvents_ComponentStateChangeNotify2EventHandler DAssemblyDocEvents_Event.ComponentStateChangeNotify2 { add { assemblyComponentStateChange += value; } remove { assemblyComponentStateChange -= value; } }
         event DAssemblyDocEvents_DestroyNotifyEventHandler DAssemblyDocEvents_Event.DestroyNotify { add { assemblyDestroy += value; } remove { assemblyDestroy -= value; } }
+        event DAssemblyDocEvents_FileSavePostNotifyEventHandler DAssemblyDocEvents_Event.FileSavePostNotify { add { assemblyFileSavePost += value; } remove { assemblyFileSavePost -= value; } }
         event DAssemblyDocEvents_NewSelectionNotifyEventHandler DAssemblyDocEvents_Event.NewSelectionNotify { add { assemblyNewSelection += value; } remove { assemblyNewSelection -= value; } }
         event DDrawingDocEvents_DestroyNotifyEventHandler DDrawingDocEvents_Event.DestroyNotify { add { drawingDestroy += value; } remove { drawingDestroy -= value; } }
         event DDrawingDocEvents_NewSelectionNotifyEventHandler DDrawingDocEvents_Event.NewSelectionNotify { add { drawingNewSelection += value; } remove { drawingNewSelection -= value; } }
+        event DPartDocEvents_ActiveConfigChangePostNotifyEventHandler DPartDocEvents_Event.ActiveConfigChangePostNotify { add { partActiveConfigChange += value; } remove { partActiveConfigChange -= value; } }
+        event DDrawingDocEvents_RegenPostNotifyEventHandler DDrawingDocEvents_Event.RegenPostNotify { add { drawingRegenPost += value; } remove { drawingRegenPost -= value; } }
         event DPartDocEvents_DestroyNotifyEventHandler DPartDocEvents_Event.DestroyNotify { add { partDestroy += value; } remove { partDestroy -= value; } }
+        event DPartDocEvents_FileSavePostNotifyEventHandler DPartDocEvents_Event.FileSavePostNotify { add { partFileSavePost += value; } remove { partFileSavePost -= value; } }
         event DPartDocEvents_NewSelectionNotifyEventHandler DPartDocEvents_Event.NewSelectionNotify { add { partNewSelection += value; } remove { partNewSelection -= value; } }
 
+        /// <summary>A drawing's active view (the sheet's own view when none is active), which is
+        /// also the document's window; a model's window.</summary>
+        public object ActiveView
+        {
+            get
+            {
+                if (Data.Type != (int)swDocumentTypes_e.swDocDRAWING || CurrentSheet == null)
+                    return modelView;
+                SheetData sheet = CurrentSheet;
+                ViewData view = sheet.Views.FirstOrDefault(v => v.Name == Data.ActiveView) ?? sheet;
+                return new SwActiveView(this, sheet, view, modelView);
+            }
+        }
+
         public SwApplication Application { get; }
+
+        public ConfigurationManager ConfigurationManager => new SwConfigurationManager(this);
 
         public DocumentData Data { get; }
 
@@ -47,9 +76,27 @@ namespace SolidWorks.Interop.Impl
 
         public ModelDocExtension Extension => new SwModelDocExtension(this);
 
+        public int FeatureManagerWidth { get; set; } = 200;
+
+        /// <summary>Views saved under a name (NameView), as the user's named views.</summary>
+        public HashSet<string> NamedViews { get; } = new HashSet<string>();
+
         public string PathName { get; private set; }
 
         public object SelectionManager => selectionManager;
+
+        public SketchManager SketchManager => new SwSketchManager(this);
+
+        /// <summary>The named view last shown (ShowNamedView2).</summary>
+        public string ShownView { get; private set; }
+
+        public bool Visible { get; set; } = true;
+
+        /// <summary>Document options (swUserPreferenceIntegerValue_e): 26 angular unit (1 degrees), 29-32 precisions.</summary>
+        public Dictionary<int, int> UserPreferenceIntegers { get; } = new Dictionary<int, int> { [26] = 1, [29] = 2, [30] = 2, [31] = 0, [32] = 0 };
+
+        /// <summary>Document options (swUserPreferenceToggle_e) set by the add-ins.</summary>
+        public Dictionary<int, bool> UserPreferenceToggles { get; } = new Dictionary<int, bool>();
 
         public bool ActivateSheet(string Name)
         {
@@ -62,19 +109,91 @@ namespace SolidWorks.Interop.Impl
 
         internal SheetData CurrentSheet => Data.Sheets.FirstOrDefault(s => s.Name == Data.ActiveSheet) ?? Data.Sheets.FirstOrDefault();
 
-        public void ClearSelection2(bool All) => selectionManager.Clear();
+        public void ClearSelection() => selectionManager.Clear();
+
+        public void ClearSelection2(bool All = false) => selectionManager.Clear();
+
+        /// <summary>Groups the selected annotations; the stand-in keeps no groups.</summary>
+        public bool CreateGroup() => selectionManager.GetSelectedObjectCount2(-1) > 0;
+
+        public bool DeleteNamedView(string ViewName) => NamedViews.Remove(ViewName);
 
         public bool DeleteSelection(bool Confirm) => selectionManager.DeleteSelected();
 
-        public bool EditRebuild3() => true;
+        public void EditDelete() => selectionManager.DeleteSelected();
 
-        public bool ForceRebuild3(bool TopOnly) => true;
+        /// <summary>Rebuilds; a drawing tells of it afterwards (RegenPostNotify).</summary>
+        public bool EditRebuild3()
+        {
+            drawingRegenPost?.Invoke();
+            return true;
+        }
+
+        /// <summary>The feature of a block definition, a table or the feature tree by its name, null
+        /// when none has it.</summary>
+        public dynamic FeatureByName(string Name)
+        {
+            BlockData block = Data.BlockDefinitions.FirstOrDefault(b => b.Name == Name);
+            if (block != null)
+                return new SwBlockFeature(this, block);
+            foreach (SheetData sheet in Data.Sheets)
+                foreach (ViewData view in SwSketchBlockDefinition.ViewsOf(sheet))
+                    foreach (TableData table in view.Tables.Where(t => t.Name == Name))
+                        return new SwFeature(this, view, table);
+            return FindFeature(Data.Features, Name);
+        }
+
+        private SwTreeFeature FindFeature(List<FeatureData> features, string name)
+        {
+            foreach (FeatureData feature in features)
+            {
+                if (feature.Name == name)
+                    return new SwTreeFeature(this, features, feature);
+                SwTreeFeature found = FindFeature(feature.SubFeatures, name);
+                if (found != null)
+                    return found;
+            }
+            return null;
+        }
+
+        public dynamic FirstFeature() => Data.Features.Count == 0 ? null : new SwTreeFeature(this, Data.Features, Data.Features[0]);
+
+
+        /// <summary>Exports a part's views or flat pattern to DXF/DWG: a small text file naming the
+        /// format, the source, the configuration and the views.</summary>
+        public bool ExportToDWG2(string FilePath, string ModelName, int Action, bool ExportToSingleFile, object Alignment, bool IsXDirFlipped, bool IsYDirFlipped, int SheetMetalOptions, object Views)
+        {
+            string views = Action == 1 ? "flat pattern " + SheetMetalOptions : string.Join(", ", (Views as string[]) ?? new string[0]);
+            int errors = 0;
+            return WriteExport(FilePath, "views: " + views, ref errors);
+        }
+
+        public bool ForceRebuild3(bool TopOnly) => EditRebuild3();
 
         public object GetActiveConfiguration()
         {
             ConfigurationData configuration = Data.Configurations.FirstOrDefault(c => c.Name == Data.ActiveConfiguration) ?? Data.Configurations.FirstOrDefault();
             return configuration == null ? null : new SwConfiguration(this, configuration);
         }
+
+        /// <summary>swBlockingStates_e: nothing blocks the stand-in's documents.</summary>
+        public int GetBlockingState() => 0;
+
+        public dynamic GetConfigurationByName(string Name)
+        {
+            ConfigurationData configuration = Data.Configurations.FirstOrDefault(c => c.Name == Name);
+            return configuration == null ? null : new SwConfiguration(this, configuration);
+        }
+
+        public dynamic GetConfigurationNames() => Data.Configurations.Select(c => c.Name).ToArray();
+
+        /// <summary>The stand-in keeps no sheet-metal features: every part is unbent (swSMBendStateNone).</summary>
+        public int GetBendState() => 0;
+
+        public int GetComponentCount(bool TopLevelOnly) => Data.Components.Count;
+
+        public object GetComponents(bool TopLevelOnly) => Data.Components.Select(c => (object)new SwComponent(this, c)).ToArray();
+
 
         public object GetCurrentSheet() => CurrentSheet == null ? null : new SwSheet(this, CurrentSheet);
 
@@ -86,6 +205,10 @@ namespace SolidWorks.Interop.Impl
             return properties?.FirstOrDefault(p => string.Equals(p.Name, FieldName, StringComparison.OrdinalIgnoreCase))?.Value ?? "";
         }
 
+        public object GetFirstModelView() => modelView;
+
+        public int GetFeatureManagerWidth() => FeatureManagerWidth;
+
         public object GetFirstView() => CurrentSheet == null ? null : new SwView(this, CurrentSheet, CurrentSheet);
 
         public object GetNext() => Application.NextDocument(this);
@@ -96,11 +219,26 @@ namespace SolidWorks.Interop.Impl
 
         public object GetSheetNames() => Data.Sheets.Select(s => s.Name).ToArray();
 
+        public object GetLayerManager() => new SwLayerMgr(this);
+
         public string GetTitle() => Path.GetFileName(PathName);
 
         public new int GetType() => Data.Type;
 
         public int GetUserPreferenceIntegerValue(int UserPreferenceValue) => 2;
+
+        /// <summary>The document's text format for the kind of annotation: the font of new notes.</summary>
+        public object GetUserPreferenceTextFormat(int UserPreferenceValue) => new SwTextFormat();
+
+        /// <summary>The document's option as set in the application's options.</summary>
+        public bool GetUserPreferenceToggle(int UserPreferenceValue) => Application.GetUserPreferenceToggle(UserPreferenceValue);
+
+        /// <summary>Per sheet an array of its sheet view and its views.</summary>
+        public object GetViews() => Data.Sheets.Select(s => (object)SwSketchBlockDefinition.ViewsOf(s).Select(v => (object)new SwView(this, s, v)).ToArray()).ToArray();
+
+        public void GraphicsRedraw2()
+        {
+        }
 
         public TableAnnotation InsertTableAnnotation2(bool UseAnchorPoint, double X, double Y, int AnchorType, string TableTemplate, int Rows, int Columns)
         {
@@ -132,7 +270,26 @@ namespace SolidWorks.Interop.Impl
             return new SwTableAnnotation(this, sheet, table);
         }
 
+        /// <summary>A note on the current sheet at the point last selected, on the current layer.</summary>
+        public object InsertNote(string Text)
+        {
+            SheetData sheet = CurrentSheet;
+            if (sheet == null)
+                return null;
+            double[] point = LastSelectionPoint();
+            var note = new NoteData { Text = Text, X = point[0], Y = point[1], Layer = Data.CurrentLayer };
+            sheet.Notes.Add(note);
+            Dirty = true;
+            return new SwNote(this, sheet, note);
+        }
+
         public bool IsOpenedViewOnly() => false;
+
+        internal double[] LastSelectionPoint()
+        {
+            int count = selectionManager.GetSelectedObjectCount2(-1);
+            return count == 0 ? new double[3] : (double[])selectionManager.GetSelectionPoint2(count, -1);
+        }
 
         public static SwDocument Load(SwApplication application, string path)
         {
@@ -140,8 +297,11 @@ namespace SolidWorks.Interop.Impl
                 return new SwDocument(application, path, (DocumentData)Serializer.Deserialize(reader));
         }
 
+        public void NameView(string VName) => NamedViews.Add(VName);
+
         internal int RaiseDestroy()
         {
+            modelView.RaiseDestroy();
             partDestroy?.Invoke();
             assemblyDestroy?.Invoke();
             return drawingDestroy?.Invoke() ?? 0;
@@ -154,11 +314,24 @@ namespace SolidWorks.Interop.Impl
             drawingNewSelection?.Invoke();
         }
 
+        /// <summary>Activates a configuration as the user does (raises ActiveConfigChangePostNotify).</summary>
+        public bool ShowConfiguration2(string Name)
+        {
+            if (Data.Configurations.All(c => c.Name != Name))
+                return false;
+            Data.ActiveConfiguration = Name;
+            partActiveConfigChange?.Invoke();
+            assemblyActiveConfigChange?.Invoke();
+            return true;
+        }
+
         public bool Save3(int Options, ref int Errors, ref int Warnings)
         {
             Errors = 0;
             Warnings = 0;
             SaveTo(PathName);
+            partFileSavePost?.Invoke(1, PathName);
+            assemblyFileSavePost?.Invoke(1, PathName);
             return true;
         }
 
@@ -169,9 +342,66 @@ namespace SolidWorks.Interop.Impl
             Dirty = false;
         }
 
-        public bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z) => false;
+        public bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z) => SelectByName(SelectionString, X, Y, 0);
+
+        /// <summary>Selects (appending) a sheet by its name, or an annotation of a sheet by its
+        /// name, the separator and the sheet's name (the separator itself is not checked; the
+        /// longest name that fits wins). The object type is not checked either.</summary>
+        internal bool SelectByName(string name, double x, double y, int mark)
+        {
+            SheetData sheet = Data.Sheets.FirstOrDefault(s => s.Name == name);
+            if (sheet != null)
+            {
+                selectionManager.Select(new SwSheet(this, sheet), (int)swSelectType_e.swSelSHEETS, mark, null, new[] { x, y, 0 });
+                return true;
+            }
+            object best = null;
+            ViewData bestView = null;
+            int bestLength = 0;
+            foreach (SheetData candidate in Data.Sheets.Where(s => !string.IsNullOrEmpty(name) && name.EndsWith(s.Name)))
+            {
+                string head = name.Substring(0, name.Length - candidate.Name.Length);
+                foreach (ViewData view in SwSketchBlockDefinition.ViewsOf(candidate))
+                {
+                    foreach (object annotation in SwAnnotation.AnnotationsOf(view))
+                    {
+                        string annotationName = new SwAnnotation(this, view, annotation).GetName();
+                        if (annotationName != "" && head.StartsWith(annotationName) && annotationName.Length > bestLength)
+                        {
+                            best = annotation;
+                            bestView = view;
+                            bestLength = annotationName.Length;
+                        }
+                    }
+                }
+            }
+            return best != null && new SwAnnotation(this, bestView, best).Select2(true, mark);
+        }
+
+        public int SetFeatureManagerWidth(int Width)
+        {
+            int old = FeatureManagerWidth;
+            FeatureManagerWidth = Width;
+            return old;
+        }
 
         public void SetSaveFlag() => Dirty = true;
+
+        public IndexedProperty<string> SummaryInfo => new IndexedProperty<string>(
+            (index, unused) => index < Data.SummaryInfo.Count ? Data.SummaryInfo[index] ?? "" : "",
+            (index, unused, value) =>
+            {
+                while (Data.SummaryInfo.Count <= index)
+                    Data.SummaryInfo.Add("");
+                Data.SummaryInfo[index] = value;
+                Dirty = true;
+            });
+
+        public Sheet Sheet(string Name)
+        {
+            SheetData sheet = Data.Sheets.FirstOrDefault(s => s.Name == Name);
+            return sheet == null ? null : new SwSheet(this, sheet);
+        }
 
         public void SheetNext() => StepSheet(1);
 
@@ -182,6 +412,69 @@ namespace SolidWorks.Interop.Impl
             int index = Data.Sheets.IndexOf(CurrentSheet) + step;
             if (index >= 0 && index < Data.Sheets.Count)
                 Data.ActiveSheet = Data.Sheets[index].Name;
+        }
+
+        /// <summary>Makes a view of the current sheet (or the sheet itself) the active one.</summary>
+        public bool ActivateView(string ViewName)
+        {
+            SheetData sheet = CurrentSheet;
+            if (sheet == null || (ViewName != sheet.Name && !sheet.Views.Any(v => v.Name == ViewName)))
+                return false;
+            Data.ActiveView = ViewName;
+            return true;
+        }
+
+        /// <summary>The active view of the current sheet, none when the sheet itself is active.</summary>
+        public object ActiveDrawingView
+        {
+            get
+            {
+                ViewData view = CurrentSheet?.Views.FirstOrDefault(v => v.Name == Data.ActiveView);
+                return view == null ? null : new SwView(this, CurrentSheet, view);
+            }
+        }
+
+        /// <summary>Views here are never broken.</summary>
+        public bool BreakView() => false;
+
+        public bool GetSaveFlag() => Dirty;
+
+        public object GetPartBox(bool NoConversion) { throw new System.NotImplementedException(); }
+
+        public object LayerManager => new SwLayerMgr(this);
+
+        public int ResolveAllLightWeightComponents(bool WarnUser) { throw new System.NotImplementedException(); }
+
+        public bool SetCurrentLayer(string LayerName) => new SwLayerMgr(this).SetCurrentLayer(LayerName);
+
+        public bool UnBreakView() => false;
+
+        public void ViewZoomToSelection() { throw new System.NotImplementedException(); }
+
+        public void ViewZoomout() { throw new System.NotImplementedException(); }
+
+        /// <summary>Shows a named view (by name, or by its view id when the name is "").</summary>
+        public void ShowNamedView2(string VName, int ViewId) => ShownView = string.IsNullOrEmpty(VName) ? "#" + ViewId : VName;
+
+        public void ViewZoomtofit2()
+        {
+        }
+
+        /// <summary>What the stand-in writes for an export to another format (it is no renderer): a
+        /// small text file naming the format (the extension), the source document, its active
+        /// configuration and the given detail (sheets or views). A missing folder fails with
+        /// swGenericSaveError.</summary>
+        internal bool WriteExport(string path, string detail, ref int Errors)
+        {
+            path = path.Replace('\\', Path.DirectorySeparatorChar);
+            if (!Directory.Exists(Path.GetDirectoryName(Path.GetFullPath(path))))
+            {
+                Errors = 1;
+                return false;
+            }
+            File.WriteAllText(path, "format: " + Path.GetExtension(path).TrimStart('.').ToUpperInvariant() + "\nsource: " + PathName + "\nconfiguration: " + Data.ActiveConfiguration + "\n" + detail + "\n");
+            Errors = 0;
+            return true;
         }
     }
 }

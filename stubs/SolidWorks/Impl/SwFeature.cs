@@ -19,6 +19,9 @@ namespace SolidWorks.Interop.Impl
             this.table = table;
         }
 
+        /// <summary>A table feature holds no custom properties.</summary>
+        public CustomPropertyManager CustomPropertyManager => null;
+
         public string Name
         {
             get { return table.Name; }
@@ -32,6 +35,12 @@ namespace SolidWorks.Interop.Impl
             return removed;
         }
 
+        public dynamic GetFirstSubFeature() => null;
+
+        public dynamic GetNextFeature() => null;
+
+        public dynamic GetNextSubFeature() => null;
+
         public string GetTypeName2() => "GeneralTableFeature";
 
         public bool Select2(bool Append, int Mark)
@@ -42,5 +51,12 @@ namespace SolidWorks.Interop.Impl
             selection.Select(this, (int)swSelectType_e.swSelNOTHING, Mark);
             return true;
         }
+
+        public object GetFirstDisplayDimension() { throw new System.NotImplementedException(); }
+        public object GetNextDisplayDimension(object DisplayDimension) { throw new System.NotImplementedException(); }
+        public object GetSpecificFeature2() { throw new System.NotImplementedException(); }
+        public bool IsSuppressed() { throw new System.NotImplementedException(); }
+
+        public object GetSpecificFeature() { throw new System.NotImplementedException(); }
     }
 }

@@ -24,6 +24,14 @@ namespace SolidWorks.Interop.Impl
             {
                 if (entry.item is SwFeature feature)
                     deleted |= feature.Delete();
+                else if (entry.item is SwBlockFeature blockFeature)
+                    deleted |= blockFeature.Delete();
+                else if (entry.item is SwNote note)
+                    deleted |= note.Delete();
+                else if (entry.item is SwSFSymbol symbol)
+                    deleted |= symbol.Delete();
+                else if (entry.item is SwSketchBlockInstance block)
+                    deleted |= block.Delete();
             }
             selected.Clear();
             return deleted;
@@ -43,9 +51,20 @@ namespace SolidWorks.Interop.Impl
             return null;
         }
 
+        public int GetSelectedObjectCount() => GetSelectedObjectCount2(-1);
+
         public int GetSelectedObjectCount2(int Mark) => selected.FindAll(e => Mark == -1 || e.mark == Mark).Count;
 
         public object GetSelectedObject6(int Index, int Mark) => Entry(Index, Mark)?.item;
+
+        public dynamic GetSelectedObjectsComponent2(int Index) => GetSelectedObjectsComponent4(Index, -1);
+
+        /// <summary>The component selected, or the component of a selected drawing component.</summary>
+        public Component2 GetSelectedObjectsComponent4(int Index, int Mark)
+        {
+            object item = Entry(Index, Mark)?.item;
+            return item as Component2 ?? (item as DrawingComponent)?.Component;
+        }
 
         public View GetSelectedObjectsDrawingView2(int Index, int Mark) => Entry(Index, Mark)?.view;
 
@@ -59,5 +78,9 @@ namespace SolidWorks.Interop.Impl
             selected.Add((item, type, mark, view, point ?? new double[] { 0, 0, 0 }));
             document.RaiseNewSelection();
         }
+
+        public object CreateSelectData() { throw new System.NotImplementedException(); }
+        public int GetSelectByIdSpecification(object SelectionObject, out string SelectByString, out string ObjectTypeStr, out int Type) { SelectByString = default; ObjectTypeStr = default; Type = default; throw new System.NotImplementedException(); }
+        public object GetSelectedObject3(int AtIndex) { throw new System.NotImplementedException(); }
     }
 }

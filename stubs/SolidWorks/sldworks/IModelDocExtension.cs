@@ -3,6 +3,19 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IModelDocExtension
     {
+        int AnnotationViewCount { get; }
+        object AnnotationViews { get; }
+        NamedProperty<CustomPropertyManager> CustomPropertyManager { get; }
         bool DeleteSelection2(int Options);
+        CustomPropertyManager get_CustomPropertyManager(string ConfigName);
+        int GetAnnotationCount();
+        object GetAnnotations();
+        int GetOLEObjectCount(int Options);
+        object GetOLEObjects(int Options);
+        int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption);
+        SFSymbol InsertSurfaceFinishSymbol3(int SymType, int LeaderType, double LocX, double LocY, double LocZ, int LaySymbol, int ArrowType, string MachAllowance, string OtherVals, string ProdMethod, string SampleLen, string MaxRoughness, string MinRoughness, string RoughnessSpacing);
+        bool SaveAs(string Name, int Version, int Options, object ExportData, ref int Errors, ref int Warnings);
+        bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, object Callout, int SelectOption);
+        bool SetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption, bool Value);
     }
 }

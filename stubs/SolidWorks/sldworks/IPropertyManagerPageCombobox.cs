@@ -4,6 +4,12 @@ namespace SolidWorks.Interop.sldworks
     public interface IPropertyManagerPageCombobox
     {
         void AddItems(object Texts);
+        void Clear();
         short CurrentSelection { get; set; }
+        string EditText { get; set; }
+        string Item(short Index);
+        int Style { get; set; }
+        [System.Runtime.CompilerServices.IndexerName("Entry")]
+        string this[short Index] { get; }
     }
 }

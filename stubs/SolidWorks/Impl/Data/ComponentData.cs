@@ -1,18 +1,19 @@
 // Stand-in data: part of the plain XML form in which the SolidWorks stand-in keeps a document
 // (see README.md: stubs/SolidWorks). Read and written with XmlSerializer.
-using System.Collections.Generic;
 using System.Xml.Serialization;
 
 namespace SolidWorks.Interop.Impl.Data
 {
-    /// <summary>A cut-list item (a folder of like bodies) of a configuration, with its properties.</summary>
-    public class CutListItemData
+    /// <summary>A component of an assembly: the document it places, in which configuration, under a name.</summary>
+    public class ComponentData
     {
         [XmlAttribute]
-        public string Name { get; set; }
-        [XmlElement("Property")]
-        public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
+        public string Configuration { get; set; }
         [XmlAttribute]
-        public int Quantity { get; set; } = 1;
+        public string Name { get; set; }
+        [XmlAttribute]
+        public string Path { get; set; }
+        [XmlAttribute]
+        public bool Suppressed { get; set; }
     }
 }
