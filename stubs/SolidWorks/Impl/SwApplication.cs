@@ -100,6 +100,12 @@ namespace SolidWorks.Interop.Impl
             ActiveDocChangeNotify?.Invoke();
         }
 
+        public void CloseAllDocuments(bool IncludeUnsaved)
+        {
+            foreach (SwDocument document in Documents.ToList())
+                CloseDoc(document.GetPathName());
+        }
+
         public object CreatePropertyManagerPage(string Title, int Options, object Handler, ref int Errors)
         {
             var page = new SwPropertyManagerPage(Title, Options, Handler);
@@ -111,6 +117,16 @@ namespace SolidWorks.Interop.Impl
         public TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip) => new SwTaskpaneView(this, Bitmap, ToolTip);
 
         public EnumDocuments2 EnumDocuments2() => new SwEnumDocuments(Documents.ToList());
+
+        /// <summary>Closes every document and ends the application.</summary>
+        public void ExitApp()
+        {
+            CloseAllDocuments(true);
+            Exited = true;
+        }
+
+        /// <summary>Set by ExitApp.</summary>
+        public bool Exited { get; private set; }
 
         public object Frame() => new SwFrame(StatusBar);
 
@@ -240,6 +256,17 @@ namespace SolidWorks.Interop.Impl
         public void SetUserPreferenceStringListValue(int UserPreference, string Value) => UserPreferenceStringLists[UserPreference] = Value;
 
         public void SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag) => UserPreferenceToggles[UserPreferenceValue] = OnFlag;
+
+        /// <summary>The releases the file was saved in, from the document file.</summary>
+        public dynamic VersionHistory(string FileName)
+        {
+            SwDocument document = Documents.FirstOrDefault(d => d.GetPathName() == Path.GetFullPath(FileName));
+            if (document == null && !File.Exists(FileName))
+                return null;
+            return (document ?? SwDocument.Load(this, Path.GetFullPath(FileName))).Data.VersionHistory.ToArray();
+        }
+
+        public bool Visible { get; set; }
 
         /// <summary>The user's integer preferences (swUserPreferenceIntegerValue_e) as set in
         /// the options; a preference not set reads 0.</summary>

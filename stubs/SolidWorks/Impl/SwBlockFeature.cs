@@ -17,7 +17,14 @@ namespace SolidWorks.Interop.Impl
             this.block = block;
         }
 
+        /// <summary>A block feature keeps no history.</summary>
+        public string CreatedBy => "";
+
         public CustomPropertyManager CustomPropertyManager => null;
+
+        public string DateCreated => "";
+
+        public string DateModified => "";
 
         public string Name
         {
@@ -42,7 +49,13 @@ namespace SolidWorks.Interop.Impl
             return removed;
         }
 
+        public int GetCreatedVersion() => 0;
+
+        public dynamic GetDefinition() => null;
+
         public dynamic GetFirstSubFeature() => null;
+
+        public int GetModifiedVersion() => 0;
 
         public dynamic GetNextFeature() => null;
 
