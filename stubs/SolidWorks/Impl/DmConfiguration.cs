@@ -46,12 +46,14 @@ namespace SolidWorks.Interop.Impl
             return linkedTo;
         }
 
-        /// <summary>The body folders of the document's cut-list folders (the same for every
-        /// configuration); null when there are none.</summary>
+        /// <summary>The items of the document's cut list (the same for every configuration): the
+        /// "CutListFolder" sub-features of a top-level "SolidBodyFolder", or the "SolidBodyFolder"
+        /// sub-features of a top-level "CutListFolder" (both forms are in use); null when none.</summary>
         public object[] GetCutListItems()
         {
-            object[] items = document.Document.Data.Features.Where(feature => feature.Type == "CutListFolder")
-                .SelectMany(folder => folder.SubFeatures).Where(feature => feature.Type == "SolidBodyFolder")
+            string[] folders = { "CutListFolder", "SolidBodyFolder" };
+            object[] items = document.Document.Data.Features.Where(feature => folders.Contains(feature.Type))
+                .SelectMany(folder => folder.SubFeatures.Where(feature => folders.Contains(feature.Type) && feature.Type != folder.Type))
                 .Select(item => (object)new DmCutListItem(document, item)).ToArray();
             return items.Length == 0 ? null : items;
         }

@@ -1,5 +1,5 @@
 // Stand-in for a cut-list item of a configuration, read through the SolidWorks Document Manager:
-// a body folder ("SolidBodyFolder") of a cut-list folder in the document's feature tree.
+// an item folder of the cut list in the document's feature tree (see DmConfiguration.GetCutListItems).
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.swdocumentmgr;
 

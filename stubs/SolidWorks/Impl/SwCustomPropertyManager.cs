@@ -1,6 +1,6 @@
 // Stand-in for a SolidWorks CustomPropertyManager: the custom properties of a file, of one of its
-// configurations or of a cut-list item, kept in the document's data. Values are evaluated as
-// SolidWorks shows them: $PRP:"name" and $PRPSHEET:"name" stand for the file's own property.
+// configurations or of a cut-list item, kept in the document's data (all text). Values are evaluated
+// as SolidWorks shows them: $PRP:"name" and $PRPSHEET:"name" stand for the file's own property.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -50,6 +50,9 @@ namespace SolidWorks.Interop.Impl
         private PropertyData Find(string name) => properties.FirstOrDefault(p => string.Equals(p.Name, name, StringComparison.OrdinalIgnoreCase));
 
         /// <summary>As Get4.</summary>
+        public void Get2(string FieldName, out string ValOut, out string ResolvedValOut) => Get4(FieldName, false, out ValOut, out ResolvedValOut);
+
+        /// <summary>As Get4.</summary>
         public bool Get3(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut) => Get4(FieldName, UseCached, out ValOut, out ResolvedValOut);
 
         public bool Get4(string FieldName, bool UseCached, out string ValOut, out string ResolvedValOut)
@@ -77,6 +80,9 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>The names in order, null when there are none (as SolidWorks answers).</summary>
         public object GetNames() => properties.Count == 0 ? null : properties.Select(p => p.Name).ToArray();
+
+        /// <summary>swCustomInfoType_e: 30 text, 0 unknown (no such property).</summary>
+        public int GetType2(string FieldName) => Find(FieldName) == null ? 0 : 30;
 
         /// <summary>swCustomInfoSetResult_e: 0 set, 1 not present.</summary>
         public int Set(string FieldName, string FieldValue)

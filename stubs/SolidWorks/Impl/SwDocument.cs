@@ -18,14 +18,21 @@ namespace SolidWorks.Interop.Impl
         private DAssemblyDocEvents_ActiveConfigChangePostNotifyEventHandler assemblyActiveConfigChange;
         private DAssemblyDocEvents_ComponentStateChangeNotify2EventHandler assemblyComponentStateChange;
         private DAssemblyDocEvents_DestroyNotifyEventHandler assemblyDestroy;
-        private DAssemblyDocEvents_FileSavePostNotifyEventHandler assemblyFileSavePost;
+        private DAssemblyDocEvents_FileSaveAsNotify2EventHandler assemblySaveAs;
+        private DAssemblyDocEvents_FileSavePostNotifyEventHandler assemblySavePost;
+        private DAssemblyDocEvents_FileSavePreNotifyEventHandler assemblySavePre;
         private DAssemblyDocEvents_NewSelectionNotifyEventHandler assemblyNewSelection;
         private DDrawingDocEvents_DestroyNotifyEventHandler drawingDestroy;
+        private DDrawingDocEvents_FileSaveAsNotify2EventHandler drawingSaveAs;
+        private DDrawingDocEvents_FileSavePostNotifyEventHandler drawingSavePost;
+        private DDrawingDocEvents_FileSavePreNotifyEventHandler drawingSavePre;
         private DDrawingDocEvents_NewSelectionNotifyEventHandler drawingNewSelection;
         private DPartDocEvents_ActiveConfigChangePostNotifyEventHandler partActiveConfigChange;
         private DDrawingDocEvents_RegenPostNotifyEventHandler drawingRegenPost;
         private DPartDocEvents_DestroyNotifyEventHandler partDestroy;
-        private DPartDocEvents_FileSavePostNotifyEventHandler partFileSavePost;
+        private DPartDocEvents_FileSaveAsNotify2EventHandler partSaveAs;
+        private DPartDocEvents_FileSavePostNotifyEventHandler partSavePost;
+        private DPartDocEvents_FileSavePreNotifyEventHandler partSavePre;
         private DPartDocEvents_NewSelectionNotifyEventHandler partNewSelection;
         private readonly SwModelView modelView = new SwModelView();
         private readonly SwSelectionMgr selectionManager;
@@ -41,14 +48,21 @@ namespace SolidWorks.Interop.Impl
         event DAssemblyDocEvents_ActiveConfigChangePostNotifyEventHandler DAssemblyDocEvents_Event.ActiveConfigChangePostNotify { add { assemblyActiveConfigChange += value; } remove { assemblyActiveConfigChange -= value; } }
         event DAssemblyDocEvents_ComponentStateChangeNotify2EventHandler DAssemblyDocEvents_Event.ComponentStateChangeNotify2 { add { assemblyComponentStateChange += value; } remove { assemblyComponentStateChange -= value; } }
         event DAssemblyDocEvents_DestroyNotifyEventHandler DAssemblyDocEvents_Event.DestroyNotify { add { assemblyDestroy += value; } remove { assemblyDestroy -= value; } }
-        event DAssemblyDocEvents_FileSavePostNotifyEventHandler DAssemblyDocEvents_Event.FileSavePostNotify { add { assemblyFileSavePost += value; } remove { assemblyFileSavePost -= value; } }
+        event DAssemblyDocEvents_FileSaveAsNotify2EventHandler DAssemblyDocEvents_Event.FileSaveAsNotify2 { add { assemblySaveAs += value; } remove { assemblySaveAs -= value; } }
+        event DAssemblyDocEvents_FileSavePostNotifyEventHandler DAssemblyDocEvents_Event.FileSavePostNotify { add { assemblySavePost += value; } remove { assemblySavePost -= value; } }
+        event DAssemblyDocEvents_FileSavePreNotifyEventHandler DAssemblyDocEvents_Event.FileSavePreNotify { add { assemblySavePre += value; } remove { assemblySavePre -= value; } }
         event DAssemblyDocEvents_NewSelectionNotifyEventHandler DAssemblyDocEvents_Event.NewSelectionNotify { add { assemblyNewSelection += value; } remove { assemblyNewSelection -= value; } }
         event DDrawingDocEvents_DestroyNotifyEventHandler DDrawingDocEvents_Event.DestroyNotify { add { drawingDestroy += value; } remove { drawingDestroy -= value; } }
+        event DDrawingDocEvents_FileSaveAsNotify2EventHandler DDrawingDocEvents_Event.FileSaveAsNotify2 { add { drawingSaveAs += value; } remove { drawingSaveAs -= value; } }
+        event DDrawingDocEvents_FileSavePostNotifyEventHandler DDrawingDocEvents_Event.FileSavePostNotify { add { drawingSavePost += value; } remove { drawingSavePost -= value; } }
+        event DDrawingDocEvents_FileSavePreNotifyEventHandler DDrawingDocEvents_Event.FileSavePreNotify { add { drawingSavePre += value; } remove { drawingSavePre -= value; } }
         event DDrawingDocEvents_NewSelectionNotifyEventHandler DDrawingDocEvents_Event.NewSelectionNotify { add { drawingNewSelection += value; } remove { drawingNewSelection -= value; } }
         event DPartDocEvents_ActiveConfigChangePostNotifyEventHandler DPartDocEvents_Event.ActiveConfigChangePostNotify { add { partActiveConfigChange += value; } remove { partActiveConfigChange -= value; } }
         event DDrawingDocEvents_RegenPostNotifyEventHandler DDrawingDocEvents_Event.RegenPostNotify { add { drawingRegenPost += value; } remove { drawingRegenPost -= value; } }
         event DPartDocEvents_DestroyNotifyEventHandler DPartDocEvents_Event.DestroyNotify { add { partDestroy += value; } remove { partDestroy -= value; } }
-        event DPartDocEvents_FileSavePostNotifyEventHandler DPartDocEvents_Event.FileSavePostNotify { add { partFileSavePost += value; } remove { partFileSavePost -= value; } }
+        event DPartDocEvents_FileSaveAsNotify2EventHandler DPartDocEvents_Event.FileSaveAsNotify2 { add { partSaveAs += value; } remove { partSaveAs -= value; } }
+        event DPartDocEvents_FileSavePostNotifyEventHandler DPartDocEvents_Event.FileSavePostNotify { add { partSavePost += value; } remove { partSavePost -= value; } }
+        event DPartDocEvents_FileSavePreNotifyEventHandler DPartDocEvents_Event.FileSavePreNotify { add { partSavePre += value; } remove { partSavePre -= value; } }
         event DPartDocEvents_NewSelectionNotifyEventHandler DPartDocEvents_Event.NewSelectionNotify { add { partNewSelection += value; } remove { partNewSelection -= value; } }
 
         /// <summary>A drawing's active view (the sheet's own view when none is active), which is
@@ -118,6 +132,16 @@ namespace SolidWorks.Interop.Impl
 
         public bool DeleteNamedView(string ViewName) => NamedViews.Remove(ViewName);
 
+        /// <summary>Removes a configuration other than the active one.</summary>
+        public bool DeleteConfiguration(string ConfigName)
+        {
+            if (ConfigName == Data.ActiveConfiguration)
+                return false;
+            bool removed = Data.Configurations.RemoveAll(c => c.Name == ConfigName) > 0;
+            Dirty |= removed;
+            return removed;
+        }
+
         public bool DeleteSelection(bool Confirm) => selectionManager.DeleteSelected();
 
         public void EditDelete() => selectionManager.DeleteSelected();
@@ -140,26 +164,12 @@ namespace SolidWorks.Interop.Impl
                 foreach (ViewData view in SwSketchBlockDefinition.ViewsOf(sheet))
                     foreach (TableData table in view.Tables.Where(t => t.Name == Name))
                         return new SwFeature(this, view, table);
-            return FindFeature(Data.Features, Name);
+            return SwTreeFeature.Find(this, Data.Features, Name);
         }
 
         public FeatureManager FeatureManager => new SwFeatureManager();
 
-        private SwTreeFeature FindFeature(List<FeatureData> features, string name)
-        {
-            foreach (FeatureData feature in features)
-            {
-                if (feature.Name == name)
-                    return new SwTreeFeature(this, features, feature);
-                SwTreeFeature found = FindFeature(feature.SubFeatures, name);
-                if (found != null)
-                    return found;
-            }
-            return null;
-        }
-
         public dynamic FirstFeature() => Data.Features.Count == 0 ? null : new SwTreeFeature(this, Data.Features, Data.Features[0]);
-
 
         /// <summary>Exports a part's views or flat pattern to DXF/DWG: a small text file naming the
         /// format, the source, the configuration and the views.</summary>
@@ -171,6 +181,25 @@ namespace SolidWorks.Interop.Impl
         }
 
         public bool ForceRebuild3(bool TopOnly) => EditRebuild3();
+
+        /// <summary>Hides the selected components.</summary>
+        public bool HideComponent() => SetSelectedHidden(true);
+
+        private bool SetSelectedHidden(bool hidden)
+        {
+            var selection = (SwSelectionMgr)SelectionManager;
+            bool changed = false;
+            for (int index = 1; index <= selection.GetSelectedObjectCount2(-1); index++)
+            {
+                if (selection.GetSelectedObject6(index, -1) is SwComponent component && component.Data != null)
+                {
+                    component.Data.Hidden = hidden;
+                    changed = true;
+                }
+            }
+            Dirty |= changed;
+            return changed;
+        }
 
         public object GetActiveConfiguration()
         {
@@ -204,8 +233,21 @@ namespace SolidWorks.Interop.Impl
 
         public object GetComponents(bool TopLevelOnly) => Data.Components.Select(c => (object)new SwComponent(this, c)).ToArray();
 
-
         public object GetCurrentSheet() => CurrentSheet == null ? null : new SwSheet(this, CurrentSheet);
+
+        /// <summary>The names of the configuration's properties (the file's own where Configuration is "").</summary>
+        public object GetCustomInfoNames2(string Configuration)
+        {
+            List<PropertyData> properties = string.IsNullOrEmpty(Configuration) ? Data.Properties : Data.Configurations.FirstOrDefault(c => c.Name == Configuration)?.Properties;
+            return properties?.Select(p => (object)p.Name).ToArray();
+        }
+
+        /// <summary>swCustomInfoType_e: 30 text (every property here), 0 unknown.</summary>
+        public int GetCustomInfoType3(string Configuration, string FieldName)
+        {
+            object names = GetCustomInfoNames2(Configuration);
+            return names is object[] list && list.Any(n => string.Equals((string)n, FieldName, StringComparison.OrdinalIgnoreCase)) ? 30 : 0;
+        }
 
         /// <summary>The property of the configuration (the file's own where Configuration is ""),
         /// "" when it has none.</summary>
@@ -295,9 +337,10 @@ namespace SolidWorks.Interop.Impl
             return new SwNote(this, sheet, note);
         }
 
-        public bool IsOpenedViewOnly() => false;
+        /// <summary>A weldment part holds a weld member feature ("WeldMemberFeat").</summary>
+        public bool IsWeldment() => Data.Weldment || Data.Features.Any(f => f.Type == "WeldMemberFeat");
 
-        public bool IsWeldment() => Data.Weldment;
+        public bool IsOpenedViewOnly() => false;
 
         /// <summary>The summary information field (swSummInfoField_e), as Model(n) reads it.</summary>
         public string this[int FieldId] => SummaryInfo[FieldId];
@@ -331,25 +374,42 @@ namespace SolidWorks.Interop.Impl
             drawingNewSelection?.Invoke();
         }
 
-        /// <summary>Activates a configuration as the user does (raises ActiveConfigChangePostNotify).</summary>
-        public bool ShowConfiguration2(string Name)
+        public int Save2(bool Silent)
         {
-            if (Data.Configurations.All(c => c.Name != Name))
-                return false;
-            Data.ActiveConfiguration = Name;
-            partActiveConfigChange?.Invoke();
-            assemblyActiveConfigChange?.Invoke();
-            return true;
+            int errors = 0, warnings = 0;
+            Save3(Silent ? 1 : 0, ref errors, ref warnings);
+            return errors;
         }
 
         public bool Save3(int Options, ref int Errors, ref int Warnings)
         {
             Errors = 0;
             Warnings = 0;
+            partSavePre?.Invoke(PathName);
+            assemblySavePre?.Invoke(PathName);
+            drawingSavePre?.Invoke(PathName);
             SaveTo(PathName);
-            partFileSavePost?.Invoke(1, PathName);
-            assemblyFileSavePost?.Invoke(1, PathName);
+            RaiseSavePost(1);
             return true;
+        }
+
+        /// <summary>Saves under a new name (swFileSaveTypes_e: 2 save as), which the document then carries.</summary>
+        public int SaveAs3(string NewName, int SaveAsVersion, int Options)
+        {
+            partSaveAs?.Invoke(NewName);
+            assemblySaveAs?.Invoke(NewName);
+            drawingSaveAs?.Invoke(NewName);
+            SaveTo(NewName);
+            PathName = Path.GetFullPath(NewName);
+            RaiseSavePost(2);
+            return 0;
+        }
+
+        private void RaiseSavePost(int saveType)
+        {
+            partSavePost?.Invoke(saveType, PathName);
+            assemblySavePost?.Invoke(saveType, PathName);
+            drawingSavePost?.Invoke(saveType, PathName);
         }
 
         public void SaveTo(string path)
@@ -403,6 +463,23 @@ namespace SolidWorks.Interop.Impl
         }
 
         public void SetSaveFlag() => Dirty = true;
+
+        /// <summary>Shows the selected components.</summary>
+        public bool ShowComponent() => SetSelectedHidden(false);
+
+        /// <summary>Makes the configuration the active one (as ShowConfiguration2).</summary>
+        public bool ShowConfiguration(string ConfigurationName) => ShowConfiguration2(ConfigurationName);
+
+        /// <summary>Activates a configuration as the user does (raises ActiveConfigChangePostNotify).</summary>
+        public bool ShowConfiguration2(string Name)
+        {
+            if (Data.Configurations.All(c => c.Name != Name))
+                return false;
+            Data.ActiveConfiguration = Name;
+            partActiveConfigChange?.Invoke();
+            assemblyActiveConfigChange?.Invoke();
+            return true;
+        }
 
         public IndexedProperty<string> SummaryInfo => new IndexedProperty<string>(
             (index, unused) => index < Data.SummaryInfo.Count ? Data.SummaryInfo[index] ?? "" : "",

@@ -1,5 +1,5 @@
-// Stand-in for a SolidWorks TaskpaneView: the window an add-in hands over by its handle is given
-// to the host (SwApplication.HostedControls), which SwHost --show puts in a window.
+// Stand-in for a SolidWorks task pane view: the control whose window the add-in hands over with
+// DisplayWindowFromHandle(x64) goes to the application's HostedControls (SwHost --show shows them).
 using System;
 using System.Windows.Forms;
 using SolidWorks.Interop.sldworks;
@@ -9,27 +9,55 @@ namespace SolidWorks.Interop.Impl
     public class SwTaskpaneView : TaskpaneView
     {
         private readonly SwApplication application;
-        private Control control;
+        private Control hosted;
 
-        public SwTaskpaneView(SwApplication application, string bitmap, string toolTip)
+        public SwTaskpaneView(SwApplication application, object images, string toolTip)
         {
             this.application = application;
+            Images = images;
+            ToolTip = toolTip;
         }
+
+        /// <summary>The bitmap file (CreateTaskpaneView2) or list of files (CreateTaskpaneView3).</summary>
+        public object Images { get; }
+
+        public string ToolTip { get; }
+
+        public bool Visible { get; private set; }
 
         public bool DeleteView()
         {
-            if (control != null)
-                application.HostedControls.Remove(control);
-            control = null;
+            if (hosted != null)
+                application.HostedControls.Remove(hosted);
+            hosted = null;
+            Visible = false;
+            return application.TaskpaneViews.Remove(this);
+        }
+
+        public bool DisplayWindowFromHandle(int Handle) => Host(new IntPtr(Handle));
+
+        public bool DisplayWindowFromHandlex64(long Handle) => Host(new IntPtr(Handle));
+
+        /// <summary>Hosts the control that owns the window handle; a top-level form becomes a child
+        /// control, as the pane makes it.</summary>
+        private bool Host(IntPtr handle)
+        {
+            Control control = Control.FromHandle(handle);
+            if (control == null)
+                return false;
+            if (control is Form form)
+                form.TopLevel = false;
+            if (hosted != null)
+                application.HostedControls.Remove(hosted);
+            hosted = control;
+            application.HostedControls.Add(control);
+            control.Visible = true;
             return true;
         }
 
-        public bool DisplayWindowFromHandlex64(long Handle)
+        public bool ShowView()
         {
-            control = Control.FromHandle(new IntPtr(Handle));
-            if (control == null)
-                return false;
-            application.HostedControls.Add(control);
+            Visible = true;
             return true;
         }
     }

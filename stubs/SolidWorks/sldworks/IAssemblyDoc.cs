@@ -6,6 +6,8 @@ namespace SolidWorks.Interop.sldworks
         dynamic FeatureByName(string Name);
         int GetComponentCount(bool TopLevelOnly);
         object GetComponents(bool TopLevelOnly);
+        bool HideComponent();
         int ResolveAllLightWeightComponents(bool WarnUser);
+        bool ShowComponent();
     }
 }

@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IConfiguration
     {
         CustomPropertyManager CustomPropertyManager { get; }
+        object GetRootComponent();
         string Name { get; set; }
     }
 }

@@ -8,6 +8,7 @@ namespace SolidWorks.Interop.sldworks
         void ClearSelection2(bool All);
         ConfigurationManager ConfigurationManager { get; }
         bool CreateGroup();
+        bool DeleteConfiguration(string ConfigName);
         bool DeleteNamedView(string ViewName);
         bool DeleteSelection(bool Confirm);
         void EditDelete();
@@ -22,6 +23,8 @@ namespace SolidWorks.Interop.sldworks
         dynamic GetConfigurationByName(string Name);
         int GetConfigurationCount();
         dynamic GetConfigurationNames();
+        object GetCustomInfoNames2(string Configuration);
+        int GetCustomInfoType3(string Configuration, string FieldName);
         string GetCustomInfoValue(string Configuration, string FieldName);
         int GetFeatureManagerWidth();
         object GetFirstModelView();
@@ -40,11 +43,14 @@ namespace SolidWorks.Interop.sldworks
         bool IsOpenedViewOnly();
         string this[int FieldId] { get; }
         void NameView(string VName);
+        int Save2(bool Silent);
         bool Save3(int Options, ref int Errors, ref int Warnings);
+        int SaveAs3(string NewName, int SaveAsVersion, int Options);
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
         object SelectionManager { get; }
         int SetFeatureManagerWidth(int Width);
         void SetSaveFlag();
+        bool ShowConfiguration(string ConfigurationName);
         bool ShowConfiguration2(string ConfigurationName);
         void ShowNamedView2(string VName, int ViewId);
         SketchManager SketchManager { get; }

@@ -5,6 +5,7 @@ namespace SolidWorks.Interop.sldworks
     {
         object CreateSelectData();
         int GetSelectByIdSpecification(object SelectionObject, out string SelectByString, out string ObjectTypeStr, out int Type);
+        object GetSelectedObject(int AtIndex);
         object GetSelectedObject3(int AtIndex);
         object GetSelectedObject6(int Index, int Mark);
         int GetSelectedObjectCount();
@@ -12,6 +13,7 @@ namespace SolidWorks.Interop.sldworks
         dynamic GetSelectedObjectsComponent2(int Index);
         Component2 GetSelectedObjectsComponent4(int Index, int Mark);
         View GetSelectedObjectsDrawingView2(int Index, int Mark);
+        int GetSelectedObjectType(int AtIndex);
         int GetSelectedObjectType3(int Index, int Mark);
         object GetSelectionPoint2(int Index, int Mark);
     }

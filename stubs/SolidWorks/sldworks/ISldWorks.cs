@@ -7,13 +7,15 @@ namespace SolidWorks.Interop.sldworks
         object ActivateDoc3(string Name, bool UseUserPreferences, int Option, ref int Errors);
         object ActiveDoc { get; }
         bool AddMenuItem3(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
-        bool AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
+        int AddMenuItem4(int DocumentType, int Cookie, string MenuItem, int Position, string MenuCallback, string MenuEnableMethod, string HintString, string BitmapFileName);
         bool AddMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string CustomNames, string HintString, string BitmapFileName);
         int AddMenuPopupItem3(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName);
         void CloseAllDocuments(bool IncludeUnsaved);
         void CloseDoc(string Name);
         object CreatePropertyManagerPage(string Title, int Options, object Handler, ref int Errors);
         TaskpaneView CreateTaskpaneView2(string Bitmap, string ToolTip);
+        TaskpaneView CreateTaskpaneView3(object ImageList, string ToolTip);
+        void DocumentVisible(bool Visible, int Type);
         EnumDocuments2 EnumDocuments2();
         void ExitApp();
         object Frame();
@@ -24,6 +26,7 @@ namespace SolidWorks.Interop.sldworks
         object GetFirstDocument();
         int GetLatestSupportedFileVersion();
         string GetLocalizedMenuName(int MenuId);
+        object GetMacroMethods(string FilePathName, int Filter);
         object GetMathUtility();
         string GetOpenFileName(string DialogTitle, string InitialFileName, string FileFilter, out int OpenOptions, out string ConfigName, out string DisplayName);
         double GetUserPreferenceDoubleValue(int UserPreferenceValue);
@@ -33,9 +36,12 @@ namespace SolidWorks.Interop.sldworks
         bool GetUserPreferenceToggle(int UserPreferenceValue);
         int IsSame(object Object1, object Object2);
         object OpenDoc6(string FileName, int Type, int Options, string Configuration, ref int Errors, ref int Warnings);
+        object OpenDocSilent(string FileName, int Type, ref int Errors);
         bool RemoveMenu(int DocType, string MenuItemString, string CallbackFcnAndModule);
         bool RemoveMenuPopupItem2(int DocumentType, int Cookie, int SelectType, string Item, string CallbackFcnAndModule, string EnableMethod, string HintString, string BitmapFileName);
         string RevisionNumber();
+        bool RunCommand(int CommandID, string NewTitle);
+        bool RunMacro2(string FilePathName, string ModuleName, string ProcedureName, int Options, out int Error);
         void SendMsgToUser(string Message);
         int SendMsgToUser2(string Message, int Icon, int Buttons);
         bool SetAddinCallbackInfo(int ModuleHandle, object AddinCallbacks, int Cookie);

@@ -4,6 +4,8 @@ namespace SolidWorks.Interop.sldworks
     public interface ITaskpaneView
     {
         bool DeleteView();
+        bool DisplayWindowFromHandle(int Handle);
         bool DisplayWindowFromHandlex64(long Handle);
+        bool ShowView();
     }
 }

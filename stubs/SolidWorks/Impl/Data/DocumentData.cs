@@ -16,7 +16,7 @@ namespace SolidWorks.Interop.Impl.Data
         public List<BlockData> BlockDefinitions { get; set; } = new List<BlockData>();
         [XmlElement("Body")]
         public List<BodyData> Bodies { get; set; } = new List<BodyData>();
-        /// <summary>The components of an assembly.</summary>
+        /// <summary>An assembly's components (its root component's children).</summary>
         [XmlElement("Component")]
         public List<ComponentData> Components { get; set; } = new List<ComponentData>();
         [XmlElement("Configuration")]

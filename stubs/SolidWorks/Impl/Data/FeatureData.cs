@@ -5,10 +5,14 @@ using System.Xml.Serialization;
 
 namespace SolidWorks.Interop.Impl.Data
 {
-    /// <summary>A feature of the design tree (e.g. "CutListFolder" with "SolidBodyFolder"
-    /// sub-features), with the custom properties it holds (cut-list items).</summary>
+    /// <summary>A feature of the feature tree: its type name (e.g. "WeldMemberFeat",
+    /// "CutListFolder", "SolidBodyFolder", "PartFolder"), sub-features, the bodies of a body folder
+    /// (each named by the feature of its first face), the custom properties of a cut-list item and
+    /// the document a derived feature refers to (with that document's configuration).</summary>
     public class FeatureData
     {
+        [XmlElement("Body")]
+        public List<string> Bodies { get; set; } = new List<string>();
         [XmlAttribute]
         public string CreatedBy { get; set; }
         [XmlAttribute]
@@ -24,6 +28,10 @@ namespace SolidWorks.Interop.Impl.Data
         public string Name { get; set; }
         [XmlElement("Property")]
         public List<PropertyData> Properties { get; set; } = new List<PropertyData>();
+        [XmlAttribute]
+        public string Reference { get; set; }
+        [XmlAttribute]
+        public string ReferenceConfiguration { get; set; }
         [XmlElement("Feature")]
         public List<FeatureData> SubFeatures { get; set; } = new List<FeatureData>();
         /// <summary>The thickness of a "SheetMetal" feature (m).</summary>
