@@ -13,6 +13,7 @@ namespace SolidWorks.Interop.Impl
     public class SwComponent : Component2
     {
         private readonly SwDocument assembly;
+        private readonly string parentName = "";
 
         public SwComponent(SwDocument assembly, ComponentData data)
         {
@@ -20,15 +21,30 @@ namespace SolidWorks.Interop.Impl
             Data = data;
         }
 
+        public SwComponent(SwDocument assembly, ComponentData data, string parentName) : this(assembly, data)
+        {
+            this.parentName = parentName;
+        }
+
         /// <summary>The component's data; null for the root component.</summary>
         public ComponentData Data { get; }
 
         private string FullPath => Data?.Path == null ? null : Path.GetFullPath(Path.Combine(Path.GetDirectoryName(assembly.PathName), Data.Path));
 
-        public object GetChildren()
+        /// <summary>The stand-in keeps no bodies.</summary>
+        public dynamic GetBodies2(int BodyType) => null;
+
+        /// <summary>The components under this one: the assembly's for the root component, the
+        /// ones kept with the component, else those of the assembly document it places (none for
+        /// a part), which go by their parent's name.</summary>
+        public dynamic GetChildren()
         {
-            List<ComponentData> children = Data == null ? assembly.Data.Components : Data.Components;
-            return children.Select(c => (object)new SwComponent(assembly, c)).ToArray();
+            if (Data == null)
+                return assembly.Data.Components.Select(c => (object)new SwComponent(assembly, c)).ToArray();
+            if (Data.Components.Count > 0)
+                return Data.Components.Select(c => (object)new SwComponent(assembly, c)).ToArray();
+            var model = GetModelDoc2() as SwDocument;
+            return model == null ? new object[0] : model.Data.Components.Select(c => (object)new SwComponent(model, c, parentName == null ? "" : Name2 + "/")).ToArray();
         }
 
         /// <summary>The component's document when it is open, else null (not loaded); the
@@ -52,13 +68,17 @@ namespace SolidWorks.Interop.Impl
 
         public string GetPathName() => Data.Path;
 
+        /// <summary>The component's name in the tree: its own, else the file name with "-1", led by
+        /// the names of the sub-assemblies above it ("Sub-1/Bolt-1").</summary>
         public int GetSuppression() => (int)(Data.Suppressed ? swComponentSuppressionState_e.swComponentSuppressed : swComponentSuppressionState_e.swComponentFullyResolved);
 
         public bool IsSuppressed() => Data != null && Data.Suppressed;
 
+        /// <summary>The component's name in the tree: its own, else the file name with "-1", led by
+        /// the names of the sub-assemblies above it ("Sub-1/Bolt-1"); "" for the root component.</summary>
         public string Name2
         {
-            get => Data?.Name ?? "";
+            get => Data == null ? "" : (parentName ?? "") + (string.IsNullOrEmpty(Data.Name) ? Path.GetFileNameWithoutExtension(Data.Path) + "-1" : Data.Name);
             set
             {
                 if (Data == null)

@@ -6,5 +6,6 @@ namespace SolidWorks.Interop.sldworks
         int GetFaceCount();
         object GetFirstFace();
         bool IsSheetMetal();
+        bool Select(bool Append, int Mark);
     }
 }

@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IComponent2
     {
+        dynamic GetBodies2(int BodyType);
         object GetChildren();
         dynamic GetModelDoc();
         dynamic GetModelDoc2();

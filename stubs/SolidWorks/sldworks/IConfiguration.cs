@@ -5,6 +5,7 @@ namespace SolidWorks.Interop.sldworks
     {
         CustomPropertyManager CustomPropertyManager { get; }
         object GetRootComponent();
+        dynamic GetRootComponent3(bool Resolve);
         string Name { get; set; }
     }
 }

@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface IModelDocExtension
     {
+        bool AlignDimensions(int ArrangeOption, double Spacing);
         int AnnotationViewCount { get; }
         object AnnotationViews { get; }
         MassProperty CreateMassProperty();
@@ -21,5 +22,6 @@ namespace SolidWorks.Interop.sldworks
         bool SaveAs(string Name, int Version, int Options, object ExportData, ref int Errors, ref int Warnings);
         bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, object Callout, int SelectOption);
         bool SetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption, bool Value);
+        int ToolboxPartType { get; set; }
     }
 }

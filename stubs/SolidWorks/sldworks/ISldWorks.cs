@@ -3,6 +3,7 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISldWorks
     {
+        object ActivateDoc(string Name);
         object ActivateDoc2(string Name, bool Silent, ref int Errors);
         object ActivateDoc3(string Name, bool UseUserPreferences, int Option, ref int Errors);
         object ActiveDoc { get; }
@@ -29,12 +30,14 @@ namespace SolidWorks.Interop.sldworks
         object GetMacroMethods(string FilePathName, int Filter);
         object GetMathUtility();
         string GetOpenFileName(string DialogTitle, string InitialFileName, string FileFilter, out int OpenOptions, out string ConfigName, out string DisplayName);
+        object GetPreviewBitmap(string FilePathName, string ConfigName);
         double GetUserPreferenceDoubleValue(int UserPreferenceValue);
         int GetUserPreferenceIntegerValue(int UserPreference);
         string GetUserPreferenceStringListValue(int UserPreference);
         string GetUserPreferenceStringValue(int UserPreference);
         bool GetUserPreferenceToggle(int UserPreferenceValue);
         int IsSame(object Object1, object Object2);
+        object NewDocument(string TemplateName, int PaperSize, double Width, double Height);
         object OpenDoc6(string FileName, int Type, int Options, string Configuration, ref int Errors, ref int Warnings);
         object OpenDocSilent(string FileName, int Type, ref int Errors);
         bool RemoveMenu(int DocType, string MenuItemString, string CallbackFcnAndModule);
