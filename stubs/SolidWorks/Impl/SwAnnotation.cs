@@ -28,6 +28,9 @@ namespace SolidWorks.Interop.Impl
             Item = item;
         }
 
+        /// <summary>The dimension it belongs to (its visibility is stored there); null for others.</summary>
+        public DimensionData Dimension { get; set; }
+
         /// <summary>The kind (swAnnotationType_e) of a plain annotation, given by its owner.</summary>
         public int AnnotationType { get; set; }
 
@@ -42,11 +45,12 @@ namespace SolidWorks.Interop.Impl
         /// <summary>The notes and then the surface-finish symbols of the view.</summary>
         internal static List<object> AnnotationsOf(ViewData view) => view.Notes.Cast<object>().Concat(view.SFSymbols).ToList();
 
-        public object GetAttachedEntities3() { throw new System.NotImplementedException(); }
+        /// <summary>The model's entities are not stored: nothing is attached.</summary>
+        public object GetAttachedEntities3() => null;
 
-        public int GetAttachedEntityCount3() { throw new System.NotImplementedException(); }
+        public int GetAttachedEntityCount3() => 0;
 
-        public object GetAttachedEntityTypes() { throw new System.NotImplementedException(); }
+        public object GetAttachedEntityTypes() => null;
 
         public object GetDisplayData() { throw new System.NotImplementedException(); }
 
@@ -176,6 +180,13 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
-        public int Visible { get; set; }
+        /// <summary>swAnnotationVisibilityState_e; that of a dimension is kept with the dimension.</summary>
+        public int Visible
+        {
+            get { return Dimension?.Visible ?? visible; }
+            set { if (Dimension != null) { Dimension.Visible = value; document?.SetSaveFlag(); } else visible = value; }
+        }
+
+        private int visible;
     }
 }

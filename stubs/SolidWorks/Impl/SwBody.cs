@@ -23,6 +23,8 @@ namespace SolidWorks.Interop.Impl
             this.featureName = featureName;
         }
 
+        public bool FaceInSurfaceSense() => true;
+
         public int GetFaceCount() => data?.Faces ?? 1;
 
         public object GetFeature() => SwTreeFeature.Find(document, document.Data.Features, featureName);
@@ -31,9 +33,15 @@ namespace SolidWorks.Interop.Impl
         /// no face to walk; a cut-list body is its own first face.</summary>
         public object GetFirstFace() => data == null ? this : null;
 
+        public object GetFirstLoop() => null;
+
         public object GetNextFace() => null;
 
+        public object GetSurface() => null;
+
         public object GetTessTriangles(bool NoConversion) => null;
+
+        public bool IsSame(object FaceIn) => ReferenceEquals(this, FaceIn);
 
         public bool IsSheetMetal() => data?.SheetMetal ?? false;
 

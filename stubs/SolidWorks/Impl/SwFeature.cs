@@ -46,13 +46,19 @@ namespace SolidWorks.Interop.Impl
 
         public dynamic GetDefinition() => null;
 
+        public object GetFirstDisplayDimension() => null;
+
         public dynamic GetFirstSubFeature() => null;
 
         public int GetModifiedVersion() => 0;
 
+        public object GetNextDisplayDimension(object DispDim) => null;
+
         public dynamic GetNextFeature() => null;
 
         public dynamic GetNextSubFeature() => null;
+
+        public object GetOwnerFeature() => null;
 
         public object GetSpecificFeature2() => null;
 
@@ -78,8 +84,6 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
-        public object GetFirstDisplayDimension() { throw new System.NotImplementedException(); }
-        public object GetNextDisplayDimension(object DisplayDimension) { throw new System.NotImplementedException(); }
         public bool IsSuppressed() { throw new System.NotImplementedException(); }
 
         public object GetSpecificFeature() { throw new System.NotImplementedException(); }

@@ -31,6 +31,18 @@ namespace SolidWorks.Interop.Impl
 
         public bool DeleteSelection2(int Options) => document.DeleteSelection(false);
 
+        /// <summary>Sets the tolerance (swTolType_e and limits) of the selected display dimension.</summary>
+        public bool EditDimensionProperties(int TolType, double TolMax, double TolMin, string TolMaxFit, string TolMinFit, bool UseDocPrec, int Precision, int ArrowsIn, bool UseDocArrows, int Arrow1, int Arrow2, string PrefixText, string SuffixText, bool ShowValue, string CalloutText1, string CalloutText2, string CenterText, bool CloseToDim, int WhichConfigurations, object Config_names)
+        {
+            if (!(((SwSelectionMgr)document.SelectionManager).GetSelectedObject6(1, -1) is SwDisplayDimension dimension))
+                return false;
+            dimension.Data.ToleranceType = TolType;
+            dimension.Data.ToleranceMax = TolMax;
+            dimension.Data.ToleranceMin = TolMin;
+            document.Dirty = true;
+            return true;
+        }
+
         /// <summary>The file's own properties for "", else those of the named configuration
         /// (null when there is none).</summary>
         public CustomPropertyManager get_CustomPropertyManager(string ConfigName)
@@ -53,6 +65,9 @@ namespace SolidWorks.Interop.Impl
         /// else as set in the application's options (0 when not set).</summary>
         public int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption) =>
             document.UserPreferenceIntegers.TryGetValue(UserPreferenceValue, out int value) ? value : document.Application.GetUserPreferenceIntegerValue(UserPreferenceValue);
+
+        /// <summary>The document's own option (false when not set).</summary>
+        public bool GetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption) => document.UserPreferenceToggles.TryGetValue(UserPreferenceValue, out bool value) && value;
 
         /// <summary>The rebuild problems of the active configuration: features, error codes and
         /// whether each is only a warning.</summary>

@@ -25,6 +25,8 @@ namespace SolidWorks.Interop.Impl
 
         public int BackgroundColor { get; set; }
         public string Bitmap { get; private set; }
+        public object Callout { get; set; }
+        public string CalloutLabel { get; private set; }
         public string Caption { get; set; }
         public bool Checked { get; set; }
         public short ControlType { get; }
@@ -114,6 +116,7 @@ namespace SolidWorks.Interop.Impl
         public short Left { get; set; }
         public int OptionsForResize { get; set; }
         public int SetLastSeparator { get; set; }
+        public bool SingleEntityOnly { get; set; }
         public bool SpaceAfter { get; set; }
         public short Top { get; set; }
         string IPropertyManagerPageLabel.Value { get => Caption; set => Caption = value; }
@@ -137,6 +140,12 @@ namespace SolidWorks.Interop.Impl
 
         public string ItemText(short Index) => Item(Index);
 
+        public bool SetCalloutLabel(string Label)
+        {
+            CalloutLabel = Label;
+            return true;
+        }
+
         public bool SetBitmapByName(string ColorBitmap, string MaskBitmap)
         {
             Bitmap = ColorBitmap;
@@ -156,6 +165,10 @@ namespace SolidWorks.Interop.Impl
             if (Selected)
                 SelectedItems.Add(Item);
             CurrentSelection = Selected ? Item : CurrentSelection;
+        }
+
+        public void SetSliderParameters(int PageIncrement, int TickFrequency)
+        {
         }
 
         public void SetSelectionFilters(object Filters) => SelectionFilters = Filters;

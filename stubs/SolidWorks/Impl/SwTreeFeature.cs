@@ -65,26 +65,42 @@ namespace SolidWorks.Interop.Impl
         /// <summary>The definition of a "SheetMetal" feature; null for other features.</summary>
         public dynamic GetDefinition() => Data.Type == "SheetMetal" ? new SwSheetMetalFeatureData(Data) : null;
 
-        public object GetFirstDisplayDimension() { throw new System.NotImplementedException(); }
+        public object GetFirstDisplayDimension() => Data.Dimensions.Count == 0 ? null : new SwDisplayDimension(document, Data, Data.Dimensions[0]);
 
         public dynamic GetFirstSubFeature() => Data.SubFeatures.Count == 0 ? null : new SwTreeFeature(document, Data.SubFeatures, Data.SubFeatures[0]);
 
         public int GetModifiedVersion() => Data.ModifiedVersion;
 
-        public object GetNextDisplayDimension(object DisplayDimension) { throw new System.NotImplementedException(); }
+        public object GetNextDisplayDimension(object DispDim) => ((DisplayDimension)DispDim).GetNext3();
 
         public dynamic GetNextFeature() => Next();
 
         public dynamic GetNextSubFeature() => Next();
 
-        public object GetSpecificFeature() { throw new System.NotImplementedException(); }
+        /// <summary>The feature whose sub-feature this is (null at the top of the tree).</summary>
+        public object GetOwnerFeature() => Owner(document.Data.Features, null);
 
-        /// <summary>The feature's own object: a cut-list folder is its body folder.</summary>
-        public object GetSpecificFeature2() => this;
+        private SwTreeFeature Owner(System.Collections.Generic.List<FeatureData> features, FeatureData parent)
+        {
+            foreach (FeatureData feature in features)
+            {
+                if (feature == Data)
+                    return parent == null ? null : new SwTreeFeature(document, features, parent);
+                SwTreeFeature found = Owner(feature.SubFeatures, feature);
+                if (found != null)
+                    return found;
+            }
+            return null;
+        }
+
+        /// <summary>A cut-list folder is its own body folder.</summary>
+        public object GetSpecificFeature2() => Data.Type == "CutListFolder" ? this : null;
 
         public string GetTypeName() => Data.Type;
 
         public string GetTypeName2() => Data.Type;
+
+        public object GetSpecificFeature() { throw new System.NotImplementedException(); }
 
         public bool IsSuppressed() { throw new System.NotImplementedException(); }
 
@@ -110,6 +126,8 @@ namespace SolidWorks.Interop.Impl
             int index = siblings.IndexOf(Data) + 1;
             return index < siblings.Count ? new SwTreeFeature(document, siblings, siblings[index]) : null;
         }
+
+        public bool UpdateCutList() => true;
 
         public bool Select2(bool Append, int Mark)
         {

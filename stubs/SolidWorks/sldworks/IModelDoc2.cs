@@ -41,6 +41,8 @@ namespace SolidWorks.Interop.sldworks
         void GraphicsRedraw2();
         object InsertNote(string Text);
         bool IsOpenedViewOnly();
+        ModelViewManager ModelViewManager { get; }
+        object Parameter(string StringIn);
         string this[int FieldId] { get; }
         void NameView(string VName);
         int Save2(bool Silent);

@@ -9,12 +9,14 @@ namespace SolidWorks.Interop.sldworks
         MassProperty CreateMassProperty();
         NamedProperty<CustomPropertyManager> CustomPropertyManager { get; }
         bool DeleteSelection2(int Options);
+        bool EditDimensionProperties(int TolType, double TolMax, double TolMin, string TolMaxFit, string TolMinFit, bool UseDocPrec, int Precision, int ArrowsIn, bool UseDocArrows, int Arrow1, int Arrow2, string PrefixText, string SuffixText, bool ShowValue, string CalloutText1, string CalloutText2, string CenterText, bool CloseToDim, int WhichConfigurations, object Config_names);
         CustomPropertyManager get_CustomPropertyManager(string ConfigName);
         int GetAnnotationCount();
         object GetAnnotations();
         int GetOLEObjectCount(int Options);
         object GetOLEObjects(int Options);
         int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption);
+        bool GetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption);
         bool GetWhatsWrong(out object Features, out object ErrorCodes, out object Warnings);
         int GetWhatsWrongCount();
         SFSymbol InsertSurfaceFinishSymbol3(int SymType, int LeaderType, double LocX, double LocY, double LocZ, int LaySymbol, int ArrowType, string MachAllowance, string OtherVals, string ProdMethod, string SampleLen, string MaxRoughness, string MinRoughness, string RoughnessSpacing);

@@ -8,6 +8,7 @@ namespace SolidWorks.Interop.sldworks
         short CurrentSelection { get; set; }
         string EditText { get; set; }
         string Item(short Index);
+        string ItemText(short Item);
         int Style { get; set; }
         [System.Runtime.CompilerServices.IndexerName("Entry")]
         string this[short Index] { get; }

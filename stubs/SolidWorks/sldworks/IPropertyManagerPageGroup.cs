@@ -7,6 +7,7 @@ namespace SolidWorks.Interop.sldworks
         object AddControl2(int Id, short ControlType, string Caption, short LeftAlign, int Options, string Tip);
         int BackgroundColor { get; set; }
         bool Checked { get; set; }
+        bool Expanded { get; set; }
         bool Visible { get; set; }
     }
 }

@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface ISketch
     {
         object GetSketchBlockInstances();
+        MathTransform ModelToSketchTransform { get; }
         object RelationManager { get; }
     }
 }

@@ -8,6 +8,7 @@ namespace SolidWorks.Interop.swconst
         swSelFACES = 2,
         swSelVERTICES = 3,
         swSelSKETCHSEGS = 9,
+        swSelSKETCHPOINTS = 11,
         swSelDRAWINGVIEWS = 12,
         swSelGTOLS = 13,
         swSelDIMENSIONS = 14,
