@@ -3,12 +3,8 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
-using DraveTraLibrary.Functions;
-using DraveTraLibrary.GraphicsPath;
-using DraveTraLibrary.String;
 using DraveTraLibrary.UI;
-using sldworks_swconst;
-using PropertyControl;
+using static QuaneNo.PropertyControl;
 using DraveTraLibrary;
 
 namespace QuaneNo
@@ -36,13 +32,13 @@ namespace QuaneNo
 
             this._PropertyType = PropertyType;
             this._ActivateWildcardsInPropertyName = ActivateWildcardsInPropertyName;
-            this._ActivateWildcardsInConfigName = ActivateWildcardsInPropertyName;
+            this._ActivateWildcardsInConfigName = ActivateWildcardsInConfigName;
             this._ActivateExcludeList = ActivateExcludeList;
 
             // Pages are removed rather than hidden so that the remaining order (name, optional
             // config or cut-list name, value, optional exclude page) matches the indices used in
             // ValidateInput.
-            if (this._PropertyType == PropertyType_e.Component || this._PropertyType == PropertyType_e.AllConfigs)
+            if (this._PropertyType == PropertyType_e.Custom || this._PropertyType == PropertyType_e.AllConfigs)
             {
                 this.tabControl.TabPages.Remove(this.configNameTabPage);
                 this.tabControl.TabPages.Remove(this.cutListNameTabPage);
@@ -58,7 +54,7 @@ namespace QuaneNo
             // Exclude pages stay only when the list is switched on and the type is Config or
             // CutList; then only the page matching that type remains.
             if (!this._ActivateExcludeList ||
-                this._PropertyType == PropertyType_e.Component || this._PropertyType == PropertyType_e.AllConfigs)
+                this._PropertyType == PropertyType_e.Custom || this._PropertyType == PropertyType_e.AllConfigs)
             {
                 this.tabControl.TabPages.Remove(this.excludeConfigTabPage);
                 this.tabControl.TabPages.Remove(this.excludeCutListTabPage);

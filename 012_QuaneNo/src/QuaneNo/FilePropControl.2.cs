@@ -16,141 +16,9 @@ namespace QuaneNo
     public partial class FilePropControl : UserControl
     {
         /// <summary>
-        /// Настройки плагина (ссылка на основной объект)
-        /// </summary>
-        private cSettings settings;
-
-        /// <summary>
-        /// Список записей файлов проекта
-        /// </summary>
-        private List<FilePropControl.FileEntry> FileEntries;
-
-        /// <summary>
-        /// Список документов проекта
-        /// </summary>
-        private List<SessionModels.ProjectDocument> FilterItems;
-
-        /// <summary>
-        /// Список названий файлов проекта. Для вывода диалогов.
-        /// </summary>
-        private List<string> customPropertyNames;
-
-        /// <summary>
-        /// Список свойств для заполнения в списке конфигурирования
-        /// </summary>
-        private List<string> configNames;
-
-        /// <summary>
-        /// Список свойств для заполнения в списке параметров
-        /// </summary>
-        private List<string> cutlistNames;
-
-
-        /// <summary>
-        /// Список свойств для заполнения в списке спецификации
-        /// </summary>
-        private List<string> distinctNames;
-
-
-        /// <summary>
-        /// Список свойств для заполнения в списке классификации
-        /// </summary>
-        private List<string> resultNames;
-
-        /// <summary>
-        /// Добавляем перечень распознаваемых свойств
-        /// </summary>
-        private bool showCustomColumns;
-
-        /// <summary>
-        /// Добавляем перечень распознаваемых свойств
-        /// </summary>
-        private bool showConfigColumns;
-
-        /// <summary>
-        /// Добавляем перечень распознаваемых свойств
-        /// </summary>
-        private bool showCutlistColumns;
-
-
-        /// <summary>
-        /// Флажок: искать файлы во вложенных папках.
-        /// </summary>
-        private CheckBox autoSaveCheck;
-
-
-        /// <summary>
-        /// Список имен файлов.
-        /// </summary>
-        private ListBox fileListBox;
-
-
-        /// <summary>
-        /// Работа в системном режиме.
-        /// </summary>
-        private RadioButton oldFormatYesRadio;
-
-
-        /// <summary>
-        /// Работа в пользовательском режиме.
-        /// </summary>
-        private RadioButton AutoApplyRadio;
-
-
-        /// <summary>
-        /// Имя INI файла
-        /// </summary>
-        private TextBox iniFileTextBox;
-
-
-        /// <summary>
-        /// Имя файла журнала
-        /// </summary>
-        private TextBox logFileTextBox;
-
-
-        /// <summary>
-        /// Флажок: записывать лог.
-        /// </summary>
-        private CheckBox outputFileCheck;
-
-        /// <summary>
-        /// Читаем все файлы из пути.
-        /// </summary>
-        private RadioButton allFilesRadio;
-
-
-        /// <summary>
-        /// Обрабатываем файлы по списку.
-        /// </summary>
-        private RadioButton selectedFilesRadio;
-
-
-        /// <summary>
-        /// Флажок: Режим предпросмотра.
-        /// </summary>
-        private CheckBox previewCheck;
-
-
-        /// <summary>
-        /// Флажок: Останавливать перед выполнением обработки страницы
-        /// </summary>
-        private ToolStripMenuItem MainPaneToggleMenuItem;
-
-        /// <summary>
         /// Флажок: Останавливать перед запись конфигурирования
         /// </summary>
-        private ToolStripMenuItem ConfigToggleMenuItem;
-
-        /// <summary>
-        /// Флажок: загружать файлы только для чтения.
-        /// </summary>
-        private CheckBox allowEditCheck;
-
-        /// <summary>
-        /// Флажок: Останавливать перед записью спецификации
-        /// </summary>
-        private ToolStripMenuItem CutlistToggleMenuItem;
+        private ToolStripMenuItem ConfigPaneToggleMenuItem;
 
         /// <summary>
         /// Переносим данные из объекта настроек в элементы управления
@@ -170,13 +38,14 @@ namespace QuaneNo
             fileListBox.Items.Clear();
             foreach (string fileName in settings.file_list)
             {
-                // A leading space in a stored name marks it as selected. An empty name is never
+                // A leading "|" in a stored name marks it as selected. An empty name is never
                 // selected.
                 bool selected = false;
                 if (fileName.Length > 0)
-                    selected = fileName[0]==' ';
-                // The name is trimmed before display. Add returns the new item's index.
-                int index = fileListBox.Items.Add(fileName.Trim());
+                    selected = fileName[0]=='|';
+                // The marker is dropped and the name trimmed before display. Add returns the new
+                // item's index.
+                int index = fileListBox.Items.Add((selected ? fileName.Substring(1) : fileName).Trim());
                 if (index>-1)
                 { 
                     fileListBox.SetSelected(index, selected);
@@ -189,7 +58,7 @@ namespace QuaneNo
 
             // Each menu item shows the inverse of its pause flag.
             this.MainPaneToggleMenuItem.Checked = !source.custom_properties_pause;
-            this.ConfigToggleMenuItem.Checked = !source.config_properties_pause;
+            this.ConfigPaneToggleMenuItem.Checked = !source.config_properties_pause;
             this.CutlistToggleMenuItem.Checked = !source.cutlist_properties_pause;
         }
 
@@ -219,7 +88,7 @@ namespace QuaneNo
             target.use_logfile = outputFileCheck.Checked;
 
             target.custom_properties_pause = this.MainPaneToggleMenuItem.Checked;
-            target.config_properties_pause = this.ConfigToggleMenuItem.Checked;
+            target.config_properties_pause = this.ConfigPaneToggleMenuItem.Checked;
             target.cutlist_properties_pause = this.CutlistToggleMenuItem.Checked;
         }
 
@@ -327,9 +196,9 @@ namespace QuaneNo
                 // Entries match a document by path, after normalizing and lowercasing both sides,
                 // so "C:\A\x.sev" and "c:/a/X.SEV" can match if NormalizeWinPath unifies
                 // separators.
-                if (FileEntries.Cast<FileEntry>().Where(entry => entry.FilePath.NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower())).Any())
+                if (FileEntries.Cast<FileEntry>().Where(entry => entry.GetName2().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower())).Any())
                 {
-                    foreach (string configName in FileEntries.Cast<FileEntry>().Where(entry => entry.FilePath.NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower())).Select(entry => entry.ConfigName).Distinct().ToList())
+                    foreach (string configName in FileEntries.Cast<FileEntry>().Where(entry => entry.GetName2().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower())).Select(entry => entry.GetCaption()).Distinct().ToList())
                     {
                         cConfig configuration = null;
                         // configuration stays null when the document has no configuration of that
@@ -341,20 +210,19 @@ namespace QuaneNo
                             document.ConfigNames.Add(configName);
 
 
-                        foreach (string itemName in FileEntries.Cast<FileEntry>().Where(entry => entry.FilePath.NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower()) && entry.ConfigName.Equals(configName)).Select(entry => entry.CutlistItemName).Distinct().ToList())
+                        foreach (string itemName in FileEntries.Cast<FileEntry>().Where(entry => entry.GetName2().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower()) && entry.GetCaption().Equals(configName)).Select(entry => entry.GetPath()).Distinct().ToList())
                         {
                             cCutlistItem cutlistItem = null;
 
                             // First match by display name. This comparison is case-sensitive.
-                            if (configuration!=null && configuration.CutlistItemValues.Where(item => item.DisplayName.Equals(itemName)).Any())
-                                cutlistItem = configuration.CutlistItemValues.Where(item => item.DisplayName.Equals(itemName)).First();
+                            if (configuration!=null && configuration.CutlistItemValues.Where(item => item.Name.Equals(itemName)).Any())
+                                cutlistItem = configuration.CutlistItemValues.Where(item => item.Name.Equals(itemName)).First();
 
                             if ((config & cutlist) && configuration!=null && (!configuration.CutlistItemNames.Where(name => name.Equals(itemName)).Any()))
                                 configuration.CutlistItemNames.Add(itemName);
 
-                            // Each entry Property is "name?value". For example, "Width?20" gives
-                            // name Width and value 20. A Property without '?' has no pair[1].
-                            foreach (string[] pair in FileEntries.Cast<FileEntry>().Where(entry => entry.FilePath.NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower()) && entry.ConfigName.Equals(configName) && entry.CutlistItemName.Equals(itemName)).Select(entry => entry.Property.Split('?')).ToList())
+                            // Each entry's items are the property's name and value.
+                            foreach (string[] pair in FileEntries.Cast<FileEntry>().Where(entry => entry.GetName2().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower()) && entry.GetCaption().Equals(configName) && entry.GetPath().Equals(itemName)).Select(entry => entry.GetItems()).ToList())
                             {
                                 string propertyName = pair[0];
                                 // The same text is passed as both constructor arguments.
@@ -481,15 +349,13 @@ namespace QuaneNo
         private void LoadProjectDocuments(List<string> fileNames, int fileCount)
         {
             // Распознавание файлов
-            if (MainPaneToggleMenuItem.Checked && ConfigToggleMenuItem.Checked && CutlistToggleMenuItem.Checked) // не распознаем
+            if (MainPaneToggleMenuItem.Checked && ConfigPaneToggleMenuItem.Checked && CutlistToggleMenuItem.Checked) // не распознаем
                 return;
 
             //Все файлы не для пропуска
             ConcurrentDictionary<string, SessionModels.ProjectDocument> scannedDocuments = new ConcurrentDictionary<string, SessionModels.ProjectDocument>();
-            // Only names ending in SEV in any letter case become documents. Each name must be at
-            // least three characters long, and names must be distinct, because ToDictionary keys
-            // on the full name.
-            Dictionary<string, SessionModels.ProjectDocument> documentsByName = fileNames.Where(name => name.ToUpper().Substring(name.Length - 3, 3).Equals("SEV")).ToDictionary(name => name, name => new SessionModels.ProjectDocument(name));
+            // Every listed file becomes a document to read (a file listed twice is read once).
+            Dictionary<string, SessionModels.ProjectDocument> documentsByName = fileNames.Distinct().ToDictionary(name => name, name => new SessionModels.ProjectDocument(name, false, false));
 
             //Бегунок в MessageBox
             using (FormProgress progressForm = new FormProgress())
@@ -497,40 +363,14 @@ namespace QuaneNo
                 progressForm.Text = "Выбор файлов для свойств..";
                 progressForm.status2.Visible = true;
 
-                // Событие, которое происходит при запуске асинхронной операции
-                progressForm.bw.DoWork += new DoWorkEventHandler(delegate (object sender, DoWorkEventArgs args)
-                {                    
-                    BackgroundWorker worker = sender as BackgroundWorker;
-
-                    for (int i = 0; i < fileCount; i++)
-                    {
-                        // Проверяем, не отменил-ли пользователь асинхронную операцию
-                        if (worker.CancellationPending)
-                        {
-                            // если да, то выставляем значение Cancel = True и выходим из метода
-                            args.Cancel = true;
-                            // On cancel, the documents added so far stay in scannedDocuments, so
-                            // FilterItems below holds only the files reached before the stop.
-                            return;
-                        }
-                        else
-                        {
-                            // если нет, просто выполняем асинхронную операцию
-                            string fileName = fileNames[i];
-                            SessionModels.ProjectDocument document;
-                            if (documentsByName.TryGetValue(fileName, out document))
-                                scannedDocuments.TryAdd(fileName, document);
-                            // Percent done after each file, rounded. For example, with 3 files the
-                            // steps are 33, 67 and 100.
-                            worker.ReportProgress(Convert.ToInt32(((double)(i + 1) / fileCount) * 100));
-                        }
-                    }
-                });
-
-                // Событие, которое происходит после завершения асинхронной операции
-                progressForm.bw.RunWorkerCompleted += new RunWorkerCompletedEventHandler(delegate (object sender, RunWorkerCompletedEventArgs args)
-                {
-                });
+                // The files are read through the Document Manager on the dialog's worker; the
+                // documents read go to scannedDocuments.
+                ScanContext scan = new ScanContext();
+                scan.FileEntries = documentsByName;
+                scan.ProgressForm = progressForm;
+                scan.ScannedEntries = scannedDocuments;
+                scan.Owner = this;
+                progressForm.bw.DoWork += new DoWorkEventHandler(scan.ScanFiles);
 
                 // отображаем форму с прогрессбаром
                 progressForm.ShowDialog(this);

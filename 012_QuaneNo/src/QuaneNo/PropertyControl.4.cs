@@ -13,7 +13,7 @@ namespace QuaneNo
         {
             // This mirrors the checkbox into the field that ReadIniFile also sets from
             // OverwriteExistingProperties.
-            this.copyDocumentProperties = this.dboo6GW4g2.Checked;
+            this.copyDocumentProperties = this.checkBoxSection.Checked;
         }
 
         void OnFrontRowDeleting(object c, DataGridViewRowCancelEventArgs e)
@@ -144,7 +144,7 @@ namespace QuaneNo
             {
                 colCalc = Color.MediumAquamarine;
             }
-            if (this.BreowT2N83 == true)
+            if (this.secondOptionEnabled == true)
             {
                 colCutList = Color.LightSteelBlue;
             }
@@ -216,14 +216,14 @@ namespace QuaneNo
         }
 
         /// <summary>
-        /// Unknown types fall back to the Document label, the same as PropertyType_e.Document.
+        /// Unknown types fall back to the Document label, the same as PropertyType_e.Custom.
         /// </summary>
         private string GetPropertyTypeLabel(PropertyType_e eConfigType)
         {
             string strIniSetting = global::StringResources.StringTable.LookupString(44704);
             switch (eConfigType)
             {
-                case PropertyType_e.Document:
+                case PropertyType_e.Custom:
                     strIniSetting = global::StringResources.StringTable.LookupString(44704);
                     break;
                 case PropertyType_e.Config:
@@ -265,7 +265,7 @@ namespace QuaneNo
             {
                 bool.TryParse(this.iniFile.IniReadValue(PWFiniteString.zINISETTINGSFILE, "CutlistReadonly"), out bFieldAsBool);
             }
-            this.BreowT2N83 = bFieldAsBool;
+            this.secondOptionEnabled = bFieldAsBool;
 
             // ConfigspecificReadonly={TRUE/FALSE}
             if (bool.TryParse(this.iniFile.IniReadValue(PWFiniteString.zINISETTINGSFILE, "ConfigspecificReadonly" + this.keySuffix), out bFieldAsBool) == false)
@@ -283,7 +283,7 @@ namespace QuaneNo
 
             // Read Dimension Replacement Values [Cut List]
             //
-            this.Mpdo3AhsOu = new string[]
+            this.propertyNames = new string[]
             {
                 PWFiniteString.zVARIABLENAME1DEFAULT,
                 PWFiniteString.zVARIABLENAME2DEFAULT,
@@ -315,7 +315,7 @@ namespace QuaneNo
                     }
                     if (valid)
                     {
-                        this.Mpdo3AhsOu = astrValues;
+                        this.propertyNames = astrValues;
                     }
                 }
             }
@@ -340,11 +340,11 @@ namespace QuaneNo
                 string bDataLogMessage = "*** ERROR *** Ini File: " + this.iniFile.INIFilename + " Error: The ini file was not read correctly: " + bErrorMessage;
                 // The list is optional. Without it, the message is only shown and, when enabled,
                 // logged.
-                if (this.thyoroh1Lv != null)
+                if (this.statusListBox != null)
                 {
                     // Items.Add returns the new item's index, so this scrolls the list to show the
                     // latest message.
-                    this.thyoroh1Lv.TopIndex = this.thyoroh1Lv.Items.Add(bDataLogMessage);
+                    this.statusListBox.TopIndex = this.statusListBox.Items.Add(bDataLogMessage);
                 }
 
                 if (this.logEnabled == true)
@@ -358,9 +358,9 @@ namespace QuaneNo
                 // Error - the section was not read        
                 MessageBox.Show(bErrorMessage, "PW File Properties Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 string bDataLogMessage = "*** ERROR *** Ini File: " + this.iniFile.INIFilename + " Error: The ini file was not read correctly: " + bErrorMessage;
-                if (this.thyoroh1Lv != null)
+                if (this.statusListBox != null)
                 {
-                    this.thyoroh1Lv.TopIndex = this.thyoroh1Lv.Items.Add(bDataLogMessage);
+                    this.statusListBox.TopIndex = this.statusListBox.Items.Add(bDataLogMessage);
                 }
 
                 if (this.logEnabled == true)
@@ -374,9 +374,9 @@ namespace QuaneNo
                 // Error - the section was not read        
                 MessageBox.Show(bErrorMessage, "PW File Properties Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 string bDataLogMessage = "*** ERROR *** Ini File: " + this.iniFile.INIFilename + " Error: The ini file was not read correctly: " + bErrorMessage;
-                if (this.thyoroh1Lv != null)
+                if (this.statusListBox != null)
                 {
-                    this.thyoroh1Lv.TopIndex = this.thyoroh1Lv.Items.Add(bDataLogMessage);
+                    this.statusListBox.TopIndex = this.statusListBox.Items.Add(bDataLogMessage);
                 }
 
                 if (this.logEnabled == true)
@@ -390,9 +390,9 @@ namespace QuaneNo
                 // Error - the section was not read        
                 MessageBox.Show(bErrorMessage, "PW File Properties Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 string bDataLogMessage = "*** ERROR *** Ini File: " + this.iniFile.INIFilename + " Error: The ini file was not read correctly: " + bErrorMessage;
-                if (this.thyoroh1Lv != null)
+                if (this.statusListBox != null)
                 {
-                    this.thyoroh1Lv.TopIndex = this.thyoroh1Lv.Items.Add(bDataLogMessage);
+                    this.statusListBox.TopIndex = this.statusListBox.Items.Add(bDataLogMessage);
                 }
 
                 if (this.logEnabled == true)
@@ -406,9 +406,9 @@ namespace QuaneNo
                 // Error - the section was not read        
                 MessageBox.Show(bErrorMessage, "PW File Properties Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 string bDataLogMessage = "*** ERROR *** Ini File: " + this.iniFile.INIFilename + " Error: The ini file was not read correctly: " + bErrorMessage;
-                if (this.thyoroh1Lv != null)
+                if (this.statusListBox != null)
                 {
-                    this.thyoroh1Lv.TopIndex = this.thyoroh1Lv.Items.Add(bDataLogMessage);
+                    this.statusListBox.TopIndex = this.statusListBox.Items.Add(bDataLogMessage);
                 }
 
                 if (this.logEnabled == true)
@@ -422,9 +422,9 @@ namespace QuaneNo
                 // Error - the section was not read        
                 MessageBox.Show(bErrorMessage, "PW File Properties Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 string bDataLogMessage = "*** ERROR *** Ini File: " + this.iniFile.INIFilename + " Error: The ini file was not read correctly: " + bErrorMessage;
-                if (this.thyoroh1Lv != null)
+                if (this.statusListBox != null)
                 {
-                    this.thyoroh1Lv.TopIndex = this.thyoroh1Lv.Items.Add(bDataLogMessage);
+                    this.statusListBox.TopIndex = this.statusListBox.Items.Add(bDataLogMessage);
                 }
 
                 if (this.logEnabled == true)
@@ -439,9 +439,9 @@ namespace QuaneNo
                 // Error - the section was not read        
                 MessageBox.Show(bErrorMessage, "PW File Properties Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 string bDataLogMessage = "*** ERROR *** Ini File: " + this.iniFile.INIFilename + " Error: The ini file was not read correctly: " + bErrorMessage;
-                if (this.thyoroh1Lv != null)
+                if (this.statusListBox != null)
                 {
-                    this.thyoroh1Lv.TopIndex = this.thyoroh1Lv.Items.Add(bDataLogMessage);
+                    this.statusListBox.TopIndex = this.statusListBox.Items.Add(bDataLogMessage);
                 }
 
                 if (this.logEnabled == true)

@@ -477,9 +477,9 @@ namespace SolidWorksPropertySync
                     }
                 }
 
-                // The configuration branch is tested before the cut-list branch, so a row that
-                // names both an existing configuration and a cut-list item is handled at
-                // configuration level.
+                // A row that names both an existing configuration and one of its cut-list items is
+                // handled at cut-list level; one that names only a configuration at configuration
+                // level.
                 if (_currCfgExists == false && _currCutlistItemExists == false)
                 {
                     string[] arr = _doc.GetCustomPropertyNames();
@@ -498,7 +498,7 @@ namespace SolidWorksPropertySync
                         }
                     }
                 }
-                else if (_currCfgExists == true)
+                else if (_currCfgExists == true && _currCutlistItemExists == false)
                 {
                     if (_targetCfg != null)
                     {
@@ -553,7 +553,7 @@ namespace SolidWorksPropertySync
             // and this step keeps them from piling up.
             _doc.CloseDoc();
 
-            Marshal.ReleaseComObject(_doc);
+            if (Marshal.IsComObject(_doc)) Marshal.ReleaseComObject(_doc);
             _doc = null;
             GC.Collect();
             GC.WaitForPendingFinalizers();
@@ -1027,7 +1027,7 @@ namespace SolidWorksPropertySync
             // file is opened.
             _doc.CloseDoc();
 
-            Marshal.ReleaseComObject(_doc);
+            if (Marshal.IsComObject(_doc)) Marshal.ReleaseComObject(_doc);
             _doc = null;
             GC.Collect();
             GC.WaitForPendingFinalizers();
@@ -1149,7 +1149,7 @@ namespace SolidWorksPropertySync
 
                 _doc.CloseDoc();
 
-                Marshal.ReleaseComObject(_doc);
+                if (Marshal.IsComObject(_doc)) Marshal.ReleaseComObject(_doc);
                 _doc = null;
                 GC.Collect();
                 GC.WaitForPendingFinalizers();
@@ -1268,7 +1268,7 @@ namespace SolidWorksPropertySync
 
                 _doc.CloseDoc();
 
-                Marshal.ReleaseComObject(_doc);
+                if (Marshal.IsComObject(_doc)) Marshal.ReleaseComObject(_doc);
                 _doc = null;
                 GC.Collect();
                 GC.WaitForPendingFinalizers();
@@ -1283,7 +1283,17 @@ namespace SolidWorksPropertySync
         /// </summary>
         public static void HideTextBoxCaret(TextBox textBox)
         {
-            HideCaret(textBox.Handle);
+            // Where the system has no Win32 caret API (Mono on Linux) the caret stays shown.
+            try
+            {
+                HideCaret(textBox.Handle);
+            }
+            catch (EntryPointNotFoundException)
+            {
+            }
+            catch (DllNotFoundException)
+            {
+            }
         }
 
         [DllImport("user32.dll")]

@@ -39,6 +39,9 @@ namespace SolidWorks.Interop.Impl
             Item = item;
         }
 
+        /// <summary>The dimension it belongs to (its visibility is stored there); null for others.</summary>
+        public DimensionData Dimension { get; set; }
+
         /// <summary>The kind (swAnnotationType_e) of a plain annotation, given by its owner.</summary>
         public int AnnotationType { get; set; }
 
@@ -69,11 +72,12 @@ namespace SolidWorks.Interop.Impl
 
         public override bool Equals(object obj) => obj is SwAnnotation other && (Item == null ? ReferenceEquals(this, other) : other.Item == Item);
 
-        public object GetAttachedEntities3() => Note?.Document.Entity(Note.Data.Attached) is object entity ? new[] { entity } : new object[] { null };
+        /// <summary>The entity a note is attached to; other annotations are attached to nothing.</summary>
+        public object GetAttachedEntities3() => Note == null ? null : Note.Document.Entity(Note.Data.Attached) is object entity ? new[] { entity } : new object[] { null };
 
         public int GetAttachedEntityCount3() => Note?.Document.Entity(Note.Data.Attached) != null ? 1 : 0;
 
-        public object GetAttachedEntityTypes() => GetAttachedEntityCount3() == 1 ? new[] { (int)(document.Entity(Note.Data.Attached) is SwEdge ? swSelectType_e.swSelEDGES : document.Entity(Note.Data.Attached) is SwSketchPoint ? swSelectType_e.swSelSKETCHPOINTS : swSelectType_e.swSelVERTICES) } : new int[0];
+        public object GetAttachedEntityTypes() => GetAttachedEntityCount3() == 1 ? new[] { (int)(document.Entity(Note.Data.Attached) is SwEdge ? swSelectType_e.swSelEDGES : document.Entity(Note.Data.Attached) is SwSketchPoint ? swSelectType_e.swSelSKETCHPOINTS : swSelectType_e.swSelVERTICES) } : Note == null ? null : new int[0];
 
         public object GetDisplayData() { throw new System.NotImplementedException(); }
 
@@ -248,6 +252,13 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
-        public int Visible { get; set; }
+        /// <summary>swAnnotationVisibilityState_e; that of a dimension is kept with the dimension.</summary>
+        public int Visible
+        {
+            get { return Dimension?.Visible ?? visible; }
+            set { if (Dimension != null) { Dimension.Visible = value; document?.SetSaveFlag(); } else visible = value; }
+        }
+
+        private int visible;
     }
 }

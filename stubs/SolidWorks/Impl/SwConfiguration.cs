@@ -25,6 +25,20 @@ namespace SolidWorks.Interop.Impl
         /// <summary>The root component: the document itself, whose children are its components.</summary>
         public dynamic GetRootComponent3(bool Resolve) => new SwComponent(document, new ComponentData { Path = document.PathName, Name = Path.GetFileNameWithoutExtension(document.PathName), Configuration = Data.Name }, null);
 
+        /// <summary>Removes it with its dimension values; the active configuration stays.</summary>
+        internal bool Delete()
+        {
+            if (document.Data.ActiveConfiguration == Data.Name || !document.Data.Configurations.Remove(Data))
+                return false;
+            foreach (DimensionData dimension in SwDocument.DimensionsOf(document.Data.Features))
+                dimension.ConfigurationValues.RemoveAll(v => v.Name == Data.Name);
+            document.Dirty = true;
+            return true;
+        }
+
+        /// <summary>The stand-in's configurations are plain ones (0).</summary>
+        public int Get3DExperienceType() => 0;
+
         public string Name
         {
             get => Data.Name;
@@ -35,6 +49,15 @@ namespace SolidWorks.Interop.Impl
                 Data.Name = value;
                 document.Dirty = true;
             }
+        }
+
+        public bool Select2(bool Append, object Data)
+        {
+            var selection = (SwSelectionMgr)document.SelectionManager;
+            if (!Append)
+                selection.Clear();
+            selection.Select(this, 0);
+            return true;
         }
     }
 }

@@ -53,6 +53,8 @@ namespace SolidWorks.Interop.Impl
 
         public dynamic GetNextSubFeature() => null;
 
+        public object GetOwnerFeature() => null;
+
         public object GetSpecificFeature() => this;
 
         public object GetSpecificFeature2() => this;

@@ -32,6 +32,10 @@ namespace SolidWorks.Interop.Impl
 
         public object GetEllipseParams() => null;
 
+        public object Evaluate2(double Parameter, int NumberOfDerivs) { throw new System.NotImplementedException(); }
+
+        public bool GetEndParams(out double Start, out double End, out bool IsClosed, out bool IsPeriodic) { throw new System.NotImplementedException(); }
+
         public double GetLength3(double StartParam, double EndParam) { throw new System.NotImplementedException(); }
 
         public int Identity() => (int)(IsCircle() ? swCurveTypes_e.CIRCLE_TYPE : swCurveTypes_e.LINE_TYPE);

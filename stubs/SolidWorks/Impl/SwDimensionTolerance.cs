@@ -21,6 +21,14 @@ namespace SolidWorks.Interop.Impl
             set { data.ToleranceType = value; document.Dirty = true; }
         }
 
+        public string GetHoleFitValue() => data.HoleFit;
+
+        public double GetMaxValue() => data.ToleranceMax;
+
+        public double GetMinValue() => data.ToleranceMin;
+
+        public string GetShaftFitValue() => data.ShaftFit;
+
         public bool SetFitValues(string HoleFit, string ShaftFit)
         {
             data.HoleFit = HoleFit ?? "";
@@ -28,10 +36,5 @@ namespace SolidWorks.Interop.Impl
             document.Dirty = true;
             return true;
         }
-
-        public string GetHoleFitValue() { throw new System.NotImplementedException(); }
-        public double GetMaxValue() { throw new System.NotImplementedException(); }
-        public double GetMinValue() { throw new System.NotImplementedException(); }
-        public string GetShaftFitValue() { throw new System.NotImplementedException(); }
     }
 }

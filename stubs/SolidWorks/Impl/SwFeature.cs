@@ -48,9 +48,13 @@ namespace SolidWorks.Interop.Impl
 
         public dynamic GetDefinition() => null;
 
+        public object GetFirstDisplayDimension() => null;
+
         public dynamic GetFirstSubFeature() => null;
 
         public int GetModifiedVersion() => 0;
+
+        public object GetNextDisplayDimension(object DispDim) => null;
 
         /// <summary>swFeatureNameID_e of the feature: a table feature has none of those the callers ask for.</summary>
         int IFeature.GetType() => 0;
@@ -59,6 +63,8 @@ namespace SolidWorks.Interop.Impl
         public dynamic GetNextFeature() => null;
 
         public dynamic GetNextSubFeature() => null;
+
+        public object GetOwnerFeature() => null;
 
         public string GetTypeName() => GetTypeName2();
 
@@ -82,8 +88,6 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
-        public object GetFirstDisplayDimension() { throw new System.NotImplementedException(); }
-        public object GetNextDisplayDimension(object DisplayDimension) { throw new System.NotImplementedException(); }
         public bool IsSuppressed() { throw new System.NotImplementedException(); }
 
         public object GetSpecificFeature() { throw new System.NotImplementedException(); }

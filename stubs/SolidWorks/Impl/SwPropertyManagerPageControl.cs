@@ -27,6 +27,8 @@ namespace SolidWorks.Interop.Impl
         public bool AllowSelectInMultipleBoxes { get; set; }
         public int BackgroundColor { get; set; }
         public string Bitmap { get; private set; }
+        public object Callout { get; set; }
+        public string CalloutLabel { get; private set; }
         public string Caption { get; set; }
         public bool Checked { get; set; }
         public short ControlType { get; }
@@ -170,6 +172,12 @@ namespace SolidWorks.Interop.Impl
 
         public string ItemText(short Index) => Item(Index);
 
+        public bool SetCalloutLabel(string Label)
+        {
+            CalloutLabel = Label;
+            return true;
+        }
+
         public bool SetBitmapByName(string ColorBitmap, string MaskBitmap)
         {
             Bitmap = ColorBitmap;
@@ -195,6 +203,10 @@ namespace SolidWorks.Interop.Impl
             if (Selected)
                 SelectedItems.Add(Item);
             CurrentSelection = Selected ? Item : CurrentSelection;
+        }
+
+        public void SetSliderParameters(int PageIncrement, int TickFrequency)
+        {
         }
 
         public void SetSelectionFilters(object Filters) => SelectionFilters = Filters;

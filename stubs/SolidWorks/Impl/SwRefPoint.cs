@@ -54,6 +54,8 @@ namespace SolidWorks.Interop.Impl
 
         public object GetRefPoint() => new SwMathPoint(new[] { Data.X, Data.Y, Data.Z });
 
+        public object GetOwnerFeature() => null;
+
         public object GetSpecificFeature() => this;
 
         public object GetSpecificFeature2() => this;

@@ -28,6 +28,8 @@ namespace SolidWorks.Interop.Impl
                     deleted |= feature.Delete();
                 else if (entry.item is SwTableAnnotation table)
                     deleted |= table.Delete();
+                else if (entry.item is SwConfiguration configuration)
+                    deleted |= configuration.Delete();
                 else if (entry.item is SwBlockFeature blockFeature)
                     deleted |= blockFeature.Delete();
                 else if (entry.item is SwNote note)

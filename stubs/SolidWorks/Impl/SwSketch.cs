@@ -35,12 +35,8 @@ namespace SolidWorks.Interop.Impl
 
         public SketchData Data { get; }
 
-        /// <summary>A 3D sketch lies in the model's space.</summary>
-        public object ModelToSketchTransform
-        {
-            get { return SwMathTransform.Identity; }
-            set { throw new NotSupportedException("the stand-in keeps 3D sketches only"); }
-        }
+        /// <summary>A 3D sketch lies in the model's space, a view's sketch in the model's plane at its origin.</summary>
+        public MathTransform ModelToSketchTransform => SwMathTransform.Identity;
 
         public string Name
         {
@@ -80,6 +76,8 @@ namespace SolidWorks.Interop.Impl
         public object GetSketchPoints2() => Data.Points.Select(p => (object)new SwSketchPoint(document, this, p)).ToArray();
 
         public int GetSketchPointsCount2() => Data.Points.Count;
+
+        public object GetOwnerFeature() => null;
 
         public object GetSpecificFeature() => this;
 

@@ -5,5 +5,6 @@ namespace SolidWorks.Interop.sldworks
     {
         object GetBodies();
         int GetBodyCount();
+        bool UpdateCutList();
     }
 }

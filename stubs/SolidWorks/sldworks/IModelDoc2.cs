@@ -47,6 +47,8 @@ namespace SolidWorks.Interop.sldworks
         object InsertNote(string Text);
         void InsertSketch();
         bool IsOpenedViewOnly();
+        ModelViewManager ModelViewManager { get; }
+        object Parameter(string StringIn);
         string this[int FieldId] { get; }
         void NameView(string VName);
         void ResetBlockingState();

@@ -10,6 +10,7 @@ namespace SolidWorks.Interop.sldworks
         NamedProperty<CustomPropertyManager> CustomPropertyManager { get; }
         bool DeleteAttachment(string FileName);
         bool DeleteSelection2(int Options);
+        bool EditDimensionProperties(int TolType, double TolMax, double TolMin, string TolMaxFit, string TolMinFit, bool UseDocPrec, int Precision, int ArrowsIn, bool UseDocArrows, int Arrow1, int Arrow2, string PrefixText, string SuffixText, bool ShowValue, string CalloutText1, string CalloutText2, string CenterText, bool CloseToDim, int WhichConfigurations, object Config_names);
         CustomPropertyManager get_CustomPropertyManager(string ConfigName);
         int GetAnnotationCount();
         object GetAnnotations();
@@ -20,6 +21,7 @@ namespace SolidWorks.Interop.sldworks
         int GetOLEObjectCount(int Options);
         object GetOLEObjects(int Options);
         int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption);
+        bool GetUserPreferenceToggle(int UserPreferenceValue, int UserPreferenceOption);
         bool GetWhatsWrong(out object Features, out object ErrorCodes, out object Warnings);
         int GetWhatsWrongCount();
         bool InsertAttachment(string FileName, bool Link);

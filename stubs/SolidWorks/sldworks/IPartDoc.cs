@@ -5,6 +5,7 @@ namespace SolidWorks.Interop.sldworks
     {
         bool ExportToDWG2(string FilePath, string ModelName, int Action, bool ExportToSingleFile, object Alignment, bool IsXDirFlipped, bool IsYDirFlipped, int SheetMetalOptions, object Views);
         dynamic FeatureByName(string Name);
+        dynamic FirstFeature();
         dynamic GetBodies2(int BodyType, bool BVisibleOnly);
         object GetPartBox(bool NoConversion);
         bool IsWeldment();

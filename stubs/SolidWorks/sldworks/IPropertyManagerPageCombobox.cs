@@ -7,9 +7,10 @@ namespace SolidWorks.Interop.sldworks
         void Clear();
         short CurrentSelection { get; set; }
         string EditText { get; set; }
+        string Item(short Index);
+        string ItemText(short Item);
+        int Style { get; set; }
         [System.Runtime.CompilerServices.IndexerName("Entry")]
         string this[short Index] { get; }
-        string Item(short Index);
-        int Style { get; set; }
     }
 }

@@ -5,9 +5,12 @@ namespace SolidWorks.Interop.sldworks
     {
         bool AllowMultipleSelectOfSameEntity { get; set; }
         bool AllowSelectInMultipleBoxes { get; set; }
+        object Callout { get; set; }
         [System.Runtime.CompilerServices.IndexerName("Item")] object this[int Index] { get; }
+        object GetSelectedItems();
         int ItemCount { get; }
         int Mark { get; set; }
+        bool SetCalloutLabel(string Label);
         void SetSelectionFilters(object Filters);
         void SetSelectionFocus();
         bool SingleEntityOnly { get; set; }

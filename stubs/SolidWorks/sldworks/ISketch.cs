@@ -7,7 +7,7 @@ namespace SolidWorks.Interop.sldworks
         object GetSketchPoints2();
         int GetSketchPointsCount2();
         bool Is3D();
-        object ModelToSketchTransform { get; set; }
+        MathTransform ModelToSketchTransform { get; }
         object RelationManager { get; }
     }
 }

@@ -13,6 +13,9 @@ namespace SolidWorks.Interop.Impl.Data
     {
         [XmlElement("Body")]
         public List<string> Bodies { get; set; } = new List<string>();
+        /// <summary>The feature's display dimensions (in a part).</summary>
+        [XmlElement("Dimension")]
+        public List<DimensionData> Dimensions { get; set; } = new List<DimensionData>();
         [XmlAttribute]
         public string CreatedBy { get; set; }
         [XmlAttribute]

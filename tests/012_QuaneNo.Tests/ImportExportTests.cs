@@ -1,0 +1,59 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using Xunit;
+
+namespace QuaneNo.Tests
+{
+    public class ImportExportTests
+    {
+        [Fact]
+        public void ImportsATabDelimitedFileIntoTheGridAndSavesIt()
+        {
+            using (Program program = GridTests.Loaded("A", "B"))
+            {
+                string a = Path.Combine(program.Folder, "A.sldprt");
+                string import = Path.Combine(program.Folder, "import.txt");
+                File.WriteAllText(import, "File\tMaterial\tFinish\n" + a + "\tTitanium\tPainted\n");
+                program.FileAnswers.Enqueue(import);
+                program.Click("OnMainLoadClicked");
+
+                DataGridView main = program.Get<DataGridView>("MainDataGrid");
+                DataGridViewRow row = main.Rows.Cast<DataGridViewRow>().Single(r => string.Equals(Convert.ToString(r.Cells[0].Value), a, StringComparison.OrdinalIgnoreCase));
+                Assert.Equal("Titanium", row.Cells["Material"].Value);
+                Assert.Equal("Painted", row.Cells["Finish"].Value);
+                Assert.Contains("*", program.Get<ToolStripMenuItem>("mainMenuItem").Text);
+
+                program.Click("OnMainSaveClicked");
+                Assert.Equal("Titanium", Program.Read(a).Properties.Single(p => p.Name == "Material").Value);
+                Assert.Equal("Painted", Program.Read(a).Properties.Single(p => p.Name == "Finish").Value);
+            }
+        }
+    
+
+        [Fact]
+        public void ExportsTheGridsAsTabDelimitedText()
+        {
+            using (Program program = GridTests.Loaded("A", "B"))
+            {
+                string export = Path.Combine(program.Folder, "export.txt");
+                program.OnDialog = form =>
+                {
+                    if (!(form is cExport))
+                        return false;
+                    Program.Get<RadioButton>(form, "checkBox_Separator_Tabstop").Checked = true;
+                    program.FileAnswers.Enqueue(export);
+                    // Pressed after this tick, so that the timer answers the save dialog it opens.
+                    form.BeginInvoke(new Action(Program.Get<Button>(form, "button_ok").PerformClick));
+                    return true;
+                };
+                program.Click("OnCheckExportMenuClick");
+
+                string[] lines = File.ReadAllLines(Path.Combine(program.Folder, "export" + cExport._files_string + ".txt"));
+                Assert.Contains(lines, l => l.Split('\t').Contains("Steel A"));
+                Assert.True(File.Exists(Path.Combine(program.Folder, "export" + cExport._configuration_string + ".txt")));
+            }
+        }
+    }
+}
