@@ -126,7 +126,7 @@ Partial Public Class CoordTool
                             b = VertexInfo.oEntity.Select2(False, -1)
                             'Select specific vertex
                             If VertexInfo.iType = AssemblyCoordInfo.RefVertextType.SelectPoint Then
-                                b = b = SelectionManager.SetSelectionPoint2(1, -1, VertexInfo.dSelPointCoords(0), VertexInfo.dSelPointCoords(1), VertexInfo.dSelPointCoords(2))
+                                b = SelectionManager.SetSelectionPoint2(1, -1, VertexInfo.dSelPointCoords(0), VertexInfo.dSelPointCoords(1), VertexInfo.dSelPointCoords(2))
                             End If
                         Else
                             _solidWorksApp.SendMsgToUser(StringResources.StringLookup.GetString(3420))
@@ -198,7 +198,7 @@ Partial Public Class CoordTool
                         Else
                             _solidWorksApp.SendMsgToUser(StringResources.StringLookup.GetString(3420))
                         End If
-                        sFormat = BuildDrawingLabel(coord, _noteIndex, 1)
+                        sFormat = BuildCoordinateText(coord, _noteIndex, 1)
                     ElseIf coord.oEntityInfo.iType = DrawingCoordInfo.EntityType.RefSketchpointType Or coord.oEntityInfo.iType = DrawingCoordInfo.EntityType.SketchpointType Then
                         Dim SPInfo As DrawingCoordInfo.SketchpointInfo = CType(coord.oEntityInfo, DrawingCoordInfo.SketchpointInfo)
                         If Not SPInfo.oSketchpoint Is Nothing Then
@@ -206,7 +206,7 @@ Partial Public Class CoordTool
                         Else
                             _solidWorksApp.SendMsgToUser(StringResources.StringLookup.GetString(3538))
                         End If
-                        sFormat = BuildDrawingLabel(coord, _noteIndex, 1)
+                        sFormat = BuildCoordinateText(coord, _noteIndex, 1)
                     ElseIf coord.oEntityInfo.iType = DrawingCoordInfo.EntityType.RefSketchsegmentType Or coord.oEntityInfo.iType = DrawingCoordInfo.EntityType.SketchsegmentType Then
                         Dim SEInfo As DrawingCoordInfo.SketchsegmentInfo = CType(coord.oEntityInfo, DrawingCoordInfo.SketchsegmentInfo)
                         If Not SEInfo.oSketchsegment Is Nothing Then
@@ -216,7 +216,7 @@ Partial Public Class CoordTool
                         Else
                             _solidWorksApp.SendMsgToUser(StringResources.StringLookup.GetString(3538))
                         End If
-                        sFormat = BuildDrawingLabel(coord, _noteIndex, 1)
+                        sFormat = BuildCoordinateText(coord, _noteIndex, 1)
                     ElseIf coord.oEntityInfo.iType = DrawingCoordInfo.EntityType.RefpointType Then
                         Dim SEInfo As DrawingCoordInfo.RefpointInfo = CType(coord.oEntityInfo, DrawingCoordInfo.RefpointInfo)
                         If Not SEInfo.oRefpoint Is Nothing Then
@@ -224,7 +224,7 @@ Partial Public Class CoordTool
                         Else
                             _solidWorksApp.SendMsgToUser(StringResources.StringLookup.GetString(3420))
                         End If
-                        sFormat = BuildDrawingLabel(coord, _noteIndex, 1)
+                        sFormat = BuildCoordinateText(coord, _noteIndex, 1)
                     ElseIf coord.oEntityInfo.iType = DrawingCoordInfo.EntityType.EntityPointType Then
                         Dim SEInfo As DrawingCoordInfo.EdgeInfo = CType(coord.oEntityInfo, DrawingCoordInfo.EdgeInfo)
                         If Not SEInfo.oEdge Is Nothing And Not SEInfo.oEdgePoint Is Nothing Then
@@ -236,7 +236,7 @@ Partial Public Class CoordTool
                         Else
                             _solidWorksApp.SendMsgToUser(StringResources.StringLookup.GetString(3420))
                         End If
-                        sFormat = BuildDrawingLabel(coord, _noteIndex, 1)
+                        sFormat = BuildCoordinateText(coord, _noteIndex, 1)
                     End If
                     ' The view is passed so CreateAnnotation skips its position-nudging scan.
                     ' Drawings are spaced by the cell grid instead.
@@ -327,10 +327,10 @@ Partial Public Class CoordTool
                 swNote.SetBalloon(iBalloontype, iBalloonStyle)
             End If
 
-            ' Both the annotation and the note get the same "coord" plus index name. The lookup
-            ' below relies on that prefix.
-            swAnnotation.SetName("coord" & _noteIndex)
-            swNote.SetName("coord" & _noteIndex)
+            ' Both the annotation and the note get the same ePW.cAnnoName plus index name, the name
+            ' the refresh and the delete look for. The lookup below relies on that prefix.
+            swAnnotation.SetName(ePW.cAnnoName & _noteIndex)
+            swNote.SetName(ePW.cAnnoName & _noteIndex)
             swAnnotation.SetLeader3(1, sEnd, True, False, False, False)
 
             ' Outside drawings there is no cell grid, so overlap is handled by scanning every
@@ -357,9 +357,9 @@ Partial Public Class CoordTool
             ' Each NoteCol entry is a two-element array of the index text and the Annotation,
             ' added without a key.
             Dim noteEntry As Object() = New Object(1) {}
-            ' The index is recovered by stripping the "coord" prefix set above, so "coord7" is
+            ' The index is recovered by stripping the prefix set above, so "#CoordNote7" is
             ' stored as "7". This only works while both names keep that prefix.
-            noteEntry(0) = swNote.GetName.Replace("coord", "")
+            noteEntry(0) = swNote.GetName.Replace(ePW.cAnnoName, "")
             noteEntry(1) = swAnnotation
             NoteCol.Add(noteEntry, Nothing, Nothing, Nothing)
         End If

@@ -9,7 +9,7 @@ Partial Public Class CoordTool
 
     ''' <summary>
     ''' Returns the rows of the devices section, each split on ";". The table comes from an embedded
-    ''' OLE object when a matching attachment exists, otherwise from the meta file on disk.
+    ''' OLE object when a matching attachment exists, otherwise from dataFileName on disk.
     ''' originName and fileContent are only set when the corresponding data is found.
     ''' </summary>
     Private Function ReadAttachmentRows(ByVal dataFileName As String, ByRef fileContent As String) As List(Of String())
@@ -111,11 +111,11 @@ Partial Public Class CoordTool
             oOleObject = Nothing
         Else
             'get meta.ocm
-            If File.Exists(ctPathstring(ctModelDoc)) Then
+            If File.Exists(dataFileName) Then
                 Try
-                    ' fileContent comes from the model's meta file, while the points are read from
-                    ' dataFileName.
-                    fileContent = File.ReadAllText(ctPathstring(ctModelDoc))
+                    ' fileContent comes from the model's meta file where there is one (else from
+                    ' dataFileName), while the points are read from dataFileName.
+                    fileContent = File.ReadAllText(If(File.Exists(ctPathstring(ctModelDoc)), ctPathstring(ctModelDoc), dataFileName))
                     Dim fReadPoints As New FileStream(dataFileName, FileMode.Open)
                     Dim sReadPoints As New StreamReader(fReadPoints)
                     Dim Zeile = ""

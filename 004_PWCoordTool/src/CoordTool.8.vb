@@ -11,11 +11,11 @@ Partial Public Class CoordTool
 
       ' The file name comes from the output pattern, e.g. "C:\p\Teil1.SLDPRT" turns
       ' "[Dokument]_Liste" into "Teil1_Liste".
-      Dim fileName As String = Me.Settings.sOutputFileFormat.Replace("[Dokument]", Me.ctModelDoc.GetPathName.Substring(Me.ctModelDoc.GetPathName.LastIndexOf("\") + 1, Me.ctModelDoc.GetPathName.LastIndexOf(".") - Me.ctModelDoc.GetPathName.LastIndexOf("\") - 1)).Replace("[Model]", Me.ctDocument)
+      Dim fileName As String = Me.Settings.sOutputFileFormat.Replace("[Dokument]", Me.ctModelDoc.GetPathName.Substring(Me.ctModelDoc.GetPathName.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1, Me.ctModelDoc.GetPathName.LastIndexOf(".") - Me.ctModelDoc.GetPathName.LastIndexOf(IO.Path.DirectorySeparatorChar) - 1)).Replace("[Model]", Me.ctDocument)
 
       ' The extension is taken from the template name, e.g. "Vorlage.xlsm" gives ".xlsm", so the
       ' saved file matches the template format.
-      Me._cachedText = IO.Path.Combine(Me.ctModelDoc.GetPathName.Substring(0, Me.ctModelDoc.GetPathName.LastIndexOf("\")), fileName + Settings.sExcelVorlage.Substring(Settings.sExcelVorlage.LastIndexOf("."), Settings.sExcelVorlage.Length - Settings.sExcelVorlage.LastIndexOf(".")))
+      Me._cachedText = IO.Path.Combine(Me.ctModelDoc.GetPathName.Substring(0, Me.ctModelDoc.GetPathName.LastIndexOf(IO.Path.DirectorySeparatorChar)), fileName + Settings.sExcelVorlage.Substring(Settings.sExcelVorlage.LastIndexOf("."), Settings.sExcelVorlage.Length - Settings.sExcelVorlage.LastIndexOf(".")))
     End If
 
     Dim swXLsApp As Microsoft.Office.Interop.Excel.Application = CreateObject("Excel.Application")
@@ -154,19 +154,19 @@ Partial Public Class CoordTool
     Catch swExp As Exception
     Finally
       Try
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(swXLsWorkSheet)
+        If System.Runtime.InteropServices.Marshal.IsComObject(swXLsWorkSheet) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(swXLsWorkSheet)
         swXLsWorkSheet = Nothing
       Catch Exp1 As Exception
         swXLsWorkSheet = Nothing
       End Try
       Try
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(swXLsWorkBook)
+        If System.Runtime.InteropServices.Marshal.IsComObject(swXLsWorkBook) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(swXLsWorkBook)
         swXLsWorkBook = Nothing
       Catch Exp2 As Exception
         swXLsWorkBook = Nothing
       End Try
       Try
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(swXLsApp)
+        If System.Runtime.InteropServices.Marshal.IsComObject(swXLsApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(swXLsApp)
         swXLsApp = Nothing
       Catch Exp3 As Exception
         swXLsApp = Nothing

@@ -23,6 +23,9 @@ Partial Public Class CoordTool
 #Region " Variables "
     'addin's variables
     Dim _solidWorksApp As SldWorks 'caller app
+    Friend AddinState As SwAddin 'caller add-in
+    Private CellGrid As DraveTraLibrary.DrawingRaster.cDrawingRaster 'free cells of the drawing for the notes
+    Private xlprocess As Process 'Excel started on the export
     Public oPPage As UserPMPage 'caller pmpage
     Dim _optionsPage As OptionsPMPage 'caller options pmpage
     Dim _regKey As RegistryKey 'registry key 
@@ -135,11 +138,11 @@ Partial Public Class CoordTool
             ' e.g. C:\Work\Bracket.SLDPRT gives Bracket; with the format "Filename_Document" a
             ' part then yields Bracket_Part.
             Dim Pathstring As String = Settings.sOutputFileFormat.Replace("Filename",
-                         swModelDoc.GetPathName.Substring(swModelDoc.GetPathName.LastIndexOf("\") + 1, swModelDoc.GetPathName.LastIndexOf(".") - swModelDoc.GetPathName.LastIndexOf("\") - 1))
+                         swModelDoc.GetPathName.Substring(swModelDoc.GetPathName.LastIndexOf(Path.DirectorySeparatorChar) + 1, swModelDoc.GetPathName.LastIndexOf(".") - swModelDoc.GetPathName.LastIndexOf(Path.DirectorySeparatorChar) - 1))
             Pathstring = Pathstring.Replace("Document", ctDocument)
             ' The output sits beside the document, e.g. C:\Work\Bracket_Part.raw for the example
             ' above.
-            Return Path.Combine(swModelDoc.GetPathName.Substring(0, swModelDoc.GetPathName.LastIndexOf("\")), Pathstring & ".raw")
+            Return Path.Combine(swModelDoc.GetPathName.Substring(0, swModelDoc.GetPathName.LastIndexOf(Path.DirectorySeparatorChar)), Pathstring & ".raw")
         End Get
     End Property
 
@@ -237,6 +240,7 @@ Partial Public Class CoordTool
         oPPage = oPPage_IN
         _optionsPage = oOptionsPPage_IN
         AddinState = oUAddin_IN
+        title = "DraveTra\" & Reflection.Assembly.GetExecutingAssembly.GetName.Name
 
         'create a new subkey
         Dim regKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\" & title & "\General", True)

@@ -26,9 +26,9 @@ Partial Public Class SwAddin
     Private SwEventPtr As SldWorks
     Private AddinID As Integer
     Private pictureBox As BitmapHandler
-    Private ppage As UserPMPage
-    Private options_ppage As OptionsPMPage
-    Private oCT As CoordTool
+    Friend ppage As UserPMPage
+    Friend options_ppage As OptionsPMPage
+    Friend oCT As CoordTool
     Private xlprocess As Process = Nothing
     ''' <summary>
     ''' The help file is looked up next to the add-in assembly, not in the working directory.
@@ -38,8 +38,8 @@ Partial Public Class SwAddin
     Private bEnglishErrors As Boolean = True
     Private bIsLicensed_ As Boolean = False
     'dialog window on/off
-    Private bDisplayed As Boolean = False
-    Private bClickRefresh As Boolean = False
+    Friend bDisplayed As Boolean = False
+    Friend bClickRefresh As Boolean = False
 
 #End Region
 
@@ -274,11 +274,11 @@ Partial Public Class SwAddin
         DetachEventHandlers()
 
         'Release SldWorks
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(_iCmdMgr)
+        If System.Runtime.InteropServices.Marshal.IsComObject(_iCmdMgr) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(_iCmdMgr)
         _iCmdMgr = Nothing
         ' After this iSwApp is Nothing. Any member that still touches SwApp, iSwApp or oMDoc
         ' fails from here on.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(iSwApp)
+        If System.Runtime.InteropServices.Marshal.IsComObject(iSwApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(iSwApp)
         iSwApp = Nothing
 
         'The addin _must_ call GC.Collect() here in order to retrieve all managed code pointers

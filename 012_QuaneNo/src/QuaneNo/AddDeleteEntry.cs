@@ -1,7 +1,7 @@
 namespace QuaneNo
 {
     using DraveTraLibrary.UI;
-    using PropertyControl;
+    using static QuaneNo.PropertyControl;
     using System;
     using System.Collections.Generic;
     using System.ComponentModel;
@@ -56,14 +56,14 @@ namespace QuaneNo
             // Set before InitializeComponent and the page removal, because both the page removal
             // and the checks read it.
             this.PropertyType = PropertyType;
-            this.ActivateWildcardsInConfigName = ActivateWildcardsInPropertyName;
+            this.ActivateWildcardsInConfigName = ActivateWildcardsInConfigName;
             this.ActivateWildcardsInPropertyName = ActivateWildcardsInPropertyName;
             this.ActivateExcludeList = ActivateExcludeList;
             this.InitializeComponent();
             // Drops the pages that do not apply to this entry type. Property and AllConfigs keep
             // only the property page and the exclude page. Config keeps the config page, and any
             // other type keeps the cut-list page.
-            if ((this.PropertyType == PropertyType_e.Property) || (this.PropertyType == PropertyType_e.AllConfigs))
+            if ((this.PropertyType == PropertyType_e.Custom) || (this.PropertyType == PropertyType_e.AllConfigs))
             {
                 this.MainTabControl.TabPages.Remove(this.AddConfigPage);
                 this.MainTabControl.TabPages.Remove(this.AddCutListPage);

@@ -51,13 +51,13 @@ namespace QuaneNo
             {
                 // The list box items are copied as strings; the CopyTo into a string array relies
                 // on every item being a string.
-                sel_files = new string[this.LClkiWY7L1.SelectedItems.Count];
-                this.LClkiWY7L1.SelectedItems.CopyTo(sel_files, 0);
+                sel_files = new string[this.fileListBox.SelectedItems.Count];
+                this.fileListBox.SelectedItems.CopyTo(sel_files, 0);
             }
             else //load all
             {
-                sel_files = new string[this.LClkiWY7L1.Items.Count];
-                ListBox.ObjectCollection listitems = this.LClkiWY7L1.Items;
+                sel_files = new string[this.fileListBox.Items.Count];
+                ListBox.ObjectCollection listitems = this.fileListBox.Items;
                 Object[] arr = sel_files;
                 listitems.CopyTo(arr, 0);
             }
@@ -229,7 +229,7 @@ namespace QuaneNo
 
                     if (property1 && MainDataGrid.Rows.Count > 0) //export file propeties
                     {
-                        string filename_full = dir_path + @"\" + filename_noext + cExport._files_string + filename_ext;
+                        string filename_full = Path.Combine(dir_path, filename_noext + cExport._files_string + filename_ext);
                         string error = String.Empty;
                         string excel_file = String.Empty;
                         if (first)
@@ -258,7 +258,7 @@ namespace QuaneNo
                     }
                     if (property2 && configGrid.Rows.Count > 0) //export configurations
                     {
-                        string filename_full = dir_path + @"\" + filename_noext + cExport._configuration_string + filename_ext;
+                        string filename_full = Path.Combine(dir_path, filename_noext + cExport._configuration_string + filename_ext);
                         string error2 = String.Empty;
                         string excel_file = String.Empty;
                         if (first)
@@ -284,7 +284,7 @@ namespace QuaneNo
                     }
                     if (property3 && cutlistGrid.Rows.Count > 0) //export summary information
                     {
-                        string filename_full = dir_path + @"\" + filename_noext + cExport._summary_string + filename_ext;
+                        string filename_full = Path.Combine(dir_path, filename_noext + cExport._summary_string + filename_ext);
                         string error3 = String.Empty;
                         string excel_file = String.Empty;
                         if (first)
@@ -382,9 +382,9 @@ namespace QuaneNo
             message = "";
             try
             {
-                // The CLSID is passed directly so Excel is started through COM without a typed
-                // ProgID lookup; a null result ends the import with no message set.
-                Excel.Application excelApplication = (Excel.Application)Activator.CreateInstance(Type.GetTypeFromCLSID(new Guid("00024500-0000-0000-C000-000000000046")));
+                // Excel is started through COM by its ProgID; a null result ends the import with
+                // no message set.
+                Excel.Application excelApplication = (Excel.Application)Microsoft.VisualBasic.Interaction.CreateObject("Excel.Application");
                 Excel.Workbook wBook = null;
                 Excel.Worksheet wSheet = null;
 
@@ -527,16 +527,16 @@ namespace QuaneNo
 
                 // Each COM reference is released and Excel quits, then the double collect clears
                 // runtime wrappers so no hidden Excel process stays alive.
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(xlCellTop);
+                if (System.Runtime.InteropServices.Marshal.IsComObject(xlCellTop)) System.Runtime.InteropServices.Marshal.ReleaseComObject(xlCellTop);
                 xlCellTop = null;
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(wSheet);
+                if (System.Runtime.InteropServices.Marshal.IsComObject(wSheet)) System.Runtime.InteropServices.Marshal.ReleaseComObject(wSheet);
                 wSheet = null;
                 wBook.Close(Type.Missing, Type.Missing, Type.Missing);
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(wBook);
+                if (System.Runtime.InteropServices.Marshal.IsComObject(wBook)) System.Runtime.InteropServices.Marshal.ReleaseComObject(wBook);
                 wBook = null;
                 excelApplication.DisplayAlerts = true;
                 excelApplication.Quit();
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(excelApplication);
+                if (System.Runtime.InteropServices.Marshal.IsComObject(excelApplication)) System.Runtime.InteropServices.Marshal.ReleaseComObject(excelApplication);
                 excelApplication = null;
                 GC.Collect();
                 GC.WaitForPendingFinalizers();

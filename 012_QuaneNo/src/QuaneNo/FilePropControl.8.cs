@@ -35,7 +35,7 @@ namespace QuaneNo
                     foreach (DataGridViewColumn column in dgv.SelectedColumns)
                     {
                         // Don't remove these columns
-                        if ((column.Index == DocumentPropertyHelpers.FirstReservedColumn) ||
+                        if ((column.Index == DocumentPropertyHelpers.FilePathColumnIndex) ||
                             (column.Index == DocumentPropertyHelpers.SecondReservedColumn) ||
                             (column.Index == DocumentPropertyHelpers.ThirdReservedColumn) ||
                             (column.Index == DocumentPropertyHelpers.ConfigColumnIndex) ||
@@ -44,12 +44,11 @@ namespace QuaneNo
 
                         // Check if column is a file property
                         ProjectDocument property = null;
-                        // A column counts as a file property only when its grid name matches a
-                        // FilterItems Display; otherwise property stays null and no cell in that
-                        // column is cleared. The match is evaluated twice, once for Any and once
+                        // A cell counts as a file property only when its row's file is one of the
+                        // FilterItems; otherwise property stays null and the cell is not cleared. The match is evaluated twice, once for Any and once
                         // for First.
-                        if (FilterItems.AsParallel().Where(p => p.Display == dgv.Columns[column.Index].Name).Any())
-                            property = FilterItems.AsParallel().Where(p => p.Display == dgv.Columns[column.Index].Name).First();
+                        if (FilterItems.AsParallel().Where(p => p.FilePath == Convert.ToString(row.Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value)).Any())
+                            property = FilterItems.AsParallel().Where(p => p.FilePath == Convert.ToString(row.Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value)).First();
 
                         // If it's a file property
                         if (property != null && !property.IsEditable && !bIsPreviewMode && !row.ReadOnly && !column.ReadOnly)
@@ -73,17 +72,17 @@ namespace QuaneNo
                 // The grid Tag selects which pair of menu items shows the unsaved-changes
                 // asterisk; a Tag other than these three leaves both items null and the asterisk
                 // update below throws.
-                if (dgv.Tag.ToString() == "File")
+                if (dgv.Tag.ToString() == "MDGVMAIN")
                 {
                     menuToolUndo = mainMenuItem;
-                    menuEditUndo = j6JQzEnocB;
+                    menuEditUndo = MainSaveAsMenuItem;
                 }
-                else if (dgv.Tag.ToString() == "Zip")
+                else if (dgv.Tag.ToString() == "MDGVCONFIG")
                 {
                     menuToolUndo = configMenuItem;
                     menuEditUndo = ConfigSaveAsMenuItem;
                 }
-                else if (dgv.Tag.ToString() == "SevenZip")
+                else if (dgv.Tag.ToString() == "MDGVCUTLIST")
                 {
                     menuToolUndo = cutlistMenuItem;
                     menuEditUndo = CutlistAutoMenuItem;
@@ -130,7 +129,10 @@ namespace QuaneNo
 
                 // Do the undo
                 // Restore old values
-                DocumentPropertyHelpers.PushRedoEntry(dgv, undoRedoManager, undoMenuItem, redoMenuItem, action.RowIndex, action.ColIndex, action.Value, UndoRedoManager.Action.ChangeMode.Modify);
+                // The action holds table rows and columns (not grid ones, which sorting moves), so
+                // the redo entry takes the current values of the same table cells.
+                DataTable undoTable = ((DataView)dgv.DataSource).Table;
+                undoRedoManager.Push(new UndoRedoManager.Action(action.RowIndex.Select((row, i) => undoTable.Rows[row][action.ColIndex[i]]).ToList(), action.RowIndex, action.ColIndex, UndoRedoManager.Action.ChangeMode.Modify), UndoRedoManager.StackType_e.REDO);
 
                 // Restore old filelist item value
                 for (int i = 0; i < action.Value.Count(); i++)
@@ -158,7 +160,8 @@ namespace QuaneNo
 
                 // Do the redo
                 // Restore old values
-                DocumentPropertyHelpers.PushUndoEntry(dgv, undoRedoManager, undoMenuItem, redoMenuItem, redoAction.RowIndex, redoAction.ColIndex, redoAction.Value, UndoRedoManager.Action.ChangeMode.Modify);
+                DataTable redoTable = ((DataView)dgv.DataSource).Table;
+                undoRedoManager.Push(new UndoRedoManager.Action(redoAction.RowIndex.Select((row, i) => redoTable.Rows[row][redoAction.ColIndex[i]]).ToList(), redoAction.RowIndex, redoAction.ColIndex, UndoRedoManager.Action.ChangeMode.Modify), UndoRedoManager.StackType_e.UNDO);
 
                 // Restore old filelist item value
                 for (int i = 0; i < redoAction.Value.Count(); i++)
@@ -211,8 +214,8 @@ namespace QuaneNo
             {
                 // Check if column is a file property
                 ProjectDocument genericProperty = null;
-                if (FilterItems.AsParallel().Where(p => p.Display == dgv.Columns[e.ColumnIndex].Name).Any())
-                    genericProperty = FilterItems.AsParallel().Where(p => p.Display == dgv.Columns[e.ColumnIndex].Name).First();
+                if (FilterItems.AsParallel().Where(p => p.FilePath == Convert.ToString(dgv.Rows[e.RowIndex].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value)).Any())
+                    genericProperty = FilterItems.AsParallel().Where(p => p.FilePath == Convert.ToString(dgv.Rows[e.RowIndex].Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value)).First();
 
                 // Edits are refused when the property is flagged IsEditable or the grid is in
                 // preview mode; this is the inverse of the condition under which DgvRemoveProperty

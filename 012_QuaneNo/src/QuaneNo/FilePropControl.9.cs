@@ -121,7 +121,7 @@ namespace QuaneNo
 								// Because valueIndex only advances inside this check, a skipped
 								// column does not use up a pasted value. The value shifts to the
 								// next writable column.
-								if (columnIndex != DocumentPropertyHelpers.FirstReservedColumn &&
+								if (columnIndex != DocumentPropertyHelpers.FilePathColumnIndex &&
 									columnIndex != DocumentPropertyHelpers.SecondReservedColumn &&
 									columnIndex != DocumentPropertyHelpers.ThirdReservedColumn &&
 									columnIndex != DocumentPropertyHelpers.ConfigColumnIndex &&
@@ -132,9 +132,9 @@ namespace QuaneNo
 									// The row is matched to its project document by comparing file
 									// paths against the first reserved column. A row with no
 									// matching document is left unchanged.
-									if ((from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, row.Cells[DocumentPropertyHelpers.FirstReservedColumn].Value.ToString()) select item).Any())
+									if ((from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, row.Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString()) select item).Any())
 									{
-										document = (from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, row.Cells[DocumentPropertyHelpers.FirstReservedColumn].Value.ToString()) select item).First();
+										document = (from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, row.Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString()) select item).First();
 									}
 									if (document != null && !document.IsEditable && !previewMode && !row.ReadOnly && !col.ReadOnly)
 									{
@@ -178,12 +178,12 @@ namespace QuaneNo
 				var columnIndices = new List<int>();
 				foreach (DataGridViewCell cell in grid.SelectedCells)
 				{
-					if (cell.ColumnIndex != DocumentPropertyHelpers.FirstReservedColumn && cell.ColumnIndex != DocumentPropertyHelpers.SecondReservedColumn && cell.ColumnIndex != DocumentPropertyHelpers.ThirdReservedColumn && cell.ColumnIndex != DocumentPropertyHelpers.ConfigColumnIndex && cell.ColumnIndex != DocumentPropertyHelpers.CutlistColumnIndex)
+					if (cell.ColumnIndex != DocumentPropertyHelpers.FilePathColumnIndex && cell.ColumnIndex != DocumentPropertyHelpers.SecondReservedColumn && cell.ColumnIndex != DocumentPropertyHelpers.ThirdReservedColumn && cell.ColumnIndex != DocumentPropertyHelpers.ConfigColumnIndex && cell.ColumnIndex != DocumentPropertyHelpers.CutlistColumnIndex)
 					{
 						ProjectDocument document = null;
-						if ((from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, cell.OwningRow.Cells[DocumentPropertyHelpers.FirstReservedColumn].Value.ToString()) select item).Any())
+						if ((from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, cell.OwningRow.Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString()) select item).Any())
 						{
-							document = (from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, cell.OwningRow.Cells[DocumentPropertyHelpers.FirstReservedColumn].Value.ToString()) select item).First();
+							document = (from ProjectDocument item in FilterItems.AsParallel() where ProjectDocument.PathEquals(item.FilePath, cell.OwningRow.Cells[DocumentPropertyHelpers.FilePathColumnIndex].Value.ToString()) select item).First();
 						}
 						if (document != null && !document.IsEditable && !previewMode && !cell.ReadOnly)
 						{
@@ -199,8 +199,8 @@ namespace QuaneNo
 				DocumentPropertyHelpers.PushUndoEntry(grid, undoManager, undoMenuItem, redoMenuItem, rowIndices, columnIndices, oldValues, mode);
 				// With no eligible cell, nothing is written. The undo entry above is still pushed
 				// with empty lists.
-				if (rowIndices.Count > 0)
-					DataRowExtensions.SetField<string>(((DataView)grid.DataSource).Table.Rows[DocumentPropertyHelpers.GetRowIndex(grid, rowIndices[0])], DocumentPropertyHelpers.GetColumnOrdinal(grid, columnIndices[0]), pastedValue);
+				for (int i = 0; i < rowIndices.Count; i++)
+					DataRowExtensions.SetField<string>(((DataView)grid.DataSource).Table.Rows[DocumentPropertyHelpers.GetRowIndex(grid, rowIndices[i])], DocumentPropertyHelpers.GetColumnOrdinal(grid, columnIndices[i]), pastedValue);
 			}
 		}
 
@@ -278,7 +278,7 @@ namespace QuaneNo
 				// Every entry, including the last, is followed by the separator. An empty
 				// selection leaves the clipboard untouched, because Clipboard.SetText rejects an
 				// empty string.
-				foreach (var i in fileList.SelectedItems)
+				foreach (var i in fileListBox.SelectedItems)
 					s += i.ToString() + StringTable.LookupString(13248);
 				if (!string.IsNullOrEmpty(s))
 					Clipboard.SetText(s);
@@ -314,7 +314,7 @@ namespace QuaneNo
 					if (e.ClickedItem.Name == StringTable.LookupString(18232))
 					{
 						string s = "";
-						foreach (var i in fileList.SelectedItems)
+						foreach (var i in fileListBox.SelectedItems)
 							s += i.ToString() + StringTable.LookupString(13248);
 						if (!string.IsNullOrEmpty(s))
 							Clipboard.SetText(s);
@@ -324,7 +324,7 @@ namespace QuaneNo
 					// alone.
 					if (e.ClickedItem.Name == StringTable.LookupString(18272))
 					{
-						RemoveSelectedListItems(fileList);
+						RemoveSelectedListItems(fileListBox);
 						return;
 					}
 				}

@@ -1,7 +1,7 @@
-// Stand-in for a SolidWorks Annotation: its position, and for the annotation of a note or a
-// surface-finish symbol of a view also its name, text format, selection and place in the
-// view's list of annotations; for a note also its layer, owner (the drawing view or sheet it
-// stands on) and visibility.
+// Stand-in for a SolidWorks Annotation: its position; for the annotation of a note (of a view or
+// a model) or a surface-finish symbol of a view also its name, text format, selection, the entity
+// it is attached to and its place in the list of annotations; for a note also its layer, owner (the
+// drawing view or sheet it stands on) and visibility; for a table's annotation its name.
 using System.Collections.Generic;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
@@ -17,13 +17,22 @@ namespace SolidWorks.Interop.Impl
         private int? ownerType;
         private readonly double[] position;
         private readonly ViewData view;
+        private readonly SwTableAnnotation tableAnnotation;
 
         public SwAnnotation(double[] position)
         {
             this.position = position;
         }
 
-        /// <summary>The annotation of a NoteData or SurfaceFinishSymbolData of the view.</summary>
+        /// <summary>The annotation of a table: named as the table.</summary>
+        public SwAnnotation(double[] position, SwTableAnnotation table)
+        {
+            this.position = position;
+            tableAnnotation = table;
+        }
+
+        /// <summary>The annotation of a NoteData (of the view, or of the model when view is null) or
+        /// a SurfaceFinishSymbolData of the view.</summary>
         public SwAnnotation(SwDocument document, ViewData view, object item)
         {
             this.document = document;
@@ -45,19 +54,37 @@ namespace SolidWorks.Interop.Impl
         /// <summary>The API object of the note or symbol (SwNote or SwSFSymbol).</summary>
         internal object ItemObject => Item is NoteData note ? (object)new SwNote(document, view, note) : new SwSFSymbol(document, view, (SurfaceFinishSymbolData)Item);
 
+        /// <summary>Leader style set last (SetLeader3).</summary>
+        public int Leader { get; private set; }
+
+        /// <summary>The note this annotation belongs to (null for other annotations).</summary>
+        public SwNote Note => Item is NoteData data ? new SwNote(document, view, data) : null;
+
+        private SwSelectionMgr Selection => (SwSelectionMgr)document.SelectionManager;
+
+        public string StyleName { get; private set; }
+
+        private TableData table => tableAnnotation?.Data;
+
         /// <summary>The notes and then the surface-finish symbols of the view.</summary>
         internal static List<object> AnnotationsOf(ViewData view) => view.Notes.Cast<object>().Concat(view.SFSymbols).ToList();
 
-        /// <summary>The model's entities are not stored: nothing is attached.</summary>
-        public object GetAttachedEntities3() => null;
+        public bool DeSelect() => Item != null && Selection.Remove(ItemObject);
 
-        public int GetAttachedEntityCount3() => 0;
+        public override bool Equals(object obj) => obj is SwAnnotation other && (Item == null ? ReferenceEquals(this, other) : other.Item == Item);
 
-        public object GetAttachedEntityTypes() => null;
+        /// <summary>The entity a note is attached to; other annotations are attached to nothing.</summary>
+        public object GetAttachedEntities3() => Note == null ? null : Note.Document.Entity(Note.Data.Attached) is object entity ? new[] { entity } : new object[] { null };
+
+        public int GetAttachedEntityCount3() => Note?.Document.Entity(Note.Data.Attached) != null ? 1 : 0;
+
+        public object GetAttachedEntityTypes() => GetAttachedEntityCount3() == 1 ? new[] { (int)(document.Entity(Note.Data.Attached) is SwEdge ? swSelectType_e.swSelEDGES : document.Entity(Note.Data.Attached) is SwSketchPoint ? swSelectType_e.swSelSKETCHPOINTS : swSelectType_e.swSelVERTICES) } : Note == null ? null : new int[0];
 
         public int GetArrowHeadStyleAtIndex(int Index) => 0;
 
         public object GetDisplayData() { throw new System.NotImplementedException(); }
+
+        public override int GetHashCode() => Item?.GetHashCode() ?? base.GetHashCode();
 
         public int GetLeaderCount() { throw new System.NotImplementedException(); }
 
@@ -66,12 +93,16 @@ namespace SolidWorks.Interop.Impl
 
         public int GetLeaderStyle() => 0;
 
-        public string GetName() => Item is NoteData note ? note.Name : (Item as SurfaceFinishSymbolData)?.Name ?? "";
+        public string GetName() => Item is NoteData note ? note.Name : (Item as SurfaceFinishSymbolData)?.Name ?? table?.Name ?? "";
 
+        /// <summary>The annotation of the next note (of the view, or of the model).</summary>
+        public object GetNext() => (Note?.GetNext() as SwNote)?.GetAnnotation();
+
+        /// <summary>In a view the next of its notes and then surface-finish symbols; in a model the next note.</summary>
         public object GetNext3()
         {
             if (view == null)
-                return null;
+                return GetNext();
             List<object> all = AnnotationsOf(view);
             int index = all.IndexOf(Item) + 1;
             return index > 0 && index < all.Count ? new SwAnnotation(document, view, all[index]) : null;
@@ -80,7 +111,7 @@ namespace SolidWorks.Interop.Impl
         public object GetPosition()
         {
             if (Item is NoteData note)
-                return new[] { note.X, note.Y, 0.0 };
+                return new[] { note.X, note.Y, note.Z };
             if (Item is SurfaceFinishSymbolData symbol)
                 return new[] { symbol.X, symbol.Y, 0.0 };
             return position;
@@ -92,13 +123,14 @@ namespace SolidWorks.Interop.Impl
         /// <summary>The note's text; for a surface-finish symbol its texts one after another.</summary>
         public string GetText() => Item is NoteData note ? note.Text : Item is SurfaceFinishSymbolData symbol ? string.Join(" ", symbol.Texts.Where(t => t != "")) : "";
 
+        /// <summary>The format of a note or symbol; a table's annotation answers the document's.</summary>
         public dynamic GetTextFormat(int Index)
         {
             if (Item is NoteData note)
                 return new SwTextFormat { TypeFaceName = note.TypeFaceName, CharHeight = note.CharHeight };
             if (Item is SurfaceFinishSymbolData symbol)
                 return new SwTextFormat { TypeFaceName = symbol.TypeFaceName, CharHeight = symbol.CharHeight };
-            return null;
+            return tableAnnotation != null ? new SwTextFormat() : null;
         }
 
         public int GetTextFormatCount() { throw new System.NotImplementedException(); }
@@ -108,9 +140,11 @@ namespace SolidWorks.Interop.Impl
 
         public bool GetUseDocTextFormat(int Index) => !(Item is NoteData note) || note.UseDocTextFormat;
 
-        public bool IsDangling() { throw new System.NotImplementedException(); }
+        /// <summary>A note is dangling when the entity it was attached to is gone.</summary>
+        public bool IsDangling() => Note?.Data.Attached != null && document.Entity(Note.Data.Attached) == null;
 
-        public bool LoadStyle(string FileName) { throw new System.NotImplementedException(); }
+        /// <summary>An annotation style is loaded from its file when the file exists.</summary>
+        public bool LoadStyle(string FileName) => System.IO.File.Exists(FileName);
 
         public string Layer
         {
@@ -145,22 +179,36 @@ namespace SolidWorks.Interop.Impl
 
         public bool Select(bool AppendFlag) => Select2(AppendFlag, 0);
 
+        /// <summary>Selects the note or symbol (the selection hands back the Note or SFSymbol, as
+        /// for a picked one), or the table.</summary>
         public bool Select2(bool AppendFlag, int Mark)
         {
+            if (tableAnnotation != null)
+                return tableAnnotation.Select(AppendFlag, Mark);
             if (Item == null)
                 return false;
-            var selection = (SwSelectionMgr)document.SelectionManager;
             if (!AppendFlag)
-                selection.Clear();
+                Selection.Clear();
             double[] point = (double[])GetPosition();
-            selection.Select(ItemObject, (int)(Item is NoteData ? swSelectType_e.swSelNOTES : swSelectType_e.swSelSFSYMBOLS), Mark, null, point);
+            Selection.Select(ItemObject, (int)(Item is NoteData ? swSelectType_e.swSelNOTES : swSelectType_e.swSelSFSYMBOLS), Mark, null, point);
             return true;
         }
 
         public bool Select3(bool AppendFlag, object Data) => Select2(AppendFlag, 0);
 
+        public object SetLeader3(int LeaderStyle, int LeaderSide, bool SmartArrowHeadStyle, bool Perpendicular, bool AllAttached, bool Bent)
+        {
+            Leader = LeaderStyle;
+            return true;
+        }
+
         public bool SetName(string NameIn)
         {
+            if (table != null)
+            {
+                table.Name = NameIn;
+                return true;
+            }
             if (Item is NoteData note)
                 note.Name = NameIn;
             else if (Item is SurfaceFinishSymbolData symbol)
@@ -173,10 +221,17 @@ namespace SolidWorks.Interop.Impl
 
         public bool SetPosition(double X, double Y, double Z)
         {
+            if (table != null)
+            {
+                table.X = X;
+                table.Y = Y;
+                return true;
+            }
             if (Item is NoteData note)
             {
                 note.X = X;
                 note.Y = Y;
+                note.Z = Z;
             }
             else if (Item is SurfaceFinishSymbolData symbol)
             {
@@ -191,11 +246,18 @@ namespace SolidWorks.Interop.Impl
 
         public bool SetPosition2(double X, double Y, double Z) { throw new System.NotImplementedException(); }
 
-        public bool SetStyleName(string StyleName) { throw new System.NotImplementedException(); }
+        public bool SetStyleName(string StyleName)
+        {
+            this.StyleName = StyleName;
+            return true;
+        }
 
+        /// <summary>Sets the font and height of a note or symbol (UseDoc: the document's defaults).</summary>
         public bool SetTextFormat(int Index, bool UseDoc, object TextFormat)
         {
-            var format = TextFormat as SwTextFormat;
+            var format = UseDoc ? new SwTextFormat() : TextFormat as SwTextFormat;
+            if (format == null)
+                return false;
             if (Item is NoteData note)
             {
                 note.UseDocTextFormat = UseDoc;

@@ -45,6 +45,9 @@ namespace SolidWorks.Interop.Impl
 
         public dynamic GetNextSubFeature() => null;
 
+        /// <summary>swFeatureNameID_e: none of those the callers ask for.</summary>
+        int IFeature.GetType() => 0;
+
         public object GetOwnerFeature() => null;
 
         public object GetSpecificFeature() => GetSpecificFeature2();

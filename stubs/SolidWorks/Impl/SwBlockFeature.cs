@@ -65,6 +65,9 @@ namespace SolidWorks.Interop.Impl
 
         public dynamic GetNextSubFeature() => null;
 
+        /// <summary>swFeatureNameID_e: none of those the callers ask for.</summary>
+        int IFeature.GetType() => 0;
+
         public string GetTypeName() => GetTypeName2();
 
         public object GetOwnerFeature() => null;

@@ -28,8 +28,8 @@ namespace SolidWorks.Interop.Impl
         public string SmallIconList { get; set; }
         public string SmallMainIcon { get; set; }
         public string Title { get; }
-        public int ToolbarId => (UserId + 1) * 1000;
-
+        /// <summary>The group's toolbar: its user id.</summary>
+        public int ToolbarId => UserId;
         public int UserId { get; }
 
         public bool Activate()

@@ -12,7 +12,16 @@ namespace SolidWorks.Interop.Impl
             Name = name;
         }
 
+        public bool AddSeparator(CommandTabBox Box, int Id)
+        {
+            Separators.Add(Id);
+            return true;
+        }
+
         public List<SwCommandTabBox> Boxes { get; } = new List<SwCommandTabBox>();
+
+        /// <summary>Separators added, by the toolbar id they stand before.</summary>
+        public List<int> Separators { get; } = new List<int>();
         public int DocType { get; }
         public string Name { get; set; }
 
@@ -21,15 +30,6 @@ namespace SolidWorks.Interop.Impl
             var box = new SwCommandTabBox();
             Boxes.Add(box);
             return box;
-        }
-
-        /// <summary>Command ids before which a separator stands.</summary>
-        public List<int> Separators { get; } = new List<int>();
-
-        public bool AddSeparator(CommandTabBox Box, int ID)
-        {
-            Separators.Add(ID);
-            return true;
         }
     }
 }

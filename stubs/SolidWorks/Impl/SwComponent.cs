@@ -1,6 +1,7 @@
 // Stand-in for a SolidWorks Component2 of an assembly: the root component (no data, its children
 // are the assembly's components) or one component: the document it places and its configuration
-// (loaded, not activated, when asked for), its visibility and suppression state.
+// (loaded, not activated, when asked for), its visibility and suppression state, and its
+// transform.
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
@@ -10,7 +11,7 @@ using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
-    public class SwComponent : Component2
+    public class SwComponent : Component2, Component
     {
         private readonly SwDocument assembly;
         private readonly string parentName = "";
@@ -29,6 +30,8 @@ namespace SolidWorks.Interop.Impl
         /// <summary>The component's data; null for the root component.</summary>
         public ComponentData Data { get; }
 
+        public override bool Equals(object obj) => obj is SwComponent other && other.Data == Data;
+
         private string FullPath => Data?.Path == null ? null : Path.GetFullPath(Path.Combine(Path.GetDirectoryName(assembly.PathName), Data.Path));
 
         /// <summary>The stand-in keeps no bodies.</summary>
@@ -46,6 +49,8 @@ namespace SolidWorks.Interop.Impl
             var model = GetModelDoc2() as SwDocument;
             return model == null ? new object[0] : model.Data.Components.Select(c => (object)new SwComponent(model, c, parentName == null ? "" : Name2 + "/")).ToArray();
         }
+
+        public override int GetHashCode() => Data?.GetHashCode() ?? assembly.GetHashCode();
 
         /// <summary>The component's document when it is open, else null (not loaded); the
         /// assembly for the root component.</summary>
@@ -111,6 +116,12 @@ namespace SolidWorks.Interop.Impl
             Data.Suppressed = State == 0;
             assembly.Dirty = true;
             return 1;
+        }
+
+        public MathTransform Transform2
+        {
+            get { return new SwMathTransform(Data.Transform); }
+            set { Data.Transform = (double[])value.ArrayData; assembly.Dirty = true; }
         }
 
         /// <summary>swComponentVisibilityState_e: 0 hidden, 1 visible.</summary>

@@ -12,7 +12,7 @@ using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
-    public class SwDocument : ModelDoc2, PartDoc, DrawingDoc, AssemblyDoc
+    public class SwDocument : ModelDoc2, PartDoc, DrawingDoc, AssemblyDoc, ModelDoc
     {
         private static readonly XmlSerializer Serializer = new XmlSerializer(typeof(DocumentData));
         private DAssemblyDocEvents_ActiveConfigChangePostNotifyEventHandler assemblyActiveConfigChange;
@@ -34,6 +34,9 @@ namespace SolidWorks.Interop.Impl
         private DPartDocEvents_FileSavePostNotifyEventHandler partSavePost;
         private DPartDocEvents_FileSavePreNotifyEventHandler partSavePre;
         private DPartDocEvents_NewSelectionNotifyEventHandler partNewSelection;
+        private DPartDocEvents_UserSelectionPostNotifyEventHandler partUserSelectionPost;
+        private DAssemblyDocEvents_UserSelectionPostNotifyEventHandler assemblyUserSelectionPost;
+        private DDrawingDocEvents_UserSelectionPostNotifyEventHandler drawingUserSelectionPost;
         private readonly SwModelView modelView = new SwModelView();
         private readonly SwSelectionMgr selectionManager;
 
@@ -64,6 +67,9 @@ namespace SolidWorks.Interop.Impl
         event DPartDocEvents_FileSavePostNotifyEventHandler DPartDocEvents_Event.FileSavePostNotify { add { partSavePost += value; } remove { partSavePost -= value; } }
         event DPartDocEvents_FileSavePreNotifyEventHandler DPartDocEvents_Event.FileSavePreNotify { add { partSavePre += value; } remove { partSavePre -= value; } }
         event DPartDocEvents_NewSelectionNotifyEventHandler DPartDocEvents_Event.NewSelectionNotify { add { partNewSelection += value; } remove { partNewSelection -= value; } }
+        event DPartDocEvents_UserSelectionPostNotifyEventHandler DPartDocEvents_Event.UserSelectionPostNotify { add { partUserSelectionPost += value; } remove { partUserSelectionPost -= value; } }
+        event DAssemblyDocEvents_UserSelectionPostNotifyEventHandler DAssemblyDocEvents_Event.UserSelectionPostNotify { add { assemblyUserSelectionPost += value; } remove { assemblyUserSelectionPost -= value; } }
+        event DDrawingDocEvents_UserSelectionPostNotifyEventHandler DDrawingDocEvents_Event.UserSelectionPostNotify { add { drawingUserSelectionPost += value; } remove { drawingUserSelectionPost -= value; } }
 
         /// <summary>A drawing's active view (the sheet's own view when none is active), which is
         /// also the document's window; a model's window.</summary>
@@ -100,14 +106,175 @@ namespace SolidWorks.Interop.Impl
 
         public void EditTemplate() => EditingTemplate = true;
 
-        public ModelDocExtension Extension => new SwModelDocExtension(this);
-
-        public FeatureManager FeatureManager => new SwFeatureManager(this);
-
         public bool ForceRebuild() => EditRebuild3();
 
         /// <summary>Nothing is ever copied (see EditCopy), so nothing is pasted.</summary>
         public bool PasteSheet(int InsertOption, int RenameOption) => false;
+
+        /// <summary>Back to editing the assembly itself: the stand-in edits no components in place.</summary>
+        public bool EditAssembly() => true;
+
+        /// <summary>An entity of the model (or of a model a drawing view shows) by its name (a vertex),
+        /// or null when there is none.</summary>
+        internal object Entity(string name)
+        {
+            VertexData vertex = name == null ? null : Data.Vertices.FirstOrDefault(v => v.Name == name);
+            if (vertex != null)
+                return new SwVertex(this, vertex);
+            EdgeData edge = name == null ? null : Data.Edges.FirstOrDefault(e => e.Name == name);
+            if (edge != null)
+                return new SwEdge(this, edge);
+            VertexData refPoint = name == null ? null : Data.ReferencePoints.FirstOrDefault(p => p.Name == name);
+            if (refPoint != null)
+                return new SwRefPoint(this, refPoint);
+            SketchData sketch = name == null ? null : Data.Sketches.FirstOrDefault(s => s.Points.Any(p => p.Name + "@" + s.Name == name));
+            if (sketch != null)
+                return new SwSketchPoint(this, new SwSketch(this, sketch), sketch.Points.First(p => p.Name + "@" + sketch.Name == name));
+            sketch = name == null ? null : Data.Sketches.FirstOrDefault(s => s.Segments.Any(g => g.Name + "@" + s.Name == name));
+            if (sketch != null)
+                return new SwSketchSegment(this, new SwSketch(this, sketch), sketch.Segments.First(g => g.Name + "@" + sketch.Name == name));
+            string[] parts = name?.Split('@');
+            ComponentData component = parts?.Length == 2 ? Data.Components.FirstOrDefault(c => c.Name == parts[1]) : null;
+            if (component != null)
+            {
+                var swComponent = new SwComponent(this, component);
+                VertexData componentVertex = (swComponent.GetModelDoc2() as SwDocument)?.Data.Vertices.FirstOrDefault(v => v.Name == parts[0]);
+                return componentVertex == null ? null : new SwVertex(this, componentVertex, swComponent);
+            }
+            var models = Data.Sheets.SelectMany(s => s.Views).Select(v => ViewOf(v).ReferencedDocument as SwDocument).Where(d => d != null && d != this);
+            return name == null ? null : models.Select(d => d.Entity(name)).FirstOrDefault(e => e != null);
+        }
+
+        /// <summary>Opens the selected sketch for editing.</summary>
+        public void EditSketch()
+        {
+            if (selectionManager.First()?.item is SwSketch sketch)
+                ActiveSketch = sketch.Data;
+        }
+
+        public ModelDocExtension Extension => new SwModelDocExtension(this);
+
+        /// <summary>The features of the tree the document file holds: its coordinate systems, reference
+        /// points and sketches, then the top level of its other features (which walk on by themselves).</summary>
+        internal System.Collections.Generic.List<Feature> Features => Data.CoordinateSystems.Select(c => (Feature)new SwCoordinateSystem(this, c))
+            .Concat(Data.ReferencePoints.Select(p => new SwRefPoint(this, p))).Concat(Data.Sketches.Select(s => new SwSketch(this, s)))
+            .Concat(Data.Features.Select(f => new SwTreeFeature(this, Data.Features, f)))
+            .Concat(Data.Attributes.Select(a => new SwAttributeFeature(this, a))).ToList();
+
+        public dynamic FirstFeature() => Features.FirstOrDefault();
+
+        internal object NextFeature(Feature feature)
+        {
+            var features = Features;
+            int index = features.IndexOf(feature) + 1;
+            return index > 0 && index < features.Count ? features[index] : null;
+        }
+
+        /// <summary>The sketch open for editing (Insert3DSketch opens and closes one), or null.</summary>
+        internal SketchData ActiveSketch { get; private set; }
+
+        public object GetActiveSketch2() => ActiveSketch == null ? null : new SwSketch(this, ActiveSketch);
+
+        /// <summary>The box around the model's vertices: xmin, ymin, zmin, xmax, ymax, zmax.</summary>
+        public object GetBox(int Options)
+        {
+            if (Data.Vertices.Count == 0)
+                return new double[6];
+            return new[] { Data.Vertices.Min(v => v.X), Data.Vertices.Min(v => v.Y), Data.Vertices.Min(v => v.Z), Data.Vertices.Max(v => v.X), Data.Vertices.Max(v => v.Y), Data.Vertices.Max(v => v.Z) };
+        }
+
+        /// <summary>The first note of a part or assembly.</summary>
+        public object GetFirstAnnotation() => Data.Notes.Count == 0 ? null : new SwNote(this, null, Data.Notes[0]).GetAnnotation();
+
+        public object GetFirstAnnotation2() => GetFirstAnnotation();
+
+        public object GetPartBox(bool NoUpdate) => GetBox(0);
+
+        /// <summary>The document's own option where it has one, else as set in the application's options.</summary>
+        public bool GetUserPreferenceToggle(int UserPreferenceValue) => UserPreferenceToggles.TryGetValue(UserPreferenceValue, out bool value) ? value : Application.GetUserPreferenceToggle(UserPreferenceValue);
+
+        /// <summary>Opens a new 3D sketch, or closes the one open.</summary>
+        public void Insert3DSketch()
+        {
+            if (ActiveSketch != null)
+            {
+                ActiveSketch = null;
+                return;
+            }
+            ActiveSketch = new SketchData { Is3D = true, Name = "3DSketch" + (Data.Sketches.Count + 1) };
+            Data.Sketches.Add(ActiveSketch);
+            Dirty = true;
+        }
+
+        /// <summary>A note with the text, on the current layer; attached to the entity selected first
+        /// (at its point), if any. In a drawing such a note goes to the view of the pick (or the active
+        /// view, else the current sheet); any other goes to the current sheet at the point last
+        /// selected.</summary>
+        public dynamic InsertNote(string Text)
+        {
+            var note = new NoteData { Text = Text, Name = "DetailItem" + (Data.Notes.Count + Data.Sheets.Sum(s => s.Notes.Count + s.Views.Sum(v => v.Notes.Count)) + 1), Layer = Data.CurrentLayer };
+            var entry = selectionManager.First();
+            bool drawing = Data.Type == (int)swDocumentTypes_e.swDocDRAWING;
+            if (drawing && CurrentSheet == null)
+                return null;
+            bool entity = entry?.item is SwSketchPoint || entry?.item is SwRefPoint || entry?.item is SwEdge || entry?.item is SwSketchSegment || entry?.item is SwVertex;
+            ViewData activeView = CurrentSheet?.Views.FirstOrDefault(v => v.Name == Data.ActiveView);
+            ViewData view = !drawing ? null : entity ? (entry?.view as SwView)?.Data ?? activeView ?? CurrentSheet : CurrentSheet;
+            if (drawing && !entity)
+            {
+                double[] point = LastSelectionPoint();
+                note.X = point[0];
+                note.Y = point[1];
+            }
+            if (entry?.item is SwSketchPoint sketchPoint)
+            {
+                note.Attached = SwSelectionMgr.NameOf(sketchPoint);
+                note.Leader = new[] { sketchPoint.X, sketchPoint.Y, sketchPoint.Z };
+                note.X = sketchPoint.X;
+                note.Y = sketchPoint.Y;
+                note.Z = sketchPoint.Z;
+            }
+            if (entry?.item is SwRefPoint refPoint)
+            {
+                note.Attached = refPoint.Name;
+                note.Leader = new[] { refPoint.Data.X, refPoint.Data.Y, refPoint.Data.Z };
+                note.X = refPoint.Data.X;
+                note.Y = refPoint.Data.Y;
+                note.Z = refPoint.Data.Z;
+            }
+            if (entry?.item is SwEdge || entry?.item is SwSketchSegment)
+            {
+                // a note on an edge or sketch segment stands where it was picked
+                note.Attached = SwSelectionMgr.NameOf(entry.Value.item);
+                note.Leader = entry.Value.point;
+                note.X = entry.Value.point[0];
+                note.Y = entry.Value.point[1];
+                note.Z = entry.Value.point[2];
+            }
+            if (entry?.item is SwVertex vertex)
+            {
+                // in a drawing the note stands where the vertex was picked on the sheet, or where the
+                // active view shows it
+                double[] point = (double[])vertex.GetPoint();
+                if (vertex.Component != null)
+                    point = ((SwMathTransform)vertex.Component.Transform2).Apply(point);
+                if (entry.Value.view != null)
+                    point = entry.Value.point;
+                else if (view != null && view != CurrentSheet)
+                    point = ((SwMathTransform)ViewOf(view).ModelToViewTransform).Apply(point);
+                note.Attached = vertex.SelectName;
+                note.Leader = point;
+                note.X = point[0];
+                note.Y = point[1];
+                note.Z = point[2];
+            }
+            (view?.Notes ?? Data.Notes).Add(note);
+            Dirty = true;
+            return new SwNote(this, view, note);
+        }
+
+        /// <summary>Closes the sketch open for editing (the stand-in opens no 2D sketches).</summary>
+        public void InsertSketch() => ActiveSketch = null;
         public int FeatureManagerWidth { get; set; } = 200;
 
         /// <summary>Views saved under a name (NameView), as the user's named views.</summary>
@@ -115,9 +282,10 @@ namespace SolidWorks.Interop.Impl
 
         public string PathName { get; private set; }
 
-        public void ResetBlockingState()
-        {
-        }
+        /// <summary>swUserBlockingState_e the add-in set: the user may not change the model while it is set.</summary>
+        public int BlockingState { get; private set; }
+
+        public void ResetBlockingState() => BlockingState = 0;
 
         public object SelectionManager => selectionManager;
 
@@ -274,10 +442,23 @@ namespace SolidWorks.Interop.Impl
             return SwTreeFeature.Find(this, Data.Features, Name);
         }
 
-        /// <summary>The feature tree: the document's features, then its attributes.</summary>
-        public dynamic FirstFeature() => Data.Features.Count == 0 ? FirstAttributeFeature() : new SwTreeFeature(this, Data.Features, Data.Features[0]);
-
         internal SwAttributeFeature FirstAttributeFeature() => Data.Attributes.Count == 0 ? null : new SwAttributeFeature(this, Data.Attributes[0]);
+
+        public FeatureManager FeatureManager => new SwFeatureManager(this);
+
+        private SwTreeFeature FindFeature(List<FeatureData> features, string name)
+        {
+            foreach (FeatureData feature in features)
+            {
+                if (feature.Name == name)
+                    return new SwTreeFeature(this, features, feature);
+                SwTreeFeature found = FindFeature(feature.SubFeatures, name);
+                if (found != null)
+                    return found;
+            }
+            return null;
+        }
+
 
         /// <summary>Exports a part's views or flat pattern to DXF/DWG: a small text file naming the
         /// format, the source, the configuration and the views.</summary>
@@ -396,9 +577,6 @@ namespace SolidWorks.Interop.Impl
         /// <summary>The document's text format for the kind of annotation: the font of new notes.</summary>
         public dynamic GetUserPreferenceTextFormat(int UserPreferenceValue) => new SwTextFormat();
 
-        /// <summary>The document's option as set in the application's options.</summary>
-        public bool GetUserPreferenceToggle(int UserPreferenceValue) => Application.GetUserPreferenceToggle(UserPreferenceValue);
-
         /// <summary>Per sheet an array of its sheet view and its views.</summary>
         public object GetViews() => Data.Sheets.Select(s => (object)SwSketchBlockDefinition.ViewsOf(s).Select(v => (object)new SwView(this, s, v)).ToArray()).ToArray();
 
@@ -408,7 +586,7 @@ namespace SolidWorks.Interop.Impl
 
         public TableAnnotation InsertTableAnnotation2(bool UseAnchorPoint, double X, double Y, int AnchorType, string TableTemplate, int Rows, int Columns)
         {
-            SheetData sheet = CurrentSheet;
+            ViewData sheet = Data.Type == (int)swDocumentTypes_e.swDocDRAWING ? CurrentSheet : ModelView;
             if (sheet == null)
                 return null;
             TableData table;
@@ -435,6 +613,8 @@ namespace SolidWorks.Interop.Impl
             Dirty = true;
             return new SwTableAnnotation(this, sheet, table);
         }
+
+        public bool IsOpenedViewOnly() => false;
 
         /// <summary>The model dimensions (swInsertAnnotation_e: 8 those marked for drawing, 0x80000
         /// those not marked) in the views of the current sheet that show a model; a dimension goes
@@ -486,23 +666,8 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
-        /// <summary>A note on the current sheet at the point last selected, on the current layer.</summary>
-        public dynamic InsertNote(string Text)
-        {
-            SheetData sheet = CurrentSheet;
-            if (sheet == null)
-                return null;
-            double[] point = LastSelectionPoint();
-            var note = new NoteData { Text = Text, Name = "DetailItem" + (sheet.Notes.Count + 1), X = point[0], Y = point[1], Layer = Data.CurrentLayer };
-            sheet.Notes.Add(note);
-            Dirty = true;
-            return new SwNote(this, sheet, note);
-        }
-
         /// <summary>A weldment part holds a weld member feature ("WeldMemberFeat").</summary>
         public bool IsWeldment() => Data.Weldment || Data.Features.Any(f => f.Type == "WeldMemberFeat");
-
-        public bool IsOpenedViewOnly() => false;
 
         public ModelViewManager ModelViewManager => modelView;
 
@@ -511,6 +676,9 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>The summary information field (swSummInfoField_e), as Model(n) reads it.</summary>
         public string this[int FieldId] => SummaryInfo[FieldId];
+
+        /// <summary>The notes and tables of a part or assembly, as a view holds those of a drawing.</summary>
+        internal ViewData ModelView => new ViewData { Notes = Data.Notes, Tables = Data.Tables };
 
         internal double[] LastSelectionPoint()
         {
@@ -552,6 +720,13 @@ namespace SolidWorks.Interop.Impl
             partNewSelection?.Invoke();
             assemblyNewSelection?.Invoke();
             drawingNewSelection?.Invoke();
+        }
+
+        internal void RaiseUserSelectionPost()
+        {
+            partUserSelectionPost?.Invoke();
+            assemblyUserSelectionPost?.Invoke();
+            drawingUserSelectionPost?.Invoke();
         }
 
         public int Save2(bool Silent)
@@ -676,6 +851,33 @@ namespace SolidWorks.Interop.Impl
             return old;
         }
 
+        /// <summary>Replaces a selected edge with its midpoint.</summary>
+        public bool SelectMidpoint()
+        {
+            if (!(selectionManager.First()?.item is SwEdge edge))
+                return false;
+            selectionManager.Clear();
+            double[] point = edge.MidPoint();
+            selectionManager.Select(new SwEdgePoint(edge, point), (int)swSelectType_e.swSelPOINTREFS, 0, null, point);
+            return true;
+        }
+
+        public void SetAddToDB(bool Setting) => AddToDB = Setting;
+
+        /// <summary>Sketch entities are added straight to the model, without snapping.</summary>
+        public bool AddToDB { get; private set; }
+
+        public void SetBlockingState(int StateIn) => BlockingState = StateIn;
+
+        public bool SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag)
+        {
+            UserPreferenceToggles[UserPreferenceValue] = OnFlag;
+            return true;
+        }
+
+        /// <summary>A drawing view of this document.</summary>
+        internal SwView ViewOf(ViewData view) => new SwView(this, Data.Sheets.FirstOrDefault(s => s == view || s.Views.Contains(view)), view);
+
         private static void SetPaper(SheetData sheet, int paperSize, double width, double height)
         {
             double[][] sizes = { new[] { 0.2794, 0.2159 }, new[] { 0.2159, 0.2794 }, new[] { 0.4318, 0.2794 }, new[] { 0.5588, 0.4318 }, new[] { 0.8636, 0.5588 }, new[] { 1.1176, 0.8636 },
@@ -706,10 +908,6 @@ namespace SolidWorks.Interop.Impl
             sheet.Template = TemplateIn == 12 ? TemplateName : "";
             Dirty = true;
             return true;
-        }
-
-        public void SetBlockingState(int StateID)
-        {
         }
 
         public void SetSaveFlag() => Dirty = true;
@@ -790,8 +988,6 @@ namespace SolidWorks.Interop.Impl
         public bool BreakView() => false;
 
         public bool GetSaveFlag() => Dirty;
-
-        public object GetPartBox(bool NoConversion) { throw new System.NotImplementedException(); }
 
         public object LayerManager => new SwLayerMgr(this);
 

@@ -60,6 +60,9 @@ namespace SolidWorks.Interop.Impl
 
         public object GetNextDisplayDimension(object DispDim) => null;
 
+        /// <summary>swFeatureNameID_e of the feature: a table feature has none of those the callers ask for.</summary>
+        int IFeature.GetType() => 0;
+
         public object GetOwnerFeature() => null;
 
         public string GetTypeName() => GetTypeName2();

@@ -1,5 +1,6 @@
-// Stand-in for the SolidWorks FeatureManager of a document: the stand-in's feature tree holds
-// the document's features, then its attributes.
+// Stand-in for the SolidWorks FeatureManager of a document: its features (the stand-in's feature
+// tree holds the document's features, then its attributes).
+using System.Linq;
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
@@ -14,5 +15,6 @@ namespace SolidWorks.Interop.Impl
         }
 
         public int GetFeatureCount(bool TopLevelOnly) => document.Data.Features.Count + document.Data.Attributes.Count;
+        public object GetFeatures(bool TopLevelOnly) => document.Features.Cast<object>().ToArray();
     }
 }

@@ -1,4 +1,5 @@
-// Stand-in for a SolidWorks MathTransform: its 16 values (3x3 rotation, translation, scale).
+// Stand-in for a SolidWorks MathTransform. ArrayData as the API gives it: 9 values of the
+// rotation (rows), 3 of the translation, the scale, 3 unused; a point p goes to p * R * scale + t.
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
@@ -18,7 +19,13 @@ namespace SolidWorks.Interop.Impl
             ArrayData = (double[])values.Clone();
         }
 
+        /// <summary>The transform that changes nothing.</summary>
+        public static SwMathTransform Identity => new SwMathTransform(new double[] { 1, 0, 0, 0, 1, 0, 0, 0, 1, 0, 0, 0, 1, 0, 0, 0 });
+
         public object ArrayData { get; set; }
+
+        /// <summary>The point p moved: p * R * scale + t.</summary>
+        internal double[] Apply(double[] p) => (double[])(object)new SwMathPoint(p).MultiplyTransform(this).ArrayData;
 
         /// <summary>The transform back: transposed rotation, inverse scale, moved back.</summary>
         public MathTransform Inverse()

@@ -30,6 +30,13 @@ namespace SolidWorks.Interop.Impl
 
         public NamedProperty<CustomPropertyManager> CustomPropertyManager => new NamedProperty<CustomPropertyManager>(get_CustomPropertyManager);
 
+        public bool DeleteAttachment(string FileName)
+        {
+            bool removed = document.Data.Attachments.RemoveAll(a => string.Equals(System.IO.Path.GetFileName(a.Path), System.IO.Path.GetFileName(FileName), System.StringComparison.OrdinalIgnoreCase)) > 0;
+            document.Dirty |= removed;
+            return removed;
+        }
+
         public bool DeleteSelection2(int Options) => document.DeleteSelection(false);
 
         /// <summary>Sets the tolerance (swTolType_e and limits) of the selected display dimension.</summary>
@@ -54,13 +61,41 @@ namespace SolidWorks.Interop.Impl
             return configuration == null ? null : new SwCustomPropertyManager(document, configuration.Properties);
         }
 
+        public int GetAttachmentCount() => document.Data.Attachments.Count;
+
+        /// <summary>The attached files' paths (also handed back in Attachments). The document holds
+        /// their text: a file no longer on disk is written there again from it.</summary>
+        public object GetAttachments(ref object Attachments)
+        {
+            foreach (AttachmentData attachment in document.Data.Attachments)
+            {
+                if (!System.IO.File.Exists(attachment.Path))
+                {
+                    System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(attachment.Path));
+                    System.IO.File.WriteAllText(attachment.Path, attachment.Content);
+                }
+            }
+            Attachments = document.Data.Attachments.Select(a => a.Path).ToArray();
+            return Attachments;
+        }
+
         public int GetAnnotationCount() { throw new System.NotImplementedException(); }
 
         public object GetAnnotations() { throw new System.NotImplementedException(); }
 
+        public object GetCoordinateSystemTransformByName(string NameIn)
+        {
+            CoordinateSystemData system = document.Data.CoordinateSystems.FirstOrDefault(c => c.Name == NameIn);
+            return system == null ? null : new SwMathTransform(system.Transform);
+        }
+
+        /// <summary>The feature made last: the newest sketch.</summary>
+        public object GetLastFeatureAdded() => document.Data.Sketches.Count == 0 ? null : new SwSketch(document, document.Data.Sketches.Last());
+
         public int GetOLEObjectCount(int Options) { throw new System.NotImplementedException(); }
 
-        public object GetOLEObjects(int Options) { throw new System.NotImplementedException(); }
+        /// <summary>The document holds no OLE objects; attached files are no OLE packages here.</summary>
+        public object GetOLEObjects(int Options) => new object[0];
 
         /// <summary>The document's own option where it has one (SwDocument.UserPreferenceIntegers),
         /// else as set in the application's options (0 when not set).</summary>
@@ -84,6 +119,18 @@ namespace SolidWorks.Interop.Impl
         public int GetWhatsWrongCount() => ActiveConfiguration?.WhatsWrong.Count ?? 0;
 
         private ConfigurationData ActiveConfiguration => document.Data.Configurations.FirstOrDefault(c => c.Name == document.Data.ActiveConfiguration) ?? document.Data.Configurations.FirstOrDefault();
+
+        public bool InsertAttachment(string FileName, bool Link)
+        {
+            if (!System.IO.File.Exists(FileName))
+                return false;
+            document.Data.Attachments.Add(new AttachmentData { Path = FileName, Content = System.IO.File.ReadAllText(FileName) });
+            document.Dirty = true;
+            return true;
+        }
+
+        /// <summary>A general table on the current sheet of a drawing, or in a part or assembly.</summary>
+        public TableAnnotation InsertGeneralTableAnnotation(bool UseAnchorPoint, double X, double Y, int AnchorType, string TableTemplate, int Rows, int Columns) => document.InsertTableAnnotation2(UseAnchorPoint, X, Y, AnchorType, TableTemplate, Rows, Columns);
 
         /// <summary>Inserts the symbol on the current sheet at the point last selected (the
         /// sheet picked with SelectByID), with its texts by swSurfaceFinishSymbolText_e index.</summary>
@@ -132,8 +179,8 @@ namespace SolidWorks.Interop.Impl
         /// <summary>
         /// Selects a drawing view ("DRAWINGVIEW", by its name or the sheet's), a dimension
         /// ("DIMENSION", "name@view") or block instances ("SUBSKETCHINST", by name, "name@view" or
-        /// the name of the block's file) of the current sheet; any other type by name: a sheet or
-        /// an annotation ("name@sheet").
+        /// the name of the block's file) of the current sheet; any other type by name: an entity
+        /// (vertex), feature or component of the model, a sheet or an annotation ("name@sheet").
         /// </summary>
         public bool SelectByID2(string Name, string Type, double X, double Y, double Z, bool Append, int Mark, object Callout, int SelectOption)
         {
@@ -172,7 +219,14 @@ namespace SolidWorks.Interop.Impl
                     }
                     return found;
                 default:
-                    return document.SelectByName(Name, X, Y, Mark);
+                    // an entity (vertex), feature or component of the model by its name, else a sheet or an annotation
+                    object item = document.Entity(Name) ?? document.Features.FirstOrDefault(f => f.Name == Name)
+                        ?? (object)document.Data.Components.Where(c => c.Name == Name).Select(c => new SwComponent(document, c)).FirstOrDefault();
+                    if (item == null)
+                        return document.SelectByName(Name, X, Y, Mark);
+                    int type = item is SwVertex ? (int)swSelectType_e.swSelVERTICES : item is SwComponent ? (int)swSelectType_e.swSelCOMPONENTS : (int)swSelectType_e.swSelNOTHING;
+                    selection.Select(item, type, Mark, null, new[] { X, Y, Z });
+                    return true;
             }
         }
 

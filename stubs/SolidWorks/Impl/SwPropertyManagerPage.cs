@@ -71,6 +71,8 @@ namespace SolidWorks.Interop.Impl
                 CloseError = error.Message;
                 return;
             }
+            foreach (var control in Controls)
+                control.ClearSelection();
             Raise(h => h.AfterClose(), h => h.AfterClose(), h => h.AfterClose());
         }
 

@@ -2,6 +2,7 @@
 // button, bitmap button, label, combo box, selection box, number box, list box, window from
 // handle): their state. Setting a
 // value as the user does (Click, Type, Choose) calls the page handler as SolidWorks would.
+using System;
 using System.Collections.Generic;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
@@ -25,7 +26,6 @@ namespace SolidWorks.Interop.Impl
         }
 
         public bool AllowSelectInMultipleBoxes { get; set; }
-
         public int BackgroundColor { get; set; }
         public string Bitmap { get; private set; }
         public object Callout { get; set; }
@@ -50,6 +50,13 @@ namespace SolidWorks.Interop.Impl
         public int Id { get; }
 
         public List<string> Items { get; } = new List<string>();
+        /// <summary>Number box: minimum, maximum and increment set with SetRange.</summary>
+        public double[] Range { get; private set; }
+        /// <summary>Selection box: the names of the entities the user selected into it, in order.</summary>
+        public List<string> Selection { get; } = new List<string>();
+        private readonly List<(SwSelectionMgr manager, object item)> selected = new List<(SwSelectionMgr, object)>();
+        public bool SingleEntityOnly { get; set; }
+
         public bool SetPictureLabelByName(string ColorBitmap, string MaskBitmap)
         {
             Bitmap = ColorBitmap;
@@ -67,6 +74,32 @@ namespace SolidWorks.Interop.Impl
         public double Value { get; set; }
         public short Width { get; set; }
         public long WindowHandle { get; private set; }
+
+        /// <summary>Selection box: the entity selected at the index.</summary>
+        object IPropertyManagerPageSelectionbox.this[int Index] => Index >= 0 && Index < Selection.Count ? Selection[Index] : null;
+
+        /// <summary>Selection box: the page closes, its entities leave the document's selection.</summary>
+        internal void ClearSelection()
+        {
+            selected.ForEach(s => s.manager.Remove(s.item));
+            selected.Clear();
+            Selection.Clear();
+        }
+
+        /// <summary>Selection box: the user picks an entity while the box has the focus. The handler
+        /// may refuse it (OnSubmitSelection); else it is selected with the box's mark and listed.</summary>
+        public void Pick(SwSelectionMgr selection, object item, int type, double[] point = null, View view = null)
+        {
+            bool accepted = true;
+            string text = "";
+            page.Raise(h => accepted = h.OnSubmitSelection(Id, item, type, ref text), h => accepted = h.OnSubmitSelection(Id, item, type, ref text));
+            if (!accepted)
+                return;
+            selection.Select(item, type, Mark, view, point);
+            selected.Add((selection, item));
+            Selection.Add(SwSelectionMgr.NameOf(item));
+            page.Raise(h => h.OnSelectionboxListChanged(Id, Selection.Count), h => h.OnSelectionboxListChanged(Id, Selection.Count));
+        }
 
         public void AddItems(object Texts) => Items.AddRange(Texts is string text ? new[] { text } : (string[])Texts);
 
@@ -132,17 +165,15 @@ namespace SolidWorks.Interop.Impl
         public bool AllowMultipleSelectOfSameEntity { get; set; }
         public string EditText { get; set; } = "";
         public short ItemCount => (short)Items.Count;
-        int IPropertyManagerPageSelectionbox.ItemCount => Selections.Count;
+        int IPropertyManagerPageSelectionbox.ItemCount => Selection.Count;
         public int Mark { get; set; }
         public object Maximum { get; private set; }
         public object Minimum { get; private set; }
         public List<short> SelectedItems { get; } = new List<short>();
         public object SelectionFilters { get; private set; }
-        public List<object> Selections { get; } = new List<object>();
         public short Left { get; set; }
         public int OptionsForResize { get; set; }
         public int SetLastSeparator { get; set; }
-        public bool SingleEntityOnly { get; set; }
         public bool SpaceAfter { get; set; }
         public short Top { get; set; }
         string IPropertyManagerPageLabel.Value { get => Caption; set => Caption = value; }
@@ -175,6 +206,12 @@ namespace SolidWorks.Interop.Impl
         public bool SetBitmapByName(string ColorBitmap, string MaskBitmap)
         {
             Bitmap = ColorBitmap;
+            return true;
+        }
+
+        public bool SetRange(int Units, double Minimum, double Maximum, double Increment, bool Inclusive)
+        {
+            Range = new[] { Minimum, Maximum, Increment };
             return true;
         }
 

@@ -35,8 +35,6 @@ namespace SolidWorks.Interop.Impl
         public object GetProperties2() => new[] { 12, 12, 1, 1, 1, Data.Width, Data.Height, 0 };
 
         /// <summary>The sheet's width and height in metres; answers swDwgPapersUserDefined (12).</summary>
-        public object GetViews() => Data.Views.Count == 0 ? null : Data.Views.Select(v => (object)new SwView(document, Data, v)).ToArray();
-
         public int GetSize(ref double Width, ref double Height)
         {
             Width = Data.Width;
@@ -45,6 +43,9 @@ namespace SolidWorks.Interop.Impl
         }
 
         public dynamic GetTemplateSketch() => new SwSketch(document, Data);
+
+        public object GetViews() => Data.Views.Count == 0 ? null : Data.Views.Select(v => (object)new SwView(document, Data, v)).ToArray();
+
         public string GetDrawingZone(double X, double Y) { throw new System.NotImplementedException(); }
     }
 }

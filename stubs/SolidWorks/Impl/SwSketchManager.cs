@@ -1,6 +1,6 @@
-// Stand-in for the SolidWorks SketchManager of a drawing: block definitions of the document and
-// block instances in the active view of the current sheet (or the sheet itself). A block file is
-// a plain XML file holding one <Block>.
+// Stand-in for the SolidWorks SketchManager of a document: the sketch being edited; in a drawing
+// block definitions of the document and block instances in the active view of the current sheet
+// (or the sheet itself). A block file is a plain XML file holding one <Block>.
 using System.IO;
 using System.Linq;
 using System.Xml.Serialization;
@@ -17,6 +17,8 @@ namespace SolidWorks.Interop.Impl
         {
             this.document = document;
         }
+
+        public object ActiveSketch => document.GetActiveSketch2();
 
         /// <summary>Whether sketch entities are added straight to the database (no snapping);
         /// the stand-in does not snap either way.</summary>
@@ -35,8 +37,18 @@ namespace SolidWorks.Interop.Impl
 
         public bool AutoSolve { get; set; }
 
-        /// <summary>A sketch point; the stand-in keeps no sketch geometry, so it is only the point.</summary>
-        public object CreatePoint(double X, double Y, double Z) => new SwMathPoint(new[] { X, Y, Z });
+        /// <summary>A point in the sketch open for editing, or null when none is open.</summary>
+        public SketchPoint CreatePoint(double X, double Y, double Z)
+        {
+            if (document.ActiveSketch == null)
+                return null;
+            var point = new VertexData { Name = "Point" + (document.ActiveSketch.Points.Count + 1), X = X, Y = Y, Z = Z };
+            document.ActiveSketch.Points.Add(point);
+            document.Dirty = true;
+            return new SwSketchPoint(document, new SwSketch(document, document.ActiveSketch), point);
+        }
+
+        public bool DisplayWhenAdded { get; set; } = true;
 
         /// <summary>The stand-in keeps no block being edited.</summary>
         public bool EditSketchBlock() => false;

@@ -78,6 +78,11 @@ namespace SolidWorks.Interop.Impl
 
         public dynamic GetNextSubFeature() => Next();
 
+        /// <summary>swFeatureNameID_e: none of those the callers ask for.</summary>
+        int IFeature.GetType() => 0;
+
+        public object GetSpecificFeature() { throw new System.NotImplementedException(); }
+
         /// <summary>The feature whose sub-feature this is (null at the top of the tree).</summary>
         public object GetOwnerFeature() => Owner(document.Data.Features, null);
 
@@ -100,8 +105,6 @@ namespace SolidWorks.Interop.Impl
         public string GetTypeName() => Data.Type;
 
         public string GetTypeName2() => Data.Type;
-
-        public object GetSpecificFeature() { throw new System.NotImplementedException(); }
 
         public bool IsSuppressed() { throw new System.NotImplementedException(); }
 

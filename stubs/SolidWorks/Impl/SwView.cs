@@ -1,9 +1,11 @@
 // Stand-in for a SolidWorks drawing View. As in SolidWorks, the first view of a drawing is the
 // sheet itself; GetNextView walks on through the sheet's views.
+using System;
 using System.Collections.Generic;
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
@@ -71,6 +73,9 @@ namespace SolidWorks.Interop.Impl
 
         public object GetDisplayDimensions() => Data.Dimensions.Count == 0 ? null : Data.Dimensions.Select(d => (object)new SwDisplayDimension(document, Data, d)).ToArray();
 
+        /// <summary>The annotation of the view's first note.</summary>
+        public object GetFirstAnnotation() => (GetFirstNote() as SwNote)?.GetAnnotation();
+
         public int GetDisplayMode2() => Data.DisplayMode;
 
         public object GetFirstAnnotation3()
@@ -107,6 +112,8 @@ namespace SolidWorks.Interop.Impl
 
         /// <summary>The view's box on the sheet; the sheet's own view covers the whole sheet.</summary>
         public object GetOutline() => Data == sheet ? new[] { 0.0, 0.0, sheet.Width, sheet.Height } : Data.Outline ?? new double[4];
+
+        public object GetPolylines(short Options = 0) => throw new NotImplementedException();
 
         public int GetSFSymbolCount() => Data.SFSymbols.Count;
 
@@ -179,6 +186,16 @@ namespace SolidWorks.Interop.Impl
 
         public bool IsBroken() => false;
 
+        /// <summary>Model to sheet: the view's scale, the model's origin at the centre of its box.</summary>
+        public object ModelToViewTransform
+        {
+            get
+            {
+                var centre = (double[])(object)Position;
+                return new SwMathTransform(new[] { 1, 0, 0, 0, 1, 0, 0, 0, 1, centre[0], centre[1], 0, ScaleDecimal, 0, 0, 0 });
+            }
+        }
+
         public string Name
         {
             get => Data.Name;
@@ -226,7 +243,7 @@ namespace SolidWorks.Interop.Impl
         /// <summary>The view shows a whole model (a part or an assembly), not one component.</summary>
         public DrawingComponent RootDrawingComponent => new SwDrawingComponent(null);
 
-        /// <summary>The scale as one number (ScaleRatio's numerator by its denominator).</summary>
+        /// <summary>The scale as one number: the ratio's numerator over its denominator.</summary>
         public double ScaleDecimal
         {
             get { double[] ratio = (double[])ScaleRatio; return ratio[0] / ratio[1]; }

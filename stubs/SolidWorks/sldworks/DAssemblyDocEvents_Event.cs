@@ -10,5 +10,6 @@ namespace SolidWorks.Interop.sldworks
         event DAssemblyDocEvents_FileSavePreNotifyEventHandler FileSavePreNotify;
         event DAssemblyDocEvents_NewSelectionNotifyEventHandler NewSelectionNotify;
         event DAssemblyDocEvents_ActiveConfigChangePostNotifyEventHandler ActiveConfigChangePostNotify;
+        event DAssemblyDocEvents_UserSelectionPostNotifyEventHandler UserSelectionPostNotify;
     }
 }

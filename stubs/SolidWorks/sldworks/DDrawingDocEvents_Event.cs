@@ -9,5 +9,6 @@ namespace SolidWorks.Interop.sldworks
         event DDrawingDocEvents_FileSavePreNotifyEventHandler FileSavePreNotify;
         event DDrawingDocEvents_NewSelectionNotifyEventHandler NewSelectionNotify;
         event DDrawingDocEvents_RegenPostNotifyEventHandler RegenPostNotify;
+        event DDrawingDocEvents_UserSelectionPostNotifyEventHandler UserSelectionPostNotify;
     }
 }

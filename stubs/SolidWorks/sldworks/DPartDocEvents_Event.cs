@@ -9,5 +9,6 @@ namespace SolidWorks.Interop.sldworks
         event DPartDocEvents_FileSavePreNotifyEventHandler FileSavePreNotify;
         event DPartDocEvents_NewSelectionNotifyEventHandler NewSelectionNotify;
         event DPartDocEvents_ActiveConfigChangePostNotifyEventHandler ActiveConfigChangePostNotify;
+        event DPartDocEvents_UserSelectionPostNotifyEventHandler UserSelectionPostNotify;
     }
 }

@@ -4,6 +4,7 @@ namespace SolidWorks.Interop.sldworks
     public interface IAnnotation
     {
         object AnnotationView { get; }
+        bool DeSelect();
         int GetArrowHeadStyleAtIndex(int Index);
         object GetAttachedEntities3();
         int GetAttachedEntityCount3();
@@ -13,6 +14,7 @@ namespace SolidWorks.Interop.sldworks
         dynamic GetLeaderPointsAtIndex(int Index);
         int GetLeaderStyle();
         string GetName();
+        object GetNext();
         object GetNext3();
         object GetPosition();
         object GetSpecificAnnotation();
@@ -28,6 +30,7 @@ namespace SolidWorks.Interop.sldworks
         bool Select(bool AppendFlag);
         bool Select2(bool AppendFlag, int Mark);
         bool Select3(bool AppendFlag, object Data);
+        object SetLeader3(int LeaderStyle, int LeaderSide, bool SmartArrowHeadStyle, bool Perpendicular, bool AllAttached, bool Bent);
         bool SetName(string NameIn);
         bool SetPosition(double X, double Y, double Z);
         bool SetPosition2(double X, double Y, double Z);

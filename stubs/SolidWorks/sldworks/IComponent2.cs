@@ -12,6 +12,7 @@ namespace SolidWorks.Interop.sldworks
         bool IsSuppressed();
         string Name2 { get; set; }
         string ReferencedConfiguration { get; set; }
+        MathTransform Transform2 { get; set; }
         bool Select(bool Append);
         int SetSuppression(int State);
         int Visible { get; set; }

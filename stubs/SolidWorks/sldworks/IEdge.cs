@@ -4,6 +4,10 @@ namespace SolidWorks.Interop.sldworks
     public interface IEdge
     {
         object GetCurve();
+        object GetCurveParams2();
         object GetCurveParams3();
+        object GetEndVertex();
+        object GetStartVertex();
+        bool Select2(bool Append, int Mark);
     }
 }

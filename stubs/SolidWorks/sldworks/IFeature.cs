@@ -18,6 +18,7 @@ namespace SolidWorks.Interop.sldworks
         object GetOwnerFeature();
         object GetSpecificFeature();
         dynamic GetSpecificFeature2();
+        int GetType();
         string GetTypeName();
         string GetTypeName2();
         bool IsSuppressed();

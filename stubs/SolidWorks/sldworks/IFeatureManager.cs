@@ -4,5 +4,6 @@ namespace SolidWorks.Interop.sldworks
     public interface IFeatureManager
     {
         int GetFeatureCount(bool TopLevelOnly);
+        object GetFeatures(bool TopLevelOnly);
     }
 }

@@ -14,11 +14,13 @@ namespace SolidWorks.Interop.sldworks
         void EditCopy();
         void EditDelete();
         bool EditRebuild3();
+        void EditSketch();
         ModelDocExtension Extension { get; }
         FeatureManager FeatureManager { get; }
         dynamic FirstFeature();
         bool ForceRebuild3(bool TopOnly);
         object GetActiveConfiguration();
+        object GetActiveSketch2();
         int GetBendState();
         int GetBlockingState();
         dynamic GetConfigurationByName(string Name);
@@ -28,6 +30,8 @@ namespace SolidWorks.Interop.sldworks
         int GetCustomInfoType3(string Configuration, string FieldName);
         string GetCustomInfoValue(string Configuration, string FieldName);
         int GetFeatureManagerWidth();
+        object GetFirstAnnotation();
+        object GetFirstAnnotation2();
         object GetFirstModelView();
         dynamic GetLayerManager();
         dynamic GetNext();
@@ -40,7 +44,9 @@ namespace SolidWorks.Interop.sldworks
         dynamic GetUserPreferenceTextFormat(int UserPreferenceValue);
         bool GetUserPreferenceToggle(int UserPreferenceValue);
         void GraphicsRedraw2();
+        void Insert3DSketch();
         dynamic InsertNote(string Text);
+        void InsertSketch();
         bool IsOpenedViewOnly();
         ModelViewManager ModelViewManager { get; }
         object Parameter(string StringIn);
@@ -54,8 +60,11 @@ namespace SolidWorks.Interop.sldworks
         bool SaveAs4(string Name, int Version, int Options, ref int Errors, ref int Warnings);
         bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z);
         dynamic SelectionManager { get; }
+        bool SelectMidpoint();
+        void SetAddToDB(bool Setting);
         int SetFeatureManagerWidth(int Width);
         void SetSaveFlag();
+        bool SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag);
         bool ShowConfiguration(string ConfigurationName);
         bool ShowConfiguration2(string ConfigurationName);
         void ShowNamedView2(string VName, int ViewId);

@@ -6,6 +6,7 @@ namespace SolidWorks.Interop.sldworks
         Annotation GetAnnotation();
         dynamic GetAttachPos();
         dynamic GetExtent();
+        object GetLeaderInfo();
         string GetName();
         dynamic GetNext();
         string GetText();
@@ -14,11 +15,17 @@ namespace SolidWorks.Interop.sldworks
         int GetTextCount();
         double GetTextHeightAtIndex(int Index);
         double GetTextLineSpacingAtIndex(int Index);
+        object GetTextPoint();
+        object GetTextPoint2();
         object GetTextPositionAtIndex(int Index);
         bool IsAttached();
         string PropertyLinkedText { get; set; }
+        bool SetBalloon(int Style, int Size);
         bool SetName(string NameIn);
         bool SetText(string Text);
+        bool SetTextJustification(int Justification);
+        bool SetTextPoint(double X, double Y, double Z);
         string TagName { get; set; }
+        bool TextRightToLeft { get; set; }
     }
 }

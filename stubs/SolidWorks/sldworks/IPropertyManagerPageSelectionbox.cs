@@ -6,6 +6,7 @@ namespace SolidWorks.Interop.sldworks
         bool AllowMultipleSelectOfSameEntity { get; set; }
         bool AllowSelectInMultipleBoxes { get; set; }
         object Callout { get; set; }
+        [System.Runtime.CompilerServices.IndexerName("Item")] object this[int Index] { get; }
         object GetSelectedItems();
         short Height { get; set; }
         int ItemCount { get; }

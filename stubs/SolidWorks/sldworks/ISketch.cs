@@ -5,6 +5,9 @@ namespace SolidWorks.Interop.sldworks
     {
         int GetSketchBlockInstanceCount();
         dynamic GetSketchBlockInstances();
+        object GetSketchPoints2();
+        int GetSketchPointsCount2();
+        bool Is3D();
         MathTransform ModelToSketchTransform { get; }
         object RelationManager { get; }
     }

@@ -3,9 +3,11 @@ namespace SolidWorks.Interop.sldworks
 {
     public interface ISketchManager
     {
+        object ActiveSketch { get; }
         bool AddToDB { get; set; }
         bool AutoSolve { get; set; }
-        object CreatePoint(double X, double Y, double Z);
+        SketchPoint CreatePoint(double X, double Y, double Z);
+        bool DisplayWhenAdded { get; set; }
         bool EditSketchBlock();
         bool EndEditSketchBlock(bool Rebuild);
         object GetSketchBlockDefinitions();

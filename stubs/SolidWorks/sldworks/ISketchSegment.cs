@@ -8,5 +8,6 @@ namespace SolidWorks.Interop.sldworks
         string GetName();
         object GetSketch();
         new int GetType();
+        bool Select2(bool Append, int Mark);
     }
 }

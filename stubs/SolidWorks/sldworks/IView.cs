@@ -17,6 +17,7 @@ namespace SolidWorks.Interop.sldworks
         object GetDimensionIds3();
         int GetDisplayDimensionCount();
         object GetDisplayDimensions();
+        object GetFirstAnnotation();
         int GetDisplayMode2();
         object GetFirstAnnotation3();
         dynamic GetFirstDisplayDimension5();
@@ -31,6 +32,7 @@ namespace SolidWorks.Interop.sldworks
         dynamic GetNotes();
         string GetOrientationName();
         object GetOutline();
+        object GetPolylines(short Options = 0);
         int GetSFSymbolCount();
         object GetSFSymbols();
         Sketch GetSketch();
@@ -43,6 +45,7 @@ namespace SolidWorks.Interop.sldworks
         BomTableAnnotation InsertBomTable5(bool UseAnchorPoint, double X, double Y, int AnchorType, int BomType, string Configuration, string TableTemplate, bool Hidden, int IndentedNumberingType, bool DetailedCutList, bool DissolvePartLevelRows);
         BomTableAnnotation InsertBomTable6(bool UseAnchorPoint, double X, double Y, int AnchorType, int BomType, string Configuration, string TableTemplate, bool Hidden, int IndentedNumberingType, bool DetailedCutList, bool DissolvePartLevelRows, bool DisplayAsOneItem);
         bool IsBroken();
+        object ModelToViewTransform { get; }
         string Name { get; set; }
         dynamic Position { get; set; }
         string ReferencedConfiguration { get; set; }

@@ -8,6 +8,8 @@ namespace SolidWorks.Interop.swconst
         swDetailingLinearTolPrecision = 30,
         swDetailingAngularDimPrecision = 31,
         swDetailingAngularTolPrecision = 32,
+        swDetailingNoOfDigits = 49,
+        swUnitsLinearDecimalPlaces = 50,
         swSystemColorsViewportBackground = 99,
         swSystemColorsSelectedItem1 = 100,
         swUnitsMassPropDecimalPlaces = 168,

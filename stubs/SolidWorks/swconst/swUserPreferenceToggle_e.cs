@@ -9,5 +9,7 @@ namespace SolidWorks.Interop.swconst
         swEdgesHiddenEdgeSelectionInWireframe = 4,
         swHLRDimensionsMeasurableEdge = 5,
         swWireframeDimensionsMeasurableEdge = 6,
+        swDisplayCoordinateSystems = 13,
+        swDisplayReferencePoints = 219,
     }
 }

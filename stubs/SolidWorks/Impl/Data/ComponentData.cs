@@ -5,8 +5,10 @@ using System.Xml.Serialization;
 
 namespace SolidWorks.Interop.Impl.Data
 {
-    /// <summary>A component of an assembly: the document it places, in which configuration, under a
-    /// name, its state and its own components.</summary>
+    /// <summary>A component of an assembly: the document it places (its file), in which
+    /// configuration, under a name, its state, its own components and its transform into the
+    /// assembly's space as the API gives it (9 values of the rotation, 3 of the translation, the
+    /// scale, 3 unused).</summary>
     public class ComponentData
     {
         [XmlElement("Component")]
@@ -21,5 +23,6 @@ namespace SolidWorks.Interop.Impl.Data
         public string Path { get; set; }
         [XmlAttribute]
         public bool Suppressed { get; set; }
+        public double[] Transform { get; set; } = { 1, 0, 0, 0, 1, 0, 0, 0, 1, 0, 0, 0, 1, 0, 0, 0 };
     }
 }

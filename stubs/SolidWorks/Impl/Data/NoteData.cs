@@ -4,15 +4,23 @@ using System.Xml.Serialization;
 
 namespace SolidWorks.Interop.Impl.Data
 {
-    /// <summary>A note; X and Y: its text point on the sheet in metres.</summary>
+    /// <summary>A note; X and Y: its text point on the sheet in metres (Z in a model).</summary>
     public class NoteData
     {
+        /// <summary>Name of the entity the note is attached to (its leader points there).</summary>
+        [XmlAttribute]
+        public string Attached { get; set; }
+        /// <summary>swBalloonStyle_e when shown as a balloon, else 0.</summary>
+        [XmlAttribute]
+        public int Balloon { get; set; }
         [XmlAttribute]
         public double CharHeight { get; set; } = 0.0035;
         [XmlAttribute]
         public bool Hidden { get; set; }
         [XmlAttribute]
         public string Layer { get; set; } = "";
+        /// <summary>Where the note's leader ends (its attach point), on the sheet or in the model.</summary>
+        public double[] Leader { get; set; }
         [XmlAttribute]
         public string Name { get; set; } = "";
         /// <summary>The attribute name of a note in a block.</summary>
@@ -29,5 +37,7 @@ namespace SolidWorks.Interop.Impl.Data
         public double X { get; set; }
         [XmlAttribute]
         public double Y { get; set; }
+        [XmlAttribute]
+        public double Z { get; set; }
     }
 }
