@@ -296,8 +296,9 @@ namespace SolidWorks.Interop.Impl
 
         public bool Visible { get; set; } = true;
 
-        /// <summary>Document options (swUserPreferenceIntegerValue_e): 26 angular unit (1 degrees), 29-32 precisions.</summary>
-        public Dictionary<int, int> UserPreferenceIntegers { get; } = new Dictionary<int, int> { [26] = 1, [29] = 2, [30] = 2, [31] = 0, [32] = 0 };
+        /// <summary>Document options (swUserPreferenceIntegerValue_e): 26 angular unit (1 degrees), 29-32 precisions,
+        /// 49/50 decimal places of detailing and of linear units (2, as a new document has them).</summary>
+        public Dictionary<int, int> UserPreferenceIntegers { get; } = new Dictionary<int, int> { [26] = 1, [29] = 2, [30] = 2, [31] = 0, [32] = 0, [49] = 2, [50] = 2 };
 
         /// <summary>Document options (swUserPreferenceToggle_e) set by the add-ins.</summary>
         public Dictionary<int, bool> UserPreferenceToggles { get; } = new Dictionary<int, bool>();
@@ -572,7 +573,8 @@ namespace SolidWorks.Interop.Impl
 
         public new int GetType() => Data.Type;
 
-        public int GetUserPreferenceIntegerValue(int UserPreferenceValue) => 2;
+        /// <summary>The document's option where it has one, else the application's (as Extension.GetUserPreferenceInteger).</summary>
+        public int GetUserPreferenceIntegerValue(int UserPreferenceValue) => ((SwModelDocExtension)Extension).GetUserPreferenceInteger(UserPreferenceValue, 0);
 
         /// <summary>The document's text format for the kind of annotation: the font of new notes.</summary>
         public dynamic GetUserPreferenceTextFormat(int UserPreferenceValue) => new SwTextFormat();
