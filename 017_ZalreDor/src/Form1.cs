@@ -44,8 +44,9 @@ namespace ZalreDor
         // is not there under Mono; only a Delete aimed at the pane is consumed anyway).
         IntPtr GetFocus() => FindFocused(this)?.Handle ?? IntPtr.Zero;
 
-        [DllImport("user32.dll", CharSet = CharSet.Auto, ExactSpelling = true)]
-        private static extern bool SetForegroundWindow(IntPtr hWnd);
+        // user32's SetForegroundWindow is not there under Mono (the call throws), and Mono gives a
+        // started process no window handle, so the window manager raises the started tool.
+        private static bool SetForegroundWindow(IntPtr hWnd) => false;
 
         private string sRegPath = "";
         private int selOccurCnt;

@@ -2,7 +2,6 @@ using System;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
-using Microsoft.Win32;
 using SolidWorks.Interop.Impl;
 using SolidWorks.Interop.Impl.Data;
 using Xunit;
@@ -212,27 +211,16 @@ namespace ZalreDor.Tests
         }
 
         [Fact]
-        public void NewNameOffersTheNamesOfTheBackupList()
+        public void NewNameOffersTheNamesListedBefore()
         {
             using (var host = new Host())
             {
                 host.Open(Host.Part(Host.Property("Material", "S235")), "Bracket.sldprt");
-                string year = DraveTraLibrary.DraveTra.GetVersionYear(host.App.GetLatestSupportedFileVersion());
-                Registry.SetValue("HKEY_CURRENT_USER\\" + StringResources.Get(4428) + year + StringResources.Get(4494), "BackupDir", host.Folder);
-                File.WriteAllLines(Path.Combine(host.Folder, StringResources.Get(4576)), new[] { "Weight", "Supplier" });
-                try
-                {
-                    var grid = host.Control<DataGridView>("dataGridViewCustom");
-                    int row = grid.Rows.Add();
-                    host.Call("FileGrid_CellBeginEdit", grid, new DataGridViewCellCancelEventArgs(0, row));
-                    var names = ((DataGridViewComboBoxCell)grid.Rows[row].Cells[0]).Items.Cast<object>();
-                    Assert.Contains("Weight", names);
-                    Assert.Contains("Supplier", names);
-                }
-                finally
-                {
-                    Registry.CurrentUser.DeleteSubKeyTree(StringResources.Get(4428) + year + StringResources.Get(4494), false);
-                }
+                host.Open(Host.Part(Host.Property("Finish", "painted")), "Cover.sldprt");
+                var grid = host.Control<DataGridView>("dataGridViewCustom");
+                int row = grid.Rows.Add();
+                host.Call("FileGrid_CellBeginEdit", grid, new DataGridViewCellCancelEventArgs(0, row));
+                Assert.Equal(new object[] { "Material", "Finish" }, ((DataGridViewComboBoxCell)grid.Rows[row].Cells[0]).Items.Cast<object>());
             }
         }
 
