@@ -144,13 +144,13 @@ namespace ZalreDor
                         Feature feature = null;
                         // GetType returns the document type: 1 is a part and 2 is an assembly; any
                         // other type finds no feature, and nothing is merged.
-                        if (this.lastDoc.GetType() == 1)
+                        if (localModelDoc.GetType() == 1)
                         {
-                            feature = ((PartDoc)this.lastDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());
+                            feature = ((PartDoc)localModelDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());
                         }
-                        if (this.lastDoc.GetType() == 2)
+                        if (localModelDoc.GetType() == 2)
                         {
-                            feature = ((AssemblyDoc)this.lastDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());
+                            feature = ((AssemblyDoc)localModelDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());
                         }
                         if (feature != null)
                         {
@@ -236,8 +236,8 @@ namespace ZalreDor
                             string versionYear = DraveTra.GetVersionYear(this.swApp.GetLatestSupportedFileVersion());
                             // The name list comes from the current user's registry for the
                             // SOLIDWORKS year of the newest supported file version; a missing key
-                            // makes OpenSubKey return null, and the catch-free call then throws.
-                            string[] value = (string[])Registry.CurrentUser.OpenSubKey(@"Software\SolidWorks\SOLIDWORKS " + versionYear + @"\Configuration Manager").GetValue((REfdS4Drnc));
+                            // gives no list.
+                            string[] value = (string[])Registry.CurrentUser.OpenSubKey(@"Software\SolidWorks\SOLIDWORKS " + versionYear + @"\Configuration Manager")?.GetValue((REfdS4Drnc));
                             if (value != null)
                             {
                                 comboBox.Items.AddRange(value);

@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using System.Windows.Forms;
 using SolidWorks.Interop.Impl;
 using Xunit;
@@ -45,6 +46,37 @@ namespace ZalreDor.Tests
                 host.Call("dataGridViewItem_CellBeginEdit", host.Control<DataGridView>("dataGridViewItem"), new DataGridViewCellCancelEventArgs(1, 0));
                 part.ShowConfiguration2("Long");
                 Assert.Equal("Long", host.Control<ComboBox>("comboBoxConfiguration").SelectedItem);
+            }
+        }
+
+        [Fact]
+        public void CutListMergeWorksInAPart()
+        {
+            using (var host = new Host())
+            {
+                var document = Host.Part();
+                document.Features[0].SubFeatures[0].Properties.Add(Host.Property("WIDTH", "40"));
+                SwDocument part = host.Open(document, "Bracket.sldprt");
+                var grid = host.Control<DataGridView>("dataGridViewItem");
+                grid.ClearSelection();
+                grid.Rows[0].Selected = true;
+                grid.Rows[1].Selected = true;
+                host.Call("buttonItem4_Click", null, EventArgs.Empty);
+                Assert.Equal("120 40", part.Data.Features[0].SubFeatures[0].Properties[0].Value);
+            }
+        }
+
+        [Fact]
+        public void NewCutListNameWithoutTheNameListInTheRegistry()
+        {
+            using (var host = new Host())
+            {
+                SwDocument part = host.Open(Host.Part(), "Bracket.sldprt");
+                var grid = host.Control<DataGridView>("dataGridViewItem");
+                int row = grid.Rows.Add();
+                host.Call("dataGridViewItem_CellBeginEdit", grid, new DataGridViewCellCancelEventArgs(0, row));
+                grid.Rows[row].Cells[0].Value = "MASS";
+                Assert.Equal(new[] { "LENGTH", "MASS" }, part.Data.Features[0].SubFeatures[0].Properties.Select(p => p.Name));
             }
         }
 
