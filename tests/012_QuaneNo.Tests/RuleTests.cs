@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using Xunit;
 
@@ -58,6 +59,42 @@ namespace QuaneNo.Tests
             {
                 File.Delete(ini);
                 File.Delete(empty);
+            }
+        }
+
+        [Fact]
+        public void IniRulesLoadAtStartIntoTheColumnsTheAddDialogFills()
+        {
+            string ini = Path.Combine(Path.GetTempPath(), "QuaneNo.Tests", Guid.NewGuid().ToString("N") + ".ini");
+            Directory.CreateDirectory(Path.GetDirectoryName(ini));
+            File.WriteAllText(ini, "[Add_AllConfigs]\nFinish=Painted\n");
+            try
+            {
+                using (Program program = new Program(false, ini))
+                {
+                    PropertyControl allConfigs = program.Get<PropertyControl>("allConfigsPropertyControl");
+                    DataGridView add = Program.Get<DataGridView>(allConfigs, "secondGrid");
+                    Assert.Equal("Finish", add.Rows[0].Cells["Property Name"].Value);
+                    Assert.Equal("Painted", add.Rows[0].Cells["Value to Add"].Value);
+                    Assert.True(add.Columns["Value to Add"].Visible);
+
+                    program.OnDialog = form =>
+                    {
+                        if (!(form is AddAddEntry))
+                            return false;
+                        Program.Get<TextBox>(form, "txtPropertyName").Text = "Coating";
+                        Program.Get<TextBox>(form, "txtPropertyValue").Text = "Zinc";
+                        form.DialogResult = DialogResult.OK;
+                        return true;
+                    };
+                    typeof(PropertyControl).GetMethod("OnAddEntryClick", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(allConfigs, new object[] { null, EventArgs.Empty });
+                    Assert.Equal("Coating", add.Rows[1].Cells["Property Name"].Value);
+                    Assert.Equal("Zinc", add.Rows[1].Cells["Value to Add"].Value);
+                }
+            }
+            finally
+            {
+                File.Delete(ini);
             }
         }
     }

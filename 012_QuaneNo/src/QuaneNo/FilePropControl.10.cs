@@ -189,10 +189,10 @@ namespace QuaneNo
                     // Old controls are removed from the tabs before the new ones are added, so
                     // each tab holds exactly one PropertyControl. With several files selected,
                     // only the last one remains loaded.
-                    propertyTabs.TabPages["tbConfigPropData"].Controls.Clear();
-                    propertyTabs.TabPages["tbAllConfigsPropData"].Controls.Clear();
-                    propertyTabs.TabPages["tbConfigurationProp"].Controls.Clear();
-                    propertyTabs.TabPages["tbCustomInfo"].Controls.Clear();
+                    propertyTabs.TabPages["Ru4kGgtPgF"].Controls.Clear();
+                    propertyTabs.TabPages["rb3kxNmR8u"].Controls.Clear();
+                    propertyTabs.TabPages["F7dkdHNaMG"].Controls.Clear();
+                    propertyTabs.TabPages["aLpkDVOC7b"].Controls.Clear();
 
                     iniFileTextBox.Text = file;
                     iniFileTextBox.Select(iniFileTextBox.Text.Length, 0);
@@ -204,10 +204,10 @@ namespace QuaneNo
                     configPropertyControl = new PropertyControl(this, PropertyControl.PropertyType_e.Config, file, LogFile, UseLogFile);
                     cutlistPropertyControl = new PropertyControl(this, PropertyControl.PropertyType_e.CutList, file, LogFile, UseLogFile);
 
-                    propertyTabs.TabPages["tbConfigPropData"].Controls.Add(customPropertyControl);
-                    propertyTabs.TabPages["tbAllConfigsPropData"].Controls.Add(allConfigsPropertyControl);
-                    propertyTabs.TabPages["tbConfigurationProp"].Controls.Add(configPropertyControl);
-                    propertyTabs.TabPages["tbCustomInfo"].Controls.Add(cutlistPropertyControl);
+                    propertyTabs.TabPages["Ru4kGgtPgF"].Controls.Add(customPropertyControl);
+                    propertyTabs.TabPages["rb3kxNmR8u"].Controls.Add(allConfigsPropertyControl);
+                    propertyTabs.TabPages["F7dkdHNaMG"].Controls.Add(configPropertyControl);
+                    propertyTabs.TabPages["aLpkDVOC7b"].Controls.Add(cutlistPropertyControl);
                 }
             }
         }

@@ -547,8 +547,8 @@ namespace QuaneNo
         string[] oValue = new string[] { };
         ace.GetData(out nm, out czero, out cone, out oValue);
 
-        // For CutList the czero and cone outputs map to Quantity Name and a second Weight Property
-        // Name. For other types cone is the destination and czero the current value.
+        // For CutList the czero output maps to Quantity Name. For every type cone is the
+        // destination; for other types czero goes to the current value.
         if (propertyType == PropertyType_e.CutList)
         {
           FindOrAddRow(seventhGrid, "Weight Property Name", nm);
@@ -569,7 +569,7 @@ namespace QuaneNo
 
         if (propertyType == PropertyType_e.CutList)
         {
-          FindOrAddRow(seventhGrid, "Weight Property Name", cone);
+          FindOrAddRow(seventhGrid, "Destination Name", cone);
         }
         else
         {

@@ -228,10 +228,10 @@ namespace QuaneNo
             // section must return them as parallel arrays at least as long as keys.
             for (int i = 0; i < keys.GetLength(0); i++)
             {
-                FindOrAddRow(mainGrid, "PropertyName", keys[i]);
+                FindOrAddRow(mainGrid, "Property Name", keys[i]);
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(mainGrid, "ValueConfigName", values[i]);
+                    FindOrAddRow(mainGrid, "Config Name", values[i]);
                 }
             }
 
@@ -241,11 +241,11 @@ namespace QuaneNo
             {
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(mainGrid, "ExcludeProperty", keysexclude[i] + "=" + valuesexclude[i]);
+                    FindOrAddRow(mainGrid, "Current Value", keysexclude[i] + "=" + valuesexclude[i]);
                 }
                 else
                 {
-                    FindOrAddRow(mainGrid, "ExcludeProperty", keysexclude[i]);
+                    FindOrAddRow(mainGrid, "Current Value", keysexclude[i]);
                 }
             }
 
@@ -257,17 +257,17 @@ namespace QuaneNo
             configvalue = secondSection.GetConfigValues();
 
             // Config and CutList types show a configuration name plus a value. Other types show
-            // only the plain value in the ValueConfigValue column.
+            // only the plain value in the Value to Add column.
             for (int i = 0; i < keys.GetLength(0); i++)
             {
-                FindOrAddRow(secondGrid, "SMProperty", keys[i]);
+                FindOrAddRow(secondGrid, "Property Name", keys[i]);
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(secondGrid, "ValueConfigName", configname[i]);
-                    FindOrAddRow(secondGrid, "ValueConfigValue", configvalue[i]);
+                    FindOrAddRow(secondGrid, "Config Name", configname[i]);
+                    FindOrAddRow(secondGrid, "Value to Add", configvalue[i]);
                 }else
                 {
-                    FindOrAddRow(secondGrid, "ValueConfigValue", values[i]);
+                    FindOrAddRow(secondGrid, "Value to Add", values[i]);
                 }
             }
             // In this section exclusions are listed only for Config and CutList types, and only as
@@ -276,7 +276,7 @@ namespace QuaneNo
             {
                 for (int i = 0; i < keysexclude.GetLength(0); i++)
                 {
-                    FindOrAddRow(secondGrid, "ExcludeProperty", keysexclude[i]);
+                    FindOrAddRow(secondGrid, "Current Value", keysexclude[i]);
                 }
             }
 
@@ -289,15 +289,15 @@ namespace QuaneNo
 
             for (int i = 0; i < keys.GetLength(0); i++)
             {
-                FindOrAddRow(thirdGrid, "DocPropertyName", keys[i]);
+                FindOrAddRow(thirdGrid, "Property Name", keys[i]);
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(thirdGrid, "ValueConfigName", configname[i]);
-                    FindOrAddRow(thirdGrid, "ValueConfigValue", configvalue[i]);
+                    FindOrAddRow(thirdGrid, "Config Name", configname[i]);
+                    FindOrAddRow(thirdGrid, "Value to Update", configvalue[i]);
                 }
                 else
                 {
-                    FindOrAddRow(thirdGrid, "ValueConfigValue", values[i]);
+                    FindOrAddRow(thirdGrid, "Value to Update", values[i]);
                 }
             }
 
@@ -305,11 +305,11 @@ namespace QuaneNo
             {
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(thirdGrid, "ExcludeProperty", keysexclude[i] + "=" + valuesexclude[i]);
+                    FindOrAddRow(thirdGrid, "Current Value", keysexclude[i] + "=" + valuesexclude[i]);
                 }
                 else
                 {
-                    FindOrAddRow(thirdGrid, "ExcludeProperty", keysexclude[i]);
+                    FindOrAddRow(thirdGrid, "Current Value", keysexclude[i]);
                 }
             }
             keys = fourthSection.GetKeys();
@@ -321,15 +321,15 @@ namespace QuaneNo
 
             for (int i = 0; i < keys.GetLength(0); i++)
             {
-                FindOrAddRow(fourthGrid, "DocConfPropertyName", keys[i]);
+                FindOrAddRow(fourthGrid, "Property Name", keys[i]);
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(fourthGrid, "ValueConfigName", configname[i]);
-                    FindOrAddRow(fourthGrid, "ValueConfigValue", configvalue[i]);
+                    FindOrAddRow(fourthGrid, "Config Name", configname[i]);
+                    FindOrAddRow(fourthGrid, "Value to Rename", configvalue[i]);
                 }
                 else
                 {
-                    FindOrAddRow(fourthGrid, "ValueConfigValue", values[i]);
+                    FindOrAddRow(fourthGrid, "Value to Rename", values[i]);
                 }
             }
 
@@ -337,7 +337,7 @@ namespace QuaneNo
             {
                 for (int i = 0; i < keysexclude.GetLength(0); i++)
                 {
-                    FindOrAddRow(fourthGrid, "ExcludeProperty", keysexclude[i]);
+                    FindOrAddRow(fourthGrid, "Current Value", keysexclude[i]);
                 }
             }
 
@@ -351,15 +351,15 @@ namespace QuaneNo
             // This section fills no exclusion rows for any property type.
             for (int i = 0; i < keys.GetLength(0); i++)
             {
-                FindOrAddRow(fifthGrid, "DocConfSpecName", keys[i]);
+                FindOrAddRow(fifthGrid, "Property Name", keys[i]);
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(fifthGrid, "ValueConfigName", configname[i]);
-                    FindOrAddRow(fifthGrid, "ValueConfigValue", configvalue[i]);
+                    FindOrAddRow(fifthGrid, "Config Name", configname[i]);
+                    FindOrAddRow(fifthGrid, "Value to Merge", configvalue[i]);
                 }
                 else
                 {
-                    FindOrAddRow(fifthGrid, "ValueConfigValue", values[i]);
+                    FindOrAddRow(fifthGrid, "Value to Merge", values[i]);
                 }
             }
 
@@ -372,12 +372,12 @@ namespace QuaneNo
 
             for (int i = 0; i < keys.GetLength(0); i++)
             {
-                FindOrAddRow(sixthGrid, "DocPropertyName", keys[i]);
+                FindOrAddRow(sixthGrid, "Property Name", keys[i]);
                 // Unlike the other sections, the Part type also gets a value column here, while
                 // AllConfigs gets only the property name.
                 if (propertyType == PropertyType_e.Custom || propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(sixthGrid, "ValueConfigValue", values[i]);
+                    FindOrAddRow(sixthGrid, "Destination Name", values[i]);
                 }
             }
 
@@ -385,11 +385,11 @@ namespace QuaneNo
             {
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(sixthGrid, "ExcludeProperty", keysexclude[i] + "=" + valuesexclude[i]);
+                    FindOrAddRow(sixthGrid, "Current Value", keysexclude[i] + "=" + valuesexclude[i]);
                 }
                 else
                 {
-                    FindOrAddRow(sixthGrid, "ExcludeProperty", keysexclude[i]);
+                    FindOrAddRow(sixthGrid, "Current Value", keysexclude[i]);
                 }
             }
             keys = cutListSection.GetKeys();
@@ -405,26 +405,26 @@ namespace QuaneNo
                 // types.
                 if (propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(seventhGrid, "DocMultipleConfiguration", keys[i]);
+                    FindOrAddRow(seventhGrid, "Weight Property Name", keys[i]);
                 }
                 else
                 {
-                    FindOrAddRow(seventhGrid, "DocMultipleConfigProp", keys[i]);
+                    FindOrAddRow(seventhGrid, "Property Name", keys[i]);
                 }
 
                 if (propertyType == PropertyType_e.Custom || propertyType == PropertyType_e.AllConfigs)
                 {
-                    FindOrAddRow(seventhGrid, "SWProperty", values[i]);
+                    FindOrAddRow(seventhGrid, "Destination Name", values[i]);
                 }
                 else if (propertyType == PropertyType_e.Config)
                 {
-                    FindOrAddRow(seventhGrid, "SWProperty", configname[i]);
-                    FindOrAddRow(seventhGrid, "SMProperty", configvalue[i]);
+                    FindOrAddRow(seventhGrid, "Destination Name", configname[i]);
+                    FindOrAddRow(seventhGrid, "Quantity Name", configvalue[i]);
                 }
                 else if (propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(seventhGrid, "SMProperty", configname[i]);
-                    FindOrAddRow(seventhGrid, "SWProperty", configvalue[i]);
+                    FindOrAddRow(seventhGrid, "Quantity Name", configname[i]);
+                    FindOrAddRow(seventhGrid, "Destination Name", configvalue[i]);
                 }
             }
 
@@ -432,11 +432,11 @@ namespace QuaneNo
             {
                 if (propertyType == PropertyType_e.CutList || propertyType == PropertyType_e.Config)
                 {
-                    FindOrAddRow(seventhGrid, "ExcludeProperty", keysexclude[i] + "=" + valuesexclude[i]);
+                    FindOrAddRow(seventhGrid, "Current Value", keysexclude[i] + "=" + valuesexclude[i]);
                 }
                 else
                 {
-                    FindOrAddRow(seventhGrid, "ExcludeProperty", keysexclude[i]);
+                    FindOrAddRow(seventhGrid, "Current Value", keysexclude[i]);
                 }
             }
 

@@ -154,8 +154,8 @@ namespace QuaneNo
             this.secondGrid.Columns.AddRange(new System.Windows.Forms.DataGridViewColumn[] {
             this.nodeColumn,
             this.valueTypeColumn,
-            this.defaultColumn,
-            this.descriptionColumn});
+            this.descriptionColumn,
+            this.defaultColumn});
             resources.ApplyResources(this.secondGrid, "outputFileGrid");
             this.secondGrid.Name = "outputFileGrid";
             this.secondGrid.CellPainting += new System.Windows.Forms.DataGridViewCellPaintingEventHandler(this.OnAddGridCellPainting);
@@ -228,8 +228,8 @@ namespace QuaneNo
             this.fourthGrid.Columns.AddRange(new System.Windows.Forms.DataGridViewColumn[] {
             this.typeColumn,
             this.sizeColumn,
-            this.dateColumn,
-            this.commentColumn});
+            this.commentColumn,
+            this.dateColumn});
             resources.ApplyResources(this.fourthGrid, "ElementConfitionAttributegrid");
             this.fourthGrid.Name = "ElementConfitionAttributegrid";
             this.fourthGrid.CellPainting += new System.Windows.Forms.DataGridViewCellPaintingEventHandler(this.OnRenameGridCellPainting);
