@@ -55,5 +55,34 @@ namespace QuaneNo.Tests
                 Assert.True(File.Exists(Path.Combine(program.Folder, "export" + cExport._configuration_string + ".txt")));
             }
         }
+
+        [Fact]
+        public void ExportsTheFilePropertiesToAnExcelWorkbook()
+        {
+            using (Program program = GridTests.Loaded("A", "B"))
+            {
+                string template = Path.Combine(program.Folder, "template.xlsx");
+                File.WriteAllText(template, "[Sheet1]\n");
+                string export = Path.Combine(program.Folder, "export.xlsx");
+                program.OnDialog = form =>
+                {
+                    if (!(form is cExport))
+                        return false;
+                    Program.Get<RadioButton>(form, "checkBox_Separator_Tabstop").Checked = true;
+                    Program.Get<TextBox>(form, "textBox_File").Text = template;
+                    program.FileAnswers.Enqueue(export);
+                    form.BeginInvoke(new Action(Program.Get<Button>(form, "button_ok").PerformClick));
+                    return true;
+                };
+                program.Click("OnCheckExportMenuClick");
+
+                // One workbook (the default), a sheet for each grid, in the stand-in's text form.
+                string[] lines = File.ReadAllLines(export);
+                Assert.Equal("[" + cExport._files_string + "]", lines[0]);
+                Assert.Contains(lines, l => l.Split('\t').Contains("Steel A"));
+                Assert.Contains("[" + cExport._configuration_string + "]", lines);
+                Assert.Equal("Properties exported!", program.Messages.Last());
+            }
+        }
     }
 }
