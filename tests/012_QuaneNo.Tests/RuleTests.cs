@@ -97,5 +97,32 @@ namespace QuaneNo.Tests
                 File.Delete(ini);
             }
         }
+
+        [Fact]
+        public void OpeningAnIniFileRebuildsTheRuleTabsFromIt()
+        {
+            string ini = Path.Combine(Path.GetTempPath(), "QuaneNo.Tests", Guid.NewGuid().ToString("N") + ".ini");
+            Directory.CreateDirectory(Path.GetDirectoryName(ini));
+            File.WriteAllText(ini, "[Add_AllConfigs]\nFinish=Painted\n");
+            try
+            {
+                using (Program program = new Program(false))
+                {
+                    // The log switch (off) turns only the log's Browse... off, not Open...
+                    Assert.False(program.Get<CheckBox>("outputFileCheck").Checked);
+                    Assert.True(program.Get<Panel>("toolbarPanel").Controls.OfType<Button>().Single(b => b.Text == "Open...").Enabled);
+                    program.FileAnswers.Enqueue(ini);
+                    program.Click("OpenConfigFiles");
+                    PropertyControl allConfigs = program.Get<PropertyControl>("allConfigsPropertyControl");
+                    Assert.Same(program.Get<TabControl>("propertyTabs").TabPages[1], allConfigs.Parent);
+                    Assert.Equal("Painted", Program.Get<DataGridView>(allConfigs, "secondGrid").Rows[0].Cells["Value to Add"].Value);
+                    Assert.Equal(ini, program.Get<TextBox>("iniFileTextBox").Text);
+                }
+            }
+            finally
+            {
+                File.Delete(ini);
+            }
+        }
     }
 }
