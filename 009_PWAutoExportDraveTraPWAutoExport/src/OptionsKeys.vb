@@ -1,17 +1,13 @@
-''' <summary>Sections of an INI profile (the section names are the member names).</summary>
+''' <summary>Sections of an INI profile that hold format arguments (the section names are the member names).</summary>
 Public Enum options_sections_e
-    DXF
     Interface_DWGExportArgs
-    Interface_EDrawingsExportArgs
     Interface_ImageExportArgs
     Interface_PDFExportArgs
     Interface_SLDPRTArgs
-    TemplateConfig
 End Enum
 
 ''' <summary>Keys of an INI profile (the key names are the member names).</summary>
 Public Enum options_keys_e
-    AssAllConfigsArr
     AssAllRefAssems
     AssAllRefComponents
     AssAllRefParts
@@ -20,7 +16,6 @@ Public Enum options_keys_e
     AssExportFileDefArr
     AssExtArr
     AssPath
-    AssPathesArr
     AssUseDocDir
     DWG_AllSheets
     DWG_AnnotationViewNamesArr
@@ -52,31 +47,16 @@ Public Enum options_keys_e
     DrwAllRefAssems
     DrwAllRefModells
     DrwAllRefParts
-    DrwAllSheetsArr
     DrwExportFileDef
     DrwExportFileDefArr
     DrwExtArr
     DrwPath
-    DrwPathesArr
     DrwUseDocDir
-    EDRAWINGS_ExportSTLOkay
-    EDRAWINGS_IncludeLayersNotToPrint
-    EDRAWINGS_OkayToMeasure
-    EDRAWINGS_SaveAnimationOkay
-    EDRAWINGS_SaveAnimationRecalculate
-    EDRAWINGS_SaveAnimationToAllConfigs
-    EDRAWINGS_SaveBOM
-    EDRAWINGS_SaveFileProperties
-    EDRAWINGS_SaveFilePropertiesForEachAssComp
-    EDRAWINGS_SaveShadedDataInDrawings
     IMAGE_JpgCompression
     IMAGE_Orientation
     IMAGE_RemoveBackground
     IMAGE_TiffCompressionScheme
     IMAGE_TiffImageType
-    IncludeAssembly
-    IncludeDrawing
-    IncludePart
     PDF_DoPrintShadedEdgesWithHighQuality
     PDF_EmbedFonts
     PDF_ExportAs3D
@@ -92,16 +72,12 @@ Public Enum options_keys_e
     PDF_ShadedExportDPI
     PDF_UseCurrentPrintLineWeights
     PDF_UseSWSettings
-    PartAllConfigsArr
     PartExportFileDef
     PartExportFileDefArr
     PartExtArr
     PartPath
-    PartPathesArr
     PartUseDocDir
     SLDPRT_SaveAsmAsPartOptions
-    TemplateFile
-    UseTemplateFile
 End Enum
 
 ''' <summary>Value names of the export-argument keys in the registry.</summary>

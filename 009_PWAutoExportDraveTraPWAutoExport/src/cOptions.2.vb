@@ -8,9 +8,10 @@ Partial Public Class cOptions
 
 #Region "Loading"
     ''' <summary>
-    ''' Reads all export settings from iniFilePath into this instance. Section and key names
-    ''' come from Enum.GetName on options_sections_e and options_keys_e. Renaming an enum member
-    ''' therefore changes the text looked up, and existing files stop supplying that entry. The
+    ''' Reads all export settings from iniFilePath into this instance. The export, template and
+    ''' eDrawings settings are read under the registry key and value names they are stored under,
+    ''' as the options page's Save writes them into a profile; the other format arguments under the
+    ''' names of options_sections_e and options_keys_e. The
     ''' section variable is reassigned several times, and each read uses the section assigned
     ''' last. A read moved across a section assignment will look in a different part of the
     ''' file.
@@ -22,9 +23,9 @@ Partial Public Class cOptions
         If _draveTraLibrary.LoadINIFile(iniFilePath) Then
 
             'DWG Export Area
-            Dim section As String = [Enum].GetName(GetType(options_sections_e), options_sections_e.DXF)
+            Dim section As String = "ExportSettings"
 
-            Dim tempstr As String = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.IncludePart))
+            Dim tempstr As String = _draveTraLibrary.GetINIFileEntryValue(section, NameOf(PartActive))
             ' An empty entry takes the default in the same text form BoolToString produces, so
             ' the comparison below can handle it like a stored value.
             If tempstr = "" Then tempstr = BoolToString(False)
@@ -37,7 +38,7 @@ Partial Public Class cOptions
                 PartActive = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.IncludeAssembly))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, NameOf(AssActive))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 AssActive = True
@@ -45,7 +46,7 @@ Partial Public Class cOptions
                 AssActive = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.IncludeDrawing))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, NameOf(DrwActive))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 DrwActive = True
@@ -181,7 +182,7 @@ Partial Public Class cOptions
             AssExportFileDef = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.AssExportFileDef))
             DrwExportFileDef = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DrwExportFileDef))
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PartPathesArr))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, NameOf(part_pathes_arr))
             ' Same clearing and splitting rule as the extension lists above.
             part_pathes_arr.Clear()
             If Not String.IsNullOrEmpty(tempstr) Then
@@ -189,14 +190,14 @@ Partial Public Class cOptions
                 Dim strlist As String() = tempstr.Trim.Split(seperator, StringSplitOptions.RemoveEmptyEntries)
                 part_pathes_arr.AddRange(strlist)
             End If
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.AssPathesArr))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, NameOf(ass_pathes_arr))
             ass_pathes_arr.Clear()
             If Not String.IsNullOrEmpty(tempstr) Then
                 Dim seperator As String() = New String() {ARR_SEPERATOR}
                 Dim strlist As String() = tempstr.Trim.Split(seperator, StringSplitOptions.RemoveEmptyEntries)
                 ass_pathes_arr.AddRange(strlist)
             End If
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DrwPathesArr))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, NameOf(drw_pathes_arr))
             drw_pathes_arr.Clear()
             If Not String.IsNullOrEmpty(tempstr) Then
                 Dim seperator As String() = New String() {ARR_SEPERATOR}
@@ -229,7 +230,7 @@ Partial Public Class cOptions
             End If
 
             'Config List
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PartAllConfigsArr))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, NameOf(part_allconfigs_arr))
             ' Configuration lists use the same split rule. Because items are not trimmed, a
             ' space written after a separator becomes part of the next configuration name.
             part_allconfigs_arr.Clear()
@@ -238,7 +239,7 @@ Partial Public Class cOptions
                 Dim strlist As String() = tempstr.Trim.Split(seperator, StringSplitOptions.RemoveEmptyEntries)
                 part_allconfigs_arr.AddRange(strlist)
             End If
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.AssAllConfigsArr))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, NameOf(ass_allconfigs_arr))
             ass_allconfigs_arr.Clear()
             If Not String.IsNullOrEmpty(tempstr) Then
                 Dim seperator As String() = New String() {ARR_SEPERATOR}
@@ -247,7 +248,7 @@ Partial Public Class cOptions
             End If
             ' Sheet names for drawings are split the same way, and the list is cleared first
             ' like the others.
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DrwAllSheetsArr))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, NameOf(drw_allsheets_arr))
             drw_allsheets_arr.Clear()
             If Not String.IsNullOrEmpty(tempstr) Then
                 Dim seperator As String() = New String() {ARR_SEPERATOR}
@@ -256,8 +257,8 @@ Partial Public Class cOptions
             End If
 
             'Template Config Section
-            section = [Enum].GetName(GetType(options_sections_e), options_sections_e.TemplateConfig)
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.UseTemplateFile))
+            section = "TemplateSettings"
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, NameOf(use_template_file))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 use_template_file = True
@@ -266,7 +267,7 @@ Partial Public Class cOptions
             End If
             ' template_file is read whether or not use_template_file is True, so the path
             ' stays in memory regardless of the flag.
-            template_file = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.TemplateFile))
+            template_file = _draveTraLibrary.GetINIFileEntryValue(section, NameOf(template_file))
 
             'DXF Mapping and ExportArgs Section
             section = [Enum].GetName(GetType(options_sections_e), options_sections_e.Interface_DWGExportArgs)
@@ -678,9 +679,7 @@ Partial Public Class cOptions
             'Image ExportArgs Section
             section = [Enum].GetName(GetType(options_sections_e), options_sections_e.Interface_ImageExportArgs)
 
-            ' The image and eDrawings sections both reuse the PDF_UseSWSettings key name, each
-            ' in its own section. Each output type keeps its own value under that one key
-            ' name.
+            ' The image section reuses the PDF_UseSWSettings key name in its own section.
             tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_UseSWSettings))
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
@@ -741,10 +740,9 @@ Partial Public Class cOptions
 
 
             'EDrawings ExportArgs Section
-            section = [Enum].GetName(GetType(options_sections_e), options_sections_e.Interface_EDrawingsExportArgs)
+            section = "EDrawingsExportSettings"
 
-            ' Same key name as the PDF and image reads, looked up in the eDrawings section.
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_UseSWSettings))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, s_reg_eDrawingExportDefaultUseSettings)
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_edrw.useSWsettings = True
@@ -752,7 +750,7 @@ Partial Public Class cOptions
                 ex_args_edrw.useSWsettings = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.EDRAWINGS_OkayToMeasure))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, s_reg_OkayToMeasure)
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_edrw.EDrawingsOkayToMeasure = True
@@ -760,7 +758,7 @@ Partial Public Class cOptions
                 ex_args_edrw.EDrawingsOkayToMeasure = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.EDRAWINGS_ExportSTLOkay))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, s_reg_eDrawingExportSTLOkay)
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_edrw.EDrawingsExportSTLOkay = True
@@ -768,7 +766,7 @@ Partial Public Class cOptions
                 ex_args_edrw.EDrawingsExportSTLOkay = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.EDRAWINGS_SaveBOM))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, s_reg_eDrawingsSaveBOM)
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_edrw.EDrawingsSaveBOM = True
@@ -776,7 +774,7 @@ Partial Public Class cOptions
                 ex_args_edrw.EDrawingsSaveBOM = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.EDRAWINGS_SaveAnimationOkay))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, s_reg_EDrawingsSaveAnimationOkay)
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_edrw.EDrawingsSaveAnimationOkay = True
@@ -784,7 +782,7 @@ Partial Public Class cOptions
                 ex_args_edrw.EDrawingsSaveAnimationOkay = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.EDRAWINGS_SaveAnimationToAllConfigs))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, s_reg_EDrawingsSaveAnimationToAllConfigs)
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_edrw.EDrawingsSaveAnimationToAllConfigs = True
@@ -792,7 +790,7 @@ Partial Public Class cOptions
                 ex_args_edrw.EDrawingsSaveAnimationToAllConfigs = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.EDRAWINGS_SaveAnimationRecalculate))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, s_reg_EDrawingsSaveAnimationRecalculate)
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_edrw.EDrawingsSaveAnimationRecalculate = True
@@ -800,7 +798,7 @@ Partial Public Class cOptions
                 ex_args_edrw.EDrawingsSaveAnimationRecalculate = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.EDRAWINGS_SaveFileProperties))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, s_reg_EDrawingsSaveFileProperties)
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_edrw.EDrawingsSaveFileProperties = True
@@ -808,7 +806,7 @@ Partial Public Class cOptions
                 ex_args_edrw.EDrawingsSaveFileProperties = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.EDRAWINGS_SaveFilePropertiesForEachAssComp))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, s_reg_EDrawingsSaveFilePropertiesForEachAssComp)
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_edrw.EDrawingsSaveFilePropertiesForEachAssComp = True
@@ -816,7 +814,7 @@ Partial Public Class cOptions
                 ex_args_edrw.EDrawingsSaveFilePropertiesForEachAssComp = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.EDRAWINGS_SaveShadedDataInDrawings))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, s_reg_EDrawingsSaveShadedDataInDrawings)
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_edrw.EDrawingsSaveShadedDataInDrawings = True
@@ -824,7 +822,7 @@ Partial Public Class cOptions
                 ex_args_edrw.EDrawingsSaveShadedDataInDrawings = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.EDRAWINGS_IncludeLayersNotToPrint))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, s_reg_eDrawingsIncludeLayersNotToPrint)
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_edrw.EDrawingsIncludeLayersNotToPrint = True
@@ -834,7 +832,7 @@ Partial Public Class cOptions
 
             ' For eDrawings only all_sheets is read for sheet selection. No sheet list,
             ' exclude list or which-files setting is loaded for this output here.
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_AllSheets))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, s_reg_drw_all_sheets)
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_edrw.all_sheets = True

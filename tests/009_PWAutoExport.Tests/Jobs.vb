@@ -125,10 +125,10 @@ Public Class Jobs
         Using host As New Host()
             Dim out = Directory.CreateDirectory(Path.Combine(host.Folder, "out")).FullName
             Dim profile = Path.Combine(host.Folder, "profile.ini")
-            File.WriteAllLines(profile, {"[DXF]", "IncludePart=1", "PartExtArr=" & Pdf,
-                                         "PartPathesArr=" & Pdf & "|" & out,
+            File.WriteAllLines(profile, {"[ExportSettings]", "PartActive=1", "PartExtArr=" & Pdf,
+                                         "part_pathes_arr=" & Pdf & "|" & out,
                                          "PartExportFileDefArr=" & Pdf & "|" & NameAndConfiguration,
-                                         "PartAllConfigsArr=" & Pdf & "|True"})
+                                         "part_allconfigs_arr=" & Pdf & "|True"})
             host.Open("Bracket.sldprt", Host.Part("Default", "Welded"))
             Dim exporter As New [Interface].cPWAutoExport(host.App, True)
             exporter.Export(profile)
@@ -196,6 +196,31 @@ Public Class Jobs
             ' the next start reads the options where they were stored
             Using again As New Host()
                 Assert.Equal(profile, again.Addin.GetOptions.template_file)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AProfileSavedFromTheOptionsPageLoadsBack()
+        Using host As New Host()
+            host.Addin.GetOptions.AssAllRefComponents = True
+            host.Addin.GetOptions.ex_args_edrw.EDrawingsSaveBOM = False
+            host.Addin.GetOptions.writesettings()
+            ' the page of the next start shows the stored options and saves them into the profile
+            Using again As New Host()
+                Dim profile = Path.Combine(again.Folder, "profile.ini")
+                File.WriteAllText(profile, "")
+                again.Open("Bracket.sldprt", Host.Part("Default"))
+                Dim page = again.App.Pages.Single()
+                page.Control(3).Text = profile
+                page.Control(6).Click()
+                Dim options = again.Addin.GetOptions
+                options.AssAllRefComponents = False
+                options.ex_args_edrw.EDrawingsSaveBOM = True
+                options.writesettings()
+                options.readsettings(profile)
+                Assert.True(options.AssAllRefComponents)
+                Assert.False(options.ex_args_edrw.EDrawingsSaveBOM)
             End Using
         End Using
     End Sub
