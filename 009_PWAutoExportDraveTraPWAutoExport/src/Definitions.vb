@@ -76,12 +76,11 @@ Public Module ExportFileTypExtensions
     End Function
 End Module
 
-''' <summary>Document kinds as the options control names them when it stores a grid (ApplySettings
-''' passes these hidden strings, so they are compared as the accessor returns them).</summary>
+''' <summary>Document kinds as the options control names them.</summary>
 Public Class objtype
-    Public Shared ReadOnly Part As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(22426)
-    Public Shared ReadOnly Ass As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(22444)
-    Public Shared ReadOnly Drawing As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(22466)
+    Public Const Part As String = "Part"
+    Public Const Ass As String = "Assembly"
+    Public Const Drawing As String = "Drawing"
 End Class
 
 ''' <summary>Column names of the export grids (see OptionsControl.InitColumns).</summary>

@@ -73,4 +73,23 @@ Public Class Faults
             Assert.Equal({"DlgOptionsDXFDWG", "DIALOG_OPTIONSPDF", "DlgOptionsSLDPRT"}, host.Dialogs)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AProfileWrittenFromTheStoredOptionsReadsBack()
+        Using host As New Host()
+            Dim options = host.Addin.GetOptions
+            Dim profile = Path.Combine(host.Folder, "profile.ini")
+            options.AssAllRefComponents = True
+            options.ex_args_edrw.EDrawingsSaveBOM = False
+            options.writesettings()
+            ' as the options page's Save writes the profile, and its Load reads it
+            host.Addin.GetAutoExport.GetDraveTraLibrary.CreateINIFileFromRegistryPath(Host.OptionsKey, profile)
+            options.AssAllRefComponents = False
+            options.ex_args_edrw.EDrawingsSaveBOM = True
+            options.writesettings()
+            options.readsettings(profile)
+            Assert.True(options.AssAllRefComponents)
+            Assert.False(options.ex_args_edrw.EDrawingsSaveBOM)
+        End Using
+    End Sub
 End Class
