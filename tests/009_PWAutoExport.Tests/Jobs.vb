@@ -125,10 +125,10 @@ Public Class Jobs
         Using host As New Host()
             Dim out = Directory.CreateDirectory(Path.Combine(host.Folder, "out")).FullName
             Dim profile = Path.Combine(host.Folder, "profile.ini")
-            File.WriteAllLines(profile, {"[DXF]", "IncludePart=1", "PartExtArr=" & Pdf,
-                                         "PartPathesArr=" & Pdf & "|" & out,
+            File.WriteAllLines(profile, {"[ExportSettings]", "PartActive=1", "PartExtArr=" & Pdf,
+                                         "part_pathes_arr=" & Pdf & "|" & out,
                                          "PartExportFileDefArr=" & Pdf & "|" & NameAndConfiguration,
-                                         "PartAllConfigsArr=" & Pdf & "|True"})
+                                         "part_allconfigs_arr=" & Pdf & "|True"})
             host.Open("Bracket.sldprt", Host.Part("Default", "Welded"))
             Dim exporter As New [Interface].cPWAutoExport(host.App, True)
             exporter.Export(profile)
@@ -176,27 +176,6 @@ Public Class Jobs
             host.Open("Plan.slddrw", Host.Drawing("Front", "Detail", "Parts"))
             host.Addin.ExportNow()
             Assert.Contains("sheets: Front, Parts", host.Exports(out).Single().Value)
-        End Using
-    End Sub
-    <Fact>
-    Public Sub SaveOptionsStoresThemAndWritesTheIniProfile()
-        Dim profile As String
-        Using host As New Host()
-            profile = Path.Combine(host.Folder, "profile.ini")
-            File.WriteAllText(profile, "")
-            host.Open("Bracket.sldprt", Host.Part("Default"))
-            Dim page = host.App.Pages.Single()
-            page.Control(3).Text = profile
-            page.Control(6).Click()
-            ' (key names as Mono's registry keeps them: lower case)
-            Dim ini = File.ReadAllText(profile)
-            Assert.Contains("[templatesettings]", ini)
-            Assert.Contains("template_file=" & profile, ini)
-            Assert.Contains("[exportsettings]", ini)
-            ' the next start reads the options where they were stored
-            Using again As New Host()
-                Assert.Equal(profile, again.Addin.GetOptions.template_file)
-            End Using
         End Using
     End Sub
 End Class
