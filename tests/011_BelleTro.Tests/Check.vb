@@ -11,6 +11,7 @@ Public Class CheckRun
 
     Public ReadOnly Program As New Program(New Dictionary(Of String, Object) From {{"RestartSW", 2}, {"OnlyLoadingTime", 0}, {"CheckAllConfigs", 1}, {"Rebuild", 1}, {"DocHistory", 1}, {"FeatureHistory", 1}})
     Public ReadOnly Files As New List(Of String)
+    Public Failure As Exception
 
     Public Sub New()
         For i As Integer = 1 To 4
@@ -22,7 +23,11 @@ Public Class CheckRun
         Files.Add(Program.Write("Part1.SLDDRW", drawing))
         Files.Add(Program.Write("Part6.sldprt", Program.Part()))
         Program.Form.lbDataToCheck.Items.AddRange(Files.ToArray())
-        Program.Form.btnStart.PerformClick()
+        Try
+            Program.Form.btnStart.PerformClick()
+        Catch ex As Exception
+            Failure = ex
+        End Try
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -39,25 +44,31 @@ Public Class Check
         Me.run = run
     End Sub
 
-    Private Function Column(grid As DataGridView, index As Integer) As List(Of String)
-        Return grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(index).Value)).ToList()
+    Private Shared Function Column(grid As DataGridView, index As Integer) As List(Of String)
+        Return CType(grid.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(index))).ToList()
     End Function
-
     <Fact>
-    Public Sub UnlicensedChecksTheFirstFiveFilesIntoTheFourGrids()
+    Public Sub UnlicensedChecksTheFirstFiveFilesIntoTheFourTables()
         Dim form = run.Program.Form
         Assert.Equal(run.Files.Take(5), Column(form.dgvAllgemeines, 2))
         Assert.Equal(run.Files.Take(5), Column(form.dgvDocHistory, 1))
-        Assert.Equal("2022 15000, 2023 16000", form.dgvDocHistory.Rows(0).Cells(2).Value)
-        Assert.Equal("SP 1.0, SP 2.0, 3.0", form.dgvDocHistory.Rows(0).Cells(3).Value)
-        Assert.Equal("Boss-Extrude1", form.dgvFeatHistory.Rows(0).Cells(2).Value)
+        Assert.Equal("2022 15000, 2023 16000", Column(form.dgvDocHistory, 2)(0))
+        Assert.Equal("SP 1.0, SP 2.0, 3.0", Column(form.dgvDocHistory, 3)(0))
+        Assert.Equal("Boss-Extrude1", Column(form.dgvFeatHistory, 2)(0))
+        ' A part's configuration warnings and geometry go to columns by plain names that the
+        ' tables hold under the hidden-string placeholders: the parts get no mass row.
         Assert.Equal({run.Files(4)}, Column(form.dgvMasseneigenschaften, 1))
-        Assert.Contains(run.Program.Messages, Function(m) m.Contains("OnCheckDocuments"))
+        Assert.Contains(run.Program.Messages, Function(m) m.Contains("Column 'WarnedConfigs' does not belong to table"))
+        ' The grids' own columns bind by plain names, so their cells stay empty and marking them
+        ' fails.
+        Assert.Equal(5, form.dgvAllgemeines.RowCount)
+        Assert.Null(form.dgvAllgemeines.Rows(0).Cells(2).Value)
+        Assert.IsType(Of NullReferenceException)(run.Failure)
     End Sub
 
-    Private Function Export(target As String, Optional excelTemplate As String = "", Optional htmlTemplate As String = "") As String
+    Friend Shared Function Export(program As Program, target As String, Optional excelTemplate As String = "", Optional htmlTemplate As String = "") As String
         Dim args As Object() = {excelTemplate, htmlTemplate, target, ""}
-        Dim ok = CBool(run.Program.Invoke("ExportByExtension", args))
+        Dim ok = CBool(program.Invoke("ExportByExtension", args))
         Return If(ok, "", "failed: ") & CStr(args(3))
     End Function
 
@@ -66,7 +77,7 @@ Public Class Check
         Dim template = Path.Combine(run.Program.Folder, "Template.xltx")
         File.WriteAllText(template, "[Allgemeines]" & vbLf & "old" & vbLf)
         Dim target = Path.Combine(run.Program.Folder, "Report.docx")
-        Assert.Equal("", Export(target, excelTemplate:=template))
+        Assert.Equal("", Export(run.Program, target, excelTemplate:=template))
         Dim text = File.ReadAllText(target)
         Assert.Contains("[Feature Historie]", text)
         Assert.Contains("[Doc Historie]", text)
@@ -76,53 +87,76 @@ Public Class Check
     End Sub
 
     <Fact>
+    Public Sub TextExportAsksForFeatureAndValuesColumns()
+        Dim target = Path.Combine(run.Program.Folder, "Report.xlsx")
+        Assert.Equal("failed: Einige Exportdaten fehlen!", Export(run.Program, target))
+        Assert.False(File.Exists(Path.Combine(run.Program.Folder, "Report_Phase.xlsx")))
+    End Sub
+
+End Class
+
+''' <summary>
+''' The exports and the grids' sorting and marking on grids that hold values: a check run's tables
+''' name their columns through the hidden-string accessor, so here each grid gets a table under
+''' the grid's own column names.
+''' </summary>
+Public Class Exports
+
+    Private Shared Function Filled() As Program
+        Dim program As New Program()
+        program.Feed(program.Form.dgvAllgemeines, {1, 0, "/tmp/b.sldprt"}, {2, 0, "/tmp/a.sldprt"}, {3, 0, "/tmp/c.sldprt"})
+        program.Feed(program.Form.dgvDocHistory, {1, "/tmp/b.sldprt", "2022 15000, 2023 16000", "SP 1.0"})
+        program.Feed(program.Form.dgvFeatHistory, {1, "/tmp/b.sldprt", "Boss-Extrude1", "designer"})
+        ' The results tab, where the grids and the export button are.
+        program.Form.TabControlMain.SelectedIndex = 1
+        Return program
+    End Function
+
+    <Fact>
     Public Sub ExportsTheHtmlReportFromTheTemplate()
-        Dim template = Path.Combine(run.Program.Folder, "Report.html")
-        File.WriteAllText(template, "<table><!--the_data_1--><!--the_data_2--></table><table><!--the_info_1--><!--the_info_2--></table>")
-        Dim target = Path.Combine(run.Program.Folder, "Report.vwx")
-        Assert.Equal("", Export(target, htmlTemplate:=template))
-        Dim html = File.ReadAllText(target)
-        Assert.Contains("<th name=""caPathname"">Pfad</th>", html)
-        Assert.Contains("<td name=""cVersion"">2022 15000, 2023 16000</td>", html)
-        Assert.DoesNotContain("<!--the_", html)
+        Using program = Filled()
+            Dim template = Path.Combine(program.Folder, "Report.html")
+            File.WriteAllText(template, "<table><!--the_data_1--><!--the_data_2--></table><table><!--the_info_1--><!--the_info_2--></table>")
+            Dim target = Path.Combine(program.Folder, "Report.vwx")
+            Assert.Equal("", Check.Export(program, target, htmlTemplate:=template))
+            Dim html = File.ReadAllText(target)
+            Assert.Contains("<th name=""caPathname"">Pfad</th>", html)
+            Assert.Contains("<td name=""cVersion"">2022 15000, 2023 16000</td>", html)
+            Assert.DoesNotContain("<!--the_", html)
+        End Using
     End Sub
 
     <Fact>
     Public Sub ExportsThePdfReport()
-        Dim target = Path.Combine(run.Program.Folder, "Report.vwt")
-        Dim message = Export(target)
-        Assert.True(File.ReadAllBytes(target).Take(5).SequenceEqual(System.Text.Encoding.ASCII.GetBytes("%PDF-")))
-        ' The mass grid's columns carry the check tables' hidden-string placeholders as headers,
-        ' so that table is left out; the other three are drawn.
-        Assert.Equal("failed: Error occured when outputing maßeigenschaften table of the overview page: One of the row of the table could not be found.", message)
-    End Sub
-
-    <Fact>
-    Public Sub TextExportAsksForFeatureAndValuesColumns()
-        Dim target = Path.Combine(run.Program.Folder, "Report.xlsx")
-        Assert.Equal("failed: Einige Exportdaten fehlen!", Export(target))
-        Assert.False(File.Exists(Path.Combine(run.Program.Folder, "Report_Phase.xlsx")))
+        Using program = Filled()
+            Dim target = Path.Combine(program.Folder, "Report.vwt")
+            Assert.Equal("", Check.Export(program, target))
+            Assert.True(File.ReadAllBytes(target).Take(5).SequenceEqual(System.Text.Encoding.ASCII.GetBytes("%PDF-")))
+        End Using
     End Sub
 
     <Fact>
     Public Sub GridsSortByTheClickedColumnAndMarkTheirCells()
-        Dim form = run.Program.Form
-        Dim click = New DataGridViewCellMouseEventArgs(2, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
-        run.Program.Invoke("SortGeneralGridColumn", form.dgvAllgemeines, click)
-        Assert.Equal(run.Files.Take(5).OrderBy(Function(f) f, StringComparer.Ordinal), Column(form.dgvAllgemeines, 2))
-        run.Program.Invoke("SortGeneralGridColumn", form.dgvAllgemeines, click)
-        Assert.Equal(run.Files.Take(5).OrderByDescending(Function(f) f, StringComparer.Ordinal), Column(form.dgvAllgemeines, 2))
-        Assert.Equal(Color.LightGray, form.dgvAllgemeines.Rows(1).Cells(0).Style.BackColor)
-        Assert.Equal(Color.White, form.dgvAllgemeines.Columns(2).HeaderCell.Style.ForeColor)
+        Using program = Filled()
+            Dim form = program.Form
+            Dim click = New DataGridViewCellMouseEventArgs(2, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+            program.Invoke("SortGeneralGridColumn", form.dgvAllgemeines, click)
+            Assert.Equal({"/tmp/a.sldprt", "/tmp/b.sldprt", "/tmp/c.sldprt"}, form.dgvAllgemeines.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(2).Value))
+            program.Invoke("SortGeneralGridColumn", form.dgvAllgemeines, click)
+            Assert.Equal({"/tmp/c.sldprt", "/tmp/b.sldprt", "/tmp/a.sldprt"}, form.dgvAllgemeines.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(2).Value))
+            Assert.Equal(Color.LightGray, form.dgvAllgemeines.Rows(1).Cells(0).Style.BackColor)
+            Assert.Equal(Color.White, form.dgvAllgemeines.Columns(2).HeaderCell.Style.ForeColor)
+        End Using
     End Sub
 
     <Fact>
     Public Sub ExportDialogTakesTheTemplateAndTheTargetAndExports()
-        Dim template = Path.Combine(run.Program.Folder, "Dialog.html")
-        File.WriteAllText(template, "<!--the_modelhistory_1--><!--the_modelhistory_2-->")
-        Dim target = Path.Combine(run.Program.Folder, "Dialog.vwx")
-        Dim exportShown As Boolean = False
-        run.Program.DialogAction = Function(dialog)
+        Using program = Filled()
+            Dim template = Path.Combine(program.Folder, "Dialog.html")
+            File.WriteAllText(template, "<!--the_modelhistory_1--><!--the_modelhistory_2-->")
+            Dim target = Path.Combine(program.Folder, "Dialog.vwx")
+            Dim exportShown As Boolean = False
+            program.DialogAction = Function(dialog)
                                        If TypeOf dialog Is Export AndAlso Not exportShown Then
                                            exportShown = True
                                            Program.Walk(dialog).OfType(Of TextBox)().Single(Function(t) t.Name = "txtTemplateFileHtml").Text = template
@@ -135,14 +169,15 @@ Public Class Check
                                        Program.Walk(dialog).OfType(Of Button)().Single(Function(b) b.Text = "Save").PerformClick()
                                        Return True
                                    End Function
-        Try
-            run.Program.Form.btnExport.PerformClick()
-        Finally
-            run.Program.DialogAction = Nothing
-        End Try
-        Assert.Contains("<td name=""cFeature"">Boss-Extrude1</td>", File.ReadAllText(target))
-        Assert.Equal(template, run.Program.Field(Of cSettings)("_settings").Export_HtmlTemplateFile)
-        Assert.True(run.Program.Field(Of Boolean)("_exportCompleted"))
+            Try
+                program.Form.btnExport.PerformClick()
+            Finally
+                program.DialogAction = Nothing
+            End Try
+            Assert.Contains("<td name=""cFeature"">Boss-Extrude1</td>", File.ReadAllText(target))
+            Assert.Equal(template, program.Field(Of cSettings)("_settings").Export_HtmlTemplateFile)
+            Assert.True(program.Field(Of Boolean)("_exportCompleted"))
+        End Using
     End Sub
 
 End Class

@@ -97,6 +97,18 @@ Public Class Program
         Return document
     End Function
 
+    ''' <summary>Gives a result grid the rows in a table under the grid's own column names.</summary>
+    Public Sub Feed(grid As DataGridView, ParamArray rows As Object()())
+        Dim table As New DataTable
+        For Each column As DataGridViewColumn In grid.Columns
+            table.Columns.Add(column.DataPropertyName)
+        Next
+        For Each row In rows
+            table.Rows.Add(row)
+        Next
+        grid.DataSource = table
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         timer.Stop()
         Form.Dispose()
