@@ -93,7 +93,7 @@ Public Class Jobs
             Assert.Contains("konnte nicht gefunden werden", program.Messages.Last())
 
             Dim table As New DataTable
-            table.Columns.Add("#3206", GetType(Integer))
+            table.Columns.Add("caNr", GetType(Integer))
             table.Rows.Add(1)
             program.Form.dgvAllgemeines.DataSource = table
             program.Form.chbAssem.Checked = True
