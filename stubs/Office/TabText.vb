@@ -39,10 +39,13 @@ Namespace OfficeStandIn
             Return value Is Nothing OrElse TypeOf value Is Reflection.Missing
         End Function
 
-        ' A field read back from a file: a number becomes a Double, any other text stays text.
+        ' A field read back from a file: a number becomes a Double, TRUE or FALSE (any case) a
+        ' Boolean, as Excel keeps them; any other text stays text.
         Public Function ParseCell(field As String) As Object
             Dim text As String = Unescape(field)
             Dim number As Double
+            Dim flag As Boolean
+            If text.Trim() = text AndAlso Boolean.TryParse(text, flag) Then Return flag
             If text <> "" AndAlso text.Trim() = text AndAlso
                Double.TryParse(text, NumberStyles.Float, CultureInfo.InvariantCulture, number) AndAlso
                Not Double.IsInfinity(number) AndAlso Not Double.IsNaN(number) Then

@@ -26,6 +26,8 @@ namespace QuaviRen.Tests
         public readonly SwAddin Addin = new SwAddin();
         public readonly string Folder = Path.Combine(Path.GetTempPath(), "QuaviRen.Tests", Guid.NewGuid().ToString("N"));
         public readonly List<string> Dialogs = new List<string>();
+        /// <summary>A test's answer to a modal dialog: true when it took the dialog, else it is closed.</summary>
+        public Func<Form, bool> Answer;
         private readonly Timer timer = new Timer { Interval = 100 };
 
         public Host(string databaseType = "Excel", Action<Host> setup = null)
@@ -40,6 +42,8 @@ namespace QuaviRen.Tests
             {
                 foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList())
                 {
+                    if (Answer != null && Answer(form))
+                        continue;
                     Dialogs.Add(form.GetType().Name);
                     // Closed after this tick, so a message the form shows on closing is answered too.
                     form.BeginInvoke((Action)form.Close);
@@ -51,7 +55,7 @@ namespace QuaviRen.Tests
 
         /// <summary>The Excel translation database (the Office stand-in's text form): the texts
         /// per language and the language layers (language, layer, main layer, red, green, blue).</summary>
-        public const string Workbook = "[Data]\nID\tTextDE\tTextEN\n1\tHallo\tHello\n2\tWelt\tWorld\n[LayerLink]\nTextDE\tDE\t1\t0\t0\t0\nTextEN\tEN\t0\t0\t0\t255\n";
+        public const string Workbook = "[Data]\nID\tTextDE\tTextEN\n1\tHallo\tHello\n2\tWelt\tWorld\n[LayerLink]\nTextDE\tDE\tTRUE\t0\t0\t0\nTextEN\tEN\tFALSE\t0\t0\t255\n";
 
         public SwDocument Open(DocumentData document)
         {

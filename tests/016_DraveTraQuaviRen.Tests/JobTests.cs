@@ -34,6 +34,30 @@ namespace QuaviRen.Tests
                 Assert.Equal(new[] { false, true }, drawing.Data.Layers.Select(l => l.Visible));
             }
         }
+
+        [Fact]
+        public void AddPutsANoteOnEachLanguageLayerIntoABlockToPlace()
+        {
+            using (var host = new Host())
+            {
+                SwDocument drawing = host.Open(Host.Drawing());
+                host.Answer = form =>
+                {
+                    if (!(form is LayerCustomNotes) || !form.Visible)
+                        return false;
+                    var grid = form.Controls.Find("advCustNotesDataGridView", true).OfType<System.Windows.Forms.DataGridView>().Single();
+                    grid.Rows[0].Cells[1].Value = "Hallo";
+                    grid.Rows[1].Cells[1].Value = "Hello";
+                    form.BeginInvoke((System.Action)(() => ((System.Windows.Forms.Button)form.Controls.Find("btnAdd", true).Single()).PerformClick()));
+                    host.Answer = null;
+                    return true;
+                };
+                host.Addin.ShowAdd();
+                BlockData block = drawing.Data.BlockDefinitions.Single();
+                Assert.Equal(new[] { "DE:Hallo", "EN:Hello" }, block.Notes.Select(n => n.Layer + ":" + n.Text));
+                Assert.NotNull(host.Addin.DragSWXObject.DraggedBlock);
+            }
+        }
     
         /// <summary>The ODBC database: the private MariaDB behind the DSN QuaviRenTest (.ci/run).</summary>
         private static void OdbcDatabase(Host host)

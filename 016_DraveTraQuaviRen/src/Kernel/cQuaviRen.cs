@@ -349,7 +349,7 @@ namespace DraveTra.QuaviRen.Kernel
             }
 
             // Database cells without a value arrive as DBNull rather than null.
-            if (item == System.DBNull.Value)
+            if (item is System.DBNull)
             {
                 return "";
             }

@@ -87,14 +87,16 @@ namespace SolidWorks.Interop.Impl
         }
 
         /// <summary>Makes one block of the selected block instances (their notes with their
-        /// attribute values, relative to the point), removes them and places the new block.</summary>
+        /// attribute values) and notes (with their layers), relative to the point, removes them and
+        /// places the new block.</summary>
         public SketchBlockDefinition MakeSketchBlockFromSelected(MathPoint InsertionPoint)
         {
             var selection = (SwSelectionMgr)document.SelectionManager;
             double[] p = (double[])(object)InsertionPoint.ArrayData;
             var block = new BlockData();
             var selected = Enumerable.Range(1, selection.GetSelectedObjectCount2(-1)).Select(i => selection.GetSelectedObject6(i, -1)).OfType<SwSketchBlockInstance>().ToList();
-            if (selected.Count == 0)
+            var notes = Enumerable.Range(1, selection.GetSelectedObjectCount2(-1)).Select(i => selection.GetSelectedObject6(i, -1)).OfType<SwNote>().ToList();
+            if (selected.Count == 0 && notes.Count == 0)
                 return null;
             foreach (SwSketchBlockInstance instance in selected)
             {
@@ -104,6 +106,8 @@ namespace SolidWorks.Interop.Impl
                     block.Notes.Add(new NoteData { Text = text, X = instance.Data.X + note.X - p[0], Y = instance.Data.Y + note.Y - p[1], CharHeight = note.CharHeight, TypeFaceName = note.TypeFaceName });
                 }
             }
+            foreach (SwNote note in notes)
+                block.Notes.Add(new NoteData { Text = note.Data.Text, Layer = note.Data.Layer, X = note.Data.X - p[0], Y = note.Data.Y - p[1], CharHeight = note.Data.CharHeight, TypeFaceName = note.Data.TypeFaceName });
             selection.DeleteSelected();
             SwSketchBlockDefinition definition = AddDefinition(block, "Block");
             InsertSketchBlockInstance(definition, InsertionPoint, 1, 0);
