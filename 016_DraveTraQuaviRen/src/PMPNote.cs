@@ -256,14 +256,14 @@ namespace DraveTra.QuaviRen
                 case swPropertyManagerPageCloseReasons_e.swPropertyManagerPageClose_Apply:
                     // Apply and OK do the same thing. The selection is cleared first. Then the
                     // whole list, not just this note, is serialized and stored under
-                    // "DontTranslateNames".
+                    // "textmap_data", where the pages read it.
                     if (this.m_SaveSelectionboxContents())
                     {
                         this.QuaviRen.SwModel.ClearSelection2(true);
                         // Runs only if a mode was actually set; otherwise the attribute is left
                         // untouched.
                         string Name = this.m_TranslateItemList.GetData();
-                        bool Success = QuaviRen.SetAttrParameterValue(this.m_par, "DontTranslateNames", Name);
+                        bool Success = QuaviRen.SetAttrParameterValue(this.m_par, "textmap_data", Name);
                         if (!Success)
                             MessageBox.Show(Properties.Resources.SaveError_Error1, Resources.Error, MessageBoxButtons.OK, MessageBoxIcon.Error);
                     }
@@ -279,7 +279,7 @@ namespace DraveTra.QuaviRen
                     {
                         this.QuaviRen.SwModel.ClearSelection2(true);
                         string Name = this.m_TranslateItemList.GetData();
-                        bool Success = QuaviRen.SetAttrParameterValue(this.m_par, "DontTranslateNames", Name);
+                        bool Success = QuaviRen.SetAttrParameterValue(this.m_par, "textmap_data", Name);
                         if (!Success)
                             MessageBox.Show(Properties.Resources.SaveError_Error1, Resources.Error, MessageBoxButtons.OK, MessageBoxIcon.Error);
                     }

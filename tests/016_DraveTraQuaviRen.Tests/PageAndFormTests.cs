@@ -27,6 +27,40 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void TheNotePageKeepsTheModeOfThePickedNote()
+        {
+            using (var host = new Host())
+            {
+                SwDocument drawing = host.Open(Host.Drawing(new NoteData { Text = "Hallo", Name = "DetailItem1" }));
+                SwPropertyManagerPage PickNote()
+                {
+                    host.Addin.ShowConfigNote();
+                    var page = host.App.Pages.Last(p => p.Shown);
+                    page.Control(PMPNote.NoteID).Pick((SwSelectionMgr)drawing.SelectionManager, ((SolidWorks.Interop.sldworks.View)drawing.GetFirstView()).GetFirstNote(), 15);
+                    return page;
+                }
+                SwPropertyManagerPage first = PickNote();
+                first.Control(PMPNote.OptionDontTranslateID).Click();
+                first.Close(true);
+                Assert.False(first.Shown, first.CloseError);
+                Assert.True(PickNote().Control(PMPNote.OptionDontTranslateID).Checked);
+            }
+        }
+
+        [Fact]
+        public void UnlicensedTheTranslatePageRefusesTheWholeDrawing()
+        {
+            using (var host = new Host())
+            {
+                SwDocument drawing = host.Open(Host.Drawing(new NoteData { Text = "Hallo", Name = "DetailItem1" }));
+                host.Addin.ShowTranslateDrawing();
+                host.App.Pages.Single(p => p.Shown).Close(true);
+                Assert.Equal(new[] { "MessageBoxForm" }, host.Dialogs);
+                Assert.Equal("Hallo", drawing.Data.Sheets[0].Notes.Single().Text);
+            }
+        }
+
+        [Fact]
         public void TheFormsOpen()
         {
             using (var host = new Host())

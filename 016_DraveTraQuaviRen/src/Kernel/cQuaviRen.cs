@@ -1013,7 +1013,6 @@ namespace DraveTra.QuaviRen.Kernel
                 result = swAttrDef.AddParameter(@"UseLayer", (int)swParamType_e.swParamTypeString, 0, 0);
                 result = swAttrDef.AddParameter(@"textmap_data", (int)swParamType_e.swParamTypeString, 0, 0);
                 result = swAttrDef.AddParameter(@"CustomNote", (int)swParamType_e.swParamTypeString, 0, 0);
-                result = swAttrDef.AddParameter(@"DontTranslateNames", (int)swParamType_e.swParamTypeString, 0, 0);
 
                 result = swAttrDef.Register();
 

@@ -92,13 +92,13 @@ namespace SolidWorks.Interop.Impl
         {
             bool accepted = true;
             string text = "";
-            page.Raise(h => accepted = h.OnSubmitSelection(Id, item, type, ref text), h => accepted = h.OnSubmitSelection(Id, item, type, ref text));
+            page.Raise(h => accepted = h.OnSubmitSelection(Id, item, type, ref text), h => accepted = h.OnSubmitSelection(Id, item, type, ref text), h => accepted = h.OnSubmitSelection(Id, item, type));
             if (!accepted)
                 return;
             selection.Select(item, type, Mark, view, point);
             selected.Add((selection, item));
             Selection.Add(SwSelectionMgr.NameOf(item));
-            page.Raise(h => h.OnSelectionboxListChanged(Id, Selection.Count), h => h.OnSelectionboxListChanged(Id, Selection.Count));
+            page.Raise(h => h.OnSelectionboxListChanged(Id, Selection.Count), h => h.OnSelectionboxListChanged(Id, Selection.Count), h => h.OnSelectionboxListChanged(Id, Selection.Count));
         }
 
         public void AddItems(object Texts) => Items.AddRange(Texts is string text ? new[] { text } : (string[])Texts);
