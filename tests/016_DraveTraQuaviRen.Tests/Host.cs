@@ -54,8 +54,9 @@ namespace QuaviRen.Tests
         }
 
         /// <summary>The Excel translation database (the Office stand-in's text form): the texts
-        /// per language and the language layers (language, layer, main layer, red, green, blue).</summary>
-        public const string Workbook = "[Data]\nID\tTextDE\tTextEN\n1\tHallo\tHello\n2\tWelt\tWorld\n[LayerLink]\nTextDE\tDE\tTRUE\t0\t0\t0\nTextEN\tEN\tFALSE\t0\t0\t255\n";
+        /// per language and the language layers (language, layer, main layer, red, green, blue).
+        /// The loader takes the header row from column F to its end, so it has seven columns at least.</summary>
+        public const string Workbook = "[Data]\nID\tTextDE\tTextEN\tTextFR\tTextIT\tTextES\tTextNL\n1\tHallo\tHello\n2\tWelt\tWorld\n[LayerLink]\nTextDE\tDE\tTRUE\t0\t0\t0\nTextEN\tEN\tFALSE\t0\t0\t255\n";
 
         public SwDocument Open(DocumentData document)
         {

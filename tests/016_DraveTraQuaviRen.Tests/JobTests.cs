@@ -58,6 +58,39 @@ namespace QuaviRen.Tests
                 Assert.NotNull(host.Addin.DragSWXObject.DraggedBlock);
             }
         }
+
+        [Fact]
+        public void TheEditorShowsTheDatabaseAndWritesItBackOnClosing()
+        {
+            using (var host = new Host())
+            {
+                host.Open(Host.Drawing());
+                string workbook = System.IO.Path.Combine(host.Folder, "XLIFF_Demo.xlsx");
+                System.DateTime written = System.IO.File.GetLastWriteTimeUtc(workbook);
+                var shown = new System.Collections.Generic.List<string>();
+                host.Answer = form =>
+                {
+                    if (form is EditDB editor && editor.Visible && shown.Count == 0)
+                    {
+                        var grid = editor.Controls.Find("proceedings_list", true).OfType<System.Windows.Forms.DataGridView>().Single();
+                        shown.AddRange(grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["TextDE"].Value.ToString()));
+                        editor.BeginInvoke((System.Action)editor.Close);
+                        return true;
+                    }
+                    if (form.GetType().Name == "MessageBoxForm")
+                    {
+                        // "Save the changes?": yes
+                        form.BeginInvoke((System.Action)form.AcceptButton.PerformClick);
+                        return true;
+                    }
+                    return false;
+                };
+                host.Addin.ShowEditDB();
+                Assert.Equal(new[] { "Hallo", "Welt" }, shown);
+                Assert.True(System.IO.File.GetLastWriteTimeUtc(workbook) > written);
+                Assert.Contains("1\tHallo\tHello", System.IO.File.ReadAllText(workbook));
+            }
+        }
     
         /// <summary>The ODBC database: the private MariaDB behind the DSN QuaviRenTest (.ci/run).</summary>
         private static void OdbcDatabase(Host host)

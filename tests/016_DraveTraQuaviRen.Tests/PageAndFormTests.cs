@@ -73,8 +73,7 @@ namespace QuaviRen.Tests
                     Assert.True(form.Visible, form.GetType().Name);
                     form.Close();
                 }
-                // The database editor is built with its data; showing it blocks under the test
-                // host (see the README), so it is only created here.
+                // The database editor is built with its data (its job test shows it).
                 using (var editor = new EditDB(kernel))
                     Assert.NotNull(editor);
             }
