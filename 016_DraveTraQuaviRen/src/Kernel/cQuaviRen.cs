@@ -183,11 +183,11 @@ namespace DraveTra.QuaviRen.Kernel
             if (m_Options == null)
             {
                 m_Options = new cOptions(this);
-                //Config-File
+                // The EPS converter (pdftops, run with -eps by the export) beside the add-in
                 string codeBase = Assembly.GetExecutingAssembly().CodeBase;
                 UriBuilder uri = new UriBuilder(codeBase);
                 string path = System.IO.Path.GetDirectoryName(Uri.UnescapeDataString(uri.Path));
-                m_Options.sEPSPath = System.IO.Path.Combine(path, "QuaviRen.ini");
+                m_Options.sEPSPath = System.IO.Path.Combine(path, "pdftops.exe");
                 m_Options.readsettings();
                 // Writing straight after reading puts any missing keys into the ini file with
                 // their current values.
