@@ -228,7 +228,9 @@ namespace DraveTra.QuaviRen
                                 }
                             }
 
-                            strSelectSQL = string.Format("SELECT {0}, DSTR_TD_LayerID{1} FROM {2}", datafields, strAllowBatchRename, aPWT.getoptions.TABLE_Translate_Data);
+                            // "*" holds the layer and batch-rename columns already; naming them again would load them
+                            // twice and the save would write the copies back under names the table lacks.
+                            strSelectSQL = string.Format(datafields == "*" ? "SELECT {0} FROM {2}" : "SELECT {0}, DSTR_TD_LayerID{1} FROM {2}", datafields, strAllowBatchRename, aPWT.getoptions.TABLE_Translate_Data);
 
 
                             try

@@ -1,0 +1,69 @@
+using System.Data.SQLite;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using DraveTra.QuaviRen;
+using Xunit;
+
+namespace QuaviRen.Tests
+{
+    public class SqliteTests
+    {
+        /// <summary>The SQLite database: the file the options name in the data folder, with the
+        /// tables under the options' default names.</summary>
+        private static void SqliteDatabase(Host host)
+        {
+            Execute(host, "CREATE TABLE TABLE_TRANSLATE_TABLELINKS (DSTR_ShowInTranslate INTEGER, DSTR_AllowBatchRename INTEGER)",
+                "CREATE TABLE TABLE_Translate_LayerLink (DSTR_LinkID INTEGER, DSTR_LinkedLayerName TEXT, DSTR_LinkCounter INTEGER)",
+                "CREATE TABLE TABLE_Translate_Data (DSTR_ID INTEGER, DSTR_AutoCAD_Name TEXT, DSTR_TD_LayerID INTEGER, DSTR_AllowBatchRename INTEGER, DSTR_SAID_DE TEXT, DSTR_SAID_EN TEXT)",
+                "INSERT INTO TABLE_Translate_Data VALUES (1, 'Greeting', 0, 0, 'Hallo', 'Hello')",
+                "INSERT INTO TABLE_Translate_Data VALUES (2, 'World', 0, 0, 'Welt', 'World')");
+        }
+
+        private static object Execute(Host host, params string[] sql)
+        {
+            object result = null;
+            using (var connection = new SQLiteConnection("Data Source=" + Path.Combine(host.Folder, "Translate_2020_V82.cvs")))
+            {
+                connection.Open();
+                foreach (string statement in sql)
+                    result = new SQLiteCommand(statement, connection).ExecuteScalar();
+            }
+            return result;
+        }
+
+        [Fact]
+        public void TheEditorShowsTheSqliteDatabaseAndSavesAnEditedText()
+        {
+            using (var host = new Host("SQLite", SqliteDatabase))
+            {
+                host.Open(Host.Drawing());
+                var shown = new System.Collections.Generic.List<string>();
+                host.Answer = form =>
+                {
+                    if (form is EditDB editor && editor.Visible && shown.Count == 0)
+                    {
+                        var grid = editor.Controls.Find("proceedings_list", true).OfType<DataGridView>().Single();
+                        shown.AddRange(grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["DSTR_SAID_DE"].Value.ToString()));
+                        editor.BeginInvoke((System.Action)editor.Close);
+                        return true;
+                    }
+                    if (form.GetType().Name == "MessageBoxForm")
+                    {
+                        // "Save the changes?": yes
+                        form.BeginInvoke((System.Action)form.AcceptButton.PerformClick);
+                        return true;
+                    }
+                    return false;
+                };
+                host.Addin.ShowEditDB();
+                Assert.Equal(new[] { "Hallo", "Welt" }, shown);
+                // the editor's save: the edited rows back through RewriteTable
+                Assert.True(host.Addin.QuaviRen.ODBC.OpenAll(out System.Data.DataTable table, true));
+                table.Rows[1]["DSTR_SAID_EN"] = "Earth";
+                Assert.True(host.Addin.QuaviRen.ODBC.RewriteTable(table, new System.Collections.Generic.Dictionary<int, System.Data.DataRow>(), table.GetChanges(System.Data.DataRowState.Added | System.Data.DataRowState.Modified)));
+                Assert.Equal("Earth", Execute(host, "SELECT DSTR_SAID_EN FROM TABLE_Translate_Data WHERE DSTR_ID = 2"));
+            }
+        }
+    }
+}
