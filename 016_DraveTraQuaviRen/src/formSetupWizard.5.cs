@@ -162,10 +162,9 @@ namespace DraveTra.QuaviRen {
 
         void btnSQLiteFilePath_Click(object sender, EventArgs e)
         {
-            // The connection string always points at DraveTra.dat inside sSqliteDBPath and
-            // requests SQLite format 3. A trailing backslash in the path gives a doubled
-            // separator.
-            string _filePath = @"data Source=" + _quaviRen.getoptions.sSqliteDBPath + @"\DraveTra.dat;Version=3";
+            // The connection string points at the database file sSqliteDBPath (the file the table
+            // steps below open) and requests SQLite format 3; a missing file is created.
+            string _filePath = @"data Source=" + _quaviRen.getoptions.sSqliteDBPath + @";Version=3";
 
             // Taken around the probe so it does not overlap with other code that locks the same
             // SQLiteConMgr.instanceLock object.
@@ -267,7 +266,7 @@ namespace DraveTra.QuaviRen {
         #region [ Generated DraveTra Key  Metadata ]
         void btnCheckFile_ScriptingCommand00_Click(object sender, EventArgs e)
         {
-            string _filePath = @"data Source=" + _quaviRen.getoptions.sSqliteDBPath + @"\DraveTra.dat;Version=3";
+            string _filePath = @"data Source=" + _quaviRen.getoptions.sSqliteDBPath + @";Version=3";
 
             // Same probe as btnSQLiteFilePath_Click: lock, open, dispose, then force finalizers
             // before the table step.

@@ -1143,7 +1143,7 @@ namespace DraveTra.QuaviRen
             gridPage6B.CellBeginEdit += GroupsGrid_CellBeginEdit;
             gridPage6B.CellEndEdit += SqliteGroupsGrid_CellEndEdit;
             gridPage6B.CellValidating += SqliteGroupsGrid_CellValidating;
-            gridPage6B.CellValueChanged += SqliteGroupsGrid_RowValidated;
+            gridPage6B.RowValidated += SqliteGroupsGrid_RowValidated;
             gridPage6B.UserDeletingRow += SqliteGroupsGrid_UserDeletingRow;
             // 
             // columnPage6B1

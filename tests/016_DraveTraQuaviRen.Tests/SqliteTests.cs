@@ -65,5 +65,34 @@ namespace QuaviRen.Tests
                 Assert.Equal("Earth", Execute(host, "SELECT DSTR_SAID_EN FROM TABLE_Translate_Data WHERE DSTR_ID = 2"));
             }
         }
+
+        private static T Field<T>(object owner, string name)
+        {
+            return (T)owner.GetType().GetField(name, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(owner);
+        }
+
+        [Fact]
+        public void TheWizardTakesTheSqliteFileCreatesTheGroupTableAndAddsAGroup()
+        {
+            using (var host = new Host("Excel", h => Execute(h, "CREATE TABLE Translate_Groups (GroupIndex INTEGER PRIMARY KEY, GroupName TEXT, GroupData TEXT)",
+                "INSERT INTO Translate_Groups (GroupName, GroupData) VALUES ('Mechanics', '')")))
+            using (var wizard = new formSetupWizard(host.Addin.QuaviRen))
+            {
+                wizard.Show();
+                // the SQLite page's file button
+                wizard.GetType().GetMethod("btnSQLiteFilePath_Click", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(wizard, new object[] { null, System.EventArgs.Empty });
+                Assert.Equal("SQLite", Microsoft.Win32.Registry.GetValue(Host.Options, "DatabaseType", ""));
+                Assert.Equal(1L, Execute(host, "SELECT COUNT(*) FROM sqlite_master WHERE name = 'TABLE_TRANSLATE_TABLE_GROUPS'"));
+                var grid = Field<DataGridView>(wizard, "gridPage6B");
+                Assert.Equal("Mechanics", grid.Rows[0].Cells[0].Value);
+                // a group typed into the groups grid
+                grid.CurrentCell = grid.Rows[grid.Rows.Add()].Cells[0];
+                grid.BeginEdit(false);
+                grid.EditingControl.Text = "Electrics";
+                grid.NotifyCurrentCellDirty(true);
+                grid.EndEdit();
+                Assert.Equal("Mechanics,Electrics", Execute(host, "SELECT group_concat(GroupName) FROM Translate_Groups"));
+            }
+        }
     }
 }
