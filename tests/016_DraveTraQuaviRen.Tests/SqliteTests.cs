@@ -61,8 +61,9 @@ namespace QuaviRen.Tests
                 // the editor's save: the edited rows back through RewriteTable
                 Assert.True(host.Addin.QuaviRen.ODBC.OpenAll(out System.Data.DataTable table, true));
                 table.Rows[1]["DSTR_SAID_EN"] = "Earth";
+                table.Rows.Add(3, "Sky", 0, 0, "Himmel", "Sky");
                 Assert.True(host.Addin.QuaviRen.ODBC.RewriteTable(table, new System.Collections.Generic.Dictionary<int, System.Data.DataRow>(), table.GetChanges(System.Data.DataRowState.Added | System.Data.DataRowState.Modified)));
-                Assert.Equal("Earth", Execute(host, "SELECT DSTR_SAID_EN FROM TABLE_Translate_Data WHERE DSTR_ID = 2"));
+                Assert.Equal("Hello,Earth,Sky", Execute(host, "SELECT group_concat(DSTR_SAID_EN) FROM TABLE_Translate_Data"));
             }
         }
 
