@@ -724,7 +724,7 @@ namespace DraveTra.QuaviRen
             gridPage4B.CellBeginEdit += GroupsGrid_CellBeginEdit;
             gridPage4B.CellEndEdit += OdbcGroupsGrid_CellEndEdit;
             gridPage4B.CellValidating += DataGridView2CellValidating;
-            gridPage4B.CellValueChanged += OdbcGroupsGrid_RowValidated;
+            gridPage4B.RowValidated += OdbcGroupsGrid_RowValidated;
             gridPage4B.UserDeletingRow += OdbcGroupsGrid_UserDeletingRow;
             // 
             // columnPage4B1
