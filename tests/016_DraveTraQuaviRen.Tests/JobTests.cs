@@ -70,10 +70,15 @@ namespace QuaviRen.Tests
                 var shown = new System.Collections.Generic.List<string>();
                 host.Answer = form =>
                 {
-                    if (form is EditDB editor && editor.Visible && shown.Count == 0)
+                    // The editor shows before its rows are loaded.
+                    if (form is EditDB editor && editor.Visible && shown.Count == 0 &&
+                        editor.Controls.Find("proceedings_list", true).OfType<System.Windows.Forms.DataGridView>().Single() is var grid && grid.RowCount > 1)
                     {
-                        var grid = editor.Controls.Find("proceedings_list", true).OfType<System.Windows.Forms.DataGridView>().Single();
                         shown.AddRange(grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["TextDE"].Value.ToString()));
+                        // A text typed into a language column stays in the data that is saved.
+                        grid.Rows[0].Cells["TextEN"].Value = "Hi";
+                        typeof(EditDB).GetMethod("DgvEntries_CellEndEdit", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                            .Invoke(editor, new object[] { grid, new System.Windows.Forms.DataGridViewCellEventArgs(grid.Columns["TextEN"].Index, 0) });
                         editor.BeginInvoke((System.Action)editor.Close);
                         return true;
                     }
@@ -88,7 +93,7 @@ namespace QuaviRen.Tests
                 host.Addin.ShowEditDB();
                 Assert.Equal(new[] { "Hallo", "Welt" }, shown);
                 Assert.True(System.IO.File.GetLastWriteTimeUtc(workbook) > written);
-                Assert.Contains("1\tHallo\tHello", System.IO.File.ReadAllText(workbook));
+                Assert.Contains("1\tHallo\tHi", System.IO.File.ReadAllText(workbook));
             }
         }
     
