@@ -65,12 +65,16 @@ namespace QuaneNo.Tests
                     if (!(form is QuaneNoStandalone.FormInput input))
                         return false;
                     input.comboBox1.Text = "Finish";
+                    input.cmbPropertyType.SelectedIndex = 3;
                     form.BeginInvoke(new Action(input.button1.PerformClick));
                     return true;
                 };
                 program.Click("AddMainProperty");
                 DataGridView main = program.Get<DataGridView>("MainDataGrid");
                 Assert.True(main.Columns.Contains("Finish"));
+                // the type picked in the dialog is the one the save adds the property with
+                Type helpers = typeof(FilePropControl).Assembly.GetType("SolidWorksPropertySync.DocumentPropertyHelpers");
+                Assert.Equal(SolidWorks.Interop.swdocumentmgr.SwDmCustomInfoType.swDmCustomInfoYesOrNo, helpers.GetMethod("ResolvePropertyType").Invoke(null, new object[] { program.Control.dictCustomColTypes, "Finish" }));
 
                 string a = Path.Combine(program.Folder, "A.sldprt");
                 Edit(main, Row(main, a), "Finish", "Painted");
