@@ -463,6 +463,7 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                     ' The dialog opens in the folder of the template currently stored in the
                     ' model, not in the folder of the text box content.
                     templateOpenFileDialog.InitialDirectory = System.IO.Path.GetDirectoryName(opt.OptXLSTemplate)
+                    TemplateFilter = STRING_XLT_FILE_FILTER_XLT_XLS
                     templateOpenFileDialog.Filter = TXTXLSTEMPLATES & TEMPLATEFILTER
                     templateOpenFileDialog.FilterIndex = 1
                     If (templateOpenFileDialog.ShowDialog() = DialogResult.OK) Then
@@ -472,6 +473,7 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                 Case .pmpButtonPathWordtemplateID
                     templateOpenFileDialog = New OpenFileDialog
                     templateOpenFileDialog.InitialDirectory = System.IO.Path.GetDirectoryName(opt.OptWordTemplate)
+                    TemplateFilter = STRING_WORD_FILE_FILTER
                     templateOpenFileDialog.Filter = TXTWORDTEMPLATES & TEMPLATEFILTER
                     templateOpenFileDialog.FilterIndex = 1
                     If (templateOpenFileDialog.ShowDialog() = DialogResult.OK) Then
