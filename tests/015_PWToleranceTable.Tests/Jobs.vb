@@ -28,6 +28,23 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub HoleCalloutGivesItsFitRowsAndTheDimensionsAfterItTheirs()
+        Using host As New Host()
+            Dim drawing = Host.Drawing()
+            Dim callout As New DimensionData With {.Name = "D3", .IsHoleCallout = True}
+            callout.Callouts.Add(New CalloutVariableData With {.Name = "Hole", .Value = 0.01, .ToleranceType = 8, .HoleFit = "H7", .ShaftFit = "m6"})
+            drawing.Sheets(0).Views(0).Dimensions(1) = callout
+            drawing.Sheets(0).Views(0).Dimensions.Reverse()
+            Dim document = host.Open(drawing)
+            host.Addin.ToolbarCallback0()
+            ' the callout's H7 and m6 of 10 mm, then the 25 mm H7 and g6 that follow it
+            Dim rows = document.Data.Sheets(0).Tables.Single().Rows.Skip(2).ToList()
+            Assert.Equal({" H7", " m6", " H7", " g6"}, rows.Select(Function(r) r.Cells(1)))
+            Assert.Contains("10", rows(0).Cells(0))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UnlicensedTableShowsPlaceholdersPastTheFifthRow()
         Using host As New Host()
             Dim drawing = Host.Drawing()

@@ -1,11 +1,11 @@
-// Stand-in for a SolidWorks hole-callout variable (CalloutLengthVariable or
-// CalloutAngleVariable, as its stored type says).
+// Stand-in for a SolidWorks hole-callout variable (a CalloutVariable, and a CalloutLengthVariable
+// or CalloutAngleVariable as its stored type says).
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
 
 namespace SolidWorks.Interop.Impl
 {
-    public class SwCalloutVariable : CalloutLengthVariable, CalloutAngleVariable
+    public class SwCalloutVariable : CalloutVariable, CalloutLengthVariable, CalloutAngleVariable
     {
         private readonly CalloutVariableData data;
 

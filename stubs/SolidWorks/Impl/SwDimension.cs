@@ -69,12 +69,13 @@ namespace SolidWorks.Interop.Impl
             return Data.Value;
         }
 
-        /// <summary>The fits as one text "shaft/hole" (lower/upper); "" without a fit.</summary>
+        /// <summary>The fits as one text "shaft.hole" (lower.upper, as 015's fit dialog joins
+        /// them); "" without a fit.</summary>
         public string GetToleranceFitValues()
         {
             if (string.IsNullOrEmpty(Data.HoleFit) && string.IsNullOrEmpty(Data.ShaftFit))
                 return "";
-            return Data.ShaftFit + "/" + Data.HoleFit;
+            return Data.ShaftFit + "." + Data.HoleFit;
         }
 
         public int GetToleranceType() => Data.ToleranceType;

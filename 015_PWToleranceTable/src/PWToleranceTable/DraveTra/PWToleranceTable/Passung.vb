@@ -117,8 +117,8 @@ Public Class Passung
                     Exit Sub
                 End If
 
-                ' The fit is always built lower first, as "lower/upper".
-                newText = m_unten & "/" & m_oben
+                ' The fit is always built lower first, as "lower.upper".
+                newText = m_unten & "." & m_oben
 
 
             Catch ex As SystemException
@@ -166,7 +166,7 @@ Public Class Passung
                 End If
 
                 ' Same order as the upper handler: lower before upper.
-                newText = m_unten & "/" & m_oben
+                newText = m_unten & "." & m_oben
 
 
             Catch ex As SystemException
@@ -237,16 +237,16 @@ Public Class Passung
 
         Me.DialogResult = Windows.Forms.DialogResult.OK
 
-        ' A side the table marks invalid is emptied, so the result can read "/upper" or "lower/".
+        ' A side the table marks invalid is emptied, so the result can read ".upper" or "lower.".
         If Not mSwApp.gettoltab.lowerisvalid Then mSwApp.gettoltab.untencs = ""
         If Not mSwApp.gettoltab.upperisvalid Then mSwApp.gettoltab.obencs = ""
 
         'oldfitvalues
-        oldfitvalues = oldfitvalues.Replace("/", "")
+        oldfitvalues = oldfitvalues.Replace(".", "")
 
         'newfitvalues
-        newfitvalues = mSwApp.gettoltab.untencs & "/" & mSwApp.gettoltab.obencs
-        newfitvalues = newfitvalues.Replace("/", "")
+        newfitvalues = mSwApp.gettoltab.untencs & "." & mSwApp.gettoltab.obencs
+        newfitvalues = newfitvalues.Replace(".", "")
 
         Me.Close()
 

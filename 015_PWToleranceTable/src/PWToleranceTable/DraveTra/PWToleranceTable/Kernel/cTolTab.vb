@@ -1176,14 +1176,14 @@ Public Class cTolTab
     ''' </summary>
     ''' <param name="lstResult">Liste mit unterschiedenen Spalten</param>
     Public Sub CalculateDimTolerance(ByVal sToleranceFitValues As String, ByVal dimwert As Double, ByVal dimformatedstr As String, ByVal delete_decimal_zeroes As Boolean, ByRef maxlentol As Integer, ByRef lstResult As Generic.List(Of String))
-        ' Splits sToleranceFitValues at its first "/" into two fit codes and evaluates each one.
+        ' Splits sToleranceFitValues at its first "." into two fit codes and evaluates each one.
         ' Each code adds one entry "dimension: code: lower: upper" to lstResult, with deviations
         ' in micrometres. An invalid code is added as "dimension: code: message: : ". maxlentol
         ' only ever grows, so the caller sets its start value.
         Dim laenge_a1 As String = ""
         Dim laenge_a2 As String = ""
         Dim tmpstring As String = dimformatedstr
-        Dim lenWord As Integer = sToleranceFitValues.IndexOf("/")
+        Dim lenWord As Integer = sToleranceFitValues.IndexOf(".")
         Dim lenlength As String = sToleranceFitValues.Length
 
 
@@ -1206,7 +1206,7 @@ Public Class cTolTab
 
 #Region "DimensionstextunterteilungLaenderung"
 
-            ' A string without "/" yields no codes at all, so a single code with no separator
+            ' A string without "." yields no codes at all, so a single code with no separator
             ' produces no entry.
             If Not sToleranceFitValues = "" And lenWord >= 0 Then
                 laenge_a1 = sToleranceFitValues.Substring(0, lenWord)
