@@ -100,6 +100,13 @@ Public Class Host
         dataFiles.Add(file)
     End Sub
 
+    ''' <summary>The fit lists the add-in ships (Data/), in its data folder, removed after the test.</summary>
+    Public Sub CopyFitLists()
+        For Each list In {"UpperIT.txt", "LowerIT.txt"}
+            WriteData(Path.Combine(Addin.gettoltab.getoptions.OptDataFolder, list), IO.File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", list)))
+        Next
+    End Sub
+
     ''' <summary>The user's options, put back after the test.</summary>
     Private Shared Function ReadSettings() As Dictionary(Of String, Object)
         Using key = Registry.CurrentUser.OpenSubKey("Software\DraveTra\PWToleranceTable\Settings")

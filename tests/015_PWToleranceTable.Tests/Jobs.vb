@@ -95,9 +95,7 @@ Public Class Jobs
     <Fact>
     Public Sub EditFitWritesTheDialogsFitsOnOk()
         Using host As New Host()
-            Dim dataFolder = host.Addin.gettoltab.getoptions.OptDataFolder
-            host.WriteData(Path.Combine(dataFolder, "UpperIT.txt"), "; upper", "7H", "8H")
-            host.WriteData(Path.Combine(dataFolder, "LowerIT.txt"), "; lower", "6g", "7f")
+            host.CopyFitLists()
             Dim document = host.Open(Host.Drawing())
             Dim view = CType(document.GetFirstView(), SwView).GetNextView()
             Dim dimension = CType(view, SwView).GetFirstDisplayDimension5()
