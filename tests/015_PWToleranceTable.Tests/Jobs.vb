@@ -115,6 +115,26 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub EditFitMarksAnInvalidLowerCodeOnTheLowerRow()
+        Using host As New Host()
+            host.CopyFitLists()
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Dimensions(0).ShaftFit = "x99"
+            Dim document = host.Open(drawing)
+            Dim view = CType(document.GetFirstView(), SwView).GetNextView()
+            CType(document.SelectionManager, SwSelectionMgr).Select(CType(view, SwView).GetFirstDisplayDimension5(), swSelectType_e.swSelDIMENSIONS, 0, view)
+            Dim lower As String = Nothing
+            host.OnDialog(Sub(form)
+                              lower = CType(form, Passung).untenualabel.Text & " " & CType(form, Passung).untenoalabel.Text
+                              form.Close()
+                          End Sub)
+            host.Addin.rmbmenu()
+            Dim invalid = Global.App.Localization.LocalizedStrings.MESSAGEINVALID
+            Assert.Equal(invalid & " " & invalid, lower)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EditFitAsksForADimensionFirst()
         Using host As New Host()
             host.Open(Host.Drawing())

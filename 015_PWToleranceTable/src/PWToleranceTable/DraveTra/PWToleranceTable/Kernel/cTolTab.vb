@@ -1284,8 +1284,8 @@ Public Class cTolTab
                 If typ = -1 Then
                     Dim ergtext As String = tmpstring & ": " & laenge_a1 & ": " & LocalizedStrings.MESSAGEISINVALID
                     lowerisvalid = False
-                    obenoa = LocalizedStrings.MESSAGEINVALID
-                    obenua = LocalizedStrings.MESSAGEINVALID
+                    untenoa = LocalizedStrings.MESSAGEINVALID
+                    untenua = LocalizedStrings.MESSAGEINVALID
                     Addunterscheidungstext(ergtext, lstResult, "", "")
                 Else
                     Dim ergtext As String = tmpstring & ": " & laenge_a1
