@@ -418,4 +418,25 @@ Public Class Jobs
             Assert.Equal("Arc1@3DSketch1", document.Data.Notes.Single().Attached)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub RefreshTableKeepsTheNotesOfAReferencePointAndASketchSegment()
+        Using host As New Host()
+            Dim part = Jobs.Part()
+            part.ReferencePoints.Add(New VertexData With {.Name = "Point1", .X = 0.05, .Y = 0.06, .Z = 0.07})
+            Dim sketch As New SketchData With {.Name = "3DSketch1", .Is3D = True}
+            sketch.Segments.Add(New EdgeData With {.Name = "Arc1", .Center = {0.1, 0.2, 0.3}, .Radius = 0.02})
+            part.Sketches.Add(sketch)
+            Dim document = host.Open(part)
+            host.Addin.ShowCT()
+            Dim page = host.App.Pages.First(Function(p) p.Shown)
+            Dim selection = CType(document.SelectionManager, SwSelectionMgr)
+            page.Control(2).Pick(selection, New SwRefPoint(document, document.Data.ReferencePoints(0)), 6)
+            page.Control(2).Pick(selection, New SwSketchSegment(document, New SwSketch(document, document.Data.Sketches(0)), document.Data.Sketches(0).Segments(0)), 10, {0.12, 0.2, 0.3})
+            page.Close(True)
+            host.Addin.RefreshTable()
+            Assert.Equal({"Point1", "Arc1@3DSketch1"}, document.Data.Notes.Select(Function(n) n.Attached))
+            Assert.Equal(3, document.Data.Tables.Single().Rows.Count)
+        End Using
+    End Sub
 End Class

@@ -78,7 +78,8 @@ namespace SolidWorks.Interop.Impl
 
         public int GetAttachedEntityCount3() => Note?.Document.Entity(Note.Data.Attached) != null ? 1 : 0;
 
-        public object GetAttachedEntityTypes() => GetAttachedEntityCount3() == 1 ? new[] { (int)(document.Entity(Note.Data.Attached) is SwEdge ? swSelectType_e.swSelEDGES : document.Entity(Note.Data.Attached) is SwSketchPoint ? swSelectType_e.swSelSKETCHPOINTS : swSelectType_e.swSelVERTICES) } : Note == null ? null : new int[0];
+        /// <summary>The selection type (swSelectType_e) of the entity a note is attached to.</summary>
+        public object GetAttachedEntityTypes() => GetAttachedEntityCount3() == 1 ? new[] { (int)(document.Entity(Note.Data.Attached) switch { SwEdge _ => swSelectType_e.swSelEDGES, SwSketchPoint _ => swSelectType_e.swSelSKETCHPOINTS, SwSketchSegment _ => swSelectType_e.swSelSKETCHSEGS, SwRefPoint _ => swSelectType_e.swSelDATUMPOINTS, _ => swSelectType_e.swSelVERTICES }) } : Note == null ? null : new int[0];
 
         public int GetArrowHeadStyleAtIndex(int Index) => 0;
 
