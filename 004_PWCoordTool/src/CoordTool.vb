@@ -249,7 +249,6 @@ Partial Public Class CoordTool
             regKey = Registry.CurrentUser.CreateSubKey("Software\" & title & "\General")
         End If
         ctRegKey = regKey
-        GetRegValues()
 
         ' Names are read once here; each default below is written only when its name was absent at
         ' this point, so values the user already has are never overwritten.
@@ -410,6 +409,7 @@ Partial Public Class CoordTool
             ctRegKey.SetValue(cGlobal.sKeys_General(41), cGlobal.sDefaultOrigin)
         End If
 
+        GetRegValues()
     End Sub
 #End Region
 

@@ -439,4 +439,19 @@ Public Class Jobs
             Assert.Equal(3, document.Data.Tables.Single().Rows.Count)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub OnFirstStartAPickAfterEditTableAppendsToTheSameRows()
+        Using host As New Host()
+            Dim document = host.Open(Part())
+            PickOnCoordinatePage(host, document, "Vertex1")
+            host.OnDialog(Sub(form) CType(form, TableLayout).Button2.PerformClick())
+            host.Addin.EditTable()
+            host.OnDialog(Nothing)
+            PickOnCoordinatePage(host, document, "Vertex2")
+            Assert.Equal({"Vertex1", "Vertex2"}, document.Data.Notes.Select(Function(n) n.Attached))
+            Dim rows = document.Data.Attachments.Single().Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Equal({"1;0.12;0.34;0.56;0;Vertex;", "2;-0.07;0;0.9;0;Vertex;"}, rows.Skip(3))
+        End Using
+    End Sub
 End Class
