@@ -4,6 +4,8 @@ Imports SolidWorks.Interop.swconst
 
 Partial Public Class CoordTool
     Dim swAnnotation As Annotation
+    ' The document the kept table annotation belongs to.
+    Dim swAnnotationDoc As ModelDoc2
 
 
     ''' <summary>
@@ -20,8 +22,9 @@ Partial Public Class CoordTool
         Dim NumDecs As Integer = ctModelDoc.GetUserPreferenceIntegerValue(49)
         Dim TableExists As Boolean
         ' Select2 succeeds only while the previous table still exists. A successful select lets
-        ' that table be deleted, so only one table is present.
-        If swAnnotation IsNot Nothing Then
+        ' that table be deleted, so only one table is present. A table of another document is
+        ' left alone and this document gets a new one.
+        If swAnnotation IsNot Nothing AndAlso swAnnotationDoc Is ctModelDoc Then
             TableExists = swAnnotation.Select2(False, -1)
         End If
 
@@ -348,6 +351,7 @@ Partial Public Class CoordTool
         ' This annotation is stored so that the next call can select and delete this table before
         ' inserting a new one.
         swAnnotation = swTableAnnotation.GetAnnotation
+        swAnnotationDoc = ctModelDoc
     End Sub
     Private Sub ApplyAnchorSettings(tbl As TableAnnotation)
         Try

@@ -454,4 +454,15 @@ Public Class Jobs
             Assert.Equal({"1;0.12;0.34;0.56;0;Vertex;", "2;-0.07;0;0.9;0;Vertex;"}, rows.Skip(3))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ASecondDocumentGetsItsOwnTable()
+        Using host As New Host()
+            PickOnCoordinatePage(host, host.Open(Part()), "Vertex1")
+            Dim second = host.Open(Part(), "Second.sldprt")
+            PickOnCoordinatePage(host, second, "Vertex2")
+            Assert.Empty(host.Dialogs)
+            Assert.Equal({"1", "-0.07", "0", "0.9"}, second.Data.Tables.Single().Rows(1).Cells.Take(4))
+        End Using
+    End Sub
 End Class
