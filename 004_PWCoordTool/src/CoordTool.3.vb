@@ -178,8 +178,8 @@ Partial Public Class CoordTool
             If Settings.bExcel = True Then
                 ExportToExcel(dblList2)
                 If Not AddinState.bClickRefresh AndAlso File.Exists(_cachedText) Then
-                    xlprocess = Process.Start(_cachedText)
                     Try
+                        xlprocess = Process.Start(_cachedText)
                         'Excel-Objekt freigeben
                         If Not xlprocess Is Nothing Then
                             Marshal.ReleaseComObject(xlprocess)

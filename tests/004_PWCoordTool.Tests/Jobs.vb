@@ -211,8 +211,8 @@ Public Class Jobs
     End Sub
 
     <Fact>
-    Public Sub CoordinatePageExportsTheRowsIntoTheExcelTemplate()
-        Using host As New Host("#942", "True", "#1160", "False", "#2104", "coords.xlsx", "#2186", "Filename_Document")
+    Public Sub CoordinatePageExportsTheRowsIntoTheExcelTemplateAndDrawsTheTable()
+        Using host As New Host("#942", "True", "#2104", "coords.xlsx", "#2186", "Filename_Document")
             Dim templates As String = ""
             host.Addin.GetDataPath("PWCoordToolTemplates", templates)
             Directory.CreateDirectory(templates)
@@ -224,7 +224,7 @@ Public Class Jobs
                 Dim workbook = File.ReadAllLines(Path.Combine(host.Folder, "Part_Part.xlsx"))
                 Assert.Equal("#1384", workbook(3).Split(ControlChars.Tab)(0))
                 Assert.StartsWith("1" & vbTab & "0.12" & vbTab & "0.34" & vbTab & "0.56", workbook(4))
-                Assert.Empty(document.Data.Tables)
+                Assert.Equal({"1", "0.12", "0.34", "0.56"}, document.Data.Tables.Single().Rows(1).Cells.Take(4))
             Finally
                 File.Delete(template)
             End Try
@@ -465,4 +465,5 @@ Public Class Jobs
             Assert.Equal({"1", "-0.07", "0", "0.9"}, second.Data.Tables.Single().Rows(1).Cells.Take(4))
         End Using
     End Sub
+
 End Class
