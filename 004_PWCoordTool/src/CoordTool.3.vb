@@ -107,9 +107,9 @@ Partial Public Class CoordTool
         End If
         For i = 0 To dictObjCol.Count - 1
 
-            ' Free users stop once i plus the stored rows exceeds 10, e.g. with 4 stored rows
-            ' entries 0 to 6 are processed and entry 7 shows the message.
-            If Not AddinState.IsLicensed AndAlso i + dblList.Count > maxListCount Then
+            ' Free users stop once i plus the stored rows reaches 10, e.g. with 4 stored rows
+            ' entries 0 to 5 are processed and entry 6 shows the message.
+            If Not AddinState.IsLicensed AndAlso i + dblList.Count >= maxListCount Then
                 _solidWorksApp.SendMsgToUser(DraveTra_FreeUserCoords)
                 Exit For
             End If

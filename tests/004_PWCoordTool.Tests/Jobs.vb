@@ -180,7 +180,7 @@ Public Class Jobs
             PickOnCoordinatePage(host, document, part.Vertices.Select(Function(v) v.Name).ToArray())
             Assert.False(host.Addin.IsLicensed)
             Assert.Contains(ctGlobal.DraveTra_FreeUserCoords, host.App.Messages)
-            Assert.Equal(11, document.Data.Notes.Count)
+            Assert.Equal(10, document.Data.Notes.Count)
         End Using
     End Sub
 
