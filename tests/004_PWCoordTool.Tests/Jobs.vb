@@ -180,7 +180,7 @@ Public Class Jobs
             PickOnCoordinatePage(host, document, part.Vertices.Select(Function(v) v.Name).ToArray())
             Assert.False(host.Addin.IsLicensed)
             Assert.Contains(ctGlobal.DraveTra_FreeUserCoords, host.App.Messages)
-            Assert.Equal(11, document.Data.Notes.Count)
+            Assert.Equal(10, document.Data.Notes.Count)
         End Using
     End Sub
 
@@ -211,8 +211,8 @@ Public Class Jobs
     End Sub
 
     <Fact>
-    Public Sub CoordinatePageExportsTheRowsIntoTheExcelTemplate()
-        Using host As New Host("#942", "True", "#1160", "False", "#2104", "coords.xlsx", "#2186", "Filename_Document")
+    Public Sub CoordinatePageExportsTheRowsIntoTheExcelTemplateAndDrawsTheTable()
+        Using host As New Host("#942", "True", "#2104", "coords.xlsx", "#2186", "Filename_Document")
             Dim templates As String = ""
             host.Addin.GetDataPath("PWCoordToolTemplates", templates)
             Directory.CreateDirectory(templates)
@@ -224,7 +224,7 @@ Public Class Jobs
                 Dim workbook = File.ReadAllLines(Path.Combine(host.Folder, "Part_Part.xlsx"))
                 Assert.Equal("#1384", workbook(3).Split(ControlChars.Tab)(0))
                 Assert.StartsWith("1" & vbTab & "0.12" & vbTab & "0.34" & vbTab & "0.56", workbook(4))
-                Assert.Empty(document.Data.Tables)
+                Assert.Equal({"1", "0.12", "0.34", "0.56"}, document.Data.Tables.Single().Rows(1).Cells.Take(4))
             Finally
                 File.Delete(template)
             End Try
@@ -418,4 +418,52 @@ Public Class Jobs
             Assert.Equal("Arc1@3DSketch1", document.Data.Notes.Single().Attached)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub RefreshTableKeepsTheNotesOfAReferencePointAndASketchSegment()
+        Using host As New Host()
+            Dim part = Jobs.Part()
+            part.ReferencePoints.Add(New VertexData With {.Name = "Point1", .X = 0.05, .Y = 0.06, .Z = 0.07})
+            Dim sketch As New SketchData With {.Name = "3DSketch1", .Is3D = True}
+            sketch.Segments.Add(New EdgeData With {.Name = "Arc1", .Center = {0.1, 0.2, 0.3}, .Radius = 0.02})
+            part.Sketches.Add(sketch)
+            Dim document = host.Open(part)
+            host.Addin.ShowCT()
+            Dim page = host.App.Pages.First(Function(p) p.Shown)
+            Dim selection = CType(document.SelectionManager, SwSelectionMgr)
+            page.Control(2).Pick(selection, New SwRefPoint(document, document.Data.ReferencePoints(0)), 6)
+            page.Control(2).Pick(selection, New SwSketchSegment(document, New SwSketch(document, document.Data.Sketches(0)), document.Data.Sketches(0).Segments(0)), 10, {0.12, 0.2, 0.3})
+            page.Close(True)
+            host.Addin.RefreshTable()
+            Assert.Equal({"Point1", "Arc1@3DSketch1"}, document.Data.Notes.Select(Function(n) n.Attached))
+            Assert.Equal(3, document.Data.Tables.Single().Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OnFirstStartAPickAfterEditTableAppendsToTheSameRows()
+        Using host As New Host()
+            Dim document = host.Open(Part())
+            PickOnCoordinatePage(host, document, "Vertex1")
+            host.OnDialog(Sub(form) CType(form, TableLayout).Button2.PerformClick())
+            host.Addin.EditTable()
+            host.OnDialog(Nothing)
+            PickOnCoordinatePage(host, document, "Vertex2")
+            Assert.Equal({"Vertex1", "Vertex2"}, document.Data.Notes.Select(Function(n) n.Attached))
+            Dim rows = document.Data.Attachments.Single().Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Equal({"1;0.12;0.34;0.56;0;Vertex;", "2;-0.07;0;0.9;0;Vertex;"}, rows.Skip(3))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASecondDocumentGetsItsOwnTable()
+        Using host As New Host()
+            PickOnCoordinatePage(host, host.Open(Part()), "Vertex1")
+            Dim second = host.Open(Part(), "Second.sldprt")
+            PickOnCoordinatePage(host, second, "Vertex2")
+            Assert.Empty(host.Dialogs)
+            Assert.Equal({"1", "-0.07", "0", "0.9"}, second.Data.Tables.Single().Rows(1).Cells.Take(4))
+        End Using
+    End Sub
+
 End Class
