@@ -45,25 +45,40 @@ Public Class Check
     End Sub
 
     Private Shared Function Column(grid As DataGridView, index As Integer) As List(Of String)
-        Return CType(grid.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(index))).ToList()
+        Return grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) Convert.ToString(r.Cells(index).Value)).ToList()
     End Function
+
+    Private Shared Function Row(grid As DataGridView, index As Integer) As List(Of String)
+        Return grid.Rows(index).Cells.Cast(Of DataGridViewCell)().Select(Function(c) Convert.ToString(c.Value)).ToList()
+    End Function
+
     <Fact>
-    Public Sub UnlicensedChecksTheFirstFiveFilesIntoTheFourTables()
+    Public Sub UnlicensedChecksTheFirstFiveFilesIntoTheFourGrids()
         Dim form = run.Program.Form
+        Assert.Null(run.Failure)
+        Assert.DoesNotContain(run.Program.Messages, Function(m) m.Contains("does not belong to table"))
         Assert.Equal(run.Files.Take(5), Column(form.dgvAllgemeines, 2))
-        Assert.Equal(run.Files.Take(5), Column(form.dgvDocHistory, 1))
-        Assert.Equal("2022 15000, 2023 16000", Column(form.dgvDocHistory, 2)(0))
-        Assert.Equal("SP 1.0, SP 2.0, 3.0", Column(form.dgvDocHistory, 3)(0))
-        Assert.Equal("Boss-Extrude1", Column(form.dgvFeatHistory, 2)(0))
-        ' A part's configuration warnings and geometry go to columns by plain names that the
-        ' tables hold under the hidden-string placeholders: the parts get no mass row.
-        Assert.Equal({run.Files(4)}, Column(form.dgvMasseneigenschaften, 1))
-        Assert.Contains(run.Program.Messages, Function(m) m.Contains("Column 'WarnedConfigs' does not belong to table"))
-        ' The grids' own columns bind by plain names, so their cells stay empty and marking them
-        ' fails.
-        Assert.Equal(5, form.dgvAllgemeines.RowCount)
-        Assert.Null(form.dgvAllgemeines.Rows(0).Cells(2).Value)
-        Assert.IsType(Of NullReferenceException)(run.Failure)
+        ' A part's configuration with a rebuild problem, then tessellation quality, configurations,
+        ' solid and sheet bodies, faces, weldment, sheet metal and its thickness.
+        Assert.Equal("Default", Row(form.dgvAllgemeines, 0)(7))
+        Assert.Equal({"3", "2", "1", "0", "6", "", "", "0"}, Row(form.dgvAllgemeines, 0).Skip(9))
+        Assert.Equal(run.Files.Take(5), Column(form.dgvMasseneigenschaften, 1))
+        Assert.Equal({"0.785", "0.0001"}, Row(form.dgvMasseneigenschaften, 0).Skip(2).Take(2))
+        Assert.Equal({run.Files(0), "2022 15000, 2023 16000", "SP 1.0, SP 2.0, 3.0", "2022-03-01", "A. Author", "2023-05-02", "S. Saver"}, Row(form.dgvDocHistory, 0).Skip(1))
+        Assert.Equal({run.Files(0), "Boss-Extrude1", "designer", "2023-05-02", "2023 31", "2022-03-01", "2022 30"}, Row(form.dgvFeatHistory, 0).Skip(1))
+    End Sub
+
+    <Fact>
+    Public Sub ExportsTheHtmlReportOfTheCheck()
+        Dim template = Path.Combine(run.Program.Folder, "Check.html")
+        File.WriteAllText(template, "<!--the_data_1--><!--the_data_2--><!--the_symbolfeatures_1--><!--the_symbolfeatures_2--><!--the_info_1--><!--the_info_2--><!--the_modelhistory_1--><!--the_modelhistory_2-->")
+        Dim target = Path.Combine(run.Program.Folder, "Check.vwx")
+        Assert.Equal("", Export(run.Program, target, htmlTemplate:=template))
+        Dim html = File.ReadAllText(target)
+        Assert.Contains("<td name=""caFaceCount"">6</td>", html)
+        Assert.Contains(">0.785</td>", html)
+        Assert.Contains("<td name=""cAuthor"">A. Author</td>", html)
+        Assert.Contains("<td name=""cFeature"">Boss-Extrude1</td>", html)
     End Sub
 
     Friend Shared Function Export(program As Program, target As String, Optional excelTemplate As String = "", Optional htmlTemplate As String = "") As String
@@ -96,9 +111,8 @@ Public Class Check
 End Class
 
 ''' <summary>
-''' The exports and the grids' sorting and marking on grids that hold values: a check run's tables
-''' name their columns through the hidden-string accessor, so here each grid gets a table under
-''' the grid's own column names.
+''' The exports and the grids' sorting and marking on grids that hold values: here each grid gets
+''' a table under the grid's own column names.
 ''' </summary>
 Public Class Exports
 

@@ -537,14 +537,14 @@ Friend Class DocumentBatchWorker
 
                 ' Report rows are addressed by counter minus one, so the counter must be 1-based
                 ' and match the row order in dt_Report.
-                dt_Report.Rows(i_LineCounter - 1)("TessellationQuality") = i_Quality
-                dt_Report.Rows(i_LineCounter - 1)("Configurations") = i_ConfigCounter
-                dt_Report.Rows(i_LineCounter - 1)("SolidBodies") = i_SolidBodies
-                dt_Report.Rows(i_LineCounter - 1)("SheetBodies") = i_SheetBodies
-                dt_Report.Rows(i_LineCounter - 1)("Faces") = i_Faces
-                dt_Report.Rows(i_LineCounter - 1)("Weldment") = str_Weldment
-                dt_Report.Rows(i_LineCounter - 1)("SheetMetal") = str_SheetMetal
-                dt_Report.Rows(i_LineCounter - 1)("SheetMetalThickness") = str_Thickness
+                dt_Report.Rows(i_LineCounter - 1)(StringDecoder.StringLookup.GetString(5720)) = i_Quality
+                dt_Report.Rows(i_LineCounter - 1)(StringDecoder.StringLookup.GetString(3412)) = i_ConfigCounter
+                dt_Report.Rows(i_LineCounter - 1)(StringDecoder.StringLookup.GetString(3440)) = i_SolidBodies
+                dt_Report.Rows(i_LineCounter - 1)(StringDecoder.StringLookup.GetString(3470)) = i_SheetBodies
+                dt_Report.Rows(i_LineCounter - 1)(StringDecoder.StringLookup.GetString(3500)) = i_Faces
+                dt_Report.Rows(i_LineCounter - 1)(StringDecoder.StringLookup.GetString(3558)) = str_Weldment
+                dt_Report.Rows(i_LineCounter - 1)(StringDecoder.StringLookup.GetString(3582)) = str_SheetMetal
+                dt_Report.Rows(i_LineCounter - 1)(StringDecoder.StringLookup.GetString(3610)) = str_Thickness
 
                 ' Values are positional and must follow the column order of dt_Data.
                 dt_Data.Rows.Add(i_LineCounter, path,
@@ -942,8 +942,8 @@ Friend Class DocumentBatchWorker
 
                     ' Configuration results go into the main file's report row, found at counter
                     ' minus one.
-                    dt_Report.Rows(i_GlobalCounter - 1)("WarnedConfigs") = str_ConfigsWithWarnings
-                    dt_Report.Rows(i_GlobalCounter - 1)("WarningDsc") = str_Warnings
+                    dt_Report.Rows(i_GlobalCounter - 1)(StringDecoder.StringLookup.GetString(3358)) = str_ConfigsWithWarnings
+                    dt_Report.Rows(i_GlobalCounter - 1)(StringDecoder.StringLookup.GetString(3386)) = str_Warnings
 
                     WriteGeometryData(oReturnModel, dt_ReportTable, dt_Report, i_GlobalCounter)
                     oReturnModel = Nothing

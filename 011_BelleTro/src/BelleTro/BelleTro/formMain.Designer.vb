@@ -404,119 +404,119 @@ Partial Class formMain
         '
         'caNr
         '
-        Me.caNr.DataPropertyName = "caNr"
+        Me.caNr.DataPropertyName = StringDecoder.StringLookup.GetString(3206)
         resources.ApplyResources(Me.caNr, "caNr")
         Me.caNr.Name = "caNr"
         Me.caNr.ReadOnly = True
         '
         'caIsReference
         '
-        Me.caIsReference.DataPropertyName = "caIsReference"
+        Me.caIsReference.DataPropertyName = StringDecoder.StringLookup.GetString(3218)
         resources.ApplyResources(Me.caIsReference, "caIsReference")
         Me.caIsReference.Name = "caIsReference"
         Me.caIsReference.ReadOnly = True
         '
         'caPathname
         '
-        Me.caPathname.DataPropertyName = "caPathname"
+        Me.caPathname.DataPropertyName = StringDecoder.StringLookup.GetString(3248)
         resources.ApplyResources(Me.caPathname, "caPathname")
         Me.caPathname.Name = "caPathname"
         Me.caPathname.ReadOnly = True
         '
         'caDate
         '
-        Me.caDate.DataPropertyName = "caDate"
+        Me.caDate.DataPropertyName = StringDecoder.StringLookup.GetString(3272)
         resources.ApplyResources(Me.caDate, "caDate")
         Me.caDate.Name = "caDate"
         Me.caDate.ReadOnly = True
         '
         'caLoadingTime
         '
-        Me.caLoadingTime.DataPropertyName = "caLoadingTime"
+        Me.caLoadingTime.DataPropertyName = StringDecoder.StringLookup.GetString(3288)
         resources.ApplyResources(Me.caLoadingTime, "caLoadingTime")
         Me.caLoadingTime.Name = "caLoadingTime"
         Me.caLoadingTime.ReadOnly = True
         '
         'caWarning
         '
-        Me.caWarning.DataPropertyName = "caWarning"
+        Me.caWarning.DataPropertyName = StringDecoder.StringLookup.GetString(3318)
         resources.ApplyResources(Me.caWarning, "caWarning")
         Me.caWarning.Name = "caWarning"
         Me.caWarning.ReadOnly = True
         '
         'caError
         '
-        Me.caError.DataPropertyName = "caError"
+        Me.caError.DataPropertyName = StringDecoder.StringLookup.GetString(3340)
         resources.ApplyResources(Me.caError, "caError")
         Me.caError.Name = "caError"
         Me.caError.ReadOnly = True
         '
         'caConfigName
         '
-        Me.caConfigName.DataPropertyName = "caConfigName"
+        Me.caConfigName.DataPropertyName = StringDecoder.StringLookup.GetString(3358)
         resources.ApplyResources(Me.caConfigName, "caConfigName")
         Me.caConfigName.Name = "caConfigName"
         Me.caConfigName.ReadOnly = True
         '
         'caFeatError
         '
-        Me.caFeatError.DataPropertyName = "caFeatError"
+        Me.caFeatError.DataPropertyName = StringDecoder.StringLookup.GetString(3386)
         resources.ApplyResources(Me.caFeatError, "caFeatError")
         Me.caFeatError.Name = "caFeatError"
         Me.caFeatError.ReadOnly = True
         '
         'caPicQuality
         '
-        Me.caPicQuality.DataPropertyName = "caPicQuality"
+        Me.caPicQuality.DataPropertyName = StringDecoder.StringLookup.GetString(5720)
         resources.ApplyResources(Me.caPicQuality, "caPicQuality")
         Me.caPicQuality.Name = "caPicQuality"
         Me.caPicQuality.ReadOnly = True
         '
         'caConfigCount
         '
-        Me.caConfigCount.DataPropertyName = "caConfigCount"
+        Me.caConfigCount.DataPropertyName = StringDecoder.StringLookup.GetString(3412)
         resources.ApplyResources(Me.caConfigCount, "caConfigCount")
         Me.caConfigCount.Name = "caConfigCount"
         Me.caConfigCount.ReadOnly = True
         '
         'caVolumeCount
         '
-        Me.caVolumeCount.DataPropertyName = "caVolumeCount"
+        Me.caVolumeCount.DataPropertyName = StringDecoder.StringLookup.GetString(3440)
         resources.ApplyResources(Me.caVolumeCount, "caVolumeCount")
         Me.caVolumeCount.Name = "caVolumeCount"
         Me.caVolumeCount.ReadOnly = True
         '
         'caSurfaceCount
         '
-        Me.caSurfaceCount.DataPropertyName = "caSurfaceCount"
+        Me.caSurfaceCount.DataPropertyName = StringDecoder.StringLookup.GetString(3470)
         resources.ApplyResources(Me.caSurfaceCount, "caSurfaceCount")
         Me.caSurfaceCount.Name = "caSurfaceCount"
         Me.caSurfaceCount.ReadOnly = True
         '
         'caFaceCount
         '
-        Me.caFaceCount.DataPropertyName = "caFaceCount"
+        Me.caFaceCount.DataPropertyName = StringDecoder.StringLookup.GetString(3500)
         resources.ApplyResources(Me.caFaceCount, "caFaceCount")
         Me.caFaceCount.Name = "caFaceCount"
         Me.caFaceCount.ReadOnly = True
         '
         'caWeldment
         '
-        Me.caWeldment.DataPropertyName = "caWeldment"
+        Me.caWeldment.DataPropertyName = StringDecoder.StringLookup.GetString(3558)
         resources.ApplyResources(Me.caWeldment, "caWeldment")
         Me.caWeldment.Name = "caWeldment"
         Me.caWeldment.ReadOnly = True
         '
         'caSheetMetal
         '
-        Me.caSheetMetal.DataPropertyName = "caSheetMetal"
+        Me.caSheetMetal.DataPropertyName = StringDecoder.StringLookup.GetString(3582)
         resources.ApplyResources(Me.caSheetMetal, "caSheetMetal")
         Me.caSheetMetal.Name = "caSheetMetal"
         Me.caSheetMetal.ReadOnly = True
         '
         'caSheetMetalThickness
         '
-        Me.caSheetMetalThickness.DataPropertyName = "caSheetMetalThickness"
+        Me.caSheetMetalThickness.DataPropertyName = StringDecoder.StringLookup.GetString(3610)
         resources.ApplyResources(Me.caSheetMetalThickness, "caSheetMetalThickness")
         Me.caSheetMetalThickness.Name = "caSheetMetalThickness"
         Me.caSheetMetalThickness.ReadOnly = True
@@ -580,14 +580,14 @@ Partial Class formMain
         '
         'cNr
         '
-        Me.cNr.DataPropertyName = "cNr"
+        Me.cNr.DataPropertyName = StringDecoder.StringLookup.GetString(3774)
         resources.ApplyResources(Me.cNr, "cNr")
         Me.cNr.Name = "cNr"
         Me.cNr.ReadOnly = True
         '
         'cPathname
         '
-        Me.cPathname.DataPropertyName = "cPathname"
+        Me.cPathname.DataPropertyName = StringDecoder.StringLookup.GetString(3784)
         resources.ApplyResources(Me.cPathname, "cPathname")
         Me.cPathname.Name = "cPathname"
         Me.cPathname.ReadOnly = True
@@ -595,42 +595,42 @@ Partial Class formMain
         '
         'cVersion
         '
-        Me.cVersion.DataPropertyName = "cVersion"
+        Me.cVersion.DataPropertyName = StringDecoder.StringLookup.GetString(3806)
         resources.ApplyResources(Me.cVersion, "cVersion")
         Me.cVersion.Name = "cVersion"
         Me.cVersion.ReadOnly = True
         '
         'cSP
         '
-        Me.cSP.DataPropertyName = "cSP"
+        Me.cSP.DataPropertyName = StringDecoder.StringLookup.GetString(3826)
         resources.ApplyResources(Me.cSP, "cSP")
         Me.cSP.Name = "cSP"
         Me.cSP.ReadOnly = True
         '
         'colCreationDate
         '
-        Me.colCreationDate.DataPropertyName = "colCreationDate"
+        Me.colCreationDate.DataPropertyName = StringDecoder.StringLookup.GetString(3836)
         resources.ApplyResources(Me.colCreationDate, "colCreationDate")
         Me.colCreationDate.Name = "colCreationDate"
         Me.colCreationDate.ReadOnly = True
         '
         'cAuthor
         '
-        Me.cAuthor.DataPropertyName = "cAuthor"
+        Me.cAuthor.DataPropertyName = StringDecoder.StringLookup.GetString(3870)
         resources.ApplyResources(Me.cAuthor, "cAuthor")
         Me.cAuthor.Name = "cAuthor"
         Me.cAuthor.ReadOnly = True
         '
         'colLastSaveDate
         '
-        Me.colLastSaveDate.DataPropertyName = "colLastSaveDate"
+        Me.colLastSaveDate.DataPropertyName = StringDecoder.StringLookup.GetString(3888)
         resources.ApplyResources(Me.colLastSaveDate, "colLastSaveDate")
         Me.colLastSaveDate.Name = "colLastSaveDate"
         Me.colLastSaveDate.ReadOnly = True
         '
         'cSavedBy
         '
-        Me.cSavedBy.DataPropertyName = "cSavedBy"
+        Me.cSavedBy.DataPropertyName = StringDecoder.StringLookup.GetString(3922)
         resources.ApplyResources(Me.cSavedBy, "cSavedBy")
         Me.cSavedBy.Name = "cSavedBy"
         Me.cSavedBy.ReadOnly = True
@@ -666,7 +666,7 @@ Partial Class formMain
         '
         'DataGridViewTextBoxColumn1
         '
-        Me.DataGridViewTextBoxColumn1.DataPropertyName = "cNr"
+        Me.DataGridViewTextBoxColumn1.DataPropertyName = StringDecoder.StringLookup.GetString(3774)
         Me.DataGridViewTextBoxColumn1.FillWeight = 121.8274!
         resources.ApplyResources(Me.DataGridViewTextBoxColumn1, "DataGridViewTextBoxColumn1")
         Me.DataGridViewTextBoxColumn1.Name = "DataGridViewTextBoxColumn1"
@@ -674,7 +674,7 @@ Partial Class formMain
         '
         'DataGridViewTextBoxColumn2
         '
-        Me.DataGridViewTextBoxColumn2.DataPropertyName = "cPathname"
+        Me.DataGridViewTextBoxColumn2.DataPropertyName = StringDecoder.StringLookup.GetString(3784)
         Me.DataGridViewTextBoxColumn2.FillWeight = 96.8818!
         resources.ApplyResources(Me.DataGridViewTextBoxColumn2, "DataGridViewTextBoxColumn2")
         Me.DataGridViewTextBoxColumn2.Name = "DataGridViewTextBoxColumn2"
@@ -682,7 +682,7 @@ Partial Class formMain
         '
         'cFeature
         '
-        Me.cFeature.DataPropertyName = "cFeature"
+        Me.cFeature.DataPropertyName = StringDecoder.StringLookup.GetString(4106)
         Me.cFeature.FillWeight = 96.8818!
         resources.ApplyResources(Me.cFeature, "cFeature")
         Me.cFeature.Name = "cFeature"
@@ -690,7 +690,7 @@ Partial Class formMain
         '
         'cCreatedBy
         '
-        Me.cCreatedBy.DataPropertyName = "cCreatedBy"
+        Me.cCreatedBy.DataPropertyName = StringDecoder.StringLookup.GetString(4126)
         Me.cCreatedBy.FillWeight = 96.8818!
         resources.ApplyResources(Me.cCreatedBy, "cCreatedBy")
         Me.cCreatedBy.Name = "cCreatedBy"
@@ -698,7 +698,7 @@ Partial Class formMain
         '
         'cModifiedDate
         '
-        Me.cModifiedDate.DataPropertyName = "cModifiedDate"
+        Me.cModifiedDate.DataPropertyName = StringDecoder.StringLookup.GetString(4150)
         Me.cModifiedDate.FillWeight = 96.8818!
         resources.ApplyResources(Me.cModifiedDate, "cModifiedDate")
         Me.cModifiedDate.Name = "cModifiedDate"
@@ -706,7 +706,7 @@ Partial Class formMain
         '
         'cModifiedVersion
         '
-        Me.cModifiedVersion.DataPropertyName = "cModifiedVersion"
+        Me.cModifiedVersion.DataPropertyName = StringDecoder.StringLookup.GetString(4180)
         Me.cModifiedVersion.FillWeight = 96.8818!
         resources.ApplyResources(Me.cModifiedVersion, "cModifiedVersion")
         Me.cModifiedVersion.Name = "cModifiedVersion"
@@ -714,7 +714,7 @@ Partial Class formMain
         '
         'cCreationDate
         '
-        Me.cCreationDate.DataPropertyName = "cCreationDate"
+        Me.cCreationDate.DataPropertyName = StringDecoder.StringLookup.GetString(4216)
         Me.cCreationDate.FillWeight = 96.8818!
         resources.ApplyResources(Me.cCreationDate, "cCreationDate")
         Me.cCreationDate.Name = "cCreationDate"
@@ -722,7 +722,7 @@ Partial Class formMain
         '
         'cCreationVersion
         '
-        Me.cCreationVersion.DataPropertyName = "cCreationVersion"
+        Me.cCreationVersion.DataPropertyName = StringDecoder.StringLookup.GetString(4246)
         Me.cCreationVersion.FillWeight = 96.8818!
         resources.ApplyResources(Me.cCreationVersion, "cCreationVersion")
         Me.cCreationVersion.Name = "cCreationVersion"
