@@ -153,11 +153,13 @@ Public Class Exports
     Public Sub GridsSortByTheClickedColumnAndMarkTheirCells()
         Using program = Filled()
             Dim form = program.Form
+            ' A row with nothing after its number, sorted first: it is hidden.
+            CType(form.dgvAllgemeines.DataSource, DataTable).Rows.Add(4, 0)
             Dim click = New DataGridViewCellMouseEventArgs(2, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
             program.Invoke("SortGeneralGridColumn", form.dgvAllgemeines, click)
-            Assert.Equal({"/tmp/a.sldprt", "/tmp/b.sldprt", "/tmp/c.sldprt"}, form.dgvAllgemeines.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(2).Value))
+            Assert.Equal({"/tmp/a.sldprt", "/tmp/b.sldprt", "/tmp/c.sldprt"}, form.dgvAllgemeines.Rows.Cast(Of DataGridViewRow)().Where(Function(r) r.Visible).Select(Function(r) r.Cells(2).Value))
             program.Invoke("SortGeneralGridColumn", form.dgvAllgemeines, click)
-            Assert.Equal({"/tmp/c.sldprt", "/tmp/b.sldprt", "/tmp/a.sldprt"}, form.dgvAllgemeines.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(2).Value))
+            Assert.Equal({"/tmp/c.sldprt", "/tmp/b.sldprt", "/tmp/a.sldprt"}, form.dgvAllgemeines.Rows.Cast(Of DataGridViewRow)().Where(Function(r) r.Visible).Select(Function(r) r.Cells(2).Value))
             Assert.Equal(Color.LightGray, form.dgvAllgemeines.Rows(1).Cells(0).Style.BackColor)
             Assert.Equal(Color.White, form.dgvAllgemeines.Columns(2).HeaderCell.Style.ForeColor)
         End Using

@@ -140,11 +140,16 @@ Partial Public Class formMain
     ' A grid with a single row is neither hidden nor banded.
     If dgvData.Rows.Count > 1 Then
 
+      ' The row at the currency manager's position cannot be hidden, so the position goes to the
+      ' first row with content; where every row is empty, the row at the position stays visible.
+      Dim manager As CurrencyManager = CType(dgvData.BindingContext(dgvData.DataSource), CurrencyManager)
+      manager.Position = dgvData.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not RowIsEmpty(r, dgvData.Columns, 2)).Select(Function(r) r.Index).DefaultIfEmpty(manager.Position).First()
+
       For Zeilentools = 0 To dgvData.Rows.Count - 1
 
         ' The first two columns are ignored, so a row counts as empty when only those columns have
         ' content.
-        If RowIsEmpty(dgvData.Rows(Zeilentools), dgvData.Columns, 2) Then
+        If RowIsEmpty(dgvData.Rows(Zeilentools), dgvData.Columns, 2) AndAlso Zeilentools <> manager.Position Then
 
           ' Hiding the row that holds the current cell can fail, so the current cell is cleared
           ' first.
