@@ -124,8 +124,8 @@ Public Class Jobs
     End Sub
 
     <Fact>
-    Public Sub ModelDimensionsMarkedForTheDrawingGoIntoItsViews()
-        Using host As New Host("AssemblyAddAnnotations=True", "AssemblyModelAnnotationsFilter=8", "AssemblyDimensionAutoArrange=True")
+    Public Sub PartDimensionsMarkedForTheDrawingGoIntoItsViews()
+        Using host As New Host("PartAddAnnotations=True", "PartModelAnnotationsFilter=8", "PartDimensionAutoArrange=True")
             Dim part = Host.Part("Default")
             part.Dimensions.Add(New DimensionData With {.Name = "D1@Sketch1", .Value = 0.04})
             part.Dimensions.Add(New DimensionData With {.Name = "D2@Sketch1", .Value = 0.02, .MarkedForDrawing = False})

@@ -666,7 +666,7 @@ Public Class CFenriTix
         Dim sPartOriginalFileName As String = Path.GetFileNameWithoutExtension(SwModel.GetPathName())
         Dim sPartOriginalFullNameExt As String = Path.GetFileName(SwModel.GetPathName())
         Dim EDrawingDoc As DrawingDoc = Nothing
-        Dim isProeDocument As Boolean = IIf(Path.GetExtension(sOriginalPath).ToLower() = ".prt", True, False)
+        Dim isProeDocument As Boolean = IIf(Path.GetExtension(sOriginalPath).ToLower() = ".sldprt", True, False)
         Dim issheetActive As Boolean
         Dim bUseSheetScale As Boolean = True
 
@@ -849,8 +849,8 @@ Public Class CFenriTix
             'inserimento annotazioni su document drawing
             Dim hasAnnotations As Object
 
-            ' Part annotation settings apply only to files ending in ".prt". Every other file,
-            ' .sldprt included, uses the Assembly settings below.
+            ' Part annotation settings apply to part files (.sldprt). Every other file uses the
+            ' Assembly settings below.
             If (Me.Settings.PartAddAnnotations) And (isProeDocument) Then
                 hasAnnotations = EDrawingDoc.InsertModelAnnotations3(0,
                      Me.Settings.PartModelAnnotationsFilter, True,
