@@ -385,22 +385,22 @@ Public Class SettingsPMPHandler
 
             ' Each list is refilled from the new folder, with the current Settings value for that
             ' size passed in. The index fileSearch returns becomes the selection.
-            index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a0, "tesz1.semdesz_a0*:rahmen.drwdot", m_addin.fenriTix.Settings.A0)
+            index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a0, "A0", m_addin.fenriTix.Settings.A0)
             m_addin.ppage_settings.cmb_a0.CurrentSelection = index
 
-            index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a1, "tesz1.semdesz_a1*:rahmen.drwdot", m_addin.fenriTix.Settings.A1)
+            index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a1, "A1", m_addin.fenriTix.Settings.A1)
             m_addin.ppage_settings.cmb_a1.CurrentSelection = index
 
-            index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a2, "tesz1.semdesz_a2*:rahmen.drwdot", m_addin.fenriTix.Settings.A2)
+            index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a2, "A2", m_addin.fenriTix.Settings.A2)
             m_addin.ppage_settings.cmb_a2.CurrentSelection = index
 
-            index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a3, "tesz1.semdesz_a3*:rahmen.drwdot", m_addin.fenriTix.Settings.A3)
+            index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a3, "A3", m_addin.fenriTix.Settings.A3)
             m_addin.ppage_settings.cmb_a3.CurrentSelection = index
 
-            index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a4h, "tesz1.semdesz_a4_querformat*:rahmen.drwdot", m_addin.fenriTix.Settings.A4H)
+            index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a4h, ".slddrt", m_addin.fenriTix.Settings.A4H)
             m_addin.ppage_settings.cmb_a4h.CurrentSelection = index
 
-            index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a4v, "tesz1.semdesz_a4_hochformat*:rahmen.drwdot", m_addin.fenriTix.Settings.A4V)
+            index = m_addin.ppage_settings.fileSearch(m_addin.ppage_settings.cmb_a4v, ".slddrt", m_addin.fenriTix.Settings.A4V)
             m_addin.ppage_settings.cmb_a4v.CurrentSelection = index
         End If
 

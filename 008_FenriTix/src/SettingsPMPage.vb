@@ -469,12 +469,12 @@ Partial Public Class SettingsPMPage
                 cmb_a2.CurrentSelection = CShort(ix)
                 ix = fileSearch(Me.cmb_a3, "A3", swAddin.fenriTix.Settings.A3)
                 cmb_a3.CurrentSelection = CShort(ix)
-                ' ".pdf" as the name filter matches every file fileSearch lists, because
+                ' ".slddrt" as the name filter matches every file fileSearch lists, because
                 ' fileSearch already requires that extension. Both A4 combos therefore list all
-                ' .pdf files in the folder.
-                ix = fileSearch(Me.cmb_a4v, ".pdf", swAddin.fenriTix.Settings.A4V)
+                ' sheet formats in the folder.
+                ix = fileSearch(Me.cmb_a4v, ".slddrt", swAddin.fenriTix.Settings.A4V)
                 cmb_a4v.CurrentSelection = CShort(ix)
-                ix = fileSearch(Me.cmb_a4h, ".pdf", swAddin.fenriTix.Settings.A4H)
+                ix = fileSearch(Me.cmb_a4h, ".slddrt", swAddin.fenriTix.Settings.A4H)
                 cmb_a4h.CurrentSelection = CShort(ix)
             End If
 
@@ -802,7 +802,7 @@ Partial Public Class SettingsPMPage
 
     ''' <summary>
     ''' Lists files in PathTemplateFolder whose name contains isInSTR in any case and whose
-    ''' extension is .pdf. It adds the bare file names to PMPControl in directory order and returns
+    ''' extension is .slddrt. It adds the bare file names to PMPControl in directory order and returns
     ''' the index of the entry equal to item, compared exactly. It returns 0 when nothing matches.
     ''' When the folder is missing or no file qualifies, the combo stays empty and 0 is still
     ''' returned.
@@ -823,7 +823,7 @@ Partial Public Class SettingsPMPage
                     Dim tmpExtension As String = FSIfile.Extension
 
                     ' InStr gives the 1-based position of the text, or 0 when it is absent.
-                    If InStr(tmpFileName.ToLower, isInSTR.ToLower, CompareMethod.Text) <> 0 And LCase(tmpExtension) = ".pdf" Then
+                    If InStr(tmpFileName.ToLower, isInSTR.ToLower, CompareMethod.Text) <> 0 And LCase(tmpExtension) = ".slddrt" Then
                         col.Add(tmpFileName)
                     End If
 

@@ -24,18 +24,21 @@ Public Class Faults
     End Sub
 
     <Fact>
-    Public Sub LandscapeA4ListsTheLandscapeSheetFormats()
-        Using host As New Host()
-            For Each name In {"tesz1.semdesz_a4_querformat*:rahmen.drwdot.pdf", "tesz1.semdesz_a4_hochformat*:rahmen.drwdot.pdf"}
-                File.WriteAllText(Path.Combine(host.Folder, "formats", name), "A4 sheet format")
+    Public Sub SheetFormatListsOfferTheSheetFormatFiles()
+        Using host As New Host("A2=A2.slddrt")
+            For Each name In {"A2.slddrt", "A2.pdf"}
+                File.WriteAllText(Path.Combine(host.Folder, "formats", name), "A2")
             Next
             host.Open("Bracket.sldprt", Host.Part("Default"))
             host.Addin.ShowPMPSettings()
             Dim page = host.App.Pages.Single(Function(p) p.Shown)
             Dim settings = host.Addin.ppage_settings
+            Dim lists = Function() {settings.cmb_a2ID, settings.cmb_a4hID}.Select(Function(id) String.Join(",", page.Control(id).Items.OrderBy(Function(i) i)))
+            Assert.Equal({"A2.slddrt", "3.slddrt,A2.slddrt"}, lists())
             page.Control(settings.cmb_sheetFormatFolderID).Choose(page.Control(settings.cmb_sheetFormatFolderID).CurrentSelection)
-            Assert.Equal({"tesz1.semdesz_a4_querformat*:rahmen.drwdot.pdf"}, page.Control(settings.cmb_a4hID).Items)
-            Assert.Equal({"tesz1.semdesz_a4_hochformat*:rahmen.drwdot.pdf"}, page.Control(settings.cmb_a4vID).Items)
+            Assert.Equal({"A2.slddrt", "3.slddrt,A2.slddrt"}, lists())
+            page.Close(True)
+            Assert.Equal("A2.slddrt", Microsoft.Win32.Registry.CurrentUser.OpenSubKey(Host.SettingsKey).GetValue("A2"))
         End Using
     End Sub
 
