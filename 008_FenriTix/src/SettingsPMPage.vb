@@ -361,14 +361,14 @@ Partial Public Class SettingsPMPage
             Next
 
             helpString = swAddin.fenriTix.Settings.FileExtension
-            ' The case indexes follow the item order {".dxf", ".dwg", ".pdf"} given to
-            ' cmb_fileType in AddControls. Unknown extensions show ".dxf".
+            ' The case indexes follow the item order {".slddrw", ".dwg", ".pdf"} given to
+            ' cmb_fileType in AddControls. Unknown extensions show ".slddrw".
             Select Case helpString
                 Case ".dwg"
                     cmb_fileType.CurrentSelection = 1
                 Case ".pdf"
                     cmb_fileType.CurrentSelection = 2
-                Case ".dxf"
+                Case ".slddrw"
                     cmb_fileType.CurrentSelection = 0
                 Case Else
                     cmb_fileType.CurrentSelection = 0
@@ -1064,7 +1064,7 @@ Partial Public Class SettingsPMPage
         Dim pass As Integer
         If cmb_fileType IsNot Nothing Then
             ' This item order defines the indexes that Show and setValueFileExt rely on.
-            Dim sContent As String() = New String() {".dxf", ".dwg", ".pdf"}
+            Dim sContent As String() = New String() {".slddrw", ".dwg", ".pdf"}
             cmb_fileType.AddItems(sContent)
             cmb_fileType.Height = 20
             ' EditBoxReadOnly restricts the choice to the listed items.

@@ -43,6 +43,22 @@ Public Class Faults
     End Sub
 
     <Fact>
+    Public Sub EachFileTypeOfTheSettingsPageIsWritten()
+        Using host As New Host()
+            host.Open("Bracket.sldprt", Host.Part("Default"))
+            For i = 0 To 2
+                host.Addin.ShowPMPSettings()
+                Dim page = host.App.Pages.Single(Function(p) p.Shown)
+                Dim fileType = page.Control(host.Addin.ppage_settings.cmb_fileTypeID)
+                fileType.Choose(i)
+                page.Close(True)
+                host.Addin.ShowPMP()
+                Assert.Single(Directory.GetFiles(Path.Combine(host.Folder, "out"), "Bracket" & fileType.Items(i), SearchOption.AllDirectories))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UnlicensedAssemblyExportStopsAfterSixComponents()
         Using host As New Host()
             Dim parts = Enumerable.Range(1, 8).Select(Function(i) host.Write("Part" & i & ".sldprt", Host.Part("Default"))).ToArray()
