@@ -98,7 +98,8 @@ Public Class Jobs
     Public Sub OtherProgramsExportAnAssemblyAsAnIniDescribes()
         Using host As New Host()
             Dim bolt = host.Write("Bolt.sldprt", Host.Part("Default"))
-            host.Open("Frame.sldasm", Host.Assembly(bolt))
+            Dim subAssembly = host.Write("Sub.sldasm", Host.Assembly(bolt))
+            host.Open("Frame.sldasm", Host.Assembly(bolt, subAssembly))
             Dim ini = Path.Combine(host.Folder, "AutoDraw.ini")
             File.WriteAllLines(ini, {"[" & Host.SettingsKey & "]",
                 "PathDefaultDrawingTemplate=" & Path.Combine(host.Folder, "Drawing.drwdot"),
@@ -107,7 +108,7 @@ Public Class Jobs
             Directory.CreateDirectory(Path.Combine(host.Folder, "ini"))
             Dim autoDraw As New DraveTra.FenriTix.Interface.icFenriTix(host.App, True)
             Assert.True(autoDraw.ExportDrawing(ini))
-            Assert.Equal({"Bolt.pdf", "Frame.pdf", "Prog_.log"}, Directory.GetFiles(Path.Combine(host.Folder, "ini")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+            Assert.Equal({"Bolt.pdf", "Frame.pdf", "Prog_.log", "Sub.pdf"}, Directory.GetFiles(Path.Combine(host.Folder, "ini")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
         End Using
     End Sub
 

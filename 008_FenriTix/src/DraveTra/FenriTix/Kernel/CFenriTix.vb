@@ -1613,16 +1613,10 @@ Public Class CFenriTix
                     ' Children without a loaded model document are neither listed nor descended
                     ' into.
                     If CType(comp.GetModelDoc2(), ModelDoc2) IsNot Nothing Then
-                        Dim _currentComponentName As String = comp.Name2
-                        If comp.Name2.LastIndexOf("/") <> -1 Then
-                            _currentComponentName = _currentComponentName.Substring(_currentComponentName.LastIndexOf("/") + 1, _currentComponentName.Length - _currentComponentName.LastIndexOf("/") - 1)
-                        End If
-
-                        Dim nodeName As String = _currentComponentName & "^" & comp.ReferencedConfiguration.ToString & "^"
+                        ' Keyed by the full name ("Sub-1/Plate-1"), as the component page keys
+                        ' them, so the same instance name at two levels gives two keys.
+                        Dim nodeName As String = comp.Name2 & "^" & comp.ReferencedConfiguration.ToString & "^"
                         cCompData.ListComps.Add(nodeName)
-                        ' Dictionary.Add throws when the key already exists. Two components with
-                        ' the same name after the last "/" and the same referenced configuration
-                        ' end the traversal with an exception.
                         cCompData.DictComponents.Add(nodeName, comp)
                         TraverseComponent(comp, nLevel + 1)
                     End If
