@@ -666,7 +666,7 @@ Public Class CFenriTix
         Dim sPartOriginalFileName As String = Path.GetFileNameWithoutExtension(SwModel.GetPathName())
         Dim sPartOriginalFullNameExt As String = Path.GetFileName(SwModel.GetPathName())
         Dim EDrawingDoc As DrawingDoc = Nothing
-        Dim isProeDocument As Boolean = IIf(Path.GetExtension(sOriginalPath).ToLower() = ".prt", True, False)
+        Dim isProeDocument As Boolean = IIf(Path.GetExtension(sOriginalPath).ToLower() = ".sldprt", True, False)
         Dim issheetActive As Boolean
         Dim bUseSheetScale As Boolean = True
 
@@ -849,8 +849,8 @@ Public Class CFenriTix
             'inserimento annotazioni su document drawing
             Dim hasAnnotations As Object
 
-            ' Part annotation settings apply only to files ending in ".prt". Every other file,
-            ' .sldprt included, uses the Assembly settings below.
+            ' Part annotation settings apply to part files (.sldprt). Every other file uses the
+            ' Assembly settings below.
             If (Me.Settings.PartAddAnnotations) And (isProeDocument) Then
                 hasAnnotations = EDrawingDoc.InsertModelAnnotations3(0,
                      Me.Settings.PartModelAnnotationsFilter, True,
@@ -1613,16 +1613,10 @@ Public Class CFenriTix
                     ' Children without a loaded model document are neither listed nor descended
                     ' into.
                     If CType(comp.GetModelDoc2(), ModelDoc2) IsNot Nothing Then
-                        Dim _currentComponentName As String = comp.Name2
-                        If comp.Name2.LastIndexOf("/") <> -1 Then
-                            _currentComponentName = _currentComponentName.Substring(_currentComponentName.LastIndexOf("/") + 1, _currentComponentName.Length - _currentComponentName.LastIndexOf("/") - 1)
-                        End If
-
-                        Dim nodeName As String = _currentComponentName & "^" & comp.ReferencedConfiguration.ToString & "^"
+                        ' Keyed by the full name ("Sub-1/Plate-1"), as the component page keys
+                        ' them, so the same instance name at two levels gives two keys.
+                        Dim nodeName As String = comp.Name2 & "^" & comp.ReferencedConfiguration.ToString & "^"
                         cCompData.ListComps.Add(nodeName)
-                        ' Dictionary.Add throws when the key already exists. Two components with
-                        ' the same name after the last "/" and the same referenced configuration
-                        ' end the traversal with an exception.
                         cCompData.DictComponents.Add(nodeName, comp)
                         TraverseComponent(comp, nLevel + 1)
                     End If
