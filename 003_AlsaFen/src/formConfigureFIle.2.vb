@@ -57,7 +57,7 @@ Partial Public Class formConfigureFile
         ' Every page whose Name differs from the wanted one is removed, so the dialog ends with a
         ' single tab. The match is by Name, so the designer names must equal the keys used in the
         ' constructor.
-        For Each eachPage As Control In tabControl.TabPages
+        For Each eachPage As Control In tabControl.TabPages.Cast(Of TabPage)().ToList()
             If eachPage.Name <> wantedTab_IN.Name Then
                 tabControl.TabPages.Remove(eachPage)
             End If

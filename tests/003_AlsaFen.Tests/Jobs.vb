@@ -101,6 +101,16 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub ConfigureShowsOnlyTheTabOfTheFileType()
+        Using host As New Host(MacroFiles)
+            Dim pages As String() = Nothing
+            host.OnDialog(Sub(form) pages = CType(form, formConfigureFile).tabControl.TabPages.Cast(Of TabPage)().Select(Function(p) p.Name).ToArray())
+            host.ClickCell(Form1.ID_CELL_CONFIG, "Export.swp")
+            Assert.Equal({"tabSWP"}, pages)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DocumentationLinkedToAMacroOpensFromItsHelpButton()
         Using host As New Host(MacroFiles)
             host.OnDialog(Sub(form)
