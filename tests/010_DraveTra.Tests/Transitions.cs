@@ -116,6 +116,18 @@ namespace PWBom.Tests
         }
 
         [Fact]
+        public void PickingARefusingVaultShowsTheVaultReadErrorAndKeepsThePicker()
+        {
+            Open("12", Vaults.Concat(new[] { "Locked\tsomeone-else" }).ToArray());
+
+            Control<ComboBox>("cmbVaults").SelectedIndex = 2;
+            Control<Button>("btnStart").PerformClick();
+
+            Assert.StartsWith("Vault read error: 80070005\r\n", Assert.Single(messages));
+            Assert.Equal(12, Assert.Single(form.watchingTransitions).ID);
+        }
+
+        [Fact]
         public void NoVaultsListsNothingAndReturnsNothing()
         {
             Open("12", "# no vaults");
