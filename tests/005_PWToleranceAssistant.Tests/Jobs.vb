@@ -68,7 +68,7 @@ Public Class Jobs
             host.App.Pages.Single().Close(True)
             ' 10 mm in ISO 2768-m (class 1, a row up to "<=30"): +-0.2
             Dim d3 = New SwDimension(document, document.Data.Features(0).Dimensions(2), "Sketch1")
-            Assert.Equal(0.0102, d3.GetSystemValue2("Default_MAX-TolInfo"), 9)
+            Assert.Equal(0.0102, d3.GetSystemValue2("Default_MAX-tol"), 9)
         End Using
     End Sub
 
@@ -82,7 +82,7 @@ Public Class Jobs
             host.App.Pages.Single().Close(True)
             ' 30 degrees in the angular table, class 1: +-0.5 degrees
             Dim d4 = New SwDimension(document, document.Data.Features(0).Dimensions(3), "Sketch1")
-            Assert.Equal(30.5, d4.GetSystemValue2("Default_MAX-TolInfo") * 180 / Math.PI, 9)
+            Assert.Equal(30.5, d4.GetSystemValue2("Default_MAX-tol") * 180 / Math.PI, 9)
         End Using
     End Sub
     <Fact>
@@ -97,6 +97,23 @@ Public Class Jobs
             host.Addin.DeleteConfigurations()
             Assert.Equal({"Default", "Variant"}, document.Data.Configurations.Select(Function(c) c.Name))
             Assert.Equal("Default", document.Data.ActiveConfiguration)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub ASecondStartReusesTheConfigurationOfTheFirstAndDeletesIt()
+        Using host As New Host()
+            Dim document = host.Open(Host.Part())
+            For run = 1 To 2
+                document.ShowConfiguration2("Default")
+                host.Addin.CollectDimensions()
+                host.App.Pages.Last().Close(True)
+                ' the next start reads the options again
+                host.Addin.DisconnectFromSW()
+                host.Addin.ConnectToSW(host.App, 1)
+            Next
+            Assert.Equal({"Default", "Default_MID-tol"}, document.Data.Configurations.Select(Function(c) c.Name))
+            host.Addin.DeleteConfigurations()
+            Assert.Equal({"Default"}, document.Data.Configurations.Select(Function(c) c.Name))
         End Using
     End Sub
     <Fact>

@@ -478,8 +478,8 @@ Public Class cOptions
             End If
 
             v = Me.m_oDraveTraLibrary.GetINIFileEntryValue(section, "CONFIGURATION SUFFIX")
-            ' An empty suffix falls back to -TolInfo, the same default as in the registry reader.
-            If (v = "") Then v = "-TolInfo"
+            ' An empty suffix falls back to the default, the same as in the registry reader.
+            If (v = "") Then v = Kernel.cTolTool.GlobalConstants.PW_DEFAULT_CONFIG_SUFFIX
             ConfigSuffix = v
 
             v = Me.m_oDraveTraLibrary.GetINIFileEntryValue(section, "DIM SELECTION ALL")
@@ -907,8 +907,8 @@ Public Class cOptions
             'CONFIGURATION SUFFIX
             sKey = ""
             sKey = keyw.GetValue("CONFIGURATION SUFFIX", "")
-            ' An empty suffix falls back to -TolInfo, which is not written back to the registry.
-            If (sKey = "") Then sKey = "-TolInfo"
+            ' An empty suffix falls back to the default, which is not written back to the registry.
+            If (sKey = "") Then sKey = Kernel.cTolTool.GlobalConstants.PW_DEFAULT_CONFIG_SUFFIX
 
             ConfigSuffix = sKey
             Dim v As Integer

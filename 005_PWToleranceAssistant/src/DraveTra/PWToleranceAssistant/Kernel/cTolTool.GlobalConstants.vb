@@ -10,6 +10,8 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
             Public Const PW_REG_FILTER_OPTIONS As String = PW_REG_TOLERANCE_ASSISTANT & "\FILTER OPTIONS"
             Public Const PW_REG_GENERAL_TOL As String = PW_REG_TOLERANCE_ASSISTANT & "\GENERAL TOL"
             Public Const PW_REG_LOG_FILE_OPTION As String = PW_REG_TOLERANCE_ASSISTANT & "\LOG FILE OPTION"
+            ''' <summary>The configuration suffix where none is read or the one given is empty.</summary>
+            Public Const PW_DEFAULT_CONFIG_SUFFIX As String = "-tol"
         End Class
     End Class
 End Namespace

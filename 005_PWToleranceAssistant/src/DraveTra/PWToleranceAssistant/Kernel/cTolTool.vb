@@ -1220,10 +1220,10 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
                         'Configname und Suffix separieren
                         Dim str_activeconfig_name As String = swconfig.Name
                         configuration_name_tolerance_values = GetOptions.ConfigSuffix
-                        ' An empty suffix falls back to "-tol", so the name always ends with a
+                        ' An empty suffix falls back to the default, so the name always ends with a
                         ' suffix the delete check can find.
                         If configuration_name_tolerance_values = "" Then
-                            configuration_name_tolerance_values = "-tol"
+                            configuration_name_tolerance_values = GlobalConstants.PW_DEFAULT_CONFIG_SUFFIX
                         End If
                         ' The target name is the active configuration name, then the marker for
                         ' the chosen mode, then the suffix. boolean_check_configuration_name
