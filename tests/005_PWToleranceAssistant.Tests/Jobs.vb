@@ -100,6 +100,16 @@ Public Class Jobs
         End Using
     End Sub
     <Fact>
+    Public Sub DeleteConfigurationsOnAFreshRegistryTakesTheDefaultSuffix()
+        Using host As New Host()
+            Dim part = Host.Part()
+            part.Configurations.Add(New ConfigurationData With {.Name = "Default_MID-tol"})
+            Dim document = host.Open(part)
+            host.Addin.DeleteConfigurations()
+            Assert.Equal({"Default"}, document.Data.Configurations.Select(Function(c) c.Name))
+        End Using
+    End Sub
+    <Fact>
     Public Sub ASecondStartReusesTheConfigurationOfTheFirstAndDeletesIt()
         Using host As New Host()
             Dim document = host.Open(Host.Part())

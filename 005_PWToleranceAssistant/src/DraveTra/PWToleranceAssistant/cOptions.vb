@@ -28,7 +28,7 @@ Public Class cOptions
     Private m_bShowOrgConf As Boolean
     Private m_bUseDocumentfolder As Boolean
     Private m_sLogFileFolder As String
-    Private m_sConfigSuffix As String
+    Private m_sConfigSuffix As String = Kernel.cTolTool.GlobalConstants.PW_DEFAULT_CONFIG_SUFFIX
     Private m_bCreateDerivedConfiguration As Boolean = True
     Private m_bDimSelectionAll As Boolean = True
     Private m_bRemoveTolerance As Boolean = False
