@@ -97,6 +97,17 @@ Public Class PMPageHandler
 	End Sub
 
 	''' <summary>
+	''' The name of the first table that the page lists under the item text: the list shows a
+	''' table's name up to its last dash, so "A-LIN" stands for "A-LIN-1.xml".
+	''' </summary>
+	Private Function tableName(ByVal itemtext As String) As String
+		For Each tmpgeneraltol As DraveTra.GeneralToleranceTables.cGeneralTol In mySwAddin.gettoltool.getgeneraltoltables.GenTols
+			If Left(tmpgeneraltol.TolName, tmpgeneraltol.TolName.LastIndexOf("-")).ToUpper = itemtext.ToUpper Then Return tmpgeneraltol.TolName
+		Next
+		Return ""
+	End Function
+
+	''' <summary>
 	''' Refills the class combobox from the first table whose name matches tolid, ignoring case. If
 	''' no table matches, the combobox is left unchanged.
 	''' </summary>
@@ -660,9 +671,8 @@ Public Class PMPageHandler
 			'------------- GENERAL Tolerance, choose different Table/Class
 			' Please retain this functionality
 			Case mySwAddin.userppage.pmpCBTolLinID
-				' The table ID is the combobox text plus ".xml". TolName must carry the same
-				' extension to match, so item "A" is compared as "A.xml".
-				mySwAddin.gettoltool.GetOptions.OptGenTolLinear = mySwAddin.userppage.pmpCBTolLin.ItemText(mySwAddin.userppage.pmpCBTolLin.CurrentSelection) + ".xml"
+				' The table ID is the name of the table listed under the combobox text.
+				mySwAddin.gettoltool.GetOptions.OptGenTolLinear = tableName(mySwAddin.userppage.pmpCBTolLin.ItemText(mySwAddin.userppage.pmpCBTolLin.CurrentSelection))
 
 				If Not updateGetOptionsGenTolComboBVox(mySwAddin.gettoltool.GetOptions.OptGenTolLinear, mySwAddin.userppage.pmpCBTolLinClass) Then
 					' not found tolID in current table
@@ -670,14 +680,14 @@ Public Class PMPageHandler
 
 
 			Case mySwAddin.userppage.pmpCBTolRadChamferID
-				mySwAddin.gettoltool.GetOptions.OptGenTolRadChamfer = mySwAddin.userppage.pmpCBTolRadChamfer.ItemText(mySwAddin.userppage.pmpCBTolRadChamfer.CurrentSelection) + ".xml"
+				mySwAddin.gettoltool.GetOptions.OptGenTolRadChamfer = tableName(mySwAddin.userppage.pmpCBTolRadChamfer.ItemText(mySwAddin.userppage.pmpCBTolRadChamfer.CurrentSelection))
 
 				If Not updateGetOptionsGenTolComboBVox(mySwAddin.gettoltool.GetOptions.OptGenTolRadChamfer, mySwAddin.userppage.pmpCBTolRadChamferClass) Then
 					' not found tolID in current table
 				End If
 
 			Case mySwAddin.userppage.pmpCBTolAngularID
-				mySwAddin.gettoltool.GetOptions.OptGenTolAngular = mySwAddin.userppage.pmpCBTolAngular.ItemText(mySwAddin.userppage.pmpCBTolAngular.CurrentSelection) + ".xml"
+				mySwAddin.gettoltool.GetOptions.OptGenTolAngular = tableName(mySwAddin.userppage.pmpCBTolAngular.ItemText(mySwAddin.userppage.pmpCBTolAngular.CurrentSelection))
 
 				If Not updateGetOptionsGenTolComboBVox(mySwAddin.gettoltool.GetOptions.OptGenTolAngular, mySwAddin.userppage.pmpCBTolAngularClass) Then
 					' not found tolID in current table

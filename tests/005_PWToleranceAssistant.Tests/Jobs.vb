@@ -202,12 +202,14 @@ Public Class Jobs
     End Sub
 
     <Fact>
-    Public Sub ChoosingALinearTableTakesItsNameFromTheComboBox()
-        Using host As New Host()
-            host.Open(Host.Part())
+    Public Sub ALinearTableChosenOnThePageGivesTheGeneralTolerance()
+        Using host As New Host({"GENERAL TOL", "GEN TOL LIN", ""}, {"GENERAL TOL", "WORK WITH GEN TOL", "1"}, {"FILTER OPTIONS", "TOLERANCE DIM MID", "0"}, {"FILTER OPTIONS", "TOLERANCE DIM MAX", "1"})
+            Dim document = host.Open(Host.Part())
             host.Addin.CollectDimensions()
             host.App.Pages.Single().Control(host.Addin.userppage.pmpCBTolLinID).Choose(0)
-            Assert.Equal("PWGeneralTolISO2768-LIN.xml", host.Addin.gettoltool.GetOptions.OptGenTolLinear)
+            host.App.Pages.Single().Close(True)
+            Dim d3 = New SwDimension(document, document.Data.Features(0).Dimensions(2), "Sketch1")
+            Assert.Equal(0.0102, d3.GetSystemValue2("Default_MAX-tol"), 9)
         End Using
     End Sub
 
