@@ -127,6 +127,19 @@ Public Class Jobs
         End Using
     End Sub
     <Fact>
+    Public Sub AllConfigurationsChosenOnThePageSetsEachConfiguration()
+        Using host As New Host()
+            Dim part = Host.Part()
+            part.Configurations.Add(New ConfigurationData With {.Name = "Short"})
+            Dim document = host.Open(part)
+            host.Addin.CollectDimensions()
+            Dim page = host.App.Pages.Single()
+            page.Control(host.Addin.userppage.optAllConfigsID).Click()
+            page.Close(True)
+            Assert.Equal({"Default", "Short", "Default_MID-tol", "Short_MID-tol"}, document.Data.Configurations.Select(Function(c) c.Name))
+        End Using
+    End Sub
+    <Fact>
     Public Sub HeaderFormatDialogPutsItsPlaceholderIntoTheHeaderThatTheLogResolves()
         Using host As New Host({"LOG FILE OPTION", "WRITE LOG", "yes"}, {"LOG FILE OPTION", "LOG FILE HEADER", "Part "})
             Dim document = host.Open(Host.Part())

@@ -4,6 +4,7 @@
 // value as the user does (Click, Type, Choose) calls the page handler as SolidWorks would.
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using SolidWorks.Interop.sldworks;
 using SolidWorks.Interop.swconst;
 using SolidWorks.Interop.swpublished;
@@ -125,7 +126,12 @@ namespace SolidWorks.Interop.Impl
                     page.Raise(h => h.OnButtonPress(Id), h => h.OnButtonPress(Id));
                     break;
                 case swPropertyManagerPageControlType_e.swControlType_Option:
-                    Checked = true;
+                    // as in the host, the others of its set clear: the options of its group box
+                    // from the one styled first in group up to the next one so styled
+                    var options = page.Groups.First(g => g.Controls.Contains(this)).Controls.Where(c => c.ControlType == ControlType).ToList();
+                    int first = (int)swPropMgrPageOptionStyle_e.swPropMgrPageOptionStyle_FirstInGroup, start = Math.Max(0, options.FindLastIndex(options.IndexOf(this), c => c.Style == first));
+                    for (int i = start; i < options.Count && (i == start || options[i].Style != first); i++)
+                        options[i].Checked = options[i] == this;
                     page.Raise(h => h.OnOptionCheck(Id), h => h.OnOptionCheck(Id), h => h.OnOptionCheck(Id));
                     break;
                 default:
