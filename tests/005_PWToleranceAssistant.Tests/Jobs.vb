@@ -44,6 +44,16 @@ Public Class Jobs
         End Using
     End Sub
     <Fact>
+    Public Sub TheLogWritesTheTabAndNewLineTokensAsATabAndALineBreak()
+        Using host As New Host({"LOG FILE OPTION", "WRITE LOG", "yes"}, {"LOG FILE OPTION", "LOG FILE HEADER", "A{Tab}B{neueZeile}C"}, {"LOG FILE OPTION", "ROW LABEL", "{Dimname}{Tab}{Nennwert}"})
+            host.Open(Host.Part())
+            host.Addin.CollectDimensions()
+            host.App.Pages.Single().Close(True)
+            Dim log = File.ReadAllLines(Directory.GetFiles(host.Folder, "*.log").Single())
+            Assert.Equal({"A" & vbTab & "B", "C", "D1@Sketch1" & vbTab & "50"}, log.Skip(3).Take(3))
+        End Using
+    End Sub
+    <Fact>
     Public Sub UnlicensedSixDimensionsAreSetThenTheBusyMessageStops()
         Using host As New Host()
             Dim part = Host.Part()

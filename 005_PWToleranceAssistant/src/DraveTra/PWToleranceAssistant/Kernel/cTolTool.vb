@@ -888,6 +888,8 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
             If InStr(logfile_header_text, Resources.str_message_text_replace_PWSOLVERSION) > 0 Then
                 logfile_header_text = logfile_header_text.Replace(Resources.str_message_text_replace_PWSOLVERSION, Me.GetDraveTraLibrary.ProductVersionString())
             End If
+            ' The format dialog's tab and new-line tokens become a tab and a line break.
+            logfile_header_text = logfile_header_text.Replace(Resources.Tabulator, ControlChars.Tab).Replace(Resources.New_Line, Environment.NewLine)
 
             WriteLogFileHeader = True
             stream_writer_logfile.WriteLine(logfile_header_text)
@@ -1010,6 +1012,7 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
             If InStr(logfile_row_text, Resources.str_message_text_replace_PWSOLVERSION) > 0 Then
                 logfile_row_text = logfile_row_text.Replace(Resources.str_message_text_replace_PWSOLVERSION, Me.GetDraveTraLibrary.ProductVersionString())
             End If
+            logfile_row_text = logfile_row_text.Replace(Resources.Tabulator, ControlChars.Tab).Replace(Resources.New_Line, Environment.NewLine)
 
             If new_text_boolean Then
                 stream_writer_logfile.WriteLine(logfile_row_text)
