@@ -44,6 +44,16 @@ Public Class Jobs
         End Using
     End Sub
     <Fact>
+    Public Sub TheLogWritesTheTabAndNewLineTokensAsATabAndALineBreak()
+        Using host As New Host({"LOG FILE OPTION", "WRITE LOG", "yes"}, {"LOG FILE OPTION", "LOG FILE HEADER", "A{Tab}B{neueZeile}C"}, {"LOG FILE OPTION", "ROW LABEL", "{Dimname}{Tab}{Nennwert}"})
+            host.Open(Host.Part())
+            host.Addin.CollectDimensions()
+            host.App.Pages.Single().Close(True)
+            Dim log = File.ReadAllLines(Directory.GetFiles(host.Folder, "*.log").Single())
+            Assert.Equal({"A" & vbTab & "B", "C", "D1@Sketch1" & vbTab & "50"}, log.Skip(3).Take(3))
+        End Using
+    End Sub
+    <Fact>
     Public Sub UnlicensedSixDimensionsAreSetThenTheBusyMessageStops()
         Using host As New Host()
             Dim part = Host.Part()
@@ -68,7 +78,7 @@ Public Class Jobs
             host.App.Pages.Single().Close(True)
             ' 10 mm in ISO 2768-m (class 1, a row up to "<=30"): +-0.2
             Dim d3 = New SwDimension(document, document.Data.Features(0).Dimensions(2), "Sketch1")
-            Assert.Equal(0.0102, d3.GetSystemValue2("Default_MAX-TolInfo"), 9)
+            Assert.Equal(0.0102, d3.GetSystemValue2("Default_MAX-tol"), 9)
         End Using
     End Sub
 
@@ -82,7 +92,7 @@ Public Class Jobs
             host.App.Pages.Single().Close(True)
             ' 30 degrees in the angular table, class 1: +-0.5 degrees
             Dim d4 = New SwDimension(document, document.Data.Features(0).Dimensions(3), "Sketch1")
-            Assert.Equal(30.5, d4.GetSystemValue2("Default_MAX-TolInfo") * 180 / Math.PI, 9)
+            Assert.Equal(30.5, d4.GetSystemValue2("Default_MAX-tol") * 180 / Math.PI, 9)
         End Using
     End Sub
     <Fact>
@@ -97,6 +107,46 @@ Public Class Jobs
             host.Addin.DeleteConfigurations()
             Assert.Equal({"Default", "Variant"}, document.Data.Configurations.Select(Function(c) c.Name))
             Assert.Equal("Default", document.Data.ActiveConfiguration)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub DeleteConfigurationsOnAFreshRegistryTakesTheDefaultSuffix()
+        Using host As New Host()
+            Dim part = Host.Part()
+            part.Configurations.Add(New ConfigurationData With {.Name = "Default_MID-tol"})
+            Dim document = host.Open(part)
+            host.Addin.DeleteConfigurations()
+            Assert.Equal({"Default"}, document.Data.Configurations.Select(Function(c) c.Name))
+        End Using
+    End Sub
+    <Fact>
+    Public Sub ASecondStartReusesTheConfigurationOfTheFirstAndDeletesIt()
+        Using host As New Host()
+            Dim document = host.Open(Host.Part())
+            For run = 1 To 2
+                document.ShowConfiguration2("Default")
+                host.Addin.CollectDimensions()
+                host.App.Pages.Last().Close(True)
+                ' the next start reads the options again
+                host.Addin.DisconnectFromSW()
+                host.Addin.ConnectToSW(host.App, 1)
+            Next
+            Assert.Equal({"Default", "Default_MID-tol"}, document.Data.Configurations.Select(Function(c) c.Name))
+            host.Addin.DeleteConfigurations()
+            Assert.Equal({"Default"}, document.Data.Configurations.Select(Function(c) c.Name))
+        End Using
+    End Sub
+    <Fact>
+    Public Sub AllConfigurationsChosenOnThePageSetsEachConfiguration()
+        Using host As New Host()
+            Dim part = Host.Part()
+            part.Configurations.Add(New ConfigurationData With {.Name = "Short"})
+            Dim document = host.Open(part)
+            host.Addin.CollectDimensions()
+            Dim page = host.App.Pages.Single()
+            page.Control(host.Addin.userppage.optAllConfigsID).Click()
+            page.Close(True)
+            Assert.Equal({"Default", "Short", "Default_MID-tol", "Short_MID-tol"}, document.Data.Configurations.Select(Function(c) c.Name))
         End Using
     End Sub
     <Fact>
@@ -175,12 +225,14 @@ Public Class Jobs
     End Sub
 
     <Fact>
-    Public Sub ChoosingALinearTableTakesItsNameFromTheComboBox()
-        Using host As New Host()
-            host.Open(Host.Part())
+    Public Sub ALinearTableChosenOnThePageGivesTheGeneralTolerance()
+        Using host As New Host({"GENERAL TOL", "GEN TOL LIN", ""}, {"GENERAL TOL", "WORK WITH GEN TOL", "1"}, {"FILTER OPTIONS", "TOLERANCE DIM MID", "0"}, {"FILTER OPTIONS", "TOLERANCE DIM MAX", "1"})
+            Dim document = host.Open(Host.Part())
             host.Addin.CollectDimensions()
             host.App.Pages.Single().Control(host.Addin.userppage.pmpCBTolLinID).Choose(0)
-            Assert.Equal("PWGeneralTolISO2768-LIN.xml", host.Addin.gettoltool.GetOptions.OptGenTolLinear)
+            host.App.Pages.Single().Close(True)
+            Dim d3 = New SwDimension(document, document.Data.Features(0).Dimensions(2), "Sketch1")
+            Assert.Equal(0.0102, d3.GetSystemValue2("Default_MAX-tol"), 9)
         End Using
     End Sub
 

@@ -28,7 +28,7 @@ Public Class cOptions
     Private m_bShowOrgConf As Boolean
     Private m_bUseDocumentfolder As Boolean
     Private m_sLogFileFolder As String
-    Private m_sConfigSuffix As String
+    Private m_sConfigSuffix As String = Kernel.cTolTool.GlobalConstants.PW_DEFAULT_CONFIG_SUFFIX
     Private m_bCreateDerivedConfiguration As Boolean = True
     Private m_bDimSelectionAll As Boolean = True
     Private m_bRemoveTolerance As Boolean = False
@@ -478,8 +478,8 @@ Public Class cOptions
             End If
 
             v = Me.m_oDraveTraLibrary.GetINIFileEntryValue(section, "CONFIGURATION SUFFIX")
-            ' An empty suffix falls back to -TolInfo, the same default as in the registry reader.
-            If (v = "") Then v = "-TolInfo"
+            ' An empty suffix falls back to the default, the same as in the registry reader.
+            If (v = "") Then v = Kernel.cTolTool.GlobalConstants.PW_DEFAULT_CONFIG_SUFFIX
             ConfigSuffix = v
 
             v = Me.m_oDraveTraLibrary.GetINIFileEntryValue(section, "DIM SELECTION ALL")
@@ -907,8 +907,8 @@ Public Class cOptions
             'CONFIGURATION SUFFIX
             sKey = ""
             sKey = keyw.GetValue("CONFIGURATION SUFFIX", "")
-            ' An empty suffix falls back to -TolInfo, which is not written back to the registry.
-            If (sKey = "") Then sKey = "-TolInfo"
+            ' An empty suffix falls back to the default, which is not written back to the registry.
+            If (sKey = "") Then sKey = Kernel.cTolTool.GlobalConstants.PW_DEFAULT_CONFIG_SUFFIX
 
             ConfigSuffix = sKey
             Dim v As Integer

@@ -888,6 +888,8 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
             If InStr(logfile_header_text, Resources.str_message_text_replace_PWSOLVERSION) > 0 Then
                 logfile_header_text = logfile_header_text.Replace(Resources.str_message_text_replace_PWSOLVERSION, Me.GetDraveTraLibrary.ProductVersionString())
             End If
+            ' The format dialog's tab and new-line tokens become a tab and a line break.
+            logfile_header_text = logfile_header_text.Replace(Resources.Tabulator, ControlChars.Tab).Replace(Resources.New_Line, Environment.NewLine)
 
             WriteLogFileHeader = True
             stream_writer_logfile.WriteLine(logfile_header_text)
@@ -1010,6 +1012,7 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
             If InStr(logfile_row_text, Resources.str_message_text_replace_PWSOLVERSION) > 0 Then
                 logfile_row_text = logfile_row_text.Replace(Resources.str_message_text_replace_PWSOLVERSION, Me.GetDraveTraLibrary.ProductVersionString())
             End If
+            logfile_row_text = logfile_row_text.Replace(Resources.Tabulator, ControlChars.Tab).Replace(Resources.New_Line, Environment.NewLine)
 
             If new_text_boolean Then
                 stream_writer_logfile.WriteLine(logfile_row_text)
@@ -1220,10 +1223,10 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
                         'Configname und Suffix separieren
                         Dim str_activeconfig_name As String = swconfig.Name
                         configuration_name_tolerance_values = GetOptions.ConfigSuffix
-                        ' An empty suffix falls back to "-tol", so the name always ends with a
+                        ' An empty suffix falls back to the default, so the name always ends with a
                         ' suffix the delete check can find.
                         If configuration_name_tolerance_values = "" Then
-                            configuration_name_tolerance_values = "-tol"
+                            configuration_name_tolerance_values = GlobalConstants.PW_DEFAULT_CONFIG_SUFFIX
                         End If
                         ' The target name is the active configuration name, then the marker for
                         ' the chosen mode, then the suffix. boolean_check_configuration_name
