@@ -53,8 +53,8 @@ namespace QuaneRa.Tests
         [Fact]
         public void UpdateChangesNothingWhereItFindsNoCollectiveNoteOfItsOwn()
         {
-            // It knows its own symbols by a name prefix and bracket characters that are hidden
-            // strings, so the placeholders never match and the note placed by Create is not found.
+            // It seeks the note's main symbol by a name (a hidden string) that no code writes, so
+            // it finds none, not even in a note placed by Create.
             using (var host = new Host())
             {
                 SwDocument document = host.Open(Host.Drawing((MachiningRequired, "6.3")));
@@ -65,14 +65,46 @@ namespace QuaneRa.Tests
         }
 
         [Fact]
-        public void RemoveAsksFirstAndKeepsTheDrawingsSymbols()
+        public void SecondCreateReplacesTheFirstNote()
         {
             using (var host = new Host())
             {
                 SwDocument document = host.Open(Host.Drawing((MachiningRequired, "6.3"), (MachiningRequired, "1.6")));
+                host.Addin.CreateSymbols();
+                host.Addin.CreateSymbols();
+                Assert.Equal(new[] { "#2600", "#2601", "#2602" }, document.Data.Sheets[0].SFSymbols.OrderBy(s => s.X).Select(s => s.Name));
+                Assert.Equal(2, document.Data.Sheets[0].Notes.Count);
+            }
+        }
+
+        [Fact]
+        public void RemoveAsksFirstThenDeletesTheNoteAndKeepsTheDrawingsSymbols()
+        {
+            using (var host = new Host())
+            {
+                SwDocument document = host.Open(Host.Drawing((MachiningRequired, "6.3"), (MachiningRequired, "1.6")));
+                host.Addin.CreateSymbols();
                 host.Addin.Remove();
                 Assert.Contains("Funktion entfernt die SolidWorks Symbole komplett. Wollen Sie fortsetzen?", host.App.Messages);
+                Assert.Empty(document.Data.Sheets[0].SFSymbols);
+                Assert.Empty(document.Data.Sheets[0].Notes);
                 Assert.Equal(2, document.Data.Sheets[0].Views[0].SFSymbols.Count);
+            }
+        }
+
+        [Fact]
+        public void SelectingASymbolOfTheNoteSelectsItsEqualsOnTheDrawing()
+        {
+            using (var host = new Host())
+            {
+                SwDocument document = host.Open(Host.Drawing((MachiningRequired, "6.3"), (MachiningRequired, "1.6"), (MachiningRequired, "6.3")));
+                host.Addin.CreateSymbols();
+                // the note's symbol of 6.3, as the selection handler hands it on
+                var noteSymbol = ((object[])((SwView)document.GetFirstView()).GetSFSymbols()).Cast<SwSFSymbol>().Single(s => s.Data.Name == "#2602");
+                host.Addin.ProcessSelection(noteSymbol);
+                var selection = (SwSelectionMgr)document.SelectionManager;
+                Assert.Equal(2, selection.GetSelectedObjectCount2(-1));
+                Assert.All(new[] { 1, 2 }, i => Assert.Equal("6.3", Roughness(((SwSFSymbol)selection.GetSelectedObject6(i, -1)).Data)));
             }
         }
 

@@ -83,7 +83,7 @@ namespace SurfaceFinishDrawing
             addin = thePi;
             this.mainSymbol = mainSymbol;
             // The two bracket notes are made from the same strings that IdentifyType tests as the
-            // last character of a name. That is how placed brackets are recognised and removed on
+            // end of a name. That is how placed brackets are recognised and removed on
             // a later run.
             openBracket = new Annotations.NoteLayout(StringTable.OT6dmPHBZC(15504));
             closeBracket = new Annotations.NoteLayout(StringTable.OT6dmPHBZC(15510));
@@ -221,19 +221,18 @@ namespace SurfaceFinishDrawing
 
         /// <summary>
         /// Always returns true; the result is only ever reported through isSFSymbol. A name must be
-        /// longer than 16 characters and start with the shared 16-character prefix. With expLen 2
-        /// only names ending in a bracket character match. With expLen 1 only names that do not end
-        /// in one match.
+        /// longer than the shared prefix and start with it. With expLen 2 only names ending in a
+        /// bracket string match. With expLen 1 only names that do not end in one match.
         /// </summary>
         bool IdentifyType(string theText, long expLen, ref bool isSFSymbol)
         {
             // Identify if a symbol is an smart PW surface finish symbol based on its name
             isSFSymbol = false;
-            if (theText.Length > 16)
+            if (theText.Length > StringTable.OT6dmPHBZC(260).Length)
             {
-                if (theText.Substring(0, 16) == StringTable.OT6dmPHBZC(260))
+                if (theText.StartsWith(StringTable.OT6dmPHBZC(260), StringComparison.Ordinal))
                 {
-                    if ((theText.Substring(theText.Length - 1, 1) == StringTable.OT6dmPHBZC(15504)) || (theText.Substring(theText.Length - 1, 1) == StringTable.OT6dmPHBZC(15510)))
+                    if (theText.EndsWith(StringTable.OT6dmPHBZC(15504), StringComparison.Ordinal) || theText.EndsWith(StringTable.OT6dmPHBZC(15510), StringComparison.Ordinal))
                     {
                         if (expLen == 2)
                             isSFSymbol = true;
