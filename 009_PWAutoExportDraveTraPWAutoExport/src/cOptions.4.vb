@@ -21,7 +21,7 @@ Partial Public Class cOptions
         k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(REGPATH_AUTOEXPORT_OPTIONS_DXF)
         If k IsNot Nothing Then
 
-            valsI = CType(k.GetValue("dxfuseSWsettings", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(9228), -1), Integer)
             ' A stored -1 counts as missing and is overwritten with the default. No integer
             ' setting can keep -1.
             If valsI = -1 Then
@@ -29,7 +29,7 @@ Partial Public Class cOptions
                 ' setting is simply missing again next time.
                 Try
                     If d.dxfuseSWsettings Then valsI = 1 Else valsI = 0
-                    k.SetValue("dxfuseSWsettings", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(9228), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
@@ -37,95 +37,95 @@ Partial Public Class cOptions
             ' means enabled.
             e.dxfuseSWsettings = (Not (valsI = 0))
 
-            valsI = CType(k.GetValue("dxfversion", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(5530), -1), Integer)
             If valsI = -1 Then
                 Try
                     valsI = d.dxfversion
-                    k.SetValue("dxfversion", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(5530), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.dxfversion = valsI
 
-            valsI = CType(k.GetValue("dxfoutputfonts", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(5554), -1), Integer)
             If valsI = -1 Then
                 Try
                     valsI = d.dxfoutputfonts
-                    k.SetValue("dxfoutputfonts", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(5554), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.dxfoutputfonts = valsI
 
-            valsI = CType(k.GetValue("dxfoutputlinestyles", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(5586), -1), Integer)
             If valsI = -1 Then
                 Try
                     valsI = d.dxfoutputlinestyles
-                    k.SetValue("dxfoutputlinestyles", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(5586), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.dxfoutputlinestyles = valsI
 
-            valsI = CType(k.GetValue("dxfmapping", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(5628), -1), Integer)
             If valsI = -1 Then
                 Try
                     If d.dxfmapping Then valsI = 1 Else valsI = 0
-                    k.SetValue("dxfmapping", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(5628), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.dxfmapping = (Not (valsI = 0))
 
-            valsS = CType(k.GetValue("dxfmappingfiles", ""), String)
+            valsS = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(5652), ""), String)
             ' An empty stored string counts as missing and is replaced by the default. An empty
             ' mapping-file list cannot persist while the default is non-empty.
             If valsS = "" Then
                 Try
                     valsS = d.dxfmappingfiles
-                    k.SetValue("dxfmappingfiles", valsS, Microsoft.Win32.RegistryValueKind.String)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(5652), valsS, Microsoft.Win32.RegistryValueKind.String)
                 Catch
                 End Try
             End If
             e.dxfmappingfiles = valsS
 
-            valsI = CType(k.GetValue("dxfdontshowmap", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(5686), -1), Integer)
             If valsI = -1 Then
                 Try
                     If d.dxfdontshowmap Then valsI = 1 Else valsI = 0
-                    k.SetValue("dxfdontshowmap", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(5686), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.dxfdontshowmap = (Not (valsI = 0))
 
-            valsI = CType(k.GetValue("dxfoutputnoscale", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(5718), -1), Integer)
             If valsI = -1 Then
                 Try
                     valsI = d.dxfoutputnoscale
-                    k.SetValue("dxfoutputnoscale", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(5718), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.dxfoutputnoscale = valsI
 
-            valsI = CType(k.GetValue("dxfendpointmerging", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(5754), -1), Integer)
             If valsI = -1 Then
                 Try
                     If d.dxfendpointmerging Then valsI = 1 Else valsI = 0
-                    k.SetValue("dxfendpointmerging", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(5754), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.dxfendpointmerging = (Not (valsI = 0))
 
-            valsS = CType(k.GetValue("dxftolerancegap", ""), String)
+            valsS = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(5794), ""), String)
             If valsS = "" Then
                 Try
                     ' Written as text rather than a DWORD so that a fractional tolerance can be
                     ' kept. For example, 0.005 is stored as "0.005".
                     valsS = d.dxftolerancegap.ToString(Globalization.CultureInfo.InvariantCulture)
-                    k.SetValue("dxftolerancegap", valsS, Microsoft.Win32.RegistryValueKind.String)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(5794), valsS, Microsoft.Win32.RegistryValueKind.String)
                 Catch
                 End Try
             End If
@@ -140,31 +140,31 @@ Partial Public Class cOptions
                 e.dxftolerancegap = d.dxftolerancegap
             End Try
 
-            valsI = CType(k.GetValue("dxfhighqualitydwgexport", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(5838), -1), Integer)
             If valsI = -1 Then
                 Try
                     If d.dxfhighqualitydwgexport Then valsI = 1 Else valsI = 0
-                    k.SetValue("dxfhighqualitydwgexport", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(5838), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.dxfhighqualitydwgexport = (Not (valsI = 0))
 
-            valsI = CType(k.GetValue("dxfexportsplinesassplines", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(5888), -1), Integer)
             If valsI = -1 Then
                 Try
                     If d.dxfexportsplinesassplines Then valsI = 1 Else valsI = 0
-                    k.SetValue("dxfexportsplinesassplines", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(5888), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.dxfexportsplinesassplines = (Not (valsI = 0))
 
-            valsI = CType(k.GetValue("whichsheets", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(5942), -1), Integer)
             If valsI = -1 Then
                 Try
                     valsI = d.whichsheets
-                    k.SetValue("whichsheets", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(5942), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
@@ -172,93 +172,93 @@ Partial Public Class cOptions
             ' sheets_e member's underlying value.
             e.whichsheets = CType(valsI, sheets_e)
 
-            valsI = CType(k.GetValue("whichfiles", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(5968), -1), Integer)
             If valsI = -1 Then
                 Try
                     valsI = d.whichfiles
-                    k.SetValue("whichfiles", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(5968), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             ' Cast straight to sheets_files_e, in the same way as whichsheets.
             e.whichfiles = CType(valsI, sheets_files_e)
 
-            valsI = CType(k.GetValue("dxfremovebendlines", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(5992), -1), Integer)
             If valsI = -1 Then
                 Try
                     valsI = d.dxfremovebendlines
-                    k.SetValue("dxfremovebendlines", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(5992), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             ' Stored and returned as an integer, not as a 0/1 boolean like the neighbouring flags.
             e.dxfremovebendlines = valsI
 
-            valsI = CType(k.GetValue("dxfexpgeometry", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(6032), -1), Integer)
             If valsI = -1 Then
                 Try
                     If d.dxfexpgeometry Then valsI = 1 Else valsI = 0
-                    k.SetValue("dxfexpgeometry", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(6032), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.dxfexpgeometry = (Not (valsI = 0))
 
-            valsI = CType(k.GetValue("dxfexphiddenedges", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(6064), -1), Integer)
             If valsI = -1 Then
                 Try
                     If d.dxfexphiddenedges Then valsI = 1 Else valsI = 0
-                    k.SetValue("dxfexphiddenedges", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(6064), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.dxfexphiddenedges = (Not (valsI = 0))
 
-            valsI = CType(k.GetValue("dxfexpsketches", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(6102), -1), Integer)
             If valsI = -1 Then
                 Try
                     If d.dxfexpsketches Then valsI = 1 Else valsI = 0
-                    k.SetValue("dxfexpsketches", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(6102), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.dxfexpsketches = (Not (valsI = 0))
 
-            valsI = CType(k.GetValue("dxfexplibfeatures", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(6134), -1), Integer)
             If valsI = -1 Then
                 Try
                     If d.dxfexplibfeatures Then valsI = 1 Else valsI = 0
-                    k.SetValue("dxfexplibfeatures", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(6134), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.dxfexplibfeatures = (Not (valsI = 0))
 
-            valsI = CType(k.GetValue("dxfexpformingtools", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(6172), -1), Integer)
             If valsI = -1 Then
                 Try
                     If d.dxfexpformingtools Then valsI = 1 Else valsI = 0
-                    k.SetValue("dxfexpformingtools", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(6172), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.dxfexpformingtools = (Not (valsI = 0))
 
-            valsI = CType(k.GetValue("dxfexpboundingbox", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(6212), -1), Integer)
             If valsI = -1 Then
                 Try
                     If d.dxfexpboundingbox Then valsI = 1 Else valsI = 0
-                    k.SetValue("dxfexpboundingbox", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(6212), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.dxfexpboundingbox = (Not (valsI = 0))
 
-            valsI = CType(k.GetValue("dxfsaveassinglefile", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(6250), -1), Integer)
             If valsI = -1 Then
                 Try
                     If d.dxfsaveassinglefile Then valsI = 1 Else valsI = 0
-                    k.SetValue("dxfsaveassinglefile", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(6250), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
@@ -266,44 +266,44 @@ Partial Public Class cOptions
 
             'set the sheet export options
 
-            valsI = CType(k.GetValue("all_sheets", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(6292), -1), Integer)
             If valsI = -1 Then
                 Try
                     If d.all_sheets Then valsI = 1 Else valsI = 0
-                    k.SetValue("all_sheets", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(6292), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.all_sheets = (Not (valsI = 0))
 
-            valsS = CType(k.GetValue("sheet_str", ""), String)
+            valsS = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(6316), ""), String)
             ' An empty sheet list counts as missing and is reset to d.sheet_str. A blank selection
             ' is not kept across loads.
             If valsS = "" Then
                 Try
                     valsS = d.sheet_str
-                    k.SetValue("sheet_str", valsS, Microsoft.Win32.RegistryValueKind.String)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(6316), valsS, Microsoft.Win32.RegistryValueKind.String)
                 Catch
                 End Try
             End If
             e.sheet_str = valsS
 
-            valsI = CType(k.GetValue("use_exclude_list", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(6338), -1), Integer)
             If valsI = -1 Then
                 Try
                     If d.use_exclude_list Then valsI = 1 Else valsI = 0
-                    k.SetValue("use_exclude_list", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(6338), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If
             e.use_exclude_list = (Not (valsI = 0))
 
-            valsS = CType(k.GetValue("sheet_exclude_str", ""), String)
+            valsS = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(6374), ""), String)
             ' Same empty-means-missing rule as sheet_str.
             If valsS = "" Then
                 Try
                     valsS = d.sheet_exclude_str
-                    k.SetValue("sheet_exclude_str", valsS, Microsoft.Win32.RegistryValueKind.String)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(6374), valsS, Microsoft.Win32.RegistryValueKind.String)
                 Catch
                 End Try
             End If
@@ -313,16 +313,16 @@ Partial Public Class cOptions
             e.dxfexpannotationviewnames.Clear()
             ' Read as a multi-string value, with {""} when it is absent. Unlike the other
             ' settings, this list is never written back.
-            e.dxfexpannotationviewnames.AddRange(DirectCast(k.GetValue("annotationviews", {""}), String()))
+            e.dxfexpannotationviewnames.AddRange(DirectCast(k.GetValue(NativeHelper.DecodeEmbeddedString(6412), {""}), String()))
             ' A single empty entry, whether from the absent value or a stored empty list, is
             ' replaced with one embedded view name. The list therefore never ends up as just [""].
             If e.dxfexpannotationviewnames.Count = 1 AndAlso String.IsNullOrEmpty(e.dxfexpannotationviewnames.Item(0)) Then e.dxfexpannotationviewnames.Item(0) = NativeHelper.DecodeEmbeddedString(9264)
 
-            valsI = CType(k.GetValue("dxfexpannotationviewfromsheetmetalparts", -1), Integer)
+            valsI = CType(k.GetValue(NativeHelper.DecodeEmbeddedString(6466), -1), Integer)
             If valsI = -1 Then
                 Try
                     If d.dxfexpannotationviewfromsheetmetalparts Then valsI = 1 Else valsI = 0
-                    k.SetValue("dxfexpannotationviewfromsheetmetalparts", valsI, Microsoft.Win32.RegistryValueKind.DWord)
+                    k.SetValue(NativeHelper.DecodeEmbeddedString(6466), valsI, Microsoft.Win32.RegistryValueKind.DWord)
                 Catch
                 End Try
             End If

@@ -58,6 +58,18 @@ Public Class Faults
     End Sub
 
     <Fact>
+    Public Sub TheFormatArgumentsComeBackAsStored()
+        Using host As New Host()
+            Dim options = host.Addin.GetOptions
+            options.ex_args_dxf.dxfversion = 5
+            options.writesettings()
+            Using again As New Host()
+                Assert.Equal(5, again.Addin.GetOptions.ex_args_dxf.dxfversion)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheOptionsButtonOfAFormatOpensItsOwnDialog()
         Using host As New Host()
             Dim app As SolidWorks.Interop.sldworks.SldWorks = host.App
