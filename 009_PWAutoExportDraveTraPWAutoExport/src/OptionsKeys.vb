@@ -80,33 +80,33 @@ Public Enum options_keys_e
     SLDPRT_SaveAsmAsPartOptions
 End Enum
 
-''' <summary>Value names of the export-argument keys in the registry.</summary>
+''' <summary>Value names of the export-argument keys in the registry: those the writers in cOptions.7.vb store each argument under.</summary>
 Public Class cRegistryKeys
-    Public Const EmbedFonts As String = "EmbedFonts"
-    Public Const ExportInColor As String = "ExportInColor"
-    Public Const HighQuality As String = "HighQuality"
-    Public Const ImageType As String = "ImageType"
-    Public Const Image_Orientation As String = "Image_Orientation"
-    Public Const JpgCompression As String = "JpgCompression"
-    Public Const PDF3DAccuracy As String = "PDF3DAccuracy"
-    Public Const PDF3DLossyCompression As String = "PDF3DLossyCompression"
-    Public Const PDFExportAs3D As String = "PDFExportAs3D"
-    Public Const PDFExportIncludeDrawingPaperColor As String = "PDFExportIncludeDrawingPaperColor"
-    Public Const PDFExportIncludeLayersNotToPrint As String = "PDFExportIncludeLayersNotToPrint"
-    Public Const PDFExportOleDPI As String = "PDFExportOleDPI"
-    Public Const PDFExportShadedDraftDPI As String = "PDFExportShadedDraftDPI"
-    Public Const PDFIncludeBookmarks As String = "PDFIncludeBookmarks"
-    Public Const PDFPrintHeaderFooter As String = "PDFPrintHeaderFooter"
-    Public Const PDFShadedEdgesWithHighQuality As String = "PDFShadedEdgesWithHighQuality"
-    Public Const PDFUseCurrentPrintLineWeights As String = "PDFUseCurrentPrintLineWeights"
-    Public Const RemoveWhiteBackground As String = "RemoveWhiteBackground"
-    Public Const SaveAsmAsPartOptions As String = "SaveAsmAsPartOptions"
-    Public Const TiffCompressionScheme As String = "TiffCompressionScheme"
-    Public Const UseSWSavedPreferences As String = "UseSWSavedPreferences"
-    Public Const all_sheets_tf As String = "all_sheets_tf"
-    Public Const sheets_exclude_list As String = "sheets_exclude_list"
-    Public Const sheets_exclude_list_tf As String = "sheets_exclude_list_tf"
-    Public Const sheets_string As String = "sheets_string"
-    Public Const which_sheets As String = "which_sheets"
-    Public Const which_sheets_files As String = "which_sheets_files"
+    Public Shared ReadOnly EmbedFonts As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(6752)
+    Public Shared ReadOnly ExportInColor As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(6722)
+    Public Shared ReadOnly HighQuality As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(6776)
+    Public Shared ReadOnly ImageType As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(7686)
+    Public Shared ReadOnly Image_Orientation As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(7822)
+    Public Shared ReadOnly JpgCompression As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(7790)
+    Public Shared ReadOnly PDF3DAccuracy As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(7138)
+    Public Shared ReadOnly PDF3DLossyCompression As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(7174)
+    Public Shared ReadOnly PDFExportAs3D As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(7314)
+    Public Shared ReadOnly PDFExportIncludeDrawingPaperColor As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(7024)
+    Public Shared ReadOnly PDFExportIncludeLayersNotToPrint As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(6894)
+    Public Shared ReadOnly PDFExportOleDPI As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(6860)
+    Public Shared ReadOnly PDFExportShadedDraftDPI As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(6802)
+    Public Shared ReadOnly PDFIncludeBookmarks As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(7096)
+    Public Shared ReadOnly PDFPrintHeaderFooter As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(7220)
+    Public Shared ReadOnly PDFShadedEdgesWithHighQuality As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(6962)
+    Public Shared ReadOnly PDFUseCurrentPrintLineWeights As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(7258)
+    Public Shared ReadOnly RemoveWhiteBackground As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(7754)
+    Public Shared ReadOnly SaveAsmAsPartOptions As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(7494)
+    Public Shared ReadOnly TiffCompressionScheme As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(7708)
+    Public Shared ReadOnly UseSWSavedPreferences As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(6692)
+    Public Shared ReadOnly all_sheets_tf As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(6292)
+    Public Shared ReadOnly sheets_exclude_list As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(6374)
+    Public Shared ReadOnly sheets_exclude_list_tf As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(6338)
+    Public Shared ReadOnly sheets_string As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(6316)
+    Public Shared ReadOnly which_sheets As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(5942)
+    Public Shared ReadOnly which_sheets_files As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(5968)
 End Class

@@ -62,9 +62,16 @@ Public Class Faults
         Using host As New Host()
             Dim options = host.Addin.GetOptions
             options.ex_args_dxf.dxfversion = 5
+            options.ex_args_pdf.ExportInColor = False
+            options.ex_args_sldprt.SaveAsmAsPartOptions = 3
+            options.ex_args_image.JpgCompression = 7
             options.writesettings()
             Using again As New Host()
-                Assert.Equal(5, again.Addin.GetOptions.ex_args_dxf.dxfversion)
+                Dim stored = again.Addin.GetOptions
+                Assert.Equal(5, stored.ex_args_dxf.dxfversion)
+                Assert.False(stored.ex_args_pdf.ExportInColor)
+                Assert.Equal(3, stored.ex_args_sldprt.SaveAsmAsPartOptions)
+                Assert.Equal(7, stored.ex_args_image.JpgCompression)
             End Using
         End Using
     End Sub
