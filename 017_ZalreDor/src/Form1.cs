@@ -379,6 +379,7 @@ namespace ZalreDor
                     lbl_CustomPropPage.Text = "Currently viewing custom property page for " + cf.Name;
                     text_cutboxCount.Text = customProperties.Count + " custom properties detected";
                     var names = (string[])customProperties.GetNames();
+                    dataGridViewCustom.Rows.Clear();
                     if (names != null)
                     {
                         for (var j = 0; j < names.Length; j++)
@@ -390,8 +391,6 @@ namespace ZalreDor
                             // is rebuilt. The second out value is the evaluated (resolved) value,
                             // and that is the one shown in the grid.
                             customProperties.Get4(sPropName, false, out sPropValue, out sPropValue2);
-                            // Rows are added to the grid without clearing what is already there.
-                            // Selecting the same folder twice therefore repeats its properties.
                             AddRowData(dataGridViewCustom, 0, sPropName);
                             AddRowData(dataGridViewCustom, 1, sPropValue2);
                         }

@@ -41,9 +41,10 @@ namespace ZalreDor.Tests
         {
             using (var host = new Host())
             {
-                SwDocument part = host.Open(Host.Part(), "Bracket.sldprt");
+                SwDocument part = host.Open(Host.Part(Host.Property("Material", "S235")), "Bracket.sldprt");
                 ((SwTreeFeature)part.FeatureByName("Plate 40x10")).Select2(false, 0);
-                Assert.Contains(new[] { "LENGTH", "120" }, host.Rows("dataGridViewCustom"));
+                ((SwTreeFeature)part.FeatureByName("Plate 40x10")).Select2(false, 0);
+                Assert.Equal(new[] { new[] { "LENGTH", "120" } }, host.Rows("dataGridViewCustom"));
                 Assert.EndsWith("Plate 40x10", host.Control<Label>("lbl_CustomPropPage").Text);
             }
         }
