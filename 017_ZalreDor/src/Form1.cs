@@ -220,6 +220,7 @@ namespace ZalreDor
         {
             try
             {
+                lastDoc = null;
                 activeDoc = swApp?.ActiveDoc as ModelDoc2;
                 if (activeDoc != null)
                 {

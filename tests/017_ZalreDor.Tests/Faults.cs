@@ -1,7 +1,9 @@
 using System;
+using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using SolidWorks.Interop.Impl;
+using SolidWorks.Interop.Impl.Data;
 using Xunit;
 
 namespace ZalreDor.Tests
@@ -22,6 +24,22 @@ namespace ZalreDor.Tests
                 grid.Rows[2].Selected = true;
                 host.Call("MergeCustomProperties_Click", null, EventArgs.Empty);
                 Assert.Empty(grid.SelectedRows);
+            }
+        }
+
+        [Fact]
+        public void DocumentChangeAfterAComponentPickShowsTheNewDocument()
+        {
+            using (var host = new Host())
+            {
+                SwDocument bracket = host.Open(Host.Part(Host.Property("Finish", "painted")), "Bracket.sldprt");
+                Host.Write(Host.Part(Host.Property("Material", "S235")), Path.Combine(host.Folder, "Pin.sldprt"));
+                var assembly = new DocumentData { Type = 2, Components = { new ComponentData { Name = "Pin-1", Path = "Pin.sldprt" } } };
+                SwDocument unit = host.Open(assembly, "Unit.sldasm");
+                ((SwSelectionMgr)unit.SelectionManager).Select(new SwComponent(unit, assembly.Components[0]), 20);
+                int errors = 0, warnings = 0;
+                host.App.OpenDoc6(bracket.PathName, 1, 0, "", ref errors, ref warnings);
+                Assert.Equal(new[] { new[] { "Finish", "painted" } }, host.Rows("dataGridViewCustom"));
             }
         }
 
