@@ -29,8 +29,8 @@ namespace ZalreDor.Tests
                 other.SummaryInfo[0] = "Cover";
                 host.Open(other, "Cover.sldprt");
                 Assert.Equal("Cover", host.Control<TextBox>("Text_TitleValue").Text);
-                int errors = 0, warnings = 0;
-                host.App.OpenDoc6(first.PathName, 1, 0, "", ref errors, ref warnings);
+                int errors = 0;
+                host.App.ActivateDoc3(first.PathName, false, 0, ref errors);
                 Assert.Equal("Bracket", host.Control<TextBox>("Text_TitleValue").Text);
                 Assert.Equal(new object[] { "Default", "Long" }, host.Control<ComboBox>("comboBoxConfiguration").Items.Cast<object>());
             }
@@ -103,7 +103,9 @@ namespace ZalreDor.Tests
             using (var host = new Host())
             {
                 SwDocument first = host.Open(Host.Part(), "Bracket.sldprt");
-                SwDocument second = host.Open(Host.Part(), "Cover.sldprt");
+                var other = Host.Part();
+                other.SummaryInfo[0] = "Cover";
+                SwDocument second = host.Open(other, "Cover.sldprt");
                 host.App.CloseDoc(second.PathName);
                 Assert.Equal("Bracket", host.Control<TextBox>("Text_TitleValue").Text);
                 host.App.CloseDoc(first.PathName);

@@ -97,6 +97,7 @@ namespace SolidWorks.Interop.Impl
                 return null;
             activeDocument = document;
             ActiveDocChangeNotify?.Invoke();
+            ActiveModelDocChangeNotify?.Invoke();
             return document;
         }
 
@@ -127,6 +128,7 @@ namespace SolidWorks.Interop.Impl
             document.RaiseDestroy();
             activeDocument = Documents.LastOrDefault();
             ActiveDocChangeNotify?.Invoke();
+            ActiveModelDocChangeNotify?.Invoke();
         }
 
         public void CloseAllDocuments(bool IncludeUnsaved)
