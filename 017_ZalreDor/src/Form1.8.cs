@@ -206,7 +206,7 @@ namespace ZalreDor
             this.tabPageSummary.Controls.Add(this.lbl_SavedByValue);
             this.tabPageSummary.Controls.Add(this.lbl_CreateDateValue);
             this.tabPageSummary.Controls.Add(this.lbl_SaveDateValue);
-            this.tabPageSummary.Name = "tabPageSummary";
+            this.tabPageSummary.Name = StringResources.Get(700);
             // 
             // buttonSummaryApply
             // 
@@ -355,7 +355,7 @@ namespace ZalreDor
             this.tabPageCustom.Controls.Add(this.text_cutboxCount);
             this.tabPageCustom.Controls.Add(this.labelCustom5);
             resources.ApplyResources(this.tabPageCustom, "tabPageCustom");
-            this.tabPageCustom.Name = "tabPageCustom";
+            this.tabPageCustom.Name = StringResources.Get(720);
             // 
             // dataGridViewCustom
             // 
@@ -500,7 +500,7 @@ namespace ZalreDor
             this.tabPageConfiguration.Controls.Add(this.labelConfiguration6);
             this.tabPageConfiguration.Controls.Add(this.labelConfiguration7);
             resources.ApplyResources(this.tabPageConfiguration, "tabPageConfiguration");
-            this.tabPageConfiguration.Name = "tabPageConfiguration";
+            this.tabPageConfiguration.Name = StringResources.Get(740);
             // 
             // dataGridViewConfiguration
             // 
@@ -684,7 +684,7 @@ namespace ZalreDor
             this.tabPageItem.Controls.Add(this.comboBoxItem);
             this.tabPageItem.Controls.Add(this.labelItem7);
             resources.ApplyResources(this.tabPageItem, "tabPageItem");
-            this.tabPageItem.Name = "tabPageItem";
+            this.tabPageItem.Name = StringResources.Get(760);
             // 
             // labelItem1
             // 

@@ -150,6 +150,19 @@ namespace ZalreDor.Tests
         }
 
         [Fact]
+        public void ReloadButtonRereadsTheCustomProperties()
+        {
+            using (var host = new Host())
+            {
+                SwDocument part = host.Open(Host.Part(Host.Property("Material", "S235")), "Bracket.sldprt");
+                part.Data.Properties[0].Value = "S355";
+                host.Control<TabControl>("tabControl1").SelectedIndex = 1;
+                host.Call("OnReloadClick", null, EventArgs.Empty);
+                Assert.Equal(new[] { new[] { "Material", "S355" } }, host.Rows("dataGridViewCustom"));
+            }
+        }
+
+        [Fact]
         public void NewNameInTheCustomGridAddsAProperty()
         {
             using (var host = new Host())
