@@ -29,8 +29,8 @@ namespace ZalreDor.Tests
                 other.SummaryInfo[0] = "Cover";
                 host.Open(other, "Cover.sldprt");
                 Assert.Equal("Cover", host.Control<TextBox>("Text_TitleValue").Text);
-                int errors = 0, warnings = 0;
-                host.App.OpenDoc6(first.PathName, 1, 0, "", ref errors, ref warnings);
+                int errors = 0;
+                host.App.ActivateDoc3(first.PathName, false, 0, ref errors);
                 Assert.Equal("Bracket", host.Control<TextBox>("Text_TitleValue").Text);
                 Assert.Equal(new object[] { "Default", "Long" }, host.Control<ComboBox>("comboBoxConfiguration").Items.Cast<object>());
             }
@@ -41,9 +41,10 @@ namespace ZalreDor.Tests
         {
             using (var host = new Host())
             {
-                SwDocument part = host.Open(Host.Part(), "Bracket.sldprt");
+                SwDocument part = host.Open(Host.Part(Host.Property("Material", "S235")), "Bracket.sldprt");
                 ((SwTreeFeature)part.FeatureByName("Plate 40x10")).Select2(false, 0);
-                Assert.Contains(new[] { "LENGTH", "120" }, host.Rows("dataGridViewCustom"));
+                ((SwTreeFeature)part.FeatureByName("Plate 40x10")).Select2(false, 0);
+                Assert.Equal(new[] { new[] { "LENGTH", "120" } }, host.Rows("dataGridViewCustom"));
                 Assert.EndsWith("Plate 40x10", host.Control<Label>("lbl_CustomPropPage").Text);
             }
         }
@@ -102,7 +103,9 @@ namespace ZalreDor.Tests
             using (var host = new Host())
             {
                 SwDocument first = host.Open(Host.Part(), "Bracket.sldprt");
-                SwDocument second = host.Open(Host.Part(), "Cover.sldprt");
+                var other = Host.Part();
+                other.SummaryInfo[0] = "Cover";
+                SwDocument second = host.Open(other, "Cover.sldprt");
                 host.App.CloseDoc(second.PathName);
                 Assert.Equal("Bracket", host.Control<TextBox>("Text_TitleValue").Text);
                 host.App.CloseDoc(first.PathName);
@@ -143,6 +146,19 @@ namespace ZalreDor.Tests
                 Assert.Equal(5, rows.Count);
                 Assert.Equal(new[] { "Drawn", "Bracket" }, rows[1]);
                 Assert.StartsWith("7", host.Control<Label>("text_cutboxCount").Text);
+            }
+        }
+
+        [Fact]
+        public void ReloadButtonRereadsTheCustomProperties()
+        {
+            using (var host = new Host())
+            {
+                SwDocument part = host.Open(Host.Part(Host.Property("Material", "S235")), "Bracket.sldprt");
+                part.Data.Properties[0].Value = "S355";
+                host.Control<TabControl>("tabControl1").SelectedIndex = 1;
+                host.Call("OnReloadClick", null, EventArgs.Empty);
+                Assert.Equal(new[] { new[] { "Material", "S355" } }, host.Rows("dataGridViewCustom"));
             }
         }
 
