@@ -1,5 +1,6 @@
 using System;
 using System.Data;
+using System.Drawing;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
@@ -54,6 +55,19 @@ namespace QuaneNo.Tests
             }
         }
     
+
+        [Fact]
+        public void TheThreeGridsPaintTheirRowsWithoutFileIcons()
+        {
+            using (Program program = Loaded("A"))
+                foreach (string name in new[] { "MainDataGrid", "configGrid", "cutlistGrid" })
+                {
+                    DataGridView grid = program.Get<DataGridView>(name);
+                    Assert.True(grid.Rows.Count > 0, name);
+                    using (Bitmap bitmap = new Bitmap(grid.Width, grid.Height))
+                        grid.DrawToBitmap(bitmap, new Rectangle(Point.Empty, grid.Size));
+                }
+        }
 
         [Fact]
         public void AddsAPropertyColumnFillsItAndSaves()

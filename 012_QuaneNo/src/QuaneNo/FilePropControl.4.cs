@@ -245,6 +245,13 @@ namespace QuaneNo
         /// </summary>
         private void FormatCellStyle(DataGridView dgv, DataGridViewCellFormattingEventArgs e, bool forceWarning)
         {
+            // A file without icon (DBNull) paints the image cell's picture for no image, as on
+            // Windows; Mono's image cell would cast DBNull to Image and stop the painting.
+            if (e.Value == DBNull.Value && e.DesiredType == typeof(Image))
+            {
+                e.Value = null;
+                e.FormattingApplied = true;
+            }
             if (dgv.Columns[e.ColumnIndex].Index != DocumentPropertyHelpers.FilePathColumnIndex &&
                 dgv.Columns[e.ColumnIndex].Index != DocumentPropertyHelpers.SecondReservedColumn &&
                 dgv.Columns[e.ColumnIndex].Index != DocumentPropertyHelpers.ThirdReservedColumn &&
