@@ -45,6 +45,16 @@ namespace QuaneNo.Tests
         }
 
         [Fact]
+        public void TheTypedPathsAddButtonLiesInsideItsGroup()
+        {
+            using (Program program = new Program())
+            {
+                Button add = program.Get<Button>("refreshButton");
+                Assert.True(program.Get<GroupBox>("browseGroup").ClientRectangle.Contains(add.Bounds), add.Bounds.ToString());
+            }
+        }
+
+        [Fact]
         public void FileListArgumentNamesTheStoredList()
         {
             using (Program program = new Program(true, null, "/file_list", "Project7"))

@@ -714,6 +714,7 @@ namespace QuaneNo
             this.browseGroup.Name = "browseGroup";
             this.browseGroup.Text = "Files";
             this.browseGroup.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.browseGroup.Size = new System.Drawing.Size(340, 580);
             this.pathLabel.Name = "pathLabel";
             this.pathLabel.Text = "File, folder or pattern:";
             this.pathLabel.Location = new System.Drawing.Point(6, 18); this.pathLabel.Size = new System.Drawing.Size(300, 18);
