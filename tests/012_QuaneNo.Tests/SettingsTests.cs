@@ -9,13 +9,16 @@ namespace QuaneNo.Tests
     public class SettingsTests
     {
         [Fact]
-        public void FileListAndItsSelectionAreKeptAcrossStarts()
+        public void FileListItsSelectionAndTheSkipTicksAreKeptAcrossStarts()
         {
             using (Program program = new Program())
             {
                 ListBox list = program.Get<ListBox>("fileListBox");
                 list.Items.AddRange(new object[] { "/data/a.sldprt", "/data/b.sldprt" });
                 list.SetSelected(1, true);
+                // "Skip configuration properties": unticked as the test's start stores it, then ticked.
+                Assert.False(program.Get<ToolStripMenuItem>("ConfigPaneToggleMenuItem").Checked);
+                program.Click("OnToggleSecondSwitchClick");
                 program.Control.WriteControlDataToRegistry();
                 string[] stored = (string[])Registry.CurrentUser.OpenSubKey(Program.SettingsKey).GetValue("file_list");
 
@@ -27,6 +30,7 @@ namespace QuaneNo.Tests
                 Assert.Equal(new[] { "/data/a.sldprt", "|/data/b.sldprt" }, stored);
                 Assert.Equal(new[] { "/data/a.sldprt", "/data/b.sldprt" }, list.Items.Cast<string>());
                 Assert.Equal(new[] { 1 }, list.SelectedIndices.Cast<int>());
+                Assert.True(program.Get<ToolStripMenuItem>("ConfigPaneToggleMenuItem").Checked);
             }
         }
 

@@ -56,7 +56,8 @@ namespace QuaneNo
             logFileTextBox.Text = source.LogFile;
             outputFileCheck.Checked = source.use_logfile;
 
-            // Each menu item shows the inverse of its pause flag.
+            // Each menu item gets the inverse of its pause flag; Init then calls each toggle
+            // handler once, which flips it, so a ticked "Skip ..." item is a set pause flag.
             this.MainPaneToggleMenuItem.Checked = !source.custom_properties_pause;
             this.ConfigPaneToggleMenuItem.Checked = !source.config_properties_pause;
             this.CutlistToggleMenuItem.Checked = !source.cutlist_properties_pause;
