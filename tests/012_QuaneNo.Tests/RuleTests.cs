@@ -74,9 +74,11 @@ namespace QuaneNo.Tests
                 {
                     PropertyControl allConfigs = program.Get<PropertyControl>("allConfigsPropertyControl");
                     DataGridView add = Program.Get<DataGridView>(allConfigs, "secondGrid");
-                    Assert.Equal("Finish", add.Rows[0].Cells["Property Name"].Value);
-                    Assert.Equal("Painted", add.Rows[0].Cells["Value to Add"].Value);
-                    Assert.True(add.Columns["Value to Add"].Visible);
+                    int name = Program.Get<DataGridViewColumn>(allConfigs, "nodeColumn").Index;
+                    DataGridViewColumn value = Program.Get<DataGridViewColumn>(allConfigs, "defaultColumn");
+                    Assert.Equal("Finish", add.Rows[0].Cells[name].Value);
+                    Assert.Equal("Painted", add.Rows[0].Cells[value.Index].Value);
+                    Assert.True(value.Visible);
 
                     program.OnDialog = form =>
                     {
@@ -88,13 +90,52 @@ namespace QuaneNo.Tests
                         return true;
                     };
                     typeof(PropertyControl).GetMethod("OnAddEntryClick", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(allConfigs, new object[] { null, EventArgs.Empty });
-                    Assert.Equal("Coating", add.Rows[1].Cells["Property Name"].Value);
-                    Assert.Equal("Zinc", add.Rows[1].Cells["Value to Add"].Value);
+                    Assert.Equal("Coating", add.Rows[1].Cells[name].Value);
+                    Assert.Equal("Zinc", add.Rows[1].Cells[value.Index].Value);
                 }
             }
             finally
             {
                 File.Delete(ini);
+            }
+        }
+
+        [Fact]
+        public void StartRunsTheAddAndUpdateRuleRowsAndSaveAsWritesThem()
+        {
+            string ini = Path.Combine(Path.GetTempPath(), "QuaneNo.Tests", Guid.NewGuid().ToString("N") + ".ini");
+            string saved = Path.ChangeExtension(ini, ".saved.ini");
+            Directory.CreateDirectory(Path.GetDirectoryName(ini));
+            File.WriteAllText(ini, "[Add_AllConfigs]\nFinish=Painted\n[Update_AllConfigs]\nPartNo=P-9\n");
+            try
+            {
+                using (Program program = new Program(false, ini))
+                {
+                    string a = program.Part("A");
+                    program.Get<ListBox>("fileListBox").Items.Add(a);
+                    PropertyControl allConfigs = program.Get<PropertyControl>("allConfigsPropertyControl");
+                    Program.Get<CheckBox>(allConfigs, "backCheck").Checked = true;
+                    Program.Get<CheckBox>(allConfigs, "checkBoxPath").Checked = true;
+                    program.Click("RunUpdate");
+                    foreach (SolidWorks.Interop.Impl.Data.ConfigurationData configuration in Program.Read(a).Configurations)
+                    {
+                        Assert.Equal("Painted", configuration.Properties.Single(p => p.Name == "Finish").Value);
+                        Assert.Equal("P-9", configuration.Properties.Single(p => p.Name == "PartNo").Value);
+                    }
+
+                    // The rule sections are written with their property names (how a line goes on
+                    // is told by hidden strings, see the README).
+                    program.FileAnswers.Enqueue(saved);
+                    program.Click("SaveConfigFiles");
+                    string[] lines = File.ReadAllLines(saved);
+                    Assert.StartsWith("Finish", lines[Array.IndexOf(lines, "[Add_AllConfigs]") + 1]);
+                    Assert.StartsWith("PartNo", lines[Array.IndexOf(lines, "[Update_AllConfigs]") + 1]);
+                }
+            }
+            finally
+            {
+                File.Delete(ini);
+                File.Delete(saved);
             }
         }
 
@@ -115,7 +156,7 @@ namespace QuaneNo.Tests
                     program.Click("OpenConfigFiles");
                     PropertyControl allConfigs = program.Get<PropertyControl>("allConfigsPropertyControl");
                     Assert.Same(program.Get<TabControl>("propertyTabs").TabPages[1], allConfigs.Parent);
-                    Assert.Equal("Painted", Program.Get<DataGridView>(allConfigs, "secondGrid").Rows[0].Cells["Value to Add"].Value);
+                    Assert.Equal("Painted", Program.Get<DataGridView>(allConfigs, "secondGrid").Rows[0].Cells[Program.Get<DataGridViewColumn>(allConfigs, "defaultColumn").Index].Value);
                     Assert.Equal(ini, program.Get<TextBox>("iniFileTextBox").Text);
                 }
             }

@@ -2,39 +2,39 @@ namespace QuaneNo
 {
     /// <summary>
     /// The fixed names of the rule pages: the INI file's settings section, its rule sections and
-    /// the key suffixes of the property types, the rule grids' column names, and the default
-    /// switches of the seven rule kinds.
+    /// the key suffixes of the property types, and the default switches of the seven rule kinds;
+    /// the rule grids' column names are those the grids are read under (PropertyControl.6.cs).
     /// </summary>
     internal static class PWFiniteString
     {
         internal const string zALLCONFIGSFILE = "_AllConfigs";
-        internal const string zBOMPROPFMTVALUE = "Current Value";
-        internal const string zBOMPROPLINKTO = "Quantity Name";
-        internal const string zBOMPROPLINKTOITEM = "Destination Name";
-        internal const string zBOMPROPNAME = "Property Name";
-        internal const string zBOMPROPVALUE = "Weight Property Name";
+        internal static readonly string zBOMPROPFMTVALUE = StringResources.StringTable.LookupString(43830);
+        internal static readonly string zBOMPROPLINKTO = StringResources.StringTable.LookupString(43790);
+        internal static readonly string zBOMPROPLINKTOITEM = StringResources.StringTable.LookupString(43690);
+        internal static readonly string zBOMPROPNAME = StringResources.StringTable.LookupString(43630);
+        internal static readonly string zBOMPROPVALUE = StringResources.StringTable.LookupString(43732);
         internal const string zCONFIGFILE = "_Config";
-        internal const string zCUSTOMPROPLINKTO = "Current Value";
-        internal const string zCUSTOMPROPNAME = "Property Name";
-        internal const string zCUSTOMPROPSCONFIG = "Value to Add";
+        internal static readonly string zCUSTOMPROPLINKTO = StringResources.StringTable.LookupString(43958);
+        internal static readonly string zCUSTOMPROPNAME = StringResources.StringTable.LookupString(44270);
+        internal static readonly string zCUSTOMPROPSCONFIG = StringResources.StringTable.LookupString(44360);
         internal const string zCUSTOMPROPSCONFIGIECTION = "Add";
         internal const string zCUSTOMPROPSIECTION = "Delete";
-        internal const string zCUSTOMPROPSVALUE = "Current Value";
-        internal const string zCUSTOMPROPVALUE = "Config Name";
+        internal static readonly string zCUSTOMPROPSVALUE = StringResources.StringTable.LookupString(43116);
+        internal static readonly string zCUSTOMPROPVALUE = StringResources.StringTable.LookupString(43034);
         internal const string zCUTLISTDIMNAMECONFIGURABLE = "CopyPropertiesExclude";
         internal const string zCUTLISTFILE = "_CutList";
         internal const string zCUTLISTITEMSECTION = "Copy";
         internal const string zCUTLISTSECTION = "Merge";
-        internal const string zDRAWINGPROPLINKTO = "Current Value";
-        internal const string zDRAWINGPROPNAME = "Property Name";
+        internal static readonly string zDRAWINGPROPLINKTO = StringResources.StringTable.LookupString(44020);
+        internal static readonly string zDRAWINGPROPNAME = StringResources.StringTable.LookupString(44404);
         internal const string zDRAWINGPROPSIECTION = "Update";
-        internal const string zDRAWINGPROPVALUE = "Value to Update";
+        internal static readonly string zDRAWINGPROPVALUE = StringResources.StringTable.LookupString(44452);
         internal const string zINISETTINGSFILE = "Settings";
         internal const string zPRINTINGSECTION = "Rename";
-        internal const string zPRINTPROPNAME = "Value to Rename";
-        internal const string zPRINTPROPVALUE = "Current Value";
+        internal static readonly string zPRINTPROPNAME = StringResources.StringTable.LookupString(44550);
+        internal static readonly string zPRINTPROPVALUE = StringResources.StringTable.LookupString(43256);
         internal const string zPUBLISHINGSECTION = "CopyFromCutList";
-        internal const string zPUBLISHPROPNAME = "Value to Merge";
+        internal static readonly string zPUBLISHPROPNAME = StringResources.StringTable.LookupString(44650);
         internal const string zVARIABLENAME1DEFAULT = "Lengths=False";
         internal const string zVARIABLENAME2DEFAULT = "MassProperties=False";
         internal const string zVARIABLENAME3DEFAULT = "DocCustomProperties=False";

@@ -4,6 +4,7 @@ using System.Data;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
+using StringTable = StringResources.StringTable;
 
 namespace QuaneNo
 {
@@ -341,21 +342,21 @@ namespace QuaneNo
         string[] values = new string[] { };
         ad.GetData(out name, out type, out unit, out values);
 
-        FindOrAddRow(mainGrid, "Property Name", name);
+        FindOrAddRow(mainGrid, StringTable.LookupString(44270), name);
 
         // Config rules keep the configuration in the type output. CutList rules keep it in the
         // unit output. Other property types have no Config Name column filled.
         if (propertyType == PropertyType_e.Config)
-          FindOrAddRow(mainGrid, "Config Name", type);
+          FindOrAddRow(mainGrid, StringTable.LookupString(43034), type);
         else if (propertyType == PropertyType_e.CutList)
-          FindOrAddRow(mainGrid, "Config Name", unit);
+          FindOrAddRow(mainGrid, StringTable.LookupString(43034), unit);
 
         // A dialog may return null values, and that skips the Current Value rows.
         if (values != null)
         {
           foreach (string s in values)
           {
-            FindOrAddRow(mainGrid, "Current Value", s);
+            FindOrAddRow(mainGrid, StringTable.LookupString(43958), s);
           }
         }
       }
@@ -377,22 +378,22 @@ namespace QuaneNo
         string[] orValues = new string[] { };
         aae.GetData(out name, out type, out unit, out value, out orValues);
 
-        FindOrAddRow(secondGrid, "Property Name", name);
+        FindOrAddRow(secondGrid, StringTable.LookupString(44318), name);
 
         if (propertyType == PropertyType_e.Config)
-          FindOrAddRow(secondGrid, "Config Name", type);
+          FindOrAddRow(secondGrid, StringTable.LookupString(43078), type);
         else if (propertyType == PropertyType_e.CutList)
         {
-          FindOrAddRow(secondGrid, "Config Name", unit);
+          FindOrAddRow(secondGrid, StringTable.LookupString(43078), unit);
         }
 
-        FindOrAddRow(secondGrid, "Value to Add", value);
+        FindOrAddRow(secondGrid, StringTable.LookupString(44360), value);
 
         if (orValues != null)
         {
           foreach (string s in orValues)
           {
-            FindOrAddRow(secondGrid, "Current Value", s);
+            FindOrAddRow(secondGrid, StringTable.LookupString(43116), s);
           }
         }
       }
@@ -414,22 +415,22 @@ namespace QuaneNo
         string[] orValues = new string[] { };
         aue.GetData(out name, out type, out unit, out value, out orValues);
 
-        FindOrAddRow(thirdGrid, "Property Name", name);
+        FindOrAddRow(thirdGrid, StringTable.LookupString(44404), name);
 
         if (propertyType == PropertyType_e.Config)
-          FindOrAddRow(thirdGrid, "Config Name", type);
+          FindOrAddRow(thirdGrid, StringTable.LookupString(43168), type);
         else if (propertyType == PropertyType_e.CutList)
         {
-          FindOrAddRow(thirdGrid, "Config Name", unit);
+          FindOrAddRow(thirdGrid, StringTable.LookupString(43168), unit);
         }
 
-        FindOrAddRow(thirdGrid, "Value to Update", value);
+        FindOrAddRow(thirdGrid, StringTable.LookupString(44452), value);
 
         if (orValues != null)
         {
           foreach (string s in orValues)
           {
-            FindOrAddRow(thirdGrid, "Current Value", s);
+            FindOrAddRow(thirdGrid, StringTable.LookupString(44020), s);
           }
         }
 
@@ -452,22 +453,22 @@ namespace QuaneNo
         string[] orValues = new string[] { };
         are.GetData(out name, out type, out unit, out value, out orValues);
 
-        FindOrAddRow(fourthGrid, "Property Name", name);
+        FindOrAddRow(fourthGrid, StringTable.LookupString(44502), name);
 
         if (propertyType == PropertyType_e.Config)
-          FindOrAddRow(fourthGrid, "Config Name", type);
+          FindOrAddRow(fourthGrid, StringTable.LookupString(43212), type);
         else if (propertyType == PropertyType_e.CutList)
         {
-          FindOrAddRow(fourthGrid, "Config Name", unit);
+          FindOrAddRow(fourthGrid, StringTable.LookupString(43212), unit);
         }
 
-        FindOrAddRow(fourthGrid, "Value to Rename", value);
+        FindOrAddRow(fourthGrid, StringTable.LookupString(44550), value);
 
         if (orValues != null)
         {
           foreach (string s in orValues)
           {
-            FindOrAddRow(fourthGrid, "Current Value", s);
+            FindOrAddRow(fourthGrid, StringTable.LookupString(43256), s);
           }
         }
 
@@ -489,16 +490,16 @@ namespace QuaneNo
         string value = "";
         ame.GetData(out name, out type, out unit, out value);
 
-        FindOrAddRow(fifthGrid, "Property Name", name);
+        FindOrAddRow(fifthGrid, StringTable.LookupString(44604), name);
 
         if (propertyType == PropertyType_e.Config)
-          FindOrAddRow(fifthGrid, "Config Name", type);
+          FindOrAddRow(fifthGrid, StringTable.LookupString(43314), type);
         else if (propertyType == PropertyType_e.CutList)
         {
-          FindOrAddRow(fifthGrid, "Config Name", unit);
+          FindOrAddRow(fifthGrid, StringTable.LookupString(43314), unit);
         }
 
-        FindOrAddRow(fifthGrid, "Value to Merge", value);
+        FindOrAddRow(fifthGrid, StringTable.LookupString(44650), value);
       }
     }
 
@@ -516,17 +517,17 @@ namespace QuaneNo
         string[] oValue = new string[] { };
         ace.GetData(out ename, out cname, out oValue);
 
-        FindOrAddRow(sixthGrid, "Property Name", ename);
+        FindOrAddRow(sixthGrid, StringTable.LookupString(43356), ename);
 
         // Every type except AllConfigs records a destination name.
         if (((propertyType == PropertyType_e.Custom) || (propertyType == PropertyType_e.Config)) || (propertyType == PropertyType_e.CutList))
-          FindOrAddRow(sixthGrid, "Destination Name", cname);
+          FindOrAddRow(sixthGrid, StringTable.LookupString(43400), cname);
 
         if (oValue != null)
         {
           foreach (string s in oValue)
           {
-            FindOrAddRow(sixthGrid, "Current Value", s);
+            FindOrAddRow(sixthGrid, StringTable.LookupString(43440), s);
           }
         }
       }
@@ -551,36 +552,36 @@ namespace QuaneNo
         // destination; for other types czero goes to the current value.
         if (propertyType == PropertyType_e.CutList)
         {
-          FindOrAddRow(seventhGrid, "Weight Property Name", nm);
+          FindOrAddRow(seventhGrid, StringTable.LookupString(43732), nm);
         }
         else
         {
-          FindOrAddRow(seventhGrid, "Property Name", nm);
+          FindOrAddRow(seventhGrid, StringTable.LookupString(43630), nm);
         }
 
         if (propertyType == PropertyType_e.CutList)
         {
-          FindOrAddRow(seventhGrid, "Quantity Name", czero);
+          FindOrAddRow(seventhGrid, StringTable.LookupString(43790), czero);
         }
         else
         {
-          FindOrAddRow(seventhGrid, "Destination Name", cone);
+          FindOrAddRow(seventhGrid, StringTable.LookupString(43690), cone);
         }
 
         if (propertyType == PropertyType_e.CutList)
         {
-          FindOrAddRow(seventhGrid, "Destination Name", cone);
+          FindOrAddRow(seventhGrid, StringTable.LookupString(43690), cone);
         }
         else
         {
-          FindOrAddRow(seventhGrid, "Current Value", czero);
+          FindOrAddRow(seventhGrid, StringTable.LookupString(43830), czero);
         }
 
         if (oValue != null)
         {
           foreach (string s in oValue)
           {
-            FindOrAddRow(seventhGrid, "Current Value", s);
+            FindOrAddRow(seventhGrid, StringTable.LookupString(43830), s);
           }
         }
       }
@@ -607,14 +608,14 @@ namespace QuaneNo
     {
       baWoaCheckedState = baWoaCheck.Checked;
 
-      thirdGrid.Columns["Current Value"].Visible = baWoaCheckedState;
-      mainGrid.Columns["Current Value"].Visible = baWoaCheckedState;
-      sixthGrid.Columns["Current Value"].Visible = baWoaCheckedState;
-      seventhGrid.Columns["Current Value"].Visible = baWoaCheckedState;
+      thirdGrid.Columns[StringTable.LookupString(44020)].Visible = baWoaCheckedState;
+      mainGrid.Columns[StringTable.LookupString(43958)].Visible = baWoaCheckedState;
+      sixthGrid.Columns[StringTable.LookupString(43440)].Visible = baWoaCheckedState;
+      seventhGrid.Columns[StringTable.LookupString(43830)].Visible = baWoaCheckedState;
       if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
       {
-        secondGrid.Columns["Current Value"].Visible = baWoaCheckedState;
-        fourthGrid.Columns["Current Value"].Visible = baWoaCheckedState;
+        secondGrid.Columns[StringTable.LookupString(43116)].Visible = baWoaCheckedState;
+        fourthGrid.Columns[StringTable.LookupString(43256)].Visible = baWoaCheckedState;
       }
 
       mainGrid.AutoResizeColumns();

@@ -3,6 +3,7 @@ using System.Data;
 using System.Linq;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
+using StringTable = StringResources.StringTable;
 
 namespace QuaneNo
 {
@@ -228,10 +229,10 @@ namespace QuaneNo
             // section must return them as parallel arrays at least as long as keys.
             for (int i = 0; i < keys.GetLength(0); i++)
             {
-                FindOrAddRow(mainGrid, "Property Name", keys[i]);
+                FindOrAddRow(mainGrid, StringTable.LookupString(44270), keys[i]);
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(mainGrid, "Config Name", values[i]);
+                    FindOrAddRow(mainGrid, StringTable.LookupString(43034), values[i]);
                 }
             }
 
@@ -241,11 +242,11 @@ namespace QuaneNo
             {
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(mainGrid, "Current Value", keysexclude[i] + "=" + valuesexclude[i]);
+                    FindOrAddRow(mainGrid, StringTable.LookupString(43958), keysexclude[i] + "=" + valuesexclude[i]);
                 }
                 else
                 {
-                    FindOrAddRow(mainGrid, "Current Value", keysexclude[i]);
+                    FindOrAddRow(mainGrid, StringTable.LookupString(43958), keysexclude[i]);
                 }
             }
 
@@ -260,14 +261,14 @@ namespace QuaneNo
             // only the plain value in the Value to Add column.
             for (int i = 0; i < keys.GetLength(0); i++)
             {
-                FindOrAddRow(secondGrid, "Property Name", keys[i]);
+                FindOrAddRow(secondGrid, StringTable.LookupString(44318), keys[i]);
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(secondGrid, "Config Name", configname[i]);
-                    FindOrAddRow(secondGrid, "Value to Add", configvalue[i]);
+                    FindOrAddRow(secondGrid, StringTable.LookupString(43078), configname[i]);
+                    FindOrAddRow(secondGrid, StringTable.LookupString(44360), configvalue[i]);
                 }else
                 {
-                    FindOrAddRow(secondGrid, "Value to Add", values[i]);
+                    FindOrAddRow(secondGrid, StringTable.LookupString(44360), values[i]);
                 }
             }
             // In this section exclusions are listed only for Config and CutList types, and only as
@@ -276,7 +277,7 @@ namespace QuaneNo
             {
                 for (int i = 0; i < keysexclude.GetLength(0); i++)
                 {
-                    FindOrAddRow(secondGrid, "Current Value", keysexclude[i]);
+                    FindOrAddRow(secondGrid, StringTable.LookupString(43116), keysexclude[i]);
                 }
             }
 
@@ -289,15 +290,15 @@ namespace QuaneNo
 
             for (int i = 0; i < keys.GetLength(0); i++)
             {
-                FindOrAddRow(thirdGrid, "Property Name", keys[i]);
+                FindOrAddRow(thirdGrid, StringTable.LookupString(44404), keys[i]);
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(thirdGrid, "Config Name", configname[i]);
-                    FindOrAddRow(thirdGrid, "Value to Update", configvalue[i]);
+                    FindOrAddRow(thirdGrid, StringTable.LookupString(43168), configname[i]);
+                    FindOrAddRow(thirdGrid, StringTable.LookupString(44452), configvalue[i]);
                 }
                 else
                 {
-                    FindOrAddRow(thirdGrid, "Value to Update", values[i]);
+                    FindOrAddRow(thirdGrid, StringTable.LookupString(44452), values[i]);
                 }
             }
 
@@ -305,11 +306,11 @@ namespace QuaneNo
             {
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(thirdGrid, "Current Value", keysexclude[i] + "=" + valuesexclude[i]);
+                    FindOrAddRow(thirdGrid, StringTable.LookupString(44020), keysexclude[i] + "=" + valuesexclude[i]);
                 }
                 else
                 {
-                    FindOrAddRow(thirdGrid, "Current Value", keysexclude[i]);
+                    FindOrAddRow(thirdGrid, StringTable.LookupString(44020), keysexclude[i]);
                 }
             }
             keys = fourthSection.GetKeys();
@@ -321,15 +322,15 @@ namespace QuaneNo
 
             for (int i = 0; i < keys.GetLength(0); i++)
             {
-                FindOrAddRow(fourthGrid, "Property Name", keys[i]);
+                FindOrAddRow(fourthGrid, StringTable.LookupString(44502), keys[i]);
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(fourthGrid, "Config Name", configname[i]);
-                    FindOrAddRow(fourthGrid, "Value to Rename", configvalue[i]);
+                    FindOrAddRow(fourthGrid, StringTable.LookupString(43212), configname[i]);
+                    FindOrAddRow(fourthGrid, StringTable.LookupString(44550), configvalue[i]);
                 }
                 else
                 {
-                    FindOrAddRow(fourthGrid, "Value to Rename", values[i]);
+                    FindOrAddRow(fourthGrid, StringTable.LookupString(44550), values[i]);
                 }
             }
 
@@ -337,7 +338,7 @@ namespace QuaneNo
             {
                 for (int i = 0; i < keysexclude.GetLength(0); i++)
                 {
-                    FindOrAddRow(fourthGrid, "Current Value", keysexclude[i]);
+                    FindOrAddRow(fourthGrid, StringTable.LookupString(43256), keysexclude[i]);
                 }
             }
 
@@ -351,15 +352,15 @@ namespace QuaneNo
             // This section fills no exclusion rows for any property type.
             for (int i = 0; i < keys.GetLength(0); i++)
             {
-                FindOrAddRow(fifthGrid, "Property Name", keys[i]);
+                FindOrAddRow(fifthGrid, StringTable.LookupString(44604), keys[i]);
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(fifthGrid, "Config Name", configname[i]);
-                    FindOrAddRow(fifthGrid, "Value to Merge", configvalue[i]);
+                    FindOrAddRow(fifthGrid, StringTable.LookupString(43314), configname[i]);
+                    FindOrAddRow(fifthGrid, StringTable.LookupString(44650), configvalue[i]);
                 }
                 else
                 {
-                    FindOrAddRow(fifthGrid, "Value to Merge", values[i]);
+                    FindOrAddRow(fifthGrid, StringTable.LookupString(44650), values[i]);
                 }
             }
 
@@ -372,12 +373,12 @@ namespace QuaneNo
 
             for (int i = 0; i < keys.GetLength(0); i++)
             {
-                FindOrAddRow(sixthGrid, "Property Name", keys[i]);
+                FindOrAddRow(sixthGrid, StringTable.LookupString(43356), keys[i]);
                 // Unlike the other sections, the Part type also gets a value column here, while
                 // AllConfigs gets only the property name.
                 if (propertyType == PropertyType_e.Custom || propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(sixthGrid, "Destination Name", values[i]);
+                    FindOrAddRow(sixthGrid, StringTable.LookupString(43400), values[i]);
                 }
             }
 
@@ -385,11 +386,11 @@ namespace QuaneNo
             {
                 if (propertyType == PropertyType_e.Config || propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(sixthGrid, "Current Value", keysexclude[i] + "=" + valuesexclude[i]);
+                    FindOrAddRow(sixthGrid, StringTable.LookupString(43440), keysexclude[i] + "=" + valuesexclude[i]);
                 }
                 else
                 {
-                    FindOrAddRow(sixthGrid, "Current Value", keysexclude[i]);
+                    FindOrAddRow(sixthGrid, StringTable.LookupString(43440), keysexclude[i]);
                 }
             }
             keys = cutListSection.GetKeys();
@@ -405,26 +406,26 @@ namespace QuaneNo
                 // types.
                 if (propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(seventhGrid, "Weight Property Name", keys[i]);
+                    FindOrAddRow(seventhGrid, StringTable.LookupString(43732), keys[i]);
                 }
                 else
                 {
-                    FindOrAddRow(seventhGrid, "Property Name", keys[i]);
+                    FindOrAddRow(seventhGrid, StringTable.LookupString(43630), keys[i]);
                 }
 
                 if (propertyType == PropertyType_e.Custom || propertyType == PropertyType_e.AllConfigs)
                 {
-                    FindOrAddRow(seventhGrid, "Destination Name", values[i]);
+                    FindOrAddRow(seventhGrid, StringTable.LookupString(43690), values[i]);
                 }
                 else if (propertyType == PropertyType_e.Config)
                 {
-                    FindOrAddRow(seventhGrid, "Destination Name", configname[i]);
-                    FindOrAddRow(seventhGrid, "Quantity Name", configvalue[i]);
+                    FindOrAddRow(seventhGrid, StringTable.LookupString(43690), configname[i]);
+                    FindOrAddRow(seventhGrid, StringTable.LookupString(43790), configvalue[i]);
                 }
                 else if (propertyType == PropertyType_e.CutList)
                 {
-                    FindOrAddRow(seventhGrid, "Quantity Name", configname[i]);
-                    FindOrAddRow(seventhGrid, "Destination Name", configvalue[i]);
+                    FindOrAddRow(seventhGrid, StringTable.LookupString(43790), configname[i]);
+                    FindOrAddRow(seventhGrid, StringTable.LookupString(43690), configvalue[i]);
                 }
             }
 
@@ -432,11 +433,11 @@ namespace QuaneNo
             {
                 if (propertyType == PropertyType_e.CutList || propertyType == PropertyType_e.Config)
                 {
-                    FindOrAddRow(seventhGrid, "Current Value", keysexclude[i] + "=" + valuesexclude[i]);
+                    FindOrAddRow(seventhGrid, StringTable.LookupString(43830), keysexclude[i] + "=" + valuesexclude[i]);
                 }
                 else
                 {
-                    FindOrAddRow(seventhGrid, "Current Value", keysexclude[i]);
+                    FindOrAddRow(seventhGrid, StringTable.LookupString(43830), keysexclude[i]);
                 }
             }
 

@@ -36,9 +36,6 @@ namespace QuaneNo
             this.nameColumnCheck = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.pathColumnCheck = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.sizeColumnCheck = new System.Windows.Forms.DataGridViewTextBoxColumn();
-            this.copyNameColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
-            this.copyValueColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
-            this.copyCurrentColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.seventhGrid = new System.Windows.Forms.DataGridView();
             this.summaryKeyColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.summaryValueColumn = new System.Windows.Forms.DataGridViewTextBoxColumn();
@@ -133,19 +130,19 @@ namespace QuaneNo
             // heightColumn
             // 
             resources.ApplyResources(this.heightColumn, "expectedInputName");
-            this.heightColumn.Name = "Property Name";
+            this.heightColumn.Name = global::StringResources.StringTable.LookupString(44270);
             this.heightColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // orderColumn
             // 
             resources.ApplyResources(this.orderColumn, "expectedInputType");
-            this.orderColumn.Name = "Config Name";
+            this.orderColumn.Name = global::StringResources.StringTable.LookupString(43034);
             this.orderColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // visibleColumn
             // 
             resources.ApplyResources(this.visibleColumn, "expectedInputDescription");
-            this.visibleColumn.Name = "Current Value";
+            this.visibleColumn.Name = global::StringResources.StringTable.LookupString(43958);
             this.visibleColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // secondGrid
@@ -164,25 +161,25 @@ namespace QuaneNo
             // nodeColumn
             // 
             resources.ApplyResources(this.nodeColumn, "outputFileName");
-            this.nodeColumn.Name = "Property Name";
+            this.nodeColumn.Name = global::StringResources.StringTable.LookupString(44318);
             this.nodeColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // valueTypeColumn
             // 
             resources.ApplyResources(this.valueTypeColumn, "outputFileSinkType");
-            this.valueTypeColumn.Name = "Config Name";
+            this.valueTypeColumn.Name = global::StringResources.StringTable.LookupString(43078);
             this.valueTypeColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // defaultColumn
             // 
             resources.ApplyResources(this.defaultColumn, "outputFileVariableName");
-            this.defaultColumn.Name = "Value to Add";
+            this.defaultColumn.Name = global::StringResources.StringTable.LookupString(44360);
             this.defaultColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // descriptionColumn
             // 
             resources.ApplyResources(this.descriptionColumn, "sampleproteinmodelfilenameDataGridViewTextBoxColumn4");
-            this.descriptionColumn.Name = "Current Value";
+            this.descriptionColumn.Name = global::StringResources.StringTable.LookupString(43116);
             this.descriptionColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // thirdGrid
@@ -201,25 +198,25 @@ namespace QuaneNo
             // keyColumn
             // 
             resources.ApplyResources(this.keyColumn, "expectedOutputName");
-            this.keyColumn.Name = "Property Name";
+            this.keyColumn.Name = global::StringResources.StringTable.LookupString(44404);
             this.keyColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // expectedOutputType
             // 
             resources.ApplyResources(this.valueColumn, "expectedOutputType");
-            this.valueColumn.Name = "Config Name";
+            this.valueColumn.Name = global::StringResources.StringTable.LookupString(43168);
             this.valueColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // nameColumn
             // 
             resources.ApplyResources(this.nameColumn, "expectedOutputDescription");
-            this.nameColumn.Name = "Value to Update";
+            this.nameColumn.Name = global::StringResources.StringTable.LookupString(44452);
             this.nameColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // pathColumn
             // 
             resources.ApplyResources(this.pathColumn, "expectedOutputTargetType");
-            this.pathColumn.Name = "Current Value";
+            this.pathColumn.Name = global::StringResources.StringTable.LookupString(44020);
             this.pathColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // fourthGrid
@@ -238,25 +235,25 @@ namespace QuaneNo
             // typeColumn
             // 
             resources.ApplyResources(this.typeColumn, "PcaCategory");
-            this.typeColumn.Name = "Property Name";
+            this.typeColumn.Name = global::StringResources.StringTable.LookupString(44502);
             this.typeColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // sizeColumn
             // 
             resources.ApplyResources(this.sizeColumn, "PcaName");
-            this.sizeColumn.Name = "Config Name";
+            this.sizeColumn.Name = global::StringResources.StringTable.LookupString(43212);
             this.sizeColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // dateColumn
             // 
             resources.ApplyResources(this.dateColumn, "PcaOperator");
-            this.dateColumn.Name = "Value to Rename";
+            this.dateColumn.Name = global::StringResources.StringTable.LookupString(44550);
             this.dateColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // commentColumn
             // 
             resources.ApplyResources(this.commentColumn, "PcaValue");
-            this.commentColumn.Name = "Current Value";
+            this.commentColumn.Name = global::StringResources.StringTable.LookupString(43256);
             this.commentColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // fifthGrid
@@ -272,19 +269,19 @@ namespace QuaneNo
             // fileColumn
             // 
             resources.ApplyResources(this.fileColumn, "derivedAttributeName");
-            this.fileColumn.Name = "Property Name";
+            this.fileColumn.Name = global::StringResources.StringTable.LookupString(44604);
             this.fileColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // formatColumn
             // 
             resources.ApplyResources(this.formatColumn, "derivedAttributeType");
-            this.formatColumn.Name = "Config Name";
+            this.formatColumn.Name = global::StringResources.StringTable.LookupString(43314);
             this.formatColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // widthColumn
             // 
             resources.ApplyResources(this.widthColumn, "derivedAttributeFormat");
-            this.widthColumn.Name = "Value to Merge";
+            this.widthColumn.Name = global::StringResources.StringTable.LookupString(44650);
             this.widthColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // sixthGrid
@@ -293,10 +290,7 @@ namespace QuaneNo
             this.sixthGrid.Columns.AddRange(new System.Windows.Forms.DataGridViewColumn[] {
             this.nameColumnCheck,
             this.pathColumnCheck,
-            this.sizeColumnCheck,
-            this.copyNameColumn,
-            this.copyValueColumn,
-            this.copyCurrentColumn});
+            this.sizeColumnCheck});
             resources.ApplyResources(this.sixthGrid, "explanatoryMessageGrid");
             this.sixthGrid.Name = "explanatoryMessageGrid";
             this.sixthGrid.CellPainting += new System.Windows.Forms.DataGridViewCellPaintingEventHandler(this.OnCopyGridCellPainting);
@@ -305,29 +299,20 @@ namespace QuaneNo
             // nameColumnCheck
             // 
             resources.ApplyResources(this.nameColumnCheck, "MessageCategory");
-            this.nameColumnCheck.Name = "Property Name";
+            this.nameColumnCheck.Name = global::StringResources.StringTable.LookupString(43356);
             this.nameColumnCheck.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // pathColumnCheck
             // 
             resources.ApplyResources(this.pathColumnCheck, "choiceValue");
-            this.pathColumnCheck.Name = "Destination Name";
+            this.pathColumnCheck.Name = global::StringResources.StringTable.LookupString(43400);
             this.pathColumnCheck.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // sizeColumnCheck
             // 
             resources.ApplyResources(this.sizeColumnCheck, "message");
-            this.sizeColumnCheck.Name = "Current Value";
+            this.sizeColumnCheck.Name = global::StringResources.StringTable.LookupString(43440);
             this.sizeColumnCheck.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
-            // 
-            // copyNameColumn, copyValueColumn, copyCurrentColumn
-            // 
-            this.copyNameColumn.Name = global::StringResources.StringTable.LookupString(43356);
-            this.copyNameColumn.Visible = false;
-            this.copyValueColumn.Name = global::StringResources.StringTable.LookupString(43400);
-            this.copyValueColumn.Visible = false;
-            this.copyCurrentColumn.Name = global::StringResources.StringTable.LookupString(43440);
-            this.copyCurrentColumn.Visible = false;
             // 
             // seventhGrid
             // 
@@ -347,29 +332,29 @@ namespace QuaneNo
             // summaryKeyColumn
             // 
             resources.ApplyResources(this.summaryKeyColumn, "WarningRule");
-            this.summaryKeyColumn.Name = "Property Name";
+            this.summaryKeyColumn.Name = global::StringResources.StringTable.LookupString(43630);
             this.summaryKeyColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // summaryValueColumn
             // 
             resources.ApplyResources(this.summaryValueColumn, "WarningMessage");
-            this.summaryValueColumn.Name = "Destination Name";
+            this.summaryValueColumn.Name = global::StringResources.StringTable.LookupString(43690);
             this.summaryValueColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // summaryTypeColumn
             // 
             resources.ApplyResources(this.summaryTypeColumn, "WarningOperation");
-            this.summaryTypeColumn.Name = "Current Value";
+            this.summaryTypeColumn.Name = global::StringResources.StringTable.LookupString(43830);
             // 
             // summarySizeColumn
             // 
             resources.ApplyResources(this.summarySizeColumn, "TheWarningColor");
-            this.summarySizeColumn.Name = "Weight Property Name";
+            this.summarySizeColumn.Name = global::StringResources.StringTable.LookupString(43732);
             // 
             // summaryNoteColumn
             // 
             resources.ApplyResources(this.summaryNoteColumn, "summaryNoteColumn");
-            this.summaryNoteColumn.Name = "Quantity Name";
+            this.summaryNoteColumn.Name = global::StringResources.StringTable.LookupString(43790);
             this.summaryNoteColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
             // 
             // summaryExcludeColumn

@@ -106,9 +106,6 @@ namespace QuaneNo
 		private DataGridViewTextBoxColumn nameColumnCheck;
 		private DataGridViewTextBoxColumn pathColumnCheck;
 		private DataGridViewTextBoxColumn sizeColumnCheck;
-		private DataGridViewTextBoxColumn copyNameColumn;
-		private DataGridViewTextBoxColumn copyValueColumn;
-		private DataGridViewTextBoxColumn copyCurrentColumn;
 		private Button loadButton;
 		private TableLayoutPanel bottomLayoutPanel;
 		private Button cutButton;
