@@ -48,6 +48,24 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void TheNotePageTakesANoteInAView()
+        {
+            using (var host = new Host())
+            {
+                DocumentData document = Host.Drawing();
+                document.Sheets[0].Views[0].Notes.Add(new NoteData { Text = "Hallo", Name = "DetailItem1" });
+                SwDocument drawing = host.Open(document);
+                host.Addin.ShowConfigNote();
+                var page = host.App.Pages.Last(p => p.Shown);
+                var view = (SolidWorks.Interop.sldworks.View)((SolidWorks.Interop.sldworks.View)drawing.GetFirstView()).GetNextView();
+                page.Control(PMPNote.NoteID).Pick((SwSelectionMgr)drawing.SelectionManager, view.GetFirstNote(), 15, null, view);
+                page.Control(PMPNote.OptionDontTranslateID).Click();
+                page.Close(true);
+                Assert.False(page.Shown, page.CloseError);
+            }
+        }
+
+        [Fact]
         public void UnlicensedTheTranslatePageRefusesTheWholeDrawing()
         {
             using (var host = new Host())

@@ -170,10 +170,10 @@ namespace SolidWorks.Interop.Impl
             set { owner = value; }
         }
 
-        /// <summary>swAnnotationOwner_e as given; else 1 a drawing view, 2 the sheet, 0 unknown.</summary>
+        /// <summary>swAnnotationOwner_e as given; else 0 a drawing view, 1 the sheet, -1 unknown.</summary>
         public int OwnerType
         {
-            get { return ownerType ?? (document == null || view == null ? 0 : document.Data.Sheets.Contains(view as SheetData) ? 2 : 1); }
+            get { return ownerType ?? (document == null || view == null ? -1 : document.Data.Sheets.Contains(view as SheetData) ? 1 : 0); }
             set { ownerType = value; }
         }
 

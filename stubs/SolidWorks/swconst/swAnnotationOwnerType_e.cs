@@ -3,9 +3,9 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swAnnotationOwnerType_e
     {
-        swAnnotationOwnerUnknown = 0,
-        swAnnotationOwnerDrawingView = 1,
-        swAnnotationOwnerSheet = 2,
-        swAnnotationOwnerDrawingTemplate = 3,
+        swAnnotationOwnerUnknown = -1,
+        swAnnotationOwnerDrawingView = 0,
+        swAnnotationOwnerSheet = 1,
+        swAnnotationOwnerDrawingTemplate = 2,
     }
 }

@@ -3,9 +3,9 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swAnnotationOwner_e
     {
-        swAnnotationOwner_Unknown = 0,
-        swAnnotationOwner_DrawingView = 1,
-        swAnnotationOwner_DrawingSheet = 2,
-        swAnnotationOwner_DrawingTemplate = 3,
+        swAnnotationOwner_Unknown = -1,
+        swAnnotationOwner_DrawingView = 0,
+        swAnnotationOwner_DrawingSheet = 1,
+        swAnnotationOwner_DrawingTemplate = 2,
     }
 }
