@@ -60,6 +60,28 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void TranslateAndExportWritesEachLanguageUnderTheDocumentsName()
+        {
+            using (var host = new Host("ODBC", OdbcDatabase))
+            {
+                string output = System.IO.Path.Combine(host.Folder, "out"), style = Host.Options + @"\Style";
+                foreach (string format in new[] { "PDF", "DXF" })
+                {
+                    Microsoft.Win32.Registry.SetValue(style, format, "1");
+                    Microsoft.Win32.Registry.SetValue(style, format + "Path", output);
+                    Microsoft.Win32.Registry.SetValue(style, format + "Filename", "<DOCUMENT>_<LANGUAGE>." + format.ToLowerInvariant());
+                }
+                host.Open(Host.Drawing());
+                try { host.Addin.TranslateAndExport(); }
+                finally { Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"Software\CV.ConfigurationTranslate\Style"); }
+                Assert.Equal(new[] { "Drawing0_DE.dxf", "Drawing0_DE.pdf", "Drawing0_EN.dxf", "Drawing0_EN.pdf" },
+                    System.IO.Directory.GetFiles(output).Select(System.IO.Path.GetFileName).OrderBy(f => f));
+                // each language goes on from the drawing, not from an export of it
+                Assert.Equal(System.IO.Path.Combine(host.Folder, "Drawing0.slddrw"), ((SwDocument)host.App.ActiveDoc).PathName);
+            }
+        }
+
+        [Fact]
         public void TheEditorShowsTheDatabaseAndWritesItBackOnClosing()
         {
             using (var host = new Host())

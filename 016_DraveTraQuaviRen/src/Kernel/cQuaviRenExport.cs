@@ -108,7 +108,7 @@ namespace DraveTra.QuaviRen.Kernel
                 // "C:\\dwg\\Part1.SLDDRW" becomes "Part1", which is then used in every output
                 // folder and file name. A name with no dot would make LastIndexOf return -1 and
                 // Substring throw.
-                sPathname = sPathname.Substring(sPathname.LastIndexOf("\\") + 1);
+                sPathname = sPathname.Substring(sPathname.LastIndexOfAny(new[] { '\\', '/' }) + 1);
                 sPathname = sPathname.Substring(0, sPathname.LastIndexOf("."));
 
                 foreach (string language in mQuaviRen.ODBC.Languages)
@@ -333,7 +333,7 @@ namespace DraveTra.QuaviRen.Kernel
             mQuaviRen.Log(Properties.Resources.EX_SAVE, true, true);
             // All enabled formats are written from the translated document before it is closed and
             // reopened.
-            ProcessExports(lcurrdoc, lpath, Language);
+            ProcessExports(lcurrdoc, Language, lpath);
 
             // Blocking is released before CloseDoc so the document can be closed while it is in
             // that state.

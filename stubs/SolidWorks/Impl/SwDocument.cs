@@ -770,9 +770,12 @@ namespace SolidWorks.Interop.Impl
         }
 
         /// <summary>Saves the document under another path (a '\\' is taken as the folder
-        /// separator), which becomes its path; a missing folder fails with swGenericSaveError.</summary>
+        /// separator), which becomes its path; a missing folder fails with swGenericSaveError.
+        /// Another format is exported as Extension.SaveAs does, leaving the document as it was.</summary>
         public bool SaveAs4(string Name, int Version, int Options, ref int Errors, ref int Warnings)
         {
+            if (!new[] { ".sldprt", ".sldasm", ".slddrw" }.Contains(Path.GetExtension(Name).ToLowerInvariant()))
+                return Extension.SaveAs(Name, Version, Options, null, ref Errors, ref Warnings);
             Warnings = 0;
             string path = Path.GetFullPath(Name.Replace('\\', Path.DirectorySeparatorChar));
             if (!Directory.Exists(Path.GetDirectoryName(path)))
