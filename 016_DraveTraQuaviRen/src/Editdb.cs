@@ -1527,6 +1527,7 @@ namespace DraveTra.QuaviRen
             dgvEntries.CellMouseClick += DgvEntries_CellMouseClick;
             dgvEntries.CellMouseDown += DgvEntries_CellMouseDown;
             dgvEntries.CellValueChanged += DgvEntries_CellValueChanged;
+            dgvEntries.ColumnAdded += DgvEntries_ColumnAdded;
             dgvEntries.ColumnHeaderMouseClick += DgvEntries_ColumnHeaderMouseClick;
             dgvEntries.RowHeaderMouseClick += DgvEntries_RowHeaderMouseClick;
             dgvEntries.UserAddedRow += DgvEntries_UserAddedRow;

@@ -86,39 +86,91 @@ namespace QuaviRen.Tests
         {
             using (var host = new Host())
             {
-                host.Open(Host.Drawing());
                 string workbook = System.IO.Path.Combine(host.Folder, "XLIFF_Demo.xlsx");
                 System.DateTime written = System.IO.File.GetLastWriteTimeUtc(workbook);
                 var shown = new System.Collections.Generic.List<string>();
-                host.Answer = form =>
+                InEditor(host, (editor, grid) =>
                 {
-                    // The editor shows before its rows are loaded.
-                    if (form is EditDB editor && editor.Visible && shown.Count == 0 &&
-                        editor.Controls.Find("proceedings_list", true).OfType<System.Windows.Forms.DataGridView>().Single() is var grid && grid.RowCount > 1)
-                    {
-                        shown.AddRange(grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["TextDE"].Value.ToString()));
-                        // A text typed into a language column stays in the data that is saved.
-                        grid.Rows[0].Cells["TextEN"].Value = "Hi";
-                        typeof(EditDB).GetMethod("DgvEntries_CellEndEdit", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
-                            .Invoke(editor, new object[] { grid, new System.Windows.Forms.DataGridViewCellEventArgs(grid.Columns["TextEN"].Index, 0) });
-                        editor.BeginInvoke((System.Action)editor.Close);
-                        return true;
-                    }
-                    if (form.GetType().Name == "MessageBoxForm")
-                    {
-                        // "Save the changes?": yes
-                        form.BeginInvoke((System.Action)form.AcceptButton.PerformClick);
-                        return true;
-                    }
-                    return false;
-                };
-                host.Addin.ShowEditDB();
+                    shown.AddRange(grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["TextDE"].Value.ToString()));
+                    // A text typed into a language column stays in the data that is saved.
+                    grid.Rows[0].Cells["TextEN"].Value = "Hi";
+                    typeof(EditDB).GetMethod("DgvEntries_CellEndEdit", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                        .Invoke(editor, new object[] { grid, new System.Windows.Forms.DataGridViewCellEventArgs(grid.Columns["TextEN"].Index, 0) });
+                });
                 Assert.Equal(new[] { "Hallo", "Welt" }, shown);
                 Assert.True(System.IO.File.GetLastWriteTimeUtc(workbook) > written);
                 Assert.Contains("1\tHallo\tHi", System.IO.File.ReadAllText(workbook));
             }
         }
     
+        /// <summary>Shows the database editor, runs the action once its rows are loaded, then closes it
+        /// (a question is answered with its default button, "yes").</summary>
+        private static void InEditor(Host host, System.Action<EditDB, System.Windows.Forms.DataGridView> action)
+        {
+            host.Open(Host.Drawing());
+            System.Exception error = null;
+            bool done = false;
+            host.Answer = form =>
+            {
+                if (form.GetType().Name == "MessageBoxForm")
+                    form.BeginInvoke((System.Action)form.AcceptButton.PerformClick);
+                if (!(form is EditDB editor))
+                    return form.GetType().Name == "MessageBoxForm";
+                // The editor shows before its rows are loaded.
+                var grid = (System.Windows.Forms.DataGridView)editor.Controls.Find("proceedings_list", true).Single();
+                if (editor.Visible && grid.RowCount > 1 && !done)
+                {
+                    done = true;
+                    try { action(editor, grid); }
+                    catch (System.Exception e) { error = e; }
+                    editor.BeginInvoke((System.Action)editor.Close);
+                }
+                return true;
+            };
+            host.Addin.ShowEditDB();
+            if (error != null)
+                throw error;
+        }
+
+        private static T Field<T>(object owner, string name) => (T)owner.GetType().GetField(name, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(owner);
+
+        [Fact]
+        public void TheEditorsSearchFiltersTheLanguageColumns()
+        {
+            // a search text counts when it holds a word (the options' "relevant words" pattern)
+            using (var host = new Host(setup: h => Microsoft.Win32.Registry.SetValue(Host.Options + @"\FONTFORMAT", "RelevantWords", @"\w")))
+            {
+                var shown = new System.Collections.Generic.List<string>();
+                try
+                {
+                    InEditor(host, (editor, grid) =>
+                    {
+                        var search = Field<System.Windows.Forms.ComboBox>(editor, "cbSearchValue");
+                        search.SelectedIndex = search.Items.Add("Welt");
+                        shown.AddRange(grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["TextDE"].Value.ToString()));
+                    });
+                }
+                finally { Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"Software\CV.ConfigurationTranslate\FONTFORMAT"); }
+                Assert.Equal(new[] { "Welt" }, shown);
+            }
+        }
+
+        [Fact]
+        public void AfterAPageChangeAColumnHeaderClickSelectsTheColumn()
+        {
+            using (var host = new Host())
+            {
+                InEditor(host, (editor, grid) =>
+                {
+                    Field<System.Windows.Forms.ToolStripButton>(editor, "btnPage1").PerformClick();
+                    typeof(System.Windows.Forms.DataGridView).GetMethod("OnColumnHeaderMouseClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                        .Invoke(grid, new object[] { new System.Windows.Forms.DataGridViewCellMouseEventArgs(1, -1, 0, 0, new System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, 0, 0, 0)) });
+                    Assert.True(grid.Columns[1].Selected);
+                });
+                Assert.Empty(host.Dialogs);
+            }
+        }
+
         /// <summary>The ODBC database: the private MariaDB behind the DSN QuaviRenTest (.ci/run).</summary>
         private static void OdbcDatabase(Host host)
         {
