@@ -66,6 +66,19 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void TheOptionsPageClosesWithOkThoughItsAfterCloseFails()
+        {
+            using (var host = new Host())
+            {
+                host.Open(Host.Drawing());
+                host.Addin.ShowOptions();
+                var page = host.App.Pages.Single(p => p.Shown);
+                page.Close(true);
+                Assert.False(page.Shown, page.CloseError);
+            }
+        }
+
+        [Fact]
         public void UnlicensedTheTranslatePageRefusesTheWholeDrawing()
         {
             using (var host = new Host())

@@ -71,9 +71,17 @@ namespace SolidWorks.Interop.Impl
                 CloseError = error.Message;
                 return;
             }
+            try
+            {
+                Raise(h => h.AfterClose(), h => h.AfterClose(), h => h.AfterClose());
+            }
+            catch (Exception error)
+            {
+                // The host reports an error raised by AfterClose and goes on.
+                Console.WriteLine("AfterClose of page " + Title + " failed: " + error.Message);
+            }
             foreach (var control in Controls)
                 control.ClearSelection();
-            Raise(h => h.AfterClose(), h => h.AfterClose(), h => h.AfterClose());
         }
 
         /// <summary>The error the handler raised to keep the page open at the last Close.</summary>
