@@ -25,5 +25,23 @@ namespace QuaviRen.Tests
                 Assert.IsType<InsertTextCtrl>(host.App.TaskpaneViews.Single().Control);
             }
         }
+
+        [Fact]
+        public void SwHostOkAnswersTheSetupWizardOnceAndGoesOn()
+        {
+            // With ODBC chosen and no database found, connecting starts the setup wizard, which
+            // shows a message on closing.
+            string folder = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "QuaviRen.Tests", System.Guid.NewGuid().ToString("N"));
+            System.IO.Directory.CreateDirectory(folder);
+            Microsoft.Win32.Registry.SetValue(@"HKEY_CURRENT_USER\Software\DraveTra\DataPath", "DraveTra", folder);
+            Microsoft.Win32.Registry.SetValue(Host.Options, "DatabaseType", "ODBC");
+            int result = -1;
+            var thread = new System.Threading.Thread(() => result = SwHost.Program.Main(new[] { typeof(SwAddin).Assembly.Location, "--ok" })) { IsBackground = true };
+            thread.SetApartmentState(System.Threading.ApartmentState.STA);
+            thread.Start();
+            Assert.True(thread.Join(30000));
+            Assert.Equal(0, result);
+            System.IO.Directory.Delete(folder, true);
+        }
     }
 }

@@ -114,22 +114,27 @@ namespace SwHost
             return connected ? 0 : 1;
         }
 
-        /// <summary>With --ok, a modal dialog that the add-in opens is answered with its OK (accept)
-        /// button, or closed where it has none, as the user would.</summary>
+        /// <summary>With --ok, a modal dialog that the add-in opens is answered once with its OK
+        /// (accept) button, or closed where it has none, as the user would; after the timer's tick,
+        /// so a message the dialog shows on closing is answered by a later tick.</summary>
         private static void AnswerDialogs()
         {
             var timer = new Timer { Interval = 200 };
+            var answered = new HashSet<Form>();
             timer.Tick += (sender, e) =>
             {
-                foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList())
+                foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal && answered.Add(f)).ToList())
                 {
                     Console.WriteLine("dialog " + form.Text + " answered with OK");
-                    if (form.AcceptButton != null)
-                        form.AcceptButton.PerformClick();
-                    else if (OkButton(form) != null)
-                        OkButton(form).PerformClick();
-                    else
-                        form.Close();
+                    form.BeginInvoke((Action)(() =>
+                    {
+                        if (form.AcceptButton != null)
+                            form.AcceptButton.PerformClick();
+                        else if (OkButton(form) != null)
+                            OkButton(form).PerformClick();
+                        else
+                            form.Close();
+                    }));
                 }
             };
             timer.Start();
