@@ -57,6 +57,21 @@ namespace QuaneNo.Tests
     
 
         [Fact]
+        public void SavingClearsTheUnsavedMarkOfAnEdit()
+        {
+            using (Program program = Loaded("A"))
+            {
+                DataGridView main = program.Get<DataGridView>("MainDataGrid");
+                ToolStripMenuItem menu = program.Get<ToolStripMenuItem>("mainMenuItem");
+                string caption = menu.Text;
+                Edit(main, Row(main, Path.Combine(program.Folder, "A.sldprt")), "Material", "Brass");
+                Assert.NotEqual(caption, menu.Text);
+                program.Click("OnMainSaveClicked");
+                Assert.Equal(caption, menu.Text);
+            }
+        }
+
+        [Fact]
         public void TheThreeGridsPaintTheirRowsWithoutFileIcons()
         {
             using (Program program = Loaded("A"))

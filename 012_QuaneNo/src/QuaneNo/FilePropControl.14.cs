@@ -286,23 +286,23 @@ namespace QuaneNo
             }
 
             PasteFromClipboard(dgView, undoRedoManager, toolStripMenuItem_RemoveUnpaintedLabels, toolStripMenuItem_UseConditions, IsDgvGridSearchIsActive);
-            // After the paste, the table's pending changes decide the marker: an asterisk is
-            // appended to both menu texts once, or all asterisks are removed when nothing is
+            // After the paste, the table's pending changes decide the marker: the marker is
+            // appended to both menu texts once, or the marker is removed when nothing is
             // pending. DataSource must be a DataView, or the cast throws.
             if (((DataView)dgView.DataSource).Table.GetChanges() != null)
             {
-                if (!toolStripMenuItem_Undo.Text.Contains("*"))
+                if (!toolStripMenuItem_Undo.Text.Contains(StringResources.StringTable.LookupString(14320)))
                 {
-                    toolStripMenuItem_Undo.Text += "*";
+                    toolStripMenuItem_Undo.Text += StringResources.StringTable.LookupString(14320);
                 }
-                if (!toolStripMenuItem_Redo.Text.Contains("*"))
+                if (!toolStripMenuItem_Redo.Text.Contains(StringResources.StringTable.LookupString(14320)))
                 {
-                    toolStripMenuItem_Redo.Text += "*";
+                    toolStripMenuItem_Redo.Text += StringResources.StringTable.LookupString(14320);
                 }                
                 return;
             }
-            toolStripMenuItem_Undo.Text = toolStripMenuItem_Undo.Text.Replace("*", "");
-            toolStripMenuItem_Redo.Text = toolStripMenuItem_Redo.Text.Replace("*", "");
+            toolStripMenuItem_Undo.Text = toolStripMenuItem_Undo.Text.Replace(StringResources.StringTable.LookupString(14320), "");
+            toolStripMenuItem_Redo.Text = toolStripMenuItem_Redo.Text.Replace(StringResources.StringTable.LookupString(14320), "");
                 
         }
 

@@ -70,7 +70,7 @@ namespace QuaneNo
                 ToolStripMenuItem menuEditUndo = null;
 
                 // The grid Tag selects which pair of menu items shows the unsaved-changes
-                // asterisk; a Tag other than these three leaves both items null and the asterisk
+                // marker; a Tag other than these three leaves both items null and the marker
                 // update below throws.
                 if (dgv.Tag.ToString() == "MDGVMAIN")
                 {
@@ -92,19 +92,19 @@ namespace QuaneNo
                 if (dgvTable.GetChanges() != null)
                 {
                     // Enable undo
-                    if (!menuToolUndo.Text.Contains("*")) menuToolUndo.Text += "*";
-                    // The asterisk is added only once, so repeated edits never stack several
-                    // asterisks.
-                    if (!menuEditUndo.Text.Contains("*")) menuEditUndo.Text += "*";
+                    if (!menuToolUndo.Text.Contains(StringResources.StringTable.LookupString(14320))) menuToolUndo.Text += StringResources.StringTable.LookupString(14320);
+                    // The marker is added only once, so repeated edits never stack several
+                    // markers.
+                    if (!menuEditUndo.Text.Contains(StringResources.StringTable.LookupString(14320))) menuEditUndo.Text += StringResources.StringTable.LookupString(14320);
                 }
                 // Else if no changes since last save
                 else
                 {
                     // Disable undo
-                    menuToolUndo.Text = menuToolUndo.Text.Replace("*", "");
+                    menuToolUndo.Text = menuToolUndo.Text.Replace(StringResources.StringTable.LookupString(14320), "");
                     // GetChanges returns null once every row is unchanged, for example after
-                    // AcceptChanges on save, so the asterisk is removed.
-                    menuEditUndo.Text = menuEditUndo.Text.Replace("*", "");
+                    // AcceptChanges on save, so the marker is removed.
+                    menuEditUndo.Text = menuEditUndo.Text.Replace(StringResources.StringTable.LookupString(14320), "");
                 }
             }
 
@@ -284,15 +284,15 @@ namespace QuaneNo
             if (dgvTable.GetChanges() != null)
             {
                 // Enable undo
-                if (!undoMenuItem.Text.Contains("*")) undoMenuItem.Text += "*";
-                if (!redoMenuItem.Text.Contains("*")) redoMenuItem.Text += "*";
+                if (!undoMenuItem.Text.Contains(StringResources.StringTable.LookupString(14320))) undoMenuItem.Text += StringResources.StringTable.LookupString(14320);
+                if (!redoMenuItem.Text.Contains(StringResources.StringTable.LookupString(14320))) redoMenuItem.Text += StringResources.StringTable.LookupString(14320);
             }
             // Else if no changes since last save
             else
             {
                 // Disable undo
-                undoMenuItem.Text = undoMenuItem.Text.Replace("*", "");
-                redoMenuItem.Text = redoMenuItem.Text.Replace("*", "");
+                undoMenuItem.Text = undoMenuItem.Text.Replace(StringResources.StringTable.LookupString(14320), "");
+                redoMenuItem.Text = redoMenuItem.Text.Replace(StringResources.StringTable.LookupString(14320), "");
             }
         }
 
