@@ -29,6 +29,18 @@ Public Class Options
     End Sub
 
     <Fact>
+    Public Sub PageOpensAgainAfterOkWithATypedField()
+        Using host As New Host()
+            Dim page = ShowDrawingOptions(host)
+            page.Control(45).Type("A@B@C")
+            page.Close(True)
+            Assert.Equal("0,0,0", Host.Stored("Dimension\qtask\layer", "LayerColor"))
+            host.Addin.ShowPMP()
+            Assert.True(page.Shown)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CancelPutsTheDrawingOptionsBack()
         Using host As New Host()
             Dim page = ShowDrawingOptions(host)

@@ -68,7 +68,13 @@ namespace SolidWorks.Interop.Impl
         }
 
         public int Style { get; set; }
-        public string Text { get; set; } = "";
+        private string text = "";
+        /// <summary>A number box's text is the value it shows.</summary>
+        public string Text
+        {
+            get => ControlType == (short)swPropertyManagerPageControlType_e.swControlType_Numberbox ? Value.ToString() : text;
+            set => text = value;
+        }
 
         public string Tip { get; set; }
         public double Value { get; set; }
