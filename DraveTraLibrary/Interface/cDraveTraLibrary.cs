@@ -173,7 +173,8 @@ namespace DraveTraLibrary.Interface
         }
 
         /// <summary>The folder set for key with SetDataPath, else the product's folder under
-        /// CommonApplicationData; created on demand.</summary>
+        /// CommonApplicationData; created on demand. It ends in the separator, as the callers
+        /// append file names to it.</summary>
         public bool GetDataPath(string key, ref string path)
         {
             try
@@ -182,7 +183,7 @@ namespace DraveTraLibrary.Interface
                 if (dataPath == "")
                     dataPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "DraveTra", key.Replace('\\', Path.DirectorySeparatorChar));
                 Directory.CreateDirectory(dataPath);
-                path = dataPath;
+                path = dataPath.TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar;
                 return true;
             }
             catch (Exception)

@@ -64,6 +64,18 @@ Public Class Options
     End Sub
 
     <Fact>
+    Public Sub OkTakesTheDefaultExcelTemplateOfTheDataFolder()
+        Using host As New Host()
+            File.WriteAllText(Path.Combine(host.Folder, "PWInspect.xlt"), "")
+            host.Open(Host.Drawing())
+            host.Addin.ShowPMP()
+            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            page.Close(True)
+            Assert.False(page.Shown, page.CloseError)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DimensionFormatDialogEditsTheThreeLines()
         Using host As New Host()
             Dim page = ShowDrawingOptions(host)

@@ -26,7 +26,7 @@ namespace QuaneRa.Tests
                     if (form is SettingsForm && !changed)
                     {
                         changed = true;
-                        Assert.Equal(host.Folder, Field<TextBox>(form, "dataPathTextBox").Text);
+                        Assert.Equal(host.Folder + Path.DirectorySeparatorChar, Field<TextBox>(form, "dataPathTextBox").Text);
                         Assert.Equal("QuaneRa.ini", Field<ComboBox>(form, "iniFileCombo").Text);
                         Field<CheckBox>(form, "showPreviewCheckBox").Checked = true;
                         Field<TextBox>(form, "countTextBox").Text = "7";
