@@ -113,12 +113,26 @@ Public Class Jobs
         End Using
     End Sub
 
+    ''' <summary>Options: notes on, dimensions and the Excel plan off; the balloon files the add-in ships in the data folder.</summary>
+    Private Shared Sub InsertNotesOnly(host As Host)
+        Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Main", "Dim", 0)
+        Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Main", "Text", 1)
+        Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Export", "UseXLS", 0)
+        host.Addin.pruefsym.GetOptions.readsettings()
+        For Each file In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data"))
+            IO.File.Copy(file, Path.Combine(host.Folder, Path.GetFileName(file)))
+        Next
+    End Sub
+
     <Fact>
-    Public Sub InsertStopsAtTheHiddenRevisionSeparator()
+    Public Sub InsertPlacesABalloonAtTheNote()
         Using host As New Host()
-            host.Open(Host.Drawing())
+            InsertNotesOnly(host)
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            Dim document = host.Open(drawing)
             host.Addin.insertps()
-            Assert.Contains(host.App.Messages, Function(m) m.StartsWith("MSGPRUEFPLAN") And m.Contains("Integer"))
+            Assert.Equal({"PS_B_Hexagon-1"}, document.Data.Sheets(0).Views(0).BlockInstances.Select(Function(b) b.Name))
         End Using
     End Sub
 End Class

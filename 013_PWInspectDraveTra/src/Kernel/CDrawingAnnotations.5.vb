@@ -161,7 +161,7 @@ ByVal testMethod As String) As Boolean
 		Dim y As Double = posY
 		Dim z As Double = posZ
 		Dim blockAngle As Double = 0
-		block = cPruefsymbole.InsertBlockSWX(SwApp, DrawingDocument, brokenViewData, ArrowFilename, x, y,
+		block = cPruefsymbole.InsertBlockSWX(SwApp, DrawingDocument, brokenViewData, BalloonFilename, x, y,
 			  z _
 			  , Options.OptBlockScaleDec, blockAngle, m_oOptions.OptLayerName, m_oParent.Silent)
 		If Not IsNothing(block) Then
@@ -175,14 +175,14 @@ ByVal testMethod As String) As Boolean
 			block.SetAttributeValue(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16072), formatText)
 			block.SetAttributeValue(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16094), testMethod)
 			'Insert Sub-Block
-			If Not String.IsNullOrEmpty(BalloonFilename) Then
+			If Not String.IsNullOrEmpty(ArrowFilename) Then
 				' Reset to the requested position, so the sub-block starts from the same values as
 				' the main block whatever the first insertion left in x, y, z and blockAngle.
 				x = posX
 				y = posY
 				z = posZ
 				blockAngle = 0
-				subBlock = cPruefsymbole.InsertBlockSWX(SwApp, DrawingDocument, brokenViewData, BalloonFilename, x, y,
+				subBlock = cPruefsymbole.InsertBlockSWX(SwApp, DrawingDocument, brokenViewData, ArrowFilename, x, y,
 					 z _
 					 , Options.OptBlockScaleDec, blockAngle, m_oOptions.OptLayerName, m_oParent.Silent)
 				If IsNothing(subBlock) Then

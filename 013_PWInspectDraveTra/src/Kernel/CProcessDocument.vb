@@ -219,8 +219,8 @@ Namespace PWInspect.Kernel
             Dim thisRevision As String
             thisRevision = swApp().RevisionNumber
             ' InStr is 1-based and Left takes that many characters, so the separator itself is
-            ' kept. If the separator is not found, Left returns an empty string and CInt throws.
-            m_OPK_PrgLevel = CInt(Left(thisRevision, InStr(thisRevision, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16694))))
+            ' kept. If the separator is not found, Left returns an empty string, which Val reads as 0.
+            m_OPK_PrgLevel = Val(Left(thisRevision, InStr(thisRevision, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16694))))
 
             ' s_Dcu always follows the current culture of the running process.
             s_Dcu = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator

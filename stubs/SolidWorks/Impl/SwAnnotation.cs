@@ -78,11 +78,31 @@ namespace SolidWorks.Interop.Impl
 
         public int GetAttachedEntityCount3() => Note?.Document.Entity(Note.Data.Attached) != null ? 1 : 0;
 
-        public object GetAttachedEntityTypes() => GetAttachedEntityCount3() == 1 ? new[] { (int)(document.Entity(Note.Data.Attached) is SwEdge ? swSelectType_e.swSelEDGES : document.Entity(Note.Data.Attached) is SwSketchPoint ? swSelectType_e.swSelSKETCHPOINTS : swSelectType_e.swSelVERTICES) } : Note == null ? null : new int[0];
+        /// <summary>The type of the entity a note is attached to; nothing when it is attached to none.</summary>
+        public object GetAttachedEntityTypes() => GetAttachedEntityCount3() == 1 ? new[] { (int)(document.Entity(Note.Data.Attached) is SwEdge ? swSelectType_e.swSelEDGES : document.Entity(Note.Data.Attached) is SwSketchPoint ? swSelectType_e.swSelSKETCHPOINTS : swSelectType_e.swSelVERTICES) } : null;
 
         public int GetArrowHeadStyleAtIndex(int Index) => 0;
 
-        public object GetDisplayData() { throw new System.NotImplementedException(); }
+        /// <summary>What it shows: a shown dimension its value in millimetres at its precision, a
+        /// shown note its lines, a surface-finish symbol its texts; else nothing.</summary>
+        public object GetDisplayData()
+        {
+            var texts = new List<string>();
+            double height = 0.0035;
+            if (Dimension != null && Dimension.Visible != 0)
+                texts.Add((Dimension.Value * 1000).ToString("F" + Dimension.Precision, System.Globalization.CultureInfo.InvariantCulture));
+            else if (Item is NoteData note && !note.Hidden)
+            {
+                texts.AddRange((note.Text ?? "").Split('\n'));
+                height = note.CharHeight;
+            }
+            else if (Item is SurfaceFinishSymbolData symbol)
+            {
+                texts.AddRange(symbol.Texts.Where(t => t != ""));
+                height = symbol.CharHeight;
+            }
+            return new SwDisplayData(texts, (double[])GetPosition(), height);
+        }
 
         public override int GetHashCode() => Item?.GetHashCode() ?? base.GetHashCode();
 

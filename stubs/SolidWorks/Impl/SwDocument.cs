@@ -826,11 +826,15 @@ namespace SolidWorks.Interop.Impl
             object best = null;
             ViewData bestView = null;
             int bestLength = 0;
-            foreach (SheetData candidate in Data.Sheets.Where(s => !string.IsNullOrEmpty(name) && name.EndsWith(s.Name)))
+            foreach (SheetData candidate in Data.Sheets.Where(s => !string.IsNullOrEmpty(name)))
             {
-                string head = name.Substring(0, name.Length - candidate.Name.Length);
                 foreach (ViewData view in SwSketchBlockDefinition.ViewsOf(candidate))
                 {
+                    // the annotation's name, a separator and the sheet's name, or its view's name
+                    string owner = name.EndsWith(view.Name) ? view.Name : name.EndsWith(candidate.Name) ? candidate.Name : null;
+                    if (owner == null)
+                        continue;
+                    string head = name.Substring(0, name.Length - owner.Length);
                     foreach (object annotation in SwAnnotation.AnnotationsOf(view))
                     {
                         string annotationName = new SwAnnotation(this, view, annotation).GetName();

@@ -33,6 +33,9 @@ namespace SolidWorks.Interop.Impl
 
         private string[] Lines => (Data.Text ?? "").Split('\n');
 
+        /// <summary>The note's name (callers read it late-bound).</summary>
+        public string Name => Data.Name;
+
         /// <summary>The list the note is kept in (of its view, or of the model).</summary>
         internal List<NoteData> Notes => notes;
 

@@ -83,7 +83,7 @@ namespace SolidWorks.Interop.Impl
         /// <summary>The older selection calls: index from 1, any mark.</summary>
         public object GetSelectedObject(int AtIndex) => GetSelectedObject6(AtIndex, -1);
 
-        public object GetSelectedObject3(int AtIndex) { throw new System.NotImplementedException(); }
+        public object GetSelectedObject3(int AtIndex) => GetSelectedObject6(AtIndex, -1);
 
         public int GetSelectedObjectCount() => GetSelectedObjectCount2(-1);
 

@@ -46,6 +46,8 @@ namespace SolidWorks.Interop.Impl
 
         public object GetViews() => Data.Views.Count == 0 ? null : Data.Views.Select(v => (object)new SwView(document, Data, v)).ToArray();
 
-        public string GetDrawingZone(double X, double Y) { throw new System.NotImplementedException(); }
+        /// <summary>The zone of a sheet point: fields of 50 mm (as ISO 5457), rows lettered from
+        /// the top edge, columns numbered from the left edge, e.g. "B3".</summary>
+        public string GetDrawingZone(double X, double Y) => (char)('A' + (int)((Data.Height - Y) / 0.05)) + ((int)(X / 0.05) + 1).ToString();
     }
 }
