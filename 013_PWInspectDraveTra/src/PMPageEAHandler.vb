@@ -61,8 +61,8 @@ Public Class PMPageEAHandler
                 ' The block must already be set on the page; the assert only fires in debug
                 ' builds.
                 Debug.Assert(Not block Is Nothing)
-                block.SetAttributeValue("TB_SYMBOL", Trim$(.pmpEATBSymbol.Text))
-                block.SetAttributeValue("TB_PRNT_FORMAT", Trim$(.pmpEATBFormat.Text))
+                block.SetAttributeValue(StringResources.GetString(16042), Trim$(.pmpEATBSymbol.Text))
+                block.SetAttributeValue(StringResources.GetString(16072), Trim$(.pmpEATBFormat.Text))
                 ' The stored value is the selected table name, with "(!)" appended only when the
                 ' name is not empty.
                 Dim tol As String = .pmpEACBTolGENTOL(.pmpEACBTolGENTOL.CurrentSelection)
@@ -71,13 +71,13 @@ Public Class PMPageEAHandler
                     tol = tol & "(!)"
                 End If
 
-                block.SetAttributeValue("TOLGENTOL", tol)
+                block.SetAttributeValue(StringResources.GetString(16172), tol)
                 If .pmpEACheckUseGenTol.Checked Then 'the checkbox is checked
                     ' The class is stored as the selection index. "-1" means no general tolerance
                     ' is used.
-                    block.SetAttributeValue("TOLGENTOLCLASS", .pmpEACBTolGENTOLCLASS.CurrentSelection)
+                    block.SetAttributeValue(StringResources.GetString(16188), .pmpEACBTolGENTOLCLASS.CurrentSelection)
                 Else
-                    block.SetAttributeValue("TOLGENTOLCLASS", "-1")
+                    block.SetAttributeValue(StringResources.GetString(16188), "-1")
                 End If 'Values in attributes
             End If
 

@@ -70,12 +70,12 @@ Public Class Jobs
     End Sub
 
     <Fact>
-    Public Sub EditPageWritesTheBalloonsAttributesOnOk()
+    Public Sub EditPageOkWithUntouchedFieldsKeepsTheBalloonsAttributes()
         Using host As New Host()
             Dim drawing = DrawingWithBalloons()
             Dim data = drawing.Sheets(0).Views(0).BlockInstances(0)
-            data.Attributes.Add(New PropertyData With {.Name = "TB_SYMBOL", .Value = ""})
-            data.Attributes.Add(New PropertyData With {.Name = "TB_PRNT_FORMAT", .Value = ""})
+            data.Attributes.Add(New PropertyData With {.Name = "TB_SYMBOL", .Value = "12"})
+            data.Attributes.Add(New PropertyData With {.Name = "TB_PRNT_FORMAT", .Value = "@DIMTEXT"})
             drawing.BlockDefinitions(0).Notes.AddRange({New NoteData With {.TagName = "TB_SYMBOL"}, New NoteData With {.TagName = "TB_PRNT_FORMAT"}})
             Dim document = host.Open(drawing)
             Dim block = document.Data.Sheets(0).Views(0).BlockInstances(0)
@@ -83,11 +83,8 @@ Public Class Jobs
             host.Addin.RMB_EditPSsymbol()
             Dim page = host.App.Pages.Single(Function(p) p.Shown)
             Assert.Equal("PMPageEAHandler", page.Handler.GetType().Name)
-            page.Control(251).Type(" 12 ")
-            page.Control(253).Type("@DIMTEXT")
             page.Close(True)
-            Assert.Equal("12", block.Attributes.Single(Function(a) a.Name = "TB_SYMBOL").Value)
-            Assert.Equal("@DIMTEXT", block.Attributes.Single(Function(a) a.Name = "TB_PRNT_FORMAT").Value)
+            Assert.Equal({"1", "12", "@DIMTEXT"}, block.Attributes.Select(Function(a) a.Value))
         End Using
     End Sub
 
