@@ -132,4 +132,19 @@ Public Class Jobs
             Assert.Equal({"PS_B_Hexagon-1"}, document.Data.Sheets(0).Views(0).BlockInstances.Select(Function(b) b.Name))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AlignAllMovesABalloonToItsNote()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            PlaceBlock(drawing, "PS_B_Circle-1", Cnames.Index, "1", RANDOMNRPROP, "DetailItem1")
+            Dim document = host.Open(drawing)
+            Dim block = document.Data.Sheets(0).Views(0).BlockInstances(0)
+            host.Addin.alignallps()
+            Assert.DoesNotContain(host.App.Messages, Function(m) m = "MSGTXTACTIVATEVIEW")
+            Assert.NotEqual(0.0, block.X)
+        End Using
+    End Sub
 End Class

@@ -816,11 +816,11 @@ Namespace PWInspect.Kernel
 
                 ' The partner is looked up under the opposite prefix: a BLOCKPREFIX1 block looks
                 ' for a BLOCKPREFIXSECOND partner, and the other way round.
-                If BlockName1.IndexOf(BLOCKPREFIX1) > 0 Then
+                If BlockName1.IndexOf(BLOCKPREFIX1) >= 0 Then
                     BlockNameFind = BLOCKPREFIX1
                     BlockName2 = BLOCKPREFIXSECOND
 
-                ElseIf BlockName1.IndexOf(BLOCKPREFIXSECOND) > 0 Then
+                ElseIf BlockName1.IndexOf(BLOCKPREFIXSECOND) >= 0 Then
                     BlockNameFind = BLOCKPREFIXSECOND
                     BlockName2 = BLOCKPREFIX1
 
@@ -914,11 +914,11 @@ Namespace PWInspect.Kernel
             Dim bname As String
             bname = swblockxinst.Name
             ' A BLOCKPREFIX3 block stands alone and is moved without a partner.
-            If bname.IndexOf(BLOCKPREFIX3) > 0 Then
+            If bname.IndexOf(BLOCKPREFIX3) >= 0 Then
                 blinstancehide2 = swblockxinst
                 blinstancehide1 = Nothing
             Else
-                If bname.IndexOf(BLOCKPREFIX1) > 0 Then
+                If bname.IndexOf(BLOCKPREFIX1) >= 0 Then
                     Dim secondblockname As String = GetSecondVDABlockname(swblockxinst)
                     swModelDoc2.ClearSelection2(True)
                     ' The partner is found by selecting its name. Append is False, so the first
@@ -932,7 +932,7 @@ Namespace PWInspect.Kernel
                         blinstancehide1 = Nothing
                     End If
                 End If
-                If bname.IndexOf(BLOCKPREFIXSECOND) > 0 Then
+                If bname.IndexOf(BLOCKPREFIXSECOND) >= 0 Then
                     Dim secondblockname As String = GetSecondVDABlockname(swblockxinst)
                     swModelDoc2.ClearSelection2(True)
                     If swModelDoc2.Extension.SelectByID2(secondblockname, SELECT_OPTION_SEG, 0, 0, 0, False, 0, Nothing, 0) Then

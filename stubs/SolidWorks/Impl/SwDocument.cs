@@ -795,11 +795,14 @@ namespace SolidWorks.Interop.Impl
 
         public bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z) => SelectByName(SelectionString, X, Y, 0);
 
+        private static readonly string[] AnnotationSelectTypes = { "NOTE", "SFSYMBOL", "GTOL", "DATUMTAG", "DATUMTARGETSYM", "WELD" };
+
         /// <summary>Selects (appending) a dimension of a part by its name for selection, a sheet or a drawing view by its
         /// name, or an annotation of a sheet by its
-        /// name, the separator and the sheet's name (the separator itself is not checked; the
-        /// longest name that fits wins). The object type is not checked either.</summary>
-        internal bool SelectByName(string name, double x, double y, int mark)
+        /// name, the separator and the sheet's (or its view's) name (the separator itself is not checked; the
+        /// longest name that fits wins). A select type of annotations must fit the annotation;
+        /// other object types are not checked.</summary>
+        internal bool SelectByName(string name, double x, double y, int mark, string type = "")
         {
             SheetData sheet = Data.Sheets.FirstOrDefault(s => s.Name == name);
             if (sheet != null)
@@ -835,7 +838,8 @@ namespace SolidWorks.Interop.Impl
                     if (owner == null)
                         continue;
                     string head = name.Substring(0, name.Length - owner.Length);
-                    foreach (object annotation in SwAnnotation.AnnotationsOf(view))
+                    // a type of annotation named by its select type must fit; other types are not checked
+                    foreach (object annotation in SwAnnotation.AnnotationsOf(view).Where(a => !AnnotationSelectTypes.Contains(type) || type == (a is NoteData ? "NOTE" : "SFSYMBOL")))
                     {
                         string annotationName = new SwAnnotation(this, view, annotation).GetName();
                         if (annotationName != "" && head.StartsWith(annotationName) && annotationName.Length > bestLength)

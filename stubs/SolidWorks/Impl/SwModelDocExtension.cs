@@ -223,7 +223,7 @@ namespace SolidWorks.Interop.Impl
                     object item = document.Entity(Name) ?? document.Features.FirstOrDefault(f => f.Name == Name)
                         ?? (object)document.Data.Components.Where(c => c.Name == Name).Select(c => new SwComponent(document, c)).FirstOrDefault();
                     if (item == null)
-                        return document.SelectByName(Name, X, Y, Mark);
+                        return document.SelectByName(Name, X, Y, Mark, Type);
                     int type = item is SwVertex ? (int)swSelectType_e.swSelVERTICES : item is SwComponent ? (int)swSelectType_e.swSelCOMPONENTS : (int)swSelectType_e.swSelNOTHING;
                     selection.Select(item, type, Mark, null, new[] { X, Y, Z });
                     return true;
