@@ -147,4 +147,15 @@ Public Class Jobs
             Assert.NotEqual(0.0, block.X)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ModelDeleteRemovesTheBalloonNotes()
+        Using host As New Host()
+            Dim part = Host.Part()
+            part.Notes.AddRange({New NoteData With {.Name = "PWInspect_1_D1 Sketch1", .Text = "1"}, New NoteData With {.Name = "DetailItem1", .Text = "Deburr"}})
+            Dim document = host.Open(part, ".sldprt")
+            host.Addin.deleteps()
+            Assert.Equal({"DetailItem1"}, document.Data.Notes.Select(Function(n) n.Name))
+        End Using
+    End Sub
 End Class

@@ -77,7 +77,17 @@ namespace SwHost
                     Console.WriteLine("run " + callback + ": no such callback");
                     continue;
                 }
-                object result = method.Invoke(callbacks, null);
+                object result;
+                try
+                {
+                    result = method.Invoke(callbacks, null);
+                }
+                catch (TargetInvocationException ex)
+                {
+                    // as SolidWorks: the add-in's error is reported and the host goes on
+                    Console.WriteLine("run " + callback + " failed: " + ex.InnerException.Message);
+                    continue;
+                }
                 Console.WriteLine("run " + callback + (result == null ? "" : ": " + result));
             }
             if (show)

@@ -79,9 +79,11 @@ namespace SolidWorks.Interop.Impl
             return Attachments;
         }
 
-        public int GetAnnotationCount() { throw new System.NotImplementedException(); }
+        /// <summary>The number of the model's annotations (its notes; a drawing keeps them in its views).</summary>
+        public int GetAnnotationCount() => document.Data.Notes.Count;
 
-        public object GetAnnotations() { throw new System.NotImplementedException(); }
+        /// <summary>The model's annotations (of its notes); null when it has none.</summary>
+        public object GetAnnotations() => document.Data.Notes.Count == 0 ? null : document.Data.Notes.Select(n => (object)new SwNote(document, null, n).GetAnnotation()).ToArray();
 
         public object GetCoordinateSystemTransformByName(string NameIn)
         {
