@@ -134,6 +134,26 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub InsertWritesTheNoteIntoTheExcelPlan()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Export", "UseXLS", 1)
+            host.Addin.pruefsym.GetOptions.readsettings()
+            File.WriteAllText(Path.Combine(host.Folder, "PWInspect.xlt"), "")
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            host.Open(drawing)
+            Dim plan = host.Folder & "_Document0_Inspection.xls"
+            Try
+                host.Addin.insertps()
+                Assert.Equal({"[Sheet1]", "", "1" & vbTab & vbTab & "Deburr"}, File.ReadAllLines(plan))
+            Finally
+                File.Delete(plan)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AlignAllMovesABalloonToItsNote()
         Using host As New Host()
             InsertNotesOnly(host)
