@@ -210,7 +210,7 @@ namespace SolidWorks.Interop.Impl
             if (!AppendFlag)
                 Selection.Clear();
             double[] point = (double[])GetPosition();
-            Selection.Select(ItemObject, (int)(Item is NoteData ? swSelectType_e.swSelNOTES : swSelectType_e.swSelSFSYMBOLS), Mark, null, point);
+            Selection.Select(ItemObject, (int)(Item is NoteData ? swSelectType_e.swSelNOTES : swSelectType_e.swSelSFSYMBOLS), Mark, Owner as SwView, point);
             return true;
         }
 
