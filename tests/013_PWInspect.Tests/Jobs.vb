@@ -147,6 +147,20 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub InsertOnSelectionPlacesABalloonAtThePickedNote()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            Dim document = host.Open(drawing)
+            Dim sheet = document.Data.Sheets(0)
+            host.Addin.insertpsonly()
+            CType(document.SelectionManager, SwSelectionMgr).Pick(New SwNote(document, sheet.Views(0), sheet.Views(0).Notes(0)), swSelectType_e.swSelNOTES, 0, New SwView(document, sheet, sheet.Views(0)))
+            Assert.Equal({"PS_B_Hexagon-1"}, sheet.Views(0).BlockInstances.Select(Function(b) b.Name))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InsertWritesTheNoteIntoTheExcelPlan()
         Using host As New Host()
             InsertNotesOnly(host)
