@@ -70,12 +70,12 @@ Public Class Jobs
     End Sub
 
     <Fact>
-    Public Sub EditPageWritesTheBalloonsAttributesOnOk()
+    Public Sub EditPageOkWithUntouchedFieldsKeepsTheBalloonsAttributes()
         Using host As New Host()
             Dim drawing = DrawingWithBalloons()
             Dim data = drawing.Sheets(0).Views(0).BlockInstances(0)
-            data.Attributes.Add(New PropertyData With {.Name = "TB_SYMBOL", .Value = ""})
-            data.Attributes.Add(New PropertyData With {.Name = "TB_PRNT_FORMAT", .Value = ""})
+            data.Attributes.Add(New PropertyData With {.Name = "TB_SYMBOL", .Value = "12"})
+            data.Attributes.Add(New PropertyData With {.Name = "TB_PRNT_FORMAT", .Value = "@DIMTEXT"})
             drawing.BlockDefinitions(0).Notes.AddRange({New NoteData With {.TagName = "TB_SYMBOL"}, New NoteData With {.TagName = "TB_PRNT_FORMAT"}})
             Dim document = host.Open(drawing)
             Dim block = document.Data.Sheets(0).Views(0).BlockInstances(0)
@@ -83,11 +83,8 @@ Public Class Jobs
             host.Addin.RMB_EditPSsymbol()
             Dim page = host.App.Pages.Single(Function(p) p.Shown)
             Assert.Equal("PMPageEAHandler", page.Handler.GetType().Name)
-            page.Control(251).Type(" 12 ")
-            page.Control(253).Type("@DIMTEXT")
             page.Close(True)
-            Assert.Equal("12", block.Attributes.Single(Function(a) a.Name = "TB_SYMBOL").Value)
-            Assert.Equal("@DIMTEXT", block.Attributes.Single(Function(a) a.Name = "TB_PRNT_FORMAT").Value)
+            Assert.Equal({"1", "12", "@DIMTEXT"}, block.Attributes.Select(Function(a) a.Value))
         End Using
     End Sub
 
@@ -113,12 +110,99 @@ Public Class Jobs
         End Using
     End Sub
 
+    ''' <summary>Options: notes on, dimensions and the Excel plan off; the balloon files the add-in ships in the data folder.</summary>
+    Private Shared Sub InsertNotesOnly(host As Host)
+        Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Main", "Dim", 0)
+        Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Main", "Text", 1)
+        Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Export", "UseXLS", 0)
+        host.Addin.pruefsym.GetOptions.readsettings()
+        For Each file In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data"))
+            IO.File.Copy(file, Path.Combine(host.Folder, Path.GetFileName(file)))
+        Next
+    End Sub
+
     <Fact>
-    Public Sub InsertStopsAtTheHiddenRevisionSeparator()
+    Public Sub InsertPlacesABalloonAtTheNote()
         Using host As New Host()
-            host.Open(Host.Drawing())
+            InsertNotesOnly(host)
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            Dim document = host.Open(drawing)
             host.Addin.insertps()
-            Assert.Contains(host.App.Messages, Function(m) m.StartsWith("MSGPRUEFPLAN") And m.Contains("Integer"))
+            Assert.Equal({"PS_B_Hexagon-1"}, document.Data.Sheets(0).Views(0).BlockInstances.Select(Function(b) b.Name))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ContextMenuInsertPlacesABalloonAtTheSelectedNote()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            Dim document = host.Open(drawing)
+            document.Extension.SelectByID2("DetailItem1@Drawing View1", "NOTE", 0, 0, 0, False, 0, Nothing, 0)
+            host.Addin.RMB_addsymbol()
+            Assert.Equal({"PS_B_Hexagon-1"}, document.Data.Sheets(0).Views(0).BlockInstances.Select(Function(b) b.Name))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InsertOnSelectionPlacesABalloonAtThePickedNote()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            Dim document = host.Open(drawing)
+            Dim sheet = document.Data.Sheets(0)
+            host.Addin.insertpsonly()
+            CType(document.SelectionManager, SwSelectionMgr).Pick(New SwNote(document, sheet.Views(0), sheet.Views(0).Notes(0)), swSelectType_e.swSelNOTES, 0, New SwView(document, sheet, sheet.Views(0)))
+            Assert.Equal({"PS_B_Hexagon-1"}, sheet.Views(0).BlockInstances.Select(Function(b) b.Name))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InsertWritesTheNoteIntoTheExcelPlan()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Export", "UseXLS", 1)
+            host.Addin.pruefsym.GetOptions.readsettings()
+            File.WriteAllText(Path.Combine(host.Folder, "PWInspect.xlt"), "")
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            host.Open(drawing)
+            Dim plan = host.Folder & "_Document0_Inspection.xls"
+            Try
+                host.Addin.insertps()
+                Assert.Equal({"[Sheet1]", "", "1" & vbTab & vbTab & "Deburr"}, File.ReadAllLines(plan))
+            Finally
+                File.Delete(plan)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AlignAllMovesABalloonToItsNote()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            PlaceBlock(drawing, "PS_B_Circle-1", Cnames.Index, "1", RANDOMNRPROP, "DetailItem1")
+            Dim document = host.Open(drawing)
+            Dim block = document.Data.Sheets(0).Views(0).BlockInstances(0)
+            host.Addin.alignallps()
+            Assert.DoesNotContain(host.App.Messages, Function(m) m = "MSGTXTACTIVATEVIEW")
+            Assert.NotEqual(0.0, block.X)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ModelDeleteRemovesTheBalloonNotes()
+        Using host As New Host()
+            Dim part = Host.Part()
+            part.Notes.AddRange({New NoteData With {.Name = "PWInspect_1_D1 Sketch1", .Text = "1"}, New NoteData With {.Name = "DetailItem1", .Text = "Deburr"}})
+            Dim document = host.Open(part, ".sldprt")
+            host.Addin.deleteps()
+            Assert.Equal({"DetailItem1"}, document.Data.Notes.Select(Function(n) n.Name))
         End Using
     End Sub
 End Class

@@ -29,6 +29,18 @@ Public Class Options
     End Sub
 
     <Fact>
+    Public Sub PageOpensAgainAfterOkWithATypedField()
+        Using host As New Host()
+            Dim page = ShowDrawingOptions(host)
+            page.Control(45).Type("A@B@C")
+            page.Close(True)
+            Assert.Equal("0,0,0", Host.Stored("Dimension\qtask\layer", "LayerColor"))
+            host.Addin.ShowPMP()
+            Assert.True(page.Shown)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CancelPutsTheDrawingOptionsBack()
         Using host As New Host()
             Dim page = ShowDrawingOptions(host)
@@ -48,6 +60,18 @@ Public Class Options
             page.Close(True)
             Assert.True(page.Shown)
             Assert.Contains(host.App.Messages, Function(m) m = "ERROR_EXCEL_TEMPLATE_NOT_EXISTS")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OkTakesTheDefaultExcelTemplateOfTheDataFolder()
+        Using host As New Host()
+            File.WriteAllText(Path.Combine(host.Folder, "PWInspect.xlt"), "")
+            host.Open(Host.Drawing())
+            host.Addin.ShowPMP()
+            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            page.Close(True)
+            Assert.False(page.Shown, page.CloseError)
         End Using
     End Sub
 

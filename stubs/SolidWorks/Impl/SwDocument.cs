@@ -798,11 +798,14 @@ namespace SolidWorks.Interop.Impl
 
         public bool SelectByID(string SelectionString, string ObjectType, double X, double Y, double Z) => SelectByName(SelectionString, X, Y, 0);
 
+        private static readonly string[] AnnotationSelectTypes = { "NOTE", "SFSYMBOL", "GTOL", "DATUMTAG", "DATUMTARGETSYM", "WELD" };
+
         /// <summary>Selects (appending) a dimension of a part by its name for selection, a sheet or a drawing view by its
         /// name, or an annotation of a sheet by its
-        /// name, the separator and the sheet's name (the separator itself is not checked; the
-        /// longest name that fits wins). The object type is not checked either.</summary>
-        internal bool SelectByName(string name, double x, double y, int mark)
+        /// name, the separator and the sheet's (or its view's) name (the separator itself is not checked; the
+        /// longest name that fits wins). A select type of annotations must fit the annotation;
+        /// other object types are not checked.</summary>
+        internal bool SelectByName(string name, double x, double y, int mark, string type = "")
         {
             SheetData sheet = Data.Sheets.FirstOrDefault(s => s.Name == name);
             if (sheet != null)
@@ -829,12 +832,17 @@ namespace SolidWorks.Interop.Impl
             object best = null;
             ViewData bestView = null;
             int bestLength = 0;
-            foreach (SheetData candidate in Data.Sheets.Where(s => !string.IsNullOrEmpty(name) && name.EndsWith(s.Name)))
+            foreach (SheetData candidate in Data.Sheets.Where(s => !string.IsNullOrEmpty(name)))
             {
-                string head = name.Substring(0, name.Length - candidate.Name.Length);
                 foreach (ViewData view in SwSketchBlockDefinition.ViewsOf(candidate))
                 {
-                    foreach (object annotation in SwAnnotation.AnnotationsOf(view))
+                    // the annotation's name, a separator and the sheet's name, or its view's name
+                    string owner = name.EndsWith(view.Name) ? view.Name : name.EndsWith(candidate.Name) ? candidate.Name : null;
+                    if (owner == null)
+                        continue;
+                    string head = name.Substring(0, name.Length - owner.Length);
+                    // a type of annotation named by its select type must fit; other types are not checked
+                    foreach (object annotation in SwAnnotation.AnnotationsOf(view).Where(a => !AnnotationSelectTypes.Contains(type) || type == (a is NoteData ? "NOTE" : "SFSYMBOL")))
                     {
                         string annotationName = new SwAnnotation(this, view, annotation).GetName();
                         if (annotationName != "" && head.StartsWith(annotationName) && annotationName.Length > bestLength)

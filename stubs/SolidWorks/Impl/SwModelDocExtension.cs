@@ -79,9 +79,11 @@ namespace SolidWorks.Interop.Impl
             return Attachments;
         }
 
-        public int GetAnnotationCount() { throw new System.NotImplementedException(); }
+        /// <summary>The number of the model's annotations (its notes; a drawing keeps them in its views).</summary>
+        public int GetAnnotationCount() => document.Data.Notes.Count;
 
-        public object GetAnnotations() { throw new System.NotImplementedException(); }
+        /// <summary>The model's annotations (of its notes); null when it has none.</summary>
+        public object GetAnnotations() => document.Data.Notes.Count == 0 ? null : document.Data.Notes.Select(n => (object)new SwNote(document, null, n).GetAnnotation()).ToArray();
 
         public object GetCoordinateSystemTransformByName(string NameIn)
         {
@@ -223,7 +225,7 @@ namespace SolidWorks.Interop.Impl
                     object item = document.Entity(Name) ?? document.Features.FirstOrDefault(f => f.Name == Name)
                         ?? (object)document.Data.Components.Where(c => c.Name == Name).Select(c => new SwComponent(document, c)).FirstOrDefault();
                     if (item == null)
-                        return document.SelectByName(Name, X, Y, Mark);
+                        return document.SelectByName(Name, X, Y, Mark, Type);
                     int type = item is SwVertex ? (int)swSelectType_e.swSelVERTICES : item is SwComponent ? (int)swSelectType_e.swSelCOMPONENTS : (int)swSelectType_e.swSelNOTHING;
                     selection.Select(item, type, Mark, null, new[] { X, Y, Z });
                     return true;
