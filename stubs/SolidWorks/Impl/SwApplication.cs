@@ -412,8 +412,9 @@ namespace SolidWorks.Interop.Impl
         public bool Visible { get; set; }
 
         /// <summary>The user's integer preferences (swUserPreferenceIntegerValue_e) as set in
-        /// the options; a preference not set reads 0.</summary>
-        public Dictionary<int, int> UserPreferenceIntegers { get; } = new Dictionary<int, int>();
+        /// the options; a preference not set reads 0, but 99 the viewport background (a COLORREF)
+        /// starts white, as in the default colour scheme.</summary>
+        public Dictionary<int, int> UserPreferenceIntegers { get; } = new Dictionary<int, int> { [99] = 0xFFFFFF };
 
         public void SendMsgToUser(string Message) => SendMsgToUser2(Message, (int)swMessageBoxIcon_e.swMbInformation, (int)swMessageBoxBtn_e.swMbOk);
 
