@@ -18,28 +18,28 @@ Partial Public Class formMain
 
         ' This switches to the results tab that shows this grid before it is formatted.
         TabControlMain.SelectedIndex = 1
-        TabControlResults.SelectedIndex = 3
+        TabControlResults.SelectedIndex = 0
 
         sub_FormatDgv(dgv)
 
       Case "dgvMasseneigenschaften"
 
         TabControlMain.SelectedIndex = 1
-        TabControlResults.SelectedIndex = 2
+        TabControlResults.SelectedIndex = 1
 
         sub_FormatDgv(dgv)
 
       Case "dgvDocHistory"
 
         TabControlMain.SelectedIndex = 1
-        TabControlResults.SelectedIndex = 1
+        TabControlResults.SelectedIndex = 2
 
         sub_FormatDgv(dgv)
 
       Case "dgvFeatHistory"
 
         TabControlMain.SelectedIndex = 1
-        TabControlResults.SelectedIndex = 0
+        TabControlResults.SelectedIndex = 3
 
         ' The compact layout swaps hiding and visible-row banding for history formatting. The
         ' highlighting that follows is the same in both branches.
