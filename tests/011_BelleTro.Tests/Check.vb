@@ -74,6 +74,11 @@ Public Class Check
     End Sub
 
     <Fact>
+    Public Sub ExportsThePdfReportOfTheCheckWithTheMassTable()
+        Assert.Equal("", Export(run.Program, Path.Combine(run.Program.Folder, "Check.vwt")))
+    End Sub
+
+    <Fact>
     Public Sub ExportsTheHtmlReportOfTheCheck()
         Dim template = Path.Combine(run.Program.Folder, "Check.html")
         File.WriteAllText(template, "<!--the_data_1--><!--the_data_2--><!--the_symbolfeatures_1--><!--the_symbolfeatures_2--><!--the_info_1--><!--the_info_2--><!--the_modelhistory_1--><!--the_modelhistory_2-->")

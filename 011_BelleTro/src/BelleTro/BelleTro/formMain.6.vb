@@ -389,8 +389,8 @@ Partial Public Class formMain
             Return False
         End If
 
-        Dim PropName_Column = FindColumnIndex(cPropName, GridView)
-        Dim Value_Column = FindColumnIndex(cPropValue, GridView)
+        Dim PropName_Column = FindColumnIndex(StringDecoder.StringLookup.GetString(5472), GridView)
+        Dim Value_Column = FindColumnIndex(StringDecoder.StringLookup.GetString(5508), GridView)
 
         'Throw an error if the member has not been found
         If PropName_Column = -1 Or Value_Column = -1 Then
