@@ -72,6 +72,37 @@ namespace QuaneNo.Tests
         }
 
         [Fact]
+        public void SavingClearsTheUnsavedMarkOfATransfer()
+        {
+            using (Program program = Loaded("A"))
+            {
+                DataGridView main = program.Get<DataGridView>("MainDataGrid");
+                ToolStripMenuItem menu = program.Get<ToolStripMenuItem>("configMenuItem");
+                string caption = menu.Text;
+                // The Material column selected by a click on its header, then transferred to the
+                // configurations.
+                foreach (DataGridViewColumn column in main.Columns)
+                    column.SortMode = DataGridViewColumnSortMode.NotSortable;
+                main.SelectionMode = DataGridViewSelectionMode.ColumnHeaderSelect;
+                main.Columns["Material"].Selected = true;
+                program.OnDialog = form =>
+                {
+                    if (!(form is FormTransferProperty transfer))
+                        return false;
+                    transfer.cmbTarget.Text = "Configurations";
+                    form.BeginInvoke(new Action(Program.Get<Button>(form, "okButton").PerformClick));
+                    return true;
+                };
+                ToolStripMenuItem item = program.Get<ToolStripMenuItem>("DeleteItem");
+                item.Tag = main;
+                program.Call("OnPreviewMenuClick", item, EventArgs.Empty);
+                Assert.NotEqual(caption, menu.Text);
+                program.Click("OnConfigSaveClicked");
+                Assert.Equal(caption, menu.Text);
+            }
+        }
+
+        [Fact]
         public void TheThreeGridsPaintTheirRowsWithoutFileIcons()
         {
             using (Program program = Loaded("A"))

@@ -238,21 +238,21 @@ namespace QuaneNo
 
 
                 // GetChanges is non-null while any row in the target table has unaccepted edits,
-                // so the " *" marker on both menu items reflects the whole table, not just this
+                // so the unsaved marker on both menu items reflects the whole table, not just this
                 // transfer.
                 if (dtWorkTable.GetChanges() != null)
                 {
-                    // The Contains check keeps repeated transfers from stacking several " *"
-                    // suffixes on the same item.
-                    if (!mnuPrv.Text.Contains(" *"))
-                        mnuPrv.Text += " *";
-                    if (!mnuAlt.Text.Contains(" *"))
-                        mnuAlt.Text += " *";
+                    // The Contains check keeps repeated transfers from stacking several markers
+                    // on the same item.
+                    if (!mnuPrv.Text.Contains(StringResources.StringTable.LookupString(14320)))
+                        mnuPrv.Text += StringResources.StringTable.LookupString(14320);
+                    if (!mnuAlt.Text.Contains(StringResources.StringTable.LookupString(14320)))
+                        mnuAlt.Text += StringResources.StringTable.LookupString(14320);
                 }
                 else
                 {
-                    mnuPrv.Text = mnuPrv.Text.Replace(" *", "");
-                    mnuAlt.Text = mnuAlt.Text.Replace(" *", "");
+                    mnuPrv.Text = mnuPrv.Text.Replace(StringResources.StringTable.LookupString(14320), "");
+                    mnuAlt.Text = mnuAlt.Text.Replace(StringResources.StringTable.LookupString(14320), "");
                 }
             }
         }
