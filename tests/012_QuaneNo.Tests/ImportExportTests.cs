@@ -38,6 +38,9 @@ namespace QuaneNo.Tests
         {
             using (Program program = GridTests.Loaded("A", "B"))
             {
+                // B's description missing: written as the not-existing text, then the separator.
+                DataGridView main = program.Get<DataGridView>("MainDataGrid");
+                GridTests.Edit(main, GridTests.Row(main, Path.Combine(program.Folder, "B.sldprt")), "Description", "");
                 string export = Path.Combine(program.Folder, "export.txt");
                 program.OnDialog = form =>
                 {
@@ -53,6 +56,7 @@ namespace QuaneNo.Tests
 
                 string[] lines = File.ReadAllLines(Path.Combine(program.Folder, "export" + cExport._files_string + ".txt"));
                 Assert.Contains(lines, l => l.Split('\t').Contains("Steel A"));
+                Assert.Contains(lines, l => l.Contains("n.a.\tSteel B\t"));
                 Assert.True(File.Exists(Path.Combine(program.Folder, "export" + cExport._configuration_string + ".txt")));
             }
         }

@@ -162,11 +162,11 @@ namespace QuaneNo
                             var dataGridViewCell = dataGridViewRow.Cells[column.Index];
                             string text3;
                             // When the cell is empty and a replacement text is configured, the
-                            // replacement is written without a separator after it. Every other
-                            // value gets the separator appended.
+                            // replacement is written instead. Every value gets the separator
+                            // appended.
                             if (IfNull(dataGridViewCell.Value) && exportTextNonExistent != "")
                             {
-                                text3 = exportTextNonExistent;
+                                text3 = exportTextNonExistent + text;
                             }
                             else
                             {
@@ -177,9 +177,9 @@ namespace QuaneNo
                             // the default one, and a space otherwise.
                             if (text3.EndsWith("$"))
                             {
-                                if (text == "txtUk7q4iK")
+                                if (text == "\t")
                                 {
-                                    text3 += "txtUk7q4iK";
+                                    text3 += "\t";
                                 }
                                 else
                                 {
