@@ -116,15 +116,17 @@ namespace PWBom.Tests
         }
 
         [Fact]
-        public void PickingARefusingVaultShowsTheVaultReadErrorAndKeepsThePicker()
+        public void PickingARefusingVaultShowsTheVaultReadErrorAndListsNothing()
         {
             Open("12", Vaults.Concat(new[] { "Locked\tsomeone-else" }).ToArray());
 
             Control<ComboBox>("cmbVaults").SelectedIndex = 2;
+            // the previous vault's tree is gone with its ticks
+            Assert.Empty(Tree());
             Control<Button>("btnStart").PerformClick();
 
             Assert.StartsWith("Vault read error: 80070005\r\n", Assert.Single(messages));
-            Assert.Equal(12, Assert.Single(form.watchingTransitions).ID);
+            Assert.Empty(form.watchingTransitions);
         }
 
         [Fact]

@@ -211,13 +211,13 @@ namespace DraveTra.PWBom
 
             try
             {
+                tvTransitions.Nodes.Clear();
                 // LoginAuto runs only for a fresh vault object that is not yet logged in, using the
                 // combo text as the vault name and this form as the owner window.
                 if (m_rVault.IsLoggedIn == false)
                     m_rVault.LoginAuto(cmbVaults.Text, this.Handle.ToInt32());
 
                 IEdmWorkflow6 pWF = null;
-                tvTransitions.Nodes.Clear();
 
                 if (pWF == null)
                 {
