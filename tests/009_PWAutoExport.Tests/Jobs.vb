@@ -99,6 +99,20 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub ExportNowOfADrawingOpenedAloneExportsTheModelsItsViewsShow()
+        Using host As New Host()
+            Dim out = Directory.CreateDirectory(Path.Combine(host.Folder, "out")).FullName
+            ExportPartsAs(host, Pdf, out, False)
+            host.Addin.GetOptions.DrwAllRefModells = True
+            Dim drawing = Host.Drawing("Sheet1")
+            drawing.Sheets(0).Views.Add(New ViewData With {.Name = "Front", .ReferencedDocument = host.Write("Bolt.sldprt", Host.Part("Long", "Short")), .ReferencedConfiguration = "Short"})
+            host.Open("Bolt.slddrw", drawing)
+            host.Addin.ExportNow()
+            Assert.Equal({"Bolt_Short"}, host.Exports(out).Keys.Select(Function(f) f.Substring(0, f.IndexOf("#"c))))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SavingAPartExportsIt()
         Using host As New Host()
             Dim out = Directory.CreateDirectory(Path.Combine(host.Folder, "out")).FullName

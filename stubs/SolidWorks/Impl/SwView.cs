@@ -230,13 +230,21 @@ namespace SolidWorks.Interop.Impl
             set { Data.ReferencedConfiguration = value; document.Dirty = true; }
         }
 
+        /// <summary>The view's model; one that is not open is loaded, as SolidWorks loads a
+        /// drawing's models.</summary>
         public ModelDoc2 ReferencedDocument
         {
             get
             {
                 if (string.IsNullOrEmpty(Data.ReferencedDocument))
                     return null;
-                return document.Application.Documents.FirstOrDefault(d => d.GetPathName() == Data.ReferencedDocument);
+                SwDocument model = document.Application.Documents.FirstOrDefault(d => d.GetPathName() == Data.ReferencedDocument);
+                if (model == null && System.IO.File.Exists(Data.ReferencedDocument))
+                {
+                    model = SwDocument.Load(document.Application, Data.ReferencedDocument);
+                    document.Application.Documents.Add(model);
+                }
+                return model;
             }
         }
 
