@@ -1,11 +1,3 @@
-''' <summary>Sections of an INI profile that hold format arguments (the section names are the member names).</summary>
-Public Enum options_sections_e
-    Interface_DWGExportArgs
-    Interface_ImageExportArgs
-    Interface_PDFExportArgs
-    Interface_SLDPRTArgs
-End Enum
-
 ''' <summary>Keys of an INI profile (the key names are the member names).</summary>
 Public Enum options_keys_e
     AssAllRefAssems
@@ -17,33 +9,6 @@ Public Enum options_keys_e
     AssExtArr
     AssPath
     AssUseDocDir
-    DWG_AllSheets
-    DWG_AnnotationViewNamesArr
-    DWG_DXFVersion
-    DWG_DontShowDxfMappings
-    DWG_EndPointMerging
-    DWG_ExportAnnotationsSMPView
-    DWG_ExportBoundingBox
-    DWG_ExportFormingTools
-    DWG_ExportGeometry
-    DWG_ExportHiddenEdges
-    DWG_ExportLibFeatures
-    DWG_ExportSketches
-    DWG_ExportSplinesAsSplines
-    DWG_HighQualityDwgExport
-    DWG_MappingFiles
-    DWG_OutputFonts
-    DWG_OutputLineStyles
-    DWG_OutputNoScale
-    DWG_RemoveBendLines
-    DWG_SaveAsSingleFile
-    DWG_SheetArr
-    DWG_SheetExcludeArr
-    DWG_ToleranceGap
-    DWG_UseExcludeList
-    DWG_UseMapping
-    DWG_Whichfiles
-    DWG_Whichsheets
     DrwAllRefAssems
     DrwAllRefModells
     DrwAllRefParts
@@ -52,32 +17,11 @@ Public Enum options_keys_e
     DrwExtArr
     DrwPath
     DrwUseDocDir
-    IMAGE_JpgCompression
-    IMAGE_Orientation
-    IMAGE_RemoveBackground
-    IMAGE_TiffCompressionScheme
-    IMAGE_TiffImageType
-    PDF_DoPrintShadedEdgesWithHighQuality
-    PDF_EmbedFonts
-    PDF_ExportAs3D
-    PDF_ExportInColor
-    PDF_HighQuality
-    PDF_IncludeBookmarks
-    PDF_IncludeDrawingsPaperColor
-    PDF_IncludeLayersNotToPrint
-    PDF_IncludeLossyCompression
-    PDF_LinAccuracy
-    PDF_OleExportDPI
-    PDF_PrintHeaderFooter
-    PDF_ShadedExportDPI
-    PDF_UseCurrentPrintLineWeights
-    PDF_UseSWSettings
     PartExportFileDef
     PartExportFileDefArr
     PartExtArr
     PartPath
     PartUseDocDir
-    SLDPRT_SaveAsmAsPartOptions
 End Enum
 
 ''' <summary>Value names of the export-argument keys in the registry: those the writers in cOptions.7.vb store each argument under.</summary>

@@ -10,8 +10,8 @@ Partial Public Class cOptions
     ''' <summary>
     ''' Reads all export settings from iniFilePath into this instance. The export, template and
     ''' eDrawings settings are read under the registry key and value names they are stored under,
-    ''' as the options page's Save writes them into a profile; the other format arguments under the
-    ''' names of options_sections_e and options_keys_e. The
+    ''' as the options page's Save writes them into a profile; the DXF, PDF, AsmAsPart and Image
+    ''' arguments likewise, under the value names their writers (cOptions.7.vb) give them. The
     ''' section variable is reassigned several times, and each read uses the section assigned
     ''' last. A read moved across a section assignment will look in a different part of the
     ''' file.
@@ -270,8 +270,8 @@ Partial Public Class cOptions
             template_file = _draveTraLibrary.GetINIFileEntryValue(section, NameOf(template_file))
 
             'DXF Mapping and ExportArgs Section
-            section = [Enum].GetName(GetType(options_sections_e), options_sections_e.Interface_DWGExportArgs)
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_DXFVersion))
+            section = "DXF"
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5530))
             If tempstr = "" Then tempstr = BoolToString(True)
             Try
                 ' Any text CInt cannot convert, and any number outside the Int32 range,
@@ -281,7 +281,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfversion = 1
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_OutputFonts))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5554))
             If tempstr = "" Then tempstr = BoolToString(False)
             Try
                 ' Unconvertible or out-of-range text gives 0 here and for the other integer
@@ -291,7 +291,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfoutputfonts = 0
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_OutputLineStyles))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5586))
             If tempstr = "" Then tempstr = BoolToString(False)
             Try
                 ex_args_dxf.dxfoutputlinestyles = CInt(tempstr)
@@ -299,7 +299,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfoutputlinestyles = 0
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_UseMapping))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5628))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_dxf.dxfmapping = True
@@ -309,9 +309,9 @@ Partial Public Class cOptions
 
             ' The mapping file entry is stored unsplit and without a default. It is read even
             ' when dxfmapping is False.
-            ex_args_dxf.dxfmappingfiles = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_MappingFiles))
+            ex_args_dxf.dxfmappingfiles = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5652))
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_DontShowDxfMappings))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5686))
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_dxf.dxfdontshowmap = True
@@ -319,7 +319,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfdontshowmap = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_OutputNoScale))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5718))
             If tempstr = "" Then tempstr = BoolToString(False)
             Try
                 ex_args_dxf.dxfoutputnoscale = CInt(tempstr)
@@ -327,7 +327,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfoutputnoscale = 0
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_EndPointMerging))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5754))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_dxf.dxfendpointmerging = True
@@ -335,7 +335,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfendpointmerging = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_ToleranceGap))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5794))
             ' An empty entry reads as 1, the same value the Catch uses for unparsable text.
             If tempstr = "" Then tempstr = "1"
             Try
@@ -347,7 +347,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxftolerancegap = 1
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_HighQualityDwgExport))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5838))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_dxf.dxfhighqualitydwgexport = True
@@ -355,7 +355,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfhighqualitydwgexport = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_ExportSplinesAsSplines))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5888))
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_dxf.dxfexportsplinesassplines = True
@@ -363,7 +363,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfexportsplinesassplines = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_Whichsheets))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5942))
             ' sheets_e.sheets_active_only.ToString() gives the member name, not its number,
             ' and CInt cannot convert a name. So an empty entry always lands in the Catch and
             ' still ends up as sheets_active_only. The file must hold the numeric value for
@@ -375,7 +375,7 @@ Partial Public Class cOptions
                 ex_args_dxf.whichsheets = sheets_e.sheets_active_only
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_Whichfiles))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5968))
             ' An empty entry ends in the Catch with file_single, since the member name from
             ' ToString is not numeric.
             If tempstr = "" Then tempstr = sheets_files_e.file_single.ToString()
@@ -385,7 +385,7 @@ Partial Public Class cOptions
                 ex_args_dxf.whichfiles = sheets_files_e.file_single
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_RemoveBendLines))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5992))
             If tempstr = "" Then tempstr = BoolToString(False)
             Try
                 ex_args_dxf.dxfremovebendlines = CInt(tempstr)
@@ -393,7 +393,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfremovebendlines = 0
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_ExportGeometry))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6032))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_dxf.dxfexpgeometry = True
@@ -401,7 +401,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfexpgeometry = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_ExportHiddenEdges))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6064))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_dxf.dxfexphiddenedges = True
@@ -409,7 +409,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfexphiddenedges = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_ExportSketches))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6102))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_dxf.dxfexpsketches = True
@@ -417,7 +417,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfexpsketches = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_ExportLibFeatures))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6134))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_dxf.dxfexplibfeatures = True
@@ -425,7 +425,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfexplibfeatures = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_ExportFormingTools))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6172))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_dxf.dxfexpformingtools = True
@@ -433,7 +433,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfexpformingtools = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_ExportBoundingBox))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6212))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_dxf.dxfexpboundingbox = True
@@ -441,7 +441,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfexpboundingbox = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_SaveAsSingleFile))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6250))
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_dxf.dxfsaveassinglefile = True
@@ -449,7 +449,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfsaveassinglefile = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_AllSheets))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6292))
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_dxf.all_sheets = True
@@ -459,17 +459,17 @@ Partial Public Class cOptions
 
             ' Sheet and exclude lists are kept as the raw entry text, unlike the annotation
             ' view names below, which are split into a list.
-            ex_args_dxf.sheet_str = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_SheetArr))
+            ex_args_dxf.sheet_str = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6316))
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_UseExcludeList))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6338))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_dxf.use_exclude_list = True
             Else
                 ex_args_dxf.use_exclude_list = False
             End If
-            ex_args_dxf.sheet_exclude_str = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_SheetExcludeArr))
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_AnnotationViewNamesArr))
+            ex_args_dxf.sheet_exclude_str = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6374))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6412))
             ' dxfexpannotationviewnames must already exist, because Clear is called
             ' unconditionally. It follows the same trim and split rule as the other lists.
             ex_args_dxf.dxfexpannotationviewnames.Clear()
@@ -479,7 +479,7 @@ Partial Public Class cOptions
                 ex_args_dxf.dxfexpannotationviewnames.AddRange(strlist)
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_ExportAnnotationsSMPView))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6466))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_dxf.dxfexpannotationviewfromsheetmetalparts = True
@@ -488,11 +488,11 @@ Partial Public Class cOptions
             End If
 
             'PDF ExportArgs Section
-            section = [Enum].GetName(GetType(options_sections_e), options_sections_e.Interface_PDFExportArgs)
+            section = "PDF"
 
-            ' From here the PDF section is read. Sheet selection further down reuses DWG_ key
+            ' From here the PDF section is read. Sheet selection further down reuses the DXF key
             ' names, but the values come from this section, not the DXF one.
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_UseSWSettings))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6692))
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_pdf.useSWsettings = True
@@ -500,7 +500,7 @@ Partial Public Class cOptions
                 ex_args_pdf.useSWsettings = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_ExportInColor))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6722))
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_pdf.ExportInColor = True
@@ -508,7 +508,7 @@ Partial Public Class cOptions
                 ex_args_pdf.ExportInColor = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_EmbedFonts))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6752))
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_pdf.EmbedFonts = True
@@ -516,7 +516,7 @@ Partial Public Class cOptions
                 ex_args_pdf.EmbedFonts = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_HighQuality))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6776))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_pdf.HighQuality = True
@@ -524,7 +524,7 @@ Partial Public Class cOptions
                 ex_args_pdf.HighQuality = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_ShadedExportDPI))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6802))
             ' Empty or unconvertible text gives 96. The OLE DPI below uses the same value.
             If tempstr = "" Then tempstr = "96"
             Try
@@ -533,7 +533,7 @@ Partial Public Class cOptions
                 ex_args_pdf.PDFExportShadedDraftDPI = 96
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_OleExportDPI))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6860))
             If tempstr = "" Then tempstr = "96"
             Try
                 ex_args_pdf.PDFExportOleDPI = CInt(tempstr)
@@ -541,7 +541,7 @@ Partial Public Class cOptions
                 ex_args_pdf.PDFExportOleDPI = 96
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_IncludeLayersNotToPrint))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6894))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_pdf.PDFExportIncludeLayersNotToPrint = True
@@ -549,7 +549,7 @@ Partial Public Class cOptions
                 ex_args_pdf.PDFExportIncludeLayersNotToPrint = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_DoPrintShadedEdgesWithHighQuality))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6962))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_pdf.PDFShadedEdgesWithHighQuality = True
@@ -557,7 +557,7 @@ Partial Public Class cOptions
                 ex_args_pdf.PDFShadedEdgesWithHighQuality = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_IncludeDrawingsPaperColor))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(7024))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_pdf.PDFExportIncludeDrawingsPaperColor = True
@@ -565,7 +565,7 @@ Partial Public Class cOptions
                 ex_args_pdf.PDFExportIncludeDrawingsPaperColor = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_IncludeBookmarks))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(7096))
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_pdf.PDFIncludeBookmarks = True
@@ -573,7 +573,7 @@ Partial Public Class cOptions
                 ex_args_pdf.PDFIncludeBookmarks = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_LinAccuracy))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(7138))
             ' Empty or unconvertible text gives 3.
             If tempstr = "" Then tempstr = "3"
             Try
@@ -582,7 +582,7 @@ Partial Public Class cOptions
                 ex_args_pdf.PDF3DAccuracy = 3
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_IncludeLossyCompression))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(7174))
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_pdf.PDF3DLossyCompression = True
@@ -591,7 +591,7 @@ Partial Public Class cOptions
             End If
 
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_PrintHeaderFooter))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(7220))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_pdf.PrintHeaderFooter = True
@@ -599,7 +599,7 @@ Partial Public Class cOptions
                 ex_args_pdf.PrintHeaderFooter = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_UseCurrentPrintLineWeights))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(7258))
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_pdf.UseCurrentPrintLineWeights = True
@@ -607,7 +607,7 @@ Partial Public Class cOptions
                 ex_args_pdf.UseCurrentPrintLineWeights = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_ExportAs3D))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(7314))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_pdf.ExportAs3D = True
@@ -615,8 +615,8 @@ Partial Public Class cOptions
                 ex_args_pdf.ExportAs3D = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_Whichsheets))
-            ' The PDF section reuses the DWG_Whichsheets key name but reads it from its own
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5942))
+            ' The PDF section reuses the DXF whichsheets key name but reads it from its own
             ' section. Its fallback is sheets_all, not the sheets_active_only used for DXF. As
             ' with the DXF read, the member name from ToString is not numeric, so an empty
             ' entry also reaches the Catch.
@@ -627,8 +627,8 @@ Partial Public Class cOptions
                 ex_args_pdf.whichsheets = sheets_e.sheets_all
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_Whichfiles))
-            ' Read from the PDF section under the DWG_Whichfiles key name, so it is
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(5968))
+            ' Read from the PDF section under the DXF whichfiles key name, so it is
             ' independent of the DXF value. An empty entry reaches the Catch for the same
             ' reason as above.
             If tempstr = "" Then tempstr = sheets_files_e.file_single.ToString()
@@ -638,9 +638,9 @@ Partial Public Class cOptions
                 ex_args_pdf.whichfiles = sheets_files_e.file_single
             End Try
 
-            ' DWG_AllSheets is read from the PDF section here, so it can differ from the DXF
+            ' The all-sheets key is read from the PDF section here, so it can differ from the DXF
             ' all_sheets flag despite the shared key name.
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_AllSheets))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6292))
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_pdf.all_sheets = True
@@ -648,9 +648,9 @@ Partial Public Class cOptions
                 ex_args_pdf.all_sheets = False
             End If
 
-            ex_args_pdf.sheet_str = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_SheetArr))
+            ex_args_pdf.sheet_str = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6316))
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_UseExcludeList))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6338))
             If tempstr = "" Then tempstr = BoolToString(False)
             If tempstr = BoolToString(True) Then
                 ex_args_pdf.use_exclude_list = True
@@ -659,12 +659,12 @@ Partial Public Class cOptions
             End If
             ' As in the DXF section, the exclude list is kept as raw text. It is read
             ' regardless of use_exclude_list.
-            ex_args_pdf.sheet_exclude_str = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.DWG_SheetExcludeArr))
+            ex_args_pdf.sheet_exclude_str = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6374))
 
             'SLDPRT ExportArgs Section
-            section = [Enum].GetName(GetType(options_sections_e), options_sections_e.Interface_SLDPRTArgs)
+            section = "AsmAsPart"
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.SLDPRT_SaveAsmAsPartOptions))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(7494))
             ' ToString yields the name of swSaveAsmAsPart_AllComponents, which CInt rejects.
             ' An empty entry therefore goes through the Catch to the same member. A stored
             ' entry only takes effect when it is the numeric enum value.
@@ -677,10 +677,10 @@ Partial Public Class cOptions
 
 
             'Image ExportArgs Section
-            section = [Enum].GetName(GetType(options_sections_e), options_sections_e.Interface_ImageExportArgs)
+            section = "Image"
 
-            ' The image section reuses the PDF_UseSWSettings key name in its own section.
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.PDF_UseSWSettings))
+            ' The image section reuses the PDF useSWsettings key name in its own section.
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(6692))
             If tempstr = "" Then tempstr = BoolToString(True)
             If tempstr = BoolToString(True) Then
                 ex_args_image.useSWsettings = True
@@ -688,7 +688,7 @@ Partial Public Class cOptions
                 ex_args_image.useSWsettings = False
             End If
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.IMAGE_TiffImageType))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(7686))
             ' Same rule as the other enum fallbacks: the member name is not numeric text.
             ' Empty and non-numeric entries both end as swTiffImageRGB.
             If tempstr = "" Then tempstr = swTiffImageType_e.swTiffImageRGB.ToString
@@ -698,7 +698,7 @@ Partial Public Class cOptions
                 ex_args_image.ImageType = swTiffImageType_e.swTiffImageRGB
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.IMAGE_TiffCompressionScheme))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(7708))
             ' Empty and non-numeric entries both end as swTiffUncompressed, because the name
             ' given by ToString cannot pass CInt.
             If tempstr = "" Then tempstr = swTiffCompressionScheme_e.swTiffUncompressed.ToString
@@ -708,7 +708,7 @@ Partial Public Class cOptions
                 ex_args_image.TiffCompressionScheme = swTiffCompressionScheme_e.swTiffUncompressed
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.IMAGE_RemoveBackground))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(7754))
             If tempstr = "" Then tempstr = Boolean.FalseString
             Try
                 ' This is the only flag read with CBool instead of comparing against
@@ -720,7 +720,7 @@ Partial Public Class cOptions
                 ex_args_image.RemoveBackground = False
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.IMAGE_JpgCompression))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(7790))
             ' Unconvertible or out-of-range text gives 1.
             If tempstr = "" Then tempstr = BoolToString(True)
             Try
@@ -729,7 +729,7 @@ Partial Public Class cOptions
                 ex_args_image.JpgCompression = 1
             End Try
 
-            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, [Enum].GetName(GetType(options_keys_e), options_keys_e.IMAGE_Orientation))
+            tempstr = _draveTraLibrary.GetINIFileEntryValue(section, Core.Utilities.NativeHelper.DecodeEmbeddedString(7822))
             ' Unconvertible or out-of-range text gives 0.
             If tempstr = "" Then tempstr = BoolToString(False)
             Try

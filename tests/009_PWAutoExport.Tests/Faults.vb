@@ -111,4 +111,23 @@ Public Class Faults
             Assert.False(options.ex_args_edrw.EDrawingsSaveBOM)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AProfileWrittenFromTheStoredOptionsGivesBackTheFormatArguments()
+        Using host As New Host()
+            Dim options = host.Addin.GetOptions
+            Dim profile = Path.Combine(host.Folder, "profile.ini")
+            options.ex_args_dxf.dxfversion = 3
+            options.ex_args_pdf.ExportInColor = False
+            options.ex_args_sldprt.SaveAsmAsPartOptions = 3
+            options.ex_args_image.JpgCompression = 7
+            options.writesettings()
+            host.Addin.GetAutoExport.GetDraveTraLibrary.CreateINIFileFromRegistryPath(Host.OptionsKey, profile)
+            options.readsettings(profile)
+            Assert.Equal(3, options.ex_args_dxf.dxfversion)
+            Assert.False(options.ex_args_pdf.ExportInColor)
+            Assert.Equal(3, options.ex_args_sldprt.SaveAsmAsPartOptions)
+            Assert.Equal(7, options.ex_args_image.JpgCompression)
+        End Using
+    End Sub
 End Class
