@@ -91,11 +91,11 @@ namespace QuaviRen.Tests
                 var shown = new System.Collections.Generic.List<string>();
                 InEditor(host, (editor, grid) =>
                 {
-                    shown.AddRange(grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["TextDE"].Value.ToString()));
+                    shown.AddRange(grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["DSTR_SAID_DE"].Value.ToString()));
                     // A text typed into a language column stays in the data that is saved.
-                    grid.Rows[0].Cells["TextEN"].Value = "Hi";
+                    grid.Rows[0].Cells["DSTR_SAID_EN"].Value = "Hi";
                     typeof(EditDB).GetMethod("DgvEntries_CellEndEdit", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
-                        .Invoke(editor, new object[] { grid, new System.Windows.Forms.DataGridViewCellEventArgs(grid.Columns["TextEN"].Index, 0) });
+                        .Invoke(editor, new object[] { grid, new System.Windows.Forms.DataGridViewCellEventArgs(grid.Columns["DSTR_SAID_EN"].Index, 0) });
                 });
                 Assert.Equal(new[] { "Hallo", "Welt" }, shown);
                 Assert.True(System.IO.File.GetLastWriteTimeUtc(workbook) > written);
@@ -105,7 +105,7 @@ namespace QuaviRen.Tests
     
         /// <summary>Shows the database editor, runs the action once its rows are loaded, then closes it
         /// (a question is answered with its default button, "yes").</summary>
-        private static void InEditor(Host host, System.Action<EditDB, System.Windows.Forms.DataGridView> action)
+        internal static void InEditor(Host host, System.Action<EditDB, System.Windows.Forms.DataGridView> action)
         {
             host.Open(Host.Drawing());
             System.Exception error = null;
@@ -147,7 +147,7 @@ namespace QuaviRen.Tests
                     {
                         var search = Field<System.Windows.Forms.ComboBox>(editor, "cbSearchValue");
                         search.SelectedIndex = search.Items.Add("Welt");
-                        shown.AddRange(grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["TextDE"].Value.ToString()));
+                        shown.AddRange(grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["DSTR_SAID_DE"].Value.ToString()));
                     });
                 }
                 finally { Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"Software\CV.ConfigurationTranslate\FONTFORMAT"); }

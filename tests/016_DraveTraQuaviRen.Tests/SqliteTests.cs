@@ -67,6 +67,31 @@ namespace QuaviRen.Tests
             }
         }
 
+        [Fact]
+        public void TheEditorSavesATextEditedInItsGridAndItsSearchFilters()
+        {
+            // a search text counts when it holds a word (the options' "relevant words" pattern)
+            using (var host = new Host("SQLite", h => { SqliteDatabase(h); Microsoft.Win32.Registry.SetValue(Host.Options + @"\FONTFORMAT", "RelevantWords", @"\w"); }))
+            {
+                var found = new System.Collections.Generic.List<string>();
+                try
+                {
+                    JobTests.InEditor(host, (editor, grid) =>
+                    {
+                        grid.Rows[1].Cells["DSTR_SAID_EN"].Value = "Earth";
+                        typeof(EditDB).GetMethod("DgvEntries_CellEndEdit", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                            .Invoke(editor, new object[] { grid, new DataGridViewCellEventArgs(grid.Columns["DSTR_SAID_EN"].Index, 1) });
+                        var search = Field<ComboBox>(editor, "cbSearchValue");
+                        search.SelectedIndex = search.Items.Add("Welt");
+                        found.AddRange(grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["DSTR_SAID_DE"].Value.ToString()));
+                    });
+                }
+                finally { Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"Software\CV.ConfigurationTranslate\FONTFORMAT"); }
+                Assert.Equal(new[] { "Welt" }, found);
+                Assert.Equal("Hello,Earth", Execute(host, "SELECT group_concat(DSTR_SAID_EN) FROM TABLE_Translate_Data"));
+            }
+        }
+
         private static T Field<T>(object owner, string name)
         {
             return (T)owner.GetType().GetField(name, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(owner);
