@@ -166,7 +166,7 @@ namespace DraveTra.QuaviRen
                             }
 
                             System.Data.DataRow DataRow = null;
-                            DataRow = dtDB.Rows.Add(oDataRow.ToArray());
+                            DataRow = dtDB.LoadDataRow(oDataRow.ToArray(), true);
                         }
                     }
 

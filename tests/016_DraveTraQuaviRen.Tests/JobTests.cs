@@ -171,6 +171,32 @@ namespace QuaviRen.Tests
             }
         }
 
+        [Fact]
+        public void TheEditorOpensOnTheWorkbooksRowsWithoutAskingToSave()
+        {
+            using (var host = new Host())
+            {
+                host.Open(Host.Drawing());
+                int rows = -1;
+                host.Answer = form =>
+                {
+                    if (!(form is EditDB editor))
+                        return false;
+                    var grid = (System.Windows.Forms.DataGridView)editor.Controls.Find("proceedings_list", true).Single();
+                    if (editor.Visible && grid.DataSource != null && rows == -1)
+                    {
+                        rows = grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Count(r => !r.IsNewRow);
+                        editor.BeginInvoke((System.Action)editor.Close);
+                    }
+                    return true;
+                };
+                host.Addin.ShowEditDB();
+                // no "save the changes?" (closed unanswered, as "no")
+                Assert.Empty(host.Dialogs);
+                Assert.Equal(2, rows);
+            }
+        }
+
         /// <summary>The ODBC database: the private MariaDB behind the DSN QuaviRenTest (.ci/run).</summary>
         private static void OdbcDatabase(Host host)
         {
