@@ -783,6 +783,7 @@ namespace DraveTra.QuaviRen
             if (_currentPage < 1)
                 _currentPage = 1;
             else if (_currentPage > _pageCount) _currentPage = _pageCount;
+            dgvEntries.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
             dgvEntries.DataSource = GetPage(_currentPage);
             FormatColumns();
             UpdatePager();
@@ -992,6 +993,7 @@ namespace DraveTra.QuaviRen
                 // Non-numeric input throws in Convert and the empty catch drops it.
                 if (num < 1 || num > _pageCount || _updatingPageText) return;
                 _currentPage = num;
+                dgvEntries.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
                 dgvEntries.DataSource = GetPage(_currentPage);
                 FormatColumns();
                 UpdatePager();

@@ -172,6 +172,22 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void APageChangeAfterAColumnHeaderClickShowsThePage()
+        {
+            using (var host = new Host())
+            {
+                InEditor(host, (editor, grid) =>
+                {
+                    typeof(System.Windows.Forms.DataGridView).GetMethod("OnColumnHeaderMouseClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                        .Invoke(grid, new object[] { new System.Windows.Forms.DataGridViewCellMouseEventArgs(1, -1, 0, 0, new System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, 0, 0, 0)) });
+                    Field<System.Windows.Forms.ToolStripButton>(editor, "btnPage1").PerformClick();
+                    Assert.Equal(2, grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Count(r => !r.IsNewRow));
+                });
+                Assert.Empty(host.Dialogs);
+            }
+        }
+
+        [Fact]
         public void TheEditorOpensOnTheWorkbooksRowsWithoutAskingToSave()
         {
             using (var host = new Host())
