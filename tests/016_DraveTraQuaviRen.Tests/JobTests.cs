@@ -91,11 +91,11 @@ namespace QuaviRen.Tests
                 var shown = new System.Collections.Generic.List<string>();
                 InEditor(host, (editor, grid) =>
                 {
-                    shown.AddRange(grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["TextDE"].Value.ToString()));
+                    shown.AddRange(grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["DSTR_SAID_DE"].Value.ToString()));
                     // A text typed into a language column stays in the data that is saved.
-                    grid.Rows[0].Cells["TextEN"].Value = "Hi";
+                    grid.Rows[0].Cells["DSTR_SAID_EN"].Value = "Hi";
                     typeof(EditDB).GetMethod("DgvEntries_CellEndEdit", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
-                        .Invoke(editor, new object[] { grid, new System.Windows.Forms.DataGridViewCellEventArgs(grid.Columns["TextEN"].Index, 0) });
+                        .Invoke(editor, new object[] { grid, new System.Windows.Forms.DataGridViewCellEventArgs(grid.Columns["DSTR_SAID_EN"].Index, 0) });
                 });
                 Assert.Equal(new[] { "Hallo", "Welt" }, shown);
                 Assert.True(System.IO.File.GetLastWriteTimeUtc(workbook) > written);
@@ -105,7 +105,7 @@ namespace QuaviRen.Tests
     
         /// <summary>Shows the database editor, runs the action once its rows are loaded, then closes it
         /// (a question is answered with its default button, "yes").</summary>
-        private static void InEditor(Host host, System.Action<EditDB, System.Windows.Forms.DataGridView> action)
+        internal static void InEditor(Host host, System.Action<EditDB, System.Windows.Forms.DataGridView> action)
         {
             host.Open(Host.Drawing());
             System.Exception error = null;
@@ -147,7 +147,7 @@ namespace QuaviRen.Tests
                     {
                         var search = Field<System.Windows.Forms.ComboBox>(editor, "cbSearchValue");
                         search.SelectedIndex = search.Items.Add("Welt");
-                        shown.AddRange(grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["TextDE"].Value.ToString()));
+                        shown.AddRange(grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["DSTR_SAID_DE"].Value.ToString()));
                     });
                 }
                 finally { Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"Software\CV.ConfigurationTranslate\FONTFORMAT"); }
@@ -168,6 +168,48 @@ namespace QuaviRen.Tests
                     Assert.True(grid.Columns[1].Selected);
                 });
                 Assert.Empty(host.Dialogs);
+            }
+        }
+
+        [Fact]
+        public void APageChangeAfterAColumnHeaderClickShowsThePage()
+        {
+            using (var host = new Host())
+            {
+                InEditor(host, (editor, grid) =>
+                {
+                    typeof(System.Windows.Forms.DataGridView).GetMethod("OnColumnHeaderMouseClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                        .Invoke(grid, new object[] { new System.Windows.Forms.DataGridViewCellMouseEventArgs(1, -1, 0, 0, new System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, 0, 0, 0)) });
+                    Field<System.Windows.Forms.ToolStripButton>(editor, "btnPage1").PerformClick();
+                    Assert.Equal(2, grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Count(r => !r.IsNewRow));
+                });
+                Assert.Empty(host.Dialogs);
+            }
+        }
+
+        [Fact]
+        public void TheEditorOpensOnTheWorkbooksRowsWithoutAskingToSave()
+        {
+            using (var host = new Host())
+            {
+                host.Open(Host.Drawing());
+                int rows = -1;
+                host.Answer = form =>
+                {
+                    if (!(form is EditDB editor))
+                        return false;
+                    var grid = (System.Windows.Forms.DataGridView)editor.Controls.Find("proceedings_list", true).Single();
+                    if (editor.Visible && grid.DataSource != null && rows == -1)
+                    {
+                        rows = grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Count(r => !r.IsNewRow);
+                        editor.BeginInvoke((System.Action)editor.Close);
+                    }
+                    return true;
+                };
+                host.Addin.ShowEditDB();
+                // no "save the changes?" (closed unanswered, as "no")
+                Assert.Empty(host.Dialogs);
+                Assert.Equal(2, rows);
             }
         }
 
