@@ -147,16 +147,17 @@ Public Class Jobs
     End Sub
 
     <Fact>
-    Public Sub InsertOnSelectionPlacesABalloonAtThePickedNote()
+    Public Sub InsertOnSelectionPlacesOneBalloonAtThePickedNote()
         Using host As New Host()
             InsertNotesOnly(host)
             Dim drawing = Host.Drawing()
             drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem2", .Text = "Polish", .X = 0.3, .Y = 0.2})
             Dim document = host.Open(drawing)
             Dim sheet = document.Data.Sheets(0)
             host.Addin.insertpsonly()
-            CType(document.SelectionManager, SwSelectionMgr).Pick(New SwNote(document, sheet.Views(0), sheet.Views(0).Notes(0)), swSelectType_e.swSelNOTES, 0, New SwView(document, sheet, sheet.Views(0)))
-            Assert.Equal({"PS_B_Hexagon-1"}, sheet.Views(0).BlockInstances.Select(Function(b) b.Name))
+            CType(document.SelectionManager, SwSelectionMgr).Pick(New SwNote(document, sheet.Views(0), sheet.Views(0).Notes(1)), swSelectType_e.swSelNOTES, 0, New SwView(document, sheet, sheet.Views(0)))
+            Assert.InRange(sheet.Views(0).BlockInstances.Single().X, 0.3, 0.4)
         End Using
     End Sub
 

@@ -31,7 +31,7 @@ Namespace PWInspect.Kernel
                 Dim annotations As New CDrawingAnnotations(Me, swApp, swDoc, limit, BalloonName, ArrowName, m_Options, m_Options.OptAllSheets = ALLSHEETSTYPE.ALL_SHEETS_SINGLE_INSPECTIONPLAN, drawing.GetSheetCount)
                 annotations.GetSelectedObjectNames()
                 annotations.CollectSymbolBlocks()
-                annotations.CollectAllObjectData(m_Options.OptFindElementsOnSheet = False And Not IsNothing(m_ListDrawingViews), Not m_Options.OptTableonly, m_ListDrawingViews)
+                annotations.CollectAllObjectData(m_Options.OptSymbolonly Or (m_Options.OptFindElementsOnSheet = False And Not IsNothing(m_ListDrawingViews)), Not m_Options.OptTableonly, m_ListDrawingViews)
                 annotations.SortSymbolBlocks(m_Options.OptRowSortAscending, m_Options.OptRowSortByPOSCol)
                 If Not m_Options.OptSymbolonly Then
                     WriteInspectionPlan(annotations.ColumnData, annotations.ReferencedDocumentData)
