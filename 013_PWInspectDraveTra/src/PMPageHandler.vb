@@ -616,8 +616,9 @@ Namespace PWInspect
             Dim aGenTols = swAddInInstance.pruefsym.GetGeneralTolTables.GenTols
             Dim CGenTol As Global.PWInspect.DraveTra.GeneralToleranceTables.CGeneralTol = Nothing
             For Each GenTol As Global.PWInspect.DraveTra.GeneralToleranceTables.CGeneralTol In aGenTols
-                If (GenTol.TolName.ToUpper = sGenTolName.ToUpper) Then
+                If (Left(GenTol.TolName, GenTol.TolName.LastIndexOf("(")).ToUpper = sGenTolName.ToUpper) Then
                     CGenTol = GenTol
+                    sGenTolName = GenTol.TolName
                     Exit For
                 End If
             Next
@@ -652,7 +653,7 @@ Namespace PWInspect
                 'insection on Gentol options
                 Select Case id
                     Case .pmpCBTolLinID
-                        ' SetCBClass looks the table up with the stored name.
+                        ' SetCBClass looks the table up by the combo entry and stores its full name.
                         Options.OptGenTolLinear = .pmpCBTolLin.Item(.pmpCBTolLin.CurrentSelection)
                         status = SetCBClass(Options.OptGenTolLinear, .pmpCBTolLinClass)
                     Case .pmpCBTolRadChamferID

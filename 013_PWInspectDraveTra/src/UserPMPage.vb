@@ -774,8 +774,8 @@ Public Class UserPMPage
         Dim atolLinArr As String() = CType(atolLin.ToArray(GetType(String)), String())
         Me.pmpCBTolLin.AddItems(atolLinArr)
         sGTol = Options.OptGenTolLinear
-        ' The saved linear tolerance is stored with its "(...)" suffix and is compared here
-        ' without it. A saved value with no "(" gives LastIndexOf -1, and Substring(0, -1) throws.
+        ' The saved linear tolerance is stored with its "(...)" suffix (the full table name, as
+        ' the page's combo handler stores it) and is compared here without it.
         sGTol = sGTol.Substring(0, sGTol.LastIndexOf("("))
 
         c = -1

@@ -41,6 +41,18 @@ Public Class Options
     End Sub
 
     <Fact>
+    Public Sub PageOpensAgainAfterOkWithAChosenGeneralToleranceTable()
+        Using host As New Host()
+            Dim page = ShowDrawingOptions(host)
+            page.Control(24).Choose(0)
+            page.Close(True)
+            Assert.Equal("ISO2768DIM(f,m,c,v).txt", Host.Stored("Dimension\QTask", "GenTolLinear"))
+            host.Addin.ShowPMP()
+            Assert.True(page.Shown)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CancelPutsTheDrawingOptionsBack()
         Using host As New Host()
             Dim page = ShowDrawingOptions(host)
