@@ -197,6 +197,22 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub ModelInsertNumbersABalloonNoteAtEachNote()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey, "ActiveDimensions", 0)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey, "ActiveText", 1)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\FoldersAndFiles", "UseXLS", 0)
+            Dim part = Host.Part()
+            part.Notes.AddRange({New NoteData With {.Name = "DetailItem1", .Text = "Deburr"}, New NoteData With {.Name = "DetailItem2", .Text = "Polish"}})
+            Dim document = host.Open(part, ".sldprt")
+            host.Addin.insertps()
+            host.App.Pages.Single(Function(p) p.Shown).Close(True)
+            Assert.Equal({"DetailItem1", "DetailItem2", "PWInspect_1_DetailItem1|1", "PWInspect_2_DetailItem2|2"}, document.Data.Notes.Select(Function(n) n.Name & If(n.Name.StartsWith("PW"), "|" & n.Text, "")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ModelDeleteRemovesTheBalloonNotes()
         Using host As New Host()
             Dim part = Host.Part()

@@ -46,8 +46,8 @@ Namespace PWInspect.Kernel
                 annotations.CompareSymbolsAndAnnotations()
                 annotations.GetDataFromAnnotations()
                 annotations.RemoveInvalidAnnotationsFromDict(False)
-                annotations.InsertInspectionSymbols()
                 annotations.SetIdValues()
+                annotations.InsertInspectionSymbols()
             End If
         End Sub
 

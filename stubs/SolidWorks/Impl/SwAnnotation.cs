@@ -264,7 +264,7 @@ namespace SolidWorks.Interop.Impl
             return true;
         }
 
-        public bool SetPosition2(double X, double Y, double Z) { throw new System.NotImplementedException(); }
+        public bool SetPosition2(double X, double Y, double Z) => SetPosition(X, Y, Z);
 
         public bool SetStyleName(string StyleName)
         {
