@@ -171,13 +171,8 @@ Public Class Jobs
             Dim drawing = Host.Drawing()
             drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
             host.Open(drawing)
-            Dim plan = host.Folder & "_Document0_Inspection.xls"
-            Try
-                host.Addin.insertps()
-                Assert.Equal({"[Sheet1]", "", "1" & vbTab & vbTab & "Deburr"}, File.ReadAllLines(plan))
-            Finally
-                File.Delete(plan)
-            End Try
+            host.Addin.insertps()
+            Assert.Equal({"[Sheet1]", "", "1" & vbTab & vbTab & "Deburr"}, File.ReadAllLines(Path.Combine(host.Folder, "Document0_Document0_Inspection.xls")))
         End Using
     End Sub
 

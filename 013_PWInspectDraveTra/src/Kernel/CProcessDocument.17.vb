@@ -306,8 +306,8 @@ Private Sub StartExport()
                 templatePath = template
             End If
 
-            ' The parts are joined with "_" and no path separator. For example, "C:\Out" and
-            ' "4711" give "C:\Out_4711".
+            ' The parts are joined with "_" and no path separator. For example, "C:\Out\Part" and
+            ' "4711" give "C:\Out\Part_4711".
             targetFileName = outputPath & "_" & dataSearch
             exportOptionFlag = exportOption
             showExcelDialog = showDialog

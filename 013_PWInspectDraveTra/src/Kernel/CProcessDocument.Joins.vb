@@ -58,13 +58,14 @@ Namespace PWInspect.Kernel
             If options.OptUseDocumentOutputFolder Or String.IsNullOrEmpty(outputFolder) Then
                 outputFolder = IO.Path.GetDirectoryName(swDoc.GetPathName())
             End If
+            Dim baseName As String = IO.Path.Combine(outputFolder, IO.Path.GetFileNameWithoutExtension(swDoc.GetPathName()))
             If options.OptQDASExport Then
                 Dim qdas As New cQDAS(options.OptQDASMappingFile, outputFolder, referencedData, columnData)
                 qdas.ExportData()
             End If
             If options.OptUseXLS Then
                 Dim fileName As String = DraveTraLibrary.CDlgOptionsFileformatDef.ResolveAll(swDoc, options.OptExcelExportFilenameTemplate, True)
-                Balloons = New CExcelDocument(Me, options.OptXLSTemplate, options.OptDataFolder, fileName, outputFolder, options.OptMaxExcelWordWindow, False, False)
+                Balloons = New CExcelDocument(Me, options.OptXLSTemplate, options.OptDataFolder, fileName, baseName, options.OptMaxExcelWordWindow, False, False)
                 Balloons.Start()
                 Dim oldPositions As Integer(,) = Nothing
                 Dim oldTestMethods As String(,) = Nothing
@@ -81,7 +82,6 @@ Namespace PWInspect.Kernel
             End If
             If options.OptUseWord Then
                 Dim fileName As String = DraveTraLibrary.CDlgOptionsFileformatDef.ResolveAll(swDoc, options.OptWordExportFilenameTemplate, True)
-                Dim baseName As String = IO.Path.Combine(outputFolder, IO.Path.GetFileNameWithoutExtension(swDoc.GetPathName()))
                 Arrows = New CWordDocument(Me, options.OptWordTemplate, options.OptDataFolder, fileName, baseName, options.OptMaxExcelWordWindow, False, False)
                 Arrows.Start()
                 Dim oldPositions As Integer(,) = Nothing
