@@ -162,7 +162,7 @@ Public Class Jobs
     End Sub
 
     <Fact>
-    Public Sub InsertWritesTheNoteIntoTheExcelPlan()
+    Public Sub InsertWritesTheNoteIntoTheExcelPlanAndClosesIt()
         Using host As New Host()
             InsertNotesOnly(host)
             Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Export", "UseXLS", 1)
@@ -173,6 +173,7 @@ Public Class Jobs
             host.Open(drawing)
             host.Addin.insertps()
             Assert.Equal({"[Sheet1]", "", "1" & vbTab & vbTab & "Deburr"}, File.ReadAllLines(Path.Combine(host.Folder, "Document0_Document0_Inspection.xls")))
+            Assert.DoesNotContain(host.App.Messages, Function(m) m.StartsWith("MSGPRUEFPLAN") AndAlso m <> "MSGPRUEFPLANMSGPROCESSED")
         End Using
     End Sub
 

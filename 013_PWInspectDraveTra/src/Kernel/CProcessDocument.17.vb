@@ -321,7 +321,7 @@ Public Sub CloseAll(ByVal closeWithoutSaving As Boolean)
             ' The sheet is released first, then the workbook, then the application, so no child
             ' object still holds Excel when the application reference goes.
             If IsNothing(xlSheet) = False Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(xlSheet)
+                If System.Runtime.InteropServices.Marshal.IsComObject(xlSheet) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(xlSheet)
                 xlSheet = Nothing
             End If
 
@@ -334,7 +334,7 @@ Public Sub CloseAll(ByVal closeWithoutSaving As Boolean)
                     xlApp.DisplayAlerts = True
                 End If
 
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(xlBook)
+                If System.Runtime.InteropServices.Marshal.IsComObject(xlBook) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(xlBook)
                 xlBook = Nothing
             End If
 
@@ -351,7 +351,7 @@ Public Sub CloseAll(ByVal closeWithoutSaving As Boolean)
                 ' Interactive is set back to True whenever xlApp exists, including when Excel
                 ' stays open for the user.
                 xlApp.Application.Interactive = True
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
+                If System.Runtime.InteropServices.Marshal.IsComObject(xlApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
                 xlApp = Nothing
 
             End If
