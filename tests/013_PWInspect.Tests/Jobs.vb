@@ -177,6 +177,24 @@ Public Class Jobs
         End Using
     End Sub
 
+    ''' <summary>SwHost as the README starts it; the progress window stays up over the 3000 views
+    ''' for SwHost's dialog timer to find it before the insert reaches the note in the last one.</summary>
+    <Fact>
+    Public Sub SwHostOkLeavesTheProgressWindowToTheInsert()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views.AddRange(Enumerable.Range(1, 3000).Select(Function(i) New ViewData With {.Name = "View" & i}))
+            drawing.Sheets(0).Views.Last().Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            Dim file = host.Open(drawing).PathName
+            Dim arguments = {Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SwHost.exe"), GetType(SwAddin).Assembly.Location, "--open", file, "--run", "insertps", "--ok"}
+            Using swHost = Process.Start("mono", String.Join(" ", arguments.Select(Function(a) """" & a & """")))
+                If Not swHost.WaitForExit(30000) Then swHost.Kill()
+            End Using
+            Assert.Contains("PS_B_Hexagon-1", IO.File.ReadAllText(file))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub AlignAllMovesABalloonToItsNote()
         Using host As New Host()

@@ -126,14 +126,15 @@ namespace SwHost
 
         /// <summary>With --ok, a modal dialog that the add-in opens is answered once with its OK
         /// (accept) button, or closed where it has none, as the user would; after the timer's tick,
-        /// so a message the dialog shows on closing is answered by a later tick.</summary>
+        /// so a message the dialog shows on closing is answered by a later tick. The library's
+        /// progress window (FormProgress) is left alone: it closes itself when its work ends.</summary>
         private static void AnswerDialogs()
         {
             var timer = new Timer { Interval = 200 };
             var answered = new HashSet<Form>();
             timer.Tick += (sender, e) =>
             {
-                foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal && answered.Add(f)).ToList())
+                foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.GetType().FullName != "DraveTraLibrary.FormProgress" && answered.Add(f)).ToList())
                 {
                     Console.WriteLine("dialog " + form.Text + " answered with OK");
                     form.BeginInvoke((Action)(() =>
