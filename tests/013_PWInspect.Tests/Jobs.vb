@@ -147,21 +147,22 @@ Public Class Jobs
     End Sub
 
     <Fact>
-    Public Sub InsertOnSelectionPlacesABalloonAtThePickedNote()
+    Public Sub InsertOnSelectionPlacesOneBalloonAtThePickedNote()
         Using host As New Host()
             InsertNotesOnly(host)
             Dim drawing = Host.Drawing()
             drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem2", .Text = "Polish", .X = 0.3, .Y = 0.2})
             Dim document = host.Open(drawing)
             Dim sheet = document.Data.Sheets(0)
             host.Addin.insertpsonly()
-            CType(document.SelectionManager, SwSelectionMgr).Pick(New SwNote(document, sheet.Views(0), sheet.Views(0).Notes(0)), swSelectType_e.swSelNOTES, 0, New SwView(document, sheet, sheet.Views(0)))
-            Assert.Equal({"PS_B_Hexagon-1"}, sheet.Views(0).BlockInstances.Select(Function(b) b.Name))
+            CType(document.SelectionManager, SwSelectionMgr).Pick(New SwNote(document, sheet.Views(0), sheet.Views(0).Notes(1)), swSelectType_e.swSelNOTES, 0, New SwView(document, sheet, sheet.Views(0)))
+            Assert.InRange(sheet.Views(0).BlockInstances.Single().X, 0.3, 0.4)
         End Using
     End Sub
 
     <Fact>
-    Public Sub InsertWritesTheNoteIntoTheExcelPlan()
+    Public Sub InsertWritesTheNoteIntoTheExcelPlanAndClosesIt()
         Using host As New Host()
             InsertNotesOnly(host)
             Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Export", "UseXLS", 1)
@@ -170,13 +171,27 @@ Public Class Jobs
             Dim drawing = Host.Drawing()
             drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
             host.Open(drawing)
-            Dim plan = host.Folder & "_Document0_Inspection.xls"
-            Try
-                host.Addin.insertps()
-                Assert.Equal({"[Sheet1]", "", "1" & vbTab & vbTab & "Deburr"}, File.ReadAllLines(plan))
-            Finally
-                File.Delete(plan)
-            End Try
+            host.Addin.insertps()
+            Assert.Equal({"[Sheet1]", "", "1" & vbTab & vbTab & "Deburr"}, File.ReadAllLines(Path.Combine(host.Folder, "Document0_Document0_Inspection.xls")))
+            Assert.DoesNotContain(host.App.Messages, Function(m) m.StartsWith("MSGPRUEFPLAN") AndAlso m <> "MSGPRUEFPLANMSGPROCESSED")
+        End Using
+    End Sub
+
+    ''' <summary>SwHost as the README starts it; the progress window stays up over the 3000 views
+    ''' for SwHost's dialog timer to find it before the insert reaches the note in the last one.</summary>
+    <Fact>
+    Public Sub SwHostOkLeavesTheProgressWindowToTheInsert()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views.AddRange(Enumerable.Range(1, 3000).Select(Function(i) New ViewData With {.Name = "View" & i}))
+            drawing.Sheets(0).Views.Last().Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            Dim file = host.Open(drawing).PathName
+            Dim arguments = {Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SwHost.exe"), GetType(SwAddin).Assembly.Location, "--open", file, "--run", "insertps", "--ok"}
+            Using swHost = Process.Start("mono", String.Join(" ", arguments.Select(Function(a) """" & a & """")))
+                If Not swHost.WaitForExit(30000) Then swHost.Kill()
+            End Using
+            Assert.Contains("PS_B_Hexagon-1", IO.File.ReadAllText(file))
         End Using
     End Sub
 
@@ -192,6 +207,22 @@ Public Class Jobs
             host.Addin.alignallps()
             Assert.DoesNotContain(host.App.Messages, Function(m) m = "MSGTXTACTIVATEVIEW")
             Assert.NotEqual(0.0, block.X)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ModelInsertNumbersABalloonNoteAtEachNote()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey, "ActiveDimensions", 0)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey, "ActiveText", 1)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\FoldersAndFiles", "UseXLS", 0)
+            Dim part = Host.Part()
+            part.Notes.AddRange({New NoteData With {.Name = "DetailItem1", .Text = "Deburr"}, New NoteData With {.Name = "DetailItem2", .Text = "Polish"}})
+            Dim document = host.Open(part, ".sldprt")
+            host.Addin.insertps()
+            host.App.Pages.Single(Function(p) p.Shown).Close(True)
+            Assert.Equal({"DetailItem1", "DetailItem2", "PWInspect_1_DetailItem1|1", "PWInspect_2_DetailItem2|2"}, document.Data.Notes.Select(Function(n) n.Name & If(n.Name.StartsWith("PW"), "|" & n.Text, "")))
         End Using
     End Sub
 
