@@ -16,6 +16,9 @@ namespace PdfFileWriter
             ScaleFactor = 72 / 2.54;
             this.FileName = FileName;
             Document = new PdfSharp.Pdf.PdfDocument();
+            // Under Mono PDFsharp's compressed streams get a wrong zlib checksum, so none is compressed.
+            Document.Options.CompressContentStreams = false;
+            Document.Options.NoCompression = true;
         }
 
         internal void AddContents(PdfContents Contents)
