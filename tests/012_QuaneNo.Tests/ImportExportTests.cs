@@ -34,7 +34,7 @@ namespace QuaneNo.Tests
     
 
         [Fact]
-        public void ExportsTheGridsAsTabDelimitedText()
+        public void ExportsTheGridsAsSemicolonDelimitedText()
         {
             using (Program program = GridTests.Loaded("A", "B"))
             {
@@ -46,7 +46,7 @@ namespace QuaneNo.Tests
                 {
                     if (!(form is cExport))
                         return false;
-                    Program.Get<RadioButton>(form, "checkBox_Separator_Tabstop").Checked = true;
+                    Program.Get<RadioButton>(form, "checkBox_Separator_Semicolon").Checked = true;
                     program.FileAnswers.Enqueue(export);
                     // Pressed after this tick, so that the timer answers the save dialog it opens.
                     form.BeginInvoke(new Action(Program.Get<Button>(form, "button_ok").PerformClick));
@@ -55,8 +55,8 @@ namespace QuaneNo.Tests
                 program.Click("OnCheckExportMenuClick");
 
                 string[] lines = File.ReadAllLines(Path.Combine(program.Folder, "export" + cExport._files_string + ".txt"));
-                Assert.Contains(lines, l => l.Split('\t').Contains("Steel A"));
-                Assert.Contains(lines, l => l.Contains("n.a.\tSteel B\t"));
+                Assert.Contains(lines, l => l.Split(';').Contains("Steel A"));
+                Assert.Contains(lines, l => l.Contains("n.a.;Steel B;"));
                 Assert.True(File.Exists(Path.Combine(program.Folder, "export" + cExport._configuration_string + ".txt")));
             }
         }
@@ -73,7 +73,7 @@ namespace QuaneNo.Tests
                 {
                     if (!(form is cExport))
                         return false;
-                    Program.Get<RadioButton>(form, "checkBox_Separator_Tabstop").Checked = true;
+                    Program.Get<RadioButton>(form, "checkBox_Separator_Semicolon").Checked = true;
                     Program.Get<TextBox>(form, "textBox_File").Text = template;
                     program.FileAnswers.Enqueue(export);
                     form.BeginInvoke(new Action(Program.Get<Button>(form, "button_ok").PerformClick));

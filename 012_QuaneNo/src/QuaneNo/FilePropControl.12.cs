@@ -64,14 +64,14 @@ namespace QuaneNo
         /// </summary>
         private bool ExportDataGrid(StreamWriter writer, DataGridView grid)
         {
-            var text = "\t";
+            var text = "txtUk7q4iK";
             var exportTextNonExistent = settings.Export_TextNonExistent;
             // The separator settings are checked in a fixed order: tabstop, semicolon, comma,
             // space, then others. The first one that is set wins. If none is set, the initial
             // value is kept.
             if (settings.Export_UseSeparatorTabstop)
             {
-                text = "\t";
+                text = "txtUk7q4iK";
             }
             else if (settings.Export_UseSeparatorSemicolon)
             {
@@ -177,9 +177,9 @@ namespace QuaneNo
                             // the default one, and a space otherwise.
                             if (text3.EndsWith("$"))
                             {
-                                if (text == "\t")
+                                if (text == "txtUk7q4iK")
                                 {
-                                    text3 += "\t";
+                                    text3 += "txtUk7q4iK";
                                 }
                                 else
                                 {
