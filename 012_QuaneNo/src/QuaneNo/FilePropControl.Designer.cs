@@ -302,7 +302,7 @@ namespace QuaneNo
             this.MainPaneToggleMenuItem.Text = "Skip file properties";
             this.MainPaneToggleMenuItem.Click += new System.EventHandler(this.OnToggleFirstSwitchClick);
             this.customFormatItem.Name = "customFormatItem";
-            this.customFormatItem.Text = "Export...";
+            this.customFormatItem.Text = "Export settings...";
             this.customFormatItem.Click += new System.EventHandler(this.OnExportMenuClick);
             this.listRenameItem.Name = "listRenameItem";
             this.listRenameItem.Text = "About this grid";
