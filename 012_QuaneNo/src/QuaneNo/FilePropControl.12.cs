@@ -128,7 +128,7 @@ namespace QuaneNo
                     {
                         // The columns excluded depend on grid.Tag. Each tag value drops a
                         // different set of reserved, config and cutlist columns.
-                        if (grid.Tag.ToString() == "MDGVMAIN")
+                        if (grid.Tag.ToString() == "jHr7fxzsg")
                         {
                             if (column.Index == DocumentPropertyHelpers.FilePathColumnIndex || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn || column.Index == DocumentPropertyHelpers.ConfigColumnIndex)
                             {
@@ -140,7 +140,7 @@ namespace QuaneNo
                                 continue;
                             }
                         }
-                        else if (grid.Tag.ToString() == "MDGVCONFIG")
+                        else if (grid.Tag.ToString() == "vSK7u1CBT")
                         {
                             if (column.Index == DocumentPropertyHelpers.FilePathColumnIndex || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn)
                             {
@@ -152,7 +152,7 @@ namespace QuaneNo
                                 continue;
                             }
                         }
-                        else if (grid.Tag.ToString() == "MDGVCUTLIST" && (column.Index == DocumentPropertyHelpers.FilePathColumnIndex || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn))
+                        else if (grid.Tag.ToString() == "JlT7AT929v" && (column.Index == DocumentPropertyHelpers.FilePathColumnIndex || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn))
                         {
                             continue;
                         }
@@ -228,7 +228,7 @@ namespace QuaneNo
 
             foreach (DataGridViewColumn column in dgvGrid.Columns)
             {
-                if (dgvGrid.Tag.ToString() == "MDGVMAIN")
+                if (dgvGrid.Tag.ToString() == "jHr7fxzsg")
                 {
                     if (column.Index == DocumentPropertyHelpers.FilePathColumnIndex || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn || column.Index == DocumentPropertyHelpers.ConfigColumnIndex)
                     {
@@ -240,7 +240,7 @@ namespace QuaneNo
                         continue;
                     }
                 }
-                else if (dgvGrid.Tag.ToString() == "MDGVCONFIG")
+                else if (dgvGrid.Tag.ToString() == "vSK7u1CBT")
                 {
                     if (column.Index == DocumentPropertyHelpers.FilePathColumnIndex || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn)
                     {
@@ -252,7 +252,7 @@ namespace QuaneNo
                         continue;
                     }
                 }
-                else if (dgvGrid.Tag.ToString() == "MDGVCUTLIST" && (column.Index == DocumentPropertyHelpers.FilePathColumnIndex || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn))
+                else if (dgvGrid.Tag.ToString() == "JlT7AT929v" && (column.Index == DocumentPropertyHelpers.FilePathColumnIndex || column.Index == DocumentPropertyHelpers.SecondReservedColumn || column.Index == DocumentPropertyHelpers.ThirdReservedColumn))
                 {
                     continue;
                 }
