@@ -954,10 +954,10 @@ namespace DraveTra.QuaviRen
                         dataRow.RowState == DataRowState.Unchanged)
                     {
                         // Page rows are copies, so IndexOf fails for them. The row is found by ID
-                        // in the view and the edited cell is copied back into _allData.
+                        // in _allData and the edited cell is copied back there.
                         if (num == -1)
                         {
-                            var enumerable = _viewData.AsEnumerable();
+                            var enumerable = _allData.AsEnumerable();
                             if (enumerable.Any(r => r[0].ToString() == dataRow[0].ToString()))
                                 num = _allData.Rows.IndexOf(
                                     enumerable.First(r => r[0].ToString() == dataRow[0].ToString()));

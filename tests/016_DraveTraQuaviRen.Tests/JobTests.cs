@@ -156,6 +156,27 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void AnEditMadeWhileSearchingIsSaved()
+        {
+            using (var host = new Host(setup: h => Microsoft.Win32.Registry.SetValue(Host.Options + @"\FONTFORMAT", "RelevantWords", @"\w")))
+            {
+                try
+                {
+                    InEditor(host, (editor, grid) =>
+                    {
+                        var search = Field<System.Windows.Forms.ComboBox>(editor, "cbSearchValue");
+                        search.SelectedIndex = search.Items.Add("Welt");
+                        grid.Rows[0].Cells["DSTR_SAID_EN"].Value = "Earth";
+                        typeof(EditDB).GetMethod("DgvEntries_CellEndEdit", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                            .Invoke(editor, new object[] { grid, new System.Windows.Forms.DataGridViewCellEventArgs(grid.Columns["DSTR_SAID_EN"].Index, 0) });
+                    });
+                }
+                finally { Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"Software\CV.ConfigurationTranslate\FONTFORMAT"); }
+                Assert.Contains("2\tWelt\tEarth", System.IO.File.ReadAllText(System.IO.Path.Combine(host.Folder, "XLIFF_Demo.xlsx")));
+            }
+        }
+
+        [Fact]
         public void AfterAPageChangeAColumnHeaderClickSelectsTheColumn()
         {
             using (var host = new Host())
