@@ -884,8 +884,8 @@ namespace DraveTra.QuaviRen
             {
                 try
                 {
-                    EditDB ed = new EditDB(QuaviRen);
-                    ed.ShowDialog();
+                    using (EditDB ed = new EditDB(QuaviRen))
+                        ed.ShowDialog();
                 }
                 catch (System.Exception ex)
                 {

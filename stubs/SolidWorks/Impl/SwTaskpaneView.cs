@@ -1,5 +1,6 @@
 // Stand-in for a SolidWorks task pane view: the control whose window the add-in hands over with
-// DisplayWindowFromHandle(x64) goes to the application's HostedControls (SwHost --show shows them).
+// DisplayWindowFromHandle(x64) goes to the application's HostedControls (SwHost --show shows them);
+// DeleteView disposes it, as SolidWorks destroys a deleted pane's window.
 using System;
 using System.Windows.Forms;
 using SolidWorks.Interop.sldworks;
@@ -31,7 +32,10 @@ namespace SolidWorks.Interop.Impl
         public bool DeleteView()
         {
             if (hosted != null)
+            {
                 application.HostedControls.Remove(hosted);
+                hosted.Dispose();
+            }
             hosted = null;
             Visible = false;
             return application.TaskpaneViews.Remove(this);
