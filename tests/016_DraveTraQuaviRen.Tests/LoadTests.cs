@@ -27,6 +27,24 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void ADrawingWithoutLayersOpensThoughTheAddinsDocumentHandlerFails()
+        {
+            using (var host = new Host())
+            {
+                // the workbook links languages to layers; the add-in's OnDocChange reads the drawing's
+                // layer list, which is null, and fails: reported, as SolidWorks does, and the drawing opens
+                var drawing = Host.Drawing();
+                drawing.Layers.Clear();
+                var output = new System.IO.StringWriter();
+                System.IO.TextWriter console = System.Console.Out;
+                System.Console.SetOut(output);
+                try { Assert.Same(host.Open(drawing), host.App.ActiveDoc); }
+                finally { System.Console.SetOut(console); }
+                Assert.Contains("event ActiveDocChangeNotify failed: ", output.ToString());
+            }
+        }
+
+        [Fact]
         public void SwHostOkAnswersTheSetupWizardOnceAndGoesOn()
         {
             // With ODBC chosen and no database found, connecting starts the setup wizard, which

@@ -96,8 +96,8 @@ namespace SolidWorks.Interop.Impl
             if (document == null)
                 return null;
             activeDocument = document;
-            ActiveDocChangeNotify?.Invoke();
-            ActiveModelDocChangeNotify?.Invoke();
+            SwEvents.Raise(ActiveDocChangeNotify);
+            SwEvents.Raise(ActiveModelDocChangeNotify);
             return document;
         }
 
@@ -127,8 +127,8 @@ namespace SolidWorks.Interop.Impl
             Documents.Remove(document);
             document.RaiseDestroy();
             activeDocument = Documents.LastOrDefault();
-            ActiveDocChangeNotify?.Invoke();
-            ActiveModelDocChangeNotify?.Invoke();
+            SwEvents.Raise(ActiveDocChangeNotify);
+            SwEvents.Raise(ActiveModelDocChangeNotify);
         }
 
         public void CloseAllDocuments(bool IncludeUnsaved)
@@ -319,8 +319,8 @@ namespace SolidWorks.Interop.Impl
             var document = new SwDocument(this, stem + number, data);
             Documents.Add(document);
             activeDocument = document;
-            FileNewNotify2?.Invoke(document, data.Type, TemplateName);
-            ActiveDocChangeNotify?.Invoke();
+            SwEvents.Raise(FileNewNotify2, document, data.Type, TemplateName);
+            SwEvents.Raise(ActiveDocChangeNotify);
             return document;
         }
 
@@ -337,13 +337,13 @@ namespace SolidWorks.Interop.Impl
                 }
                 document = SwDocument.Load(this, Path.GetFullPath(FileName));
                 Documents.Add(document);
-                DocumentLoadNotify2?.Invoke(Path.GetFileName(FileName), FileName);
+                SwEvents.Raise(DocumentLoadNotify2, Path.GetFileName(FileName), FileName);
             }
             Errors = 0;
             activeDocument = document;
-            FileOpenPostNotify?.Invoke(FileName);
-            ActiveDocChangeNotify?.Invoke();
-            ActiveModelDocChangeNotify?.Invoke();
+            SwEvents.Raise(FileOpenPostNotify, FileName);
+            SwEvents.Raise(ActiveDocChangeNotify);
+            SwEvents.Raise(ActiveModelDocChangeNotify);
             return document;
         }
 
@@ -356,8 +356,8 @@ namespace SolidWorks.Interop.Impl
         /// (CommandCloseNotify, reason 0).</summary>
         public bool RunCommand(int CommandID, string NewTitle)
         {
-            CommandOpenPreNotify?.Invoke(CommandID, 0);
-            CommandCloseNotify?.Invoke(CommandID, 0);
+            SwEvents.Raise(CommandOpenPreNotify, CommandID, 0);
+            SwEvents.Raise(CommandCloseNotify, CommandID, 0);
             return true;
         }
 

@@ -425,7 +425,7 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Rebuilds; a drawing tells of it afterwards (RegenPostNotify).</summary>
         public bool EditRebuild3()
         {
-            drawingRegenPost?.Invoke();
+            SwEvents.Raise(drawingRegenPost);
             return true;
         }
 
@@ -712,23 +712,23 @@ namespace SolidWorks.Interop.Impl
         internal int RaiseDestroy()
         {
             modelView.RaiseDestroy();
-            partDestroy?.Invoke();
-            assemblyDestroy?.Invoke();
-            return drawingDestroy?.Invoke() ?? 0;
+            SwEvents.Raise(partDestroy);
+            SwEvents.Raise(assemblyDestroy);
+            return (int?)SwEvents.Raise(drawingDestroy) ?? 0;
         }
 
         internal void RaiseNewSelection()
         {
-            partNewSelection?.Invoke();
-            assemblyNewSelection?.Invoke();
-            drawingNewSelection?.Invoke();
+            SwEvents.Raise(partNewSelection);
+            SwEvents.Raise(assemblyNewSelection);
+            SwEvents.Raise(drawingNewSelection);
         }
 
         internal void RaiseUserSelectionPost()
         {
-            partUserSelectionPost?.Invoke();
-            assemblyUserSelectionPost?.Invoke();
-            drawingUserSelectionPost?.Invoke();
+            SwEvents.Raise(partUserSelectionPost);
+            SwEvents.Raise(assemblyUserSelectionPost);
+            SwEvents.Raise(drawingUserSelectionPost);
         }
 
         public int Save2(bool Silent)
@@ -742,9 +742,9 @@ namespace SolidWorks.Interop.Impl
         {
             Errors = 0;
             Warnings = 0;
-            partSavePre?.Invoke(PathName);
-            assemblySavePre?.Invoke(PathName);
-            drawingSavePre?.Invoke(PathName);
+            SwEvents.Raise(partSavePre, PathName);
+            SwEvents.Raise(assemblySavePre, PathName);
+            SwEvents.Raise(drawingSavePre, PathName);
             SaveTo(PathName);
             RaiseSavePost(1);
             return true;
@@ -753,9 +753,9 @@ namespace SolidWorks.Interop.Impl
         /// <summary>Saves under a new name (swFileSaveTypes_e: 2 save as), which the document then carries.</summary>
         public int SaveAs3(string NewName, int SaveAsVersion, int Options)
         {
-            partSaveAs?.Invoke(NewName);
-            assemblySaveAs?.Invoke(NewName);
-            drawingSaveAs?.Invoke(NewName);
+            SwEvents.Raise(partSaveAs, NewName);
+            SwEvents.Raise(assemblySaveAs, NewName);
+            SwEvents.Raise(drawingSaveAs, NewName);
             SaveTo(NewName);
             PathName = Path.GetFullPath(NewName);
             RaiseSavePost(2);
@@ -764,9 +764,9 @@ namespace SolidWorks.Interop.Impl
 
         private void RaiseSavePost(int saveType)
         {
-            partSavePost?.Invoke(saveType, PathName);
-            assemblySavePost?.Invoke(saveType, PathName);
-            drawingSavePost?.Invoke(saveType, PathName);
+            SwEvents.Raise(partSavePost, saveType, PathName);
+            SwEvents.Raise(assemblySavePost, saveType, PathName);
+            SwEvents.Raise(drawingSavePost, saveType, PathName);
         }
 
         /// <summary>Saves the document under another path (a '\\' is taken as the folder
@@ -937,8 +937,8 @@ namespace SolidWorks.Interop.Impl
             if (Data.Configurations.All(c => c.Name != Name))
                 return false;
             Data.ActiveConfiguration = Name;
-            partActiveConfigChange?.Invoke();
-            assemblyActiveConfigChange?.Invoke();
+            SwEvents.Raise(partActiveConfigChange);
+            SwEvents.Raise(assemblyActiveConfigChange);
             return true;
         }
 

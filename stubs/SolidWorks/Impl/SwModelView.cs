@@ -22,9 +22,9 @@ namespace SolidWorks.Interop.Impl
 
         public object GetNext() => null;
 
-        internal void RaiseDestroy() => DestroyNotify2?.Invoke(0);
+        internal void RaiseDestroy() => SwEvents.Raise(DestroyNotify2, 0);
 
-        internal void RaiseGraphicsRenderPost() => GraphicsRenderPostNotify?.Invoke();
+        internal void RaiseGraphicsRenderPost() => SwEvents.Raise(GraphicsRenderPostNotify);
 
         public double Scale2 { get; set; } = 1;
     }
