@@ -135,7 +135,8 @@ namespace PdfFileWriter
         public PdfTableCell[] Header { get; private set; } = new PdfTableCell[0];
 
         // The cell's text in lines: broken at line breaks and, with MultiLineText, wrapped at
-        // spaces to the column width; otherwise one line.
+        // spaces to the column width, a word wider than the column broken into pieces that fit;
+        // otherwise one line.
         private List<string> Lines(PdfTableCell cell, PdfTableStyle style, double width)
         {
             string text = cell.Value == null ? "" : Convert.ToString(cell.Value, CultureInfo.CurrentCulture);
@@ -159,6 +160,16 @@ namespace PdfFileWriter
                     else
                     {
                         line = longer;
+                    }
+                    while (line.Length > 1 && font.TextWidth(fontSize, line) > width)
+                    {
+                        int fit = 1;
+                        while (font.TextWidth(fontSize, line.Substring(0, fit + 1)) <= width)
+                        {
+                            fit++;
+                        }
+                        lines.Add(line.Substring(0, fit));
+                        line = line.Substring(fit);
                     }
                 }
                 lines.Add(line);

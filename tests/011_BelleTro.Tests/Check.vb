@@ -75,7 +75,16 @@ Public Class Check
 
     <Fact>
     Public Sub ExportsThePdfReportOfTheCheckWithTheMassTable()
-        Assert.Equal("", Export(run.Program, Path.Combine(run.Program.Folder, "Check.vwt")))
+        Dim target = Path.Combine(run.Program.Folder, "Check.vwt")
+        Assert.Equal("", Export(run.Program, target))
+        ' Each line of a cell is a string of its own ("(line) Tj"): the path, wider than its
+        ' column, is drawn in pieces one under the other, the mass values in their own cells.
+        Dim texts = System.Text.RegularExpressions.Regex.Matches(File.ReadAllText(target, System.Text.Encoding.GetEncoding(28591)), "\((.+)\) Tj").Cast(Of System.Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value).ToList()
+        Dim document = run.Files(0)
+        Assert.DoesNotContain(document, texts)
+        Assert.Equal(document, String.Concat(texts.SkipWhile(Function(t) Not document.StartsWith(t)).TakeWhile(Function(t) document.Contains(t))))
+        Assert.Contains("0.785", texts)
+        Assert.Contains("0.0001", texts)
     End Sub
 
     <Fact>
