@@ -205,11 +205,13 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
         Dim actGenTol As CGeneralTol
         Dim gentols As ArrayList = swaddin1.pruefsym.GetGeneralTolTablesModel.GenTols
         actGenTol = Nothing
-        ' The table name is matched without regard to case and the first match wins. With no
-        ' match, the class combo box is left exactly as it was.
+        ' The combo entry is matched with the table name cut at its last separator, without
+        ' regard to case, and the first match wins; sGenTolName then gets the full table name.
+        ' With no match, the class combo box is left exactly as it was.
         For Each tGenTol As CGeneralTol In gentols
-            If tGenTol.TolName.toupper = sGenTolName.toupper Then
+            If Left(tGenTol.TolName, tGenTol.TolName.LastIndexOf(DraveTraVariable.HYPEN)).toupper = sGenTolName.toupper Then
                 actGenTol = tGenTol
+                sGenTolName = tGenTol.TolName
                 Exit For
             End If
         Next
@@ -241,16 +243,15 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
         With swaddin1.getppageModel
             Dim bOK As Boolean = True
             If id = .pmpCBTolLinID Then
-                ' The combo item text gets "DIN" appended to form the table name that SetCBClass
-                ' looks up, so item "X" is stored and searched as "XDIN". Changing the table
-                ' refills the class box next to it.
-                opt.OptGenTolLinear = .pmpCBTolLin.item(.pmpCBTolLin.CurrentSelection) & "DIN"
+                ' SetCBClass looks the table up by the combo entry and stores its full name.
+                ' Changing the table refills the class box next to it.
+                opt.OptGenTolLinear = .pmpCBTolLin.item(.pmpCBTolLin.CurrentSelection)
                 bOK = SetCBClass(opt.OptGenTolLinear, .pmpCBTolLinClass)
             ElseIf id = .pmpCBTolRadChamferID Then
-                opt.OptGenTolRadChamfer = .pmpCBTolRadChamfer.item(.pmpCBTolRadChamfer.CurrentSelection) & "DIN"
+                opt.OptGenTolRadChamfer = .pmpCBTolRadChamfer.item(.pmpCBTolRadChamfer.CurrentSelection)
                 bOK = SetCBClass(opt.OptGenTolRadChamfer, .pmpCBTolRadChamferClass)
             ElseIf id = .pmpCBTolAngularID Then
-                opt.OptGenTolAngular = .pmpCBTolAngular.item(.pmpCBTolAngular.CurrentSelection) & "DIN"
+                opt.OptGenTolAngular = .pmpCBTolAngular.item(.pmpCBTolAngular.CurrentSelection)
                 bOK = SetCBClass(opt.OptGenTolAngular, .pmpCBTolAngularClass)
             ElseIf id = .pmpCBTolLinClassID Then
                 ' Tolerance classes are stored as the selected index, not as text. The index only

@@ -120,20 +120,37 @@ Public Class Options
         End Using
     End Sub
 
+    ''' <summary>The model options page of a part, with the Excel and Word export off.</summary>
+    Private Shared Function ShowModelOptions(host As Host) As SwPropertyManagerPage
+        Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\FoldersAndFiles", "UseXLS", 0)
+        Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\FoldersAndFiles", "UseWord", 0)
+        Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\OutputFolder", "UseDocumentOutputFolder", 1)
+        host.Open(Host.Part(), ".sldprt")
+        host.Addin.ShowPMP()
+        Return host.App.Pages.Single(Function(p) p.Shown)
+    End Function
+
     <Fact>
     Public Sub OkSavesTheModelOptions()
         Using host As New Host()
-            Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\FoldersAndFiles", "UseXLS", 0)
-            Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\FoldersAndFiles", "UseWord", 0)
-            Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\OutputFolder", "UseDocumentOutputFolder", 1)
-            host.Open(Host.Part(), ".sldprt")
-            host.Addin.ShowPMP()
-            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            Dim page = ShowModelOptions(host)
             Dim before As Boolean = host.Addin.pruefsym.GetOptionsModel.OptGTOL
             page.Controls.Single(Function(c) c.Caption = "PMPCHECKGTOLCAPTION").Click()
             page.Close(True)
             Assert.False(page.Shown, page.CloseError)
             Assert.Equal(Not before, host.Addin.pruefsym.GetOptionsModel.OptGTOL)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ModelPageOpensAgainAfterOkWithAChosenGeneralToleranceTable()
+        Using host As New Host()
+            Dim page = ShowModelOptions(host)
+            page.Control(24).Choose(0)
+            page.Close(True)
+            Assert.Equal(page.Control(24).Items(0) & ".txt", Registry.GetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\Advanced", "GenTolLinear", Nothing))
+            host.Addin.ShowPMP()
+            Assert.True(page.Shown)
         End Using
     End Sub
 End Class
