@@ -857,7 +857,7 @@ Public Class UserPMPage
         ' When no entry matches, genToll keeps whatever the linear lookup found, and the angular
         ' class list is filled from that table.
         For Each gt In tl
-            If gt.TolName.ToUpper() = Options.OptGenTolAngular.ToUpper + "(ANG" Then
+            If gt.TolName.ToUpper() = Options.OptGenTolAngular.ToUpper Then
                 genToll = gt
             End If
         Next
@@ -869,7 +869,7 @@ Public Class UserPMPage
         ' As with the angular lookup, no match leaves genToll on the table found by the previous
         ' loop.
         For Each gt In tl
-            If gt.TolName.ToUpper() = Options.OptGenTolRadChamfer.ToUpper + "(RAD" Then
+            If gt.TolName.ToUpper() = Options.OptGenTolRadChamfer.ToUpper Then
                 genToll = gt
             End If
         Next

@@ -23,7 +23,9 @@ Public Class Host
     Private ReadOnly savedDataPath As Object = Registry.GetValue(DataPathKey, "data", Nothing)
 
     ''' <summary>Options as GetReg writes them by default; the licence server at 127.0.0.1 (it refuses).</summary>
-    Public Sub New()
+    ''' <param name="ownTable">the file name of an own table in the data folder, beside the ISO tables</param>
+    ''' <param name="ownLines">its lines</param>
+    Public Sub New(Optional ownTable As String = Nothing, Optional ownLines As String() = Nothing)
         Directory.CreateDirectory(Folder)
         Registry.SetValue("HKEY_CURRENT_USER\Software\PWNetzlizenz\misc", "serverip", "127.0.0.1")
         Registry.CurrentUser.DeleteSubKeyTree(OptionsKey, False)
@@ -33,6 +35,7 @@ Public Class Host
             File.WriteAllLines(Path.Combine(Folder, "ISO2768" & table & "(f,m,c,v).txt"),
                                {"#Desc ISO 2768-1 " & table, "f" & ChrW(&H2002) & "m", "0.5 30: 0.1" & ChrW(&H2002) & "0.2", ">30 400: 0.2" & ChrW(&H2002) & "0.5"})
         Next
+        If ownTable IsNot Nothing Then File.WriteAllLines(Path.Combine(Folder, ownTable), ownLines)
         AddHandler timer.Tick, AddressOf AnswerDialogs
         timer.Start()
         Assert.True(Addin.ConnectToSW(App, 1))

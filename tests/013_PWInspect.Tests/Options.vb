@@ -120,6 +120,19 @@ Public Class Options
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RadiusAndAngleClassesStayTheirTablesAfterAnOwnLinearTableWasChosen()
+        Using host As New Host("SHOP42DIM(fine,medium,coarse).txt", {"fine" & ChrW(&H2002) & "medium" & ChrW(&H2002) & "coarse", "0.5 30: 0.1" & ChrW(&H2002) & "0.2" & ChrW(&H2002) & "0.3"})
+            Dim page = ShowDrawingOptions(host)
+            page.Control(24).Choose(page.Control(24).Items.IndexOf("SHOP42DIM"))
+            page.Close(True)
+            host.Addin.ShowPMP()
+            Assert.Equal({"fine", "medium", "coarse"}, page.Control(25).Items)
+            Assert.Equal({"f", "m"}, page.Control(27).Items)
+            Assert.Equal({"f", "m"}, page.Control(29).Items)
+        End Using
+    End Sub
+
     ''' <summary>The model options page of a part, with the Excel and Word export off.</summary>
     Private Shared Function ShowModelOptions(host As Host) As SwPropertyManagerPage
         Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\FoldersAndFiles", "UseXLS", 0)
