@@ -780,19 +780,19 @@ Public Class COptionsModel
 
             str = MyDraveTraLibrary.GetINIFileEntryValue(section, "UseGenTolLinear")
             If str = "" Then
-                str = "0.00"
+                str = CON_TOLC
             End If
             Me.OptGenTolLinear = str
 
             str = MyDraveTraLibrary.GetINIFileEntryValue(section, "UseGenTolAngular")
             If str = "" Then
-                str = "0.0"
+                str = CON_TOLA
             End If
             Me.OptGenTolAngular = str
 
             str = MyDraveTraLibrary.GetINIFileEntryValue(section, "UseGenTolRadChamfer")
             If str = "" Then
-                str = "0.00"
+                str = CON_TOLR
             End If
             Me.OptGenTolRadChamfer = str
 
@@ -1278,9 +1278,9 @@ Public Class COptionsModel
                 Me.OptUseGenTol = False
             End If
 
-            ' Class and tolerance entries are text. An empty stored string counts as absent and is
-            ' replaced by its default, "1" for classes and "0.00" or "0.0" for tolerances, which
-            ' is then written back.
+            ' Class and table entries are text. An empty stored string counts as absent and is
+            ' replaced by its default, "1" for classes and the ISO 2768 tables' full names for
+            ' tables, which is then written back.
             str = myRegKey.GetValue(REG_GenTolLinClass, "")
             If str = "" Then
                 Try
@@ -1317,7 +1317,7 @@ Public Class COptionsModel
             str = myRegKey.GetValue(REG_GenTolLinear, "")
             If str = "" Then
                 Try
-                    str = "0.00"
+                    str = CON_TOLC
                     myRegKey.SetValue(REG_GenTolLinear, str, Microsoft.Win32.RegistryValueKind.String)
                 Catch
 
@@ -1328,7 +1328,7 @@ Public Class COptionsModel
             str = myRegKey.GetValue(REG_GenTolAngular, "")
             If str = "" Then
                 Try
-                    str = "0.0"
+                    str = CON_TOLA
                     myRegKey.SetValue(REG_GenTolAngular, str, Microsoft.Win32.RegistryValueKind.String)
                 Catch
 
@@ -1340,7 +1340,7 @@ Public Class COptionsModel
             str = myRegKey.GetValue(REG_GenTolRadChamfer, "")
             If str = "" Then
                 Try
-                    str = "0.00"
+                    str = CON_TOLR
                     myRegKey.SetValue(REG_GenTolRadChamfer, str, Microsoft.Win32.RegistryValueKind.String)
                 Catch
 
