@@ -604,9 +604,8 @@ Namespace PWInspect
             ' gentolitemtable is not reset before this search. If nothing matches, the angular
             ' classes come from the linear match or from element 0.
             For Each gentolitem As Global.PWInspect.DraveTra.GeneralToleranceTables.CGeneralTol In generaltolslist
-                ' The angular lookup appends TOLCLASS_EXTENTION to the stored name before
-                ' comparing.
-                If gentolitem.TolName.ToUpper = userOptions.OptGenTolAngular.ToUpper & DraveTraVariable.TOLCLASS_EXTENTION Then
+                ' The angular lookup compares the full stored name as the linear one does.
+                If gentolitem.TolName.ToUpper = userOptions.OptGenTolAngular.ToUpper Then
                     gentolitemtable = gentolitem
                 End If
             Next
@@ -620,8 +619,8 @@ Namespace PWInspect
             ' The same carry-over applies here. With no match, the radius and chamfer classes come
             ' from the angular search result.
             For Each gentolitem As Global.PWInspect.DraveTra.GeneralToleranceTables.CGeneralTol In generaltolslist
-                ' The radius and chamfer lookup also appends TOLCLASS_EXTENTION.
-                If gentolitem.TolName.ToUpper = userOptions.OptGenTolRadChamfer.ToUpper & DraveTraVariable.TOLCLASS_EXTENTION Then
+                ' The radius and chamfer lookup also compares the full stored name.
+                If gentolitem.TolName.ToUpper = userOptions.OptGenTolRadChamfer.ToUpper Then
                     gentolitemtable = gentolitem
                 End If
             Next

@@ -161,9 +161,24 @@ Public Class Options
             Dim page = ShowModelOptions(host)
             page.Control(24).Choose(0)
             page.Close(True)
-            Assert.Equal(page.Control(24).Items(0) & ".txt", Registry.GetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\Advanced", "GenTolLinear", Nothing))
+            Assert.Equal("ISO2768DIM(f,m,c,v).txt", Registry.GetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\Advanced", "GenTolLinear", Nothing))
             host.Addin.ShowPMP()
             Assert.True(page.Shown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ModelPageRadiusAndAngleListsHoldTheirTablesAndClassesAfterAnOwnLinearTableWasChosen()
+        Using host As New Host("SHOP42DIM(fine,medium,coarse).txt", {"fine" & ChrW(&H2002) & "medium" & ChrW(&H2002) & "coarse", "0.5 30: 0.1" & ChrW(&H2002) & "0.2" & ChrW(&H2002) & "0.3"})
+            Dim page = ShowModelOptions(host)
+            page.Control(24).Choose(page.Control(24).Items.IndexOf("SHOP42DIM"))
+            page.Close(True)
+            host.Addin.ShowPMP()
+            Assert.Equal({"fine", "medium", "coarse"}, page.Control(25).Items)
+            Assert.Equal({"ISO2768RAD"}, page.Control(26).Items)
+            Assert.Equal({"f", "m"}, page.Control(27).Items)
+            Assert.Equal({"ISO2768ANG"}, page.Control(28).Items)
+            Assert.Equal({"f", "m"}, page.Control(29).Items)
         End Using
     End Sub
 End Class
