@@ -121,19 +121,64 @@ Public Class Options
     End Sub
 
     <Fact>
+    Public Sub RadiusAndAngleClassesStayTheirTablesAfterAnOwnLinearTableWasChosen()
+        Using host As New Host("SHOP42DIM(fine,medium,coarse).txt", {"fine" & ChrW(&H2002) & "medium" & ChrW(&H2002) & "coarse", "0.5 30: 0.1" & ChrW(&H2002) & "0.2" & ChrW(&H2002) & "0.3"})
+            Dim page = ShowDrawingOptions(host)
+            page.Control(24).Choose(page.Control(24).Items.IndexOf("SHOP42DIM"))
+            page.Close(True)
+            host.Addin.ShowPMP()
+            Assert.Equal({"fine", "medium", "coarse"}, page.Control(25).Items)
+            Assert.Equal({"f", "m"}, page.Control(27).Items)
+            Assert.Equal({"f", "m"}, page.Control(29).Items)
+        End Using
+    End Sub
+
+    ''' <summary>The model options page of a part, with the Excel and Word export off.</summary>
+    Private Shared Function ShowModelOptions(host As Host) As SwPropertyManagerPage
+        Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\FoldersAndFiles", "UseXLS", 0)
+        Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\FoldersAndFiles", "UseWord", 0)
+        Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\OutputFolder", "UseDocumentOutputFolder", 1)
+        host.Open(Host.Part(), ".sldprt")
+        host.Addin.ShowPMP()
+        Return host.App.Pages.Single(Function(p) p.Shown)
+    End Function
+
+    <Fact>
     Public Sub OkSavesTheModelOptions()
         Using host As New Host()
-            Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\FoldersAndFiles", "UseXLS", 0)
-            Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\FoldersAndFiles", "UseWord", 0)
-            Registry.SetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\OutputFolder", "UseDocumentOutputFolder", 1)
-            host.Open(Host.Part(), ".sldprt")
-            host.Addin.ShowPMP()
-            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            Dim page = ShowModelOptions(host)
             Dim before As Boolean = host.Addin.pruefsym.GetOptionsModel.OptGTOL
             page.Controls.Single(Function(c) c.Caption = "PMPCHECKGTOLCAPTION").Click()
             page.Close(True)
             Assert.False(page.Shown, page.CloseError)
             Assert.Equal(Not before, host.Addin.pruefsym.GetOptionsModel.OptGTOL)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ModelPageOpensAgainAfterOkWithAChosenGeneralToleranceTable()
+        Using host As New Host()
+            Dim page = ShowModelOptions(host)
+            page.Control(24).Choose(0)
+            page.Close(True)
+            Assert.Equal("ISO2768DIM(f,m,c,v).txt", Registry.GetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\Advanced", "GenTolLinear", Nothing))
+            host.Addin.ShowPMP()
+            Assert.True(page.Shown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ModelPageRadiusAndAngleListsHoldTheirTablesAndClassesAfterAnOwnLinearTableWasChosen()
+        Using host As New Host("SHOP42DIM(fine,medium,coarse).txt", {"fine" & ChrW(&H2002) & "medium" & ChrW(&H2002) & "coarse", "0.5 30: 0.1" & ChrW(&H2002) & "0.2" & ChrW(&H2002) & "0.3"})
+            Dim page = ShowModelOptions(host)
+            page.Control(24).Choose(page.Control(24).Items.IndexOf("SHOP42DIM"))
+            page.Close(True)
+            host.Addin.ShowPMP()
+            Assert.Equal({"fine", "medium", "coarse"}, page.Control(25).Items)
+            Assert.Equal({"ISO2768RAD"}, page.Control(26).Items)
+            Assert.Equal({"f", "m"}, page.Control(27).Items)
+            Assert.Equal({"ISO2768ANG"}, page.Control(28).Items)
+            Assert.Equal({"f", "m"}, page.Control(29).Items)
         End Using
     End Sub
 End Class
