@@ -79,13 +79,29 @@ Public Class Check
         Assert.Equal("", Export(run.Program, target))
         ' Each line of a cell is a string of its own ("(line) Tj"): the path, wider than its
         ' column, is drawn in pieces one under the other, the mass values in their own cells.
-        Dim texts = System.Text.RegularExpressions.Regex.Matches(File.ReadAllText(target, System.Text.Encoding.GetEncoding(28591)), "\((.+)\) Tj").Cast(Of System.Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value).ToList()
+        Dim texts = PdfTexts(target)
         Dim document = run.Files(0)
         Assert.DoesNotContain(document, texts)
         Assert.Equal(document, String.Concat(texts.SkipWhile(Function(t) Not document.StartsWith(t)).TakeWhile(Function(t) document.Contains(t))))
         Assert.Contains("0.785", texts)
         Assert.Contains("0.0001", texts)
     End Sub
+
+    <Fact>
+    Public Sub ThePdfReportsGeneralTableHasThePathHeaderOverThePaths()
+        Dim target = Path.Combine(run.Program.Folder, "General.vwt")
+        Assert.Equal("", Export(run.Program, target))
+        ' The general table comes first: its header row begins with the number's header, and the
+        ' header of the wide second column, over the paths, follows it.
+        Dim texts = PdfTexts(target)
+        Dim form = run.Program.Form
+        Assert.Equal(form.caPathname.HeaderText, texts(texts.IndexOf(form.caNr.HeaderText) + 1))
+    End Sub
+
+    ' The PDF's strings ("(text) Tj") in the order they are drawn.
+    Private Shared Function PdfTexts(target As String) As List(Of String)
+        Return System.Text.RegularExpressions.Regex.Matches(File.ReadAllText(target, System.Text.Encoding.GetEncoding(28591)), "\((.+)\) Tj").Cast(Of System.Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value).ToList()
+    End Function
 
     <Fact>
     Public Sub ExportsTheHtmlReportOfTheCheck()
