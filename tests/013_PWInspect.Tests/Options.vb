@@ -120,9 +120,12 @@ Public Class Options
         End Using
     End Sub
 
+    ''' <summary>An own linear table's lines (classes fine, medium, coarse) for the data folder.</summary>
+    Private Shared ReadOnly OwnLinearTable As String() = {"fine" & ChrW(&H2002) & "medium" & ChrW(&H2002) & "coarse", "0.5 30: 0.1" & ChrW(&H2002) & "0.2" & ChrW(&H2002) & "0.3"}
+
     <Fact>
     Public Sub RadiusAndAngleClassesStayTheirTablesAfterAnOwnLinearTableWasChosen()
-        Using host As New Host("SHOP42DIM(fine,medium,coarse).txt", {"fine" & ChrW(&H2002) & "medium" & ChrW(&H2002) & "coarse", "0.5 30: 0.1" & ChrW(&H2002) & "0.2" & ChrW(&H2002) & "0.3"})
+        Using host As New Host("SHOP42DIM(fine,medium,coarse).txt", OwnLinearTable)
             Dim page = ShowDrawingOptions(host)
             page.Control(24).Choose(page.Control(24).Items.IndexOf("SHOP42DIM"))
             page.Close(True)
@@ -169,7 +172,7 @@ Public Class Options
 
     <Fact>
     Public Sub ModelPageRadiusAndAngleListsHoldTheirTablesAndClassesAfterAnOwnLinearTableWasChosen()
-        Using host As New Host("SHOP42DIM(fine,medium,coarse).txt", {"fine" & ChrW(&H2002) & "medium" & ChrW(&H2002) & "coarse", "0.5 30: 0.1" & ChrW(&H2002) & "0.2" & ChrW(&H2002) & "0.3"})
+        Using host As New Host("SHOP42DIM(fine,medium,coarse).txt", OwnLinearTable)
             Dim page = ShowModelOptions(host)
             page.Control(24).Choose(page.Control(24).Items.IndexOf("SHOP42DIM"))
             page.Close(True)
