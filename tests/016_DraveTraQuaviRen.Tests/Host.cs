@@ -56,7 +56,7 @@ namespace QuaviRen.Tests
         /// <summary>The Excel translation database (the Office stand-in's text form): the texts
         /// per language and the language layers (language, layer, main layer, red, green, blue).
         /// The loader takes the header row from column F to its end, so it has seven columns at least.</summary>
-        public const string Workbook = "[Data]\nID\tDSTR_SAID_DE\tDSTR_SAID_EN\tDSTR_SAID_FR\tDSTR_SAID_IT\tDSTR_SAID_ES\tDSTR_SAID_NL\n1\tHallo\tHello\n2\tWelt\tWorld\n[LayerLink]\nDSTR_SAID_DE\tDE\tTRUE\t0\t0\t0\nDSTR_SAID_EN\tEN\tFALSE\t0\t0\t255\n";
+        public const string Workbook = "[Data]\nDSTR_SAID_DE\tDSTR_SAID_EN\tDSTR_SAID_FR\tDSTR_SAID_IT\tDSTR_SAID_ES\tDSTR_SAID_NL\tDSTR_SAID_PL\nHallo\tHello\nWelt\tWorld\n[LayerLink]\nDSTR_SAID_DE\tDE\tTRUE\t0\t0\t0\nDSTR_SAID_EN\tEN\tFALSE\t0\t0\t255\n";
 
         public SwDocument Open(DocumentData document)
         {

@@ -99,7 +99,7 @@ namespace QuaviRen.Tests
                 });
                 Assert.Equal(new[] { "Hallo", "Welt" }, shown);
                 Assert.True(System.IO.File.GetLastWriteTimeUtc(workbook) > written);
-                Assert.Contains("1\tHallo\tHi", System.IO.File.ReadAllText(workbook));
+                Assert.Contains("\nHallo\tHi", System.IO.File.ReadAllText(workbook));
             }
         }
     
@@ -172,7 +172,7 @@ namespace QuaviRen.Tests
                     });
                 }
                 finally { Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"Software\CV.ConfigurationTranslate\FONTFORMAT"); }
-                Assert.Contains("2\tWelt\tEarth", System.IO.File.ReadAllText(System.IO.Path.Combine(host.Folder, "XLIFF_Demo.xlsx")));
+                Assert.Contains("\nWelt\tEarth", System.IO.File.ReadAllText(System.IO.Path.Combine(host.Folder, "XLIFF_Demo.xlsx")));
             }
         }
 
