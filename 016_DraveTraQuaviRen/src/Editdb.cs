@@ -605,7 +605,7 @@ namespace DraveTra.QuaviRen
                 case DataRowState.Modified:
                 {
                     var idx = -1;
-                    var enumerable = _viewData.AsEnumerable().Where(
+                    var enumerable = _allData.AsEnumerable().Where(
                         r => r.RowState != DataRowState.Deleted);
                     if (enumerable.Any(r => r[0].ToString() == dataRow[0].ToString()))
                         idx = _allData.Rows.IndexOf(enumerable.First(r => r[0].ToString() == dataRow[0].ToString()));

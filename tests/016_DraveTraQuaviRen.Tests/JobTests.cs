@@ -177,6 +177,32 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void ARowDeletedWhileSearchingIsDeleted()
+        {
+            using (var host = new Host(setup: h => Microsoft.Win32.Registry.SetValue(Host.Options + @"\FONTFORMAT", "RelevantWords", @"\w")))
+            {
+                var kept = new System.Collections.Generic.List<string>();
+                try
+                {
+                    InEditor(host, (editor, grid) =>
+                    {
+                        var search = Field<System.Windows.Forms.ComboBox>(editor, "cbSearchValue");
+                        search.SelectedIndex = search.Items.Add("Welt");
+                        grid.Rows[0].Selected = true;
+                        // the Delete key: the editor's key handler starts the batch, then the grid asks before it removes the row
+                        typeof(EditDB).GetMethod("DgvEntries_KeyDown", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                            .Invoke(editor, new object[] { grid, new System.Windows.Forms.KeyEventArgs(System.Windows.Forms.Keys.Delete) });
+                        typeof(System.Windows.Forms.DataGridView).GetMethod("OnUserDeletingRow", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                            .Invoke(grid, new object[] { new System.Windows.Forms.DataGridViewRowCancelEventArgs(grid.Rows[0]) });
+                        kept.AddRange(Field<System.Data.DataTable>(editor, "_allData").Select().Select(r => r["DSTR_SAID_DE"].ToString()));
+                    });
+                }
+                finally { Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"Software\CV.ConfigurationTranslate\FONTFORMAT"); }
+                Assert.Equal(new[] { "Hallo" }, kept);
+            }
+        }
+
+        [Fact]
         public void AfterAPageChangeAColumnHeaderClickSelectsTheColumn()
         {
             using (var host = new Host())
