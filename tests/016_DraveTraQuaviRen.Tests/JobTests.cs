@@ -103,11 +103,11 @@ namespace QuaviRen.Tests
             }
         }
     
-        /// <summary>Shows the database editor, runs the action once its rows are loaded, then closes it
-        /// (a question is answered with its default button, "yes").</summary>
-        internal static void InEditor(Host host, System.Action<EditDB, System.Windows.Forms.DataGridView> action)
+        /// <summary>Shows the database editor on the drawing (else an empty one), runs the action once
+        /// its rows are loaded, then closes it (a question is answered with its default button, "yes").</summary>
+        internal static void InEditor(Host host, System.Action<EditDB, System.Windows.Forms.DataGridView> action, DocumentData drawing = null)
         {
-            host.Open(Host.Drawing());
+            host.Open(drawing ?? Host.Drawing());
             System.Exception error = null;
             bool done = false;
             host.Answer = form =>
@@ -121,9 +121,13 @@ namespace QuaviRen.Tests
                 if (editor.Visible && grid.RowCount > 1 && !done)
                 {
                     done = true;
-                    try { action(editor, grid); }
-                    catch (System.Exception e) { error = e; }
-                    editor.BeginInvoke((System.Action)editor.Close);
+                    // after this tick: the timer does not tick while a tick runs, so a question the action asks is answered only so
+                    editor.BeginInvoke((System.Action)(() =>
+                    {
+                        try { action(editor, grid); }
+                        catch (System.Exception e) { error = e; }
+                        editor.BeginInvoke((System.Action)editor.Close);
+                    }));
                 }
                 return true;
             };
@@ -133,6 +137,29 @@ namespace QuaviRen.Tests
         }
 
         private static T Field<T>(object owner, string name) => (T)owner.GetType().GetField(name, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(owner);
+
+        [Fact]
+        public void TextsImportedFromTheDrawingReachTheWorkbook()
+        {
+            using (var host = new Host(setup: h => Microsoft.Win32.Registry.SetValue(Host.Options + @"\FONTFORMAT", "RelevantWords", @"\w")))
+            {
+                DocumentData drawing = Host.Drawing(new NoteData { Name = "Note1", Text = "Lager" });
+                drawing.Sheets[0].Tables.Add(new TableData { Name = "Table1", Rows = { new TableRowData { Cells = { "Welle" } } } });
+                try
+                {
+                    // the DE column's header picked, Import, "yes"
+                    InEditor(host, (editor, grid) =>
+                    {
+                        typeof(System.Windows.Forms.DataGridView).GetMethod("OnColumnHeaderMouseClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                            .Invoke(grid, new object[] { new System.Windows.Forms.DataGridViewCellMouseEventArgs(grid.Columns["DSTR_SAID_DE"].Index, -1, 0, 0, new System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, 0, 0, 0)) });
+                        Field<System.Windows.Forms.Button>(editor, "btnImport").PerformClick();
+                    }, drawing);
+                }
+                finally { Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"Software\CV.ConfigurationTranslate\FONTFORMAT"); }
+                string[] lines = System.IO.File.ReadAllLines(System.IO.Path.Combine(host.Folder, "XLIFF_Demo.xlsx"));
+                Assert.Subset(new System.Collections.Generic.HashSet<string>(lines), new System.Collections.Generic.HashSet<string> { "Hallo\tHello", "Welt\tWorld", "Lager", "Welle" });
+            }
+        }
 
         [Fact]
         public void TheEditorsSearchFiltersTheLanguageColumns()
