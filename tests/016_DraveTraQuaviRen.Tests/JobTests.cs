@@ -102,6 +102,33 @@ namespace QuaviRen.Tests
                 Assert.Contains("\nHallo\tHi", System.IO.File.ReadAllText(workbook));
             }
         }
+
+        [Fact]
+        public void RowsDeletedInTheEditorLeaveTheWorkbookWithoutABlankLine()
+        {
+            using (var host = new Host(setup: h => System.IO.File.WriteAllText(System.IO.Path.Combine(h.Folder, "XLIFF_Demo.xlsx"), Host.Workbook.Replace("World\n", "World\nGut\tGood\n"))))
+            {
+                InEditor(host, (editor, grid) =>
+                {
+                    grid.Rows[0].Selected = grid.Rows[1].Selected = true;
+                    // The Delete key as Windows Forms handles it: KeyDown, then for each selected row
+                    // UserDeletingRow, its removal and UserDeletedRow (Mono's grid raises neither).
+                    typeof(EditDB).GetMethod("DgvEntries_KeyDown", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                        .Invoke(editor, new object[] { grid, new System.Windows.Forms.KeyEventArgs(System.Windows.Forms.Keys.Delete) });
+                    foreach (System.Windows.Forms.DataGridViewRow row in grid.SelectedRows.Cast<System.Windows.Forms.DataGridViewRow>().ToList())
+                    {
+                        GridEvent(grid, "OnUserDeletingRow", new System.Windows.Forms.DataGridViewRowCancelEventArgs(row));
+                        ((System.Windows.Forms.CurrencyManager)grid.BindingContext[grid.DataSource]).RemoveAt(row.Index);
+                        GridEvent(grid, "OnUserDeletedRow", new System.Windows.Forms.DataGridViewRowEventArgs(row));
+                    }
+                });
+                // the kept row right under the header: no deleted text and no blank line before it
+                Assert.Contains("DSTR_SAID_PL\nGut\tGood\n[LayerLink]", System.IO.File.ReadAllText(System.IO.Path.Combine(host.Folder, "XLIFF_Demo.xlsx")));
+            }
+        }
+
+        private static void GridEvent(System.Windows.Forms.DataGridView grid, string name, object e) =>
+            typeof(System.Windows.Forms.DataGridView).GetMethod(name, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(grid, new[] { e });
     
         /// <summary>Shows the database editor, runs the action once its rows are loaded, then closes it
         /// (a question is answered with its default button, "yes").</summary>
