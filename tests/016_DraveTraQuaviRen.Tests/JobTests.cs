@@ -246,8 +246,7 @@ namespace QuaviRen.Tests
                         // the Delete key: the editor's key handler starts the batch, then the grid asks before it removes the row
                         typeof(EditDB).GetMethod("DgvEntries_KeyDown", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
                             .Invoke(editor, new object[] { grid, new System.Windows.Forms.KeyEventArgs(System.Windows.Forms.Keys.Delete) });
-                        typeof(System.Windows.Forms.DataGridView).GetMethod("OnUserDeletingRow", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
-                            .Invoke(grid, new object[] { new System.Windows.Forms.DataGridViewRowCancelEventArgs(grid.Rows[0]) });
+                        GridEvent(grid, "OnUserDeletingRow", new System.Windows.Forms.DataGridViewRowCancelEventArgs(grid.Rows[0]));
                         kept.AddRange(Field<System.Data.DataTable>(editor, "_allData").Select().Select(r => r["DSTR_SAID_DE"].ToString()));
                     });
                 }
