@@ -33,9 +33,6 @@ namespace DraveTra.PWBom.Kernel
             sStatus = "";
             saExcelFilePath = "";
 
-            if (config.Rebuild)
-                SwModel.EditRebuild3();
-
             if (sBomNames != string.Empty)
                 sBomNames.Split(';');
 
@@ -43,6 +40,9 @@ namespace DraveTra.PWBom.Kernel
                 ReadConfig(out sStatus, "");
             if (sStatus != "")
                 return false;
+
+            if (config.Rebuild)
+                SwModel.EditRebuild3();
 
             var selMgr = SwModel.SelectionManager as SelectionMgr;
 
@@ -119,13 +119,13 @@ namespace DraveTra.PWBom.Kernel
                                 // Balloons are gathered from both the model view and the sheet
                                 // view, but only when at least one configuration is marked for
                                 // export.
-                                foreach (Note note in swView.GetNotes() as object[])
+                                foreach (Note note in swView.GetNotes() as object[] ?? new object[0])
                                 {
                                     CollectBomBalloons(note, tableData);
                                 }
 
                                 if (swDrawV != null)
-                                    foreach (Note note in swDrawV.GetNotes() as object[])
+                                    foreach (Note note in swDrawV.GetNotes() as object[] ?? new object[0])
                                     {
                                         CollectBomBalloons(note, tableData);
                                     }
