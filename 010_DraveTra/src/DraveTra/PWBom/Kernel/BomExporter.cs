@@ -208,13 +208,16 @@ namespace DraveTra.PWBom.Kernel
             CTable firstBomTable = pBomTables.First().Value;
 
             Excel.Workbook wrkBook = CreateExportWorkbook(pActive, firstBomTable, exportItem, ref Errors, out sOutFileName, out fName);
+            if (wrkBook == null)
+            {
+                return false;
+            }
             
             pActive.Calculation = Excel.XlCalculation.xlCalculationManual;
             // Later sheets are created as copies of this first sheet, so whatever the template
             // sheet holds is repeated on every table's sheet. If CreateExportWorkbook returned
             // null (no Excel instance, the export flag is off, the folder can't be created, or the
-            // name can't be generated), this dereference throws, because the result is not
-            // checked.
+            // name can't be generated), the method has already returned false before this point.
             Excel.Worksheet pWrksheetToReturn = wrkBook.Worksheets[1];
 
             //Creation des feuilles Excel pour tous les tableaux de BOM
@@ -342,9 +345,9 @@ namespace DraveTra.PWBom.Kernel
             {
                 WriteLog(string.Format("Unable to save Excel to  :  {0}  with error " + ex.Message, sOutFileName), true, true);
                 pActive.Visible = true;
-                // Save failures still return true. The caller learns of them only through the log,
-                // and Excel is made visible so the user can see the unsaved workbook.
-                return true;
+                // Save failures return false, and Excel is made visible so the user can see the
+                // unsaved workbook.
+                return false;
             }
             finally
             {
@@ -547,7 +550,7 @@ namespace DraveTra.PWBom.Kernel
             {
                 WriteLog(string.Format("Unable to save Excel to  :  {0}  with error " + ex.Message, sOutFileName), true, true);
                 pActive.Visible = true;
-                return true;
+                return false;
             }
 
             finally
@@ -595,7 +598,7 @@ namespace DraveTra.PWBom.Kernel
                             }
                             else
                             {
-                                additionalName = System.IO.Path.Combine(exportItem.ExportFolder, fName + ".pdf");
+                                additionalName = System.IO.Path.Combine(exportItem.ExportFolder.Length == 0 ? "?" : exportItem.ExportFolder, fName + ".pdf");
                             }
                             additionalName = additionalName.Replace("?", System.IO.Path.GetDirectoryName(pPath));
                             additionalName = additionalName.Replace("$", System.IO.Path.GetDirectoryName(pPath));
@@ -608,7 +611,7 @@ namespace DraveTra.PWBom.Kernel
                             }
                             else
                             {
-                                additionalName = System.IO.Path.Combine(exportItem.ExportFolder, fName +  ".csv");
+                                additionalName = System.IO.Path.Combine(exportItem.ExportFolder.Length == 0 ? "?" : exportItem.ExportFolder, fName +  ".csv");
                             }
                             additionalName = additionalName.Replace("?", System.IO.Path.GetDirectoryName(pPath));
                             additionalName = additionalName.Replace("$", System.IO.Path.GetDirectoryName(pPath));
