@@ -60,5 +60,17 @@ namespace QuaneNo.Tests
             using (Program program = new Program(true, null, "/file_list", "Project7"))
                 Assert.Equal("project7", program.Get<cSettings>("settings").file_list_alternative);
         }
+
+        [Fact]
+        public void DoubleClickOnATypedPathSuggestsANameBesideIt()
+        {
+            using (Program program = new Program())
+            {
+                TextBox path = program.Get<TextBox>("filePathTextBox");
+                path.Text = Path.Combine(program.Folder, "A.sldprt");
+                program.Click("SuggestMainFilePath");
+                Assert.StartsWith(Path.Combine(program.Folder, "A"), path.Text);
+            }
+        }
     }
 }
