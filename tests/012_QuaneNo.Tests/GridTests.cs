@@ -165,5 +165,25 @@ namespace QuaneNo.Tests
                 Assert.Equal("Steel B", b.Cells["Material"].Value);
             }
         }
+
+        [Fact]
+        public void TheCutListColumnFilterKeepsTheBodyValues()
+        {
+            using (Program program = new Program(true))
+            {
+                string a = program.Part("A");
+                var data = Program.Read(a);
+                data.Features[0].SubFeatures[0].Properties.Add(new SolidWorks.Interop.Impl.Data.PropertyData { Name = "Description", Value = "Flat bar" });
+                Program.Write(a, data);
+                program.Get<ListBox>("fileListBox").Items.Add(a);
+                program.Click("RunUpdate");
+                // The filter lists the file property names; the ticked one stays shown.
+                program.Click("OpenThirdFilterForm");
+                FormGridFilter filter = Application.OpenForms.OfType<FormGridFilter>().Single();
+                filter.clbData.SetItemChecked(filter.clbData.Items.IndexOf("Description"), true);
+                filter.btnOk.PerformClick();
+                Assert.Equal("Flat bar", Row(program.Get<DataGridView>("cutlistGrid"), a).Cells["Description"].Value);
+            }
+        }
     }
 }

@@ -321,7 +321,7 @@ namespace QuaneNo
                                                     }
                                                     else // we're pulling props from the bodies
                                                     {
-                                                        int bodyIndex = config.CutlistItemNames.FindIndex(columnState.MatchesTargetColumn4);
+                                                        int bodyIndex = config.CutlistItemNames.FindIndex(rowState.MatchesCutlistName);
                                                         cCutlistItem bodyForCfg = null;
                                                         if (bodyIndex != -1) bodyForCfg = config.CutlistItemValues[bodyIndex];
 
