@@ -185,5 +185,25 @@ namespace QuaneNo.Tests
                 Assert.Equal("Flat bar", Row(program.Get<DataGridView>("cutlistGrid"), a).Cells["Description"].Value);
             }
         }
+
+        [Fact]
+        public void ReplaceChangesEveryMatchingColumnOfARow()
+        {
+            using (Program program = Loaded("A"))
+            {
+                DataGridView main = program.Get<DataGridView>("MainDataGrid");
+                DataGridViewRow a = Row(main, Path.Combine(program.Folder, "A.sldprt"));
+                using (QuaneNoStandalone.FormInput input = new QuaneNoStandalone.FormInput(1, null))
+                {
+                    input.comboBox1.Text = "A";
+                    input.textBox2.Text = "B";
+                    input.selectedColumns.Add(main.Columns["Material"].Index);
+                    input.selectedColumns.Add(main.Columns["Description"].Index);
+                    program.Call("ExecuteSearchAndReplace", input, main, program.Get<QuaneNoStandalone.UndoRedoManager>("mainUndoManager"), program.Get<ToolStripMenuItem>("MainUndoMenuItem"), program.Get<ToolStripMenuItem>("MainRedoMenuItem"), false);
+                }
+                Assert.Equal("Steel B", a.Cells["Material"].Value);
+                Assert.Equal("Plate B", a.Cells["Description"].Value);
+            }
+        }
     }
 }

@@ -105,7 +105,8 @@ namespace QuaneNo
                             // are dropped before the undo entry is pushed.
                             manager.ClearStacks(StackType_e.REDO);
                             DocumentPropertyHelpers.PushUndoEntry(dgv, manager, btnUndo, btnRedo, lrow, lcol, lo, ChangeMode.Modify);
-                            ((DataView)dgv.DataSource).Table.Rows[DocumentPropertyHelpers.GetRowIndex(dgv, matchRow.Index)].SetField(lcol[0], lo[0]);
+                            for (int i = 0; i < lcol.Count; i++)
+                                ((DataView)dgv.DataSource).Table.Rows[DocumentPropertyHelpers.GetRowIndex(dgv, matchRow.Index)].SetField(DocumentPropertyHelpers.GetColumnOrdinal(dgv, lcol[i]), lo[i]);
                         }
                     }
                 }
