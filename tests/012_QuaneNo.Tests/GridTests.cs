@@ -205,5 +205,21 @@ namespace QuaneNo.Tests
                 Assert.Equal("Plate B", a.Cells["Description"].Value);
             }
         }
+
+        [Fact]
+        public void PastesTwoValuesIntoTwoCellsOffTheDiagonal()
+        {
+            using (Program program = Loaded("A", "B"))
+            {
+                DataGridView main = program.Get<DataGridView>("MainDataGrid");
+                // The upper cell lies right of the lower one (the columns stand in name order), so
+                // no selected cell is the top-left one.
+                main.CurrentCell = main.Rows[0].Cells["Material"];
+                main.Rows[1].Cells["Description"].Selected = true;
+                Clipboard.SetText("Brass\tCopper");
+                program.Click("MarkMainChanges");
+                Assert.Equal("Brass", main.Rows[0].Cells["Material"].Value);
+            }
+        }
     }
 }

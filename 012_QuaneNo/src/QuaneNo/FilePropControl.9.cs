@@ -85,7 +85,7 @@ namespace QuaneNo
 				int minColumnIndex = (from DataGridViewCell cell in grid.SelectedCells select cell.ColumnIndex).Min();
 				// The top-left cell of the selection anchors the block, whatever order the cells
 				// were selected in.
-				DataGridViewCell startCell = (from DataGridViewCell cell in grid.SelectedCells where cell.RowIndex == minRowIndex && cell.ColumnIndex == minColumnIndex select cell).First() ?? grid.SelectedCells[0];
+				DataGridViewCell startCell = (from DataGridViewCell cell in grid.SelectedCells where cell.RowIndex == minRowIndex && cell.ColumnIndex == minColumnIndex select cell).FirstOrDefault() ?? grid.SelectedCells[0];
 				if (startCell == null)
 					return;
 				int rowIndex = startCell.RowIndex;
