@@ -440,6 +440,8 @@ namespace QuaneNo
                         }
                         if (document != null)
                         {
+                            this.Grid.Invoke(new MethodInvoker(delegate
+                            {
                             // When the HighlightAllRows flag is set, every matched row gets the
                             // light band. Otherwise only editable documents are banded.
                             if (this.HighlightAllRows || document.IsEditable)
@@ -468,12 +470,13 @@ namespace QuaneNo
                                 // Setting the row to read-only stops any edit of a locked
                                 // document's properties in the grid.
                                 dataGridViewRow.ReadOnly = true;
-                                // This style change is made on a grid row from the worker thread
-                                // and is not marshalled through Invoke.
+                                // This style change runs on the UI thread through the Invoke
+                                // that wraps this block.
                                 dataGridViewRow.DefaultCellStyle.BackColor =
                                     SolidWorksPropertySync.DocumentPropertyHelpers.ArgbToColor(SolidWorksPropertySync.DocumentPropertyHelpers
                                         .MutedTextArgb);
                             }
+                            }));
                         }
                         // Progress is reported for every row, including rows with no matching
                         // document, so the bar still reaches the end.
