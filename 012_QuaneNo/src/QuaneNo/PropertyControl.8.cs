@@ -50,6 +50,9 @@ namespace QuaneNo
                     cutLists.Add(name);
                 }
             }
+            // True is set only when a cut list has been matched, so with no matching cut list
+            // the method returns false; any failed deletion clears it for good.
+            returnVal = cutLists.Count > 0;
             foreach (var currentCutList in cutLists)
             {
                 var localProperties = new StringCollection();
@@ -77,9 +80,6 @@ namespace QuaneNo
                         }
                     }
                 }
-                // True is set only once a cut list has been matched, so with no matching cut list
-                // the method returns false; any later failed deletion clears it again.
-                returnVal = true;
                 foreach (var currentPropertyName in localProperties)
                 {
                     var useProperty = true;
