@@ -165,5 +165,36 @@ namespace QuaneNo.Tests
                 File.Delete(ini);
             }
         }
+
+        [Fact]
+        public void CopyingACutListPropertyToTheFileReportsSuccess()
+        {
+            string ini = Path.Combine(Path.GetTempPath(), "QuaneNo.Tests", Guid.NewGuid().ToString("N") + ".ini");
+            Directory.CreateDirectory(Path.GetDirectoryName(ini));
+            File.WriteAllText(ini, "");
+            try
+            {
+                using (Program program = new Program(false, ini))
+                {
+                    string a = program.Part("A");
+                    program.Get<ListBox>("fileListBox").Items.Add(a);
+                    PropertyControl custom = program.Get<PropertyControl>("customPropertyControl");
+                    Program.Get<CheckBox>(custom, "b3eCheck").Checked = true;
+                    DataGridView copy = Program.Get<DataGridView>(custom, "seventhGrid");
+                    DataGridViewRow row = copy.Rows[copy.Rows.Add()];
+                    row.Cells[Program.Get<DataGridViewColumn>(custom, "summaryKeyColumn").Index].Value = "LENGTH";
+                    row.Cells[Program.Get<DataGridViewColumn>(custom, "summaryValueColumn").Index].Value = "Cut-List-Item1";
+                    program.Click("RunUpdate");
+                    string[] status = program.Get<ListBox>("cutlistList").Items.Cast<string>().ToArray();
+                    Assert.Equal("100", Program.Read(a).Properties.Single(p => p.Name == "LENGTH").Value);
+                    Assert.Contains(status, s => s.StartsWith("Sub-Properties updated"));
+                    Assert.DoesNotContain(status, s => s.StartsWith("Failed"));
+                }
+            }
+            finally
+            {
+                File.Delete(ini);
+            }
+        }
     }
 }

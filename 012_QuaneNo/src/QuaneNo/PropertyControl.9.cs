@@ -303,6 +303,7 @@ namespace QuaneNo
             string[] keys = cutListSection.GetKeys();
             string[] values = cutListSection.GetValues();
             string[] configs = cutListSection.GetConfigNames();
+            success = true;
             // This branch tests the propertyType field, not the type parameter. The inner checks
             // use both.
             if (propertyType == PropertyType_e.CutList)
@@ -397,6 +398,7 @@ namespace QuaneNo
                     }
                 }
             }
+            success = true;
             // Despite its name, configName holds a cut-list item name throughout this loop.
             foreach (string configName in configs)
             {
