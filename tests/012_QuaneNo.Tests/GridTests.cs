@@ -221,5 +221,33 @@ namespace QuaneNo.Tests
                 Assert.Equal("Brass", main.Rows[0].Cells["Material"].Value);
             }
         }
+
+        [Fact]
+        public void CutListPropertiesClearedAndAddedKeepTheirSavedValuesWhenTheGridsReload()
+        {
+            using (Program program = Loaded("A"))
+            {
+                DataGridView cutlist = program.Get<DataGridView>("cutlistGrid");
+                string a = Path.Combine(program.Folder, "A.sldprt");
+                program.OnDialog = form =>
+                {
+                    if (!(form is QuaneNoStandalone.FormInput input))
+                        return false;
+                    input.comboBox1.Text = "WIDTH";
+                    form.BeginInvoke(new Action(input.button1.PerformClick));
+                    return true;
+                };
+                program.Click("AddCutlistProperty");
+                Edit(cutlist, Row(cutlist, a), "LENGTH", null);
+                Edit(cutlist, Row(cutlist, a), "WIDTH", "40");
+                program.Click("HandleSaveRequested");
+                Assert.DoesNotContain(Program.Read(a).Features[0].SubFeatures[0].Properties, p => p.Name == "LENGTH");
+                // The "No questions" tick rebuilds the grids from the properties held since the
+                // files were loaded and saved.
+                program.Click("OnColorCheckChanged");
+                Assert.Equal("", Convert.ToString(Row(cutlist, a).Cells["LENGTH"].Value));
+                Assert.Equal("40", Row(cutlist, a).Cells["WIDTH"].Value);
+            }
+        }
     }
 }

@@ -910,12 +910,12 @@ namespace SolidWorksPropertySync
                                                 if (projectDocument7.ConfigNames.Where(syncContext.MatchesConfigNameE).Any())
                                                 {
                                                     QuaneNo.cConfig cConfig4 = projectDocument7.Configurations.Where(syncContext.MatchesConfigObjectE).First();
-                                                    if (cConfig4.ConfigPropertyNames.Where(columnMatcher.MatchesColumnNameL).Any())
+                                                    if (cConfig4.CutlistItemNames.Where(syncContext.MatchesCutlistNameA).Any())
                                                     {
                                                         QuaneNo.cCutlistItem cCutlistItem = cConfig4.CutlistItemValues.Where(syncContext.MatchesCutlistItemA).First();
-                                                        if (cCutlistItem.CutlistItemPropertyNames.Where(syncContext.MatchesCutlistNameA).Any())
+                                                        if (cCutlistItem.CutlistItemPropertyNames.Where(columnMatcher.MatchesColumnNameL).Any())
                                                         {
-                                                            int _index = cCutlistItem.CutlistItemPropertyNames.IndexOf(syncContext.CutlistItem.Name);
+                                                            int _index = cCutlistItem.CutlistItemPropertyNames.IndexOf(columnMatcher.Column.ColumnName);
                                                             if (_index != -1)
                                                             {
                                                                 cCutlistItem.CutlistItemPropertyNames.RemoveAt(_index);
@@ -983,12 +983,12 @@ namespace SolidWorksPropertySync
                                                 if (projectDocument9.ConfigNames.Where(syncContext.MatchesConfigNameG).Any())
                                                 {
                                                     QuaneNo.cConfig cConfig6 = projectDocument9.Configurations.Where(syncContext.MatchesConfigObjectG).First();
-                                                    if (cConfig6.ConfigPropertyNames.Where(columnMatcher.MatchesColumnNameN).Any())
+                                                    if (cConfig6.CutlistItemNames.Where(syncContext.MatchesCutlistNameC).Any())
                                                     {
                                                         QuaneNo.cCutlistItem cCutlistItem3 = cConfig6.CutlistItemValues.Where(syncContext.MatchesCutlistItemC).First();
-                                                        if (!cCutlistItem3.CutlistItemPropertyNames.Where(syncContext.MatchesCutlistNameC).Any())
+                                                        if (!cCutlistItem3.CutlistItemPropertyNames.Where(columnMatcher.MatchesColumnNameN).Any())
                                                         {
-                                                            cCutlistItem3.CutlistItemPropertyNames.Add(syncContext.CutlistItem.Name);
+                                                            cCutlistItem3.CutlistItemPropertyNames.Add(columnMatcher.Column.ColumnName);
                                                             cCutlistItem3.CutlistItemPropertyValues.Add(new QuaneNo.cProperty(syncContext.SourceRow.ItemArray[_curIdx].ToString(), syncContext.SourceRow.ItemArray[_curIdx].ToString()));
                                                             // New cut-list entries are recorded as editable.
                                                             cCutlistItem3.CutlistItemPropertyEditable.Add(true);
