@@ -56,6 +56,8 @@ namespace DraveTra.QuaneRa
             if (!handlingSelection)
             {
                 handlingSelection = true;
+                try
+                {
                 SolidWorks.Interop.sldworks.ModelDoc2 model = (SolidWorks.Interop.sldworks.ModelDoc2)drawingDoc;
                 SolidWorks.Interop.sldworks.SelectionMgr selectionMgr = (SolidWorks.Interop.sldworks.SelectionMgr)model.SelectionManager;
                 // Acts only on a single selected item of type 35, which is then cast to a surface
@@ -75,9 +77,13 @@ namespace DraveTra.QuaneRa
                         Application.DoEvents();
                     }
                 }
-                // Not in a finally block, so an exception above would leave the flag set and
-                // ignore later selections.
-                handlingSelection = false;
+                }
+                finally
+                {
+                    // Reset in a finally block, so an exception above cannot leave the flag set and
+                    // ignore later selections.
+                    handlingSelection = false;
+                }
             }
             return 0;
         }
