@@ -401,21 +401,22 @@ namespace DraveTra.QuaneRa.Models {
 				var current = this.SymbolDataValue as SFSymbolData_1302_1992;
 				if ((current != null)) {
 					// Each field is checked in order. Any field that is smaller returns true at
-					// once. A field that is equal or larger passes on to the next check.
-					if (current.MaximumRoughness.CompareTo(deriveObj.MaximumRoughness) < 0) {
-						return true;
+					// once, and any field that is larger returns false at once. A field that is
+					// equal passes on to the next check.
+					if (current.MaximumRoughness.CompareTo(deriveObj.MaximumRoughness) != 0) {
+						return current.MaximumRoughness.CompareTo(deriveObj.MaximumRoughness) < 0;
 					}
 
-					if (current.MinimumRoughness.CompareTo(deriveObj.MinimumRoughness) < 0) {
-						return true;
+					if (current.MinimumRoughness.CompareTo(deriveObj.MinimumRoughness) != 0) {
+						return current.MinimumRoughness.CompareTo(deriveObj.MinimumRoughness) < 0;
 					}
 
-					if (current.MaterialRemovalAllowance.CompareTo(deriveObj.MaterialRemovalAllowance) < 0) {
-						return true;
+					if (current.MaterialRemovalAllowance.CompareTo(deriveObj.MaterialRemovalAllowance) != 0) {
+						return current.MaterialRemovalAllowance.CompareTo(deriveObj.MaterialRemovalAllowance) < 0;
 					}
 
-					if (current.SamplingLength.CompareTo(deriveObj.SamplingLength) < 0) {
-						return true;
+					if (current.SamplingLength.CompareTo(deriveObj.SamplingLength) != 0) {
+						return current.SamplingLength.CompareTo(deriveObj.SamplingLength) < 0;
 					}
 
 					// Values that both carry the same unit are compared by their numbers.
@@ -446,15 +447,15 @@ namespace DraveTra.QuaneRa.Models {
 							dblValue75 = 0;
 						}
 
-						if (dblValue50 < dblValue75) {
-							return true;
+						if (dblValue50 != dblValue75) {
+							return dblValue50 < dblValue75;
 						}
-					} else if (current.OtherRoughnessValue.CompareTo(deriveObj.OtherRoughnessValue) < 0) {
-						return true;
+					} else if (current.OtherRoughnessValue.CompareTo(deriveObj.OtherRoughnessValue) != 0) {
+						return current.OtherRoughnessValue.CompareTo(deriveObj.OtherRoughnessValue) < 0;
 					}
 
-					if (current.RoughnessSpacing.CompareTo(deriveObj.RoughnessSpacing) < 0) {
-						return true;
+					if (current.RoughnessSpacing.CompareTo(deriveObj.RoughnessSpacing) != 0) {
+						return current.RoughnessSpacing.CompareTo(deriveObj.RoughnessSpacing) < 0;
 					}
 
 					// The production method is used only as a final tiebreak, when everything else
