@@ -367,14 +367,22 @@ namespace DraveTra.QuaneRa.Models
                 if (SymbolDataValue is Iso21920SymbolData data21920_2)
                 {
                     // The string comparisons use the current culture, not ordinal order. A greater
-                    // field does not return false; checking simply continues with the next field.
+                    // maximum or minimum roughness returns false; otherwise checking continues with the next field.
                     if (data21920_2.MaximumRoughness.CompareTo(data21920.MaximumRoughness) < 0)
                     {
                         return true;
                     }
+                    if (data21920_2.MaximumRoughness.CompareTo(data21920.MaximumRoughness) > 0)
+                    {
+                        return false;
+                    }
                     if (data21920_2.MinimumRoughness.CompareTo(data21920.MinimumRoughness) < 0)
                     {
                         return true;
+                    }
+                    if (data21920_2.MinimumRoughness.CompareTo(data21920.MinimumRoughness) > 0)
+                    {
+                        return false;
                     }
                     // Lowering uses the current culture, and Strings.ISO_ROUGHNESS_MAX must be
                     // lowercase to be found.
