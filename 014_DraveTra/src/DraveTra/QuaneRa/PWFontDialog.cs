@@ -141,9 +141,10 @@ namespace DraveTra.QuaneRa
                     Double.TryParse(tb_sizeMM.Text.Replace(",", "."), out db);
 
                     // Zero, negative or unparsable input is reset to the lower limit of 0,6 mm and
-                    // 2 px. db keeps its old value, so the pixel box is then recomputed from that.
+                    // 2 px. db is set to the limit as well, so the pixel box below is recomputed from it.
                     if (db <= 0)
                     {
+                        db = 0.6;
                         tb_sizeMM.Text = "0,6";
                         tb_sizePixel.Text = "2";
 
@@ -154,6 +155,7 @@ namespace DraveTra.QuaneRa
                     // The upper limit matches 4096 px at 96 DPI: 4096 * 25.4 / 96 = 1083.73 mm.
                     if (db > 1083.73)
                     {
+                        db = 1083.72;
                         tb_sizeMM.Text = "1083,72";
                         tb_sizePixel.Text = "4096";
 
