@@ -72,7 +72,8 @@ namespace DraveTra.QuaneRa
             // The surface-texture variant is read only for these JIS types. For every other type
             // textureType keeps its previous or default value. CalculateWidthHeight and IsEqual
             // read it only for the JIS types.
-            if (symbolType == swSFSymType_e.swSFJIS_Machining_Req || symbolType == swSFSymType_e.swSFJIS_Basic)
+            if (symbolType == swSFSymType_e.swSFJIS_Machining_Req || symbolType == swSFSymType_e.swSFJIS_Basic
+                || symbolType == swSFSymType_e.swSFJIS_No_Machining)
             {
                 textureType = (swSFSymType_e)poSFSymbol.GetSymbolSurfaceTexture();
             }
@@ -456,7 +457,7 @@ namespace DraveTra.QuaneRa
                 return true;
             }
             // Production method decides only when all other fields are equal.
-            if (IsEqual(poSFSymbol, false) && productionMethod.CompareTo(poSFSymbol.ProductionMethod) > 0)
+            if (IsEqual(poSFSymbol, false) && productionMethod.CompareTo(poSFSymbol.ProductionMethod) < 0)
             {
                 return true;
             }
