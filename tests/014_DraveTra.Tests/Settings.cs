@@ -50,6 +50,35 @@ namespace QuaneRa.Tests
         }
 
         [Fact]
+        public void SaveAcceptsTheIniWithABehaviourSymbolSection()
+        {
+            using (var host = new Host())
+            {
+                host.Open(Host.Drawing());
+                File.AppendAllText(host.IniFile, "\r\n[VerhaltensSymbol1]\r\nAutomatischeAuswahl=1\r\nSameAlways=1\r\nZusatz=A\r\n_AUTOACTIVE_=1\r\n");
+                host.Addin.GetOptions().Reload(host.IniFile, null);
+                bool changed = false;
+                host.OnDialog(form =>
+                {
+                    if (form is SettingsForm && !changed)
+                    {
+                        changed = true;
+                        Field<CheckBox>(form, "showPreviewCheckBox").Checked = true;
+                        form.BeginInvoke(new System.Action(() =>
+                        {
+                            Field<Button>(form, "saveButton").PerformClick();
+                            form.Close();
+                        }));
+                    }
+                    else if (!(form is SettingsForm))
+                        form.Close();
+                });
+                host.Addin.Settings();
+                Assert.Contains("RegenUpdate=1", File.ReadAllText(host.IniFile));
+            }
+        }
+
+        [Fact]
         public void CancelLeavesTheIniAsItWas()
         {
             using (var host = new Host())

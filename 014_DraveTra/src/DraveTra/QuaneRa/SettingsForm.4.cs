@@ -98,7 +98,7 @@ namespace DraveTra.QuaneRa
                     {
                         continue;
                     }
-                    if (this.layersGrid.Rows[i].Cells[0].Value != null && !this.layersGrid.Rows[i].Cells[0].Value.ToString().ToLower().StartsWith(RenderResource.对象_无对象))
+                    if (this.layersGrid.Rows[i].Cells[0].Value != null && this.layersGrid.Rows[i].Cells[0].Value.ToString().ToLower().StartsWith(RenderResource.对象_无对象))
                     {
                         bres = false;
                         this.layersGrid.Rows[i].Cells[0].Style.BackColor = Color.Tomato;
