@@ -46,6 +46,25 @@ namespace QuaneRa.Tests
             }
         }
 
+        /// <summary>Selects the sheet's only block, opens the edit dialog on it and enters the value.</summary>
+        private static SwDocument ShowEditWstOn(Host host, DocumentData drawing)
+        {
+            SwDocument document = host.Open(drawing);
+            var instance = new SwSketchBlockInstance(document, document.Data.Sheets[0], document.Data.Sheets[0].BlockInstances[0]);
+            instance.Select(false, null);
+            Assert.Equal(1, host.Addin.EnableEditWST());
+            bool entered = false;
+            host.OnDialog(form =>
+            {
+                // once the dialog's own loop runs
+                if (form is wstForm && !entered)
+                    form.BeginInvoke(new System.Action(() => EnterValue(form)));
+                entered |= form is wstForm;
+            });
+            host.Addin.ShowEditWST();
+            return document;
+        }
+
         [Fact]
         public void ShowEditWstRewritesTheSelectedBlocksValue()
         {
@@ -53,22 +72,26 @@ namespace QuaneRa.Tests
             {
                 DocumentData drawing = Host.Drawing();
                 Host.AddWstBlock(drawing, "#18942#19042", 0.05, 0.1, "#19090", "1x#159221.6");
-                SwDocument document = host.Open(drawing);
-                var instance = new SwSketchBlockInstance(document, document.Data.Sheets[0], document.Data.Sheets[0].BlockInstances[0]);
-                instance.Select(false, null);
-                Assert.Equal(1, host.Addin.EnableEditWST());
-                bool entered = false;
-                host.OnDialog(form =>
-                {
-                    // once the dialog's own loop runs
-                    if (form is wstForm && !entered)
-                        form.BeginInvoke(new System.Action(() => EnterValue(form)));
-                    entered |= form is wstForm;
-                });
-                host.Addin.ShowEditWST();
+                // the add-in knows its symbols by a hidden text in the block's name
+                drawing.BlockDefinitions[0].Name = drawing.Sheets[0].BlockInstances[0].Block = "#18942#19566";
+                SwDocument document = ShowEditWstOn(host, drawing);
                 BlockInstanceData block = document.Data.Sheets[0].BlockInstances.Single();
                 Assert.Equal("2x#159220.5mm x 45deg", block.Attributes.Single(a => a.Name == "#19060").Value);
                 Assert.Equal("", block.Attributes.Single(a => a.Name == "#19090").Value);
+            }
+        }
+
+        [Fact]
+        public void ShowEditWstOnAnotherBlockInsertsASymbolAndLeavesThatBlock()
+        {
+            using (var host = new Host())
+            {
+                DocumentData drawing = Host.Drawing();
+                Host.AddWstBlock(drawing, "#18942#19042", 0.05, 0.1, "#19090", "1x#159221.6");
+                SwDocument document = ShowEditWstOn(host, drawing);
+                var blocks = document.Data.Sheets[0].BlockInstances;
+                Assert.Equal("1x#159221.6", blocks[0].Attributes.Single(a => a.Name == "#19090").Value);
+                Assert.Equal("2x#159220.5mm x 45deg", blocks[1].Attributes.Single(a => a.Name == "#19060").Value);
             }
         }
 

@@ -472,8 +472,7 @@ namespace DraveTra.QuaneRa {
                 Feature blockFeature = sbd.GetFeature();
                 // Only blocks whose lower-cased feature name contains this text are treated as
                 // this add-in's symbols; any other selected block falls through to the insert
-                // layout below while editedBlockInstance stays set, so OK still writes attributes
-                // into that block.
+                // layout below with editedBlockInstance cleared, so OK inserts a new symbol.
                 if ((blockFeature.Name.ToLower().Contains(StringTable.StringTable.OT6dmPHBZC(19566)) == true)) {
                     // In edit mode the symbol type and the one/two value choice are fixed, because
                     // okButton_Click only rewrites attributes of the existing block and never
@@ -625,6 +624,7 @@ namespace DraveTra.QuaneRa {
                     symbolPictureBox.Image = symbolImage;
                 }
                 else {
+                    editedBlockInstance = null;
                     symbolTypeGroupBox.Enabled = true;
                     twoValuesCheckBox.Enabled = true;
                     Text = StringTable.StringTable.OT6dmPHBZC(17874);
