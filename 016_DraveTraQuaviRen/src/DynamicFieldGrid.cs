@@ -161,8 +161,15 @@ namespace DraveTra.QuaviRen
             System.Threading.Tasks.Task<string> task = System.Threading.Tasks.Task.Factory.StartNew(() => UserPrincipal.Current.EmailAddress);
             // If the wait times out the task keeps running in the background, its result is
             // ignored and the row starts empty.
-            if (task.Wait(TimeSpan.FromSeconds(1)))
-                email = task.Result;
+            try
+            {
+                if (task.Wait(TimeSpan.FromSeconds(1)))
+                    email = task.Result;
+            }
+            catch (AggregateException)
+            {
+                // A failed lookup leaves the row empty.
+            }
 
             return email;
         }

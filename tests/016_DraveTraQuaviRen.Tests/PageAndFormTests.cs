@@ -109,5 +109,18 @@ namespace QuaviRen.Tests
                     Assert.NotNull(editor);
             }
         }
+
+        [Fact]
+        public void TheReportFieldsOpenWithAnEmailField()
+        {
+            using (var host = new Host())
+            {
+                // the user's address is looked up for it; a lookup that fails leaves the field empty
+                string fields = System.IO.Path.Combine(host.Folder, "fields.ini");
+                System.IO.File.WriteAllText(fields, "[Mail]\nHeader=Email\n");
+                new DynamicFieldGrid(host.Addin.QuaviRen, fields).Init();
+                Assert.Equal(new[] { "FormFailedTranslations_ExportHeaders" }, host.Dialogs);
+            }
+        }
     }
 }
