@@ -35,7 +35,14 @@ namespace DraveTra.QuaviRen
 		public FormSelectMatch(List<List<string>> rows)
 		{
 			InitializeComponent();
-			dataGridView1.DataSource = rows;
+			foreach (List<string> row in rows)
+			{
+				while (dataGridView1.ColumnCount < Math.Max(1, row.Count))
+				{
+					dataGridView1.Columns.Add("", "");
+				}
+				dataGridView1.Rows.Add(row.ToArray());
+			}
 			dataGridView1.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
 		}
 

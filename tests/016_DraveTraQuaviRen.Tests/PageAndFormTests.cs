@@ -122,5 +122,15 @@ namespace QuaviRen.Tests
                 Assert.Equal(new[] { "FormFailedTranslations_ExportHeaders" }, host.Dialogs);
             }
         }
+
+        [Fact]
+        public void TheMatchPickerShowsTheMatches()
+        {
+            using (var picker = new FormSelectMatch(new[] { new[] { "Hallo", "Hello" }, new[] { "Welt", "World" } }.Select(m => m.ToList()).ToList()))
+            {
+                picker.Show();
+                Assert.Equal("World", picker.dataGridView1.Rows[1].Cells[1].Value);
+            }
+        }
     }
 }
