@@ -374,7 +374,8 @@ namespace DraveTra.QuaviRen
                 return;
             }
 
-            translate.ODBC.Open(mainLanguage, refLanguage, out dataTable, 0);
+            DataTable loadedTable;
+            translate.ODBC.Open(mainLanguage, refLanguage, out loadedTable, 0);
 
             bool layerLinked = false;
 
@@ -681,6 +682,12 @@ namespace DraveTra.QuaviRen
                     // With the reference column hidden, the search runs over the full table from
                     // all groups, ignoring the group filter.
                     bool m = translate.ODBC.Open(mainLanguage, refLanguage, out dataTable, 0);
+
+                    if (!m)
+                        return false;
+
+                    if (!(dataTable == null))
+                        dataTable = new DataView(dataTable).ToTable(false, fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(3702), global::QuaviRen.NoteTextHelper.AddPrefix(mainLanguage));
 
                     if (!translate.ODBC.SearchAll(tCbx_SearchPhrase.Text, ref dataTable))
 
