@@ -48,7 +48,8 @@ namespace DraveTra.QuaviRen.Interface
 		~icQuaviRen()
 		{
 			// Report
-			this.pwt.Log("QuaviRen API interface stopped.", true, true);
+			if (this.pwt != null)
+				this.pwt.Log("QuaviRen API interface stopped.", true, true);
 
 			// Kill translator engine
 			this.pwt = null;
