@@ -99,6 +99,12 @@ namespace DraveTra.QuaviRen.Kernel
             set { m_CurrentLinkLayer = value; }
         }
 
+        ModelDoc2 m_AttrModel = null;
+        private ModelDoc2 AttrModel
+        {
+            get { return m_AttrModel ?? SwModel; }
+        }
+
         String m_AttrName;
         public String AttributeName
         {
@@ -329,7 +335,7 @@ namespace DraveTra.QuaviRen.Kernel
                 // so logging never breaks the caller.
                 using (EventLog eventLog = new EventLog(@"DraveTra.QuaviRen"))
                 {
-                    eventLog.Source = @"";
+                    eventLog.Source = @"DraveTra.QuaviRen";
                     eventLog.WriteEntry(sMessage, System.Diagnostics.EventLogEntryType.Information);
                 }
             }
@@ -741,6 +747,7 @@ namespace DraveTra.QuaviRen.Kernel
             }
 
             SolidWorks.Interop.sldworks.Attribute swAttr = null;
+            m_AttrModel = swModel;
 
             //Attribut anlegen oder das vorhandene holen - egal
             try
@@ -763,6 +770,10 @@ namespace DraveTra.QuaviRen.Kernel
             {
                 Log("Fehler bei Abfrage oder Erstellung des Attribut-Feature: " + ex.Message + Environment.NewLine + ex.StackTrace);
                 return false;
+            }
+            finally
+            {
+                m_AttrModel = null;
             }
 
 
@@ -958,11 +969,11 @@ namespace DraveTra.QuaviRen.Kernel
         {
             oAttributeInstance = null;
 
-            if (SwModel == null)
+            if (AttrModel == null)
                 return false;
 
-            int nFeatCount = SwModel.FeatureManager.GetFeatureCount(true);
-            SolidWorks.Interop.sldworks.Feature swFeat = SwModel.FirstFeature();
+            int nFeatCount = AttrModel.FeatureManager.GetFeatureCount(true);
+            SolidWorks.Interop.sldworks.Feature swFeat = AttrModel.FirstFeature();
             while (!(swFeat == null))
             {
                 if (swFeat.Name.Contains("PWT"))
@@ -1022,7 +1033,7 @@ namespace DraveTra.QuaviRen.Kernel
                 while (oAttributeInstance == null)
                 {
                     if (i > 500) break;
-                    oAttributeInstance = swAttrDef.CreateInstance5(this.SwModel, null, sAttrName + (i > 0 ? "_" + i.ToString() : ""), System.Convert.ToInt32(swInConfigurationOpts_e.swThisConfiguration), (int)swAttributeFlags_e.swAttributeFlagsTopLevelFeature);
+                    oAttributeInstance = swAttrDef.CreateInstance5(this.AttrModel, null, sAttrName + (i > 0 ? "_" + i.ToString() : ""), System.Convert.ToInt32(swInConfigurationOpts_e.swThisConfiguration), (int)swAttributeFlags_e.swAttributeFlagsTopLevelFeature);
                     i++;
                 }
 
