@@ -77,6 +77,8 @@ namespace DraveTra.QuaviRen
 			m_ShowRefLanguage = chkRefLanguage.Checked;
 			m_RefLanguage = cbRefLanguages.Text;
 			m_RowsPerPage = rowsperpage;
+			m_SortAscending = sortascending;
+			m_SortLanguage = sortlanguage;
 
             // prefill table columns to sort by
             idx = -1;
