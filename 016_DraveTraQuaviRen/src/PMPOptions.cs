@@ -108,7 +108,7 @@ namespace DraveTra.QuaviRen
             c = 15;
             e = 1;
             f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g1_formatSettings = group1.AddControl(g1_formatSettingsID, c, Resources.PMPOptions_FormatSettings, e, f, Resources.PMPOptions_FormatSettings);
+            g1_formatSettings = (PropertyManagerPageWindowFromHandle)group1.AddControl(g1_formatSettingsID, c, Resources.PMPOptions_FormatSettings, e, f, Resources.PMPOptions_FormatSettings);
 
             c = 2;
             e = 1;
@@ -318,10 +318,10 @@ namespace DraveTra.QuaviRen
                 PropertyManagerPageControl pageControl;
 
                 pageControl = (PropertyManagerPageControl)g3_translateFP_Custom_checkbox;
-                pageControl.Enabled = true;
+                pageControl.Enabled = !options.LockTranslateFPCustom;
 
                 pageControl = (PropertyManagerPageControl)g3_translateFP_Config_checkbox;
-                pageControl.Enabled = true;
+                pageControl.Enabled = !options.LockTranslateFPConfig;
             }
 
 
@@ -635,10 +635,10 @@ namespace DraveTra.QuaviRen
                 PropertyManagerPageControl pageControl;
 
                 pageControl = (PropertyManagerPageControl)g3_translateFP_Custom_checkbox;
-                pageControl.Enabled = true;
+                pageControl.Enabled = !mQuaviRen.getoptions.LockTranslateFPCustom;
 
                 pageControl = (PropertyManagerPageControl)g3_translateFP_Config_checkbox;
-                pageControl.Enabled = true;
+                pageControl.Enabled = !mQuaviRen.getoptions.LockTranslateFPConfig;
             }
 
             // Show2 comes after all controls are filled, so the page opens with its final values.

@@ -132,5 +132,30 @@ namespace QuaviRen.Tests
                 Assert.Equal("World", picker.dataGridView1.Rows[1].Cells[1].Value);
             }
         }
+
+        [Fact]
+        public void ALockedFilePropertyBoxStaysLockedWhenModelPropertiesAreTurnedOn()
+        {
+            using (var host = new Host(setup: h => Microsoft.Win32.Registry.SetValue(Host.Options, "LockTranslateFPCustom", "1")))
+            {
+                host.Open(Host.Drawing());
+                try
+                {
+                    host.Addin.ShowOptions();
+                    var page = host.App.Pages.Single(p => p.Shown);
+                    page.Control(PMPOptions.g3_translateFileProperties_ModelID).Click();
+                    Assert.False(page.Control(PMPOptions.g3_translateFileProperties_CustomID).Enabled);
+                    page.Close(true);
+                    host.Addin.ShowOptions();
+                    Assert.False(host.App.Pages.Single(p => p.Shown).Control(PMPOptions.g3_translateFileProperties_CustomID).Enabled);
+                }
+                finally
+                {
+                    host.Addin.QuaviRen.getoptions.TranslateFPModel = false;
+                    host.Addin.QuaviRen.getoptions.writesettings();
+                    Microsoft.Win32.Registry.CurrentUser.OpenSubKey(@"Software\CV.ConfigurationTranslate", true).DeleteValue("LockTranslateFPCustom");
+                }
+            }
+        }
     }
 }
