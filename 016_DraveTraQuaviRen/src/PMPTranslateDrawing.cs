@@ -1676,7 +1676,6 @@ namespace DraveTra.QuaviRen
         public bool Translate(string targetlanguage, int options, out ArrayList FailedTranslations)
         {
             m_attrTargetLanguage = targetlanguage;
-            options = 18;
 
             if ((options & 1) == 1) m_newTargetLanguage = true;
             if ((options & 2) == 2) m_bCheckbox_TranslateViews = true;
