@@ -278,7 +278,7 @@ namespace QuaviRen
 			ownerName = "";
 			// Exactly one selected object is required. Zero or several both give false with an
 			// empty name.
-			bool notSingle = selectionMgr.GetSelectedObjectCount2(1) != 1;
+			bool notSingle = selectionMgr.GetSelectedObjectCount2(mark) != 1;
 			bool result;
 			if (notSingle)
 			{
