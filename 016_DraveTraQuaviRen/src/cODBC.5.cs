@@ -101,7 +101,7 @@ namespace DraveTra.QuaviRen
                             {
                                 dcDBColumn = new System.Data.DataColumn();
                                 dcDBColumn.ColumnName = (string)rgArray[1, k];
-                                if (dcDBColumn.ColumnName.ToLower() != sColA.ToLower() && dcDBColumn.ColumnName.ToLower() != sColB.ToLower())
+                                if (PWPlugins.None.PWPlugin_None.RemoveWhiteSpace(dcDBColumn.ColumnName).ToLower() != sColA.ToLower() && dcDBColumn.ColumnName.ToLower() != sColB.ToLower())
                                     dtDB.Columns.Add(dcDBColumn);
                             }
                         }
@@ -133,7 +133,7 @@ namespace DraveTra.QuaviRen
                                     // quotes.
                                     object val = rgArray[j, k] == null ? "" : rgArray[j, k];
                                     object header = rgArray[1, k] == null ? "" : rgArray[1, k];
-                                    if (header.ToString().ToLower() == sColA.ToLower())
+                                    if (PWPlugins.None.PWPlugin_None.RemoveWhiteSpace(header.ToString()).ToLower() == sColA.ToLower())
                                         oDataRow.Add(val.ToString().Replace("\"", "'"));
                                 }
 
@@ -152,7 +152,7 @@ namespace DraveTra.QuaviRen
                                 {
                                     object val = rgArray[j, k] == null ? "" : rgArray[j, k];
                                     object header = rgArray[1, k] == null ? "" : rgArray[1, k];
-                                    if (header.ToString().ToLower() != sColA.ToLower() && header.ToString().ToLower() != sColB.ToLower())
+                                    if (PWPlugins.None.PWPlugin_None.RemoveWhiteSpace(header.ToString()).ToLower() != sColA.ToLower() && header.ToString().ToLower() != sColB.ToLower())
                                         oDataRow.Add(val.ToString().Replace("\"", "'"));
                                 }
                             }
@@ -194,7 +194,7 @@ namespace DraveTra.QuaviRen
                             for (int j = 1; j <= rgArray.GetUpperBound(0); j++)
                             {
                                 // A row is kept or skipped based on the last of its six cells
-                                // checked.
+                                // checked, and skipped when its first cell is empty.
                                 bool blankrow = false;
                                 for (int k = 1; k <= xLastCol; k++)
                                 {
@@ -204,7 +204,7 @@ namespace DraveTra.QuaviRen
                                         blankrow = false;
                                 }
 
-                                if (!blankrow)
+                                if (!blankrow && rgArray[j, 1] != null)
                                 {
                                     object[] LLRow = new object[] { rgArray[j, 1], rgArray[j, 2], rgArray[j, 3], rgArray[j, 4], rgArray[j, 5], rgArray[j, 6] };
 
