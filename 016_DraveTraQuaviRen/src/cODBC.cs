@@ -280,17 +280,17 @@ namespace DraveTra.QuaviRen
                         xlWB.Windows[xlWB.Name].Visible = true;
                         foreach (var sheet in xlWB.Worksheets)
                         {
-                            // Sheets are matched by name but taken by position. "Data" must be the
-                            // first sheet and "LayerLink" the second, or the wrong sheet is bound.
+                            // Sheets are matched by name and the matching sheet itself is bound,
+                            // whatever its position in the workbook.
                             if (((Excel.Worksheet)sheet).Name == "Data")
                             {
-                                xlWS = (Excel.Worksheet)xlWB.Worksheets[1];
+                                xlWS = (Excel.Worksheet)sheet;
                                 if (xlWS != null) bDBDataLoaded = true;
                                 else bDBDataLoaded = false;
                             }
                             if (((Excel.Worksheet)sheet).Name == "LayerLink")
                             {
-                                xlWSLL = (Excel.Worksheet)xlWB.Worksheets[2];
+                                xlWSLL = (Excel.Worksheet)sheet;
                                 if (xlWSLL != null) bDBLayerLinkLoaded = true;
                                 else bDBLayerLinkLoaded = false;
                             }

@@ -364,5 +364,13 @@ namespace QuaviRen.Tests
             using (var host = new Host(setup: h => System.IO.File.WriteAllText(System.IO.Path.Combine(h.Folder, "XLIFF_Demo.xlsx"), Host.Workbook.Replace("DSTR_SAID_EN\tEN", "\tFR\tFALSE\t0\t0\t0\nDSTR_SAID_EN\tEN"))))
                 Assert.Equal(new[] { "DE", "EN" }, host.Addin.QuaviRen.ODBC.ArrLNG_LayerLink.Cast<object[]>().Select(l => l[1].ToString()));
         }
+
+        [Fact]
+        public void TheWorkbooksSheetsAreTakenByNameWhateverTheirOrder()
+        {
+            string workbook = Host.Workbook.Substring(Host.Workbook.IndexOf("[LayerLink]")) + Host.Workbook.Substring(0, Host.Workbook.IndexOf("[LayerLink]"));
+            using (var host = new Host(setup: h => System.IO.File.WriteAllText(System.IO.Path.Combine(h.Folder, "XLIFF_Demo.xlsx"), workbook)))
+                Assert.Equal(new[] { "DE", "EN" }, host.Addin.QuaviRen.ODBC.ArrLNG_LayerLink.Cast<object[]>().Select(l => l[1].ToString()));
+        }
     }
 }
