@@ -815,8 +815,8 @@ namespace DraveTra.QuaviRen
 
             c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "LogType"));
             // Unlike the registry path, there is no default here. A missing or empty LogType entry
-            // gives "", and Convert.ToInt32 throws on it.
-            eloXu9HpP3 = (LogTypes_e)Convert.ToInt32(c);
+            // gives "", and the current value is kept.
+            if (c != "") eloXu9HpP3 = (LogTypes_e)Convert.ToInt32(c);
 
             TABLE_Translate_Data = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TABLE_Translate_Data"));
             TABLE_Translate_LayerLink = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TABLE_Translate_LayerLink"));

@@ -372,5 +372,20 @@ namespace QuaviRen.Tests
             using (var host = new Host(setup: h => System.IO.File.WriteAllText(System.IO.Path.Combine(h.Folder, "XLIFF_Demo.xlsx"), workbook)))
                 Assert.Equal(new[] { "DE", "EN" }, host.Addin.QuaviRen.ODBC.ArrLNG_LayerLink.Cast<object[]>().Select(l => l[1].ToString()));
         }
+
+        [Fact]
+        public void AnotherProgramExportsWithAnIniFileWithoutLogType()
+        {
+            using (var host = new Host("ODBC", OdbcDatabase))
+            {
+                string output = System.IO.Path.Combine(host.Folder, "out"), ini = System.IO.Path.Combine(host.Folder, "options.ini");
+                System.IO.File.WriteAllText(ini, "[" + Host.Options + "]\niRowsPerPage=100\nDatabaseType=ODBC\nDSN=QuaviRenTest\nUserName=" + CryptHelper.Crypt("quaviren", "password", CryptHelper.CryptType.Encrypt)
+                    + "\n[" + Host.Options + "\\Style]\nPDFPath=" + output + "\nPDFFilename=<DOCUMENT>_<LANGUAGE>.pdf\n[" + Host.Options + "\\DB]\nExportpath=" + output + "\n");
+                host.Open(Host.Drawing());
+                DraveTra.QuaviRen.Interface.IQuaviRen api = new DraveTra.QuaviRen.Interface.icQuaviRen(host.App, true);
+                api.TranslateAndExport(ini, "PDF");
+                Assert.Equal(new[] { "Drawing0_DE.pdf", "Drawing0_EN.pdf" }, System.IO.Directory.GetFiles(output).Select(System.IO.Path.GetFileName).OrderBy(f => f));
+            }
+        }
     }
 }
