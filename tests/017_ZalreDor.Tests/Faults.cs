@@ -98,6 +98,20 @@ namespace ZalreDor.Tests
             }
         }
 
+        [Theory]
+        [InlineData(2, "Unit.sldasm")]
+        public void DocumentLoadedWhileNoneIsActiveGetsItsHandler(int type, string name)
+        {
+            using (var host = new Host())
+            {
+                string file = Path.Combine(host.Folder, name);
+                Host.Write(type == 1 ? Host.Part() : new DocumentData { Type = type }, file);
+                SwDocument document = SwDocument.Load(host.App, file);
+                host.App.Documents.Add(document);
+                Assert.True(host.Addin.AttachModelDocEventHandler(document));
+            }
+        }
+
         [Fact]
         public void CutListFilterCountsIntoItsOwnLabel()
         {
