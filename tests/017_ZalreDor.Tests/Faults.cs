@@ -100,6 +100,7 @@ namespace ZalreDor.Tests
 
         [Theory]
         [InlineData(2, "Unit.sldasm")]
+        [InlineData(3, "Sheet.slddrw")]
         public void DocumentLoadedWhileNoneIsActiveGetsItsHandler(int type, string name)
         {
             using (var host = new Host())
