@@ -17,7 +17,7 @@ namespace ZalreDor
 
             // The pane is refreshed only when the active document is this same part, matched by
             // path, so opening a part in the background leaves the pane showing the active one.
-            if (newDoc.GetType() == (int)swDocumentTypes_e.swDocPART)
+            if (newDoc != null && newDoc.GetType() == (int)swDocumentTypes_e.swDocPART)
             {
                 if (newDoc.GetPathName() == modDoc.GetPathName())
                 {

@@ -101,6 +101,7 @@ namespace ZalreDor.Tests
         [Theory]
         [InlineData(2, "Unit.sldasm")]
         [InlineData(3, "Sheet.slddrw")]
+        [InlineData(1, "Bracket.sldprt")]
         public void DocumentLoadedWhileNoneIsActiveGetsItsHandler(int type, string name)
         {
             using (var host = new Host())
