@@ -627,7 +627,7 @@ namespace DraveTra.PWBom.Kernel
                             }
                             else
                             {
-                                additionalName = System.IO.Path.Combine(exportItem.ExportFolder, fName +  format[1].Replace(".", ""));
+                                additionalName = System.IO.Path.Combine(exportItem.ExportFolder.Length == 0 ? "?" : exportItem.ExportFolder, fName +  format[1].Replace(".", ""));
                             }
                             additionalName = additionalName.Replace("?", System.IO.Path.GetDirectoryName(pPath));
                             additionalName = additionalName.Replace("$", System.IO.Path.GetDirectoryName(pPath));
