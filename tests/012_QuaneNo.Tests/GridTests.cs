@@ -223,12 +223,13 @@ namespace QuaneNo.Tests
         }
 
         [Fact]
-        public void CutListPropertiesClearedAndAddedKeepTheirSavedValuesWhenTheGridsReload()
+        public void CutListPropertiesClearedAddedAndEditedKeepTheirSavedValuesWhenTheGridsReload()
         {
-            using (Program program = Loaded("A"))
+            using (Program program = Loaded("A", "B"))
             {
                 DataGridView cutlist = program.Get<DataGridView>("cutlistGrid");
                 string a = Path.Combine(program.Folder, "A.sldprt");
+                string b = Path.Combine(program.Folder, "B.sldprt");
                 program.OnDialog = form =>
                 {
                     if (!(form is QuaneNoStandalone.FormInput input))
@@ -240,6 +241,7 @@ namespace QuaneNo.Tests
                 program.Click("AddCutlistProperty");
                 Edit(cutlist, Row(cutlist, a), "LENGTH", null);
                 Edit(cutlist, Row(cutlist, a), "WIDTH", "40");
+                Edit(cutlist, Row(cutlist, b), "LENGTH", "120");
                 program.Click("HandleSaveRequested");
                 Assert.DoesNotContain(Program.Read(a).Features[0].SubFeatures[0].Properties, p => p.Name == "LENGTH");
                 // The "No questions" tick rebuilds the grids from the properties held since the
@@ -247,6 +249,7 @@ namespace QuaneNo.Tests
                 program.Click("OnColorCheckChanged");
                 Assert.Equal("", Convert.ToString(Row(cutlist, a).Cells["LENGTH"].Value));
                 Assert.Equal("40", Row(cutlist, a).Cells["WIDTH"].Value);
+                Assert.Equal("120", Row(cutlist, b).Cells["LENGTH"].Value);
             }
         }
     }

@@ -954,12 +954,12 @@ namespace SolidWorksPropertySync
                                                     if (projectDocument8.ConfigNames.Where(syncContext.MatchesConfigNameF).Any())
                                                     {
                                                         QuaneNo.cConfig cConfig5 = projectDocument8.Configurations.Where(syncContext.MatchesConfigObjectF).First();
-                                                        if (cConfig5.ConfigPropertyNames.Where(columnMatcher.MatchesColumnNameM).Any())
+                                                        if (cConfig5.CutlistItemNames.Where(syncContext.MatchesCutlistNameB).Any())
                                                         {
                                                             QuaneNo.cCutlistItem cCutlistItem2 = cConfig5.CutlistItemValues.Where(syncContext.MatchesCutlistItemB).First();
-                                                            if (cCutlistItem2.CutlistItemPropertyNames.Where(syncContext.MatchesCutlistNameB).Any())
+                                                            if (cCutlistItem2.CutlistItemPropertyNames.Where(columnMatcher.MatchesColumnNameM).Any())
                                                             {
-                                                                int _index = cCutlistItem2.CutlistItemPropertyNames.IndexOf(syncContext.CutlistItem.Name);
+                                                                int _index = cCutlistItem2.CutlistItemPropertyNames.IndexOf(columnMatcher.Column.ColumnName);
                                                                 if (_index != -1)
                                                                 {
                                                                     cCutlistItem2.CutlistItemPropertyValues[_index].RawValue = _val;
