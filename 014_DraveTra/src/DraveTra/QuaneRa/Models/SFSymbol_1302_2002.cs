@@ -318,17 +318,22 @@ namespace DraveTra.QuaneRa.Models
         {
             if (symbol.SymbolDataValue is SFSymbolData_1302_2002 symbData && SymbolDataValue is SFSymbolData_1302_2002 data)
             {
-                // Each key returns true only when this symbol is smaller; a larger key does not
-                // return false but falls through to the next key, so this is not a strict
-                // lexicographic order.
+                // Each key returns true when this symbol is smaller and false when it is larger;
+                // only an equal key falls through to the next one.
                 if (data.MaximumRoughness.CompareTo(symbData.MaximumRoughness) < 0)
                     return true;
+                if (data.MaximumRoughness.CompareTo(symbData.MaximumRoughness) > 0)
+                    return false;
 
                 if (data.MinimumRoughness.CompareTo(symbData.MinimumRoughness) < 0)
                     return true;
+                if (data.MinimumRoughness.CompareTo(symbData.MinimumRoughness) > 0)
+                    return false;
 
                 if (data.MaterialRemovalAllowance.CompareTo(symbData.MaterialRemovalAllowance) < 0)
                     return true;
+                if (data.MaterialRemovalAllowance.CompareTo(symbData.MaterialRemovalAllowance) > 0)
+                    return false;
 
                 var s1 = data.RoughnessValue3.ToLower();
                 var s2 = symbData.RoughnessValue3.ToLower();
