@@ -14,6 +14,7 @@ namespace QuaneRa.Tests
     public class Jobs
     {
         private const int MachiningRequired = 1;
+        private const int JisNoMachining = 7;
 
         private static string Roughness(SurfaceFinishSymbolData symbol) => symbol.Texts[5];
 
@@ -35,6 +36,22 @@ namespace QuaneRa.Tests
                 Assert.Equal(new[] { "#15504", "#15510" }, sheet.Notes.OrderBy(n => n.X).Select(n => n.Text));
                 Assert.True(sheet.Notes.Min(n => n.X) < placed[1].X && sheet.Notes.Max(n => n.X) > placed[2].X);
                 Assert.Contains("Für Demozwecke wird temporär nur das erste Symbol bearbeitet.", host.App.Messages);
+            }
+        }
+
+        [Fact]
+        public void CreateKeepsJisNoMachiningSymbolsThatDifferInTheirTexture()
+        {
+            using (var host = new Host())
+            {
+                DocumentData drawing = Host.Drawing((JisNoMachining, "6.3"), (JisNoMachining, "6.3"));
+                // swSFJIS_Surface_Texture_1 and _2
+                drawing.Sheets[0].Views[0].SFSymbols[0].SurfaceTexture = 3;
+                drawing.Sheets[0].Views[0].SFSymbols[1].SurfaceTexture = 4;
+                SwDocument document = host.Open(drawing);
+                host.Addin.CreateSymbols();
+                // the main symbol and both others
+                Assert.Equal(3, document.Data.Sheets[0].SFSymbols.Count);
             }
         }
 

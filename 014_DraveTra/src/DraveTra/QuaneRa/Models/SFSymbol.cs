@@ -129,9 +129,10 @@ namespace DraveTra.QuaneRa.Models
         {
             SwSymbolValue = sfSymbol;
             SymbolTypeValue = (swSFSymType_e)sfSymbol.GetSymbol();
-            // The surface texture type is read only for the two JIS types. For every other type
+            // The surface texture type is read only for the three JIS types. For every other type
             // TextureTypeValue keeps its earlier value.
-            if (SymbolTypeValue == swSFSymType_e.swSFJIS_Machining_Req || SymbolTypeValue == swSFSymType_e.swSFJIS_Basic)
+            if (SymbolTypeValue == swSFSymType_e.swSFJIS_Machining_Req || SymbolTypeValue == swSFSymType_e.swSFJIS_Basic
+                || SymbolTypeValue == swSFSymType_e.swSFJIS_No_Machining)
             {
                 TextureTypeValue = (swSFSymType_e)sfSymbol.GetSymbolSurfaceTexture();
             }
