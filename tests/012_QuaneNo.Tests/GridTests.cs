@@ -165,5 +165,92 @@ namespace QuaneNo.Tests
                 Assert.Equal("Steel B", b.Cells["Material"].Value);
             }
         }
+
+        [Fact]
+        public void TheCutListColumnFilterKeepsTheBodyValues()
+        {
+            using (Program program = new Program(true))
+            {
+                string a = program.Part("A");
+                var data = Program.Read(a);
+                data.Features[0].SubFeatures[0].Properties.Add(new SolidWorks.Interop.Impl.Data.PropertyData { Name = "Description", Value = "Flat bar" });
+                Program.Write(a, data);
+                program.Get<ListBox>("fileListBox").Items.Add(a);
+                program.Click("RunUpdate");
+                // The filter lists the file property names; the ticked one stays shown.
+                program.Click("OpenThirdFilterForm");
+                FormGridFilter filter = Application.OpenForms.OfType<FormGridFilter>().Single();
+                filter.clbData.SetItemChecked(filter.clbData.Items.IndexOf("Description"), true);
+                filter.btnOk.PerformClick();
+                Assert.Equal("Flat bar", Row(program.Get<DataGridView>("cutlistGrid"), a).Cells["Description"].Value);
+            }
+        }
+
+        [Fact]
+        public void ReplaceChangesEveryMatchingColumnOfARow()
+        {
+            using (Program program = Loaded("A"))
+            {
+                DataGridView main = program.Get<DataGridView>("MainDataGrid");
+                DataGridViewRow a = Row(main, Path.Combine(program.Folder, "A.sldprt"));
+                using (QuaneNoStandalone.FormInput input = new QuaneNoStandalone.FormInput(1, null))
+                {
+                    input.comboBox1.Text = "A";
+                    input.textBox2.Text = "B";
+                    input.selectedColumns.Add(main.Columns["Material"].Index);
+                    input.selectedColumns.Add(main.Columns["Description"].Index);
+                    program.Call("ExecuteSearchAndReplace", input, main, program.Get<QuaneNoStandalone.UndoRedoManager>("mainUndoManager"), program.Get<ToolStripMenuItem>("MainUndoMenuItem"), program.Get<ToolStripMenuItem>("MainRedoMenuItem"), false);
+                }
+                Assert.Equal("Steel B", a.Cells["Material"].Value);
+                Assert.Equal("Plate B", a.Cells["Description"].Value);
+            }
+        }
+
+        [Fact]
+        public void PastesTwoValuesIntoTwoCellsOffTheDiagonal()
+        {
+            using (Program program = Loaded("A", "B"))
+            {
+                DataGridView main = program.Get<DataGridView>("MainDataGrid");
+                // The upper cell lies right of the lower one (the columns stand in name order), so
+                // no selected cell is the top-left one.
+                main.CurrentCell = main.Rows[0].Cells["Material"];
+                main.Rows[1].Cells["Description"].Selected = true;
+                Clipboard.SetText("Brass\tCopper");
+                program.Click("MarkMainChanges");
+                Assert.Equal("Brass", main.Rows[0].Cells["Material"].Value);
+            }
+        }
+
+        [Fact]
+        public void CutListPropertiesClearedAddedAndEditedKeepTheirSavedValuesWhenTheGridsReload()
+        {
+            using (Program program = Loaded("A", "B"))
+            {
+                DataGridView cutlist = program.Get<DataGridView>("cutlistGrid");
+                string a = Path.Combine(program.Folder, "A.sldprt");
+                string b = Path.Combine(program.Folder, "B.sldprt");
+                program.OnDialog = form =>
+                {
+                    if (!(form is QuaneNoStandalone.FormInput input))
+                        return false;
+                    input.comboBox1.Text = "WIDTH";
+                    form.BeginInvoke(new Action(input.button1.PerformClick));
+                    return true;
+                };
+                program.Click("AddCutlistProperty");
+                Edit(cutlist, Row(cutlist, a), "LENGTH", null);
+                Edit(cutlist, Row(cutlist, a), "WIDTH", "40");
+                Edit(cutlist, Row(cutlist, b), "LENGTH", "120");
+                program.Click("HandleSaveRequested");
+                Assert.DoesNotContain(Program.Read(a).Features[0].SubFeatures[0].Properties, p => p.Name == "LENGTH");
+                // The "No questions" tick rebuilds the grids from the properties held since the
+                // files were loaded and saved.
+                program.Click("OnColorCheckChanged");
+                Assert.Equal("", Convert.ToString(Row(cutlist, a).Cells["LENGTH"].Value));
+                Assert.Equal("40", Row(cutlist, a).Cells["WIDTH"].Value);
+                Assert.Equal("120", Row(cutlist, b).Cells["LENGTH"].Value);
+            }
+        }
     }
 }

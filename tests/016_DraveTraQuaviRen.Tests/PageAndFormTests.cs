@@ -109,5 +109,53 @@ namespace QuaviRen.Tests
                     Assert.NotNull(editor);
             }
         }
+
+        [Fact]
+        public void TheReportFieldsOpenWithAnEmailField()
+        {
+            using (var host = new Host())
+            {
+                // the user's address is looked up for it; a lookup that fails leaves the field empty
+                string fields = System.IO.Path.Combine(host.Folder, "fields.ini");
+                System.IO.File.WriteAllText(fields, "[Mail]\nHeader=Email\n");
+                new DynamicFieldGrid(host.Addin.QuaviRen, fields).Init();
+                Assert.Equal(new[] { "FormFailedTranslations_ExportHeaders" }, host.Dialogs);
+            }
+        }
+
+        [Fact]
+        public void TheMatchPickerShowsTheMatches()
+        {
+            using (var picker = new FormSelectMatch(new[] { new[] { "Hallo", "Hello" }, new[] { "Welt", "World" } }.Select(m => m.ToList()).ToList()))
+            {
+                picker.Show();
+                Assert.Equal("World", picker.dataGridView1.Rows[1].Cells[1].Value);
+            }
+        }
+
+        [Fact]
+        public void ALockedFilePropertyBoxStaysLockedWhenModelPropertiesAreTurnedOn()
+        {
+            using (var host = new Host(setup: h => Microsoft.Win32.Registry.SetValue(Host.Options, "LockTranslateFPCustom", "1")))
+            {
+                host.Open(Host.Drawing());
+                try
+                {
+                    host.Addin.ShowOptions();
+                    var page = host.App.Pages.Single(p => p.Shown);
+                    page.Control(PMPOptions.g3_translateFileProperties_ModelID).Click();
+                    Assert.False(page.Control(PMPOptions.g3_translateFileProperties_CustomID).Enabled);
+                    page.Close(true);
+                    host.Addin.ShowOptions();
+                    Assert.False(host.App.Pages.Single(p => p.Shown).Control(PMPOptions.g3_translateFileProperties_CustomID).Enabled);
+                }
+                finally
+                {
+                    host.Addin.QuaviRen.getoptions.TranslateFPModel = false;
+                    host.Addin.QuaviRen.getoptions.writesettings();
+                    Microsoft.Win32.Registry.CurrentUser.OpenSubKey(@"Software\CV.ConfigurationTranslate", true).DeleteValue("LockTranslateFPCustom");
+                }
+            }
+        }
     }
 }
