@@ -11,13 +11,13 @@ Partial Public Class formMain
     Partial Friend NotInheritable Class CheckContext
         Public _owner As formMain
         Public _documentWorker As ModelBatchProcessing.DocumentBatchWorker
-        Public _flag As Boolean
-        Public _documentTable As System.Data.DataTable
-        Public _featureTable As System.Data.DataTable
-        Public _massPropertiesTable As System.Data.DataTable
+        Public _allConfigurations As Boolean
         Public _generalTable As System.Data.DataTable
+        Public _massPropertiesTable As System.Data.DataTable
+        Public _docHistoryTable As System.Data.DataTable
+        Public _featureHistoryTable As System.Data.DataTable
         Public _solidWorksApp As SldWorks
-        Public _completed As Boolean
+        Public _isNewSession As Boolean
     End Class
 
     ''' <summary>

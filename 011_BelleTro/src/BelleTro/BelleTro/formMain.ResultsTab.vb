@@ -41,9 +41,9 @@ Partial Public Class formMain
         TabControlMain.SelectedIndex = 1
         TabControlResults.SelectedIndex = 3
 
-        ' The compact layout swaps hiding and visible-row banding for history formatting. The
+        ' Only loading times swaps hiding and visible-row banding for history formatting. The
         ' highlighting that follows is the same in both branches.
-        If Not _compactLayout Then
+        If Not _onlyLoadingTimes Then
 
           sub_FormatDgv(dgv)
 

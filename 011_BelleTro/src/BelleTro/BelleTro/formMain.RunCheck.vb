@@ -25,15 +25,15 @@ Partial Public Class formMain
 
         ' These fields take the checkbox states before validation, so they are updated even when
         ' the start is rejected below.
-        _checkRunning = chbSubFolder.Checked 'with subfolders
-        _compactLayout = chbOnlyLoadingTimes.Checked 'only loading times
-        _isCancelRequested = chbRebuild.Checked ' rebuild
-        _resultsShown = chbSaveDoc.Checked 'save doc
-        _demoLimitReached = chbAdvancedBodyChecking.Checked 'advanced body checking
-        _licenseValid = chbDocHis.Checked 'show doc history
-        _featuresChecked = chbFeatHis.Checked 'show feat history
+        _searchSubfolders = chbSubFolder.Checked 'with subfolders
+        _onlyLoadingTimes = chbOnlyLoadingTimes.Checked 'only loading times
+        _rebuild = chbRebuild.Checked ' rebuild
+        _saveDocuments = chbSaveDoc.Checked 'save doc
+        _advancedBodyChecking = chbAdvancedBodyChecking.Checked 'advanced body checking
+        _docHistory = chbDocHis.Checked 'show doc history
+        _featureHistory = chbFeatHis.Checked 'show feat history
 
-        checkContext._flag = Me.chkAllConfigs.Checked
+        checkContext._allConfigurations = Me.chkAllConfigs.Checked
 
         If Me.cbSWVersion.SelectedItem Is Nothing Then
             MsgBox(StringLookup.GetString(5344), MsgBoxStyle.OkOnly)
@@ -55,76 +55,76 @@ Partial Public Class formMain
         ' Each column is added under one looked-up name and then renamed, so the second lookup is
         ' the name the grid shows. Column order matters because the grids address columns by
         ' index.
-        checkContext._documentTable = New System.Data.DataTable
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5472), GetType(Integer)).ColumnName = StringLookup.GetString(3206)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5482), GetType(Integer)).ColumnName = StringLookup.GetString(3218)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5508), GetType(String)).ColumnName = StringLookup.GetString(3248)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5530), GetType(String)).ColumnName = StringLookup.GetString(3272)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5544), GetType(Double)).ColumnName = StringLookup.GetString(3288)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5572), GetType(String)).ColumnName = StringLookup.GetString(3318)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5590), GetType(String)).ColumnName = StringLookup.GetString(3340)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5606), GetType(String)).ColumnName = StringLookup.GetString(3358)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5646), GetType(String)).ColumnName = StringLookup.GetString(3386)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5694), GetType(String)).ColumnName = StringLookup.GetString(5720)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5748), GetType(Integer)).ColumnName = StringLookup.GetString(3412)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5778), GetType(Integer)).ColumnName = StringLookup.GetString(3440)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5816), GetType(Integer)).ColumnName = StringLookup.GetString(3470)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5850), GetType(Integer)).ColumnName = StringLookup.GetString(3500)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5892), GetType(Integer)).ColumnName = StringLookup.GetString(3532)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5914), GetType(String)).ColumnName = StringLookup.GetString(3558)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5940), GetType(String)).ColumnName = StringLookup.GetString(3582)
-        checkContext._documentTable.Columns.Add(StringLookup.GetString(5962), GetType(Double)).ColumnName = StringLookup.GetString(3610)
+        checkContext._generalTable = New System.Data.DataTable
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5472), GetType(Integer)).ColumnName = StringLookup.GetString(3206)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5482), GetType(Integer)).ColumnName = StringLookup.GetString(3218)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5508), GetType(String)).ColumnName = StringLookup.GetString(3248)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5530), GetType(String)).ColumnName = StringLookup.GetString(3272)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5544), GetType(Double)).ColumnName = StringLookup.GetString(3288)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5572), GetType(String)).ColumnName = StringLookup.GetString(3318)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5590), GetType(String)).ColumnName = StringLookup.GetString(3340)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5606), GetType(String)).ColumnName = StringLookup.GetString(3358)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5646), GetType(String)).ColumnName = StringLookup.GetString(3386)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5694), GetType(String)).ColumnName = StringLookup.GetString(5720)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5748), GetType(Integer)).ColumnName = StringLookup.GetString(3412)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5778), GetType(Integer)).ColumnName = StringLookup.GetString(3440)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5816), GetType(Integer)).ColumnName = StringLookup.GetString(3470)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5850), GetType(Integer)).ColumnName = StringLookup.GetString(3500)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5892), GetType(Integer)).ColumnName = StringLookup.GetString(3532)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5914), GetType(String)).ColumnName = StringLookup.GetString(3558)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5940), GetType(String)).ColumnName = StringLookup.GetString(3582)
+        checkContext._generalTable.Columns.Add(StringLookup.GetString(5962), GetType(Double)).ColumnName = StringLookup.GetString(3610)
 
-        checkContext._featureTable = New System.Data.DataTable
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(5472), GetType(Integer))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(5508), GetType(String))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(5998), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6022), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6052), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6088), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6124), GetType(String))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6172), GetType(String))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6206), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6220), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6234), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6248), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6274), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6300), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6326), GetType(String))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6352), GetType(String))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6378), GetType(String))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6404), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6432), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6460), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6488), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6516), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6544), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6572), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6600), GetType(Double))
-        checkContext._featureTable.Columns.Add(StringLookup.GetString(6628), GetType(Double))
+        checkContext._massPropertiesTable = New System.Data.DataTable
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(5472), GetType(Integer))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(5508), GetType(String))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(5998), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6022), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6052), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6088), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6124), GetType(String))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6172), GetType(String))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6206), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6220), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6234), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6248), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6274), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6300), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6326), GetType(String))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6352), GetType(String))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6378), GetType(String))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6404), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6432), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6460), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6488), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6516), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6544), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6572), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6600), GetType(Double))
+        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6628), GetType(Double))
 
 
         ' This table is bound to dgvDocHistory below.
-        checkContext._massPropertiesTable = New System.Data.DataTable
-        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(5472), GetType(Integer)).ColumnName = StringLookup.GetString(3774)
-        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(5508), GetType(String)).ColumnName = StringLookup.GetString(3784)
-        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6656), GetType(String)).ColumnName = StringLookup.GetString(3806)
-        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6674), GetType(String)).ColumnName = StringLookup.GetString(3826)
-        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6704), GetType(String)).ColumnName = StringLookup.GetString(3836)
-        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6730), GetType(String)).ColumnName = StringLookup.GetString(3888)
-        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6778), GetType(String)).ColumnName = StringLookup.GetString(3922)
-        checkContext._massPropertiesTable.Columns.Add(StringLookup.GetString(6812), GetType(String)).ColumnName = StringLookup.GetString(3870)
+        checkContext._docHistoryTable = New System.Data.DataTable
+        checkContext._docHistoryTable.Columns.Add(StringLookup.GetString(5472), GetType(Integer)).ColumnName = StringLookup.GetString(3774)
+        checkContext._docHistoryTable.Columns.Add(StringLookup.GetString(5508), GetType(String)).ColumnName = StringLookup.GetString(3784)
+        checkContext._docHistoryTable.Columns.Add(StringLookup.GetString(6656), GetType(String)).ColumnName = StringLookup.GetString(3806)
+        checkContext._docHistoryTable.Columns.Add(StringLookup.GetString(6674), GetType(String)).ColumnName = StringLookup.GetString(3826)
+        checkContext._docHistoryTable.Columns.Add(StringLookup.GetString(6704), GetType(String)).ColumnName = StringLookup.GetString(3836)
+        checkContext._docHistoryTable.Columns.Add(StringLookup.GetString(6730), GetType(String)).ColumnName = StringLookup.GetString(3888)
+        checkContext._docHistoryTable.Columns.Add(StringLookup.GetString(6778), GetType(String)).ColumnName = StringLookup.GetString(3922)
+        checkContext._docHistoryTable.Columns.Add(StringLookup.GetString(6812), GetType(String)).ColumnName = StringLookup.GetString(3870)
 
         ' This table is bound to dgvFeatHistory below.
-        checkContext._generalTable = New System.Data.DataTable
-        checkContext._generalTable.Columns.Add(StringLookup.GetString(5472), GetType(Integer)).ColumnName = StringLookup.GetString(3774)
-        checkContext._generalTable.Columns.Add(StringLookup.GetString(5508), GetType(String)).ColumnName = StringLookup.GetString(3784)
-        checkContext._generalTable.Columns.Add(StringLookup.GetString(6826), GetType(String)).ColumnName = StringLookup.GetString(4106)
-        checkContext._generalTable.Columns.Add(StringLookup.GetString(6844), GetType(String)).ColumnName = StringLookup.GetString(4126)
-        checkContext._generalTable.Columns.Add(StringLookup.GetString(6704), GetType(String)).ColumnName = StringLookup.GetString(4216)
-        checkContext._generalTable.Columns.Add(StringLookup.GetString(6872), GetType(String)).ColumnName = StringLookup.GetString(4246)
-        checkContext._generalTable.Columns.Add(StringLookup.GetString(6916), GetType(String)).ColumnName = StringLookup.GetString(4150)
-        checkContext._generalTable.Columns.Add(StringLookup.GetString(6958), GetType(String)).ColumnName = StringLookup.GetString(4180)
+        checkContext._featureHistoryTable = New System.Data.DataTable
+        checkContext._featureHistoryTable.Columns.Add(StringLookup.GetString(5472), GetType(Integer)).ColumnName = StringLookup.GetString(3774)
+        checkContext._featureHistoryTable.Columns.Add(StringLookup.GetString(5508), GetType(String)).ColumnName = StringLookup.GetString(3784)
+        checkContext._featureHistoryTable.Columns.Add(StringLookup.GetString(6826), GetType(String)).ColumnName = StringLookup.GetString(4106)
+        checkContext._featureHistoryTable.Columns.Add(StringLookup.GetString(6844), GetType(String)).ColumnName = StringLookup.GetString(4126)
+        checkContext._featureHistoryTable.Columns.Add(StringLookup.GetString(6704), GetType(String)).ColumnName = StringLookup.GetString(4216)
+        checkContext._featureHistoryTable.Columns.Add(StringLookup.GetString(6872), GetType(String)).ColumnName = StringLookup.GetString(4246)
+        checkContext._featureHistoryTable.Columns.Add(StringLookup.GetString(6916), GetType(String)).ColumnName = StringLookup.GetString(4150)
+        checkContext._featureHistoryTable.Columns.Add(StringLookup.GetString(6958), GetType(String)).ColumnName = StringLookup.GetString(4180)
 
         ' This is set again after the running-process prompt. This early value only counts when an
         ' exception is thrown before that point.
@@ -132,15 +132,15 @@ Partial Public Class formMain
 
         ' Cleared so that CloseSolidWorks receives Nothing when the launch never happens or fails.
         checkContext._solidWorksApp = Nothing
-        checkContext._completed = False
+        checkContext._isNewSession = False
 
         Try 'do the stuff here
 
             Dim batchWorker As New BatchCheckWorker
-            batchWorker._exportContext = checkContext
+            batchWorker._checkContext = checkContext
             ' The selected version text minus 1992, e.g. "2020" gives 28. Text that is not numeric
             ' throws a FormatException here, and the Catch below shows it.
-            batchWorker._processedCount = Convert.ToInt32(Me.cbSWVersion.SelectedItem.ToString) - 1992
+            batchWorker._swMajorVersion = Convert.ToInt32(Me.cbSWVersion.SelectedItem.ToString) - 1992
 
             ' Any instance already running triggers a warning. There is one text for a single
             ' instance and another built around the count.
@@ -161,23 +161,23 @@ Partial Public Class formMain
             startTime = Date.Now
 
 
-            batchWorker._exportContext._solidWorksApp = SolidWorksControl.SolidWorksLauncher.StartSolidWorks(batchWorker._exportContext._completed, batchWorker._processedCount)
+            batchWorker._checkContext._solidWorksApp = SolidWorksControl.SolidWorksLauncher.StartSolidWorks(batchWorker._checkContext._isNewSession, batchWorker._swMajorVersion)
 
 
-            If IsNothing(batchWorker._exportContext._solidWorksApp) Then
+            If IsNothing(batchWorker._checkContext._solidWorksApp) Then
                 MessageBox.Show(StringLookup.GetString(7554))
                 Exit Sub
             End If
             Dim PWX2 As New DraveTra
             ' A failed version check closes the started application and ends the run silently,
             ' without a message.
-            If PWX2.IsValidSWXVersion(CType(batchWorker._exportContext._solidWorksApp, SldWorks), Nothing, StringLookup.GetString(5186), False, 2) = False Then
-                SolidWorksControl.SolidWorksLauncher.CloseSolidWorks(checkContext._solidWorksApp, checkContext._completed)
+            If PWX2.IsValidSWXVersion(CType(batchWorker._checkContext._solidWorksApp, SldWorks), Nothing, StringLookup.GetString(5186), False, 2) = False Then
+                SolidWorksControl.SolidWorksLauncher.CloseSolidWorks(checkContext._solidWorksApp, checkContext._isNewSession)
                 Exit Sub
             End If
 
             ' Cleared so that only text set during this run is shown after the dialog closes.
-            batchWorker._currentName = ""
+            batchWorker._errorMessage = ""
             batchWorker._progressForm = New FormProgress
             batchWorker._progressForm.Text = StringLookup.GetString(7658)
             batchWorker._progressForm.status2.Text = ""
@@ -188,8 +188,8 @@ Partial Public Class formMain
             AddHandler batchWorker._progressForm.bw.DoWork, AddressOf batchWorker.DoWork
             batchWorker._progressForm.ShowDialog()
             batchWorker._progressForm = Nothing
-            If batchWorker._currentName <> "" Then
-                MessageBox.Show(batchWorker._currentName)
+            If batchWorker._errorMessage <> "" Then
+                MessageBox.Show(batchWorker._errorMessage)
             End If
 
         Catch ex As Exception
@@ -200,9 +200,9 @@ Partial Public Class formMain
         ' Measured before CloseSolidWorks, so the shutdown time is not included.
         Dim elapsed As TimeSpan = Date.Now - startTime
 
-        ' checkContext is the same object as batchWorker._exportContext, so this sees the
+        ' checkContext is the same object as batchWorker._checkContext, so this sees the
         ' application started inside the Try.
-        SolidWorksControl.SolidWorksLauncher.CloseSolidWorks(checkContext._solidWorksApp, checkContext._completed)
+        SolidWorksControl.SolidWorksLauncher.CloseSolidWorks(checkContext._solidWorksApp, checkContext._isNewSession)
 
         ' Wrapping, auto-sizing and row headers are switched off while the table is bound, then
         ' switched on again after binding.
@@ -212,7 +212,7 @@ Partial Public Class formMain
         dgvAllgemeines.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None
         dgvAllgemeines.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
         dgvAllgemeines.RowHeadersVisible = False
-        dgvAllgemeines.DataSource = checkContext._documentTable
+        dgvAllgemeines.DataSource = checkContext._generalTable
         dgvAllgemeines.ScrollBars = ScrollBars.Both
         ' Columns(0) is touched only when rows exist.
         If dgvAllgemeines.RowCount > 0 Then dgvAllgemeines.Columns(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
@@ -226,8 +226,8 @@ Partial Public Class formMain
             col.SortMode = DataGridViewColumnSortMode.Programmatic
         Next
 
-        ' The compact layout turns wrapping back off after it was enabled above.
-        If _compactLayout = True Then
+        ' Only loading times turns wrapping back off after it was enabled above.
+        If _onlyLoadingTimes = True Then
             dgvAllgemeines.DefaultCellStyle.WrapMode = DataGridViewTriState.False
             '    "false" for only load/ check times!
         End If
@@ -240,7 +240,7 @@ Partial Public Class formMain
         dgvMasseneigenschaften.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None
         dgvMasseneigenschaften.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
         dgvMasseneigenschaften.RowHeadersVisible = False
-        dgvMasseneigenschaften.DataSource = checkContext._featureTable
+        dgvMasseneigenschaften.DataSource = checkContext._massPropertiesTable
         dgvMasseneigenschaften.ScrollBars = ScrollBars.Both
         If dgvMasseneigenschaften.RowCount > 0 Then dgvMasseneigenschaften.Columns(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
         dgvMasseneigenschaften.RowHeadersVisible = True
@@ -248,7 +248,7 @@ Partial Public Class formMain
         dgvMasseneigenschaften.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
         dgvMasseneigenschaften.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
 
-        ' These tooltip indices follow the column order of _featureTable.
+        ' These tooltip indices follow the column order of _massPropertiesTable.
         dgvMasseneigenschaften.Columns(6).ToolTipText = StringLookup.GetString(7762)
         dgvMasseneigenschaften.Columns(7).ToolTipText = StringLookup.GetString(7830)
         dgvMasseneigenschaften.Columns(8).ToolTipText = StringLookup.GetString(7882)
@@ -279,7 +279,7 @@ Partial Public Class formMain
         dgvDocHistory.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None
         dgvDocHistory.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
         dgvDocHistory.RowHeadersVisible = False
-        dgvDocHistory.DataSource = checkContext._massPropertiesTable
+        dgvDocHistory.DataSource = checkContext._docHistoryTable
         dgvDocHistory.ScrollBars = ScrollBars.Both
         If dgvDocHistory.RowCount > 0 Then dgvDocHistory.Columns(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
         dgvDocHistory.RowHeadersVisible = True
@@ -294,7 +294,7 @@ Partial Public Class formMain
         dgvFeatHistory.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None
         dgvFeatHistory.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
         dgvFeatHistory.RowHeadersVisible = False
-        dgvFeatHistory.DataSource = checkContext._generalTable
+        dgvFeatHistory.DataSource = checkContext._featureHistoryTable
         dgvFeatHistory.ScrollBars = ScrollBars.Both
         If dgvFeatHistory.RowCount > 0 Then dgvFeatHistory.Columns(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
         dgvFeatHistory.RowHeadersVisible = True
@@ -310,9 +310,9 @@ Partial Public Class formMain
         sort1(dgvMasseneigenschaften)
         sort1(dgvAllgemeines)
 
-        ' The full layout reports file size totals and the configuration issue count. The compact
-        ' layout reports reference part and reference assembly counts instead.
-        If _compactLayout = False Then
+        ' A full check reports file size totals and the configuration issue count. Only loading
+        ' times reports reference part and reference assembly counts instead.
+        If _onlyLoadingTimes = False Then
             ' The elapsed time is shown as separate TimeSpan components. Hours is 0 to 23, so a
             ' run of 25 hours displays as 1 hour.
             Me.lTotalCheckedDocs.Text = StringLookup.GetString(8464) + CStr(checkContext._documentWorker.GetPartOpenCount()) + StringLookup.GetString(8520) + CStr(checkContext._documentWorker.GetPartFileSizeTotal()) + StringLookup.GetString(8576) + CStr(checkContext._documentWorker.GetOtherOpenCount()) + StringLookup.GetString(8616) + CStr(checkContext._documentWorker.GetOtherFileSizeTotal()) + StringLookup.GetString(8576) + CStr(checkContext._documentWorker.GetAssemblyOpenCount()) + StringLookup.GetString(8648) + CStr(checkContext._documentWorker.GetDrawingFileSizeTotal()) + StringLookup.GetString(8576) + CStr(checkContext._documentWorker.GetReadOnlyOpenCount()) + StringLookup.GetString(8684) + CStr(elapsed.Hours) + StringLookup.GetString(8750) + CStr(elapsed.Minutes) + StringLookup.GetString(8762) + CStr(elapsed.Seconds) + StringLookup.GetString(8778) + CStr(elapsed.Milliseconds) + StringLookup.GetString(8784)

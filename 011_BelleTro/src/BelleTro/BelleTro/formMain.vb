@@ -19,13 +19,13 @@ Partial Public Class formMain
     ''' </summary>
     Public Const DEMO_FILE_COUNTER_MAX As Integer = 5
 
-    Private _checkRunning As Boolean
-    Private _compactLayout As Boolean
-    Private _isCancelRequested As Boolean
-    Private _resultsShown As Boolean
-    Private _demoLimitReached As Boolean
-    Private _licenseValid As Boolean
-    Private _featuresChecked As Boolean
+    Private _searchSubfolders As Boolean
+    Private _onlyLoadingTimes As Boolean
+    Private _rebuild As Boolean
+    Private _saveDocuments As Boolean
+    Private _advancedBodyChecking As Boolean
+    Private _docHistory As Boolean
+    Private _featureHistory As Boolean
     Private _exportCompleted As Boolean
 
     Private _library As IDraveTraLibrary
