@@ -447,7 +447,7 @@ Friend Class DocumentBatchWorker
     ''' Writes geometry and mass data for parts and assemblies only; drawings add nothing. Needs the
     ''' report row for i_LineCounter to exist already.
     ''' </summary>
-    Private Sub WriteGeometryData(ByVal oModel As ModelDoc2, ByRef dt_Data As DataTable, ByRef dt_Report As DataTable, ByRef i_LineCounter As Integer)
+    Private Sub WriteGeometryData(ByVal oModel As ModelDoc2, ByRef dt_MassProperties As DataTable, ByRef dt_Report As DataTable, ByRef i_LineCounter As Integer)
         If Not oModel Is Nothing Then
 
             If CType(oModel, IModelDoc2).GetType = swDocumentTypes_e.swDocPART Or CType(oModel, IModelDoc2).GetType = swDocumentTypes_e.swDocASSEMBLY Then
@@ -546,8 +546,8 @@ Friend Class DocumentBatchWorker
                 dt_Report.Rows(i_LineCounter - 1)(StringDecoder.StringLookup.GetString(3582)) = str_SheetMetal
                 dt_Report.Rows(i_LineCounter - 1)(StringDecoder.StringLookup.GetString(3610)) = str_Thickness
 
-                ' Values are positional and must follow the column order of dt_Data.
-                dt_Data.Rows.Add(i_LineCounter, path,
+                ' Values are positional and must follow the column order of dt_MassProperties.
+                dt_MassProperties.Rows.Add(i_LineCounter, path,
                 str_Mass,
                 str_Volume,
                 str_Density,
@@ -642,10 +642,10 @@ Friend Class DocumentBatchWorker
 
     ''' <summary>
     ''' Opens one document with a timeout and writes its report rows. Then it either checks its
-    ''' referenced files (bl_DoNotOpenFiles) or checks configurations, geometry and history. Returns
+    ''' referenced files (bl_OnlyLoadingTimes) or checks configurations, geometry and history. Returns
     ''' False only when an open times out or throws; cancellation and restart failures return True.
     ''' </summary>
-    Public Function ProcessDocuments(ByVal bl_AllConfigFromModel As Boolean, ByVal fFolder As String, ByVal bl_ForceRebuild As Boolean, ByVal bl_OEMViewToFit As Boolean, ByVal bl_DoNotOpenFiles As Boolean, ByVal bl_OEMApplySWSettings As Boolean, ByVal bl_VersionHistory As Boolean, ByVal bl_SaveData As Boolean, ByRef Sw_App As SldWorks, ByVal i_MaxOpenDocs As Integer, ByRef i_OpenDocCount As Integer, ByRef dt_ReportTable As DataTable, ByRef dt_Report As DataTable, ByRef dt_SwDoc As DataTable, ByRef dt_SubComps As DataTable, ByRef i_GlobalCounter As Integer, worker As FormProgress, e As DoWorkEventArgs, DraveTra As DraveTraLibrary.Interface.IDraveTraLibrary, o_MySettings As cSettings) As Boolean
+    Public Function ProcessDocuments(ByVal bl_AllConfigFromModel As Boolean, ByVal str_FilePath As String, ByVal bl_ForceRebuild As Boolean, ByVal bl_SaveDocument As Boolean, ByVal bl_OnlyLoadingTimes As Boolean, ByVal bl_AdvancedBodyChecking As Boolean, ByVal bl_VersionHistory As Boolean, ByVal bl_FeatureHistory As Boolean, ByRef Sw_App As SldWorks, ByVal i_SwMajorVersion As Integer, ByRef i_OpenDocCount As Integer, ByRef dt_MassProperties As DataTable, ByRef dt_Report As DataTable, ByRef dt_DocHistory As DataTable, ByRef dt_FeatureHistory As DataTable, ByRef i_GlobalCounter As Integer, worker As FormProgress, e As DoWorkEventArgs, DraveTra As DraveTraLibrary.Interface.IDraveTraLibrary, o_MySettings As cSettings) As Boolean
 
         Dim StartTime As DateTime = Now
 
@@ -663,24 +663,24 @@ Friend Class DocumentBatchWorker
 
             ' Wait returns False on timeout but does not stop the task, so the open can keep
             ' running after the timeout row is written.
-            If Task.Run(Sub() oReturnModel = OpenDocument(fFolder, str_ElapsedTime, str_ErrorDesc, str_WarningDesc, Sw_AppTask, i_DocType, bl_Repair)).Wait(TimeSpan.FromMinutes(o_MySettings.TimeOutVal)) Then
+            If Task.Run(Sub() oReturnModel = OpenDocument(str_FilePath, str_ElapsedTime, str_ErrorDesc, str_WarningDesc, Sw_AppTask, i_DocType, bl_Repair)).Wait(TimeSpan.FromMinutes(o_MySettings.TimeOutVal)) Then
 
                 ' Row layout: counter, level (0 for the main file, 1 for a reference), path, start
                 ' time, seconds, warnings, errors.
-                dt_Report.Rows.Add(i_GlobalCounter, 0, fFolder, StartTime, str_ElapsedTime, str_WarningDesc, str_ErrorDesc)
+                dt_Report.Rows.Add(i_GlobalCounter, 0, str_FilePath, StartTime, str_ElapsedTime, str_WarningDesc, str_ErrorDesc)
 
             Else
 
                 'timeout
                 str_ElapsedTime = CStr(-1)
-                dt_Report.Rows.Add(i_GlobalCounter, 0, fFolder, StartTime, str_ElapsedTime, str_WarningDesc, "Timeout!")
+                dt_Report.Rows.Add(i_GlobalCounter, 0, str_FilePath, StartTime, str_ElapsedTime, str_WarningDesc, "Timeout!")
                 ' Elapsed time -1 marks a timeout in the report.
                 Return False
 
             End If
 
         Catch ex As Exception
-            dt_Report.Rows.Add(i_GlobalCounter, 0, fFolder, StartTime, str_ElapsedTime, str_WarningDesc, "Error: " & ex.Message)
+            dt_Report.Rows.Add(i_GlobalCounter, 0, str_FilePath, StartTime, str_ElapsedTime, str_WarningDesc, "Error: " & ex.Message)
             Return False
         End Try
 
@@ -689,12 +689,12 @@ Friend Class DocumentBatchWorker
 
             ' The main file is closed first, then each dependency is opened on its own and closed
             ' again.
-            If bl_DoNotOpenFiles Then
+            If bl_OnlyLoadingTimes Then
                 'make sure we close the doc before continue
-                Sw_App.CloseDoc(fFolder)
+                Sw_App.CloseDoc(str_FilePath)
 
                 Dim oSubComps As New Collection
-                GeometryUtilities.AddDocumentDependencies(fFolder, oSubComps, Sw_App)
+                GeometryUtilities.AddDocumentDependencies(str_FilePath, oSubComps, Sw_App)
 
                 If oSubComps.Count > 0 Then
 
@@ -704,8 +704,8 @@ Friend Class DocumentBatchWorker
                     bl_Repair = True
 
                     Dim fileName As String
-                    Dim p As Integer = InStrRev(fFolder, ".")
-                    fileName = Right(fFolder, fFolder.Length - p + 1)
+                    Dim p As Integer = InStrRev(str_FilePath, ".")
+                    fileName = Right(str_FilePath, str_FilePath.Length - p + 1)
                     fileName = fileName.ToUpper
 
                     ' An .ASM file's references add to ReferencePartCount and a .DRW file's to
@@ -792,7 +792,7 @@ Friend Class DocumentBatchWorker
                             i_OpenDocCount = 0
 
                             Try
-                                SolidWorksLauncher.RestartSolidWorks(True, i_MaxOpenDocs, Sw_App)
+                                SolidWorksLauncher.RestartSolidWorks(True, i_SwMajorVersion, Sw_App)
                             Catch ex As Exception
                                 ' The count is left at the threshold, so the caller sees that a
                                 ' restart is still due.
@@ -818,14 +818,14 @@ Friend Class DocumentBatchWorker
             End If
 
 
-            If Not bl_DoNotOpenFiles Then
+            If Not bl_OnlyLoadingTimes Then
 
                 If bl_VersionHistory Then
-                    WriteVersionHistory(fFolder, Sw_App, oReturnModel, DraveTra, dt_SwDoc, i_GlobalCounter)
+                    WriteVersionHistory(str_FilePath, Sw_App, oReturnModel, DraveTra, dt_DocHistory, i_GlobalCounter)
                 End If
 
-                If bl_SaveData Then
-                    WriteFeatureHistory(Sw_App, oReturnModel, dt_SubComps, i_DocType, i_GlobalCounter)
+                If bl_FeatureHistory Then
+                    WriteFeatureHistory(Sw_App, oReturnModel, dt_FeatureHistory, i_DocType, i_GlobalCounter)
                 End If
 
             End If
@@ -835,13 +835,13 @@ Friend Class DocumentBatchWorker
             ' The current value of toggle 102 is kept and put back after the documents are closed.
             bl_ReadOnly = Sw_App.GetUserPreferenceToggle(102)
 
-            If bl_OEMApplySWSettings Then
+            If bl_AdvancedBodyChecking Then
                 Sw_App.SetUserPreferenceToggle(102, True)
             Else
                 Sw_App.SetUserPreferenceToggle(102, False)
             End If
 
-            Dim fi As New FileInfo(fFolder)
+            Dim fi As New FileInfo(str_FilePath)
             ' The file's read-only attribute decides whether the zoom-to-fit save is attempted.
             Dim bl_FileIsReadOnly As Boolean = (fi.Attributes And FileAttributes.ReadOnly) <> 0
 
@@ -861,9 +861,9 @@ Friend Class DocumentBatchWorker
 
                     ' This table also receives the full mass rows from WriteGeometryData, so a
                     ' drawing gets a row with only counter and path.
-                    dt_ReportTable.Rows.Add(i_GlobalCounter, fFolder)
+                    dt_MassProperties.Rows.Add(i_GlobalCounter, str_FilePath)
 
-                    If bl_OEMViewToFit Then
+                    If bl_SaveDocument Then
                         oReturnModel.ViewZoomtofit2()
 
                         If bl_FileIsReadOnly = False Then
@@ -928,7 +928,7 @@ Friend Class DocumentBatchWorker
                         oReturnModel.ForceRebuild3(False)
                     End If
 
-                    If bl_OEMViewToFit Then
+                    If bl_SaveDocument Then
                         ' Switches back to the configuration that was active at open before
                         ' zooming and saving.
                         oReturnModel.ShowConfiguration2(str_ConfigCounter)
@@ -945,14 +945,14 @@ Friend Class DocumentBatchWorker
                     dt_Report.Rows(i_GlobalCounter - 1)(StringDecoder.StringLookup.GetString(3358)) = str_ConfigsWithWarnings
                     dt_Report.Rows(i_GlobalCounter - 1)(StringDecoder.StringLookup.GetString(3386)) = str_Warnings
 
-                    WriteGeometryData(oReturnModel, dt_ReportTable, dt_Report, i_GlobalCounter)
+                    WriteGeometryData(oReturnModel, dt_MassProperties, dt_Report, i_GlobalCounter)
                     oReturnModel = Nothing
 
                 End If
 
                 ' All documents are closed, including ones loaded with this file, before the next
                 ' file is processed.
-                Sw_App.CloseDoc(fFolder)
+                Sw_App.CloseDoc(str_FilePath)
                 Sw_App.CloseAllDocuments(True)
 
                 Sw_App.SetUserPreferenceToggle(102, bl_ReadOnly)
@@ -971,7 +971,7 @@ Friend Class DocumentBatchWorker
     ''' Writes one row with the file's save-version history, formatted as year and number plus
     ''' service-pack text. DraveTra resolves the year and service-pack values.
     ''' </summary>
-    Private Sub WriteVersionHistory(ByVal fFolder As String, ByVal SwApp As ISldWorks, ByVal Model As ModelDoc2, ByVal DraveTra As DraveTraLibrary.Interface.IDraveTraLibrary, ByRef dt_SwDoc As DataTable, ByRef i_GlobalCounter As Integer)
+    Private Sub WriteVersionHistory(ByVal str_FilePath As String, ByVal SwApp As ISldWorks, ByVal Model As ModelDoc2, ByVal DraveTra As DraveTraLibrary.Interface.IDraveTraLibrary, ByRef dt_DocHistory As DataTable, ByRef i_GlobalCounter As Integer)
 
         Dim partPath As String = Model(8)
         Dim Title As String = Model(2)
@@ -991,7 +991,7 @@ Friend Class DocumentBatchWorker
         Dim VersionString_Final As String = ""
         Dim VersionString_ServicePack_arr() As String = Nothing
 
-        versions = CType(SwApp.VersionHistory(fFolder), String())
+        versions = CType(SwApp.VersionHistory(str_FilePath), String())
 
         For i = 0 To UBound(versions)
 
@@ -1060,7 +1060,7 @@ Friend Class DocumentBatchWorker
 
         Next
 
-        dt_SwDoc.Rows.Add(i_GlobalCounter, Model.GetPathName, VersionNumberConcat, VersionString_Final, partPath, Description, SearchID, Title)
+        dt_DocHistory.Rows.Add(i_GlobalCounter, Model.GetPathName, VersionNumberConcat, VersionString_Final, partPath, Description, SearchID, Title)
 
     End Sub
 
@@ -1069,7 +1069,7 @@ Friend Class DocumentBatchWorker
     ''' the first "Reference" feature. Only parts and assemblies are walked; other types get a row
     ''' with empty fields.
     ''' </summary>
-    Private Sub WriteFeatureHistory(ByVal SwApp As ISldWorks, ByVal Model As ModelDoc2, ByRef dt_SubComps As DataTable, ByVal i_DocType As Long, ByRef i_GlobalCounter As Integer)
+    Private Sub WriteFeatureHistory(ByVal SwApp As ISldWorks, ByVal Model As ModelDoc2, ByRef dt_FeatureHistory As DataTable, ByVal i_DocType As Long, ByRef i_GlobalCounter As Integer)
 
         Dim s_ComponentName As String = ""
         Dim s_CreatedBy As String = ""
@@ -1174,7 +1174,7 @@ Friend Class DocumentBatchWorker
         End If
 
         ' A row is added even when no feature was collected.
-        dt_SubComps.Rows.Add(i_GlobalCounter, Model.GetPathName, s_ComponentName, s_CreatedBy, s_CreatedDate, s_CreatedVersion, s_ModifiedDate, s_ModifiedVersion)
+        dt_FeatureHistory.Rows.Add(i_GlobalCounter, Model.GetPathName, s_ComponentName, s_CreatedBy, s_CreatedDate, s_CreatedVersion, s_ModifiedDate, s_ModifiedVersion)
 
     End Sub
 
