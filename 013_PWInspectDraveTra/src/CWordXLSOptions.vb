@@ -159,7 +159,7 @@ Namespace PWInspect
 
 
         ' 22.02.2013
-        ' (Bug #69) Fehler bei Umwandeln von Textblock mit fehlenden Spalten
+        ' Fehler bei Umwandeln von Textblock mit fehlenden Spalten
         Public Function setXLSCols(ByRef xlwb As Excel.Workbook) As Boolean
             ' Names are resolved against whichever sheet is active when this is called.
             Dim xlsws As Excel.Worksheet = xlwb.ActiveSheet
@@ -172,7 +172,7 @@ Namespace PWInspect
 
             ' 22.02.2013
             ' neu, da durch Spaltenwerte vom vorherhigen Dok ohne Spalteninformation anderen Spalten um Umrechnung gemacht wird!
-            ' (Bug#64) Position muss im Worddokument nicht immer vorhanden sein (kann aber in der Tabelle vorkommen!)
+            ' Position muss im Worddokument nicht immer vorhanden sein (kann aber in der Tabelle vorkommen!)
             nXLSPosCol = -1
             ' Without these resets, a workbook lacking one of the names would keep that column
             ' from the workbook read before it.
@@ -229,7 +229,7 @@ Namespace PWInspect
 
             setWordCols = True
 
-            ' 22.02.2013 bug #69
+            ' 22.02.2013
             nWordPosCol = -1
             ' The resets keep column numbers from a previously read document from carrying over.
             nWordInspectionCol = -1
@@ -243,7 +243,7 @@ Namespace PWInspect
             For Each wordBookmark As Word.Bookmark In worddocx.Bookmarks
                 Select Case wordBookmark.Name.ToUpper
                     Case "NUMMER"
-                        ' #60 bei der Suche nach dem Text werden nur 1-zellige Bereiche gefunden
+                        ' Bei der Suche nach dem Text werden nur 1-zellige Bereiche gefunden
                         wordBookmark.Select()
                         ' Only a selection lying in a single column sets the index. A bookmark
                         ' spanning two columns leaves -1. The index is the 1-based column within
