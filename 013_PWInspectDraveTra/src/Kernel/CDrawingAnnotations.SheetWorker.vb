@@ -5,22 +5,22 @@ Imports SolidWorks.Interop.swconst
 Namespace PWInspect.Kernel
     Partial Public Class CDrawingAnnotations
 
-        Partial Friend NotInheritable Class f
+        Partial Friend NotInheritable Class SheetWorker
             ''' <summary>
-            ''' These fields hold the settings and shared counters that DoWork reads. ai is the
+            ''' These fields hold the settings and shared counters that DoWork reads. SheetIndex is the
             ''' 1-based sheet index that the status text also shows.
             ''' </summary>
-            Public ai As Integer
-            Public aj As FormProgress
-            Public ak As Boolean
-            Public al As List(Of View)
-            Public am As String
-            Public an As Boolean
-            Public ao As Boolean
-            Public ap As Integer
-            Public aq As Collection
-            Public ar As String
-            Public at As CDrawingAnnotations
+            Public SheetIndex As Integer
+            Public ProgressForm As FormProgress
+            Public SelectedOnly As Boolean
+            Public DrawingViews As List(Of View)
+            Public HoleOwnerView As String
+            Public Succeeded As Boolean
+            Public InsertNew As Boolean
+            Public Language As Integer
+            Public HoleTables As Collection
+            Public NoteText As String
+            Public Annotations As CDrawingAnnotations
 
             ''' <summary>
             ''' This runs on the BackgroundWorker thread, and the status labels are changed only
@@ -28,35 +28,35 @@ Namespace PWInspect.Kernel
             ''' limit, or with Cancel set when cancellation is requested.
             ''' </summary>
             Friend Sub DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
-                Dim state As g = Nothing
+                Dim state As SheetStatus = Nothing
                 Dim annotationCount As Integer = 0
-                Dim sheetCount As Integer = at.m_NumSheets
-                ai = 1
-                Do While ai <= sheetCount
+                Dim sheetCount As Integer = Annotations.m_NumSheets
+                SheetIndex = 1
+                Do While SheetIndex <= sheetCount
                     ' A new state per sheet carries over the sheet name, progress and view name
                     ' from the previous one. Owner and the cached invoker are not copied.
-                    state = New g(state)
+                    state = New SheetStatus(state)
                     state.Owner = Me
                     state.ViewName = ""
-                    Dim swSheet As Sheet = CType(at.DrawingDocument().GetCurrentSheet(), Sheet)
+                    Dim swSheet As Sheet = CType(Annotations.DrawingDocument().GetCurrentSheet(), Sheet)
                     state.SheetName = swSheet.GetName()
                     ' This is the percent of sheets started, rounded. Sheet 2 of 3 gives 66.67,
                     ' which is stored as 67. Convert.ToInt16 rounds half to even.
-                    state.Progress = Convert.ToInt16((CDbl(ai) / CDbl(at.m_NumSheets)) * 100.0R)
-                    ' Invoke blocks until UpdateStatus has run on the UI thread, so it reads ai
+                    state.Progress = Convert.ToInt16((CDbl(SheetIndex) / CDbl(Annotations.m_NumSheets)) * 100.0R)
+                    ' Invoke blocks until UpdateStatus has run on the UI thread, so it reads SheetIndex
                     ' and this state before the worker changes them.
-                    aj.status.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf state.UpdateStatus))
-                    If Not ak Then at.CollectReferenceItems(at.DrawingDocument(), at.m_ListSelectedNames)
+                    ProgressForm.status.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf state.UpdateStatus))
+                    If Not SelectedOnly Then Annotations.CollectReferenceItems(Annotations.DrawingDocument(), Annotations.m_ListSelectedNames)
                     Dim views As List(Of View) = New List(Of View)
                     ' A given view list replaces the sheet's views and is used again on every
                     ' sheet pass.
-                    If IsNothing(al) Then
+                    If IsNothing(DrawingViews) Then
                         Dim sheetViews As Object = swSheet.GetViews()
                         Dim firstView As View = Nothing
-                        If at.Options().OptFindElementsOnSheet = True Then
+                        If Annotations.Options().OptFindElementsOnSheet = True Then
                             ' GetFirstView returns the sheet itself as a view, which brings in
                             ' annotations placed on the sheet rather than in a drawing view.
-                            firstView = CType(at.DrawingDocument().GetFirstView(), View)
+                            firstView = CType(Annotations.DrawingDocument().GetFirstView(), View)
                         End If
                         If Not IsNothing(firstView) Then views.Add(firstView)
                         If Not IsNothing(sheetViews) Then
@@ -65,19 +65,19 @@ Namespace PWInspect.Kernel
                             Next
                         End If
                     Else
-                        views.AddRange(al)
+                        views.AddRange(DrawingViews)
                     End If
                     For Each swView As View In views
                         Dim refModel As ModelDoc2 = Nothing
                         Dim viewName As String = GetViewName(swView, state.ViewName)
                         Dim brokenviewdoc As String = GetReferencedDocumentFileName(swView, refModel)
-                        If Not IsNothing(at.m_RefDocCtrl) Then
-                            at.m_RefDocCtrl.AddRefDocumentProperties(refModel, "")
+                        If Not IsNothing(Annotations.m_RefDocCtrl) Then
+                            Annotations.m_RefDocCtrl.AddRefDocumentProperties(refModel, "")
                         End If
                         ' Named views whose name equals their orientation name are skipped, as is
-                        ' the view named am.
+                        ' the view named HoleOwnerView.
                         If swView.Type = swDrawingViewTypes_e.swDrawingNamedView And viewName = swView.GetOrientationName() Then Continue For
-                        If viewName = am Then Continue For
+                        If viewName = HoleOwnerView Then Continue For
                         ' Shit alert !!!
                         ' Wo falsche Ansichtstypen im Dokument vorliegen, werden die Anmerkungen sonst inkorrekt mehrmals
                         ' gelesen!!!!!
@@ -88,20 +88,20 @@ Namespace PWInspect.Kernel
                         If state.Status2Invoker Is Nothing Then
                             state.Status2Invoker = New System.Windows.Forms.MethodInvoker(AddressOf state.UpdateStatus2)
                         End If
-                        aj.status2.Invoke(state.Status2Invoker)
+                        ProgressForm.status2.Invoke(state.Status2Invoker)
 
                         Dim viewUnbroken As Boolean = False
                         If swView.IsBroken() Then
-                            If at.Options().OptShowBlocksInBrokenViews = False Then
-                                at.ModelDocument().ClearSelection2(True)
+                            If Annotations.Options().OptShowBlocksInBrokenViews = False Then
+                                Annotations.ModelDocument().ClearSelection2(True)
 
                                 ' The view must be the only selection before UnBreakView.
                                 ' viewUnbroken records that the view was unbroken here, so that
                                 ' only such views are broken again after the pass.
-                                an = at.ModelDocument().Extension.SelectByID2(viewName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(28586), 0.0, 0.0, 0.0, False, 0, Nothing, 0)
-                                If an = True Then
+                                Succeeded = Annotations.ModelDocument().Extension.SelectByID2(viewName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(28586), 0.0, 0.0, 0.0, False, 0, Nothing, 0)
+                                If Succeeded = True Then
                                     viewUnbroken = True
-                                    at.DrawingDocument().UnBreakView()
+                                    Annotations.DrawingDocument().UnBreakView()
                                 End If
                             End If
                             brokenData.isbrokenview = False
@@ -111,21 +111,21 @@ Namespace PWInspect.Kernel
                                 Dim breakLines As Object = swView.GetBreakLines()
                                 If Not IsNothing(breakLines) Then
                                     ' Only the first break line's setting is changed.
-                                    CType(breakLines(0), BreakLine).BreakSketchBlocks = Not at.Options().OptShowBlocksInBrokenViews
+                                    CType(breakLines(0), BreakLine).BreakSketchBlocks = Not Annotations.Options().OptShowBlocksInBrokenViews
                                 End If
                             End If
                         Else
                             brokenData.isbrokenview = False
                         End If
-                        an = at.DrawingDocument().ActivateView(viewName)
+                        Succeeded = Annotations.DrawingDocument().ActivateView(viewName)
                         ' The current AutoSolve value is always saved, but it is changed and
                         ' restored only when OptBalloonType is 0.
-                        Dim blAutoSolve As Boolean = at.ModelDocument().SketchManager.AutoSolve
-                        If at.Options().OptBalloonType = 0 Then
+                        Dim blAutoSolve As Boolean = Annotations.ModelDocument().SketchManager.AutoSolve
+                        If Annotations.Options().OptBalloonType = 0 Then
                             ' Die Positionen werden so bercksichtigt, da diese bei autosolve = True vom System angepasst werden
                             ' und dann auch stimmen !!!
                             ' (Aufgezeichnet, bitte nicht ndern !!!)
-                            at.ModelDocument().SketchManager.AutoSolve = True
+                            Annotations.ModelDocument().SketchManager.AutoSolve = True
                         End If
                         ' Note names are collected first and joined with the view name in the form
                         ' the later SelectByID2 call looks up.
@@ -138,7 +138,7 @@ Namespace PWInspect.Kernel
                             Dim swNote As Note = CType(swView.GetFirstNote(), Note)
                             Do While Not IsNothing(swNote)
                                 Dim notename As String = swNote.GetName()
-                                If at.IsSingleDimension(swNote, viewName) Then
+                                If Annotations.IsSingleDimension(swNote, viewName) Then
                                     ReDim Preserve noteNames(noteCount)
                                     noteNames(noteCount) = notename & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16036) & viewName
                                     noteCount += 1
@@ -147,14 +147,14 @@ Namespace PWInspect.Kernel
                                 swNote = CType(swNote.GetNext(), Note)
                             Loop
 
-                            If at.Options().OptDim AndAlso swView.GetDisplayDimensionCount() > 0 Then
+                            If Annotations.Options().OptDim AndAlso swView.GetDisplayDimensionCount() > 0 Then
                                 Dim dispDims As Object = swView.GetDisplayDimensions()
 
                                 For Each dispDim As DisplayDimension In dispDims
                                     ' The key joins the dimension's full name with the view name,
                                     ' so one dimension shown in two views gives two keys.
-                                    If at.IsInList(at.m_ListSelectedNames, dispDim.GetDimension.FullName & swView.Name, ak) Then
-                                        If at.HasDisplayData(dispDim.GetAnnotation()) Then
+                                    If Annotations.IsInList(Annotations.m_ListSelectedNames, dispDim.GetDimension.FullName & swView.Name, SelectedOnly) Then
+                                        If Annotations.HasDisplayData(dispDim.GetAnnotation()) Then
                                             annotationCount += 1
                                             ' A limit above -1 caps the count and -1 means no cap.
                                             ' The item that pushes the count past the limit is
@@ -162,12 +162,12 @@ Namespace PWInspect.Kernel
                                             ' sixth item ends the loop after five were handed on.
                                             ' This Exit For leaves only the dimension loop, and
                                             ' the check after the loop leaves the view loop.
-                                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
+                                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit For
                                             ' Dimensions dropped by the inspection-only filter
                                             ' were already counted, so they still use up the
                                             ' limit.
-                                            If at.Options().OptInspectionOnly = False Or (at.Options().OptInspectionOnly = True And dispDim.Inspection = True) Then
-                                                at.ProcessDisplayDimension(at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, dispDim)
+                                            If Annotations.Options().OptInspectionOnly = False Or (Annotations.Options().OptInspectionOnly = True And dispDim.Inspection = True) Then
+                                                Annotations.ProcessDisplayDimension(Annotations.DrawingDocument(), brokenviewdoc, InsertNew, state.SheetName, viewName, state.ViewName, brokenData, dispDim)
                                             End If
                                         End If
                                     End If
@@ -175,73 +175,73 @@ Namespace PWInspect.Kernel
                             End If
                             ' Exit For here leaves the loop over views. The sheet loop then stops
                             ' at its own limit check.
-                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
-                            If at.Options().OptSurfaceFinish AndAlso swView.GetSFSymbolCount() > 0 Then
+                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If Annotations.Options().OptSurfaceFinish AndAlso swView.GetSFSymbolCount() > 0 Then
                                 Dim sfSymbols As Object = swView.GetSFSymbols()
                                 For Each sfSym As SFSymbol In sfSymbols
-                                    If at.IsInList(at.m_ListSelectedNames, CType(sfSym.GetAnnotation, Object).Name & swView.Name, ak) Then
+                                    If Annotations.IsInList(Annotations.m_ListSelectedNames, CType(sfSym.GetAnnotation, Object).Name & swView.Name, SelectedOnly) Then
                                         ' Symbols whose names start with this prefix are skipped
                                         ' and not counted. Notes use the same test.
                                         If Not CType(sfSym.GetAnnotation, Object).Name.ToString.StartsWith(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48358)) Then
                                             annotationCount += 1
-                                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
-                                            at.ProcessSurfaceFinish(ap, at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, sfSym)
+                                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit For
+                                            Annotations.ProcessSurfaceFinish(Language, Annotations.DrawingDocument(), brokenviewdoc, InsertNew, state.SheetName, viewName, state.ViewName, brokenData, sfSym)
                                         End If
                                     End If
                                 Next
                             End If
-                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
-                            If at.Options().OptGTOL AndAlso swView.GetGTolCount() > 0 Then
+                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If Annotations.Options().OptGTOL AndAlso swView.GetGTolCount() > 0 Then
                                 Dim gtols As Object = swView.GetGTols()
                                 For Each gtolObj As Gtol In gtols
-                                    If at.IsInList(at.m_ListSelectedNames, gtolObj.GetAnnotation.Name & swView.Name, ak) Then
-                                        If at.HasDisplayData(gtolObj.GetAnnotation()) Then
+                                    If Annotations.IsInList(Annotations.m_ListSelectedNames, gtolObj.GetAnnotation.Name & swView.Name, SelectedOnly) Then
+                                        If Annotations.HasDisplayData(gtolObj.GetAnnotation()) Then
                                             annotationCount += 1
-                                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
-                                            at.ProcessGtol(ap, at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, gtolObj)
+                                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit For
+                                            Annotations.ProcessGtol(Language, Annotations.DrawingDocument(), brokenviewdoc, InsertNew, state.SheetName, viewName, state.ViewName, brokenData, gtolObj)
                                         End If
                                     End If
                                 Next
                             End If
-                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
-                            If at.Options().OptDatum AndAlso swView.GetDatumTagCount() > 0 Then
+                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If Annotations.Options().OptDatum AndAlso swView.GetDatumTagCount() > 0 Then
                                 Dim datumTags As Object = swView.GetDatumTags()
                                 For Each datumTagObj As DatumTag In datumTags
-                                    If at.IsInList(at.m_ListSelectedNames, datumTagObj.GetAnnotation.Name & swView.Name, ak) Then
+                                    If Annotations.IsInList(Annotations.m_ListSelectedNames, datumTagObj.GetAnnotation.Name & swView.Name, SelectedOnly) Then
                                         annotationCount += 1
-                                        If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
-                                        at.processDatumAnnotation(at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, datumTagObj)
+                                        If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit For
+                                        Annotations.processDatumAnnotation(Annotations.DrawingDocument(), brokenviewdoc, InsertNew, state.SheetName, viewName, state.ViewName, brokenData, datumTagObj)
                                     End If
                                 Next
                             End If
 
-                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
-                            If at.Options().OptDatumTarget AndAlso swView.GetDatumTargetSymCount() > 0 Then
+                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If Annotations.Options().OptDatumTarget AndAlso swView.GetDatumTargetSymCount() > 0 Then
                                 Dim targetSyms As Object = swView.GetDatumTargetSyms()
                                 For Each targetSym As DatumTargetSym In targetSyms
-                                    If at.IsInList(at.m_ListSelectedNames, targetSym.GetAnnotation.Name & swView.Name, ak) Then
+                                    If Annotations.IsInList(Annotations.m_ListSelectedNames, targetSym.GetAnnotation.Name & swView.Name, SelectedOnly) Then
                                         annotationCount += 1
-                                        If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
-                                        at.processDatumTargetAnnotation(at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, targetSym)
+                                        If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit For
+                                        Annotations.processDatumTargetAnnotation(Annotations.DrawingDocument(), brokenviewdoc, InsertNew, state.SheetName, viewName, state.ViewName, brokenData, targetSym)
                                     End If
                                 Next
                             End If
-                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
-                            If at.Options().OptWeld AndAlso swView.GetWeldSymbolCount() > 0 Then
+                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If Annotations.Options().OptWeld AndAlso swView.GetWeldSymbolCount() > 0 Then
                                 Dim weldSymbols As Object = swView.GetWeldSymbols()
                                 For Each weldSym As WeldSymbol In weldSymbols
-                                    If at.IsInList(at.m_ListSelectedNames, weldSym.GetAnnotation.Name & swView.Name, ak) Then
+                                    If Annotations.IsInList(Annotations.m_ListSelectedNames, weldSym.GetAnnotation.Name & swView.Name, SelectedOnly) Then
                                         annotationCount += 1
-                                        If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
-                                        at.ProcessWeldSymbol(at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, weldSym)
+                                        If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit For
+                                        Annotations.ProcessWeldSymbol(Annotations.DrawingDocument(), brokenviewdoc, InsertNew, state.SheetName, viewName, state.ViewName, brokenData, weldSym)
                                     End If
                                 Next
                             End If
-                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then swView = Nothing : Exit For
                             ' Die Sketchblcke sind an und fr sich aus der Analyse ausgeschlossen
                             ' wohl aber mssen selbige behandelt werden, wenn sie einen Text beinhalten.
 
-                            If at.Options().OptBlock Then
+                            If Annotations.Options().OptBlock Then
                                 Dim blockInstances As Object = CType(swView.GetSketch(), Sketch).GetSketchBlockInstances()
                                 If Not IsNothing(blockInstances) Then
                                     For blockIndex As Integer = 0 To UBound(blockInstances)
@@ -250,40 +250,40 @@ Namespace PWInspect.Kernel
                                         ' InStr returns 0 when the text is absent, so only block
                                         ' names without this text are taken.
                                         If InStr(blockName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(15954)) < 1 Then
-                                            If at.IsInList(at.m_ListSelectedNames, blockName & swView.Name, ak) Then
+                                            If Annotations.IsInList(Annotations.m_ListSelectedNames, blockName & swView.Name, SelectedOnly) Then
                                                 annotationCount += 1
-                                                If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
-                                                at.processBlockInstance(at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, blockInstance)
+                                                If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit For
+                                                Annotations.processBlockInstance(Annotations.DrawingDocument(), brokenviewdoc, InsertNew, state.SheetName, viewName, state.ViewName, brokenData, blockInstance)
                                             End If
                                         End If
                                     Next
                                 End If
                             End If
-                            If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
-                            If at.Options().OptText Or at.Options().OptHoletable Then
+                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If Annotations.Options().OptText Or Annotations.Options().OptHoletable Then
                                 For noteIndex As Integer = 0 To noteCount - 1
                                     ' Clearing first makes the note the only selection, so index 1
                                     ' of the selection manager is this note.
-                                    at.ModelDocument().ClearSelection()
-                                    an = at.ModelDocument().Extension.SelectByID2(noteNames(noteIndex), eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16214), 0.0, 0.0, 0.0, False, 0, Nothing, 0)
-                                    If an = True Then
-                                        Dim selMgr As SelectionMgr = CType(at.ModelDocument().SelectionManager, SelectionMgr)
+                                    Annotations.ModelDocument().ClearSelection()
+                                    Succeeded = Annotations.ModelDocument().Extension.SelectByID2(noteNames(noteIndex), eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16214), 0.0, 0.0, 0.0, False, 0, Nothing, 0)
+                                    If Succeeded = True Then
+                                        Dim selMgr As SelectionMgr = CType(Annotations.ModelDocument().SelectionManager, SelectionMgr)
                                         Dim Noteobj As Object = selMgr.GetSelectedObject3(1)
 
                                         ' A name lookup may select something other than a note.
                                         ' Only note selections are processed.
                                         If selMgr.GetSelectedObjectType3(1, -1) = swSelectType_e.swSelNOTES Then
-                                            If at.IsInList(at.m_ListSelectedNames, Noteobj.Name & swView.Name, ak) Then
+                                            If Annotations.IsInList(Annotations.m_ListSelectedNames, Noteobj.Name & swView.Name, SelectedOnly) Then
                                                 If Not Noteobj.Name.ToString.StartsWith(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48358)) Then
                                                     annotationCount += 1
-                                                    If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit For
-                                                    at.AddQualityFeatures(at.DrawingDocument(), brokenviewdoc, ao, state.SheetName, viewName, state.ViewName, brokenData, CType(Noteobj, Note), aq, ar)
+                                                    If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit For
+                                                    Annotations.AddQualityFeatures(Annotations.DrawingDocument(), brokenviewdoc, InsertNew, state.SheetName, viewName, state.ViewName, brokenData, CType(Noteobj, Note), HoleTables, NoteText)
                                                 End If
                                             End If
                                         End If
                                     End If
                                 Next
-                                at.ModelDocument().ClearSelection()
+                                Annotations.ModelDocument().ClearSelection()
                             End If
                         Catch ex As Exception
                             ' An exception abandons the remaining annotation kinds of this view
@@ -292,24 +292,24 @@ Namespace PWInspect.Kernel
                         End Try
                         ' This restore sits after the Try, so an exception in the annotation pass
                         ' still restores AutoSolve.
-                        If at.Options().OptBalloonType = 0 Then
-                            at.ModelDocument().SketchManager.AutoSolve = blAutoSolve
+                        If Annotations.Options().OptBalloonType = 0 Then
+                            Annotations.ModelDocument().SketchManager.AutoSolve = blAutoSolve
                         End If
                         ' The selection changed during the pass, so the view is selected again by
                         ' name before BreakView.
                         If viewUnbroken = True Then
-                            If at.Options().OptShowBlocksInBrokenViews = False Then
-                                at.ModelDocument().ClearSelection2(True)
-                                an = at.ModelDocument().Extension.SelectByID2(viewName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(28586), 0.0, 0.0, 0.0, False, 0, Nothing, 0)
-                                If an = True Then
-                                    at.DrawingDocument().BreakView()
+                            If Annotations.Options().OptShowBlocksInBrokenViews = False Then
+                                Annotations.ModelDocument().ClearSelection2(True)
+                                Succeeded = Annotations.ModelDocument().Extension.SelectByID2(viewName, eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(28586), 0.0, 0.0, 0.0, False, 0, Nothing, 0)
+                                If Succeeded = True Then
+                                    Annotations.DrawingDocument().BreakView()
                                 End If
                             End If
                         End If
-                        If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then swView = Nothing : Exit For
+                        If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then swView = Nothing : Exit For
                         ' Cancellation is checked only after this view has been broken again and
                         ' AutoSolve restored.
-                        If aj.bw.CancellationPending Then
+                        If ProgressForm.bw.CancellationPending Then
                             ' With Cancel set, the completed event reports Cancelled and reading
                             ' its Result throws, so this False cannot be read there.
                             e.Cancel = True
@@ -319,31 +319,31 @@ Namespace PWInspect.Kernel
                     Next
                     ' After the limit there is no OLE pass, no sheet change and no further
                     ' progress report, yet the result is still True.
-                    If at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit() Then Exit Do
-                    If at.Options().OptOle Then
-                        If Not (at.SymbolCounterLimit() > -1 And annotationCount > at.SymbolCounterLimit()) Then
-                            Dim currentSheet As Sheet = CType(at.DrawingDocument().GetCurrentSheet(), Sheet)
+                    If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit Do
+                    If Annotations.Options().OptOle Then
+                        If Not (Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit()) Then
+                            Dim currentSheet As Sheet = CType(Annotations.DrawingDocument().GetCurrentSheet(), Sheet)
                             If Not IsNothing(currentSheet) Then
                                 Dim currentSheetName As String = currentSheet.GetName()
-                                an = at.DrawingDocument().ActivateSheet(currentSheetName)
+                                Succeeded = Annotations.DrawingDocument().ActivateSheet(currentSheetName)
                                 Dim oleBrokenData As New cBrokenViewData
-                                at.AddOLEViewCOMOLE(at.DrawingDocument(), ao, state.SheetName, currentSheetName, currentSheetName, oleBrokenData)
+                                Annotations.AddOLEViewCOMOLE(Annotations.DrawingDocument(), InsertNew, state.SheetName, currentSheetName, currentSheetName, oleBrokenData)
                             End If
                         End If
                     End If
                     ' Sheets advance only through SheetNext, because each pass reads the current
                     ' sheet. With this flag False, every pass processes the same sheet again.
-                    If at.m_doSheets = True Then
-                        at.DrawingDocument().SheetNext()
+                    If Annotations.m_doSheets = True Then
+                        Annotations.DrawingDocument().SheetNext()
                     End If
                     ' ReportProgress throws unless the worker has WorkerReportsProgress set.
-                    aj.bw.ReportProgress(state.Progress)
-                    If aj.bw.CancellationPending Then
+                    ProgressForm.bw.ReportProgress(state.Progress)
+                    If ProgressForm.bw.CancellationPending Then
                         e.Cancel = True
                         e.Result = False
                         Exit Sub
                     End If
-                    ai += 1
+                    SheetIndex += 1
                 Loop
                 e.Result = True
             End Sub
@@ -353,18 +353,18 @@ Namespace PWInspect.Kernel
         ''' <summary>
         ''' This holds per-sheet values handed to the UI thread for the status labels.
         ''' </summary>
-        Friend NotInheritable Class g
+        Friend NotInheritable Class SheetStatus
             Public SheetName As String
             Public Progress As Integer
             Public ViewName As String
-            Public Owner As f
+            Public Owner As SheetWorker
             Public Status2Invoker As System.Windows.Forms.MethodInvoker
 
             ''' <summary>
             ''' Only the three display fields are copied. Owner and Status2Invoker start empty, so
             ''' the view-status invoker is built again for each sheet.
             ''' </summary>
-            Public Sub New(previous As g)
+            Public Sub New(previous As SheetStatus)
                 If previous IsNot Nothing Then
                     SheetName = previous.SheetName
                     Progress = previous.Progress
@@ -373,52 +373,52 @@ Namespace PWInspect.Kernel
             End Sub
 
             Friend Sub UpdateStatus()
-                ' The text shows the sheet name, ai of the total sheets and the percentage. It
+                ' The text shows the sheet name, SheetIndex of the total sheets and the percentage. It
                 ' must run on the UI thread.
-                Owner.aj.status.Text = eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48394) & SheetName & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48412) & Owner.ai.ToString() & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48422) & Owner.at.m_NumSheets.ToString() & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48432) & Progress.ToString() & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(37112)
+                Owner.ProgressForm.status.Text = eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48394) & SheetName & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48412) & Owner.SheetIndex.ToString() & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48422) & Owner.Annotations.m_NumSheets.ToString() & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(48432) & Progress.ToString() & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(37112)
             End Sub
 
             Friend Sub UpdateStatus2()
-                Owner.aj.status2.Text = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.SBPANETEXTBEARBEITE & ViewName
+                Owner.ProgressForm.status2.Text = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.SBPANETEXTBEARBEITE & ViewName
             End Sub
         End Class
 
         ''' <summary>
         ''' This is the match test for one CInspectionSymbols entry. It is true only when both the
-        ''' item name and the sheet name equal bc and bd.
+        ''' item name and the sheet name equal ItemName and SheetName.
         ''' </summary>
-        Friend NotInheritable Class h
-            Public bc As String
-            Public bd As String
+        Friend NotInheritable Class ItemSheetMatch
+            Public ItemName As String
+            Public SheetName As String
 
-            Friend Function be(data As CInspectionSymbols) As Boolean
-                Return data.ItemName = bc And data.Sheetname = bd
+            Friend Function Matches(data As CInspectionSymbols) As Boolean
+                Return data.ItemName = ItemName And data.Sheetname = SheetName
             End Function
         End Class
 
         ''' <summary>
-        ''' bj matches on Pos alone and bk matches on Pos and sheet name. The constructor does not
-        ''' copy the Func fields, so they start as Nothing on each new instance.
+        ''' MatchesPos matches on Pos alone and MatchesPosAndSheet on Pos and sheet name. The constructor
+        ''' does not copy the Func fields, so they start as Nothing on each new instance.
         ''' </summary>
-        Friend NotInheritable Class i
-            Public bf As Integer
-            Public bg As String
-            Public bh As Func(Of CInspectionSymbols, Boolean)
-            Public bi As Func(Of CInspectionSymbols, Boolean)
+        Friend NotInheritable Class PositionMatch
+            Public Pos As Integer
+            Public SheetName As String
+            Public MatchPos As Func(Of CInspectionSymbols, Boolean)
+            Public MatchPosAndSheet As Func(Of CInspectionSymbols, Boolean)
 
-            Public Sub New(previous As i)
+            Public Sub New(previous As PositionMatch)
                 If previous IsNot Nothing Then
-                    bf = previous.bf
-                    bg = previous.bg
+                    Pos = previous.Pos
+                    SheetName = previous.SheetName
                 End If
             End Sub
 
-            Friend Function bj(data As CInspectionSymbols) As Boolean
-                Return data.Pos = bf
+            Friend Function MatchesPos(data As CInspectionSymbols) As Boolean
+                Return data.Pos = Pos
             End Function
 
-            Friend Function bk(data As CInspectionSymbols) As Boolean
-                Return data.Pos = bf And data.Sheetname = bg
+            Friend Function MatchesPosAndSheet(data As CInspectionSymbols) As Boolean
+                Return data.Pos = Pos And data.Sheetname = SheetName
             End Function
         End Class
 

@@ -319,7 +319,7 @@ Namespace PWInspect.Kernel
             oBW.AskForCanceling = True
             '*** WARNING BACKGROUNDWORKER NOT WORKING WITH CIRCLES, PROBLEMS WITH INVOKE ***
             '*** WARNING idView.BoundingBox in Backgroundworker is not working
-            Dim worker As New f With {.aj = oBW, .ak = bProcessSelectedAnnotationsOnly, .al = ListDrawingViews, .am = sHoleOwnerView, .ao = bInsertNewAnnotations, .ap = nLanguage, .aq = col, .ar = "", .at = Me}
+            Dim worker As New SheetWorker With {.ProgressForm = oBW, .SelectedOnly = bProcessSelectedAnnotationsOnly, .DrawingViews = ListDrawingViews, .HoleOwnerView = sHoleOwnerView, .InsertNew = bInsertNewAnnotations, .Language = nLanguage, .HoleTables = col, .NoteText = "", .Annotations = Me}
             AddHandler oBW.bw.DoWork, AddressOf worker.DoWork
             oBW.ShowDialog()
             oBW = Nothing
