@@ -129,7 +129,7 @@ ByVal displayDim As SolidWorks.Interop.sldworks.DisplayDimension) As Boolean
 
    ''' <summary>
    ''' Inserts the main symbol block, stores all item data as block attributes, optionally adds and
-   ''' groups a sub-block, then registers the symbol in B1YTANyXpt. If the sub-block cannot be
+   ''' groups a sub-block, then registers the symbol in m_ListSymbolBlocks. If the sub-block cannot be
    ''' inserted, the main block stays in the drawing with its attributes but is not registered, and
    ''' False is returned.
    ''' </summary>

@@ -12,7 +12,7 @@ Partial Public Class CDrawingAnnotations
 
 #Region " Methods for Annotations with Attributes "
     ''' <summary>
-    ''' Adds every inspection symbol of the chosen sheets to B1YTANyXpt, including those on the
+    ''' Adds every inspection symbol of the chosen sheets to m_ListSymbolBlocks, including those on the
     ''' sheet view. The list is never cleared here, so repeated calls append.
     ''' </summary>
     Private Function ReadAnnotationsWithAttributes() As Integer

@@ -34,7 +34,7 @@ Partial Public Class CDrawingAnnotations
             Dim weldItem As New cWeldItem(Options().OptWeldFormat)
             Dim savedFormat As String
             Dim blockInstance As SketchBlockInstance = Nothing
-            ' When wA1IG53KaZ returns False, a balloon is created only if createNew is set.
+            ' When FindInspectionBlock returns False, a balloon is created only if createNew is set.
             ' Otherwise the symbol is skipped and no table row is written.
             If Not FindInspectionBlock(viewName, blockName, blockInstance) Then
                 If createNew Then
@@ -44,7 +44,7 @@ Partial Public Class CDrawingAnnotations
                     ' The same newIndex goes to the table row and to the new balloon, so both
                     ' carry one number.
                     Dim newIndex As Integer = GetNextIndex("")
-                    ' The dialog runs before GbaItAWVw0 so that any values the user edits are the
+                    ' The dialog runs before InsertInspectionBlock so that any values the user edits are the
                     ' ones written to the balloon.
                     AskWeldItem(newIndex, noteName, noteName, weldItem, zone, nonFlat)
                     InsertInspectionBlock(viewName, sheetName, configName, brokenViewData, posX, posY, posZ, rotation, newIndex, blockName, weldItem.Text, weldItem.TolText, weldItem.TolType, weldItem.GenTol, weldItem.GenTolClass, weldItem.Format, weldItem.TestMethod)

@@ -404,7 +404,7 @@ Namespace PWInspect.Kernel
                 End If
 
                 ' An exception anywhere in the loops ends the filling. Slots already written are
-                ' kept and go on to FillEmptyRowsInViewmatrix.
+                ' kept and go on to CalculateAngles.
                 Try
                     Dim i2 As Integer
                     For i2 = nStartSheet To nEndSheet

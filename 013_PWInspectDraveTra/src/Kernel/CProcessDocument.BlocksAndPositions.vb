@@ -314,7 +314,7 @@ Namespace PWInspect.Kernel
                 angle = swgtol.Angle
 
 
-                ' Two elements, one for x and one for y, filled by GetSymbolPositionGTOL together
+                ' Two elements, one for x and one for y, filled by GetGtolBounds together
                 ' with the symbol width and height.
                 ReDim symbolpoint(1)
                 Call GetGtolBounds(swgtol, symbolpoint, symbolwidth, symbolheight)

@@ -117,7 +117,7 @@ Partial Public Class CProcessDocument
 
     ''' <summary>
     ''' Fills DimItemX from either a plain dimension or a hole callout. Tolerances and fits come
-    ''' from GetSOTypeAndTol, and the nominal, min, mid and max values are derived from them at the
+    ''' from GetDimensionTolerance and GetToleranceText, and the nominal, min, mid and max values are derived from them at the
     ''' end.
     ''' </summary>
     Public Sub GetTolInfo(ByVal ReferencedDocumentFileName As String, _
@@ -411,7 +411,7 @@ Partial Public Class CProcessDocument
                         End If
                     Case 2
                         swCalloutAngleVariable = swCalloutVariable
-                        ' The angle is shown in degrees, but GetSOTypeAndTol below receives the
+                        ' The angle is shown in degrees, but GetToleranceText below receives the
                         ' raw Angle value.
                         TolText = TolText + Replace((swCalloutAngleVariable.Angle * 180 / PI) & Chr(176), s_Dcu, s_DCd)
                         Dim textofseason As String = ""
@@ -486,7 +486,7 @@ Partial Public Class CProcessDocument
             ' it ByRef along with x, y and z.
             angle = swSF.GetAngle()
 
-            ' This two-element buffer is filled by GetPosSF and then passed on to
+            ' This two-element buffer is filled by GetSFSymbolBounds and then passed on to
             ' CalculateSymbolPosition.
             Dim pointxy() As Double = {0.0, 0.0}
 
