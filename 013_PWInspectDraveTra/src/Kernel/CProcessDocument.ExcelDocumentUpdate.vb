@@ -36,16 +36,16 @@ Partial Public Class CProcessDocument
         End Function
 
         <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
-        Private Shared Function ysSWddrbt9(ByVal oRange As Excel.Range) As Excel.Range
+        Private Shared Function FindLastDescriptionCell(ByVal oRange As Excel.Range) As Excel.Range
             Dim oFound As Excel.Range = Nothing
 
             With oRange
                 oFound = .Find("Descripción Elemento", .Range("A:A"), Excel.XlFindLookIn.xlValues, Excel.XlLookAt.xlWhole,
                                , Excel.XlSearchDirection.xlPrevious)
                 If oFound Is Nothing Then
-                    ysSWddrbt9 = .Range("A:A")
+                    FindLastDescriptionCell = .Range("A:A")
                 Else
-                    ysSWddrbt9 = oFound
+                    FindLastDescriptionCell = oFound
                 End If
             End With
         End Function
@@ -77,7 +77,7 @@ Partial Public Class CProcessDocument
 
             ' The search range starts one row above the first data row. So when the header text is
             ' missing, the result is m_StartRow - 1, which callers treat as "no data rows".
-            SearchLastRowIndex = ysSWddrbt9(xlSheet.Range _
+            SearchLastRowIndex = FindLastDescriptionCell(xlSheet.Range _
                         (xlSheet.Cells(m_StartRow - 1, iTemplColumn), xlSheet.Cells(IMaxRow, iTemplColumn))) _
                         .Row
         End Function
@@ -203,12 +203,12 @@ Partial Public Class CProcessDocument
                     ' Positions and test methods are read before the clearing below, so the caller
                     ' gets the old values. Both arrays stay Nothing unless both columns are
                     ' configured.
-                    H5kWSo9QFL(oRng, posValues) 'Dades de validació de la cel·la d'inspecció.
+                    ReadIntegerValues(oRng, posValues) 'Dades de validació de la cel·la d'inspecció.
 
                     oRng = xlSheet.Range _
                                (xlSheet.Cells(m_StartRow, officeOptionValues.TestMethodCol),
                                 xlSheet.Cells(iMaxXLSRow, officeOptionValues.TestMethodCol))
-                    VR4WJPL1A2(oRng, testMethods) 'Dades de validació de la cel·la d'inspecció.
+                    ReadStringValues(oRng, testMethods) 'Dades de validació de la cel·la d'inspecció.
                 End If
 
                 ' Each column is cleared in its own Try, so a failure on one column does not stop
@@ -310,7 +310,7 @@ Partial Public Class CProcessDocument
         End Sub
 
         <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
-        Private Sub H5kWSo9QFL(ByVal oRange As Excel.Range, ByRef values As Integer(,))
+        Private Sub ReadIntegerValues(ByVal oRange As Excel.Range, ByRef values As Integer(,))
             values = Nothing
 
             If Not IsNothing(oRange) Then
@@ -340,7 +340,7 @@ Partial Public Class CProcessDocument
         End Sub
 
         <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
-        Private Sub VR4WJPL1A2(ByVal oRange As Excel.Range, ByRef values As String(,))
+        Private Sub ReadStringValues(ByVal oRange As Excel.Range, ByRef values As String(,))
             values = Nothing
 
             If Not IsNothing(oRange) Then
