@@ -168,10 +168,10 @@ Partial Public Class formMain
                 MessageBox.Show(StringLookup.GetString(7554))
                 Exit Sub
             End If
-            Dim PWX2 As New DraveTra
+            Dim versionChecker As New DraveTra
             ' A failed version check closes the started application and ends the run silently,
             ' without a message.
-            If PWX2.IsValidSWXVersion(CType(batchWorker._checkContext._solidWorksApp, SldWorks), Nothing, StringLookup.GetString(5186), False, 2) = False Then
+            If versionChecker.IsValidSWXVersion(batchWorker._checkContext._solidWorksApp, Nothing, StringLookup.GetString(5186), False, 2) = False Then
                 SolidWorksControl.SolidWorksLauncher.CloseSolidWorks(checkContext._solidWorksApp, checkContext._isNewSession)
                 Exit Sub
             End If
@@ -194,8 +194,7 @@ Partial Public Class formMain
 
         Catch ex As Exception
 
-            Dim errorMessage As String = ex.Message
-            MessageBox.Show(StringLookup.GetString(7710) + errorMessage)
+            MessageBox.Show(StringLookup.GetString(7710) + ex.Message)
         End Try
         ' Measured before CloseSolidWorks, so the shutdown time is not included.
         Dim elapsed As TimeSpan = Date.Now - startTime
