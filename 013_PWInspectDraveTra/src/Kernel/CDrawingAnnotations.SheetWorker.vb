@@ -288,7 +288,6 @@ Namespace PWInspect.Kernel
                         Catch ex As Exception
                             ' An exception abandons the remaining annotation kinds of this view
                             ' only. The loop goes on with the next view.
-                            Dim Tp As String = ex.Message
                         End Try
                         ' This restore sits after the Try, so an exception in the annotation pass
                         ' still restores AutoSolve.
