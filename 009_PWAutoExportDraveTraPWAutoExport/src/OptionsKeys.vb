@@ -24,7 +24,7 @@ Public Enum options_keys_e
     PartUseDocDir
 End Enum
 
-''' <summary>Value names of the export-argument keys in the registry: those the writers in cOptions.7.vb store each argument under.</summary>
+''' <summary>Value names of the export-argument keys in the registry: those the writers in cOptions.WriteDxfPdfSldprtImage.vb store each argument under.</summary>
 Public Class cRegistryKeys
     Public Shared ReadOnly EmbedFonts As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(6752)
     Public Shared ReadOnly ExportInColor As String = Core.Utilities.NativeHelper.DecodeEmbeddedString(6722)

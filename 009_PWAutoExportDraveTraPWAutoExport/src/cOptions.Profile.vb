@@ -11,7 +11,7 @@ Partial Public Class cOptions
     ''' Reads all export settings from iniFilePath into this instance. The export, template and
     ''' eDrawings settings are read under the registry key and value names they are stored under,
     ''' as the options page's Save writes them into a profile; the DXF, PDF, AsmAsPart and Image
-    ''' arguments likewise, under the value names their writers (cOptions.7.vb) give them. The
+    ''' arguments likewise, under the value names their writers (cOptions.WriteDxfPdfSldprtImage.vb) give them. The
     ''' section variable is reassigned several times, and each read uses the section assigned
     ''' last. A read moved across a section assignment will look in a different part of the
     ''' file.
