@@ -44,7 +44,7 @@ Partial Public Class CoordTool
             strbldr.AppendLine(sHEADER_DEVICES)
 
             '--寫入資料
-            Dim decpn As Integer = ctModelDoc.GetUserPreferenceIntegerValue(49)     '目前小數位數
+            Dim decpn As Integer = ctModelDoc.GetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingNoOfDigits)     '目前小數位數
             For i As Integer = 0 To DataCol.Count - 1  '執行迴圈
                 Dim index As Integer = i + 1
                 Dim point As Object = DataCol(i)
@@ -72,7 +72,7 @@ Partial Public Class CoordTool
                 strbldr.Append(attachmenthead)                  '標題行
 
                 '--寫入資料
-                Dim decpn As Integer = ctModelDoc.GetUserPreferenceIntegerValue(49)     '目前小數位數
+                Dim decpn As Integer = ctModelDoc.GetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingNoOfDigits)     '目前小數位數
                 For i As Integer = 0 To DataCol.Count - 1  '執行迴圈
 
                     ' Numbering continues from the last row's point number, e.g. last row 12 plus

@@ -21,7 +21,7 @@ Partial Public Class CoordTool
 
             Case swDocumentTypes_e.swDocDRAWING
                 Dim ByVal_E1 As Boolean
-                Dim preferenceValue As Integer = ctModelDoc.GetUserPreferenceIntegerValue(49)
+                Dim preferenceValue As Integer = ctModelDoc.GetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingNoOfDigits)
                 ' Select2 with False replaces the current selection, so EditDelete below removes
                 ' only the previous table. If that table no longer exists, Select2 returns False
                 ' and nothing is deleted.
@@ -267,7 +267,7 @@ Partial Public Class CoordTool
 
                 'Part and assembly mode.
             Case Else
-                Dim preferenceValue As Integer = ctModelDoc.GetUserPreferenceIntegerValue(49)
+                Dim preferenceValue As Integer = ctModelDoc.GetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingNoOfDigits)
                 Dim ByVal_E1 As Boolean
                 If Not Note_EL Is Nothing Then
                     ByVal_E1 = Note_EL.Select2(False, -1)

@@ -171,7 +171,7 @@ Partial Public Class CoordTool
     End Sub
 
     Sub DeleteAllAnnotations()
-        Dim oSWitch As Integer = _solidWorksApp.SendMsgToUser2(ePW.cQ_DLT_ALL_COORDS, 3, 5)
+        Dim oSWitch As Integer = _solidWorksApp.SendMsgToUser2(ePW.cQ_DLT_ALL_COORDS, swMessageBoxIcon_e.swMbQuestion, swMessageBoxBtn_e.swMbYesNo)
         ' Every answer except No goes on to delete.
         If Not oSWitch = swMessageBoxResult_e.swMbHitNo Then
 
@@ -245,7 +245,7 @@ Partial Public Class CoordTool
     End Sub
 
     Sub ShowFormatHelp()
-        _solidWorksApp.SendMsgToUser2(ePW.cQ_HLP_FRMT, 2, 2)
+        _solidWorksApp.SendMsgToUser2(ePW.cQ_HLP_FRMT, swMessageBoxIcon_e.swMbInformation, swMessageBoxBtn_e.swMbOk)
     End Sub
 
 End Class

@@ -170,7 +170,7 @@ Partial Public Class CoordTool
         Dim sFormatString As String
         ' swap internal representation, by adding/multipluing or Subst./Div. constants   
         If step_ = 1 Then
-            Dim sUserPreferenceValue = ModelDoc.GetUserPreferenceIntegerValue(49)
+            Dim sUserPreferenceValue = ModelDoc.GetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingNoOfDigits)
             ' Math.Round uses banker's rounding, so 0.125 rounded to 2 digits gives 0.12. A digit
             ' count outside 0 to 15 throws.
             axCurValues(0) = Math.Round(CDbl(value(1)), sUserPreferenceValue)
@@ -224,7 +224,7 @@ Partial Public Class CoordTool
         ' swap internal representation, by adding/multipluing or Subst./Div. constants   
         If step_ = 1 Then
             ' muss erst auf den Userpref. Int. Value gerundet werden, da ansonsten bei z.B. da abweichend // maximaler Wert ist 4 db.            
-            Dim sUserPreferenceValue = ModelDoc.GetUserPreferenceIntegerValue(49)
+            Dim sUserPreferenceValue = ModelDoc.GetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingNoOfDigits)
             ' Rounding happens before formatting so the label shows the same number of decimals as
             ' the document preference.
             axCurValues(0) = Math.Round(point.X, sUserPreferenceValue)
@@ -380,7 +380,7 @@ Partial Public Class CoordTool
         ' swap internal representation, by adding/multipluing or Subst./Div. constants   
         If step_ = 1 Then
             ' muss erst auf den Userpref. Int. Value gerundet werden, da ansonsten bei z.B. da abweichend // maximaler Wert ist 4 db.            
-            Dim sUserPreferenceValue = ModelDoc.GetUserPreferenceIntegerValue(49)
+            Dim sUserPreferenceValue = ModelDoc.GetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingNoOfDigits)
             axCurValues(0) = Math.Round(point.X, sUserPreferenceValue)
             axCurValues(1) = Math.Round(point.Y, sUserPreferenceValue)
             axCurValues(2) = Math.Round(point.Z, sUserPreferenceValue)

@@ -13,7 +13,7 @@ Partial Public Class CoordTool
 
 			baseNote = Nothing
 			NoteCol.Clear()
-			If ctModelDoc.GetType = 3 Then
+			If ctModelDoc.GetType = swDocumentTypes_e.swDocDRAWING Then
 				Dim swView As View = CType(ctModelDoc, DrawingDoc).GetFirstView
 				While Not swView Is Nothing
 
@@ -357,7 +357,7 @@ Partial Public Class CoordTool
 									Continue For
 							End Select
 							If Not coordInfo Is Nothing Then
-								Dim Digits As Integer = ctModelDoc.GetUserPreferenceIntegerValue(49)
+								Dim Digits As Integer = ctModelDoc.GetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingNoOfDigits)
 								' Both sides are compared at the document's precision. Example: X
 								' = 12.34567 with Digits 3 gives 12.346. If the stored text is
 								' "12.346", the stored text is kept unchanged.

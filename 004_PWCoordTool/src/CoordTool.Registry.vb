@@ -59,8 +59,8 @@ Partial Public Class CoordTool
     ' The default argument is evaluated even when the entry exists, so SolidWorks is queried every
     ' time. Once the entry is written back, the stored value no longer follows the SolidWorks
     ' preference.
-    Settings.bDisplayCoordSystems = CBool(ctRegKey.GetValue(StringResources.StringLookup.GetString(2552), _solidWorksApp.GetUserPreferenceToggle(13)))
-    Settings.bDisplayRefPoints = CBool(ctRegKey.GetValue(StringResources.StringLookup.GetString(2594), _solidWorksApp.GetUserPreferenceToggle(219)))
+    Settings.bDisplayCoordSystems = CBool(ctRegKey.GetValue(StringResources.StringLookup.GetString(2552), _solidWorksApp.GetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayCoordinateSystems)))
+    Settings.bDisplayRefPoints = CBool(ctRegKey.GetValue(StringResources.StringLookup.GetString(2594), _solidWorksApp.GetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayReferencePoints)))
     ' CInt comes before the enum cast because the registry returns the stored value as an object.
     ' A string entry such as "2" is converted through CInt as well.
     Settings.eNumberFormat = CType(CInt(ctRegKey.GetValue(StringResources.StringLookup.GetString(2298), NumberFormats_e.NUMBER)), NumberFormats_e)
@@ -116,8 +116,8 @@ Partial Public Class CoordTool
     If Not allRegEntries.Contains(StringResources.StringLookup.GetString(2520)) Then ctRegKey.SetValue(StringResources.StringLookup.GetString(2520), "jQueryUIDBNotCreatedException")
     ' GetUserPreferenceToggle returns a Boolean, so this is stored as a string. It captures the
     ' SolidWorks preference only at the moment of this first write.
-    If Not allRegEntries.Contains(StringResources.StringLookup.GetString(2552)) Then ctRegKey.SetValue(StringResources.StringLookup.GetString(2552), _solidWorksApp.GetUserPreferenceToggle(13))
-    If Not allRegEntries.Contains(StringResources.StringLookup.GetString(2594)) Then ctRegKey.SetValue(StringResources.StringLookup.GetString(2594), _solidWorksApp.GetUserPreferenceToggle(219))
+    If Not allRegEntries.Contains(StringResources.StringLookup.GetString(2552)) Then ctRegKey.SetValue(StringResources.StringLookup.GetString(2552), _solidWorksApp.GetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayCoordinateSystems))
+    If Not allRegEntries.Contains(StringResources.StringLookup.GetString(2594)) Then ctRegKey.SetValue(StringResources.StringLookup.GetString(2594), _solidWorksApp.GetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayReferencePoints))
     ' The number format is stored as the integer 0 and read back through CInt before the enum
     ' cast.
     If Not allRegEntries.Contains(StringResources.StringLookup.GetString(2298)) Then ctRegKey.SetValue(StringResources.StringLookup.GetString(2298), 0)

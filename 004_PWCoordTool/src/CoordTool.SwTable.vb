@@ -19,7 +19,7 @@ Partial Public Class CoordTool
             TooBig = _solidWorksApp.SendMsgToUser2("The selected components have " & DataCol.Count & " locations. The table may not fit in the drawing sheet. Press 'Yes' to continue anyway.", swMessageBoxIcon_e.swMbQuestion, swMessageBoxBtn_e.swMbYesNo)
         End If
         If TooBig = swMessageBoxResult_e.swMbHitNo Then Exit Sub
-        Dim NumDecs As Integer = ctModelDoc.GetUserPreferenceIntegerValue(49)
+        Dim NumDecs As Integer = ctModelDoc.GetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingNoOfDigits)
         Dim TableExists As Boolean
         ' Select2 succeeds only while the previous table still exists. A successful select lets
         ' that table be deleted, so only one table is present. A table of another document is
@@ -485,7 +485,7 @@ Partial Public Class CoordTool
     ''' attachment file.
     ''' </summary>
     Private Sub RemoveMatchingCoordinates()
-        Dim numdecs As Integer = ctModelDoc.GetUserPreferenceIntegerValue(49)
+        Dim numdecs As Integer = ctModelDoc.GetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingNoOfDigits)
 
         Dim LinesTbl As New List(Of String())
 

@@ -74,8 +74,8 @@ Partial Public Class PMPageHandler
                     MsgBox([excep].Message.ToString())
                     ctModelDoc.ResetBlockingState()
                     swAddin.bDisplayed = False
-                    ctModelDoc.SetUserPreferenceToggle(13, swAddin.ppage.bCoordSysState)
-                    ctModelDoc.SetUserPreferenceToggle(219, swAddin.ppage.bRefPointState)
+                    ctModelDoc.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayCoordinateSystems, swAddin.ppage.bCoordSysState)
+                    ctModelDoc.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayReferencePoints, swAddin.ppage.bRefPointState)
 
                 End Try
                 ' Resetting the flag means a later close that is not OK takes neither branch.
@@ -98,8 +98,8 @@ Partial Public Class PMPageHandler
                     ctModelDoc.ResetBlockingState()
                     swAddin.bDisplayed = False
 
-                    ctModelDoc.SetUserPreferenceToggle(13, swAddin.ppage.bCoordSysState)
-                    ctModelDoc.SetUserPreferenceToggle(219, swAddin.ppage.bRefPointState)
+                    ctModelDoc.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayCoordinateSystems, swAddin.ppage.bCoordSysState)
+                    ctModelDoc.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayReferencePoints, swAddin.ppage.bRefPointState)
                 End Try
                 _OperationCancelled = 0
                 swAddin.bDisplayed = True
@@ -110,8 +110,8 @@ Partial Public Class PMPageHandler
         ctModelDoc.ResetBlockingState()
         swAddin.bDisplayed = False
         swAddin.bClickRefresh = False
-        ctModelDoc.SetUserPreferenceToggle(13, swAddin.ppage.bCoordSysState)
-        ctModelDoc.SetUserPreferenceToggle(219, swAddin.ppage.bRefPointState)
+        ctModelDoc.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayCoordinateSystems, swAddin.ppage.bCoordSysState)
+        ctModelDoc.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayReferencePoints, swAddin.ppage.bRefPointState)
     End Sub
 
     ''' <summary>
@@ -252,12 +252,12 @@ Partial Public Class PMPageHandler
         ElseIf _switchVal = 38 Then
             ' The toggle is flipped, then read back, so the button shows the document's actual
             ' state, not an assumed one.
-            ctModelDoc.SetUserPreferenceToggle(13, Not (ctModelDoc.GetUserPreferenceToggle(13)))
-            swAddin.ppage.button4.Checked = swAddin.oCT.ctModelDoc.GetUserPreferenceToggle(13)
+            ctModelDoc.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayCoordinateSystems, Not (ctModelDoc.GetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayCoordinateSystems)))
+            swAddin.ppage.button4.Checked = swAddin.oCT.ctModelDoc.GetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayCoordinateSystems)
             swAddin.oCT.saveSettings(id)
         ElseIf _switchVal = 39 Then
-            ctModelDoc.SetUserPreferenceToggle(219, Not (ctModelDoc.GetUserPreferenceToggle(219)))
-            swAddin.ppage.button5.Checked = swAddin.oCT.ctModelDoc.GetUserPreferenceToggle(219)
+            ctModelDoc.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayReferencePoints, Not (ctModelDoc.GetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayReferencePoints)))
+            swAddin.ppage.button5.Checked = swAddin.oCT.ctModelDoc.GetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplayReferencePoints)
             swAddin.oCT.saveSettings(id)
         End If
     End Sub
