@@ -20,15 +20,15 @@ Partial Public Class CoordTool
         Select Case ctModelDoc.GetType
 
             Case swDocumentTypes_e.swDocDRAWING
-                Dim ByVal_E1 As Boolean
+                Dim TableExists As Boolean
                 Dim preferenceValue As Integer = ctModelDoc.GetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingNoOfDigits)
                 ' Select2 with False replaces the current selection, so EditDelete below removes
                 ' only the previous table. If that table no longer exists, Select2 returns False
                 ' and nothing is deleted.
                 If Not Note_EL Is Nothing Then
-                    ByVal_E1 = Note_EL.Select2(False, -1)
+                    TableExists = Note_EL.Select2(False, -1)
                 End If
-                If ByVal_E1 = True Then
+                If TableExists = True Then
                     Dim ta As TableAnnotation
                     Dim selectionMgr As SelectionMgr = SelectionManager
                     ta = selectionMgr.GetSelectedObject6(1, -1)
@@ -268,14 +268,14 @@ Partial Public Class CoordTool
                 'Part and assembly mode.
             Case Else
                 Dim preferenceValue As Integer = ctModelDoc.GetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingNoOfDigits)
-                Dim ByVal_E1 As Boolean
+                Dim TableExists As Boolean
                 If Not Note_EL Is Nothing Then
-                    ByVal_E1 = Note_EL.Select2(False, -1)
+                    TableExists = Note_EL.Select2(False, -1)
                 End If
                 Dim TablePoint(2) As Double
                 ' The previous table is removed first, so only one coordinate table exists in the
                 ' model.
-                If ByVal_E1 = True Then
+                If TableExists = True Then
                     Dim selectionMgr As SelectionMgr = SelectionManager
                     Dim ta As TableAnnotation
                     ta = selectionMgr.GetSelectedObject6(1, -1)
