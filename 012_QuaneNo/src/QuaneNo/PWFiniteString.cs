@@ -3,7 +3,7 @@ namespace QuaneNo
     /// <summary>
     /// The fixed names of the rule pages: the INI file's settings section, its rule sections and
     /// the key suffixes of the property types, and the default switches of the seven rule kinds;
-    /// the rule grids' column names are those the grids are read under (PropertyControl.6.cs).
+    /// the rule grids' column names are those the grids are read under (PropertyControl.ControlData.cs).
     /// </summary>
     internal static class PWFiniteString
     {
