@@ -242,7 +242,7 @@ namespace QuaneNo.Tests
                 Edit(cutlist, Row(cutlist, a), "LENGTH", null);
                 Edit(cutlist, Row(cutlist, a), "WIDTH", "40");
                 Edit(cutlist, Row(cutlist, b), "LENGTH", "120");
-                program.Click("HandleSaveRequested");
+                program.Click("OnCutlistSaveClicked");
                 Assert.DoesNotContain(Program.Read(a).Features[0].SubFeatures[0].Properties, p => p.Name == "LENGTH");
                 // The "No questions" tick rebuilds the grids from the properties held since the
                 // files were loaded and saved.

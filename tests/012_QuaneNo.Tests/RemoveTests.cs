@@ -20,7 +20,7 @@ namespace QuaneNo.Tests
                 cutlist.SelectionMode = DataGridViewSelectionMode.FullColumnSelect;
                 cutlist.Columns["LENGTH"].Selected = true;
                 program.Click("RemoveCutlistProperty");
-                program.Click("HandleSaveRequested");
+                program.Click("OnCutlistSaveClicked");
 
                 var data = Program.Read(Path.Combine(program.Folder, "A.sldprt"));
                 Assert.Empty(data.Features[0].SubFeatures[0].Properties);

@@ -13,17 +13,17 @@ namespace QuaneNo
 {
     public partial class FilePropControl : UserControl
     {
-        private void HandleCellMouseDown(object c, DataGridViewCellMouseEventArgs e)
+        private void HandleCutlistCellMouseUp(object c, DataGridViewCellMouseEventArgs e)
         {
             UpdateCellHoverTooltip((DataGridView)c, e, ref cutlistCurrentCell, ref customValidated, ref configValidated);
         }
 
-        private void HandleCellMouseUp(object c, DataGridViewCellMouseEventArgs e)
+        private void HandleCutlistCellMouseMenu(object c, DataGridViewCellMouseEventArgs e)
         {
             FillCellsFromPressed((DataGridView)c, e, cutlistUndoManager, CutlistUndoMenuItem, CutlistRedoMenuItem, IsDgvCutlistPreviewMode, ref cutlistCurrentCell, ref customValidated, ref configValidated);
         }
 
-        private void HandleGridKeyDown(object c, KeyEventArgs e)
+        private void HandleCutlistKeyDown(object c, KeyEventArgs e)
         {
             HandleKeyDown((DataGridView)c, e, cutlistUndoManager, CutlistUndoMenuItem, CutlistRedoMenuItem, cutlistMenuItem, CutlistAutoMenuItem, IsDgvCutlistPreviewMode);
         }
@@ -32,7 +32,7 @@ namespace QuaneNo
         /// Custom painting is skipped while the toggle item is checked. Saving is blocked by the
         /// same check.
         /// </summary>
-        private void HandleCellPainting(object c, DataGridViewCellPaintingEventArgs e)
+        private void PaintCutlistCell(object c, DataGridViewCellPaintingEventArgs e)
         {
             if (CutlistToggleMenuItem.Checked == false)
             {
@@ -40,28 +40,28 @@ namespace QuaneNo
             }
         }
 
-        private void HandleGridMouseClick(object c, MouseEventArgs e)
+        private void HandleCutlistMouseClick(object c, MouseEventArgs e)
         {
             DgvMouseClick((DataGridView)c, e, IsDgvCutlistPreviewMode);
         }
 
-        private void HandleSelectionChanged(object c, EventArgs e)
+        private void HandleCutlistSelectionChanged(object c, EventArgs e)
         {
             DgvSelectionChanged((DataGridView)c, e);
             SetMenuEnabledStates((DataGridView)c, IsDgvCutlistPreviewMode, CutlistAutoMenuItem, cutlistWidthItem, cutMenuItem, cutlistMarginItem, cutlistFontItem, cutlistColorItem, clearMenuItem);
         }
 
-        private void HandleColumnHeaderClick(object c, DataGridViewCellMouseEventArgs e)
+        private void HandleCutlistColumnHeaderClick(object c, DataGridViewCellMouseEventArgs e)
         {
             DgvColumnHeaderMouseClick((DataGridView)c, e);
         }
 
-        private void HandleRowHeaderClick(object c, DataGridViewCellMouseEventArgs e)
+        private void HandleCutlistRowHeaderClick(object c, DataGridViewCellMouseEventArgs e)
         {
             DgvRowHeaderMouseClick((DataGridView)c, e);
         }
 
-        private void HandleGridMouseDown(object c, MouseEventArgs e)
+        private void HandleCutlistMouseDown(object c, MouseEventArgs e)
         {
             DgvMouseDown((DataGridView)c, e);
         }
@@ -70,40 +70,40 @@ namespace QuaneNo
         /// cutlistValidated is true while a cell is in edit mode and false once editing ends;
         /// ValidateCellEdit receives it as a flag.
         /// </summary>
-        private void HandleCellBeginEdit(object c, DataGridViewCellCancelEventArgs e)
+        private void HandleCutlistCellBeginEdit(object c, DataGridViewCellCancelEventArgs e)
         {
             HandleCellCancel((DataGridView)c, e);
             cutlistValidated = true;
         }
 
-        private void HandleCellEndEdit(object c, DataGridViewCellEventArgs e)
+        private void HandleCutlistCellEndEdit(object c, DataGridViewCellEventArgs e)
         {
             HandleCellEvent((DataGridView)c, e);
             cutlistValidated = false;
         }
 
-        private void HandleCellValidating(object c, DataGridViewCellValidatingEventArgs e)
+        private void HandleCutlistCellValidating(object c, DataGridViewCellValidatingEventArgs e)
         {
             ValidateCellEdit((DataGridView)c, e, cutlistUndoManager, cutlistValidated, CutlistUndoMenuItem, CutlistRedoMenuItem, IsDgvCutlistPreviewMode);
         }
 
-        private void HandleCellContentClick(object c, DataGridViewCellEventArgs e)
+        private void HandleCutlistCellContent(object c, DataGridViewCellEventArgs e)
         {
             RefreshDirtyState((DataGridView)c, e, IsDgvCutlistPreviewMode, cutlistMenuItem, CutlistAutoMenuItem);
         }
 
-        private void HandleCellDoubleClick(object c, DataGridViewCellEventArgs e)
+        private void HandleCutlistCellContentClick(object c, DataGridViewCellEventArgs e)
         {
             ReplaceNullWithEmpty((DataGridView)c, e, ref cutlistValidated);
         }
 
         #region TOOLSTRIP BUTTONS EVENTS
-        private void dgv_ToolStripRow_DropDownOpening(object c, EventArgs e)
+        private void OnCutlistReloadClicked(object c, EventArgs e)
         {
             DgvReload(cutlistGrid, columnNames, false, false, true, true);
         }
 
-        private void HandleSaveRequested(object c, EventArgs e)
+        private void OnCutlistSaveClicked(object c, EventArgs e)
         {
             if (CutlistToggleMenuItem.Checked == false)
             {
@@ -111,39 +111,39 @@ namespace QuaneNo
             }
         }
 
-        private void HandleUndoClick(object c, EventArgs e)
+        private void OnCutlistUndoClicked(object c, EventArgs e)
         {
             UndoEdit(cutlistGrid, e, cutlistUndoManager, CutlistUndoMenuItem, CutlistRedoMenuItem);
         }
 
-        private void HandleRedoClick(object c, EventArgs e)
+        private void OnCutlistRedoClicked(object c, EventArgs e)
         {
             RedoEdit(cutlistGrid, e, cutlistUndoManager, CutlistUndoMenuItem, CutlistRedoMenuItem);
         }
         #endregion TOOLSTRIP BUTTONS EVENTS
 
         /// <summary>
-        /// Each time the selected index changes, the group option flips and the grid reloads, so
-        /// this acts as a toggle and does not follow the chosen index.
+        /// Each click flips the group option's check mark by hand and reloads the grid, so the
+        /// reload sees the new option state.
         /// </summary>
-        private void cut_tab_page_control_order_by_SelectedIndexChanged(object c, EventArgs e)
+        private void OnCutlistOptionToggled(object c, EventArgs e)
         {
             cutlistGroupItem.Checked = !cutlistGroupItem.Checked;
             DgvReload(cutlistGrid, columnNames, false, false, true, false);
         }
 
-        private void HandleShowDetailsToggle(object c, EventArgs e)
+        private void OnCutlistOption2Toggled(object c, EventArgs e)
         {
             cutlistFilterItem.Checked = !cutlistFilterItem.Checked;
             DgvReload(cutlistGrid, columnNames, false, false, true, false);
         }
 
-        private void HandleHelpClick(object c, EventArgs e)
+        private void ShowCutlistTooltip(object c, EventArgs e)
         {
             MessageBox.Show(cutlistClearItem.ToolTipText, "Option Description", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
         }
 
-        private void HandleColumnWidthChanged(object c, DataGridViewColumnEventArgs e)
+        private void HandleCutlistColumnWidthChanged(object c, DataGridViewColumnEventArgs e)
         {
             dgvFileList_ColumnWidthChanged((DataGridView)c, e);
         }

@@ -88,7 +88,7 @@ namespace QuaneNo{public partial class FilePropControl:UserControl
 /// Saves the main, configuration and cut-list panes in that order. The handlers are called with
 /// null sender and args, so they must not rely on either.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]public void SaveAllChanges(){OnMainSaveClicked(null,null);OnConfigSaveClicked(null,null);HandleSaveRequested(null,null);}
+[MethodImpl(MethodImplOptions.NoInlining)]public void SaveAllChanges(){OnMainSaveClicked(null,null);OnConfigSaveClicked(null,null);OnCutlistSaveClicked(null,null);}
 /// <summary>
 /// Show All and Show Modified are kept exclusive: checking one unchecks the other. The checked item
 /// is shaded gray and the other gets the light default. The grid is then reloaded under the new
