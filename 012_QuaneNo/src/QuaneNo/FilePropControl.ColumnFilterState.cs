@@ -95,9 +95,9 @@ namespace QuaneNo
                             }
                         }
                         // This check runs after the limit step, so a name found in
-                        // customEditValues hides the column even after it was counted. That
+                        // customDeletedProperties hides the column even after it was counted. That
                         // counted column still takes one of the limited slots.
-                        if (Context.Owner.customEditValues.Where(NameFilterTwo ?? (NameFilterTwo = MatchesSharedPropertyHeader)).Any())
+                        if (Context.Owner.customDeletedProperties.Where(NameFilterTwo ?? (NameFilterTwo = MatchesSharedPropertyHeader)).Any())
                         {
                             Context.Grid.Columns[ColumnIndex2].Visible = false;
                         }
@@ -135,7 +135,7 @@ namespace QuaneNo
                     }
 
                     // This block follows the same rules again, for cut-list columns, using the
-                    // cut-list limit, cutlistHeaders and columnNames.
+                    // cut-list limit, cutlistHeaders and cutlistDeletedProperties.
                     if (Context.Grid.Tag.ToString() == COLUMN_BOM &&
                         Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.SecondReservedColumn && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ThirdReservedColumn &&
                         Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.FilePathColumnIndex && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ConfigColumnIndex &&
@@ -159,7 +159,7 @@ namespace QuaneNo
                                 StartIndex++;
                             }
                         }
-                        if (Context.Owner.columnNames.Where(NameFilterSix ?? (NameFilterSix = MatchesColumnNameHeader)).Any())
+                        if (Context.Owner.cutlistDeletedProperties.Where(NameFilterSix ?? (NameFilterSix = MatchesColumnNameHeader)).Any())
                         {
                             Context.Grid.Columns[ColumnIndex2].Visible = false;
                         }

@@ -15,12 +15,12 @@ namespace QuaneNo
     {
         private void HandleCutlistCellMouseUp(object c, DataGridViewCellMouseEventArgs e)
         {
-            UpdateCellHoverTooltip((DataGridView)c, e, ref cutlistCurrentCell, ref customValidated, ref configValidated);
+            UpdateCellHoverTooltip((DataGridView)c, e, ref cutlistPressedCell, ref cutlistCellMouseDown, ref cutlistDragging);
         }
 
         private void HandleCutlistCellMouseMenu(object c, DataGridViewCellMouseEventArgs e)
         {
-            FillCellsFromPressed((DataGridView)c, e, cutlistUndoManager, CutlistUndoMenuItem, CutlistRedoMenuItem, IsDgvCutlistPreviewMode, ref cutlistCurrentCell, ref customValidated, ref configValidated);
+            FillCellsFromPressed((DataGridView)c, e, cutlistUndoManager, CutlistUndoMenuItem, CutlistRedoMenuItem, IsDgvCutlistPreviewMode, ref cutlistPressedCell, ref cutlistCellMouseDown, ref cutlistDragging);
         }
 
         private void HandleCutlistKeyDown(object c, KeyEventArgs e)
@@ -67,24 +67,24 @@ namespace QuaneNo
         }
 
         /// <summary>
-        /// cutlistValidated is true while a cell is in edit mode and false once editing ends;
+        /// cutlistEditing is true while a cell is in edit mode and false once editing ends;
         /// ValidateCellEdit receives it as a flag.
         /// </summary>
         private void HandleCutlistCellBeginEdit(object c, DataGridViewCellCancelEventArgs e)
         {
             HandleCellCancel((DataGridView)c, e);
-            cutlistValidated = true;
+            cutlistEditing = true;
         }
 
         private void HandleCutlistCellEndEdit(object c, DataGridViewCellEventArgs e)
         {
             HandleCellEvent((DataGridView)c, e);
-            cutlistValidated = false;
+            cutlistEditing = false;
         }
 
         private void HandleCutlistCellValidating(object c, DataGridViewCellValidatingEventArgs e)
         {
-            ValidateCellEdit((DataGridView)c, e, cutlistUndoManager, cutlistValidated, CutlistUndoMenuItem, CutlistRedoMenuItem, IsDgvCutlistPreviewMode);
+            ValidateCellEdit((DataGridView)c, e, cutlistUndoManager, cutlistEditing, CutlistUndoMenuItem, CutlistRedoMenuItem, IsDgvCutlistPreviewMode);
         }
 
         private void HandleCutlistCellContent(object c, DataGridViewCellEventArgs e)
@@ -94,20 +94,20 @@ namespace QuaneNo
 
         private void HandleCutlistCellContentClick(object c, DataGridViewCellEventArgs e)
         {
-            ReplaceNullWithEmpty((DataGridView)c, e, ref cutlistValidated);
+            ReplaceNullWithEmpty((DataGridView)c, e, ref cutlistEditing);
         }
 
         #region TOOLSTRIP BUTTONS EVENTS
         private void OnCutlistReloadClicked(object c, EventArgs e)
         {
-            DgvReload(cutlistGrid, columnNames, false, false, true, true);
+            DgvReload(cutlistGrid, cutlistDeletedProperties, false, false, true, true);
         }
 
         private void OnCutlistSaveClicked(object c, EventArgs e)
         {
             if (CutlistToggleMenuItem.Checked == false)
             {
-                DgvSave(cutlistGrid, columnNames, IsDgvCutlistPreviewMode, cutlistMenuItem, CutlistAutoMenuItem, false, true);
+                DgvSave(cutlistGrid, cutlistDeletedProperties, IsDgvCutlistPreviewMode, cutlistMenuItem, CutlistAutoMenuItem, false, true);
             }
         }
 
@@ -129,13 +129,13 @@ namespace QuaneNo
         private void OnCutlistOptionToggled(object c, EventArgs e)
         {
             cutlistGroupItem.Checked = !cutlistGroupItem.Checked;
-            DgvReload(cutlistGrid, columnNames, false, false, true, false);
+            DgvReload(cutlistGrid, cutlistDeletedProperties, false, false, true, false);
         }
 
         private void OnCutlistOption2Toggled(object c, EventArgs e)
         {
             cutlistFilterItem.Checked = !cutlistFilterItem.Checked;
-            DgvReload(cutlistGrid, columnNames, false, false, true, false);
+            DgvReload(cutlistGrid, cutlistDeletedProperties, false, false, true, false);
         }
 
         private void ShowCutlistTooltip(object c, EventArgs e)

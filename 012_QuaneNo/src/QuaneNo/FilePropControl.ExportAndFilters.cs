@@ -589,7 +589,7 @@ namespace QuaneNo
             }
 
             // The grid is reloaded so the new preview state takes effect immediately.
-            DgvReload(MainDataGrid, customEditValues, true, false, false, true);
+            DgvReload(MainDataGrid, customDeletedProperties, true, false, false, true);
         }
 
         private void OnToggleSecondHideClick(object sender, EventArgs e)
@@ -619,7 +619,7 @@ namespace QuaneNo
                 cutlistPreviewItem.Image = Resources.show;
             }
 
-            DgvReload(cutlistGrid, columnNames, false, false, true, true);
+            DgvReload(cutlistGrid, cutlistDeletedProperties, false, false, true, true);
         }
 
         private void OpenMainFilterForm(object sender, EventArgs e)

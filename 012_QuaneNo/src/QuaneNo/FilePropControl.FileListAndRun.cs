@@ -131,9 +131,9 @@ namespace QuaneNo
             }
             SetMenuEnabledStates(MainDataGrid, IsDgvMainPreviewMode, MainSaveAsMenuItem, pasteItem, selectAllItem, cutItem, deleteItem, boldItem, italicItem);
             SetMenuEnabledStates(configGrid, IsDgvConfigPreviewMode, ConfigSaveAsMenuItem, findItem, replaceItem, zoomInItem, zoomOutItem, configShowAllItem, alignLeftItem);
-            DgvReload(MainDataGrid, customEditValues, true, false, false, false);
+            DgvReload(MainDataGrid, customDeletedProperties, true, false, false, false);
             DgvReload(configGrid, configDeletedProperties, false, true, false, false);
-            DgvReload(cutlistGrid, columnNames, false, false, true, false);
+            DgvReload(cutlistGrid, cutlistDeletedProperties, false, false, true, false);
         }
 
         private void UpdateModeVisibility(object sender, EventArgs e)

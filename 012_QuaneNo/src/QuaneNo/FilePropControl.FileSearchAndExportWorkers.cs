@@ -315,7 +315,7 @@ namespace QuaneNo
             {
                 this.Dialog.Close();
                 this.Owner.customHeaders = this.Dialog.clbData.CheckedItems.OfType<string>().ToList<string>();
-                this.Owner.DgvReload(this.Owner.MainDataGrid, this.Owner.customEditValues, true, false, false, false);
+                this.Owner.DgvReload(this.Owner.MainDataGrid, this.Owner.customDeletedProperties, true, false, false, false);
             }
         }
 
@@ -348,7 +348,7 @@ namespace QuaneNo
             {
                 this.Dialog.Close();
                 this.Owner.cutlistHeaders = this.Dialog.clbData.CheckedItems.OfType<string>().ToList<string>();
-                this.Owner.DgvReload(this.Owner.cutlistGrid, this.Owner.columnNames, false, false, true, false);
+                this.Owner.DgvReload(this.Owner.cutlistGrid, this.Owner.cutlistDeletedProperties, false, false, true, false);
             }
         }
 

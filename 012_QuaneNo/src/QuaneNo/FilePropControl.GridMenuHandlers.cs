@@ -47,18 +47,18 @@ namespace QuaneNo{public partial class FilePropControl:UserControl
 /// </summary>
 [MethodImpl(MethodImplOptions.NoInlining)]void MarkMainChanges(object sender,EventArgs e){DataGridView grid=MainDataGrid;if(grid.SelectedCells.Count>0&&grid.CurrentCell!=null){PasteFromClipboard(grid,mainUndoManager,MainUndoMenuItem,MainRedoMenuItem,IsDgvMainPreviewMode);if(((DataView)grid.DataSource).Table.GetChanges()!=null){if(!mainMenuItem.Text.Contains(StringResources.StringTable.LookupString(14320))){mainMenuItem.Text+=StringResources.StringTable.LookupString(14320);}if(MainSaveAsMenuItem.Text.Contains(StringResources.StringTable.LookupString(14320))){return;}MainSaveAsMenuItem.Text+=StringResources.StringTable.LookupString(14320);}else{mainMenuItem.Text=mainMenuItem.Text.Replace(StringResources.StringTable.LookupString(14320),"");MainSaveAsMenuItem.Text=MainSaveAsMenuItem.Text.Replace(StringResources.StringTable.LookupString(14320),"");}}}
 /// <summary>
-/// Removed custom properties are tracked in customEditValues, which IsPropertiesChanged counts as a
+/// Removed custom properties are tracked in customDeletedProperties, which IsPropertiesChanged counts as a
 /// pending change.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]void RemoveMainProperty(object sender,EventArgs e){DgvRemoveProperty(MainDataGrid,IsDgvMainPreviewMode,ref customEditValues);}
+[MethodImpl(MethodImplOptions.NoInlining)]void RemoveMainProperty(object sender,EventArgs e){DgvRemoveProperty(MainDataGrid,IsDgvMainPreviewMode,ref customDeletedProperties);}
 [MethodImpl(MethodImplOptions.NoInlining)]void AddConfigProperty(object sender,EventArgs e){DgvAddProperty(configGrid,IsDgvConfigPreviewMode,dictConfigColTypes,false,true);}
 [MethodImpl(MethodImplOptions.NoInlining)]void AddCutlistProperty(object sender,EventArgs e){DgvAddProperty(cutlistGrid,IsDgvCutlistPreviewMode,dictCutlistColTypes,false,false);}
 [MethodImpl(MethodImplOptions.NoInlining)]void RemoveConfigProperty(object sender,EventArgs e){DgvRemoveProperty(configGrid,IsDgvConfigPreviewMode,ref configDeletedProperties);}
 /// <summary>
-/// Removed cut-list properties are tracked in columnNames, the list IsPropertiesChanged counts for
+/// Removed cut-list properties are tracked in cutlistDeletedProperties, the list IsPropertiesChanged counts for
 /// this pane.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]void RemoveCutlistProperty(object sender,EventArgs e){DgvRemoveProperty(cutlistGrid,IsDgvCutlistPreviewMode,ref columnNames);}
+[MethodImpl(MethodImplOptions.NoInlining)]void RemoveCutlistProperty(object sender,EventArgs e){DgvRemoveProperty(cutlistGrid,IsDgvCutlistPreviewMode,ref cutlistDeletedProperties);}
 [MethodImpl(MethodImplOptions.NoInlining)]void CopyConfigGridContent(object sender,EventArgs e){if(configGrid.SelectedCells!=null&&configGrid.GetClipboardContent()!=null){Clipboard.SetDataObject(configGrid.GetClipboardContent(),false);}}
 [MethodImpl(MethodImplOptions.NoInlining)]void CopyCutlistGridContent(object sender,EventArgs e){if(cutlistGrid.SelectedCells!=null&&cutlistGrid.GetClipboardContent()!=null){Clipboard.SetDataObject(cutlistGrid.GetClipboardContent(),false);}}
 [MethodImpl(MethodImplOptions.NoInlining)]void MarkConfigChanges(object sender,EventArgs e){DataGridView grid=configGrid;if(grid.SelectedCells.Count>0&&grid.CurrentCell!=null){PasteFromClipboard(grid,configUndoManager,ConfigUndoMenuItem,ConfigRedoMenuItem,IsDgvConfigPreviewMode);if(((DataView)grid.DataSource).Table.GetChanges()!=null){if(!configMenuItem.Text.Contains(StringResources.StringTable.LookupString(14320))){configMenuItem.Text+=StringResources.StringTable.LookupString(14320);}if(ConfigSaveAsMenuItem.Text.Contains(StringResources.StringTable.LookupString(14320))){return;}ConfigSaveAsMenuItem.Text+=StringResources.StringTable.LookupString(14320);}else{configMenuItem.Text=configMenuItem.Text.Replace(StringResources.StringTable.LookupString(14320),"");ConfigSaveAsMenuItem.Text=ConfigSaveAsMenuItem.Text.Replace(StringResources.StringTable.LookupString(14320),"");}}}
@@ -83,7 +83,7 @@ namespace QuaneNo{public partial class FilePropControl:UserControl
 /// has pending changes or its removed-property list is non-empty, so a removal alone is enough.
 /// GetChanges runs on a copy of the table.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]public bool IsPropertiesChanged(){bool changed=false;if(!MainPaneToggleMenuItem.Checked&&MainDataGrid.DataSource!=null){if(((DataView)MainDataGrid.DataSource).Table.Copy().GetChanges()!=null||customEditValues.Count>0){changed=true;}}if(!ConfigPaneToggleMenuItem.Checked&&configGrid.DataSource!=null){if(((DataView)configGrid.DataSource).Table.Copy().GetChanges()!=null||configDeletedProperties.Count>0){changed=true;}}if(!CutlistToggleMenuItem.Checked&&cutlistGrid.DataSource!=null){if(((DataView)cutlistGrid.DataSource).Table.Copy().GetChanges()!=null||columnNames.Count>0){changed=true;}}return changed;}
+[MethodImpl(MethodImplOptions.NoInlining)]public bool IsPropertiesChanged(){bool changed=false;if(!MainPaneToggleMenuItem.Checked&&MainDataGrid.DataSource!=null){if(((DataView)MainDataGrid.DataSource).Table.Copy().GetChanges()!=null||customDeletedProperties.Count>0){changed=true;}}if(!ConfigPaneToggleMenuItem.Checked&&configGrid.DataSource!=null){if(((DataView)configGrid.DataSource).Table.Copy().GetChanges()!=null||configDeletedProperties.Count>0){changed=true;}}if(!CutlistToggleMenuItem.Checked&&cutlistGrid.DataSource!=null){if(((DataView)cutlistGrid.DataSource).Table.Copy().GetChanges()!=null||cutlistDeletedProperties.Count>0){changed=true;}}return changed;}
 /// <summary>
 /// Saves the main, configuration and cut-list panes in that order. The handlers are called with
 /// null sender and args, so they must not rely on either.
@@ -94,8 +94,8 @@ namespace QuaneNo{public partial class FilePropControl:UserControl
 /// is shaded gray and the other gets the light default. The grid is then reloaded under the new
 /// filter.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]void ToggleMainShowAll(object sender,EventArgs e){if(boldItem.Checked){italicItem.Checked=!boldItem.Checked;}if(boldItem.Checked){boldItem.BackColor=Color.Gray;}else{boldItem.BackColor=Color.FromArgb(255,247,247,247);}if(italicItem.Checked){italicItem.BackColor=Color.Gray;}else{italicItem.BackColor=Color.FromArgb(255,247,247,247);}DgvReload(MainDataGrid,customEditValues,true,false,false,true);}
-[MethodImpl(MethodImplOptions.NoInlining)]void ToggleMainShowModified(object sender,EventArgs e){if(italicItem.Checked){boldItem.Checked=!italicItem.Checked;}if(boldItem.Checked){boldItem.BackColor=Color.Gray;}else{boldItem.BackColor=Color.FromArgb(255,247,247,247);}if(italicItem.Checked){italicItem.BackColor=Color.Gray;}else{italicItem.BackColor=Color.FromArgb(255,247,247,247);}DgvReload(MainDataGrid,customEditValues,true,false,false,true);}
+[MethodImpl(MethodImplOptions.NoInlining)]void ToggleMainShowAll(object sender,EventArgs e){if(boldItem.Checked){italicItem.Checked=!boldItem.Checked;}if(boldItem.Checked){boldItem.BackColor=Color.Gray;}else{boldItem.BackColor=Color.FromArgb(255,247,247,247);}if(italicItem.Checked){italicItem.BackColor=Color.Gray;}else{italicItem.BackColor=Color.FromArgb(255,247,247,247);}DgvReload(MainDataGrid,customDeletedProperties,true,false,false,true);}
+[MethodImpl(MethodImplOptions.NoInlining)]void ToggleMainShowModified(object sender,EventArgs e){if(italicItem.Checked){boldItem.Checked=!italicItem.Checked;}if(boldItem.Checked){boldItem.BackColor=Color.Gray;}else{boldItem.BackColor=Color.FromArgb(255,247,247,247);}if(italicItem.Checked){italicItem.BackColor=Color.Gray;}else{italicItem.BackColor=Color.FromArgb(255,247,247,247);}DgvReload(MainDataGrid,customDeletedProperties,true,false,false,true);}
 /// <summary>
 /// Same exclusive pairing and shading as the main pane, applied to the configuration grid.
 /// </summary>
@@ -104,8 +104,8 @@ namespace QuaneNo{public partial class FilePropControl:UserControl
 /// <summary>
 /// Same exclusive pairing and shading as the main pane, applied to the cut-list grid.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]void ToggleCutlistShowAll(object sender,EventArgs e){if(cutlistColorItem.Checked){clearMenuItem.Checked=!cutlistColorItem.Checked;}if(cutlistColorItem.Checked){cutlistColorItem.BackColor=Color.Gray;}else{cutlistColorItem.BackColor=Color.FromArgb(255,247,247,247);}if(clearMenuItem.Checked){clearMenuItem.BackColor=Color.Gray;}else{clearMenuItem.BackColor=Color.FromArgb(255,247,247,247);}DgvReload(cutlistGrid,columnNames,false,false,true,true);}
-[MethodImpl(MethodImplOptions.NoInlining)]void ToggleCutlistShowModified(object sender,EventArgs e){if(clearMenuItem.Checked){cutlistColorItem.Checked=!clearMenuItem.Checked;}if(cutlistColorItem.Checked){cutlistColorItem.BackColor=Color.Gray;}else{cutlistColorItem.BackColor=Color.FromArgb(255,247,247,247);}if(clearMenuItem.Checked){clearMenuItem.BackColor=Color.Gray;}else{clearMenuItem.BackColor=Color.FromArgb(255,247,247,247);}DgvReload(cutlistGrid,columnNames,false,false,true,true);}
+[MethodImpl(MethodImplOptions.NoInlining)]void ToggleCutlistShowAll(object sender,EventArgs e){if(cutlistColorItem.Checked){clearMenuItem.Checked=!cutlistColorItem.Checked;}if(cutlistColorItem.Checked){cutlistColorItem.BackColor=Color.Gray;}else{cutlistColorItem.BackColor=Color.FromArgb(255,247,247,247);}if(clearMenuItem.Checked){clearMenuItem.BackColor=Color.Gray;}else{clearMenuItem.BackColor=Color.FromArgb(255,247,247,247);}DgvReload(cutlistGrid,cutlistDeletedProperties,false,false,true,true);}
+[MethodImpl(MethodImplOptions.NoInlining)]void ToggleCutlistShowModified(object sender,EventArgs e){if(clearMenuItem.Checked){cutlistColorItem.Checked=!clearMenuItem.Checked;}if(cutlistColorItem.Checked){cutlistColorItem.BackColor=Color.Gray;}else{cutlistColorItem.BackColor=Color.FromArgb(255,247,247,247);}if(clearMenuItem.Checked){clearMenuItem.BackColor=Color.Gray;}else{clearMenuItem.BackColor=Color.FromArgb(255,247,247,247);}DgvReload(cutlistGrid,cutlistDeletedProperties,false,false,true,true);}
 /// <summary>
 /// Builds a file with every header and exactly one record holding all the fields in order.
 /// </summary>

@@ -230,11 +230,11 @@ namespace QuaneNo
 			// Each grid passes its own list by ref, so DgvRemoveProperty may replace the field
 			// itself.
 			if (dgv.Name == StringTable.LookupString(7412))
-				DgvRemoveProperty(dgv, IsDgvMainPreviewMode, ref customEditValues);
+				DgvRemoveProperty(dgv, IsDgvMainPreviewMode, ref customDeletedProperties);
 			if (dgv.Name == StringTable.LookupString(7558))
 				DgvRemoveProperty(dgv, IsDgvConfigPreviewMode, ref configDeletedProperties);
 			if (dgv.Name == StringTable.LookupString(7580))
-				DgvRemoveProperty(dgv, IsDgvCutlistPreviewMode, ref columnNames);
+				DgvRemoveProperty(dgv, IsDgvCutlistPreviewMode, ref cutlistDeletedProperties);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]

@@ -88,7 +88,7 @@ namespace QuaneNo
                 MainUndoMenuItem.Enabled = mainUndoManager.UndoStack.Count > 0;
                 MainRedoMenuItem.Enabled = mainUndoManager.RedoStack.Count > 0;
 
-                customEditValues.Clear();
+                customDeletedProperties.Clear();
 
                 // The grid gets a copy of the loaded table, so later edits leave the context table
                 // untouched.
@@ -122,7 +122,7 @@ namespace QuaneNo
                 CutlistUndoMenuItem.Enabled = cutlistUndoManager.UndoStack.Count > 0;
                 CutlistRedoMenuItem.Enabled = cutlistUndoManager.RedoStack.Count > 0;
 
-                columnNames.Clear();
+                cutlistDeletedProperties.Clear();
 
                 cutlistData = context.SummaryTable.Copy();
                 LoadPropertyValues(cutlistData, FilterItems, cutlistHeaders, cutlistPreviewItem.Checked);
@@ -259,15 +259,15 @@ namespace QuaneNo
         }
         void HandleMainCellMouseDown(object sender, DataGridViewCellMouseEventArgs e)
         {
-            DetectDropdownClick((DataGridView)sender, e, ref customCurrentCell, ref customDirty);
+            DetectDropdownClick((DataGridView)sender, e, ref customPressedCell, ref customCellMouseDown);
         }
         void HandleMainCellMouseUp(object sender, DataGridViewCellMouseEventArgs e)
         {
-            UpdateCellHoverTooltip((DataGridView)sender, e, ref customCurrentCell, ref customDirty, ref configDirty);
+            UpdateCellHoverTooltip((DataGridView)sender, e, ref customPressedCell, ref customCellMouseDown, ref customDragging);
         }
         void HandleMainCellMouseMenu(object sender, DataGridViewCellMouseEventArgs e)
         {
-            FillCellsFromPressed((DataGridView)sender, e, mainUndoManager, MainUndoMenuItem, MainRedoMenuItem, IsDgvMainPreviewMode, ref customCurrentCell, ref customDirty, ref configDirty);
+            FillCellsFromPressed((DataGridView)sender, e, mainUndoManager, MainUndoMenuItem, MainRedoMenuItem, IsDgvMainPreviewMode, ref customPressedCell, ref customCellMouseDown, ref customDragging);
         }
         void HandleMainKeyDown(object sender, KeyEventArgs e)
         {
@@ -310,22 +310,22 @@ namespace QuaneNo
         void HandleMainCellBeginEdit(object sender, DataGridViewCellCancelEventArgs e)
         {
             HandleCellCancel((DataGridView)sender, e);
-            cutlistDirty = true;
+            customEditing = true;
         }
         void HandleMainCellEndEdit(object sender, DataGridViewCellEventArgs e)
         {
             HandleCellEvent((DataGridView)sender, e);
-            cutlistDirty = false;
+            customEditing = false;
         }
         void HandleMainCellValidating(object sender, DataGridViewCellValidatingEventArgs e)
         {
             // The shared validation uses this grid's undo manager and menu items, so each grid
             // keeps its own undo history.
-            ValidateCellEdit((DataGridView)sender, e, mainUndoManager, cutlistDirty, MainUndoMenuItem, MainRedoMenuItem, IsDgvMainPreviewMode);
+            ValidateCellEdit((DataGridView)sender, e, mainUndoManager, customEditing, MainUndoMenuItem, MainRedoMenuItem, IsDgvMainPreviewMode);
         }
         void HandleMainCellContentClick(object sender, DataGridViewCellEventArgs e)
         {
-            ReplaceNullWithEmpty((DataGridView)sender, e, ref cutlistDirty);
+            ReplaceNullWithEmpty((DataGridView)sender, e, ref customEditing);
         }
         void HandleMainCellContent(object sender, DataGridViewCellEventArgs e)
         {
@@ -335,7 +335,7 @@ namespace QuaneNo
         {
             // The boolean arguments select which section is reloaded; the last one differs between
             // an explicit reload (true) and an option toggle (false).
-            DgvReload(MainDataGrid, customEditValues, true, false, false, true);
+            DgvReload(MainDataGrid, customDeletedProperties, true, false, false, true);
         }
         void OnMainSaveClicked(object sender, EventArgs e)
         {
@@ -343,7 +343,7 @@ namespace QuaneNo
             // above.
             if (!MainPaneToggleMenuItem.Checked)
             {
-                DgvSave(MainDataGrid, customEditValues, IsDgvMainPreviewMode, mainMenuItem, MainSaveAsMenuItem, true, false);
+                DgvSave(MainDataGrid, customDeletedProperties, IsDgvMainPreviewMode, mainMenuItem, MainSaveAsMenuItem, true, false);
             }
         }
         void OnMainUndoClicked(object sender, EventArgs e)
@@ -361,12 +361,12 @@ namespace QuaneNo
         void OnMainOptionToggled(object sender, EventArgs e)
         {
             listCutItem.Checked = !listCutItem.Checked;
-            DgvReload(MainDataGrid, customEditValues, true, false, false, false);
+            DgvReload(MainDataGrid, customDeletedProperties, true, false, false, false);
         }
         void OnMainOption2Toggled(object sender, EventArgs e)
         {
             customSortItem.Checked = !customSortItem.Checked;
-            DgvReload(MainDataGrid, customEditValues, true, false, false, false);
+            DgvReload(MainDataGrid, customDeletedProperties, true, false, false, false);
         }
         void ShowMainTooltip(object sender, EventArgs e)
         {
@@ -382,15 +382,15 @@ namespace QuaneNo
         }
         void HandleConfigCellMouseDown(object sender, DataGridViewCellMouseEventArgs e)
         {
-            DetectDropdownClick((DataGridView)sender, e, ref configCurrentCell, ref customEditing);
+            DetectDropdownClick((DataGridView)sender, e, ref configPressedCell, ref configCellMouseDown);
         }
         void HandleConfigCellMouseUp(object sender, DataGridViewCellMouseEventArgs e)
         {
-            UpdateCellHoverTooltip((DataGridView)sender, e, ref configCurrentCell, ref customEditing, ref configEditing);
+            UpdateCellHoverTooltip((DataGridView)sender, e, ref configPressedCell, ref configCellMouseDown, ref configDragging);
         }
         void HandleConfigCellMouseMenu(object sender, DataGridViewCellMouseEventArgs e)
         {
-            FillCellsFromPressed((DataGridView)sender, e, configUndoManager, ConfigUndoMenuItem, ConfigRedoMenuItem, IsDgvConfigPreviewMode, ref configCurrentCell, ref customEditing, ref configEditing);
+            FillCellsFromPressed((DataGridView)sender, e, configUndoManager, ConfigUndoMenuItem, ConfigRedoMenuItem, IsDgvConfigPreviewMode, ref configPressedCell, ref configCellMouseDown, ref configDragging);
         }
         void HandleConfigKeyDown(object sender, KeyEventArgs e)
         {
@@ -431,16 +431,16 @@ namespace QuaneNo
         void HandleConfigCellBeginEdit(object sender, DataGridViewCellCancelEventArgs e)
         {
             HandleCellCancel((DataGridView)sender, e);
-            cutlistEditing = true;
+            configEditing = true;
         }
         void HandleConfigCellEndEdit(object sender, DataGridViewCellEventArgs e)
         {
             HandleCellEvent((DataGridView)sender, e);
-            cutlistEditing = false;
+            configEditing = false;
         }
         void HandleConfigCellValidating(object sender, DataGridViewCellValidatingEventArgs e)
         {
-            ValidateCellEdit((DataGridView)sender, e, configUndoManager, cutlistEditing, ConfigUndoMenuItem, ConfigRedoMenuItem, IsDgvConfigPreviewMode);
+            ValidateCellEdit((DataGridView)sender, e, configUndoManager, configEditing, ConfigUndoMenuItem, ConfigRedoMenuItem, IsDgvConfigPreviewMode);
         }
         void HandleConfigCellContent(object sender, DataGridViewCellEventArgs e)
         {
@@ -448,7 +448,7 @@ namespace QuaneNo
         }
         void HandleConfigCellContentClick(object sender, DataGridViewCellEventArgs e)
         {
-            ReplaceNullWithEmpty((DataGridView)sender, e, ref cutlistEditing);
+            ReplaceNullWithEmpty((DataGridView)sender, e, ref configEditing);
         }
         void OnConfigReloadClicked(object sender, EventArgs e)
         {
@@ -495,7 +495,7 @@ namespace QuaneNo
         }
         void HandleCutlistCellMouseDown(object sender, DataGridViewCellMouseEventArgs e)
         {
-            DetectDropdownClick((DataGridView)sender, e, ref cutlistCurrentCell, ref customValidated);
+            DetectDropdownClick((DataGridView)sender, e, ref cutlistPressedCell, ref cutlistCellMouseDown);
         }
     }
 }
