@@ -62,19 +62,19 @@ namespace QuaneNo
             {
                 Instance = new DelegateCache2();
             }
-            internal string ReadFileName(FileEntry x)
+            internal string ReadConfigName(FileEntry x)
             {
-                return x.GetCaption();
+                return x.GetConfigName();
             }
 
-            internal string ReadFileTitle(FileEntry x)
+            internal string ReadCutlistItemName(FileEntry x)
             {
-                return x.GetPath();
+                return x.GetCutlistItemName();
             }
 
-            internal string[] ReadFileTags(FileEntry x)
+            internal string[] ReadProperty(FileEntry x)
             {
-                return x.GetItems();
+                return x.GetProperty();
             }
 
             internal bool IsUnprefixedFile(string x)
@@ -281,13 +281,13 @@ namespace QuaneNo
 
             internal bool FileExists(FileEntry x)
             {
-                // Files are checked by GetName2, which is the same value that GetFilePath returns.
-                return File.Exists(x.GetName2());
+                // Files are checked by the entry's file path, the same value that GetFilePath returns.
+                return File.Exists(x.GetFilePath());
             }
 
             internal string GetFilePath(FileEntry x)
             {
-                return x.GetName2();
+                return x.GetFilePath();
             }
 
             internal int GetColumnIndexOf(DataGridViewCell x)

@@ -376,7 +376,7 @@ namespace QuaneNo
             {
                 // Names are compared after ToLower using the current culture; a null name in the
                 // row throws.
-                return entry.GetName2().ToLower().Equals(this.Row.Field<string>(DocumentPropertyHelpers.FilePathColumnIndex).ToLower());
+                return entry.GetFilePath().ToLower().Equals(this.Row.Field<string>(DocumentPropertyHelpers.FilePathColumnIndex).ToLower());
             }
         }
 
@@ -473,12 +473,12 @@ namespace QuaneNo
 
             internal bool MatchesCategory(FileEntry entry)
             {
-                return entry.GetName2().ToLower().Equals(this.Target.FilePath.ToLower());
+                return entry.GetFilePath().ToLower().Equals(this.Target.FilePath.ToLower());
             }
 
             internal bool MatchesCategoryAgain(FileEntry entry)
             {
-                return entry.GetName2().ToLower().Equals(this.Target.FilePath.ToLower());
+                return entry.GetFilePath().ToLower().Equals(this.Target.FilePath.ToLower());
             }
         }
 
@@ -506,14 +506,14 @@ namespace QuaneNo
             }
 
             /// <summary>
-            /// A file entry matches only when its name equals the target path and its caption
-            /// equals ExpectedName, with case ignored in both.
+            /// A file entry matches only when its file path equals the target path and its configuration
+            /// name equals ExpectedName, with case ignored in both.
             /// </summary>
             internal bool MatchesFileCategory(FileEntry entry)
             {
-                if (entry.GetName2().ToLower().Equals(this.CategoryFilter.Target.FilePath.ToLower()))
+                if (entry.GetFilePath().ToLower().Equals(this.CategoryFilter.Target.FilePath.ToLower()))
                 {
-                    return entry.GetCaption().ToLower().Equals(this.ExpectedName.ToLower());
+                    return entry.GetConfigName().ToLower().Equals(this.ExpectedName.ToLower());
                 }
                 return false;
             }
@@ -553,13 +553,13 @@ namespace QuaneNo
 
             /// <summary>
             /// A cut-list entry matches only when all three levels agree: file path, configuration
-            /// caption, and item path against this ExpectedName.
+            /// name, and cut-list item name against this ExpectedName.
             /// </summary>
             internal bool MatchesItemWithCategory(FileEntry entry)
             {
-                if (entry.GetName2().ToLower().Equals(this.ConfigFilter.CategoryFilter.Target.FilePath.ToLower()) && entry.GetCaption().ToLower().Equals(this.ConfigFilter.ExpectedName.ToLower()))
+                if (entry.GetFilePath().ToLower().Equals(this.ConfigFilter.CategoryFilter.Target.FilePath.ToLower()) && entry.GetConfigName().ToLower().Equals(this.ConfigFilter.ExpectedName.ToLower()))
                 {
-                    return entry.GetPath().ToLower().Equals(this.ExpectedName.ToLower());
+                    return entry.GetCutlistItemName().ToLower().Equals(this.ExpectedName.ToLower());
                 }
                 return false;
             }

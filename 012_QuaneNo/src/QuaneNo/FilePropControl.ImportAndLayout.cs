@@ -154,8 +154,8 @@ namespace QuaneNo
             // File existence is checked again here. Distinct keeps each referenced file once, even
             // when it contributed several property entries.
             referencedFilenamesWithEmptyLines = FileEntries.
-                                                Where(x => File.Exists(x.GetName2())).
-                                                Select(a => a.GetName2()).Distinct().ToList();
+                                                Where(x => File.Exists(x.GetFilePath())).
+                                                Select(a => a.GetFilePath()).Distinct().ToList();
 
             if (AutoApplyRadio.Checked)
             {

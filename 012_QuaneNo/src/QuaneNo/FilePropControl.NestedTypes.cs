@@ -350,62 +350,62 @@ namespace QuaneNo
 
         }
         /// <summary>
-        /// This record holds a file's name, caption, path and item list as plain get/set pairs with
-        /// no checks.
+        /// This record holds an imported property's file path, configuration name, cut-list item name
+        /// and name/value pair as plain get/set pairs with no checks.
         /// </summary>
         private class FileEntry
         {
-            private string name;
-            private string caption;
-            private string path;
-            private string[] items;
+            private string filePath;
+            private string configName;
+            private string cutlistItemName;
+            private string[] property;
 
-            public FileEntry(string entryName, string entryCaption, string entryPath, string[] entryItems)
+            public FileEntry(string filePath, string configName, string cutlistItemName, string[] property)
             {
-                SetName(entryName);
-                SetCaption(entryCaption);
-                SetPath(entryPath);
-                SetItems(entryItems);
+                SetFilePath(filePath);
+                SetConfigName(configName);
+                SetCutlistItemName(cutlistItemName);
+                SetProperty(property);
             }
 
-            public string GetName2()
+            public string GetFilePath()
             {
-                return name;
+                return filePath;
             }
 
-            public void SetName(string value)
+            public void SetFilePath(string value)
             {
-                name = value;
+                filePath = value;
             }
 
-            public string GetCaption()
+            public string GetConfigName()
             {
-                return caption;
+                return configName;
             }
 
-            public void SetCaption(string value)
+            public void SetConfigName(string value)
             {
-                caption = value;
+                configName = value;
             }
 
-            public string GetPath()
+            public string GetCutlistItemName()
             {
-                return path;
+                return cutlistItemName;
             }
 
-            public void SetPath(string value)
+            public void SetCutlistItemName(string value)
             {
-                path = value;
+                cutlistItemName = value;
             }
 
-            public string[] GetItems()
+            public string[] GetProperty()
             {
-                return items;
+                return property;
             }
 
-            public void SetItems(string[] value)
+            public void SetProperty(string[] value)
             {
-                items = value;
+                property = value;
             }
         }
         /// <summary>

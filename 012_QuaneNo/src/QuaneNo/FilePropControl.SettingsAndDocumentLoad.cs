@@ -197,9 +197,9 @@ namespace QuaneNo
                 // Entries match a document by path, after normalizing and lowercasing both sides,
                 // so "C:\A\x.sev" and "c:/a/X.SEV" can match if NormalizeWinPath unifies
                 // separators.
-                if (FileEntries.Cast<FileEntry>().Where(entry => entry.GetName2().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower())).Any())
+                if (FileEntries.Cast<FileEntry>().Where(entry => entry.GetFilePath().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower())).Any())
                 {
-                    foreach (string configName in FileEntries.Cast<FileEntry>().Where(entry => entry.GetName2().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower())).Select(entry => entry.GetCaption()).Distinct().ToList())
+                    foreach (string configName in FileEntries.Cast<FileEntry>().Where(entry => entry.GetFilePath().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower())).Select(entry => entry.GetConfigName()).Distinct().ToList())
                     {
                         cConfig configuration = null;
                         // configuration stays null when the document has no configuration of that
@@ -211,7 +211,7 @@ namespace QuaneNo
                             document.ConfigNames.Add(configName);
 
 
-                        foreach (string itemName in FileEntries.Cast<FileEntry>().Where(entry => entry.GetName2().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower()) && entry.GetCaption().Equals(configName)).Select(entry => entry.GetPath()).Distinct().ToList())
+                        foreach (string itemName in FileEntries.Cast<FileEntry>().Where(entry => entry.GetFilePath().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower()) && entry.GetConfigName().Equals(configName)).Select(entry => entry.GetCutlistItemName()).Distinct().ToList())
                         {
                             cCutlistItem cutlistItem = null;
 
@@ -223,7 +223,7 @@ namespace QuaneNo
                                 configuration.CutlistItemNames.Add(itemName);
 
                             // Each entry's items are the property's name and value.
-                            foreach (string[] pair in FileEntries.Cast<FileEntry>().Where(entry => entry.GetName2().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower()) && entry.GetCaption().Equals(configName) && entry.GetPath().Equals(itemName)).Select(entry => entry.GetItems()).ToList())
+                            foreach (string[] pair in FileEntries.Cast<FileEntry>().Where(entry => entry.GetFilePath().NormalizeWinPath().ToLower().Equals(document.FilePath.NormalizeWinPath().ToLower()) && entry.GetConfigName().Equals(configName) && entry.GetCutlistItemName().Equals(itemName)).Select(entry => entry.GetProperty()).ToList())
                             {
                                 string propertyName = pair[0];
                                 // The same text is passed as both constructor arguments.
