@@ -64,7 +64,7 @@ namespace QuaneNo
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void LoadFileProperties(string[] delimiter, bool Q12 = false, bool R12 = false)
+        private void LoadFileProperties(string[] delimiter, bool withConfigColumn = false, bool withCutlistColumn = false)
         {
 
             if (OpenFileDialog.ShowDialog() != DialogResult.OK)
@@ -84,15 +84,15 @@ namespace QuaneNo
             // The file is split on the platform newline with empty lines removed, so blank lines
             // never reach the header logic. The first non-empty line is always treated as the
             // header.
-            string[] array = File.ReadAllText(fileName, Encoding.Default).Split(new string[] { Environment.NewLine }, StringSplitOptions.RemoveEmptyEntries);
+            string[] lines = File.ReadAllText(fileName, Encoding.Default).Split(new string[] { Environment.NewLine }, StringSplitOptions.RemoveEmptyEntries);
 
-            List<string> referencedFilenamesWithEmptyLines;
+            List<string> referencedFiles;
 
-            string[] array2 = array;
-            foreach (string obj in array2)
+            string[] array2 = lines;
+            foreach (string line in array2)
             {
                 
-                string[] cells = obj.Split(delimiter, StringSplitOptions.None);
+                string[] cells = line.Split(delimiter, StringSplitOptions.None);
                 // Header row: every cell is kept, including the reference column, so header
                 // indexes line up with cell indexes in the data rows.
                 if (i == 0)
@@ -109,27 +109,28 @@ namespace QuaneNo
                 // The reference is the first cell with every match of the pattern removed. Entries
                 // are matched to documents by this path in any letter case, and the path must exist
                 // on disk (as written, for case-sensitive file systems) for the row to be used.
-                string reference = Regex.Replace(cells[0], Question4Ugly, "");
-                // When Q12 is set, every data row must have at least two cells, and when R12 is
-                // set at least three. This is read before the header-count check.
-                string rotate = Q12 ? cells[1] : string.Empty;
-                string cutlistMachinings = R12 ? cells[2] : string.Empty;
+                string reference = Regex.Replace(cells[0], QuoteMark, "");
+                // When withConfigColumn is set, every data row must have at least two cells, and
+                // when withCutlistColumn is set at least three. This is read before the header-count
+                // check.
+                string configName = withConfigColumn ? cells[1] : string.Empty;
+                string cutlistItemName = withCutlistColumn ? cells[2] : string.Empty;
 
                 // A row is imported only if its cell count equals the header count. This keeps the
                 // ColumnHeaders[j] lookup below in range for every j.
                 if (File.Exists(reference) && ColumnHeaders.Count == cells.Length)
                 {
-                    // Leading key columns are skipped: the reference always, the rotate cell when
-                    // Q12 is set and non-empty, and the machinings cell when both flags are set
-                    // and both cells are non-empty. If the rotate cell is empty, column 1 is read
-                    // as an ordinary property.
+                    // Leading key columns are skipped: the reference always, the configuration cell
+                    // when withConfigColumn is set and non-empty, and the cut-list item cell when both
+                    // flags are set and both cells are non-empty. If the configuration cell is empty,
+                    // column 1 is read as an ordinary property.
                     int cellStart = 1;
 
-                    if (Q12 && rotate != string.Empty)
+                    if (withConfigColumn && configName != string.Empty)
                     {
                         cellStart = 2;
                     }
-                    if (Q12 && R12 && rotate != string.Empty && cutlistMachinings != string.Empty)
+                    if (withConfigColumn && withCutlistColumn && configName != string.Empty && cutlistItemName != string.Empty)
                     {
                         cellStart = 3;
                     }
@@ -145,7 +146,7 @@ namespace QuaneNo
                         {
                             cell = cell.Substring(Convert.ToChar(34).ToString().Length, cell.Length - 2 * Convert.ToChar(34).ToString().Length);
                         }
-                        FileEntry item = new FileEntry(reference, rotate, cutlistMachinings, new string[2] { ColumnHeaders[j], cell });
+                        FileEntry item = new FileEntry(reference, configName, cutlistItemName, new string[2] { ColumnHeaders[j], cell });
                         FileEntries.Add(item);
                     }
                 }
@@ -153,17 +154,17 @@ namespace QuaneNo
 
             // File existence is checked again here. Distinct keeps each referenced file once, even
             // when it contributed several property entries.
-            referencedFilenamesWithEmptyLines = FileEntries.
+            referencedFiles = FileEntries.
                                                 Where(x => File.Exists(x.GetFilePath())).
                                                 Select(a => a.GetFilePath()).Distinct().ToList();
 
             if (AutoApplyRadio.Checked)
             {
                 RecognizeProperties(
-                    referencedFilenamesWithEmptyLines,
-                    !Q12,
-                    Q12 ? true : false,
-                    R12 ? true : false,
+                    referencedFiles,
+                    !withConfigColumn,
+                    withConfigColumn ? true : false,
+                    withCutlistColumn ? true : false,
                     true
                     );
             }

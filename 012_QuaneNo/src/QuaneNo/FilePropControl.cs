@@ -85,7 +85,7 @@ namespace QuaneNo
         private FormMain mainForm;
 
         // Removed from the first cell of an imported row before it is taken as a file path.
-        private const string Question4Ugly = "\"";
+        private const string QuoteMark = "\"";
 
         string installPath = "";
 
