@@ -88,8 +88,7 @@ namespace QuaneNo
 
             List<string> referencedFiles;
 
-            string[] array2 = lines;
-            foreach (string line in array2)
+            foreach (string line in lines)
             {
                 
                 string[] cells = line.Split(delimiter, StringSplitOptions.None);
@@ -97,8 +96,7 @@ namespace QuaneNo
                 // indexes line up with cell indexes in the data rows.
                 if (i == 0)
                 {
-                    string[] array3 = cells;
-                    foreach (string cell in array3)
+                    foreach (string cell in cells)
                     {
                         ColumnHeaders.Add(cell);
                     }
@@ -142,9 +140,9 @@ namespace QuaneNo
                         // end. Example: "\"a\"b\"" becomes "a\"b". A lone single-quote cell also
                         // matches both tests, and removing a quote from each end of a
                         // one-character string fails.
-                        if (cell.StartsWith(Convert.ToChar(34).ToString()) && cell.EndsWith(Convert.ToChar(34).ToString()))
+                        if (cell.StartsWith(QuoteMark) && cell.EndsWith(QuoteMark))
                         {
-                            cell = cell.Substring(Convert.ToChar(34).ToString().Length, cell.Length - 2 * Convert.ToChar(34).ToString().Length);
+                            cell = cell.Substring(QuoteMark.Length, cell.Length - 2 * QuoteMark.Length);
                         }
                         FileEntry item = new FileEntry(reference, configName, cutlistItemName, new string[2] { ColumnHeaders[j], cell });
                         FileEntries.Add(item);
@@ -163,8 +161,8 @@ namespace QuaneNo
                 RecognizeProperties(
                     referencedFiles,
                     !withConfigColumn,
-                    withConfigColumn ? true : false,
-                    withCutlistColumn ? true : false,
+                    withConfigColumn,
+                    withCutlistColumn,
                     true
                     );
             }
