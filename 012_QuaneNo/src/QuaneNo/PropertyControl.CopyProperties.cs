@@ -314,8 +314,7 @@ namespace QuaneNo
                     // non-empty.
                     if (!string.IsNullOrEmpty(keys[z]) && !string.IsNullOrEmpty(values[z]) && !string.IsNullOrEmpty(configs[z]))
                     {
-                        bool TreeClkSuccess = this.ApplyToDocument(overwrite, document, keys[z], values[z], configName, configs[z], checkSection, propertyWildcard, configWildcard, ref updated);
-                        success &= TreeClkSuccess;
+                        success &= this.ApplyToDocument(overwrite, document, keys[z], values[z], configName, configs[z], checkSection, propertyWildcard, configWildcard, ref updated);
                     }
                 }
             }
@@ -348,8 +347,7 @@ namespace QuaneNo
                             {
                                 // The row value is passed as the cut-list item name, and the row
                                 // key as the property name.
-                                bool TreeClkSuccess = this.ApplyCutListProperty(type, overwrite, document, configName, keys[i], values[i], checkSection, propertyWildcard, configWildcard, ref updated);
-                                success &= TreeClkSuccess;
+                                success &= this.ApplyCutListProperty(type, overwrite, document, configName, keys[i], values[i], checkSection, propertyWildcard, configWildcard, ref updated);
                             }
                         }
                     }
