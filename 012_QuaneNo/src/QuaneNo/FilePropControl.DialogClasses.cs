@@ -16,7 +16,7 @@ namespace QuaneNo
 {
 	public partial class FilePropControl : UserControl
 	{
-		private sealed partial class DelegateCache
+		private sealed partial class PreviewTablesContext
 		{
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal void ProcessFiles(object sender, DoWorkEventArgs e)

@@ -215,7 +215,7 @@ namespace QuaneNo
             }
         }
 
-        private sealed partial class DelegateCache
+        private sealed partial class PreviewTablesContext
         {
             public FilePropControl Owner;
             public FormProgress ProgressForm;

@@ -11,7 +11,7 @@ namespace QuaneNo
 {
     public partial class FilePropControl : UserControl
     {
-        private sealed partial class DelegateCache
+        private sealed partial class PreviewTablesContext
         {
             /// <summary>
             /// Shows or hides the column-limit entries and sets or clears their tooltips. The
@@ -82,7 +82,7 @@ namespace QuaneNo
         {
             public int Position;
             public double PercentDone;
-            public DelegateCache MenuHelper;
+            public PreviewTablesContext MenuHelper;
         }
 
         private sealed class ProgressUpdate

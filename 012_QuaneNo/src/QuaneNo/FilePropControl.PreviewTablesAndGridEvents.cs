@@ -21,7 +21,7 @@ namespace QuaneNo
         {
 
 
-            DelegateCache context = new DelegateCache();
+            PreviewTablesContext context = new PreviewTablesContext();
 
             context.Owner = this;
 
