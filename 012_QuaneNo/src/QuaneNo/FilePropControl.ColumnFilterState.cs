@@ -310,7 +310,7 @@ namespace QuaneNo
                 // Only visible rows supply values, so the list reflects the filters already
                 // applied. Values that differ only by letter case appear once, and the first one
                 // found is kept.
-                applyContext.FilterForm = new FormGridFilter(context.Context.Grid, context.Context.Grid.Rows.Cast<DataGridViewRow>().Where(DelegateCache2.Instance.IsRowVisible).GroupBy(cellTextSelector ?? (cellTextSelector = GetRowCellText)).Select(DelegateCache2.Instance.GetGroupKey).Distinct(StringComparer.CurrentCultureIgnoreCase).ToList(),
+                applyContext.FilterForm = new FormGridFilter(context.Context.Grid, context.Context.Grid.Rows.Cast<DataGridViewRow>().Where(CachedDelegates.Instance.IsRowVisible).GroupBy(cellTextSelector ?? (cellTextSelector = GetRowCellText)).Select(CachedDelegates.Instance.GetGroupKey).Distinct(StringComparer.CurrentCultureIgnoreCase).ToList(),
                                                     applyContext.CheckedValues, context.Context.Grid.PointToScreen(new Point(altura.Right, altura.Bottom)), 0);
 
                 applyContext.FilterForm.btnOk.Click += applyContext.OnApplyClicked;

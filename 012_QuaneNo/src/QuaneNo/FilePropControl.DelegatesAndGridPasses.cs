@@ -14,9 +14,9 @@ namespace QuaneNo
         /// calls reuse one delegate instance instead of allocating a new one per call.
         /// </summary>
         [Serializable]
-        private sealed class DelegateCache2
+        private sealed class CachedDelegates
         {
-            public static readonly DelegateCache2 Instance;
+            public static readonly CachedDelegates Instance;
             public static Func<FileEntry, string> FileNameSelector;
             public static Func<FileEntry, string> FileTitleSelector;
             public static Func<FileEntry, string[]> FileTagsSelector;
@@ -58,9 +58,9 @@ namespace QuaneNo
             public static Func<FileEntry, string> FilePathSelector;
             public static Func<DataGridViewCell, int> CellColumnSelector;
             public static Func<int, int> IntIdentitySelector;
-            static DelegateCache2()
+            static CachedDelegates()
             {
-                Instance = new DelegateCache2();
+                Instance = new CachedDelegates();
             }
             internal string ReadConfigName(FileEntry x)
             {

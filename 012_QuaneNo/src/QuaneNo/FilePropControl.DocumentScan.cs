@@ -139,7 +139,7 @@ namespace QuaneNo
 								// The menu item is shown and its tooltip set once any cached entry
 								// matches IsSmallFile, but only while the cutlist toggle is off.
 								// The calls are marshalled onto the menu strip's UI thread.
-								if (!this.Context.Owner.CutlistToggleMenuItem.Checked && this.Context.ScannedEntries.Where(DelegateCache2.Instance.IsSmallFile).Any<KeyValuePair<string, ProjectDocument>>())
+								if (!this.Context.Owner.CutlistToggleMenuItem.Checked && this.Context.ScannedEntries.Where(CachedDelegates.Instance.IsSmallFile).Any<KeyValuePair<string, ProjectDocument>>())
 								{
                                     // The invokers are created on first use and reused for every
                                     // later file.

@@ -549,7 +549,7 @@ namespace QuaneNo
                     // Only names passing IsFileNameUnprefixed are kept, but file_counter below
                     // adds the unfiltered count. The progress text can therefore be higher than
                     // the number of paths returned.
-                    filePathList.AddRange(files.Where(DelegateCache2.Instance.IsFileNameUnprefixed).ToArray<string>());
+                    filePathList.AddRange(files.Where(CachedDelegates.Instance.IsFileNameUnprefixed).ToArray<string>());
                     // inform progress dialog of events as they happen
                     folder_counter++;
                     reporter.Count = folder_counter;

@@ -41,8 +41,8 @@ namespace QuaneNo
                 // hidden by another column's filter stay hidden.
                 if (gridContext.Grid.Columns.Cast<DataGridViewColumn>().Where(gridContext.HasFilterTag).Count() == 0)
                 {
-                    List<DataGridViewRow> hiddenRows = gridContext.Grid.Rows.Cast<DataGridViewRow>().Where(DelegateCache2.Instance.IsRowHidden).ToList();
-                    hiddenRows.ForEach(DelegateCache2.Instance.ShowRow);
+                    List<DataGridViewRow> hiddenRows = gridContext.Grid.Rows.Cast<DataGridViewRow>().Where(CachedDelegates.Instance.IsRowHidden).ToList();
+                    hiddenRows.ForEach(CachedDelegates.Instance.ShowRow);
                 }
             }
         }

@@ -32,7 +32,7 @@ namespace QuaneNo
                 // The first-column texts of the current rows are collected before reloading,
                 // compared without regard to case with duplicates dropped, so the reload can work
                 // from the same set of files.
-                var list = dgv.Rows.Cast<DataGridViewRow>().Select<DataGridViewRow, string>(DelegateCache2.Instance.GetRawCellText).Distinct(StringComparer.CurrentCultureIgnoreCase).ToList();
+                var list = dgv.Rows.Cast<DataGridViewRow>().Select<DataGridViewRow, string>(CachedDelegates.Instance.GetRawCellText).Distinct(StringComparer.CurrentCultureIgnoreCase).ToList();
                 // Pending edits or queued deletions would be lost by reloading, so the user is
                 // asked first; answering No leaves the grid and the menu captions as they are.
                 if (dtChanges != null || listPropertiesToDelete.Count != 0)
