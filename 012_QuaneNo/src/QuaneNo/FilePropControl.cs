@@ -85,7 +85,7 @@ namespace QuaneNo
         private FormMain mainForm;
 
         // Removed from the first cell of an imported row before it is taken as a file path.
-        private const string Question4Ugly = "\"";
+        private const string QuoteMark = "\"";
 
         string installPath = "";
 
@@ -117,21 +117,21 @@ namespace QuaneNo
         private List<string> customHeaders = new List<string>();
         private List<string> configHeaders = new List<string>();
         private List<string> cutlistHeaders = new List<string>();
-        private bool customDirty;
-        private bool configDirty;
-        private bool cutlistDirty;
-        private DataGridViewCell customCurrentCell;
-        private List<string> customEditValues = new List<string>();
+        private bool customCellMouseDown;
+        private bool customDragging;
         private bool customEditing;
+        private DataGridViewCell customPressedCell;
+        private List<string> customDeletedProperties = new List<string>();
+        private bool configCellMouseDown;
+        private bool configDragging;
         private bool configEditing;
-        private bool cutlistEditing;
-        private DataGridViewCell configCurrentCell;
+        private DataGridViewCell configPressedCell;
         private List<string> configDeletedProperties = new List<string>();
-        private bool customValidated;
-        private bool configValidated;
-        private bool cutlistValidated;
-        private DataGridViewCell cutlistCurrentCell;
-        private List<string> columnNames = new List<string>();
+        private bool cutlistCellMouseDown;
+        private bool cutlistDragging;
+        private bool cutlistEditing;
+        private DataGridViewCell cutlistPressedCell;
+        private List<string> cutlistDeletedProperties = new List<string>();
         private Dictionary<string, int> columnIndexByName = new Dictionary<string, int>();
 
         public Dictionary<string, string> dictCustomColTypes = new Dictionary<string, string>();

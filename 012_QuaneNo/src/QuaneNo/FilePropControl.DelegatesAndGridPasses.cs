@@ -14,9 +14,9 @@ namespace QuaneNo
         /// calls reuse one delegate instance instead of allocating a new one per call.
         /// </summary>
         [Serializable]
-        private sealed class DelegateCache2
+        private sealed class CachedDelegates
         {
-            public static readonly DelegateCache2 Instance;
+            public static readonly CachedDelegates Instance;
             public static Func<FileEntry, string> FileNameSelector;
             public static Func<FileEntry, string> FileTitleSelector;
             public static Func<FileEntry, string[]> FileTagsSelector;
@@ -58,23 +58,23 @@ namespace QuaneNo
             public static Func<FileEntry, string> FilePathSelector;
             public static Func<DataGridViewCell, int> CellColumnSelector;
             public static Func<int, int> IntIdentitySelector;
-            static DelegateCache2()
+            static CachedDelegates()
             {
-                Instance = new DelegateCache2();
+                Instance = new CachedDelegates();
             }
-            internal string ReadFileName(FileEntry x)
+            internal string ReadConfigName(FileEntry x)
             {
-                return x.GetCaption();
-            }
-
-            internal string ReadFileTitle(FileEntry x)
-            {
-                return x.GetPath();
+                return x.GetConfigName();
             }
 
-            internal string[] ReadFileTags(FileEntry x)
+            internal string ReadCutlistItemName(FileEntry x)
             {
-                return x.GetItems();
+                return x.GetCutlistItemName();
+            }
+
+            internal string[] ReadProperty(FileEntry x)
+            {
+                return x.GetProperty();
             }
 
             internal bool IsUnprefixedFile(string x)
@@ -281,13 +281,13 @@ namespace QuaneNo
 
             internal bool FileExists(FileEntry x)
             {
-                // Files are checked by GetName2, which is the same value that GetFilePath returns.
-                return File.Exists(x.GetName2());
+                // Files are checked by the entry's file path, the same value that GetFilePath returns.
+                return File.Exists(x.GetFilePath());
             }
 
             internal string GetFilePath(FileEntry x)
             {
-                return x.GetName2();
+                return x.GetFilePath();
             }
 
             internal int GetColumnIndexOf(DataGridViewCell x)

@@ -131,9 +131,9 @@ namespace QuaneNo
             }
             SetMenuEnabledStates(MainDataGrid, IsDgvMainPreviewMode, MainSaveAsMenuItem, pasteItem, selectAllItem, cutItem, deleteItem, boldItem, italicItem);
             SetMenuEnabledStates(configGrid, IsDgvConfigPreviewMode, ConfigSaveAsMenuItem, findItem, replaceItem, zoomInItem, zoomOutItem, configShowAllItem, alignLeftItem);
-            DgvReload(MainDataGrid, customEditValues, true, false, false, false);
+            DgvReload(MainDataGrid, customDeletedProperties, true, false, false, false);
             DgvReload(configGrid, configDeletedProperties, false, true, false, false);
-            DgvReload(cutlistGrid, columnNames, false, false, true, false);
+            DgvReload(cutlistGrid, cutlistDeletedProperties, false, false, true, false);
         }
 
         private void UpdateModeVisibility(object sender, EventArgs e)
@@ -549,7 +549,7 @@ namespace QuaneNo
                     // Only names passing IsFileNameUnprefixed are kept, but file_counter below
                     // adds the unfiltered count. The progress text can therefore be higher than
                     // the number of paths returned.
-                    filePathList.AddRange(files.Where(DelegateCache2.Instance.IsFileNameUnprefixed).ToArray<string>());
+                    filePathList.AddRange(files.Where(CachedDelegates.Instance.IsFileNameUnprefixed).ToArray<string>());
                     // inform progress dialog of events as they happen
                     folder_counter++;
                     reporter.Count = folder_counter;
