@@ -284,12 +284,12 @@ namespace DraveTra.QuaviRen
 		private ArrayList lst_ClientTabPages;
 		private ArrayList lst_ClientTabPages_Text;
 		private IContainer components;
-		private string sZl5RyYUQ2;
-		private bool Obe5tlm6ZC;
-		private bool e6J5l3O6tP;
-		private ArrayList GPN5iNnaOs;
-		private ArrayList ip75nkHHUG;
-		private ArrayList hWO5feCaZC;
-		private ArrayList haV50S7BRw;
+		private string _connectionString;
+		private bool _groupEditStarted;
+		private bool _editStarted;
+		private ArrayList _layerLinkMarkers;
+		private ArrayList _groupsDataMarkers;
+		private ArrayList _groupsMarkers;
+		private ArrayList _dataMarkers;
 	}
 }

@@ -10,7 +10,7 @@ namespace DraveTra.QuaviRen
     {
         void formSetupWizard_Shown(object sender, EventArgs e)
         {
-            using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
+            using(OdbcConnection conn = new OdbcConnection(_connectionString))
             {
                 try
                 {
@@ -80,7 +80,7 @@ namespace DraveTra.QuaviRen
         
         void ButtonCreateTable_LayerLinkClick(object sender, EventArgs e)
         {
-            using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
+            using(OdbcConnection conn = new OdbcConnection(_connectionString))
             {
                 try
                 {
@@ -239,7 +239,7 @@ namespace DraveTra.QuaviRen
             }
             else
             {
-                using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
+                using(OdbcConnection conn = new OdbcConnection(_connectionString))
                 {
                     try
                     {
@@ -256,7 +256,7 @@ namespace DraveTra.QuaviRen
                         // The delete runs only when the scanned column list contains both
                         // numProperty and strValue. Otherwise the row leaves the grid while the
                         // database is left unchanged.
-                        if(haV50S7BRw.Contains("numProperty") && haV50S7BRw.Contains("strValue"))
+                        if(_dataMarkers.Contains("numProperty") && _dataMarkers.Contains("strValue"))
                         {
                             OdbcCommand cmd = new OdbcCommand
                                 ("SELECT COUNT(*) FROM " + _quaviRen.getoptions.TABLE_Translate_Data + " WHERE numProperty=?", conn);
@@ -305,12 +305,12 @@ namespace DraveTra.QuaviRen
         {
             // Marks a new entry as in progress. The validating and value-changed handlers act only
             // while this flag is set.
-            e6J5l3O6tP = true;
+            _editStarted = true;
         }
         
         void DataGridView1CellValidating(object sender, DataGridViewCellValidatingEventArgs e)
         {
-            if(e6J5l3O6tP)
+            if(_editStarted)
             {
                 if(e.FormattedValue.ToString() == "")
                 {
@@ -324,7 +324,7 @@ namespace DraveTra.QuaviRen
                 }
                 else
                 {
-                    using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
+                    using(OdbcConnection conn = new OdbcConnection(_connectionString))
                     {
                         try
                         {
@@ -337,12 +337,12 @@ namespace DraveTra.QuaviRen
                             // On a connection failure the edit is ended and the flag cleared, so
                             // validation does not keep running against an unreachable database.
                             gridPage4D.EndEdit();
-                            e6J5l3O6tP = false;
+                            _editStarted = false;
                             return;
                         }
                         if(conn.State == ConnectionState.Open)
                         {
-                            if(haV50S7BRw.Contains("numProperty"))
+                            if(_dataMarkers.Contains("numProperty"))
                             {
                                 OdbcCommand cmd = new OdbcCommand
                                     ("SELECT COUNT(*) FROM " + _quaviRen.getoptions.TABLE_Translate_Data +
@@ -367,12 +367,12 @@ namespace DraveTra.QuaviRen
         
         void DataGridView1CellValueChanged(object sender, DataGridViewCellEventArgs e)
         {
-            if(e6J5l3O6tP)
+            if(_editStarted)
             {
                 if(gridPage4D.Rows[e.RowIndex] == null)
                 {
                     gridPage4D.Rows[e.RowIndex].ErrorText = "";
-                    e6J5l3O6tP = false;
+                    _editStarted = false;
                     gridPage4D.EndEdit();
                     gridPage4D.Rows.RemoveAt(e.RowIndex);
                     return;
@@ -382,13 +382,13 @@ namespace DraveTra.QuaviRen
                 if(gridPage4D.Rows[e.RowIndex].Cells[0].Value == null)
                 {
                     gridPage4D.Rows[e.RowIndex].ErrorText = "";
-                    e6J5l3O6tP = false;
+                    _editStarted = false;
                     gridPage4D.EndEdit();
                     gridPage4D.Rows.RemoveAt(e.RowIndex);
                     return;
                 }
                 gridPage4D.Rows[e.RowIndex].ErrorText = "";
-                using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
+                using(OdbcConnection conn = new OdbcConnection(_connectionString))
                 {
                     try
                     {
@@ -402,7 +402,7 @@ namespace DraveTra.QuaviRen
                     }
                     if(conn.State == ConnectionState.Open)
                     {
-                        if(haV50S7BRw.Contains("numProperty") && haV50S7BRw.Contains("strValue"))
+                        if(_dataMarkers.Contains("numProperty") && _dataMarkers.Contains("strValue"))
                         {
                             OdbcCommand cmd = new OdbcCommand
                                 ("SELECT COUNT(*) FROM " + _quaviRen.getoptions.TABLE_Translate_Data + " WHERE numProperty=?", conn);
@@ -443,7 +443,7 @@ namespace DraveTra.QuaviRen
                                 // The property already exists, so the new grid row is discarded
                                 // and nothing is written.
                                 gridPage4D.Rows[e.RowIndex].ErrorText = "";
-                                e6J5l3O6tP = false;
+                                _editStarted = false;
                                 gridPage4D.EndEdit();
                                 gridPage4D.Rows.RemoveAt(e.RowIndex);
                                 return;
@@ -453,7 +453,7 @@ namespace DraveTra.QuaviRen
                 }
                 // Clears the flag and locks the row, so the stored property cannot be edited in
                 // place.
-                e6J5l3O6tP = false;
+                _editStarted = false;
                 gridPage4D.Rows[e.RowIndex].ReadOnly = true;
             }
         }
@@ -462,9 +462,9 @@ namespace DraveTra.QuaviRen
         {
             // Clears the new-entry flag, so editing an existing row skips the duplicate check and
             // the insert.
-            e6J5l3O6tP = false;
+            _editStarted = false;
             gridPage4D.Rows[e.RowIndex].ErrorText = "";
-            using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
+            using(OdbcConnection conn = new OdbcConnection(_connectionString))
             {
                 try
                 {
@@ -478,7 +478,7 @@ namespace DraveTra.QuaviRen
                 }
                 if(conn.State == ConnectionState.Open)
                 {
-                    if(haV50S7BRw.Contains("numProperty"))
+                    if(_dataMarkers.Contains("numProperty"))
                     {
                         OdbcCommand cmd = new OdbcCommand
                             ("SELECT COUNT(*) FROM " + _quaviRen.getoptions.TABLE_Translate_Data, conn);
@@ -494,12 +494,12 @@ namespace DraveTra.QuaviRen
         {
             // Plays the same role for the group grid as the flag set in the first grid's
             // CancelEdit handler.
-            Obe5tlm6ZC = true;
+            _groupEditStarted = true;
         }
         
         void DataGridView2CellValidating(object sender, DataGridViewCellValidatingEventArgs e)
         {
-            if(Obe5tlm6ZC)
+            if(_groupEditStarted)
             {
                 if(e.FormattedValue.ToString() == "")
                 {
@@ -508,7 +508,7 @@ namespace DraveTra.QuaviRen
                 }
                 else
                 {
-                    using(OdbcConnection conn = new OdbcConnection(sZl5RyYUQ2))
+                    using(OdbcConnection conn = new OdbcConnection(_connectionString))
                     {
                         try
                         {
@@ -519,14 +519,14 @@ namespace DraveTra.QuaviRen
                             labelPage4AResult.Text = "Invalid Database Connection";
                             labelPage4AResult.ForeColor = Color.Red;
                             gridPage4B.EndEdit();
-                            Obe5tlm6ZC = false;
+                            _groupEditStarted = false;
                             return;
                         }
                         if(conn.State == ConnectionState.Open)
                         {
-                            // The presence of numProperty in hWO5feCaZC gates the duplicate-name
+                            // The presence of numProperty in _groupsMarkers gates the duplicate-name
                             // check against the groups table.
-                            if(hWO5feCaZC.Contains("numProperty"))
+                            if(_groupsMarkers.Contains("numProperty"))
                             {
                                 OdbcCommand cmd = new OdbcCommand
                                     (

@@ -36,7 +36,7 @@ namespace DraveTra.QuaviRen
                 if (conn.State == ConnectionState.Open)
                 {
                     // The connection string is kept only once the connection has opened.
-                    sZl5RyYUQ2 = connectionString;
+                    _connectionString = connectionString;
                     labelPage2Line3.Text = "Access Granted";
                     labelPage2Line3.ForeColor = Color.Green;
                     this._quaviRen.getoptions.sDatabaseType = "ODBC";
@@ -53,16 +53,16 @@ namespace DraveTra.QuaviRen
                     DataTable table = new DataTable();
                     table.Load(reader);
 
-                    haV50S7BRw = new System.Collections.ArrayList();
+                    _dataMarkers = new System.Collections.ArrayList();
                     foreach (DataRow row in table.Rows)
                     {
                         // Only rows whose second column is empty count as markers, and their third
                         // column holds the name. For example, a row ("", "Client") adds "Client",
                         // while ("x", "Client") is ignored.
                         if(row[1].ToString() == "")
-                            haV50S7BRw.Add(row[2].ToString());
+                            _dataMarkers.Add(row[2].ToString());
                     }
-                    foreach (string item in haV50S7BRw)
+                    foreach (string item in _dataMarkers)
                     {
                         switch (item)
                         {
@@ -86,7 +86,7 @@ namespace DraveTra.QuaviRen
 
                     // An empty marker list leaves the settings grid disabled. A list containing
                     // only unknown names still enables it.
-                    if(haV50S7BRw.Count == 0)
+                    if(_dataMarkers.Count == 0)
                     {
                         gridPage4D.Enabled = false;
                     }
@@ -103,13 +103,13 @@ namespace DraveTra.QuaviRen
                     DataTable table2 = new DataTable();
                     table2.Load(reader);
 
-                    hWO5feCaZC = new System.Collections.ArrayList();
+                    _groupsMarkers = new System.Collections.ArrayList();
                     foreach (DataRow row in table2.Rows)
                     {
                         if (row[1].ToString() == "")
-                            hWO5feCaZC.Add(row[2].ToString());
+                            _groupsMarkers.Add(row[2].ToString());
                     }
-                    foreach (string item in hWO5feCaZC)
+                    foreach (string item in _groupsMarkers)
                     {
                         switch (item)
                         {
@@ -131,7 +131,7 @@ namespace DraveTra.QuaviRen
                         }
                     }
 
-                    if (hWO5feCaZC.Count == 0)
+                    if (_groupsMarkers.Count == 0)
                     {
                         gridPage4B.Enabled = false;
                     }
@@ -149,13 +149,13 @@ namespace DraveTra.QuaviRen
                     DataTable table3 = new DataTable();
                     table3.Load(reader);
 
-                    GPN5iNnaOs = new System.Collections.ArrayList();
+                    _layerLinkMarkers = new System.Collections.ArrayList();
                     foreach (DataRow row in table3.Rows)
                     {
                         if (row[1].ToString() == "")
-                            GPN5iNnaOs.Add(row[2].ToString());
+                            _layerLinkMarkers.Add(row[2].ToString());
                     }
-                    foreach (string item in GPN5iNnaOs)
+                    foreach (string item in _layerLinkMarkers)
                     {
                         switch (item)
                         {
@@ -185,13 +185,13 @@ namespace DraveTra.QuaviRen
                     table4.Load(reader);
 
 
-                    ip75nkHHUG = new System.Collections.ArrayList();
+                    _groupsDataMarkers = new System.Collections.ArrayList();
                     foreach (DataRow row in table4.Rows)
                     {
                         if (row[1].ToString() == "")
-                            ip75nkHHUG.Add(row[2].ToString());
+                            _groupsDataMarkers.Add(row[2].ToString());
                     }
-                    foreach (string item in ip75nkHHUG)
+                    foreach (string item in _groupsDataMarkers)
                     {
                         switch (item)
                         {
@@ -216,10 +216,10 @@ namespace DraveTra.QuaviRen
 
                     // The settings table is checked only when its "Client" marker exists. Without
                     // it, only the button below is enabled and the status label is left unchanged.
-                    if (haV50S7BRw.Contains("Client"))
+                    if (_dataMarkers.Contains("Client"))
                     {
                         // Users can add rows only when the "Standard" marker is also present.
-                        if (haV50S7BRw.Contains("Standard"))
+                        if (_dataMarkers.Contains("Standard"))
                             gridPage4D.AllowUserToAddRows = true;
                         else
                             gridPage4D.AllowUserToAddRows = false;
@@ -288,7 +288,7 @@ namespace DraveTra.QuaviRen
                     }
                     // The layer-link table check also keys on its own "Client" marker and counts
                     // the Setting column.
-                    if (GPN5iNnaOs.Contains("Client"))
+                    if (_layerLinkMarkers.Contains("Client"))
                     {
                         command = new OdbcCommand("select count(Setting) AS [Count] FROM " + this._quaviRen.getoptions.TABLE_Translate_LayerLink, conn);
                         int count = Convert.ToInt32(command.ExecuteScalar());
@@ -315,7 +315,7 @@ namespace DraveTra.QuaviRen
 
                     // The group-data result is also needed further down. It decides whether the
                     // groups grid is filled through a join with this table.
-                    if (ip75nkHHUG.Contains("Client"))
+                    if (_groupsDataMarkers.Contains("Client"))
                     {
                         command = new OdbcCommand("select count(Setting) AS [Count] FROM " + this._quaviRen.getoptions.TABLE_Translate_GroupsData, conn);
 
@@ -340,9 +340,9 @@ namespace DraveTra.QuaviRen
 
                     // The groups table is checked only when its own "Client" marker exists. Rows
                     // can be added only when its "Vendor" marker is also present.
-                    if (hWO5feCaZC.Contains("Client"))
+                    if (_groupsMarkers.Contains("Client"))
                     {
-                        if (hWO5feCaZC.Contains("Vendor"))
+                        if (_groupsMarkers.Contains("Vendor"))
                             gridPage4B.AllowUserToAddRows = true;
                         else
                             gridPage4B.AllowUserToAddRows = false;
@@ -366,7 +366,7 @@ namespace DraveTra.QuaviRen
                             // When group-data has a "Client" marker, the groups grid is filled
                             // from a join on KeyField grouped by BlockType. Otherwise it lists
                             // Name from the groups table alone.
-                            if (ip75nkHHUG.Contains("Client"))
+                            if (_groupsDataMarkers.Contains("Client"))
                             {
                                 command = new OdbcCommand("select B.BlockType , Min(B.BlockType) AS [BlockType] FROM " + this._quaviRen.getoptions.TABLE_Translate_Groups + " A, " + this._quaviRen.getoptions.TABLE_Translate_GroupsData + " B WHERE A.KeyField = B.KeyField GROUP BY B.BlockType", conn);
                                 reader = command.ExecuteReader();

@@ -15,17 +15,17 @@ namespace DraveTra.QuaviRen
     {
         /// <summary>
         /// Handles the end of a cell edit in the ODBC groups grid. The work happens only while
-        /// Obe5tlm6ZC is set, which GroupsGrid_CellBeginEdit raises. Each exit path clears it
+        /// _groupEditStarted is set, which GroupsGrid_CellBeginEdit raises. Each exit path clears it
         /// again, so a later end-edit that was not started by the user does nothing.
         /// </summary>
         private void OdbcGroupsGrid_CellEndEdit(object sender, DataGridViewCellEventArgs e)
         {
-            if (Obe5tlm6ZC)
+            if (_groupEditStarted)
             {
                 if (gridPage4B.Rows[e.RowIndex] == null)
                 {
                     gridPage4B.Rows[e.RowIndex].ErrorText = "";
-                    Obe5tlm6ZC = false;
+                    _groupEditStarted = false;
                     gridPage4B.EndEdit();
                     // Clearing the flag and ending the edit before RemoveAt means the removal
                     // cannot re-enter this handler with the flag still raised.
@@ -34,7 +34,7 @@ namespace DraveTra.QuaviRen
                 else if (gridPage4B.Rows[e.RowIndex].Cells[0].Value == null)
                 {
                     gridPage4B.Rows[e.RowIndex].ErrorText = "";
-                    Obe5tlm6ZC = false;
+                    _groupEditStarted = false;
                     gridPage4B.EndEdit();
                     gridPage4B.Rows.RemoveAt(e.RowIndex);
                 }
@@ -42,16 +42,16 @@ namespace DraveTra.QuaviRen
                 {
                     gridPage4B.Rows[e.RowIndex].ErrorText = "";
                     string groupName = gridPage4B.Rows[e.RowIndex].Cells[0].Value?.ToString();
-                    using (OdbcConnection dbcon = new OdbcConnection(sZl5RyYUQ2))
+                    using (OdbcConnection dbcon = new OdbcConnection(_connectionString))
                     {
                         try { dbcon.Open(); }
                         catch { labelPage4AResult.Text = "Datenverbindungsfehler!"; labelPage4AResult.ForeColor = Color.Red; return; }
                         if (dbcon.State == ConnectionState.Open)
                         {
-                            // Names are written only when hWO5feCaZC lists both WorksID and
+                            // Names are written only when _groupsMarkers lists both WorksID and
                             // ObjectName. Otherwise nothing is stored, but the flag is still
                             // cleared below.
-                            if (hWO5feCaZC.Contains("WorksID") && hWO5feCaZC.Contains("ObjectName"))
+                            if (_groupsMarkers.Contains("WorksID") && _groupsMarkers.Contains("ObjectName"))
                             {
                                 // The table name comes from settings and is put into the SQL text.
                                 // The group name is always passed as a positional ODBC parameter,
@@ -100,7 +100,7 @@ namespace DraveTra.QuaviRen
                                 else
                                 {
                                     gridPage4B.Rows[e.RowIndex].ErrorText = "";
-                                    Obe5tlm6ZC = false;
+                                    _groupEditStarted = false;
                                     gridPage4B.EndEdit();
                                     // The row is removed and the method returns at once, so the
                                     // flag clearing after the using block is not needed on this
@@ -111,7 +111,7 @@ namespace DraveTra.QuaviRen
                             }
                         }
                     }
-                    Obe5tlm6ZC = false;
+                    _groupEditStarted = false;
                 }
             }
         }
@@ -121,7 +121,7 @@ namespace DraveTra.QuaviRen
         /// </summary>
         private void OdbcGroupsGrid_RowValidated(object sender, DataGridViewCellEventArgs e)
         {
-            Obe5tlm6ZC = false;
+            _groupEditStarted = false;
             gridPage4B.Rows[e.RowIndex].ErrorText = "";
             gridPage4B.Rows[e.RowIndex].ReadOnly = true;
         }
@@ -132,13 +132,13 @@ namespace DraveTra.QuaviRen
         private void OdbcGroupsGrid_UserDeletingRow(object sender, DataGridViewRowCancelEventArgs e)
         {
             if (e.Row.Cells[0].Value == null) return;
-            using (OdbcConnection dbcon = new OdbcConnection(sZl5RyYUQ2))
+            using (OdbcConnection dbcon = new OdbcConnection(_connectionString))
             {
                 try { dbcon.Open(); }
                 catch { labelPage4AResult.Text = "Datenverbindungsfehler!"; labelPage4AResult.ForeColor = Color.Red; return; }
                 if (dbcon.State == ConnectionState.Open)
                 {
-                    if (hWO5feCaZC.Contains("ObjectName"))
+                    if (_groupsMarkers.Contains("ObjectName"))
                     {
                         // FirstOrDefault on a dictionary gives a default pair when no name
                         // matches, so i is then 0 and the deletes target GroupIndex 0.
@@ -160,10 +160,10 @@ namespace DraveTra.QuaviRen
         /// Marks that a user edit is in progress. The validating and end-edit handlers act only
         /// while this flag is set.
         /// </summary>
-        private void GroupsGrid_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs e) { Obe5tlm6ZC = true; }
+        private void GroupsGrid_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs e) { _groupEditStarted = true; }
         private void SqliteGroupsGrid_CellValidating(object sender, DataGridViewCellValidatingEventArgs e)
         {
-            if (Obe5tlm6ZC)
+            if (_groupEditStarted)
             {
                 // Only a completely empty text is rejected here. Whitespace-only names pass this
                 // check.
@@ -195,7 +195,7 @@ namespace DraveTra.QuaviRen
                                 sqliteCon.Dispose();
                             }
                         }
-                        catch { labelPage6BResult.Text = "Datenverbindungsfehler!"; labelPage6BResult.ForeColor = Color.Red; gridPage6B.EndEdit(); Obe5tlm6ZC = false; return; }
+                        catch { labelPage6BResult.Text = "Datenverbindungsfehler!"; labelPage6BResult.ForeColor = Color.Red; gridPage6B.EndEdit(); _groupEditStarted = false; return; }
                         finally { GC.Collect(); GC.WaitForPendingFinalizers(); }
                     }
                 }
@@ -207,19 +207,19 @@ namespace DraveTra.QuaviRen
         /// </summary>
         private void SqliteGroupsGrid_CellEndEdit(object sender, DataGridViewCellEventArgs e)
         {
-            if (Obe5tlm6ZC)
+            if (_groupEditStarted)
             {
                 if (gridPage6B.Rows[e.RowIndex] == null)
                 {
                     gridPage6B.Rows[e.RowIndex].ErrorText = "";
-                    Obe5tlm6ZC = false;
+                    _groupEditStarted = false;
                     gridPage6B.EndEdit();
                     gridPage6B.Rows.RemoveAt(e.RowIndex);
                 }
                 else if (gridPage6B.Rows[e.RowIndex].Cells[0].Value == null)
                 {
                     gridPage6B.Rows[e.RowIndex].ErrorText = "";
-                    Obe5tlm6ZC = false;
+                    _groupEditStarted = false;
                     gridPage6B.EndEdit();
                     gridPage6B.Rows.RemoveAt(e.RowIndex);
                 }
@@ -259,7 +259,7 @@ namespace DraveTra.QuaviRen
                                     else
                                     {
                                         gridPage6B.Rows[e.RowIndex].ErrorText = "";
-                                        Obe5tlm6ZC = false;
+                                        _groupEditStarted = false;
                                         gridPage6B.EndEdit();
                                         gridPage6B.Rows.RemoveAt(e.RowIndex);
                                         return;
@@ -269,14 +269,14 @@ namespace DraveTra.QuaviRen
                             }
                         }
                         catch { labelPage6BResult.Text = "Datenverbindungsfehler!"; labelPage6BResult.ForeColor = Color.Red; return; }
-                        finally { Obe5tlm6ZC = false; GC.Collect(); GC.WaitForPendingFinalizers(); }
+                        finally { _groupEditStarted = false; GC.Collect(); GC.WaitForPendingFinalizers(); }
                     }
                 }
             }
         }
         private void SqliteGroupsGrid_RowValidated(object sender, DataGridViewCellEventArgs e)
         {
-            Obe5tlm6ZC = false;
+            _groupEditStarted = false;
             gridPage6B.Rows[e.RowIndex].ErrorText = "";
             gridPage6B.Rows[e.RowIndex].ReadOnly = true;
         }

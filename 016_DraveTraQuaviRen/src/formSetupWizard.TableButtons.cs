@@ -16,8 +16,8 @@ namespace DraveTra.QuaviRen {
         void btnTable_Translate_Groups_Click(object sender, EventArgs e)
         {
             // A new ODBC connection is opened on every click and closed when the using block ends.
-            // The connection string comes from sZl5RyYUQ2.
-            using (OdbcConnection _conn = new OdbcConnection(sZl5RyYUQ2))
+            // The connection string comes from _connectionString.
+            using (OdbcConnection _conn = new OdbcConnection(_connectionString))
                           {
                               try
                               {
@@ -90,7 +90,7 @@ namespace DraveTra.QuaviRen {
 
         void OnTable_Translate_GroupsData_Click(object sender, EventArgs e)
         {
-            using (OdbcConnection _conn = new OdbcConnection(sZl5RyYUQ2))
+            using (OdbcConnection _conn = new OdbcConnection(_connectionString))
                           {
                               try
                               {

@@ -450,12 +450,12 @@ namespace DraveTra.QuaviRen
         /// </summary>
         private void dataGridView1_UserDeletingRow(object sender, DataGridViewCellCancelEventArgs e)
         {
-            e6J5l3O6tP = true;
+            _editStarted = true;
         }
 
         private void dataGridView1_CellValidating(object sender, DataGridViewCellValidatingEventArgs e)
         {
-            if (e6J5l3O6tP)
+            if (_editStarted)
             {
                 // Empty names and the exact name "Expression" are refused. The row shows an error
                 // and stays in edit mode.
@@ -492,7 +492,7 @@ namespace DraveTra.QuaviRen
                             labelPage6BResult.Text = QuaviRen.Properties.Resources.cannotConnectDatabase;
                             labelPage6BResult.ForeColor = System.Drawing.Color.Red;
                             gridPage6D.EndEdit();
-                            e6J5l3O6tP = false;
+                            _editStarted = false;
                             return;
                         }
                         finally
@@ -520,21 +520,21 @@ namespace DraveTra.QuaviRen
 
         private void dataGridView1_CellValueChanged(object sender, DataGridViewCellEventArgs e)
         {
-            if (e6J5l3O6tP)
+            if (_editStarted)
             {
                 // A row with no name is dropped, and the flag is cleared first so removing the row
                 // does not run this handler again.
                 if (gridPage6D.Rows[e.RowIndex] == null)
                 {
                     gridPage6D.Rows[e.RowIndex].ErrorText = string.Empty;
-                    e6J5l3O6tP = false;
+                    _editStarted = false;
                     gridPage6D.EndEdit();
                     gridPage6D.Rows.RemoveAt(e.RowIndex);
                 }
                 else if (gridPage6D.Rows[e.RowIndex].Cells[0].Value == null)
                 {
                     gridPage6D.Rows[e.RowIndex].ErrorText = string.Empty;
-                    e6J5l3O6tP = false;
+                    _editStarted = false;
                     gridPage6D.EndEdit();
                     gridPage6D.Rows.RemoveAt(e.RowIndex);
                 }
@@ -606,13 +606,13 @@ namespace DraveTra.QuaviRen
                         // A name that already exists removes the grid row instead of adding a
                         // duplicate column.
                         gridPage6D.Rows[e.RowIndex].ErrorText = "";
-                        e6J5l3O6tP = false;
+                        _editStarted = false;
                         gridPage6D.EndEdit();
                         gridPage6D.Rows.RemoveAt(e.RowIndex);
                         return;
                     }
 
-                    e6J5l3O6tP = false;
+                    _editStarted = false;
                     // A row that was saved becomes read-only, so renaming it later cannot go out
                     // of step with the stored column.
                     gridPage6D.Rows[e.RowIndex].ReadOnly = true;
@@ -626,7 +626,7 @@ namespace DraveTra.QuaviRen
         /// </summary>
         private void dataGridView1_UserAddedRow(object sender, DataGridViewCellEventArgs e)
         {
-            e6J5l3O6tP = false;
+            _editStarted = false;
 
             gridPage6D.Rows[e.RowIndex].ErrorText = string.Empty;
 
