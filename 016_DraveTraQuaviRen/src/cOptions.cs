@@ -11,248 +11,248 @@ namespace DraveTra.QuaviRen
 {
     public class cOptions
     {
-        private cQuaviRen goDqJuadq;
+        private cQuaviRen _quaviRen;
         #region "Datenfelder"
 
-        private bool KYI5EOQ86;
-        private string LbO3QUTvU;
-        private string MqPve81yJ;
+        private bool _pdf;
+        private string _pdfFile;
+        private string _pdfPath;
 
-        private bool DsTp52fD2;
-        private string uDN9yC1UQ;
-        private string WMM2jvXkC;
+        private bool _dwg;
+        private string _dwgFile;
+        private string _dwgPath;
 
-        private bool tjo8D8ZnJ;
-        private string bmTA0SUnP;
-        private string bmOxDZWbl;
+        private bool _dxf;
+        private string _dxfFile;
+        private string _dxfPath;
 
-        private bool D3Byb828g;
-        private string XyGJ7ER0k;
-        private string wksYJaRTG;
+        private bool _eps;
+        private string _epsFile;
+        private string _epsPath;
 
-        private bool BYHKvxFlK;
-        private string ReDFyFh9g;
-        private string HeUbETu3m;
+        private bool _leafletEps;
+        private string _leafletEpsFile;
+        private string _leafletEpsPath;
 
-        private string pJ61KbRHJ;
-        private string W8bTvW5HY;
-        private string IsFkIlvU7;
-        private string ynFHXXlr9;
+        private string _exportPath;
+        private string _errorMessage;
+        private string _formatUsed;
+        private string _languageUsed;
 
-        private string tbbenLQRL;
+        private string _epsConverterPath;
 
-        private string uTvsfrvuE;
-
-
-
-        private string YMaGQ7QtI;
-        private string vrpuiYX27;
-        private string wyvm7SRrE;
-
-        private string q6oOHdgD7;
-        private string aaXchETOj;
-
-        private bool lWSCBUXfk;
-        private bool H3XwUX0WL;
-        private bool CBcZx0W8x;
-        private bool t0PoBmpIq;
-        private string OsmEiSL5l;
-        private bool SXCdFl3Sh;
-        private string dilBryKag;
-        private string p4k6CjkR5;
-        private string jYkRIgbAy;
-        private bool y5alSmCsR;
-        private string sIjtJrbHw;
-        private bool IobUmrp7c;
-        private int zKB0NoyY8;
-        private bool FKIfGZSIx;
-        private string rRqiTjttG;
-
-        private string ucHnHoqlV;
-        private string MPUVYIUM5;
-        private string f5mSMaTZf;
-        private string JumgBEf2y;
-
-        private string  ucHNZyibe;
-        private string DrLWJrSqm;
-        private string cujajnyOC;
-
-        private bool s24ImTsaX;
-        private bool VNghYhpoA;
-        private bool bR5PVpMxe;
-        private bool XEbrIsHbc;
-        private bool ujWQq1FSD;
-        private bool Vp6MeplI7;
-        private bool JVO7Ws8yZ;
-        private bool IPGzFcIYv;
-        private bool K2sX4bi1Qc;
-        private bool xjeXXwXyRC;
-        private List<string> PUdXLrJqMh;
-
-        private bool WaJXjnxi4A;
-        private bool aX6XDRfo5A;
-        private bool CNEXqmAVvs;
-        private bool CTcX5PysFV;
-        private bool lLUX3vwTHd;
-        private bool igJXvEyBO1;
-        private bool ubVXphn8vD;
-        private bool ACpX9bFlQa;
-
-        private bool gFEX2vQeql;
-        private bool T7OX8ESVgP;
-        private bool uutXA2dt5C;
-        private bool U8ZXxHNjre;
-        private bool JONXyncy6Y;
-        private bool g7nXJOSkA9;
-        private bool HG5XYf8mqW;
-        private bool iPLXKQR3Tq;
+        private string _databaseType;
 
 
-        private bool dRJXFbaXGE;
-        private bool TGTXbCK5ld;
-        private bool KkUX12oi9j;
-        private bool w5cXTlEU3m;
-        private bool dpkXk240gK;
-        private bool UwcXHlwBkN;
-        private bool fwdXeZflEq;
-        private bool i7GXsjKro1;
 
-        private string CTXXGIbrv6;
+        private string _dsn;
+        private string _userName;
+        private string _password;
 
-        private LogTypes_e eloXu9HpP3;
+        private string _sqliteDbPath;
+        private string _excelDbPath;
+
+        private bool _forceRebuild;
+        private bool _dbReadOnly;
+        private bool _dbGroupsReadOnly;
+        private bool _convertToBlock;
+        private string _localMainLayer;
+        private bool _showRefLng;
+        private string _mainLng;
+        private string _refLng;
+        private string _sheetMode;
+        private bool _showMissingTranslations;
+        private string _missingTranslationsFileNameFormat;
+        private bool _exportMissingTranslations;
+        private int _rowsPerPage;
+        private bool _sortAscending;
+        private string _sortLanguage;
+
+        private string _tableTranslateData;
+        private string _tableTranslateLayerLink;
+        private string _tableTranslateGroups;
+        private string _tableTranslateGroupsData;
+
+        private string  _rxFontFormat;
+        private string _rxRelevantWords;
+        private string _rxCustom;
+
+        private bool _allowFont;
+        private bool _translateRows;
+        private bool _translateFPCustom;
+        private bool _translateFPConfig;
+        private bool _translateFPDrawing;
+        private bool _translateFPModel;
+        private bool _lockTranslateFPCustom;
+        private bool _lockTranslateFPConfig;
+        private bool _lockTranslateFPDrawing;
+        private bool _lockTranslateFPModel;
+        private List<string> _allowedFileProperties;
+
+        private bool _translateAnnotations;
+        private bool _translateSheetFormat;
+        private bool _translateBlocks;
+        private bool _translateBlockAttributes;
+        private bool _translateDimensions;
+        private bool _translateSurfaceSymbols;
+        private bool _translateTables;
+        private bool _translateFileProperties;
+
+        private bool _lockTranslateAnnotations;
+        private bool _lockTranslateSheetFormat;
+        private bool _lockTranslateBlocks;
+        private bool _lockTranslateBlockAttributes;
+        private bool _lockTranslateDimensions;
+        private bool _lockTranslateSurfaceSymbols;
+        private bool _lockTranslateTables;
+        private bool _lockTranslateFileProperties;
+
+
+        private bool _hasTranslateAnnotations;
+        private bool _hasTranslateSheetFormat;
+        private bool _hasTranslateBlocks;
+        private bool _hasTranslateBlockAttributes;
+        private bool _hasTranslateDimensions;
+        private bool _hasTranslateSurfaceSymbols;
+        private bool _hasTranslateTables;
+        private bool _hasTranslateFileProperties;
+
+        private string _translateMainSourceLanguage;
+
+        private LogTypes_e _logType;
 
         #endregion
         #region Properties
 
         public LogTypes_e LogType
         {
-            get { return eloXu9HpP3; }
+            get { return _logType; }
         }
 
         public string TranslateMainSourceLanguage
         {
-            get { return CTXXGIbrv6; }
+            get { return _translateMainSourceLanguage; }
         }
 
         public bool TranslateAnnotations
         {
-            get { return WaJXjnxi4A; }
+            get { return _translateAnnotations; }
         }
 
         public bool HasTranslateAnnotations
         {
-            get { return dRJXFbaXGE; }
+            get { return _hasTranslateAnnotations; }
         }
 
         public bool LockTranslateAnnotations
         {
-            get { return gFEX2vQeql; }
+            get { return _lockTranslateAnnotations; }
         }
 
         public bool TranslateSheetFormat
         {
-            get { return aX6XDRfo5A; }
+            get { return _translateSheetFormat; }
         }
 
         public bool HasTranslateSheetFormat
         {
-            get { return TGTXbCK5ld; }
+            get { return _hasTranslateSheetFormat; }
         }
 
         public bool LockTranslateSheetFormat
         {
-            get { return T7OX8ESVgP; }
+            get { return _lockTranslateSheetFormat; }
         }
 
         public bool TranslateBlocks
         {
-            get { return CNEXqmAVvs; }
+            get { return _translateBlocks; }
         }
 
         public bool HasTranslateBlocks
         {
-            get { return KkUX12oi9j; }
+            get { return _hasTranslateBlocks; }
         }
 
         public bool LockTranslateBlocks
         {
-            get { return uutXA2dt5C; }
+            get { return _lockTranslateBlocks; }
         }
 
         public bool TranslateBlockAttributes
         {
-            get { return CTcX5PysFV; }
+            get { return _translateBlockAttributes; }
         }
 
         public bool HasTranslateBlockAttributes
         {
-            get { return w5cXTlEU3m; }
+            get { return _hasTranslateBlockAttributes; }
         }
 
         public bool LockTranslateBlockAttributes
         {
-            get { return U8ZXxHNjre; }
+            get { return _lockTranslateBlockAttributes; }
         }
 
         public bool TranslateDimensions
         {
-            get { return lLUX3vwTHd; }
+            get { return _translateDimensions; }
         }
 
         public bool HasTranslateDimensions
         {
-            get { return dpkXk240gK; }
+            get { return _hasTranslateDimensions; }
         }
 
         public bool LockTranslateDimensions
         {
-            get { return JONXyncy6Y; }
+            get { return _lockTranslateDimensions; }
         }
 
         public bool TranslateSurfaceSymbols
         {
-            get { return igJXvEyBO1; }
+            get { return _translateSurfaceSymbols; }
         }
 
         public bool HasTranslateSurfaceSymbols
         {
-            get { return UwcXHlwBkN; }
+            get { return _hasTranslateSurfaceSymbols; }
         }
 
         public bool LockTranslateSurfaceSymbols
         {
-            get { return g7nXJOSkA9; }
+            get { return _lockTranslateSurfaceSymbols; }
         }
 
         public bool TranslateTables
         {
-            get { return ubVXphn8vD; }
+            get { return _translateTables; }
         }
 
         public bool HasTranslateTables
         {
-            get { return fwdXeZflEq; }
+            get { return _hasTranslateTables; }
         }
 
         public bool LockTranslateTables
         {
-            get { return HG5XYf8mqW; }
+            get { return _lockTranslateTables; }
         }
 
         public bool TranslateFileProperties
         {
-            get { return ACpX9bFlQa; }
+            get { return _translateFileProperties; }
         }
 
 
         public bool HasTranslateFileProperties
         {
-            get { return i7GXsjKro1; }
+            get { return _hasTranslateFileProperties; }
         }
 
         public bool LockTranslateFileProperties
         {
-            get { return iPLXKQR3Tq; }
+            get { return _lockTranslateFileProperties; }
         }
 
         /// <summary>
@@ -261,336 +261,336 @@ namespace DraveTra.QuaviRen
         /// </summary>
         public List<string> AllowedFileProperties
         {
-            get { return PUdXLrJqMh; }
-            set { PUdXLrJqMh = value; }
+            get { return _allowedFileProperties; }
+            set { _allowedFileProperties = value; }
         }
 
         public bool TranslateFPCustom
         {
-            get { return bR5PVpMxe; }
-            set { bR5PVpMxe = value; }
+            get { return _translateFPCustom; }
+            set { _translateFPCustom = value; }
         }
 
         public bool TranslateFPConfig
         {
-            get { return XEbrIsHbc; }
-            set { XEbrIsHbc = value; }
+            get { return _translateFPConfig; }
+            set { _translateFPConfig = value; }
         }
 
         public bool TranslateFPDrawing
         {
-            get { return ujWQq1FSD; }
-            set { ujWQq1FSD = value; }
+            get { return _translateFPDrawing; }
+            set { _translateFPDrawing = value; }
         }
 
         public bool TranslateFPModel
         {
-            get { return Vp6MeplI7; }
-            set { Vp6MeplI7 = value; }
+            get { return _translateFPModel; }
+            set { _translateFPModel = value; }
         }
 
         public bool LockTranslateFPCustom
         {
-            get { return JVO7Ws8yZ; }
-            set { JVO7Ws8yZ = value; }
+            get { return _lockTranslateFPCustom; }
+            set { _lockTranslateFPCustom = value; }
         }
 
         public bool LockTranslateFPConfig
         {
-            get { return IPGzFcIYv; }
-            set { IPGzFcIYv = value; }
+            get { return _lockTranslateFPConfig; }
+            set { _lockTranslateFPConfig = value; }
         }
 
         public bool LockTranslateFPDrawing
         {
-            get { return K2sX4bi1Qc; }
-            set { K2sX4bi1Qc = value; }
+            get { return _lockTranslateFPDrawing; }
+            set { _lockTranslateFPDrawing = value; }
         }
 
         public bool LockTranslateFPModel
         {
-            get { return xjeXXwXyRC; }
-            set { xjeXXwXyRC = value; }
+            get { return _lockTranslateFPModel; }
+            set { _lockTranslateFPModel = value; }
         }
 
         public bool AllowFont
         {
-            get { return s24ImTsaX; }
-            set { s24ImTsaX = value; }
+            get { return _allowFont; }
+            set { _allowFont = value; }
         }
 
         public bool TranslateRows
         {
-            get { return VNghYhpoA; }
-            set { VNghYhpoA = value; }
+            get { return _translateRows; }
+            set { _translateRows = value; }
         }
         public string rxFontFormat
         {
-            get { return ucHNZyibe; }
-            set { ucHNZyibe = value; }
+            get { return _rxFontFormat; }
+            set { _rxFontFormat = value; }
         }
 
         public string rxRelevantWords
         {
-            get { return DrLWJrSqm; }
-            set { DrLWJrSqm = value; }
+            get { return _rxRelevantWords; }
+            set { _rxRelevantWords = value; }
         }
 
         public string rxCustom
         {
-            get { return cujajnyOC; }
-            set { cujajnyOC = value; }
+            get { return _rxCustom; }
+            set { _rxCustom = value; }
         }
 
         public string TABLE_Translate_Data
         {
-            get { return ucHnHoqlV; }
-            set { ucHnHoqlV = value; }
+            get { return _tableTranslateData; }
+            set { _tableTranslateData = value; }
         }
         public string TABLE_Translate_LayerLink
         {
-            get { return MPUVYIUM5; }
-            set { MPUVYIUM5 = value; }
+            get { return _tableTranslateLayerLink; }
+            set { _tableTranslateLayerLink = value; }
         }
         public string TABLE_Translate_Groups
         {
-            get { return f5mSMaTZf; }
-            set { f5mSMaTZf = value; }
+            get { return _tableTranslateGroups; }
+            set { _tableTranslateGroups = value; }
         }
         public string TABLE_Translate_GroupsData
         {
-            get { return JumgBEf2y; }
-            set { JumgBEf2y = value; }
+            get { return _tableTranslateGroupsData; }
+            set { _tableTranslateGroupsData = value; }
         }
 
         public bool bSortAscending
         {
-            get { return FKIfGZSIx; }
-            set { FKIfGZSIx = value; }
+            get { return _sortAscending; }
+            set { _sortAscending = value; }
         }
         public string sSortLanguage
         {
-            get { return rRqiTjttG; }
-            set { rRqiTjttG = value; }
+            get { return _sortLanguage; }
+            set { _sortLanguage = value; }
         }
         public int iRowsPerPage
         {
-            get { return zKB0NoyY8; }
-            set { zKB0NoyY8 = value; }
+            get { return _rowsPerPage; }
+            set { _rowsPerPage = value; }
         }
 
         public bool ForceRebuild
         {
-            get { return lWSCBUXfk; }
-            set { lWSCBUXfk = value; }
+            get { return _forceRebuild; }
+            set { _forceRebuild = value; }
         }
 
         public bool bShowMissingTranslations
         {
-            get { return y5alSmCsR; }
-            set { y5alSmCsR = value; }
+            get { return _showMissingTranslations; }
+            set { _showMissingTranslations = value; }
         }
         public bool bExportMissingTranslations
         {
-            get { return IobUmrp7c; }
-            set { IobUmrp7c = value; }
+            get { return _exportMissingTranslations; }
+            set { _exportMissingTranslations = value; }
         }
         public string sShowMissingTranslations_FileNameFormat
         {
-            get { return sIjtJrbHw; }
-            set { sIjtJrbHw = value; }
+            get { return _missingTranslationsFileNameFormat; }
+            set { _missingTranslationsFileNameFormat = value; }
         }
         public bool bShowRefLng
         {
-            get { return SXCdFl3Sh; }
-            set { SXCdFl3Sh = value; }
+            get { return _showRefLng; }
+            set { _showRefLng = value; }
         }
         public string sMainLng
         {
-            get { return dilBryKag; }
-            set { dilBryKag = value; }
+            get { return _mainLng; }
+            set { _mainLng = value; }
         }
         public string sRefLng
         {
-            get { return p4k6CjkR5; }
-            set { p4k6CjkR5 = value; }
+            get { return _refLng; }
+            set { _refLng = value; }
         }
 
         public string sEPSPath
         {
-            get { return tbbenLQRL; }
-            set { tbbenLQRL = value; }
+            get { return _epsConverterPath; }
+            set { _epsConverterPath = value; }
         }
         public string sLNGused
         {
-            get { return ynFHXXlr9; }
-            set { ynFHXXlr9 = value; }
+            get { return _languageUsed; }
+            set { _languageUsed = value; }
         }
 
         public string sFormatUsed
         {
-            get { return IsFkIlvU7; }
-            set { IsFkIlvU7 = value; }
+            get { return _formatUsed; }
+            set { _formatUsed = value; }
         }
         public string sErrormsg
         {
-            get { return W8bTvW5HY; }
-            set { W8bTvW5HY = value; }
+            get { return _errorMessage; }
+            set { _errorMessage = value; }
         }
 
         public string sExportpath
         {
-            get { return pJ61KbRHJ; }
-            set { pJ61KbRHJ = value; }
+            get { return _exportPath; }
+            set { _exportPath = value; }
         }
         
         public string sSqliteDBPath
         {
-            get { return q6oOHdgD7; }
-            set { q6oOHdgD7 = value; }
+            get { return _sqliteDbPath; }
+            set { _sqliteDbPath = value; }
         }
         public string sExcelDBPath
         {
-            get { return aaXchETOj; }
-            set { aaXchETOj = value; }
+            get { return _excelDbPath; }
+            set { _excelDbPath = value; }
         }
 
         // für Export (bestimmt bei Export welches Format benutzt wird)
         public bool bEPS
         {
-            get { return D3Byb828g; }
-            set { D3Byb828g = value; }
+            get { return _eps; }
+            set { _eps = value; }
         }
         public string EPSfile
         {
-            get { return XyGJ7ER0k; }
-            set { XyGJ7ER0k = value; }
+            get { return _epsFile; }
+            set { _epsFile = value; }
         }
         public string EPSpath
         {
-            get { return wksYJaRTG; }
-            set { wksYJaRTG = value; }
+            get { return _epsPath; }
+            set { _epsPath = value; }
         
         }
         public bool bPDF
         {
-            get { return KYI5EOQ86; }
-            set { KYI5EOQ86 = value; }
+            get { return _pdf; }
+            set { _pdf = value; }
         }
         public string PDFfile
         {
-            get { return LbO3QUTvU; }
-            set { LbO3QUTvU = value; }
+            get { return _pdfFile; }
+            set { _pdfFile = value; }
         }
         public string PDFpath
         {
-            get { return MqPve81yJ; }
-            set { MqPve81yJ = value; }
+            get { return _pdfPath; }
+            set { _pdfPath = value; }
         }
         public bool bLeafletEPS
         {
-            get { return BYHKvxFlK; }
-            set { BYHKvxFlK = value; }
+            get { return _leafletEps; }
+            set { _leafletEps = value; }
         }
         public string LeafletEPSfile
         {
-            get { return ReDFyFh9g; }
-            set { ReDFyFh9g = value; }
+            get { return _leafletEpsFile; }
+            set { _leafletEpsFile = value; }
         }
         public string LeafletEPSpath
         {
-            get { return HeUbETu3m; }
-            set { HeUbETu3m = value; }
+            get { return _leafletEpsPath; }
+            set { _leafletEpsPath = value; }
         }
         public bool bDXF
         {
-            get { return tjo8D8ZnJ; }
-            set { tjo8D8ZnJ = value; }
+            get { return _dxf; }
+            set { _dxf = value; }
         }
         public string DXFfile
         {
-            get { return bmTA0SUnP; }
-            set { bmTA0SUnP = value; }
+            get { return _dxfFile; }
+            set { _dxfFile = value; }
         }
         public string DXFpath
         {
-            get { return bmOxDZWbl; }
-            set { bmOxDZWbl = value; }
+            get { return _dxfPath; }
+            set { _dxfPath = value; }
         }
         public bool bDWG
         {
-            get { return DsTp52fD2; }
-            set { DsTp52fD2 = value; }
+            get { return _dwg; }
+            set { _dwg = value; }
         }
         public string DWGfile
         {
-            get { return uDN9yC1UQ; }
-            set { uDN9yC1UQ = value; }
+            get { return _dwgFile; }
+            set { _dwgFile = value; }
         }
         public string DWGpath
         {
-            get { return WMM2jvXkC; }
-            set { WMM2jvXkC = value; }
+            get { return _dwgPath; }
+            set { _dwgPath = value; }
         }
 
         public string sDatabaseType
         {
-            get { return uTvsfrvuE; }
-            set { uTvsfrvuE = value; }
+            get { return _databaseType; }
+            set { _databaseType = value; }
         }
 
         public string sDSN
         {
-            get { return YMaGQ7QtI; }
-            set { YMaGQ7QtI = value; }
+            get { return _dsn; }
+            set { _dsn = value; }
         }
         public string sUserName
         {
-            get { return vrpuiYX27; }
-            set { vrpuiYX27 = value; }
+            get { return _userName; }
+            set { _userName = value; }
         }
         public string sPassword
         {
-            get { return wyvm7SRrE; }
-            set { wyvm7SRrE = value; }
+            get { return _password; }
+            set { _password = value; }
         }
 
 
         public bool bDBReadOnly
         {
-            get { return H3XwUX0WL; }
-            set { H3XwUX0WL = value; }
+            get { return _dbReadOnly; }
+            set { _dbReadOnly = value; }
         }
         public bool bDBGroupsReadOnly
         {
-            get { return CBcZx0W8x; }
-            set { CBcZx0W8x = value; }
+            get { return _dbGroupsReadOnly; }
+            set { _dbGroupsReadOnly = value; }
         }
 
         public bool bConvertToBlock
         {
-            get { return t0PoBmpIq; }
-            set { t0PoBmpIq = value; }
+            get { return _convertToBlock; }
+            set { _convertToBlock = value; }
         }
         public string sLocalMainLayer
         {
-            get { return OsmEiSL5l; }
-            set { OsmEiSL5l = value; }
+            get { return _localMainLayer; }
+            set { _localMainLayer = value; }
         }
 
         public string sSheetMode
         {
-            get { return jYkRIgbAy; }
-            set { jYkRIgbAy = value; }
+            get { return _sheetMode; }
+            set { _sheetMode = value; }
         }
 
         #endregion
         #region "Aux Functions"
 
         /// <summary>
-        /// Writes a flag as "1" or "0", the two forms kROLtjwu6 reads back.
+        /// Writes a flag as "1" or "0", the two forms ParseFlag reads back.
         /// </summary>
-        private string RWjXwDohT(bool c)
+        private string FlagText(bool c)
         {
             if (c) return "1"; else return "0";
         }
@@ -605,69 +605,69 @@ namespace DraveTra.QuaviRen
         /// </summary>
         public cOptions(cQuaviRen quaviRen)
         {
-            goDqJuadq = null;
+            _quaviRen = null;
 
-            uTvsfrvuE = "";
-            YMaGQ7QtI = "WorldData";
-            vrpuiYX27 = "";
-            wyvm7SRrE = "";
+            _databaseType = "";
+            _dsn = "WorldData";
+            _userName = "";
+            _password = "";
 
-            ucHnHoqlV = "TABLE_Translate_Data";
-            MPUVYIUM5 = "TABLE_Translate_LayerLink";
-            f5mSMaTZf = "TABLE_TRANSLATE_TABLELINKS";
-            JumgBEf2y = "TABLE_TRANSLATE_TABLE_GROUPS";
+            _tableTranslateData = "TABLE_Translate_Data";
+            _tableTranslateLayerLink = "TABLE_Translate_LayerLink";
+            _tableTranslateGroups = "TABLE_TRANSLATE_TABLELINKS";
+            _tableTranslateGroupsData = "TABLE_TRANSLATE_TABLE_GROUPS";
 
-            ucHNZyibe = "Arial; Courier New; Couriernew";
-            DrLWJrSqm = "#TextHeight#;#TextFontName#;#DrawingTemplateName#;#TextBold#;#TextJustification#;#TextItalic#;#TextWidthFactor#";
-            cujajnyOC = "";
-
-
-            s24ImTsaX = false;
-            VNghYhpoA = true;
-
-            bR5PVpMxe = false;
-            XEbrIsHbc = false;
-            ujWQq1FSD = false;
-            Vp6MeplI7 = false;
-            JVO7Ws8yZ = false;
-            IPGzFcIYv = false;
-            K2sX4bi1Qc = false;
-            xjeXXwXyRC = false;
-            PUdXLrJqMh = new List<string>();
-
-            WaJXjnxi4A = false;
-            aX6XDRfo5A = false;
-            CNEXqmAVvs = false;
-            CTcX5PysFV = false;
-            lLUX3vwTHd = false;
-            igJXvEyBO1 = false;
-            ubVXphn8vD = false;
-            ACpX9bFlQa = false;
-
-            gFEX2vQeql = false;
-            T7OX8ESVgP = false;
-            uutXA2dt5C = false;
-            U8ZXxHNjre = false;
-            JONXyncy6Y = false;
-            g7nXJOSkA9 = false;
-            HG5XYf8mqW = false;
-            iPLXKQR3Tq = false;
-
-            dRJXFbaXGE = false;
-            TGTXbCK5ld = false;
-            KkUX12oi9j = false;
-            w5cXTlEU3m = false;
-            dpkXk240gK = false;
-            UwcXHlwBkN = false;
-            fwdXeZflEq = false;
-            i7GXsjKro1 = false;
-
-            CTXXGIbrv6 = "";
-
-            eloXu9HpP3 = LogTypes_e.File;
+            _rxFontFormat = "Arial; Courier New; Couriernew";
+            _rxRelevantWords = "#TextHeight#;#TextFontName#;#DrawingTemplateName#;#TextBold#;#TextJustification#;#TextItalic#;#TextWidthFactor#";
+            _rxCustom = "";
 
 
-            goDqJuadq = quaviRen;
+            _allowFont = false;
+            _translateRows = true;
+
+            _translateFPCustom = false;
+            _translateFPConfig = false;
+            _translateFPDrawing = false;
+            _translateFPModel = false;
+            _lockTranslateFPCustom = false;
+            _lockTranslateFPConfig = false;
+            _lockTranslateFPDrawing = false;
+            _lockTranslateFPModel = false;
+            _allowedFileProperties = new List<string>();
+
+            _translateAnnotations = false;
+            _translateSheetFormat = false;
+            _translateBlocks = false;
+            _translateBlockAttributes = false;
+            _translateDimensions = false;
+            _translateSurfaceSymbols = false;
+            _translateTables = false;
+            _translateFileProperties = false;
+
+            _lockTranslateAnnotations = false;
+            _lockTranslateSheetFormat = false;
+            _lockTranslateBlocks = false;
+            _lockTranslateBlockAttributes = false;
+            _lockTranslateDimensions = false;
+            _lockTranslateSurfaceSymbols = false;
+            _lockTranslateTables = false;
+            _lockTranslateFileProperties = false;
+
+            _hasTranslateAnnotations = false;
+            _hasTranslateSheetFormat = false;
+            _hasTranslateBlocks = false;
+            _hasTranslateBlockAttributes = false;
+            _hasTranslateDimensions = false;
+            _hasTranslateSurfaceSymbols = false;
+            _hasTranslateTables = false;
+            _hasTranslateFileProperties = false;
+
+            _translateMainSourceLanguage = "";
+
+            _logType = LogTypes_e.File;
+
+
+            _quaviRen = quaviRen;
 
         }
 
@@ -679,7 +679,7 @@ namespace DraveTra.QuaviRen
         /// "false" and "no" all turn a setting on. A missing registry key or value reaches here as
         /// "", because Convert.ToString(null) returns "".
         /// </summary>
-        private bool kROLtjwu6(string c)
+        private bool ParseFlag(string c)
         {
             if (c == "" || c == "0") return false; else return true;
         }
@@ -689,7 +689,7 @@ namespace DraveTra.QuaviRen
         /// and IV must have sizes Rijndael accepts, or assigning them throws
         /// CryptographicException.
         /// </summary>
-        private static byte[] jOSjlFtC3(string c, byte[] e, byte[] f)
+        private static byte[] EncryptText(string c, byte[] e, byte[] f)
         {
             #region "Plausibilitätsprüfung"
 
@@ -737,10 +737,10 @@ namespace DraveTra.QuaviRen
         }
 
         /// <summary>
-        /// Reverses jOSjlFtC3 with the same key and IV. If the bytes were not made with that key
+        /// Reverses EncryptText with the same key and IV. If the bytes were not made with that key
         /// and IV, or the padding is broken, reading throws CryptographicException.
         /// </summary>
-        private static string wvMDZHPNM(byte[] c, byte[] e, byte[] f)
+        private static string DecryptText(byte[] c, byte[] e, byte[] f)
         {
             #region "Plausibilitätsprüfung"
 
@@ -798,7 +798,7 @@ namespace DraveTra.QuaviRen
         {
             if (string.IsNullOrEmpty(INIFilename)) return;
             if (!File.Exists(INIFilename)) return;
-            if (!goDqJuadq.DraveTraLib.LoadINIFile(INIFilename)) return;
+            if (!_quaviRen.DraveTraLib.LoadINIFile(INIFilename)) return;
 
             String c;
 
@@ -813,155 +813,155 @@ namespace DraveTra.QuaviRen
 
             // Einstellungen einlesen
 
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "LogType"));
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "LogType"));
             // Unlike the registry path, there is no default here. A missing or empty LogType entry
             // gives "", and the current value is kept.
-            if (c != "") eloXu9HpP3 = (LogTypes_e)Convert.ToInt32(c);
+            if (c != "") _logType = (LogTypes_e)Convert.ToInt32(c);
 
-            TABLE_Translate_Data = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TABLE_Translate_Data"));
-            TABLE_Translate_LayerLink = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TABLE_Translate_LayerLink"));
-            TABLE_Translate_Groups = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TABLE_Translate_Groups"));
-            TABLE_Translate_GroupsData = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TABLE_Translate_GroupsData"));
+            TABLE_Translate_Data = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TABLE_Translate_Data"));
+            TABLE_Translate_LayerLink = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TABLE_Translate_LayerLink"));
+            TABLE_Translate_Groups = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TABLE_Translate_Groups"));
+            TABLE_Translate_GroupsData = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TABLE_Translate_GroupsData"));
 
             // Sortierung
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "bSortAscending"));
-            bSortAscending = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "bSortAscending"));
+            bSortAscending = ParseFlag(c);
 
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "sSortLanguage"));
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "sSortLanguage"));
             sSortLanguage = c;
 
             // Anzahl Zeilen pro Seite
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "iRowsPerPage"));
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "iRowsPerPage"));
             // Throws FormatException when the entry is missing, because "" is not a number.
             iRowsPerPage = Convert.ToInt32(c);
 
             // Datenbankeigenschaften
 
-            sDatabaseType = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "DatabaseType"));
-            YMaGQ7QtI = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "DSN"));
+            sDatabaseType = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "DatabaseType"));
+            _dsn = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "DSN"));
             // Benutzer
-            vrpuiYX27 = CryptHelper.Crypt(Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "UserName")), "password", CryptHelper.CryptType.Decrypt);
-            wyvm7SRrE = CryptHelper.Crypt(Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "Password")), "password", CryptHelper.CryptType.Decrypt);
+            _userName = CryptHelper.Crypt(Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "UserName")), "password", CryptHelper.CryptType.Decrypt);
+            _password = CryptHelper.Crypt(Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "Password")), "password", CryptHelper.CryptType.Decrypt);
 
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "DB_ReadOnly"));
-            bDBReadOnly = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "DB_ReadOnly"));
+            bDBReadOnly = ParseFlag(c);
 
             // Tabellen gesperrt
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "DB_Groups_ReadOnly"));
-            bDBGroupsReadOnly = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "DB_Groups_ReadOnly"));
+            bDBGroupsReadOnly = ParseFlag(c);
 
             // Hauptsprache anzeigen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "ShowRefLng"));
-            bShowRefLng = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "ShowRefLng"));
+            bShowRefLng = ParseFlag(c);
 
             // Wandeln Ansichten in Zeichnungsstüke
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "ConvertToBlock"));
-            bConvertToBlock = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "ConvertToBlock"));
+            bConvertToBlock = ParseFlag(c);
 
             // Auto Reload benutzen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "ForceRebuild"));
-            lWSCBUXfk = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "ForceRebuild"));
+            _forceRebuild = ParseFlag(c);
 
             // Anmerkungen übersetzen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TranslateAnnotations"));
-            WaJXjnxi4A = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TranslateAnnotations"));
+            _translateAnnotations = ParseFlag(c);
 
             // Blattformat übersetzen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TranslateSheetFormat"));
-            aX6XDRfo5A = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TranslateSheetFormat"));
+            _translateSheetFormat = ParseFlag(c);
 
             // Blöcke übersetzen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TranslateBlocks"));
-            CNEXqmAVvs = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TranslateBlocks"));
+            _translateBlocks = ParseFlag(c);
 
             // Blockattributwerte übersetzen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TranslateBlockAttributes"));
-            CTcX5PysFV = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TranslateBlockAttributes"));
+            _translateBlockAttributes = ParseFlag(c);
 
             // Bemaßung übersetzen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TranslateDimensions"));
-            lLUX3vwTHd = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TranslateDimensions"));
+            _translateDimensions = ParseFlag(c);
 
             // Oberflächensymbole übersetzen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TranslateSurfaceSymbols"));
-            igJXvEyBO1 = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TranslateSurfaceSymbols"));
+            _translateSurfaceSymbols = ParseFlag(c);
 
             // Tabellen übersetzen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TranslateTables"));
-            ubVXphn8vD = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TranslateTables"));
+            _translateTables = ParseFlag(c);
 
             // Dokumenteigenschaften übersetzen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TranslateFileProperties"));
-            ACpX9bFlQa = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TranslateFileProperties"));
+            _translateFileProperties = ParseFlag(c);
 
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TranslateFPModel"));
-            ujWQq1FSD = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TranslateFPModel"));
+            _translateFPDrawing = ParseFlag(c);
 
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TranslateFPDrawing"));
-            Vp6MeplI7 = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TranslateFPDrawing"));
+            _translateFPModel = ParseFlag(c);
 
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TranslateFPCustom"));
-            bR5PVpMxe = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TranslateFPCustom"));
+            _translateFPCustom = ParseFlag(c);
 
             // Aktive Konfiguration von Modellen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TranslateFPConfig"));
-            XEbrIsHbc = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TranslateFPConfig"));
+            _translateFPConfig = ParseFlag(c);
 
             // Einstellungen sperren für Anmerkungen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateAnnotations"));
-            gFEX2vQeql = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateAnnotations"));
+            _lockTranslateAnnotations = ParseFlag(c);
 
             // Einstellungen sperren für Blattformat
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateSheetFormat"));
-            T7OX8ESVgP = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateSheetFormat"));
+            _lockTranslateSheetFormat = ParseFlag(c);
 
             // Einstellungen sperren für Blöcke
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateBlocks"));
-            uutXA2dt5C = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateBlocks"));
+            _lockTranslateBlocks = ParseFlag(c);
 
             // Einstellungen sperren für Blockattribute
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateBlockAttributes"));
-            U8ZXxHNjre = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateBlockAttributes"));
+            _lockTranslateBlockAttributes = ParseFlag(c);
 
             // Einstellungen sperren für Bemaßungen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateDimensions"));
-            JONXyncy6Y = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateDimensions"));
+            _lockTranslateDimensions = ParseFlag(c);
 
             // Einstellungen sperren für Oberflächensymbol-Knoten
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateSurfaceSymbols"));
-            g7nXJOSkA9 = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateSurfaceSymbols"));
+            _lockTranslateSurfaceSymbols = ParseFlag(c);
 
             // Einstellungen sperren für Tabellen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateTables"));
-            HG5XYf8mqW = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateTables"));
+            _lockTranslateTables = ParseFlag(c);
 
             // Einstellungen sperren für FileProperties
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateFileProperties"));
-            iPLXKQR3Tq = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateFileProperties"));
+            _lockTranslateFileProperties = ParseFlag(c);
 
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateFPModel"));
-            K2sX4bi1Qc = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateFPModel"));
+            _lockTranslateFPDrawing = ParseFlag(c);
 
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateFPDrawing"));
-            xjeXXwXyRC = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateFPDrawing"));
+            _lockTranslateFPModel = ParseFlag(c);
 
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateFPCustom"));
-            JVO7Ws8yZ = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateFPCustom"));
+            _lockTranslateFPCustom = ParseFlag(c);
 
             // Einstellungen sperren für Aktive Konfiguration von Modellen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateFPConfig"));
-            IPGzFcIYv = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "LockTranslateFPConfig"));
+            _lockTranslateFPConfig = ParseFlag(c);
 
-            sLocalMainLayer = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "LocalMainLayer"));
+            sLocalMainLayer = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "LocalMainLayer"));
 
             // Einstellungen über gefundene Sprachen
-            sMainLng = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "MainLng"));
-            sRefLng = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "RefLng"));
+            sMainLng = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "MainLng"));
+            sRefLng = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "RefLng"));
 
-            sSheetMode = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "SheetMode"));
+            sSheetMode = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "SheetMode"));
 
             // ohne Anmeldedaten auf Access/Excel umschalten
-            if (YMaGQ7QtI == "" || vrpuiYX27 == "")
+            if (_dsn == "" || _userName == "")
                 sDatabaseType = "Excel";
 
 
@@ -974,73 +974,73 @@ namespace DraveTra.QuaviRen
             }
             catch { }
 
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TranslateFPCustom"));
-            bR5PVpMxe = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TranslateFPCustom"));
+            _translateFPCustom = ParseFlag(c);
 
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TranslateFPConfig"));
-            XEbrIsHbc = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TranslateFPConfig"));
+            _translateFPConfig = ParseFlag(c);
 
             // Bestätigungsdialog anzeigen bei fehlenden Übersetzungen.
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "ShowMissingTranslations"));
-            bShowMissingTranslations = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "ShowMissingTranslations"));
+            bShowMissingTranslations = ParseFlag(c);
 
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "ShowMissingTranslations_FileNameFormat"));
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "ShowMissingTranslations_FileNameFormat"));
             sShowMissingTranslations_FileNameFormat = c;
 
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "ExportMissingTranslations"));
-            bExportMissingTranslations = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "ExportMissingTranslations"));
+            bExportMissingTranslations = ParseFlag(c);
 
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "FPAllowFont"));
-            s24ImTsaX = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "FPAllowFont"));
+            _allowFont = ParseFlag(c);
 
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(e, "TranslateRows"));
-            VNghYhpoA = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(e, "TranslateRows"));
+            _translateRows = ParseFlag(c);
             // EPS benutzen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(m, "EPS"));
-            bEPS = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(m, "EPS"));
+            bEPS = ParseFlag(c);
 
-            EPSfile = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(m, "EPSFilename"));
-            EPSpath = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(m, "EPSPath"));
+            EPSfile = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(m, "EPSFilename"));
+            EPSpath = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(m, "EPSPath"));
 
             // PDF benutzen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(m, "PDF"));
-            bPDF = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(m, "PDF"));
+            bPDF = ParseFlag(c);
 
-            PDFfile = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(m, "PDFFilename"));
-            PDFpath = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(m, "PDFPath"));
+            PDFfile = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(m, "PDFFilename"));
+            PDFpath = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(m, "PDFPath"));
 
             // LeafletEPS benutzen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(m, "LeafletEPS"));
-            bLeafletEPS = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(m, "LeafletEPS"));
+            bLeafletEPS = ParseFlag(c);
 
-            LeafletEPSfile = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(m, "LeafletEPSFilename"));
-            LeafletEPSpath = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(m, "LeafletEPSPath"));
+            LeafletEPSfile = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(m, "LeafletEPSFilename"));
+            LeafletEPSpath = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(m, "LeafletEPSPath"));
 
             // DXF benutzen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(m, "DXF"));
-            bDXF = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(m, "DXF"));
+            bDXF = ParseFlag(c);
 
-            DXFfile = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(m, "DXFFilename"));
-            DXFpath = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(m, "DXFPath"));
+            DXFfile = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(m, "DXFFilename"));
+            DXFpath = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(m, "DXFPath"));
 
             // DWG benutzen
-            c = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(m, "DWG"));
-            bDWG = kROLtjwu6(c);
+            c = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(m, "DWG"));
+            bDWG = ParseFlag(c);
 
-            DWGfile = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(m, "DWGFilename"));
-            DWGpath = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(m, "DWGPath"));
+            DWGfile = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(m, "DWGFilename"));
+            DWGpath = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(m, "DWGPath"));
 
-            sExportpath = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(s, "Exportpath"));
+            sExportpath = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(s, "Exportpath"));
 
 
             // Wordtrennung auf die Rx-Schreibweise umstellen
-            rxFontFormat = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(t, "FontFormat"));
-            rxRelevantWords = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(t, "RelevantWords"));
+            rxFontFormat = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(t, "FontFormat"));
+            rxRelevantWords = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(t, "RelevantWords"));
 
-            rxCustom = Convert.ToString(goDqJuadq.DraveTraLib.GetINIFileEntryValue(t, "Custom"));
+            rxCustom = Convert.ToString(_quaviRen.DraveTraLib.GetINIFileEntryValue(t, "Custom"));
 
             string sExcelDBFolder = "";
-            goDqJuadq.DraveTraLib.GetDataPath("DraveTra", ref sExcelDBFolder);
+            _quaviRen.DraveTraLib.GetDataPath("DraveTra", ref sExcelDBFolder);
             sExcelDBPath = Path.Combine(sExcelDBFolder, "XLIFF_Demo.xlsx");
             sSqliteDBPath = Path.Combine(sExcelDBFolder, "Translate_2020_V82.cvs");
         }
@@ -1096,7 +1096,7 @@ namespace DraveTra.QuaviRen
             // Convert.ToInt32 throws FormatException on non-numeric text. The default "1" maps to
             // LogTypes_e.File; because the enum is [Flags], a stored 3 means File and Eventlog
             // together.
-            eloXu9HpP3 = (LogTypes_e)Convert.ToInt32(c);
+            _logType = (LogTypes_e)Convert.ToInt32(c);
 
             TABLE_Translate_Data = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "TABLE_Translate_Data", "TABLE_Translate_Data"));
             TABLE_Translate_LayerLink = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "TABLE_Translate_LayerLink", "TABLE_Translate_LayerLink"));
@@ -1105,7 +1105,7 @@ namespace DraveTra.QuaviRen
 
             // Sortierung
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "bSortAscending", "0"));
-            bSortAscending = kROLtjwu6(c);
+            bSortAscending = ParseFlag(c);
 
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "sSortLanguage", "Standard"));
             sSortLanguage = c;
@@ -1119,110 +1119,110 @@ namespace DraveTra.QuaviRen
             // Datenbankeigenschaften
             // Access
             sDatabaseType = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "DatabaseType", "Excel"));
-            YMaGQ7QtI = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "DSN", "WorldData"));
+            _dsn = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "DSN", "WorldData"));
             // Benutzer
-            vrpuiYX27 = CryptHelper.Crypt(Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "UserName", "")), "password", CryptHelper.CryptType.Decrypt);
-            wyvm7SRrE = CryptHelper.Crypt(Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "Password", "")), "password", CryptHelper.CryptType.Decrypt);
+            _userName = CryptHelper.Crypt(Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "UserName", "")), "password", CryptHelper.CryptType.Decrypt);
+            _password = CryptHelper.Crypt(Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "Password", "")), "password", CryptHelper.CryptType.Decrypt);
 
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "DB_ReadOnly", "0"));
-            bDBReadOnly = kROLtjwu6(c);
+            bDBReadOnly = ParseFlag(c);
 
             // Tabellen gesperrt
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "DB_Groups_ReadOnly", "0"));
-            bDBGroupsReadOnly = kROLtjwu6(c);
+            bDBGroupsReadOnly = ParseFlag(c);
 
             // Hauptsprache anzeigen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "ShowRefLng", "1"));
-            bShowRefLng = kROLtjwu6(c);
+            bShowRefLng = ParseFlag(c);
 
             // Wandeln Ansichten in Zeichnungsstüke
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "ConvertToBlock", "0"));
-            bConvertToBlock = kROLtjwu6(c);
+            bConvertToBlock = ParseFlag(c);
 
             // Auto Reload benutzen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "ForceRebuild", "0"));
-            lWSCBUXfk = kROLtjwu6(c);
+            _forceRebuild = ParseFlag(c);
 
 
             // Anmerkungen übersetzen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "TranslateAnnotations", ""));
-            if (c == string.Empty) dRJXFbaXGE = false; else { dRJXFbaXGE = true; WaJXjnxi4A = kROLtjwu6(c); } // If Registry setting dosnt exist set False
+            if (c == string.Empty) _hasTranslateAnnotations = false; else { _hasTranslateAnnotations = true; _translateAnnotations = ParseFlag(c); } // If Registry setting dosnt exist set False
             // Blattformat übersetzen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "TranslateSheetFormat", ""));
-            if (c == string.Empty) TGTXbCK5ld = false; else { TGTXbCK5ld = true; aX6XDRfo5A = kROLtjwu6(c); }
+            if (c == string.Empty) _hasTranslateSheetFormat = false; else { _hasTranslateSheetFormat = true; _translateSheetFormat = ParseFlag(c); }
             // Blöcke übersetzen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "TranslateBlocks", ""));
-            if (c == string.Empty) KkUX12oi9j = false; else { KkUX12oi9j = true; CNEXqmAVvs = kROLtjwu6(c); }
+            if (c == string.Empty) _hasTranslateBlocks = false; else { _hasTranslateBlocks = true; _translateBlocks = ParseFlag(c); }
             // Blockattributwerte übersetzen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "TranslateBlockAttributes", ""));
-            if (c == string.Empty) w5cXTlEU3m = false; else { w5cXTlEU3m = true; CTcX5PysFV = kROLtjwu6(c); }
+            if (c == string.Empty) _hasTranslateBlockAttributes = false; else { _hasTranslateBlockAttributes = true; _translateBlockAttributes = ParseFlag(c); }
             // Bemaßung übersetzen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "TranslateDimensions", ""));
-            if (c == string.Empty) dpkXk240gK = false; else { dpkXk240gK = true; lLUX3vwTHd = kROLtjwu6(c); }
+            if (c == string.Empty) _hasTranslateDimensions = false; else { _hasTranslateDimensions = true; _translateDimensions = ParseFlag(c); }
             // Oberflächensymbole übersetzen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "TranslateSurfaceSymbols", ""));
-            if (c == string.Empty) UwcXHlwBkN = false; else { UwcXHlwBkN = true; igJXvEyBO1 = kROLtjwu6(c); }
+            if (c == string.Empty) _hasTranslateSurfaceSymbols = false; else { _hasTranslateSurfaceSymbols = true; _translateSurfaceSymbols = ParseFlag(c); }
             // Tabellen übersetzen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "TranslateTables", ""));
-            if (c == string.Empty) fwdXeZflEq = false; else { fwdXeZflEq = true; ubVXphn8vD = kROLtjwu6(c); }
+            if (c == string.Empty) _hasTranslateTables = false; else { _hasTranslateTables = true; _translateTables = ParseFlag(c); }
             // Dokumenteigenschaften übersetzen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "TranslateFileProperties", ""));
-            if (c == string.Empty) i7GXsjKro1 = false; else { i7GXsjKro1 = true; ACpX9bFlQa = kROLtjwu6(c); }
+            if (c == string.Empty) _hasTranslateFileProperties = false; else { _hasTranslateFileProperties = true; _translateFileProperties = ParseFlag(c); }
             // These four switches have no Has flag. A missing value simply leaves them false.
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "TranslateFPModel", ""));
-            if (c == string.Empty) ujWQq1FSD = false; else ujWQq1FSD = kROLtjwu6(c);
+            if (c == string.Empty) _translateFPDrawing = false; else _translateFPDrawing = ParseFlag(c);
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "TranslateFPDrawing", ""));
-            if (c == string.Empty) Vp6MeplI7 = false; else Vp6MeplI7 = kROLtjwu6(c);
+            if (c == string.Empty) _translateFPModel = false; else _translateFPModel = ParseFlag(c);
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "TranslateFPCustom", ""));
-            if (c == string.Empty) bR5PVpMxe = false; else bR5PVpMxe = kROLtjwu6(c);
+            if (c == string.Empty) _translateFPCustom = false; else _translateFPCustom = ParseFlag(c);
             // Aktive Konfiguration von Modellen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "TranslateFPConfig", ""));
-            if (c == string.Empty) XEbrIsHbc = false; else XEbrIsHbc = kROLtjwu6(c);
+            if (c == string.Empty) _translateFPConfig = false; else _translateFPConfig = ParseFlag(c);
 
             // Einstellungen sperren für Anmerkungen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "LockTranslateAnnotations", ""));
-            gFEX2vQeql = kROLtjwu6(c);
+            _lockTranslateAnnotations = ParseFlag(c);
 
             // Einstellungen sperren für Blattformat
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "LockTranslateSheetFormat", ""));
-            T7OX8ESVgP = kROLtjwu6(c);
+            _lockTranslateSheetFormat = ParseFlag(c);
 
             // Einstellungen sperren für Blöcke
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "LockTranslateBlocks", ""));
-            uutXA2dt5C = kROLtjwu6(c);
+            _lockTranslateBlocks = ParseFlag(c);
 
             // Einstellungen sperren für Blockattribute
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "LockTranslateBlockAttributes", ""));
-            U8ZXxHNjre = kROLtjwu6(c);
+            _lockTranslateBlockAttributes = ParseFlag(c);
 
             // Einstellungen sperren für Bemaßungen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "LockTranslateDimensions", ""));
-            JONXyncy6Y = kROLtjwu6(c);
+            _lockTranslateDimensions = ParseFlag(c);
 
             // Einstellungen sperren für Oberflächensymbol-Knoten
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "LockTranslateSurfaceSymbols", ""));
-            g7nXJOSkA9 = kROLtjwu6(c);
+            _lockTranslateSurfaceSymbols = ParseFlag(c);
 
             // Einstellungen sperren für Tabellen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "LockTranslateTables", ""));
-            HG5XYf8mqW = kROLtjwu6(c);
+            _lockTranslateTables = ParseFlag(c);
 
             // Einstellungen sperren für FileProperties
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "LockTranslateFileProperties", ""));
-            iPLXKQR3Tq = kROLtjwu6(c);
+            _lockTranslateFileProperties = ParseFlag(c);
 
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "LockTranslateFPModel", ""));
-            K2sX4bi1Qc = kROLtjwu6(c);
+            _lockTranslateFPDrawing = ParseFlag(c);
 
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "LockTranslateFPDrawing", ""));
-            xjeXXwXyRC = kROLtjwu6(c);
+            _lockTranslateFPModel = ParseFlag(c);
 
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "LockTranslateFPCustom", ""));
-            JVO7Ws8yZ = kROLtjwu6(c);
+            _lockTranslateFPCustom = ParseFlag(c);
 
             // Einstellungen sperren für Aktive Konfiguration von Modellen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "LockTranslateFPConfig", ""));
-            IPGzFcIYv = kROLtjwu6(c);
+            _lockTranslateFPConfig = ParseFlag(c);
 
             sLocalMainLayer = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "LocalMainLayer", ""));
 
@@ -1234,7 +1234,7 @@ namespace DraveTra.QuaviRen
             sSheetMode = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "SheetMode", "0"));
 
             // ohne vollständige Anmeldedaten auf Access/Excel umschalten
-            if (sDatabaseType == "ODBC" && (YMaGQ7QtI == "" || vrpuiYX27 == "" || wyvm7SRrE == ""))
+            if (sDatabaseType == "ODBC" && (_dsn == "" || _userName == "" || _password == ""))
                 sDatabaseType = "Excel";
 
 
@@ -1248,22 +1248,22 @@ namespace DraveTra.QuaviRen
 
             
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "ShowMissingTranslations", "0"));
-            bShowMissingTranslations = kROLtjwu6(c);
+            bShowMissingTranslations = ParseFlag(c);
 
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "ShowMissingTranslations_FileNameFormat", "[LngCode]_[LayerName][ResetLayerNameOnLayerConflict]-[FileName]"));
             sShowMissingTranslations_FileNameFormat = c;
 
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "ExportMissingTranslations", "1"));
-            bExportMissingTranslations = kROLtjwu6(c);
+            bExportMissingTranslations = ParseFlag(c);
 
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "FPAllowFont", "1"));
-            s24ImTsaX = kROLtjwu6(c);
+            _allowFont = ParseFlag(c);
 
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(e, "TranslateRows", "1"));
-            VNghYhpoA = kROLtjwu6(c);
+            _translateRows = ParseFlag(c);
 
             string sExcelDBFolder = "";
-            goDqJuadq.DraveTraLib.GetDataPath("DraveTra", ref sExcelDBFolder);
+            _quaviRen.DraveTraLib.GetDataPath("DraveTra", ref sExcelDBFolder);
 
             // The export path must be read before the format paths, because each format path falls
             // back to it. The default is the "Exportpath" folder under the DraveTra data folder.
@@ -1271,21 +1271,21 @@ namespace DraveTra.QuaviRen
 
             // EPS benutzen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(m, "EPS", "0"));
-            bEPS = kROLtjwu6(c);
+            bEPS = ParseFlag(c);
 
             EPSfile = Convert.ToString(Microsoft.Win32.Registry.GetValue(m, "EPSFilename", "*.eps"));
             EPSpath = Convert.ToString(Microsoft.Win32.Registry.GetValue(m, "EPSPath", sExportpath));
 
             // PDF benutzen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(m, "PDF", "1"));
-            bPDF = kROLtjwu6(c);
+            bPDF = ParseFlag(c);
 
             PDFfile = Convert.ToString(Microsoft.Win32.Registry.GetValue(m, "PDFFilename", "*.pdf"));
             PDFpath = Convert.ToString(Microsoft.Win32.Registry.GetValue(m, "PDFPath", sExportpath));
 
             // LeafletEPS benutzen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(m, "LeafletEPS", "0"));
-            bLeafletEPS = kROLtjwu6(c);
+            bLeafletEPS = ParseFlag(c);
 
             LeafletEPSfile = Convert.ToString(Microsoft.Win32.Registry.GetValue(m, "LeafletEPSFilename", "*.eps"));
             LeafletEPSpath = Convert.ToString(Microsoft.Win32.Registry.GetValue(m, "LeafletEPSPath", sExportpath));
@@ -1293,14 +1293,14 @@ namespace DraveTra.QuaviRen
 
             // DXF benutzen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(m, "DXF", "0"));
-            bDXF = kROLtjwu6(c);
+            bDXF = ParseFlag(c);
 
             DXFfile = Convert.ToString(Microsoft.Win32.Registry.GetValue(m, "DXFFilename", "*.dxf"));
             DXFpath = Convert.ToString(Microsoft.Win32.Registry.GetValue(m, "DXFPath", sExportpath));
 
             // DWG benutzen
             c = Convert.ToString(Microsoft.Win32.Registry.GetValue(m, "DWG", "0"));
-            bDWG = kROLtjwu6(c);
+            bDWG = ParseFlag(c);
 
             DWGfile = Convert.ToString(Microsoft.Win32.Registry.GetValue(m, "DWGFilename", "*.dwg"));
             DWGpath = Convert.ToString(Microsoft.Win32.Registry.GetValue(m, "DWGPath", sExportpath));
@@ -1370,20 +1370,20 @@ namespace DraveTra.QuaviRen
             Microsoft.Win32.Registry.SetValue(e, "TABLE_Translate_Groups", TABLE_Translate_Groups);
             Microsoft.Win32.Registry.SetValue(e, "TABLE_Translate_GroupsData", TABLE_Translate_GroupsData);
 
-            c = RWjXwDohT(bSortAscending);
+            c = FlagText(bSortAscending);
             Microsoft.Win32.Registry.SetValue(e, "bSortAscending", c);
             Microsoft.Win32.Registry.SetValue(e, "sSortLanguage", sSortLanguage);
             // Stored as an integer, so the value becomes a DWORD, not a string.
             Microsoft.Win32.Registry.SetValue(e, "iRowsPerPage", iRowsPerPage);
 
             Microsoft.Win32.Registry.SetValue(e, "DatabaseType", sDatabaseType);
-            Microsoft.Win32.Registry.SetValue(e, "DSN", YMaGQ7QtI);
+            Microsoft.Win32.Registry.SetValue(e, "DSN", _dsn);
             // User name and password are stored encrypted with CryptHelper, matching the Decrypt
             // calls in readsettings.
-            Microsoft.Win32.Registry.SetValue(e, "UserName", CryptHelper.Crypt(vrpuiYX27, "password", CryptHelper.CryptType.Encrypt));
-            Microsoft.Win32.Registry.SetValue(e, "Password", CryptHelper.Crypt(wyvm7SRrE, "password", CryptHelper.CryptType.Encrypt));
+            Microsoft.Win32.Registry.SetValue(e, "UserName", CryptHelper.Crypt(_userName, "password", CryptHelper.CryptType.Encrypt));
+            Microsoft.Win32.Registry.SetValue(e, "Password", CryptHelper.Crypt(_password, "password", CryptHelper.CryptType.Encrypt));
 
-            c = RWjXwDohT(bShowRefLng);
+            c = FlagText(bShowRefLng);
             Microsoft.Win32.Registry.SetValue(e, "ShowRefLng", c);
 
             Microsoft.Win32.Registry.SetValue(e, "MainLng", sMainLng);
@@ -1391,61 +1391,61 @@ namespace DraveTra.QuaviRen
 
             Microsoft.Win32.Registry.SetValue(e, "SheetMode", sSheetMode);
 
-            c = RWjXwDohT(bShowMissingTranslations);
+            c = FlagText(bShowMissingTranslations);
             Microsoft.Win32.Registry.SetValue(e, "ShowMissingTranslations", c);
             Microsoft.Win32.Registry.SetValue(e, "ShowMissingTranslations_FileNameFormat", sShowMissingTranslations_FileNameFormat);
 
-            c = RWjXwDohT(bExportMissingTranslations);
+            c = FlagText(bExportMissingTranslations);
             Microsoft.Win32.Registry.SetValue(e, "ExportMissingTranslations", c);
 
-            c = RWjXwDohT(s24ImTsaX);
+            c = FlagText(_allowFont);
             Microsoft.Win32.Registry.SetValue(e, "FPAllowFont", c);
 
-            c = RWjXwDohT(VNghYhpoA);
+            c = FlagText(_translateRows);
             Microsoft.Win32.Registry.SetValue(e, "TranslateRows", c);
 
             // EPS 
-            c = RWjXwDohT(bEPS);
+            c = FlagText(bEPS);
             Microsoft.Win32.Registry.SetValue(f, "EPS", c);
             Microsoft.Win32.Registry.SetValue(f, "EPSFilename", EPSfile);
             Microsoft.Win32.Registry.SetValue(f, "EPSPath", EPSpath);
 
             // PDF
-            c = RWjXwDohT(bPDF);
+            c = FlagText(bPDF);
             Microsoft.Win32.Registry.SetValue(f, "PDF", c);
             Microsoft.Win32.Registry.SetValue(f, "PDFFilename", PDFfile);
             Microsoft.Win32.Registry.SetValue(f, "PDFPath", PDFpath);
 
             // LeafletEPS
-            c = RWjXwDohT(bLeafletEPS);
+            c = FlagText(bLeafletEPS);
             Microsoft.Win32.Registry.SetValue(f, "LeafletEPS", c);
             Microsoft.Win32.Registry.SetValue(f, "LeafletEPSFilename", LeafletEPSfile);
             Microsoft.Win32.Registry.SetValue(f, "LeafletEPSPath", LeafletEPSpath);
 
             // DXF
-            c = RWjXwDohT(bDXF);
+            c = FlagText(bDXF);
             Microsoft.Win32.Registry.SetValue(f, "DXF", c);
             Microsoft.Win32.Registry.SetValue(f, "DXFFilename", DXFfile);
             Microsoft.Win32.Registry.SetValue(f, "DXFPath", DXFpath);
 
             // DWG
-            c = RWjXwDohT(bDWG);
+            c = FlagText(bDWG);
             Microsoft.Win32.Registry.SetValue(f, "DWG", c);
             Microsoft.Win32.Registry.SetValue(f, "DWGFilename", DWGfile);
             Microsoft.Win32.Registry.SetValue(f, "DWGPath", DWGpath);
 
             // Dateieinstellungen die Standardmäßig selektiert werden 
-            c = RWjXwDohT(bConvertToBlock);
+            c = FlagText(bConvertToBlock);
             Microsoft.Win32.Registry.SetValue(e, "ConvertToBlock", c);
-            c = RWjXwDohT(lWSCBUXfk);
+            c = FlagText(_forceRebuild);
             Microsoft.Win32.Registry.SetValue(e, "ForceRebuild", c);
-            c = RWjXwDohT(ujWQq1FSD);
+            c = FlagText(_translateFPDrawing);
             Microsoft.Win32.Registry.SetValue(e, "TranslateFPModel", c);
-            c = RWjXwDohT(Vp6MeplI7);
+            c = FlagText(_translateFPModel);
             Microsoft.Win32.Registry.SetValue(e, "TranslateFPDrawing", c);
-            c = RWjXwDohT(bR5PVpMxe);
+            c = FlagText(_translateFPCustom);
             Microsoft.Win32.Registry.SetValue(e, "TranslateFPCustom", c);
-            c = RWjXwDohT(XEbrIsHbc);
+            c = FlagText(_translateFPConfig);
             Microsoft.Win32.Registry.SetValue(e, "TranslateFPConfig", c);
 
             Microsoft.Win32.Registry.SetValue(e, "LocalMainLayer", sLocalMainLayer);
@@ -1464,7 +1464,7 @@ namespace DraveTra.QuaviRen
             {
                 // In user-interface mode the user is asked before the folder is created. In other
                 // modes it is created silently, and any failure is swallowed.
-                if (goDqJuadq.Mode == cQuaviRen.VisibilityMode.USERINTERFACE)
+                if (_quaviRen.Mode == cQuaviRen.VisibilityMode.USERINTERFACE)
                 {
                     DialogResult oResult = MessageBox.Show(string.Format("The export path: '{0}' does not exist. Would you like to create it now?", sExportpath), "DraveTra", MessageBoxButtons.YesNo, MessageBoxIcon.Question);
                     if (oResult == DialogResult.Yes)
@@ -1501,42 +1501,42 @@ namespace DraveTra.QuaviRen
         public class PWSettings
         {
             [DebuggerBrowsableAttribute(DebuggerBrowsableState.Never)]
-            private string XNdJKJhZoQ; // ini Ordner
+            private string _iniPath; // ini Ordner
 
             [DebuggerBrowsableAttribute(DebuggerBrowsableState.Never)]
-            private string YeoJF7XHvq;   // Registry-Pfad
+            private string _registryPath;   // Registry-Pfad
 
 
 
             [DebuggerBrowsableAttribute(DebuggerBrowsableState.Never)]
-            private Dictionary<string, object> Qs6JbK4eVl;
+            private Dictionary<string, object> _settings;
 
 
 
             public string IniPath
             {
-                get => XNdJKJhZoQ;
-                set => XNdJKJhZoQ = value;
+                get => _iniPath;
+                set => _iniPath = value;
             }
 
             public string RegistryPath
             {
-                get => YeoJF7XHvq;
-                set => YeoJF7XHvq = value;
+                get => _registryPath;
+                set => _registryPath = value;
             }
 
 
 
             public Dictionary<string, object> Settings
             {
-                get => Qs6JbK4eVl;
-                set => Qs6JbK4eVl = value;
+                get => _settings;
+                set => _settings = value;
             }
             public PWSettings(bool ini, bool registry)
             {
-                XNdJKJhZoQ = "";
-                YeoJF7XHvq = "";
-                Qs6JbK4eVl = new Dictionary<string, object>();
+                _iniPath = "";
+                _registryPath = "";
+                _settings = new Dictionary<string, object>();
             }
         }
 
