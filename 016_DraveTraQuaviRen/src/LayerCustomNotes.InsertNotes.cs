@@ -24,7 +24,7 @@ namespace DraveTra.QuaviRen
       else
       {
         ArrayList arrayList1 = new ArrayList();
-        Note note1 = (Note) null;
+        Note note1 = null;
         Annotation annotation;
         ArrayList arrayList2 = new ArrayList();
         // Each link row holds the language in [0], the layer name in [1] and a format flag in [2].
@@ -32,7 +32,7 @@ namespace DraveTra.QuaviRen
         for (int index = 0; index < this.quaviRen.ODBC.ArrLNG_LayerLink.Count; ++index)
         {
           object[] objArray = (object[]) this.quaviRen.ODBC.ArrLNG_LayerLink[index];
-          arrayList2.Add((object) objArray);
+          arrayList2.Add(objArray);
         }
         double[] pos = new double[3];
         double[] attachPos = new double[3];
@@ -99,7 +99,7 @@ namespace DraveTra.QuaviRen
                   text = this.chkUseFirstText.Checked && cQuaviRen.CnvrtString(row.ItemArray[1]) == "" ? cQuaviRen.CnvrtString(((DataTable) this.dgvCustomNotes.DataSource).Rows[0].ItemArray[1]) : cQuaviRen.CnvrtString(row.ItemArray[1]);
                   if (text != "")
                   {
-                    note1 = (Note) null;
+                    note1 = null;
                     // blockNotes is rebuilt from the block definition for every row written, so it
                     // always reflects the definition's current notes.
                     this.blockNotes.Clear();
@@ -122,11 +122,11 @@ namespace DraveTra.QuaviRen
                           }
                           // The tag name is cleared on every note matched to a linked layer.
                           note2.TagName = "";
-                          this.blockNotes.Add((object) new object[3]
+                          this.blockNotes.Add(new object[3]
                           {
-                            (object) objArray1[0].ToString(),
-                            (object) layerAnnotation.Layer,
-                            (object) note2
+                            objArray1[0].ToString(),
+                            layerAnnotation.Layer,
+                            note2
                           });
                           break;
                         }
@@ -150,7 +150,7 @@ namespace DraveTra.QuaviRen
                           annotation.SetTextFormat(0, this.chkUseDocTextFormat.Checked, this.chkUseDocTextFormat.Checked ? this.docTextFormat : this.customTextFormat);
                         else
                           annotation.SetTextFormat(0, this.chkUseDocTextFormat.Checked, this.docTextFormat);
-                        arrayList1.Add((object) note1);
+                        arrayList1.Add(note1);
                       }
                     }
                     else
@@ -176,7 +176,7 @@ namespace DraveTra.QuaviRen
                             arrayData[0]
                           });
                         }
-                        arrayList1.Add((object) note1);
+                        arrayList1.Add(note1);
                       }
                     }
                   }
@@ -257,7 +257,7 @@ namespace DraveTra.QuaviRen
                       }
                       else
                         annotation.SetPosition(0.0, 0.0, 0.0);
-                      arrayList1.Add((object) note1);
+                      arrayList1.Add(note1);
                     }
                   }
                 }
@@ -287,7 +287,7 @@ namespace DraveTra.QuaviRen
           // The block's insertion point is the leader end, or the note position when there is no
           // leader.
           double[] Pos = this.ScaleNotePosition(numArray);
-          SketchBlockDefinition blockFromSelected = this.quaviRen.SwModel.SketchManager.MakeSketchBlockFromSelected((MathPoint) mathUtility.CreatePoint((object) Pos));
+          SketchBlockDefinition blockFromSelected = this.quaviRen.SwModel.SketchManager.MakeSketchBlockFromSelected((MathPoint) mathUtility.CreatePoint(Pos));
           if (blockFromSelected != null)
           {
             // A block made from the selection has one instance, its first.
@@ -303,7 +303,7 @@ namespace DraveTra.QuaviRen
                 this.blockInstance.Scale2 = 1.0;
                 if (this.sourceNote.IsAttached())
                   this.blockInstance.SetLeader(1, arrowHeadStyleAtIndex);
-                this.blockInstance.InstancePosition = (MathPoint) mathUtility.CreatePoint((object) this.ScaleNotePosition(attachPos));
+                this.blockInstance.InstancePosition = (MathPoint) mathUtility.CreatePoint(this.ScaleNotePosition(attachPos));
               }
             }
             // ReturnValue is set only when a block instance exists.
