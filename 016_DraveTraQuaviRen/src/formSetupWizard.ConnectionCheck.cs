@@ -457,19 +457,19 @@ namespace DraveTra.QuaviRen
                     System.Windows.Forms.MessageBox.Show("CurrentUser Path Does not exist" + strKeyODBC + subKeysODBC);
                 // The value name under ODBC.INI is the DSN name and its data is the driver name.
                 // This pairs the entry with the subkey written below.
-                key3.SetValue(lastDSNvalue, (object)driverName);
+                key3.SetValue(lastDSNvalue, driverName);
                 Microsoft.Win32.RegistryKey key4 = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(strKeyODBC + subKeysODBC + "\\" + lastDSNvalue);
                 if (key4 == null)
                     System.Windows.Forms.MessageBox.Show("Unable to createsubkey");
-                key4.SetValue("Server", (object)server);
-                key4.SetValue("Trusted_Connection", (object)Authentication);
-                key4.SetValue("Driver", (object)odbcPath);
-                key4.SetValue("Username", (object)_userName);
-                key4.SetValue("Database", (object)DB);
-                key4.SetValue("Server", (object)server);
-                key4.SetValue("User", (object)_userName);
+                key4.SetValue("Server", server);
+                key4.SetValue("Trusted_Connection", Authentication);
+                key4.SetValue("Driver", odbcPath);
+                key4.SetValue("Username", _userName);
+                key4.SetValue("Database", DB);
+                key4.SetValue("Server", server);
+                key4.SetValue("User", _userName);
                 // connectionPooling is fixed to false above, so this always stores "No".
-                key4.SetValue("Pooling", (object)(connectionPooling ? "Yes" : "No"));
+                key4.SetValue("Pooling", connectionPooling ? "Yes" : "No");
             
                 // This string is built like the one in connectioncheck, so the DSN that passes
                 // here is the same one connectioncheck will open later.
