@@ -678,7 +678,7 @@ namespace DraveTra.QuaviRen
 
             // An empty first entry is added here; InitialiseFormcontrols appends the table names
             // after it.
-            m_pControl_ComboBomTables?.AddItems((string)"");
+            m_pControl_ComboBomTables?.AddItems("");
 
             m_pLabel_SelectColumns = (IPropertyManagerPageLabel)m_pGroup_BomTables.AddControl(
                 26,

@@ -356,7 +356,7 @@ namespace DraveTra.QuaviRen
                 }           
                 try
                 {
-                    if (xlWS != null) Marshal.ReleaseComObject((object)xlWS);
+                    if (xlWS != null) Marshal.ReleaseComObject(xlWS);
                     xlWS = null;
                 }
                 catch (System.Exception xlEvent)
