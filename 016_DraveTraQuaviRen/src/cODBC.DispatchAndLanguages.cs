@@ -51,7 +51,6 @@ namespace DraveTra.QuaviRen
         [MethodImpl(MethodImplOptions.NoInlining)]
         public string GetLanguageByName(string sLanguage)
         {
-            string functionReturnValue = "";
             foreach (string sLang in lLanguages)
             {
                 // Matches either the exact name or the name with a fixed prefix; the first match
@@ -60,7 +59,7 @@ namespace DraveTra.QuaviRen
                     return sLang;
             }
             // Returns an empty string, never null, when no language matches.
-            return functionReturnValue;
+            return "";
         }
 
         public string[] Languages
