@@ -1129,7 +1129,7 @@ namespace DraveTra.QuaviRen
             buttonPage6B.Name = EncodedStrings.Table.Get(28844);
             toolTip.SetToolTip(buttonPage6B, resources.GetString(EncodedStrings.Table.Get(28894)));
             buttonPage6B.UseVisualStyleBackColor = true;
-            buttonPage6B.Click += btnCheckFile_ScriptingCommand00_Click;
+            buttonPage6B.Click += btnSQLiteTable_Translate_Groups_Click;
             // 
             // gridPage6B
             // 

@@ -11,7 +11,7 @@ using System.Security.Principal;
 namespace DraveTra.QuaviRen {
     public partial class formSetupWizard : Form {
 
-        #region [ OninitializeComponent ]
+        #region [ Table buttons ]
 
         void btnTable_Translate_Groups_Click(object sender, EventArgs e)
         {
@@ -263,8 +263,8 @@ namespace DraveTra.QuaviRen {
 
 
 
-        #region [ Generated DraveTra Key  Metadata ]
-        void btnCheckFile_ScriptingCommand00_Click(object sender, EventArgs e)
+        #region [ SQLite groups table ]
+        void btnSQLiteTable_Translate_Groups_Click(object sender, EventArgs e)
         {
             string _filePath = @"data Source=" + _quaviRen.getoptions.sSqliteDBPath + @";Version=3";
 
