@@ -23,27 +23,27 @@ namespace DraveTra.QuaviRen
       }
       else
       {
-        ArrayList arrayList1 = new ArrayList();
+        ArrayList insertedNotes = new ArrayList();
         Note note1 = null;
         Annotation annotation;
-        ArrayList arrayList2 = new ArrayList();
+        ArrayList layerLinks = new ArrayList();
         // Each link row holds the language in [0], the layer name in [1] and a format flag in [2].
         // The copy is the list every lookup below iterates.
         for (int index = 0; index < this.quaviRen.ODBC.ArrLNG_LayerLink.Count; ++index)
         {
           object[] objArray = (object[]) this.quaviRen.ODBC.ArrLNG_LayerLink[index];
-          arrayList2.Add(objArray);
+          layerLinks.Add(objArray);
         }
         double[] pos = new double[3];
         double[] attachPos = new double[3];
-        double[] numArray = new double[3];
+        double[] notePosition = new double[3];
         // Without a source note, every position stays at the origin (0,0,0).
         if (this.sourceNote != null)
         {
           Annotation noteAnnotation = this.sourceNote.GetAnnotation();
           dynamic position = noteAnnotation.GetPosition();
           attachPos = position;
-          numArray = position;
+          notePosition = position;
           Annotation leaderAnnotation = this.sourceNote.GetAnnotation();
           if (this.sourceNote.IsAttached() && leaderAnnotation != null)
           {
@@ -61,10 +61,10 @@ namespace DraveTra.QuaviRen
               // Leader points are flat x,y,z triplets, so the last point's x and y sit at count-3
               // and count-2. For example, two points give length 6, so indices 3 and 4 are read.
               int count = ((double[]) leaderPoints).Length;
-              numArray = new double[3];
-              numArray[0] = leaderPoints[count - 3];
-              numArray[1] = leaderPoints[count - 2];
-              numArray[2] = 0.0;
+              notePosition = new double[3];
+              notePosition[0] = leaderPoints[count - 3];
+              notePosition[1] = leaderPoints[count - 2];
+              notePosition[2] = 0.0;
               attachPos = new double[3];
               // The block is placed just off the leader's first point by a fixed small x/y offset.
               attachPos[0] = leaderPoints[0] + 0.000215;
@@ -72,7 +72,7 @@ namespace DraveTra.QuaviRen
               attachPos[2] = 0.0;
             }
             else
-              numArray = this.sourceNote.GetAttachPos();
+              notePosition = this.sourceNote.GetAttachPos();
           }
         }
         // An existing block has its notes rewritten in place. Otherwise new notes are inserted and
@@ -82,10 +82,10 @@ namespace DraveTra.QuaviRen
           for (int index3 = 0; index3 < ((DataTable) this.dgvCustomNotes.DataSource).Rows.Count; ++index3)
           {
             DataRow row = ((DataTable) this.dgvCustomNotes.DataSource).Rows[index3];
-            for (int index4 = 0; index4 < arrayList2.Count; ++index4)
+            for (int index4 = 0; index4 < layerLinks.Count; ++index4)
             {
-              object[] objArray1 = (object[]) arrayList2[index4];
-              if (objArray1[0].ToString() == cQuaviRen.CnvrtString(row.ItemArray[0]))
+              object[] link = (object[]) layerLinks[index4];
+              if (link[0].ToString() == cQuaviRen.CnvrtString(row.ItemArray[0]))
               {
                 string text;
                 // Skip-empty yields "", and the later text check then writes nothing for that
@@ -108,9 +108,9 @@ namespace DraveTra.QuaviRen
                     foreach (Note note2 in (object[]) definition.GetNotes())
                     {
                       Annotation layerAnnotation = note2.GetAnnotation();
-                      for (int index5 = 0; index5 < arrayList2.Count; ++index5)
+                      for (int index5 = 0; index5 < layerLinks.Count; ++index5)
                       {
-                        object[] objArray2 = (object[]) arrayList2[index5];
+                        object[] objArray2 = (object[]) layerLinks[index5];
                         if (layerAnnotation.Layer.ToLower() == objArray2[1].ToString().ToLower())
                         {
                           // Only the layer whose link flag is "0" supplies the text format and the
@@ -124,7 +124,7 @@ namespace DraveTra.QuaviRen
                           note2.TagName = "";
                           this.blockNotes.Add(new object[3]
                           {
-                            objArray1[0].ToString(),
+                            link[0].ToString(),
                             layerAnnotation.Layer,
                             note2
                           });
@@ -135,7 +135,7 @@ namespace DraveTra.QuaviRen
                     // If several block notes match the language and layer, the last one wins.
                     foreach (object[] objArray3 in this.blockNotes)
                     {
-                      if (objArray1[0].ToString() == objArray3[0].ToString() && objArray1[1].ToString() == objArray3[1].ToString())
+                      if (link[0].ToString() == objArray3[0].ToString() && link[1].ToString() == objArray3[1].ToString())
                         note1 = (Note) objArray3[2];
                     }
                     if (note1 != null)
@@ -150,7 +150,7 @@ namespace DraveTra.QuaviRen
                           annotation.SetTextFormat(0, this.chkUseDocTextFormat.Checked, this.chkUseDocTextFormat.Checked ? this.docTextFormat : this.customTextFormat);
                         else
                           annotation.SetTextFormat(0, this.chkUseDocTextFormat.Checked, this.docTextFormat);
-                        arrayList1.Add(note1);
+                        insertedNotes.Add(note1);
                       }
                     }
                     else
@@ -161,7 +161,7 @@ namespace DraveTra.QuaviRen
                         global::QuaviRen.NoteTextHelper.SetLinkedText(ref note1, text);
                         annotation = (Annotation) note1.GetAnnotation();
                         // A freshly inserted note takes the layer linked to this language.
-                        annotation.Layer = objArray1[1].ToString();
+                        annotation.Layer = link[1].ToString();
                         if (this.customTextFormat != null)
                           annotation.SetTextFormat(0, this.chkUseDocTextFormat.Checked, this.chkUseDocTextFormat.Checked ? this.docTextFormat : this.customTextFormat);
                         else
@@ -176,7 +176,7 @@ namespace DraveTra.QuaviRen
                             arrayData[0]
                           });
                         }
-                        arrayList1.Add(note1);
+                        insertedNotes.Add(note1);
                       }
                     }
                   }
@@ -193,15 +193,15 @@ namespace DraveTra.QuaviRen
           // This is the 1-based position of the main layer in the link list. If the main layer is
           // absent, it ends equal to the list count.
           int num1 = 0;
-          for (int index6 = 0; index6 < arrayList2.Count; ++index6)
+          for (int index6 = 0; index6 < layerLinks.Count; ++index6)
           {
             ++num1;
-            object[] objArray = (object[]) arrayList2[index6];
+            object[] objArray = (object[]) layerLinks[index6];
             if (objArray[1].ToString() == this.quaviRen.getoptions.sLocalMainLayer)
               break;
           }
           this.quaviRen.CurrentLinkLayer = num1;
-          this.quaviRen.ToggleLayers(num1, arrayList2);
+          this.quaviRen.ToggleLayers(num1, layerLinks);
           SketchBlockDefinition definition1 = this.blockInstance.Definition;
           Feature feature = definition1.GetFeature();
           // The prefix is added only when the name lacks it, so repeated runs do not stack it.
@@ -213,10 +213,10 @@ namespace DraveTra.QuaviRen
           for (int index7 = 0; index7 < ((DataTable) this.dgvCustomNotes.DataSource).Rows.Count; ++index7)
           {
             DataRow row = ((DataTable) this.dgvCustomNotes.DataSource).Rows[index7];
-            for (int index8 = 0; index8 < arrayList2.Count; ++index8)
+            for (int index8 = 0; index8 < layerLinks.Count; ++index8)
             {
-              object[] objArray1 = (object[]) arrayList2[index8];
-              if (objArray1[0].ToString() == cQuaviRen.CnvrtString(row.ItemArray[0]))
+              object[] link = (object[]) layerLinks[index8];
+              if (link[0].ToString() == cQuaviRen.CnvrtString(row.ItemArray[0]))
               {
                 string text;
                 if (this.chkSkipEmpty.Checked && cQuaviRen.CnvrtString(row.ItemArray[1]) == "")
@@ -233,7 +233,7 @@ namespace DraveTra.QuaviRen
                     {
                       global::QuaviRen.NoteTextHelper.SetLinkedText(ref note1, text);
                       annotation = (Annotation) note1.GetAnnotation();
-                      annotation.Layer = objArray1[1].ToString();
+                      annotation.Layer = link[1].ToString();
                       if (this.customTextFormat != null)
                         annotation.SetTextFormat(0, this.chkUseDocTextFormat.Checked, this.chkUseDocTextFormat.Checked ? this.docTextFormat : this.customTextFormat);
                       else
@@ -247,17 +247,17 @@ namespace DraveTra.QuaviRen
                           dynamic extent = note1.GetExtent();
                           ((object)annotation).GetType().InvokeMember(fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(31892), BindingFlags.InvokeMethod, null, annotation, new object[3]
                           {
-                            numArray[0] + 5E-05,
-                            numArray[1] + (extent[4] - extent[1]),
-                            numArray[2]
+                            notePosition[0] + 5E-05,
+                            notePosition[1] + (extent[4] - extent[1]),
+                            notePosition[2]
                           });
                         }
                         else
-                          annotation.SetPosition(numArray[0], numArray[1], numArray[2]);
+                          annotation.SetPosition(notePosition[0], notePosition[1], notePosition[2]);
                       }
                       else
                         annotation.SetPosition(0.0, 0.0, 0.0);
-                      arrayList1.Add(note1);
+                      insertedNotes.Add(note1);
                     }
                   }
                 }
@@ -266,17 +266,17 @@ namespace DraveTra.QuaviRen
           }
           this.quaviRen.SwModel.ClearSelection2(true);
           int num = 0;
-          for (int index9 = 0; index9 < arrayList2.Count; ++index9)
+          for (int index9 = 0; index9 < layerLinks.Count; ++index9)
           {
             ++num;
-            object[] objArray = (object[]) arrayList2[index9];
+            object[] objArray = (object[]) layerLinks[index9];
             if (objArray[1].ToString() == this.quaviRen.getoptions.sLocalMainLayer)
               break;
           }
           this.quaviRen.CurrentLinkLayer = num;
-          this.quaviRen.ToggleLayers(num, arrayList2);
+          this.quaviRen.ToggleLayers(num, layerLinks);
           // Selection is appended so that all new notes together form the block selection.
-          foreach (Note note2 in arrayList1)
+          foreach (Note note2 in insertedNotes)
           {
             annotation = (Annotation) note2.GetAnnotation();
             annotation.Select2(true, -1);
@@ -286,7 +286,7 @@ namespace DraveTra.QuaviRen
           this.quaviRen.SwModel.SketchManager.AddToDB = true;
           // The block's insertion point is the leader end, or the note position when there is no
           // leader.
-          double[] Pos = this.ScaleNotePosition(numArray);
+          double[] Pos = this.ScaleNotePosition(notePosition);
           SketchBlockDefinition blockFromSelected = this.quaviRen.SwModel.SketchManager.MakeSketchBlockFromSelected((MathPoint) mathUtility.CreatePoint(Pos));
           if (blockFromSelected != null)
           {
