@@ -11,13 +11,13 @@ using System.Security.Principal;
 namespace DraveTra.QuaviRen {
     public partial class formSetupWizard : Form {
 
-        #region [ OninitializeComponent ]
+        #region [ Table buttons ]
 
         void btnTable_Translate_Groups_Click(object sender, EventArgs e)
         {
             // A new ODBC connection is opened on every click and closed when the using block ends.
-            // The connection string comes from sZl5RyYUQ2.
-            using (OdbcConnection _conn = new OdbcConnection(sZl5RyYUQ2))
+            // The connection string comes from _connectionString.
+            using (OdbcConnection _conn = new OdbcConnection(_connectionString))
                           {
                               try
                               {
@@ -90,7 +90,7 @@ namespace DraveTra.QuaviRen {
 
         void OnTable_Translate_GroupsData_Click(object sender, EventArgs e)
         {
-            using (OdbcConnection _conn = new OdbcConnection(sZl5RyYUQ2))
+            using (OdbcConnection _conn = new OdbcConnection(_connectionString))
                           {
                               try
                               {
@@ -263,8 +263,8 @@ namespace DraveTra.QuaviRen {
 
 
 
-        #region [ Generated DraveTra Key  Metadata ]
-        void btnCheckFile_ScriptingCommand00_Click(object sender, EventArgs e)
+        #region [ SQLite groups table ]
+        void btnSQLiteTable_Translate_Groups_Click(object sender, EventArgs e)
         {
             string _filePath = @"data Source=" + _quaviRen.getoptions.sSqliteDBPath + @";Version=3";
 
