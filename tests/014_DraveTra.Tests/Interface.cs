@@ -6,7 +6,7 @@ using Xunit;
 namespace QuaneRa.Tests
 {
     /// <summary>
-    /// Job 6: another program drives the kernel through IQuaneRa, silently, with an INI of its own.
+    /// Another program drives the kernel through IQuaneRa, silently, with an INI of its own.
     /// </summary>
     [Collection("registry")]
     public class Interface

@@ -7,7 +7,7 @@ using Xunit;
 namespace QuaneRa.Tests
 {
     /// <summary>
-    /// The settings dialog (job 3) through its own buttons.
+    /// The settings dialog through its own buttons.
     /// </summary>
     [Collection("registry")]
     public class Settings

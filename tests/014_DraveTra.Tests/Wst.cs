@@ -10,7 +10,7 @@ using Xunit;
 namespace QuaneRa.Tests
 {
     /// <summary>
-    /// Wst symbols (job 4): insert from the shipped block files, edit the selected one, remove the
+    /// Wst symbols: insert from the shipped block files, edit the selected one, remove the
     /// sheet's Wst copy. Block, attribute and separator names are hidden strings (placeholders).
     /// </summary>
     [Collection("registry")]
