@@ -28,7 +28,7 @@ namespace QuaneRa.Tests
                         changed = true;
                         Assert.Equal(host.Folder + Path.DirectorySeparatorChar, Field<TextBox>(form, "dataPathTextBox").Text);
                         Assert.Equal("QuaneRa.ini", Field<ComboBox>(form, "iniFileCombo").Text);
-                        Field<CheckBox>(form, "showPreviewCheckBox").Checked = true;
+                        Field<CheckBox>(form, "regenUpdateCheckBox").Checked = true;
                         Field<TextBox>(form, "countTextBox").Text = "7";
                         // after this tick, so that the message box it shows is answered too
                         form.BeginInvoke(new System.Action(() =>
@@ -63,7 +63,7 @@ namespace QuaneRa.Tests
                     if (form is SettingsForm && !changed)
                     {
                         changed = true;
-                        Field<CheckBox>(form, "showPreviewCheckBox").Checked = true;
+                        Field<CheckBox>(form, "regenUpdateCheckBox").Checked = true;
                         form.BeginInvoke(new System.Action(() =>
                         {
                             Field<Button>(form, "saveButton").PerformClick();
@@ -89,7 +89,7 @@ namespace QuaneRa.Tests
                 {
                     if (form is SettingsForm)
                     {
-                        Field<CheckBox>(form, "showPreviewCheckBox").Checked = true;
+                        Field<CheckBox>(form, "regenUpdateCheckBox").Checked = true;
                         Field<Button>(form, "cancelButton").PerformClick();
                     }
                     else

@@ -96,17 +96,17 @@ namespace DraveTra.QuaneRa
 			// Unlike the other grids, this grid only numbers rows while isReady is false.
 			if (!isReady)
 			{
-				DataGridViewSelectedCellCollection selectedCells = lubricationGrid.SelectedCells;
+				DataGridViewSelectedCellCollection selectedCells = maxRoughnessGrid.SelectedCells;
 				if (selectedCells.Count > 0)
 				{
 					DataGridViewCell dataGridViewCell = selectedCells[0];
 					// A number is only filled in when column 0 is empty, so numbers the user has
 					// typed are never overwritten.
-					if (lubricationGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
+					if (maxRoughnessGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
 					{
 						// A new row gets one more than the highest number already in the grid, so
 						// gaps left by deleted rows are not reused.
-						lubricationGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(lubricationGrid) + 1;
+						maxRoughnessGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(maxRoughnessGrid) + 1;
 					}
 				}
 			}
@@ -115,13 +115,13 @@ namespace DraveTra.QuaneRa
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void AutoNumberSixthGrid(object sender, DataGridViewCellCancelEventArgs e)
 		{
-			DataGridViewSelectedCellCollection selectedCells = adhesionGrid.SelectedCells;
+			DataGridViewSelectedCellCollection selectedCells = minRoughnessGrid.SelectedCells;
 			if (selectedCells.Count > 0)
 			{
 				DataGridViewCell dataGridViewCell = selectedCells[0];
-				if (adhesionGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
+				if (minRoughnessGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
 				{
-					adhesionGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(adhesionGrid) + 1;
+					minRoughnessGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(minRoughnessGrid) + 1;
 				}
 			}
 		}
@@ -129,13 +129,13 @@ namespace DraveTra.QuaneRa
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void AutoNumberFifthGrid(object sender, DataGridViewCellCancelEventArgs e)
 		{
-			DataGridViewSelectedCellCollection selectedCells = coatingGrid.SelectedCells;
+			DataGridViewSelectedCellCollection selectedCells = materialRemovalAllowanceGrid.SelectedCells;
 			if (selectedCells.Count > 0)
 			{
 				DataGridViewCell dataGridViewCell = selectedCells[0];
-				if (coatingGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
+				if (materialRemovalAllowanceGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
 				{
-					coatingGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(coatingGrid) + 1;
+					materialRemovalAllowanceGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(materialRemovalAllowanceGrid) + 1;
 				}
 			}
 		}
@@ -143,13 +143,13 @@ namespace DraveTra.QuaneRa
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void AutoNumberFirstGrid(object sender, DataGridViewCellCancelEventArgs e)
 		{
-			DataGridViewSelectedCellCollection selectedCells = firstGrid.SelectedCells;
+			DataGridViewSelectedCellCollection selectedCells = roughnessSpacingGrid.SelectedCells;
 			if (selectedCells.Count > 0)
 			{
 				DataGridViewCell dataGridViewCell = selectedCells[0];
-				if (firstGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
+				if (roughnessSpacingGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
 				{
-					firstGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(firstGrid) + 1;
+					roughnessSpacingGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(roughnessSpacingGrid) + 1;
 				}
 			}
 		}
@@ -157,13 +157,13 @@ namespace DraveTra.QuaneRa
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void AutoNumberSecondGrid(object sender, DataGridViewCellCancelEventArgs e)
 		{
-			DataGridViewSelectedCellCollection selectedCells = roughnessGrid.SelectedCells;
+			DataGridViewSelectedCellCollection selectedCells = otherRoughnessGrid.SelectedCells;
 			if (selectedCells.Count > 0)
 			{
 				DataGridViewCell dataGridViewCell = selectedCells[0];
-				if (roughnessGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
+				if (otherRoughnessGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
 				{
-					roughnessGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(roughnessGrid) + 1;
+					otherRoughnessGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(otherRoughnessGrid) + 1;
 				}
 			}
 		}
@@ -171,13 +171,13 @@ namespace DraveTra.QuaneRa
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void AutoNumberFourthGrid(object sender, DataGridViewCellCancelEventArgs e)
 		{
-			DataGridViewSelectedCellCollection selectedCells = fourthGrid.SelectedCells;
+			DataGridViewSelectedCellCollection selectedCells = productionMethodGrid.SelectedCells;
 			if (selectedCells.Count > 0)
 			{
 				DataGridViewCell dataGridViewCell = selectedCells[0];
-				if (fourthGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
+				if (productionMethodGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
 				{
-					fourthGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(fourthGrid) + 1;
+					productionMethodGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(productionMethodGrid) + 1;
 				}
 			}
 		}
@@ -185,13 +185,13 @@ namespace DraveTra.QuaneRa
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void AutoNumberThirdGrid(object sender, DataGridViewCellCancelEventArgs e)
 		{
-			DataGridViewSelectedCellCollection selectedCells = colorGrid.SelectedCells;
+			DataGridViewSelectedCellCollection selectedCells = samplingLengthGrid.SelectedCells;
 			if (selectedCells.Count > 0)
 			{
 				DataGridViewCell dataGridViewCell = selectedCells[0];
-				if (colorGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
+				if (samplingLengthGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value == null)
 				{
-					colorGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(colorGrid) + 1;
+					samplingLengthGrid.Rows[dataGridViewCell.RowIndex].Cells[0].Value = FindMaxNumber(samplingLengthGrid) + 1;
 				}
 			}
 		}
@@ -232,43 +232,43 @@ namespace DraveTra.QuaneRa
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void CleanSeventhGridOnCellClick(object sender, DataGridViewCellEventArgs e)
 		{
-			CleanGrid(lubricationGrid);
+			CleanGrid(maxRoughnessGrid);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void CleanSixthGridOnCellClick(object sender, DataGridViewCellEventArgs e)
 		{
-			CleanGrid(adhesionGrid);
+			CleanGrid(minRoughnessGrid);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void CleanFifthGridOnCellClick(object sender, DataGridViewCellEventArgs e)
 		{
-			CleanGrid(coatingGrid);
+			CleanGrid(materialRemovalAllowanceGrid);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void CleanFirstGridOnCellClick(object sender, DataGridViewCellEventArgs e)
 		{
-			CleanGrid(firstGrid);
+			CleanGrid(roughnessSpacingGrid);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void CleanSecondGridOnCellClick(object sender, DataGridViewCellEventArgs e)
 		{
-			CleanGrid(roughnessGrid);
+			CleanGrid(otherRoughnessGrid);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void CleanFourthGridOnCellClick(object sender, DataGridViewCellEventArgs e)
 		{
-			CleanGrid(fourthGrid);
+			CleanGrid(productionMethodGrid);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void CleanThirdGridOnCellClick(object sender, DataGridViewCellEventArgs e)
 		{
-			CleanGrid(colorGrid);
+			CleanGrid(samplingLengthGrid);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -313,13 +313,13 @@ namespace DraveTra.QuaneRa
 			bool flag = false;
 			while (true)
 			{
-				for (int i = 0; i <= layersGrid.Rows.Count - 1; i++)
+				for (int i = 0; i <= behaviourSymbolsGrid.Rows.Count - 1; i++)
 				{
 					try
 					{
 						// The match ignores case, so "Proposal2" also counts as taken. Empty cells
 						// throw here, and the empty catch skips them.
-						if (layersGrid.Rows[i].Cells[0].Value.ToString().ToLower() == "proposal" + num)
+						if (behaviourSymbolsGrid.Rows[i].Cells[0].Value.ToString().ToLower() == "proposal" + num)
 						{
 							flag = true;
 							break;

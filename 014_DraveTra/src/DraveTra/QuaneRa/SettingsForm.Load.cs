@@ -93,44 +93,44 @@ namespace DraveTra.QuaneRa
                     break;
             }
 
-            this.showPreviewCheckBox.Checked = addin.GetOptions().RegenUpdate;
-            this.strictCheckBox.Checked = addin.GetOptions().SavePos;
-            this.keepOpenCheckBox.Checked = addin.GetOptions().ScanInFirstView;
-            this.autoSaveCheckBox.Checked = addin.GetOptions().UseAllSheets;
-            this.metricCheckBox.Checked = addin.GetOptions().UseLayer;
-            this.verboseCheckBox.Checked = addin.GetOptions().UseMainSymbolAsEmpty;
+            this.regenUpdateCheckBox.Checked = addin.GetOptions().RegenUpdate;
+            this.savePositionCheckBox.Checked = addin.GetOptions().SavePos;
+            this.scanInFirstViewCheckBox.Checked = addin.GetOptions().ScanInFirstView;
+            this.useAllSheetsCheckBox.Checked = addin.GetOptions().UseAllSheets;
+            this.useLayerCheckBox.Checked = addin.GetOptions().UseLayer;
+            this.mainSymbolAsEmptyCheckBox.Checked = addin.GetOptions().UseMainSymbolAsEmpty;
 
             // An index outside the list's item range makes SelectedIndex throw
             // ArgumentOutOfRangeException; the catch then picks the fixed default item 5, so the
             // list needs at least six entries.
             try
             {
-                this.materialComboBox.SelectedIndex = addin.GetOptions().SortRa;
+                this.sortRaComboBox.SelectedIndex = addin.GetOptions().SortRa;
             } catch
             {   // standard index
-                this.materialComboBox.SelectedIndex = 5;
+                this.sortRaComboBox.SelectedIndex = 5;
             }
 
             // Same fallback as above; the default item 3 requires at least four entries in this
             // list.
             try
             {
-                this.standardComboBox.SelectedIndex = addin.GetOptions().SortRz;
+                this.sortRzComboBox.SelectedIndex = addin.GetOptions().SortRz;
             } catch  
             {   // standard index
-                this.standardComboBox.SelectedIndex = 3;
+                this.sortRzComboBox.SelectedIndex = 3;
             }
 
             
-            this.noteTextBox.Text = addin.GetOptions().SymbolLayer;
-            this.heightTextBox.Text = addin.GetOptions().TypeFaceName;
+            this.symbolLayerTextBox.Text = addin.GetOptions().SymbolLayer;
+            this.symbolFontTextBox.Text = addin.GetOptions().TypeFaceName;
 
             // Numeric options are turned into text before StripPlaceholders is applied, so the
             // fields always show the value formatted for the current culture.
-            this.primaryFontSizeMm.Text = StripPlaceholders(addin.GetOptions().CharHeight.ToString());
-            this.iniFileTextBox.Text = StripPlaceholders(addin.GetOptions().BracketTypeFaceName);
+            this.symbolCharHeightTextBox.Text = StripPlaceholders(addin.GetOptions().CharHeight.ToString());
+            this.bracketFontTextBox.Text = StripPlaceholders(addin.GetOptions().BracketTypeFaceName);
 
-            this.pathTextBox.Text = StripPlaceholders(addin.GetOptions().BracketCharHeight.ToString());
+            this.bracketCharHeightTextBox.Text = StripPlaceholders(addin.GetOptions().BracketCharHeight.ToString());
             this.countTextBox.Text = StripPlaceholders(addin.GetOptions().SymbolCount);
             string[] myTags;
             int i;
@@ -140,92 +140,92 @@ namespace DraveTra.QuaneRa
             // the section has keys, otherwise the indexer throws. A missing section makes the
             // Sections lookup yield null and Select throw.
             myTags = addin.GetOptions().iniData.Sections["Max"].Select(k => k.KeyName).ToArray();
-            lubricationGrid.Rows.Clear();
+            maxRoughnessGrid.Rows.Clear();
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
             {
-                lubricationGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().MaximumRoughness[i]));
+                maxRoughnessGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().MaximumRoughness[i]));
                 // The key column is locked and greyed so only the value column can be edited; the
                 // same styling is repeated for every grid below.
-                lubricationGrid.Rows[i].Cells[0].ReadOnly = true;
-                lubricationGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
-                lubricationGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
+                maxRoughnessGrid.Rows[i].Cells[0].ReadOnly = true;
+                maxRoughnessGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
+                maxRoughnessGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
 
             }
 
 
             myTags = addin.GetOptions().iniData.Sections["Min"].Select(k => k.KeyName).ToArray();
-            adhesionGrid.Rows.Clear();
+            minRoughnessGrid.Rows.Clear();
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
             {
-                adhesionGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().MinimumRoughness[i]));
-                adhesionGrid.Rows[i].Cells[0].ReadOnly = true;
-                adhesionGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
-                adhesionGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
+                minRoughnessGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().MinimumRoughness[i]));
+                minRoughnessGrid.Rows[i].Cells[0].ReadOnly = true;
+                minRoughnessGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
+                minRoughnessGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
 
             }
 
             myTags = addin.GetOptions().iniData.Sections["MaterialRemovalAllowance"].Select(k => k.KeyName).ToArray();
-            coatingGrid.Rows.Clear();
+            materialRemovalAllowanceGrid.Rows.Clear();
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
             {
-                coatingGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().MaterialRemovalAllowance[i]));
-                coatingGrid.Rows[i].Cells[0].ReadOnly = true;
-                coatingGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
-                coatingGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
+                materialRemovalAllowanceGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().MaterialRemovalAllowance[i]));
+                materialRemovalAllowanceGrid.Rows[i].Cells[0].ReadOnly = true;
+                materialRemovalAllowanceGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
+                materialRemovalAllowanceGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
 
             }
 
             myTags = addin.GetOptions().iniData.Sections["ProductionMethod"].Select(k => k.KeyName).ToArray();
-            fourthGrid.Rows.Clear();
+            productionMethodGrid.Rows.Clear();
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
             {
-                fourthGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().ProductionMethod[i]));
-                fourthGrid.Rows[i].Cells[0].ReadOnly = true;
-                fourthGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
-                fourthGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
+                productionMethodGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().ProductionMethod[i]));
+                productionMethodGrid.Rows[i].Cells[0].ReadOnly = true;
+                productionMethodGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
+                productionMethodGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
 
             }
 
 
             myTags = addin.GetOptions().iniData.Sections["RoughnessValue"].Select(k => k.KeyName).ToArray();
-            colorGrid.Rows.Clear();
+            samplingLengthGrid.Rows.Clear();
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
             {
                 // This grid is built from the keys of the RoughnessValue section but takes its
                 // values from SamplingLength, so both lists must stay aligned item by item.
-                colorGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().SamplingLength[i]));
-                colorGrid.Rows[i].Cells[0].ReadOnly = true;
-                colorGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
-                colorGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
+                samplingLengthGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().SamplingLength[i]));
+                samplingLengthGrid.Rows[i].Cells[0].ReadOnly = true;
+                samplingLengthGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
+                samplingLengthGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
 
             }
 
             myTags = addin.GetOptions().iniData.Sections["OtherRoughnessValue"].Select(k => k.KeyName).ToArray();
-            roughnessGrid.Rows.Clear();
+            otherRoughnessGrid.Rows.Clear();
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
             {
-                roughnessGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().OtherRoughnessValue[i]));
-                roughnessGrid.Rows[i].Cells[0].ReadOnly = true;
-                roughnessGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
-                roughnessGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
+                otherRoughnessGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().OtherRoughnessValue[i]));
+                otherRoughnessGrid.Rows[i].Cells[0].ReadOnly = true;
+                otherRoughnessGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
+                otherRoughnessGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
 
             }
 
             myTags = addin.GetOptions().iniData.Sections["RoughnessSpacing"].Select(k => k.KeyName).ToArray();
-            firstGrid.Rows.Clear();
+            roughnessSpacingGrid.Rows.Clear();
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
             {
-                firstGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().RoughnessSpacing[i]));
-                firstGrid.Rows[i].Cells[0].ReadOnly = true;
-                firstGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
-                firstGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
+                roughnessSpacingGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().RoughnessSpacing[i]));
+                roughnessSpacingGrid.Rows[i].Cells[0].ReadOnly = true;
+                roughnessSpacingGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
+                roughnessSpacingGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
 
             }
 
@@ -239,14 +239,14 @@ namespace DraveTra.QuaneRa
                     break;
                 case SFSymbolStandard.Standard_1302_2002:
                     MainSign.SetImage("DraveTra.QuaneRa.activesign_1302_2.bmp", logoBox);
-                    colorGroup.Visible = false;
-                    thicknessGroup.Visible = false;
+                    samplingLengthGroup.Visible = false;
+                    roughnessSpacingGroup.Visible = false;
                     break;
                 case SFSymbolStandard.Standard_21920_1:
                     MainSign.SetImage("DraveTra.QuaneRa.activesign_21920_1.bmp", logoBox);
-                    colorGroup.Visible = false;
-                    thicknessGroup.Visible = false;
-                    coatingGroup.Visible = false;
+                    samplingLengthGroup.Visible = false;
+                    roughnessSpacingGroup.Visible = false;
+                    materialRemovalAllowanceGroup.Visible = false;
                     break;
                 default:
                     break;
@@ -255,7 +255,7 @@ namespace DraveTra.QuaneRa
 
 
             myTags = addin.GetOptions().iniData.Sections[Constants.KantenAngaben].Select(k => k.KeyName).ToArray();
-            exclusionsGrid.Rows.Clear();
+            edgeSpecificationsGrid.Rows.Clear();
 
             // When the edge-specification section has no keys, built-in names and values are shown
             // instead. The two arrays are paired by index and must keep the same length.
@@ -263,10 +263,10 @@ namespace DraveTra.QuaneRa
             {
                 for (i = 0; i <= myTags.GetLength(0) - 1; i++)
                 {
-                    exclusionsGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().Kantenangaben[i]));
-                    exclusionsGrid.Rows[i].Cells[0].ReadOnly = true;
-                    exclusionsGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
-                    exclusionsGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
+                    edgeSpecificationsGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().Kantenangaben[i]));
+                    edgeSpecificationsGrid.Rows[i].Cells[0].ReadOnly = true;
+                    edgeSpecificationsGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
+                    edgeSpecificationsGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
 
                 }
             }
@@ -277,10 +277,10 @@ namespace DraveTra.QuaneRa
 
                 for (i = 0; i <= namen.GetLength(0) - 1; i++)
                 {
-                    exclusionsGrid.Rows.Add(namen[i], StripPlaceholders(geiwerte[i]));
-                    exclusionsGrid.Rows[i].Cells[0].ReadOnly = true;
-                    exclusionsGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
-                    exclusionsGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
+                    edgeSpecificationsGrid.Rows.Add(namen[i], StripPlaceholders(geiwerte[i]));
+                    edgeSpecificationsGrid.Rows[i].Cells[0].ReadOnly = true;
+                    edgeSpecificationsGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
+                    edgeSpecificationsGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
                 }
             }
 
@@ -299,7 +299,7 @@ namespace DraveTra.QuaneRa
 
             string[] liste = addin.GetOptions().iniData.Sections.Select(m => m.SectionName).ToArray();
 
-            layersGrid.Rows.Clear();
+            behaviourSymbolsGrid.Rows.Clear();
 
             for (i = 0; i <= liste.GetLength(0) - 1; i++)
             {
@@ -325,12 +325,12 @@ namespace DraveTra.QuaneRa
                     // Only the first cell is filled here; columns 1 to 6 and the named columns
                     // below are set per cell, so the column layout of the grid has to match these
                     // indexes.
-                    layersGrid.Rows.Add(StripPlaceholders(liste[i]));
-                    layersGrid.Rows[rowCount].Cells[0].ReadOnly = true;
-                    layersGrid.Rows[rowCount].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
-                    layersGrid.Rows[rowCount].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
+                    behaviourSymbolsGrid.Rows.Add(StripPlaceholders(liste[i]));
+                    behaviourSymbolsGrid.Rows[rowCount].Cells[0].ReadOnly = true;
+                    behaviourSymbolsGrid.Rows[rowCount].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
+                    behaviourSymbolsGrid.Rows[rowCount].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
 
-                    comboBoxCell = (DataGridViewComboBoxCell)layersGrid.Rows[rowCount].Cells[1];
+                    comboBoxCell = (DataGridViewComboBoxCell)behaviourSymbolsGrid.Rows[rowCount].Cells[1];
 
                     writedefault = false;
 
@@ -434,24 +434,24 @@ namespace DraveTra.QuaneRa
                     // them.
                     if (!writedefault)
                     {
-                        layersGrid.Rows[rowCount].Cells[2].Value = "";
-                        layersGrid.Rows[rowCount].Cells[2].ReadOnly = true;
-                        layersGrid.Rows[rowCount].Cells[2].Style.BackColor = System.Drawing.Color.Silver;
-                        layersGrid.Rows[rowCount].Cells[3].Value = "";
-                        layersGrid.Rows[rowCount].Cells[3].ReadOnly = true;
-                        layersGrid.Rows[rowCount].Cells[3].Style.BackColor = System.Drawing.Color.Silver;
+                        behaviourSymbolsGrid.Rows[rowCount].Cells[2].Value = "";
+                        behaviourSymbolsGrid.Rows[rowCount].Cells[2].ReadOnly = true;
+                        behaviourSymbolsGrid.Rows[rowCount].Cells[2].Style.BackColor = System.Drawing.Color.Silver;
+                        behaviourSymbolsGrid.Rows[rowCount].Cells[3].Value = "";
+                        behaviourSymbolsGrid.Rows[rowCount].Cells[3].ReadOnly = true;
+                        behaviourSymbolsGrid.Rows[rowCount].Cells[3].Style.BackColor = System.Drawing.Color.Silver;
                     } else
                     {
-                        layersGrid.Rows[rowCount].Cells[2].Value = StripPlaceholders(valueb);
-                        layersGrid.Rows[rowCount].Cells[3].Value = StripPlaceholders(valueg);
+                        behaviourSymbolsGrid.Rows[rowCount].Cells[2].Value = StripPlaceholders(valueb);
+                        behaviourSymbolsGrid.Rows[rowCount].Cells[3].Value = StripPlaceholders(valueg);
 
                     }
 
 
-                    layersGrid.Rows[rowCount].Cells[4].Value = StripPlaceholders(valued);
-                    layersGrid.Rows[rowCount].Cells[5].Value = StripPlaceholders(valuee);
+                    behaviourSymbolsGrid.Rows[rowCount].Cells[4].Value = StripPlaceholders(valued);
+                    behaviourSymbolsGrid.Rows[rowCount].Cells[5].Value = StripPlaceholders(valuee);
 
-                    comboBoxCell = (DataGridViewComboBoxCell)layersGrid.Rows[rowCount].Cells[6];
+                    comboBoxCell = (DataGridViewComboBoxCell)behaviourSymbolsGrid.Rows[rowCount].Cells[6];
                     // Any value other than the two known flags, including a missing one, is shown
                     // as inactive.
                     switch (valueaktive)
@@ -471,29 +471,29 @@ namespace DraveTra.QuaneRa
                     // Any non-zero bracket value counts as true; the same applies to the
                     // visibility flag.
                     bool bn = Convert.ToBoolean(valueBracket);
-                    (layersGrid.Rows[rowCount].Cells[Constants.KLAMMER] as DataGridViewCheckBoxCell).Value = bn;
-                    layersGrid.Rows[rowCount].Cells[Constants.HOEHE].Value = valueHeight.ToString();
-                    (layersGrid.Rows[rowCount].Cells[Constants.VISIBLE] as DataGridViewCheckBoxCell).Value = Convert.ToBoolean(valueVisible);
+                    (behaviourSymbolsGrid.Rows[rowCount].Cells[Constants.KLAMMER] as DataGridViewCheckBoxCell).Value = bn;
+                    behaviourSymbolsGrid.Rows[rowCount].Cells[Constants.HOEHE].Value = valueHeight.ToString();
+                    (behaviourSymbolsGrid.Rows[rowCount].Cells[Constants.VISIBLE] as DataGridViewCheckBoxCell).Value = Convert.ToBoolean(valueVisible);
 
 
                     // The cell was just set to a boxed bool, so this check always passes. Without
                     // a bracket, height and visibility are greyed and locked; with one they become
                     // editable.
-                    if ((layersGrid.Rows[rowCount].Cells[Constants.KLAMMER] as DataGridViewCheckBoxCell).Value != null)
+                    if ((behaviourSymbolsGrid.Rows[rowCount].Cells[Constants.KLAMMER] as DataGridViewCheckBoxCell).Value != null)
                     {
                         if (bn == false)
                         {
-                            layersGrid.Rows[rowCount].Cells[Constants.HOEHE].Style.BackColor = System.Drawing.Color.Silver;
-                            layersGrid.Rows[rowCount].Cells[Constants.VISIBLE].Style.BackColor = System.Drawing.Color.Silver;
-                            layersGrid.Rows[rowCount].Cells[Constants.HOEHE].ReadOnly = true;
-                            layersGrid.Rows[rowCount].Cells[Constants.VISIBLE].ReadOnly = true;
+                            behaviourSymbolsGrid.Rows[rowCount].Cells[Constants.HOEHE].Style.BackColor = System.Drawing.Color.Silver;
+                            behaviourSymbolsGrid.Rows[rowCount].Cells[Constants.VISIBLE].Style.BackColor = System.Drawing.Color.Silver;
+                            behaviourSymbolsGrid.Rows[rowCount].Cells[Constants.HOEHE].ReadOnly = true;
+                            behaviourSymbolsGrid.Rows[rowCount].Cells[Constants.VISIBLE].ReadOnly = true;
                         }
                         else
                         {
-                            layersGrid.Rows[rowCount].Cells[Constants.HOEHE].Style.BackColor = System.Drawing.Color.White;
-                            layersGrid.Rows[rowCount].Cells[Constants.VISIBLE].Style.BackColor = System.Drawing.Color.White;
-                            layersGrid.Rows[rowCount].Cells[Constants.HOEHE].ReadOnly = false;
-                            layersGrid.Rows[rowCount].Cells[Constants.VISIBLE].ReadOnly = false;
+                            behaviourSymbolsGrid.Rows[rowCount].Cells[Constants.HOEHE].Style.BackColor = System.Drawing.Color.White;
+                            behaviourSymbolsGrid.Rows[rowCount].Cells[Constants.VISIBLE].Style.BackColor = System.Drawing.Color.White;
+                            behaviourSymbolsGrid.Rows[rowCount].Cells[Constants.HOEHE].ReadOnly = false;
+                            behaviourSymbolsGrid.Rows[rowCount].Cells[Constants.VISIBLE].ReadOnly = false;
                         }
                     }
 

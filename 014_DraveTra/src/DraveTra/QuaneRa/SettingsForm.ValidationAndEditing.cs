@@ -26,46 +26,46 @@ namespace DraveTra.QuaneRa
             // Colours are reset first so that marks from an earlier run do not stay once an entry
             // has been corrected.
             ResetCellColors();
-            // When the groups box is checked, the font, size and ini fields are not checked. The
-            // count field below is always checked.
+            // When the groups box is checked, the symbol's and the bracket's font and character
+            // height fields are not checked. The count field below is always checked.
             if (!this.disableGroupsBox.Checked)
             {
                 double dOut;
-                if (this.pathTextBox.Text != "")
+                if (this.bracketCharHeightTextBox.Text != "")
                 {
-                    if (!double.TryParse(this.pathTextBox.Text, out dOut))
+                    if (!double.TryParse(this.bracketCharHeightTextBox.Text, out dOut))
                     {
                         bres = false;
-                        this.pathTextBox.BackColor = Color.Tomato;
+                        this.bracketCharHeightTextBox.BackColor = Color.Tomato;
                     }
                 }
                 else
                 {
                     bres = false;
-                    this.pathTextBox.BackColor = Color.Tomato;
+                    this.bracketCharHeightTextBox.BackColor = Color.Tomato;
                 }
-                if (this.primaryFontSizeMm.Text != "")
+                if (this.symbolCharHeightTextBox.Text != "")
                 {
-                    if (!double.TryParse(this.primaryFontSizeMm.Text, out dOut))
+                    if (!double.TryParse(this.symbolCharHeightTextBox.Text, out dOut))
                     {
                         bres = false;
-                        this.primaryFontSizeMm.BackColor = Color.Tomato;
+                        this.symbolCharHeightTextBox.BackColor = Color.Tomato;
                     }
                 }
                 else
                 {
                     bres = false;
-                    this.primaryFontSizeMm.BackColor = Color.Tomato;
+                    this.symbolCharHeightTextBox.BackColor = Color.Tomato;
                 }
-                if (this.iniFileTextBox.Text == "")
+                if (this.bracketFontTextBox.Text == "")
                 {
                     bres = false;
-                    this.iniFileTextBox.BackColor = Color.Tomato;
+                    this.bracketFontTextBox.BackColor = Color.Tomato;
                 }
-                if (this.heightTextBox.Text == "")
+                if (this.symbolFontTextBox.Text == "")
                 {
                     bres = false;
-                    this.heightTextBox.BackColor = Color.Tomato;
+                    this.symbolFontTextBox.BackColor = Color.Tomato;
                 }
             }
             int iout;
@@ -86,7 +86,7 @@ namespace DraveTra.QuaneRa
             #region DataGridView
             // The last grid row is skipped, because it is the grid's placeholder row for new
             // entries.
-            for (int i = 0; i <= layersGrid.Rows.Count - 2; i++)
+            for (int i = 0; i <= behaviourSymbolsGrid.Rows.Count - 2; i++)
             {
                 // Any exception on a row is swallowed, so a faulty row stops being checked partway
                 // and keeps whatever marks it already has.
@@ -94,80 +94,80 @@ namespace DraveTra.QuaneRa
                 {
                     // Rows with an empty first cell are not checked at all, including their
                     // required columns.
-                    if (this.layersGrid.Rows[i].Cells[0].Value == null)
+                    if (this.behaviourSymbolsGrid.Rows[i].Cells[0].Value == null)
                     {
                         continue;
                     }
-                    if (this.layersGrid.Rows[i].Cells[0].Value != null && this.layersGrid.Rows[i].Cells[0].Value.ToString().ToLower().StartsWith(RenderResource.对象_无对象))
+                    if (this.behaviourSymbolsGrid.Rows[i].Cells[0].Value != null && this.behaviourSymbolsGrid.Rows[i].Cells[0].Value.ToString().ToLower().StartsWith(RenderResource.对象_无对象))
                     {
                         bres = false;
-                        this.layersGrid.Rows[i].Cells[0].Style.BackColor = Color.Tomato;
+                        this.behaviourSymbolsGrid.Rows[i].Cells[0].Style.BackColor = Color.Tomato;
                     }
                     // When column 1 holds the 看符方式_带线 value, columns 2 and 3 must be filled and
                     // column 0 must start with the 对象_带弯折的引线_不带基准 prefix.
-                    if (this.layersGrid.Rows[i].Cells[1].Value != null && this.layersGrid.Rows[i].Cells[1].Value.ToString() == RenderResource.看符方式_带线)
+                    if (this.behaviourSymbolsGrid.Rows[i].Cells[1].Value != null && this.behaviourSymbolsGrid.Rows[i].Cells[1].Value.ToString() == RenderResource.看符方式_带线)
                     {
-                        if (this.layersGrid.Rows[i].Cells[2].Value == null)
+                        if (this.behaviourSymbolsGrid.Rows[i].Cells[2].Value == null)
                         {
                             bres = false;
-                            this.layersGrid.Rows[i].Cells[2].Style.BackColor = Color.Tomato;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[2].Style.BackColor = Color.Tomato;
                         }
-                        if (this.layersGrid.Rows[i].Cells[3].Value == null)
+                        if (this.behaviourSymbolsGrid.Rows[i].Cells[3].Value == null)
                         {
                             bres = false;
-                            this.layersGrid.Rows[i].Cells[3].Style.BackColor = Color.Tomato;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[3].Style.BackColor = Color.Tomato;
                         }
 
-                        if (this.layersGrid.Rows[i].Cells[0].Value == null)
+                        if (this.behaviourSymbolsGrid.Rows[i].Cells[0].Value == null)
                         {
                             bres = false;
-                            this.layersGrid.Rows[i].Cells[0].Style.BackColor = Color.Tomato;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[0].Style.BackColor = Color.Tomato;
                         }
-                        else if (!this.layersGrid.Rows[i].Cells[0].Value.ToString().ToLower().StartsWith(RenderResource.对象_带弯折的引线_不带基准))
+                        else if (!this.behaviourSymbolsGrid.Rows[i].Cells[0].Value.ToString().ToLower().StartsWith(RenderResource.对象_带弯折的引线_不带基准))
                         {
                             bres = false;
-                            this.layersGrid.Rows[i].Cells[0].Style.BackColor = Color.Tomato;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[0].Style.BackColor = Color.Tomato;
                         }
                     }
-                    if (this.layersGrid.Rows[i].Cells[4].Value == null)
+                    if (this.behaviourSymbolsGrid.Rows[i].Cells[4].Value == null)
                     {
                         bres = false;
-                        this.layersGrid.Rows[i].Cells[4].Style.BackColor = Color.Tomato;
+                        this.behaviourSymbolsGrid.Rows[i].Cells[4].Style.BackColor = Color.Tomato;
                     }
-                    if (this.layersGrid.Rows[i].Cells[5].Value == null)
+                    if (this.behaviourSymbolsGrid.Rows[i].Cells[5].Value == null)
                     {
                         bres = false;
-                        this.layersGrid.Rows[i].Cells[5].Style.BackColor = Color.Tomato;
+                        this.behaviourSymbolsGrid.Rows[i].Cells[5].Style.BackColor = Color.Tomato;
                     }
-                    if (this.layersGrid.Rows[i].Cells[6].Value == null)
+                    if (this.behaviourSymbolsGrid.Rows[i].Cells[6].Value == null)
                     {
                         bres = false;
-                        this.layersGrid.Rows[i].Cells[6].Style.BackColor = Color.Tomato;
+                        this.behaviourSymbolsGrid.Rows[i].Cells[6].Style.BackColor = Color.Tomato;
                     }
 
                     #region 是否单值节标注,最大值，最小值不能为空
                     // Column 13 is the checkbox that enables columns 14 and 15. Column 14 must
                     // hold a value, and it must be at least 1 when the box is checked.
                     bool bCell13 = false;
-                    if (this.layersGrid.Rows[i].Cells[13].Value == null)
+                    if (this.behaviourSymbolsGrid.Rows[i].Cells[13].Value == null)
                     {
                         bres = false;
-                        this.layersGrid.Rows[i].Cells[13].Style.BackColor = Color.Tomato;
+                        this.behaviourSymbolsGrid.Rows[i].Cells[13].Style.BackColor = Color.Tomato;
                     }
                     else
                     {
-                        bCell13 = Convert.ToBoolean(((DataGridViewCheckBoxCell)this.layersGrid.Rows[i].Cells[13]).Value);
+                        bCell13 = Convert.ToBoolean(((DataGridViewCheckBoxCell)this.behaviourSymbolsGrid.Rows[i].Cells[13]).Value);
                     }
 
-                    if ((this.layersGrid.Rows[i].Cells[14].Value == null) || (bCell13 && (Convert.ToInt32(this.layersGrid.Rows[i].Cells[14].Value) < 1)))
+                    if ((this.behaviourSymbolsGrid.Rows[i].Cells[14].Value == null) || (bCell13 && (Convert.ToInt32(this.behaviourSymbolsGrid.Rows[i].Cells[14].Value) < 1)))
                     {
                         bres = false;
-                        this.layersGrid.Rows[i].Cells[14].Style.BackColor = Color.Tomato;
+                        this.behaviourSymbolsGrid.Rows[i].Cells[14].Style.BackColor = Color.Tomato;
                     }
-                    if (this.layersGrid.Rows[i].Cells[15].Value == null)
+                    if (this.behaviourSymbolsGrid.Rows[i].Cells[15].Value == null)
                     {
                         bres = false;
-                        this.layersGrid.Rows[i].Cells[15].Style.BackColor = Color.Tomato;
+                        this.behaviourSymbolsGrid.Rows[i].Cells[15].Style.BackColor = Color.Tomato;
                     }
                     #endregion
                 }
@@ -182,83 +182,83 @@ namespace DraveTra.QuaneRa
         }
         private void ResetCellColors()
         {
-            pathTextBox.BackColor = Color.White;
-            primaryFontSizeMm.BackColor = Color.White;
-            iniFileTextBox.BackColor = Color.White;
-            heightTextBox.BackColor = Color.White;
+            bracketCharHeightTextBox.BackColor = Color.White;
+            symbolCharHeightTextBox.BackColor = Color.White;
+            bracketFontTextBox.BackColor = Color.White;
+            symbolFontTextBox.BackColor = Color.White;
             countTextBox.BackColor = Color.White;
 
 
-            for (int i = 0; i <= this.layersGrid.Rows.Count - 1; i++)
+            for (int i = 0; i <= this.behaviourSymbolsGrid.Rows.Count - 1; i++)
             {
                 try
                 {
                     // BlueViolet text marks a cell that is shown grey, so its background returns
                     // to Silver rather than White.
-                    if (this.layersGrid.Rows[i].Cells[0].Style.ForeColor == Color.BlueViolet)
+                    if (this.behaviourSymbolsGrid.Rows[i].Cells[0].Style.ForeColor == Color.BlueViolet)
                     {
-                        this.layersGrid.Rows[i].Cells[0].Style.BackColor = Color.Silver;
+                        this.behaviourSymbolsGrid.Rows[i].Cells[0].Style.BackColor = Color.Silver;
                     }
                     else
                     {
-                        this.layersGrid.Rows[i].Cells[0].Style.BackColor = Color.White;
+                        this.behaviourSymbolsGrid.Rows[i].Cells[0].Style.BackColor = Color.White;
                     }
-                    if (this.layersGrid.Rows[i].Cells[1].Style.ForeColor == Color.BlueViolet)
+                    if (this.behaviourSymbolsGrid.Rows[i].Cells[1].Style.ForeColor == Color.BlueViolet)
                     {
-                        this.layersGrid.Rows[i].Cells[1].Style.BackColor = Color.Silver;
+                        this.behaviourSymbolsGrid.Rows[i].Cells[1].Style.BackColor = Color.Silver;
                     }
                     else
                     {
-                        this.layersGrid.Rows[i].Cells[1].Style.BackColor = Color.White;
+                        this.behaviourSymbolsGrid.Rows[i].Cells[1].Style.BackColor = Color.White;
                     }
                     // Columns 2 and 3 are greyed unless column 1 holds the 看符方式_带线 value. An empty
                     // column 1 leaves them white.
-                    if (this.layersGrid.Rows[i].Cells[1].Value != null)
+                    if (this.behaviourSymbolsGrid.Rows[i].Cells[1].Value != null)
                     {
-                        if (this.layersGrid.Rows[i].Cells[1].Value.ToString() == RenderResource.看符方式_带线)
+                        if (this.behaviourSymbolsGrid.Rows[i].Cells[1].Value.ToString() == RenderResource.看符方式_带线)
                         {
-                            this.layersGrid.Rows[i].Cells[2].Style.BackColor = Color.White;
-                            this.layersGrid.Rows[i].Cells[3].Style.BackColor = Color.White;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[2].Style.BackColor = Color.White;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[3].Style.BackColor = Color.White;
                         }
                         else
                         {
-                            this.layersGrid.Rows[i].Cells[2].Style.BackColor = Color.Silver;
-                            this.layersGrid.Rows[i].Cells[3].Style.BackColor = Color.Silver;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[2].Style.BackColor = Color.Silver;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[3].Style.BackColor = Color.Silver;
                         }
                     }
                     else
                     {
-                        this.layersGrid.Rows[i].Cells[2].Style.BackColor = Color.White;
-                        this.layersGrid.Rows[i].Cells[3].Style.BackColor = Color.White;
+                        this.behaviourSymbolsGrid.Rows[i].Cells[2].Style.BackColor = Color.White;
+                        this.behaviourSymbolsGrid.Rows[i].Cells[3].Style.BackColor = Color.White;
                     }
 
-                    if (this.layersGrid.Rows[i].Cells[4] != null)
-                    { this.layersGrid.Rows[i].Cells[4].Style.BackColor = Color.White; }
+                    if (this.behaviourSymbolsGrid.Rows[i].Cells[4] != null)
+                    { this.behaviourSymbolsGrid.Rows[i].Cells[4].Style.BackColor = Color.White; }
 
-                    if (this.layersGrid.Rows[i].Cells[5] != null)
-                    { this.layersGrid.Rows[i].Cells[5].Style.BackColor = Color.White; }
+                    if (this.behaviourSymbolsGrid.Rows[i].Cells[5] != null)
+                    { this.behaviourSymbolsGrid.Rows[i].Cells[5].Style.BackColor = Color.White; }
 
-                    if (this.layersGrid.Rows[i].Cells[6] != null)
-                    { this.layersGrid.Rows[i].Cells[6].Style.BackColor = Color.White; }
+                    if (this.behaviourSymbolsGrid.Rows[i].Cells[6] != null)
+                    { this.behaviourSymbolsGrid.Rows[i].Cells[6].Style.BackColor = Color.White; }
 
                     // A checkbox left unchecked locks columns 14 and 15 and greys them. A checked
                     // box unlocks them. A null value leaves them unchanged.
-                    if (((DataGridViewCheckBoxCell)this.layersGrid.Rows[i].Cells[13]).Value != null)
+                    if (((DataGridViewCheckBoxCell)this.behaviourSymbolsGrid.Rows[i].Cells[13]).Value != null)
                     {
-                        if (!Convert.ToBoolean(((DataGridViewCheckBoxCell)this.layersGrid.Rows[i].Cells[13]).Value))
+                        if (!Convert.ToBoolean(((DataGridViewCheckBoxCell)this.behaviourSymbolsGrid.Rows[i].Cells[13]).Value))
                         {
-                            this.layersGrid.Rows[i].Cells[14].Style.BackColor = Color.Silver;
-                            this.layersGrid.Rows[i].Cells[15].Style.BackColor = Color.Silver;
-                            this.layersGrid.Rows[i].Cells[14].ReadOnly = true;
-                            this.layersGrid.Rows[i].Cells[15].ReadOnly = true;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[14].Style.BackColor = Color.Silver;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[15].Style.BackColor = Color.Silver;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[14].ReadOnly = true;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[15].ReadOnly = true;
                           
                         }
                         else
                         {
-                            this.layersGrid.Rows[i].Cells[14].Style.BackColor = Color.White;
-                            this.layersGrid.Rows[i].Cells[15].Style.BackColor = Color.White;
-                            this.layersGrid.Rows[i].Cells[14].ReadOnly = false;
-                            this.layersGrid.Rows[i].Cells[15].ReadOnly = false;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[14].Style.BackColor = Color.White;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[15].Style.BackColor = Color.White;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[14].ReadOnly = false;
+                            this.behaviourSymbolsGrid.Rows[i].Cells[15].ReadOnly = false;
                             
                         }
                     }
@@ -347,28 +347,28 @@ namespace DraveTra.QuaneRa
         }
         private void OnPrimaryFontClick(object sender, EventArgs e)
         {
-            PWFontDialog pWFontDialog = new PWFontDialog(heightTextBox.Text, primaryFontSizeMm.Text);
+            PWFontDialog pWFontDialog = new PWFontDialog(symbolFontTextBox.Text, symbolCharHeightTextBox.Text);
            if(pWFontDialog.ShowDialog() == DialogResult.OK)
             {
                 // If nothing is selected in the list, the typed list text is used as the font
                 // name.
-                heightTextBox.Text = pWFontDialog.fontListBox.SelectedItem == null ? pWFontDialog.fontListBox.Text : pWFontDialog.fontListBox.SelectedItem.ToString();
+                symbolFontTextBox.Text = pWFontDialog.fontListBox.SelectedItem == null ? pWFontDialog.fontListBox.Text : pWFontDialog.fontListBox.SelectedItem.ToString();
                 // The dialog's size text is divided by 1000 before it is stored, so a size of
                 // "3,5" is written back as "0,0035". The comma is restored as the decimal mark.
-                primaryFontSizeMm.Text = (Convert.ToDouble(pWFontDialog.tb_sizeMM.Text.ToString().Replace(",", ".")) / 1000).ToString().Replace(".", ",");
+                symbolCharHeightTextBox.Text = (Convert.ToDouble(pWFontDialog.tb_sizeMM.Text.ToString().Replace(",", ".")) / 1000).ToString().Replace(".", ",");
                 
 
             }
         }
         private void OnSecondaryFontClick(object sender, EventArgs e)
         {
-            PWFontDialog pWFontDialog = new PWFontDialog(iniFileTextBox.Text, pathTextBox.Text);
+            PWFontDialog pWFontDialog = new PWFontDialog(bracketFontTextBox.Text, bracketCharHeightTextBox.Text);
             if (pWFontDialog.ShowDialog() == DialogResult.OK)
             {
-                iniFileTextBox.Text = pWFontDialog.fontListBox.SelectedItem == null ? pWFontDialog.fontListBox.Text : pWFontDialog.fontListBox.SelectedItem.ToString();
+                bracketFontTextBox.Text = pWFontDialog.fontListBox.SelectedItem == null ? pWFontDialog.fontListBox.Text : pWFontDialog.fontListBox.SelectedItem.ToString();
                 // This uses the same conversion as the primary font: the dialog size is divided by
                 // 1000 and written with a comma.
-                pathTextBox.Text = (Convert.ToDouble(pWFontDialog.tb_sizeMM.Text.ToString().Replace(",", ".")) / 1000).ToString().Replace(".", ",");
+                bracketCharHeightTextBox.Text = (Convert.ToDouble(pWFontDialog.tb_sizeMM.Text.ToString().Replace(",", ".")) / 1000).ToString().Replace(".", ",");
 
             }
         }
@@ -418,22 +418,22 @@ namespace DraveTra.QuaneRa
         }    
         private void AssignRowNumber(object sender, DataGridViewCellCancelEventArgs e)
         {
-            DataGridViewSelectedCellCollection s = this.exclusionsGrid.SelectedCells;
+            DataGridViewSelectedCellCollection s = this.edgeSpecificationsGrid.SelectedCells;
             if (s.Count > 0)
             {
                 DataGridViewCell selCell = s[0];
                 // Only a row whose number cell is still empty gets a number, one more than the
                 // largest number in the grid.
-                if (this.exclusionsGrid.Rows[selCell.RowIndex].Cells[0].Value == null)
+                if (this.edgeSpecificationsGrid.Rows[selCell.RowIndex].Cells[0].Value == null)
                 {
-                    this.exclusionsGrid.Rows[selCell.RowIndex].Cells[0].Value = FindMaxNumber(exclusionsGrid) + 1;
+                    this.edgeSpecificationsGrid.Rows[selCell.RowIndex].Cells[0].Value = FindMaxNumber(edgeSpecificationsGrid) + 1;
                 }
             }
         }
         private void RenumberRows(object sender, DataGridViewCellEventArgs e)
         {
             // The rows are renumbered after each row change so the sequence stays gapless.
-            UpDataSeqNum(exclusionsGrid);
+            UpDataSeqNum(edgeSpecificationsGrid);
         }
         private void OnOpenIniFileClick(object sender, EventArgs e)
         {
@@ -455,18 +455,18 @@ namespace DraveTra.QuaneRa
             {
                 case 1:
                     // This throws if the changed cell in column 1 is null.
-                    string modelText = this.layersGrid.Rows[e.RowIndex].Cells[e.ColumnIndex].Value.ToString();
+                    string modelText = this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[e.ColumnIndex].Value.ToString();
                     if (modelText == RenderResource.看符方式_带线)
                     {
-                        this.layersGrid.Rows[e.RowIndex].Cells[2].ReadOnly = false;
-                        this.layersGrid.Rows[e.RowIndex].Cells[2].Style.BackColor = Color.White;
-                        this.layersGrid.Rows[e.RowIndex].Cells[3].ReadOnly = false;
-                        this.layersGrid.Rows[e.RowIndex].Cells[3].Style.BackColor = Color.White;
+                        this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[2].ReadOnly = false;
+                        this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[2].Style.BackColor = Color.White;
+                        this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[3].ReadOnly = false;
+                        this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[3].Style.BackColor = Color.White;
                         try
                         {
                             // A missing first cell is replaced by a generated name, which then
                             // gets the prefix.
-                            modelText = this.layersGrid.Rows[e.RowIndex].Cells[0].Value.ToString();
+                            modelText = this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[0].Value.ToString();
                         }
                         catch
                         {
@@ -482,7 +482,7 @@ namespace DraveTra.QuaneRa
                         if (!modelText.ToLower().StartsWith(RenderResource.对象_带弯折的引线_不带基准))
                         {
                             modelText = RenderResource.对象_带弯折的引线_不带基准 + modelText;
-                            this.layersGrid.Rows[e.RowIndex].Cells[0].Value = modelText;
+                            this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[0].Value = modelText;
                         }
                     }
                     else
@@ -491,35 +491,35 @@ namespace DraveTra.QuaneRa
                         {
                             // Leaving 看符方式_带线 strips the prefix and clears columns 2 and 3, then
                             // locks them and greys them.
-                            this.layersGrid.Rows[e.RowIndex].Cells[0].Value = this.layersGrid.Rows[e.RowIndex].Cells[0].Value.ToString().Replace(RenderResource.对象_带弯折的引线_不带基准, "");
+                            this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[0].Value = this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[0].Value.ToString().Replace(RenderResource.对象_带弯折的引线_不带基准, "");
                         }
                         catch { }
-                        this.layersGrid.Rows[e.RowIndex].Cells[2].Value = "";
-                        this.layersGrid.Rows[e.RowIndex].Cells[2].ReadOnly = true;
-                        this.layersGrid.Rows[e.RowIndex].Cells[2].Style.BackColor = Color.Silver;
-                       this.layersGrid.Rows[e.RowIndex].Cells[3].Value = "";
-                        this.layersGrid.Rows[e.RowIndex].Cells[3].ReadOnly = true;
-                        this.layersGrid.Rows[e.RowIndex].Cells[3].Style.BackColor = Color.Silver;
+                        this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[2].Value = "";
+                        this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[2].ReadOnly = true;
+                        this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[2].Style.BackColor = Color.Silver;
+                       this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[3].Value = "";
+                        this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[3].ReadOnly = true;
+                        this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[3].Style.BackColor = Color.Silver;
                     }
                     break;
                 case 7:
                     // This applies the same lock rule for columns 14 and 15 that ResetCellColors
                     // uses, driven by the checkbox in column 13.
-                    if (((DataGridViewCheckBoxCell)this.layersGrid.Rows[e.RowIndex].Cells[13]).Value != null)
+                    if (((DataGridViewCheckBoxCell)this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[13]).Value != null)
                     {
-                        if (!Convert.ToBoolean(((DataGridViewCheckBoxCell)this.layersGrid.Rows[e.RowIndex].Cells[13]).Value))
+                        if (!Convert.ToBoolean(((DataGridViewCheckBoxCell)this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[13]).Value))
                         {
-                            this.layersGrid.Rows[e.RowIndex].Cells[14].Style.BackColor = Color.Silver;
-                            this.layersGrid.Rows[e.RowIndex].Cells[15].Style.BackColor = Color.Silver;
-                            this.layersGrid.Rows[e.RowIndex].Cells[14].ReadOnly = true;
-                            this.layersGrid.Rows[e.RowIndex].Cells[15].ReadOnly = true;
+                            this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[14].Style.BackColor = Color.Silver;
+                            this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[15].Style.BackColor = Color.Silver;
+                            this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[14].ReadOnly = true;
+                            this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[15].ReadOnly = true;
                         }
                         else
                         {
-                            this.layersGrid.Rows[e.RowIndex].Cells[14].Style.BackColor = Color.White;
-                            this.layersGrid.Rows[e.RowIndex].Cells[15].Style.BackColor = Color.White;
-                            this.layersGrid.Rows[e.RowIndex].Cells[14].ReadOnly = false;
-                            this.layersGrid.Rows[e.RowIndex].Cells[15].ReadOnly = false;
+                            this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[14].Style.BackColor = Color.White;
+                            this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[15].Style.BackColor = Color.White;
+                            this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[14].ReadOnly = false;
+                            this.behaviourSymbolsGrid.Rows[e.RowIndex].Cells[15].ReadOnly = false;
                         }
                     }
                     break;
@@ -534,9 +534,9 @@ namespace DraveTra.QuaneRa
             if (isReady) return;
             // Pending edits in the current cell, such as a checkbox toggle, are committed at once
             // so that CellValueChanged fires without the user leaving the cell.
-            if (this.layersGrid.CurrentCell.IsInEditMode && this.layersGrid.IsCurrentCellDirty)
+            if (this.behaviourSymbolsGrid.CurrentCell.IsInEditMode && this.behaviourSymbolsGrid.IsCurrentCellDirty)
             {
-                this.layersGrid.EndEdit();
+                this.behaviourSymbolsGrid.EndEdit();
             }
         }
         /// <summary>
