@@ -238,8 +238,8 @@ namespace DraveTra.QuaneRa
       roughnessSpacingGrid.RowTemplate.Height = 20;
       roughnessSpacingGrid.SelectionMode = DataGridViewSelectionMode.CellSelect;
       toolTip.SetToolTip(roughnessSpacingGrid, componentResourceManager.GetString("XfA6XKYNUY.ToolTip"));
-      roughnessSpacingGrid.CellBeginEdit += new DataGridViewCellCancelEventHandler(AutoNumberFirstGrid);
-      roughnessSpacingGrid.CellEndEdit += new DataGridViewCellEventHandler(CleanFirstGridOnCellClick);
+      roughnessSpacingGrid.CellBeginEdit += new DataGridViewCellCancelEventHandler(AutoNumberRoughnessSpacingGrid);
+      roughnessSpacingGrid.CellEndEdit += new DataGridViewCellEventHandler(CleanRoughnessSpacingGridOnEndEdit);
       dataGridViewCellStyle1.BackColor = Color.Silver;
       roughnessSpacingNameColumn.DefaultCellStyle = dataGridViewCellStyle1;
       componentResourceManager.ApplyResources(roughnessSpacingNameColumn, "V3M6SW4KwF");
@@ -269,8 +269,8 @@ namespace DraveTra.QuaneRa
       otherRoughnessGrid.RowTemplate.Height = 20;
       otherRoughnessGrid.SelectionMode = DataGridViewSelectionMode.CellSelect;
       toolTip.SetToolTip(otherRoughnessGrid, componentResourceManager.GetString("Deg6dqa9Nd.ToolTip"));
-      otherRoughnessGrid.CellBeginEdit += new DataGridViewCellCancelEventHandler(AutoNumberSecondGrid);
-      otherRoughnessGrid.CellEndEdit += new DataGridViewCellEventHandler(CleanSecondGridOnCellClick);
+      otherRoughnessGrid.CellBeginEdit += new DataGridViewCellCancelEventHandler(AutoNumberOtherRoughnessGrid);
+      otherRoughnessGrid.CellEndEdit += new DataGridViewCellEventHandler(CleanOtherRoughnessGridOnEndEdit);
       dataGridViewCellStyle2.BackColor = Color.Silver;
       otherRoughnessNameColumn.DefaultCellStyle = dataGridViewCellStyle2;
       componentResourceManager.ApplyResources(otherRoughnessNameColumn, "LXG64KhNQP");
@@ -300,8 +300,8 @@ namespace DraveTra.QuaneRa
       samplingLengthGrid.RowTemplate.Height = 20;
       samplingLengthGrid.SelectionMode = DataGridViewSelectionMode.CellSelect;
       toolTip.SetToolTip(samplingLengthGrid, componentResourceManager.GetString("e0j6RXkVUZ.ToolTip"));
-      samplingLengthGrid.CellBeginEdit += new DataGridViewCellCancelEventHandler(AutoNumberThirdGrid);
-      samplingLengthGrid.CellEndEdit += new DataGridViewCellEventHandler(CleanThirdGridOnCellClick);
+      samplingLengthGrid.CellBeginEdit += new DataGridViewCellCancelEventHandler(AutoNumberSamplingLengthGrid);
+      samplingLengthGrid.CellEndEdit += new DataGridViewCellEventHandler(CleanSamplingLengthGridOnEndEdit);
       dataGridViewCellStyle3.BackColor = Color.Silver;
       samplingLengthNameColumn.DefaultCellStyle = dataGridViewCellStyle3;
       componentResourceManager.ApplyResources(samplingLengthNameColumn, "jIg65qFWw6");
@@ -331,8 +331,8 @@ namespace DraveTra.QuaneRa
       productionMethodGrid.RowTemplate.Height = 20;
       productionMethodGrid.SelectionMode = DataGridViewSelectionMode.CellSelect;
       toolTip.SetToolTip(productionMethodGrid, componentResourceManager.GetString("KHJ6n6KSb5.ToolTip"));
-      productionMethodGrid.CellBeginEdit += new DataGridViewCellCancelEventHandler(AutoNumberFourthGrid);
-      productionMethodGrid.CellEndEdit += new DataGridViewCellEventHandler(CleanFourthGridOnCellClick);
+      productionMethodGrid.CellBeginEdit += new DataGridViewCellCancelEventHandler(AutoNumberProductionMethodGrid);
+      productionMethodGrid.CellEndEdit += new DataGridViewCellEventHandler(CleanProductionMethodGridOnEndEdit);
       dataGridViewCellStyle4.BackColor = Color.Silver;
       productionMethodNameColumn.DefaultCellStyle = dataGridViewCellStyle4;
       componentResourceManager.ApplyResources(productionMethodNameColumn, "trT6FoWJbI");
@@ -362,8 +362,8 @@ namespace DraveTra.QuaneRa
       materialRemovalAllowanceGrid.RowTemplate.Height = 20;
       materialRemovalAllowanceGrid.SelectionMode = DataGridViewSelectionMode.CellSelect;
       toolTip.SetToolTip(materialRemovalAllowanceGrid, componentResourceManager.GetString("k296NhLRM9.ToolTip"));
-      materialRemovalAllowanceGrid.CellBeginEdit += new DataGridViewCellCancelEventHandler(AutoNumberFifthGrid);
-      materialRemovalAllowanceGrid.CellEndEdit += new DataGridViewCellEventHandler(CleanFifthGridOnCellClick);
+      materialRemovalAllowanceGrid.CellBeginEdit += new DataGridViewCellCancelEventHandler(AutoNumberMaterialRemovalAllowanceGrid);
+      materialRemovalAllowanceGrid.CellEndEdit += new DataGridViewCellEventHandler(CleanMaterialRemovalAllowanceGridOnEndEdit);
       dataGridViewCellStyle5.BackColor = Color.Silver;
       materialRemovalAllowanceNameColumn.DefaultCellStyle = dataGridViewCellStyle5;
       componentResourceManager.ApplyResources(materialRemovalAllowanceNameColumn, "kT56iQyj9T");
@@ -393,8 +393,8 @@ namespace DraveTra.QuaneRa
       minRoughnessGrid.RowTemplate.Height = 20;
       minRoughnessGrid.SelectionMode = DataGridViewSelectionMode.CellSelect;
       toolTip.SetToolTip(minRoughnessGrid, componentResourceManager.GetString("pSa6EBUApR.ToolTip"));
-      minRoughnessGrid.CellBeginEdit += new DataGridViewCellCancelEventHandler(AutoNumberSixthGrid);
-      minRoughnessGrid.CellEndEdit += new DataGridViewCellEventHandler(CleanSixthGridOnCellClick);
+      minRoughnessGrid.CellBeginEdit += new DataGridViewCellCancelEventHandler(AutoNumberMinRoughnessGrid);
+      minRoughnessGrid.CellEndEdit += new DataGridViewCellEventHandler(CleanMinRoughnessGridOnEndEdit);
       dataGridViewCellStyle6.BackColor = Color.Silver;
       minRoughnessNameColumn.DefaultCellStyle = dataGridViewCellStyle6;
       componentResourceManager.ApplyResources(minRoughnessNameColumn, "Ysh6cgS5h3");
@@ -424,8 +424,8 @@ namespace DraveTra.QuaneRa
       maxRoughnessGrid.RowTemplate.Height = 20;
       maxRoughnessGrid.SelectionMode = DataGridViewSelectionMode.CellSelect;
       toolTip.SetToolTip(maxRoughnessGrid, componentResourceManager.GetString("Oym6tImo1H.ToolTip"));
-      maxRoughnessGrid.CellBeginEdit += new DataGridViewCellCancelEventHandler(AutoNumberSeventhGrid);
-      maxRoughnessGrid.CellEndEdit += new DataGridViewCellEventHandler(CleanSeventhGridOnCellClick);
+      maxRoughnessGrid.CellBeginEdit += new DataGridViewCellCancelEventHandler(AutoNumberMaxRoughnessGrid);
+      maxRoughnessGrid.CellEndEdit += new DataGridViewCellEventHandler(CleanMaxRoughnessGridOnEndEdit);
       dataGridViewCellStyle7.BackColor = Color.Silver;
       maxRoughnessNameColumn.DefaultCellStyle = dataGridViewCellStyle7;
       componentResourceManager.ApplyResources(maxRoughnessNameColumn, "wqK6DUyJPo");
@@ -461,8 +461,8 @@ namespace DraveTra.QuaneRa
       behaviourSymbolsGrid.RowTemplate.Height = 20;
       behaviourSymbolsGrid.SelectionMode = DataGridViewSelectionMode.CellSelect;
       toolTip.SetToolTip(behaviourSymbolsGrid, componentResourceManager.GetString("x2Z6sJA5jx.ToolTip"));
-      behaviourSymbolsGrid.CellContentClick += new DataGridViewCellEventHandler(OnPagesCellDirtyChanged);
-      behaviourSymbolsGrid.CellValueChanged += new DataGridViewCellEventHandler(OnPagesCellValueChanged);
+      behaviourSymbolsGrid.CellContentClick += new DataGridViewCellEventHandler(OnBehaviourCellContentClick);
+      behaviourSymbolsGrid.CellValueChanged += new DataGridViewCellEventHandler(OnBehaviourCellValueChanged);
       ruleNameColumn.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
       componentResourceManager.ApplyResources(ruleNameColumn, "jaw7hFm4aL");
       ruleNameColumn.Name = "jaw7hFm4aL";
@@ -867,7 +867,7 @@ namespace DraveTra.QuaneRa
       componentResourceManager.ApplyResources(saveButton, "Wa274s7KCL");
       saveButton.Name = "Wa274s7KCL";
       saveButton.UseVisualStyleBackColor = true;
-      saveButton.Click += new EventHandler(ReloadOptions);
+      saveButton.Click += new EventHandler(SaveAndReloadOptions);
       componentResourceManager.ApplyResources(cancelButton, "CL87fWC82D");
       cancelButton.Name = "CL87fWC82D";
       cancelButton.UseVisualStyleBackColor = true;
@@ -912,7 +912,7 @@ namespace DraveTra.QuaneRa
       Controls.Add(headerPanel);
       Name = "SettingsForm";
       ShowInTaskbar = false;
-      Load += new EventHandler(SaveSettings);
+      Load += new EventHandler(OnFormLoad);
       ((ISupportInitialize) roughnessSpacingGrid).EndInit();
       ((ISupportInitialize) otherRoughnessGrid).EndInit();
       ((ISupportInitialize) samplingLengthGrid).EndInit();

@@ -51,7 +51,7 @@ namespace DraveTra.QuaneRa
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private string StripPlaceholders(string value)
+		private string UsePeriodDecimalMark(string value)
 		{
 			string text = "";
 			_ = CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator;
@@ -91,7 +91,7 @@ namespace DraveTra.QuaneRa
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private void AutoNumberSeventhGrid(object sender, DataGridViewCellCancelEventArgs e)
+		private void AutoNumberMaxRoughnessGrid(object sender, DataGridViewCellCancelEventArgs e)
 		{
 			// Unlike the other grids, this grid only numbers rows while isReady is false.
 			if (!isReady)
@@ -113,7 +113,7 @@ namespace DraveTra.QuaneRa
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private void AutoNumberSixthGrid(object sender, DataGridViewCellCancelEventArgs e)
+		private void AutoNumberMinRoughnessGrid(object sender, DataGridViewCellCancelEventArgs e)
 		{
 			DataGridViewSelectedCellCollection selectedCells = minRoughnessGrid.SelectedCells;
 			if (selectedCells.Count > 0)
@@ -127,7 +127,7 @@ namespace DraveTra.QuaneRa
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private void AutoNumberFifthGrid(object sender, DataGridViewCellCancelEventArgs e)
+		private void AutoNumberMaterialRemovalAllowanceGrid(object sender, DataGridViewCellCancelEventArgs e)
 		{
 			DataGridViewSelectedCellCollection selectedCells = materialRemovalAllowanceGrid.SelectedCells;
 			if (selectedCells.Count > 0)
@@ -141,7 +141,7 @@ namespace DraveTra.QuaneRa
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private void AutoNumberFirstGrid(object sender, DataGridViewCellCancelEventArgs e)
+		private void AutoNumberRoughnessSpacingGrid(object sender, DataGridViewCellCancelEventArgs e)
 		{
 			DataGridViewSelectedCellCollection selectedCells = roughnessSpacingGrid.SelectedCells;
 			if (selectedCells.Count > 0)
@@ -155,7 +155,7 @@ namespace DraveTra.QuaneRa
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private void AutoNumberSecondGrid(object sender, DataGridViewCellCancelEventArgs e)
+		private void AutoNumberOtherRoughnessGrid(object sender, DataGridViewCellCancelEventArgs e)
 		{
 			DataGridViewSelectedCellCollection selectedCells = otherRoughnessGrid.SelectedCells;
 			if (selectedCells.Count > 0)
@@ -169,7 +169,7 @@ namespace DraveTra.QuaneRa
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private void AutoNumberFourthGrid(object sender, DataGridViewCellCancelEventArgs e)
+		private void AutoNumberProductionMethodGrid(object sender, DataGridViewCellCancelEventArgs e)
 		{
 			DataGridViewSelectedCellCollection selectedCells = productionMethodGrid.SelectedCells;
 			if (selectedCells.Count > 0)
@@ -183,7 +183,7 @@ namespace DraveTra.QuaneRa
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private void AutoNumberThirdGrid(object sender, DataGridViewCellCancelEventArgs e)
+		private void AutoNumberSamplingLengthGrid(object sender, DataGridViewCellCancelEventArgs e)
 		{
 			DataGridViewSelectedCellCollection selectedCells = samplingLengthGrid.SelectedCells;
 			if (selectedCells.Count > 0)
@@ -230,43 +230,43 @@ namespace DraveTra.QuaneRa
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private void CleanSeventhGridOnCellClick(object sender, DataGridViewCellEventArgs e)
+		private void CleanMaxRoughnessGridOnEndEdit(object sender, DataGridViewCellEventArgs e)
 		{
 			CleanGrid(maxRoughnessGrid);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private void CleanSixthGridOnCellClick(object sender, DataGridViewCellEventArgs e)
+		private void CleanMinRoughnessGridOnEndEdit(object sender, DataGridViewCellEventArgs e)
 		{
 			CleanGrid(minRoughnessGrid);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private void CleanFifthGridOnCellClick(object sender, DataGridViewCellEventArgs e)
+		private void CleanMaterialRemovalAllowanceGridOnEndEdit(object sender, DataGridViewCellEventArgs e)
 		{
 			CleanGrid(materialRemovalAllowanceGrid);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private void CleanFirstGridOnCellClick(object sender, DataGridViewCellEventArgs e)
+		private void CleanRoughnessSpacingGridOnEndEdit(object sender, DataGridViewCellEventArgs e)
 		{
 			CleanGrid(roughnessSpacingGrid);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private void CleanSecondGridOnCellClick(object sender, DataGridViewCellEventArgs e)
+		private void CleanOtherRoughnessGridOnEndEdit(object sender, DataGridViewCellEventArgs e)
 		{
 			CleanGrid(otherRoughnessGrid);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private void CleanFourthGridOnCellClick(object sender, DataGridViewCellEventArgs e)
+		private void CleanProductionMethodGridOnEndEdit(object sender, DataGridViewCellEventArgs e)
 		{
 			CleanGrid(productionMethodGrid);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private void CleanThirdGridOnCellClick(object sender, DataGridViewCellEventArgs e)
+		private void CleanSamplingLengthGridOnEndEdit(object sender, DataGridViewCellEventArgs e)
 		{
 			CleanGrid(samplingLengthGrid);
 		}
@@ -280,7 +280,7 @@ namespace DraveTra.QuaneRa
 			{
 				if (!grid.Rows[num].IsNewRow && grid.Rows[num].Cells[1].Value != null && !(grid.Rows[num].Cells[1].Value.ToString() == ""))
 				{
-					grid.Rows[num].Cells[1].Value = StripPlaceholders(grid.Rows[num].Cells[1].Value.ToString());
+					grid.Rows[num].Cells[1].Value = UsePeriodDecimalMark(grid.Rows[num].Cells[1].Value.ToString());
 				}
 			}
 			// This pass walks up from the bottom and clears the row numbers of trailing rows whose

@@ -125,13 +125,13 @@ namespace DraveTra.QuaneRa
             this.symbolLayerTextBox.Text = addin.GetOptions().SymbolLayer;
             this.symbolFontTextBox.Text = addin.GetOptions().TypeFaceName;
 
-            // Numeric options are turned into text before StripPlaceholders is applied, so the
+            // Numeric options are turned into text before UsePeriodDecimalMark is applied, so the
             // fields always show the value formatted for the current culture.
-            this.symbolCharHeightTextBox.Text = StripPlaceholders(addin.GetOptions().CharHeight.ToString());
-            this.bracketFontTextBox.Text = StripPlaceholders(addin.GetOptions().BracketTypeFaceName);
+            this.symbolCharHeightTextBox.Text = UsePeriodDecimalMark(addin.GetOptions().CharHeight.ToString());
+            this.bracketFontTextBox.Text = UsePeriodDecimalMark(addin.GetOptions().BracketTypeFaceName);
 
-            this.bracketCharHeightTextBox.Text = StripPlaceholders(addin.GetOptions().BracketCharHeight.ToString());
-            this.countTextBox.Text = StripPlaceholders(addin.GetOptions().SymbolCount);
+            this.bracketCharHeightTextBox.Text = UsePeriodDecimalMark(addin.GetOptions().BracketCharHeight.ToString());
+            this.countTextBox.Text = UsePeriodDecimalMark(addin.GetOptions().SymbolCount);
             string[] myTags;
             int i;
 
@@ -144,7 +144,7 @@ namespace DraveTra.QuaneRa
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
             {
-                maxRoughnessGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().MaximumRoughness[i]));
+                maxRoughnessGrid.Rows.Add(myTags[i], UsePeriodDecimalMark(addin.GetOptions().MaximumRoughness[i]));
                 // The key column is locked and greyed so only the value column can be edited; the
                 // same styling is repeated for every grid below.
                 maxRoughnessGrid.Rows[i].Cells[0].ReadOnly = true;
@@ -159,7 +159,7 @@ namespace DraveTra.QuaneRa
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
             {
-                minRoughnessGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().MinimumRoughness[i]));
+                minRoughnessGrid.Rows.Add(myTags[i], UsePeriodDecimalMark(addin.GetOptions().MinimumRoughness[i]));
                 minRoughnessGrid.Rows[i].Cells[0].ReadOnly = true;
                 minRoughnessGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
                 minRoughnessGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
@@ -171,7 +171,7 @@ namespace DraveTra.QuaneRa
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
             {
-                materialRemovalAllowanceGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().MaterialRemovalAllowance[i]));
+                materialRemovalAllowanceGrid.Rows.Add(myTags[i], UsePeriodDecimalMark(addin.GetOptions().MaterialRemovalAllowance[i]));
                 materialRemovalAllowanceGrid.Rows[i].Cells[0].ReadOnly = true;
                 materialRemovalAllowanceGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
                 materialRemovalAllowanceGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
@@ -183,7 +183,7 @@ namespace DraveTra.QuaneRa
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
             {
-                productionMethodGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().ProductionMethod[i]));
+                productionMethodGrid.Rows.Add(myTags[i], UsePeriodDecimalMark(addin.GetOptions().ProductionMethod[i]));
                 productionMethodGrid.Rows[i].Cells[0].ReadOnly = true;
                 productionMethodGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
                 productionMethodGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
@@ -198,7 +198,7 @@ namespace DraveTra.QuaneRa
             {
                 // This grid is built from the keys of the RoughnessValue section but takes its
                 // values from SamplingLength, so both lists must stay aligned item by item.
-                samplingLengthGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().SamplingLength[i]));
+                samplingLengthGrid.Rows.Add(myTags[i], UsePeriodDecimalMark(addin.GetOptions().SamplingLength[i]));
                 samplingLengthGrid.Rows[i].Cells[0].ReadOnly = true;
                 samplingLengthGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
                 samplingLengthGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
@@ -210,7 +210,7 @@ namespace DraveTra.QuaneRa
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
             {
-                otherRoughnessGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().OtherRoughnessValue[i]));
+                otherRoughnessGrid.Rows.Add(myTags[i], UsePeriodDecimalMark(addin.GetOptions().OtherRoughnessValue[i]));
                 otherRoughnessGrid.Rows[i].Cells[0].ReadOnly = true;
                 otherRoughnessGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
                 otherRoughnessGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
@@ -222,7 +222,7 @@ namespace DraveTra.QuaneRa
 
             for (i = 0; i <= myTags.GetLength(0) - 1; i++)
             {
-                roughnessSpacingGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().RoughnessSpacing[i]));
+                roughnessSpacingGrid.Rows.Add(myTags[i], UsePeriodDecimalMark(addin.GetOptions().RoughnessSpacing[i]));
                 roughnessSpacingGrid.Rows[i].Cells[0].ReadOnly = true;
                 roughnessSpacingGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
                 roughnessSpacingGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
@@ -263,7 +263,7 @@ namespace DraveTra.QuaneRa
             {
                 for (i = 0; i <= myTags.GetLength(0) - 1; i++)
                 {
-                    edgeSpecificationsGrid.Rows.Add(myTags[i], StripPlaceholders(addin.GetOptions().Kantenangaben[i]));
+                    edgeSpecificationsGrid.Rows.Add(myTags[i], UsePeriodDecimalMark(addin.GetOptions().Kantenangaben[i]));
                     edgeSpecificationsGrid.Rows[i].Cells[0].ReadOnly = true;
                     edgeSpecificationsGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
                     edgeSpecificationsGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
@@ -277,7 +277,7 @@ namespace DraveTra.QuaneRa
 
                 for (i = 0; i <= namen.GetLength(0) - 1; i++)
                 {
-                    edgeSpecificationsGrid.Rows.Add(namen[i], StripPlaceholders(geiwerte[i]));
+                    edgeSpecificationsGrid.Rows.Add(namen[i], UsePeriodDecimalMark(geiwerte[i]));
                     edgeSpecificationsGrid.Rows[i].Cells[0].ReadOnly = true;
                     edgeSpecificationsGrid.Rows[i].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
                     edgeSpecificationsGrid.Rows[i].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
@@ -325,7 +325,7 @@ namespace DraveTra.QuaneRa
                     // Only the first cell is filled here; columns 1 to 6 and the named columns
                     // below are set per cell, so the column layout of the grid has to match these
                     // indexes.
-                    behaviourSymbolsGrid.Rows.Add(StripPlaceholders(liste[i]));
+                    behaviourSymbolsGrid.Rows.Add(UsePeriodDecimalMark(liste[i]));
                     behaviourSymbolsGrid.Rows[rowCount].Cells[0].ReadOnly = true;
                     behaviourSymbolsGrid.Rows[rowCount].Cells[0].Style.BackColor = System.Drawing.Color.Silver;
                     behaviourSymbolsGrid.Rows[rowCount].Cells[0].Style.ForeColor = System.Drawing.Color.BlueViolet;
@@ -442,14 +442,14 @@ namespace DraveTra.QuaneRa
                         behaviourSymbolsGrid.Rows[rowCount].Cells[3].Style.BackColor = System.Drawing.Color.Silver;
                     } else
                     {
-                        behaviourSymbolsGrid.Rows[rowCount].Cells[2].Value = StripPlaceholders(valueb);
-                        behaviourSymbolsGrid.Rows[rowCount].Cells[3].Value = StripPlaceholders(valueg);
+                        behaviourSymbolsGrid.Rows[rowCount].Cells[2].Value = UsePeriodDecimalMark(valueb);
+                        behaviourSymbolsGrid.Rows[rowCount].Cells[3].Value = UsePeriodDecimalMark(valueg);
 
                     }
 
 
-                    behaviourSymbolsGrid.Rows[rowCount].Cells[4].Value = StripPlaceholders(valued);
-                    behaviourSymbolsGrid.Rows[rowCount].Cells[5].Value = StripPlaceholders(valuee);
+                    behaviourSymbolsGrid.Rows[rowCount].Cells[4].Value = UsePeriodDecimalMark(valued);
+                    behaviourSymbolsGrid.Rows[rowCount].Cells[5].Value = UsePeriodDecimalMark(valuee);
 
                     comboBoxCell = (DataGridViewComboBoxCell)behaviourSymbolsGrid.Rows[rowCount].Cells[6];
                     // Any value other than the two known flags, including a missing one, is shown

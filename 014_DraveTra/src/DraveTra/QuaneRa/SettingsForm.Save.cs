@@ -32,10 +32,10 @@ namespace DraveTra.QuaneRa
             ini["Base"]["UseMainSymbolAsEmpty"] = this.mainSymbolAsEmptyCheckBox.Checked ? "1" : "0";
             ini["Base"]["SymbolLayer"] = this.symbolLayerTextBox.Text;
             ini["Symbol"]["TypeFaceName"] = this.symbolFontTextBox.Text;
-            ini["Symbol"]["CharHeight"] = StripPlaceholders(this.symbolCharHeightTextBox.Text);
+            ini["Symbol"]["CharHeight"] = UsePeriodDecimalMark(this.symbolCharHeightTextBox.Text);
             ini["Symbol"]["SymbolCountPos"] = this.countTextBox.Text;
             ini["Chart"]["TypeFaceName"] = this.bracketFontTextBox.Text;
-            ini["Chart"]["CharHeight"] = StripPlaceholders(this.bracketCharHeightTextBox.Text);
+            ini["Chart"]["CharHeight"] = UsePeriodDecimalMark(this.bracketCharHeightTextBox.Text);
             SaveGrid(ini, "MainSymbol_MaximumRoughness", maxRoughnessGrid);
             SaveGrid(ini, "MainSymbol_MinimumRoughness", minRoughnessGrid);
             SaveGrid(ini, "MainSymbol_MaterialRemovalAllowance", materialRemovalAllowanceGrid);
@@ -64,7 +64,7 @@ namespace DraveTra.QuaneRa
                 {
                     continue;
                 }
-                string value = row.Cells[1].Value == null ? "" : StripPlaceholders(row.Cells[1].Value.ToString());
+                string value = row.Cells[1].Value == null ? "" : UsePeriodDecimalMark(row.Cells[1].Value.ToString());
                 string key = index < keys.Length ? keys[index].KeyName : row.Cells[0].Value.ToString();
                 ini[section][key] = value;
                 index++;

@@ -284,11 +284,11 @@ namespace DraveTra.QuaneRa
                     // The chosen file name and the help flag are saved to the registry so the next
                     // start uses them.
                     Option.SaveRegValues(addin.GetOptions().IniFilename, addin.GetOptions().ShowWstHelp ? "True" : "False");
-                    // LoadSettings runs before ReloadOptions, so the options are rebuilt from the
-                    // settings of the newly chosen file.
+                    // LoadSettings runs before SaveAndReloadOptions, so the options are rebuilt from
+                    // the settings of the newly chosen file.
                     LoadSettings(false);
 
-                    ReloadOptions(null, null);
+                    SaveAndReloadOptions(null, null);
 
                 }
                 else
@@ -444,7 +444,7 @@ namespace DraveTra.QuaneRa
               
             }
         }
-        private void OnPagesCellValueChanged(object sender, DataGridViewCellEventArgs e)
+        private void OnBehaviourCellValueChanged(object sender, DataGridViewCellEventArgs e)
         {
             // While isReady is true the handler does nothing, so setting values from code does not
             // rewrite other cells.
@@ -529,7 +529,7 @@ namespace DraveTra.QuaneRa
             
         }
 
-        private void OnPagesCellDirtyChanged(object sender, DataGridViewCellEventArgs e)
+        private void OnBehaviourCellContentClick(object sender, DataGridViewCellEventArgs e)
         {
             if (isReady) return;
             // Pending edits in the current cell, such as a checkbox toggle, are committed at once

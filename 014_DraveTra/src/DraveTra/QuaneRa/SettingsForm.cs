@@ -214,7 +214,7 @@ namespace DraveTra.QuaneRa
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void ReloadOptions(object sender, EventArgs e)
+        private void SaveAndReloadOptions(object sender, EventArgs e)
         {
             if (this.SaveSettings())
             {
@@ -234,7 +234,7 @@ namespace DraveTra.QuaneRa
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void SaveSettings(object sender, EventArgs e)
+        private void OnFormLoad(object sender, EventArgs e)
         {
             // ReservedStub always runs first, before any settings are loaded.
             this.ReservedStub();
