@@ -25,7 +25,6 @@ namespace DraveTra.QuaneRa
 				{
 					if (fileSystemInfo.Attributes != FileAttributes.Directory)
 					{
-						_ = fileSystemInfo.FullName;
 						string name = fileSystemInfo.Name;
 						if (fileSystemInfo.Extension.ToLower() == ".ini")
 						{
@@ -53,17 +52,10 @@ namespace DraveTra.QuaneRa
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private string UsePeriodDecimalMark(string value)
 		{
-			string text = "";
-			_ = CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator;
-			text = ".";
 			// Commas become periods whatever the current culture is, so "3,5" is stored as "3.5".
 			if (value.Contains(","))
 			{
-				value = value.Replace(",", text);
-			}
-			if (value.Contains("."))
-			{
-				value = value.Replace(".", text);
+				value = value.Replace(",", ".");
 			}
 			return value;
 		}
