@@ -380,17 +380,17 @@ namespace DraveTra.QuaneRa
             myOptionMainSymbol.Copy(addin.SFCore.GetOptions.GetMainSymbolOption);
             SFSymbolStandard mySymbolStandard = addin.SFCore.GetCurrentSymbolStandard(null);
             // A count of 5 is used when the stored symbol count cannot be converted to an integer.
-            int strCount = 5;
+            int symbolCount = 5;
             try
             {
-                strCount = Convert.ToInt32(addin.SFCore.GetOptions.SymbolCount);
+                symbolCount = Convert.ToInt32(addin.SFCore.GetOptions.SymbolCount);
             }
             catch { }
 
 
             MainSign myFrm = new MainSign(addin.SFCore.CurrentMainSymbolIndex, 
                 mySymbolStandard, addin.SFCore.GetOptions, 
-                myOptionMainSymbol, addin.SFCore.HelpFile, strCount);
+                myOptionMainSymbol, addin.SFCore.HelpFile, symbolCount);
 
             if (myFrm == null)
                 return;
@@ -449,9 +449,7 @@ namespace DraveTra.QuaneRa
             // While isReady is true the handler does nothing, so setting values from code does not
             // rewrite other cells.
             if (isReady) return;
-            // The switch selects on the column index, despite the variable's name.
-            int iRow = e.ColumnIndex;
-            switch (iRow)
+            switch (e.ColumnIndex)
             {
                 case 1:
                     // This throws if the changed cell in column 1 is null.
