@@ -66,7 +66,7 @@ namespace ZalreDor
 
 		private void FileGrid_CellEndEdit(object sender, DataGridViewCellEventArgs o)
 		{
-			if (defaultCheck1 == true)
+			if (readOnlyMode == true)
 			{
 				return;
 			}
@@ -87,7 +87,7 @@ namespace ZalreDor
 				{
 					if (dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value != null)
 					{
-						if (defaultCheck2 == true)
+						if (cellValueEdited == true)
 						{
 							customProperties.Set(dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value.ToString(), dataGridViewCustom.Rows[o.RowIndex].Cells[1].Value.ToString());
 
@@ -124,12 +124,12 @@ namespace ZalreDor
 					}
 				}
 			}
-			defaultCheck2 = false;
+			cellValueEdited = false;
 		}
 
 		private void FileGrid_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs o)
 		{
-			if (defaultCheck1 == true)
+			if (readOnlyMode == true)
 			{
 				return;
 			}
@@ -219,18 +219,18 @@ namespace ZalreDor
 
 		private void FileGrid_CellValueChanged(object sender, DataGridViewCellEventArgs o)
 		{
-			if (defaultCheck1 == true)
+			if (readOnlyMode == true)
 			{
 				return;
 			}
 
 			ModelDoc2 swDoc = GetActiveDoc();
-			if (swDoc != null && defaultCheck3 == false)
+			if (swDoc != null && skipCellValueChanged == false)
 			{
 				customProperties = swDoc.Extension.get_CustomPropertyManager("");
 				if (o.RowIndex.ToString() != customProperties.Count.ToString())
 				{
-					defaultCheck2 = true;
+					cellValueEdited = true;
 				}
 				else
 				{
@@ -280,7 +280,7 @@ namespace ZalreDor
 
 		private void ConfigGrid_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs o)
 		{
-			if (defaultCheck1 == true)
+			if (readOnlyMode == true)
 			{
 				return;
 			}
@@ -381,7 +381,7 @@ namespace ZalreDor
 
 		private void ConfigGrid_CellClick(object sender, DataGridViewCellEventArgs o)
 		{
-			if (defaultCheck1 == true)
+			if (readOnlyMode == true)
 			{
 				return;
 			}
@@ -391,7 +391,7 @@ namespace ZalreDor
 
 		private void ConfigGrid_CellEndEdit(object sender, DataGridViewCellEventArgs o)
 		{
-			if (defaultCheck1 == true)
+			if (readOnlyMode == true)
 			{
 				return;
 			}
@@ -411,7 +411,7 @@ namespace ZalreDor
 				{
 					if (dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value != null)
 					{
-						if (defaultCheck2 == true)
+						if (cellValueEdited == true)
 						{
 							customProperties.Set(dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value.ToString(), dataGridViewConfiguration.Rows[o.RowIndex].Cells[1].Value.ToString());
 
@@ -448,7 +448,7 @@ namespace ZalreDor
 					}
 				}
 			}
-			defaultCheck2 = false;
+			cellValueEdited = false;
 		}
 
 		private void ConfigGrid_CellValidating(object sender, DataGridViewCellValidatingEventArgs o)
@@ -458,20 +458,20 @@ namespace ZalreDor
 
 		private void ConfigGrid_CellValueChanged(object sender, DataGridViewCellEventArgs o)
 		{
-			if (defaultCheck1 == true)
+			if (readOnlyMode == true)
 			{
 				return;
 			}
 
 			ModelDoc2 swDoc = GetActiveDoc();
-			if (swDoc != null && defaultCheck3 == false && bSkipConfigEvent == false)
+			if (swDoc != null && skipCellValueChanged == false && bSkipConfigEvent == false)
 			{
 				Configuration swConfig = (Configuration)swDoc.GetConfigurationByName(strLastDoc);
 				customProperties = swConfig.CustomPropertyManager;
 
 				if (o.RowIndex.ToString() != customProperties.Count.ToString())
 				{
-					defaultCheck2 = true;
+					cellValueEdited = true;
 				}
 				else
 				{
@@ -620,7 +620,7 @@ namespace ZalreDor
 					string rawValue = "";
 					string resolvedValue = "";
 					customProperties.Get4(dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value.ToString(), false, out rawValue, out resolvedValue);
-					defaultCheck3 = true;
+					skipCellValueChanged = true;
 					if (HasRowAt(dataGridViewCustom, o.RowIndex))
 					{
 						if (rawValue.ToString().Contains("$PRPSHEET:") || rawValue.ToString().Contains("$LINKEDPROP:"))   //DataRows that are linked has a grey color
@@ -643,14 +643,14 @@ namespace ZalreDor
 						{
 							if (HasRowAt(dataGridViewCustom, o.RowIndex))
 							{
-								if (defaultCheck2 == true)  //Check if cell has been manually edited
+								if (cellValueEdited == true)  //Check if cell has been manually edited
 								{
 									o.Value = rawValue;
 								}
 							}
 						}
 					}
-					defaultCheck3 = false;
+					skipCellValueChanged = false;
 				}
 			}
 			catch (Exception ex)

@@ -31,7 +31,7 @@ namespace ZalreDor
                     this.customProperties.Get4(this.dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value.ToString(), false, out value, out fullname);
                     // Held true while the formatted value is swapped, so the cell-value-changed
                     // handler ignores changes raised during formatting.
-                    this.defaultCheck3 = true;
+                    this.skipCellValueChanged = true;
                     if (HasRowAt(this.dataGridViewConfiguration, o.RowIndex))
                     {
                         // A value containing a slash or backslash is treated as a reference:
@@ -53,12 +53,12 @@ namespace ZalreDor
                                 }
                             }
                         }
-                        else if (HasRowAt(this.dataGridViewConfiguration, o.RowIndex) && defaultCheck2)
+                        else if (HasRowAt(this.dataGridViewConfiguration, o.RowIndex) && cellValueEdited)
                         {
                             o.Value = value;
                         }
                     }
-                    this.defaultCheck3 = false;
+                    this.skipCellValueChanged = false;
                 }
             }
             catch (Exception)
@@ -113,7 +113,7 @@ namespace ZalreDor
 		[MethodImpl(MethodImplOptions.NoInlining)]
         private void buttonItem4_Click(object e, EventArgs o)
         {
-            if (this.defaultCheck1) return;
+            if (this.readOnlyMode) return;
             ArrayList list = new ArrayList();
             DataGridViewSelectedRowCollection selectedRows = this.dataGridViewItem.SelectedRows;
             if (selectedRows.Count > 0)
@@ -185,7 +185,7 @@ namespace ZalreDor
 		[MethodImpl(MethodImplOptions.NoInlining)]
         private void dataGridViewItem_CellBeginEdit(object e, DataGridViewCellCancelEventArgs o)
         {
-            if (defaultCheck1) return;
+            if (readOnlyMode) return;
             ModelDoc2 localModelDoc = GetActiveDoc();
             if (localModelDoc != null)
             {
@@ -276,7 +276,7 @@ namespace ZalreDor
 		[MethodImpl(MethodImplOptions.NoInlining)]
         private void dataGridViewItem_CellClick(object e, DataGridViewCellEventArgs o)
         {
-            if (defaultCheck1) return;
+            if (readOnlyMode) return;
 
             this.dataGridViewItem.BeginEdit(true);
         }
@@ -284,7 +284,7 @@ namespace ZalreDor
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void dataGridViewItem_CellEndEdit(object e, DataGridViewCellEventArgs o)
         {
-            if (defaultCheck1) return;
+            if (readOnlyMode) return;
 
             ModelDoc2 localModelDoc = this.GetActiveDoc();
             if (localModelDoc != null)
@@ -295,7 +295,7 @@ namespace ZalreDor
                 {
                     if (dataGridViewItem.Rows[o.RowIndex].Cells[0].Value != null)
                     {
-                        if (this.defaultCheck2)
+                        if (this.cellValueEdited)
                         {
                             this.customProperties.Set(this.dataGridViewItem.Rows[o.RowIndex].Cells[0].Value.ToString(), this.dataGridViewItem.Rows[o.RowIndex].Cells[1].Value.ToString());
                             localModelDoc.SetSaveFlag();
@@ -341,7 +341,7 @@ namespace ZalreDor
             }
             // Cleared on every path, including when no document is open, so a stale flag can't
             // commit the next edit.
-            this.defaultCheck2 = false;
+            this.cellValueEdited = false;
         }
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -357,7 +357,7 @@ namespace ZalreDor
                 string value = "";
                 string fullname = "";
                 this.customProperties.Get4(this.dataGridViewItem.Rows[o.RowIndex].Cells[0].Value.ToString(), false, out value, out fullname);
-                this.defaultCheck3 = true;
+                this.skipCellValueChanged = true;
                 if (HasRowAt(this.dataGridViewItem, o.RowIndex))
                 {
                     string configName = "";
@@ -385,12 +385,12 @@ namespace ZalreDor
                             }
                         }
                     }
-                    else if (HasRowAt(this.dataGridViewItem, o.RowIndex) && defaultCheck2)
+                    else if (HasRowAt(this.dataGridViewItem, o.RowIndex) && cellValueEdited)
                     {
                         o.Value = value;
                     }
                 }
-                this.defaultCheck3 = false;
+                this.skipCellValueChanged = false;
             }
         }
 
@@ -403,10 +403,10 @@ namespace ZalreDor
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void dataGridViewItem_CellValueChanged(object e, DataGridViewCellEventArgs o)
         {
-            if (defaultCheck1) return;
+            if (readOnlyMode) return;
 
             ModelDoc2 localModelDoc = this.GetActiveDoc();
-            if (localModelDoc == null || this.defaultCheck3 || this.bSkipCutlistEvent) return;
+            if (localModelDoc == null || this.skipCellValueChanged || this.bSkipCutlistEvent) return;
 
             Feature feature = null;
             if (comboBoxItem.SelectedItem != null)
@@ -437,7 +437,7 @@ namespace ZalreDor
             {
                 // Read by the end-edit handler, which writes the value back and then clears this
                 // flag, so a value is committed only once per edit.
-                this.defaultCheck2 = true;
+                this.cellValueEdited = true;
                 return;
             }
 

@@ -26,12 +26,12 @@ namespace ZalreDor
         private void AddRowData(DataGridView grid, int columnIndex, string value)
         {
             AddComboColumnItem(grid, columnIndex, value);
-            defaultCheck3 = true;
+            skipCellValueChanged = true;
             if (columnIndex == 0)
                 grid.Rows.Add(value);
             else
                 grid.Rows[grid.Rows.Count - (grid.AllowUserToAddRows ? 2 : 1)].Cells[columnIndex].Value = value;
-            defaultCheck3 = false;
+            skipCellValueChanged = false;
         }
 
         private static Control FindFocused(Control parent)

@@ -156,7 +156,7 @@ namespace ZalreDor
         private void MergeCustomProperties_Click(object sender, EventArgs e)
         {
             // While this flag is set the merge does nothing.
-            if (defaultCheck1)
+            if (readOnlyMode)
             {
                 return;
             }
@@ -202,7 +202,7 @@ namespace ZalreDor
         private void MergeConfigProperties_Click(object sender, EventArgs e)
         {
             // While this flag is set the merge does nothing.
-            if (defaultCheck1)
+            if (readOnlyMode)
             {
                 return;
             }
@@ -504,7 +504,7 @@ namespace ZalreDor
 
         private void CustomGrid_CellEnter(object sender, DataGridViewCellEventArgs e)
         {
-            if (defaultCheck1)
+            if (readOnlyMode)
             {
                 return;
             }

@@ -352,7 +352,7 @@ namespace ZalreDor
         private void DeleteCustomProperties()
         {
             // While this flag is set, the delete does nothing and the pane is not reloaded.
-            if (defaultCheck1)
+            if (readOnlyMode)
                 return;
 
             ModelDoc2 doc = GetActiveDoc();
@@ -397,7 +397,7 @@ namespace ZalreDor
 
         private void DeleteConfigProperties()
         {
-            if (defaultCheck1)
+            if (readOnlyMode)
                 return;
 
             ModelDoc2 doc = GetActiveDoc();
@@ -429,7 +429,7 @@ namespace ZalreDor
 
         private void DeleteCutlistProperties()
         {
-            if (defaultCheck1)
+            if (readOnlyMode)
                 return;
 
             ModelDoc2 doc = GetActiveDoc();

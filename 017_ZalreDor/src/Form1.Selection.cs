@@ -139,7 +139,7 @@ namespace ZalreDor
                         // This flag records that the view was picked through geometry. The next
                         // call with no view selected then clears it instead of resetting the pane
                         // to the open document.
-                        defaultCheck5 = true;
+                        viewPickedByGeometry = true;
                         tmpV = selectMgr.GetSelectedObject6(i, -1);
                         dynamic tmpComp1 = tmpV.GetComponent();
                         vComp = tmpComp1;
@@ -191,12 +191,12 @@ namespace ZalreDor
             {
                 // A selection with no view resets the pane only when the previous pick was not
                 // geometry. The flag is cleared either way.
-                if(defaultCheck5 == false)
+                if(viewPickedByGeometry == false)
                 {
                     lastDoc = null;
                     DocOpen(oSWApp);
                 }
-                defaultCheck5 = false;
+                viewPickedByGeometry = false;
             }
         }        
         #endregion Selection Changed events
@@ -225,7 +225,7 @@ namespace ZalreDor
 
             dataGridViewCustom.Rows.Clear();
             // Mono raises CellValueChanged for rows added with values (.NET does not): ignored.
-            defaultCheck3 = true;
+            skipCellValueChanged = true;
 
             if (strVals != null)
             {
@@ -253,7 +253,7 @@ namespace ZalreDor
                 }
             }
 
-            defaultCheck3 = false;
+            skipCellValueChanged = false;
             tmp1 = this;
             tmp1.FormatPropGrid();
 

@@ -23,11 +23,11 @@ namespace ZalreDor
         public bool bFilterValue = false;
         private string? strLastDoc;
         private ArrayList Custom2RelationData = new ArrayList();
-        private bool defaultCheck1;
-        private bool defaultCheck2;
-        private bool defaultCheck3;
+        private bool readOnlyMode;
+        private bool cellValueEdited;
+        private bool skipCellValueChanged;
         private bool bSkipSummaryEvent;
-        private bool defaultCheck5;
+        private bool viewPickedByGeometry;
         public bool bSkipConfigEvent = false;
         public bool bSkipCutlistEvent = false;
         private static bool bShiftIsDown = false;

@@ -22,35 +22,35 @@ namespace ZalreDor
 				ModelDoc2 activeDoc = GetActiveDoc();
 				// A missing registry value falls back to 0, which converts to false, so the grids
 				// stay editable by default.
-				defaultCheck1 = Convert.ToBoolean(uAddin.regKey.GetValue(StringResources.Get(678), 0));
-				dataGridViewCustom.ReadOnly = defaultCheck1;
-				dataGridViewConfiguration.ReadOnly = defaultCheck1;
-				dataGridViewItem.ReadOnly = defaultCheck1;
+				readOnlyMode = Convert.ToBoolean(uAddin.regKey.GetValue(StringResources.Get(678), 0));
+				dataGridViewCustom.ReadOnly = readOnlyMode;
+				dataGridViewConfiguration.ReadOnly = readOnlyMode;
+				dataGridViewItem.ReadOnly = readOnlyMode;
 				// The add-row flag is changed only when a new row is already present, and the
 				// delete flag only when real rows exist, so empty grids keep their current flags.
 				if (dataGridViewCustom.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => row.IsNewRow).Count() > 0)
 				{
-					dataGridViewCustom.AllowUserToAddRows = !defaultCheck1;
+					dataGridViewCustom.AllowUserToAddRows = !readOnlyMode;
 				}
 				if (dataGridViewConfiguration.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => row.IsNewRow).Count() > 0)
 				{
-					dataGridViewConfiguration.AllowUserToAddRows = !defaultCheck1;
+					dataGridViewConfiguration.AllowUserToAddRows = !readOnlyMode;
 				}
 				if (dataGridViewItem.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => row.IsNewRow).Count() > 0)
 				{
-					dataGridViewItem.AllowUserToAddRows = !defaultCheck1;
+					dataGridViewItem.AllowUserToAddRows = !readOnlyMode;
 				}
 				if (dataGridViewCustom.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => !row.IsNewRow).Count() > 0)
 				{
-					dataGridViewCustom.AllowUserToDeleteRows = !defaultCheck1;
+					dataGridViewCustom.AllowUserToDeleteRows = !readOnlyMode;
 				}
 				if (dataGridViewConfiguration.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => !row.IsNewRow).Count() > 0)
 				{
-					dataGridViewConfiguration.AllowUserToDeleteRows = !defaultCheck1;
+					dataGridViewConfiguration.AllowUserToDeleteRows = !readOnlyMode;
 				}
 				if (dataGridViewItem.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => !row.IsNewRow).Count() > 0)
 				{
-					dataGridViewItem.AllowUserToDeleteRows = !defaultCheck1;
+					dataGridViewItem.AllowUserToDeleteRows = !readOnlyMode;
 				}
 				// Clear the pane when no document is active or the application is in a blocking
 				// state, because reading properties then is not possible.
@@ -269,7 +269,7 @@ namespace ZalreDor
 			selectMgr = null;
 			ConfigMgr = null;
 			customProperties = null;
-			defaultCheck5 = false;
+			viewPickedByGeometry = false;
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
