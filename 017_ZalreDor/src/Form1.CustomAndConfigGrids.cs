@@ -290,8 +290,8 @@ namespace ZalreDor
 			{
 				if (comboBoxConfiguration.SelectedItem != null)
 				{
-					strLastDoc = comboBoxConfiguration.SelectedItem.ToString();
-					Configuration swConfig = (Configuration)swDoc.GetConfigurationByName(strLastDoc);
+					selectedConfigName = comboBoxConfiguration.SelectedItem.ToString();
+					Configuration swConfig = (Configuration)swDoc.GetConfigurationByName(selectedConfigName);
 					customProperties = swConfig.CustomPropertyManager;
 				}
 				if (customProperties == null)
@@ -466,7 +466,7 @@ namespace ZalreDor
 			ModelDoc2 swDoc = GetActiveDoc();
 			if (swDoc != null && skipCellValueChanged == false && bSkipConfigEvent == false)
 			{
-				Configuration swConfig = (Configuration)swDoc.GetConfigurationByName(strLastDoc);
+				Configuration swConfig = (Configuration)swDoc.GetConfigurationByName(selectedConfigName);
 				customProperties = swConfig.CustomPropertyManager;
 
 				if (o.RowIndex.ToString() != customProperties.Count.ToString())

@@ -237,7 +237,7 @@ namespace ZalreDor
                             // The name list comes from the current user's registry for the
                             // SOLIDWORKS year of the newest supported file version; a missing key
                             // gives no list.
-                            string[] value = (string[])Registry.CurrentUser.OpenSubKey(@"Software\SolidWorks\SOLIDWORKS " + versionYear + @"\Configuration Manager")?.GetValue((REfdS4Drnc));
+                            string[] value = (string[])Registry.CurrentUser.OpenSubKey(@"Software\SolidWorks\SOLIDWORKS " + versionYear + @"\Configuration Manager")?.GetValue((cutlistNamesValueName));
                             if (value != null)
                             {
                                 comboBox.Items.AddRange(value);

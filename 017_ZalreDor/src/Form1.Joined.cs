@@ -12,7 +12,7 @@ namespace ZalreDor
     public partial class Form1 : Form
     {
         private SwAddin uAddin;
-        private string REfdS4Drnc;
+        private string cutlistNamesValueName;
 
         /// <summary>Filters the custom grid and greys its linked values, as after each edit.</summary>
         private void FormatPropGrid()

@@ -34,13 +34,13 @@ namespace ZalreDor
                 {
                     cell.Items.Add(currentValue.Trim());
                 }
-                if (Custom2RelationData.Count != 0)
+                if (recentNames.Count != 0)
                 {
                     // The stored names are walked from last to first. Blank and already-listed
                     // entries are skipped, and the rest are added trimmed.
-                    for (int index = Custom2RelationData.Count - 1; index >= 0; index--)
+                    for (int index = recentNames.Count - 1; index >= 0; index--)
                     {
-                        string entry = Custom2RelationData[index].ToString();
+                        string entry = recentNames[index].ToString();
                         if (!cell.Items.Contains(entry) && !string.IsNullOrEmpty(entry.Trim()))
                         {
                             cell.Items.Add(entry.Trim());

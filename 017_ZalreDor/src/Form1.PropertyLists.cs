@@ -282,13 +282,13 @@ namespace ZalreDor
 
             // The list keeps at most three entries. Once full, the oldest entry at index 0 is
             // dropped before the new one is added.
-            if (Custom2RelationData.Count < 3)
+            if (recentNames.Count < 3)
             {
-                Custom2RelationData.Add(entry);
+                recentNames.Add(entry);
                 return;
             }
-            Custom2RelationData.RemoveAt(0);
-            Custom2RelationData.Add(entry);
+            recentNames.RemoveAt(0);
+            recentNames.Add(entry);
         }
 
         public static bool HasRowAt(DataGridView dt, int index)

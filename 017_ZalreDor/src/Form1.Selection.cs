@@ -72,7 +72,7 @@ namespace ZalreDor
 
                         bSkipSummaryEvent = false;
 
-                        ReloadCustom2();
+                        ReloadCustomProperties();
                         ReadConfig(lastDoc);
                         ReadCutlist(lastDoc);
 
@@ -207,7 +207,7 @@ namespace ZalreDor
         /// This rebuilds the property grid from the custom properties read from Extension[""] of
         /// the current model. It expects GetActiveDoc to return a document.
         /// </summary>
-        public void ReloadCustom2()
+        public void ReloadCustomProperties()
         {
             ModelDoc2 thismodel = GetActiveDoc();
             dynamic tmpEXT = thismodel.Extension;

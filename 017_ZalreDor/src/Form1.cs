@@ -21,8 +21,8 @@ namespace ZalreDor
         CustomPropertyManager? customProperties;
         public bool bFilterName = false;
         public bool bFilterValue = false;
-        private string? strLastDoc;
-        private ArrayList Custom2RelationData = new ArrayList();
+        private string? selectedConfigName;
+        private ArrayList recentNames = new ArrayList();
         private bool readOnlyMode;
         private bool cellValueEdited;
         private bool skipCellValueChanged;
@@ -247,7 +247,7 @@ namespace ZalreDor
                     // text box.
                     Text_TitleValue.Select(Text_TitleValue.Text.Length, Text_TitleValue.Text.Length + 1);
                     bSkipSummaryEvent = false;
-                    ReloadCustom2();
+                    ReloadCustomProperties();
                     ReadConfig(activeDoc);
                     ReadCutlist(activeDoc);
                 }

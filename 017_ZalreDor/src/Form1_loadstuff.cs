@@ -79,7 +79,7 @@ namespace ZalreDor
 				}
 				if (tabControl1.SelectedTab.Name == StringResources.Get(720))
 				{
-					ReloadCustom2();
+					ReloadCustomProperties();
 				}
 				if (tabControl1.SelectedTab.Name == StringResources.Get(740))
 				{
@@ -125,7 +125,7 @@ namespace ZalreDor
 								Text_TitleValue.Select();
 								Text_TitleValue.Select(Text_TitleValue.Text.Length, Text_TitleValue.Text.Length + 1);
 								bSkipSummaryEvent = false;
-								ReloadCustom2();
+								ReloadCustomProperties();
 								ReadConfig(componentDoc);
 							}
 							else
@@ -187,7 +187,7 @@ namespace ZalreDor
 								Text_TitleValue.Select();
 								Text_TitleValue.Select(Text_TitleValue.Text.Length, Text_TitleValue.Text.Length + 1);
 								bSkipSummaryEvent = false;
-								ReloadCustom2();
+								ReloadCustomProperties();
 								ReadConfig(selectedDoc);
 								ReadCutlist(selectedDoc);
 							}
