@@ -64,7 +64,7 @@ namespace ZalreDor
 			}
 		}
 
-		private void FileGrid_CellEndEdit(object sender, DataGridViewCellEventArgs o)
+		private void FileGrid_CellEndEdit(object sender, DataGridViewCellEventArgs e)
 		{
 			if (readOnlyMode == true)
 			{
@@ -75,49 +75,49 @@ namespace ZalreDor
 
 			if (swDoc != null)
 			{
-				if (HasRowAt(dataGridViewCustom, o.RowIndex) == false)
+				if (HasRowAt(dataGridViewCustom, e.RowIndex) == false)
 				{
 					return;
 				}
-				if (dataGridViewCustom.Rows[o.RowIndex].Cells[1].Value == null)
+				if (dataGridViewCustom.Rows[e.RowIndex].Cells[1].Value == null)
 				{
-					dataGridViewCustom.Rows[o.RowIndex].Cells[1].Value = "";
+					dataGridViewCustom.Rows[e.RowIndex].Cells[1].Value = "";
 				}
-				if (dataGridViewCustom.Rows[o.RowIndex] != null)
+				if (dataGridViewCustom.Rows[e.RowIndex] != null)
 				{
-					if (dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value != null)
+					if (dataGridViewCustom.Rows[e.RowIndex].Cells[0].Value != null)
 					{
 						if (cellValueEdited == true)
 						{
-							customProperties.Set(dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value.ToString(), dataGridViewCustom.Rows[o.RowIndex].Cells[1].Value.ToString());
+							customProperties.Set(dataGridViewCustom.Rows[e.RowIndex].Cells[0].Value.ToString(), dataGridViewCustom.Rows[e.RowIndex].Cells[1].Value.ToString());
 
 							swDoc.SetSaveFlag();
 
-							if (dataGridViewCustom.Rows[o.RowIndex].Cells[1].Value.ToString().Contains("$PRPSHEET:") || dataGridViewCustom.Rows[o.RowIndex].Cells[1].Value.ToString().Contains("$LINKEDPROP:"))
+							if (dataGridViewCustom.Rows[e.RowIndex].Cells[1].Value.ToString().Contains("$PRPSHEET:") || dataGridViewCustom.Rows[e.RowIndex].Cells[1].Value.ToString().Contains("$LINKEDPROP:"))
 							{
-								if (HasRowAt(dataGridViewCustom, o.RowIndex))
+								if (HasRowAt(dataGridViewCustom, e.RowIndex))
 								{
-									dataGridViewCustom.Rows[o.RowIndex].DefaultCellStyle.BackColor = Color.LightGray;
+									dataGridViewCustom.Rows[e.RowIndex].DefaultCellStyle.BackColor = Color.LightGray;
 								}
 							}
 							else
 							{
-								if (HasRowAt(dataGridViewCustom, o.RowIndex))
+								if (HasRowAt(dataGridViewCustom, e.RowIndex))
 								{
-									dataGridViewCustom.Rows[o.RowIndex].DefaultCellStyle.BackColor = Color.White;
+									dataGridViewCustom.Rows[e.RowIndex].DefaultCellStyle.BackColor = Color.White;
 								}
 							}
 						}
 					}
 					else
 					{
-						if ((o.ColumnIndex == 0))
+						if ((e.ColumnIndex == 0))
 						{
-							if (dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value == null || dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value.ToString() == string.Empty)
+							if (dataGridViewCustom.Rows[e.RowIndex].Cells[0].Value == null || dataGridViewCustom.Rows[e.RowIndex].Cells[0].Value.ToString() == string.Empty)
 							{
 								BeginInvoke((MethodInvoker)delegate ()
 		{
-			dataGridViewCustom.Rows.Remove(dataGridViewCustom.Rows[o.RowIndex]);
+			dataGridViewCustom.Rows.Remove(dataGridViewCustom.Rows[e.RowIndex]);
 		});
 							}
 						}
@@ -127,7 +127,7 @@ namespace ZalreDor
 			cellValueEdited = false;
 		}
 
-		private void FileGrid_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs o)
+		private void FileGrid_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs e)
 		{
 			if (readOnlyMode == true)
 			{
@@ -141,26 +141,26 @@ namespace ZalreDor
 
 
 
-				if (o.RowIndex.ToString() != dataGridViewCustom.Rows.Count.ToString())
+				if (e.RowIndex.ToString() != dataGridViewCustom.Rows.Count.ToString())
 				{
-					DataGridViewComboBoxCell nameCell = (DataGridViewComboBoxCell)dataGridViewCustom.Rows[o.RowIndex].Cells[0];
-					if (o.ColumnIndex == 0)
+					DataGridViewComboBoxCell nameCell = (DataGridViewComboBoxCell)dataGridViewCustom.Rows[e.RowIndex].Cells[0];
+					if (e.ColumnIndex == 0)
 					{
 						if (nameCell.FormattedValue.ToString() != "")
 						{
-							o.Cancel = true;
+							e.Cancel = true;
 							dataGridViewCustom.EndEdit();
 							return;
 						}
 					}
-					if (o.ColumnIndex == 1 && nameCell.FormattedValue.ToString() == "")
+					if (e.ColumnIndex == 1 && nameCell.FormattedValue.ToString() == "")
 					{
-						o.Cancel = true;
+						e.Cancel = true;
 						dataGridViewCustom.EndEdit();
 						return;
 					}
 
-					if (o.ColumnIndex == 0)
+					if (e.ColumnIndex == 0)
 					{
 						#region Generate enum items
 						string year = DraveTra.GetVersionYear(swApp.GetLatestSupportedFileVersion());
@@ -186,14 +186,14 @@ namespace ZalreDor
 						#endregion
 					}
 
-					if (o.ColumnIndex == 1)
+					if (e.ColumnIndex == 1)
 					{
-						DataGridViewComboBoxCell valueCell = (DataGridViewComboBoxCell)dataGridViewCustom.Rows[o.RowIndex].Cells[1];
+						DataGridViewComboBoxCell valueCell = (DataGridViewComboBoxCell)dataGridViewCustom.Rows[e.RowIndex].Cells[1];
 
 						string rawValue = "";
 						string resolvedValue = "";
 
-						customProperties.Get4(dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value.ToString(), false, out rawValue, out resolvedValue);
+						customProperties.Get4(dataGridViewCustom.Rows[e.RowIndex].Cells[0].Value.ToString(), false, out rawValue, out resolvedValue);
 
 						FillPropertyNameItems(ref valueCell, resolvedValue, rawValue);
 						if (valueCell.Items.Contains(rawValue) == false)
@@ -204,11 +204,11 @@ namespace ZalreDor
 				}
 				else
 				{
-					if (((DataGridViewComboBoxCell)dataGridViewCustom.Rows[o.RowIndex].Cells[0]).Value.ToString() == "")
+					if (((DataGridViewComboBoxCell)dataGridViewCustom.Rows[e.RowIndex].Cells[0]).Value.ToString() == "")
 					{
-						if (o.ColumnIndex == 1)
+						if (e.ColumnIndex == 1)
 						{
-							o.Cancel = true;
+							e.Cancel = true;
 							dataGridViewCustom.EndEdit();
 							return;
 						}
@@ -217,7 +217,7 @@ namespace ZalreDor
 			}
 		}
 
-		private void FileGrid_CellValueChanged(object sender, DataGridViewCellEventArgs o)
+		private void FileGrid_CellValueChanged(object sender, DataGridViewCellEventArgs e)
 		{
 			if (readOnlyMode == true)
 			{
@@ -228,33 +228,33 @@ namespace ZalreDor
 			if (swDoc != null && skipCellValueChanged == false)
 			{
 				customProperties = swDoc.Extension.get_CustomPropertyManager("");
-				if (o.RowIndex.ToString() != customProperties.Count.ToString())
+				if (e.RowIndex.ToString() != customProperties.Count.ToString())
 				{
 					cellValueEdited = true;
 				}
 				else
 				{
-					if (o.ColumnIndex == 0)
+					if (e.ColumnIndex == 0)
 					{
-						if (dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value != null)
+						if (dataGridViewCustom.Rows[e.RowIndex].Cells[0].Value != null)
 						{
-							if (dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value.ToString() != string.Empty)
+							if (dataGridViewCustom.Rows[e.RowIndex].Cells[0].Value.ToString() != string.Empty)
 							{
 								String[] propertyNames = (String[])customProperties.GetNames() ?? new String[0];
-								string newName = dataGridViewCustom.Rows[o.RowIndex].Cells[0].FormattedValue.ToString();
+								string newName = dataGridViewCustom.Rows[e.RowIndex].Cells[0].FormattedValue.ToString();
 								IEnumerable<string> matches = propertyNames.Where(delegate (string existingName)
 								{
 									return existingName == newName;
 								});
 								if (matches.Any<string>())
 								{
-									DataGridViewRow duplicateRow = dataGridViewCustom.Rows[o.RowIndex];
+									DataGridViewRow duplicateRow = dataGridViewCustom.Rows[e.RowIndex];
 									dataGridViewCustom.Rows.Remove(duplicateRow);
 									return;
 								}
 								else
 								{
-									customProperties.Add2(dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value.ToString(), 30, "");
+									customProperties.Add2(dataGridViewCustom.Rows[e.RowIndex].Cells[0].Value.ToString(), 30, "");
 
 									lbl_CustomPropPage.Text = GetDocumentTitle(swDoc);
 									text_cutboxCount.Text = customProperties.Count.ToString() + StringResources.Get(610);
@@ -269,16 +269,16 @@ namespace ZalreDor
 			}
 		}
 
-		private void FileGrid_ColumnAdded(object sender, DataGridViewColumnEventArgs o)
+		private void FileGrid_ColumnAdded(object sender, DataGridViewColumnEventArgs e)
 		{
-			o.Column.SortMode = DataGridViewColumnSortMode.NotSortable;
+			e.Column.SortMode = DataGridViewColumnSortMode.NotSortable;
 		}
 
-		private void FileGrid_DataError(object sender, DataGridViewDataErrorEventArgs o)
+		private void FileGrid_DataError(object sender, DataGridViewDataErrorEventArgs e)
 		{
 		}
 
-		private void ConfigGrid_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs o)
+		private void ConfigGrid_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs e)
 		{
 			if (readOnlyMode == true)
 			{
@@ -299,26 +299,26 @@ namespace ZalreDor
 					return;
 				}
 
-				if (o.RowIndex.ToString() != dataGridViewConfiguration.Rows.Count.ToString())
+				if (e.RowIndex.ToString() != dataGridViewConfiguration.Rows.Count.ToString())
 				{
-					DataGridViewComboBoxCell nameCell = (DataGridViewComboBoxCell)dataGridViewConfiguration.Rows[o.RowIndex].Cells[0];
-					if (o.ColumnIndex == 0)
+					DataGridViewComboBoxCell nameCell = (DataGridViewComboBoxCell)dataGridViewConfiguration.Rows[e.RowIndex].Cells[0];
+					if (e.ColumnIndex == 0)
 					{
 						if (nameCell.FormattedValue.ToString() != string.Empty)
 						{
-							o.Cancel = true;
+							e.Cancel = true;
 							dataGridViewConfiguration.EndEdit();
 							return;
 						}
 					}
-					if (o.ColumnIndex == 1 && nameCell.FormattedValue.ToString() == string.Empty)
+					if (e.ColumnIndex == 1 && nameCell.FormattedValue.ToString() == string.Empty)
 					{
-						o.Cancel = true;
+						e.Cancel = true;
 						dataGridViewConfiguration.EndEdit();
 						return;
 					}
 
-					if (o.ColumnIndex == 0)
+					if (e.ColumnIndex == 0)
 					{
 						#region Generate enum items
 						string year = DraveTra.GetVersionYear(swApp.GetLatestSupportedFileVersion());
@@ -344,16 +344,16 @@ namespace ZalreDor
 						#endregion
 					}
 
-					if (o.ColumnIndex == 1)
+					if (e.ColumnIndex == 1)
 					{
-						DataGridViewComboBoxCell valueCell = (DataGridViewComboBoxCell)dataGridViewConfiguration.Rows[o.RowIndex].Cells[1];
+						DataGridViewComboBoxCell valueCell = (DataGridViewComboBoxCell)dataGridViewConfiguration.Rows[e.RowIndex].Cells[1];
 
 						bSkipConfigEvent = true;
 
 						string rawValue = "";
 						string resolvedValue = "";
 
-						customProperties.Get4(dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value.ToString(), false, out rawValue, out resolvedValue);
+						customProperties.Get4(dataGridViewConfiguration.Rows[e.RowIndex].Cells[0].Value.ToString(), false, out rawValue, out resolvedValue);
 
 						FillPropertyNameItems(ref valueCell, resolvedValue, rawValue);
 						if (valueCell.Items.Contains(rawValue) == false)
@@ -366,11 +366,11 @@ namespace ZalreDor
 				}
 				else
 				{
-					if (((DataGridViewComboBoxCell)dataGridViewConfiguration.Rows[o.RowIndex].Cells[0]).Value.ToString() == string.Empty)
+					if (((DataGridViewComboBoxCell)dataGridViewConfiguration.Rows[e.RowIndex].Cells[0]).Value.ToString() == string.Empty)
 					{
-						if (o.ColumnIndex == 1)
+						if (e.ColumnIndex == 1)
 						{
-							o.Cancel = true;
+							e.Cancel = true;
 							dataGridViewConfiguration.EndEdit();
 							return;
 						}
@@ -379,7 +379,7 @@ namespace ZalreDor
 			}
 		}
 
-		private void ConfigGrid_CellClick(object sender, DataGridViewCellEventArgs o)
+		private void ConfigGrid_CellClick(object sender, DataGridViewCellEventArgs e)
 		{
 			if (readOnlyMode == true)
 			{
@@ -389,7 +389,7 @@ namespace ZalreDor
 			dataGridViewConfiguration.BeginEdit(true);
 		}
 
-		private void ConfigGrid_CellEndEdit(object sender, DataGridViewCellEventArgs o)
+		private void ConfigGrid_CellEndEdit(object sender, DataGridViewCellEventArgs e)
 		{
 			if (readOnlyMode == true)
 			{
@@ -399,49 +399,49 @@ namespace ZalreDor
 			ModelDoc2 swDoc = GetActiveDoc();
 			if (swDoc != null)
 			{
-				if (HasRowAt(dataGridViewConfiguration, o.RowIndex) == false)
+				if (HasRowAt(dataGridViewConfiguration, e.RowIndex) == false)
 				{
 					return;
 				}
-				if (dataGridViewConfiguration.Rows[o.RowIndex].Cells[1].Value == null)
+				if (dataGridViewConfiguration.Rows[e.RowIndex].Cells[1].Value == null)
 				{
-					dataGridViewConfiguration.Rows[o.RowIndex].Cells[1].Value = "";
+					dataGridViewConfiguration.Rows[e.RowIndex].Cells[1].Value = "";
 				}
-				if (dataGridViewConfiguration.Rows[o.RowIndex] != null)
+				if (dataGridViewConfiguration.Rows[e.RowIndex] != null)
 				{
-					if (dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value != null)
+					if (dataGridViewConfiguration.Rows[e.RowIndex].Cells[0].Value != null)
 					{
 						if (cellValueEdited == true)
 						{
-							customProperties.Set(dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value.ToString(), dataGridViewConfiguration.Rows[o.RowIndex].Cells[1].Value.ToString());
+							customProperties.Set(dataGridViewConfiguration.Rows[e.RowIndex].Cells[0].Value.ToString(), dataGridViewConfiguration.Rows[e.RowIndex].Cells[1].Value.ToString());
 
 							swDoc.SetSaveFlag();
 
-							if (dataGridViewConfiguration.Rows[o.RowIndex].Cells[1].Value.ToString().Contains("$PRPSHEET:") || dataGridViewConfiguration.Rows[o.RowIndex].Cells[1].Value.ToString().Contains("$LINKEDPROP:"))
+							if (dataGridViewConfiguration.Rows[e.RowIndex].Cells[1].Value.ToString().Contains("$PRPSHEET:") || dataGridViewConfiguration.Rows[e.RowIndex].Cells[1].Value.ToString().Contains("$LINKEDPROP:"))
 							{
-								if (HasRowAt(dataGridViewConfiguration, o.RowIndex))
+								if (HasRowAt(dataGridViewConfiguration, e.RowIndex))
 								{
-									dataGridViewConfiguration.Rows[o.RowIndex].DefaultCellStyle.BackColor = Color.LightGray;
+									dataGridViewConfiguration.Rows[e.RowIndex].DefaultCellStyle.BackColor = Color.LightGray;
 								}
 							}
 							else
 							{
-								if (HasRowAt(dataGridViewConfiguration, o.RowIndex))
+								if (HasRowAt(dataGridViewConfiguration, e.RowIndex))
 								{
-									dataGridViewConfiguration.Rows[o.RowIndex].DefaultCellStyle.BackColor = Color.White;
+									dataGridViewConfiguration.Rows[e.RowIndex].DefaultCellStyle.BackColor = Color.White;
 								}
 							}
 						}
 					}
 					else
 					{
-						if ((o.ColumnIndex == 0))
+						if ((e.ColumnIndex == 0))
 						{
-							if (dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value == null || dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value.ToString() == string.Empty)
+							if (dataGridViewConfiguration.Rows[e.RowIndex].Cells[0].Value == null || dataGridViewConfiguration.Rows[e.RowIndex].Cells[0].Value.ToString() == string.Empty)
 							{
 								BeginInvoke((MethodInvoker)delegate ()
 		{
-			dataGridViewConfiguration.Rows.Remove(dataGridViewConfiguration.Rows[o.RowIndex]);
+			dataGridViewConfiguration.Rows.Remove(dataGridViewConfiguration.Rows[e.RowIndex]);
 		});
 							}
 						}
@@ -451,12 +451,12 @@ namespace ZalreDor
 			cellValueEdited = false;
 		}
 
-		private void ConfigGrid_CellValidating(object sender, DataGridViewCellValidatingEventArgs o)
+		private void ConfigGrid_CellValidating(object sender, DataGridViewCellValidatingEventArgs e)
 		{
-			AddComboColumnItem(dataGridViewConfiguration, o.ColumnIndex, o.FormattedValue.ToString());
+			AddComboColumnItem(dataGridViewConfiguration, e.ColumnIndex, e.FormattedValue.ToString());
 		}
 
-		private void ConfigGrid_CellValueChanged(object sender, DataGridViewCellEventArgs o)
+		private void ConfigGrid_CellValueChanged(object sender, DataGridViewCellEventArgs e)
 		{
 			if (readOnlyMode == true)
 			{
@@ -469,31 +469,31 @@ namespace ZalreDor
 				Configuration swConfig = (Configuration)swDoc.GetConfigurationByName(selectedConfigName);
 				customProperties = swConfig.CustomPropertyManager;
 
-				if (o.RowIndex.ToString() != customProperties.Count.ToString())
+				if (e.RowIndex.ToString() != customProperties.Count.ToString())
 				{
 					cellValueEdited = true;
 				}
 				else
 				{
-					if (o.ColumnIndex == 0)
+					if (e.ColumnIndex == 0)
 					{
-						if (dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value != null)
+						if (dataGridViewConfiguration.Rows[e.RowIndex].Cells[0].Value != null)
 						{
-							if (dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value.ToString() != string.Empty)
+							if (dataGridViewConfiguration.Rows[e.RowIndex].Cells[0].Value.ToString() != string.Empty)
 							{
 								string[] propertyNames = (string[])customProperties.GetNames() ?? new string[0];
-								string newName = dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].FormattedValue.ToString();
+								string newName = dataGridViewConfiguration.Rows[e.RowIndex].Cells[0].FormattedValue.ToString();
 								IEnumerable<string> matches = propertyNames.Where((string existingName) => existingName == newName);
 
 								if (matches.Any<string>())
 								{
-									DataGridViewRow duplicateRow = dataGridViewConfiguration.Rows[o.RowIndex];
+									DataGridViewRow duplicateRow = dataGridViewConfiguration.Rows[e.RowIndex];
 									dataGridViewConfiguration.Rows.Remove(duplicateRow);
 									return;
 								}
 								else
 								{
-									customProperties.Add2(dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value.ToString(), 30, "");
+									customProperties.Add2(dataGridViewConfiguration.Rows[e.RowIndex].Cells[0].Value.ToString(), 30, "");
 
 									labelConfiguration2.Text = GetDocumentTitle(swDoc);
 
@@ -510,23 +510,23 @@ namespace ZalreDor
 			}
 		}
 
-		private void ConfigGrid_ColumnAdded(object sender, DataGridViewColumnEventArgs o)
+		private void ConfigGrid_ColumnAdded(object sender, DataGridViewColumnEventArgs e)
 		{
-			o.Column.SortMode = DataGridViewColumnSortMode.NotSortable;
+			e.Column.SortMode = DataGridViewColumnSortMode.NotSortable;
 		}
 
-		private void ConfigGrid_DataError(object sender, DataGridViewDataErrorEventArgs o)
+		private void ConfigGrid_DataError(object sender, DataGridViewDataErrorEventArgs e)
 		{
 		}
 
-		private void ConfigGrid_EditingControlShowing(object sender, DataGridViewEditingControlShowingEventArgs o)
+		private void ConfigGrid_EditingControlShowing(object sender, DataGridViewEditingControlShowingEventArgs e)
 		{
 			if (dataGridViewConfiguration.CurrentCellAddress.X == 0)
 			{
-				ComboBox nameBox = o.Control as ComboBox;
+				ComboBox nameBox = e.Control as ComboBox;
 				if (nameBox != null)
 				{
-					o.CellStyle.BackColor = dataGridViewConfiguration.DefaultCellStyle.BackColor;
+					e.CellStyle.BackColor = dataGridViewConfiguration.DefaultCellStyle.BackColor;
 					nameBox.AutoCompleteMode = AutoCompleteMode.None;
 					nameBox.DropDownStyle = ComboBoxStyle.DropDown;
 					nameBox.TextChanged -= new EventHandler(ConfigGridEditor_TextChanged);
@@ -537,7 +537,7 @@ namespace ZalreDor
 
 			if (dataGridViewConfiguration.CurrentCellAddress.X == 1)
 			{
-				ComboBox valueBox = o.Control as ComboBox;
+				ComboBox valueBox = e.Control as ComboBox;
 				if (valueBox != null)
 				{
 					valueBox.AutoCompleteMode = AutoCompleteMode.None;
@@ -548,7 +548,7 @@ namespace ZalreDor
 			}
 		}
 
-		private void ConfigGrid_SelectionChanged(object sender, EventArgs o)
+		private void ConfigGrid_SelectionChanged(object sender, EventArgs e)
 		{
 			ModelDoc2 swDoc = GetActiveDoc();
 			if (swDoc != null)
@@ -597,55 +597,55 @@ namespace ZalreDor
 			}
 		}
 
-		private void OnReload(object sender, EventArgs o)
+		private void OnReload(object sender, EventArgs e)
 		{
 			ReloadIT();
 		}
 
-		private void FileGrid_CellFormatting(object sender, DataGridViewCellFormattingEventArgs o)
+		private void FileGrid_CellFormatting(object sender, DataGridViewCellFormattingEventArgs e)
 		{
-			if (dataGridViewCustom.Rows[o.RowIndex].Cells[o.ColumnIndex].Value == null)
+			if (dataGridViewCustom.Rows[e.RowIndex].Cells[e.ColumnIndex].Value == null)
 			{
 				return;
 			}
-			if (dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value == null)
+			if (dataGridViewCustom.Rows[e.RowIndex].Cells[0].Value == null)
 			{
 				return;
 			}
 
 			try
 			{
-				if (o.ColumnIndex == 1)
+				if (e.ColumnIndex == 1)
 				{
 					string rawValue = "";
 					string resolvedValue = "";
-					customProperties.Get4(dataGridViewCustom.Rows[o.RowIndex].Cells[0].Value.ToString(), false, out rawValue, out resolvedValue);
+					customProperties.Get4(dataGridViewCustom.Rows[e.RowIndex].Cells[0].Value.ToString(), false, out rawValue, out resolvedValue);
 					skipCellValueChanged = true;
-					if (HasRowAt(dataGridViewCustom, o.RowIndex))
+					if (HasRowAt(dataGridViewCustom, e.RowIndex))
 					{
 						if (rawValue.ToString().Contains("$PRPSHEET:") || rawValue.ToString().Contains("$LINKEDPROP:"))   //DataRows that are linked has a grey color
 						{
-							if (HasRowAt(dataGridViewCustom, o.RowIndex))
+							if (HasRowAt(dataGridViewCustom, e.RowIndex))
 							{
-								if (dataGridViewCustom.Rows[o.RowIndex].Cells[1].IsInEditMode == false)   //Check if the cell is in edit mode
+								if (dataGridViewCustom.Rows[e.RowIndex].Cells[1].IsInEditMode == false)   //Check if the cell is in edit mode
 								{
-									AddComboColumnItem(dataGridViewCustom, o.ColumnIndex, resolvedValue);
-									o.Value = resolvedValue;
-									o.FormattingApplied = true;
+									AddComboColumnItem(dataGridViewCustom, e.ColumnIndex, resolvedValue);
+									e.Value = resolvedValue;
+									e.FormattingApplied = true;
 								}
 								else
 								{
-									o.Value = rawValue;
+									e.Value = rawValue;
 								}
 							}
 						}
 						else    //DataRows that are NOT linked
 						{
-							if (HasRowAt(dataGridViewCustom, o.RowIndex))
+							if (HasRowAt(dataGridViewCustom, e.RowIndex))
 							{
 								if (cellValueEdited == true)  //Check if cell has been manually edited
 								{
-									o.Value = rawValue;
+									e.Value = rawValue;
 								}
 							}
 						}

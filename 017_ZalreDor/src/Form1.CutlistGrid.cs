@@ -16,46 +16,46 @@ namespace ZalreDor
     public partial class Form1 : Form
     {
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void dataGridViewConfiguration_CellFormatting(object e, DataGridViewCellFormattingEventArgs o)
+        private void dataGridViewConfiguration_CellFormatting(object sender, DataGridViewCellFormattingEventArgs e)
         {
             // The formatting event can fire for cells with no value yet, and for rows without a
             // name there is nothing to look up.
-            if (this.dataGridViewConfiguration.Rows[o.RowIndex].Cells[o.ColumnIndex].Value == null) return;
-            if (this.dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value == null) return;
+            if (this.dataGridViewConfiguration.Rows[e.RowIndex].Cells[e.ColumnIndex].Value == null) return;
+            if (this.dataGridViewConfiguration.Rows[e.RowIndex].Cells[0].Value == null) return;
             try
             {
-                if (o.ColumnIndex == 1)
+                if (e.ColumnIndex == 1)
                 {
                     string value = "";
                     string fullname = "";
-                    this.customProperties.Get4(this.dataGridViewConfiguration.Rows[o.RowIndex].Cells[0].Value.ToString(), false, out value, out fullname);
+                    this.customProperties.Get4(this.dataGridViewConfiguration.Rows[e.RowIndex].Cells[0].Value.ToString(), false, out value, out fullname);
                     // Held true while the formatted value is swapped, so the cell-value-changed
                     // handler ignores changes raised during formatting.
                     this.skipCellValueChanged = true;
-                    if (HasRowAt(this.dataGridViewConfiguration, o.RowIndex))
+                    if (HasRowAt(this.dataGridViewConfiguration, e.RowIndex))
                     {
                         // A value containing a slash or backslash is treated as a reference:
                         // outside editing it shows the resolved text, while in edit mode it shows
                         // the raw expression so the user edits the source and not the result.
                         if ((value.ToString().Contains(@"\") || value.ToString().Contains(@"/")))
                         {
-                            if (HasRowAt(this.dataGridViewConfiguration, o.RowIndex))
+                            if (HasRowAt(this.dataGridViewConfiguration, e.RowIndex))
                             {
-                                if (!this.dataGridViewConfiguration.Rows[o.RowIndex].Cells[1].IsInEditMode)
+                                if (!this.dataGridViewConfiguration.Rows[e.RowIndex].Cells[1].IsInEditMode)
                                 {
-                                    AddComboColumnItem(this.dataGridViewConfiguration, o.ColumnIndex, fullname);
-                                    o.Value = fullname;
-                                    o.FormattingApplied = true;
+                                    AddComboColumnItem(this.dataGridViewConfiguration, e.ColumnIndex, fullname);
+                                    e.Value = fullname;
+                                    e.FormattingApplied = true;
                                 }
                                 else
                                 {
-                                    o.Value = value;
+                                    e.Value = value;
                                 }
                             }
                         }
-                        else if (HasRowAt(this.dataGridViewConfiguration, o.RowIndex) && cellValueEdited)
+                        else if (HasRowAt(this.dataGridViewConfiguration, e.RowIndex) && cellValueEdited)
                         {
-                            o.Value = value;
+                            e.Value = value;
                         }
                     }
                     this.skipCellValueChanged = false;
@@ -67,7 +67,7 @@ namespace ZalreDor
         }
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-        private void comboBoxItem_DropDown(object e, EventArgs o)
+        private void comboBoxItem_DropDown(object sender, EventArgs e)
         {
             var localModelDoc = GetActiveDoc();
             if (localModelDoc != null)
@@ -77,7 +77,7 @@ namespace ZalreDor
         }
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-        private void comboBoxItem_SelectionChangeCommitted(object e, EventArgs o)
+        private void comboBoxItem_SelectionChangeCommitted(object sender, EventArgs e)
         {
             var localModelDoc = GetActiveDoc();
             if (localModelDoc != null)
@@ -87,7 +87,7 @@ namespace ZalreDor
         }
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-        private void textBoxItem_TextChanged(object e, EventArgs o)
+        private void textBoxItem_TextChanged(object sender, EventArgs e)
         {
             ModelDoc2 localModelDoc = GetActiveDoc();
             if (localModelDoc != null)
@@ -99,19 +99,19 @@ namespace ZalreDor
         }
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-        private void buttonItem1_Click(object e, EventArgs o)
+        private void buttonItem1_Click(object sender, EventArgs e)
         {
             this.OpenSettings(StringResources.Get(962));
         }
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-        private void buttonItem2_Click(object e, EventArgs o)
+        private void buttonItem2_Click(object sender, EventArgs e)
         {
             this.ReloadIT();
         }
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-        private void buttonItem4_Click(object e, EventArgs o)
+        private void buttonItem4_Click(object sender, EventArgs e)
         {
             if (this.readOnlyMode) return;
             ArrayList list = new ArrayList();
@@ -177,13 +177,13 @@ namespace ZalreDor
         }
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-        private void buttonItem3_Click(object e, EventArgs o)
+        private void buttonItem3_Click(object sender, EventArgs e)
         {
             DeleteCutlistProperties();
         }
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-        private void dataGridViewItem_CellBeginEdit(object e, DataGridViewCellCancelEventArgs o)
+        private void dataGridViewItem_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs e)
         {
             if (readOnlyMode) return;
             ModelDoc2 localModelDoc = GetActiveDoc();
@@ -214,24 +214,24 @@ namespace ZalreDor
                 // The comparison is between strings, so it is equivalent to comparing the row
                 // index with the grid's row count; a row index never equals the count, so this
                 // branch is the one that always runs.
-                if (o.RowIndex.ToString() != this.dataGridViewItem.Rows.Count.ToString())
+                if (e.RowIndex.ToString() != this.dataGridViewItem.Rows.Count.ToString())
                 {
-                    DataGridViewComboBoxCell comboBox = (DataGridViewComboBoxCell)this.dataGridViewItem.Rows[o.RowIndex].Cells[0];
+                    DataGridViewComboBoxCell comboBox = (DataGridViewComboBoxCell)this.dataGridViewItem.Rows[e.RowIndex].Cells[0];
                     // A row whose name is already set can't be renamed, and a value can't be typed
                     // before a name exists; both cancel the edit.
-                    if (o.ColumnIndex == 0 && comboBox.FormattedValue.ToString() != string.Empty)
+                    if (e.ColumnIndex == 0 && comboBox.FormattedValue.ToString() != string.Empty)
                     {
-                        o.Cancel = true;
+                        e.Cancel = true;
                         this.dataGridViewItem.EndEdit();
                     }
-                    else if (o.ColumnIndex == 1 && comboBox.FormattedValue.ToString() == string.Empty)
+                    else if (e.ColumnIndex == 1 && comboBox.FormattedValue.ToString() == string.Empty)
                     {
-                        o.Cancel = true;
+                        e.Cancel = true;
                         this.dataGridViewItem.EndEdit();
                     }
                     else
                     {
-                        if (o.ColumnIndex == 0)
+                        if (e.ColumnIndex == 0)
                         {
                             string versionYear = DraveTra.GetVersionYear(this.swApp.GetLatestSupportedFileVersion());
                             // The name list comes from the current user's registry for the
@@ -243,13 +243,13 @@ namespace ZalreDor
                                 comboBox.Items.AddRange(value);
                             }
                         }
-                        if (o.ColumnIndex == 1)
+                        if (e.ColumnIndex == 1)
                         {
-                            DataGridViewComboBoxCell comboBox2 = (DataGridViewComboBoxCell)this.dataGridViewItem.Rows[o.RowIndex].Cells[1];
+                            DataGridViewComboBoxCell comboBox2 = (DataGridViewComboBoxCell)this.dataGridViewItem.Rows[e.RowIndex].Cells[1];
                             this.bSkipCutlistEvent = true;
                             string propertyValue = "";
                             string fullname = "";
-                            this.customProperties.Get4(this.dataGridViewItem.Rows[o.RowIndex].Cells[0].Value.ToString(),false, out propertyValue, out fullname);
+                            this.customProperties.Get4(this.dataGridViewItem.Rows[e.RowIndex].Cells[0].Value.ToString(),false, out propertyValue, out fullname);
                             // The list is filled from both the resolved and the raw value so that
                             // the current value can be picked again.
                             FillPropertyNameItems(ref comboBox2, fullname, propertyValue);
@@ -263,9 +263,9 @@ namespace ZalreDor
                 }
                 else
                 {
-                    if (((DataGridViewComboBoxCell)this.dataGridViewItem.Rows[o.RowIndex].Cells[0]).Value.ToString() == string.Empty && o.ColumnIndex == 1)
+                    if (((DataGridViewComboBoxCell)this.dataGridViewItem.Rows[e.RowIndex].Cells[0]).Value.ToString() == string.Empty && e.ColumnIndex == 1)
                     {
-                        o.Cancel = true;
+                        e.Cancel = true;
                         this.dataGridViewItem.EndEdit();
                     }
 
@@ -274,7 +274,7 @@ namespace ZalreDor
         }
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-        private void dataGridViewItem_CellClick(object e, DataGridViewCellEventArgs o)
+        private void dataGridViewItem_CellClick(object sender, DataGridViewCellEventArgs e)
         {
             if (readOnlyMode) return;
 
@@ -282,22 +282,22 @@ namespace ZalreDor
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void dataGridViewItem_CellEndEdit(object e, DataGridViewCellEventArgs o)
+        private void dataGridViewItem_CellEndEdit(object sender, DataGridViewCellEventArgs e)
         {
             if (readOnlyMode) return;
 
             ModelDoc2 localModelDoc = this.GetActiveDoc();
             if (localModelDoc != null)
             {
-                if (!HasRowAt(this.dataGridViewItem, o.RowIndex)) return;
-                if (dataGridViewItem.Rows[o.RowIndex].Cells[1].Value == null) dataGridViewItem.Rows[o.RowIndex].Cells[1].Value = "";
-                if (dataGridViewItem.Rows[o.RowIndex] != null)
+                if (!HasRowAt(this.dataGridViewItem, e.RowIndex)) return;
+                if (dataGridViewItem.Rows[e.RowIndex].Cells[1].Value == null) dataGridViewItem.Rows[e.RowIndex].Cells[1].Value = "";
+                if (dataGridViewItem.Rows[e.RowIndex] != null)
                 {
-                    if (dataGridViewItem.Rows[o.RowIndex].Cells[0].Value != null)
+                    if (dataGridViewItem.Rows[e.RowIndex].Cells[0].Value != null)
                     {
                         if (this.cellValueEdited)
                         {
-                            this.customProperties.Set(this.dataGridViewItem.Rows[o.RowIndex].Cells[0].Value.ToString(), this.dataGridViewItem.Rows[o.RowIndex].Cells[1].Value.ToString());
+                            this.customProperties.Set(this.dataGridViewItem.Rows[e.RowIndex].Cells[0].Value.ToString(), this.dataGridViewItem.Rows[e.RowIndex].Cells[1].Value.ToString());
                             localModelDoc.SetSaveFlag();
 
                             string configName = "";
@@ -308,32 +308,32 @@ namespace ZalreDor
 
                             // The same test as in the formatting handler decides the shading, so
                             // rows that show resolved values are grey and all others are white.
-                            if (this.dataGridViewItem.Rows[o.RowIndex].Cells[1].Value.ToString().Contains(@"\") || this.dataGridViewItem.Rows[o.RowIndex].Cells[1].Value.ToString().Contains(@"/") || this.dataGridViewItem.Rows[o.RowIndex].Cells[1].Value.ToString().Contains(@"<" + configName + ">"))
+                            if (this.dataGridViewItem.Rows[e.RowIndex].Cells[1].Value.ToString().Contains(@"\") || this.dataGridViewItem.Rows[e.RowIndex].Cells[1].Value.ToString().Contains(@"/") || this.dataGridViewItem.Rows[e.RowIndex].Cells[1].Value.ToString().Contains(@"<" + configName + ">"))
                             {
-                                if (HasRowAt(this.dataGridViewItem, o.RowIndex))
+                                if (HasRowAt(this.dataGridViewItem, e.RowIndex))
                                 {
-                                    this.dataGridViewItem.Rows[o.RowIndex].DefaultCellStyle.BackColor = Color.LightGray;
+                                    this.dataGridViewItem.Rows[e.RowIndex].DefaultCellStyle.BackColor = Color.LightGray;
                                 }
                             }
                             else
                             {
-                                if (HasRowAt(this.dataGridViewItem, o.RowIndex))
+                                if (HasRowAt(this.dataGridViewItem, e.RowIndex))
                                 {
-                                    this.dataGridViewItem.Rows[o.RowIndex].DefaultCellStyle.BackColor = Color.White;
+                                    this.dataGridViewItem.Rows[e.RowIndex].DefaultCellStyle.BackColor = Color.White;
                                 }
                             }
                         }
                     }
                     else
                     {
-                        if (o.ColumnIndex == 0)
+                        if (e.ColumnIndex == 0)
                         {
-                            if (dataGridViewItem.Rows[o.RowIndex].Cells[0].Value == null || dataGridViewItem.Rows[o.RowIndex].Cells[0].Value.ToString() == string.Empty)
+                            if (dataGridViewItem.Rows[e.RowIndex].Cells[0].Value == null || dataGridViewItem.Rows[e.RowIndex].Cells[0].Value.ToString() == string.Empty)
                             {
                                 // Deferred with BeginInvoke because a row can't be changed from
                                 // inside its own end-edit event; an empty name cell means the row
                                 // holds no property.
-                                this.BeginInvoke((MethodInvoker)delegate () { this.dataGridViewItem.Rows.Remove(this.dataGridViewItem.Rows[o.RowIndex]); });
+                                this.BeginInvoke((MethodInvoker)delegate () { this.dataGridViewItem.Rows.Remove(this.dataGridViewItem.Rows[e.RowIndex]); });
                             }
                         }
                     }
@@ -345,20 +345,20 @@ namespace ZalreDor
         }
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-        private void dataGridViewItem_CellFormatting(object e, DataGridViewCellFormattingEventArgs o)
+        private void dataGridViewItem_CellFormatting(object sender, DataGridViewCellFormattingEventArgs e)
         {
-            if (this.dataGridViewItem.Rows[o.RowIndex].Cells[o.ColumnIndex].Value == null) return;
-            if (this.dataGridViewItem.Rows[o.RowIndex].Cells[0].Value == null) return;
+            if (this.dataGridViewItem.Rows[e.RowIndex].Cells[e.ColumnIndex].Value == null) return;
+            if (this.dataGridViewItem.Rows[e.RowIndex].Cells[0].Value == null) return;
             // With no property manager there is nothing to resolve, so the cell keeps its stored
             // text.
             if (this.customProperties == null) return;
-            if (o.ColumnIndex == 1)
+            if (e.ColumnIndex == 1)
             {
                 string value = "";
                 string fullname = "";
-                this.customProperties.Get4(this.dataGridViewItem.Rows[o.RowIndex].Cells[0].Value.ToString(), false, out value, out fullname);
+                this.customProperties.Get4(this.dataGridViewItem.Rows[e.RowIndex].Cells[0].Value.ToString(), false, out value, out fullname);
                 this.skipCellValueChanged = true;
-                if (HasRowAt(this.dataGridViewItem, o.RowIndex))
+                if (HasRowAt(this.dataGridViewItem, e.RowIndex))
                 {
                     string configName = "";
                     if (this.comboBoxItem.SelectedItem != null)
@@ -371,23 +371,23 @@ namespace ZalreDor
                     // text "<Default>".
                     if (value.ToString().Contains(@"\") || value.ToString().Contains(@"/") || value.ToString().Contains(@"<" + configName + ">"))
                     {
-                        if (HasRowAt(this.dataGridViewItem, o.RowIndex))
+                        if (HasRowAt(this.dataGridViewItem, e.RowIndex))
                         {
-                            if (!this.dataGridViewItem.Rows[o.RowIndex].Cells[1].IsInEditMode)
+                            if (!this.dataGridViewItem.Rows[e.RowIndex].Cells[1].IsInEditMode)
                             {
-                                AddComboColumnItem(this.dataGridViewItem, o.ColumnIndex, fullname);
-                                o.Value = fullname;
-                                o.FormattingApplied = true;
+                                AddComboColumnItem(this.dataGridViewItem, e.ColumnIndex, fullname);
+                                e.Value = fullname;
+                                e.FormattingApplied = true;
                             }
                             else
                             {
-                                o.Value = value;
+                                e.Value = value;
                             }
                         }
                     }
-                    else if (HasRowAt(this.dataGridViewItem, o.RowIndex) && cellValueEdited)
+                    else if (HasRowAt(this.dataGridViewItem, e.RowIndex) && cellValueEdited)
                     {
-                        o.Value = value;
+                        e.Value = value;
                     }
                 }
                 this.skipCellValueChanged = false;
@@ -395,13 +395,13 @@ namespace ZalreDor
         }
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-        private void dataGridViewItem_CellValidating(object e, DataGridViewCellValidatingEventArgs o)
+        private void dataGridViewItem_CellValidating(object sender, DataGridViewCellValidatingEventArgs e)
         {
-            AddComboColumnItem(this.dataGridViewItem, o.ColumnIndex, o.FormattedValue.ToString());
+            AddComboColumnItem(this.dataGridViewItem, e.ColumnIndex, e.FormattedValue.ToString());
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void dataGridViewItem_CellValueChanged(object e, DataGridViewCellEventArgs o)
+        private void dataGridViewItem_CellValueChanged(object sender, DataGridViewCellEventArgs e)
         {
             if (readOnlyMode) return;
 
@@ -433,7 +433,7 @@ namespace ZalreDor
             // Only the row whose index equals the property count is treated as newly added; any
             // other row marks the next end-edit as a value commit and stops here, leaving the
             // commit to the end-edit handler.
-            if (o.RowIndex.ToString() != this.customProperties.Count.ToString())
+            if (e.RowIndex.ToString() != this.customProperties.Count.ToString())
             {
                 // Read by the end-edit handler, which writes the value back and then clears this
                 // flag, so a value is committed only once per edit.
@@ -441,25 +441,25 @@ namespace ZalreDor
                 return;
             }
 
-            if (o.ColumnIndex == 0 && dataGridViewItem.Rows[o.RowIndex].Cells[0].Value != null && dataGridViewItem.Rows[o.RowIndex].Cells[0].Value.ToString() != string.Empty)
+            if (e.ColumnIndex == 0 && dataGridViewItem.Rows[e.RowIndex].Cells[0].Value != null && dataGridViewItem.Rows[e.RowIndex].Cells[0].Value.ToString() != string.Empty)
             {
                 string[] name = (string[])customProperties.GetNames();
                 if (name == null)
                 {
                     name = new string[0];
                 }
-                string newName = dataGridViewItem.Rows[o.RowIndex].Cells[0].FormattedValue.ToString();
+                string newName = dataGridViewItem.Rows[e.RowIndex].Cells[0].FormattedValue.ToString();
                 // A name that already exists is not added twice; the grid row is removed instead,
                 // and the existing property keeps its value.
                 if (name.Where(n => n == newName).Any())
                 {
-                    var row = this.dataGridViewItem.Rows[o.RowIndex];
+                    var row = this.dataGridViewItem.Rows[e.RowIndex];
                     this.dataGridViewItem.Rows.Remove(row);
                     return;
                 }
                 // The new property starts with an empty value; type 30 is passed as it stands, and
                 // the value is set later through the value column.
-                this.customProperties.Add2(this.dataGridViewItem.Rows[o.RowIndex].Cells[0].Value.ToString(), 30, "");
+                this.customProperties.Add2(this.dataGridViewItem.Rows[e.RowIndex].Cells[0].Value.ToString(), 30, "");
                 this.labelItem2.Text = this.GetDocumentTitle(localModelDoc);
                 this.labelItem3.Text = this.customProperties.Count.ToString() + " custom properties";
                 // The new row of the grid is left out of the count, so an empty grid shows "Shown
@@ -473,24 +473,24 @@ namespace ZalreDor
         }
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-        private void dataGridViewItem_ColumnAdded(object e, DataGridViewColumnEventArgs o)
+        private void dataGridViewItem_ColumnAdded(object sender, DataGridViewColumnEventArgs e)
         {
             // Sorting would reorder rows away from the property order, and the handlers rely on
             // row positions.
-            o.Column.SortMode = DataGridViewColumnSortMode.NotSortable;
+            e.Column.SortMode = DataGridViewColumnSortMode.NotSortable;
         }
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-        private void dataGridViewItem_EditingControlShowing(object e, DataGridViewEditingControlShowingEventArgs o)
+        private void dataGridViewItem_EditingControlShowing(object sender, DataGridViewEditingControlShowingEventArgs e)
         {
             if (this.dataGridViewItem.CurrentCellAddress.X == 0)
             {
-                ComboBox comboBox = o.Control as ComboBox;
+                ComboBox comboBox = e.Control as ComboBox;
                 if (comboBox != null)
                 {
                     // The editing combo box takes the grid's default background so that grey
                     // shading from the row isn't carried into the editor.
-                    o.CellStyle.BackColor = this.dataGridViewItem.DefaultCellStyle.BackColor;
+                    e.CellStyle.BackColor = this.dataGridViewItem.DefaultCellStyle.BackColor;
                     comboBox.BackColor = this.dataGridViewItem.DefaultCellStyle.BackColor;
                     comboBox.AutoCompleteMode = AutoCompleteMode.None;
                     comboBox.DropDownStyle = ComboBoxStyle.DropDown;
@@ -503,7 +503,7 @@ namespace ZalreDor
             }
             if (this.dataGridViewItem.CurrentCellAddress.X == 1)
             {
-                ComboBox comboBox2 = o.Control as ComboBox;
+                ComboBox comboBox2 = e.Control as ComboBox;
                 if (comboBox2 != null)
                 {
                     comboBox2.AutoCompleteMode = AutoCompleteMode.None;
@@ -515,7 +515,7 @@ namespace ZalreDor
         }
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
-        private void dataGridViewItem_SelectionChanged(object e, EventArgs o)
+        private void dataGridViewItem_SelectionChanged(object sender, EventArgs e)
         {
             if (this.GetActiveDoc() != null)
             {
@@ -564,7 +564,7 @@ namespace ZalreDor
 		/// value that isn't in its list.
 		/// </summary>
 		[MethodImpl(MethodImplOptions.NoInlining)]
-        private void dataGridViewItem_DataError(object e, DataGridViewDataErrorEventArgs o)
+        private void dataGridViewItem_DataError(object sender, DataGridViewDataErrorEventArgs e)
         {
         }
     }

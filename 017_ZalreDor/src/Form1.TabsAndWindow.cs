@@ -18,10 +18,10 @@ namespace ZalreDor
         /// drawn before this handler ran.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void tabControl1_DrawItem(object e, DrawItemEventArgs o)
+        private void tabControl1_DrawItem(object sender, DrawItemEventArgs e)
         {
-            var tabPage = tabControl1.TabPages[o.Index];
-            var tabRect = tabControl1.GetTabRect(o.Index);
+            var tabPage = tabControl1.TabPages[e.Index];
+            var tabRect = tabControl1.GetTabRect(e.Index);
 
             var foreBrush = new SolidBrush(Color.Black);
             var text = tabPage.Text;
@@ -29,24 +29,24 @@ namespace ZalreDor
             {
                 // A transparent fill paints nothing, so an empty caption leaves the header
                 // unchanged.
-                o.Graphics.FillRectangle(new SolidBrush(Color.Transparent), tabRect);
+                e.Graphics.FillRectangle(new SolidBrush(Color.Transparent), tabRect);
             }
             else if (text == "HDP")
             {
-                o.Graphics.FillRectangle(new SolidBrush(Color.FromArgb(192, byte.MaxValue, 192)), tabRect);
+                e.Graphics.FillRectangle(new SolidBrush(Color.FromArgb(192, byte.MaxValue, 192)), tabRect);
             }
             else if (text == "IMP")
             {
-                o.Graphics.FillRectangle(new SolidBrush(Color.FromArgb(192, 192, byte.MaxValue)), tabRect);
+                e.Graphics.FillRectangle(new SolidBrush(Color.FromArgb(192, 192, byte.MaxValue)), tabRect);
             }
             else if (text == "PWE")
             {
-                o.Graphics.FillRectangle(new SolidBrush(Color.FromArgb(192, byte.MaxValue, byte.MaxValue)), tabRect);
+                e.Graphics.FillRectangle(new SolidBrush(Color.FromArgb(192, byte.MaxValue, byte.MaxValue)), tabRect);
             }
 
             // Set before DrawString, because the hint only affects text drawn after it is set.
-            o.Graphics.TextRenderingHint = TextRenderingHint.ClearTypeGridFit;
-            o.Graphics.CompositingQuality = CompositingQuality.HighQuality;
+            e.Graphics.TextRenderingHint = TextRenderingHint.ClearTypeGridFit;
+            e.Graphics.CompositingQuality = CompositingQuality.HighQuality;
             var layoutRectangle = tabRect;
             var stringFormat = new StringFormat();
             stringFormat.Alignment = StringAlignment.Center;
@@ -55,11 +55,11 @@ namespace ZalreDor
             // is clipped at the tab edge, not shortened with an ellipsis.
             stringFormat.Trimming = StringTrimming.None;
             stringFormat.FormatFlags = StringFormatFlags.NoWrap;
-            o.Graphics.DrawString(tabPage.Text, o.Font, foreBrush, layoutRectangle, stringFormat);
+            e.Graphics.DrawString(tabPage.Text, e.Font, foreBrush, layoutRectangle, stringFormat);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void Form1_Activated(object e, EventArgs o)
+        private void Form1_Activated(object sender, EventArgs e)
         {
             // Always called with null first, so the second call with the field never follows
             // straight after an earlier one with no reset between them.
@@ -73,7 +73,7 @@ namespace ZalreDor
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void Form1_Deactivate(object e, EventArgs o)
+        private void Form1_Deactivate(object sender, EventArgs e)
         {
             if (lastDoc != null)
             {
