@@ -15,7 +15,7 @@ namespace ZalreDor
 {
 	public partial class Form1 : Form
 	{
-		private void FileGrid_SelectionChanged(object sender, EventArgs e)
+		private void CustomGrid_SelectionChanged(object sender, EventArgs e)
 		{
 			ModelDoc2 swDoc = GetActiveDoc();
 			if (swDoc != null)
@@ -64,7 +64,7 @@ namespace ZalreDor
 			}
 		}
 
-		private void FileGrid_CellEndEdit(object sender, DataGridViewCellEventArgs e)
+		private void CustomGrid_CellEndEdit(object sender, DataGridViewCellEventArgs e)
 		{
 			if (readOnlyMode == true)
 			{
@@ -127,7 +127,7 @@ namespace ZalreDor
 			cellValueEdited = false;
 		}
 
-		private void FileGrid_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs e)
+		private void CustomGrid_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs e)
 		{
 			if (readOnlyMode == true)
 			{
@@ -217,7 +217,7 @@ namespace ZalreDor
 			}
 		}
 
-		private void FileGrid_CellValueChanged(object sender, DataGridViewCellEventArgs e)
+		private void CustomGrid_CellValueChanged(object sender, DataGridViewCellEventArgs e)
 		{
 			if (readOnlyMode == true)
 			{
@@ -269,12 +269,12 @@ namespace ZalreDor
 			}
 		}
 
-		private void FileGrid_ColumnAdded(object sender, DataGridViewColumnEventArgs e)
+		private void CustomGrid_ColumnAdded(object sender, DataGridViewColumnEventArgs e)
 		{
 			e.Column.SortMode = DataGridViewColumnSortMode.NotSortable;
 		}
 
-		private void FileGrid_DataError(object sender, DataGridViewDataErrorEventArgs e)
+		private void CustomGrid_DataError(object sender, DataGridViewDataErrorEventArgs e)
 		{
 		}
 
@@ -602,7 +602,7 @@ namespace ZalreDor
 			ReloadIT();
 		}
 
-		private void FileGrid_CellFormatting(object sender, DataGridViewCellFormattingEventArgs e)
+		private void CustomGrid_CellFormatting(object sender, DataGridViewCellFormattingEventArgs e)
 		{
 			if (dataGridViewCustom.Rows[e.RowIndex].Cells[e.ColumnIndex].Value == null)
 			{

@@ -16,7 +16,7 @@ namespace ZalreDor
     public partial class Form1 : Form
     {
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void dataGridViewConfiguration_CellFormatting(object sender, DataGridViewCellFormattingEventArgs e)
+        private void ConfigGrid_CellFormatting(object sender, DataGridViewCellFormattingEventArgs e)
         {
             // The formatting event can fire for cells with no value yet, and for rows without a
             // name there is nothing to look up.
@@ -497,8 +497,8 @@ namespace ZalreDor
                     // Removed before it is added because editing controls are reused between
                     // cells, and adding it again would run the handler several times per
                     // keystroke.
-                    comboBox.TextChanged -= this.ThirdGridEditor_TextChanged;
-                    comboBox.TextChanged += this.ThirdGridEditor_TextChanged;
+                    comboBox.TextChanged -= this.CutlistGridEditor_TextChanged;
+                    comboBox.TextChanged += this.CutlistGridEditor_TextChanged;
                 }
             }
             if (this.dataGridViewItem.CurrentCellAddress.X == 1)
@@ -508,8 +508,8 @@ namespace ZalreDor
                 {
                     comboBox2.AutoCompleteMode = AutoCompleteMode.None;
                     comboBox2.DropDownStyle = ComboBoxStyle.DropDown;
-                    comboBox2.TextChanged -= this.ThirdGridEditor_TextChanged;
-                    comboBox2.TextChanged += this.ThirdGridEditor_TextChanged;
+                    comboBox2.TextChanged -= this.CutlistGridEditor_TextChanged;
+                    comboBox2.TextChanged += this.CutlistGridEditor_TextChanged;
                 }
             }
         }

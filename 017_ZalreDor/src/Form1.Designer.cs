@@ -368,16 +368,16 @@ namespace ZalreDor
             this.columnCustomValue});
             this.dataGridViewCustom.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.DisplayedCells;
             this.dataGridViewCustom.Name = "dataGridViewCustom";
-            this.dataGridViewCustom.CellBeginEdit += new DataGridViewCellCancelEventHandler(this.FileGrid_CellBeginEdit);
+            this.dataGridViewCustom.CellBeginEdit += new DataGridViewCellCancelEventHandler(this.CustomGrid_CellBeginEdit);
             this.dataGridViewCustom.CellClick += new DataGridViewCellEventHandler(this.CustomGrid_CellEnter);
-            this.dataGridViewCustom.CellEndEdit += new DataGridViewCellEventHandler(this.FileGrid_CellEndEdit);
-            this.dataGridViewCustom.CellFormatting += new DataGridViewCellFormattingEventHandler(this.FileGrid_CellFormatting);
+            this.dataGridViewCustom.CellEndEdit += new DataGridViewCellEventHandler(this.CustomGrid_CellEndEdit);
+            this.dataGridViewCustom.CellFormatting += new DataGridViewCellFormattingEventHandler(this.CustomGrid_CellFormatting);
             this.dataGridViewCustom.CellValidating += new DataGridViewCellValidatingEventHandler(this.CustomGrid_CellValidating);
-            this.dataGridViewCustom.CellValueChanged += new DataGridViewCellEventHandler(this.FileGrid_CellValueChanged);
-            this.dataGridViewCustom.ColumnAdded += new DataGridViewColumnEventHandler(this.FileGrid_ColumnAdded);
-            this.dataGridViewCustom.DataError += new DataGridViewDataErrorEventHandler(this.FileGrid_DataError);
+            this.dataGridViewCustom.CellValueChanged += new DataGridViewCellEventHandler(this.CustomGrid_CellValueChanged);
+            this.dataGridViewCustom.ColumnAdded += new DataGridViewColumnEventHandler(this.CustomGrid_ColumnAdded);
+            this.dataGridViewCustom.DataError += new DataGridViewDataErrorEventHandler(this.CustomGrid_DataError);
             this.dataGridViewCustom.EditingControlShowing += new DataGridViewEditingControlShowingEventHandler(this.CustomGrid_EditingControlShowing);
-            this.dataGridViewCustom.SelectionChanged += new EventHandler(this.FileGrid_SelectionChanged);
+            this.dataGridViewCustom.SelectionChanged += new EventHandler(this.CustomGrid_SelectionChanged);
             // 
             // columnCustomName
             // 
@@ -516,7 +516,7 @@ namespace ZalreDor
             this.dataGridViewConfiguration.CellBeginEdit += new DataGridViewCellCancelEventHandler(this.ConfigGrid_CellBeginEdit);
             this.dataGridViewConfiguration.CellClick += new DataGridViewCellEventHandler(this.ConfigGrid_CellClick);
             this.dataGridViewConfiguration.CellEndEdit += new DataGridViewCellEventHandler(this.ConfigGrid_CellEndEdit);
-            this.dataGridViewConfiguration.CellFormatting += new DataGridViewCellFormattingEventHandler(this.dataGridViewConfiguration_CellFormatting);
+            this.dataGridViewConfiguration.CellFormatting += new DataGridViewCellFormattingEventHandler(this.ConfigGrid_CellFormatting);
             this.dataGridViewConfiguration.CellValidating += new DataGridViewCellValidatingEventHandler(this.ConfigGrid_CellValidating);
             this.dataGridViewConfiguration.CellValueChanged += new DataGridViewCellEventHandler(this.ConfigGrid_CellValueChanged);
             this.dataGridViewConfiguration.ColumnAdded += new DataGridViewColumnEventHandler(this.ConfigGrid_ColumnAdded);

@@ -146,9 +146,9 @@ namespace ZalreDor
         }
         [MethodImpl(MethodImplOptions.NoInlining)]
 
-        private void ThirdGridEditor_TextChanged(object sender, EventArgs e)
+        private void CutlistGridEditor_TextChanged(object sender, EventArgs e)
         {
-            // Marks the third grid's cell dirty on each keystroke.
+            // Marks the cut-list grid's cell dirty on each keystroke.
             dataGridViewItem.NotifyCurrentCellDirty(true);
         }
         [MethodImpl(MethodImplOptions.NoInlining)]

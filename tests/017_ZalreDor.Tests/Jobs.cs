@@ -172,7 +172,7 @@ namespace ZalreDor.Tests
                 int row = grid.Rows.Add();
                 grid.Rows[row].Cells[0].Value = "Weight";
                 grid.Rows[row].Cells[1].Value = "12 kg";
-                host.Call("FileGrid_CellEndEdit", grid, Cell(1, row));
+                host.Call("CustomGrid_CellEndEdit", grid, Cell(1, row));
                 Assert.Equal("12 kg", part.GetCustomInfoValue("", "Weight"));
                 Assert.True(part.Dirty);
             }
@@ -186,11 +186,11 @@ namespace ZalreDor.Tests
                 SwDocument part = host.Open(Host.Part(Host.Property("Material", "S235"), Host.Property("Drawn", "")), "Bracket.sldprt");
                 var grid = host.Control<DataGridView>("dataGridViewCustom");
                 grid.Rows[0].Cells[1].Value = "S355";
-                host.Call("FileGrid_CellValueChanged", grid, Cell(1, 0));
-                host.Call("FileGrid_CellEndEdit", grid, Cell(1, 0));
+                host.Call("CustomGrid_CellValueChanged", grid, Cell(1, 0));
+                host.Call("CustomGrid_CellEndEdit", grid, Cell(1, 0));
                 grid.Rows[1].Cells[1].Value = "$PRPSHEET:\"Author\"";
-                host.Call("FileGrid_CellValueChanged", grid, Cell(1, 1));
-                host.Call("FileGrid_CellEndEdit", grid, Cell(1, 1));
+                host.Call("CustomGrid_CellValueChanged", grid, Cell(1, 1));
+                host.Call("CustomGrid_CellEndEdit", grid, Cell(1, 1));
                 Assert.Equal("S355", part.Data.Properties[0].Value);
                 Assert.Equal(System.Drawing.Color.LightGray, grid.Rows[1].DefaultCellStyle.BackColor);
             }
@@ -206,7 +206,7 @@ namespace ZalreDor.Tests
                 grid.ClearSelection();
                 grid.Rows[0].Selected = true;
                 // a click into the row's cell, as the user selects it
-                host.Call("FileGrid_CellBeginEdit", grid, new DataGridViewCellCancelEventArgs(0, 0));
+                host.Call("CustomGrid_CellBeginEdit", grid, new DataGridViewCellCancelEventArgs(0, 0));
                 host.Call("OnDeleteCustomClick", null, EventArgs.Empty);
                 Assert.Equal(new[] { "Finish" }, part.Data.Properties.Select(p => p.Name));
                 Assert.Equal(new[] { new[] { "Finish", "painted" } }, host.Rows("dataGridViewCustom"));
@@ -235,7 +235,7 @@ namespace ZalreDor.Tests
                 host.Open(Host.Part(Host.Property("Finish", "painted")), "Cover.sldprt");
                 var grid = host.Control<DataGridView>("dataGridViewCustom");
                 int row = grid.Rows.Add();
-                host.Call("FileGrid_CellBeginEdit", grid, new DataGridViewCellCancelEventArgs(0, row));
+                host.Call("CustomGrid_CellBeginEdit", grid, new DataGridViewCellCancelEventArgs(0, row));
                 Assert.Equal(new object[] { "Material", "Finish" }, ((DataGridViewComboBoxCell)grid.Rows[row].Cells[0]).Items.Cast<object>());
             }
         }
