@@ -12,39 +12,30 @@ namespace ZalreDor
 
         public void AssemblySelection(SldWorks oSWApp)
         {
-            dynamic tmp = oSWApp.ActiveDoc;
-            activeDoc = tmp;
-            dynamic gTmp;
-            gTmp = activeDoc.SelectionManager;
-            selectMgr = gTmp;
+            activeDoc = oSWApp.ActiveDoc;
+            selectMgr = activeDoc.SelectionManager;
 
             // A selection type of 47 ends the handler before any field is touched, so the pane
             // keeps showing the previous model.
             int selType = selectMgr.GetSelectedObjectType3(1, -1);
             if (selType == 47) { return; }
 
-            dynamic tmpC;
-            dynamic tmpD;
-            tmpC = selectMgr.GetSelectedObjectsComponent2(1);
-            Component2 vComp = tmpC;
+            Component2 vComp = selectMgr.GetSelectedObjectsComponent2(1);
 
             if (vComp != null)
             {
                 // The assembly reference is cleared here, so GetActiveDoc falls back to it only
                 // while no component document is set.
-                dynamic tmp1 = activeDoc;
                 activeDoc = null;
                 // A suppressed component still sets the active document and its units, but its
                 // fields and properties are left as they were.
                 if ((vComp.GetSuppression()) != (int)swComponentSuppressionState_e.swComponentSuppressed)
                 {
-                    tmpD = vComp.GetModelDoc2();
-                    lastDoc = tmpD;
+                    lastDoc = vComp.GetModelDoc2();
 
                     if (lastDoc != null)
                     {
-                        tmpC = lastDoc.SelectionManager;
-                        selectMgr = tmpC;
+                        selectMgr = lastDoc.SelectionManager;
 
                         ConfigMgr = lastDoc.ConfigurationManager;
 
@@ -84,8 +75,7 @@ namespace ZalreDor
                 }
                 else
                 {
-                    tmpD = vComp.GetModelDoc2();
-                    lastDoc = tmpD;
+                    lastDoc = vComp.GetModelDoc2();
 
                     SetConfigListData(lastDoc);
                 }
@@ -100,13 +90,10 @@ namespace ZalreDor
 
         public void DrawingSelection(SldWorks oSWApp)
         {
-            dynamic tmpD = oSWApp.ActiveDoc;
-            activeDoc = tmpD;
+            activeDoc = oSWApp.ActiveDoc;
 
-            dynamic tmpE = activeDoc.SelectionManager;
-            selectMgr = tmpE;
+            selectMgr = activeDoc.SelectionManager;
 
-            dynamic ddDoc;
             dynamic vitemDocComp;
             Component2 vComp = null;
             dynamic tmpV;
@@ -115,7 +102,6 @@ namespace ZalreDor
 
             if (drwVeiw != null)
             {
-                dynamic tmpC = activeDoc;
                 activeDoc = null;
 
                 // The loop stops at the first component, edge, face or vertex. A drawing view
@@ -128,8 +114,7 @@ namespace ZalreDor
                     if (selType == (int)swSelectType_e.swSelCOMPONENTS)
                     {
                         vitemDocComp = selectMgr.GetSelectedObject6(i, -1);
-                        ddDoc = vitemDocComp;
-                        vComp = ddDoc.Component;
+                        vComp = vitemDocComp.Component;
                         break;
                     }
                     if (selType == (int)swSelectType_e.swSelEDGES ||
@@ -141,8 +126,7 @@ namespace ZalreDor
                         // to the open document.
                         viewPickedByGeometry = true;
                         tmpV = selectMgr.GetSelectedObject6(i, -1);
-                        dynamic tmpComp1 = tmpV.GetComponent();
-                        vComp = tmpComp1;
+                        vComp = tmpV.GetComponent();
                         break;
                     }
                     if (selType == (int)swSelectType_e.swSelDRAWINGVIEWS)
@@ -159,8 +143,7 @@ namespace ZalreDor
 
                 if(vComp != null)
                 {
-                    dynamic tmpCM = vComp.GetModelDoc2();
-                    lastDoc = tmpCM;
+                    lastDoc = vComp.GetModelDoc2();
                 } else
                 {
                     // When no component is found, the model referenced by the selected view is
@@ -170,8 +153,7 @@ namespace ZalreDor
 
                 if (lastDoc != null)
                 {
-                    dynamic tmpCC = lastDoc.SelectionManager;
-                    selectMgr = tmpCC;
+                    selectMgr = lastDoc.SelectionManager;
 
                     ConfigMgr = lastDoc.ConfigurationManager;
 
@@ -212,15 +194,13 @@ namespace ZalreDor
             ModelDoc2 thismodel = GetActiveDoc();
             dynamic tmpEXT = thismodel.Extension;
             customProperties = tmpEXT.CustomPropertyManager[""];
-            dynamic tmp1 = this.lbl_CustomPropPage;
-            tmp1.Text = GetDocumentTitle(thismodel);
+            this.lbl_CustomPropPage.Text = GetDocumentTitle(thismodel);
 
             // The count shows every property, even when an unlicensed copy lists only five rows.
             this.text_cutboxCount.Text = String.Concat(customProperties.Count.ToString(), " Properties");
 
 
-            dynamic tmpNames = customProperties.GetNames();
-            string[] strVals = tmpNames;
+            string[] strVals = customProperties.GetNames();
             bool hitZeroPoint = false;
 
             dataGridViewCustom.Rows.Clear();
@@ -254,8 +234,7 @@ namespace ZalreDor
             }
 
             skipCellValueChanged = false;
-            tmp1 = this;
-            tmp1.FormatPropGrid();
+            this.FormatPropGrid();
 
             // When the grid was cut short, adding rows is turned off only if it still has a
             // new-row line and is visible. Otherwise adding rows is turned back on.
