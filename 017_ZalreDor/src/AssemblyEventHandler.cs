@@ -25,7 +25,7 @@ namespace ZalreDor
 			// by type and path name. A document opened without becoming active leaves the panel as
 			// it is.
 			ModelDoc2 modelDoc = (ModelDoc2)this.iSwApp.ActiveDoc;
-			if (modelDoc != null && ((IModelDoc2)modelDoc).GetType() == (int)swDocumentTypes_e.swDocASSEMBLY && modelDoc.GetPathName() == modDoc.GetPathName())
+			if (modelDoc != null && modelDoc.GetType() == (int)swDocumentTypes_e.swDocASSEMBLY && modelDoc.GetPathName() == modDoc.GetPathName())
 			{
 				this.userAddin.TaskPanWinFormControl.DocOpen((global::SolidWorks.Interop.sldworks.SldWorks)this.iSwApp);
 			}

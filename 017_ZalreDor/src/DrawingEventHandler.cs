@@ -20,7 +20,7 @@ namespace ZalreDor
 			// The panel is refreshed only when the active document is this drawing, matched by
 			// type and path name.
 			ModelDoc2 modelDoc = (ModelDoc2)this.iSwApp.ActiveDoc;
-			if (modelDoc != null && ((IModelDoc2)modelDoc).GetType() == (int)swDocumentTypes_e.swDocDRAWING && modelDoc.GetPathName() == modDoc.GetPathName())
+			if (modelDoc != null && modelDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING && modelDoc.GetPathName() == modDoc.GetPathName())
 			{
 				this.userAddin.TaskPanWinFormControl.DocOpen((global::SolidWorks.Interop.sldworks.SldWorks)this.iSwApp);
 			}

@@ -122,7 +122,7 @@ namespace ZalreDor
         public void ReadConfig(ModelDoc2 UsedDoc)
         {
             // Drawings have no configuration properties here, so nothing is read for them.
-            if (UsedDoc == null || ((IModelDoc2)UsedDoc).GetType() == (int)swDocumentTypes_e.swDocDRAWING)
+            if (UsedDoc == null || UsedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
                 return;
 
             if (comboBoxConfiguration.SelectedItem != null)
@@ -203,7 +203,7 @@ namespace ZalreDor
                 return;
 
             labelItem2.Text = GetDocumentTitle(UsedDoc);
-            if (((IModelDoc2)UsedDoc).GetType() == (int)swDocumentTypes_e.swDocDRAWING)
+            if (UsedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
                 return;
 
             Feature feature = null;
@@ -211,9 +211,9 @@ namespace ZalreDor
             {
                 // FeatureByName is reached through the part or assembly interface, chosen by
                 // document type. Other types leave feature null and return below.
-                if (((IModelDoc2)UsedDoc).GetType() == (int)swDocumentTypes_e.swDocPART)
+                if (UsedDoc.GetType() == (int)swDocumentTypes_e.swDocPART)
                     feature = (Feature)((PartDoc)UsedDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());
-                if (((IModelDoc2)UsedDoc).GetType() == (int)swDocumentTypes_e.swDocASSEMBLY)
+                if (UsedDoc.GetType() == (int)swDocumentTypes_e.swDocASSEMBLY)
                     feature = (Feature)((AssemblyDoc)UsedDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());
 
                 if (feature != null)

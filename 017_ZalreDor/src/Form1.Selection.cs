@@ -264,10 +264,10 @@ namespace ZalreDor
             ModelDoc2 swModel = null;
             if (lastDoc != null)
             {
-                swModel = (ModelDoc2)lastDoc;
+                swModel = lastDoc;
             } else if(activeDoc != null)
             {
-                swModel = (ModelDoc2)activeDoc;
+                swModel = activeDoc;
             }
 
             return swModel;

@@ -94,7 +94,7 @@ namespace ZalreDor
 						Component2 component = null;
 						// In a drawing the selection is a DrawingComponent wrapping the component,
 						// while in an assembly it is the Component2 itself.
-						if (((IModelDoc2)this.activeDoc).GetType() == (int)swDocumentTypes_e.swDocDRAWING)
+						if (this.activeDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
 						{
 							component = ((DrawingComponent)((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObject6(1, -1)).Component;
 						}
@@ -156,7 +156,7 @@ namespace ZalreDor
 					else if (((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObjectCount2(-1) == 1 && ((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObjectType3(1, -1) == (int)swSelectType_e.swSelCOMPONENTS)
 					{
 						Component2 selectedComponent = null;
-						if (((IModelDoc2)this.activeDoc).GetType() == (int)swDocumentTypes_e.swDocDRAWING)
+						if (this.activeDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
 						{
 							selectedComponent = ((DrawingComponent)((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObject6(1, -1)).Component;
 						}
