@@ -15,10 +15,10 @@ namespace ZalreDor
             activeDoc = oSWApp.ActiveDoc;
             selectMgr = activeDoc.SelectionManager;
 
-            // A selection type of 47 ends the handler before any field is touched, so the pane
+            // A selected configuration ends the handler before any field is touched, so the pane
             // keeps showing the previous model.
             int selType = selectMgr.GetSelectedObjectType3(1, -1);
-            if (selType == 47) { return; }
+            if (selType == (int)swSelectType_e.swSelCONFIGURATIONS) { return; }
 
             Component2 vComp = selectMgr.GetSelectedObjectsComponent2(1);
 
