@@ -172,12 +172,12 @@ namespace ZalreDor
             hook?.Install();
         }
 
-        private void KEYBOARD_WH_KEYDOWN(object? e, LocalWindowsHook.HookEventArgs o)
+        private void KEYBOARD_WH_KEYDOWN(object? sender, LocalWindowsHook.HookEventArgs e)
         {
-            Keys key = (Keys)(int)o.wParam;
+            Keys key = (Keys)(int)e.wParam;
             // Windows sets bit 31 of lParam when the key is being released, so a key-up message
             // returns early and a single press deletes only once.
-            bool keyReleased = (((IntPtr)o.lParam).ToInt64() & 0x80000000L) != 0; // Bit 31 of the lParam is the transition state.
+            bool keyReleased = (e.lParam.ToInt64() & 0x80000000L) != 0; // Bit 31 of the lParam is the transition state.
             if (keyReleased == true)
                 return;
             if (key == Keys.Delete)
@@ -191,7 +191,7 @@ namespace ZalreDor
                     DeleteRows();
                     // Marking the event handled stops the key from reaching the focused control
                     // and the host application, so the rows are not removed twice.
-                    o.Handled = true;
+                    e.Handled = true;
                 }
             }
         }
@@ -385,7 +385,7 @@ namespace ZalreDor
                     {
                         for (var j = 0; j < names.Length; j++)
                         {
-                            var sPropName = (string)names[j];
+                            var sPropName = names[j];
                             var sPropValue = "";
                             var sPropValue2 = "";
                             // Get4 is called with false so that cached values are read and nothing
