@@ -64,14 +64,14 @@ namespace ZalreDor
 					// This flag is true only while the fields are filled from the document and is
 					// set back to false right after.
 					bSkipSummaryEvent = true;
-					Text_AuthorValue.Text = activeDoc.SummaryInfo[2];
-					Text_CommentsValue.Text = activeDoc.SummaryInfo[4];
-					lbl_CreateDateValue.Text = activeDoc.SummaryInfo[6];
-					Text_KeywordsValue.Text = activeDoc.SummaryInfo[3];
-					lbl_SaveDateValue.Text = activeDoc.SummaryInfo[7];
-					lbl_SavedByValue.Text = activeDoc.SummaryInfo[5];
-					Text_SubjectValue.Text = activeDoc.SummaryInfo[1];
-					Text_TitleValue.Text = activeDoc.SummaryInfo[0];
+					Text_AuthorValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoAuthor];
+					Text_CommentsValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoComment];
+					lbl_CreateDateValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoCreateDate];
+					Text_KeywordsValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoKeywords];
+					lbl_SaveDateValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSaveDate];
+					lbl_SavedByValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSavedBy];
+					Text_SubjectValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSubject];
+					Text_TitleValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoTitle];
 					// Focus the first field and put the caret at the end of its text.
 					Text_TitleValue.Select();
 					Text_TitleValue.Select(Text_TitleValue.Text.Length, Text_TitleValue.Text.Length + 1);
@@ -114,14 +114,14 @@ namespace ZalreDor
 								ConfigMgr = componentDoc.ConfigurationManager;
 								SetConfigListData(componentDoc);
 								bSkipSummaryEvent = true;
-								Text_AuthorValue.Text = componentDoc.SummaryInfo[2];
-								Text_CommentsValue.Text = componentDoc.SummaryInfo[4];
-								lbl_CreateDateValue.Text = componentDoc.SummaryInfo[6];
-								Text_KeywordsValue.Text = componentDoc.SummaryInfo[3];
-								lbl_SaveDateValue.Text = componentDoc.SummaryInfo[7];
-								lbl_SavedByValue.Text = componentDoc.SummaryInfo[5];
-								Text_SubjectValue.Text = componentDoc.SummaryInfo[1];
-								Text_TitleValue.Text = componentDoc.SummaryInfo[0];
+								Text_AuthorValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoAuthor];
+								Text_CommentsValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoComment];
+								lbl_CreateDateValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoCreateDate];
+								Text_KeywordsValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoKeywords];
+								lbl_SaveDateValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSaveDate];
+								lbl_SavedByValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSavedBy];
+								Text_SubjectValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSubject];
+								Text_TitleValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoTitle];
 								Text_TitleValue.Select();
 								Text_TitleValue.Select(Text_TitleValue.Text.Length, Text_TitleValue.Text.Length + 1);
 								bSkipSummaryEvent = false;
@@ -176,14 +176,14 @@ namespace ZalreDor
 								// fields, which the configuration path does not.
 								SetCutlistListData(selectedDoc);
 								bSkipSummaryEvent = true;
-								Text_AuthorValue.Text = selectedDoc.SummaryInfo[2];
-								Text_CommentsValue.Text = selectedDoc.SummaryInfo[4];
-								lbl_CreateDateValue.Text = selectedDoc.SummaryInfo[6];
-								Text_KeywordsValue.Text = selectedDoc.SummaryInfo[3];
-								lbl_SaveDateValue.Text = selectedDoc.SummaryInfo[7];
-								lbl_SavedByValue.Text = selectedDoc.SummaryInfo[5];
-								Text_SubjectValue.Text = selectedDoc.SummaryInfo[1];
-								Text_TitleValue.Text = selectedDoc.SummaryInfo[0];
+								Text_AuthorValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoAuthor];
+								Text_CommentsValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoComment];
+								lbl_CreateDateValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoCreateDate];
+								Text_KeywordsValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoKeywords];
+								lbl_SaveDateValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSaveDate];
+								lbl_SavedByValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSavedBy];
+								Text_SubjectValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSubject];
+								Text_TitleValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoTitle];
 								Text_TitleValue.Select();
 								Text_TitleValue.Select(Text_TitleValue.Text.Length, Text_TitleValue.Text.Length + 1);
 								bSkipSummaryEvent = false;
