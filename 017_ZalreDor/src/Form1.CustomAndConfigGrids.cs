@@ -254,7 +254,7 @@ namespace ZalreDor
 								}
 								else
 								{
-									customProperties.Add2(dataGridViewCustom.Rows[e.RowIndex].Cells[0].Value.ToString(), 30, "");
+									customProperties.Add2(dataGridViewCustom.Rows[e.RowIndex].Cells[0].Value.ToString(), (int)swCustomInfoType_e.swCustomInfoText, "");
 
 									lbl_CustomPropPage.Text = GetDocumentTitle(swDoc);
 									text_cutboxCount.Text = customProperties.Count.ToString() + StringResources.Get(610);
@@ -493,7 +493,7 @@ namespace ZalreDor
 								}
 								else
 								{
-									customProperties.Add2(dataGridViewConfiguration.Rows[e.RowIndex].Cells[0].Value.ToString(), 30, "");
+									customProperties.Add2(dataGridViewConfiguration.Rows[e.RowIndex].Cells[0].Value.ToString(), (int)swCustomInfoType_e.swCustomInfoText, "");
 
 									labelConfiguration2.Text = GetDocumentTitle(swDoc);
 

@@ -459,7 +459,7 @@ namespace ZalreDor
                 }
                 // The new property starts with an empty value; type 30 is passed as it stands, and
                 // the value is set later through the value column.
-                this.customProperties.Add2(this.dataGridViewItem.Rows[e.RowIndex].Cells[0].Value.ToString(), 30, "");
+                this.customProperties.Add2(this.dataGridViewItem.Rows[e.RowIndex].Cells[0].Value.ToString(), (int)swCustomInfoType_e.swCustomInfoText, "");
                 this.labelItem2.Text = this.GetDocumentTitle(localModelDoc);
                 this.labelItem3.Text = this.customProperties.Count.ToString() + " custom properties";
                 // The new row of the grid is left out of the count, so an empty grid shows "Shown

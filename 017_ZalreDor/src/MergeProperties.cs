@@ -3,6 +3,7 @@ using System.Collections;
 using System.Linq;
 using System.Windows.Forms;
 using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
 
 namespace ZalreDor
 {
@@ -57,7 +58,7 @@ namespace ZalreDor
             if (name != "" && properties.Count > 0)
             {
                 string value = string.Join(textBoxSeparator.Text, properties.Cast<string[]>().Select(p => p[1]));
-                if (propertyManager.Add2(name, 30, value) == 0)
+                if (propertyManager.Add2(name, (int)swCustomInfoType_e.swCustomInfoText, value) == 0)
                     propertyManager.Set(name, value);
                 document.SetSaveFlag();
             }
