@@ -31,7 +31,6 @@ namespace DraveTra.QuaneRa.Interface
         public icQuaneRa(object swapp, bool silent_batch_mode = false)
         {
             this.swApp = swapp;
-            _ = this.swApp;
             if ((swapp != null))
             {
                 // The kernel is built only when an application object is given; with a null swapp
@@ -51,7 +50,6 @@ namespace DraveTra.QuaneRa.Interface
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         bool IQuaneRa.CreateSymbols(string INIFilename, bool AllSheets)
         {
-            _ = this.swApp;
             if (((this.QuaneRa != null) 
                         && (this.swApp != null)))
             {
@@ -91,7 +89,6 @@ namespace DraveTra.QuaneRa.Interface
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         bool IQuaneRa.UpdateSymbols(string INIFilename, bool AllSheets)
         {
-            _ = this.swApp;
             if (((this.QuaneRa != null) 
                         && (this.swApp != null)))
             {
@@ -123,7 +120,6 @@ namespace DraveTra.QuaneRa.Interface
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         bool IQuaneRa.RemoveSymbols(bool AllSheets)
         {
-            _ = this.swApp;
             if (((this.QuaneRa != null) 
                         && (this.swApp != null)))
             {
