@@ -439,7 +439,7 @@ namespace DraveTra.QuaneRa.Kernel
 
             if (currentStandard == SFSymbol.SFSymbolStandard.Standard_1302_1992)
             {
-                SFSymbolData_1302_1992 data1992 = (object)sheetWriter.MainSymbol.SymbolDataValue as SFSymbolData_1302_1992;
+                SFSymbolData_1302_1992 data1992 = sheetWriter.MainSymbol.SymbolDataValue as SFSymbolData_1302_1992;
                 if (data1992 != null)
                 {
                     symbolData = new SFSymbolData_1302_1992
@@ -457,7 +457,7 @@ namespace DraveTra.QuaneRa.Kernel
             }
             if (currentStandard == SFSymbol.SFSymbolStandard.Standard_1302_2002)
             {
-                SFSymbolData_1302_2002 data2002 = (object)sheetWriter.MainSymbol.SymbolDataValue as SFSymbolData_1302_2002;
+                SFSymbolData_1302_2002 data2002 = sheetWriter.MainSymbol.SymbolDataValue as SFSymbolData_1302_2002;
                 if (data2002 != null)
                 {
                     symbolData = new SFSymbolData_1302_2002
@@ -475,7 +475,7 @@ namespace DraveTra.QuaneRa.Kernel
             }
             if (currentStandard == SFSymbol.SFSymbolStandard.Standard_21920_1)
             {
-                Iso21920SymbolData data21920 = (object)sheetWriter.MainSymbol.SymbolDataValue as Iso21920SymbolData;
+                Iso21920SymbolData data21920 = sheetWriter.MainSymbol.SymbolDataValue as Iso21920SymbolData;
                 if (data21920 != null)
                 {
                     symbolData = new Iso21920SymbolData
