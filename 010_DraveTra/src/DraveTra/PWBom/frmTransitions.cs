@@ -77,7 +77,7 @@ namespace DraveTra.PWBom
                 IntPtr lPar = Marshal.AllocHGlobal(Marshal.SizeOf(tvItem));
                 Marshal.StructureToPtr(tvItem, lPar, false);
 
-                IntPtr res = SendMessage(tView.Handle, TVM_SETITEM, IntPtr.Zero, lPar);
+                SendMessage(tView.Handle, TVM_SETITEM, IntPtr.Zero, lPar);
                 Marshal.FreeHGlobal(lPar);
             }
         }
@@ -221,12 +221,12 @@ namespace DraveTra.PWBom
 
                 if (pWF == null)
                 {
-                    IEdmWorkflowMgr6 ppoRetValue = (IEdmWorkflowMgr6)m_rVault.CreateUtility(EdmUtility.EdmUtil_WorkflowMgr);
+                    IEdmWorkflowMgr6 workflowMgr = (IEdmWorkflowMgr6)m_rVault.CreateUtility(EdmUtility.EdmUtil_WorkflowMgr);
 
-                    IEdmPos5 pos2 = ppoRetValue.GetFirstWorkflowPosition();
+                    IEdmPos5 pos2 = workflowMgr.GetFirstWorkflowPosition();
                     while (!pos2.IsNull)
                     {
-                        pWF = ppoRetValue.GetNextWorkflow(pos2);
+                        pWF = workflowMgr.GetNextWorkflow(pos2);
 
                         IEdmPos5 pos1 = pWF.GetFirstTransitionPosition();
                         while (!pos1.IsNull)
@@ -300,7 +300,7 @@ namespace DraveTra.PWBom
             Close();
         }
 
-        void fnGetCheckedTreeNodes(TreeNode node, ref List<Transition> IDsList)
+        void fnGetCheckedTreeNodes(TreeNode node, ref List<Transition> checkedTransitions)
         {
             if (node.Nodes.Count > 0)
             {
@@ -310,7 +310,7 @@ namespace DraveTra.PWBom
                     {
                         // Tag always holds a Transition for child nodes, since fnFillTreeView sets
                         // it on every node it adds under a workflow.
-                        IDsList.Add((Transition)item.Tag);
+                        checkedTransitions.Add((Transition)item.Tag);
                     }
                 }
             }
