@@ -31,12 +31,11 @@ namespace BomProperties
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        public bool TrySetTypedValue(string c, string g)
+        public bool TrySetTypedValue(string typeName, string text)
         {
             // The type name is matched case-insensitively, so "customInfo" selects CustomInfo. A
             // null type name throws here.
-            string m = c.ToUpper();
-                        switch(m) 
+                        switch(typeName.ToUpper()) 
             {
                 case "BOMFIELD":
                     propertyType = PropertyType_e.PropertyType_BOMField;
@@ -59,17 +58,17 @@ namespace BomProperties
             }
 
             // Value is not set here and keeps its previous text.
-            payload = g;
+            payload = text;
             return true;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        public bool SetPlainText(string c)
+        public bool SetPlainText(string text)
         {
             // Plain text is its own displayed value, so payload and value hold the same string.
             propertyType = PropertyType_e.PropertyType_PlainText;
-            payload = c;
-            value = c;
+            payload = text;
+            value = text;
             return true;
         }
 
