@@ -7,9 +7,9 @@ namespace Fonts
 		public Font CurrentFont;
 
 
-		public FontHolder(Font e)
+		public FontHolder(Font font)
 		{
-		    CurrentFont = e;
+		    CurrentFont = font;
 		}
 
 

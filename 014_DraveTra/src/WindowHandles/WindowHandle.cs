@@ -11,9 +11,9 @@ namespace WindowHandles
 		nint handle;
 
 
-		public WindowHandle(nint e)
+		public WindowHandle(nint windowHandle)
 		{
-		    Handle = e;
+		    Handle = windowHandle;
 		}
 
 
