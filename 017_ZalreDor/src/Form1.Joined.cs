@@ -12,7 +12,7 @@ namespace ZalreDor
     public partial class Form1 : Form
     {
         private SwAddin uAddin;
-        private string REfdS4Drnc;
+        private string cutlistNamesValueName;
 
         /// <summary>Filters the custom grid and greys its linked values, as after each edit.</summary>
         private void FormatPropGrid()
@@ -26,12 +26,12 @@ namespace ZalreDor
         private void AddRowData(DataGridView grid, int columnIndex, string value)
         {
             AddComboColumnItem(grid, columnIndex, value);
-            defaultCheck3 = true;
+            skipCellValueChanged = true;
             if (columnIndex == 0)
                 grid.Rows.Add(value);
             else
                 grid.Rows[grid.Rows.Count - (grid.AllowUserToAddRows ? 2 : 1)].Cells[columnIndex].Value = value;
-            defaultCheck3 = false;
+            skipCellValueChanged = false;
         }
 
         private static Control FindFocused(Control parent)

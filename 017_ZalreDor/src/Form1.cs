@@ -21,13 +21,13 @@ namespace ZalreDor
         CustomPropertyManager? customProperties;
         public bool bFilterName = false;
         public bool bFilterValue = false;
-        private string? strLastDoc;
-        private ArrayList Custom2RelationData = new ArrayList();
-        private bool defaultCheck1;
-        private bool defaultCheck2;
-        private bool defaultCheck3;
+        private string? selectedConfigName;
+        private ArrayList recentNames = new ArrayList();
+        private bool readOnlyMode;
+        private bool cellValueEdited;
+        private bool skipCellValueChanged;
         private bool bSkipSummaryEvent;
-        private bool defaultCheck5;
+        private bool viewPickedByGeometry;
         public bool bSkipConfigEvent = false;
         public bool bSkipCutlistEvent = false;
         private static bool bShiftIsDown = false;
@@ -172,12 +172,12 @@ namespace ZalreDor
             hook?.Install();
         }
 
-        private void KEYBOARD_WH_KEYDOWN(object? e, LocalWindowsHook.HookEventArgs o)
+        private void KEYBOARD_WH_KEYDOWN(object? sender, LocalWindowsHook.HookEventArgs e)
         {
-            Keys key = (Keys)(int)o.wParam;
+            Keys key = (Keys)(int)e.wParam;
             // Windows sets bit 31 of lParam when the key is being released, so a key-up message
             // returns early and a single press deletes only once.
-            bool keyReleased = (((IntPtr)o.lParam).ToInt64() & 0x80000000L) != 0; // Bit 31 of the lParam is the transition state.
+            bool keyReleased = (e.lParam.ToInt64() & 0x80000000L) != 0; // Bit 31 of the lParam is the transition state.
             if (keyReleased == true)
                 return;
             if (key == Keys.Delete)
@@ -191,7 +191,7 @@ namespace ZalreDor
                     DeleteRows();
                     // Marking the event handled stops the key from reaching the focused control
                     // and the host application, so the rows are not removed twice.
-                    o.Handled = true;
+                    e.Handled = true;
                 }
             }
         }
@@ -247,7 +247,7 @@ namespace ZalreDor
                     // text box.
                     Text_TitleValue.Select(Text_TitleValue.Text.Length, Text_TitleValue.Text.Length + 1);
                     bSkipSummaryEvent = false;
-                    ReloadCustom2();
+                    ReloadCustomProperties();
                     ReadConfig(activeDoc);
                     ReadCutlist(activeDoc);
                 }
@@ -385,7 +385,7 @@ namespace ZalreDor
                     {
                         for (var j = 0; j < names.Length; j++)
                         {
-                            var sPropName = (string)names[j];
+                            var sPropName = names[j];
                             var sPropValue = "";
                             var sPropValue2 = "";
                             // Get4 is called with false so that cached values are read and nothing

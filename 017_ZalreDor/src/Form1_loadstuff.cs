@@ -22,35 +22,35 @@ namespace ZalreDor
 				ModelDoc2 activeDoc = GetActiveDoc();
 				// A missing registry value falls back to 0, which converts to false, so the grids
 				// stay editable by default.
-				defaultCheck1 = Convert.ToBoolean(uAddin.regKey.GetValue(StringResources.Get(678), 0));
-				dataGridViewCustom.ReadOnly = defaultCheck1;
-				dataGridViewConfiguration.ReadOnly = defaultCheck1;
-				dataGridViewItem.ReadOnly = defaultCheck1;
+				readOnlyMode = Convert.ToBoolean(uAddin.regKey.GetValue(StringResources.Get(678), 0));
+				dataGridViewCustom.ReadOnly = readOnlyMode;
+				dataGridViewConfiguration.ReadOnly = readOnlyMode;
+				dataGridViewItem.ReadOnly = readOnlyMode;
 				// The add-row flag is changed only when a new row is already present, and the
 				// delete flag only when real rows exist, so empty grids keep their current flags.
 				if (dataGridViewCustom.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => row.IsNewRow).Count() > 0)
 				{
-					dataGridViewCustom.AllowUserToAddRows = !defaultCheck1;
+					dataGridViewCustom.AllowUserToAddRows = !readOnlyMode;
 				}
 				if (dataGridViewConfiguration.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => row.IsNewRow).Count() > 0)
 				{
-					dataGridViewConfiguration.AllowUserToAddRows = !defaultCheck1;
+					dataGridViewConfiguration.AllowUserToAddRows = !readOnlyMode;
 				}
 				if (dataGridViewItem.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => row.IsNewRow).Count() > 0)
 				{
-					dataGridViewItem.AllowUserToAddRows = !defaultCheck1;
+					dataGridViewItem.AllowUserToAddRows = !readOnlyMode;
 				}
 				if (dataGridViewCustom.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => !row.IsNewRow).Count() > 0)
 				{
-					dataGridViewCustom.AllowUserToDeleteRows = !defaultCheck1;
+					dataGridViewCustom.AllowUserToDeleteRows = !readOnlyMode;
 				}
 				if (dataGridViewConfiguration.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => !row.IsNewRow).Count() > 0)
 				{
-					dataGridViewConfiguration.AllowUserToDeleteRows = !defaultCheck1;
+					dataGridViewConfiguration.AllowUserToDeleteRows = !readOnlyMode;
 				}
 				if (dataGridViewItem.Rows.Cast<DataGridViewRow>().Where((DataGridViewRow row) => !row.IsNewRow).Count() > 0)
 				{
-					dataGridViewItem.AllowUserToDeleteRows = !defaultCheck1;
+					dataGridViewItem.AllowUserToDeleteRows = !readOnlyMode;
 				}
 				// Clear the pane when no document is active or the application is in a blocking
 				// state, because reading properties then is not possible.
@@ -64,14 +64,14 @@ namespace ZalreDor
 					// This flag is true only while the fields are filled from the document and is
 					// set back to false right after.
 					bSkipSummaryEvent = true;
-					Text_AuthorValue.Text = activeDoc.SummaryInfo[2];
-					Text_CommentsValue.Text = activeDoc.SummaryInfo[4];
-					lbl_CreateDateValue.Text = activeDoc.SummaryInfo[6];
-					Text_KeywordsValue.Text = activeDoc.SummaryInfo[3];
-					lbl_SaveDateValue.Text = activeDoc.SummaryInfo[7];
-					lbl_SavedByValue.Text = activeDoc.SummaryInfo[5];
-					Text_SubjectValue.Text = activeDoc.SummaryInfo[1];
-					Text_TitleValue.Text = activeDoc.SummaryInfo[0];
+					Text_AuthorValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoAuthor];
+					Text_CommentsValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoComment];
+					lbl_CreateDateValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoCreateDate];
+					Text_KeywordsValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoKeywords];
+					lbl_SaveDateValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSaveDate];
+					lbl_SavedByValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSavedBy];
+					Text_SubjectValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSubject];
+					Text_TitleValue.Text = activeDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoTitle];
 					// Focus the first field and put the caret at the end of its text.
 					Text_TitleValue.Select();
 					Text_TitleValue.Select(Text_TitleValue.Text.Length, Text_TitleValue.Text.Length + 1);
@@ -79,7 +79,7 @@ namespace ZalreDor
 				}
 				if (tabControl1.SelectedTab.Name == StringResources.Get(720))
 				{
-					ReloadCustom2();
+					ReloadCustomProperties();
 				}
 				if (tabControl1.SelectedTab.Name == StringResources.Get(740))
 				{
@@ -94,7 +94,7 @@ namespace ZalreDor
 						Component2 component = null;
 						// In a drawing the selection is a DrawingComponent wrapping the component,
 						// while in an assembly it is the Component2 itself.
-						if (((IModelDoc2)this.activeDoc).GetType() == (int)swDocumentTypes_e.swDocDRAWING)
+						if (this.activeDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
 						{
 							component = ((DrawingComponent)((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObject6(1, -1)).Component;
 						}
@@ -114,18 +114,18 @@ namespace ZalreDor
 								ConfigMgr = componentDoc.ConfigurationManager;
 								SetConfigListData(componentDoc);
 								bSkipSummaryEvent = true;
-								Text_AuthorValue.Text = componentDoc.SummaryInfo[2];
-								Text_CommentsValue.Text = componentDoc.SummaryInfo[4];
-								lbl_CreateDateValue.Text = componentDoc.SummaryInfo[6];
-								Text_KeywordsValue.Text = componentDoc.SummaryInfo[3];
-								lbl_SaveDateValue.Text = componentDoc.SummaryInfo[7];
-								lbl_SavedByValue.Text = componentDoc.SummaryInfo[5];
-								Text_SubjectValue.Text = componentDoc.SummaryInfo[1];
-								Text_TitleValue.Text = componentDoc.SummaryInfo[0];
+								Text_AuthorValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoAuthor];
+								Text_CommentsValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoComment];
+								lbl_CreateDateValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoCreateDate];
+								Text_KeywordsValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoKeywords];
+								lbl_SaveDateValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSaveDate];
+								lbl_SavedByValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSavedBy];
+								Text_SubjectValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSubject];
+								Text_TitleValue.Text = componentDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoTitle];
 								Text_TitleValue.Select();
 								Text_TitleValue.Select(Text_TitleValue.Text.Length, Text_TitleValue.Text.Length + 1);
 								bSkipSummaryEvent = false;
-								ReloadCustom2();
+								ReloadCustomProperties();
 								ReadConfig(componentDoc);
 							}
 							else
@@ -156,7 +156,7 @@ namespace ZalreDor
 					else if (((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObjectCount2(-1) == 1 && ((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObjectType3(1, -1) == (int)swSelectType_e.swSelCOMPONENTS)
 					{
 						Component2 selectedComponent = null;
-						if (((IModelDoc2)this.activeDoc).GetType() == (int)swDocumentTypes_e.swDocDRAWING)
+						if (this.activeDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
 						{
 							selectedComponent = ((DrawingComponent)((SelectionMgr)this.activeDoc.SelectionManager).GetSelectedObject6(1, -1)).Component;
 						}
@@ -176,18 +176,18 @@ namespace ZalreDor
 								// fields, which the configuration path does not.
 								SetCutlistListData(selectedDoc);
 								bSkipSummaryEvent = true;
-								Text_AuthorValue.Text = selectedDoc.SummaryInfo[2];
-								Text_CommentsValue.Text = selectedDoc.SummaryInfo[4];
-								lbl_CreateDateValue.Text = selectedDoc.SummaryInfo[6];
-								Text_KeywordsValue.Text = selectedDoc.SummaryInfo[3];
-								lbl_SaveDateValue.Text = selectedDoc.SummaryInfo[7];
-								lbl_SavedByValue.Text = selectedDoc.SummaryInfo[5];
-								Text_SubjectValue.Text = selectedDoc.SummaryInfo[1];
-								Text_TitleValue.Text = selectedDoc.SummaryInfo[0];
+								Text_AuthorValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoAuthor];
+								Text_CommentsValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoComment];
+								lbl_CreateDateValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoCreateDate];
+								Text_KeywordsValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoKeywords];
+								lbl_SaveDateValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSaveDate];
+								lbl_SavedByValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSavedBy];
+								Text_SubjectValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoSubject];
+								Text_TitleValue.Text = selectedDoc.SummaryInfo[(int)swSummInfoField_e.swSumInfoTitle];
 								Text_TitleValue.Select();
 								Text_TitleValue.Select(Text_TitleValue.Text.Length, Text_TitleValue.Text.Length + 1);
 								bSkipSummaryEvent = false;
-								ReloadCustom2();
+								ReloadCustomProperties();
 								ReadConfig(selectedDoc);
 								ReadCutlist(selectedDoc);
 							}
@@ -269,7 +269,7 @@ namespace ZalreDor
 			selectMgr = null;
 			ConfigMgr = null;
 			customProperties = null;
-			defaultCheck5 = false;
+			viewPickedByGeometry = false;
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]

@@ -30,68 +30,68 @@ namespace DraveTra.QuaneRa
         private TabPage generalTab;
         private PictureBox logoBox;
         private GroupBox dataPathGroup;
-        private Button browseButton;
-        private GroupBox layersGroup;
-        private DataGridView layersGrid;
+        private Button mainSymbolButton;
+        private GroupBox behaviourSymbolsGroup;
+        private DataGridView behaviourSymbolsGrid;
         private GroupBox nameGroup;
         private TextBox countTextBox;
-        private GroupBox thicknessGroup;
-        private Label thicknessLabel;
-        private DataGridView firstGrid;
-        private DataGridViewTextBoxColumn thicknessNameColumn;
-        private DataGridViewTextBoxColumn thicknessValueColumn;
-        private GroupBox roughnessGroup;
-        private Label roughnessLabel;
-        private DataGridView roughnessGrid;
-        private DataGridViewTextBoxColumn roughnessNameColumn;
-        private DataGridViewTextBoxColumn roughnessValueColumn;
-        private GroupBox colorGroup;
-        private Label colorLabel;
-        private DataGridView colorGrid;
-        private DataGridViewTextBoxColumn colorNameColumn;
-        private DataGridViewTextBoxColumn colorValueColumn;
-        private GroupBox hardnessGroup;
-        private Label hardnessLabel;
-        private DataGridView fourthGrid;
-        private DataGridViewTextBoxColumn hardnessNameColumn;
-        private DataGridViewTextBoxColumn hardnessValueColumn;
-        private GroupBox coatingGroup;
-        private Label coatingLabel;
-        private DataGridView coatingGrid;
-        private DataGridViewTextBoxColumn coatingNameColumn;
-        private DataGridViewTextBoxColumn coatingValueColumn;
-        private GroupBox adhesionGroup;
-        private Label adhesionLabel;
-        private DataGridView adhesionGrid;
-        private DataGridViewTextBoxColumn adhesionNameColumn;
-        private DataGridViewTextBoxColumn adhesionValueColumn;
-        private GroupBox lubricationGroup;
-        private Label lubricationLabel;
-        private DataGridView lubricationGrid;
-        private DataGridViewTextBoxColumn lubricationNameColumn;
-        private DataGridViewTextBoxColumn lubricationValueColumn;
+        private GroupBox roughnessSpacingGroup;
+        private Label roughnessSpacingLabel;
+        private DataGridView roughnessSpacingGrid;
+        private DataGridViewTextBoxColumn roughnessSpacingNameColumn;
+        private DataGridViewTextBoxColumn roughnessSpacingValueColumn;
+        private GroupBox otherRoughnessGroup;
+        private Label otherRoughnessLabel;
+        private DataGridView otherRoughnessGrid;
+        private DataGridViewTextBoxColumn otherRoughnessNameColumn;
+        private DataGridViewTextBoxColumn otherRoughnessValueColumn;
+        private GroupBox samplingLengthGroup;
+        private Label samplingLengthLabel;
+        private DataGridView samplingLengthGrid;
+        private DataGridViewTextBoxColumn samplingLengthNameColumn;
+        private DataGridViewTextBoxColumn samplingLengthValueColumn;
+        private GroupBox productionMethodGroup;
+        private Label productionMethodLabel;
+        private DataGridView productionMethodGrid;
+        private DataGridViewTextBoxColumn productionMethodNameColumn;
+        private DataGridViewTextBoxColumn productionMethodValueColumn;
+        private GroupBox materialRemovalAllowanceGroup;
+        private Label materialRemovalAllowanceLabel;
+        private DataGridView materialRemovalAllowanceGrid;
+        private DataGridViewTextBoxColumn materialRemovalAllowanceNameColumn;
+        private DataGridViewTextBoxColumn materialRemovalAllowanceValueColumn;
+        private GroupBox minRoughnessGroup;
+        private Label minRoughnessLabel;
+        private DataGridView minRoughnessGrid;
+        private DataGridViewTextBoxColumn minRoughnessNameColumn;
+        private DataGridViewTextBoxColumn minRoughnessValueColumn;
+        private GroupBox maxRoughnessGroup;
+        private Label maxRoughnessLabel;
+        private DataGridView maxRoughnessGrid;
+        private DataGridViewTextBoxColumn maxRoughnessNameColumn;
+        private DataGridViewTextBoxColumn maxRoughnessValueColumn;
         private GroupBox optionsGroup;
-        private Button pathBrowseButton;
-        private TextBox pathTextBox;
-        private TextBox iniFileTextBox;
+        private Button bracketFontButton;
+        private TextBox bracketCharHeightTextBox;
+        private TextBox bracketFontTextBox;
         private Label pathLabel;
         private Label iniLabel;
         private GroupBox advancedGroup;
-        private Button dimensionsBrowseButton;
-        private TextBox primaryFontSizeMm;
-        private TextBox heightTextBox;
+        private Button symbolFontButton;
+        private TextBox symbolCharHeightTextBox;
+        private TextBox symbolFontTextBox;
         private Label widthLabel;
         private Label heightLabel;
         private GroupBox unitsGroup;
         private Label unitLabel;
-        private Label standardLabel;
-        private ComboBox standardComboBox;
-        private Label materialLabel;
-        private ComboBox materialComboBox;
-        private TextBox noteTextBox;
-        private CheckBox metricCheckBox;
-        private CheckBox autoSaveCheckBox;
-        private CheckBox showPreviewCheckBox;
+        private Label sortRzLabel;
+        private ComboBox sortRzComboBox;
+        private Label sortRaLabel;
+        private ComboBox sortRaComboBox;
+        private TextBox symbolLayerTextBox;
+        private CheckBox useLayerCheckBox;
+        private CheckBox useAllSheetsCheckBox;
+        private CheckBox regenUpdateCheckBox;
         private Panel sideRadioPanel;
         private RadioButton topRadio;
         private RadioButton bottomRadio;
@@ -114,15 +114,15 @@ namespace DraveTra.QuaneRa
         internal Panel leftPanel;
         internal Panel rightPanel;
         internal Panel bottomPanel;
-        private CheckBox keepOpenCheckBox;
+        private CheckBox scanInFirstViewCheckBox;
         private TabPage advancedTab;
-        private GroupBox exclusionsGroup;
-        private DataGridView exclusionsGrid;
-        private DataGridViewTextBoxColumn exclusionsNameColumn;
-        private DataGridViewTextBoxColumn exclusionsValueColumn;
+        private GroupBox edgeSpecificationsGroup;
+        private DataGridView edgeSpecificationsGrid;
+        private DataGridViewTextBoxColumn edgeSpecificationNameColumn;
+        private DataGridViewTextBoxColumn edgeSpecificationValueColumn;
         private TabPage rulesTab;
-        private CheckBox strictCheckBox;
-        private Button addRuleButton;
+        private CheckBox savePositionCheckBox;
+        private Button openIniFileButton;
         private DataGridViewTextBoxColumn ruleNameColumn;
         private DataGridViewComboBoxColumn ruleTypeColumn;
         private DataGridViewTextBoxColumn ruleMinColumn;
@@ -133,7 +133,7 @@ namespace DraveTra.QuaneRa
         private DataGridViewCheckBoxColumn ruleEnabledColumn;
         private DataGridViewTextBoxColumn ruleValueColumn;
         private DataGridViewCheckBoxColumn ruleActiveColumn;
-        private CheckBox verboseCheckBox;
+        private CheckBox mainSymbolAsEmptyCheckBox;
         private FlowLayoutPanel buttonFlowPanel;
 
         [System.Runtime.InteropServices.DllImport("Shcore.dll")]
@@ -214,7 +214,7 @@ namespace DraveTra.QuaneRa
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void ReloadOptions(object sender, EventArgs e)
+        private void SaveAndReloadOptions(object sender, EventArgs e)
         {
             if (this.SaveSettings())
             {
@@ -234,7 +234,7 @@ namespace DraveTra.QuaneRa
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void SaveSettings(object sender, EventArgs e)
+        private void OnFormLoad(object sender, EventArgs e)
         {
             // ReservedStub always runs first, before any settings are loaded.
             this.ReservedStub();

@@ -122,7 +122,7 @@ namespace ZalreDor
         public void ReadConfig(ModelDoc2 UsedDoc)
         {
             // Drawings have no configuration properties here, so nothing is read for them.
-            if (UsedDoc == null || ((IModelDoc2)UsedDoc).GetType() == (int)swDocumentTypes_e.swDocDRAWING)
+            if (UsedDoc == null || UsedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
                 return;
 
             if (comboBoxConfiguration.SelectedItem != null)
@@ -203,7 +203,7 @@ namespace ZalreDor
                 return;
 
             labelItem2.Text = GetDocumentTitle(UsedDoc);
-            if (((IModelDoc2)UsedDoc).GetType() == (int)swDocumentTypes_e.swDocDRAWING)
+            if (UsedDoc.GetType() == (int)swDocumentTypes_e.swDocDRAWING)
                 return;
 
             Feature feature = null;
@@ -211,9 +211,9 @@ namespace ZalreDor
             {
                 // FeatureByName is reached through the part or assembly interface, chosen by
                 // document type. Other types leave feature null and return below.
-                if (((IModelDoc2)UsedDoc).GetType() == (int)swDocumentTypes_e.swDocPART)
+                if (UsedDoc.GetType() == (int)swDocumentTypes_e.swDocPART)
                     feature = (Feature)((PartDoc)UsedDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());
-                if (((IModelDoc2)UsedDoc).GetType() == (int)swDocumentTypes_e.swDocASSEMBLY)
+                if (UsedDoc.GetType() == (int)swDocumentTypes_e.swDocASSEMBLY)
                     feature = (Feature)((AssemblyDoc)UsedDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());
 
                 if (feature != null)
@@ -282,13 +282,13 @@ namespace ZalreDor
 
             // The list keeps at most three entries. Once full, the oldest entry at index 0 is
             // dropped before the new one is added.
-            if (Custom2RelationData.Count < 3)
+            if (recentNames.Count < 3)
             {
-                Custom2RelationData.Add(entry);
+                recentNames.Add(entry);
                 return;
             }
-            Custom2RelationData.RemoveAt(0);
-            Custom2RelationData.Add(entry);
+            recentNames.RemoveAt(0);
+            recentNames.Add(entry);
         }
 
         public static bool HasRowAt(DataGridView dt, int index)
@@ -352,7 +352,7 @@ namespace ZalreDor
         private void DeleteCustomProperties()
         {
             // While this flag is set, the delete does nothing and the pane is not reloaded.
-            if (defaultCheck1)
+            if (readOnlyMode)
                 return;
 
             ModelDoc2 doc = GetActiveDoc();
@@ -397,7 +397,7 @@ namespace ZalreDor
 
         private void DeleteConfigProperties()
         {
-            if (defaultCheck1)
+            if (readOnlyMode)
                 return;
 
             ModelDoc2 doc = GetActiveDoc();
@@ -429,7 +429,7 @@ namespace ZalreDor
 
         private void DeleteCutlistProperties()
         {
-            if (defaultCheck1)
+            if (readOnlyMode)
                 return;
 
             ModelDoc2 doc = GetActiveDoc();

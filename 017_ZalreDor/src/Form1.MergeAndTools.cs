@@ -34,13 +34,13 @@ namespace ZalreDor
                 {
                     cell.Items.Add(currentValue.Trim());
                 }
-                if (Custom2RelationData.Count != 0)
+                if (recentNames.Count != 0)
                 {
                     // The stored names are walked from last to first. Blank and already-listed
                     // entries are skipped, and the rest are added trimmed.
-                    for (int index = Custom2RelationData.Count - 1; index >= 0; index--)
+                    for (int index = recentNames.Count - 1; index >= 0; index--)
                     {
-                        string entry = Custom2RelationData[index].ToString();
+                        string entry = recentNames[index].ToString();
                         if (!cell.Items.Contains(entry) && !string.IsNullOrEmpty(entry.Trim()))
                         {
                             cell.Items.Add(entry.Trim());
@@ -146,9 +146,9 @@ namespace ZalreDor
         }
         [MethodImpl(MethodImplOptions.NoInlining)]
 
-        private void ThirdGridEditor_TextChanged(object sender, EventArgs e)
+        private void CutlistGridEditor_TextChanged(object sender, EventArgs e)
         {
-            // Marks the third grid's cell dirty on each keystroke.
+            // Marks the cut-list grid's cell dirty on each keystroke.
             dataGridViewItem.NotifyCurrentCellDirty(true);
         }
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -156,7 +156,7 @@ namespace ZalreDor
         private void MergeCustomProperties_Click(object sender, EventArgs e)
         {
             // While this flag is set the merge does nothing.
-            if (defaultCheck1)
+            if (readOnlyMode)
             {
                 return;
             }
@@ -202,7 +202,7 @@ namespace ZalreDor
         private void MergeConfigProperties_Click(object sender, EventArgs e)
         {
             // While this flag is set the merge does nothing.
-            if (defaultCheck1)
+            if (readOnlyMode)
             {
                 return;
             }
@@ -504,7 +504,7 @@ namespace ZalreDor
 
         private void CustomGrid_CellEnter(object sender, DataGridViewCellEventArgs e)
         {
-            if (defaultCheck1)
+            if (readOnlyMode)
             {
                 return;
             }
