@@ -514,11 +514,11 @@ Public Class Form1
         End Try
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles ButtonClose.Click
+    Private Sub ButtonClose_Click(sender As Object, e As EventArgs) Handles ButtonClose.Click
         Close()
     End Sub
 
-    Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxProxyLogin.CheckedChanged
+    Private Sub CheckBoxProxyLogin_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxProxyLogin.CheckedChanged
         If CheckBoxProxyLogin.Checked = True Then
             Me.TextBoxProxyPass.Enabled = True
             Me.TextBoxProxyUser.Enabled = True
