@@ -772,13 +772,11 @@ Public Class Form1
     End Function
 
     Public Function GetProxyHost() As String
-        Dim sValue As String = ReadRegInfo("proxyhost")
-        Return sValue
+        Return ReadRegInfo("proxyhost")
     End Function
 
     Public Function GetProxyPort() As String
-        Dim sValue As String = ReadRegInfo("proxyport")
-        Return sValue
+        Return ReadRegInfo("proxyport")
     End Function
 
     Public Function GetServerIP() As String
