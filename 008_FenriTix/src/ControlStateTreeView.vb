@@ -108,7 +108,7 @@ Partial Public Class ControlStateTreeView
                 swAddin.fenriTix.cCompData.ColCompFeatures.Add(swChildComp, Nothing, Nothing, Nothing)
 
 
-                If swModel.GetType = 2 Then
+                If swModel.GetType = swDocumentTypes_e.swDocASSEMBLY Then
                     ChildTreeNode.ImageIndex = 0
                     ChildTreeNode.SelectedImageIndex = 0
                 End If
@@ -121,17 +121,17 @@ Partial Public Class ControlStateTreeView
                 ' VB And does not short-circuit, so every operand is evaluated. Icon 3 needs the
                 ' exact text "1 - Fully Defined" and a Get5 result of 2. Otherwise types 1 or 2
                 ' get icon 2 and type 0 gets icon 1. Assemblies keep icon 0.
-                If swModel.GetType = 1 And swModel.Extension.ToolboxPartType = 0 And cmp2 = "1 - Fully Defined" And retval = 2 Then
+                If swModel.GetType = swDocumentTypes_e.swDocPART And swModel.Extension.ToolboxPartType = 0 And cmp2 = "1 - Fully Defined" And retval = 2 Then
                     ChildTreeNode.ImageIndex = 3
                     ChildTreeNode.SelectedImageIndex = 3
                 Else
 
-                    If swModel.GetType = 1 And (swModel.Extension.ToolboxPartType = 1 Or swModel.Extension.ToolboxPartType = 2) Then
+                    If swModel.GetType = swDocumentTypes_e.swDocPART And (swModel.Extension.ToolboxPartType = 1 Or swModel.Extension.ToolboxPartType = 2) Then
                         ChildTreeNode.ImageIndex = 2
                         ChildTreeNode.SelectedImageIndex = 2
 
                     Else
-                        If swModel.GetType = 1 And swModel.Extension.ToolboxPartType = 0 Then
+                        If swModel.GetType = swDocumentTypes_e.swDocPART And swModel.Extension.ToolboxPartType = 0 Then
                             ChildTreeNode.ImageIndex = 1
                             ChildTreeNode.SelectedImageIndex = 1
                         End If
@@ -411,10 +411,10 @@ Partial Public Class ControlStateTreeView
                                 If swModel IsNot Nothing Then
                                     ' Assemblies (type 2) are selected as a whole component. Parts
                                     ' are highlighted by selecting each solid body instead.
-                                    If swModel.GetType = 2 Then
+                                    If swModel.GetType = swDocumentTypes_e.swDocASSEMBLY Then
                                         swComponent.Select(True)
                                     Else
-                                        Dim vBodies = swComponent.GetBodies2(0)
+                                        Dim vBodies = swComponent.GetBodies2(swBodyType_e.swSolidBody)
                                         If (vBodies IsNot Nothing) Then
                                             For Each body As Body2 In vBodies
                                                 body.Select(True, -1)

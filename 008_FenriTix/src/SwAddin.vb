@@ -166,7 +166,7 @@ Public Class SwAddin
 
         Catch ex As Exception
 
-            iSwApp.SendMsgToUser2(ex.Message, 1, 2)
+            iSwApp.SendMsgToUser2(ex.Message, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
 
             Return False
 
@@ -713,7 +713,7 @@ Public Class SwAddin
 
         ' An empty message means the form had nothing to report, so no message is shown.
         If msg <> "" Then
-            SwApp.SendMsgToUser2(msg, 2, 2)
+            SwApp.SendMsgToUser2(msg, swMessageBoxIcon_e.swMbInformation, swMessageBoxBtn_e.swMbOk)
 
         End If
 

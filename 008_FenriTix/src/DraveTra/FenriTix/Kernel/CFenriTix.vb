@@ -937,7 +937,7 @@ Public Class CFenriTix
                 ' the "VISTE 2z" step.
                 EDrawingDoc.ActivateView(oView.Key)
                 issheetActive = swDrawModel.Extension.SelectByID2(oView.Key, "DRAWINGVIEW", 0, 0, 0, False, 0, Nothing, 0)
-                swDrawModel.Extension.DeleteSelection2(2)
+                swDrawModel.Extension.DeleteSelection2(swDeleteSelectionOptions_e.swDelete_Children)
             Next
 
             ' GetProperties2 holds the sheet scale at indices 2 and 3 (numerator, denominator) and
