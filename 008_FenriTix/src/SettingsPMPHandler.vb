@@ -324,7 +324,7 @@ Public Class SettingsPMPHandler
                         m_addin.ppage_settings.cmb_sheetFormatFolder.CurrentSelection = int
                         ' The selection handler is called directly so that the paper size lists
                         ' are reloaded from the newly chosen folder.
-                        OnComboboxSelectionChanged(m_addin.ppage_settings.cmb_sheetFormatFolderID, CInt(int))
+                        OnComboboxSelectionChanged(m_addin.ppage_settings.cmb_sheetFormatFolderID, int)
                     End If
                     int += 1
                 Loop

@@ -890,7 +890,7 @@ Partial Public Class SettingsPMPage
         End If
 
         Dim options As Integer = CInt(swPropertyManagerPageOptions_e.swPropertyManagerOptions_OkayButton) Or CInt(swPropertyManagerPageOptions_e.swPropertyManagerOptions_CancelButton) Or 8192
-        iWhatTypOfPageToShow = CInt(options)
+        iWhatTypOfPageToShow = options
         Dim setting = "PWA_Autodraw V" + Assembly.GetExecutingAssembly().GetName().Version.ToString() + vnumber
         ' iErrors receives the status code of the page creation.
         m_pPage = DirectCast(m_SwApp.CreatePropertyManagerPage(setting, iWhatTypOfPageToShow, m_Handler, iErrors), PropertyManagerPage2)

@@ -652,17 +652,17 @@ Public Class SwAddin
 
         If swModDoc Is Nothing Then
         Else
-            Select Case (CType(swModDoc, ModelDoc2).GetType())
+            Select Case (swModDoc.GetType())
                 Case swDocumentTypes_e.swDocASSEMBLY
 
                     ' An assembly counts only once it has been saved, is not blocked, and has
                     ' at least one component at any level. GetComponentCount(False) does not
                     ' count only the top level.
-                    If CType(swModDoc, ModelDoc2).GetPathName() <> "" Then
-                        If (CType(swModDoc, ModelDoc2).GetBlockingState <> swBlockingStates_e.swNoBlock) Then
+                    If swModDoc.GetPathName() <> "" Then
+                        If (swModDoc.GetBlockingState <> swBlockingStates_e.swNoBlock) Then
                             Return (0)
                         End If
-                        If CType(CType(swModDoc, ModelDoc2), AssemblyDoc).GetComponentCount(False) <> 0 Then
+                        If CType(swModDoc, AssemblyDoc).GetComponentCount(False) <> 0 Then
                             Return (1)
                         Else
                             Return (0)
@@ -675,7 +675,7 @@ Public Class SwAddin
 
                     ' A part only needs to be not blocked. Drawings and all other types fall
                     ' through to 0.
-                    If (CType(swModDoc, ModelDoc2).GetBlockingState <> swBlockingStates_e.swNoBlock) Then
+                    If (swModDoc.GetBlockingState <> swBlockingStates_e.swNoBlock) Then
                         Return (0)
 
                     End If
@@ -701,8 +701,7 @@ Public Class SwAddin
     ' This function Is called when the document changes.  This function Is required such that
     ' the button Is enabled And disabled based on If the document
     Public Function PMPSettingsEnable() As Integer
-        Dim dwEnable As Integer = 1
-        Return dwEnable
+        Return 1
     End Function
 
     Public Sub ShowLicence()
