@@ -111,12 +111,12 @@ Public Class CFenriTix
         Dim pluginVersion As String = CStr(IIf(lvInfo.Contains("."), lvInfo, Assembly.GetExecutingAssembly.GetName.Version.ToString()))
         Dim psInternalPluginName As String = Assembly.GetExecutingAssembly.GetName.Name & " " & pluginVersion
 
-        Dim IsEN_US As Boolean = Thread.CurrentThread.CurrentUICulture.Name <> "en-US"
+        Dim IsNotEN_US As Boolean = Thread.CurrentThread.CurrentUICulture.Name <> "en-US"
 
         ' "LanguageTest" is chosen whenever the UI culture is not "en-US".
-        Dim lvFolderLang As String = CStr(Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location) & "\" & IIf(IsEN_US, "LanguageTest", "LanguageAdd-Ins"))
+        Dim lvFolderLang As String = CStr(Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location) & "\" & IIf(IsNotEN_US, "LanguageTest", "LanguageAdd-Ins"))
 
-        Me.DraveTraLib = New DraveTraLibrary.[Interface].cDraveTraLibrary(Me.SwApp, IsEN_US, pluginName, pluginVersion, psInternalPluginName, lvFolderLang, "")
+        Me.DraveTraLib = New DraveTraLibrary.[Interface].cDraveTraLibrary(Me.SwApp, IsNotEN_US, pluginName, pluginVersion, psInternalPluginName, lvFolderLang, "")
 
         If Me.DraveTraLib Is Nothing Then
             sError = "[Error001] DraveTraLibrary"
@@ -666,7 +666,7 @@ Public Class CFenriTix
         Dim sPartOriginalFileName As String = Path.GetFileNameWithoutExtension(SwModel.GetPathName())
         Dim sPartOriginalFullNameExt As String = Path.GetFileName(SwModel.GetPathName())
         Dim EDrawingDoc As DrawingDoc = Nothing
-        Dim isProeDocument As Boolean = IIf(Path.GetExtension(sOriginalPath).ToLower() = ".sldprt", True, False)
+        Dim isPartDocument As Boolean = IIf(Path.GetExtension(sOriginalPath).ToLower() = ".sldprt", True, False)
         Dim issheetActive As Boolean
         Dim bUseSheetScale As Boolean = True
 
@@ -851,7 +851,7 @@ Public Class CFenriTix
 
             ' Part annotation settings apply to part files (.sldprt). Every other file uses the
             ' Assembly settings below.
-            If (Me.Settings.PartAddAnnotations) And (isProeDocument) Then
+            If (Me.Settings.PartAddAnnotations) And (isPartDocument) Then
                 hasAnnotations = EDrawingDoc.InsertModelAnnotations3(0,
                      Me.Settings.PartModelAnnotationsFilter, True,
                      Me.Settings.PartModelAnnotationsDuplicate,
@@ -870,7 +870,7 @@ Public Class CFenriTix
                 End If
             End If
 
-            If (Me.Settings.AssemblyAddAnnotations) And (Not isProeDocument) Then
+            If (Me.Settings.AssemblyAddAnnotations) And (Not isPartDocument) Then
                 hasAnnotations = EDrawingDoc.InsertModelAnnotations3(0,
                      Me.Settings.AssemblyModelAnnotationsFilter, True,
                      Me.Settings.AssemblyModelAnnotationsDuplicate,
@@ -1116,7 +1116,7 @@ Public Class CFenriTix
                         swView = CType(swView.GetNextView(), View)
                     End While
 
-                    If (Me.Settings.PartAddAnnotations) And (isProeDocument) Then
+                    If (Me.Settings.PartAddAnnotations) And (isPartDocument) Then
                         hasAnnotations = EDrawingDoc.InsertModelAnnotations3(0,
                              Me.Settings.PartModelAnnotationsFilter, True,
                              Me.Settings.PartModelAnnotationsDuplicate,
@@ -1132,7 +1132,7 @@ Public Class CFenriTix
                         End If
                     End If
 
-                    If (Me.Settings.AssemblyAddAnnotations) And (Not isProeDocument) Then
+                    If (Me.Settings.AssemblyAddAnnotations) And (Not isPartDocument) Then
                         hasAnnotations = EDrawingDoc.InsertModelAnnotations3(0,
                              Me.Settings.AssemblyModelAnnotationsFilter, True,
                              Me.Settings.AssemblyModelAnnotationsDuplicate,
@@ -1275,7 +1275,7 @@ Public Class CFenriTix
                         swView = CType(swView.GetNextView(), View)
                     End While
 
-                    If (Me.Settings.PartAddAnnotations) And (isProeDocument) Then
+                    If (Me.Settings.PartAddAnnotations) And (isPartDocument) Then
                         hasAnnotations = EDrawingDoc.InsertModelAnnotations3(0,
                              Me.Settings.PartModelAnnotationsFilter, True,
                              Me.Settings.PartModelAnnotationsDuplicate,
@@ -1291,7 +1291,7 @@ Public Class CFenriTix
                         End If
                     End If
 
-                    If (Me.Settings.AssemblyAddAnnotations) And (Not isProeDocument) Then
+                    If (Me.Settings.AssemblyAddAnnotations) And (Not isPartDocument) Then
                         hasAnnotations = EDrawingDoc.InsertModelAnnotations3(0,
                              Me.Settings.AssemblyModelAnnotationsFilter, True,
                              Me.Settings.AssemblyModelAnnotationsDuplicate,
