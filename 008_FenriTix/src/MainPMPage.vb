@@ -378,46 +378,46 @@ Partial Public Class MainPMPage
         thisAssembly = [Assembly].GetAssembly(Me.GetType())
 
 
-        Dim iGroupHeight As Integer = 8
+        Dim groupOptions As Integer = 8
 
 
-        m_gb_demo = m_Page.AddGroupBox(gb_demoID, "                                   Demo                            ", iGroupHeight)
+        m_gb_demo = m_Page.AddGroupBox(gb_demoID, "                                   Demo                            ", groupOptions)
         ' The demo label below uses the same preference value, so the group and its label share
         ' one background.
         m_gb_demo.BackgroundColor = m_SWApp.GetUserPreferenceIntegerValue(294)
 
 
-        iGroupHeight = 12
+        groupOptions = 12
 
-        m_group1 = m_Page.AddGroupBox(group1ID, "   ", iGroupHeight)
+        m_group1 = m_Page.AddGroupBox(group1ID, "   ", groupOptions)
 
-        Dim iCtrlposY As Integer
-        Dim iCtrlposX As Integer
-        Dim iHeight As Integer
+        Dim controlType As Integer
+        Dim leftAlign As Integer
+        Dim controlOptions As Integer
 
-        iCtrlposY = 1
-        iCtrlposX = 1
-        iHeight = 3
-        m_label_demo = m_gb_demo.AddControl(label_demoID, iCtrlposY, "", iCtrlposX, iHeight, "")
+        controlType = 1
+        leftAlign = 1
+        controlOptions = 3
+        m_label_demo = m_gb_demo.AddControl(label_demoID, controlType, "", leftAlign, controlOptions, "")
 
         m_label_demo.BackgroundColor = m_SWApp.GetUserPreferenceIntegerValue(294)
 
 
-        iCtrlposY = 1
-        iCtrlposX = 1
-        iHeight = 3
-        m_label_compFilter = m_group1.AddControl(label_compFilterID, iCtrlposY, "Komponente suchen", iCtrlposX, iHeight, "")
+        controlType = 1
+        leftAlign = 1
+        controlOptions = 3
+        m_label_compFilter = m_group1.AddControl(label_compFilterID, controlType, "Komponente suchen", leftAlign, controlOptions, "")
 
 
-        iCtrlposY = 5
-        iCtrlposX = 1
-        iHeight = 3
-        m_tb_filter = m_group1.AddControl(tb_filterID, iCtrlposY, "", iCtrlposX, iHeight, "Filter eingeben")
+        controlType = 5
+        leftAlign = 1
+        controlOptions = 3
+        m_tb_filter = m_group1.AddControl(tb_filterID, controlType, "", leftAlign, controlOptions, "Filter eingeben")
 
-        iCtrlposY = 11
-        iCtrlposX = 1
-        iHeight = 3
-        m_btn_useFilter = m_group1.AddControl(btn_useFilterID, iCtrlposY, "", iCtrlposX, iHeight, "")
+        controlType = 11
+        leftAlign = 1
+        controlOptions = 3
+        m_btn_useFilter = m_group1.AddControl(btn_useFilterID, controlType, "", leftAlign, controlOptions, "")
         If (Not m_btn_useFilter Is Nothing) Then
             ' A bitmap is set only when AddControl returned a control.
             m_btn_useFilter.SetBitmapsByName2(oBMP.CreateFileFromResourceBitmap("FenriTix.Funnel.bmp", thisAssembly), "")
@@ -426,47 +426,47 @@ Partial Public Class MainPMPage
         End If
 
 
-        iCtrlposY = 11
-        iCtrlposX = 2
-        iHeight = 3
-        m_btn_resetChecked = m_group1.AddControl(btn_resetCheckedID, iCtrlposY, "", iCtrlposX, iHeight, "")
+        controlType = 11
+        leftAlign = 2
+        controlOptions = 3
+        m_btn_resetChecked = m_group1.AddControl(btn_resetCheckedID, controlType, "", leftAlign, controlOptions, "")
         If (Not m_btn_resetChecked Is Nothing) Then
             m_btn_resetChecked.SetBitmapsByName2(oBMP.CreateFileFromResourceBitmap("FenriTix.reset.bmp", thisAssembly), "")
             m_btn_resetChecked.Height = 80
         End If
 
 
-        iCtrlposY = 12
-        iCtrlposX = 1
-        iHeight = 3
-        btn_toolbox = m_group1.AddControl(btn_toolboxID, iCtrlposY, "", iCtrlposX, iHeight, "")
+        controlType = 12
+        leftAlign = 1
+        controlOptions = 3
+        btn_toolbox = m_group1.AddControl(btn_toolboxID, controlType, "", leftAlign, controlOptions, "")
         If (Not btn_toolbox Is Nothing) Then
             btn_toolbox.SetBitmapsByName2(oBMP.CreateFileFromResourceBitmap("FenriTix.ToolboxLogo.bmp", thisAssembly), "")
 
             btn_toolbox.Height = 100
         End If
 
-        iCtrlposY = 12
-        iCtrlposX = 2
-        iHeight = 3
-        btn_pwnorm = m_group1.AddControl(btn_pwnormID, iCtrlposY, "", iCtrlposX, iHeight, "")
+        controlType = 12
+        leftAlign = 2
+        controlOptions = 3
+        btn_pwnorm = m_group1.AddControl(btn_pwnormID, controlType, "", leftAlign, controlOptions, "")
         If (Not btn_pwnorm Is Nothing) Then
             btn_pwnorm.SetBitmapsByName2(oBMP.CreateFileFromResourceBitmap("FenriTix.PWNorm.bmp", thisAssembly), "")
 
             btn_pwnorm.Height = 100
         End If
 
-        iCtrlposY = 15
-        iCtrlposX = 1
-        iHeight = 3
-        m_DotNetCustomControl1 = m_group1.AddControl(DotNetCustomControl1ID, iCtrlposY, "", iCtrlposX, iHeight, "")
+        controlType = 15
+        leftAlign = 1
+        controlOptions = 3
+        m_DotNetCustomControl1 = m_group1.AddControl(DotNetCustomControl1ID, controlType, "", leftAlign, controlOptions, "")
 
         m_DotNetCustomControl1.Height = 340
 
-        iCtrlposY = 1
-        iCtrlposX = 1
-        iHeight = 3
-        label_count = m_group1.AddControl(label_countID, iCtrlposY, "Anzahl der Komponenten", iCtrlposX, iHeight, "")
+        controlType = 1
+        leftAlign = 1
+        controlOptions = 3
+        label_count = m_group1.AddControl(label_countID, controlType, "Anzahl der Komponenten", leftAlign, controlOptions, "")
     End Sub
 
 End Class

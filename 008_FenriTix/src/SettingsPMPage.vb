@@ -913,25 +913,25 @@ Partial Public Class SettingsPMPage
 
 #Region "Group controls"
 
-        Dim intLeft As Integer = 8
+        Dim groupOptions As Integer = 8
 
 
-        ' intLeft goes into the Options argument of AddGroupBox, a bit mask of
-        ' swAddGroupBoxOptions_e flags. So 12 and 4 choose different group options, not margins.
-        intLeft = 12
-        m_Group3 = DirectCast(m_pPage.AddGroupBox(group3ID, "Model Annotations, for assembly and part", intLeft), PropertyManagerPageGroup)
+        ' groupOptions goes into the Options argument of AddGroupBox, a bit mask of
+        ' swAddGroupBoxOptions_e flags. So 12 and 4 choose different group options.
+        groupOptions = 12
+        m_Group3 = DirectCast(m_pPage.AddGroupBox(group3ID, "Model Annotations, for assembly and part", groupOptions), PropertyManagerPageGroup)
 
-        intLeft = 12
-        m_Group1 = DirectCast(m_pPage.AddGroupBox(group1ID, "export settings", intLeft), PropertyManagerPageGroup)
+        groupOptions = 12
+        m_Group1 = DirectCast(m_pPage.AddGroupBox(group1ID, "export settings", groupOptions), PropertyManagerPageGroup)
 
-        intLeft = 4
-        m_Group5 = DirectCast(m_pPage.AddGroupBox(group5ID, "export paper sizes", intLeft), PropertyManagerPageGroup)
+        groupOptions = 4
+        m_Group5 = DirectCast(m_pPage.AddGroupBox(group5ID, "export paper sizes", groupOptions), PropertyManagerPageGroup)
 
-        intLeft = 4
-        m_Group4 = DirectCast(m_pPage.AddGroupBox(group4ID, "export target", intLeft), PropertyManagerPageGroup)
+        groupOptions = 4
+        m_Group4 = DirectCast(m_pPage.AddGroupBox(group4ID, "export target", groupOptions), PropertyManagerPageGroup)
 
-        intLeft = 4
-        m_Group2 = DirectCast(m_pPage.AddGroupBox(group2ID, "Template settings", intLeft), PropertyManagerPageGroup)
+        groupOptions = 4
+        m_Group2 = DirectCast(m_pPage.AddGroupBox(group2ID, "Template settings", groupOptions), PropertyManagerPageGroup)
 
 #End Region
 #Region "Export settings"
@@ -967,58 +967,58 @@ Partial Public Class SettingsPMPage
 
         Dim height As Integer = 1
         Dim width As Integer = 1
-        Dim spacing As Integer = 1
-        ' The fifth AddControl2 argument is the control options bit mask, so the value in spacing
-        ' is read as swAddControlOptions_e flags. This empty label takes up a row of its own.
-        label_dummy1 = (DirectCast(m_Group1.AddControl2(label_dummy1ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel))
+        Dim controlOptions As Integer = 1
+        ' The fifth AddControl2 argument is the control options bit mask, so controlOptions is
+        ' read as swAddControlOptions_e flags. This empty label takes up a row of its own.
+        label_dummy1 = (DirectCast(m_Group1.AddControl2(label_dummy1ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel))
 
         height = 1
         width = 1
-        spacing = 3
-        label_exportPath = DirectCast(m_Group1.AddControl2(label_exportPathID, swPropertyManagerPageControlType_e.swControlType_Label, "export destination", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Export Destination"), PropertyManagerPageLabel)
+        controlOptions = 3
+        label_exportPath = DirectCast(m_Group1.AddControl2(label_exportPathID, swPropertyManagerPageControlType_e.swControlType_Label, "export destination", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Export Destination"), PropertyManagerPageLabel)
 
         height = 5
         width = 1
-        spacing = 7
-        tb_exportPath = DirectCast(m_Group1.AddControl2(tb_exportPathID, swPropertyManagerPageControlType_e.swControlType_Textbox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageTextbox)
+        controlOptions = 7
+        tb_exportPath = DirectCast(m_Group1.AddControl2(tb_exportPathID, swPropertyManagerPageControlType_e.swControlType_Textbox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageTextbox)
         ' Read-only, so the export path cannot be typed into the text box.
         tb_exportPath.Style = swPropMgrPageTextBoxStyle_e.swPropMgrPageTextBoxStyle_ReadOnly
 
         height = 2
         width = 1
-        spacing = 3
-        cb_openExportPath = DirectCast(m_Group1.AddControl2(cb_openExportPathID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "open export folder after 3d model export ", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Open export folder automatically in windows explorer after the export of the 3D models."), PropertyManagerPageCheckbox)
+        controlOptions = 3
+        cb_openExportPath = DirectCast(m_Group1.AddControl2(cb_openExportPathID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "open export folder after 3d model export ", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Open export folder automatically in windows explorer after the export of the 3D models."), PropertyManagerPageCheckbox)
 
 
         height = 3
         width = 2
-        spacing = 3
-        btn_changeDataPath = DirectCast(m_Group1.AddControl2(btn_changeDataPathID, swPropertyManagerPageControlType_e.swControlType_Button, "Select Path", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Select the directory data will be exported."), PropertyManagerPageButton)
+        controlOptions = 3
+        btn_changeDataPath = DirectCast(m_Group1.AddControl2(btn_changeDataPathID, swPropertyManagerPageControlType_e.swControlType_Button, "Select Path", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Select the directory data will be exported."), PropertyManagerPageButton)
 
         height = 3
         width = 2
-        spacing = 3
-        btn_openExportPath = DirectCast(m_Group1.AddControl2(btn_openExportPathID, swPropertyManagerPageControlType_e.swControlType_Button, "Open Path", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Open the export directory in a windows explorer window."), PropertyManagerPageButton)
+        controlOptions = 3
+        btn_openExportPath = DirectCast(m_Group1.AddControl2(btn_openExportPathID, swPropertyManagerPageControlType_e.swControlType_Button, "Open Path", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Open the export directory in a windows explorer window."), PropertyManagerPageButton)
 
         height = 1
         width = 1
-        spacing = 1
-        label_dummy2 = DirectCast(m_Group1.AddControl2(label_dummy2ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel)
+        controlOptions = 1
+        label_dummy2 = DirectCast(m_Group1.AddControl2(label_dummy2ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel)
 
         'add label
         height = 3
         width = 1
-        spacing = 3
+        controlOptions = 3
 
         height = 1
         width = 1
-        spacing = 1
-        label_dummy3 = (DirectCast(m_Group1.AddControl2(label_dummy3ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel))
+        controlOptions = 1
+        label_dummy3 = (DirectCast(m_Group1.AddControl2(label_dummy3ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel))
 
         height = 4
         width = 2
-        spacing = 7
-        opt_exportOnlyActive = DirectCast(m_Group3.AddControl2(opt_exportOnlyActiveID, swPropertyManagerPageControlType_e.swControlType_Option, "Export only active document", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Export only active document."), PropertyManagerPageOption)
+        controlOptions = 7
+        opt_exportOnlyActive = DirectCast(m_Group3.AddControl2(opt_exportOnlyActiveID, swPropertyManagerPageControlType_e.swControlType_Option, "Export only active document", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Export only active document."), PropertyManagerPageOption)
         If opt_exportOnlyActive IsNot Nothing Then
             opt_exportOnlyActive.Checked = True
             ' Starts a second option set, separate from the save-to options.
@@ -1027,8 +1027,8 @@ Partial Public Class SettingsPMPage
 
         height = 4
         width = 2
-        spacing = 7
-        opt_exportConfigsToSheets = DirectCast(m_Group3.AddControl2(opt_exportConfigsToSheetsID, swPropertyManagerPageControlType_e.swControlType_Option, "Export configurations as sheets in one drawing", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Export all configurations of one 3D model as sheets in one drawing."), PropertyManagerPageOption)
+        controlOptions = 7
+        opt_exportConfigsToSheets = DirectCast(m_Group3.AddControl2(opt_exportConfigsToSheetsID, swPropertyManagerPageControlType_e.swControlType_Option, "Export configurations as sheets in one drawing", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Export all configurations of one 3D model as sheets in one drawing."), PropertyManagerPageOption)
         If opt_exportConfigsToSheets IsNot Nothing Then
             opt_exportConfigsToSheets.Checked = True
         End If
@@ -1036,31 +1036,31 @@ Partial Public Class SettingsPMPage
 
         height = 4
         width = 2
-        spacing = 3
-        opt_exportConfigsToDrawings = DirectCast(m_Group3.AddControl2(opt_exportConfigsToDrawingsID, swPropertyManagerPageControlType_e.swControlType_Option, "Export configurations as separate drawings", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Export every configuration of a 3D model in a separate drawing."), PropertyManagerPageOption)
+        controlOptions = 3
+        opt_exportConfigsToDrawings = DirectCast(m_Group3.AddControl2(opt_exportConfigsToDrawingsID, swPropertyManagerPageControlType_e.swControlType_Option, "Export configurations as separate drawings", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Export every configuration of a 3D model in a separate drawing."), PropertyManagerPageOption)
         If opt_exportConfigsToDrawings IsNot Nothing Then
             opt_exportConfigsToDrawings.Checked = False
         End If
 
         height = 2
         width = 1
-        spacing = 3
-        cb_overwrite = DirectCast(m_Group3.AddControl(cb_overwriteID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Overwrite existing export files", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Overwrite existing export files without warning the user."), PropertyManagerPageCheckbox)
+        controlOptions = 3
+        cb_overwrite = DirectCast(m_Group3.AddControl(cb_overwriteID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Overwrite existing export files", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Overwrite existing export files without warning the user."), PropertyManagerPageCheckbox)
 
         height = 2
         width = 1
-        spacing = 3
-        cb_exportOnlyAsm = DirectCast(m_Group3.AddControl(cb_exportOnlyAsmID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Export only assemblies", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "This option will help you to export only assemblies, opens and closes files too, which saves memory. Suppressed and excluded parts won't be exported."), PropertyManagerPageCheckbox)
+        controlOptions = 3
+        cb_exportOnlyAsm = DirectCast(m_Group3.AddControl(cb_exportOnlyAsmID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Export only assemblies", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "This option will help you to export only assemblies, opens and closes files too, which saves memory. Suppressed and excluded parts won't be exported."), PropertyManagerPageCheckbox)
 
         height = 1
         width = 1
-        spacing = 3
-        label_fileExt = DirectCast(m_Group3.AddControl2(label_fileExtID, swPropertyManagerPageControlType_e.swControlType_Label, "export filetype", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Export Filetype"), PropertyManagerPageLabel)
+        controlOptions = 3
+        label_fileExt = DirectCast(m_Group3.AddControl2(label_fileExtID, swPropertyManagerPageControlType_e.swControlType_Label, "export filetype", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Export Filetype"), PropertyManagerPageLabel)
 
         height = 7
         width = 1
-        spacing = 7
-        cmb_fileType = DirectCast(m_Group3.AddControl2(cmb_fileTypeID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Export Filetype"), PropertyManagerPageCombobox)
+        controlOptions = 7
+        cmb_fileType = DirectCast(m_Group3.AddControl2(cmb_fileTypeID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Export Filetype"), PropertyManagerPageCombobox)
         Dim pass As Integer
         If cmb_fileType IsNot Nothing Then
             ' This item order defines the indexes that Show and setValueFileExt rely on.
@@ -1075,20 +1075,20 @@ Partial Public Class SettingsPMPage
 #Region "dims and insert dims"
         height = 1
         width = 1
-        spacing = 3
-        lb_insertDimensionsPRT = DirectCast(m_Group4.AddControl2(lb_insertDimensionsPRTID, swPropertyManagerPageControlType_e.swControlType_Label, "model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Dimensions and annotations settings."), PropertyManagerPageLabel)
+        controlOptions = 3
+        lb_insertDimensionsPRT = DirectCast(m_Group4.AddControl2(lb_insertDimensionsPRTID, swPropertyManagerPageControlType_e.swControlType_Label, "model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Dimensions and annotations settings."), PropertyManagerPageLabel)
 
         height = 2
         width = 1
-        spacing = 3
-        cb_addAnnotations = DirectCast(m_Group4.AddControl2(cb_addAnnotationsID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Add model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Auto add model annotations/dimensions for parts."), PropertyManagerPageCheckbox)
+        controlOptions = 3
+        cb_addAnnotations = DirectCast(m_Group4.AddControl2(cb_addAnnotationsID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Add model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Auto add model annotations/dimensions for parts."), PropertyManagerPageCheckbox)
 
         pass = 80
         'add part insert model annotation bitmap buttons
         height = 12
         width = 1
-        spacing = 3
-        bitmapButton_part_markedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_part_markedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Display item(s) as used for drawing."), PropertyManagerPageBitmapButton)
+        controlOptions = 3
+        bitmapButton_part_markedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_part_markedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Display item(s) as used for drawing."), PropertyManagerPageBitmapButton)
         ' CreateFileFromResourceBitmap writes the embedded bitmap to a file and returns its path.
         ' The name must match the full resource name inside m_Assembly. The ?. skips the call when
         ' AddControl2 returned Nothing.
@@ -1101,24 +1101,24 @@ Partial Public Class SettingsPMPage
 
         height = 12
         width = 1
-        spacing = 3
-        bitmapButton_part_notMarkedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_part_notMarkedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Display item(s) as not used for drawing."), PropertyManagerPageBitmapButton)
+        controlOptions = 3
+        bitmapButton_part_notMarkedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_part_notMarkedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Display item(s) as not used for drawing."), PropertyManagerPageBitmapButton)
         bitmapButton_part_notMarkedForDrawing?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_notMarkedForDrawing.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_notMarkedForDrawing, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_notMarkedForDrawing, PropertyManagerPageControl).Left = 40
 
         height = 12
         width = 1
-        spacing = 3
-        bitmapButton_part_revolutionCounts = DirectCast(m_Group4.AddControl2(bitmapButton_part_revolutionCountsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Add instance and revolution counts."), PropertyManagerPageBitmapButton)
+        controlOptions = 3
+        bitmapButton_part_revolutionCounts = DirectCast(m_Group4.AddControl2(bitmapButton_part_revolutionCountsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Add instance and revolution counts."), PropertyManagerPageBitmapButton)
         bitmapButton_part_revolutionCounts?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_revolutionCounts.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_revolutionCounts, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_revolutionCounts, PropertyManagerPageControl).Left = 60
 
         height = 12
         width = 1
-        spacing = 3
-        bitmapButton_part_toleranced = DirectCast(m_Group4.AddControl2(bitmapButton_part_tolerancedID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include toleranced dimensions."), PropertyManagerPageBitmapButton)
+        controlOptions = 3
+        bitmapButton_part_toleranced = DirectCast(m_Group4.AddControl2(bitmapButton_part_tolerancedID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include toleranced dimensions."), PropertyManagerPageBitmapButton)
         bitmapButton_part_toleranced?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_toleranced.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_toleranced, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_toleranced, PropertyManagerPageControl).Left = 80
@@ -1128,24 +1128,24 @@ Partial Public Class SettingsPMPage
         'add part insert hole annotation bitmap buttons
         height = 12
         width = 1
-        spacing = 3
-        bitmapButton_part_holeWizardProfiles = DirectCast(m_Group4.AddControl2(bitmapButton_part_holeWizardProfilesID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include Hole Wizard hole profiles."), PropertyManagerPageBitmapButton)
+        controlOptions = 3
+        bitmapButton_part_holeWizardProfiles = DirectCast(m_Group4.AddControl2(bitmapButton_part_holeWizardProfilesID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include Hole Wizard hole profiles."), PropertyManagerPageBitmapButton)
         bitmapButton_part_holeWizardProfiles?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeWizardProfiles.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_holeWizardProfiles, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_holeWizardProfiles, PropertyManagerPageControl).Left = 20
 
         height = 12
         width = 1
-        spacing = 3
-        bitmapButton_part_holeWizardLocations = DirectCast(m_Group4.AddControl2(bitmapButton_part_holeWizardLocationsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include Hole Wizard location dimensions."), PropertyManagerPageBitmapButton)
+        controlOptions = 3
+        bitmapButton_part_holeWizardLocations = DirectCast(m_Group4.AddControl2(bitmapButton_part_holeWizardLocationsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include Hole Wizard location dimensions."), PropertyManagerPageBitmapButton)
         bitmapButton_part_holeWizardLocations?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeWizardLocations.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_holeWizardLocations, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_holeWizardLocations, PropertyManagerPageControl).Left = 40
 
         height = 12
         width = 1
-        spacing = 3
-        bitmapButton_part_holeCallout = DirectCast(m_Group4.AddControl2(bitmapButton_part_holeCalloutID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include hole callouts from Hole Wizard holes."), PropertyManagerPageBitmapButton)
+        controlOptions = 3
+        bitmapButton_part_holeCallout = DirectCast(m_Group4.AddControl2(bitmapButton_part_holeCalloutID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include hole callouts from Hole Wizard holes."), PropertyManagerPageBitmapButton)
         bitmapButton_part_holeCallout?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeCallout.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_holeCallout, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_holeCallout, PropertyManagerPageControl).Left = 60
@@ -1154,66 +1154,66 @@ Partial Public Class SettingsPMPage
         'add part insert model annotation checkboxes
         height = 2
         width = 2
-        spacing = 3
-        cb_part_eliminateDuplicates = DirectCast(m_Group4.AddControl2(cb_part_eliminateDuplicatesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Eliminate duplicates", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Eliminate duplicate dimensions."), PropertyManagerPageCheckbox)
+        controlOptions = 3
+        cb_part_eliminateDuplicates = DirectCast(m_Group4.AddControl2(cb_part_eliminateDuplicatesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Eliminate duplicates", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Eliminate duplicate dimensions."), PropertyManagerPageCheckbox)
 
         height = 2
         width = 2
-        spacing = 3
-        cb_part_includeFromHiddenFeatures = DirectCast(m_Group4.AddControl2(cb_part_includeFromHiddenFeaturesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Include dimentions for hidden features", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Insert dimensions for hidden features. This selection applies to both drawing insertion and for documenting a model item by item."), PropertyManagerPageCheckbox)
+        controlOptions = 3
+        cb_part_includeFromHiddenFeatures = DirectCast(m_Group4.AddControl2(cb_part_includeFromHiddenFeaturesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Include dimentions for hidden features", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Insert dimensions for hidden features. This selection applies to both drawing insertion and for documenting a model item by item."), PropertyManagerPageCheckbox)
 
         height = 2
         width = 2
-        spacing = 3
-        cb_part_usePlacementInSketch = DirectCast(m_Group4.AddControl2(cb_part_usePlacementInSketchID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "UseComponent placement in sketch", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Insert dimensions relative to the component origin for dimensions in sketches of components. When this option is not checked, the dimensions are relative to the main origin."), PropertyManagerPageCheckbox)
+        controlOptions = 3
+        cb_part_usePlacementInSketch = DirectCast(m_Group4.AddControl2(cb_part_usePlacementInSketchID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "UseComponent placement in sketch", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Insert dimensions relative to the component origin for dimensions in sketches of components. When this option is not checked, the dimensions are relative to the main origin."), PropertyManagerPageCheckbox)
 
         height = 2
         width = 2
-        spacing = 3
-        cb_PRTdimensionAutoArrange = DirectCast(m_Group4.AddControl2(cb_PRTdimensionAutoArrangeID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Dimension auto arrange", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Dimensions are automatically arranged in a horizontal and vertical set when inserted."), PropertyManagerPageCheckbox)
+        controlOptions = 3
+        cb_PRTdimensionAutoArrange = DirectCast(m_Group4.AddControl2(cb_PRTdimensionAutoArrangeID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Dimension auto arrange", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Dimensions are automatically arranged in a horizontal and vertical set when inserted."), PropertyManagerPageCheckbox)
 
         'assembly annotations
         height = 1
         width = 1
-        spacing = 3
-        lb_insertDimensionsASM = DirectCast(m_Group4.AddControl2(lb_insertDimensionsASMID, swPropertyManagerPageControlType_e.swControlType_Label, "model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Dimensions and annotations for assemblies."), PropertyManagerPageLabel)
+        controlOptions = 3
+        lb_insertDimensionsASM = DirectCast(m_Group4.AddControl2(lb_insertDimensionsASMID, swPropertyManagerPageControlType_e.swControlType_Label, "model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Dimensions and annotations for assemblies."), PropertyManagerPageLabel)
 
         height = 2
         width = 1
-        spacing = 3
-        cb_ASMaddAnnotations = DirectCast(m_Group4.AddControl2(cb_ASMaddAnnotationsID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Add model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Auto add model annotations/dimensions for assemblies."), PropertyManagerPageCheckbox)
+        controlOptions = 3
+        cb_ASMaddAnnotations = DirectCast(m_Group4.AddControl2(cb_ASMaddAnnotationsID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Add model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Auto add model annotations/dimensions for assemblies."), PropertyManagerPageCheckbox)
 
         ' The assembly buttons use rows 300 and 320 with the same columns as the part set.
         pass = 300
         'add drawing component insert model annotation bitmap buttons
         height = 12
         width = 1
-        spacing = 3
-        bitmapButton_assembly_markedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_markedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Display item(s) as used for drawing."), PropertyManagerPageBitmapButton)
+        controlOptions = 3
+        bitmapButton_assembly_markedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_markedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Display item(s) as used for drawing."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_markedForDrawing?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_markedForDrawing.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_markedForDrawing, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_markedForDrawing, PropertyManagerPageControl).Left = 20
 
         height = 12
         width = 1
-        spacing = 3
-        bitmapButton_assembly_notMarkedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_notMarkedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Display item(s) as not used for drawing."), PropertyManagerPageBitmapButton)
+        controlOptions = 3
+        bitmapButton_assembly_notMarkedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_notMarkedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Display item(s) as not used for drawing."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_notMarkedForDrawing?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_notMarkedForDrawing.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_notMarkedForDrawing, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_notMarkedForDrawing, PropertyManagerPageControl).Left = 40
 
         height = 12
         width = 1
-        spacing = 3
-        bitmapButton_assembly_revolutionCounts = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_revolutionCountsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Add instance and revolution counts."), PropertyManagerPageBitmapButton)
+        controlOptions = 3
+        bitmapButton_assembly_revolutionCounts = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_revolutionCountsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Add instance and revolution counts."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_revolutionCounts?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_revolutionCounts.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_revolutionCounts, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_revolutionCounts, PropertyManagerPageControl).Left = 60
 
         height = 12
         width = 1
-        spacing = 3
-        bitmapButton_assembly_toleranced = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_tolerancedID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include toleranced dimensions."), PropertyManagerPageBitmapButton)
+        controlOptions = 3
+        bitmapButton_assembly_toleranced = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_tolerancedID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include toleranced dimensions."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_toleranced?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_toleranced.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_toleranced, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_toleranced, PropertyManagerPageControl).Left = 80
@@ -1222,55 +1222,55 @@ Partial Public Class SettingsPMPage
         'add assembly insert hole annotation bitmap buttons
         height = 12
         width = 1
-        spacing = 3
-        bitmapButton_assembly_holeWizardProfiles = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_holeWizardProfilesID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include Hole Wizard hole profiles."), PropertyManagerPageBitmapButton)
+        controlOptions = 3
+        bitmapButton_assembly_holeWizardProfiles = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_holeWizardProfilesID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include Hole Wizard hole profiles."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_holeWizardProfiles?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeWizardProfiles.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_holeWizardProfiles, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_holeWizardProfiles, PropertyManagerPageControl).Left = 20
 
         height = 12
         width = 1
-        spacing = 3
-        bitmapButton_assembly_holeWizardLocations = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_holeWizardLocationsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include Hole Wizard location dimensions."), PropertyManagerPageBitmapButton)
+        controlOptions = 3
+        bitmapButton_assembly_holeWizardLocations = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_holeWizardLocationsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include Hole Wizard location dimensions."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_holeWizardLocations?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeWizardLocations.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_holeWizardLocations, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_holeWizardLocations, PropertyManagerPageControl).Left = 40
 
         height = 12
         width = 1
-        spacing = 3
-        bitmapButton_assembly_holeCallout = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_holeCalloutID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Include hole callouts from Hole Wizard holes."), PropertyManagerPageBitmapButton)
+        controlOptions = 3
+        bitmapButton_assembly_holeCallout = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_holeCalloutID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include hole callouts from Hole Wizard holes."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_holeCallout?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeCallout.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_holeCallout, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_holeCallout, PropertyManagerPageControl).Left = 60
 
         height = 2
         width = 2
-        spacing = 3
-        cb_assembly_eliminateDuplicates = DirectCast(m_Group4.AddControl2(cb_assembly_eliminateDuplicatesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Eliminate duplicates", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Eliminate duplicate dimensions."), PropertyManagerPageCheckbox)
+        controlOptions = 3
+        cb_assembly_eliminateDuplicates = DirectCast(m_Group4.AddControl2(cb_assembly_eliminateDuplicatesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Eliminate duplicates", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Eliminate duplicate dimensions."), PropertyManagerPageCheckbox)
 
         height = 2
         width = 2
-        spacing = 3
-        cb_assembly_includeFromHiddenFeatures = DirectCast(m_Group4.AddControl2(cb_assembly_includeFromHiddenFeaturesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Include dimentions for hidden features", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Insert dimensions for hidden features. This selection applies to both drawing insertion and for documenting a model item by item."), PropertyManagerPageCheckbox)
+        controlOptions = 3
+        cb_assembly_includeFromHiddenFeatures = DirectCast(m_Group4.AddControl2(cb_assembly_includeFromHiddenFeaturesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Include dimentions for hidden features", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Insert dimensions for hidden features. This selection applies to both drawing insertion and for documenting a model item by item."), PropertyManagerPageCheckbox)
 
         height = 2
         width = 2
-        spacing = 3
-        cb_assembly_usePlacementInSketch = DirectCast(m_Group4.AddControl2(cb_assembly_usePlacementInSketchID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "UseComponent placement in sketch", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Insert dimensions relative to the component origin for dimensions in sketches of components. When this option is not checked, the dimensions are relative to the main origin."), PropertyManagerPageCheckbox)
+        controlOptions = 3
+        cb_assembly_usePlacementInSketch = DirectCast(m_Group4.AddControl2(cb_assembly_usePlacementInSketchID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "UseComponent placement in sketch", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Insert dimensions relative to the component origin for dimensions in sketches of components. When this option is not checked, the dimensions are relative to the main origin."), PropertyManagerPageCheckbox)
 
         height = 2
         width = 2
-        spacing = 3
-        cb_ASMdimensionAutoArrange = DirectCast(m_Group4.AddControl2(cb_ASMdimensionAutoArrangeID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Dimension auto arrange", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Dimensions are automatically arranged in a horizontal and vertical set when inserted."), PropertyManagerPageCheckbox)
+        controlOptions = 3
+        cb_ASMdimensionAutoArrange = DirectCast(m_Group4.AddControl2(cb_ASMdimensionAutoArrangeID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Dimension auto arrange", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Dimensions are automatically arranged in a horizontal and vertical set when inserted."), PropertyManagerPageCheckbox)
 
 #End Region
 
 #Region "advanced setting"
         height = 3
         width = 2
-        spacing = 3
-        btn_bomTableSettings = DirectCast(m_Group5.AddControl(btn_bomTableSettingsID, swPropertyManagerPageControlType_e.swControlType_Button, "bill of material table settings", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "Change bill of material table settings."), PropertyManagerPageButton)
+        controlOptions = 3
+        btn_bomTableSettings = DirectCast(m_Group5.AddControl(btn_bomTableSettingsID, swPropertyManagerPageControlType_e.swControlType_Button, "bill of material table settings", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Change bill of material table settings."), PropertyManagerPageButton)
         If btn_bomTableSettings IsNot Nothing Then
             CType(btn_bomTableSettings, PropertyManagerPageControl).Width = 300
         End If
@@ -1278,13 +1278,13 @@ Partial Public Class SettingsPMPage
 
         height = 1
         width = 1
-        spacing = 3
-        label_paperSize = DirectCast(m_Group5.AddControl2(label_paperSizeID, swPropertyManagerPageControlType_e.swControlType_Label, "paper size", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Paper size"), PropertyManagerPageLabel)
+        controlOptions = 3
+        label_paperSize = DirectCast(m_Group5.AddControl2(label_paperSizeID, swPropertyManagerPageControlType_e.swControlType_Label, "paper size", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Paper size"), PropertyManagerPageLabel)
 
         height = 7
         width = 1
-        spacing = 7
-        cmb_paperSize = DirectCast(m_Group5.AddControl2(cmb_paperSizeID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Paper size settings."), PropertyManagerPageCombobox)
+        controlOptions = 7
+        cmb_paperSize = DirectCast(m_Group5.AddControl2(cmb_paperSizeID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Paper size settings."), PropertyManagerPageCombobox)
         If cmb_paperSize IsNot Nothing Then
             ' This order defines the indexes Show maps paper sizes to.
             Dim paperSizeContent As String() = New String() {"Custom", "A4", "A3", "A2", "A1", "A0"}
@@ -1295,18 +1295,18 @@ Partial Public Class SettingsPMPage
 
         height = 1
         width = 1
-        spacing = 1
-        label_dummy5 = (DirectCast(m_Group5.AddControl2(label_dummy5ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel))
+        controlOptions = 1
+        label_dummy5 = (DirectCast(m_Group5.AddControl2(label_dummy5ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel))
 
         height = 1
         width = 1
-        spacing = 3
-        label_drw_default_template = DirectCast(m_Group5.AddControl2(label_drw_default_templateID, swPropertyManagerPageControlType_e.swControlType_Label, "drawing default template", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Drawing default template"), PropertyManagerPageLabel)
+        controlOptions = 3
+        label_drw_default_template = DirectCast(m_Group5.AddControl2(label_drw_default_templateID, swPropertyManagerPageControlType_e.swControlType_Label, "drawing default template", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Drawing default template"), PropertyManagerPageLabel)
 
         height = 7
         width = 1
-        spacing = 7
-        cmb_drw_default_template = DirectCast(m_Group5.AddControl2(cmb_drw_default_templateID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "Drawing default template"), PropertyManagerPageCombobox)
+        controlOptions = 7
+        cmb_drw_default_template = DirectCast(m_Group5.AddControl2(cmb_drw_default_templateID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Drawing default template"), PropertyManagerPageCombobox)
         If cmb_drw_default_template IsNot Nothing Then
             cmb_drw_default_template.Height = 20
             cmb_drw_default_template.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
@@ -1314,20 +1314,20 @@ Partial Public Class SettingsPMPage
 
         height = 3
         width = 2
-        spacing = 3
-        btn_drw_select_default_template = DirectCast(m_Group5.AddControl2(btn_drw_select_default_templateID, swPropertyManagerPageControlType_e.swControlType_Button, "select default drawing template", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "default drawing template"), PropertyManagerPageButton)
+        controlOptions = 3
+        btn_drw_select_default_template = DirectCast(m_Group5.AddControl2(btn_drw_select_default_templateID, swPropertyManagerPageControlType_e.swControlType_Button, "select default drawing template", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "default drawing template"), PropertyManagerPageButton)
 #End Region
 #Region "Layer and sheetformat settings"
         'template folder
         height = 1
         width = 1
-        spacing = 3
-        label_sheetFormatFolder = DirectCast(m_Group2.AddControl2(label_sheetFormatFolderID, swPropertyManagerPageControlType_e.swControlType_Label, "drawing template folder", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "drawing template folder"), PropertyManagerPageLabel)
+        controlOptions = 3
+        label_sheetFormatFolder = DirectCast(m_Group2.AddControl2(label_sheetFormatFolderID, swPropertyManagerPageControlType_e.swControlType_Label, "drawing template folder", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "drawing template folder"), PropertyManagerPageLabel)
 
         height = 7
         width = 1
-        spacing = 7
-        cmb_sheetFormatFolder = DirectCast(m_Group2.AddControl2(cmb_sheetFormatFolderID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, "drawing template folder"), PropertyManagerPageCombobox)
+        controlOptions = 7
+        cmb_sheetFormatFolder = DirectCast(m_Group2.AddControl2(cmb_sheetFormatFolderID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "drawing template folder"), PropertyManagerPageCombobox)
         If cmb_sheetFormatFolder IsNot Nothing Then
             cmb_sheetFormatFolder.Height = 50
             cmb_sheetFormatFolder.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
@@ -1335,21 +1335,21 @@ Partial Public Class SettingsPMPage
 
         height = 3
         width = 2
-        spacing = 3
-        btn_select_sheetformat_folder = DirectCast(m_Group2.AddControl2(btn_select_sheetformat_folderID, swPropertyManagerPageControlType_e.swControlType_Button, "change default folder", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, spacing, "change default standard drawing template folder"), PropertyManagerPageButton)
+        controlOptions = 3
+        btn_select_sheetformat_folder = DirectCast(m_Group2.AddControl2(btn_select_sheetformat_folderID, swPropertyManagerPageControlType_e.swControlType_Button, "change default folder", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "change default standard drawing template folder"), PropertyManagerPageButton)
 
 #End Region
 #Region "Paper Sizes"
 
         height = 1
         width = 1
-        spacing = 3
-        label_a4v = (DirectCast(m_Group2.AddControl2(label_a4vID, swPropertyManagerPageControlType_e.swControlType_Label, "portrait A4", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel))
+        controlOptions = 3
+        label_a4v = (DirectCast(m_Group2.AddControl2(label_a4vID, swPropertyManagerPageControlType_e.swControlType_Label, "portrait A4", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel))
 
         height = 7
         width = 1
-        spacing = 7
-        cmb_a4v = DirectCast(m_Group2.AddControl2(cmb_a4vID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
+        controlOptions = 7
+        cmb_a4v = DirectCast(m_Group2.AddControl2(cmb_a4vID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageCombobox)
         If cmb_a4v IsNot Nothing Then
             cmb_a4v.Height = 50
             cmb_a4v.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
@@ -1357,13 +1357,13 @@ Partial Public Class SettingsPMPage
 
         height = 1
         width = 1
-        spacing = 3
-        label_a4h = (DirectCast(m_Group2.AddControl2(label_a4hID, swPropertyManagerPageControlType_e.swControlType_Label, "landscape A4", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel))
+        controlOptions = 3
+        label_a4h = (DirectCast(m_Group2.AddControl2(label_a4hID, swPropertyManagerPageControlType_e.swControlType_Label, "landscape A4", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel))
 
         height = 7
         width = 1
-        spacing = 7
-        cmb_a4h = DirectCast(m_Group2.AddControl2(cmb_a4hID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
+        controlOptions = 7
+        cmb_a4h = DirectCast(m_Group2.AddControl2(cmb_a4hID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageCombobox)
         If cmb_a4v IsNot Nothing Then
             cmb_a4h.Height = 50
             cmb_a4h.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
@@ -1371,13 +1371,13 @@ Partial Public Class SettingsPMPage
 
         height = 1
         width = 1
-        spacing = 3
-        label_a3 = DirectCast(m_Group2.AddControl2(label_a3ID, swPropertyManagerPageControlType_e.swControlType_Label, "A3", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel)
+        controlOptions = 3
+        label_a3 = DirectCast(m_Group2.AddControl2(label_a3ID, swPropertyManagerPageControlType_e.swControlType_Label, "A3", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel)
 
         height = 7
         width = 1
-        spacing = 7
-        cmb_a3 = DirectCast(m_Group2.AddControl2(cmb_a3ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
+        controlOptions = 7
+        cmb_a3 = DirectCast(m_Group2.AddControl2(cmb_a3ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageCombobox)
         If cmb_a3 IsNot Nothing Then
             cmb_a3.Height = 50
             cmb_a3.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
@@ -1386,13 +1386,13 @@ Partial Public Class SettingsPMPage
 
         height = 1
         width = 1
-        spacing = 3
-        label_a2 = DirectCast(m_Group2.AddControl2(label_a2ID, swPropertyManagerPageControlType_e.swControlType_Label, "A2", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel)
+        controlOptions = 3
+        label_a2 = DirectCast(m_Group2.AddControl2(label_a2ID, swPropertyManagerPageControlType_e.swControlType_Label, "A2", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel)
 
         height = 7
         width = 1
-        spacing = 7
-        cmb_a2 = DirectCast(m_Group2.AddControl2(cmb_a2ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
+        controlOptions = 7
+        cmb_a2 = DirectCast(m_Group2.AddControl2(cmb_a2ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageCombobox)
         If cmb_a2 IsNot Nothing Then
             cmb_a2.Height = 50
             cmb_a2.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
@@ -1400,13 +1400,13 @@ Partial Public Class SettingsPMPage
 
         height = 1
         width = 1
-        spacing = 3
-        label_a1 = DirectCast(m_Group2.AddControl2(label_a1ID, swPropertyManagerPageControlType_e.swControlType_Label, "A1", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel)
+        controlOptions = 3
+        label_a1 = DirectCast(m_Group2.AddControl2(label_a1ID, swPropertyManagerPageControlType_e.swControlType_Label, "A1", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel)
 
         height = 7
         width = 1
-        spacing = 7
-        cmb_a1 = DirectCast(m_Group2.AddControl2(cmb_a1ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
+        controlOptions = 7
+        cmb_a1 = DirectCast(m_Group2.AddControl2(cmb_a1ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageCombobox)
         If cmb_a1 IsNot Nothing Then
             cmb_a1.Height = 50
             cmb_a1.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
@@ -1414,13 +1414,13 @@ Partial Public Class SettingsPMPage
 
         height = 1
         width = 1
-        spacing = 3
-        label_a0 = DirectCast(m_Group2.AddControl2(label_a0ID, swPropertyManagerPageControlType_e.swControlType_Label, "A0", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageLabel)
+        controlOptions = 3
+        label_a0 = DirectCast(m_Group2.AddControl2(label_a0ID, swPropertyManagerPageControlType_e.swControlType_Label, "A0", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel)
 
         height = 7
         width = 1
-        spacing = 7
-        cmb_a0 = DirectCast(m_Group2.AddControl2(cmb_a0ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, spacing, ""), PropertyManagerPageCombobox)
+        controlOptions = 7
+        cmb_a0 = DirectCast(m_Group2.AddControl2(cmb_a0ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageCombobox)
         If cmb_a0 IsNot Nothing Then
             cmb_a0.Height = 50
             cmb_a0.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
