@@ -965,58 +965,38 @@ Partial Public Class SettingsPMPage
             opt_saveToFolder.Checked = False
         End If
 
-        Dim height As Integer = 1
-        Dim width As Integer = 1
         Dim controlOptions As Integer = 1
         ' The fifth AddControl2 argument is the control options bit mask, so controlOptions is
         ' read as swAddControlOptions_e flags. This empty label takes up a row of its own.
         label_dummy1 = (DirectCast(m_Group1.AddControl2(label_dummy1ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel))
 
-        height = 1
-        width = 1
         controlOptions = 3
         label_exportPath = DirectCast(m_Group1.AddControl2(label_exportPathID, swPropertyManagerPageControlType_e.swControlType_Label, "export destination", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Export Destination"), PropertyManagerPageLabel)
 
-        height = 5
-        width = 1
         controlOptions = 7
         tb_exportPath = DirectCast(m_Group1.AddControl2(tb_exportPathID, swPropertyManagerPageControlType_e.swControlType_Textbox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageTextbox)
         ' Read-only, so the export path cannot be typed into the text box.
         tb_exportPath.Style = swPropMgrPageTextBoxStyle_e.swPropMgrPageTextBoxStyle_ReadOnly
 
-        height = 2
-        width = 1
         controlOptions = 3
         cb_openExportPath = DirectCast(m_Group1.AddControl2(cb_openExportPathID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "open export folder after 3d model export ", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Open export folder automatically in windows explorer after the export of the 3D models."), PropertyManagerPageCheckbox)
 
 
-        height = 3
-        width = 2
         controlOptions = 3
         btn_changeDataPath = DirectCast(m_Group1.AddControl2(btn_changeDataPathID, swPropertyManagerPageControlType_e.swControlType_Button, "Select Path", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Select the directory data will be exported."), PropertyManagerPageButton)
 
-        height = 3
-        width = 2
         controlOptions = 3
         btn_openExportPath = DirectCast(m_Group1.AddControl2(btn_openExportPathID, swPropertyManagerPageControlType_e.swControlType_Button, "Open Path", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Open the export directory in a windows explorer window."), PropertyManagerPageButton)
 
-        height = 1
-        width = 1
         controlOptions = 1
         label_dummy2 = DirectCast(m_Group1.AddControl2(label_dummy2ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel)
 
         'add label
-        height = 3
-        width = 1
         controlOptions = 3
 
-        height = 1
-        width = 1
         controlOptions = 1
         label_dummy3 = (DirectCast(m_Group1.AddControl2(label_dummy3ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel))
 
-        height = 4
-        width = 2
         controlOptions = 7
         opt_exportOnlyActive = DirectCast(m_Group3.AddControl2(opt_exportOnlyActiveID, swPropertyManagerPageControlType_e.swControlType_Option, "Export only active document", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Export only active document."), PropertyManagerPageOption)
         If opt_exportOnlyActive IsNot Nothing Then
@@ -1025,8 +1005,6 @@ Partial Public Class SettingsPMPage
             opt_exportOnlyActive.Style = swPropMgrPageOptionStyle_e.swPropMgrPageOptionStyle_FirstInGroup
         End If
 
-        height = 4
-        width = 2
         controlOptions = 7
         opt_exportConfigsToSheets = DirectCast(m_Group3.AddControl2(opt_exportConfigsToSheetsID, swPropertyManagerPageControlType_e.swControlType_Option, "Export configurations as sheets in one drawing", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Export all configurations of one 3D model as sheets in one drawing."), PropertyManagerPageOption)
         If opt_exportConfigsToSheets IsNot Nothing Then
@@ -1034,31 +1012,21 @@ Partial Public Class SettingsPMPage
         End If
 
 
-        height = 4
-        width = 2
         controlOptions = 3
         opt_exportConfigsToDrawings = DirectCast(m_Group3.AddControl2(opt_exportConfigsToDrawingsID, swPropertyManagerPageControlType_e.swControlType_Option, "Export configurations as separate drawings", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Export every configuration of a 3D model in a separate drawing."), PropertyManagerPageOption)
         If opt_exportConfigsToDrawings IsNot Nothing Then
             opt_exportConfigsToDrawings.Checked = False
         End If
 
-        height = 2
-        width = 1
         controlOptions = 3
         cb_overwrite = DirectCast(m_Group3.AddControl(cb_overwriteID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Overwrite existing export files", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Overwrite existing export files without warning the user."), PropertyManagerPageCheckbox)
 
-        height = 2
-        width = 1
         controlOptions = 3
         cb_exportOnlyAsm = DirectCast(m_Group3.AddControl(cb_exportOnlyAsmID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Export only assemblies", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "This option will help you to export only assemblies, opens and closes files too, which saves memory. Suppressed and excluded parts won't be exported."), PropertyManagerPageCheckbox)
 
-        height = 1
-        width = 1
         controlOptions = 3
         label_fileExt = DirectCast(m_Group3.AddControl2(label_fileExtID, swPropertyManagerPageControlType_e.swControlType_Label, "export filetype", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Export Filetype"), PropertyManagerPageLabel)
 
-        height = 7
-        width = 1
         controlOptions = 7
         cmb_fileType = DirectCast(m_Group3.AddControl2(cmb_fileTypeID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Export Filetype"), PropertyManagerPageCombobox)
         Dim pass As Integer
@@ -1073,20 +1041,14 @@ Partial Public Class SettingsPMPage
 
 #End Region
 #Region "dims and insert dims"
-        height = 1
-        width = 1
         controlOptions = 3
         lb_insertDimensionsPRT = DirectCast(m_Group4.AddControl2(lb_insertDimensionsPRTID, swPropertyManagerPageControlType_e.swControlType_Label, "model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Dimensions and annotations settings."), PropertyManagerPageLabel)
 
-        height = 2
-        width = 1
         controlOptions = 3
         cb_addAnnotations = DirectCast(m_Group4.AddControl2(cb_addAnnotationsID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Add model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Auto add model annotations/dimensions for parts."), PropertyManagerPageCheckbox)
 
         pass = 80
         'add part insert model annotation bitmap buttons
-        height = 12
-        width = 1
         controlOptions = 3
         bitmapButton_part_markedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_part_markedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Display item(s) as used for drawing."), PropertyManagerPageBitmapButton)
         ' CreateFileFromResourceBitmap writes the embedded bitmap to a file and returns its path.
@@ -1099,24 +1061,18 @@ Partial Public Class SettingsPMPage
         CType(bitmapButton_part_markedForDrawing, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_markedForDrawing, PropertyManagerPageControl).Left = 20
 
-        height = 12
-        width = 1
         controlOptions = 3
         bitmapButton_part_notMarkedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_part_notMarkedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Display item(s) as not used for drawing."), PropertyManagerPageBitmapButton)
         bitmapButton_part_notMarkedForDrawing?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_notMarkedForDrawing.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_notMarkedForDrawing, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_notMarkedForDrawing, PropertyManagerPageControl).Left = 40
 
-        height = 12
-        width = 1
         controlOptions = 3
         bitmapButton_part_revolutionCounts = DirectCast(m_Group4.AddControl2(bitmapButton_part_revolutionCountsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Add instance and revolution counts."), PropertyManagerPageBitmapButton)
         bitmapButton_part_revolutionCounts?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_revolutionCounts.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_revolutionCounts, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_revolutionCounts, PropertyManagerPageControl).Left = 60
 
-        height = 12
-        width = 1
         controlOptions = 3
         bitmapButton_part_toleranced = DirectCast(m_Group4.AddControl2(bitmapButton_part_tolerancedID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include toleranced dimensions."), PropertyManagerPageBitmapButton)
         bitmapButton_part_toleranced?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_toleranced.bmp", Me.m_Assembly), "")
@@ -1126,24 +1082,18 @@ Partial Public Class SettingsPMPage
         ' Second row of part buttons, 20 below the first, reusing the columns 20, 40 and 60.
         pass = 100
         'add part insert hole annotation bitmap buttons
-        height = 12
-        width = 1
         controlOptions = 3
         bitmapButton_part_holeWizardProfiles = DirectCast(m_Group4.AddControl2(bitmapButton_part_holeWizardProfilesID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include Hole Wizard hole profiles."), PropertyManagerPageBitmapButton)
         bitmapButton_part_holeWizardProfiles?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeWizardProfiles.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_holeWizardProfiles, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_holeWizardProfiles, PropertyManagerPageControl).Left = 20
 
-        height = 12
-        width = 1
         controlOptions = 3
         bitmapButton_part_holeWizardLocations = DirectCast(m_Group4.AddControl2(bitmapButton_part_holeWizardLocationsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include Hole Wizard location dimensions."), PropertyManagerPageBitmapButton)
         bitmapButton_part_holeWizardLocations?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeWizardLocations.bmp", Me.m_Assembly), "")
         CType(bitmapButton_part_holeWizardLocations, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_part_holeWizardLocations, PropertyManagerPageControl).Left = 40
 
-        height = 12
-        width = 1
         controlOptions = 3
         bitmapButton_part_holeCallout = DirectCast(m_Group4.AddControl2(bitmapButton_part_holeCalloutID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include hole callouts from Hole Wizard holes."), PropertyManagerPageBitmapButton)
         bitmapButton_part_holeCallout?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeCallout.bmp", Me.m_Assembly), "")
@@ -1152,66 +1102,46 @@ Partial Public Class SettingsPMPage
 
 
         'add part insert model annotation checkboxes
-        height = 2
-        width = 2
         controlOptions = 3
         cb_part_eliminateDuplicates = DirectCast(m_Group4.AddControl2(cb_part_eliminateDuplicatesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Eliminate duplicates", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Eliminate duplicate dimensions."), PropertyManagerPageCheckbox)
 
-        height = 2
-        width = 2
         controlOptions = 3
         cb_part_includeFromHiddenFeatures = DirectCast(m_Group4.AddControl2(cb_part_includeFromHiddenFeaturesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Include dimentions for hidden features", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Insert dimensions for hidden features. This selection applies to both drawing insertion and for documenting a model item by item."), PropertyManagerPageCheckbox)
 
-        height = 2
-        width = 2
         controlOptions = 3
         cb_part_usePlacementInSketch = DirectCast(m_Group4.AddControl2(cb_part_usePlacementInSketchID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "UseComponent placement in sketch", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Insert dimensions relative to the component origin for dimensions in sketches of components. When this option is not checked, the dimensions are relative to the main origin."), PropertyManagerPageCheckbox)
 
-        height = 2
-        width = 2
         controlOptions = 3
         cb_PRTdimensionAutoArrange = DirectCast(m_Group4.AddControl2(cb_PRTdimensionAutoArrangeID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Dimension auto arrange", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Dimensions are automatically arranged in a horizontal and vertical set when inserted."), PropertyManagerPageCheckbox)
 
         'assembly annotations
-        height = 1
-        width = 1
         controlOptions = 3
         lb_insertDimensionsASM = DirectCast(m_Group4.AddControl2(lb_insertDimensionsASMID, swPropertyManagerPageControlType_e.swControlType_Label, "model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Dimensions and annotations for assemblies."), PropertyManagerPageLabel)
 
-        height = 2
-        width = 1
         controlOptions = 3
         cb_ASMaddAnnotations = DirectCast(m_Group4.AddControl2(cb_ASMaddAnnotationsID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Add model annotations", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Auto add model annotations/dimensions for assemblies."), PropertyManagerPageCheckbox)
 
         ' The assembly buttons use rows 300 and 320 with the same columns as the part set.
         pass = 300
         'add drawing component insert model annotation bitmap buttons
-        height = 12
-        width = 1
         controlOptions = 3
         bitmapButton_assembly_markedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_markedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Display item(s) as used for drawing."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_markedForDrawing?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_markedForDrawing.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_markedForDrawing, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_markedForDrawing, PropertyManagerPageControl).Left = 20
 
-        height = 12
-        width = 1
         controlOptions = 3
         bitmapButton_assembly_notMarkedForDrawing = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_notMarkedForDrawingID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Display item(s) as not used for drawing."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_notMarkedForDrawing?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_notMarkedForDrawing.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_notMarkedForDrawing, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_notMarkedForDrawing, PropertyManagerPageControl).Left = 40
 
-        height = 12
-        width = 1
         controlOptions = 3
         bitmapButton_assembly_revolutionCounts = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_revolutionCountsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Add instance and revolution counts."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_revolutionCounts?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_revolutionCounts.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_revolutionCounts, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_revolutionCounts, PropertyManagerPageControl).Left = 60
 
-        height = 12
-        width = 1
         controlOptions = 3
         bitmapButton_assembly_toleranced = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_tolerancedID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include toleranced dimensions."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_toleranced?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_toleranced.bmp", Me.m_Assembly), "")
@@ -1220,55 +1150,39 @@ Partial Public Class SettingsPMPage
 
         pass = 320
         'add assembly insert hole annotation bitmap buttons
-        height = 12
-        width = 1
         controlOptions = 3
         bitmapButton_assembly_holeWizardProfiles = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_holeWizardProfilesID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include Hole Wizard hole profiles."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_holeWizardProfiles?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeWizardProfiles.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_holeWizardProfiles, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_holeWizardProfiles, PropertyManagerPageControl).Left = 20
 
-        height = 12
-        width = 1
         controlOptions = 3
         bitmapButton_assembly_holeWizardLocations = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_holeWizardLocationsID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include Hole Wizard location dimensions."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_holeWizardLocations?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeWizardLocations.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_holeWizardLocations, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_holeWizardLocations, PropertyManagerPageControl).Left = 40
 
-        height = 12
-        width = 1
         controlOptions = 3
         bitmapButton_assembly_holeCallout = DirectCast(m_Group4.AddControl2(bitmapButton_assembly_holeCalloutID, swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Include hole callouts from Hole Wizard holes."), PropertyManagerPageBitmapButton)
         bitmapButton_assembly_holeCallout?.SetBitmapsByName2(Me.m_BitmapHndlr.CreateFileFromResourceBitmap("FenriTix.icon_annotationFilters_holeCallout.bmp", Me.m_Assembly), "")
         CType(bitmapButton_assembly_holeCallout, PropertyManagerPageControl).Top = CShort(pass)
         CType(bitmapButton_assembly_holeCallout, PropertyManagerPageControl).Left = 60
 
-        height = 2
-        width = 2
         controlOptions = 3
         cb_assembly_eliminateDuplicates = DirectCast(m_Group4.AddControl2(cb_assembly_eliminateDuplicatesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Eliminate duplicates", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Eliminate duplicate dimensions."), PropertyManagerPageCheckbox)
 
-        height = 2
-        width = 2
         controlOptions = 3
         cb_assembly_includeFromHiddenFeatures = DirectCast(m_Group4.AddControl2(cb_assembly_includeFromHiddenFeaturesID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Include dimentions for hidden features", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Insert dimensions for hidden features. This selection applies to both drawing insertion and for documenting a model item by item."), PropertyManagerPageCheckbox)
 
-        height = 2
-        width = 2
         controlOptions = 3
         cb_assembly_usePlacementInSketch = DirectCast(m_Group4.AddControl2(cb_assembly_usePlacementInSketchID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "UseComponent placement in sketch", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Insert dimensions relative to the component origin for dimensions in sketches of components. When this option is not checked, the dimensions are relative to the main origin."), PropertyManagerPageCheckbox)
 
-        height = 2
-        width = 2
         controlOptions = 3
         cb_ASMdimensionAutoArrange = DirectCast(m_Group4.AddControl2(cb_ASMdimensionAutoArrangeID, swPropertyManagerPageControlType_e.swControlType_Checkbox, "Dimension auto arrange", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Dimensions are automatically arranged in a horizontal and vertical set when inserted."), PropertyManagerPageCheckbox)
 
 #End Region
 
 #Region "advanced setting"
-        height = 3
-        width = 2
         controlOptions = 3
         btn_bomTableSettings = DirectCast(m_Group5.AddControl(btn_bomTableSettingsID, swPropertyManagerPageControlType_e.swControlType_Button, "bill of material table settings", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "Change bill of material table settings."), PropertyManagerPageButton)
         If btn_bomTableSettings IsNot Nothing Then
@@ -1276,13 +1190,9 @@ Partial Public Class SettingsPMPage
         End If
 
 
-        height = 1
-        width = 1
         controlOptions = 3
         label_paperSize = DirectCast(m_Group5.AddControl2(label_paperSizeID, swPropertyManagerPageControlType_e.swControlType_Label, "paper size", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Paper size"), PropertyManagerPageLabel)
 
-        height = 7
-        width = 1
         controlOptions = 7
         cmb_paperSize = DirectCast(m_Group5.AddControl2(cmb_paperSizeID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Paper size settings."), PropertyManagerPageCombobox)
         If cmb_paperSize IsNot Nothing Then
@@ -1293,18 +1203,12 @@ Partial Public Class SettingsPMPage
             cmb_paperSize.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
         End If
 
-        height = 1
-        width = 1
         controlOptions = 1
         label_dummy5 = (DirectCast(m_Group5.AddControl2(label_dummy5ID, swPropertyManagerPageControlType_e.swControlType_Label, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel))
 
-        height = 1
-        width = 1
         controlOptions = 3
         label_drw_default_template = DirectCast(m_Group5.AddControl2(label_drw_default_templateID, swPropertyManagerPageControlType_e.swControlType_Label, "drawing default template", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Drawing default template"), PropertyManagerPageLabel)
 
-        height = 7
-        width = 1
         controlOptions = 7
         cmb_drw_default_template = DirectCast(m_Group5.AddControl2(cmb_drw_default_templateID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "Drawing default template"), PropertyManagerPageCombobox)
         If cmb_drw_default_template IsNot Nothing Then
@@ -1312,20 +1216,14 @@ Partial Public Class SettingsPMPage
             cmb_drw_default_template.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
         End If
 
-        height = 3
-        width = 2
         controlOptions = 3
         btn_drw_select_default_template = DirectCast(m_Group5.AddControl2(btn_drw_select_default_templateID, swPropertyManagerPageControlType_e.swControlType_Button, "select default drawing template", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "default drawing template"), PropertyManagerPageButton)
 #End Region
 #Region "Layer and sheetformat settings"
         'template folder
-        height = 1
-        width = 1
         controlOptions = 3
         label_sheetFormatFolder = DirectCast(m_Group2.AddControl2(label_sheetFormatFolderID, swPropertyManagerPageControlType_e.swControlType_Label, "drawing template folder", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "drawing template folder"), PropertyManagerPageLabel)
 
-        height = 7
-        width = 1
         controlOptions = 7
         cmb_sheetFormatFolder = DirectCast(m_Group2.AddControl2(cmb_sheetFormatFolderID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, "drawing template folder"), PropertyManagerPageCombobox)
         If cmb_sheetFormatFolder IsNot Nothing Then
@@ -1333,21 +1231,15 @@ Partial Public Class SettingsPMPage
             cmb_sheetFormatFolder.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
         End If
 
-        height = 3
-        width = 2
         controlOptions = 3
         btn_select_sheetformat_folder = DirectCast(m_Group2.AddControl2(btn_select_sheetformat_folderID, swPropertyManagerPageControlType_e.swControlType_Button, "change default folder", swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent, controlOptions, "change default standard drawing template folder"), PropertyManagerPageButton)
 
 #End Region
 #Region "Paper Sizes"
 
-        height = 1
-        width = 1
         controlOptions = 3
         label_a4v = (DirectCast(m_Group2.AddControl2(label_a4vID, swPropertyManagerPageControlType_e.swControlType_Label, "portrait A4", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel))
 
-        height = 7
-        width = 1
         controlOptions = 7
         cmb_a4v = DirectCast(m_Group2.AddControl2(cmb_a4vID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageCombobox)
         If cmb_a4v IsNot Nothing Then
@@ -1355,13 +1247,9 @@ Partial Public Class SettingsPMPage
             cmb_a4v.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
         End If
 
-        height = 1
-        width = 1
         controlOptions = 3
         label_a4h = (DirectCast(m_Group2.AddControl2(label_a4hID, swPropertyManagerPageControlType_e.swControlType_Label, "landscape A4", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel))
 
-        height = 7
-        width = 1
         controlOptions = 7
         cmb_a4h = DirectCast(m_Group2.AddControl2(cmb_a4hID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageCombobox)
         If cmb_a4v IsNot Nothing Then
@@ -1369,13 +1257,9 @@ Partial Public Class SettingsPMPage
             cmb_a4h.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
         End If
 
-        height = 1
-        width = 1
         controlOptions = 3
         label_a3 = DirectCast(m_Group2.AddControl2(label_a3ID, swPropertyManagerPageControlType_e.swControlType_Label, "A3", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel)
 
-        height = 7
-        width = 1
         controlOptions = 7
         cmb_a3 = DirectCast(m_Group2.AddControl2(cmb_a3ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageCombobox)
         If cmb_a3 IsNot Nothing Then
@@ -1384,13 +1268,9 @@ Partial Public Class SettingsPMPage
         End If
 
 
-        height = 1
-        width = 1
         controlOptions = 3
         label_a2 = DirectCast(m_Group2.AddControl2(label_a2ID, swPropertyManagerPageControlType_e.swControlType_Label, "A2", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel)
 
-        height = 7
-        width = 1
         controlOptions = 7
         cmb_a2 = DirectCast(m_Group2.AddControl2(cmb_a2ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageCombobox)
         If cmb_a2 IsNot Nothing Then
@@ -1398,13 +1278,9 @@ Partial Public Class SettingsPMPage
             cmb_a2.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
         End If
 
-        height = 1
-        width = 1
         controlOptions = 3
         label_a1 = DirectCast(m_Group2.AddControl2(label_a1ID, swPropertyManagerPageControlType_e.swControlType_Label, "A1", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel)
 
-        height = 7
-        width = 1
         controlOptions = 7
         cmb_a1 = DirectCast(m_Group2.AddControl2(cmb_a1ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageCombobox)
         If cmb_a1 IsNot Nothing Then
@@ -1412,13 +1288,9 @@ Partial Public Class SettingsPMPage
             cmb_a1.Style = swPropMgrPageComboBoxStyle_e.swPropMgrPageComboBoxStyle_EditBoxReadOnly
         End If
 
-        height = 1
-        width = 1
         controlOptions = 3
         label_a0 = DirectCast(m_Group2.AddControl2(label_a0ID, swPropertyManagerPageControlType_e.swControlType_Label, "A0", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageLabel)
 
-        height = 7
-        width = 1
         controlOptions = 7
         cmb_a0 = DirectCast(m_Group2.AddControl2(cmb_a0ID, swPropertyManagerPageControlType_e.swControlType_Combobox, "", swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge, controlOptions, ""), PropertyManagerPageCombobox)
         If cmb_a0 IsNot Nothing Then
