@@ -667,7 +667,7 @@ Public Class CFenriTix
         Dim sPartOriginalFullNameExt As String = Path.GetFileName(SwModel.GetPathName())
         Dim EDrawingDoc As DrawingDoc = Nothing
         Dim isPartDocument As Boolean = IIf(Path.GetExtension(sOriginalPath).ToLower() = ".sldprt", True, False)
-        Dim issheetActive As Boolean
+        Dim bLastStepOK As Boolean
         Dim bUseSheetScale As Boolean = True
 
         System.Windows.Forms.Application.DoEvents()
@@ -728,7 +728,7 @@ Public Class CFenriTix
         sCurrentSheetName = sPartOriginalFileName
         ' Fails while no sheet has this name yet. SetupSheet5 below applies the name to the
         ' current sheet.
-        issheetActive = EDrawingDoc.ActivateSheet(NewEDrawingSheetName)
+        bLastStepOK = EDrawingDoc.ActivateSheet(NewEDrawingSheetName)
 
         vSheetHasOrthoView = False
         vSheetHasNoOrthoView = False
@@ -773,7 +773,7 @@ Public Class CFenriTix
         ' The model goes into the template's predefined views only when the sheet holds views
         ' outside a parent-with-two-projections group.
         If vSheetHasOrthoView Then
-            issheetActive = EDrawingDoc.InsertModelInPredefinedView(sOriginalPath)
+            bLastStepOK = EDrawingDoc.InsertModelInPredefinedView(sOriginalPath)
         End If
 
         Try
@@ -785,19 +785,19 @@ Public Class CFenriTix
 
             ' Sets the current sheet to A4 at scale 1:1 without a template, before any view is
             ' placed.
-            issheetActive = EDrawingDoc.SetupSheet5(NewEDrawingSheetName, swDwgPaperSizes_e.swDwgPaperA4size, swDwgTemplates_e.swDwgTemplateNone, 1, 1, True, "", 0, 0, "", True)
+            bLastStepOK = EDrawingDoc.SetupSheet5(NewEDrawingSheetName, swDwgPaperSizes_e.swDwgPaperA4size, swDwgTemplates_e.swDwgTemplateNone, 1, 1, True, "", 0, 0, "", True)
             Dim swDrawModel As ModelDoc2 = Nothing
-            If issheetActive Then
+            If bLastStepOK Then
                 'esegue il forcerebuild del drawing
                 swDrawModel = CType(EDrawingDoc, ModelDoc2)
                 If swDrawModel IsNot Nothing Then swDrawModel.ForceRebuild3(False)
             End If
 
             'seleziona il drawing sheet
-            issheetActive = EDrawingDoc.SetupSheet5(NewEDrawingSheetName, swDwgPaperSizes_e.swDwgPaperA4size, swDwgTemplates_e.swDwgTemplateNone, 1, 1, True, "", 0, 0, "", True)
+            bLastStepOK = EDrawingDoc.SetupSheet5(NewEDrawingSheetName, swDwgPaperSizes_e.swDwgPaperA4size, swDwgTemplates_e.swDwgTemplateNone, 1, 1, True, "", 0, 0, "", True)
             ' The same setup is repeated after a rebuild, and this second result decides whether
             ' the sheet failure is logged.
-            If issheetActive Then
+            If bLastStepOK Then
                 'seleziona il drawing document e forza controllo errori
                 swDrawModel = CType(EDrawingDoc, ModelDoc2)
                 If swDrawModel IsNot Nothing Then swDrawModel.ForceRebuild3(False)
@@ -815,7 +815,7 @@ Public Class CFenriTix
                     ' Standard views are created only when the sheet had no
                     ' parent-with-projections group of its own.
                     _ListNoOrthoViews.Clear()
-                    issheetActive = EDrawingDoc.Create1stAngleViews2(sOriginalPath)
+                    bLastStepOK = EDrawingDoc.Create1stAngleViews2(sOriginalPath)
 
                     _Views = CType(swSheet.GetViews(), Object())
                     For iView As Integer = 0 To UBound(_Views)
@@ -936,7 +936,7 @@ Public Class CFenriTix
                 ' measured. They are created again once the paper size and template are applied in
                 ' the "VISTE 2z" step.
                 EDrawingDoc.ActivateView(oView.Key)
-                issheetActive = swDrawModel.Extension.SelectByID2(oView.Key, "DRAWINGVIEW", 0, 0, 0, False, 0, Nothing, 0)
+                bLastStepOK = swDrawModel.Extension.SelectByID2(oView.Key, "DRAWINGVIEW", 0, 0, 0, False, 0, Nothing, 0)
                 swDrawModel.Extension.DeleteSelection2(swDeleteSelectionOptions_e.swDelete_Children)
             Next
 
@@ -1017,20 +1017,20 @@ Public Class CFenriTix
             If File.Exists(sTemplateFolderPath) Then
                 ' The sheet is first resized without a template and rebuilt, then set up again
                 ' with the custom template at the same size and scale.
-                issheetActive = EDrawingDoc.SetupSheet5(NewEDrawingSheetName, CInt(iPaperSize), swDwgTemplates_e.swDwgTemplateNone,
+                bLastStepOK = EDrawingDoc.SetupSheet5(NewEDrawingSheetName, CInt(iPaperSize), swDwgTemplates_e.swDwgTemplateNone,
                     nSheetScale_Width, nSheetScale_Height, True,
                     "", vSheetWidth, vSheetHeight, "", True)
-                If issheetActive Then
+                If bLastStepOK Then
                     'seleziona il drawing document e forza controllo errori
                     swDrawModel = CType(EDrawingDoc, ModelDoc2)
                     If swDrawModel IsNot Nothing Then swDrawModel.ForceRebuild3(False)
                 End If
 
                 'applica il template
-                issheetActive = EDrawingDoc.SetupSheet5(NewEDrawingSheetName, CInt(iPaperSize), swDwgTemplates_e.swDwgTemplateCustom,
+                bLastStepOK = EDrawingDoc.SetupSheet5(NewEDrawingSheetName, CInt(iPaperSize), swDwgTemplates_e.swDwgTemplateCustom,
                     nSheetScale_Width, nSheetScale_Height, True,
                     sTemplateFolderPath, vSheetWidth, vSheetHeight, "", True)
-                If issheetActive Then
+                If bLastStepOK Then
                     'seleziona il drawing document e forza controllo errori
                     swDrawModel = CType(EDrawingDoc, ModelDoc2)
                     If swDrawModel IsNot Nothing Then swDrawModel.ForceRebuild3(False)
@@ -1047,7 +1047,7 @@ Public Class CFenriTix
                     _ListNoOrthoViews.Clear()
                     ' Views are created once the final paper size is in place. The list is
                     ' refilled from the sheet so that the renaming below works on these new views.
-                    issheetActive = EDrawingDoc.Create1stAngleViews2(sOriginalPath)
+                    bLastStepOK = EDrawingDoc.Create1stAngleViews2(sOriginalPath)
 
                     _Views = CType(swSheet.GetViews(), Object())
                     For iView As Integer = 0 To UBound(_Views)
@@ -1070,7 +1070,7 @@ Public Class CFenriTix
 
                 ' Renaming runs only when the last sheet step returned True and at least one view
                 ' group exists.
-                If issheetActive And vSheetHasNoOrthoView Then
+                If bLastStepOK And vSheetHasNoOrthoView Then
 
                     'seleziona il drawing document e forza controllo errori
                     swDrawModel = CType(EDrawingDoc, ModelDoc2)
@@ -1184,19 +1184,19 @@ Public Class CFenriTix
                     SwModel.ViewZoomtofit2()
 
                     'sistema il BOM
-                    issheetActive = CType(EDrawingDoc, ModelDoc2).Extension.SelectByID2(_CurrentView.Name, "DRAWINGVIEW", 0, 0, 0, False, 0, Nothing, 0)
+                    bLastStepOK = CType(EDrawingDoc, ModelDoc2).Extension.SelectByID2(_CurrentView.Name, "DRAWINGVIEW", 0, 0, 0, False, 0, Nothing, 0)
 
                     ' Display mode and balloons need the view to be selected first; the balloons
                     ' go to the selected view.
-                    If issheetActive Then
+                    If bLastStepOK Then
 
                         ' SetDisplayMode3 is used up to 2019 and SetDisplayMode4 afterwards. The
                         ' third argument is True while balloons are placed and set back to False
                         ' afterwards.
                         If DraveTraLib.GetSWXVersion() <= 2019 Then
-                            issheetActive = _CurrentView.SetDisplayMode3(False, _CurrentView.GetDisplayMode2(), True, True)
+                            bLastStepOK = _CurrentView.SetDisplayMode3(False, _CurrentView.GetDisplayMode2(), True, True)
                         Else
-                            issheetActive = _CurrentView.SetDisplayMode4(False, _CurrentView.GetDisplayMode2(), True, True, False)
+                            bLastStepOK = _CurrentView.SetDisplayMode4(False, _CurrentView.GetDisplayMode2(), True, True, False)
                         End If
 
                         'balloon
@@ -1206,9 +1206,9 @@ Public Class CFenriTix
                         Dim objBallon As Object = EDrawingDoc.AutoBalloon5(objABO)
 
                         If DraveTraLib.GetSWXVersion() <= 2019 Then
-                            issheetActive = _CurrentView.SetDisplayMode3(False, _CurrentView.GetDisplayMode2(), False, True)
+                            bLastStepOK = _CurrentView.SetDisplayMode3(False, _CurrentView.GetDisplayMode2(), False, True)
                         Else
-                            issheetActive = _CurrentView.SetDisplayMode4(False, _CurrentView.GetDisplayMode2(), False, True, False)
+                            bLastStepOK = _CurrentView.SetDisplayMode4(False, _CurrentView.GetDisplayMode2(), False, True, False)
                         End If
 
                     End If
@@ -1374,15 +1374,15 @@ Public Class CFenriTix
                 sOriginalPartName = pn
             End If
 
-            issheetActive = checkDirectory(sSheetFormatFileName)
-            If Not issheetActive Then
+            bLastStepOK = checkDirectory(sSheetFormatFileName)
+            If Not bLastStepOK Then
 
                 ' MkDir runs only when the folder is missing. If it is still missing afterwards,
                 ' False is returned before anything is saved.
                 MkDir(sSheetFormatFileName)
-                issheetActive = checkDirectory(sSheetFormatFileName)
+                bLastStepOK = checkDirectory(sSheetFormatFileName)
 
-                If Not issheetActive Then
+                If Not bLastStepOK Then
                     If Mode = VisibilityMode.USERINTERFACE Then
                         SwApp.SendMsgToUser("Cannot create the directory.")
                     End If
@@ -1403,15 +1403,15 @@ Public Class CFenriTix
                         ' status rather than a failure.
                         If Not Me.Settings.Overwrite Then
                             If MsgBox("File already exists: " & vbCrLf & vbCrLf & sSheetFormatFileName & sOriginalPartName & ".slddrw", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.MsgBoxSetForeground, "Overwrite?") = MsgBoxResult.Yes Then
-                                issheetActive = SwModel.SaveAs4(sSheetFormatFileName & sOriginalPartName & ".slddrw", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, iErrors, iWarnings)
+                                bLastStepOK = SwModel.SaveAs4(sSheetFormatFileName & sOriginalPartName & ".slddrw", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, iErrors, iWarnings)
                             Else
                                 colFileCreate.Add("File already exists and no overwrite selected: " & sOriginalPartName & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & sSheetFormatFileName & " - ")
                             End If
                         Else
-                            issheetActive = SwModel.SaveAs4(sSheetFormatFileName & sOriginalPartName & ".slddrw", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, iErrors, iWarnings)
+                            bLastStepOK = SwModel.SaveAs4(sSheetFormatFileName & sOriginalPartName & ".slddrw", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, iErrors, iWarnings)
                         End If
                     Else
-                        issheetActive = SwModel.SaveAs4(sSheetFormatFileName & sOriginalPartName & ".slddrw", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, iErrors, iWarnings)
+                        bLastStepOK = SwModel.SaveAs4(sSheetFormatFileName & sOriginalPartName & ".slddrw", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, iErrors, iWarnings)
                     End If
 
                 Case ".pdf"
@@ -1433,7 +1433,7 @@ Public Class CFenriTix
                         _objSheets = New Object(_objSheetsNames.Length - 1) {}
 
                         For iSheet As Integer = 0 To _objSheetsNames.Length - 1
-                            issheetActive = EDrawingDoc.ActivateSheet(_objSheetsNames(iSheet))
+                            bLastStepOK = EDrawingDoc.ActivateSheet(_objSheetsNames(iSheet))
                             swSheet = CType(EDrawingDoc.GetCurrentSheet(), Sheet)
                             _objSheets(iSheet) = swSheet
                         Next
@@ -1443,20 +1443,20 @@ Public Class CFenriTix
                     DispWraps = ObjectArrayToDispatchWrapperArray(_objSheets)
                     expPdfData = CType(SwApp.GetExportFileData(swExportDataFileType_e.swExportPdfData), ExportPdfData)
                     ' Exports exactly the sheets collected above, not just the active one.
-                    issheetActive = expPdfData.SetSheets(swExportDataSheetsToExport_e.swExportData_ExportSpecifiedSheets, DispWraps)
+                    bLastStepOK = expPdfData.SetSheets(swExportDataSheetsToExport_e.swExportData_ExportSpecifiedSheets, DispWraps)
 
                     If File.Exists(sSheetFormatFileName & sOriginalPartName & ".pdf") Then
                         If Not Me.Settings.Overwrite Then
                             If MsgBox("File already exists: " & vbCrLf & vbCrLf & sSheetFormatFileName & sOriginalPartName & ".pdf", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.MsgBoxSetForeground, "Overwrite?") = MsgBoxResult.Yes Then
-                                issheetActive = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".pdf", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, expPdfData, iErrors, iWarnings)
+                                bLastStepOK = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".pdf", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, expPdfData, iErrors, iWarnings)
                             Else
                                 colFileCreate.Add("File already exists and no overwrite selected: " & sOriginalPartName & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & sSheetFormatFileName & " - ")
                             End If
                         Else
-                            issheetActive = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".pdf", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, expPdfData, iErrors, iWarnings)
+                            bLastStepOK = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".pdf", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, expPdfData, iErrors, iWarnings)
                         End If
                     Else
-                        issheetActive = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".pdf", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, expPdfData, iErrors, iWarnings)
+                        bLastStepOK = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".pdf", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, expPdfData, iErrors, iWarnings)
                     End If
 
                 Case ".dwg"
@@ -1465,15 +1465,15 @@ Public Class CFenriTix
                         If Not Me.Settings.Overwrite Then
                             If MsgBox("File already exists: " & vbCrLf & vbCrLf & sSheetFormatFileName & sOriginalPartName & ".dwg", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.MsgBoxSetForeground, "Overwrite?") = MsgBoxResult.Yes Then
                                 ' DWG is saved without an export data object.
-                                issheetActive = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".dwg", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, Nothing, iErrors, iWarnings)
+                                bLastStepOK = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".dwg", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, Nothing, iErrors, iWarnings)
                             Else
                                 colFileCreate.Add("File already exists and no overwrite selected: " & sOriginalPartName & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & sSheetFormatFileName & " - ")
                             End If
                         Else
-                            issheetActive = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".dwg", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, Nothing, iErrors, iWarnings)
+                            bLastStepOK = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".dwg", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, Nothing, iErrors, iWarnings)
                         End If
                     Else
-                        issheetActive = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".dwg", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, Nothing, iErrors, iWarnings)
+                        bLastStepOK = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".dwg", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, Nothing, iErrors, iWarnings)
                     End If
 
             End Select
@@ -1489,9 +1489,9 @@ Public Class CFenriTix
             EDrawingMainDoc = EDrawingDoc
         End If
 
-        ' Returns the last step that set issheetActive, normally the save. When a save is
+        ' Returns the last step that set bLastStepOK, normally the save. When a save is
         ' declined, it is the result of the directory check.
-        Return issheetActive
+        Return bLastStepOK
     End Function
 
     ''' <summary>
