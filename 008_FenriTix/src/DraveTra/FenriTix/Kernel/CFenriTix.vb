@@ -75,7 +75,7 @@ Public Class CFenriTix
     ''' Paper-size code ("4V", "4H", "3", ...) from the last CreateNewEDrawingDocument. It is empty
     ''' before the first one and is used as a subfolder name when SaveToFormat is 1.
     ''' </summary>
-    Private vSheetFormatFileName As String = ""
+    Private vPaperSizeCode As String = ""
     Public Settings As Settings
 
     ''' <summary>
@@ -246,8 +246,8 @@ Public Class CFenriTix
         End If
 
         Dim bExportOK As Boolean
-        Dim FileProgressBar As String = ""
-        Dim FileProgressNotify As String = ""
+        Dim SaveFolder As String = ""
+        Dim SaveFileName As String = ""
         Dim SaveTo As String = Me.Settings.PathExport
         If Me.Settings.ExportOption = 0 Then
             Dim frm As New DraveTraLibrary.FormProgress
@@ -263,12 +263,11 @@ Public Class CFenriTix
 
                                               ' Sheet index 0 out of a total of 0 makes this
                                               ' single call both create and save the drawing.
-                                              bExportOK = CreateNewEDrawingDocument(1, 1, 0, 0, "", SwModel.ConfigurationManager.ActiveConfiguration.Name, FileProgressBar, FileProgressNotify, vErrors, vWarnings)
+                                              bExportOK = CreateNewEDrawingDocument(1, 1, 0, 0, "", SwModel.ConfigurationManager.ActiveConfiguration.Name, SaveFolder, SaveFileName, vErrors, vWarnings)
 
-                                              ' FileProgressBar comes back holding the save folder
-                                              ' and FileProgressNotify the file name; both are
-                                              ' filled only by calls that save.
-                                              SaveTo = FileProgressBar
+                                              ' SaveFolder and SaveFileName are filled only by
+                                              ' calls that save.
+                                              SaveTo = SaveFolder
 
                                               frm.bw.ReportProgress(iProg)
 
@@ -308,9 +307,9 @@ Public Class CFenriTix
                                               ' first or the last configuration. With 3
                                               ' configurations, option 1 creates the drawing at i
                                               ' = 0 and saves it at i = 2.
-                                              bExportOK = CreateNewEDrawingDocument(1, 1, i, UBound(partConfigs), "", CStr(partConfigs(i)), FileProgressBar, FileProgressNotify, vErrors, vWarnings)
+                                              bExportOK = CreateNewEDrawingDocument(1, 1, i, UBound(partConfigs), "", CStr(partConfigs(i)), SaveFolder, SaveFileName, vErrors, vWarnings)
 
-                                              SaveTo = FileProgressBar
+                                              SaveTo = SaveFolder
 
                                               frm.bw.ReportProgress(iProg)
 
@@ -330,21 +329,21 @@ Public Class CFenriTix
         ' Only the error count and result of the last iteration reach these checks.
         If vErrors <> 0 Then
             returnOK = False
-            colFileCreate.Add("Export " & FileProgressNotify & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & FileProgressBar & " - ")
+            colFileCreate.Add("Export " & SaveFileName & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & SaveFolder & " - ")
         End If
 
         If Not bExportOK Then
             returnOK = False
-            colFileCreate.Add("Export " & FileProgressNotify & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & FileProgressBar & " - ")
+            colFileCreate.Add("Export " & SaveFileName & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & SaveFolder & " - ")
         Else
-            colFileOK.Add("Export " & FileProgressNotify & Replace(Me.Settings.FileExtension, ".", ""))
+            colFileOK.Add("Export " & SaveFileName & Replace(Me.Settings.FileExtension, ".", ""))
         End If
         TimeEnd = CStr(Now)
 
         ' The log goes in the paper-size subfolder for SaveToFormat 1 and in PathExport otherwise,
         ' even when drawings are saved beside the model.
         If Me.Settings.SaveToFormat = 1 Then
-            vCurrentLogFile = Path.Combine(Me.Settings.PathExport, vSheetFormatFileName, "Prog_.log")
+            vCurrentLogFile = Path.Combine(Me.Settings.PathExport, vPaperSizeCode, "Prog_.log")
         Else
             vCurrentLogFile = Path.Combine(Me.Settings.PathExport, "Prog_.log")
         End If
@@ -430,8 +429,8 @@ Public Class CFenriTix
                                                       Continue For
                                                   End If
 
-                                                  Dim fProgBar As String = ""
-                                                  Dim fProgNotif As String = ""
+                                                  Dim saveFolder As String = ""
+                                                  Dim saveFileName As String = ""
                                                   If Me.Settings.ExportOption = 0 Then
                                                       'esportazione file parte
                                                       frm.status.Invoke(Sub() frm.status.Text = "Export FileNumber " & (i + 1) & " of " & SelectedComp.Count & " - PartNumber: " & iProg & "%")
@@ -439,8 +438,8 @@ Public Class CFenriTix
                                                       SwModel = CType(SwApp.ActivateDoc(swCompDoc.GetPathName()), ModelDoc2)
                                                       ' iCurrentFile is 0-based here, so the status bar
                                                       ' shows "0/3" for the first of three.
-                                                      bExportOK = CreateNewEDrawingDocument(i, SelectedComp.Count, 0, 0, SelectedComp(i), SwModel.ConfigurationManager.ActiveConfiguration.Name, fProgBar, fProgNotif, vErrors, vWarnings)
-                                                      SaveTo = fProgBar
+                                                      bExportOK = CreateNewEDrawingDocument(i, SelectedComp.Count, 0, 0, SelectedComp(i), SwModel.ConfigurationManager.ActiveConfiguration.Name, saveFolder, saveFileName, vErrors, vWarnings)
+                                                      SaveTo = saveFolder
                                                       cntExported += 1
                                                   ElseIf (Me.Settings.ExportOption = 1) Or (Me.Settings.ExportOption = 2) Then
                                                       'estrae i vari files di configurazione
@@ -451,8 +450,8 @@ Public Class CFenriTix
 
                                                           SwModel = CType(SwApp.ActivateDoc(swCompDoc.GetPathName()), ModelDoc2)
                                                           bExportOK = SwModel.ShowConfiguration2(CStr(partConfigs(iConf)))
-                                                          bExportOK = CreateNewEDrawingDocument(i, SelectedComp.Count, iConf, UBound(partConfigs), SelectedComp(i), CStr(partConfigs(iConf)), fProgBar, fProgNotif, vErrors, vWarnings)
-                                                          SaveTo = fProgBar
+                                                          bExportOK = CreateNewEDrawingDocument(i, SelectedComp.Count, iConf, UBound(partConfigs), SelectedComp(i), CStr(partConfigs(iConf)), saveFolder, saveFileName, vErrors, vWarnings)
+                                                          SaveTo = saveFolder
                                                           cntExported += 1
 
                                                           frm.bw.ReportProgress(iProg)
@@ -469,17 +468,17 @@ Public Class CFenriTix
                                                   If vErrors <> 0 Then
                                                       'files creato con errori
                                                       IsGenerated = False
-                                                      colFileCreate.Add("Export " & fProgNotif & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & fProgBar & " - ")
+                                                      colFileCreate.Add("Export " & saveFileName & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & saveFolder & " - ")
                                                       Continue For
                                                   End If
 
                                                   If Not bExportOK Then
                                                       'files NON creato
                                                       IsGenerated = False
-                                                      colFileCreate.Add("Export " & fProgNotif & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & fProgBar & " - ")
+                                                      colFileCreate.Add("Export " & saveFileName & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & saveFolder & " - ")
                                                   Else
                                                       'files creato ok
-                                                      colFileOK.Add("Export " & fProgNotif & Replace(Me.Settings.FileExtension, ".", ""))
+                                                      colFileOK.Add("Export " & saveFileName & Replace(Me.Settings.FileExtension, ".", ""))
                                                   End If
 
                                                   ' Without a license, the loop stops after the entry
@@ -514,15 +513,15 @@ Public Class CFenriTix
                                                   End If
 
                                                   'ho aperto correttamente il componente, ora genero i files
-                                                  Dim fProgBar As String = ""
-                                                  Dim fProgNotif As String = ""
+                                                  Dim saveFolder As String = ""
+                                                  Dim saveFileName As String = ""
                                                   If Me.Settings.ExportOption = 0 Then
                                                       'esportazione file assembly
                                                       frm.status.Invoke(Sub() frm.status.Text = "Export FileNumber " & (i + 1).ToString() & " of " & SelectedComp.Count.ToString() & " - PartNumber: " & iProg.ToString() & "%")
 
                                                       SwModel = CType(SwApp.ActivateDoc(swCompDoc.GetPathName()), ModelDoc2)
-                                                      bAssemblyExportOK = CreateNewEDrawingDocument(i, SelectedComp.Count, 0, 0, SelectedComp(i), SwModel.ConfigurationManager.ActiveConfiguration.Name, fProgBar, fProgNotif, vErrors, vWarnings)
-                                                      SaveTo = fProgBar
+                                                      bAssemblyExportOK = CreateNewEDrawingDocument(i, SelectedComp.Count, 0, 0, SelectedComp(i), SwModel.ConfigurationManager.ActiveConfiguration.Name, saveFolder, saveFileName, vErrors, vWarnings)
+                                                      SaveTo = saveFolder
                                                       cntExported += 1
                                                   ElseIf (Me.Settings.ExportOption = 1) Or (Me.Settings.ExportOption = 2) Then
                                                       Dim partConfigs As Object = SwModel.GetConfigurationNames()
@@ -532,8 +531,8 @@ Public Class CFenriTix
 
                                                           SwModel = CType(SwApp.ActivateDoc(swCompDoc.GetPathName()), ModelDoc2)
                                                           bAssemblyExportOK = SwModel.ShowConfiguration2(CStr(partConfigs(iConf)))
-                                                          bAssemblyExportOK = CreateNewEDrawingDocument(i, SelectedComp.Count, iConf, UBound(partConfigs), SelectedComp(i), CStr(partConfigs(iConf)), fProgBar, fProgNotif, vErrors, vWarnings)
-                                                          SaveTo = fProgBar
+                                                          bAssemblyExportOK = CreateNewEDrawingDocument(i, SelectedComp.Count, iConf, UBound(partConfigs), SelectedComp(i), CStr(partConfigs(iConf)), saveFolder, saveFileName, vErrors, vWarnings)
+                                                          SaveTo = saveFolder
                                                           cntExported += 1
 
                                                           frm.bw.ReportProgress(iProg)
@@ -554,17 +553,17 @@ Public Class CFenriTix
                                                   If vErrors <> 0 Then
                                                       'files creato con errori
                                                       IsGenerated = False
-                                                      colFileCreate.Add("Export " & fProgNotif & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & fProgBar & " - ")
+                                                      colFileCreate.Add("Export " & saveFileName & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & saveFolder & " - ")
                                                       Continue For
                                                   End If
 
                                                   If Not bAssemblyExportOK Then
                                                       'files NON creato
                                                       IsGenerated = False
-                                                      colFileCreate.Add("Export " & fProgNotif & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & fProgBar & " - ")
+                                                      colFileCreate.Add("Export " & saveFileName & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & saveFolder & " - ")
                                                   Else
                                                       'files creato ok
-                                                      colFileOK.Add("Export " & fProgNotif & Replace(Me.Settings.FileExtension, ".", ""))
+                                                      colFileOK.Add("Export " & saveFileName & Replace(Me.Settings.FileExtension, ".", ""))
                                                   End If
 
                                                   If Not IsLicensed Then
@@ -632,7 +631,7 @@ Public Class CFenriTix
 
         TimeEnd = CStr(Now)
         If Me.Settings.SaveToFormat = 1 Then
-            vCurrentLogFile = Path.Combine(Me.Settings.PathExport, vSheetFormatFileName, "Prog_.log")
+            vCurrentLogFile = Path.Combine(Me.Settings.PathExport, vPaperSizeCode, "Prog_.log")
         Else
             vCurrentLogFile = Path.Combine(Me.Settings.PathExport, "Prog_.log")
         End If
@@ -654,10 +653,10 @@ Public Class CFenriTix
     ''' <summary>
     ''' Builds one sheet for sPartConfig from SwModel, sets paper size and template, and adds views
     ''' and annotations, or for assemblies a bill of materials and balloons. Saves when this is the
-    ''' drawing's last sheet. sSheetFormatFileName and sOriginalPartName return the save folder and
+    ''' drawing's last sheet. sSaveFolder and sOriginalPartName return the save folder and
     ''' file name, and iErrors and iWarnings come from the save.
     ''' </summary>
-    Private Function CreateNewEDrawingDocument(ByVal iCurrentFile As Integer, ByVal iTotalFiles As Integer, ByVal iIndexSheet As Integer, ByVal iTotalSheet As Integer, ByVal sComponentName As String, ByVal sPartConfig As String, ByRef sSheetFormatFileName As String, ByRef sOriginalPartName As String, ByRef iErrors As Integer, ByRef iWarnings As Integer) As Boolean
+    Private Function CreateNewEDrawingDocument(ByVal iCurrentFile As Integer, ByVal iTotalFiles As Integer, ByVal iIndexSheet As Integer, ByVal iTotalSheet As Integer, ByVal sComponentName As String, ByVal sPartConfig As String, ByRef sSaveFolder As String, ByRef sOriginalPartName As String, ByRef iErrors As Integer, ByRef iWarnings As Integer) As Boolean
         Dim bOldValue As Boolean
         Dim vSheetWidth As Double, vSheetHeight As Double
         Dim iPaperSize As Long
@@ -953,12 +952,12 @@ Public Class CFenriTix
 
             ' Sizes are in meters, as the SOLIDWORKS API expects; A3 is 0.42 x 0.297. An unknown
             ' PaperSize leaves the template path empty, which ends in "Template not found", and
-            ' keeps the previous vSheetFormatFileName.
+            ' keeps the previous vPaperSizeCode.
             Select Case Me.Settings.PaperSize
                 Case "A4V"
                     iPaperSize = swDwgPaperSizes_e.swDwgPaperA4sizeVertical
                     sTemplateFolderPath = Path.Combine(Me.Settings.PathTemplateFolder, Me.Settings.A4V)
-                    vSheetFormatFileName = "4V"
+                    vPaperSizeCode = "4V"
                     vSheetWidth = 0.21
                     vSheetHeight = 0.297
 
@@ -966,35 +965,35 @@ Public Class CFenriTix
                 Case "A4H", "A4"
                     iPaperSize = swDwgPaperSizes_e.swDwgPaperA4size
                     sTemplateFolderPath = Path.Combine(Me.Settings.PathTemplateFolder, Me.Settings.A4H)
-                    vSheetFormatFileName = "4H"
+                    vPaperSizeCode = "4H"
                     vSheetWidth = 0.297
                     vSheetHeight = 0.21
 
                 Case "A3"
                     iPaperSize = swDwgPaperSizes_e.swDwgPaperA3size
                     sTemplateFolderPath = Path.Combine(Me.Settings.PathTemplateFolder, Me.Settings.A3)
-                    vSheetFormatFileName = "3"
+                    vPaperSizeCode = "3"
                     vSheetWidth = 0.42
                     vSheetHeight = 0.297
 
                 Case "A2"
                     iPaperSize = swDwgPaperSizes_e.swDwgPaperA2size
                     sTemplateFolderPath = Path.Combine(Me.Settings.PathTemplateFolder, Me.Settings.A2)
-                    vSheetFormatFileName = "2"
+                    vPaperSizeCode = "2"
                     vSheetWidth = 0.594
                     vSheetHeight = 0.42
 
                 Case "A1"
                     iPaperSize = swDwgPaperSizes_e.swDwgPaperA1size
                     sTemplateFolderPath = Path.Combine(Me.Settings.PathTemplateFolder, Me.Settings.A1)
-                    vSheetFormatFileName = "1"
+                    vPaperSizeCode = "1"
                     vSheetWidth = 0.84
                     vSheetHeight = 0.594
 
                 Case "A0"
                     iPaperSize = swDwgPaperSizes_e.swDwgPaperA0size
                     sTemplateFolderPath = Path.Combine(Me.Settings.PathTemplateFolder, Me.Settings.A0)
-                    vSheetFormatFileName = "0"
+                    vPaperSizeCode = "0"
                     vSheetWidth = 1.188
                     vSheetHeight = 0.84
             End Select
@@ -1348,15 +1347,15 @@ Public Class CFenriTix
             If Me.Settings.SaveToFormat = 0 Then
                 ' SaveToFormat 0 saves beside the model, 1 into a PathExport subfolder named by
                 ' paper size ("4V", "3", ...), and any other value straight into PathExport.
-                sSheetFormatFileName = Path.GetDirectoryName(sPartModelTitle)
+                sSaveFolder = Path.GetDirectoryName(sPartModelTitle)
             ElseIf Me.Settings.SaveToFormat = 1 Then
-                sSheetFormatFileName = Path.Combine(Me.Settings.PathExport, vSheetFormatFileName)
+                sSaveFolder = Path.Combine(Me.Settings.PathExport, vPaperSizeCode)
             Else
-                sSheetFormatFileName = Me.Settings.PathExport
+                sSaveFolder = Me.Settings.PathExport
             End If
 
             ' The paths below are built by plain concatenation, so the folder has to end with "\".
-            If Not sSheetFormatFileName.EndsWith(Path.DirectorySeparatorChar) Then sSheetFormatFileName = sSheetFormatFileName & Path.DirectorySeparatorChar
+            If Not sSaveFolder.EndsWith(Path.DirectorySeparatorChar) Then sSaveFolder = sSaveFolder & Path.DirectorySeparatorChar
 
             'gestione file duplicati
             If InStr(1, sOriginalPartName, "^", CompareMethod.Text) <> 0 Then
@@ -1366,7 +1365,7 @@ Public Class CFenriTix
                 Dim pn As String = nameParts(0)
                 Dim i As Integer = 0
 
-                While File.Exists(sSheetFormatFileName & pn & Replace(Me.Settings.FileExtension, ".", "", 1, -1, CompareMethod.Binary))
+                While File.Exists(sSaveFolder & pn & Replace(Me.Settings.FileExtension, ".", "", 1, -1, CompareMethod.Binary))
                     pn = nameParts(0) & "_" & i
                     i += 1
                 End While
@@ -1374,13 +1373,13 @@ Public Class CFenriTix
                 sOriginalPartName = pn
             End If
 
-            bLastStepOK = checkDirectory(sSheetFormatFileName)
+            bLastStepOK = checkDirectory(sSaveFolder)
             If Not bLastStepOK Then
 
                 ' MkDir runs only when the folder is missing. If it is still missing afterwards,
                 ' False is returned before anything is saved.
-                MkDir(sSheetFormatFileName)
-                bLastStepOK = checkDirectory(sSheetFormatFileName)
+                MkDir(sSaveFolder)
+                bLastStepOK = checkDirectory(sSaveFolder)
 
                 If Not bLastStepOK Then
                     If Mode = VisibilityMode.USERINTERFACE Then
@@ -1397,21 +1396,21 @@ Public Class CFenriTix
             swSheet = Nothing
             Select Case Me.Settings.FileExtension.ToLower()
                 Case ".slddrw"
-                    If File.Exists(sSheetFormatFileName & sOriginalPartName & ".slddrw") Then
+                    If File.Exists(sSaveFolder & sOriginalPartName & ".slddrw") Then
                         ' With Overwrite off, an existing file raises a Yes/No box in either mode.
                         ' Answering No only logs the refusal, and the method then returns the last
                         ' status rather than a failure.
                         If Not Me.Settings.Overwrite Then
-                            If MsgBox("File already exists: " & vbCrLf & vbCrLf & sSheetFormatFileName & sOriginalPartName & ".slddrw", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.MsgBoxSetForeground, "Overwrite?") = MsgBoxResult.Yes Then
-                                bLastStepOK = SwModel.SaveAs4(sSheetFormatFileName & sOriginalPartName & ".slddrw", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, iErrors, iWarnings)
+                            If MsgBox("File already exists: " & vbCrLf & vbCrLf & sSaveFolder & sOriginalPartName & ".slddrw", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.MsgBoxSetForeground, "Overwrite?") = MsgBoxResult.Yes Then
+                                bLastStepOK = SwModel.SaveAs4(sSaveFolder & sOriginalPartName & ".slddrw", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, iErrors, iWarnings)
                             Else
-                                colFileCreate.Add("File already exists and no overwrite selected: " & sOriginalPartName & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & sSheetFormatFileName & " - ")
+                                colFileCreate.Add("File already exists and no overwrite selected: " & sOriginalPartName & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & sSaveFolder & " - ")
                             End If
                         Else
-                            bLastStepOK = SwModel.SaveAs4(sSheetFormatFileName & sOriginalPartName & ".slddrw", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, iErrors, iWarnings)
+                            bLastStepOK = SwModel.SaveAs4(sSaveFolder & sOriginalPartName & ".slddrw", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, iErrors, iWarnings)
                         End If
                     Else
-                        bLastStepOK = SwModel.SaveAs4(sSheetFormatFileName & sOriginalPartName & ".slddrw", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, iErrors, iWarnings)
+                        bLastStepOK = SwModel.SaveAs4(sSaveFolder & sOriginalPartName & ".slddrw", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, iErrors, iWarnings)
                     End If
 
                 Case ".pdf"
@@ -1445,35 +1444,35 @@ Public Class CFenriTix
                     ' Exports exactly the sheets collected above, not just the active one.
                     bLastStepOK = expPdfData.SetSheets(swExportDataSheetsToExport_e.swExportData_ExportSpecifiedSheets, DispWraps)
 
-                    If File.Exists(sSheetFormatFileName & sOriginalPartName & ".pdf") Then
+                    If File.Exists(sSaveFolder & sOriginalPartName & ".pdf") Then
                         If Not Me.Settings.Overwrite Then
-                            If MsgBox("File already exists: " & vbCrLf & vbCrLf & sSheetFormatFileName & sOriginalPartName & ".pdf", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.MsgBoxSetForeground, "Overwrite?") = MsgBoxResult.Yes Then
-                                bLastStepOK = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".pdf", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, expPdfData, iErrors, iWarnings)
+                            If MsgBox("File already exists: " & vbCrLf & vbCrLf & sSaveFolder & sOriginalPartName & ".pdf", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.MsgBoxSetForeground, "Overwrite?") = MsgBoxResult.Yes Then
+                                bLastStepOK = SwModel.Extension.SaveAs(sSaveFolder & sOriginalPartName & ".pdf", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, expPdfData, iErrors, iWarnings)
                             Else
-                                colFileCreate.Add("File already exists and no overwrite selected: " & sOriginalPartName & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & sSheetFormatFileName & " - ")
+                                colFileCreate.Add("File already exists and no overwrite selected: " & sOriginalPartName & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & sSaveFolder & " - ")
                             End If
                         Else
-                            bLastStepOK = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".pdf", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, expPdfData, iErrors, iWarnings)
+                            bLastStepOK = SwModel.Extension.SaveAs(sSaveFolder & sOriginalPartName & ".pdf", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, expPdfData, iErrors, iWarnings)
                         End If
                     Else
-                        bLastStepOK = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".pdf", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, expPdfData, iErrors, iWarnings)
+                        bLastStepOK = SwModel.Extension.SaveAs(sSaveFolder & sOriginalPartName & ".pdf", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, expPdfData, iErrors, iWarnings)
                     End If
 
                 Case ".dwg"
 
-                    If File.Exists(sSheetFormatFileName & sOriginalPartName & ".dwg") Then
+                    If File.Exists(sSaveFolder & sOriginalPartName & ".dwg") Then
                         If Not Me.Settings.Overwrite Then
-                            If MsgBox("File already exists: " & vbCrLf & vbCrLf & sSheetFormatFileName & sOriginalPartName & ".dwg", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.MsgBoxSetForeground, "Overwrite?") = MsgBoxResult.Yes Then
+                            If MsgBox("File already exists: " & vbCrLf & vbCrLf & sSaveFolder & sOriginalPartName & ".dwg", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.MsgBoxSetForeground, "Overwrite?") = MsgBoxResult.Yes Then
                                 ' DWG is saved without an export data object.
-                                bLastStepOK = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".dwg", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, Nothing, iErrors, iWarnings)
+                                bLastStepOK = SwModel.Extension.SaveAs(sSaveFolder & sOriginalPartName & ".dwg", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, Nothing, iErrors, iWarnings)
                             Else
-                                colFileCreate.Add("File already exists and no overwrite selected: " & sOriginalPartName & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & sSheetFormatFileName & " - ")
+                                colFileCreate.Add("File already exists and no overwrite selected: " & sOriginalPartName & Replace(Me.Settings.FileExtension, ".", "") & " not OK - " & sSaveFolder & " - ")
                             End If
                         Else
-                            bLastStepOK = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".dwg", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, Nothing, iErrors, iWarnings)
+                            bLastStepOK = SwModel.Extension.SaveAs(sSaveFolder & sOriginalPartName & ".dwg", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, Nothing, iErrors, iWarnings)
                         End If
                     Else
-                        bLastStepOK = SwModel.Extension.SaveAs(sSheetFormatFileName & sOriginalPartName & ".dwg", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, Nothing, iErrors, iWarnings)
+                        bLastStepOK = SwModel.Extension.SaveAs(sSaveFolder & sOriginalPartName & ".dwg", swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Silent, Nothing, iErrors, iWarnings)
                     End If
 
             End Select
