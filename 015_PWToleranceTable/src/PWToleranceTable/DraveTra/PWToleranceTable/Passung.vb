@@ -75,11 +75,11 @@ Public Class Passung
         Dim errMsg As String = ""
         ' A missing or unreadable list file aborts construction after telling the user.
         If Not FillObenSelections(errMsg) Then
-            addin.GetSWApp.SendMsgToUser2(errMsg, 4, 2)
+            addin.GetSWApp.SendMsgToUser2(errMsg, swMessageBoxIcon_e.swMbStop, swMessageBoxBtn_e.swMbOk)
             Throw New Exception
         End If
         If Not FillUntenSelections(errMsg) Then
-            addin.GetSWApp.SendMsgToUser2(errMsg, 4, 2)
+            addin.GetSWApp.SendMsgToUser2(errMsg, swMessageBoxIcon_e.swMbStop, swMessageBoxBtn_e.swMbOk)
             Throw New Exception
         End If
 

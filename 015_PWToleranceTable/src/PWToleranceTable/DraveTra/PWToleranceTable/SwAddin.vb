@@ -263,7 +263,7 @@ LoadAtStartup:=True)>
                 ' command manager, events and property page are never set up.
                 m_ToleranceTable = New cTolTab(iSwApp, False, False)
             Catch ex As System.Exception
-                iSwApp.SendMsgToUser2(ex.Message, 1, 2)
+                iSwApp.SendMsgToUser2(ex.Message, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
                 Return False
             End Try
 
