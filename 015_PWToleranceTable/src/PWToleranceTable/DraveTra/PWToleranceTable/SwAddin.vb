@@ -443,7 +443,7 @@ LoadAtStartup:=True)>
             Dim mainTBStrings(5) As String
             ' From 2016 on, the icon lists hold one bitmap per command. The imageListIndex
             ' argument of each AddCommandItem2 below points into these six entries, so positions
-            ' here must stay aligned with 0, 1, mainItemID3 and mainItemID4.
+            ' here must stay aligned with mainItemID1 to mainItemID4.
             If (m_ToleranceTable.GetDraveTraLibrary.GetSWXVersion() >= 2016) Then
                 smallTBStrings(0) = m_bitmapfile.CreateFileFromResourceBitmap("PWToleranceTable.PWToleranceTable16px.bmp", thisAssembly)
                 smallTBStrings(1) = m_bitmapfile.CreateFileFromResourceBitmap("PWToleranceTable.PWToleranceTableHelp16px.bmp", thisAssembly)
@@ -470,10 +470,10 @@ LoadAtStartup:=True)>
 
             ' 3 combines the menu-item and toolbar-item flags of swCommandItemType_e.
             Dim nStyle = 3
-            Dim MyCmdID0 = iCmdGroup.AddCommandItem2(LocalizedStrings.IDS_TOOLBAR_TIP0, -1, LocalizedStrings.IDS_TOOLBAR_HINT0, LocalizedStrings.IDS_TOOLBAR_TIP0, CInt(mainItemID1), LocalizedStrings.IDS_TOOLBAR_CALLBACK0, LocalizedStrings.IDS_TOOLBAR_ENABLE0, 0, nStyle)
-            Dim MyCmdID1 = iCmdGroup.AddCommandItem2(LocalizedStrings.IDS_TOOLBAR_PMPTIP, -1, LocalizedStrings.IDS_TOOLBAR_PMPHINT, LocalizedStrings.IDS_TOOLBAR_PMPTIP, CInt(mainItemID2), LocalizedStrings.IDS_TOOLBAR_PMPCALLBACK, LocalizedStrings.IDS_TOOLBAR_PMPENABLE, 1, nStyle)
-            Dim MyCmdID2 = iCmdGroup.AddCommandItem2(LocalizedStrings.IDS_TOOLBAR_DELETE_TIP, -1, LocalizedStrings.IDS_TOOLBAR_DELETE_HINT, LocalizedStrings.IDS_TOOLBAR_DELETE_TIP, CInt(mainItemID3), LocalizedStrings.IDS_TOOLBAR_DELETE_CALLBACK, LocalizedStrings.IDS_TOOLBAR_DELETE_ENABLE, CInt(mainItemID3), nStyle)
-            Dim MyCmdID3 = iCmdGroup.AddCommandItem2(LocalizedStrings.IDS_TOOLBAR_UPDATE_TIP, -1, LocalizedStrings.IDS_TOOLBAR_UPDATE_HINT, LocalizedStrings.IDS_TOOLBAR_UPDATE_TIP, CInt(mainItemID4), LocalizedStrings.IDS_TOOLBAR_UPDATE_CALLBACK, LocalizedStrings.IDS_TOOLBAR_UPDATE_ENABLE, CInt(mainItemID4), nStyle)
+            Dim MyCmdID0 = iCmdGroup.AddCommandItem2(LocalizedStrings.IDS_TOOLBAR_TIP0, -1, LocalizedStrings.IDS_TOOLBAR_HINT0, LocalizedStrings.IDS_TOOLBAR_TIP0, mainItemID1, LocalizedStrings.IDS_TOOLBAR_CALLBACK0, LocalizedStrings.IDS_TOOLBAR_ENABLE0, mainItemID1, nStyle)
+            Dim MyCmdID1 = iCmdGroup.AddCommandItem2(LocalizedStrings.IDS_TOOLBAR_PMPTIP, -1, LocalizedStrings.IDS_TOOLBAR_PMPHINT, LocalizedStrings.IDS_TOOLBAR_PMPTIP, mainItemID2, LocalizedStrings.IDS_TOOLBAR_PMPCALLBACK, LocalizedStrings.IDS_TOOLBAR_PMPENABLE, mainItemID2, nStyle)
+            Dim MyCmdID2 = iCmdGroup.AddCommandItem2(LocalizedStrings.IDS_TOOLBAR_DELETE_TIP, -1, LocalizedStrings.IDS_TOOLBAR_DELETE_HINT, LocalizedStrings.IDS_TOOLBAR_DELETE_TIP, mainItemID3, LocalizedStrings.IDS_TOOLBAR_DELETE_CALLBACK, LocalizedStrings.IDS_TOOLBAR_DELETE_ENABLE, mainItemID3, nStyle)
+            Dim MyCmdID3 = iCmdGroup.AddCommandItem2(LocalizedStrings.IDS_TOOLBAR_UPDATE_TIP, -1, LocalizedStrings.IDS_TOOLBAR_UPDATE_HINT, LocalizedStrings.IDS_TOOLBAR_UPDATE_TIP, mainItemID4, LocalizedStrings.IDS_TOOLBAR_UPDATE_CALLBACK, LocalizedStrings.IDS_TOOLBAR_UPDATE_ENABLE, mainItemID4, nStyle)
 
             iCmdGroup.ShowInDocumentType = 8
             iCmdGroup.HasToolbar = True
