@@ -278,8 +278,6 @@ Public Class cTolTab
     ''' </summary>
     Private Function CheckDimensionenzuordnung(ByVal defined_tol_precision As Double, ByRef zz As Integer, ByRef ok_with_decimal_point As Boolean) As Integer
         Dim ds_large As Integer = -1
-        Dim _ret As Integer = -1
-        Dim _result As Integer
 
         ' Rounding to four places after scaling keeps floating-point noise from pushing a value
         ' over a range bound. For example, a product just above 30 rounds back to 30 and stays in
@@ -452,15 +450,11 @@ Public Class cTolTab
             End If
 
         Else
-            _result = -1
-            _ret = _result
-            Return _ret
+            Return -1
 
         End If
 
-        _result = ds_large
-        _ret = _result
-        Return _ret
+        Return ds_large
     End Function
 
 
