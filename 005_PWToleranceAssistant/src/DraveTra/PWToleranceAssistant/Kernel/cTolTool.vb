@@ -1391,7 +1391,7 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
                                                         If (dimensionpara.DispDim.Type2 = swDimensionType_e.swAngularDimension) Then
                                                             ' Nominal is in radians and the table is looked up
                                                             ' in degrees, so 0.5236 rad is looked up as 30.
-                                                            value = CType(getgeneraltoltables, cGeneralTolTables).gettolvalue(dimitem, dimensionpara.DispDim, dimensionpara.DispDim.Type2, (dimensionpara.NomVal * 180) / Math.PI)
+                                                            value = getgeneraltoltables.gettolvalue(dimitem, dimensionpara.DispDim, dimensionpara.DispDim.Type2, (dimensionpara.NomVal * 180) / Math.PI)
                                                             Dim pp As String = value
 
                                                             ' Only formats 0, 1 and 2 are parsed. Any other
@@ -1418,7 +1418,7 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
                                                             ' Linear nominals are in metres and the table is
                                                             ' looked up in millimetres, so 0.05 m is looked up
                                                             ' as 50.
-                                                            value = CType(getgeneraltoltables, cGeneralTolTables).gettolvalue(dimitem, dimensionpara.DispDim, dimensionpara.DispDim.Type2, (dimensionpara.NomVal * 1000))
+                                                            value = getgeneraltoltables.gettolvalue(dimitem, dimensionpara.DispDim, dimensionpara.DispDim.Type2, (dimensionpara.NomVal * 1000))
 
                                                             ' An empty table result keeps the zero band, and the
                                                             ' zero-band branch below then leaves the dimension
