@@ -35,8 +35,8 @@ Public Class cTolTab
 
     Private _PWLibraryInterface As IDraveTraLibrary
 
-    Private S_ystem_Decimal_Separator As String = "."
-    Private D_ocument_Decimal_Separator As String = "."
+    Private System_Decimal_Separator As String = "."
+    Private Document_Decimal_Separator As String = "."
 
     Private _tAnndbl As TableAnnotation = Nothing
 
@@ -1237,15 +1237,15 @@ Public Class cTolTab
 
             If delete_decimal_zeroes Then
                 ' Trimming only runs when the decimal separator occurs after the first character,
-                ' so whole numbers keep their trailing characters. S_ystem_Decimal_Separator is
+                ' so whole numbers keep their trailing characters. System_Decimal_Separator is
                 ' "." until insertTableAnnotation has run.
-                If tmpstring.IndexOf(Me.S_ystem_Decimal_Separator) > 0 Then
+                If tmpstring.IndexOf(Me.System_Decimal_Separator) > 0 Then
                     Do While (tmpstring.Substring(tmpstring.Length - 1) = StringDecoder.bB7HFnTS4x(4858) And tmpstring.Length > 0)
                         tmpstring = tmpstring.Substring(0, tmpstring.Length - 1)
                     Loop
                 End If
                 ' Removes a separator left at the end after trimming, so "25." becomes "25".
-                If (tmpstring.Substring(tmpstring.Length - 1) = Me.S_ystem_Decimal_Separator) Then
+                If (tmpstring.Substring(tmpstring.Length - 1) = Me.System_Decimal_Separator) Then
                     tmpstring = tmpstring.Substring(0, tmpstring.Length - 1)
                 End If
             End If
@@ -1486,7 +1486,7 @@ Public Class cTolTab
                             ' For this variable Dimwert holds degrees, unlike the metres used for
                             ' lengths.
                             Dimwert = CalloutAngleVariable.Angle * 180 / Math.PI
-                            dimstring = Replace(Dimwert & StringDecoder.bB7HFnTS4x(6322), Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                            dimstring = Replace(Dimwert & StringDecoder.bB7HFnTS4x(6322), Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
                             dimstring = Removebehind(dimstring)
 
                             Dim decimaloption_psb As Integer = 3
@@ -1592,7 +1592,7 @@ Public Class cTolTab
 
                     End If
 
-                    strSuffix = Replace(strSuffix, Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                    strSuffix = Replace(strSuffix, Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
 
                 Case swTolType_e.swTolFIT
                     sReplacementbyVariable = ""
@@ -1619,7 +1619,7 @@ Public Class cTolTab
 
                     End If
 
-                    strSuffix = Replace(strSuffix, Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                    strSuffix = Replace(strSuffix, Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
 
                 Case Else
                     strSuffix = ""
@@ -1683,16 +1683,16 @@ Public Class cTolTab
 
         ' Both separators are refreshed on every run, and CalculateDimTolerance and
         ' insertTableAnnotationD use these values.
-        Me.S_ystem_Decimal_Separator = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+        Me.System_Decimal_Separator = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
 
         ' With user-preference toggle 82 set, the document separator follows the system one;
         ' otherwise it is read from string preference 46.
         If Me._swApplication.GetUserPreferenceToggle(82) Then
 
-            Me.D_ocument_Decimal_Separator = Me.S_ystem_Decimal_Separator
+            Me.Document_Decimal_Separator = Me.System_Decimal_Separator
         Else
-            Me.D_ocument_Decimal_Separator = Me._swApplication.GetUserPreferenceStringValue(46)
+            Me.Document_Decimal_Separator = Me._swApplication.GetUserPreferenceStringValue(46)
         End If
 
         ' iBoffset_dez is only reset here; insertTableAnnotationD writes its final value through
@@ -2051,7 +2051,7 @@ Public Class cTolTab
                                 txtdim = txtdim.Replace(StringDecoder.bB7HFnTS4x(5988), "")
                             End If
                             tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(StringDecoder.bB7HFnTS4x(6412), txtdim)
-                            tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                            tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
                         End If
                     End If
 
@@ -2088,7 +2088,7 @@ Public Class cTolTab
                                 strv = "+" & strv
                             End If
                             tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(StringDecoder.bB7HFnTS4x(6440), strv)
-                            tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                            tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
                         Else
                             tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(StringDecoder.bB7HFnTS4x(6440), tabellen_col_array(2))
                         End If
@@ -2109,7 +2109,7 @@ Public Class cTolTab
                                 strv = "+" & strv
                             End If
                             tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(StringDecoder.bB7HFnTS4x(6502), strv)
-                            tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                            tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
                         Else
                             tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(StringDecoder.bB7HFnTS4x(6502), tabellen_col_array(3))
                         End If
@@ -2139,7 +2139,7 @@ Public Class cTolTab
                                     i_infowahr = True
                                 End Try
                                 tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(StringDecoder.bB7HFnTS4x(6554), strv)
-                                tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                                tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
                             End If
                         End If
                         If tmp_zell_Inhalt.IndexOf(StringDecoder.bB7HFnTS4x(6598)) >= 0 Then
@@ -2154,7 +2154,7 @@ Public Class cTolTab
                                     i_infowahr = True
                                 End Try
                                 tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(StringDecoder.bB7HFnTS4x(6598), strv)
-                                tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                                tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
                             End If
                         End If
                     Catch ex5 As Exception
