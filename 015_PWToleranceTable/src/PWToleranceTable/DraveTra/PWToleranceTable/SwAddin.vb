@@ -986,20 +986,20 @@ LoadAtStartup:=True)>
                 ' Cancel leaves the dimension untouched.
                 If paasung.DialogResult = System.Windows.Forms.DialogResult.OK Then
 
-                    Dim songo As Boolean
+                    Dim fitChanged As Boolean
                     ' New fit values are written only when they differ from the old ones. An
                     ' unchanged fit confirmed with OK still switches the tolerance type to metric
                     ' but skips the rebuild.
                     If paasung.oldfitvalues <> paasung.newfitvalues Then
-                        songo = True
+                        fitChanged = True
                         m_ToleranceTable.untencs = paasung.m_unten
                         m_ToleranceTable.obencs = paasung.m_oben
                     Else
                         dimtol.Type = CInt(swTolType_e.swTolMETRIC)
-                        songo = False
+                        fitChanged = False
                     End If
 
-                    If songo Then
+                    If fitChanged Then
                         dimtol.Type = CInt(swTolType_e.swTolMETRIC)
                         ' SetFitValues takes the hole fit first and the shaft fit second, so
                         ' obencs holds the hole fit, such as H7, and untencs the shaft fit, such

@@ -2685,21 +2685,21 @@ Public Class cTolTab
     ''' for example ("a1b2", "12") gives "12". An empty string on either side gives "".
     ''' </summary>
     Public Function SpanIncluding(ByVal sCheck As String, ByVal sCharSet As String) As String
-        Dim ichk2k As Long
-        Dim stargrunds As String = ""
+        Dim iChar As Long
+        Dim sResult As String = ""
         If (sCheck.Length = 0) Or (sCharSet.Length = 0) Then
             SpanIncluding = ""
             Exit Function
         End If
 
-        For ichk2k = 0 To sCheck.Length - 1
-            Dim tgrundx As String = sCheck(ichk2k)
-            If sCharSet.IndexOf(tgrundx) > -1 Then
-                stargrunds = stargrunds & tgrundx
+        For iChar = 0 To sCheck.Length - 1
+            Dim sChar As String = sCheck(iChar)
+            If sCharSet.IndexOf(sChar) > -1 Then
+                sResult = sResult & sChar
             End If
         Next
 
-        SpanIncluding = stargrunds
+        SpanIncluding = sResult
 
     End Function
 
@@ -2762,12 +2762,12 @@ Public Class cTolTab
 
         decimalcount = PrecheckDimensionvalarr(2).Length - 1
 
-        Dim dm4 As Double = 0
+        Dim deviation As Double = 0
         Try
-            dm4 = CDbl(PrecheckDimensionvalarr(2))
+            deviation = CDbl(PrecheckDimensionvalarr(2))
         Catch : End Try
         ' CStr uses the current culture, so the separator in fields 4 and 5 follows it.
-        PrecheckDimensionvalarr(4) = CStr(savewert + (dm4 * 0.001))
+        PrecheckDimensionvalarr(4) = CStr(savewert + (deviation * 0.001))
 
         tmp_2 = PrecheckDimensionvalarr(4).Length
         If tmp_2 > maxl Then
@@ -2779,28 +2779,28 @@ Public Class cTolTab
         If (tmp_i = -1) Then
             tmp_i = PrecheckDimensionvalarr(4).LastIndexOf(".")
         End If
-        Dim vc3_3 As Integer
+        Dim decimals As Integer
         If (tmp_i <> -1) Then
             ' The deviation text length minus one, which counts the leading space, sets the wanted
             ' number of decimals. For example, " +20" asks for 3 decimals, so 25.02 gets one
             ' StringDecoder text 4858 appended.
-            vc3_3 = PrecheckDimensionvalarr(4).Length - tmp_i - 1
-            If vc3_3 < decimalcount Then
-                Dim isawm As Integer = decimalcount - vc3_3 - 1
-                Dim ijk23 As Integer = 0
-                Do While (ijk23 <= isawm)
+            decimals = PrecheckDimensionvalarr(4).Length - tmp_i - 1
+            If decimals < decimalcount Then
+                Dim lastPad As Integer = decimalcount - decimals - 1
+                Dim iPad As Integer = 0
+                Do While (iPad <= lastPad)
                     PrecheckDimensionvalarr(4) = PrecheckDimensionvalarr(4) & StringDecoder.bB7HFnTS4x(4858)
-                    ijk23 = ijk23 + 1
+                    iPad = iPad + 1
                 Loop
             End If
         End If
 
         decimalcount = PrecheckDimensionvalarr(3).Length - 1
-        dm4 = 0
+        deviation = 0
         Try
-            dm4 = CDbl(PrecheckDimensionvalarr(3))
+            deviation = CDbl(PrecheckDimensionvalarr(3))
         Catch : End Try
-        PrecheckDimensionvalarr(5) = CStr(savewert + (dm4 * 0.001))
+        PrecheckDimensionvalarr(5) = CStr(savewert + (deviation * 0.001))
         tmp_2 = PrecheckDimensionvalarr(5).Length
         If tmp_2 > maxl Then
             maxl = 1
@@ -2810,13 +2810,13 @@ Public Class cTolTab
             tmp_i = PrecheckDimensionvalarr(5).LastIndexOf(".")
         End If
         If tmp_i <> -1 Then
-            vc3_3 = PrecheckDimensionvalarr(5).Length - tmp_i - 1
-            If vc3_3 < decimalcount Then
-                Dim isawm As Integer = decimalcount - vc3_3 - 1
-                Dim ijk23 As Integer = 0
-                Do While (ijk23 <= isawm)
+            decimals = PrecheckDimensionvalarr(5).Length - tmp_i - 1
+            If decimals < decimalcount Then
+                Dim lastPad As Integer = decimalcount - decimals - 1
+                Dim iPad As Integer = 0
+                Do While (iPad <= lastPad)
                     PrecheckDimensionvalarr(5) = PrecheckDimensionvalarr(5) & StringDecoder.bB7HFnTS4x(4858)
-                    ijk23 = ijk23 + 1
+                    iPad = iPad + 1
                 Loop
             End If
             extractpsbarray = maxl
