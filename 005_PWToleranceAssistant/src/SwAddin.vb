@@ -559,12 +559,12 @@ Partial Public Class SwAddin
     Public Sub ShowHelp()
         Try
             ' The help file is expected in the same folder as the add-in assembly.
-            Dim strWhatever As String = System.IO.Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location) & "\PWToleranceAssistant.chm"
+            Dim helpFile As String = System.IO.Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location) & "\PWToleranceAssistant.chm"
 
-            If IO.File.Exists(strWhatever) Then
-                Process.Start(strWhatever)
+            If IO.File.Exists(helpFile) Then
+                Process.Start(helpFile)
             Else
-                Me.iSwApp.SendMsgToUser2(Assembly.GetExecutingAssembly().GetName().Name & " Datei nicht gefunden " & strWhatever, CInt(swMessageBoxIcon_e.swMbWarning), CInt(swMessageBoxBtn_e.swMbOk))
+                Me.iSwApp.SendMsgToUser2(Assembly.GetExecutingAssembly().GetName().Name & " Datei nicht gefunden " & helpFile, CInt(swMessageBoxIcon_e.swMbWarning), CInt(swMessageBoxBtn_e.swMbOk))
             End If
         Catch excep As Exception
             Me.iSwApp.SendMsgToUser(excep.Message)
