@@ -89,13 +89,13 @@ Partial Public Class ControlStateTreeView
                 item = item.Substring(item.LastIndexOf("/") + 1, item.Length - item.LastIndexOf("/") - 1)
             End If
             ' For example, "Bolt-2" with configuration "Default" gives "Bolt-2-Default".
-            Dim dype As String = item & "-" & swChildComp.ReferencedConfiguration.ToString & ""
+            Dim nodeText As String = item & "-" & swChildComp.ReferencedConfiguration.ToString & ""
 
-            ' item is already cut after its last "/", so TrimCompName returns dype unchanged
+            ' item is already cut after its last "/", so TrimCompName returns nodeText unchanged
             ' unless the configuration name itself holds a "/". The check compares Text only among
             ' direct children of TreeNode.
-            If Not IsListViewItemExistInSubNodes(TreeNode, TrimCompName(dype)) Then
-                ChildTreeNode = TreeNode.Nodes.Add(dype)
+            If Not IsListViewItemExistInSubNodes(TreeNode, TrimCompName(nodeText)) Then
+                ChildTreeNode = TreeNode.Nodes.Add(nodeText)
                 ChildTreeNode.Tag = swChildComp.Name2 & "-" & swChildComp.ReferencedConfiguration.ToString & ""
                 If Not swAddin.fenriTix.cCompData.ListComps.Contains(ChildTreeNode.Tag) Then swAddin.fenriTix.cCompData.ListComps.Add(ChildTreeNode.Tag)
                 If Not swAddin.fenriTix.cCompData.DictComponents.ContainsKey(ChildTreeNode.Tag) Then
