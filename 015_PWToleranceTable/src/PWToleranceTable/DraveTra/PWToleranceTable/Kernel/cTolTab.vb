@@ -35,8 +35,8 @@ Public Class cTolTab
 
     Private _PWLibraryInterface As IDraveTraLibrary
 
-    Private S_ystem_Decimal_Separator As String = "."
-    Private D_ocument_Decimal_Separator As String = "."
+    Private System_Decimal_Separator As String = "."
+    Private Document_Decimal_Separator As String = "."
 
     Private _tAnndbl As TableAnnotation = Nothing
 
@@ -278,8 +278,6 @@ Public Class cTolTab
     ''' </summary>
     Private Function CheckDimensionenzuordnung(ByVal defined_tol_precision As Double, ByRef zz As Integer, ByRef ok_with_decimal_point As Boolean) As Integer
         Dim ds_large As Integer = -1
-        Dim _ret As Integer = -1
-        Dim _result As Integer
 
         ' Rounding to four places after scaling keeps floating-point noise from pushing a value
         ' over a range bound. For example, a product just above 30 rounds back to 30 and stays in
@@ -452,15 +450,11 @@ Public Class cTolTab
             End If
 
         Else
-            _result = -1
-            _ret = _result
-            Return _ret
+            Return -1
 
         End If
 
-        _result = ds_large
-        _ret = _result
-        Return _ret
+        Return ds_large
     End Function
 
 
@@ -1243,15 +1237,15 @@ Public Class cTolTab
 
             If delete_decimal_zeroes Then
                 ' Trimming only runs when the decimal separator occurs after the first character,
-                ' so whole numbers keep their trailing characters. S_ystem_Decimal_Separator is
+                ' so whole numbers keep their trailing characters. System_Decimal_Separator is
                 ' "." until insertTableAnnotation has run.
-                If tmpstring.IndexOf(Me.S_ystem_Decimal_Separator) > 0 Then
+                If tmpstring.IndexOf(Me.System_Decimal_Separator) > 0 Then
                     Do While (tmpstring.Substring(tmpstring.Length - 1) = StringDecoder.bB7HFnTS4x(4858) And tmpstring.Length > 0)
                         tmpstring = tmpstring.Substring(0, tmpstring.Length - 1)
                     Loop
                 End If
                 ' Removes a separator left at the end after trimming, so "25." becomes "25".
-                If (tmpstring.Substring(tmpstring.Length - 1) = Me.S_ystem_Decimal_Separator) Then
+                If (tmpstring.Substring(tmpstring.Length - 1) = Me.System_Decimal_Separator) Then
                     tmpstring = tmpstring.Substring(0, tmpstring.Length - 1)
                 End If
             End If
@@ -1492,7 +1486,7 @@ Public Class cTolTab
                             ' For this variable Dimwert holds degrees, unlike the metres used for
                             ' lengths.
                             Dimwert = CalloutAngleVariable.Angle * 180 / Math.PI
-                            dimstring = Replace(Dimwert & StringDecoder.bB7HFnTS4x(6322), Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                            dimstring = Replace(Dimwert & StringDecoder.bB7HFnTS4x(6322), Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
                             dimstring = Removebehind(dimstring)
 
                             Dim decimaloption_psb As Integer = 3
@@ -1598,7 +1592,7 @@ Public Class cTolTab
 
                     End If
 
-                    strSuffix = Replace(strSuffix, Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                    strSuffix = Replace(strSuffix, Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
 
                 Case swTolType_e.swTolFIT
                     sReplacementbyVariable = ""
@@ -1625,7 +1619,7 @@ Public Class cTolTab
 
                     End If
 
-                    strSuffix = Replace(strSuffix, Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                    strSuffix = Replace(strSuffix, Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
 
                 Case Else
                     strSuffix = ""
@@ -1689,16 +1683,16 @@ Public Class cTolTab
 
         ' Both separators are refreshed on every run, and CalculateDimTolerance and
         ' insertTableAnnotationD use these values.
-        Me.S_ystem_Decimal_Separator = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+        Me.System_Decimal_Separator = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
 
         ' With user-preference toggle 82 set, the document separator follows the system one;
         ' otherwise it is read from string preference 46.
         If Me._swApplication.GetUserPreferenceToggle(82) Then
 
-            Me.D_ocument_Decimal_Separator = Me.S_ystem_Decimal_Separator
+            Me.Document_Decimal_Separator = Me.System_Decimal_Separator
         Else
-            Me.D_ocument_Decimal_Separator = Me._swApplication.GetUserPreferenceStringValue(46)
+            Me.Document_Decimal_Separator = Me._swApplication.GetUserPreferenceStringValue(46)
         End If
 
         ' iBoffset_dez is only reset here; insertTableAnnotationD writes its final value through
@@ -2057,7 +2051,7 @@ Public Class cTolTab
                                 txtdim = txtdim.Replace(StringDecoder.bB7HFnTS4x(5988), "")
                             End If
                             tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(StringDecoder.bB7HFnTS4x(6412), txtdim)
-                            tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                            tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
                         End If
                     End If
 
@@ -2094,7 +2088,7 @@ Public Class cTolTab
                                 strv = "+" & strv
                             End If
                             tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(StringDecoder.bB7HFnTS4x(6440), strv)
-                            tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                            tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
                         Else
                             tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(StringDecoder.bB7HFnTS4x(6440), tabellen_col_array(2))
                         End If
@@ -2115,7 +2109,7 @@ Public Class cTolTab
                                 strv = "+" & strv
                             End If
                             tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(StringDecoder.bB7HFnTS4x(6502), strv)
-                            tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                            tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
                         Else
                             tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(StringDecoder.bB7HFnTS4x(6502), tabellen_col_array(3))
                         End If
@@ -2145,7 +2139,7 @@ Public Class cTolTab
                                     i_infowahr = True
                                 End Try
                                 tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(StringDecoder.bB7HFnTS4x(6554), strv)
-                                tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                                tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
                             End If
                         End If
                         If tmp_zell_Inhalt.IndexOf(StringDecoder.bB7HFnTS4x(6598)) >= 0 Then
@@ -2160,7 +2154,7 @@ Public Class cTolTab
                                     i_infowahr = True
                                 End Try
                                 tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(StringDecoder.bB7HFnTS4x(6598), strv)
-                                tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.S_ystem_Decimal_Separator, Me.D_ocument_Decimal_Separator)
+                                tmp_zell_Inhalt = tmp_zell_Inhalt.Replace(Me.System_Decimal_Separator, Me.Document_Decimal_Separator)
                             End If
                         End If
                     Catch ex5 As Exception
@@ -2691,21 +2685,21 @@ Public Class cTolTab
     ''' for example ("a1b2", "12") gives "12". An empty string on either side gives "".
     ''' </summary>
     Public Function SpanIncluding(ByVal sCheck As String, ByVal sCharSet As String) As String
-        Dim ichk2k As Long
-        Dim stargrunds As String = ""
+        Dim iChar As Long
+        Dim sResult As String = ""
         If (sCheck.Length = 0) Or (sCharSet.Length = 0) Then
             SpanIncluding = ""
             Exit Function
         End If
 
-        For ichk2k = 0 To sCheck.Length - 1
-            Dim tgrundx As String = sCheck(ichk2k)
-            If sCharSet.IndexOf(tgrundx) > -1 Then
-                stargrunds = stargrunds & tgrundx
+        For iChar = 0 To sCheck.Length - 1
+            Dim sChar As String = sCheck(iChar)
+            If sCharSet.IndexOf(sChar) > -1 Then
+                sResult = sResult & sChar
             End If
         Next
 
-        SpanIncluding = stargrunds
+        SpanIncluding = sResult
 
     End Function
 
@@ -2768,12 +2762,12 @@ Public Class cTolTab
 
         decimalcount = PrecheckDimensionvalarr(2).Length - 1
 
-        Dim dm4 As Double = 0
+        Dim deviation As Double = 0
         Try
-            dm4 = CDbl(PrecheckDimensionvalarr(2))
+            deviation = CDbl(PrecheckDimensionvalarr(2))
         Catch : End Try
         ' CStr uses the current culture, so the separator in fields 4 and 5 follows it.
-        PrecheckDimensionvalarr(4) = CStr(savewert + (dm4 * 0.001))
+        PrecheckDimensionvalarr(4) = CStr(savewert + (deviation * 0.001))
 
         tmp_2 = PrecheckDimensionvalarr(4).Length
         If tmp_2 > maxl Then
@@ -2785,28 +2779,28 @@ Public Class cTolTab
         If (tmp_i = -1) Then
             tmp_i = PrecheckDimensionvalarr(4).LastIndexOf(".")
         End If
-        Dim vc3_3 As Integer
+        Dim decimals As Integer
         If (tmp_i <> -1) Then
             ' The deviation text length minus one, which counts the leading space, sets the wanted
             ' number of decimals. For example, " +20" asks for 3 decimals, so 25.02 gets one
             ' StringDecoder text 4858 appended.
-            vc3_3 = PrecheckDimensionvalarr(4).Length - tmp_i - 1
-            If vc3_3 < decimalcount Then
-                Dim isawm As Integer = decimalcount - vc3_3 - 1
-                Dim ijk23 As Integer = 0
-                Do While (ijk23 <= isawm)
+            decimals = PrecheckDimensionvalarr(4).Length - tmp_i - 1
+            If decimals < decimalcount Then
+                Dim lastPad As Integer = decimalcount - decimals - 1
+                Dim iPad As Integer = 0
+                Do While (iPad <= lastPad)
                     PrecheckDimensionvalarr(4) = PrecheckDimensionvalarr(4) & StringDecoder.bB7HFnTS4x(4858)
-                    ijk23 = ijk23 + 1
+                    iPad = iPad + 1
                 Loop
             End If
         End If
 
         decimalcount = PrecheckDimensionvalarr(3).Length - 1
-        dm4 = 0
+        deviation = 0
         Try
-            dm4 = CDbl(PrecheckDimensionvalarr(3))
+            deviation = CDbl(PrecheckDimensionvalarr(3))
         Catch : End Try
-        PrecheckDimensionvalarr(5) = CStr(savewert + (dm4 * 0.001))
+        PrecheckDimensionvalarr(5) = CStr(savewert + (deviation * 0.001))
         tmp_2 = PrecheckDimensionvalarr(5).Length
         If tmp_2 > maxl Then
             maxl = 1
@@ -2816,13 +2810,13 @@ Public Class cTolTab
             tmp_i = PrecheckDimensionvalarr(5).LastIndexOf(".")
         End If
         If tmp_i <> -1 Then
-            vc3_3 = PrecheckDimensionvalarr(5).Length - tmp_i - 1
-            If vc3_3 < decimalcount Then
-                Dim isawm As Integer = decimalcount - vc3_3 - 1
-                Dim ijk23 As Integer = 0
-                Do While (ijk23 <= isawm)
+            decimals = PrecheckDimensionvalarr(5).Length - tmp_i - 1
+            If decimals < decimalcount Then
+                Dim lastPad As Integer = decimalcount - decimals - 1
+                Dim iPad As Integer = 0
+                Do While (iPad <= lastPad)
                     PrecheckDimensionvalarr(5) = PrecheckDimensionvalarr(5) & StringDecoder.bB7HFnTS4x(4858)
-                    ijk23 = ijk23 + 1
+                    iPad = iPad + 1
                 Loop
             End If
             extractpsbarray = maxl
