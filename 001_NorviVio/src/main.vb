@@ -169,7 +169,7 @@ Partial Public Class main
                             ' to the bound lets Next end the loop.
                             For zeile = 6 To xmlarray_dim2
                                 If xmlarray(spalte, zeile) <> "" Then
-                                    WriterDestination.WriteLine("          zeile" & (zeile - 5) & "=" & Chr(34) & xmlarray(spalte, zeile) & Chr(34))
+                                    WriterDestination.WriteLine("          zeile" & (zeile - 5) & "=" & Chr(34) & Replace(xmlarray(spalte, zeile), vbNewLine, "<CR>") & Chr(34))
                                 Else
                                     zeile = xmlarray_dim2 'abbruch inner_loop
                                 End If
@@ -467,7 +467,7 @@ Partial Public Class main
             ' its pulldown holds a value.
             leere_alle_felder()
             ' lade_Daten reads SelectedTab. A file without any feld line leaves no tab, and
-            ' SelectedTab is then Nothing.
+            ' lade_Daten then loads nothing.
             lade_Daten()
             LaufnummerFeld(True)
             ' Shows the sheet name of the first field.
@@ -489,6 +489,9 @@ Partial Public Class main
     Sub lade_Daten()
         Dim i, j As Integer
 
+        If TabControl1.SelectedTab Is Nothing Then
+            Exit Sub
+        End If
         If VorlageBlatt <> "laufnummer" Then
             j = -1 'SMP-Daten
             ' Rows 1 to 200 are the field rows, matching xmlarray_dim1; row 0 is never a field.
