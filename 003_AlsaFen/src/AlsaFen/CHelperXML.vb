@@ -21,10 +21,10 @@ Public Module CHelperXML
         Try
             doc.Load(fs)
         Catch ex As Exception
-            ' The document is rebuilt only for a parse failure with exactly this message, as a
+            ' The document is rebuilt only for a parse failure at line 1, position 1, as a
             ' blank file gives. Any other exception is caught and ignored, and doc is left as it
             ' was.
-            If ex.Message.ToString = "Data at the root level is invalid. Line 1, position 1." Then
+            If TypeOf ex Is XmlException AndAlso DirectCast(ex, XmlException).LineNumber = 1 AndAlso DirectCast(ex, XmlException).LinePosition = 1 Then
                 doc = New XmlDocument()
                 Dim xmlnode As XmlNode = doc.CreateXmlDeclaration("1.0", "UTF-8", String.Empty)
                 doc.AppendChild(xmlnode)
@@ -41,6 +41,7 @@ Public Module CHelperXML
     Public Function GetAttributeValueByName(node_in As XmlNode, sAttributeName As String) As String
         Dim listAttributes As New Dictionary(Of String, String)
         Dim collection As XmlAttributeCollection = node_in.Attributes
+        If collection Is Nothing Then Return ""
 
         For Each att As XmlAttribute In collection
             If listAttributes.ContainsKey(att.Name) = False Then
