@@ -116,7 +116,7 @@ Public Class AssemblyEventHandler
 
     ''' <summary>
     ''' Attaches document listeners to a component's model only when the new state matches the local
-    ''' constants 2 or 3. Any other state leaves it untouched. A call without a state takes the
+    ''' fully resolved or resolved constants. Any other state leaves it untouched. A call without a state takes the
     ''' attach path through the default.
     ''' </summary>
     Protected Function ComponentStateChange( _
@@ -126,7 +126,7 @@ Public Class AssemblyEventHandler
         Dim swCompModel As ModelDoc2
         Dim swNewCompState As swComponentSuppressionState_e
 
-        Const swComponentLightweight As Integer = 2
+        Const swComponentFullyResolved As Integer = swComponentSuppressionState_e.swComponentFullyResolved
         Const swComponentResolved As Integer = 3
 
 
@@ -136,9 +136,8 @@ Public Class AssemblyEventHandler
 
         Select Case swNewCompState
 
-            'The new state is either resolved or lightweight. It cannot be suppressed.
-            'Note - I did not handle the state fully resolved.
-            Case swComponentResolved, swComponentLightweight
+            'The new state is either resolved or fully resolved. It cannot be suppressed.
+            Case swComponentResolved, swComponentFullyResolved
 
                 ' A component with no model arrives as Nothing and is skipped.
                 If (swCompModel IsNot Nothing) Then
