@@ -169,10 +169,10 @@ Public Class Form_Configs2SingleFile
                             Dim warnings As Integer = 0
                             ' Saving as a copy keeps the active document on the source file, so
                             ' prt still points at the original on the next pass.
-                            prt.Extension.SaveAs(NewPartConfigListString, swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Copy, Nothing, errors, warnings)
+                            Dim saved As Boolean = prt.Extension.SaveAs(NewPartConfigListString, swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Copy, Nothing, errors, warnings)
                             ' A copy that returns warning value 128 is not counted, opened or
                             ' trimmed.
-                            If warnings <> 128 Then
+                            If saved AndAlso errors = 0 AndAlso warnings <> 128 Then
                                 'Add 1 to count
                                 FileCount = FileCount + 1
 
