@@ -203,7 +203,8 @@ Public Class Form_MainUpdateCutList
                     ' Other bodies are skipped silently.
                     If myFeatx.GetTypeName = "PartFolder" Then
                         'get Parent Part and config
-                        If GetParentInfoCutListItem(myFeatx, swModeldocX, mpublishedName) = False Then
+                        Dim parentDoc As ModelDoc2 = Nothing
+                        If GetParentInfoCutListItem(myFeatx, parentDoc, mpublishedName) = False Then
                             Exit Function
                         End If
                         ' When defaults are chosen, the empty configuration name makes the copy
@@ -211,8 +212,12 @@ Public Class Form_MainUpdateCutList
                         If bODefault Then
                             mpublishedName = ""
                         End If
-                        If GetCustProp(sfeature.CustomPropertyManager, swModeldocX, mpublishedName, nchg) = False Then
-                            Exit Function
+                        If parentDoc IsNot Nothing Then
+                            Dim copied As Boolean = GetCustProp(sfeature.CustomPropertyManager, parentDoc, mpublishedName, nchg)
+                            If Not parentDoc.Visible Then swApp.CloseDoc(parentDoc.GetTitle)
+                            If copied = False Then
+                                Exit Function
+                            End If
                         End If
                     End If ' feat name = "partfolder"
                 Next bodyidx
@@ -322,13 +327,13 @@ Errorhandler:
                 Dim oprior As swCustomInfoType_e
                 oprior = swCustPropMgr.GetType2("" & swCustInfoName)
 
-                ' GetType2 giving -1 is taken as no existing property. A property whose type
+                ' GetType2 giving -1 or unknown is taken as no existing property. A property whose type
                 ' differs from the parent's is deleted here so that it is re-added below with the
                 ' parent's type.
-                If oprior <> -1 And oprior <> swCustInfoType Then
+                If oprior <> -1 And oprior <> swCustomInfoType_e.swCustomInfoUnknown And oprior <> swCustInfoType Then
                     Dim bret As Long
                     bret = swCustPropMgr.Delete("" & swCustInfoName)
-                    If bret = 0 Then
+                    If bret <> 0 Then
                         MsgBox("Failed to update variable type of: " & swCustInfoName & ", the prior variable could not be deleted.")
                         Exit Function
                     End If
