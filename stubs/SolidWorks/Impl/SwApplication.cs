@@ -18,6 +18,7 @@ namespace SolidWorks.Interop.Impl
     {
         private SwDocument activeDocument;
         private readonly Dictionary<int, SwCommandManager> commandManagers = new Dictionary<int, SwCommandManager>();
+        private readonly HashSet<int> hiddenTypes = new HashSet<int>();
 
         public event DSldWorksEvents_ActiveDocChangeNotifyEventHandler ActiveDocChangeNotify;
         public event DSldWorksEvents_ActiveModelDocChangeNotifyEventHandler ActiveModelDocChangeNotify;
@@ -156,9 +157,13 @@ namespace SolidWorks.Interop.Impl
             return view;
         }
 
-        /// <summary>Whether documents opened from now on get a window; the stand-in has none.</summary>
+        /// <summary>Whether documents of the type opened from now on get a window (are Visible).</summary>
         public void DocumentVisible(bool Visible, int Type)
         {
+            if (Visible)
+                hiddenTypes.Remove(Type);
+            else
+                hiddenTypes.Add(Type);
         }
 
         public EnumDocuments2 EnumDocuments2() => new SwEnumDocuments(Documents.ToList());
@@ -336,6 +341,7 @@ namespace SolidWorks.Interop.Impl
                     return null;
                 }
                 document = SwDocument.Load(this, Path.GetFullPath(FileName));
+                document.Visible = !hiddenTypes.Contains(Type);
                 Documents.Add(document);
                 SwEvents.Raise(DocumentLoadNotify2, Path.GetFileName(FileName), FileName);
             }
