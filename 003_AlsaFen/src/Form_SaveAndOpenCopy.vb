@@ -96,7 +96,7 @@ Public Class Form_SaveAndOpenCopy
 
 
                     If textbox_DateiName.Text <> "" Then
-                        If lengphad & textbox_DateiName.Text & "." & dateiende <> AktuellerPfad Then
+                        If Not String.Equals(lengphad & textbox_DateiName.Text & "." & dateiende, AktuellerPfad, StringComparison.OrdinalIgnoreCase) Then
                             Zielpfad = lengphad & textbox_DateiName.Text & "." & dateiende
 
                             If System.IO.File.Exists(Zielpfad) Then
@@ -174,7 +174,7 @@ Public Class Form_SaveAndOpenCopy
             FuturePath.ForeColor = Color.Red
             FuturePath.Text = "Please enter a name."
         Else
-            If lengphad & textbox_DateiName.Text & "." & dateiende <> AktuellerPfad Then
+            If Not String.Equals(lengphad & textbox_DateiName.Text & "." & dateiende, AktuellerPfad, StringComparison.OrdinalIgnoreCase) Then
                 FuturePath.ForeColor = Color.Black
                 FuturePath.Text = "The copy will be saved under the following path: " + lengphad & textbox_DateiName.Text & "." & dateiende
             Else
