@@ -53,8 +53,9 @@ Public Class ImageRunCell : Inherits DataGridViewButtonCell
 			' Create a variable that stores the disabled image.
 			Dim imageDisabled As Image
 			' Load the image from the top-level (class level) project namespace.
-			imageDisabled = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-				.GetManifestResourceStream("AlsaFen.ImageRunDisabled.bmp"))
+			Dim imageDisabledStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+				.GetManifestResourceStream("AlsaFen.ImageRunDisabled.bmp")
+			imageDisabled = New Bitmap(imageDisabledStream)
 
 			' Paint the background and the borders if required by the paintParts parameter.
 			If (paintParts And DataGridViewPaintParts.Background) = DataGridViewPaintParts.Background Then
@@ -93,6 +94,8 @@ Public Class ImageRunCell : Inherits DataGridViewButtonCell
 
 			' Draw the image.
 			graphics.DrawImage(imageDisabled, imageBounds)
+			imageDisabled.Dispose()
+			imageDisabledStream.Dispose()
 		Else
 			' Paint the regular button look by calling the base class version of Paint.
 			MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, elementState, value,
@@ -104,14 +107,17 @@ Public Class ImageRunCell : Inherits DataGridViewButtonCell
 			' The lookup returns Nothing for an unknown name, so this string must match the
 			' embedded resource name exactly. Renaming the image file or the root namespace
 			' breaks it.
-			Image = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-				.GetManifestResourceStream("AlsaFen.ImageRun.bmp"))
+			Dim imageStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+				.GetManifestResourceStream("AlsaFen.ImageRun.bmp")
+			Image = New Bitmap(imageStream)
 			Dim imageBounds As Rectangle
 			imageBounds =
 				New Rectangle(New Point(CInt(cellBounds.X + cellBounds.Width / 2 - 9), cellBounds.Y + 2),
 				New Size(18, 18))
 
 			graphics.DrawImage(Image, imageBounds)
+			Image.Dispose()
+			imageStream.Dispose()
 		End If
 
 	End Sub
@@ -187,8 +193,9 @@ Public Class ImageConfigCell : Inherits DataGridViewButtonCell
 			' Create a variable that stores the disabled image.
 			Dim imageDisabled As Image
 			' Load the image from the top-level (class level) project namespace.
-			imageDisabled = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-				.GetManifestResourceStream("AlsaFen.ImageConfigDisabled.bmp"))
+			Dim imageDisabledStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+				.GetManifestResourceStream("AlsaFen.ImageConfigDisabled.bmp")
+			imageDisabled = New Bitmap(imageDisabledStream)
 
 			' Paint the background and the borders if required by the paintParts parameter.
 			If (paintParts And DataGridViewPaintParts.Background) = DataGridViewPaintParts.Background Then
@@ -220,20 +227,25 @@ Public Class ImageConfigCell : Inherits DataGridViewButtonCell
 
 			' Draw the image.
 			graphics.DrawImage(imageDisabled, imageBounds)
+			imageDisabled.Dispose()
+			imageDisabledStream.Dispose()
 		Else
 			' Paint the regular button look by calling the base class version of Paint.
 			MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, elementState, value,
 				formattedValue, errorText, cellStyle, advancedBorderStyle, paintParts)
 
 			Dim Image As Image
-			Image = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-					.GetManifestResourceStream("AlsaFen.ImageConfig.bmp"))
+			Dim imageStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+					.GetManifestResourceStream("AlsaFen.ImageConfig.bmp")
+			Image = New Bitmap(imageStream)
 			Dim imageBounds As Rectangle
 			imageBounds =
 				New Rectangle(New Point(CInt(cellBounds.X + cellBounds.Width / 2 - 9), cellBounds.Y + 2),
 				New Size(18, 18))
 
 			graphics.DrawImage(Image, imageBounds)
+			Image.Dispose()
+			imageStream.Dispose()
 		End If
 	End Sub
 
@@ -301,8 +313,9 @@ Public Class ImageHelpCell : Inherits DataGridViewButtonCell
 			' Create a variable that stores the disabled image.
 			Dim imageDisabled As Image
 			' Load the image from the top-level (class level) project namespace.
-			imageDisabled = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-				.GetManifestResourceStream("AlsaFen.ImageHelpDisabled.bmp"))
+			Dim imageDisabledStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+				.GetManifestResourceStream("AlsaFen.ImageHelpDisabled.bmp")
+			imageDisabled = New Bitmap(imageDisabledStream)
 
 			' Paint the background and the borders if required by the paintParts parameter.
 			If (paintParts And DataGridViewPaintParts.Background) = DataGridViewPaintParts.Background Then
@@ -334,20 +347,25 @@ Public Class ImageHelpCell : Inherits DataGridViewButtonCell
 
 			' Draw the image.
 			graphics.DrawImage(imageDisabled, imageBounds)
+			imageDisabled.Dispose()
+			imageDisabledStream.Dispose()
 		Else
 			' Paint the regular button look by calling the base class version of Paint.
 			MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, elementState, value,
 				formattedValue, errorText, cellStyle, advancedBorderStyle, paintParts)
 
 			Dim Image As Image
-			Image = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-				.GetManifestResourceStream("AlsaFen.ImageHelp.bmp"))
+			Dim imageStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+				.GetManifestResourceStream("AlsaFen.ImageHelp.bmp")
+			Image = New Bitmap(imageStream)
 			Dim imageBounds As Rectangle
 			imageBounds =
 				New Rectangle(New Point(CInt(cellBounds.X + cellBounds.Width / 2 - 9), cellBounds.Y + 2),
 				New Size(18, 18))
 
 			graphics.DrawImage(Image, imageBounds)
+			Image.Dispose()
+			imageStream.Dispose()
 		End If
 	End Sub
 
@@ -415,8 +433,9 @@ Public Class ImageIniCell : Inherits DataGridViewButtonCell
 			' Create a variable that stores the disabled image.
 			Dim imageDisabled As Image
 			' Load the image from the top-level (class level) project namespace.
-			imageDisabled = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-				.GetManifestResourceStream("AlsaFen.ImageIniDisabled.bmp"))
+			Dim imageDisabledStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+				.GetManifestResourceStream("AlsaFen.ImageIniDisabled.bmp")
+			imageDisabled = New Bitmap(imageDisabledStream)
 
 			' Paint the background and the borders if required by the paintParts parameter.
 			If (paintParts And DataGridViewPaintParts.Background) = DataGridViewPaintParts.Background Then
@@ -448,20 +467,25 @@ Public Class ImageIniCell : Inherits DataGridViewButtonCell
 
 			' Draw the image.
 			graphics.DrawImage(imageDisabled, imageBounds)
+			imageDisabled.Dispose()
+			imageDisabledStream.Dispose()
 		Else
 			' Paint the regular button look by calling the base class version of Paint.
 			MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, elementState, value,
 				formattedValue, errorText, cellStyle, advancedBorderStyle, paintParts)
 
 			Dim Image As Image
-			Image = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-				.GetManifestResourceStream("AlsaFen.ImageIni.bmp"))
+			Dim imageStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+				.GetManifestResourceStream("AlsaFen.ImageIni.bmp")
+			Image = New Bitmap(imageStream)
 			Dim imageBounds As Rectangle
 			imageBounds =
 				New Rectangle(New Point(CInt(cellBounds.X + cellBounds.Width / 2 - 9), cellBounds.Y + 2),
 				New Size(18, 18))
 
 			graphics.DrawImage(Image, imageBounds)
+			Image.Dispose()
+			imageStream.Dispose()
 		End If
 	End Sub
 
@@ -511,6 +535,7 @@ Public Class ImageFileTypeCell : Inherits DataGridViewTextBoxCell
 
 		Dim cell As ImageFileTypeCell = DirectCast(MyBase.Clone(), ImageFileTypeCell)
 		cell.Enabled = Me.Enabled
+		cell.FileType = Me.FileType
 
 		Return cell
 
@@ -529,23 +554,29 @@ Public Class ImageFileTypeCell : Inherits DataGridViewTextBoxCell
 		MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, elementState, value,
 			formattedValue, errorText, cellStyle, advancedBorderStyle, paintParts)
 
-		Dim PdfImage As Image = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-			.GetManifestResourceStream("AlsaFen.FileTypes.Pdf.ico"))
+		Dim PdfStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+			.GetManifestResourceStream("AlsaFen.FileTypes.Pdf.ico")
+		Dim PdfImage As Image = New Bitmap(PdfStream)
 
-		Dim SwpImage As Image = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-			.GetManifestResourceStream("AlsaFen.FileTypes.Swp.ico"))
+		Dim SwpStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+			.GetManifestResourceStream("AlsaFen.FileTypes.Swp.ico")
+		Dim SwpImage As Image = New Bitmap(SwpStream)
 
-		Dim ExeImage As Image = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-			.GetManifestResourceStream("AlsaFen.FileTypes.Exe.ico"))
+		Dim ExeStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+			.GetManifestResourceStream("AlsaFen.FileTypes.Exe.ico")
+		Dim ExeImage As Image = New Bitmap(ExeStream)
 
-		Dim BatImage As Image = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-			.GetManifestResourceStream("AlsaFen.FileTypes.Bat.ico"))
+		Dim BatStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+			.GetManifestResourceStream("AlsaFen.FileTypes.Bat.ico")
+		Dim BatImage As Image = New Bitmap(BatStream)
 
-		Dim DocImage As Image = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-			.GetManifestResourceStream("AlsaFen.FileTypes.Doc.ico"))
+		Dim DocStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+			.GetManifestResourceStream("AlsaFen.FileTypes.Doc.ico")
+		Dim DocImage As Image = New Bitmap(DocStream)
 
-		Dim TxtImage As Image = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-			.GetManifestResourceStream("AlsaFen.FileTypes.Txt.ico"))
+		Dim TxtStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+			.GetManifestResourceStream("AlsaFen.FileTypes.Txt.ico")
+		Dim TxtImage As Image = New Bitmap(TxtStream)
 
 		Dim ImageBounds As Rectangle
 		' One pixel further left than the button cells use. For X=0 and Width=30: 0 + 15 - 9 -
@@ -567,6 +598,13 @@ Public Class ImageFileTypeCell : Inherits DataGridViewTextBoxCell
 			Case CFile.FileTypes_e.docx : graphics.DrawImage(DocImage, ImageBounds)
 			Case CFile.FileTypes_e.txt : graphics.DrawImage(TxtImage, ImageBounds)
 		End Select
+
+		PdfImage.Dispose() : PdfStream.Dispose()
+		SwpImage.Dispose() : SwpStream.Dispose()
+		ExeImage.Dispose() : ExeStream.Dispose()
+		BatImage.Dispose() : BatStream.Dispose()
+		DocImage.Dispose() : DocStream.Dispose()
+		TxtImage.Dispose() : TxtStream.Dispose()
 
 	End Sub
 
@@ -635,8 +673,9 @@ Public Class ImageRemoveCell : Inherits DataGridViewButtonCell
 			' Create a variable that stores the disabled image.
 			Dim imageDisabled As Image
 			' Load the image from the top-level (class level) project namespace.
-			imageDisabled = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-				.GetManifestResourceStream("AlsaFen.ImageRemoveDisabled.bmp"))
+			Dim imageDisabledStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+				.GetManifestResourceStream("AlsaFen.ImageRemoveDisabled.bmp")
+			imageDisabled = New Bitmap(imageDisabledStream)
 
 			' Paint the background and the borders if required by the paintParts parameter.
 			If (paintParts And DataGridViewPaintParts.Background) = DataGridViewPaintParts.Background Then
@@ -668,20 +707,25 @@ Public Class ImageRemoveCell : Inherits DataGridViewButtonCell
 
 			' Draw the image.
 			graphics.DrawImage(imageDisabled, imageBounds)
+			imageDisabled.Dispose()
+			imageDisabledStream.Dispose()
 		Else
 			' Paint the regular button look by calling the base class version of Paint.
 			MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, elementState, value,
 				formattedValue, errorText, cellStyle, advancedBorderStyle, paintParts)
 
 			Dim Image As Image
-			Image = New Bitmap(Reflection.Assembly.GetExecutingAssembly _
-				.GetManifestResourceStream("AlsaFen.ImageRemove.bmp"))
+			Dim imageStream As Stream = Reflection.Assembly.GetExecutingAssembly _
+				.GetManifestResourceStream("AlsaFen.ImageRemove.bmp")
+			Image = New Bitmap(imageStream)
 			Dim imageBounds As Rectangle
 			imageBounds =
 				New Rectangle(New Point(CInt(cellBounds.X + cellBounds.Width / 2 - 9), cellBounds.Y + 2),
 				New Size(18, 18))
 
 			graphics.DrawImage(Image, imageBounds)
+			Image.Dispose()
+			imageStream.Dispose()
 		End If
 	End Sub
 
