@@ -246,7 +246,7 @@ Partial Public Class SwAddin
 		Dim Minor As Integer = 0
 		Int32.TryParse(sSWRev(1), Minor)
 		Dim SWRelease As Integer = 1992 + Major
-		Dim setupKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\SolidWorks\SOLIDWORKS " & SWRelease.ToString() & "\Setup")
+		Using setupKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\SolidWorks\SOLIDWORKS " & SWRelease.ToString() & "\Setup")
 		If setupKey IsNot Nothing Then
 			' Returns the stored integer, or 0 when the key, the value or an integer parse is
 			' missing.
@@ -258,6 +258,7 @@ Partial Public Class SwAddin
 				End If
 			End If
 		End If
+		End Using
 		Return 0
 	End Function
 
@@ -351,6 +352,7 @@ Partial Public Class SwAddin
 		m_TaskpaneView = Nothing
 		' Event handlers check this field for Nothing, so after removal they stop forwarding
 		' to the pane.
+		If TaskPanWinformControl IsNot Nothing Then TaskPanWinformControl.Dispose()
 		TaskPanWinformControl = Nothing
 
 	End Sub
