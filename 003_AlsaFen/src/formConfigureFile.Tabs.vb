@@ -45,6 +45,7 @@ Partial Public Class formConfigureFile
             ' Any other file type closes the dialog instead of choosing a tab.
             Case Else
                 Me.Close()
+                Return
         End Select
         FormProcessControls(mimikri)
         prepareSelection()
