@@ -251,6 +251,7 @@ Partial Public Class formConfigureFile
                             ' Leaving here also skips LinkedFile and the append of nodeDoku, so
                             ' neither side of the link is saved.
                             If nodePropertiesFile Is Nothing Then Exit Sub
+                            containsNode.AppendChild(nodePropertiesFile)
                         End If
                         ' The link goes both ways. The linked file's Documentation points at this
                         ' document, and this document's LinkedFile is set to the linked file
@@ -262,6 +263,7 @@ Partial Public Class formConfigureFile
                         If nodePropertiesFile Is Nothing Then
                             nodePropertiesFile = linkedFile.bat_Properties.PropertiesToNode(xmlDoc)
                             If nodePropertiesFile Is Nothing Then Exit Sub
+                            containsNode.AppendChild(nodePropertiesFile)
                         End If
                         linkedFile.bat_Properties.Documentation = file.FullPath
                         CHelperXML.SetValueOrAppend(xmlDoc, nodePropertiesFile, "FilePath", linkedFile.bat_Properties.Documentation)
@@ -270,6 +272,7 @@ Partial Public Class formConfigureFile
                         If nodePropertiesFile Is Nothing Then
                             nodePropertiesFile = linkedFile.exe_Properties.PropertiesToNode(xmlDoc)
                             If nodePropertiesFile Is Nothing Then Exit Sub
+                            containsNode.AppendChild(nodePropertiesFile)
                         End If
                         linkedFile.exe_Properties.Documentation = file.FullPath
                         CHelperXML.SetValueOrAppend(xmlDoc, nodePropertiesFile, "FilePath", linkedFile.exe_Properties.Documentation)
