@@ -40,8 +40,10 @@ Partial Public Class formConfigureFile
             File.Replace(myNewFilePath, formMain.fileSettings, formMain.fileSettings & ".old")
         Catch ex As Exception
             ' On any failure inside the Try, only the temporary copy is removed and the settings
-            ' file keeps its old content. The dialog closes either way.
+            ' file keeps its old content. The error is shown and the dialog stays open.
             File.Delete(myNewFilePath)
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
         End Try
         Me.Close()
     End Sub
@@ -72,6 +74,8 @@ Partial Public Class formConfigureFile
             File.Replace(myNewFilePath, formMain.fileSettings, formMain.fileSettings & ".old")
         Catch ex As Exception
             File.Delete(myNewFilePath)
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
         End Try
         Me.Close()
     End Sub
@@ -103,6 +107,8 @@ Partial Public Class formConfigureFile
             File.Replace(myNewFilePath, formMain.fileSettings, formMain.fileSettings & ".old")
         Catch ex As Exception
             File.Delete(myNewFilePath)
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
         End Try
         Me.Close()
     End Sub
@@ -141,6 +147,8 @@ Partial Public Class formConfigureFile
             File.Replace(myNewFilePath, formMain.fileSettings, formMain.fileSettings & ".old")
         Catch ex As Exception
             File.Delete(myNewFilePath)
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
         End Try
         Me.Close()
     End Sub
