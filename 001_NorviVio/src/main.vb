@@ -156,10 +156,10 @@ Partial Public Class main
                         ' LNR1 to LNR4 instead of xmlarray, and further lines stored for it are
                         ' not written.
                         If akttab = 0 And spalte = 1 And VorlageBlatt <> "laufnummer" Then
-                            WriterDestination.WriteLine("          zeile1=" & Chr(34) & LNR1.Text & Chr(34))
-                            WriterDestination.WriteLine("          zeile2=" & Chr(34) & LNR2.Text & Chr(34))
-                            WriterDestination.WriteLine("          zeile3=" & Chr(34) & LNR3.Text & Chr(34))
-                            WriterDestination.WriteLine("          zeile4=" & Chr(34) & LNR4.Text & Chr(34))
+                            WriterDestination.WriteLine("          zeile1=" & Chr(34) & Replace(LNR1.Text, vbNewLine, "<CR>") & Chr(34))
+                            WriterDestination.WriteLine("          zeile2=" & Chr(34) & Replace(LNR2.Text, vbNewLine, "<CR>") & Chr(34))
+                            WriterDestination.WriteLine("          zeile3=" & Chr(34) & Replace(LNR3.Text, vbNewLine, "<CR>") & Chr(34))
+                            WriterDestination.WriteLine("          zeile4=" & Chr(34) & Replace(LNR4.Text, vbNewLine, "<CR>") & Chr(34))
                             WriterDestination.WriteLine("        >")
                             WriterDestination.WriteLine("        </pulldown>")
                             WriterDestination.WriteLine("    </feld>")
