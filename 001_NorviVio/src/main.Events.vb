@@ -266,6 +266,7 @@ Partial Public Class main
         speichern_in_array()
         leere_alle_felder()
         lade_Daten()
+        If TabControl1.SelectedTab Is Nothing Then Exit Sub
         ' The first tab is found by comparing captions. A later tab with the same caption as the
         ' first one also gets LaufnummerFeld(True).
         If TabControl1.Controls(0).Text = TabControl1.SelectedTab.Text Then
@@ -279,6 +280,7 @@ Partial Public Class main
     ''' keyboard therefore runs no save or load here.
     ''' </summary>
     Private Sub TabControl1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TabControl1.Click
+        If TabControl1.SelectedTab Is Nothing Then Exit Sub
         Ausfuehren_tab_click()
 
         ' The caption label is updated only after the new tab's data has been loaded.
@@ -326,7 +328,7 @@ Partial Public Class main
         ' The dialog is shown first and filled afterwards. It gets the index and caption of the
         ' tab that is current at the time of the click.
         neuer_reiter_formular.index.Text = TabControl1.SelectedIndex
-        neuer_reiter_formular.Label2.Text = TabControl1.SelectedTab.Text
+        If TabControl1.SelectedTab IsNot Nothing Then neuer_reiter_formular.Label2.Text = TabControl1.SelectedTab.Text
 
     End Sub
 
