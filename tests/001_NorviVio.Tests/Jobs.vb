@@ -189,4 +189,30 @@ Public Class Jobs
             Assert.True(form.bol_change, box.Name)
         Next
     End Sub
+    <Fact>
+    Public Sub SaveWritesALineBreakInAPulldownValueAsTheMarker()
+        Write("PropPart.xml",
+              Feld("Kopf", "feldname = ""Nummer"" feldbezeichnung = ""Nr"" feldtyp = ""all"" addinfo1 = """" addinfo2 = """"", "P<CR>Q", "-", "0001", "X") &
+              Feld("Fertigung", "feldname = ""Oberfläche"" feldbezeichnung = ""Surface"" feldtyp = ""all"" addinfo1 = """" addinfo2 = """"", "roh<CR>glatt", "lackiert"))
+        form.Blatt_Prt.PerformClick()
+        form.Button1.PerformClick()
+        Dim saved As String = File.ReadAllText(Path.Combine(folder, "PropPart.xml"))
+        Assert.Contains("zeile1=""roh<CR>glatt""", saved)
+        Assert.Contains("zeile2=""lackiert""", saved)
+        Assert.Contains("zeile1=""P<CR>Q""", saved)
+    End Sub
+    <Fact>
+    Public Sub ASheetWithoutFieldsLoadsSavesAndTakesANewTab()
+        Write("PropPart.xml", "")
+        form.Blatt_Prt.PerformClick()
+        Assert.Empty(form.TabControl1.TabPages)
+        Invoke("TabControl1_Click", form.TabControl1, EventArgs.Empty)
+        form.Button1.PerformClick()
+        Assert.DoesNotContain("<feld", File.ReadAllText(Path.Combine(folder, "PropPart.xml")))
+        form.Neu.GetType().GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form.Neu, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+        Dim neu = Application.OpenForms.OfType(Of Neu).Single()
+        neu.Reitername.Text = "Kopf"
+        neu.OK.PerformClick()
+        Assert.Equal({"Kopf"}, form.TabControl1.TabPages.Cast(Of TabPage).Select(Function(t) t.Text))
+    End Sub
 End Class
