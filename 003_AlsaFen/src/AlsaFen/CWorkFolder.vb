@@ -83,7 +83,7 @@ Public Class CWorkFolder
         For Each item As XmlNode In listChild
             ' Only children with both a Name and a FullPath attribute become files. All other
             ' children are skipped.
-            If (item.Attributes("Name") Is Nothing) = False And (item.Attributes("FullPath") Is Nothing) = False Then
+            If item.NodeType = XmlNodeType.Element AndAlso (item.Attributes("Name") Is Nothing) = False AndAlso (item.Attributes("FullPath") Is Nothing) = False Then
                 Dim newFile As New CFile(Me, item)
                 ' When two entries share a full path, the later one replaces the earlier.
                 If dictFiles.ContainsKey(newFile.GetFullPathName) Then dictFiles.Remove(newFile.GetFullPathName)
