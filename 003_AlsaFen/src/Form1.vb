@@ -216,6 +216,7 @@ Partial Public Class Form1
                 Dim ParentNode As XmlNodeList = NewXMLDoc.SelectSingleNode(XML_BASE).ChildNodes
 
                 For Each node As XmlNode In ParentNode
+                    If node.NodeType <> XmlNodeType.Element Then Continue For
                     Dim newWorkFolder As New CWorkFolder(node)
                     If dictWorkFolders.ContainsKey(newWorkFolder.Name) Then
                         dictWorkFolders.Remove(newWorkFolder.Name)
