@@ -235,6 +235,7 @@ Public Class formOptions
                     Dim xChildlist As XmlNodeList = RootNode.ChildNodes
                     'Vorhandene Workfolders Updaten
                     For Each xNode As XmlNode In xChildlist
+                        If xNode.NodeType <> XmlNodeType.Element Then Continue For
                         Dim workfolder As New CWorkFolder(xNode)
                         For i As Integer = 0 To dgv_workfolders.Rows.Count - 1
                             Dim dgRow As DataGridViewRow = dgv_workfolders.Rows(i)
