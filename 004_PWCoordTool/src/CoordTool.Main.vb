@@ -182,7 +182,7 @@ Partial Public Class CoordTool
                         xlprocess = Process.Start(_cachedText)
                         'Excel-Objekt freigeben
                         If Not xlprocess Is Nothing Then
-                            Marshal.ReleaseComObject(xlprocess)
+                            xlprocess.Dispose()
                         End If
                         xlprocess = Nothing
                     Catch ex As Exception
@@ -212,8 +212,8 @@ Partial Public Class CoordTool
                 Dim yvalue As Double = CDbl(oCartes(1))
                 Dim zvalue As Double = CDbl(oCartes(2))
                 Dim norm As Double = Math.Sqrt(xvalue ^ 2 + yvalue ^ 2 + zvalue ^ 2)
-                ' At the origin norm is 0, so 0/0 makes fiGross NaN.
-                Dim fiGross As Double = Math.Acos(zvalue / norm)
+                ' At the origin norm is 0, so fiGross is set to 0 there.
+                Dim fiGross As Double = If(norm = 0, 0, Math.Acos(zvalue / norm))
                 Dim alphaGross As Double
                 If xvalue > 0 Then
                     alphaGross = Math.Atan(yvalue / xvalue)
