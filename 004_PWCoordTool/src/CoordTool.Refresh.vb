@@ -24,9 +24,9 @@ Partial Public Class CoordTool
 						If name.Contains("BaseCoordNote") Then
 							baseNote = annot
 						End If
-						Dim isOk As Boolean
+						Dim isOk As Boolean = False
 						If name.Contains("#CoordNote") Then
-							If CType(annot.GetAttachedEntities3, Object())(0) IsNot Nothing And Not annot.IsDangling Then
+							If annot.GetAttachedEntities3 IsNot Nothing AndAlso CType(annot.GetAttachedEntities3, Object())(0) IsNot Nothing And Not annot.IsDangling Then
 								Dim objEintrag(1) As Object
 								objEintrag(0) = name.Replace("#CoordNote", "")
 								objEintrag(1) = annot
@@ -62,7 +62,7 @@ Partial Public Class CoordTool
 					If name.Contains("BaseCoordNote") Then
 						baseNote = annot
 					End If
-					Dim isOk As Boolean
+					Dim isOk As Boolean = False
 					If name.Contains("#CoordNote") Then
 						Dim attEnt() As Object = annot.GetAttachedEntities3
 						If Not IsNothing(attEnt) Then

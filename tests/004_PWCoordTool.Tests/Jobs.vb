@@ -268,6 +268,19 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub DroppingABrokenNoteKeepsTheNextOrdinaryNote()
+        Using host As New Host()
+            Dim document = host.Open(Part())
+            PickOnCoordinatePage(host, document, "Vertex1", "Vertex2")
+            document.Data.Notes.Add(New NoteData With {.Name = "Remark", .Text = "checked"})
+            document.Data.Vertices.RemoveAt(1)
+            PickOnCoordinatePage(host, document)
+            Assert.Equal({"Vertex1", Nothing}, document.Data.Notes.Select(Function(n) n.Attached))
+            Assert.Equal("checked", document.Data.Notes(1).Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CoordinatesAreTakenInTheChosenCoordinateSystem()
         Using host As New Host()
             Dim part = Jobs.Part()
