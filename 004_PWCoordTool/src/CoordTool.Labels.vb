@@ -116,8 +116,8 @@ Partial Public Class CoordTool
                     ' fileContent comes from the model's meta file where there is one (else from
                     ' dataFileName), while the points are read from dataFileName.
                     fileContent = File.ReadAllText(If(File.Exists(ctPathstring(ctModelDoc)), ctPathstring(ctModelDoc), dataFileName))
-                    Dim fReadPoints As New FileStream(dataFileName, FileMode.Open)
-                    Dim sReadPoints As New StreamReader(fReadPoints)
+                    Using fReadPoints As New FileStream(dataFileName, FileMode.Open)
+                    Using sReadPoints As New StreamReader(fReadPoints)
                     Dim Zeile = ""
                     Dim sTrenner() As String = Nothing
                     Dim iSection As Integer = 0
@@ -142,6 +142,8 @@ Partial Public Class CoordTool
                     End While
                     sReadPoints.Close()
                     fReadPoints.Close()
+                    End Using
+                    End Using
                     Try
                         ' The meta file is deleted once it has been read. If the delete fails, it
                         ' is ignored and the rows are still returned.
