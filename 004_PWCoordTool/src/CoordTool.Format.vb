@@ -240,6 +240,8 @@ Partial Public Class CoordTool
                 File.Delete(Me(ctModelDoc))
                 RefreshAttachment(ctPathstringTemp(), True)
             Catch ex As Exception
+                ' An unsaved document has no stored file (an empty path), so it has nothing to report.
+                If Me(ctModelDoc) <> "" Then _solidWorksApp.SendMsgToUser2(ex.Message, swMessageBoxIcon_e.swMbStop, swMessageBoxBtn_e.swMbOk)
             End Try
         End If
     End Sub
