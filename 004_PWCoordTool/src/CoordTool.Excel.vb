@@ -8,6 +8,10 @@ Partial Public Class CoordTool
     ' The target path is only rebuilt after the refresh button; otherwise the path from the last
     ' refresh is reused.
     If AddinState.bClickRefresh = True Then 'Aktualisierung-Button und kein durch Excel ausgelöster worksheet-change
+      If String.IsNullOrEmpty(Me.ctModelDoc.GetPathName) Then
+        Me._solidWorksApp.SendMsgToUser("Dokument ist noch nicht gespeichert.")
+        Return False
+      End If
 
       ' The file name comes from the output pattern, e.g. "C:\p\Teil1.SLDPRT" turns
       ' "[Dokument]_Liste" into "Teil1_Liste".
@@ -36,6 +40,7 @@ Partial Public Class CoordTool
       AddinState.GetDataPath("PWCoordToolTemplates", templatePath)
       If IO.File.Exists(IO.Path.Combine(templatePath, Settings.sExcelVorlage)) = False Then
         Me._solidWorksApp.SendMsgToUser("Excel-Vorlage nicht vorhanden: " + IO.Path.Combine(templatePath, Settings.sExcelVorlage))
+        CloseExcel(swXLsApp, Nothing, Nothing)
         Return False
       End If
       swXLsWorkBook = swXLsApp.Workbooks.Open(IO.Path.Combine(templatePath, Settings.sExcelVorlage))
@@ -58,6 +63,7 @@ Partial Public Class CoordTool
     Next
     If swXLsWorkSheet Is Nothing Then
       Me._solidWorksApp.SendMsgToUser("Useable Workbook nicht gefunden.")
+      CloseExcel(swXLsApp, swXLsWorkBook, Nothing)
       Return False
     End If
     Dim swXLsStartCell As Microsoft.Office.Interop.Excel.Range
@@ -142,6 +148,7 @@ Partial Public Class CoordTool
       swXLsWorkBook.SaveAs(filename:=Me._cachedText, FileFormat:=fileFormat)
     Catch sldWexp As Exception
       Me._solidWorksApp.SendMsgToUser(sldWexp.Message)
+      CloseExcel(swXLsApp, swXLsWorkBook, swXLsWorkSheet)
       Return False
     End Try
     swXLsApp.DisplayAlerts = True
@@ -180,6 +187,25 @@ Partial Public Class CoordTool
 
     Return True
   End Function
+
+  Private Sub CloseExcel(swXLsApp As Microsoft.Office.Interop.Excel.Application, swXLsWorkBook As Microsoft.Office.Interop.Excel.Workbook, swXLsWorkSheet As Microsoft.Office.Interop.Excel.Worksheet)
+    Try
+      swXLsApp.DisplayAlerts = False
+      If swXLsWorkBook IsNot Nothing Then
+        swXLsWorkBook.Close(False)
+      End If
+      swXLsApp.Quit()
+    Catch ex As Exception
+    End Try
+    ' As in ExportToExcel's cleanup, only COM wrappers are released.
+    For Each comObject As Object In {swXLsWorkSheet, swXLsWorkBook, swXLsApp}
+      If comObject IsNot Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(comObject) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(comObject)
+    Next
+    GC.Collect()
+    GC.WaitForPendingFinalizers()
+    GC.Collect()
+    GC.WaitForPendingFinalizers()
+  End Sub
 
   Private Sub FormatColumns(swXLsWorkSheet As Microsoft.Office.Interop.Excel.Worksheet, swXlStartcolumn As Integer, bNominal As Boolean, bAltpos As Boolean)
 
