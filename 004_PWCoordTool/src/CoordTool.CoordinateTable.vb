@@ -219,13 +219,7 @@ Partial Public Class CoordTool
                     If TableTemplA = False Then
                         Dim tbRowHeight As Integer
                         tbRowHeight = Settings.iTableRowHeight
-                        Table.SetRowHeight(0, (tbRowHeight) / 1000, 0)
-                        Table.SetRowHeight(1, (tbRowHeight) / 1000, 0)
-                        Table.SetRowHeight(2, (tbRowHeight) / 1000, 0)
-                        Table.SetRowHeight(3, (tbRowHeight) / 1000, 0)
-                        Table.SetRowHeight(4, (tbRowHeight) / 1000, 0)
-                        Table.SetRowHeight(5, (tbRowHeight) / 1000, 0)
-                        Table.SetRowHeight(6, (tbRowHeight) / 1000, 0)
+                        Table.SetRowHeight(TableRowLoopIndex + 1, (tbRowHeight) / 1000, 0)
                     End If
 
                 Next TableRowLoopIndex
