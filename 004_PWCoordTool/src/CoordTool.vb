@@ -189,7 +189,7 @@ Partial Public Class CoordTool
         swOLE = Nothing
         If bAttached Then
             Dim AttachOLEs As Object
-            AttachOLEs = ctModelDoc.Extension.GetOLEObjects(i)
+            AttachOLEs = ctModelDoc.Extension.GetOLEObjects(swOleObjectOptions_e.swOleObjectOptions_GetAll)
             If Not AttachOLEs Is Nothing Then
                 Dim AttachOLE As SwOLEObject
                 AttachOLE = Nothing
