@@ -62,7 +62,7 @@ Partial Public Class DrawingCoordInfo
                 Case swSelSKETCHSEGS, swSelEXTSKETCHSEGS
                     ' Replacing the selection makes index 1 below refer to this segment.
                     data.selEntity.Select4(False, oSelectData)
-                    Component = swModel.SelectionManager.GetSelectedObjectsComponent4(1, -1).Component
+                    Component = CType(swModel.SelectionManager.GetSelectedObjectsComponent4(1, -1), DrawingComponent)?.Component
                     Dim swCurve As SolidWorks.Interop.sldworks.Curve
                     swCurve = data.selEntity.GetCurve
                     ' Lines go through SketchpointInfo, which keeps the nearer end point; the
@@ -295,8 +295,8 @@ Partial Public Class DrawingCoordInfo
         End If
 
         Dim swSketch As Sketch = Nothing
-        Dim SPointXYZ() As Double = {swStartVertex.GetPoint(0), swStartVertex.GetPoint(1), swStartVertex.GetPoint(2)}
-        Dim EPointXYZ() As Double = {swEndVertex.GetPoint(0), swEndVertex.GetPoint(1), swEndVertex.GetPoint(2)}
+        Dim SPointXYZ() As Double = If(bUsePoints, New Double() {swStartVertex.GetPoint(0), swStartVertex.GetPoint(1), swStartVertex.GetPoint(2)}, Nothing)
+        Dim EPointXYZ() As Double = If(bUsePoints, New Double() {swEndVertex.GetPoint(0), swEndVertex.GetPoint(1), swEndVertex.GetPoint(2)}, Nothing)
 
         GetNearestCalc(CurveParams, swSketch, bUsePoints, SPointXYZ, EPointXYZ, RawSXYZ, RawEXYZ, SXYZ, EXYZ, dSelectionPoint, ESD, SED)
 
@@ -490,7 +490,7 @@ Partial Public Class DrawingCoordInfo
                 CurveParams(0) = dStartModel(0)
                 CurveParams(1) = dStartModel(1)
                 CurveParams(2) = dStartModel(2)
-                Dim dEndModel() As Double = CalcSketchToModel(oSwApp, swModel, New Double() {CurveParams(0), CurveParams(1), CurveParams(2)}, swSketch)
+                Dim dEndModel() As Double = CalcSketchToModel(oSwApp, swModel, New Double() {CurveParams(3), CurveParams(4), CurveParams(5)}, swSketch)
                 CurveParams(3) = dEndModel(0)
                 CurveParams(4) = dEndModel(1)
                 CurveParams(5) = dEndModel(2)
@@ -685,7 +685,7 @@ Partial Public Class DrawingCoordInfo
                 CurveParams(0) = dStartModel(0)
                 CurveParams(1) = dStartModel(1)
                 CurveParams(2) = dStartModel(2)
-                Dim dEndModel() As Double = CalcSketchToModel(oSwApp, swModel, New Double() {CurveParams(0), CurveParams(1), CurveParams(2)}, swSketch)
+                Dim dEndModel() As Double = CalcSketchToModel(oSwApp, swModel, New Double() {CurveParams(3), CurveParams(4), CurveParams(5)}, swSketch)
                 CurveParams(3) = dEndModel(0)
                 CurveParams(4) = dEndModel(1)
                 CurveParams(5) = dEndModel(2)
@@ -1404,7 +1404,7 @@ Partial Public Class DrawingCoordInfo
     End Class
 
     ''' <summary>
-    ''' Reads a reference point from its feature definition.
+    ''' Reads a reference point through its specific feature.
     ''' </summary>
     Public Class RefpointInfo
         Inherits EntityInfo
@@ -1421,7 +1421,7 @@ Partial Public Class DrawingCoordInfo
             ' Me. is needed because the parameter has the same name as the field. The field gets
             ' the specific feature, while the parameter stays the Feature.
             Me.oRefpoint = oRefpoint.GetSpecificFeature2
-            swMPoint = oRefpoint.GetDefinition
+            swMPoint = Me.oRefpoint.GetRefPoint
             iType = swSelDATUMPOINTS
             sType = swSelectType_e.swSelDATUMPOINTS.ToString
 

@@ -255,6 +255,27 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub CoordinatePageStoresAReferencePointOfADrawingView()
+        Using host As New Host()
+            Dim part = Jobs.Part()
+            part.ReferencePoints.Add(New VertexData With {.Name = "Point1", .X = 0.05, .Y = 0.06, .Z = 0.07})
+            Dim model = host.Open(part)
+            Dim drawing As New DocumentData With {.Type = 3, .ActiveSheet = "Sheet1"}
+            Dim sheet As New SheetData With {.Name = "Sheet1"}
+            sheet.Views.Add(New ViewData With {.Name = "Drawing View1", .ReferencedDocument = model.GetPathName(), .Outline = {0.1, 0.1, 0.3, 0.3}, .Scale = {1, 2}})
+            drawing.Sheets.Add(sheet)
+            Dim document = host.Open(drawing, "Drawing.slddrw")
+            Dim view As New SwView(document, document.Data.Sheets(0), document.Data.Sheets(0).Views(0))
+            host.Addin.ShowCT()
+            Dim page = host.App.Pages.First(Function(p) p.Shown)
+            page.Control(2).Pick(CType(document.SelectionManager, SwSelectionMgr), New SwRefPoint(model, model.Data.ReferencePoints(0)), 6, {0.225, 0.23, 0}, view)
+            page.Close(True)
+            Dim rows = document.Data.Attachments.Single().Content.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Contains("1;0.05;0.06;0.07;0;swSelDATUMPOINTS;", rows)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CoordinatePageWithNothingPickedRenumbersAndDropsBrokenNotes()
         Using host As New Host()
             Dim document = host.Open(Part())
