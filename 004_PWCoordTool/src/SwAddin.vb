@@ -843,8 +843,9 @@ Partial Public Class SwAddin
 
     Public Sub ShowRead3DCloud()
 
-        Dim frmT As New Read3DCloud(Me)
-        frmT.ShowDialog()
+        Using frmT As New Read3DCloud(Me)
+            frmT.ShowDialog()
+        End Using
 
     End Sub
 
