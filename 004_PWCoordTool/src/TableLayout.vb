@@ -204,10 +204,11 @@ Partial Public Class TableLayout
             End If
         Else
             swApp.SendMsgToUser(MyResources.TableLayout_UNKNOWN_NOT_ALL_FIELDS_FILLED)
+            Exit Sub
         End If
-        ' This runs on every path, including after the missing-fields message. The dialog then
-        ' closes with bUserSaved set, so FormClosed refreshes either way. GetRegValues runs before
-        ' Close so it finishes before that refresh.
+        ' This runs on every path except the missing-fields message, which keeps the dialog open.
+        ' The dialog then closes with bUserSaved set, so FormClosed refreshes either way.
+        ' GetRegValues runs before Close so it finishes before that refresh.
         YJic0B1ged.oCT.GetRegValues()
 
         bUserSaved = True
