@@ -36,22 +36,21 @@ Public Class clNoteUtility
     Public Sub Initialize(ByVal oSwappIN As SldWorks, ByVal oSheetIN As Sheet)
 
         swApp = oSwappIN
-        swDraw = swApp.ActiveDoc
+        swModel = swApp.ActiveDoc
         iMoveAttempts = 0
 
-        If swDraw Is Nothing Then
+        If swModel Is Nothing Then
             swApp.SendMsgToUser(DgATR2JS5Z(446))
             Exit Sub
         End If
 
         ' If either check fails, the method returns before the grid is built, so VirtualCellCol
         ' stays empty.
-        swModel = CType(swDraw, ModelDoc2)
-
         If swModel.GetType <> 3 Then
             swApp.SendMsgToUser(DgATR2JS5Z(446))
             Exit Sub
         End If
+        swDraw = CType(swModel, DrawingDoc)
 
         drwaing_app = oSheetIN
         Dim mySize As Object = drwaing_app.Size
@@ -84,9 +83,9 @@ Public Class clNoteUtility
     End Sub
 
     ''' <summary>
-    ''' Returns the origin cell followed by 35 x 35 cells, in column-major order with the row as the
-    ''' inner loop. The cell starts run from one cell size up to 35 cell sizes, so the list holds
-    ''' 1226 cells.
+    ''' Returns the origin cell followed by the rest of a 35 x 35 grid, in column-major order with the
+    ''' row as the inner loop. The cell starts run from 0 up to 34 cell sizes, so the list holds
+    ''' 1225 cells.
     ''' </summary>
     Private Function CreateVirtualCells(ByVal dCellXdim As Double, ByVal dCellYdim As Double) As ArrayList
         Dim oVirtualCellCol As New ArrayList
@@ -104,8 +103,8 @@ Public Class clNoteUtility
         oVirtualCellCol.Add(oVirtualCell)
 
 
-        For iCol = 1 To 35
-            For iRow = 1 To 35
+        For iCol = 0 To 34
+            For iRow = If(iCol = 0, 1, 0) To 34
                 oVirtualCell = New clVirtualCell
                 oVirtualCell.ColStart = dCellXdim * iCol
                 oVirtualCell.RowStart = dCellYdim * iRow
@@ -619,6 +618,7 @@ Public Class clNoteUtility
 
             If bCC = True Then
                 iMoveAttempts = iMoveAttempts + 1
+                VirtualCellCol(oVCellClosestIndex).InUse = True
                 ' After 70 crossing results in a row, the last candidate is returned even though
                 ' its leader crosses a note line.
                 If iMoveAttempts < 70 Then
@@ -627,7 +627,6 @@ Public Class clNoteUtility
                 Else
                     GetNearestCellPos = cPointArrayNew
                 End If
-                VirtualCellCol(oVCellClosestIndex).InUse = True
             Else
                 ' Only a clean pick resets the counter, so the limit counts consecutive crossings
                 ' across calls.
@@ -850,12 +849,12 @@ skip_point:
             iVCellCurr = VirtualCellCol(iCellVar)
             If iVCellCurr.RowMid = aVExcludeCell.RowMid Then
                 Select Case iVCellCurr.ColMid
-                    Case y_check_point_1
+                    Case y_check_point_1 - dCellColDim / 2 To y_check_point_1 + dCellColDim / 2
                         VirtualCellCol(iCellVar).InUse = True
                     Case y_check_point_2
                     Case y_check_point_3
 
-                    Case y_check_point_4
+                    Case y_check_point_4 - dCellColDim / 2 To y_check_point_4 + dCellColDim / 2
                         VirtualCellCol(iCellVar).InUse = True
 
                     Case y_check_point_5
