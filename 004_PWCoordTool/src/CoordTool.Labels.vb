@@ -17,7 +17,6 @@ Partial Public Class CoordTool
         Dim aoNewrows As New List(Of String())
         Dim oxOleObjects As Object
         Dim oOleObject As SwOLEObject
-        Dim cNumber As Long
         Dim sEmbeddedOcmName As String = String.Empty
         Dim bOcmIsEmbedded As Boolean = False
 
@@ -38,7 +37,7 @@ Partial Public Class CoordTool
         End If
         oOleObject = Nothing
         If bOcmIsEmbedded Then
-            oxOleObjects = ctModelDoc.Extension.GetOLEObjects(cNumber)
+            oxOleObjects = ctModelDoc.Extension.GetOLEObjects(swOleObjectOptions_e.swOleObjectOptions_GetAll)
             If oxOleObjects IsNot Nothing Then
                 Dim oleIterator As SwOLEObject = Nothing
                 ' The loop does not stop at the first hit, so the last OLE object whose buffer
