@@ -358,7 +358,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                     dCoords = CalcCompToOrigin(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dCoords, coordInfo.swCoordSysFeat)
                     coordInfo.sCoordSysName = coordInfo.swCoordSysFeat.Name
                 Else
-                    dCoords = CalcCompToAssem(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dRawCoords)
+                    dCoords = CalcCompToAssem(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dCoords)
                 End If
             Else
                 If coordInfo.swCoordSysFeat IsNot Nothing Then
@@ -475,7 +475,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                     dCoords = CalcCompToOrigin(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dCoords, coordInfo.swCoordSysFeat)
                     coordInfo.sCoordSysName = coordInfo.swCoordSysFeat.Name
                 Else
-                    dCoords = CalcCompToAssem(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dRawCoords)
+                    dCoords = CalcCompToAssem(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dCoords)
                 End If
             Else
                 If coordInfo.swCoordSysFeat IsNot Nothing Then
