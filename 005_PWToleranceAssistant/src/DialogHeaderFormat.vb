@@ -21,7 +21,7 @@ Public Class DialogHeaderFormat
 
         ' Place form next to mouse
 
-        Dim curpos As Point = Me.PointToClient(Cursor.Position)
+        Dim curpos As Point = Cursor.Position
 
         Me.Left = curpos.X
         Me.Top = curpos.Y - Me.Size.Height
