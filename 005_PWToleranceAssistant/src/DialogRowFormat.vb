@@ -22,9 +22,9 @@ Public Class DialogRowFormat
         TextBox1.Text = rowtext
 
 
-        Dim mousePosition As Point = Me.PointToClient(Cursor.Position)
+        Dim mousePosition As Point = Cursor.Position
         Me.Left = mousePosition.X
-        ' Subtracting the form height puts the dialog's bottom edge at the converted pointer Y.
+        ' Subtracting the form height puts the dialog's bottom edge at the pointer's screen Y.
         Me.Top = mousePosition.Y - Me.Size.Height
     End Sub
 
