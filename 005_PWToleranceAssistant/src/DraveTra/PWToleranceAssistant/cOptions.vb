@@ -388,8 +388,8 @@ Public Class cOptions
                     OptWhichConfiguration = Kernel.cTolTool.WHICH_CONFIGURATION.ALL
             End Select
 
-            ' Section names are built by appending a suffix to the key text exactly as written.
-            section = key & "FILTER OPTIONS"
+            ' Section names are used exactly as written.
+            section = "FILTER OPTIONS"
             v = Me.m_oDraveTraLibrary.GetINIFileEntryValue(section, "USE TOLERANCE FILTER")
             ' Empty entries take the same defaults as the registry reader uses for missing values.
             If (v = "") Then v = "yes"
@@ -588,7 +588,7 @@ Public Class cOptions
             ToleranceDimTypeCustom = IIf((i > 0), True, False)
 
 
-            section = key & "LOG FILE OPTION"
+            section = "LOG FILE OPTION"
             v = Me.m_oDraveTraLibrary.GetINIFileEntryValue(section, "LOG FILE HEADER")
             If (v = "") Then v = "Log file "
             HeaderText = v
@@ -636,7 +636,7 @@ Public Class cOptions
             End If
 
             'Lese Einstellung der Tolerances
-            section = key & "GENERAL TOL"
+            section = "GENERAL TOL"
             v = Me.m_oDraveTraLibrary.GetINIFileEntryValue(section, "WORK WITH GEN TOL")
             If (v = "") Then v = "no"
 
