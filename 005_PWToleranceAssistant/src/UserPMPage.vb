@@ -545,10 +545,10 @@ Public Class UserPMPage
 
         'angular class combobox
         For Each aktGenTol In aktcTols
-            ' The angular option is compared with "-UTOL" appended. If nothing matches,
+            ' The angular option is compared with the full table name. If nothing matches,
             ' saveFirstselection still holds the table found for the linear classes, so the
             ' angular class list is filled from that table.
-            If aktGenTol.TolName.ToUpper = m_SwAddin.gettoltool.GetOptions.OptGenTolAngular.ToUpper + "-UTOL" Then
+            If aktGenTol.TolName.ToUpper = m_SwAddin.gettoltool.GetOptions.OptGenTolAngular.ToUpper Then
                 saveFirstselection = aktGenTol
             End If
         Next
@@ -560,9 +560,9 @@ Public Class UserPMPage
 
         'radius and chamfer class combobox
         For Each aktGenTol In aktcTols
-            ' Same "-UTOL" rule as for the angular classes. Without a match, the classes come from
+            ' Same rule as for the angular classes. Without a match, the classes come from
             ' whichever table the two loops above left in saveFirstselection.
-            If aktGenTol.TolName.ToUpper = m_SwAddin.gettoltool.GetOptions.OptGenTolRadChamfer.ToUpper + "-UTOL" Then
+            If aktGenTol.TolName.ToUpper = m_SwAddin.gettoltool.GetOptions.OptGenTolRadChamfer.ToUpper Then
                 saveFirstselection = aktGenTol
             End If
         Next
@@ -956,7 +956,7 @@ Public Class UserPMPage
         leftAlign = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         controlOptions = swAddControlOptions_e.swControlOptions_Visible Or swAddControlOptions_e.swControlOptions_Enabled
 
-        pmpSepBitmap2 = groupTolSelection.AddControl(pmpSepBitmap1ID, CShort(controlType), "", CShort(leftAlign), controlOptions, "")
+        pmpSepBitmap2 = groupTolSelection.AddControl(pmpSepBitmap2ID, CShort(controlType), "", CShort(leftAlign), controlOptions, "")
         If Not pmpSepBitmap2 Is Nothing Then pmpSepBitmap2.SetBitmapByName(filestring, "")
 
         '****************************************************************
