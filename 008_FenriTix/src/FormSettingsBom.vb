@@ -69,7 +69,7 @@ Public Class FormSettingsBom
                 AnchorType = 4
         End Select
 
-        Select Case cmb_Type.SelectedItem.ToString
+        Select Case Convert.ToString(cmb_Type.SelectedItem)
             Case "indented"
                 BomType = 2
             Case "parts only"
@@ -78,6 +78,9 @@ Public Class FormSettingsBom
                 BomType = 3
             Case "flat"
                 BomType = 4
+            Case Else
+                ' No type chosen (flat is not offered before 2025): the stored type stays.
+                BomType = s.BomType
         End Select
 
         Select Case cmb_Numbering.SelectedItem.ToString

@@ -70,4 +70,25 @@ Public Class Faults
             Assert.Equal(6, Directory.GetFiles(Path.Combine(host.Folder, "out"), "*.slddrw").Length)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub BomSettingsSaveKeepsAFlatTypeThatTheVersionDoesNotOffer()
+        Using host As New Host("BomType=4")
+            host.Open("Bracket.sldprt", Host.Part("Default"))
+            host.Addin.ShowPMPSettings()
+            Dim failure As Exception = Nothing
+            host.DialogAction = Sub(form)
+                                    Try
+                                        CType(form, FormSettingsBom).btn_Save.PerformClick()
+                                    Catch ex As Exception
+                                        failure = ex
+                                        form.Close()
+                                    End Try
+                                End Sub
+            host.App.Pages.Single(Function(p) p.Shown).Control(host.Addin.ppage_settings.btn_bomTableSettingsID).Click()
+            Assert.Null(failure)
+            Assert.Equal(4, host.Addin.fenriTix.Settings.BomType)
+        End Using
+    End Sub
+
 End Class
