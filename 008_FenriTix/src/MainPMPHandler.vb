@@ -86,12 +86,13 @@ Public Class MainPMPHandler
             If addin.ppage_main.MyUserControl.SelectedNode.Count <> 0 Then
                 Dim prompt As String = ""
                 ' The warning appears only above 100: with 101 parts selected the warning line is
-                ' shown, with exactly 100 the question text is empty.
+                ' shown before the question, with exactly 100 only the question is shown.
                 If addin.ppage_main.MyUserControl.SelectedNode.Count > 100 Then
                     prompt = "Too many parts selected. Results may be unpredictable." & vbCrLf
                 Else
                     prompt = ""
                 End If
+                prompt &= "Export the selected parts?"
 
                 ' Only Yes arms the export. The export itself runs later in AfterClose.
                 If swApp.SendMsgToUser2(prompt, swMessageBoxIcon_e.swMbQuestion, swMessageBoxBtn_e.swMbYesNo) = swMessageBoxResult_e.swMbHitYes Then
