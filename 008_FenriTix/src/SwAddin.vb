@@ -89,7 +89,7 @@ Public Class SwAddin
             Dim hklm As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
             Dim hkcu As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
 
-            Dim keyname As String = $"KSWAddin{[t].GUID.ToString()}"
+            Dim keyname As String = $"SOFTWARE\SolidWorks\Addins\{{{[t].GUID.ToString()}}}"
             ' Writing under HKEY_LOCAL_MACHINE needs administrator rights. A failure here ends
             ' up in the general handler and the startup key is not written.
             Dim addinkey As Microsoft.Win32.RegistryKey = hklm.CreateSubKey(keyname)
@@ -98,7 +98,7 @@ Public Class SwAddin
             addinkey.SetValue($"Description", myAttribute.Description)
             addinkey.SetValue($"Title", myAttribute.Title)
 
-            keyname = $"Software\SolidWorks\AddInsStartup\{[t].GUID.ToString()}"
+            keyname = $"Software\SolidWorks\AddInsStartup\{{{[t].GUID.ToString()}}}"
             ' Written as a DWord, so the Boolean is stored as 1 or 0.
             hkcu.CreateSubKey(keyname).SetValue(Nothing, myAttribute.LoadAtStartup, Microsoft.Win32.RegistryValueKind.DWord)
         Catch nex As System.NullReferenceException
@@ -117,12 +117,12 @@ Public Class SwAddin
             Dim hklm As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
             Dim hkcu As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
 
-            Dim keyname As String = $"KSWAddin{[t].GUID.ToString()}"
+            Dim keyname As String = $"SOFTWARE\SolidWorks\Addins\{{{[t].GUID.ToString()}}}"
             ' DeleteSubKey throws when the key is missing, and then the HKCU key below is not
             ' deleted either.
             hklm.DeleteSubKey(keyname)
 
-            keyname = $"Software\SolidWorks\AddInsStartup\{[t].GUID.ToString()}"
+            keyname = $"Software\SolidWorks\AddInsStartup\{{{[t].GUID.ToString()}}}"
             hkcu.DeleteSubKey(keyname)
         Catch nex As System.NullReferenceException
             Console.WriteLine($"There may be a problem with the registry. This could be cause by an incorrect GUID incorrect entry in the addin description. {nex.Message}")

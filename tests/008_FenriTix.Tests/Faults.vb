@@ -91,4 +91,16 @@ Public Class Faults
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RegistrationWritesTheAddinAndStartupKeysOfTheHost()
+        Dim guid As String = "{" & GetType(SwAddin).GUID.ToString() & "}"
+        SwAddin.RegisterFunction(GetType(SwAddin))
+        Try
+            Assert.Equal("PT AutoDraw", Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\SolidWorks\Addins\" & guid, "Title", Nothing))
+            Assert.Equal(1, Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\SolidWorks\AddInsStartup\" & guid, "", Nothing))
+        Finally
+            SwAddin.UnregisterFunction(GetType(SwAddin))
+        End Try
+        Assert.Null(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\SolidWorks\Addins\" & guid))
+    End Sub
 End Class
