@@ -76,7 +76,7 @@ Partial Public Class AssemblyEventHandler
                     Me.userAddin.GetAutoExport.PrepareExport(saveType, FileName, ".sldasm", SwValues.swDocTYPE_e.swDocASSEMBLY)
                 End If
             Catch ex As Exception
-
+                Me.iSwApp.SendMsgToUser2("Auto export failed for " & FileName & ": " & ex.Message, CInt(swMessageBoxIcon_e.swMbWarning), CInt(swMessageBoxBtn_e.swMbOk))
             End Try
 
         End If
