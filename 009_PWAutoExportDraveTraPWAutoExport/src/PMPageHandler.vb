@@ -169,8 +169,12 @@ Public Class PMPageHandler
 
                 Dim oSFD As New SaveFileDialog
                 Dim sApplyUserInputMessage As String = String.Empty
-                ' The result is not checked, so the dialog still opens when applying fails.
-                userPage.ApplyUserInput(sApplyUserInputMessage)  ' Update user input variables for correct filename and output folder
+                ' When applying fails while the INI file exists, the error is shown and the dialog does
+                ' not open. With no INI file yet, the stored options go into the new file.
+                If Not userPage.ApplyUserInput(sApplyUserInputMessage) AndAlso IO.File.Exists(userPage.textFilename.Text) Then  ' Update user input variables for correct filename and output folder
+                    swApp.SendMsgToUser2(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name() & ": " & sApplyUserInputMessage, swMessageBoxIcon_e.swMbStop, swMessageBoxBtn_e.swMbOk)
+                    Exit Sub
+                End If
 
                 ' Use the current folder of the Options field for the initial folder
                 Try
