@@ -39,6 +39,7 @@ Partial Public Class PartEventHandler
                     Me.userAddin.GetAutoExport.PrepareExport(saveType, FileName, ".sldprt", SwValues.swDocTYPE_e.swDocPART)
                 End If
             Catch ex As Exception
+                Me.iSwApp.SendMsgToUser2("Auto export failed for " & FileName & ": " & ex.Message, CInt(swMessageBoxIcon_e.swMbWarning), CInt(swMessageBoxBtn_e.swMbOk))
             End Try
         End If
 
