@@ -177,7 +177,7 @@ Partial Public Class cOptions
             DrwPath = CStr(currentUserKey.GetValue("DrwPath", ""))
 
             PartExportFileDef = CStr(currentUserKey.GetValue("PartExportFileDef", "*.SLDPRT"))
-            AssExportFileDef = CStr(currentUserKey.GetValue("AssExportFileDef", "*.SLDPRT"))
+            AssExportFileDef = CStr(currentUserKey.GetValue("AssExportFileDef", "*.SLDASM"))
             DrwExportFileDef = CStr(currentUserKey.GetValue("DrwExportFileDef", "*.SLDDRW"))
 
             part_pathes_arr.Clear()
