@@ -264,6 +264,7 @@ Partial Public Class cOptions
             End If
             options.sheet_exclude_str = str
 
+            regkey.Close()
         End If
     End Sub
     ''' <summary>
@@ -290,6 +291,7 @@ Partial Public Class cOptions
             End If
             options.SaveAsmAsPartOptions = i
 
+            regkey.Close()
         End If
     End Sub
     ''' <summary>
@@ -375,6 +377,7 @@ Partial Public Class cOptions
                 End Try
             End If
             options.Orientation = i
+            regkey.Close()
         End If
     End Sub
 End Class
