@@ -193,6 +193,7 @@ Partial Public Class cOptions
                 End Try
             End If
             options.all_sheets = (dw_value <> 0)
+            keysave.Close()
         End If
     End Sub
 
