@@ -269,6 +269,7 @@ Partial Public Class cOptions
             Catch
             End Try
 
+            OptionsRegistryKey.Close()
         End If
 
     End Sub
@@ -473,6 +474,7 @@ Partial Public Class cOptions
             Catch
             End Try
 
+            OptionsRegistryKey.Close()
         End If
 
     End Sub
@@ -496,6 +498,7 @@ Partial Public Class cOptions
             Catch
             End Try
 
+            OptionsRegistryKey.Close()
         End If
 
     End Sub
@@ -558,6 +561,7 @@ Partial Public Class cOptions
             Catch
             End Try
 
+            OptionsRegistryKey.Close()
         End If
 
     End Sub
