@@ -99,6 +99,8 @@ Partial Public Class cOptions
             Catch
             End Try
 
+            ks.Close()
+
 
         End If
 
