@@ -89,6 +89,8 @@ Partial Public Class cOptions
                 ' A stored value that cannot convert to Integer, or any registry error, also ends
                 ' up here as False.
                 GetHideWarningOptions1 = False
+            Finally
+                If regKey IsNot Nothing Then regKey.Close()
             End Try
         End Get
     End Property
@@ -114,6 +116,8 @@ Partial Public Class cOptions
             Catch ex As Exception
             End Try
         Catch ex As Exception
+        Finally
+            If regKey IsNot Nothing Then regKey.Close()
         End Try
     End Sub
 
