@@ -50,8 +50,12 @@ Public Class myGroupBox
             maskRectF.Height = tSize.Height
 
             ' Filling the caption area with the back colour hides the border line behind the text.
-            e.Graphics.FillRectangle(New SolidBrush(Me.BackColor), maskRectF)
-            e.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), maskRectF)
+            Using backBrush As New SolidBrush(Me.BackColor)
+                e.Graphics.FillRectangle(backBrush, maskRectF)
+            End Using
+            Using foreBrush As New SolidBrush(Me.ForeColor)
+                e.Graphics.DrawString(Me.Text, Me.Font, foreBrush, maskRectF)
+            End Using
 
         End If
 
