@@ -332,6 +332,7 @@ Public Class DlgOptionsDXFDWG
             sheet_dialog.GetOptions(exp_dxf_.all_sheets, exp_dxf_.sheet_str, exp_dxf_.use_exclude_list, exp_dxf_.sheet_exclude_str)
 
         End If
+        sheet_dialog.Dispose()
     End Sub
 
     Private Sub CHECK_DXFDWGENDPOINTMERGING_CheckedChanged(sender As Object, e As EventArgs) _
