@@ -328,6 +328,7 @@ Partial Public Class cOptions
             End If
             e.dxfexpannotationviewfromsheetmetalparts = (Not (valsI = 0))
 
+            k.Close()
         End If
     End Sub
 
