@@ -243,7 +243,7 @@ Partial Class Export
         '
         'openFileDialogHtmlTemplate
         '
-        Me.openFileDialogHtmlTemplate.DefaultExt = "xlsx"
+        Me.openFileDialogHtmlTemplate.DefaultExt = "html"
         resources.ApplyResources(Me.openFileDialogHtmlTemplate, "openFileDialogHtmlTemplate")
         '
         'Export
