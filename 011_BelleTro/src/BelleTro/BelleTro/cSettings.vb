@@ -556,8 +556,11 @@ Public Class cSettings
 
                 file_list.Clear()
             End If
-            my_reg.Close()
         Catch
+        Finally
+            If my_reg IsNot Nothing Then
+                my_reg.Close()
+            End If
         End Try
     End Sub
     ''' <summary>
