@@ -219,6 +219,7 @@ nextpart:
                                                         CollectFiles(bCanceled, bgwWorker, args, lstResult, New IO.DirectoryInfo(strName), chbSubFolder.Checked, chbPart.Checked, chbLibFeat.Checked, chbAssem.Checked, chbDrawing.Checked)
                                                     End Sub
                     bgwWorker.ShowDialog()
+                    bgwWorker.Dispose()
                     bgwWorker = Nothing
 
 
