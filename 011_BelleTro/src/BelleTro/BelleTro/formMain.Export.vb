@@ -76,7 +76,7 @@ Partial Public Class formMain
                     If grid.Name = "dgvScanResults" Then
 
 
-                        If ii < grid.Columns.Count - 1 Then
+                        If ii < grid.Columns.Count - 1 AndAlso ii <> 1 Then
 
                             ' Backslashes become slashes and div blocks are flattened, so
                             ' "<div>a</div><div>b</div>" becomes "a<br>b". The pair must be
@@ -496,11 +496,14 @@ Partial Public Class formMain
         End If
 
 
+        Dim fileStream As System.IO.FileStream = Nothing
+        Dim writer As IO.StreamWriter = Nothing
+
         ' FileMode.Create overwrites an existing file of the same name.
         Try
 
             ' Dateistream anlegen
-            Dim fileStream As System.IO.FileStream = New System.IO.FileStream(filePath, IO.FileMode.Create)
+            fileStream = New System.IO.FileStream(filePath, IO.FileMode.Create)
 
             ' ungültiger dateistream
             If IsNothing(fileStream) Then
@@ -512,7 +515,7 @@ Partial Public Class formMain
             End If
 
             ' Writer 
-            Dim writer As IO.StreamWriter = New IO.StreamWriter(fileStream, System.Text.Encoding.UTF8)
+            writer = New IO.StreamWriter(fileStream, System.Text.Encoding.UTF8)
 
             ' ungültiger Writer
             If IsNothing(writer) Then
@@ -532,7 +535,7 @@ Partial Public Class formMain
             Next
 
             ' Removes the separator left after the last visible header.
-            line = line.TrimEnd(separator)
+            If Not String.IsNullOrEmpty(separator) AndAlso line.EndsWith(separator) Then line = line.Substring(0, line.Length - separator.Length)
 
             ' Spaltennamen schreiben
             writer.WriteLine(line)
@@ -705,6 +708,14 @@ Partial Public Class formMain
         Catch ex As Exception
 
             errortext = "Fehler beim schreiben der Datei " & ex.Message & vbCr & filePath
+            Try
+                If Not IsNothing(writer) Then writer.Close()
+            Catch
+            End Try
+            Try
+                If Not IsNothing(fileStream) Then fileStream.Close()
+            Catch
+            End Try
             Return False
 
         End Try
