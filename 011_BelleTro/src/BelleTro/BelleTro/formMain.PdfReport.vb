@@ -363,7 +363,7 @@ Partial Public Class formMain
             TableObj.Close()
 
         Catch ex As Exception
-            ErrText = "Error occured while creating the table. Error details: "
+            ErrText = "Error occured while creating the table. Error details: " & ex.Message
             Return False
         End Try
 
@@ -488,7 +488,7 @@ Partial Public Class formMain
             TableObj.Close()
 
         Catch ex As Exception
-            ErrText = "Error occured while creating the table. Error details: "
+            ErrText = "Error occured while creating the table. Error details: " & ex.Message
             Return False
         End Try
 
@@ -611,7 +611,7 @@ Partial Public Class formMain
             TableObj.Close()
 
         Catch ex As Exception
-            ErrText = "Error occured while creating the table. Error details: "
+            ErrText = "Error occured while creating the table. Error details: " & ex.Message
             Return False
         End Try
 
@@ -737,7 +737,7 @@ Partial Public Class formMain
             TableObj.Close()
 
         Catch ex As Exception
-            ErrText = "Error occured while creating the table. Error details: "
+            ErrText = "Error occured while creating the table. Error details: " & ex.Message
             Return False
         End Try
 
