@@ -47,6 +47,7 @@ Namespace BelleTro.BelleTro
                     aktivesArbeitsbuch = xlApp.Workbooks.Open(sourceFile)
                 Catch ex As Exception
                     ergebnislog = "exceldateiOeffnen: " + ex.Message
+                    xlApp.Quit()
                     ReleaseComObject(xlApp)
                     Return False
                 End Try
@@ -224,7 +225,7 @@ Namespace BelleTro.BelleTro
                         ' do nothing
                         sTest1 = ex.Message
                         success = True
-                        If count = 0 Then
+                        If count <= 1 Then
                             Throw
                         End If
                     End Try
@@ -250,7 +251,7 @@ Namespace BelleTro.BelleTro
                         ' do nothing
                         sTest1 = ex.Message
                         success = True
-                        If count = 0 Then
+                        If count <= 1 Then
                             Throw
                         End If
                     End Try
@@ -448,6 +449,7 @@ Namespace BelleTro.BelleTro
             If settingsForm.ShowDialog() = DialogResult.OK Then
                 _settings.WriteSettings()
             End If
+            settingsForm.Dispose()
 
         End Sub
 
