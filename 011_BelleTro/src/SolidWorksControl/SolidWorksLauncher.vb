@@ -6,14 +6,17 @@ Friend Module SolidWorksLauncher
 
         Dim pi As Process() = Nothing
         Dim i As Integer = 0
-        ' Any failure ends the loop; the count of processes killed so far is still returned.
+        ' A process that cannot be killed is skipped; the count of processes killed is returned.
         Try
             pi = Process.GetProcessesByName(nomeProc)
             If Not IsNothing(pi) Then
                 For j As Integer = 0 To pi.Length - 1
-                    pi(j).Kill()
+                    Try
+                        pi(j).Kill()
+                        i += 1
+                    Catch
+                    End Try
                     pi(j) = Nothing
-                    i += 1
                 Next
             End If
 
