@@ -106,7 +106,9 @@ Public Class COfficeOptions
                 ' The match is on the text stored in the named cell, not on the name itself. That
                 ' text is then resolved as a range on the active sheet, so it must be a name or
                 ' address valid there.
-                sMarkName = nam.RefersToRange.Value
+                Dim vMarkValue As Object = nam.RefersToRange.Value
+                If TypeOf vMarkValue Is System.Array Then Continue For
+                sMarkName = vMarkValue
                 Select Case sMarkName
                     Case "PosCol", "Pos"
                         xlrng = xlws.Range(sMarkName)
