@@ -263,13 +263,14 @@ Namespace PWInspect
                 ' Nothing, Replace throws before either field changes, so both keep their old
                 ' values.
                 Try
-                    ' This is stored before the parse, so "1,5 " is kept as "1.5". If the parse
-                    ' then fails (for example on "" or "1:2"), this field already holds the new
-                    ' text while OptBlockScaleDec keeps the previous number.
-                    m_BlockScale = Value.Replace(",", ".").Trim()
+                    ' This is stored only after the parse succeeds, so "1,5 " is kept as "1.5". If
+                    ' the parse fails (for example on "" or "1:2"), this field keeps its old text
+                    ' and OptBlockScaleDec keeps the previous number.
+                    Dim scaleText As String = Value.Replace(",", ".").Trim()
                     ' The invariant culture accepts only a dot as decimal separator, which is why
                     ' commas were replaced first. "1.5" gives 1.5 whatever the machine culture is.
-                    OptBlockScaleDec = Convert.ToDouble(m_BlockScale, Globalization.CultureInfo.InvariantCulture)
+                    OptBlockScaleDec = Convert.ToDouble(scaleText, Globalization.CultureInfo.InvariantCulture)
+                    m_BlockScale = scaleText
                 Catch ex As Exception
                 End Try
             End Set
@@ -277,7 +278,7 @@ Namespace PWInspect
         ''' <summary>
         ''' Holds the trimmed text with commas replaced by dots, not the raw input.
         ''' </summary>
-        Private m_BlockScale As String
+        Private m_BlockScale As String = ""
 
         ''' <summary>
         ''' Sortier-Reihenfolge
