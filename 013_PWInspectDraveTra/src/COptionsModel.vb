@@ -2023,37 +2023,37 @@ Public Class COptionsModel
         myRegKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(P_PW_KEY + P_REGKEY_APPLICATION + P_REGKEY_SOLIDWORKS + P_REGKEY_INSPECT_FORMATTING)
         If Not (myRegKey Is Nothing) Then
             Try
-                str = FormatDirectoryString(MyOptDimFormat)
+                str = FormatDirectoryStringNoBackslash(MyOptDimFormat)
                 myRegKey.SetValue(REG_ActiveDim, str, Microsoft.Win32.RegistryValueKind.String)
             Catch
             End Try
             Try
-                str = FormatDirectoryString(MyOptGTOLFormat)
+                str = FormatDirectoryStringNoBackslash(MyOptGTOLFormat)
                 myRegKey.SetValue(REG_ActiveTolGTOL, str, Microsoft.Win32.RegistryValueKind.String)
             Catch
             End Try
             Try
-                str = FormatDirectoryString(MyOptTextFormat)
+                str = FormatDirectoryStringNoBackslash(MyOptTextFormat)
                 myRegKey.SetValue(REG_ActiveText, str, Microsoft.Win32.RegistryValueKind.String)
             Catch
             End Try
             Try
-                str = FormatDirectoryString(MyOptSFFormat)
+                str = FormatDirectoryStringNoBackslash(MyOptSFFormat)
                 myRegKey.SetValue(REG_ActiveSF, str, Microsoft.Win32.RegistryValueKind.String)
             Catch
             End Try
             Try
-                str = FormatDirectoryString(MyOptDatumFormat)
+                str = FormatDirectoryStringNoBackslash(MyOptDatumFormat)
                 myRegKey.SetValue(REG_ActiveDatum, str, Microsoft.Win32.RegistryValueKind.String)
             Catch
             End Try
             Try
-                str = FormatDirectoryString(MyOptDatumTargetFormat)
+                str = FormatDirectoryStringNoBackslash(MyOptDatumTargetFormat)
                 myRegKey.SetValue(REG_ActiveDatumTarget, str, Microsoft.Win32.RegistryValueKind.String)
             Catch
             End Try
             Try
-                str = FormatDirectoryString(MyOptWeldFormat)
+                str = FormatDirectoryStringNoBackslash(MyOptWeldFormat)
                 myRegKey.SetValue(REG_ActiveWeld, str, Microsoft.Win32.RegistryValueKind.String)
             Catch
             End Try

@@ -159,6 +159,16 @@ Public Class Options
     End Sub
 
     <Fact>
+    Public Sub OkStoresTheModelFormatsAsTheyAre()
+        Using host As New Host()
+            Dim page = ShowModelOptions(host)
+            page.Close(True)
+            Assert.False(page.Shown, page.CloseError)
+            Assert.Equal("DP2", Registry.GetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\Formatting", "ActiveDimensions", Nothing))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ModelPageOpensAgainAfterOkWithAChosenGeneralToleranceTable()
         Using host As New Host()
             Dim page = ShowModelOptions(host)
