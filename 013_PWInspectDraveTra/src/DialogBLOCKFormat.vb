@@ -48,8 +48,8 @@ Public Class DialogBLOCKFormat
         m_activeTB = TextBox1
 
         ' only pos dialog 
-        Dim cP As Point = Me.PointToClient(System.Windows.Forms.Cursor.Position)
-        ' Places the dialog 10 pixels right of the converted cursor point and vertically centred
+        Dim cP As Point = System.Windows.Forms.Cursor.Position
+        ' Places the dialog 10 pixels right of the cursor's screen point and vertically centred
         ' on it. For example, a height of 300 puts the top 150 above that point.
         Me.Left = cP.X + 10
         Me.Top = CInt(cP.Y - Me.Size.Height / 2)
