@@ -67,7 +67,7 @@ Public Class DialogDATUMTARGETFormat
         ' The form's left edge goes 10 pixels right of the cursor point, and the form is centred
         ' vertically on it. For example, with the point at (200, 300) and a height of 400, Left is
         ' 210 and Top is 100.
-        Dim p2 As Point = PointToClient(Cursor.Position)
+        Dim p2 As Point = Cursor.Position
         Me.Left = p2.X + 10
         Me.Top = p2.Y - Me.Size.Height / 2
 
