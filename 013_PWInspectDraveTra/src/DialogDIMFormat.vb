@@ -61,7 +61,7 @@ Public Class DialogDIMFormat
 		' objControl is the box the placeholder buttons insert into; it is set here because the
 		' Focus call above may not raise GotFocus before the form is shown.
 		objControl = TextBox1
-		Dim pointPictureBox = PointToClient(System.Windows.Forms.Cursor.Position)
+		Dim pointPictureBox = System.Windows.Forms.Cursor.Position
 		' Puts the form 10 pixels right of the cursor point and centres it vertically on that
 		' point, e.g. point (300, 400) and height 200 give Left 310, Top 300.
 		Left = pointPictureBox.X + 10
