@@ -49,7 +49,7 @@ Partial Public Class DialogHTFormat
         scursor = TextBox1
         ' This places the dialog 10 px right of the mouse point and centres it on it vertically:
         ' for p.Y = 500 and height 300, Top = 350.
-        Dim p As Point = Me.PointToClient(Cursor.Position)
+        Dim p As Point = Cursor.Position
         Me.Left = p.X + 10
         Me.Top = p.Y - Me.Size.Height / 2
     End Sub
