@@ -71,7 +71,7 @@ Public Class DialogWELDFormat
         ThisTextBoxControl = TextBox1
 
         'Fenster an aktuellen Cursor andocken
-        Dim position = Me.PointToClient(Cursor.Position)
+        Dim position = Cursor.Position
         Me.Left = position.X + 10
         ' Height / 2 is a Double division and CInt rounds half to even, e.g. a height of 301 gives
         ' 150.5 and a shift of 150.
