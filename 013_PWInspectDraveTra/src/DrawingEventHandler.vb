@@ -159,7 +159,7 @@ Namespace PWInspect
         End Function
 
         ''' <summary>
-        ''' Returns True when GetSecondVDABlockname yields a non-empty name. That block is then
+        ''' Returns True when GetSecondVDABlockname yields a non-empty name that can be selected. That block is then
         ''' appended to the current selection (append flag True) so it is deleted along with the
         ''' rest. An empty name returns False.
         ''' </summary>
@@ -167,9 +167,9 @@ Namespace PWInspect
             Dim bDelete As Boolean = False
             Dim blockname As String = CStr(userAddin.pruefsym.GetSecondVDABlockname(swSketchBlockInst))
             If blockname <> "" Then
-                bDelete = True
-                If iDocument.Extension.SelectByID2(blockname, "", 0, 0, 0, True, 0, Nothing, 0) = False Then
-                    iDocument.Extension.SelectByID2(blockname, "", 0, 0, 0, True, 0, Nothing, 0)
+                bDelete = iDocument.Extension.SelectByID2(blockname, "", 0, 0, 0, True, 0, Nothing, 0)
+                If bDelete = False Then
+                    bDelete = iDocument.Extension.SelectByID2(blockname, "", 0, 0, 0, True, 0, Nothing, 0)
                 End If
             End If
             Return bDelete
