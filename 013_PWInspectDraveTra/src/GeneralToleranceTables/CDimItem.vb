@@ -177,7 +177,7 @@ Public Class CDimItem
             Return s
         End Get
         Set(ByVal Value As String)
-            m_Fit = ""
+            m_Fit = Value
         End Set
     End Property
 End Class
