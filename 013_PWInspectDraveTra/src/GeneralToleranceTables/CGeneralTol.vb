@@ -177,6 +177,7 @@ Public Class CGeneralTol
         ' UTF-16 when the file starts with a byte order mark. The separators U+2002, U+2003 and
         ' U+2009 are only read as such if the file's encoding holds them.
         tr = New StreamReader(sFilename, System.Text.Encoding.Default)
+        Try
         Dim sTemp As String = ""
         Dim pTable As Boolean = False
         sTemp = tr.ReadLine
@@ -185,13 +186,13 @@ Public Class CGeneralTol
         sTemp = sTemp.Trim
         Desc = ""
         ' Leading ";" lines are skipped first, then "#" directive lines are read. Both loops
-        ' expect non-empty lines until the first table line.
-        Do While (sTemp.Substring(0, 1) = ";")
+        ' expect non-empty lines until the first table line or the end of the file.
+        Do While (sTemp IsNot Nothing AndAlso sTemp.Substring(0, 1) = ";")
             sTemp = tr.ReadLine
             If sTemp IsNot Nothing Then sTemp = sTemp.Trim
         Loop
         ShowSpace = False
-        Do While (sTemp.Substring(0, 1) = "#")
+        Do While (sTemp IsNot Nothing AndAlso sTemp.Substring(0, 1) = "#")
 
             ' This matches anywhere in the line and ignores case, so "#ShowSpace" also sets the
             ' flag.
@@ -235,7 +236,9 @@ Public Class CGeneralTol
 
 
         Loop
-        tr.Close()
+        Finally
+            tr.Close()
+        End Try
 
     End Sub
 #Region "Конструктор"
