@@ -114,11 +114,11 @@ Module BoundingBoxHelpers
 
         Dim result As Object
         Dim bodies As Object
-        ' These start at zero, so the final box always contains the origin. A model with no
-        ' tessellated bodies therefore yields 0.
-        Dim maxX As Double, minX As Double
-        Dim maxY As Double, minY As Double
-        Dim maxZ As Double, minZ As Double
+        ' These start at the far ends of the Double range, so the final box holds only real
+        ' coordinates. A model with no tessellated bodies yields 0.
+        Dim maxX As Double = -1.79769313486231E+308, minX As Double = 1.79769313486231E+308
+        Dim maxY As Double = -1.79769313486231E+308, minY As Double = 1.79769313486231E+308
+        Dim maxZ As Double = -1.79769313486231E+308, minZ As Double = 1.79769313486231E+308
         ' Seeds lie at the far ends of the Double range, so the first real coordinate replaces
         ' them.
         Dim bodyMaxX As Double = -1.79769313486231E+308
@@ -146,9 +146,11 @@ Module BoundingBoxHelpers
             End If
         Next
         Dim extent(2) As Double
-        extent(0) = maxX - minX
-        extent(1) = maxY - minY
-        extent(2) = maxZ - minZ
+        If maxX >= minX Then
+            extent(0) = maxX - minX
+            extent(1) = maxY - minY
+            extent(2) = maxZ - minZ
+        End If
         result = Math.Sqrt(extent(0) * extent(0) + extent(1) * extent(1) + extent(2) * extent(2))
         Return result
     End Function
