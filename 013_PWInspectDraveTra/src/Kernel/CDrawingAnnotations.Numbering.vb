@@ -102,8 +102,8 @@ Partial Public Class CDrawingAnnotations
         Dim iLastCommaPos As Integer = Result.LastIndexOf(VBS & "<coma>")
         If iLastCommaPos > -1 Then
             Dim offSetResult As String = Result.Substring(0, iLastCommaPos)
-            If Result.Length > iLastCommaPos + 1 Then
-                offSetResult &= INSP_PRUEFBEMERKUNGNAME_BZ & Result.Substring(iLastCommaPos + 1)
+            If Result.Length > iLastCommaPos + (VBS & "<coma>").Length Then
+                offSetResult &= INSP_PRUEFBEMERKUNGNAME_BZ & Result.Substring(iLastCommaPos + (VBS & "<coma>").Length)
             End If
             Result = offSetResult
         End If
@@ -213,6 +213,8 @@ Partial Public Class CDrawingAnnotations
                         values(iSheet, iView, iPoint, 3) = 180 + Math.Atan(dRatio) * 180 / Math.PI
                     ElseIf dX < 0 And dY > 0 Then
                         values(iSheet, iView, iPoint, 3) = 360 - Math.Atan(dRatio) * 180 / Math.PI
+                    ElseIf bXNull And dY < 0 Then
+                        values(iSheet, iView, iPoint, 3) = 180.0
                     Else
                         values(iSheet, iView, iPoint, 3) = 0.0
                     End If
@@ -266,14 +268,20 @@ Partial Public Class CDrawingAnnotations
                                         tmp(1) = values(iSheet, iView, iPoint, 1)
                                         tmp(2) = values(iSheet, iView, iPoint, 2)
                                         tmp(3) = values(iSheet, iView, iPoint, 3)
+                                        tmp(4) = values(iSheet, iView, iPoint, 4)
+                                        tmp(5) = values(iSheet, iView, iPoint, 5)
                                         values(iSheet, iView, iPoint, 0) = values(iSheet, iView, iPoint + 1, 0)
                                         values(iSheet, iView, iPoint, 1) = values(iSheet, iView, iPoint + 1, 1)
                                         values(iSheet, iView, iPoint, 2) = values(iSheet, iView, iPoint + 1, 2)
                                         values(iSheet, iView, iPoint, 3) = values(iSheet, iView, iPoint + 1, 3)
+                                        values(iSheet, iView, iPoint, 4) = values(iSheet, iView, iPoint + 1, 4)
+                                        values(iSheet, iView, iPoint, 5) = values(iSheet, iView, iPoint + 1, 5)
                                         values(iSheet, iView, iPoint + 1, 0) = tmp(0)
                                         values(iSheet, iView, iPoint + 1, 1) = tmp(1)
                                         values(iSheet, iView, iPoint + 1, 2) = tmp(2)
                                         values(iSheet, iView, iPoint + 1, 3) = tmp(3)
+                                        values(iSheet, iView, iPoint + 1, 4) = tmp(4)
+                                        values(iSheet, iView, iPoint + 1, 5) = tmp(5)
                                     End If
                                 Next
                             Next
