@@ -335,7 +335,7 @@ Public Class CModelAnnotations
         ' Both dictionaries are emptied so balloons deleted since the last scan do not remain.
         m_SymbolAnnotations.Clear()
         m_CorruptSymbolAnnotations.Clear()
-        GetSymbolAnnotations()
+        CollectSymbolAnnotations = GetSymbolAnnotations()
 
     End Function
 
@@ -794,8 +794,8 @@ Public Class CModelAnnotations
 
         If Not IsNothing(aDict) Then
             If Not aDict.Count = 0 Then
-                Try
-                    For Each aPair As KeyValuePair(Of String, CAnnoData) In aDict
+                For Each aPair As KeyValuePair(Of String, CAnnoData) In aDict
+                    Try
 
                         Dim bValidData As Boolean = False
                         Dim bIsBasic As Boolean = False
@@ -808,8 +808,8 @@ Public Class CModelAnnotations
                                                     oDataItem)
                         ' ValidData, IsBasic and DataItem are overwritten on every call. The
                         ' stored position is the source annotation's, which CreateBalloon offsets
-                        ' from. An exception ends the loop, and later entries keep their previous
-                        ' values.
+                        ' from. An exception marks only that entry as invalid, and the loop goes
+                        ' on with the next one.
                         aPair.Value.ValidData = bValidData
                         aPair.Value.IsBasic = bIsBasic
                         aPair.Value.DataItem = oDataItem
@@ -818,10 +818,11 @@ Public Class CModelAnnotations
                         Dim sPos As Object = aPair.Value.AnnoObject.GetPosition
                         aPair.Value.Position = sPos
 
-                    Next
-                Catch ex As Exception
-                    Dim bDummy = ex.Message
-                End Try
+                    Catch ex As Exception
+                        aPair.Value.ValidData = False
+                        Dim bDummy = ex.Message
+                    End Try
+                Next
             End If
         End If
 
@@ -849,8 +850,8 @@ Public Class CModelAnnotations
             Exit Sub
         End If
 
-        ' An exception ends insertion, and names gathered up to then are not removed from the
-        ' dictionary.
+        ' An exception while creating a balloon drops only that entry. Any other exception ends
+        ' insertion, and names gathered up to then are not removed from the dictionary.
         Try
 
             Dim symbol_cnt As Integer = 0 'counts the added symbols
@@ -883,7 +884,13 @@ Public Class CModelAnnotations
                     Dim id As String = PWINSPECT_ANNOTATION_NAME_PREFIX & pair.Value.id.ToString & "_" & pair.Key
                     Dim oPos(2) As Double
                     oPos = pair.Value.Position
-                    If CreateBalloon(pair.Value.id, id, oPos) = False Then
+                    Dim bCreated As Boolean = False
+                    Try
+                        bCreated = CreateBalloon(pair.Value.id, id, oPos)
+                    Catch ex As Exception
+                        Dim bDummy = ex.Message
+                    End Try
+                    If bCreated = False Then
                         'Annotation could not be created so remove it
                         removedNames.Add(pair.Key)
                         Continue For
@@ -1288,7 +1295,7 @@ Public Class CModelAnnotations
                 ' but only while the balloon's id still equals the annotation's id.
                 If Not IsNothing(aData.AnnoObject) And aData.id = id Then
                     Dim oPos() As Double = aData.AnnoObject.GetPosition
-                    Dim dOffset As Double = GetAnnoHeight(aData.AnnoObject)
+                    Dim dOffset As Double = GetAnnoHeight(swAnnoSymbol)
                     oPos(0) -= dOffset
                     oPos(1) += dOffset
                     swAnnoSymbol.SetPosition2(oPos(0), oPos(1), oPos(2))
