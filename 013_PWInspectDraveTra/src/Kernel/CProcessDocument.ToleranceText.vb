@@ -60,7 +60,7 @@ Namespace PWInspect.Kernel
                                     If angleUnit = swAngleUnit_e.swDEGREES Then
                                         Dim valueText As String = tolText
                                         valueText = ConvertAngleToDecimal(tolText)
-                                        valueText = valueText.Replace(".", ",")
+                                        valueText = valueText.Replace(",", ".")
                                         maxTol = Convert.ToDouble(valueText, CultureInfo.InvariantCulture)
                                         minTol = -maxTol
                                         tolText = " (" & tolText
@@ -72,7 +72,7 @@ Namespace PWInspect.Kernel
                                         If angleUnit = swAngleUnit_e.swDEG_MIN Or angleUnit = swAngleUnit_e.swDEG_MIN_SEC Then
                                             Dim degText As String = tolText
                                             degText = ConvertAngleToDecimal(tolText)
-                                            degText = degText.Replace(".", ",")
+                                            degText = degText.Replace(",", ".")
                                             maxTol = Convert.ToDouble(degText, CultureInfo.InvariantCulture)
                                             minTol = -maxTol
                                             tolText = " (" & tolText
@@ -132,7 +132,7 @@ Namespace PWInspect.Kernel
                     Case swTolType_e.swTolMIN
                         tolText = " (MIN)"
                     Case swTolType_e.swTolMAX
-                        tolText = " (MIN)"
+                        tolText = " (MAX)"
                     Case swTolType_e.swTolMETRIC
                         fitText = ""
                         holeFit = Trim(callout.HoleFit)
