@@ -125,9 +125,9 @@ Namespace PWInspect.Kernel
                             line = Replace(line, "<ger_text>", item.GERText, 1, -1, CompareMethod.Text)
                             line = Replace(line, "<en_text>", item.ENText, 1, -1, CompareMethod.Text)
                             line = Replace(line, "<text_ext>", item.TextExt, 1, -1, CompareMethod.Text)
-                            ' Text compare ignores case, so this step already turns both "\N" and
-                            ' "\n" into CR LF.
-                            line = Replace(line, "\N", vbCrLf, 1, -1, CompareMethod.Text)
+                            ' Binary compare keeps case, so this step turns only "\N" into CR LF
+                            ' and leaves "\n" for the next step.
+                            line = Replace(line, "\N", vbCrLf, 1, -1, CompareMethod.Binary)
                             line = Replace(line, "\n", Chr(10), 1, -1, CompareMethod.Text)
                             line = Replace(line, "<instance_count>", instanceCount, 1, -1, CompareMethod.Text)
                             line = Replace(line, "<sample_size>", sampleSize, 1, -1, CompareMethod.Text)
