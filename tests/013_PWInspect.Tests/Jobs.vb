@@ -134,6 +134,18 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub InsertPlacesABalloonAtANoteWithADollarBeforeABar()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr $5 | each", .X = 0.2, .Y = 0.1})
+            Dim document = host.Open(drawing)
+            host.Addin.insertps()
+            Assert.Equal({"PS_B_Hexagon-1"}, document.Data.Sheets(0).Views(0).BlockInstances.Select(Function(b) b.Name))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ContextMenuInsertPlacesABalloonAtTheSelectedNote()
         Using host As New Host()
             InsertNotesOnly(host)

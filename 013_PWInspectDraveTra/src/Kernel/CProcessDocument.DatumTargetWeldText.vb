@@ -264,7 +264,7 @@ Partial Public Class CProcessDocument
             If startPos > -1 Then
                 Dim endPos As Integer = text.IndexOf(Chr(124), startPos + 1)
                 If endPos > -1 Then
-                    Dim markerPos As Integer = text.IndexOf(Chr(65533), startPos + 1)
+                    Dim markerPos As Integer = text.IndexOf(ChrW(65533), startPos + 1)
                     If markerPos > -1 AndAlso markerPos < endPos Then
                         ' The '|' is dropped together with the segment. The recursion then handles
                         ' the next '$', and each pass shortens the text, so it terminates.
