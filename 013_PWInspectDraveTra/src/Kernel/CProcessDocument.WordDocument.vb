@@ -201,7 +201,7 @@ Namespace PWInspect.Kernel
 					Try
 						Me.m_WordApp = CType(CreateObject(GetResourceString(49018), ""), Word.Application)
 					Catch exception2 As Exception
-						Throw New Exception(GetResourceString(49054) & exception.Message)
+						Throw New Exception(GetResourceString(49054) & exception2.Message)
 					End Try
 				End Try
 				If IsNothing(Me.m_WordApp) Then
