@@ -23,7 +23,7 @@ Namespace PWInspect.Kernel
             ' placeholders in the format resolve to empty strings.
             If l_ModelName <> "" Then
 
-                BlockItemx.ModelName = ""
+                BlockItemx.ModelName = ReferencedDocumentFileName
                 ' GetFileName keeps the extension, so Name is the file name with its extension,
                 ' not a bare block name.
                 BlockItemx.Name = System.IO.Path.GetFileName(l_ModelName)
