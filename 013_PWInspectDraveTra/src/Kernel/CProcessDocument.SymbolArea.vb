@@ -71,6 +71,7 @@ Partial Public Class CProcessDocument
             ' drawing view.
             propView = Doc.GetFirstView
             propView = propView.GetNextView
+            If propView Is Nothing Then Return lCountNotFound
             refModel = propView.ReferencedDocument
         Else
             refModel = propView.ReferencedDocument
@@ -130,7 +131,7 @@ Partial Public Class CProcessDocument
                     If Not modelPropMgr Is Nothing Then
                         For j = 0 To modelPropMgr.Count - 1
                             Try
-                                docProp = "configuration." & modelPropNames(j).ToUpper
+                                docProp = "CONFIGURATION." & modelPropNames(j).ToUpper
                                 If excelProp = docProp Then
                                     modelPropMgr.Get3(CType(modelPropNames(j), String), False, propertyValue, propertyValueReturn)
                                     oCell.Value = propertyValueReturn
@@ -144,7 +145,7 @@ Partial Public Class CProcessDocument
                     If Not configPropMgr Is Nothing Then
                         For j = 0 To configPropMgr.Count - 1
                             Try
-                                docProp = "configuration." & configPropNames(j).ToUpper
+                                docProp = "CONFIGURATION." & configPropNames(j).ToUpper
                                 If excelProp = docProp Then
                                     configPropMgr.Get3(CType(configPropNames(j), String), False, propertyValue, propertyValueReturn)
                                     oCell.Value = propertyValueReturn
@@ -157,27 +158,27 @@ Partial Public Class CProcessDocument
                     End If
                     'Buildtin- Properties
                     Try
-                        If excelProp = "builtin:numberofpages" Then
+                        If excelProp = "BUILTIN:NUMBEROFPAGES" Then
                             ' Summary info is read from the drawing itself, not from the
                             ' referenced model.
                             oCell.Value = swModel.SummaryInfo(0)
-                        ElseIf excelProp = "builtin:categories" Then
+                        ElseIf excelProp = "BUILTIN:CATEGORIES" Then
                             oCell.Value = swModel.SummaryInfo(1)
-                        ElseIf excelProp = "builtin:template" Then
+                        ElseIf excelProp = "BUILTIN:TEMPLATE" Then
                             oCell.Value = swModel.SummaryInfo(2)
-                        ElseIf excelProp = "builtin:manager" Then
+                        ElseIf excelProp = "BUILTIN:MANAGER" Then
                             oCell.Value = swModel.SummaryInfo(3)
-                        ElseIf excelProp = "builtin:revisionnumber" Then
+                        ElseIf excelProp = "BUILTIN:REVISIONNUMBER" Then
                             oCell.Value = swModel.SummaryInfo(4)
-                        ElseIf excelProp = "builtin:applicationname" Then
+                        ElseIf excelProp = "BUILTIN:APPLICATIONNAME" Then
                             oCell.Value = swModel.SummaryInfo(5)
-                        ElseIf excelProp = "builtin:author" Then
+                        ElseIf excelProp = "BUILTIN:AUTHOR" Then
                             oCell.Value = swModel.SummaryInfo(6)
-                        ElseIf excelProp = "builtin:title" Then
+                        ElseIf excelProp = "BUILTIN:TITLE" Then
                             oCell.Value = swModel.SummaryInfo(7)
-                        ElseIf excelProp = "builtin:subject" Then
+                        ElseIf excelProp = "BUILTIN:SUBJECT" Then
                             oCell.Value = swModel.SummaryInfo(8)
-                        ElseIf excelProp = "builtin:keywords" Then
+                        ElseIf excelProp = "BUILTIN:KEYWORDS" Then
                             oCell.Value = swModel.SummaryInfo(9)
                         End If
                     Catch ex As Exception
@@ -236,7 +237,9 @@ Partial Public Class CProcessDocument
                     xJEm9HuqM4().SendMsgToUser2("Beim Vergleichen der Größe der Symbolbereiche in Balloons und Stückliste sind Fehler aufgetretenFehlermeldung: " & eErrorMessage, eMsg.iError, eMsgSymbol.iBmpError)
                 End If
             End If
+            Return False
         End If
+        Return True
     End Function
 
     ''' <summary>
@@ -285,25 +288,25 @@ Partial Public Class CProcessDocument
                 Next
                 'Buildtin- Properties
                 Try
-                    If excelProp = "builtin:numberofpages" Then
+                    If excelProp = "BUILTIN:NUMBEROFPAGES" Then
                         oCell.Value = swModel.SummaryInfo(0)
-                    ElseIf excelProp = "builtin:categories" Then
+                    ElseIf excelProp = "BUILTIN:CATEGORIES" Then
                         oCell.Value = swModel.SummaryInfo(1)
-                    ElseIf excelProp = "builtin:template" Then
+                    ElseIf excelProp = "BUILTIN:TEMPLATE" Then
                         oCell.Value = swModel.SummaryInfo(2)
-                    ElseIf excelProp = "builtin:manager" Then
+                    ElseIf excelProp = "BUILTIN:MANAGER" Then
                         oCell.Value = swModel.SummaryInfo(3)
-                    ElseIf excelProp = "builtin:revisionnumber" Then
+                    ElseIf excelProp = "BUILTIN:REVISIONNUMBER" Then
                         oCell.Value = swModel.SummaryInfo(4)
-                    ElseIf excelProp = "builtin:applicationname" Then
+                    ElseIf excelProp = "BUILTIN:APPLICATIONNAME" Then
                         oCell.Value = swModel.SummaryInfo(5)
-                    ElseIf excelProp = "builtin:author" Then
+                    ElseIf excelProp = "BUILTIN:AUTHOR" Then
                         oCell.Value = swModel.SummaryInfo(6)
-                    ElseIf excelProp = "builtin:title" Then
+                    ElseIf excelProp = "BUILTIN:TITLE" Then
                         oCell.Value = swModel.SummaryInfo(7)
-                    ElseIf excelProp = "builtin:subject" Then
+                    ElseIf excelProp = "BUILTIN:SUBJECT" Then
                         oCell.Value = swModel.SummaryInfo(8)
-                    ElseIf excelProp = "builtin:keywords" Then
+                    ElseIf excelProp = "BUILTIN:KEYWORDS" Then
                         oCell.Value = swModel.SummaryInfo(9)
                     End If
                 Catch ex As Exception
