@@ -341,7 +341,7 @@ Partial Public Class CProcessDocument
 				End If
 			End If
 			'Cancel all doing
-			Exit Function
+			Return True
 		End If
 
 		Dim mannos As CModelAnnotations = New CModelAnnotations(Me, swApp, swDoc, InspectSymbAssignFromSheet, StyleFile, StyleName, m_OptionsModel)
@@ -415,9 +415,10 @@ Partial Public Class CProcessDocument
 	#Region " Referenzen absetzen in das Merkmal "
 	Private Sub SetReferences(d As Dictionary(Of String, CAnnoData))
 		If m_OptionsModel.ExportMDS Then
-			' Returning here also skips the support-list step below whenever ExportMDS is set.
-			If IsNothing(zRUmPEpVKa) OrElse IsNothing(Q6emnum2DN) Then Return
-			SetTestMethods(d, zRUmPEpVKa, Q6emnum2DN)
+			' Without loaded MDS arrays only the MDS step is skipped; the support-list step below still runs.
+			If Not IsNothing(zRUmPEpVKa) AndAlso Not IsNothing(Q6emnum2DN) Then
+				SetTestMethods(d, zRUmPEpVKa, Q6emnum2DN)
+			End If
 		End If
 
 		If m_OptionsModel.ExportSupportListReference AndAlso Not IsNothing(uPEmrdN68a) AndAlso Not IsNothing(xpnmz2qIoX) Then
