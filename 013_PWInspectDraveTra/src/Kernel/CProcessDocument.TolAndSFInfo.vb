@@ -70,8 +70,8 @@ Partial Public Class CProcessDocument
                 Dim l As Integer
                 l = swsubSF.GetSymbolSurfaceTexture()
                 SFItemx.Text = SFItemx.Text + ";" + SFarray(l, langindex)
-                SFItemx.SFGERText = SFItemx.SFGERText + ";" + SFarray(l, 0)
-                SFItemx.SFENText = SFItemx.SFENText + ";" + SFarray(l, 1)
+                SFItemx.SFGERText = SFarray(SFType, 0) + ";" + SFarray(l, 0)
+                SFItemx.SFENText = SFarray(SFType, 1) + ";" + SFarray(l, 1)
             Case 9
                 SFItemx.Text = SFarray(SFType, langindex)
                 SFItemx.SFGERText = SFarray(SFType, 0)
