@@ -717,6 +717,7 @@ Partial Public Class CProcessDocument
                         maxx = Math.Max(CDbl(xrot + textwidth), maxx)
                         maxy = Math.Max(CDbl(yrot + textheight), maxy)
                     Next
+                    textFont.Dispose()
                     ' The minimum corner is turned back by textangle and moved to the annotation
                     ' position to give sheet coordinates.
                     posx = minx * Math.Cos(textangle) - miny * Math.Sin(textangle)
