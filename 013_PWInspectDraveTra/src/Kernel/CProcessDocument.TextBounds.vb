@@ -79,6 +79,7 @@ Partial Public Class CProcessDocument
             PT_(0) = aX0_ + _locationXY(0)
             PT_(1) = bY0_ + _locationXY(1)
             WD_ = MX_ - min_ : HG_ = MY_ - my
+            fnt_.Dispose()
 
         End If
 
@@ -132,6 +133,7 @@ Partial Public Class CProcessDocument
             PT_(0) = aX0_ + _locationXY(0)
             PT_(1) = bY0_ + _locationXY(1)
             WD_ = MX_ - min_ : HG_ = MY_ - my
+            fnt_.Dispose()
 
         End If
 
@@ -185,6 +187,7 @@ Partial Public Class CProcessDocument
             PT_(0) = aX0_ + _locationXY(0)
             PT_(1) = bY0_ + _locationXY(1)
             WD_ = MX_ - min_ : HG_ = MY_ - my
+            fnt_.Dispose()
 
         End If
 
@@ -238,6 +241,7 @@ Partial Public Class CProcessDocument
             PT_(0) = aX0_ + _locationXY(0)
             PT_(1) = bY0_ + _locationXY(1)
             WD_ = MX_ - min_ : HG_ = MY_ - my
+            fnt_.Dispose()
 
         End If
 
