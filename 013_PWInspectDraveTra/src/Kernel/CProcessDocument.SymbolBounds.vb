@@ -300,6 +300,9 @@ Namespace PWInspect.Kernel
             ' Lines that share no endpoint with another line are dropped before measuring, so they
             ' cannot stretch the box.
             RemoveIsolatedLines(lines)
+            If lines.Count = 0 Then
+                Return False
+            End If
             Dim minX As Double = 10000
             Dim minY As Double = 10000
             Dim maxX As Double = -10000
