@@ -454,16 +454,16 @@ Partial Public Class CProcessDocument
             ' With all four texts set, for example "1", "2", "3", "4", out becomes "1 / 2 / 3 /
             ' 4".
             Dim out As String = oWeld.WELDLeftTextAbove
-            If Not String.IsNullOrEmpty(out) Then
-                out &= " / "
-            End If
             If Not String.IsNullOrEmpty(oWeld.WELDLeftTextBelow) Then
-                out &= oWeld.WELDLeftTextBelow & " / "
+                If Not String.IsNullOrEmpty(out) Then out &= " / "
+                out &= oWeld.WELDLeftTextBelow
             End If
             If Not String.IsNullOrEmpty(oWeld.WELDRightTextAbove) Then
-                out &= oWeld.WELDRightTextAbove & " / "
+                If Not String.IsNullOrEmpty(out) Then out &= " / "
+                out &= oWeld.WELDRightTextAbove
             End If
             If Not String.IsNullOrEmpty(oWeld.WELDRightTextBelow) Then
+                If Not String.IsNullOrEmpty(out) Then out &= " / "
                 out &= oWeld.WELDRightTextBelow
             End If
             pureTXT &= out
