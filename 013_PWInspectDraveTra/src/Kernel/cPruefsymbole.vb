@@ -501,7 +501,7 @@ Namespace PWInspect.Kernel
                 End If
 
             End If
-            InsertRebuildBlock = True
+            InsertRebuildBlock = is_Selected AndAlso InsertRebuildBlock
 
         End Function
 
@@ -970,7 +970,7 @@ Namespace PWInspect.Kernel
             Dim brokenview As Boolean = False
             BrokenViewData.isbrokenview = False
             ' A broken view is only offered for unbreaking in this branch. The positioning below
-            ' runs only in the Else branch, that is, for views that are not broken.
+            ' runs only for views that are not broken, or that were just unbroken.
             If Not IsNothing(View) AndAlso View.IsBroken Then
                 brokenview = True
                 If g_bSilentBatchMode = False Then
@@ -981,7 +981,8 @@ Namespace PWInspect.Kernel
                         BrokenViewData.isbrokenview = False
                     End If
                 End If
-            Else
+            End If
+            If IsNothing(View) OrElse Not View.IsBroken Then
                 If BrokenViewData.isbrokenview Then
 
                     If View IsNot Nothing Then
