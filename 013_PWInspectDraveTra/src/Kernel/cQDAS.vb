@@ -215,17 +215,19 @@ Public Class cQDAS
 
     ''' <summary>
     ''' Encoding.Default is the system ANSI code page, and lines end in CRLF. Any exception is
-    ''' swallowed, so the caller gets no sign that the file was not written.
+    ''' passed on to the caller, so a file that was not written does not go unnoticed.
     ''' </summary>
     Private Sub writeAsciiFile(fn As String, list_file As List(Of String))
         Try
-            Dim sw As New System.IO.StreamWriter(fn, False, Text.Encoding.Default)
-            sw.NewLine = vbNewLine
-            For Each s In list_file
-                sw.WriteLine(s)
-            Next
-            sw.Close()
+            Using sw As New System.IO.StreamWriter(fn, False, Text.Encoding.Default)
+                sw.NewLine = vbNewLine
+                For Each s In list_file
+                    sw.WriteLine(s)
+                Next
+                sw.Close()
+            End Using
         Catch
+            Throw
         End Try
     End Sub
 
