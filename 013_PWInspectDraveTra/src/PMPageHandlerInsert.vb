@@ -62,8 +62,7 @@ Public Class PMPageHandlerInsert
         ' options and places no marks.
         If reason = swPropertyManagerPageCloseReasons_e.swPropertyManagerPageClose_Okay Then
             swModel = addin.SwApp.ActiveDoc
-            ' The cast requires the active document to be a drawing, because GetFirstView below
-            ' needs the DrawingDoc.
+            ' The cast requires the active document to be a drawing.
             swDrawing = swModel
             selMgr = swModel.SelectionManager
             ' The count comes from the page's selection box, but the objects come from the
@@ -88,10 +87,10 @@ Public Class PMPageHandlerInsert
                         If boolstatus Then
                             Debug.Print("  - Auswahl: " & markstr & " | " & typStr)
                             ' A selected break line is not a drawing view. It is replaced by the
-                            ' drawing's first view, which is the sheet, so the list passed to
+                            ' drawing view that owns it, so the list passed to
                             ' InsertPruefsymbole holds only View objects.
                             If typStr = "BREAKLINE" Then
-                                objSel = swDrawing.GetFirstView
+                                objSel = selMgr.GetSelectedObjectsDrawingView2(i, 1)
                             End If
                             listSelView.Add(objSel)
                         End If
