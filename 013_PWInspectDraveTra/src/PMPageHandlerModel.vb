@@ -235,8 +235,8 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
     End Function
     
     ''' <summary>
-    ''' Table changes store the table name and refill the matching class box. Class changes store
-    ''' only the index.
+    ''' Table changes store the table name, refill the matching class box and store its index. Class
+    ''' changes store only the index.
     ''' </summary>
     Sub OnComboboxSelectionChanged(ByVal id As Integer, ByVal item As Integer) Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9.OnComboboxSelectionChanged
         Dim opt As COptionsModel = swaddin1.pruefsym.GetOptionsModel
@@ -247,12 +247,15 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                 ' Changing the table refills the class box next to it.
                 opt.OptGenTolLinear = .pmpCBTolLin.item(.pmpCBTolLin.CurrentSelection)
                 bOK = SetCBClass(opt.OptGenTolLinear, .pmpCBTolLinClass)
+                opt.OptGenTolLinClass = .pmpCBTolLinClass.CurrentSelection
             ElseIf id = .pmpCBTolRadChamferID Then
                 opt.OptGenTolRadChamfer = .pmpCBTolRadChamfer.item(.pmpCBTolRadChamfer.CurrentSelection)
                 bOK = SetCBClass(opt.OptGenTolRadChamfer, .pmpCBTolRadChamferClass)
+                opt.OptGenTolRadChamferClass = .pmpCBTolRadChamferClass.CurrentSelection
             ElseIf id = .pmpCBTolAngularID Then
                 opt.OptGenTolAngular = .pmpCBTolAngular.item(.pmpCBTolAngular.CurrentSelection)
                 bOK = SetCBClass(opt.OptGenTolAngular, .pmpCBTolAngularClass)
+                opt.OptGenTolAngClass = .pmpCBTolAngularClass.CurrentSelection
             ElseIf id = .pmpCBTolLinClassID Then
                 ' Tolerance classes are stored as the selected index, not as text. The index only
                 ' has meaning for the table currently chosen.
@@ -424,6 +427,8 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
             swaddin1.pruefsym.GetOptionsModel.OptExcelExportFilenameTemplate = swaddin1.getppageModel.pmpTextBoxExcelExportFilenameTemplate.Text
             swaddin1.pruefsym.GetOptionsModel.OptWordExportFilenameTemplate = swaddin1.getppageModel.pmpTextBoxWordExportFilenameTemplate.Text
             swaddin1.pruefsym.GetOptionsModel.OptOutputFolder = swaddin1.getppageModel.pmpTextOutputFolder.Text
+            swaddin1.pruefsym.GetOptionsModel.OptDatumTargetFormat = swaddin1.getppageModel.pmpTextBoxDatumTargetFormat.Text
+            swaddin1.pruefsym.GetOptionsModel.OptWeldFormat = swaddin1.getppageModel.pmpTextBoxWeldFormat.Text
             'Prüfen, ob der Verzeichnisname existiert, es sei denn, es soll Dokumentverzeichnis verwendet werden
             If swaddin1.getppageModel.pmpCheckUseDocumentOutputFolder.Checked = False Then
                 If IO.Directory.Exists(swaddin1.pruefsym.GetOptionsModel.OptOutputFolder) = False Then
@@ -463,7 +468,9 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                     templateOpenFileDialog = New OpenFileDialog
                     ' The dialog opens in the folder of the template currently stored in the
                     ' model, not in the folder of the text box content.
-                    templateOpenFileDialog.InitialDirectory = System.IO.Path.GetDirectoryName(opt.OptXLSTemplate)
+                    If Not String.IsNullOrEmpty(opt.OptXLSTemplate) Then
+                        templateOpenFileDialog.InitialDirectory = System.IO.Path.GetDirectoryName(opt.OptXLSTemplate)
+                    End If
                     TemplateFilter = STRING_XLT_FILE_FILTER_XLT_XLS
                     templateOpenFileDialog.Filter = TXTXLSTEMPLATES & TEMPLATEFILTER
                     templateOpenFileDialog.FilterIndex = 1
@@ -473,7 +480,9 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                     End If
                 Case .pmpButtonPathWordtemplateID
                     templateOpenFileDialog = New OpenFileDialog
-                    templateOpenFileDialog.InitialDirectory = System.IO.Path.GetDirectoryName(opt.OptWordTemplate)
+                    If Not String.IsNullOrEmpty(opt.OptWordTemplate) Then
+                        templateOpenFileDialog.InitialDirectory = System.IO.Path.GetDirectoryName(opt.OptWordTemplate)
+                    End If
                     TemplateFilter = STRING_WORD_FILE_FILTER
                     templateOpenFileDialog.Filter = TXTWORDTEMPLATES & TEMPLATEFILTER
                     templateOpenFileDialog.FilterIndex = 1
@@ -483,7 +492,9 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                     End If
                 Case .pmpButtonQDASMapFileID
                     outputOpenFileDialog = New OpenFileDialog
-                    outputOpenFileDialog.InitialDirectory = System.IO.Path.GetDirectoryName(opt.OptQDASMappingFile)
+                    If Not String.IsNullOrEmpty(opt.OptQDASMappingFile) Then
+                        outputOpenFileDialog.InitialDirectory = System.IO.Path.GetDirectoryName(opt.OptQDASMappingFile)
+                    End If
                     outputOpenFileDialog.Filter = TXTMAPPINGFILE & MAPPINGFILTER
                     outputOpenFileDialog.FilterIndex = 1
                     If (outputOpenFileDialog.ShowDialog() = DialogResult.OK) Then
@@ -511,6 +522,7 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                         opt.OptQDASExportFilenameTemplate = actPFD.FileformatDef
                         .pmpTextBoxQDASExportFilenameTemplate.Text = actPFD.FileformatDef
                     End If
+                    actPFD.Dispose()
 
                 Case .pmpButtonExcelExportFilenameTemplateID
                     FileformatDefs = New List(Of String)
@@ -522,6 +534,7 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                         opt.OptExcelExportFilenameTemplate = actPFD.FileformatDef
                         .pmpTextBoxExcelExportFilenameTemplate.Text = actPFD.FileformatDef
                     End If
+                    actPFD.Dispose()
                 Case .pmpButtonWordExportFilenameTemplateID
                     FileformatDefs = New List(Of String)
                     FileformatDefs.Add(FormatNameWordFileTyp)
@@ -532,6 +545,7 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                         opt.OptWordExportFilenameTemplate = actPFD.FileformatDef
                         .pmpTextBoxWordExportFilenameTemplate.Text = actPFD.FileformatDef
                     End If
+                    actPFD.Dispose()
 
                 Case .pmpBButtonBemFormateditID
                     ' Each format dialog edits a copy of the row text. Only OK writes it back to
@@ -542,6 +556,7 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                         opt.OptDimFormat = actBDF.rowtext
                         .pmpTextBoxDimFormat.Text = actBDF.rowtext
                     End If
+                    actBDF.Dispose()
                 Case .pmpBButtonGTOLFormatEditID
                     Dim actGTOLF As DialogGTOLFormat = New DialogGTOLFormat(True)
                     actGTOLF.rowtext = .pmpTextBoxGTOLFormat.Text
@@ -549,6 +564,7 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                         opt.OptGTOLFormat = actGTOLF.rowtext
                         .pmpTextBoxGTOLFormat.Text = actGTOLF.rowtext
                     End If
+                    actGTOLF.Dispose()
                 Case .pmpBButtonTextFormatEditID
                     Dim actTF As DialogTextFormat = New DialogTextFormat(True)
                     actTF.rowtext = .pmpTextBoxTextFormat.Text
@@ -556,6 +572,7 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                         opt.OptTextFormat = actTF.rowtext
                         .pmpTextBoxTextFormat.Text = actTF.rowtext
                     End If
+                    actTF.Dispose()
                 Case .pmpBButtonFinishFormatEditID
                     Dim actSFF As DialogSFFormat = New DialogSFFormat(True)
                     actSFF.rowtext = .pmpTextBoxFinishFormat.Text
@@ -563,6 +580,7 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                         opt.OptSFFormat = actSFF.rowtext
                         .pmpTextBoxFinishFormat.Text = actSFF.rowtext
                     End If
+                    actSFF.Dispose()
                 Case .pmpBButtonDatumFormatEditID
                     Dim actDF As DialogDATUMFormat = New DialogDATUMFormat(True)
                     actDF.rowtext = .pmpTextBoxDatumFormat.Text
@@ -570,6 +588,7 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                         opt.OptDatumFormat = actDF.rowtext
                         .pmpTextBoxDatumFormat.Text = actDF.rowtext
                     End If
+                    actDF.Dispose()
                 Case .pmpBButtonDatumTargetFormatEditID
                     Dim actDD As DialogDATUMTARGETFormat = New DialogDATUMTARGETFormat(True)
                     actDD.rowtext = .pmpTextBoxDatumTargetFormat.Text
@@ -577,6 +596,7 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                         opt.OptDatumTargetFormat = actDD.rowtext
                         .pmpTextBoxDatumTargetFormat.Text = actDD.rowtext
                     End If
+                    actDD.Dispose()
                 Case .pmpBButtonWeldFormatEditID
                     Dim actSG As DialogWELDFormat = New DialogWELDFormat(True)
                     actSG.rowtext = .pmpTextBoxWeldFormat.Text
@@ -584,6 +604,7 @@ Implements SolidWorks.Interop.swpublished.PropertyManagerPage2Handler9
                         opt.OptWeldFormat = actSG.rowtext
                         .pmpTextBoxWeldFormat.Text = actSG.rowtext
                     End If
+                    actSG.Dispose()
                 ' All six balloon shape buttons share one handler that picks the shape and clears
                 ' the others.
                 Case .pmpBButtonPSForm1ID, .pmpBButtonPSForm2ID, .pmpBButtonPSForm3ID, .pmpBButtonPSForm4ID, .pmpBButtonPSForm5ID, .pmpBButtonPSForm6ID

@@ -194,4 +194,29 @@ Public Class Options
             Assert.Equal({"f", "m"}, page.Control(29).Items)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ModelPageOkKeepsTheTypedDatumTargetAndWeldFormats()
+        Using host As New Host()
+            Dim page = ShowModelOptions(host)
+            page.Control(116).Type("DT@X")
+            page.Control(118).Type("WELD@Y")
+            page.Close(True)
+            Assert.False(page.Shown, page.CloseError)
+            Assert.Equal("DT@X", host.Addin.pruefsym.GetOptionsModel.OptDatumTargetFormat)
+            Assert.Equal("WELD@Y", host.Addin.pruefsym.GetOptionsModel.OptWeldFormat)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ModelPageStoresTheClassShownAfterATableWithFewerClassesWasChosen()
+        Using host As New Host("SHOP42DIM(fine,medium,coarse).txt", OwnLinearTable)
+            Dim page = ShowModelOptions(host)
+            page.Control(24).Choose(page.Control(24).Items.IndexOf("SHOP42DIM"))
+            page.Control(25).Choose(2)
+            page.Control(24).Choose(page.Control(24).Items.IndexOf("ISO2768DIM"))
+            Assert.Equal(0, CInt(page.Control(25).CurrentSelection))
+            Assert.Equal("0", host.Addin.pruefsym.GetOptionsModel.OptGenTolLinClass)
+        End Using
+    End Sub
 End Class
