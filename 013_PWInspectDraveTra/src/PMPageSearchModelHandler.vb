@@ -67,8 +67,8 @@ Public Class PMPageSearchModelHandler
             Swin.pruefsym.GetOptions().writesettings()
         End If
 
-        Swin.getppageSearch.ValidSymbols.Clear()
-        Swin.getppageSearch.InvalidSymbols.Clear()
+        Swin.getppageSearchModel.ValidSymbols.Clear()
+        Swin.getppageSearchModel.InvalidSymbols.Clear()
     End Sub
 
     Public Sub OnComboboxEditChanged(ByVal Id As Integer, ByVal Text As String) Implements PropertyManagerPage2Handler9.OnComboboxEditChanged
