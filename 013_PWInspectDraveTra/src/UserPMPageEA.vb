@@ -18,6 +18,7 @@ Namespace PWInspect
 		''' </summary>
 		Private bsetvalueX As Boolean
 		Private dMaxSpaceValue As Double
+		Private oSpaceDoc As SolidWorks.Interop.sldworks.ModelDoc2
 
 		Private pmpgDimEleGroup1 As SolidWorks.Interop.sldworks.PropertyManagerPageGroup
 		Private pmpgDimEleGroupPGL2 As SolidWorks.Interop.sldworks.PropertyManagerPageGroup
@@ -303,6 +304,7 @@ Namespace PWInspect
 								End If
 							End If
 						Else
+							pgen = Nothing
 							pmpgDimEleGroupPGL2.Visible = False
 						End If
 					Else
@@ -320,13 +322,14 @@ Namespace PWInspect
 						
 						If (pgen.ShowSpace) Then
 							' The cached spacing is kept across Show calls and recomputed only
-							' when the model has unsaved changes or nothing is cached yet. Init
-							' clears the cache.
-							If oDoc.GetSaveFlag Then
+							' when the model has unsaved changes, is another model, or nothing is
+							' cached yet. Init clears the cache.
+							If oDoc.GetSaveFlag OrElse Not (oDoc Is oSpaceDoc) Then
 								bsetvalueX = False
 							End If
 							If Not bsetvalueX Then
 								dMaxSpaceValue = SpaceCalculation.GetMaxSpace(oDoc)
+								oSpaceDoc = oDoc
 								bsetvalueX = True
 							End If
 							pmpEASpaceLabel.Visible = True
