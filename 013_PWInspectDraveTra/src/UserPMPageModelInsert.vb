@@ -129,7 +129,7 @@ Namespace PWInspect
                 Return retVal
             End If
 
-            Dim iFeature As SolidWorks.Interop.sldworks.Feature
+            Dim iFeature As SolidWorks.Interop.sldworks.AnnotationView
             Dim i As Integer
             Dim swnotes As Object
             If swModel.Extension.AnnotationViewCount = 0 Then

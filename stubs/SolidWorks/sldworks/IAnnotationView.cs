@@ -5,5 +5,6 @@ namespace SolidWorks.Interop.sldworks
     {
         int AnnotationCount { get; }
         object GetAnnotations2(bool IncludeSuppressed, int Filter, bool IncludeHidden = false, bool IncludeInvisibleAnnotations = false);
+        string Name { get; set; }
     }
 }
