@@ -200,8 +200,8 @@ Public Class UserPMPageSearch
             ' The last "(" must lie before the last " (Sheet:", or the entry is rejected. The
             ' caption is the text between them; the trimmed text before "(" is split at the first
             ' "]" into position and sheet name.
-            Dim laengeAktSpalte As Integer = sTmp.LastIndexOf("(")
             Dim lengeVorgaengerSpalte As Integer = sTmp.LastIndexOf(" (Sheet:")
+            Dim laengeAktSpalte As Integer = If(lengeVorgaengerSpalte >= 0, sTmp.LastIndexOf("("c, lengeVorgaengerSpalte), -1)
 
 
             If laengeAktSpalte = -1 Or lengeVorgaengerSpalte = -1 Or laengeAktSpalte >= lengeVorgaengerSpalte Then
