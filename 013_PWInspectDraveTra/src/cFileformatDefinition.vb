@@ -132,7 +132,7 @@ Namespace PWInspect
     Private Function ConvertStringToText(sSymbol As String) As String
       If String.IsNullOrEmpty(sSymbol) Then Return String.Empty
       Try
-        Dim ma As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(sSymbol, "(?<=\{).+?(?=\})")
+        Dim ma As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(sSymbol, "^\{?(.+?)\}?$", System.Text.RegularExpressions.RegexOptions.Singleline)
         ' A matching key returns its name, an unknown key returns the input unchanged, and
         ' everything else, including errors, returns "??".
         If ma.Success AndAlso ma.Groups.Count = 2 Then

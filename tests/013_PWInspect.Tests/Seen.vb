@@ -40,4 +40,10 @@ Public Class Seen
             Assert.Single(page.Groups, Function(g) g.Id = 6)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub GtolModifyingSymbolsResolveToTheirNames()
+        Dim item As New CGTOLItem("")
+        Assert.Equal("0.1{BEREICHSMODIFIKATOR_ZKZ}{Text:0000}", item.ResolveModifyingSymbols("0.1{Text:0085}{Text:0000}"))
+    End Sub
 End Class
