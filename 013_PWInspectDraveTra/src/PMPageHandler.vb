@@ -656,12 +656,15 @@ Namespace PWInspect
                         ' SetCBClass looks the table up by the combo entry and stores its full name.
                         Options.OptGenTolLinear = .pmpCBTolLin.Item(.pmpCBTolLin.CurrentSelection)
                         status = SetCBClass(Options.OptGenTolLinear, .pmpCBTolLinClass)
+                        Options.OptGenTolLinClass = .pmpCBTolLinClass.CurrentSelection
                     Case .pmpCBTolRadChamferID
                         Options.OptGenTolRadChamfer = .pmpCBTolRadChamfer.Item(.pmpCBTolRadChamfer.CurrentSelection)
                         status = SetCBClass(Options.OptGenTolRadChamfer, .pmpCBTolRadChamferClass)
+                        Options.OptGenTolRadChamferClass = .pmpCBTolRadChamferClass.CurrentSelection
                     Case .pmpCBTolAngularID
                         Options.OptGenTolAngular = .pmpCBTolAngular.Item(.pmpCBTolAngular.CurrentSelection)
                         status = SetCBClass(Options.OptGenTolAngular, .pmpCBTolAngularClass)
+                        Options.OptGenTolAngClass = .pmpCBTolAngularClass.CurrentSelection
                     Case .pmpCBTolLinClassID
                         ' Classes are stored as the combo index, not as the class name, so they
                         ' depend on the order of TolClasses.
