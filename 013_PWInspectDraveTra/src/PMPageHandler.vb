@@ -782,6 +782,10 @@ Namespace PWInspect
                         Options.OptSFFormat = .pmpTextBoxFinishFormat.Text
                     Case .pmpTextBoxDatumFormatID
                         Options.OptDatumFormat = .pmpTextBoxDatumFormat.Text
+                    Case .pmpTextBoxDatumTargetFormatID
+                        Options.OptDatumTargetFormat = .pmpTextBoxDatumTargetFormat.Text
+                    Case .pmpTextBoxWeldFormatID
+                        Options.OptWeldFormat = .pmpTextBoxWeldFormat.Text
                     Case .pmpTextBoxOLEFormatID
                         Options.OptOLEFormat = .pmpTextBoxOLEFormat.Text
                     Case .pmpTextBoxBlockFormatID

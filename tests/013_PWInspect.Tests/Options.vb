@@ -53,6 +53,18 @@ Public Class Options
     End Sub
 
     <Fact>
+    Public Sub OkKeepsTheTypedDatumTargetAndWeldFormats()
+        Using host As New Host()
+            Dim page = ShowDrawingOptions(host)
+            page.Control(125).Type("DT@X")
+            page.Control(127).Type("WELD@Y")
+            page.Close(True)
+            Assert.Equal("DT@X", host.Addin.pruefsym.GetOptions.OptDatumTargetFormat)
+            Assert.Equal("WELD@Y", host.Addin.pruefsym.GetOptions.OptWeldFormat)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CancelPutsTheDrawingOptionsBack()
         Using host As New Host()
             Dim page = ShowDrawingOptions(host)
