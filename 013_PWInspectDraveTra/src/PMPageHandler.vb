@@ -301,6 +301,7 @@ Namespace PWInspect
                             Options.OptQDASExportFilenameTemplate = ofd.FileformatDef
                             .pmpTextBoxQDASExportFilenameTemplate.Text = ofd.FileformatDef
                         End If
+                        ofd.Dispose()
                     Case .pmpButtonExcelExportFilenameTemplateID
                         Dim AutotextList As New List(Of String)
                         AutotextList.Add("$part.name()")
@@ -313,6 +314,7 @@ Namespace PWInspect
                             Options.OptExcelExportFilenameTemplate = ofd.FileformatDef
                             .pmpTextBoxExcelExportFilenameTemplate.Text = ofd.FileformatDef
                         End If
+                        ofd.Dispose()
                     Case .pmpButtonWordExportFilenameTemplateID
                         Dim AutotextList As New List(Of String)
                         AutotextList.Add("$part.name()")
@@ -325,6 +327,7 @@ Namespace PWInspect
                             Options.OptWordExportFilenameTemplate = ofd.FileformatDef
                             .pmpTextBoxWordExportFilenameTemplate.Text = ofd.FileformatDef
                         End If
+                        ofd.Dispose()
                         'inspection on XLS, Word und QDASE export
                         'insection show a dialog for string/number values
                     Case .pmpBButtonBemFormateditID
@@ -337,6 +340,7 @@ Namespace PWInspect
                             Options.OptDimFormat = dlg.rowtext
                             .pmpTextBoxDimFormat.Text = Options.OptDimFormat
                         End If
+                        dlg.Dispose()
                     Case .pmpBButtonGTOLFormatEditID
                         Dim dlg As New DialogGTOLFormat(False)
                         dlg.rowtext = .pmpTextBoxGTOLFormat.Text
@@ -344,6 +348,7 @@ Namespace PWInspect
                             Options.OptGTOLFormat = dlg.rowtext
                             .pmpTextBoxGTOLFormat.Text = Options.OptGTOLFormat
                         End If
+                        dlg.Dispose()
                     Case .pmpBButtonTextFormatEditID
                         Dim dlg As New DialogTextFormat(False)
                         dlg.rowtext = .pmpTextBoxTextFormat.Text
@@ -351,6 +356,7 @@ Namespace PWInspect
                             Options.OptTextFormat = dlg.rowtext
                             .pmpTextBoxTextFormat.Text = Options.OptTextFormat
                         End If
+                        dlg.Dispose()
                     Case .pmpBButtonFinishFormatEditID
                         Dim dlg As New DialogSFFormat(False)
                         dlg.rowtext = .pmpTextBoxFinishFormat.Text
@@ -358,6 +364,7 @@ Namespace PWInspect
                             Options.OptSFFormat = dlg.rowtext
                             .pmpTextBoxFinishFormat.Text = Options.OptSFFormat
                         End If
+                        dlg.Dispose()
                     Case .pmpBButtonDatumFormatEditID
                         Dim dlg As New DialogDATUMFormat(False)
                         dlg.rowtext = .pmpTextBoxDatumFormat.Text
@@ -365,6 +372,7 @@ Namespace PWInspect
                             Options.OptDatumFormat = dlg.rowtext
                             .pmpTextBoxDatumFormat.Text = Options.OptDatumFormat
                         End If
+                        dlg.Dispose()
                     Case .pmpBButtonDatumTargetFormatEditID
                         Dim dlg As New DialogDATUMTARGETFormat(False)
                         dlg.rowtext = .pmpTextBoxDatumTargetFormat.Text
@@ -372,6 +380,7 @@ Namespace PWInspect
                             Options.OptDatumTargetFormat = dlg.rowtext
                             .pmpTextBoxDatumTargetFormat.Text = Options.OptDatumTargetFormat
                         End If
+                        dlg.Dispose()
                     Case .pmpBButtonWeldFormatEditID
                         Dim dlg As New DialogWELDFormat(False)
                         dlg.rowtext = .pmpTextBoxWeldFormat.Text
@@ -379,6 +388,7 @@ Namespace PWInspect
                             Options.OptWeldFormat = dlg.rowtext
                             .pmpTextBoxWeldFormat.Text = Options.OptWeldFormat
                         End If
+                        dlg.Dispose()
                     Case .pmpBButtonBlockFormatEditID
                         Dim dlg As New DialogBLOCKFormat()
                         dlg.rowtext = .pmpTextBoxBlockFormat.Text
@@ -386,6 +396,7 @@ Namespace PWInspect
                             Options.OptBlockFormat = dlg.rowtext
                             .pmpTextBoxBlockFormat.Text = Options.OptBlockFormat
                         End If
+                        dlg.Dispose()
                     Case .pmpBButtonHoletableFormatEditID
                         Dim dlg As New DialogHTFormat()
                         dlg.rowtext = .pmpTextBoxHoletableFormat.Text
@@ -393,6 +404,7 @@ Namespace PWInspect
                             Options.OptHoleTableFormat = dlg.rowtext
                             .pmpTextBoxHoletableFormat.Text = Options.OptHoleTableFormat
                         End If
+                        dlg.Dispose()
                     Case .pmpBButtonOLEFormatEditID
                         Dim dlg As New DialogOLEFormat()
                         dlg.rowtext = .pmpTextBoxOLEFormat.Text
@@ -400,6 +412,7 @@ Namespace PWInspect
                             Options.OptOLEFormat = dlg.rowtext
                             .pmpTextBoxOLEFormat.Text = Options.OptOLEFormat
                         End If
+                        dlg.Dispose()
                         'insection  callouts look
                     Case .pmpBButtonPSForm1ID, .pmpBButtonPSForm2ID, .pmpBButtonPSForm3ID, _
                         .pmpBButtonPSForm4ID, .pmpBButtonPSForm5ID, .pmpBButtonPSForm6ID
