@@ -205,7 +205,7 @@ Namespace PWToleranceTable.DraveTra.PWToleranceTable
 
             controlType = swPropertyManagerPageControlType_e.swControlType_BitmapButton ' Bitmap button and no label
             alignType = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
-            option3 = Group1.AddControl(option3ID, controlType, LocalizedStrings.IDS_PMP_BOTTOMLEFT_CAPTION, alignType, options, LocalizedStrings.IDS_PMP_BOTTOMLEFT_CAPTION)
+            option3 = Group1.AddControl(option3ID, controlType, LocalizedStrings.IDS_PMP_BOTTOMLEFT_CAPTION, alignType, options, LocalizedStrings.IDS_PMP_BOTTOMLEFT_TIP)
             option3.Height = 80
             option3.Width = 10
             If option3 IsNot Nothing Then
