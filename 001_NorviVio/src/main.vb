@@ -156,10 +156,10 @@ Partial Public Class main
                         ' LNR1 to LNR4 instead of xmlarray, and further lines stored for it are
                         ' not written.
                         If akttab = 0 And spalte = 1 And VorlageBlatt <> "laufnummer" Then
-                            WriterDestination.WriteLine("          zeile1=" & Chr(34) & LNR1.Text & Chr(34))
-                            WriterDestination.WriteLine("          zeile2=" & Chr(34) & LNR2.Text & Chr(34))
-                            WriterDestination.WriteLine("          zeile3=" & Chr(34) & LNR3.Text & Chr(34))
-                            WriterDestination.WriteLine("          zeile4=" & Chr(34) & LNR4.Text & Chr(34))
+                            WriterDestination.WriteLine("          zeile1=" & Chr(34) & Replace(LNR1.Text, vbNewLine, "<CR>") & Chr(34))
+                            WriterDestination.WriteLine("          zeile2=" & Chr(34) & Replace(LNR2.Text, vbNewLine, "<CR>") & Chr(34))
+                            WriterDestination.WriteLine("          zeile3=" & Chr(34) & Replace(LNR3.Text, vbNewLine, "<CR>") & Chr(34))
+                            WriterDestination.WriteLine("          zeile4=" & Chr(34) & Replace(LNR4.Text, vbNewLine, "<CR>") & Chr(34))
                             WriterDestination.WriteLine("        >")
                             WriterDestination.WriteLine("        </pulldown>")
                             WriterDestination.WriteLine("    </feld>")
@@ -169,7 +169,7 @@ Partial Public Class main
                             ' to the bound lets Next end the loop.
                             For zeile = 6 To xmlarray_dim2
                                 If xmlarray(spalte, zeile) <> "" Then
-                                    WriterDestination.WriteLine("          zeile" & (zeile - 5) & "=" & Chr(34) & xmlarray(spalte, zeile) & Chr(34))
+                                    WriterDestination.WriteLine("          zeile" & (zeile - 5) & "=" & Chr(34) & Replace(xmlarray(spalte, zeile), vbNewLine, "<CR>") & Chr(34))
                                 Else
                                     zeile = xmlarray_dim2 'abbruch inner_loop
                                 End If
@@ -467,7 +467,7 @@ Partial Public Class main
             ' its pulldown holds a value.
             leere_alle_felder()
             ' lade_Daten reads SelectedTab. A file without any feld line leaves no tab, and
-            ' SelectedTab is then Nothing.
+            ' lade_Daten then loads nothing.
             lade_Daten()
             LaufnummerFeld(True)
             ' Shows the sheet name of the first field.
@@ -489,6 +489,9 @@ Partial Public Class main
     Sub lade_Daten()
         Dim i, j As Integer
 
+        If TabControl1.SelectedTab Is Nothing Then
+            Exit Sub
+        End If
         If VorlageBlatt <> "laufnummer" Then
             j = -1 'SMP-Daten
             ' Rows 1 to 200 are the field rows, matching xmlarray_dim1; row 0 is never a field.

@@ -286,7 +286,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                     dCoords = CalcCompToOrigin(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dCoords, coordInfo.swCoordSysFeat)
                     coordInfo.sCoordSysName = coordInfo.swCoordSysFeat.Name
                 Else
-                    dCoords = CalcCompToAssem(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dRawCoords)
+                    dCoords = CalcCompToAssem(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dCoords)
                 End If
             Else
                 If coordInfo.swCoordSysFeat IsNot Nothing Then
@@ -358,7 +358,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                     dCoords = CalcCompToOrigin(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dCoords, coordInfo.swCoordSysFeat)
                     coordInfo.sCoordSysName = coordInfo.swCoordSysFeat.Name
                 Else
-                    dCoords = CalcCompToAssem(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dRawCoords)
+                    dCoords = CalcCompToAssem(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dCoords)
                 End If
             Else
                 If coordInfo.swCoordSysFeat IsNot Nothing Then
@@ -440,7 +440,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                     dCoords = CalcCompToOrigin(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dCoords, coordInfo.swCoordSysFeat)
                     coordInfo.sCoordSysName = coordInfo.swCoordSysFeat.Name
                 Else
-                    dCoords = CalcCompToAssem(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dRawCoords)
+                    dCoords = CalcCompToAssem(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dCoords)
                 End If
             Else
                 If coordInfo.swCoordSysFeat IsNot Nothing Then
@@ -475,7 +475,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                     dCoords = CalcCompToOrigin(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dCoords, coordInfo.swCoordSysFeat)
                     coordInfo.sCoordSysName = coordInfo.swCoordSysFeat.Name
                 Else
-                    dCoords = CalcCompToAssem(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dRawCoords)
+                    dCoords = CalcCompToAssem(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dCoords)
                 End If
             Else
                 If coordInfo.swCoordSysFeat IsNot Nothing Then
@@ -914,7 +914,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                     CurveParams(0) = dStartParams(0)
                     CurveParams(1) = dStartParams(1)
                     CurveParams(2) = dStartParams(2)
-                    Dim dEndParams() As Double = CalcSketchToModel(oSwApp, swModel, New Double() {CurveParams(0), CurveParams(1), CurveParams(2)}, swsketch)
+                    Dim dEndParams() As Double = CalcSketchToModel(oSwApp, swModel, New Double() {CurveParams(3), CurveParams(4), CurveParams(5)}, swsketch)
                     CurveParams(3) = dEndParams(0)
                     CurveParams(4) = dEndParams(1)
                     CurveParams(5) = dEndParams(2)
@@ -1100,7 +1100,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                     CurveParams(0) = dStartParams(0)
                     CurveParams(1) = dStartParams(1)
                     CurveParams(2) = dStartParams(2)
-                    Dim dEndParams() As Double = CalcSketchToModel(oSwApp, swModel, New Double() {CurveParams(0), CurveParams(1), CurveParams(2)}, swsketch)
+                    Dim dEndParams() As Double = CalcSketchToModel(oSwApp, swModel, New Double() {CurveParams(3), CurveParams(4), CurveParams(5)}, swsketch)
                     CurveParams(3) = dEndParams(0)
                     CurveParams(4) = dEndParams(1)
                     CurveParams(5) = dEndParams(2)

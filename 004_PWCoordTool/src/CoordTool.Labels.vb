@@ -17,7 +17,6 @@ Partial Public Class CoordTool
         Dim aoNewrows As New List(Of String())
         Dim oxOleObjects As Object
         Dim oOleObject As SwOLEObject
-        Dim cNumber As Long
         Dim sEmbeddedOcmName As String = String.Empty
         Dim bOcmIsEmbedded As Boolean = False
 
@@ -38,7 +37,7 @@ Partial Public Class CoordTool
         End If
         oOleObject = Nothing
         If bOcmIsEmbedded Then
-            oxOleObjects = ctModelDoc.Extension.GetOLEObjects(cNumber)
+            oxOleObjects = ctModelDoc.Extension.GetOLEObjects(swOleObjectOptions_e.swOleObjectOptions_GetAll)
             If oxOleObjects IsNot Nothing Then
                 Dim oleIterator As SwOLEObject = Nothing
                 ' The loop does not stop at the first hit, so the last OLE object whose buffer
@@ -116,8 +115,8 @@ Partial Public Class CoordTool
                     ' fileContent comes from the model's meta file where there is one (else from
                     ' dataFileName), while the points are read from dataFileName.
                     fileContent = File.ReadAllText(If(File.Exists(ctPathstring(ctModelDoc)), ctPathstring(ctModelDoc), dataFileName))
-                    Dim fReadPoints As New FileStream(dataFileName, FileMode.Open)
-                    Dim sReadPoints As New StreamReader(fReadPoints)
+                    Using fReadPoints As New FileStream(dataFileName, FileMode.Open)
+                    Using sReadPoints As New StreamReader(fReadPoints)
                     Dim Zeile = ""
                     Dim sTrenner() As String = Nothing
                     Dim iSection As Integer = 0
@@ -142,6 +141,8 @@ Partial Public Class CoordTool
                     End While
                     sReadPoints.Close()
                     fReadPoints.Close()
+                    End Using
+                    End Using
                     Try
                         ' The meta file is deleted once it has been read. If the delete fails, it
                         ' is ignored and the rows are still returned.

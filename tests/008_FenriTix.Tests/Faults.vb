@@ -70,4 +70,37 @@ Public Class Faults
             Assert.Equal(6, Directory.GetFiles(Path.Combine(host.Folder, "out"), "*.slddrw").Length)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub BomSettingsSaveKeepsAFlatTypeThatTheVersionDoesNotOffer()
+        Using host As New Host("BomType=4")
+            host.Open("Bracket.sldprt", Host.Part("Default"))
+            host.Addin.ShowPMPSettings()
+            Dim failure As Exception = Nothing
+            host.DialogAction = Sub(form)
+                                    Try
+                                        CType(form, FormSettingsBom).btn_Save.PerformClick()
+                                    Catch ex As Exception
+                                        failure = ex
+                                        form.Close()
+                                    End Try
+                                End Sub
+            host.App.Pages.Single(Function(p) p.Shown).Control(host.Addin.ppage_settings.btn_bomTableSettingsID).Click()
+            Assert.Null(failure)
+            Assert.Equal(4, host.Addin.fenriTix.Settings.BomType)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RegistrationWritesTheAddinAndStartupKeysOfTheHost()
+        Dim guid As String = "{" & GetType(SwAddin).GUID.ToString() & "}"
+        SwAddin.RegisterFunction(GetType(SwAddin))
+        Try
+            Assert.Equal("PT AutoDraw", Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\SolidWorks\Addins\" & guid, "Title", Nothing))
+            Assert.Equal(1, Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\SolidWorks\AddInsStartup\" & guid, "", Nothing))
+        Finally
+            SwAddin.UnregisterFunction(GetType(SwAddin))
+        End Try
+        Assert.Null(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\SolidWorks\Addins\" & guid))
+    End Sub
 End Class

@@ -134,6 +134,18 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub InsertPlacesABalloonAtANoteWithADollarBeforeABar()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr $5 | each", .X = 0.2, .Y = 0.1})
+            Dim document = host.Open(drawing)
+            host.Addin.insertps()
+            Assert.Equal({"PS_B_Hexagon-1"}, document.Data.Sheets(0).Views(0).BlockInstances.Select(Function(b) b.Name))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ContextMenuInsertPlacesABalloonAtTheSelectedNote()
         Using host As New Host()
             InsertNotesOnly(host)
@@ -174,6 +186,21 @@ Public Class Jobs
             host.Addin.insertps()
             Assert.Equal({"[Sheet1]", "", "1" & vbTab & vbTab & "Deburr"}, File.ReadAllLines(Path.Combine(host.Folder, "Document0_Document0_Inspection.xls")))
             Assert.DoesNotContain(host.App.Messages, Function(m) m.StartsWith("MSGPRUEFPLAN") AndAlso m <> "MSGPRUEFPLANMSGPROCESSED")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InsertWritesTheExcelPlanOfATemplateWithAPrintArea()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Export", "UseXLS", 1)
+            host.Addin.pruefsym.GetOptions.readsettings()
+            File.WriteAllLines(Path.Combine(host.Folder, "PWInspect.xlt"), {"[Sheet1]", "[:Names]", "Print_Area" & vbTab & "Sheet1!$A$1:$E$20"})
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            host.Open(drawing)
+            host.Addin.insertps()
+            Assert.Contains("1" & vbTab & vbTab & "Deburr", File.ReadAllLines(Path.Combine(host.Folder, "Document0_Document0_Inspection.xls")))
         End Using
     End Sub
 

@@ -53,6 +53,18 @@ Public Class Options
     End Sub
 
     <Fact>
+    Public Sub OkKeepsTheTypedDatumTargetAndWeldFormats()
+        Using host As New Host()
+            Dim page = ShowDrawingOptions(host)
+            page.Control(125).Type("DT@X")
+            page.Control(127).Type("WELD@Y")
+            page.Close(True)
+            Assert.Equal("DT@X", host.Addin.pruefsym.GetOptions.OptDatumTargetFormat)
+            Assert.Equal("WELD@Y", host.Addin.pruefsym.GetOptions.OptWeldFormat)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CancelPutsTheDrawingOptionsBack()
         Using host As New Host()
             Dim page = ShowDrawingOptions(host)
@@ -159,6 +171,16 @@ Public Class Options
     End Sub
 
     <Fact>
+    Public Sub OkStoresTheModelFormatsAsTheyAre()
+        Using host As New Host()
+            Dim page = ShowModelOptions(host)
+            page.Close(True)
+            Assert.False(page.Shown, page.CloseError)
+            Assert.Equal("DP2", Registry.GetValue("HKEY_CURRENT_USER\" & Host.ModelOptionsKey & "\Formatting", "ActiveDimensions", Nothing))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ModelPageOpensAgainAfterOkWithAChosenGeneralToleranceTable()
         Using host As New Host()
             Dim page = ShowModelOptions(host)
@@ -182,6 +204,31 @@ Public Class Options
             Assert.Equal({"f", "m"}, page.Control(27).Items)
             Assert.Equal({"ISO2768ANG"}, page.Control(28).Items)
             Assert.Equal({"f", "m"}, page.Control(29).Items)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ModelPageOkKeepsTheTypedDatumTargetAndWeldFormats()
+        Using host As New Host()
+            Dim page = ShowModelOptions(host)
+            page.Control(116).Type("DT@X")
+            page.Control(118).Type("WELD@Y")
+            page.Close(True)
+            Assert.False(page.Shown, page.CloseError)
+            Assert.Equal("DT@X", host.Addin.pruefsym.GetOptionsModel.OptDatumTargetFormat)
+            Assert.Equal("WELD@Y", host.Addin.pruefsym.GetOptionsModel.OptWeldFormat)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ModelPageStoresTheClassShownAfterATableWithFewerClassesWasChosen()
+        Using host As New Host("SHOP42DIM(fine,medium,coarse).txt", OwnLinearTable)
+            Dim page = ShowModelOptions(host)
+            page.Control(24).Choose(page.Control(24).Items.IndexOf("SHOP42DIM"))
+            page.Control(25).Choose(2)
+            page.Control(24).Choose(page.Control(24).Items.IndexOf("ISO2768DIM"))
+            Assert.Equal(0, CInt(page.Control(25).CurrentSelection))
+            Assert.Equal("0", host.Addin.pruefsym.GetOptionsModel.OptGenTolLinClass)
         End Using
     End Sub
 End Class
