@@ -20,7 +20,7 @@ Public Class Form_MainUpdateCutList
     Dim swModeldocX As ModelDoc2
     Dim swPartx As PartDoc
     Dim swModelDoc As ModelDoc2
-    Dim mpublishedName As String
+    Dim parentConfigName As String
     Declare Function GetPrivateProfileInt& Lib "kernel32" Alias "GetPrivateProfileIntA" (ByVal lpApplicationName$, ByVal lpKeyName$, ByVal nDefault&, ByVal lpFileName$)
     Declare Function PathRemoveFileSpec& Lib "shlwapi" Alias "PathRemoveFileSpecA" (ByVal pPath$)
     Declare Function PathRemoveExtension& Lib "shlwapi" Alias "PathRemoveExtensionA" (ByVal pPath$)
@@ -115,7 +115,7 @@ Public Class Form_MainUpdateCutList
             Exit Function
         End If 'GetIniLong
 
-        Dim DoRun As Boolean = True
+        Dim useDefaults As Boolean = True
 
         ' 0 asks the user, 1 copies the default properties, 2 copies per configuration, and any
         ' other value ends without a message.
@@ -129,42 +129,42 @@ Public Class Form_MainUpdateCutList
                     Exit Function
                 End If
                 If frmup.RadioButton2.Checked = True Then
-                    DoRun = False
+                    useDefaults = False
                 End If
                 frmup = Nothing
             Case 1
-                DoRun = True
+                useDefaults = True
             Case 2
-                DoRun = False
+                useDefaults = False
             Case Else
                 Exit Function
         End Select
 
-        Dim opublishedname As Feature
-        opublishedname = swModeldocX.FirstFeature
+        Dim swFeature As Feature
+        swFeature = swModeldocX.FirstFeature
 
         Dim nchg As Integer = 0
 
         ' Only top-level features and their direct sub-features are searched for cut-list folders.
-        Do While Not opublishedname Is Nothing
+        Do While Not swFeature Is Nothing
             Dim oSubFeature As Feature
-            oSubFeature = opublishedname.GetFirstSubFeature
+            oSubFeature = swFeature.GetFirstSubFeature
 
             Do While Not oSubFeature Is Nothing
                 If oSubFeature.GetTypeName = "CutListFolder" Then
                     ' The first failed item stops the whole run, and no count is shown.
-                    If UpdateCutListItems(oSubFeature, nchg, DoRun) = False Then Exit Function
+                    If UpdateCutListItems(oSubFeature, nchg, useDefaults) = False Then Exit Function
                 End If
                 oSubFeature = oSubFeature.GetNextSubFeature
             Loop
-            opublishedname = opublishedname.GetNextFeature
+            swFeature = swFeature.GetNextFeature
         Loop
         MsgBox(nchg & " ITEMS have been updated.")
         Return 0
     End Function
 
 
-    Private Function UpdateCutListItems(ByVal sfeature As Feature, ByRef nchg As Integer, ByVal bODefault As Boolean) As Boolean
+    Private Function UpdateCutListItems(ByVal sfeature As Feature, ByRef nchg As Integer, ByVal useDefaults As Boolean) As Boolean
 
         ' The handler sits after the Return True, so it runs only when an error is raised.
         On Error GoTo Errorhandler
@@ -204,16 +204,16 @@ Public Class Form_MainUpdateCutList
                     If myFeatx.GetTypeName = "PartFolder" Then
                         'get Parent Part and config
                         Dim parentDoc As ModelDoc2 = Nothing
-                        If GetParentInfoCutListItem(myFeatx, parentDoc, mpublishedName) = False Then
+                        If GetParentInfoCutListItem(myFeatx, parentDoc, parentConfigName) = False Then
                             Exit Function
                         End If
                         ' When defaults are chosen, the empty configuration name makes the copy
                         ' read the parent's file-level properties instead of the configuration's.
-                        If bODefault Then
-                            mpublishedName = ""
+                        If useDefaults Then
+                            parentConfigName = ""
                         End If
                         If parentDoc IsNot Nothing Then
-                            Dim copied As Boolean = GetCustProp(sfeature.CustomPropertyManager, parentDoc, mpublishedName, nchg)
+                            Dim copied As Boolean = GetCustProp(sfeature.CustomPropertyManager, parentDoc, parentConfigName, nchg)
                             If Not parentDoc.Visible Then swApp.CloseDoc(parentDoc.GetTitle)
                             If copied = False Then
                                 Exit Function
@@ -245,18 +245,18 @@ errorhandler:
         Dim swRefModel As ModelDoc2
         Dim swRefActiveDocErrors As Long
         Dim swRefActiveDocWarnings As Long
-        Dim refFileOpenError As Long
+        Dim openOptions As Long
         Dim ReferenceFilePath As String
 
         On Error GoTo Errorhandler
 
         GetParentInfoCutListItem = False
-        Dim tempPartLoc As String = ""
+        Dim referenceConfigName As String = ""
         ' With no external reference this returns True without changing the ByRef outputs.
         If pFeature.ListExternalFileReferencesCount = 0 Then
             Return True
         End If
-        pFeature.ListExternalFileReferences2(pathNames, fileNames, refConfigs, featNames, isRolledBack, suppStates, lockStates, pathNamesCount, tempPartLoc)
+        pFeature.ListExternalFileReferences2(pathNames, fileNames, refConfigs, featNames, isRolledBack, suppStates, lockStates, pathNamesCount, referenceConfigName)
 
         If IsNothing(pathNames) Then Return False
 
@@ -272,22 +272,22 @@ errorhandler:
         refConfigName = ""
         ' Parts opened while this flag is off stay hidden. It is turned back on straight after the
         ' open so later part opens are shown again.
-        swApp.DocumentVisible(False, 1)
-        swRefModel = swApp.OpenDoc6(ReferenceFilePath, swDocumentTypes_e.swDocPART, refFileOpenError, refConfigName, swRefActiveDocErrors, swRefActiveDocWarnings)
-        swApp.DocumentVisible(True, 1)
+        swApp.DocumentVisible(False, swDocumentTypes_e.swDocPART)
+        swRefModel = swApp.OpenDoc6(ReferenceFilePath, swDocumentTypes_e.swDocPART, openOptions, refConfigName, swRefActiveDocErrors, swRefActiveDocWarnings)
+        swApp.DocumentVisible(True, swDocumentTypes_e.swDocPART)
         If swRefModel Is Nothing Then
             MsgBox("WARNING: Parent skeleton part " & ReferenceFilePath & " could not be opened.")
             Exit Function
         End If
         ' The references are listed again once the parent is open, and the configuration name is
         ' taken from this second listing.
-        pFeature.ListExternalFileReferences2(pathNames, fileNames, refConfigs, featNames, isRolledBack, suppStates, lockStates, pathNamesCount, tempPartLoc)
+        pFeature.ListExternalFileReferences2(pathNames, fileNames, refConfigs, featNames, isRolledBack, suppStates, lockStates, pathNamesCount, referenceConfigName)
         parentModelDoc = swRefModel
         parentConfig = ""
         ' A parent configuration named "Default" is mapped to the empty name, so file-level
         ' properties are copied for it.
-        If tempPartLoc <> "Default" Then
-            parentConfig = tempPartLoc
+        If referenceConfigName <> "Default" Then
+            parentConfig = referenceConfigName
         End If ' <> "Default"
         Return True
 
