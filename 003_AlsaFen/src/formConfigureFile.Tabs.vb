@@ -21,33 +21,33 @@ Partial Public Class formConfigureFile
         swApp = swApp_IN
         cFile = cFile_IN
         workFolder = cFile_IN.workfolder
-        Dim mimikri As TabPage = Nothing
+        Dim wantedTab As TabPage = Nothing
         ' cFile_IN is typed Object, so type and workfolder are read late-bound at run time. The
         ' type must convert to FileTypes_e.
         Select Case CType(cFile_IN.type, CFile.FileTypes_e)
             Case CFile.FileTypes_e.swp
-                mimikri = tabControl.TabPages("tabSWP")
+                wantedTab = tabControl.TabPages("tabSWP")
             Case CFile.FileTypes_e.exe
-                mimikri = tabControl.TabPages("tabEXE")
+                wantedTab = tabControl.TabPages("tabEXE")
             Case CFile.FileTypes_e.bat
-                mimikri = tabControl.TabPages("tabBAT")
+                wantedTab = tabControl.TabPages("tabBAT")
             ' pdf, docx and txt share the details tab. Only the matching group box is enabled
             ' here, and the other two are left as the designer set them.
             Case CFile.FileTypes_e.pdf
-                mimikri = tabControl.TabPages("tabDOKU")
+                wantedTab = tabControl.TabPages("tabDOKU")
                 gb_pdf.Enabled = True
             Case CFile.FileTypes_e.docx
-                mimikri = tabControl.TabPages("tabDOKU")
+                wantedTab = tabControl.TabPages("tabDOKU")
                 gb_docx.Enabled = True
             Case CFile.FileTypes_e.txt
-                mimikri = tabControl.TabPages("tabDOKU")
+                wantedTab = tabControl.TabPages("tabDOKU")
                 gb_txt.Enabled = True
             ' Any other file type closes the dialog instead of choosing a tab.
             Case Else
                 Me.Close()
                 Return
         End Select
-        FormProcessControls(mimikri)
+        FormProcessControls(wantedTab)
         prepareSelection()
         ' This runs after FormProcessControls, so the form is sized with only the remaining tab
         ' present.
