@@ -115,8 +115,8 @@ Public Class AssemblyEventHandler
     End Function
 
     ''' <summary>
-    ''' Attaches document listeners to a component's model only when the new state matches the local
-    ''' fully resolved or resolved constants. Any other state leaves it untouched. A call without a state takes the
+    ''' Attaches document listeners to a component's model only when the new state is fully
+    ''' resolved or resolved. Any other state leaves it untouched. A call without a state takes the
     ''' attach path through the default.
     ''' </summary>
     Protected Function ComponentStateChange( _
@@ -126,10 +126,6 @@ Public Class AssemblyEventHandler
         Dim swCompModel As ModelDoc2
         Dim swNewCompState As swComponentSuppressionState_e
 
-        Const swComponentFullyResolved As Integer = swComponentSuppressionState_e.swComponentFullyResolved
-        Const swComponentResolved As Integer = 3
-
-
         swCompModel = DirectCast(componentModel, ModelDoc2)
 
         swNewCompState = CType(newCompState, swComponentSuppressionState_e)
@@ -137,7 +133,7 @@ Public Class AssemblyEventHandler
         Select Case swNewCompState
 
             'The new state is either resolved or fully resolved. It cannot be suppressed.
-            Case swComponentResolved, swComponentFullyResolved
+            Case swComponentSuppressionState_e.swComponentResolved, swComponentSuppressionState_e.swComponentFullyResolved
 
                 ' A component with no model arrives as Nothing and is skipped.
                 If (swCompModel IsNot Nothing) Then
@@ -168,8 +164,8 @@ Public Class AssemblyEventHandler
         ' DirectCast throws InvalidCastException if the sender is not a Component2.
         Dim myModeldoc As ModelDoc2 = DirectCast(DirectCast(swObject, Component2).GetModelDoc(), ModelDoc2)
 
-        ' Passing 3 forces the attach path whatever the component's actual state is.
-        Return ComponentStateChange(myModeldoc, 3)
+        ' Passing the resolved state forces the attach path whatever the component's actual state is.
+        Return ComponentStateChange(myModeldoc, swComponentSuppressionState_e.swComponentResolved)
     End Function
 
     Public Function AssemblyDoc_ComponentDisplayStateChangeNotify(ByVal swObject As Object) As Integer
