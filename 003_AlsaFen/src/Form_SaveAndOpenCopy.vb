@@ -100,11 +100,11 @@ Public Class Form_SaveAndOpenCopy
                             Zielpfad = lengphad & textbox_DateiName.Text & "." & dateiende
 
                             If System.IO.File.Exists(Zielpfad) Then
-                                Dim meldung As Integer = swApp.SendMsgToUser2("The file name already exists. " & Chr(10) & "Do you want to overwrite it?", CType(swMessageBoxIcon_e.swMbWarning, Integer), CType(swMessageBoxBtn_e.swMbYesNo, Integer))
+                                Dim meldung As Integer = swApp.SendMsgToUser2("The file name already exists. " & Chr(10) & "Do you want to overwrite it?", swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbYesNo)
 
                                 ' Only an explicit No cancels. Any other answer overwrites the
                                 ' file.
-                                If meldung = CType(swMessageBoxResult_e.swMbHitNo, Integer) Then
+                                If meldung = swMessageBoxResult_e.swMbHitNo Then
                                     EnableButtons(True)
                                     Exit Sub
                                 End If
@@ -114,7 +114,7 @@ Public Class Form_SaveAndOpenCopy
                             ' swSaveAsOptions_Copy writes the file but leaves the open model on
                             ' its old path. That is why the original is closed and the copy is
                             ' opened afterwards.
-                            If Model.Extension.SaveAs(Zielpfad, CType(swSaveAsVersion_e.swSaveAsCurrentVersion, Integer), CType(swSaveAsOptions_e.swSaveAsOptions_Copy, Integer), Nothing, ErrorCode, WarningCode) Then
+                            If Model.Extension.SaveAs(Zielpfad, swSaveAsVersion_e.swSaveAsCurrentVersion, swSaveAsOptions_e.swSaveAsOptions_Copy, Nothing, ErrorCode, WarningCode) Then
                                 swApp.CloseDoc(AktuellerPfad)
                                 Dim type As Integer = 0
 
@@ -123,11 +123,11 @@ Public Class Form_SaveAndOpenCopy
                                 ' is not opened, and the dialog stays open.
                                 Select Case dateiende.ToLower()
                                     Case "sldprt"
-                                        type = 1
+                                        type = swDocumentTypes_e.swDocPART
                                     Case "sldasm"
-                                        type = 2
+                                        type = swDocumentTypes_e.swDocASSEMBLY
                                     Case "slddrw"
-                                        type = 3
+                                        type = swDocumentTypes_e.swDocDRAWING
                                 End Select
 
                                 If type <> 0 Then
