@@ -779,7 +779,6 @@ Partial Public Class Form1
         ' load are outside the Try and reach the caller.
         xmlDoc.Load(fileSettingsBackup)
 
-        Dim xmlString As String = xmlDoc.InnerXml
 
         Try
 
@@ -787,7 +786,6 @@ Partial Public Class Form1
                                                     FileMode.Truncate,
                                                     FileAccess.ReadWrite,
                                                     FileShare.None)
-                Dim filesize As Int64 = xmlDoc.InnerXml.Length
                 Dim xmlParent As XmlNode = xmlDoc.SelectSingleNode(XML_BASE)
 
                 ' The entry is removed only when both the folder node and the file node are found.
@@ -803,7 +801,6 @@ Partial Public Class Form1
                 End If
 
                 stream.Seek(0, SeekOrigin.Begin)
-                filesize = xmlDoc.InnerXml.Length
                 xmlDoc.Save(stream)
                 xmlDoc = Nothing
                 stream.Close()

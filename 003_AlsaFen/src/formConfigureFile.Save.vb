@@ -15,13 +15,11 @@ Partial Public Class formConfigureFile
         File.Copy(formMain.fileSettings, myNewFilePath, True)
         Dim settingsSWP As New XmlDocument
         settingsSWP.Load(myNewFilePath)
-        Dim myXml = settingsSWP.InnerXml
         Try
             ' Truncate empties the copy before writing. Its content is already loaded into
             ' settingsSWP, so nothing is lost. FileShare.None keeps other handles off the file
             ' while it is rewritten.
             Using fileStrm As New FileStream(myNewFilePath, FileMode.Truncate, FileAccess.ReadWrite, FileShare.None)
-                Dim l = settingsSWP.InnerXml.Length
                 Dim _node = settingsSWP.SelectSingleNode("AlsaFenSettings")
                 ' The folder node is looked up by the work folder's name under the
                 ' AlsaFenSettings root. If the lookup returns Nothing, the next line throws and
@@ -30,7 +28,6 @@ Partial Public Class formConfigureFile
                 Dim fileNode = folderNode.SelectSingleNode(XML_PATH)
                 appendCFile(settingsSWP, fileNode, folderNode, True)
                 fileStrm.Seek(0, SeekOrigin.Begin)
-                l = settingsSWP.InnerXml.Length
                 settingsSWP.Save(fileStrm)
                 settingsSWP = Nothing
                 fileStrm.Close()
@@ -57,16 +54,13 @@ Partial Public Class formConfigureFile
         File.Copy(formMain.fileSettings, myNewFilePath, True)
         Dim settingsSWP As New XmlDocument
         settingsSWP.Load(myNewFilePath)
-        Dim myXml = settingsSWP.InnerXml
         Try
             Using fileStrm As New FileStream(myNewFilePath, FileMode.Truncate, FileAccess.ReadWrite, FileShare.None)
-                Dim l = settingsSWP.InnerXml.Length
                 Dim _node = settingsSWP.SelectSingleNode("AlsaFenSettings")
                 Dim folderNode = CHelperXML.ContainsNodeByName(workFolder.Name, _node)
                 Dim fileNode = folderNode.SelectSingleNode(XML_PATH)
                 appendCFileBAT(settingsSWP, fileNode, folderNode, True)
                 fileStrm.Seek(0, SeekOrigin.Begin)
-                l = settingsSWP.InnerXml.Length
                 settingsSWP.Save(fileStrm)
                 settingsSWP = Nothing
                 fileStrm.Close()
@@ -90,16 +84,13 @@ Partial Public Class formConfigureFile
         File.Copy(formMain.fileSettings, myNewFilePath, True)
         Dim settingsSWP As New XmlDocument
         settingsSWP.Load(myNewFilePath)
-        Dim myXml = settingsSWP.InnerXml
         Try
             Using fileStrm As New FileStream(myNewFilePath, FileMode.Truncate, FileAccess.ReadWrite, FileShare.None)
-                Dim l = settingsSWP.InnerXml.Length
                 Dim _node = settingsSWP.SelectSingleNode("AlsaFenSettings")
                 Dim folderNode = CHelperXML.ContainsNodeByName(workFolder.Name, _node)
                 Dim fileNode = folderNode.SelectSingleNode(XML_PATH)
                 appendCFileEXE(settingsSWP, fileNode, folderNode, True)
                 fileStrm.Seek(0, SeekOrigin.Begin)
-                l = settingsSWP.InnerXml.Length
                 settingsSWP.Save(fileStrm)
                 settingsSWP = Nothing
                 fileStrm.Close()
@@ -119,10 +110,8 @@ Partial Public Class formConfigureFile
         File.Copy(formMain.fileSettings, myNewFilePath, True)
         Dim settingsSWP As New XmlDocument
         settingsSWP.Load(myNewFilePath)
-        Dim myXml = settingsSWP.InnerXml
         Try
             Using fileStrm As New FileStream(myNewFilePath, FileMode.Truncate, FileAccess.ReadWrite, FileShare.None)
-                Dim l = settingsSWP.InnerXml.Length
                 Dim _node = settingsSWP.SelectSingleNode("AlsaFenSettings")
                 Dim folderNode = CHelperXML.ContainsNodeByName(workFolder.Name, _node)
                 Dim fileNode = folderNode.SelectSingleNode(XML_PATH)
@@ -139,7 +128,6 @@ Partial Public Class formConfigureFile
                     appendCFileDOKU(settingsSWP, fileNode, folderNode, True, CFile.FileTypes_e.txt)
                 End If
                 fileStrm.Seek(0, SeekOrigin.Begin)
-                l = settingsSWP.InnerXml.Length
                 settingsSWP.Save(fileStrm)
                 settingsSWP = Nothing
                 fileStrm.Close()

@@ -166,7 +166,6 @@ Public Class formOptions
         Dim fTmp As String = formMain.fileSettings & ".tmp"
 
         If Not IO.File.Exists(formMain.fileSettings) Then
-            Dim x As String = xDocumentSettings.InnerXml
             Try
                 ' CreateNew throws if a .tmp file is already present. The catch then reports it
                 ' and the settings file is not created.
@@ -213,13 +212,11 @@ Public Class formOptions
             End Try
 
             xDocumentSettings.Load(fTmp)
-            Dim x = xDocumentSettings.InnerXml
             'Datei neu erzeugen
             Try
                 ' The copy is already loaded into memory, so truncating it here loses nothing and
                 ' the write starts from an empty file.
                 Using fs As New FileStream(fTmp, FileMode.Truncate, FileAccess.ReadWrite, FileShare.None)
-                    Dim len As Long = xDocumentSettings.InnerXml.Length
                     Dim RootNode As XmlNode = xDocumentSettings.SelectSingleNode(constXMLRootNodeSettings)
                     ' Folders removed in the grid are dropped from the file and from the main
                     ' dictionary, but only when a node with that name is found.
@@ -302,7 +299,6 @@ Public Class formOptions
                     End If
 
                     fs.Seek(0, 0)
-                    len = xDocumentSettings.InnerXml.Length
                     xDocumentSettings.Save(fs)
                     xDocumentSettings = Nothing
                     fs.Close()
