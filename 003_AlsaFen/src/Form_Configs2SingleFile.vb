@@ -21,7 +21,7 @@ Public Class Form_Configs2SingleFile
     Private PrtConfig As String
     Private NewPartConfigListString As String
     Private Part_InputPath As String
-    Private PrtCurrentConfig As String
+    Private PrtPathName As String
 
     Private oPartDerived As ModelDoc2
     Private longerrors As Long
@@ -30,7 +30,7 @@ Public Class Form_Configs2SingleFile
 
     Dim ToolForm As Form1
 
-    Dim configArray2 As Object()
+    Dim configNames As Object()
 
     Dim FileExt As String
     Dim DerivedPath As String
@@ -52,10 +52,10 @@ Public Class Form_Configs2SingleFile
         Dim iHwnd As Long = CType(swApp.Frame(), Frame).GetHWnd()
         prt = swApp.ActiveDoc
         If prt IsNot Nothing Then
-            PrtCurrentConfig = prt.GetPathName()
+            PrtPathName = prt.GetPathName()
 
             'Create an Assembly Path variable so the code can see where the original assembly is saved
-            Part_InputPath = PrtCurrentConfig.Substring(0, InStrRev(PrtCurrentConfig, IO.Path.DirectorySeparatorChar))
+            Part_InputPath = PrtPathName.Substring(0, InStrRev(PrtPathName, IO.Path.DirectorySeparatorChar))
             TextBox2.Text = Part_InputPath
         End If
         button1.Select()
@@ -75,44 +75,43 @@ Public Class Form_Configs2SingleFile
         If swApp IsNot Nothing Then
             prt = swApp.ActiveDoc
             If prt IsNot Nothing Then
-                PrtCurrentConfig = prt.GetPathName()
+                PrtPathName = prt.GetPathName()
 
                 ' An unsaved document has no path to take the name and extension from.
-                If PrtCurrentConfig <> "" Then
+                If PrtPathName <> "" Then
                     FileType = prt.GetType()
 
-                    Dim MiniS As String
-                    Dim Xtype As Long = FileType
-                    ' Only types 1 and 2 go on; anything else is rejected with MiniS.
-                    Select Case Xtype
-                        Case 0
-                            MiniS = "This macro can not work with assemblies"
-                        Case 1 ' Part 
-                            MiniS = ""
-                        Case 2
-                            MiniS = ""
-                        Case 3
-                            MiniS = "This macro can not work with assemblies"
+                    Dim rejectMessage As String
+                    ' Only parts and assemblies go on; anything else is rejected with rejectMessage.
+                    Select Case FileType
+                        Case swDocumentTypes_e.swDocNONE
+                            rejectMessage = "This macro can not work with assemblies"
+                        Case swDocumentTypes_e.swDocPART
+                            rejectMessage = ""
+                        Case swDocumentTypes_e.swDocASSEMBLY
+                            rejectMessage = ""
+                        Case swDocumentTypes_e.swDocDRAWING
+                            rejectMessage = "This macro can not work with assemblies"
                         Case Else
-                            MiniS = "The file type is not recognized: " & FileType
+                            rejectMessage = "The file type is not recognized: " & FileType
                     End Select
 
-                    If MiniS = "" Then
+                    If rejectMessage = "" Then
 
                         FileCount = 0
 
-                        Dim outputPath2path As String = TextBox2.Text
+                        Dim outputPath As String = TextBox2.Text
 
 
                         'Get just the file name ex box.SLDPART
-                        FileName = PrtCurrentConfig.Substring(InStrRev(PrtCurrentConfig, IO.Path.DirectorySeparatorChar))
+                        FileName = PrtPathName.Substring(InStrRev(PrtPathName, IO.Path.DirectorySeparatorChar))
 
 
                         'Remove extention from file name
                         FileName = FileName.Substring(0, InStrRev(FileName, ".") - 1)
 
                         'Get the extention including the period
-                        PartExtention = Mid(PrtCurrentConfig, InStrRev(PrtCurrentConfig, "."))
+                        PartExtention = Mid(PrtPathName, InStrRev(PrtPathName, "."))
 
                         ConfigCount = prt.GetConfigurationCount
 
@@ -133,7 +132,7 @@ Public Class Form_Configs2SingleFile
                             End If 'selectobject type
                         Next
 
-                        configArray2 = prt.GetConfigurationNames
+                        configNames = prt.GetConfigurationNames
 
                         ' With no configurations selected, every configuration is exported;
                         ' otherwise only the selected ones are.
@@ -148,7 +147,7 @@ Public Class Form_Configs2SingleFile
 
                             If i = 0 Then
                                 ' This assumes GetConfigurationNames returns ConfigCount entries.
-                                aConfig = configArray2(j)
+                                aConfig = configNames(j)
 
                             Else
                                 ' Note that arrays like this start at zero
@@ -160,7 +159,7 @@ Public Class Form_Configs2SingleFile
                             ' extension, for example "C:\out\" & "box" & "_" & "Default" &
                             ' ".SLDPRT" gives "C:\out\box_Default.SLDPRT". The folder text must
                             ' end in the directory separator for this to work.
-                            NewPartConfigListString = outputPath2path & FileName & "_" & aConfig & PartExtention
+                            NewPartConfigListString = outputPath & FileName & "_" & aConfig & PartExtention
                             ' The configuration is shown before saving so that the copy opens in
                             ' it.
                             prt.ShowConfiguration(aConfig)
@@ -180,7 +179,7 @@ Public Class Form_Configs2SingleFile
                                 oPartDerived = swApp.OpenDoc6(NewPartConfigListString, FileType, 0, "", errors, warnings)
                                 If oPartDerived IsNot Nothing Then
                                     'remove all other configs, Do a for loop to go thrpugh the config and delete them all, only keeping the one lisited as PartConfig
-                                    For Each tempConfigName As Object In configArray2
+                                    For Each tempConfigName As Object In configNames
                                         ' Every name except aConfig is deleted, so each copy keeps
                                         ' exactly one configuration.
                                         If (tempConfigName <> aConfig) Then
@@ -207,7 +206,7 @@ Public Class Form_Configs2SingleFile
                         swApp = Nothing
 
                     Else
-                        swApp.SendMsgToUser(MiniS)
+                        swApp.SendMsgToUser(rejectMessage)
                     End If
                 Else
                     swApp.SendMsgToUser("You must save the file (above) before using this macro. (Your file already seems to be saved)")
