@@ -443,12 +443,12 @@ Partial Public Class main
                             varinhalt7 = extract_varinhalt()
                             'ersetze "<CR>" an diesen Positionen  in xmlarray
                             puffer = Replace(varinhalt7, "<CR>", vbNewLine)
-                            Dim dummy As Integer
-                            dummy = InStr(zeileninhalt, "    >")
+                            Dim found_tagende As Integer
+                            found_tagende = InStr(zeileninhalt, "    >")
                             ' The closing "        >" line contains four spaces followed by ">",
                             ' which marks it as not a value. A value line containing that sequence
                             ' is skipped as well.
-                            If dummy = 0 Then
+                            If found_tagende = 0 Then
                                 pullfeldnr = pullfeldnr + 1
                                 'Selektion, abspeichern Inhalte Attribute bezüglich Reiter
                                 xmlarray(aktive_feldnr, pullfeldnr + 5) = puffer
