@@ -6,8 +6,8 @@ Public Class Form_SaveAndOpenCopy
     Private swApp As SldWorks
     Private Model As ModelDoc2
     Private AktuellerPfad As String
-    Private lengath As Integer
-    Private lengphad As String
+    Private ordnerlaenge As Integer
+    Private ordnerpfad As String
     Private modellename As String
     Private dateiende As String
     Private Zielpfad As String
@@ -57,12 +57,12 @@ Public Class Form_SaveAndOpenCopy
                 End If
 
                 ' The split keeps the trailing backslash in the folder and splits the file name at
-                ' its last dot. For example, "C:\Parts\Bracket.SLDPRT" gives lengath 9, lengphad
+                ' its last dot. For example, "C:\Parts\Bracket.SLDPRT" gives ordnerlaenge 9, ordnerpfad
                 ' "C:\Parts\", modellename "Bracket" and dateiende "SLDPRT".
-                lengath = AktuellerPfad.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1
-                lengphad = AktuellerPfad.Substring(0, lengath)
+                ordnerlaenge = AktuellerPfad.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1
+                ordnerpfad = AktuellerPfad.Substring(0, ordnerlaenge)
 
-                Dim dateiname As String = AktuellerPfad.Substring(lengath)
+                Dim dateiname As String = AktuellerPfad.Substring(ordnerlaenge)
 
                 modellename = dateiname.Substring(0, dateiname.LastIndexOf("."c))
                 dateiende = dateiname.Substring(dateiname.LastIndexOf("."c) + 1)
@@ -96,8 +96,8 @@ Public Class Form_SaveAndOpenCopy
 
 
                     If textbox_DateiName.Text <> "" Then
-                        If Not String.Equals(lengphad & textbox_DateiName.Text & "." & dateiende, AktuellerPfad, StringComparison.OrdinalIgnoreCase) Then
-                            Zielpfad = lengphad & textbox_DateiName.Text & "." & dateiende
+                        If Not String.Equals(ordnerpfad & textbox_DateiName.Text & "." & dateiende, AktuellerPfad, StringComparison.OrdinalIgnoreCase) Then
+                            Zielpfad = ordnerpfad & textbox_DateiName.Text & "." & dateiende
 
                             If System.IO.File.Exists(Zielpfad) Then
                                 Dim meldung As Integer = swApp.SendMsgToUser2("The file name already exists. " & Chr(10) & "Do you want to overwrite it?", swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbYesNo)
@@ -174,9 +174,9 @@ Public Class Form_SaveAndOpenCopy
             FuturePath.ForeColor = Color.Red
             FuturePath.Text = "Please enter a name."
         Else
-            If Not String.Equals(lengphad & textbox_DateiName.Text & "." & dateiende, AktuellerPfad, StringComparison.OrdinalIgnoreCase) Then
+            If Not String.Equals(ordnerpfad & textbox_DateiName.Text & "." & dateiende, AktuellerPfad, StringComparison.OrdinalIgnoreCase) Then
                 FuturePath.ForeColor = Color.Black
-                FuturePath.Text = "The copy will be saved under the following path: " + lengphad & textbox_DateiName.Text & "." & dateiende
+                FuturePath.Text = "The copy will be saved under the following path: " + ordnerpfad & textbox_DateiName.Text & "." & dateiende
             Else
                 FuturePath.ForeColor = Color.Red
                 FuturePath.Text = "Warning: This combination already exists!"
