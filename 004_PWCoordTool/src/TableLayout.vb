@@ -3,7 +3,7 @@ Imports SolidWorks.Interop.sldworks
 Imports SolidWorks.Interop.swconst
 Partial Public Class TableLayout
     Private swApp As SolidWorks.Interop.sldworks.SldWorks
-    Private YJic0B1ged As SwAddin
+    Private addin As SwAddin
     Private swModel As SolidWorks.Interop.sldworks.ModelDoc2
     Private bUseTmeplateModified As Boolean
     ''' <summary>
@@ -14,12 +14,12 @@ Partial Public Class TableLayout
     Private regKey As Microsoft.Win32.RegistryKey = Nothing
 
     ''' <summary>
-    ''' YJic0B1ged must be assigned before ShowDialog because Load and the handlers use it.
+    ''' addin must be assigned before ShowDialog because Load and the handlers use it.
     ''' ShowDialog blocks until the form closes.
     ''' </summary>
     Public Sub InitializeVars(ByRef useraddin As SwAddin)
-        YJic0B1ged = useraddin
-        swApp = YJic0B1ged.iSwApp
+        addin = useraddin
+        swApp = addin.iSwApp
         swModel = swApp.ActiveDoc
         Me.ShowDialog()
     End Sub
@@ -209,7 +209,7 @@ Partial Public Class TableLayout
         ' This runs on every path except the missing-fields message, which keeps the dialog open.
         ' The dialog then closes with bUserSaved set, so FormClosed refreshes either way.
         ' GetRegValues runs before Close so it finishes before that refresh.
-        YJic0B1ged.oCT.GetRegValues()
+        addin.oCT.GetRegValues()
 
         bUserSaved = True
         Me.Close()
@@ -248,13 +248,13 @@ Partial Public Class TableLayout
     ''' </summary>
     Private Sub TableLayout_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
         If bUserSaved Then
-            YJic0B1ged.bClickRefresh = True
-            If File.Exists(YJic0B1ged.oCT(YJic0B1ged.oCT.ctModelDoc)) Then
-                YJic0B1ged.oCT.RefreshCoordData(YJic0B1ged.oCT(YJic0B1ged.oCT.ctModelDoc))
+            addin.bClickRefresh = True
+            If File.Exists(addin.oCT(addin.oCT.ctModelDoc)) Then
+                addin.oCT.RefreshCoordData(addin.oCT(addin.oCT.ctModelDoc))
             Else
-                YJic0B1ged.oCT.RefreshCoordData(YJic0B1ged.oCT.ctPathstringTemp)
+                addin.oCT.RefreshCoordData(addin.oCT.ctPathstringTemp)
             End If
-            YJic0B1ged.bClickRefresh = False
+            addin.bClickRefresh = False
             bUserSaved = False
         End If
     End Sub
@@ -264,7 +264,7 @@ Partial Public Class TableLayout
     Private Sub cbUseTableTemplate_CheckedChanged(sender As Object, e As EventArgs) Handles cbUseTableTemplate.CheckedChanged
         If cbUseTableTemplate.Checked Then
             Dim strPath as string = string.Empty
-            YJic0B1ged.GetDataPath(MyResources.TableLayout_UNKNOWN_TABLEFOLDER, strPath)
+            addin.GetDataPath(MyResources.TableLayout_UNKNOWN_TABLEFOLDER, strPath)
 
             cmbTemplates.Items.Clear()
             ' This branch is also taken when strPath comes back empty. Unchecking the box
