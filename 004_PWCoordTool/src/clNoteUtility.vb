@@ -9,7 +9,7 @@ Imports StringTable.StringTable
 ''' </summary>
 Public Class clNoteUtility
 
-    Private drwaing_app As Object
+    Private swSheet As Object
     Private swApp As SolidWorks.Interop.sldworks.SldWorks
     Private swDraw As SolidWorks.Interop.sldworks.DrawingDoc
     Private swModel As SolidWorks.Interop.sldworks.ModelDoc2
@@ -52,8 +52,8 @@ Public Class clNoteUtility
         End If
         swDraw = CType(swModel, DrawingDoc)
 
-        drwaing_app = oSheetIN
-        Dim mySize As Object = drwaing_app.Size
+        swSheet = oSheetIN
+        Dim mySize As Object = swSheet.Size
 
         Dim dSheetWidth As Double = mySize(2)
         Dim dSheetHeight As Double = mySize(3)
@@ -835,30 +835,30 @@ skip_point:
         Dim iCellVar As Integer
         Dim iVCellCurr As clVirtualCell
 
-        Dim y_check_point_1 As Double = aVExcludeCell.ColMid - dCellColDim
+        Dim x_check_point_1 As Double = aVExcludeCell.ColMid - dCellColDim
 
 
-        Dim y_check_point_2 As Double = aVExcludeCell.ColMid - (dCellColDim * 2)
-        Dim y_check_point_3 As Double = aVExcludeCell.ColMid - dCellColDim - (dCellColDim * 2)
+        Dim x_check_point_2 As Double = aVExcludeCell.ColMid - (dCellColDim * 2)
+        Dim x_check_point_3 As Double = aVExcludeCell.ColMid - dCellColDim - (dCellColDim * 2)
 
-        Dim y_check_point_4 As Double = aVExcludeCell.ColMid + dCellColDim
-        Dim y_check_point_5 As Double = aVExcludeCell.ColMid + (dCellColDim * 2)
-        Dim y_check_point_6 As Double = aVExcludeCell.ColMid + dCellColDim + (dCellColDim * 2)
+        Dim x_check_point_4 As Double = aVExcludeCell.ColMid + dCellColDim
+        Dim x_check_point_5 As Double = aVExcludeCell.ColMid + (dCellColDim * 2)
+        Dim x_check_point_6 As Double = aVExcludeCell.ColMid + dCellColDim + (dCellColDim * 2)
 
         For iCellVar = 0 To VirtualCellCol.Count - 1
             iVCellCurr = VirtualCellCol(iCellVar)
             If iVCellCurr.RowMid = aVExcludeCell.RowMid Then
                 Select Case iVCellCurr.ColMid
-                    Case y_check_point_1 - dCellColDim / 2 To y_check_point_1 + dCellColDim / 2
+                    Case x_check_point_1 - dCellColDim / 2 To x_check_point_1 + dCellColDim / 2
                         VirtualCellCol(iCellVar).InUse = True
-                    Case y_check_point_2
-                    Case y_check_point_3
+                    Case x_check_point_2
+                    Case x_check_point_3
 
-                    Case y_check_point_4 - dCellColDim / 2 To y_check_point_4 + dCellColDim / 2
+                    Case x_check_point_4 - dCellColDim / 2 To x_check_point_4 + dCellColDim / 2
                         VirtualCellCol(iCellVar).InUse = True
 
-                    Case y_check_point_5
-                    Case y_check_point_6
+                    Case x_check_point_5
+                    Case x_check_point_6
                 End Select
             End If
         Next
