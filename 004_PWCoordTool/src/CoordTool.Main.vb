@@ -136,12 +136,12 @@ Partial Public Class CoordTool
             RemoveMatchingCoordinates()
         End If
         If AddinState.bClickRefresh = False AndAlso Settings.bExcel Then
-            ' The file name replaces swT2D with the document name between the last swSeparator and
-            ' the last swTSLDRW, and swTable with ctDocument.
-            Dim excelFileName As String = Settings.sOutputFileFormat.Replace(swT2D, ctModelDoc.GetPathName.Substring(ctModelDoc.GetPathName.LastIndexOf(swSeparator) + 1, ctModelDoc.GetPathName.LastIndexOf(swTSLDRW) - ctModelDoc.GetPathName.LastIndexOf(swSeparator) - 1)).Replace(swTable, ctDocument)
-            ' The template's extension is taken from its last swTSLDRW onward; if that text is
+            ' The file name replaces cFILENAME_TOKEN with the document name between the last swSeparator and
+            ' the last cEXTENSION_DOT, and cDOCUMENT_TOKEN with ctDocument.
+            Dim excelFileName As String = Settings.sOutputFileFormat.Replace(cFILENAME_TOKEN, ctModelDoc.GetPathName.Substring(ctModelDoc.GetPathName.LastIndexOf(swSeparator) + 1, ctModelDoc.GetPathName.LastIndexOf(cEXTENSION_DOT) - ctModelDoc.GetPathName.LastIndexOf(swSeparator) - 1)).Replace(cDOCUMENT_TOKEN, ctDocument)
+            ' The template's extension is taken from its last cEXTENSION_DOT onward; if that text is
             ' missing, LastIndexOf gives -1 and Substring throws.
-            _cachedText = System.IO.Path.Combine(New String() {ctModelDoc.GetPathName.Substring(0, ctModelDoc.GetPathName.LastIndexOf(swSeparator)), excelFileName & Settings.sExcelVorlage.Substring(Settings.sExcelVorlage.LastIndexOf(swTSLDRW), Settings.sExcelVorlage.Length - Settings.sExcelVorlage.LastIndexOf(swTSLDRW))}) ''hier wird der festgelegte Dateiname der EXCEL-Vorlage um den jetzt variablen Namen erweitert.
+            _cachedText = System.IO.Path.Combine(New String() {ctModelDoc.GetPathName.Substring(0, ctModelDoc.GetPathName.LastIndexOf(swSeparator)), excelFileName & Settings.sExcelVorlage.Substring(Settings.sExcelVorlage.LastIndexOf(cEXTENSION_DOT), Settings.sExcelVorlage.Length - Settings.sExcelVorlage.LastIndexOf(cEXTENSION_DOT))}) ''hier wird der festgelegte Dateiname der EXCEL-Vorlage um den jetzt variablen Namen erweitert.
         End If
         If coordCol.Count > 250 And Settings.iAnzeige <> 2 Then
             res = _solidWorksApp.SendMsgToUser2(DraveTra_AddedAnnotations & coordCol.Count & DraveTra_Annotations, swMessageBoxIcon_e.swMbQuestion, swMessageBoxBtn_e.swMbYesNo)

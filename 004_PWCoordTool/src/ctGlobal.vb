@@ -54,10 +54,10 @@ Public Module ctGlobal
     Public Const cLocalUserPathTemp As String = "Temp_SW_PW_Coordtool"
 
     ' output file names: "Filename" and "Document" in the format are replaced
-    Public Const swT2D As String = "Filename"
-    Public Const swTable As String = "Document"
+    Public Const cFILENAME_TOKEN As String = "Filename"
+    Public Const cDOCUMENT_TOKEN As String = "Document"
     Public ReadOnly swSeparator As String = IO.Path.DirectorySeparatorChar
-    Public Const swTSLDRW As String = "."
+    Public Const cEXTENSION_DOT As String = "."
     Public Const swTemp As String = "Temp_*"
     Public Const swTmpEx As String = ".raw"
 
