@@ -136,7 +136,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                     coordInfo.GetEdgeCoords(Me, oEdge, dSelPointCoords)
                 Case swCurveTypes_e.SPCURVE_TYPE
                     coordInfo.GetEdgeCoords(Me, oEdge, dSelPointCoords)
-                Case 3009
+                Case swCurveTypes_e.TRIMMED_TYPE
                     coordInfo.GetEdgeCoords(Me, oEdge, dSelPointCoords)
             End Select
 
@@ -412,7 +412,7 @@ Partial Public Class AssemblyCoordInfo : Inherits BaseCoordInfo ' this is the on
                     coordInfo.GetSegmentCoords(Me, oSketchseg, dSelPointCoords)
                 Case swCurveTypes_e.SPCURVE_TYPE
                     coordInfo.GetSegmentCoords(Me, oSketchseg, dSelPointCoords)
-                Case 3009
+                Case swCurveTypes_e.TRIMMED_TYPE
                     coordInfo.GetSegmentCoords(Me, oSketchseg, dSelPointCoords)
             End Select
 

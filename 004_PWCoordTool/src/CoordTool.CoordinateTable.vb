@@ -177,9 +177,9 @@ Partial Public Class CoordTool
                 ' data row. Every later point always adds a row.
                 For TableRowLoopIndex As Integer = 0 To d.Count - 1
                     If TableRowLoopIndex >= 1 Then
-                        Table.InsertRow(4, TableRowLoopIndex + 1)
+                        Table.InsertRow(swTableItemInsertPosition_e.swTableItemInsertPosition_After, TableRowLoopIndex + 1)
                     ElseIf Table.RowCount = 1 Then
-                        Table.InsertRow(4, TableRowLoopIndex + 1)
+                        Table.InsertRow(swTableItemInsertPosition_e.swTableItemInsertPosition_After, TableRowLoopIndex + 1)
                     End If
                     Table.Item(TableRowLoopIndex + 1, 0) = d(TableRowLoopIndex)(0)
 
@@ -442,9 +442,9 @@ Partial Public Class CoordTool
                 For i = 0 To d.Count - 1
                     If TemplA = True Then
                         If i >= 1 Then
-                            TableAnn1.InsertRow(4, i + 1)
+                            TableAnn1.InsertRow(swTableItemInsertPosition_e.swTableItemInsertPosition_After, i + 1)
                         ElseIf TableAnn1.RowCount = 1 Then
-                            TableAnn1.InsertRow(4, i + 1)
+                            TableAnn1.InsertRow(swTableItemInsertPosition_e.swTableItemInsertPosition_After, i + 1)
                         End If
 
                         TableAnn1.Item(i + 1, 0) = d(i)(0)

@@ -305,7 +305,7 @@ Partial Public Class CoordTool
 									End If
 							End Select
 							Select Case ctModelDoc.GetType
-								Case 2 'assembly
+								Case swDocumentTypes_e.swDocASSEMBLY
 									If Not oColData.selType = swSelectType_e.swSelSKETCHPOINTS And _
 								 Not oColData.selType = swSelectType_e.swSelEXTSKETCHPOINTS And _
 								 Not oColData.selType = swSelectType_e.swSelSKETCHSEGS And _
@@ -317,12 +317,12 @@ Partial Public Class CoordTool
 										' Select2 above.
 										oColData.oComponent = SelectionManager.GetSelectedObjectsComponent3(1, -1)
 									End If
-								Case 3 'drawing
+								Case swDocumentTypes_e.swDocDRAWING
 									oColData.oView = SelectionManager.GetSelectedObjectsDrawingView2(1, -1)
 									If oColData.oView Is Nothing And swAnnot.OwnerType = 0 Then
 										oColData.oView = swAnnot.Owner
 									End If
-								Case 1 'part
+								Case swDocumentTypes_e.swDocPART
 							End Select
 
 							Dim oFeat As Feature

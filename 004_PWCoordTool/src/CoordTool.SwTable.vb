@@ -232,10 +232,10 @@ Partial Public Class CoordTool
                 ' only when the table has just its header row, so a template that already brings a
                 ' second row has that row reused.
                 If i >= 1 Then
-                    swTableAnnotation.InsertRow(4, i + 1)
+                    swTableAnnotation.InsertRow(swTableItemInsertPosition_e.swTableItemInsertPosition_After, i + 1)
 
                 ElseIf swTableAnnotation.RowCount = 1 Then
-                    swTableAnnotation.InsertRow(4, i + 1)
+                    swTableAnnotation.InsertRow(swTableItemInsertPosition_e.swTableItemInsertPosition_After, i + 1)
                 End If
                 Dim a As Integer = i + 1
                 ' Row 0 is the header, so data row i goes into table row i + 1.

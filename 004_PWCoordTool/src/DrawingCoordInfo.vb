@@ -115,10 +115,10 @@ Partial Public Class DrawingCoordInfo
         swModel.SelectMidpoint()
 
         oSelectionManager = swModel.SelectionManager
-        'check if selection is a vertex (aka: 11) or edgepoint
+        'check if selection is a sketch point or edgepoint
         If oSelectionManager.GetSelectedObjectCount2(-1) = 1 Then
             Select Case oSelectionManager.GetSelectedObjectType3(1, -1)
-                Case 11 'Vertex
+                Case swSelSKETCHPOINTS
                     Dim oVertex As SolidWorks.Interop.sldworks.SketchPoint = Nothing
                     oVertex = oSelectionManager.GetSelectedObject6(1, -1)
                     If oVertex IsNot Nothing Then
@@ -154,7 +154,7 @@ Partial Public Class DrawingCoordInfo
 
         ' Document types other than 1 and 2 keep the dCoords set by GetNearestVertex.
         Select Case ReferencedDocument.GetType
-            Case 1 'part
+            Case swDocumentTypes_e.swDocPART
                 If swCoordSysFeat IsNot Nothing Then
                     oVertexInfo.dCoords = CalcPartToOrigin(oSwApp, swModel, oVertexInfo.dRawCoords, swCoordSysFeat, ReferencedDocument)
                     sCoordSysName = swCoordSysFeat.Name
@@ -162,7 +162,7 @@ Partial Public Class DrawingCoordInfo
                     oVertexInfo.dCoords = oVertexInfo.dRawCoords
                 End If
 
-            Case 2 'assembly
+            Case swDocumentTypes_e.swDocASSEMBLY
                 If Component IsNot Nothing Then
                     oVertexInfo.dCoords = CalcCompToAssem(oSwApp, swModel, Component, oVertexInfo.dRawCoords)
                     If swCoordSysFeat IsNot Nothing Then
@@ -213,7 +213,7 @@ Partial Public Class DrawingCoordInfo
 
         Dim swRootComponent As Component2 = ReferencedDocument.ConfigurationManager.ActiveConfiguration.GetRootComponent3(True)
         Select Case ReferencedDocument.GetType
-            Case 1 'part
+            Case swDocumentTypes_e.swDocPART
                 If swCoordSysFeat IsNot Nothing Then
                     SXYZ = CalcPartToOrigin(oSwApp, swModel, RawSXYZ, swCoordSysFeat, ReferencedDocument)
                     EXYZ = CalcPartToOrigin(oSwApp, swModel, RawEXYZ, swCoordSysFeat, ReferencedDocument)
@@ -222,7 +222,7 @@ Partial Public Class DrawingCoordInfo
                     EXYZ = RawEXYZ
                 End If
 
-            Case 2 'assembly
+            Case swDocumentTypes_e.swDocASSEMBLY
                 If Component IsNot Nothing Then
                     If swRootComponent Is Component Then
                         ' When swSketch is Nothing, as it always is when called from
@@ -391,7 +391,7 @@ Partial Public Class DrawingCoordInfo
 
         Dim iDocType As Integer = ReferencedDocument.GetType
         Select Case iDocType
-            Case 1 'part
+            Case swDocumentTypes_e.swDocPART
                 If swCoordSysFeat IsNot Nothing Then
                     oSketchpointInfo.dCoords = CalcPartToOrigin(oSwApp, swModel, oSketchpointInfo.dRawCoords, swCoordSysFeat, ReferencedDocument)
                     sCoordSysName = swCoordSysFeat.Name
@@ -399,7 +399,7 @@ Partial Public Class DrawingCoordInfo
                     oSketchpointInfo.dCoords = oSketchpointInfo.dRawCoords
                 End If
 
-            Case 2 'assembly
+            Case swDocumentTypes_e.swDocASSEMBLY
                 Dim swRootComponent As Component2 = ReferencedDocument.ConfigurationManager.ActiveConfiguration.GetRootComponent3(True)
                 ' The root component is treated like no component, so the raw sketch values are
                 ' kept.
@@ -445,23 +445,23 @@ Partial Public Class DrawingCoordInfo
         Dim swSketch As Sketch
 
         Select Case oSketchsegment.GetType
-            Case 1 'arc
+            Case swSketchSegments_e.swSketchARC
                 Dim swArc As SketchArc = oSketchsegment
                 swStartPoint = swArc.GetStartPoint2
                 swEndPoint = swArc.GetEndPoint2
-            Case 2 'ellipse
+            Case swSketchSegments_e.swSketchELLIPSE
                 Dim swEllipse As SketchEllipse = oSketchsegment
                 swStartPoint = swEllipse.GetStartPoint2
                 swEndPoint = swEllipse.GetEndPoint2
-            Case 0 'line
+            Case swSketchSegments_e.swSketchLINE
                 Dim swLine As SketchLine = oSketchsegment
                 swStartPoint = swLine.GetStartPoint2
                 swEndPoint = swLine.GetEndPoint2
-            Case 5 'parabola
+            Case swSketchSegments_e.swSketchPARABOLA
                 Dim swParabola As SketchParabola = oSketchsegment
                 swStartPoint = swParabola.GetStartPoint2
                 swEndPoint = swParabola.GetEndPoint2
-            Case 3 'spline
+            Case swSketchSegments_e.swSketchSPLINE
                 Dim vPoints() As Object = CType(oSketchsegment, SketchSpline).GetPoints2
                 ' A spline's first and last points stand for its ends.
                 If vPoints.Length >= 2 Then
@@ -593,7 +593,7 @@ Partial Public Class DrawingCoordInfo
 
         Dim iDocType As Integer = ReferencedDocument.GetType
         Select Case iDocType
-            Case 1 'part
+            Case swDocumentTypes_e.swDocPART
                 If swCoordSysFeat IsNot Nothing Then
                     oSketchpointInfo.dCoords = CalcPartToOrigin(oSwApp, swModel, oSketchpointInfo.dRawCoords, swCoordSysFeat, ReferencedDocument)
                     sCoordSysName = swCoordSysFeat.Name
@@ -601,7 +601,7 @@ Partial Public Class DrawingCoordInfo
                     oSketchpointInfo.dCoords = oSketchpointInfo.dRawCoords
                 End If
 
-            Case 2 'assembly
+            Case swDocumentTypes_e.swDocASSEMBLY
                 Dim swRootComponent As Component2 = ReferencedDocument.ConfigurationManager.ActiveConfiguration.GetRootComponent3(True)
                 If Component IsNot Nothing And Not swRootComponent Is Component Then
                     oSketchpointInfo.dCoords = CalcCompToAssem(oSwApp, swModel, Component, oSketchpointInfo.dRawCoords)
@@ -643,23 +643,23 @@ Partial Public Class DrawingCoordInfo
         Dim swSketch As Sketch
 
         Select Case oSketchsegment.GetType
-            Case 1 'arc
+            Case swSketchSegments_e.swSketchARC
                 Dim swArc As SketchArc = oSketchsegment
                 swStartPoint = swArc.GetStartPoint2
                 swEndPoint = swArc.GetEndPoint2
-            Case 2 'ellipse
+            Case swSketchSegments_e.swSketchELLIPSE
                 Dim swEllipse As SketchEllipse = oSketchsegment
                 swStartPoint = swEllipse.GetStartPoint2
                 swEndPoint = swEllipse.GetEndPoint2
-            Case 0 'line
+            Case swSketchSegments_e.swSketchLINE
                 Dim swLine As SketchLine = oSketchsegment
                 swStartPoint = swLine.GetStartPoint2
                 swEndPoint = swLine.GetEndPoint2
-            Case 5 'parabola
+            Case swSketchSegments_e.swSketchPARABOLA
                 Dim swParabola As SketchParabola = oSketchsegment
                 swStartPoint = swParabola.GetStartPoint2
                 swEndPoint = swParabola.GetEndPoint2
-            Case 3 'spline
+            Case swSketchSegments_e.swSketchSPLINE
                 Dim vPoints() As Object = CType(oSketchsegment, SketchSpline).GetPoints2
                 If vPoints.Length >= 2 Then
                     swStartPoint = vPoints(0)
@@ -841,7 +841,7 @@ Partial Public Class DrawingCoordInfo
 
             With coordInfo
                 Select Case .ReferencedDocument.GetType
-                    Case 1 'part
+                    Case swDocumentTypes_e.swDocPART
                         If .swCoordSysFeat IsNot Nothing Then
                             dCoords = CalcPartToOrigin(.oSwApp, .swModel, dRawCoords, .swCoordSysFeat, .ReferencedDocument)
                             .sCoordSysName = .swCoordSysFeat.Name
@@ -849,7 +849,7 @@ Partial Public Class DrawingCoordInfo
                             dCoords = dRawCoords
                         End If
 
-                    Case 2 'assembly
+                    Case swDocumentTypes_e.swDocASSEMBLY
                         If .Component IsNot Nothing Then
                             dCoords = CalcCompToAssem(.oSwApp, .swModel, .Component, dRawCoords)
                             If .swCoordSysFeat IsNot Nothing Then
@@ -908,11 +908,11 @@ Partial Public Class DrawingCoordInfo
             ' Identities not listed write no coordinates, though a midpoint is still requested
             ' below.
             Select Case swCurve.Identity
-                Case 3002 'Circle
+                Case swCurveTypes_e.CIRCLE_TYPE
                     Edge_Circle(swCurve, oEdge, dSelPointCoords)
-                Case 3003 ' Ellipse
+                Case swCurveTypes_e.ELLIPSE_TYPE
                     Edge_Ellipse(swCurve, oEdge, dSelPointCoords)
-                Case 3001, 3005, 3008, 3004, 3006, 3009
+                Case swCurveTypes_e.LINE_TYPE, swCurveTypes_e.BCURVE_TYPE, swCurveTypes_e.CONSTPARAM_TYPE, swCurveTypes_e.INTERSECTION_TYPE, swCurveTypes_e.SPCURVE_TYPE, swCurveTypes_e.TRIMMED_TYPE
                     With coordInfo
                         .GetEdgeCoords(Me, oEdge, dSelPointCoords)
                     End With
@@ -941,7 +941,7 @@ Partial Public Class DrawingCoordInfo
 
             With coordInfo
                 Select Case .ReferencedDocument.GetType
-                    Case 1 'part
+                    Case swDocumentTypes_e.swDocPART
                         If .swCoordSysFeat IsNot Nothing Then
                             dCoords = CalcPartToOrigin(.oSwApp, .swModel, dRawCoords, .swCoordSysFeat, .ReferencedDocument)
                             .sCoordSysName = .swCoordSysFeat.Name
@@ -949,7 +949,7 @@ Partial Public Class DrawingCoordInfo
                             dCoords = dRawCoords
                         End If
 
-                    Case 2 'assembly
+                    Case swDocumentTypes_e.swDocASSEMBLY
                         If .Component IsNot Nothing Then
                             dCoords = CalcCompToAssem(.oSwApp, .swModel, .Component, dRawCoords)
                             If .swCoordSysFeat IsNot Nothing Then
@@ -985,7 +985,7 @@ Partial Public Class DrawingCoordInfo
 
             With coordInfo
                 Select Case .ReferencedDocument.GetType
-                    Case 1 'part
+                    Case swDocumentTypes_e.swDocPART
                         If .swCoordSysFeat IsNot Nothing Then
                             dCoords = CalcPartToOrigin(.oSwApp, .swModel, dRawCoords, .swCoordSysFeat, .ReferencedDocument)
                             .sCoordSysName = .swCoordSysFeat.Name
@@ -993,7 +993,7 @@ Partial Public Class DrawingCoordInfo
                             dCoords = dRawCoords
                         End If
 
-                    Case 2 'assembly
+                    Case swDocumentTypes_e.swDocASSEMBLY
                         If .Component IsNot Nothing Then
                             dCoords = CalcCompToAssem(.oSwApp, .swModel, .Component, dRawCoords)
                             If .swCoordSysFeat IsNot Nothing Then
@@ -1040,7 +1040,7 @@ Partial Public Class DrawingCoordInfo
 
             With coordInfo
                 Select Case .ReferencedDocument.GetType
-                    Case 1 'part
+                    Case swDocumentTypes_e.swDocPART
                         If .swCoordSysFeat IsNot Nothing Then
                             dCoords = CalcPartToOrigin(.oSwApp, .swModel, dRawCoords, .swCoordSysFeat, .ReferencedDocument)
                             .sCoordSysName = .swCoordSysFeat.Name
@@ -1048,7 +1048,7 @@ Partial Public Class DrawingCoordInfo
                             dCoords = dRawCoords
                         End If
 
-                    Case 2 'assembly
+                    Case swDocumentTypes_e.swDocASSEMBLY
                         If .Component IsNot Nothing Then
                             dCoords = CalcCompToAssem(.oSwApp, .swModel, .Component, dRawCoords)
                             If .swCoordSysFeat IsNot Nothing Then
@@ -1085,7 +1085,7 @@ Partial Public Class DrawingCoordInfo
             If coordInfo.ReferencedDocument IsNot Nothing Then
                 Dim swSketch As Sketch
                 Select Case coordInfo.ReferencedDocument.GetType
-                    Case 1 'part
+                    Case swDocumentTypes_e.swDocPART
                         'get the sketch coords for a part
                         swSketch = coordInfo.View.GetSketch
                         dCoords = CalcModelToSketch(coordInfo.oSwApp, coordInfo.swModel, dRawCoords, swSketch)
@@ -1094,7 +1094,7 @@ Partial Public Class DrawingCoordInfo
                             coordInfo.sCoordSysName = coordInfo.swCoordSysFeat.Name
                         End If
 
-                    Case 2 'assembly
+                    Case swDocumentTypes_e.swDocASSEMBLY
                         Dim swRootComponent As Component2 = coordInfo.ReferencedDocument.ConfigurationManager.ActiveConfiguration.GetRootComponent3(True)
                         If coordInfo.Component IsNot Nothing And Not swRootComponent Is coordInfo.Component Then
                             dCoords = CalcCompToAssem(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dRawCoords)
@@ -1151,13 +1151,13 @@ Partial Public Class DrawingCoordInfo
             If coordInfo.ReferencedDocument IsNot Nothing Then
                 Select Case coordInfo.ReferencedDocument.GetType
 
-                    Case 1 'part
+                    Case swDocumentTypes_e.swDocPART
                         If Not coordInfo.swCoordSysFeat Is Nothing Then
                             dCoords = CalcPartToOrigin(coordInfo.oSwApp, coordInfo.swModel, dCoords, coordInfo.swCoordSysFeat, coordInfo.ReferencedDocument)
                             coordInfo.sCoordSysName = coordInfo.swCoordSysFeat.Name
                         End If
 
-                    Case 2 'assembly
+                    Case swDocumentTypes_e.swDocASSEMBLY
                         Dim swRootComponent As Component2 = coordInfo.ReferencedDocument.ConfigurationManager.ActiveConfiguration.GetRootComponent3(True)
                         ' For a non-root component, the result starts again from dRawCoords rather
                         ' than from the sketch-to-model value. For the root or no component, the
@@ -1242,12 +1242,12 @@ Partial Public Class DrawingCoordInfo
             End If
 
             Select Case coordInfo.ReferencedDocument.GetType
-                Case 1 'part
+                Case swDocumentTypes_e.swDocPART
                     If Not coordInfo.swCoordSysFeat Is Nothing Then
                         dCoords = CalcPartToOrigin(coordInfo.oSwApp, coordInfo.swModel, dCoords, coordInfo.swCoordSysFeat, coordInfo.ReferencedDocument)
                         coordInfo.sCoordSysName = coordInfo.swCoordSysFeat.Name
                     End If
-                Case 2 'assembly
+                Case swDocumentTypes_e.swDocASSEMBLY
                     If coordInfo.Component IsNot Nothing Then
                         dCoords = CalcCompToAssem(coordInfo.oSwApp, coordInfo.swModel, coordInfo.Component, dRawCoords)
                         If Not coordInfo.swCoordSysFeat Is Nothing Then
@@ -1287,11 +1287,11 @@ Partial Public Class DrawingCoordInfo
             End If
 
             Select Case swCurve.Identity
-                Case 3002 'Circle
+                Case swCurveTypes_e.CIRCLE_TYPE
                     Sketchsegment_Circle(swCurve, oSketchseg, dSelPointCoords)
-                Case 3003 'Ellipse
+                Case swCurveTypes_e.ELLIPSE_TYPE
                     Sketchsegment_Ellipse(swCurve, oSketchseg, dSelPointCoords)
-                Case 3001, 3005, 3008, 3004, 3006, 3009
+                Case swCurveTypes_e.LINE_TYPE, swCurveTypes_e.BCURVE_TYPE, swCurveTypes_e.CONSTPARAM_TYPE, swCurveTypes_e.INTERSECTION_TYPE, swCurveTypes_e.SPCURVE_TYPE, swCurveTypes_e.TRIMMED_TYPE
                     With coordInfo
                         .GetSegmentCoords(Me, oSketchseg, dSelPointCoords)
                     End With
@@ -1326,12 +1326,12 @@ Partial Public Class DrawingCoordInfo
 
             With coordInfo
                 Select Case .ReferencedDocument.GetType
-                    Case 1 'part
+                    Case swDocumentTypes_e.swDocPART
                         If Not .swCoordSysFeat Is Nothing Then
                             dCoords = CalcPartToOrigin(.oSwApp, .swModel, dCoords, .swCoordSysFeat, .ReferencedDocument)
                             .sCoordSysName = .swCoordSysFeat.Name
                         End If
-                    Case 2 'assembly
+                    Case swDocumentTypes_e.swDocASSEMBLY
                         Dim swRootComponent As Component2 = .ReferencedDocument.ConfigurationManager.ActiveConfiguration.GetRootComponent3(True)
                         ' For the root or no component, dCoords falls back to the raw sketch
                         ' values, replacing the model-space value set above.
@@ -1376,12 +1376,12 @@ Partial Public Class DrawingCoordInfo
 
             With coordInfo
                 Select Case .ReferencedDocument.GetType
-                    Case 1 'part
+                    Case swDocumentTypes_e.swDocPART
                         If Not .swCoordSysFeat Is Nothing Then
                             dCoords = CalcPartToOrigin(.oSwApp, .swModel, dCoords, .swCoordSysFeat, .ReferencedDocument)
                             .sCoordSysName = .swCoordSysFeat.Name
                         End If
-                    Case 2 'assembly
+                    Case swDocumentTypes_e.swDocASSEMBLY
                         Dim swRootComponent As Component2 = .ReferencedDocument.ConfigurationManager.ActiveConfiguration.GetRootComponent3(True)
                         If .Component IsNot Nothing And Not swRootComponent Is .Component Then
                             dCoords = CalcCompToAssem(.oSwApp, .swModel, .Component, dRawCoords)
@@ -1432,7 +1432,7 @@ Partial Public Class DrawingCoordInfo
 
             With coordInfo
                 Select Case .ReferencedDocument.GetType
-                    Case 1 'part
+                    Case swDocumentTypes_e.swDocPART
                         If .swCoordSysFeat IsNot Nothing Then
                             dCoords = CalcPartToOrigin(.oSwApp, .swModel, dRawCoords, .swCoordSysFeat, .ReferencedDocument)
                             .sCoordSysName = .swCoordSysFeat.Name
@@ -1440,7 +1440,7 @@ Partial Public Class DrawingCoordInfo
                             dCoords = dRawCoords
                         End If
 
-                    Case 2 'assembly
+                    Case swDocumentTypes_e.swDocASSEMBLY
                         If .Component IsNot Nothing Then
                             dCoords = CalcCompToAssem(.oSwApp, .swModel, .Component, dRawCoords)
                             If .swCoordSysFeat IsNot Nothing Then

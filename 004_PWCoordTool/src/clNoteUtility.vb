@@ -46,7 +46,7 @@ Public Class clNoteUtility
 
         ' If either check fails, the method returns before the grid is built, so VirtualCellCol
         ' stays empty.
-        If swModel.GetType <> 3 Then
+        If swModel.GetType <> swDocumentTypes_e.swDocDRAWING Then
             swApp.SendMsgToUser(DgATR2JS5Z(446))
             Exit Sub
         End If
@@ -594,13 +594,13 @@ Public Class clNoteUtility
         ' types checked below, the cell is treated as occupied.
         swModel.Extension.SelectByID2("", DgATR2JS5Z(586), cPointArrayNew(0), cPointArrayNew(1), 0, False, -1, Nothing, 0)
 
-        If swSelMan.GetSelectedObjectType(1) = 12 Then
+        If swSelMan.GetSelectedObjectType(1) = swSelectType_e.swSelDRAWINGVIEWS Then
             oFeat = swSelMan.GetSelectedObject(2)
         Else
             oFeat = Nothing
         End If
 
-        If swSelMan.GetSelectedObjectType(1) = 2 Or swSelMan.GetSelectedObjectType(1) = 1 Or swSelMan.GetSelectedObjectType(1) = 3 Or swSelMan.GetSelectedObjectType(1) = 15 Then
+        If swSelMan.GetSelectedObjectType(1) = swSelectType_e.swSelFACES Or swSelMan.GetSelectedObjectType(1) = swSelectType_e.swSelEDGES Or swSelMan.GetSelectedObjectType(1) = swSelectType_e.swSelVERTICES Or swSelMan.GetSelectedObjectType(1) = swSelectType_e.swSelNOTES Then
             oFeat = swSelMan.GetSelectedObject(1)
         End If
 
