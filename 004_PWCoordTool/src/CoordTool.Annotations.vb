@@ -278,7 +278,7 @@ Partial Public Class CoordTool
             swNote = ctModelDoc.InsertNote(sFormat)
 
             ' Only drawings use the cell grid and justification logic.
-            If (CType(ctModelDoc, IModelDoc2)).GetType = swDocumentTypes_e.swDocDRAWING Then
+            If ctModelDoc.GetType = swDocumentTypes_e.swDocDRAWING Then
                 dAttachPos = swNote.GetAttachPos
                 Dim b As Boolean = False
                 ' Any exception from the grid is swallowed. The note then keeps the position
