@@ -514,7 +514,7 @@ Public Class PMPageHandler
 					' The folder is checked only when a log is written to a fixed folder.
 					' Document-folder logging needs no path.
 					If Not System.IO.Directory.Exists(mySwAddin.userppage.LogFilePath.Text) Then
-						mySw.SendMsgToUser2(cMSSTR_1.ERROR_LOGPATH_NOT_EXISTS,
+						mySw.SendMsgToUser2(PageMessages.ERROR_LOGPATH_NOT_EXISTS,
 						 swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
 						Err.Raise(0)
 						Exit Sub
