@@ -66,14 +66,13 @@ Public Class DialogHeaderFormat
     ''' </summary>
     Private Sub InsertText(ByVal text As String)
 
-        Dim ss As Integer = TextBox1.SelectionStart
-        Dim h As String = TextBox1.Text.Substring(0, ss)
-        Dim f As String = TextBox1.Text.Substring(ss)
-        Dim t As String = text
+        Dim caret As Integer = TextBox1.SelectionStart
+        Dim textBeforeCaret As String = TextBox1.Text.Substring(0, caret)
+        Dim textAfterCaret As String = TextBox1.Text.Substring(caret)
 
         ' Assigning Text resets the caret, so it is put back after the placeholder.
-        TextBox1.Text = h & t & f
-        TextBox1.SelectionStart = ss + t.Length
+        TextBox1.Text = textBeforeCaret & text & textAfterCaret
+        TextBox1.SelectionStart = caret + text.Length
         TextBox1.Focus()
 
     End Sub

@@ -37,10 +37,9 @@ Public Class DialogRowFormat
         Dim cursorPosition As Integer = TextBox1.SelectionStart
         Dim textBeforeCursor As String = TextBox1.Text.Substring(0, cursorPosition)
         Dim textAfterCursor As String = TextBox1.Text.Substring(cursorPosition)
-        Dim text As String = textToAppend
 
-        TextBox1.Text = textBeforeCursor & text & textAfterCursor
-        TextBox1.SelectionStart = cursorPosition + text.Length
+        TextBox1.Text = textBeforeCursor & textToAppend & textAfterCursor
+        TextBox1.SelectionStart = cursorPosition + textToAppend.Length
         TextBox1.Focus()
     End Sub
 
