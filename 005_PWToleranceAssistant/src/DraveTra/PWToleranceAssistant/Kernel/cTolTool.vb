@@ -1032,9 +1032,9 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
                 Return Nothing
             End If
 
-            Dim chktmp As String = swmodel.GetPathName
+            Dim modelPath As String = swmodel.GetPathName
             ' An unsaved document has no path, so no log file is created.
-            If chktmp = "" Then
+            If modelPath = "" Then
                 If Not boolean_silent_batch_mode Then
                     m_swapp.SendMsgToUser2(Resources.no_valid_path_selected, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
                 End If
@@ -1042,12 +1042,12 @@ Namespace DraveTra.PWToleranceAssistant.Kernel
             Else
                 ' For a part file Bracket.SLDPRT the stem is Bracket. The log name is folder +
                 ' stem + logfile_default_filename + ending, so each mode gets its own file.
-                Dim directoryname As String = Left(chktmp, InStrRev(chktmp, IO.Path.DirectorySeparatorChar) - 1)
-                Dim filename As String = Mid(chktmp, InStrRev(chktmp, IO.Path.DirectorySeparatorChar) + 1)
+                Dim directoryname As String = Left(modelPath, InStrRev(modelPath, IO.Path.DirectorySeparatorChar) - 1)
+                Dim filename As String = Mid(modelPath, InStrRev(modelPath, IO.Path.DirectorySeparatorChar) + 1)
                 filename = Left(filename, InStrRev(filename, ".") - 1)
                 Dim directoryname_final As String
                 If useDocumentfolder Then
-                    directoryname_final = chktmp
+                    directoryname_final = modelPath
                     directoryname_final = Left(directoryname_final, InStrRev(directoryname_final, IO.Path.DirectorySeparatorChar))
                 Else
                     directoryname_final = str_log_file_folder
