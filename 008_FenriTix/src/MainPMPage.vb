@@ -336,12 +336,12 @@ Partial Public Class MainPMPage
     End Function
 
     Public Sub openHelp()
-        Dim z As String = System.IO.Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
+        Dim helpFile As String = System.IO.Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
 
-        z = System.IO.Path.Combine(z, "PT AutoDraw.pdf")
+        helpFile = System.IO.Path.Combine(helpFile, "PT AutoDraw.pdf")
 
-        If System.IO.File.Exists(z) Then
-            Process.Start(z)
+        If System.IO.File.Exists(helpFile) Then
+            Process.Start(helpFile)
         Else
             m_SWApp.SendMsgToUser("Die Anleitung konnte nicht geöffnet werden!")
         End If
