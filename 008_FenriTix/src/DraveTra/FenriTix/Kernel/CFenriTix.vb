@@ -1946,23 +1946,23 @@ Public Class CFenriTix
         DisplayData = CType(obj.GetDisplayData(), DisplayData)
         obj.Select(False)
 
-        ' Only annotations whose type value is 4 are read, and their specific annotation is
-        ' treated as a DisplayDimension. All other annotations add no points.
-        If 4 = CType(obj, IAnnotation).GetType() Then
+        ' Only display dimensions are read, and their specific annotation is treated as a
+        ' DisplayDimension. All other annotations add no points.
+        If swAnnotationType_e.swDisplayDimension = CType(obj, IAnnotation).GetType() Then
             Dim _sa As DisplayDimension = CType(obj.GetSpecificAnnotation(), DisplayDimension)
 
             Dim IsCircleRadial As Boolean = False
 
-            ' Cases 3 and 4 read the first arc and the others the first line, and only when the
-            ' display data holds text. Any other Type2 leaves dimensionBox empty, so nothing is
-            ' recorded.
+            ' Angular and arc length dimensions read the first arc and the others the first line, and
+            ' only when the display data holds text. Any other Type2 leaves dimensionBox empty, so
+            ' nothing is recorded.
             Select Case _sa.Type2
-                Case 2
+                Case swDimensionType_e.swLinearDimension
                     If DisplayData.GetTextCount() <> 0 Then
                         Dim dimensionText As String = DisplayData.GetTextAtIndex(0)
                         dimensionBox = CType(DisplayData.GetLineAtIndex3(0), Double())
                     End If
-                Case 3
+                Case swDimensionType_e.swAngularDimension
                     If DisplayData.GetTextCount() <> 0 Then
                         dimensionBox = CType(DisplayData.GetArcAtIndex2(0), Double())
                         IsCircleRadial = True
@@ -1971,22 +1971,22 @@ Public Class CFenriTix
                     If DisplayData.GetTextCount() <> 0 Then
                         dimensionBox = CType(DisplayData.GetLineAtIndex3(0), Double())
                     End If
-                Case 6
+                Case swDimensionType_e.swDiameterDimension
                     If DisplayData.GetTextCount() <> 0 Then
                         dimensionBox = CType(DisplayData.GetLineAtIndex3(0), Double())
                     End If
-                Case 5
+                Case swDimensionType_e.swRadialDimension
                     If DisplayData.GetTextCount() <> 0 Then
                         dimensionBox = CType(DisplayData.GetLineAtIndex3(0), Double())
                     End If
-                Case 4
+                Case swDimensionType_e.swArcLengthDimension
                     If DisplayData.GetTextCount() <> 0 Then
                         dimensionBox = CType(DisplayData.GetArcAtIndex2(0), Double())
                     End If
             End Select
 
-            ' Indices 7 and 8 of the returned line or arc array give the box point. Case 3 also
-            ' records indices 4 and 5 as the text point.
+            ' Indices 7 and 8 of the returned line or arc array give the box point. An angular
+            ' dimension also records indices 4 and 5 as the text point.
             If dimensionBox IsNot Nothing Then
                 Dim BoxPoint As Object = New Object(1) {}
                 BoxPoint(0) = dimensionBox(7)
