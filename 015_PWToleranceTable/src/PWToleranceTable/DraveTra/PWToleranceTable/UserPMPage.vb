@@ -36,9 +36,9 @@ Namespace PWToleranceTable.DraveTra.PWToleranceTable
         Public pmpusemicrometer As SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox
         Public pmpdeletedecimalzeroes As SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox
 
-        Dim m_checkboxText4 As SolidWorks.Interop.sldworks.PropertyManagerPageLabel
+        Dim m_borderLinesLabel As SolidWorks.Interop.sldworks.PropertyManagerPageLabel
         Public pmpborderlines As SolidWorks.Interop.sldworks.PropertyManagerPageCombobox
-        Dim m_checkboxText1 As SolidWorks.Interop.sldworks.PropertyManagerPageLabel
+        Dim m_gridLinesLabel As SolidWorks.Interop.sldworks.PropertyManagerPageLabel
         Public pmpgridlines As SolidWorks.Interop.sldworks.PropertyManagerPageCombobox
         Public pmpautosave As SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox
         Public pmpautoopen As SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox
@@ -46,8 +46,8 @@ Namespace PWToleranceTable.DraveTra.PWToleranceTable
         Public pmpusediameterradiusbeforedim As SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox
         Public pmpshowtableerrors As SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox
 
-        Dim m_checkboxText2 As SolidWorks.Interop.sldworks.PropertyManagerPageLabel
-        Dim m_checkboxText3 As SolidWorks.Interop.sldworks.PropertyManagerPageLabel
+        Dim m_sortOrderSpacer As SolidWorks.Interop.sldworks.PropertyManagerPageLabel
+        Dim m_positionSpacer As SolidWorks.Interop.sldworks.PropertyManagerPageLabel
 
         Public pmpAnalyseHoleCallouts As SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox
         Public pmpAnalyseSheet As SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox
@@ -87,8 +87,8 @@ Namespace PWToleranceTable.DraveTra.PWToleranceTable
         Public pmpshowtableerrorsID As Integer = 21
         Public pmpautoopenID As Integer = 22
 
-        Dim checkboxText1ID As Integer = 23
-        Dim checkboxText4ID As Integer = 24
+        Dim sortOrderSpacerID As Integer = 23
+        Dim positionSpacerID As Integer = 24
 
         Public pmpAnalyseHoleCalloutsID As Integer = 25
         Public pmpAnalyseSheetID As Integer = 26
@@ -227,7 +227,7 @@ Namespace PWToleranceTable.DraveTra.PWToleranceTable
             ' This label has Visible only, not Enabled, and no caption or tip, so it just adds
             ' vertical room between the position buttons and the checkboxes.
             options = swAddControlOptions_e.swControlOptions_Visible
-            m_checkboxText3 = Group1.AddControl2(checkboxText4ID, controlType, "", alignType, options, "")
+            m_positionSpacer = Group1.AddControl2(positionSpacerID, controlType, "", alignType, options, "")
 
             'Added check box for appending to anchor
             controlType = swPropertyManagerPageControlType_e.swControlType_Checkbox
@@ -270,9 +270,9 @@ Namespace PWToleranceTable.DraveTra.PWToleranceTable
             alignType = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
             options = swAddControlOptions_e.swControlOptions_Visible
             ' This is the same kind of empty label, placed between the checkboxes and the sort
-            ' order options. It uses checkboxText1ID and the one above uses checkboxText4ID, so
+            ' order options. It uses sortOrderSpacerID and the one above uses positionSpacerID, so
             ' the two IDs must stay different.
-            m_checkboxText2 = Group1.AddControl2(checkboxText1ID, controlType, "", alignType, options, "")
+            m_sortOrderSpacer = Group1.AddControl2(sortOrderSpacerID, controlType, "", alignType, options, "")
 
             controlType = swPropertyManagerPageControlType_e.swControlType_Option
             alignType = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
@@ -291,12 +291,12 @@ Namespace PWToleranceTable.DraveTra.PWToleranceTable
             'Group 2 has two normal comboboxes with a label for formatting the background
             controlType = swPropertyManagerPageControlType_e.swControlType_Label
             alignType = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
-            m_checkboxText4 = group2.AddControl(pmpborderlabelID, controlType, "", alignType, options, LocalizedStrings.IDS_PMP_BORDERLINES_TIP)
-            If m_checkboxText4 IsNot Nothing Then
+            m_borderLinesLabel = group2.AddControl(pmpborderlabelID, controlType, "", alignType, options, LocalizedStrings.IDS_PMP_BORDERLINES_TIP)
+            If m_borderLinesLabel IsNot Nothing Then
                 ' The border label is kept at height 15; the grid label below gets 55 to fit its
                 ' larger image.
-                m_checkboxText4.Height = 15
-                Dim bLineTypeSet As Boolean = m_checkboxText4.SetLineTypeColorsByName2(pixName, pixName)
+                m_borderLinesLabel.Height = 15
+                Dim bLineTypeSet As Boolean = m_borderLinesLabel.SetLineTypeColorsByName2(pixName, pixName)
             End If
             controlType = swPropertyManagerPageControlType_e.swControlType_Combobox
             alignType = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
@@ -312,10 +312,10 @@ Namespace PWToleranceTable.DraveTra.PWToleranceTable
 
             controlType = swPropertyManagerPageControlType_e.swControlType_Label
             alignType = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
-            m_checkboxText1 = group2.AddControl(pmpgridlabelID, controlType, "", alignType, options, LocalizedStrings.IDS_PMP_GRIDLINES_TIP)
-            If m_checkboxText1 IsNot Nothing Then
-                m_checkboxText1.Height = 55
-                Dim bLineTypeSet As Boolean = m_checkboxText1.SetLineTypeColorsByName2(browseName, browseName)
+            m_gridLinesLabel = group2.AddControl(pmpgridlabelID, controlType, "", alignType, options, LocalizedStrings.IDS_PMP_GRIDLINES_TIP)
+            If m_gridLinesLabel IsNot Nothing Then
+                m_gridLinesLabel.Height = 55
+                Dim bLineTypeSet As Boolean = m_gridLinesLabel.SetLineTypeColorsByName2(browseName, browseName)
             End If
             controlType = swPropertyManagerPageControlType_e.swControlType_Combobox
             alignType = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
