@@ -369,14 +369,13 @@ Public Class cOptions
 
     Private Sub doReadINIFileSettings(ByVal INIFilename As String)
 
-        Dim key As String = "CONFIGURATION OPTIONS"
         Dim section As String
         Dim v As String
 
         ' If the INI file cannot be loaded, no option is changed.
         If (Me.m_oDraveTraLibrary.LoadINIFile(INIFilename) = True) Then
             ' WHICH CONFIGURATION
-            section = key
+            section = "CONFIGURATION OPTIONS"
             v = Me.m_oDraveTraLibrary.GetINIFileEntryValue(section, "Which Configuration")
             If (v = "") Then v = "no"
             ' Only the value no, or an empty entry, gives ACTIVE. Any other text, including yes,
