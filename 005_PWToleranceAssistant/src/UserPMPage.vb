@@ -869,7 +869,7 @@ Public Class UserPMPage
         autofindlineardimfilletfeature = group2.AddControl2(autofindlineardimfilletfeatureID, CShort(controlType), "Select Dim if feature type is fillet ", CShort(leftAlign), controlOptions, "Select normal dimensions if feature type is fillet to avoid interference with radius tolerances")
 
         '****************************************************************
-        'Selectionbox ignored components
+        'Selectionbox ignored dimensions
         controlType = swPropertyManagerPageControlType_e.swControlType_Selectionbox
         leftAlign = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         controlOptions = swAddControlOptions_e.swControlOptions_Visible Or swAddControlOptions_e.swControlOptions_Enabled
