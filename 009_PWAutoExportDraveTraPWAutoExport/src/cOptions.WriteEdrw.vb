@@ -5,7 +5,7 @@ Partial Public Class cOptions
 
 #Region "Options-Function: WriteSettingsToRegistry "
     ''' <summary>
-    ''' Stores each export option as a DWord of 1 (on) or 0 (off) under s_ads in the current user's
+    ''' Stores each export option as a DWord of 1 (on) or 0 (off) under EDrawingsArgumentRegKey in the current user's
     ''' hive, so the choices persist per user.
     ''' </summary>
     Sub WriteSettingsToRegistry_EDRW(ByRef options As ExportArgumentEDRW)
@@ -16,7 +16,7 @@ Partial Public Class cOptions
 
         ' CreateSubKey opens the key or creates it when absent; if it returns Nothing, every write
         ' is skipped.
-        ks = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(s_ads)
+        ks = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(EDrawingsArgumentRegKey)
 
         If Not (ks Is Nothing) Then
 

@@ -8,7 +8,7 @@ Public Module theMain
     Public Const SLDPRTArgumentRegKey As String = cOptions.REGPATH_AUTOEXPORT_OPTIONS_SLDPRT
     Public Const ImageArgumentRegKey As String = cOptions.REGPATH_AUTOEXPORT_OPTIONS_IMAGE
 
-    Public Const s_ads As String = Constants.registry_root_name & "\EDrawingsExportSettings"
+    Public Const EDrawingsArgumentRegKey As String = Constants.registry_root_name & "\EDrawingsExportSettings"
     Public Const s_reg_eDrawingExportDefaultUseSettings As String = "useSWsettings"
     Public Const s_reg_OkayToMeasure As String = "EDrawingsOkayToMeasure"
     Public Const s_reg_eDrawingExportSTLOkay As String = "EDrawingsExportSTLOkay"
