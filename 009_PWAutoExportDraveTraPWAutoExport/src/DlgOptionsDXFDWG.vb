@@ -373,7 +373,7 @@ Public Class DlgOptionsDXFDWG
 
     End Sub
 
-    Private Sub btnAddModelName_Click_1(sender As Object, e As EventArgs) Handles btnResetModelNames.Click
+    Private Sub btnResetModelNames_Click(sender As Object, e As EventArgs) Handles btnResetModelNames.Click
         ' Walks from the end and removes user-added names until it reaches the first name starting
         ' with "*". This assumes the built-in "*" entries come before any added names.
         For i = chkListBoxAnnoNames.Items.Count - 1 To 0 Step -1
