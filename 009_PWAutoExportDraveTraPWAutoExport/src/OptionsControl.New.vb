@@ -30,30 +30,30 @@ Partial Public Class OptionsControl
         Dim versionNumber As Integer = CInt(_solidWorksApp.RevisionNumber.Split(".")(0)) + 1992
 
 
-        Dim dTable1 As New DataTable
+        Dim partTable As New DataTable
         ' Without this the grid would add a column for every DataTable column; only the columns
         ' built by InitColumns should show.
         PartDataGridView.AutoGenerateColumns = False
         ' Columns and table rows are set up before DataSource is assigned, so the grid binds to a
         ' complete table.
-        InitColumns(swDocumentTypes_e.swDocPART, PartDataGridView, dTable1)
-        GetPartDatasource(versionNumber, dTable1)
-        PartDataGridView.DataSource = dTable1
+        InitColumns(swDocumentTypes_e.swDocPART, PartDataGridView, partTable)
+        GetPartDatasource(versionNumber, partTable)
+        PartDataGridView.DataSource = partTable
 
-        Dim dTable2 As New DataTable
+        Dim asmTable As New DataTable
         AsmDataGridView.AutoGenerateColumns = False
-        InitColumns(swDocumentTypes_e.swDocASSEMBLY, AsmDataGridView, dTable2)
-        GetAsmDatasource(versionNumber, dTable2)
-        AsmDataGridView.DataSource = dTable2
+        InitColumns(swDocumentTypes_e.swDocASSEMBLY, AsmDataGridView, asmTable)
+        GetAsmDatasource(versionNumber, asmTable)
+        AsmDataGridView.DataSource = asmTable
 
-        Dim dTable3 As New DataTable
+        Dim drwTable As New DataTable
         DrwDataGridView.AutoGenerateColumns = False
-        InitColumns(swDocumentTypes_e.swDocDRAWING, DrwDataGridView, dTable3)
-        GetDrwDatasource(versionNumber, dTable3)
-        DrwDataGridView.DataSource = dTable3
+        InitColumns(swDocumentTypes_e.swDocDRAWING, DrwDataGridView, drwTable)
+        GetDrwDatasource(versionNumber, drwTable)
+        DrwDataGridView.DataSource = drwTable
 
 
-        dTable1 = Nothing
+        partTable = Nothing
 
 
         Dim clr As Object = _addin.GetAutoExport.GetDraveTraLibrary.GetSWXBackgroundColor()
