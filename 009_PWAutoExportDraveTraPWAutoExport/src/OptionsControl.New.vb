@@ -53,9 +53,6 @@ Partial Public Class OptionsControl
         DrwDataGridView.DataSource = drwTable
 
 
-        partTable = Nothing
-
-
         Dim clr As Object = _addin.GetAutoExport.GetDraveTraLibrary.GetSWXBackgroundColor()
 
 
@@ -65,7 +62,7 @@ Partial Public Class OptionsControl
         If IsNothing(clr) = False Then
 
             ' clr is an Object and must hold a Color for these assignments to convert.
-            PartDataGridView.BackgroundColor = CType(clr, Color)
+            PartDataGridView.BackgroundColor = clr
 
             AsmDataGridView.BackgroundColor = clr
             DrwDataGridView.BackgroundColor = clr
