@@ -120,12 +120,12 @@ Public Class PMPageHandler
                     ' the loaded file.
                     Call userPage.ReloadOptions(userPage.textFilename.Text)
 
-                    userPage.group0.Checked = userAddin.GetOptions.use_template_file
+                    userPage.templateGroup.Checked = userAddin.GetOptions.use_template_file
                     userPage.textFilename.Text = userAddin.GetOptions.template_file
 
                     ' Checked is set here in code, so the group's controls are shown or hidden
                     ' explicitly to match it.
-                    userPage.ShowGroupControls(userPage.group0ID, userPage.group0.Checked)
+                    userPage.ShowGroupControls(userPage.templateGroupID, userPage.templateGroup.Checked)
 
                 Else
                     swApp.SendMsgToUser2(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name() & ": " & sFiletypeHint, swMessageBoxIcon_e.swMbStop, swMessageBoxBtn_e.swMbOk)

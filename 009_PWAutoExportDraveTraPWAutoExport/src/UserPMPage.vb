@@ -20,9 +20,9 @@ Public Class UserPMPage
 
     Private m_ResourceManager As New Resources.ResourceManager(Core.Utilities.NativeHelper.DecodeEmbeddedString(0), GetType(SwAddin).Assembly)
 
-    Public group0 As PropertyManagerPageGroup
+    Public templateGroup As PropertyManagerPageGroup
 
-    Private group1 As PropertyManagerPageGroup
+    Private optionsGroup As PropertyManagerPageGroup
 
     Dim iPageHandle As PropertyManagerPageWindowFromHandle
 
@@ -41,8 +41,8 @@ Public Class UserPMPage
     ''' Every group and control ID on this page must be unique, because the page handler identifies
     ''' the source of an event only by this number.
     ''' </summary>
-    Public group0ID As Integer = 0
-    Private group1ID As Integer = 1
+    Public templateGroupID As Integer = 0
+    Private optionsGroupID As Integer = 1
 
     Private groupHandleID As Integer = 2
 
@@ -101,12 +101,12 @@ Public Class UserPMPage
         ' earlier cancelled session.
         oOptionsControl.ResetSettings(False)
 
-        group0.Checked = m_SwAddin.GetOptions.use_template_file
+        templateGroup.Checked = m_SwAddin.GetOptions.use_template_file
         textFilename.Text = m_SwAddin.GetOptions.template_file
 
         ' The enabled state of the template controls follows the group checkbox set just above, so
         ' it must come after it.
-        ShowGroupControls(group0ID, group0.Checked)
+        ShowGroupControls(templateGroupID, templateGroup.Checked)
 
         m_iPropertyManagerPage.Show2(0)
 
@@ -146,8 +146,8 @@ Public Class UserPMPage
     End Sub
 
     ''' <summary>
-    ''' The template controls go into group0 and the options window goes into group1. A control that
-    ''' fails to create stays Nothing, so its sizing is skipped.
+    ''' The template controls go into templateGroup and the options window goes into optionsGroup. A
+    ''' control that fails to create stays Nothing, so its sizing is skipped.
     ''' </summary>
     Public Sub AddControls()
 
@@ -157,10 +157,10 @@ Public Class UserPMPage
         Dim sOptionsTitle As String = m_ResourceManager.GetString("PngePropertyOptionsTitle")
 
         options = 5
-        group0 = CType(m_iPropertyManagerPage.AddGroupBox(group0ID, sGeneralTitle, options), PropertyManagerPageGroup)
+        templateGroup = CType(m_iPropertyManagerPage.AddGroupBox(templateGroupID, sGeneralTitle, options), PropertyManagerPageGroup)
 
         options = 12
-        group1 = CType(m_iPropertyManagerPage.AddGroupBox(group1ID, sOptionsTitle, options), PropertyManagerPageGroup)
+        optionsGroup = CType(m_iPropertyManagerPage.AddGroupBox(optionsGroupID, sOptionsTitle, options), PropertyManagerPageGroup)
 
 
         Dim iControlType As Integer
@@ -171,7 +171,7 @@ Public Class UserPMPage
         iAlignment = CInt(swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge)
         options = CInt(swAddControlOptions_e.swControlOptions_Visible Or swAddControlOptions_e.swControlOptions_Enabled)
 
-        textFilename = CType(group0.AddControl2(groupControlStartID, CShort(iControlType), "", CShort(iAlignment), CInt(options), "filename to save template to (only for CutList and Purchase components)"), PropertyManagerPageTextbox)
+        textFilename = CType(templateGroup.AddControl2(groupControlStartID, CShort(iControlType), "", CShort(iAlignment), CInt(options), "filename to save template to (only for CutList and Purchase components)"), PropertyManagerPageTextbox)
         If (Not textFilename Is Nothing) Then
             CObj(textFilename).Height = 10
             CObj(textFilename).Style = 0
@@ -183,7 +183,7 @@ Public Class UserPMPage
         iAlignment = CInt(swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge)
         options = CInt(swAddControlOptions_e.swControlOptions_Visible Or swAddControlOptions_e.swControlOptions_Enabled)
 
-        btn_filename = CType(group0.AddControl2(buttonFilenameID, CShort(iControlType), _
+        btn_filename = CType(templateGroup.AddControl2(buttonFilenameID, CShort(iControlType), _
         "...", CShort(iAlignment), CInt(options), ""), PropertyManagerPageButton)
         If Not btn_filename Is Nothing Then
             CObj(btn_filename).Height = 10
@@ -195,7 +195,7 @@ Public Class UserPMPage
         iAlignment = CInt(swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent)
         options = CInt(swAddControlOptions_e.swControlOptions_Visible Or swAddControlOptions_e.swControlOptions_Enabled)
 
-        buttonLoadOptions = CType(group0.AddControl2(buttonLoadOptionsID, CShort(iControlType), _
+        buttonLoadOptions = CType(templateGroup.AddControl2(buttonLoadOptionsID, CShort(iControlType), _
         ResourceStrings.PMP_BUTTONLOADOPTIONS, CShort(iAlignment), CInt(options), ResourceStrings.PMP_BUTTONLOADOPTIONS_TIP), PropertyManagerPageButton)
         If Not buttonLoadOptions Is Nothing Then
             CObj(buttonLoadOptions).Height = 30
@@ -205,7 +205,7 @@ Public Class UserPMPage
         iAlignment = CInt(swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent)
         options = CInt(swAddControlOptions_e.swControlOptions_Visible Or swAddControlOptions_e.swControlOptions_Enabled)
 
-        buttonSaveOptions = CType(group0.AddControl2(buttonSaveOptionsID, CShort(iControlType), _
+        buttonSaveOptions = CType(templateGroup.AddControl2(buttonSaveOptionsID, CShort(iControlType), _
         ResourceStrings.PMP_BUTTONSAVEOPTIONS, CShort(iAlignment), CInt(options), ResourceStrings.PMP_BUTTONSAVEOPTIONS_TIP), PropertyManagerPageButton)
         If Not buttonSaveOptions Is Nothing Then
             CObj(buttonSaveOptions).Height = 50
@@ -215,7 +215,7 @@ Public Class UserPMPage
         iAlignment = CInt(swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent)
         options = CInt(swAddControlOptions_e.swControlOptions_Visible Or swAddControlOptions_e.swControlOptions_Enabled)
 
-        buttonSaveAsOptions = CType(group0.AddControl2(buttonSaveAsOptionsID, CShort(iControlType), _
+        buttonSaveAsOptions = CType(templateGroup.AddControl2(buttonSaveAsOptionsID, CShort(iControlType), _
         ResourceStrings.PMP_BUTTONSAVEASOPTIONS, CShort(iAlignment), CInt(options), ResourceStrings.PMP_BUTTONSAVEASOPTIONS_TIP), PropertyManagerPageButton)
         If Not buttonSaveAsOptions Is Nothing Then
             CObj(buttonSaveAsOptions).Height = 70
@@ -227,7 +227,7 @@ Public Class UserPMPage
         options = CInt(swAddControlOptions_e.swControlOptions_Visible Or swAddControlOptions_e.swControlOptions_Enabled)
 
         ' This control only reserves the slot; Show attaches the options control window to it.
-        iPageHandle = CType(group1.AddControl(groupHandleID, CShort(iControlType), sOptionsTitle, CShort(iAlignment), CInt(options), sOptionsTitle), PropertyManagerPageWindowFromHandle)
+        iPageHandle = CType(optionsGroup.AddControl(groupHandleID, CShort(iControlType), sOptionsTitle, CShort(iAlignment), CInt(options), sOptionsTitle), PropertyManagerPageWindowFromHandle)
 
     End Sub
 
@@ -236,7 +236,7 @@ Public Class UserPMPage
     ''' copied into its options before ApplySettings runs.
     ''' </summary>
     Public Function ApplyUserInput(ByRef err_msg As String) As Boolean
-        oOptionsControl.Options.use_template_file = group0.Checked
+        oOptionsControl.Options.use_template_file = templateGroup.Checked
         oOptionsControl.Options.template_file = textFilename.Text
 
         Return oOptionsControl.ApplySettings(err_msg)
@@ -256,11 +256,11 @@ Public Class UserPMPage
     End Sub
 
     ''' <summary>
-    ''' Only group 0 is handled; any other ID changes nothing. AddControls must have run first, or
-    ''' the casts have nothing to act on.
+    ''' Only the template group is handled; any other ID changes nothing. AddControls must have run
+    ''' first, or the casts have nothing to act on.
     ''' </summary>
     Public Sub ShowGroupControls(ByVal group_id As Integer, ByVal status As Boolean)
-        If group_id = 0 Then
+        If group_id = templateGroupID Then
             CType(textFilename, PropertyManagerPageControl).Enabled = status
             CType(btn_filename, PropertyManagerPageControl).Enabled = status
 
