@@ -156,10 +156,10 @@ Public Class UserPMPage
         Dim sGeneralTitle As String = m_ResourceManager.GetString("NgePropertyGeneralTitle")
         Dim sOptionsTitle As String = m_ResourceManager.GetString("PngePropertyOptionsTitle")
 
-        options = 5
+        options = CInt(swAddGroupBoxOptions_e.swGroupBoxOptions_Checkbox Or swAddGroupBoxOptions_e.swGroupBoxOptions_Visible)
         templateGroup = CType(m_iPropertyManagerPage.AddGroupBox(templateGroupID, sGeneralTitle, options), PropertyManagerPageGroup)
 
-        options = 12
+        options = CInt(swAddGroupBoxOptions_e.swGroupBoxOptions_Visible Or swAddGroupBoxOptions_e.swGroupBoxOptions_Expanded)
         optionsGroup = CType(m_iPropertyManagerPage.AddGroupBox(optionsGroupID, sOptionsTitle, options), PropertyManagerPageGroup)
 
 
@@ -171,7 +171,7 @@ Public Class UserPMPage
         iAlignment = CInt(swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge)
         options = CInt(swAddControlOptions_e.swControlOptions_Visible Or swAddControlOptions_e.swControlOptions_Enabled)
 
-        textFilename = CType(templateGroup.AddControl2(groupControlStartID, CShort(iControlType), "", CShort(iAlignment), CInt(options), "filename to save template to (only for CutList and Purchase components)"), PropertyManagerPageTextbox)
+        textFilename = CType(templateGroup.AddControl2(groupControlStartID, CShort(iControlType), "", CShort(iAlignment), options, "filename to save template to (only for CutList and Purchase components)"), PropertyManagerPageTextbox)
         If (Not textFilename Is Nothing) Then
             CObj(textFilename).Height = 10
             CObj(textFilename).Style = 0
@@ -184,7 +184,7 @@ Public Class UserPMPage
         options = CInt(swAddControlOptions_e.swControlOptions_Visible Or swAddControlOptions_e.swControlOptions_Enabled)
 
         btn_filename = CType(templateGroup.AddControl2(buttonFilenameID, CShort(iControlType), _
-        "...", CShort(iAlignment), CInt(options), ""), PropertyManagerPageButton)
+        "...", CShort(iAlignment), options, ""), PropertyManagerPageButton)
         If Not btn_filename Is Nothing Then
             CObj(btn_filename).Height = 10
             CObj(btn_filename).Style = 62
@@ -196,7 +196,7 @@ Public Class UserPMPage
         options = CInt(swAddControlOptions_e.swControlOptions_Visible Or swAddControlOptions_e.swControlOptions_Enabled)
 
         buttonLoadOptions = CType(templateGroup.AddControl2(buttonLoadOptionsID, CShort(iControlType), _
-        ResourceStrings.PMP_BUTTONLOADOPTIONS, CShort(iAlignment), CInt(options), ResourceStrings.PMP_BUTTONLOADOPTIONS_TIP), PropertyManagerPageButton)
+        ResourceStrings.PMP_BUTTONLOADOPTIONS, CShort(iAlignment), options, ResourceStrings.PMP_BUTTONLOADOPTIONS_TIP), PropertyManagerPageButton)
         If Not buttonLoadOptions Is Nothing Then
             CObj(buttonLoadOptions).Height = 30
         End If
@@ -206,7 +206,7 @@ Public Class UserPMPage
         options = CInt(swAddControlOptions_e.swControlOptions_Visible Or swAddControlOptions_e.swControlOptions_Enabled)
 
         buttonSaveOptions = CType(templateGroup.AddControl2(buttonSaveOptionsID, CShort(iControlType), _
-        ResourceStrings.PMP_BUTTONSAVEOPTIONS, CShort(iAlignment), CInt(options), ResourceStrings.PMP_BUTTONSAVEOPTIONS_TIP), PropertyManagerPageButton)
+        ResourceStrings.PMP_BUTTONSAVEOPTIONS, CShort(iAlignment), options, ResourceStrings.PMP_BUTTONSAVEOPTIONS_TIP), PropertyManagerPageButton)
         If Not buttonSaveOptions Is Nothing Then
             CObj(buttonSaveOptions).Height = 50
         End If
@@ -216,18 +216,18 @@ Public Class UserPMPage
         options = CInt(swAddControlOptions_e.swControlOptions_Visible Or swAddControlOptions_e.swControlOptions_Enabled)
 
         buttonSaveAsOptions = CType(templateGroup.AddControl2(buttonSaveAsOptionsID, CShort(iControlType), _
-        ResourceStrings.PMP_BUTTONSAVEASOPTIONS, CShort(iAlignment), CInt(options), ResourceStrings.PMP_BUTTONSAVEASOPTIONS_TIP), PropertyManagerPageButton)
+        ResourceStrings.PMP_BUTTONSAVEASOPTIONS, CShort(iAlignment), options, ResourceStrings.PMP_BUTTONSAVEASOPTIONS_TIP), PropertyManagerPageButton)
         If Not buttonSaveAsOptions Is Nothing Then
             CObj(buttonSaveAsOptions).Height = 70
         End If
 
 
-        iControlType = 15
+        iControlType = CInt(swPropertyManagerPageControlType_e.swControlType_WindowFromHandle)
         iAlignment = CInt(swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge)
         options = CInt(swAddControlOptions_e.swControlOptions_Visible Or swAddControlOptions_e.swControlOptions_Enabled)
 
         ' This control only reserves the slot; Show attaches the options control window to it.
-        iPageHandle = CType(optionsGroup.AddControl(groupHandleID, CShort(iControlType), sOptionsTitle, CShort(iAlignment), CInt(options), sOptionsTitle), PropertyManagerPageWindowFromHandle)
+        iPageHandle = CType(optionsGroup.AddControl(groupHandleID, CShort(iControlType), sOptionsTitle, CShort(iAlignment), options, sOptionsTitle), PropertyManagerPageWindowFromHandle)
 
     End Sub
 
