@@ -131,9 +131,9 @@ Partial Public Class SwAddin
     Public Sub AddCommandMgr()
         Dim cmdGroupErr As Integer = 0
         Dim cmdGroup As ICommandGroup = iCmdMgr.CreateCommandGroup2(mainCmdGroupID, ResourceStrings.TOOLBAR_TITLE, ResourceStrings.BUTTON_OPTIONS, "", -1, True, cmdGroupErr)
-        cmdGroup.AddCommandItem2(ResourceStrings.TOOLBAR_TIP0, -1, ResourceStrings.TOOLBAR_HINT0, ResourceStrings.TOOLBAR_TIP0, 0, "ExportNow", "ExportEnable", 0, 3)
-        cmdGroup.AddCommandItem2(ResourceStrings.TOOLBAR_TIP1, -1, ResourceStrings.TOOLBAR_HINT1, ResourceStrings.TOOLBAR_TIP1, 1, "ShowOptions", "ExportEnable", 1, 3)
-        cmdGroup.AddCommandItem2(ResourceStrings.TOOLBAR_TIP2, -1, ResourceStrings.TOOLBAR_HINT2, ResourceStrings.TOOLBAR_TIP2, 2, "ToggleLanguage", "", 2, 3)
+        cmdGroup.AddCommandItem2(ResourceStrings.TOOLBAR_TIP0, -1, ResourceStrings.TOOLBAR_HINT0, ResourceStrings.TOOLBAR_TIP0, 0, "ExportNow", "ExportEnable", 0, swCommandItemType_e.swMenuItem Or swCommandItemType_e.swToolbarItem)
+        cmdGroup.AddCommandItem2(ResourceStrings.TOOLBAR_TIP1, -1, ResourceStrings.TOOLBAR_HINT1, ResourceStrings.TOOLBAR_TIP1, 1, "ShowOptions", "ExportEnable", 1, swCommandItemType_e.swMenuItem Or swCommandItemType_e.swToolbarItem)
+        cmdGroup.AddCommandItem2(ResourceStrings.TOOLBAR_TIP2, -1, ResourceStrings.TOOLBAR_HINT2, ResourceStrings.TOOLBAR_TIP2, 2, "ToggleLanguage", "", 2, swCommandItemType_e.swMenuItem Or swCommandItemType_e.swToolbarItem)
         cmdGroup.HasToolbar = True
         cmdGroup.HasMenu = True
         cmdGroup.Activate()
