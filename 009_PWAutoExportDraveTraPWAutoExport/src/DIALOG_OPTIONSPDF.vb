@@ -54,8 +54,8 @@ Public Class DIALOG_OPTIONSPDF
   Private Sub BUTTON_SHEETSELECTION_Click(sender As Object, e As EventArgs) Handles BUTTON_SHEETSELECTION.Click
     ' The sheet choices are written straight into the working copy on OK, not when the main OK is
     ' pressed.
-    Using s = New DIALOG_SHEETSELECTION(this_exportPDF.all_sheets, this_exportPDF.sheet_str, this_exportPDF.use_exclude_list, this_exportPDF.sheet_exclude_str)
-      If s.ShowDialog = Windows.Forms.DialogResult.OK Then s.GetOptions(this_exportPDF.all_sheets, this_exportPDF.sheet_str, this_exportPDF.use_exclude_list, this_exportPDF.sheet_exclude_str)
+    Using sheet_dialog = New DIALOG_SHEETSELECTION(this_exportPDF.all_sheets, this_exportPDF.sheet_str, this_exportPDF.use_exclude_list, this_exportPDF.sheet_exclude_str)
+      If sheet_dialog.ShowDialog = Windows.Forms.DialogResult.OK Then sheet_dialog.GetOptions(this_exportPDF.all_sheets, this_exportPDF.sheet_str, this_exportPDF.use_exclude_list, this_exportPDF.sheet_exclude_str)
     End Using
   End Sub
 
