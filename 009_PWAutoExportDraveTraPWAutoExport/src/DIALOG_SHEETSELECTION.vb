@@ -149,16 +149,16 @@ Public Class DIALOG_SHEETSELECTION
                 End If
             Else
                 'try to convert to numeric 
-                Dim aw_value As Integer = 0
+                Dim sheet_number As Integer = 0
                 Dim str_value As String = ""
-                If handleSingle(b, aw_value, str_value) = True Then
-                    If aw_value < minValue Then
+                If handleSingle(b, sheet_number, str_value) = True Then
+                    If sheet_number < minValue Then
                         Return 0
                     End If
-                    If aw_value > maxValue Then
+                    If sheet_number > maxValue Then
                         Return 0
                     End If
-                    tmp_list_numeric.Add(aw_value)
+                    tmp_list_numeric.Add(sheet_number)
                 Else
                     ' Names are trimmed and lowercased so "A" and " a" count once; an empty block
                     ' such as the one in "1,,2" adds "" as a name.
@@ -201,9 +201,9 @@ Public Class DIALOG_SHEETSELECTION
     ''' </summary>
     Private Shared Function handleRange(ByVal min_value As Integer, ByVal max_value As Integer, ByVal list_numeric As List(Of Integer), ByVal str As String) As Boolean
         'parse range 
-        Dim aw_value_start As Integer = 0
+        Dim start_number As Integer = 0
         Dim str_value_start As String = ""
-        Dim aw_value_end As Integer = 0
+        Dim end_number As Integer = 0
         Dim str_value_end As String = ""
 
         'split start and end sheet 
@@ -228,23 +228,23 @@ Public Class DIALOG_SHEETSELECTION
             end_str = max_value.ToString
         End If
 
-        Dim start_ok As Boolean = handleSingle(start_str, aw_value_start, str_value_start)
-        Dim end_ok As Boolean = handleSingle(end_str, aw_value_end, str_value_end)
+        Dim start_ok As Boolean = handleSingle(start_str, start_number, str_value_start)
+        Dim end_ok As Boolean = handleSingle(end_str, end_number, str_value_end)
         If Not start_ok Or Not end_ok Then
             Return False
         End If
-        If aw_value_start > aw_value_end Then
+        If start_number > end_number Then
             Return False
         End If
-        If aw_value_start < min_value Then
+        If start_number < min_value Then
             Return False
         End If
-        If aw_value_end > max_value Then
+        If end_number > max_value Then
             Return False
         End If
 
         'range ok 
-        list_numeric.AddRange(Enumerable.Range(aw_value_start, aw_value_end - aw_value_start + 1))
+        list_numeric.AddRange(Enumerable.Range(start_number, end_number - start_number + 1))
         Return True
     End Function
 
