@@ -15,12 +15,12 @@ Partial Public Class formMain
     ''' Cell indices in the feature history grid (number, path, feature, created by, modified
     ''' date, modified version, creation date, creation version) that MarkNotFilledCells marks.
     ''' </summary>
-    Friend Const ID_HISTORY_SKEVVERSION As Integer = 0
-    Friend Const ID_HISTORY_DESCRIPTIONNAME As Integer = 2
-    Friend Const ID_HISTORY_FIELDNAME As Integer = 3
-    Friend Const ID_HISTORY_SKEVNO As Integer = 4
-    Friend Const ID_HISTORY_SKEVDESC As Integer = 5
-    Friend Const ID_HISTORY_FIELDVALUE As Integer = 6
+    Friend Const ID_HISTORY_NUMBER As Integer = 0
+    Friend Const ID_HISTORY_FEATURE As Integer = 2
+    Friend Const ID_HISTORY_CREATEDBY As Integer = 3
+    Friend Const ID_HISTORY_MODIFIEDDATE As Integer = 4
+    Friend Const ID_HISTORY_MODIFIEDVERSION As Integer = 5
+    Friend Const ID_HISTORY_CREATIONDATE As Integer = 6
 
     ''' <summary>
     ''' Markers in the HTML report template where WriteHtml puts the head and the rows of each

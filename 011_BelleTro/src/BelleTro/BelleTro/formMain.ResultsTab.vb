@@ -50,20 +50,20 @@ Partial Public Class formMain
           'Zellen mit Inhalt markieren
           For rowindex = 0 To dgv.Rows.Count - 1
 
-            If Not dgv.Rows(rowindex).Cells(ID_HISTORY_DESCRIPTIONNAME).Value = "" Then
-              dgv.Rows(rowindex).Cells(ID_HISTORY_DESCRIPTIONNAME).Style.BackColor = Color.Yellow
+            If Not dgv.Rows(rowindex).Cells(ID_HISTORY_FEATURE).Value = "" Then
+              dgv.Rows(rowindex).Cells(ID_HISTORY_FEATURE).Style.BackColor = Color.Yellow
             End If
 
-            If Not dgv.Rows(rowindex).Cells(ID_HISTORY_FIELDNAME).Value = "" Then
-              dgv.Rows(rowindex).Cells(ID_HISTORY_FIELDNAME).Style.BackColor = Color.Pink
-              dgv.Rows(rowindex).Cells(ID_HISTORY_FIELDVALUE).Style.BackColor = Color.Pink
+            If Not dgv.Rows(rowindex).Cells(ID_HISTORY_CREATEDBY).Value = "" Then
+              dgv.Rows(rowindex).Cells(ID_HISTORY_CREATEDBY).Style.BackColor = Color.Pink
+              dgv.Rows(rowindex).Cells(ID_HISTORY_CREATIONDATE).Style.BackColor = Color.Pink
             End If
 
             ' The DBNull check has to come first, because AndAlso then skips the string comparison
             ' for DBNull values.
-            If Not IsDBNull(dgv.Rows(rowindex).Cells(ID_HISTORY_SKEVNO).Value) AndAlso Not dgv.Rows(rowindex).Cells(ID_HISTORY_SKEVNO).Value = "" Then
-              dgv.Rows(rowindex).Cells(ID_HISTORY_SKEVNO).Style.BackColor = Color.Pink
-              dgv.Rows(rowindex).Cells(ID_HISTORY_SKEVDESC).Style.BackColor = Color.Pink
+            If Not IsDBNull(dgv.Rows(rowindex).Cells(ID_HISTORY_MODIFIEDDATE).Value) AndAlso Not dgv.Rows(rowindex).Cells(ID_HISTORY_MODIFIEDDATE).Value = "" Then
+              dgv.Rows(rowindex).Cells(ID_HISTORY_MODIFIEDDATE).Style.BackColor = Color.Pink
+              dgv.Rows(rowindex).Cells(ID_HISTORY_MODIFIEDVERSION).Style.BackColor = Color.Pink
             End If
 
           Next rowindex
@@ -74,18 +74,18 @@ Partial Public Class formMain
 
           For rowindex = 0 To dgv.Rows.Count - 1
 
-            If Not dgv.Rows(rowindex).Cells(ID_HISTORY_DESCRIPTIONNAME).Value = "" Then
-              dgv.Rows(rowindex).Cells(ID_HISTORY_DESCRIPTIONNAME).Style.BackColor = Color.Yellow
+            If Not dgv.Rows(rowindex).Cells(ID_HISTORY_FEATURE).Value = "" Then
+              dgv.Rows(rowindex).Cells(ID_HISTORY_FEATURE).Style.BackColor = Color.Yellow
             End If
 
-            If Not dgv.Rows(rowindex).Cells(ID_HISTORY_FIELDNAME).Value = "" Then
-              dgv.Rows(rowindex).Cells(ID_HISTORY_FIELDNAME).Style.BackColor = Color.Pink
-              dgv.Rows(rowindex).Cells(ID_HISTORY_FIELDVALUE).Style.BackColor = Color.Pink
+            If Not dgv.Rows(rowindex).Cells(ID_HISTORY_CREATEDBY).Value = "" Then
+              dgv.Rows(rowindex).Cells(ID_HISTORY_CREATEDBY).Style.BackColor = Color.Pink
+              dgv.Rows(rowindex).Cells(ID_HISTORY_CREATIONDATE).Style.BackColor = Color.Pink
             End If
 
-            If Not IsDBNull(dgv.Rows(rowindex).Cells(ID_HISTORY_SKEVNO).Value) AndAlso Not dgv.Rows(rowindex).Cells(ID_HISTORY_SKEVNO).Value = "" Then
-              dgv.Rows(rowindex).Cells(ID_HISTORY_SKEVNO).Style.BackColor = Color.Pink
-              dgv.Rows(rowindex).Cells(ID_HISTORY_SKEVDESC).Style.BackColor = Color.Pink
+            If Not IsDBNull(dgv.Rows(rowindex).Cells(ID_HISTORY_MODIFIEDDATE).Value) AndAlso Not dgv.Rows(rowindex).Cells(ID_HISTORY_MODIFIEDDATE).Value = "" Then
+              dgv.Rows(rowindex).Cells(ID_HISTORY_MODIFIEDDATE).Style.BackColor = Color.Pink
+              dgv.Rows(rowindex).Cells(ID_HISTORY_MODIFIEDVERSION).Style.BackColor = Color.Pink
             End If
           Next rowindex
         End If
@@ -205,9 +205,9 @@ Partial Public Class formMain
 
     If dgvData.Rows.Count > 1 Then
       For i = 0 To dgvData.Rows.Count - 1
-        ' A version of 0 marks the first cell green. Every other row gets its first cell
+        ' A number of 0 marks the first cell green. Every other row gets its first cell
         ' right-aligned.
-        If dgvData.Rows(i).Cells(ID_HISTORY_SKEVVERSION).Value = 0 Then 'ID_HISTORY_SKEVVERSION = ID Version Skev#
+        If dgvData.Rows(i).Cells(ID_HISTORY_NUMBER).Value = 0 Then
           dgvData.Rows(i).Cells(0).Style.BackColor = Color.LightGreen
         Else
           dgvData.Rows(i).Cells(0).Style.Alignment = DataGridViewContentAlignment.MiddleRight
