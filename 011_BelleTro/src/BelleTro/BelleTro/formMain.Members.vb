@@ -39,7 +39,7 @@ Partial Public Class formMain
     ''' Sorts a result grid by its first column, ascending; the grid's Sorted handler then marks
     ''' and bands its rows.
     ''' </summary>
-    Private Sub sort1(ByVal dgv As DataGridView)
+    Private Sub SortByFirstColumn(ByVal dgv As DataGridView)
         If dgv.Columns.Count > 0 AndAlso dgv.RowCount > 0 Then
             dgv.Sort(dgv.Columns(0), ListSortDirection.Ascending)
         End If

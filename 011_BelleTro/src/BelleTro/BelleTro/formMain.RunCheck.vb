@@ -221,7 +221,7 @@ Partial Public Class formMain
         dgvAllgemeines.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
         For Each col As DataGridViewColumn In dgvAllgemeines.Columns
             ' With Programmatic mode, clicking a header does not sort. Sorting is left to code
-            ' such as sort1.
+            ' such as SortByFirstColumn.
             col.SortMode = DataGridViewColumnSortMode.Programmatic
         Next
 
@@ -304,10 +304,10 @@ Partial Public Class formMain
         Next
 
         ' Called only after all four grids are bound and set to programmatic sorting.
-        sort1(dgvFeatHistory)
-        sort1(dgvDocHistory)
-        sort1(dgvMasseneigenschaften)
-        sort1(dgvAllgemeines)
+        SortByFirstColumn(dgvFeatHistory)
+        SortByFirstColumn(dgvDocHistory)
+        SortByFirstColumn(dgvMasseneigenschaften)
+        SortByFirstColumn(dgvAllgemeines)
 
         ' A full check reports file size totals and the configuration issue count. Only loading
         ' times reports reference part and reference assembly counts instead.
