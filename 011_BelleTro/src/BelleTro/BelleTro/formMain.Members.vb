@@ -5,11 +5,11 @@ Partial Public Class formMain
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Header texts of the number and path columns: the PDF report writes them as the name and
-    ''' value of each row.
+    ''' Header texts of the number and path columns: the PDF report writes them as the first two
+    ''' cells of each row.
     ''' </summary>
-    Friend Const cPropName As String = "Nr."
-    Friend Const cPropValue As String = "Pfad"
+    Friend Const cNumberHeader As String = "Nr."
+    Friend Const cPathHeader As String = "Pfad"
 
     ''' <summary>
     ''' Cell indices in the feature history grid (number, path, feature, created by, modified

@@ -187,7 +187,7 @@ Partial Public Class formMain
 
     ''' <summary>
     ''' Writes the general properties grid as a table on a new page, with highlighted cells. An
-    ''' empty grid returns False with no error text, so it is not reported. A missing name or value
+    ''' empty grid returns False with no error text, so it is not reported. A missing number or path
     ''' column returns False with a message.
     ''' </summary>
     Private Function WriteGeneralTable(
@@ -204,11 +204,11 @@ Partial Public Class formMain
             Return False
         End If
 
-        Dim PropName_Column = FindColumnIndex(cPropName, GridView)
-        Dim Value_Column = FindColumnIndex(cPropValue, GridView)
+        Dim Number_Column = FindColumnIndex(cNumberHeader, GridView)
+        Dim Path_Column = FindColumnIndex(cPathHeader, GridView)
 
         'Throw an error if the member has not been found
-        If PropName_Column = -1 Or Value_Column = -1 Then
+        If Number_Column = -1 Or Path_Column = -1 Then
             ErrText = "One of the row of the table could not be found."
             Return False
         End If
@@ -272,8 +272,8 @@ Partial Public Class formMain
             'Define the name of the columns' header
             Dim iCol As Integer = 0
             ' Header positions count visible columns only. The row loop below copies every cell
-            ' after the value column, hidden or not. Headers and cells therefore line up only when
-            ' no hidden column follows the value column.
+            ' after the path column, hidden or not. Headers and cells therefore line up only when
+            ' no hidden column follows the path column.
             For Each GridCol As DataGridViewColumn In GridView.Columns
                 If GridCol.Visible Then
                     TableObj.Header(iCol).Value = GridCol.HeaderText
@@ -302,20 +302,20 @@ Partial Public Class formMain
                 If GridRow.Visible Then
                     ' A cell whose Value is Nothing makes ToString throw, which aborts the whole
                     ' table through the outer Catch.
-                    Dim PropertyName As String = GridRow.Cells(PropName_Column).Value.ToString()
-                    Dim PropertyValue As String = GridRow.Cells(Value_Column).Value.ToString()
+                    Dim NumberText As String = GridRow.Cells(Number_Column).Value.ToString()
+                    Dim PathText As String = GridRow.Cells(Path_Column).Value.ToString()
 
-                    TableObj.Cell(0).Value = PropertyName
-                    ' The green flag on the name is taken from the grid cell's back colour, not
+                    TableObj.Cell(0).Value = NumberText
+                    ' The green flag on the number is taken from the grid cell's back colour, not
                     ' from its value.
-                    If GridRow.Cells(PropName_Column).Style.BackColor = Color.LightGreen Then
+                    If GridRow.Cells(Number_Column).Style.BackColor = Color.LightGreen Then
                         TableObj.Cell(0).Style = GreenStyle
                     Else
                         TableObj.Cell(0).Style = TableObj.CellStyle
                     End If
                     ' Cell 1 is first given the plain style so that only column 5 or 7 of this row
                     ' can turn it pink.
-                    TableObj.Cell(1).Value = PropertyValue
+                    TableObj.Cell(1).Value = PathText
                     TableObj.Cell(1).Style = TableObj.CellStyle
                     ' Column 4 gets a plain style even when the grid has too few cells for the
                     ' loop below to reach it.
@@ -323,10 +323,10 @@ Partial Public Class formMain
 
                     'Loop for all columns
                     iCol = 2
-                    ' Table columns 2 and up are filled from the grid cells after the value
-                    ' column, in grid order. Grid cells before the value column, other than the
-                    ' name, are never copied.
-                    For indC = (Value_Column + 1) To GridRow.Cells.Count - 1 Step 1
+                    ' Table columns 2 and up are filled from the grid cells after the path
+                    ' column, in grid order. Grid cells before the path column, other than the
+                    ' number, are never copied.
+                    For indC = (Path_Column + 1) To GridRow.Cells.Count - 1 Step 1
                         ' Trim makes a value of only spaces count as empty, so it does not trigger
                         ' a highlight.
                         Dim Value As String = GridRow.Cells(indC).Value.ToString().Trim()
@@ -334,7 +334,7 @@ Partial Public Class formMain
                         TableObj.Cell(iCol).Style = TableObj.CellStyle
 
                         ' A non-empty value in column 4 is marked yellow. A non-empty value in
-                        ' column 5 or 7 is marked pink, and so is the property value in column 1.
+                        ' column 5 or 7 is marked pink, and so is the path in column 1.
                         If Not String.IsNullOrEmpty(CStr(TableObj.Cell(iCol).Value)) Then
                             If iCol = 4 Then
                                 TableObj.Cell(iCol).Style = YellowStyle
@@ -514,11 +514,11 @@ Partial Public Class formMain
             Return False
         End If
 
-        Dim PropName_Column = FindColumnIndex(cPropName, GridView)
-        Dim Value_Column = FindColumnIndex(cPropValue, GridView)
+        Dim Number_Column = FindColumnIndex(cNumberHeader, GridView)
+        Dim Path_Column = FindColumnIndex(cPathHeader, GridView)
 
         'Throw an error if the member has not been found
-        If PropName_Column = -1 Or Value_Column = -1 Then
+        If Number_Column = -1 Or Path_Column = -1 Then
             ErrText = "One of the row of the table could not be found."
             Return False
         End If
@@ -585,15 +585,15 @@ Partial Public Class formMain
 
             For Each GridRow As DataGridViewRow In GridView.Rows
                 If GridRow.Visible Then
-                    Dim PropertyName As String = GridRow.Cells(PropName_Column).Value.ToString()
-                    Dim PropertyValue As String = GridRow.Cells(Value_Column).Value.ToString()
+                    Dim NumberText As String = GridRow.Cells(Number_Column).Value.ToString()
+                    Dim PathText As String = GridRow.Cells(Path_Column).Value.ToString()
 
-                    TableObj.Cell(0).Value = PropertyName
-                    TableObj.Cell(1).Value = PropertyValue
+                    TableObj.Cell(0).Value = NumberText
+                    TableObj.Cell(1).Value = PathText
 
                     'Loop for all columns
                     iCol = 2
-                    For indC = (Value_Column + 1) To GridRow.Cells.Count - 1 Step 1
+                    For indC = (Path_Column + 1) To GridRow.Cells.Count - 1 Step 1
                         Dim Value As String = GridRow.Cells(indC).Value.ToString()
                         TableObj.Cell(iCol).Value = Value
                         iCol = iCol + 1
@@ -637,11 +637,11 @@ Partial Public Class formMain
             Return False
         End If
 
-        Dim PropName_Column = FindColumnIndex(cPropName, GridView)
-        Dim Value_Column = FindColumnIndex(cPropValue, GridView)
+        Dim Number_Column = FindColumnIndex(cNumberHeader, GridView)
+        Dim Path_Column = FindColumnIndex(cPathHeader, GridView)
 
         'Throw an error if the member has not been found
-        If PropName_Column = -1 Or Value_Column = -1 Then
+        If Number_Column = -1 Or Path_Column = -1 Then
             ErrText = "One of the row of the table could not be found."
             Return False
         End If
@@ -711,15 +711,15 @@ Partial Public Class formMain
 
             For Each GridRow As DataGridViewRow In GridView.Rows
                 If GridRow.Visible Then
-                    Dim PropertyName As String = GridRow.Cells(PropName_Column).Value.ToString()
-                    Dim PropertyValue As String = GridRow.Cells(Value_Column).Value.ToString()
+                    Dim NumberText As String = GridRow.Cells(Number_Column).Value.ToString()
+                    Dim PathText As String = GridRow.Cells(Path_Column).Value.ToString()
 
-                    TableObj.Cell(0).Value = PropertyName
-                    TableObj.Cell(1).Value = PropertyValue
+                    TableObj.Cell(0).Value = NumberText
+                    TableObj.Cell(1).Value = PathText
 
                     'Loop for all columns
                     iCol = 2
-                    For indC = (Value_Column + 1) To GridRow.Cells.Count - 1 Step 1
+                    For indC = (Path_Column + 1) To GridRow.Cells.Count - 1 Step 1
                         Dim Value As String = GridRow.Cells(indC).Value.ToString()
                         TableObj.Cell(iCol).Value = Value
                         iCol = iCol + 1
