@@ -188,7 +188,7 @@ Namespace BelleTro.BelleTro
 
                 ' Objekt für die Zwischenablage kopieren
 
-                Dim Setupc As Boolean = dgv.RowHeadersVisible
+                Dim rowHeadersVisible As Boolean = dgv.RowHeadersVisible
                 ' Row headers are hidden during the copy so the clipboard data starts with the
                 ' first data column, then the user's setting is restored.
                 dgv.RowHeadersVisible = False
@@ -201,7 +201,7 @@ Namespace BelleTro.BelleTro
                 Dim dataObj As DataObject = dgv.GetClipboardContent()
                 ' The user's selection in the grid is lost after an export.
                 dgv.ClearSelection()
-                dgv.RowHeadersVisible = Setupc
+                dgv.RowHeadersVisible = rowHeadersVisible
 
 
                 ' dataObj enthält nun alle Daten aus dem Datagrid
@@ -221,9 +221,6 @@ Namespace BelleTro.BelleTro
                             Clipboard.SetDataObject(dataObj, False, 30, 300)
                         End If
                     Catch ex As System.Runtime.InteropServices.ExternalException
-                        Dim sTest1 As String
-                        ' do nothing
-                        sTest1 = ex.Message
                         success = True
                         If count <= 1 Then
                             Throw
@@ -247,9 +244,6 @@ Namespace BelleTro.BelleTro
                         worksheet.Cells(1, 1).Select()
 
                     Catch ex As Exception
-                        Dim sTest1 As String
-                        ' do nothing
-                        sTest1 = ex.Message
                         success = True
                         If count <= 1 Then
                             Throw
@@ -294,10 +288,10 @@ Namespace BelleTro.BelleTro
         Public Sub DgvCellDoubleClick(dgv As DataGridView, e As DataGridViewCellEventArgs)
             Try
                 If dgv.Columns(e.ColumnIndex).HeaderText = "Pfad" Then
-                    Dim ftest As String
-                    ftest = dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString
-                    If File.Exists(ftest) Then
-                        Process.Start(ftest)
+                    Dim filePath As String
+                    filePath = dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString
+                    If File.Exists(filePath) Then
+                        Process.Start(filePath)
                     End If
                 End If
             Catch
