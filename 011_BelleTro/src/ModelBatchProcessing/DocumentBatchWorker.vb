@@ -31,7 +31,7 @@ Friend Class DocumentBatchWorker
     Private ConfigurationIssueCount As Integer
     Private ReferencePartCount As Integer
     Private ReferenceAssemblyCount As Integer
-    Private i_PR_OpenSaveTime2 As Integer
+    Private i_RestartAfterOpens As Integer
 
     Public Function GetPartOpenCount() As Integer
         Return PartOpenCount
@@ -82,10 +82,10 @@ Friend Class DocumentBatchWorker
     End Function
 
     ''' <summary>
-    ''' PR_OpenSaveTime2 is the number of referenced documents opened before the application is
+    ''' restartAfterOpens is the number of referenced documents opened before the application is
     ''' restarted in ProcessDocuments.
     ''' </summary>
-    Public Sub New(ByVal PR_OpenSaveTime2 As Integer)
+    Public Sub New(ByVal restartAfterOpens As Integer)
 
         Me.PartOpenCount = 0
         Me.PartFileSizeTotal = 0
@@ -99,9 +99,9 @@ Friend Class DocumentBatchWorker
         Me.ConfigurationIssueCount = 0
         Me.ReferencePartCount = 0
         Me.ReferenceAssemblyCount = 0
-        Me.i_PR_OpenSaveTime2 = 20
+        Me.i_RestartAfterOpens = 20
 
-        Me.i_PR_OpenSaveTime2 = PR_OpenSaveTime2
+        Me.i_RestartAfterOpens = restartAfterOpens
 
     End Sub
 
@@ -399,8 +399,8 @@ Friend Class DocumentBatchWorker
 
         End Select
 
-        Dim perfomanceTimeGetError As Stopwatch = Stopwatch.StartNew
-        perfomanceTimeGetError.Start()
+        Dim openTimer As Stopwatch = Stopwatch.StartNew
+        openTimer.Start()
 
         Dim oModel As ModelDoc2 = Nothing
         Try
@@ -409,10 +409,10 @@ Friend Class DocumentBatchWorker
         Catch ex As Exception
             Debugger.Break()
         End Try
-        perfomanceTimeGetError.Stop()
+        openTimer.Stop()
 
         ' Seconds as text in the current culture, e.g. 2350 ms gives "2.35".
-        str_ElapsedTime = (perfomanceTimeGetError.Elapsed.TotalMilliseconds / 1000).ToString
+        str_ElapsedTime = (openTimer.Elapsed.TotalMilliseconds / 1000).ToString
 
         ' ErrorCount and WarningCount rise by one per document, however many flags are set.
         If i_Errors > 0 Then
@@ -585,11 +585,11 @@ Friend Class DocumentBatchWorker
     ''' </summary>
     Private Sub CheckConfiguration(ByRef Model As ModelDoc2, ByVal bl_ForceRebuild As Boolean, ByVal ConfigName As String, ByRef str_Warning As String)
 
-        Dim CachedModelErrors As Object
+        Dim errorFeature As Object
         Dim msg As String = ""
 
         Dim arRetErrors As Object = Nothing
-        Dim arRetErrorStrings As Object = Nothing
+        Dim arRetErrorCodes As Object = Nothing
         Dim arRetErrorCanBeFixed As Object = Nothing
 
         ' The configuration is shown before the rebuild, so the rebuild and the what's-wrong list
@@ -606,31 +606,31 @@ Friend Class DocumentBatchWorker
         ' When the count is zero the arrays stay Nothing, and UBound would throw.
         If Model.Extension.GetWhatsWrongCount <> 0 Then
 
-            Model.Extension.GetWhatsWrong(arRetErrors, arRetErrorStrings, arRetErrorCanBeFixed)
+            Model.Extension.GetWhatsWrong(arRetErrors, arRetErrorCodes, arRetErrorCanBeFixed)
 
             Dim i As Integer
-            Dim str_ConfigName As String
+            Dim str_FixText As String
 
             For i = 0 To UBound(arRetErrors)
 
-                CachedModelErrors = arRetErrors(i)
+                errorFeature = arRetErrors(i)
                 ' Entries with code 0 are skipped and not counted.
-                If arRetErrorStrings(i) <> 0 Then
+                If arRetErrorCodes(i) <> 0 Then
 
-                    DescribeRebuildError(arRetErrorStrings(i), msg)
+                    DescribeRebuildError(arRetErrorCodes(i), msg)
 
                     If arRetErrorCanBeFixed(i) Then
-                        str_ConfigName = My.Resources.lng_FixoperationCanBeFixed
+                        str_FixText = My.Resources.lng_FixoperationCanBeFixed
                     Else
-                        str_ConfigName = My.Resources.lng_FixoperationCanNotBeFixed
+                        str_FixText = My.Resources.lng_FixoperationCanNotBeFixed
                     End If
 
                     If str_Warning = "" Then
                         ' Each entry reads: fixability text, feature name, then " (" and the error
                         ' text.
-                        str_Warning = str_Warning & str_ConfigName & CachedModelErrors.Name & " (" & msg
+                        str_Warning = str_Warning & str_FixText & errorFeature.Name & " (" & msg
                     Else
-                        str_Warning = str_Warning & ", " & str_ConfigName & CachedModelErrors.Name & " (" & msg
+                        str_Warning = str_Warning & ", " & str_FixText & errorFeature.Name & " (" & msg
                     End If
 
                     ConfigurationIssueCount += 1
@@ -703,17 +703,17 @@ Friend Class DocumentBatchWorker
                     ' From here on, opens are not added to the open counters.
                     bl_Repair = True
 
-                    Dim fileName As String
+                    Dim str_FileExt As String
                     Dim p As Integer = InStrRev(str_FilePath, ".")
-                    fileName = Right(str_FilePath, str_FilePath.Length - p + 1)
-                    fileName = fileName.ToUpper
+                    str_FileExt = Right(str_FilePath, str_FilePath.Length - p + 1)
+                    str_FileExt = str_FileExt.ToUpper
 
                     ' An .ASM file's references add to ReferencePartCount and a .DRW file's to
                     ' ReferenceAssemblyCount.
-                    If fileName = ".ASM" Then
+                    If str_FileExt = ".ASM" Then
                         ReferencePartCount = ReferencePartCount + oSubComps.Count
 
-                    ElseIf fileName = ".DRW" Then
+                    ElseIf str_FileExt = ".DRW" Then
                         ReferenceAssemblyCount = ReferenceAssemblyCount + oSubComps.Count
                     End If
 
@@ -786,9 +786,9 @@ Friend Class DocumentBatchWorker
                         End If
 
 
-                        ' After i_PR_OpenSaveTime2 reference opens, the application is restarted
+                        ' After i_RestartAfterOpens reference opens, the application is restarted
                         ' and the count starts again.
-                        If i_OpenDocCount >= i_PR_OpenSaveTime2 Then
+                        If i_OpenDocCount >= i_RestartAfterOpens Then
                             i_OpenDocCount = 0
 
                             Try
@@ -796,12 +796,12 @@ Friend Class DocumentBatchWorker
                             Catch ex As Exception
                                 ' The count is left at the threshold, so the caller sees that a
                                 ' restart is still due.
-                                i_OpenDocCount = i_PR_OpenSaveTime2
+                                i_OpenDocCount = i_RestartAfterOpens
                                 Return True
                             End Try
 
                             If IsNothing(Sw_App) Then
-                                i_OpenDocCount = i_PR_OpenSaveTime2
+                                i_OpenDocCount = i_RestartAfterOpens
                                 Return True
                             End If
 
@@ -830,10 +830,10 @@ Friend Class DocumentBatchWorker
 
             End If
 
-            Dim bl_ReadOnly As Boolean = False
+            Dim bl_PreviousBodyChecking As Boolean = False
 
             ' The current value of toggle 102 is kept and put back after the documents are closed.
-            bl_ReadOnly = Sw_App.GetUserPreferenceToggle(102)
+            bl_PreviousBodyChecking = Sw_App.GetUserPreferenceToggle(102)
 
             If bl_AdvancedBodyChecking Then
                 Sw_App.SetUserPreferenceToggle(102, True)
@@ -875,7 +875,7 @@ Friend Class DocumentBatchWorker
 
                     ' The active configuration is remembered, so it can be shown again before
                     ' saving.
-                    Dim str_ConfigCounter As String = oReturnModel.GetActiveConfiguration.Name
+                    Dim str_ActiveConfig As String = oReturnModel.GetActiveConfiguration.Name
                     Dim c_ConfNames As String() = Nothing
 
                     Dim str_Conf As String = ""
@@ -887,7 +887,7 @@ Friend Class DocumentBatchWorker
 
                     Else
                         ReDim c_ConfNames(0)
-                        c_ConfNames(0) = str_ConfigCounter
+                        c_ConfNames(0) = str_ActiveConfig
 
                     End If
 
@@ -931,7 +931,7 @@ Friend Class DocumentBatchWorker
                     If bl_SaveDocument Then
                         ' Switches back to the configuration that was active at open before
                         ' zooming and saving.
-                        oReturnModel.ShowConfiguration2(str_ConfigCounter)
+                        oReturnModel.ShowConfiguration2(str_ActiveConfig)
                         oReturnModel.ViewZoomtofit2()
 
                         If bl_FileIsReadOnly = False Then
@@ -955,7 +955,7 @@ Friend Class DocumentBatchWorker
                 Sw_App.CloseDoc(str_FilePath)
                 Sw_App.CloseAllDocuments(True)
 
-                Sw_App.SetUserPreferenceToggle(102, bl_ReadOnly)
+                Sw_App.SetUserPreferenceToggle(102, bl_PreviousBodyChecking)
             End If
 
 
@@ -973,10 +973,10 @@ Friend Class DocumentBatchWorker
     ''' </summary>
     Private Sub WriteVersionHistory(ByVal str_FilePath As String, ByVal SwApp As ISldWorks, ByVal Model As ModelDoc2, ByVal DraveTra As DraveTraLibrary.Interface.IDraveTraLibrary, ByRef dt_DocHistory As DataTable, ByRef i_GlobalCounter As Integer)
 
-        Dim partPath As String = Model(8)
-        Dim Title As String = Model(2)
-        Dim SearchID As String = Model(5)
-        Dim Description As String = Model(9)
+        Dim createDate As String = Model(8)
+        Dim author As String = Model(2)
+        Dim savedBy As String = Model(5)
+        Dim saveDate As String = Model(9)
 
         Dim versions As String()
         Dim VersionNumber As String
@@ -1060,7 +1060,7 @@ Friend Class DocumentBatchWorker
 
         Next
 
-        dt_DocHistory.Rows.Add(i_GlobalCounter, Model.GetPathName, VersionNumberConcat, VersionString_Final, partPath, Description, SearchID, Title)
+        dt_DocHistory.Rows.Add(i_GlobalCounter, Model.GetPathName, VersionNumberConcat, VersionString_Final, createDate, saveDate, savedBy, author)
 
     End Sub
 
