@@ -4,11 +4,11 @@ Imports SolidWorks.Interop.swconst
 Namespace DocumentGeometry
     Friend Module GeometryUtilities
         ''' <summary>
-        ''' Document types 1 and 2 are part and assembly in swDocumentTypes_e. Any other type, such
-        ''' as a drawing, returns -1.
+        ''' Only parts and assemblies have a tessellation quality. Any other type, such as a
+        ''' drawing, returns -1.
         ''' </summary>
         Public Function GetTessellationQuality(ByVal Model As ModelDoc2) As Integer
-            If (Model.GetType = 1 Or Model.GetType = 2) Then
+            If (Model.GetType = swDocumentTypes_e.swDocPART Or Model.GetType = swDocumentTypes_e.swDocASSEMBLY) Then
                 GetTessellationQuality = Model.GetTessellationQuality()
             Else
                 GetTessellationQuality = -1
@@ -19,7 +19,7 @@ Namespace DocumentGeometry
         ''' Returns -1 for anything but a part or an assembly.
         ''' </summary>
         Public Function GetConfigurationCount(ByVal ModelDoc As ModelDoc2) As Integer
-            If (ModelDoc.GetType = 1 Or ModelDoc.GetType = 2) Then
+            If (ModelDoc.GetType = swDocumentTypes_e.swDocPART Or ModelDoc.GetType = swDocumentTypes_e.swDocASSEMBLY) Then
                 GetConfigurationCount = ModelDoc.GetConfigurationCount
             Else
                 GetConfigurationCount = -1
@@ -70,7 +70,7 @@ Namespace DocumentGeometry
             CountBodies = -1
 
             If Not Model Is Nothing Then
-                If Model.GetType = 1 Then
+                If Model.GetType = swDocumentTypes_e.swDocPART Then
                     Part = Model
                     CountBodies = 0
                     aBodies = Part.GetBodies2(CInt(nb), False)
@@ -94,11 +94,11 @@ Namespace DocumentGeometry
             Dim is_sheet_metal As Boolean = False
 
             ' check Model if it is sheet metal
-            If (Model.GetType = 1) Then
+            If (Model.GetType = swDocumentTypes_e.swDocPART) Then
                 Dim Part As PartDoc, aBodies As Object()
                 Part = CType(Model, PartDoc)
                 ' True restricts the check to visible bodies.
-                aBodies = CType(Part.GetBodies2(CInt(swBodyType_e.swAllBodies), True), Object())
+                aBodies = CType(Part.GetBodies2(swBodyType_e.swAllBodies, True), Object())
                 If (aBodies Is Nothing) Then
                     is_sheet_metal = False
                 Else
@@ -131,18 +131,18 @@ Namespace DocumentGeometry
         End Function
 
         ''' <summary>
-        ''' Counts faces over all bodies, hidden ones included (-1 is swAllBodies). Returns -1 for a
-        ''' non-part and 0 for a part without bodies.
+        ''' Counts faces over all bodies, hidden ones included. Returns -1 for a non-part and 0 for a
+        ''' part without bodies.
         ''' </summary>
         Public Function CountFaces(ByVal Model As ModelDoc2) As Integer
             Dim i As Integer, Bodies As Object, Body As Body2, Count As Long
 
             Count = -1
 
-            If (Model.GetType = 1) Then
+            If (Model.GetType = swDocumentTypes_e.swDocPART) Then
                 Dim Part As PartDoc = Model
                 Count = 0
-                Bodies = Part.GetBodies2(-1, False)
+                Bodies = Part.GetBodies2(swBodyType_e.swAllBodies, False)
                 If Not (IsNothing(Bodies)) Then
                     ' A failing statement is skipped, and the count goes on with the next body.
                     On Error Resume Next

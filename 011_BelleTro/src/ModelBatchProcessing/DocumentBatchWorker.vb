@@ -227,9 +227,9 @@ Friend Class DocumentBatchWorker
             str_WarningDesc = str_WarningDesc & "Load warning 524288"
         End If
 
-        ' If no flag matched, the text becomes Undefined, except when the field is exactly 128,
-        ' where it stays empty.
-        If str_WarningDesc = "" And en_Warnings <> 128 Then
+        ' If no flag matched, the text becomes Undefined, except when the field is exactly
+        ' swFileLoadWarning_AlreadyOpen, where it stays empty.
+        If str_WarningDesc = "" And en_Warnings <> swFileLoadWarning_e.swFileLoadWarning_AlreadyOpen Then
             str_WarningDesc = My.Resources.lng_Undefined
         End If
 
@@ -473,11 +473,11 @@ Friend Class DocumentBatchWorker
 
                 End Select
 
-                Dim i_SolidBodies As Long = GeometryUtilities.CountBodies(oModel, 0)
+                Dim i_SolidBodies As Long = GeometryUtilities.CountBodies(oModel, swBodyType_e.swSolidBody)
                 ' A negative count becomes 0, because Nothing assigned to a Long is 0.
                 i_SolidBodies = IIf(i_SolidBodies > -1, i_SolidBodies, Nothing)
 
-                Dim i_SheetBodies As Long = GeometryUtilities.CountBodies(oModel, 1)
+                Dim i_SheetBodies As Long = GeometryUtilities.CountBodies(oModel, swBodyType_e.swSheetBody)
                 i_SheetBodies = IIf(i_SheetBodies > -1, i_SheetBodies, Nothing)
 
                 Dim i_Faces As Integer = GeometryUtilities.CountFaces(oModel)
@@ -867,7 +867,7 @@ Friend Class DocumentBatchWorker
                         oReturnModel.ViewZoomtofit2()
 
                         If bl_FileIsReadOnly = False Then
-                            oReturnModel.Save3(1, 0, 0)
+                            oReturnModel.Save3(swSaveAsOptions_e.swSaveAsOptions_Silent, 0, 0)
                         End If
 
                     End If
@@ -935,7 +935,7 @@ Friend Class DocumentBatchWorker
                         oReturnModel.ViewZoomtofit2()
 
                         If bl_FileIsReadOnly = False Then
-                            oReturnModel.Save3(1, 0, 0)
+                            oReturnModel.Save3(swSaveAsOptions_e.swSaveAsOptions_Silent, 0, 0)
                         End If
 
                     End If
@@ -974,8 +974,8 @@ Friend Class DocumentBatchWorker
     Private Sub WriteVersionHistory(ByVal str_FilePath As String, ByVal SwApp As ISldWorks, ByVal Model As ModelDoc2, ByVal DraveTra As DraveTraLibrary.Interface.IDraveTraLibrary, ByRef dt_DocHistory As DataTable, ByRef i_GlobalCounter As Integer)
 
         Dim createDate As String = Model(8)
-        Dim author As String = Model(2)
-        Dim savedBy As String = Model(5)
+        Dim author As String = Model(swSummInfoField_e.swSumInfoAuthor)
+        Dim savedBy As String = Model(swSummInfoField_e.swSumInfoSavedBy)
         Dim saveDate As String = Model(9)
 
         Dim versions As String()
