@@ -28,10 +28,10 @@ Namespace BelleTro.BelleTro
         ''' resolved or isn't in the list; a match on the first entry also gives 0.
         ''' </summary>
         Private Shared Function GetSWXVersionIndex(ByRef InstalledSWXVersion As StringCollection) As Long
-            Dim pStrProgId As String = Nothing
-            Dim tmpClsID As Guid
+            Dim progId As String = Nothing
+            Dim clsid As Guid
             Dim ok As Boolean = True
-            Dim tmp As String = ""
+            Dim currentVersion As String = ""
 
             GetSWXVersionIndex = 0
 
@@ -41,21 +41,21 @@ Namespace BelleTro.BelleTro
                 ' "SldWorks.Application.30" gives "30".
                 ' Without ole32 (as under Mono) the current version stays unknown.
                 Try
-                If Not CLSIDFromProgID("SldWorks.Application", tmpClsID) = 0 Then
+                If Not CLSIDFromProgID("SldWorks.Application", clsid) = 0 Then
                     ok = False
                 End If
                 If ok Then
-                    If Not ProgIDFromCLSID(tmpClsID, pStrProgId) = 0 Then
+                    If Not ProgIDFromCLSID(clsid, progId) = 0 Then
                         ok = False
                     End If
                     If ok Then
-                        Dim i As Integer = pStrProgId.LastIndexOf("."c)
+                        Dim i As Integer = progId.LastIndexOf("."c)
                         If i = -1 Then
                             ok = False
                         End If
                         If ok Then
-                            tmp = pStrProgId.Substring(i + 1)
-                            If tmp = "" Then ok = False
+                            currentVersion = progId.Substring(i + 1)
+                            If currentVersion = "" Then ok = False
                         End If
                     End If
                 End If
@@ -81,7 +81,7 @@ Namespace BelleTro.BelleTro
                 Next
                 If ok Then
                     For i As Integer = 0 To InstalledSWXVersion.Count - 1
-                        If InstalledSWXVersion(i) = tmp Then
+                        If InstalledSWXVersion(i) = currentVersion Then
                             Return i
                         End If
                     Next
