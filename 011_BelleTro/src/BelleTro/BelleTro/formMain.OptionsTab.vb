@@ -52,17 +52,17 @@ Partial Public Class formMain
     ''' Removes all items of a String List that are already contained in a ListBox and returns the number of deleted items.
     ''' </summary>
     ''' <param name="lbListbox"></param>
-    ''' <param name="lstString"></param>
+    ''' <param name="paths"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function RemoveAlreadyListed(ByVal lbListbox As ListBox, ByVal lstString As List(Of String)) As Integer
+    Private Function RemoveAlreadyListed(ByVal lbListbox As ListBox, ByVal paths As List(Of String)) As Integer
         Dim deletedItems As Integer = 0
 
         'iterate through the loop backwards in order to avoid index shifts
-        For index As Integer = lstString.Count - 1 To 0 Step -1
-            Dim strCurrentItem As String = lstString(index)
+        For index As Integer = paths.Count - 1 To 0 Step -1
+            Dim strCurrentItem As String = paths(index)
             If lbListbox.Items.OfType(Of String).Contains(strCurrentItem, StringComparer.CurrentCultureIgnoreCase) Then
-                lstString.RemoveAt(index)
+                paths.RemoveAt(index)
                 deletedItems += 1
             End If
         Next
@@ -73,16 +73,16 @@ Partial Public Class formMain
     ''' <summary>
     ''' checks whether a string list contains a certain entry of a string
     ''' </summary>
-    ''' <param name="lstObj"></param>
+    ''' <param name="paths"></param>
     ''' <param name="strSearch"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function ListContainsPath(ByVal lstObj As List(Of String), ByVal strSearch As String) As Boolean
-        Return lstObj.OfType(Of String).Contains(strSearch, StringComparer.CurrentCultureIgnoreCase)
+    Private Function ListContainsPath(ByVal paths As List(Of String), ByVal strSearch As String) As Boolean
+        Return paths.OfType(Of String).Contains(strSearch, StringComparer.CurrentCultureIgnoreCase)
 
     End Function
-    Private Function IsInCheckList(ByVal strTest As String) As Boolean
-        Return lbDataToCheck.Items.OfType(Of String).Contains(strTest, StringComparer.CurrentCultureIgnoreCase)
+    Private Function IsInCheckList(ByVal path As String) As Boolean
+        Return lbDataToCheck.Items.OfType(Of String).Contains(path, StringComparer.CurrentCultureIgnoreCase)
 
     End Function
 
@@ -92,7 +92,7 @@ Partial Public Class formMain
     ''' with no case-insensitive duplicates. bCanceled is ByRef and shared by every level of the
     ''' recursion, so one cancel stops all remaining folders.
     ''' </summary>
-    Private Sub CollectFiles(ByRef bCanceled As Boolean, ByVal bgw As DraveTraLibrary.FormProgress, ByRef doWorkEventArgs As System.ComponentModel.DoWorkEventArgs,
+    Private Sub CollectFiles(ByRef bCanceled As Boolean, ByVal progress As DraveTraLibrary.FormProgress, ByRef doWorkEventArgs As System.ComponentModel.DoWorkEventArgs,
                            ByVal lstFiles As List(Of String), ByVal dInfo As System.IO.DirectoryInfo, ByVal recursive As Boolean,
                            ByVal includeParts As Boolean, ByVal includeLibFeatures As Boolean,
                            ByVal includeAssemblies As Boolean, ByVal includeDrawings As Boolean)
@@ -118,7 +118,7 @@ Partial Public Class formMain
                     Dim strFullFilePath As String = file.FullName
                     ' This runs on the worker thread, so the status label is only touched through
                     ' Invoke.
-                    bgw.status.Invoke(Sub() bgw.status.Text = (GetTranslationFor(sSearching) & GetTranslationFor(sFiles) & " " & lstFiles.Count))
+                    progress.status.Invoke(Sub() progress.status.Text = (GetTranslationFor(sSearching) & GetTranslationFor(sFiles) & " " & lstFiles.Count))
 
                     'Skip temporary files
                     If strFilename.Substring(0, 1) = "~" Then
@@ -156,7 +156,7 @@ Partial Public Class formMain
 nextpart:
                     ' Cancellation is checked after every file, including skipped temporary files,
                     ' so a large folder can be stopped partway.
-                    If bgw.bw.CancellationPending Then
+                    If progress.bw.CancellationPending Then
                         doWorkEventArgs.Cancel = True
                         doWorkEventArgs.Result = False
                         bCanceled = True
@@ -179,7 +179,7 @@ nextpart:
                     For Each subDir In subdirectoryEntries
 
                         'recursion
-                        CollectFiles(bCanceled, bgw, doWorkEventArgs, lstFiles, subDir, recursive, includeParts, includeLibFeatures, includeAssemblies, includeDrawings)
+                        CollectFiles(bCanceled, progress, doWorkEventArgs, lstFiles, subDir, recursive, includeParts, includeLibFeatures, includeAssemblies, includeDrawings)
                     Next
                 Catch e As Exception
 
@@ -206,21 +206,21 @@ nextpart:
                     'Load worker
                     Dim bCanceled As Boolean = False
                     Dim lstResult As New List(Of String)
-                    Dim bgwWorker As New DraveTraLibrary.FormProgress
-                    bgwWorker.Text = GetTranslationFor(sSearchingFolders)
-                    bgwWorker.progressBar1.Style = ProgressBarStyle.Marquee
-                    bgwWorker.status.Text = GetTranslationFor(sPleaseWait)
-                    bgwWorker.status2.Visible = True
-                    bgwWorker.status2.Text = ""
-                    bgwWorker.AskForCanceling = True
-                    AddHandler bgwWorker.bw.DoWork, Sub(workSender As Object, args As System.ComponentModel.DoWorkEventArgs)
+                    Dim progressForm As New DraveTraLibrary.FormProgress
+                    progressForm.Text = GetTranslationFor(sSearchingFolders)
+                    progressForm.progressBar1.Style = ProgressBarStyle.Marquee
+                    progressForm.status.Text = GetTranslationFor(sPleaseWait)
+                    progressForm.status2.Visible = True
+                    progressForm.status2.Text = ""
+                    progressForm.AskForCanceling = True
+                    AddHandler progressForm.bw.DoWork, Sub(workSender As Object, args As System.ComponentModel.DoWorkEventArgs)
                                                         ' The checkbox values are read when the worker runs,
                                                         ' so they apply to the whole search of this folder.
-                                                        CollectFiles(bCanceled, bgwWorker, args, lstResult, New IO.DirectoryInfo(strName), chbSubFolder.Checked, chbPart.Checked, chbLibFeat.Checked, chbAssem.Checked, chbDrawing.Checked)
+                                                        CollectFiles(bCanceled, progressForm, args, lstResult, New IO.DirectoryInfo(strName), chbSubFolder.Checked, chbPart.Checked, chbLibFeat.Checked, chbAssem.Checked, chbDrawing.Checked)
                                                     End Sub
-                    bgwWorker.ShowDialog()
-                    bgwWorker.Dispose()
-                    bgwWorker = Nothing
+                    progressForm.ShowDialog()
+                    progressForm.Dispose()
+                    progressForm = Nothing
 
 
                     'Remove duplicate entries
@@ -464,23 +464,23 @@ nextpart:
     End Sub
 
     Private Sub InitializeSwVersions()
-        Dim config_iteration As Integer = -1
-        Dim config_installed_versions As New Specialized.StringCollection
-        DocumentCheckerHelper.GetSWXVersions(config_iteration, config_installed_versions)
+        Dim currentVersionIndex As Integer = -1
+        Dim installedVersions As New Specialized.StringCollection
+        DocumentCheckerHelper.GetSWXVersions(currentVersionIndex, installedVersions)
 
         cbSWVersion.Items.Clear()
         ' The combo box is only filled when both a current index and at least one version are
         ' returned. If not, it stays empty and the saved index is ignored.
-        If config_iteration > -1 And config_installed_versions.Count > 0 Then
-            Dim enumerator As Specialized.StringEnumerator = config_installed_versions.GetEnumerator()
+        If currentVersionIndex > -1 And installedVersions.Count > 0 Then
+            Dim enumerator As Specialized.StringEnumerator = installedVersions.GetEnumerator()
             While enumerator.MoveNext()
-                Dim cur = enumerator.Current
+                Dim version = enumerator.Current
                 ' Each entry is turned into a year by adding 1992. For example, "30" is shown as
                 ' "2022".
-                cbSWVersion.Items.Add((1992 + System.Convert.ToInt32(cur)).ToString())
+                cbSWVersion.Items.Add((1992 + System.Convert.ToInt32(version)).ToString())
             End While
-            ' config_iteration is used as an index into the items just added.
-            cbSWVersion.SelectedIndex = config_iteration
+            ' currentVersionIndex is used as an index into the items just added.
+            cbSWVersion.SelectedIndex = currentVersionIndex
         End If
         ' The settings are applied after the combo box is filled, so the range check on
         ' SWXVersionIndex sees the real item count.
