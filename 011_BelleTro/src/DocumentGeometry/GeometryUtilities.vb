@@ -62,9 +62,9 @@ Namespace DocumentGeometry
 
         ''' <summary>
         ''' Returns -1 when Model is Nothing or not a part. Returns 0 when the part has no bodies of
-        ''' type nb. Hidden bodies are included in the count.
+        ''' type bodyType. Hidden bodies are included in the count.
         ''' </summary>
-        Public Function CountBodies(ByVal Model As ModelDoc2, ByVal nb As Long) As Long
+        Public Function CountBodies(ByVal Model As ModelDoc2, ByVal bodyType As Long) As Long
 
             Dim Part As PartDoc, aBodies As Object
             CountBodies = -1
@@ -73,7 +73,7 @@ Namespace DocumentGeometry
                 If Model.GetType = swDocumentTypes_e.swDocPART Then
                     Part = Model
                     CountBodies = 0
-                    aBodies = Part.GetBodies2(CInt(nb), False)
+                    aBodies = Part.GetBodies2(CInt(bodyType), False)
                     If (Not aBodies Is Nothing) Then CountBodies = UBound(aBodies) + 1
                 End If
             End If
@@ -110,23 +110,23 @@ Namespace DocumentGeometry
                     Next
                 End If
             End If
-            Dim flat_th As SheetMetalFeatureData = Nothing
+            Dim sheetMetalData As SheetMetalFeatureData = Nothing
             If is_sheet_metal Then
                 Dim FeatMgr As FeatureManager = Model.FeatureManager
-                Dim aFeats As Feature = Model.FirstFeature
-                Do While (Not aFeats Is Nothing)
-                    If (aFeats.GetTypeName2 = "SheetMetal") Then
-                        flat_th = aFeats.GetDefinition()
+                Dim feat As Feature = Model.FirstFeature
+                Do While (Not feat Is Nothing)
+                    If (feat.GetTypeName2 = "SheetMetal") Then
+                        sheetMetalData = feat.GetDefinition()
                         Exit Do
                     End If
-                    aFeats = aFeats.GetNextFeature
+                    feat = feat.GetNextFeature
                 Loop
-                aFeats = Nothing
+                feat = Nothing
             End If
-            If flat_th Is Nothing Then
+            If sheetMetalData Is Nothing Then
                 GetSheetMetalThickness = -1
             Else
-                GetSheetMetalThickness = flat_th.Thickness
+                GetSheetMetalThickness = sheetMetalData.Thickness
             End If
         End Function
 
