@@ -102,7 +102,7 @@ Friend Module SolidWorksLauncher
         curSW = StartSolidWorks(isNewSession, newSession)
     End Sub
 
-    Public Sub Log(ByVal LastMacroOper As String)
+    Public Sub Log(ByVal message As String)
 
 
     End Sub
