@@ -12,7 +12,7 @@ Public Class formSettings
 
    End Sub
 
-   Private Sub formSettings_Load(e As Object, o As EventArgs) Handles MyBase.Load
+   Private Sub formSettings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
       ' NumericUpDown throws if the stored counter is outside 1 to 1000.
       numRestarts.Value = m_Settings.RestartSWCounter
 
