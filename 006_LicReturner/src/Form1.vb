@@ -336,7 +336,7 @@ Public Class Form1
         Dim arrProducts As New Collection
 
         Dim sProductName As String = GetProductNameFromBoxEntry(Me.LicensesComboBox.SelectedItem.ToString)
-        Dim bIsGlobal As Boolean = GetIsGlobalFromBoxyEntry(Me.LicensesComboBox.SelectedItem.ToString)
+        Dim bIsGlobal As Boolean = GetIsGlobalFromBoxEntry(Me.LicensesComboBox.SelectedItem.ToString)
         If bWithAll = True Then
             Dim sProductVersion As String = GetProductVersionFromBoxEntry(sProductName)
             If IsPWToolsProduct(sProductName) = True Then
@@ -670,7 +670,7 @@ Public Class Form1
         Return sEntry
     End Function
 
-    Private Function GetIsGlobalFromBoxyEntry(ByVal sEntry As String) As Boolean
+    Private Function GetIsGlobalFromBoxEntry(ByVal sEntry As String) As Boolean
         Dim pos As Integer = sEntry.IndexOf("(")
         If pos > -1 Then
             sEntry = sEntry.Substring(pos + 1)
