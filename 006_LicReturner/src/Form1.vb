@@ -357,17 +357,17 @@ Public Class Form1
 
         For i As Integer = 1 To arrProducts.Count
             sProductName = arrProducts(i)
-            Dim sNewHash As String = ""
+            Dim sReturnNote As String = ""
             Dim strHostName As String = ""
             strHostName = System.Net.Dns.GetHostName()
-            sNewHash &= "PcName " & strHostName & " Liz zurueckgegeben uber externes Tool am " & Date.Now.ToString & ";"
+            sReturnNote &= "PcName " & strHostName & " Liz zurueckgegeben uber externes Tool am " & Date.Now.ToString & ";"
             Dim sSerial As String = (From lic As RegLicense In lics
                            Where lic.bIsGlobal = bIsGlobal And lic.ProductName = sProductName
                            Select lic).First.Serial
             If sSerial = String.Empty Then
                 sSerial = Me.sSldWrxSerial
             End If
-            If Connect2ServerAndReturnLicense(sSerial, sProductName, sNewHash, sServerIP, bIsGlobal) = True Then
+            If Connect2ServerAndReturnLicense(sSerial, sProductName, sReturnNote, sServerIP, bIsGlobal) = True Then
                 If bWithEnglishErrors = True Then
                     StatusBox.AppendText("Success: License for '" & sProductName & "' has been returned." & vbCrLf & "----------------------------" & vbCrLf)
                 Else
