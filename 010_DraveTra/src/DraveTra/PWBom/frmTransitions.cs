@@ -223,15 +223,15 @@ namespace DraveTra.PWBom
                 {
                     IEdmWorkflowMgr6 workflowMgr = (IEdmWorkflowMgr6)m_rVault.CreateUtility(EdmUtility.EdmUtil_WorkflowMgr);
 
-                    IEdmPos5 pos2 = workflowMgr.GetFirstWorkflowPosition();
-                    while (!pos2.IsNull)
+                    IEdmPos5 workflowPos = workflowMgr.GetFirstWorkflowPosition();
+                    while (!workflowPos.IsNull)
                     {
-                        pWF = workflowMgr.GetNextWorkflow(pos2);
+                        pWF = workflowMgr.GetNextWorkflow(workflowPos);
 
-                        IEdmPos5 pos1 = pWF.GetFirstTransitionPosition();
-                        while (!pos1.IsNull)
+                        IEdmPos5 transitionPos = pWF.GetFirstTransitionPosition();
+                        while (!transitionPos.IsNull)
                         {
-                            IEdmTransition6 t = pWF.GetNextTransition(pos1);
+                            IEdmTransition6 t = pWF.GetNextTransition(transitionPos);
 
                             TreeNode wfNode = null;
                             // Workflows are matched by display name, so two workflows with the
