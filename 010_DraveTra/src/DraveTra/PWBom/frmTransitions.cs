@@ -49,7 +49,7 @@ namespace DraveTra.PWBom
 
         #region
 
-        void fnUncheckTreeViewNodes(TreeView tView)
+        void fnHideParentCheckBoxes(TreeView tView)
         {
             List<TreeNode> nodeList = new List<TreeNode>();
             // Only top-level nodes that have children are collected here. A workflow with no
@@ -58,7 +58,7 @@ namespace DraveTra.PWBom
             {
                 if (item.Nodes.Count > 0)
                 {
-                    nodeList.AddRange(fnGetAllTreeViewNodes(item));
+                    nodeList.AddRange(fnGetParentTreeViewNodes(item));
                 }
             }
 
@@ -86,7 +86,7 @@ namespace DraveTra.PWBom
         /// Returns this node if it has children, then recurses into each child. Leaves are never
         /// returned, so with the two-level tree only workflow nodes come back.
         /// </summary>
-        List<TreeNode> fnGetAllTreeViewNodes(TreeNode treeNode)
+        List<TreeNode> fnGetParentTreeViewNodes(TreeNode treeNode)
         {
             List<TreeNode> nodeList = new List<TreeNode>();
 
@@ -99,7 +99,7 @@ namespace DraveTra.PWBom
             {
                 if (treeNode.Nodes.Count > 0)
                 {
-                    nodeList.AddRange(fnGetAllTreeViewNodes(item));
+                    nodeList.AddRange(fnGetParentTreeViewNodes(item));
                 }
             }
 
@@ -269,7 +269,7 @@ namespace DraveTra.PWBom
                 // Clears the checkbox state image of every workflow (parent) node, so only
                 // transition nodes show a box. The leaf transition nodes are left alone and keep
                 // the ticks set above.
-                fnUncheckTreeViewNodes(tvTransitions);
+                fnHideParentCheckBoxes(tvTransitions);
             }
             catch (COMException EX)
             {
@@ -319,7 +319,7 @@ namespace DraveTra.PWBom
         private void tvTransitions_AfterCheck(object sender, TreeViewEventArgs e)
         {
             // Parent is null for a top-level node, whose checkbox Mono still shows after
-            // fnUncheckTreeViewNodes.
+            // fnHideParentCheckBoxes.
             e.Node.Parent?.Expand();
         }
     }
