@@ -26,8 +26,6 @@ namespace BomProperties
             payload = "";
             value            = "";
             propertyType            = PropertyType_e.PropertyType_Unknown;
-            payload = "";
-            value            = "";
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
