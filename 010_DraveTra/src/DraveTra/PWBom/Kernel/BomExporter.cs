@@ -223,7 +223,6 @@ namespace DraveTra.PWBom.Kernel
             //Creation des feuilles Excel pour tous les tableaux de BOM
             for (int i = 1; i < exportItem.BomTables.Count; i++)
             {
-                int c = pActive.Worksheets.Count;
                 pWrksheetToReturn.Copy(After: pActive.Worksheets[i]);
             }
 
@@ -403,11 +402,11 @@ namespace DraveTra.PWBom.Kernel
             // and table "BOM1" gives "A-BOM1".
             if (sWrkSheetName.Contains("#config#"))
             {
-                sWrkSheetName = sWrkSheetName.Replace("#config#", exportItem.Name).ToString();
+                sWrkSheetName = sWrkSheetName.Replace("#config#", exportItem.Name);
             }
             if (sWrkSheetName.Contains("#table#"))
             {
-                sWrkSheetName = sWrkSheetName.Replace("#table#", pTable.TableName).ToString();
+                sWrkSheetName = sWrkSheetName.Replace("#table#", pTable.TableName);
             }
 
             //Lancement de l'export Excel
