@@ -50,22 +50,22 @@ namespace DraveTra.PWBom.Kernel
 
             bool do_export = false;
             var sheet = SwDrawing.GetCurrentSheet() as Sheet;
-            var vArr1 = SwDrawing.GetViews() as object[];
-            // GetViews returns one array per sheet. The loop swaps vArr1 for the current sheet's
+            var sheetViews = SwDrawing.GetViews() as object[];
+            // GetViews returns one array per sheet. The loop swaps sheetViews for the current sheet's
             // array, whose first element is the sheet view and whose remaining elements are the
             // model views.
-            foreach (object[] objList in vArr1.Cast<object[]>())
+            foreach (object[] objList in sheetViews.Cast<object[]>())
             {
                 if ((objList.Length > 0) && (((View)(objList[0])).Name.Equals(sheet.GetName(), StringComparison.CurrentCultureIgnoreCase)))
                 {
-                    vArr1 = objList;
+                    sheetViews = objList;
                     break;
                 }
             }
 
             View swDrawV = null;
-            if ((vArr1 != null) && (vArr1.Length > 0))
-                swDrawV = (View)(vArr1[0]);
+            if ((sheetViews != null) && (sheetViews.Length > 0))
+                swDrawV = (View)(sheetViews[0]);
 
             View swView = null;
 
@@ -75,9 +75,9 @@ namespace DraveTra.PWBom.Kernel
             {
                 // The loop starts at 1 because element 0 of the sheet's array is the sheet view,
                 // which is already held in swDrawV.
-                for (int j = 1; j < vArr1.Length; j++)
+                for (int j = 1; j < sheetViews.Length; j++)
                 {
-                    swView = (View)vArr1[j];
+                    swView = (View)sheetViews[j];
                     if (swView.ReferencedDocument != null)
                     {
                         CTableData tableData = null;
