@@ -74,12 +74,9 @@ namespace SurfaceFinishDrawing
             drawingDoc = sdd;
             modelDocExt = modelDoc.Extension;
 
-            dynamic temp0 = modelDoc.SelectionManager;
-            selectionMgr = temp0;
-            dynamic temp1 = modelDoc.ActiveView;
-            modelView = temp1;
-            dynamic temp2 = drawingDoc.GetCurrentSheet();
-            sheet = temp2;
+            selectionMgr = modelDoc.SelectionManager;
+            modelView = (IModelView)modelDoc.ActiveView;
+            sheet = drawingDoc.GetCurrentSheet();
             addin = thePi;
             this.mainSymbol = mainSymbol;
             // The two bracket notes are made from the same strings that IdentifyType tests as the
@@ -118,8 +115,7 @@ namespace SurfaceFinishDrawing
             // every later view is always scanned.
             bool searchAllSymbols = true;
             // Go through all views looking for sfSymbols
-            dynamic temp3 = drawingDoc.GetFirstView();
-            IView sfv = temp3;
+            IView sfv = (IView)drawingDoc.GetFirstView();
 
             while (sfv != null)
             {
@@ -133,10 +129,8 @@ namespace SurfaceFinishDrawing
                         // indexing still goes into the array fetched above.
                         for (int si = 0; si < sfv.GetSFSymbolCount(); si++)
                         {
-                            dynamic temp4 = sfs[si];
-                            SolidWorks.Interop.sldworks.ISFSymbol sf = temp4;
-                            dynamic temp5 = sf.GetAnnotation();
-                            IAnnotation sfAnn = temp5;
+                            SolidWorks.Interop.sldworks.ISFSymbol sf = sfs[si];
+                            IAnnotation sfAnn = sf.GetAnnotation();
                             string fn = sfAnn.GetName();
 
                             bool isEmptySymbol = false;
@@ -211,8 +205,7 @@ namespace SurfaceFinishDrawing
                     }
                 }
                 // Next view
-                dynamic temp6 = sfv.GetNextView();
-                sfv = temp6;
+                sfv = sfv.GetNextView();
                 searchAllSymbols = false;
             }
 
@@ -292,8 +285,7 @@ namespace SurfaceFinishDrawing
             modelDoc.ClearSelection2(true);
 
             // 1. Go through all views looking for sfSymbols
-            dynamic temp7 = drawingDoc.GetFirstView();
-            IView sfv = temp7;
+            IView sfv = (IView)drawingDoc.GetFirstView();
             while (sfv != null)
             {
                 // 2. Get the sfSymbols in the view
@@ -304,12 +296,10 @@ namespace SurfaceFinishDrawing
                     {
                         for (int si = 0; si < sfv.GetSFSymbolCount(); si++)
                         {
-                            dynamic temp8 = sfs[si];
-                            SolidWorks.Interop.sldworks.ISFSymbol sf = temp8;
+                            SolidWorks.Interop.sldworks.ISFSymbol sf = sfs[si];
 
                             // 3. SF on this view - is it one of ours?
-                            dynamic temp9 = sf.GetAnnotation();
-                            IAnnotation sfAnn = temp9;
+                            IAnnotation sfAnn = sf.GetAnnotation();
                             string fn = sfAnn.GetName();
                             bool itIsAnSFSymbol = false;
 
@@ -319,14 +309,11 @@ namespace SurfaceFinishDrawing
                             if (itIsAnSFSymbol)
                             {
                                 // Yep - select it so we can delete it - the ID ?? is for selecting individual symbols (not utilised by QuaneRa)
-                                string temp10 = StringTable.OT6dmPHBZC(15516);
-                                string temp11 = sheet.GetName();
-                                string temp12 = StringTable.OT6dmPHBZC(15522);
                                 // The selection id is the annotation name, then the separator
                                 // string, then the sheet name. The last argument before options is
                                 // true, so each hit is appended to the selection instead of
                                 // replacing it.
-                                if (!(modelDocExt.SelectByID2(fn + temp10 + temp11, temp12, 0, 0, 0, true, 0, null, (int)swSelectOption_e.swSelectOptionDefault)))
+                                if (!(modelDocExt.SelectByID2(fn + StringTable.OT6dmPHBZC(15516) + sheet.GetName(), StringTable.OT6dmPHBZC(15522), 0, 0, 0, true, 0, null, (int)swSelectOption_e.swSelectOptionDefault)))
                                     return false;
                             }
                         }
@@ -335,13 +322,11 @@ namespace SurfaceFinishDrawing
 
                 // 4. Now look for a brackets
 
-                dynamic temp13 = sfv.GetFirstAnnotation3();
-                IAnnotation ann = temp13;
+                IAnnotation ann = (IAnnotation)sfv.GetFirstAnnotation3();
 
                 while (ann != null)
                 {
-                    dynamic temp14 = ann.GetName();
-                    string fn = temp14;
+                    string fn = ann.GetName();
                     bool itIsAnSFSymbol = false;
 
                     if (!IdentifyType(fn, 2, ref itIsAnSFSymbol))
@@ -356,13 +341,11 @@ namespace SurfaceFinishDrawing
                             return false;
                     }
 
-                    dynamic temp15 = ann.GetNext3();
-                    ann = temp15;
+                    ann = (IAnnotation)ann.GetNext3();
                 }
 
                 // 5. Next view
-                dynamic temp16 = sfv.GetNextView();
-                sfv = temp16;
+                sfv = sfv.GetNextView();
             }
 
             // Deletion only runs when something was selected, so a sheet with no placed symbols is
@@ -439,8 +422,7 @@ namespace SurfaceFinishDrawing
             bool allInOneSet = true;
 
             // Set the desired layer
-            dynamic temp17 = modelDoc.GetLayerManager();
-            ILayerMgr layer = temp17;
+            ILayerMgr layer = modelDoc.GetLayerManager();
             string layerPrevName = layer.GetCurrentLayer();
 
             // The layer is only touched when UseLayer is set and a name is given. A missing layer
@@ -449,8 +431,7 @@ namespace SurfaceFinishDrawing
             if (options.UseLayer && (options.SymbolLayer.Length > 0))
             {
                 // Check if layer exists first
-                dynamic temp18 = layer.GetLayer(options.SymbolLayer);
-                ILayer templ2 = temp18;
+                ILayer templ2 = layer.GetLayer(options.SymbolLayer);
 
                 if (templ2 != null)
                 {
@@ -828,8 +809,7 @@ namespace SurfaceFinishDrawing
             {
                 xDelta = -newWidth;
             }
-            dynamic temp19 = noteAnn.GetPosition();
-            double[] p = temp19;
+            double[] p = (double[])noteAnn.GetPosition();
             double[] v = new double[] { 0, 0, 0 };
             // A saved position, when SavePos is set, moves the main note onto usingPos. It cancels
             // the alignment shift, and every other part moves by the same vector so the layout
@@ -843,8 +823,7 @@ namespace SurfaceFinishDrawing
             noteAnn.SetPosition(p[0] + xDelta + v[0], p[1] + v[1], p[2] + v[2]);
 
             select = bracketAnn1.Select3(true, null);
-            dynamic temp20 = bracketAnn1.GetPosition();
-            p = temp20;
+            p = (double[])bracketAnn1.GetPosition();
 
             bracketAnn1.SetPosition(p[0] + xDelta + v[0], p[1] + v[1], p[2] + v[2]);
 
@@ -858,8 +837,7 @@ namespace SurfaceFinishDrawing
             }
 
             select = bracketAnn2.Select3(true, null);
-            dynamic temp21 = bracketAnn2.GetPosition();
-            p = temp21;
+            p = (double[])bracketAnn2.GetPosition();
 
             bracketAnn2.SetPosition(p[0] + xDelta + v[0], p[1] + v[1], p[2] + v[2]);
 
@@ -911,8 +889,7 @@ namespace SurfaceFinishDrawing
             bool appendTo = false;
             foreach (SFSymbol sf in symsWithSameText)
             {
-                dynamic temp22 = sf.GetSWSFSymbol.GetAnnotation();
-                Annotation ann = temp22;
+                Annotation ann = sf.GetSWSFSymbol.GetAnnotation();
                 // The first match replaces the current selection, and later ones append. Only
                 // selections that succeed are counted.
                 if (ann.Select2(appendTo, 0))
@@ -1013,8 +990,7 @@ namespace SurfaceFinishDrawing
                     tempSFSym.SetSymbol(((int)symType), ((int)(sfsymbol.SFSymbolTextureGetType)), false);
             }
 
-            dynamic temp23 = tempSFSym.GetAnnotation();
-            thisNote = temp23;
+            thisNote = tempSFSym.GetAnnotation();
             // The return value is ignored, so a missing selection here does not stop the insert.
             modelDocExt.SelectByID2(StringTable.OT6dmPHBZC(260) + symbolIndex.ToString() + StringTable.OT6dmPHBZC(15516) + sheet.GetName(), StringTable.OT6dmPHBZC(15522), 0, 0, 0, true, 0, null, 0);
             if (!thisNote.SetName(StringTable.OT6dmPHBZC(260) + symbolIndex.ToString()))
@@ -1023,8 +999,7 @@ namespace SurfaceFinishDrawing
             // Apply the configured font to the symbol text
             if (!options.UseDocFormat)
             {
-                dynamic temp24 = thisNote.GetTextFormat(0);
-                ITextFormat t3 = temp24;
+                ITextFormat t3 = thisNote.GetTextFormat(0);
                 t3.TypeFaceName = options.TypeFaceName;
                 t3.CharHeight = options.CharHeight;
                 if (!(thisNote.SetTextFormat(0, false, t3)))
@@ -1046,10 +1021,8 @@ namespace SurfaceFinishDrawing
             if (!tempVar6)
                 return false;
 
-            dynamic temp25 = modelDoc.InsertNote(thePoint.GetText());
-            INote aNote = temp25;
-            dynamic temp26 = aNote.GetAnnotation();
-            thisNote = temp26;
+            INote aNote = modelDoc.InsertNote(thePoint.GetText());
+            thisNote = aNote.GetAnnotation();
             bool tempVar7 = thisNote.SetPosition(thePoint.XPos, thePoint.YPos, 0);
             if (!tempVar7)
                 return false;
@@ -1060,8 +1033,7 @@ namespace SurfaceFinishDrawing
             if (!tempVar8)
                 return false;
 
-            dynamic temp27 = thisNote.GetTextFormat(0);
-            ITextFormat tempTF = temp27;
+            ITextFormat tempTF = thisNote.GetTextFormat(0);
 
             tempTF.TypeFaceName = options.BracketTypeFaceName;
             tempTF.CharHeight = options.BracketCharHeight;
@@ -1091,15 +1063,12 @@ namespace SurfaceFinishDrawing
             if (!tempVar11)
                 return false;
 
-            dynamic temp28 = modelDoc.InsertNote("");
-            INote ntr = temp28;
+            INote ntr = modelDoc.InsertNote("");
             if (ntr == null)
                 return false;
 
-            dynamic temp29 = ntr.GetAnnotation();
-            IAnnotation ann = temp29;
-            dynamic temp30 = ann.GetTextFormat(0);
-            ITextFormat tempTF = temp30;
+            IAnnotation ann = ntr.GetAnnotation();
+            ITextFormat tempTF = ann.GetTextFormat(0);
             tempTF.TypeFaceName = options.TypeFaceName;
             tempTF.CharHeight = options.CharHeight;
             ann.SetTextFormat(0, false, tempTF);
@@ -1150,8 +1119,7 @@ namespace SurfaceFinishDrawing
                     // the X and Y would then be set to the topleft
 
                     // Now override the values with in the drawing format
-                    dynamic temp31 = sheet.GetProperties();
-                    double[] listO = temp31;
+                    double[] listO = sheet.GetProperties();
                     format = null;
                     // The starting x and y come from the format that matches the sheet properties.
                     // A missing format fails the measurement.
@@ -1207,8 +1175,7 @@ namespace SurfaceFinishDrawing
 
             // And delete the big note
 
-            dynamic temp32 = ntr.GetAnnotation();
-            ann = temp32;
+            ann = ntr.GetAnnotation();
             if (!ann.Select(false))
             {
                 return false;
