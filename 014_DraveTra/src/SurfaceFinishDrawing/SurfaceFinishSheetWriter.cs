@@ -964,8 +964,7 @@ namespace SurfaceFinishDrawing
             // Ensure that the sheet is the only object selected (so that the note gets location properly)
             thisNote = null;
             modelDoc.ClearSelection2(true);
-            bool tempVar4 = modelDoc.SelectByID(sheet.GetName(), StringTable.OT6dmPHBZC(15728), sfsymbol.XPos, sfsymbol.YPos, 0);
-            if (!tempVar4)
+            if (!modelDoc.SelectByID(sheet.GetName(), StringTable.OT6dmPHBZC(15728), sfsymbol.XPos, sfsymbol.YPos, 0))
             {
                 return false;
             }
@@ -1017,28 +1016,24 @@ namespace SurfaceFinishDrawing
             // Ensure that no selections are present
             modelDoc.ClearSelection2(true);
             // Select the sheet
-            bool tempVar6 = modelDoc.SelectByID(sheet.GetName(), StringTable.OT6dmPHBZC(15728), (thePoint.XPos), (thePoint.YPos), 0);
-            if (!tempVar6)
+            if (!modelDoc.SelectByID(sheet.GetName(), StringTable.OT6dmPHBZC(15728), (thePoint.XPos), (thePoint.YPos), 0))
                 return false;
 
             INote aNote = modelDoc.InsertNote(thePoint.GetText());
             thisNote = aNote.GetAnnotation();
-            bool tempVar7 = thisNote.SetPosition(thePoint.XPos, thePoint.YPos, 0);
-            if (!tempVar7)
+            if (!thisNote.SetPosition(thePoint.XPos, thePoint.YPos, 0))
                 return false;
 
             // The bracket is named prefix plus its text, so the name ends in a bracket character
             // and is matched by IdentifyType with expLen 2.
-            bool tempVar8 = thisNote.SetName(StringTable.OT6dmPHBZC(260) + thePoint.GetText());
-            if (!tempVar8)
+            if (!thisNote.SetName(StringTable.OT6dmPHBZC(260) + thePoint.GetText()))
                 return false;
 
             ITextFormat tempTF = thisNote.GetTextFormat(0);
 
             tempTF.TypeFaceName = options.BracketTypeFaceName;
             tempTF.CharHeight = options.BracketCharHeight;
-            bool tempVar9 = thisNote.SetTextFormat(0, false, tempTF);
-            if (!tempVar9)
+            if (!thisNote.SetTextFormat(0, false, tempTF))
             {
                 return false;
             }
@@ -1059,8 +1054,7 @@ namespace SurfaceFinishDrawing
             // Ensure that this sheet is the only object selected
             if (!drawingDoc.ActivateSheet(sheet.GetName()))
                 return false;
-            bool tempVar11 = modelDocExt.SelectByID2(sheet.GetName(), StringTable.OT6dmPHBZC(15728), 0, 0, 0, false, 0, null, (int)swSelectOption_e.swSelectOptionDefault);
-            if (!tempVar11)
+            if (!modelDocExt.SelectByID2(sheet.GetName(), StringTable.OT6dmPHBZC(15728), 0, 0, 0, false, 0, null, (int)swSelectOption_e.swSelectOptionDefault))
                 return false;
 
             INote ntr = modelDoc.InsertNote("");
