@@ -422,8 +422,8 @@ namespace SurfaceFinishDrawing
             bool allInOneSet = true;
 
             // Set the desired layer
-            ILayerMgr layer = modelDoc.GetLayerManager();
-            string layerPrevName = layer.GetCurrentLayer();
+            ILayerMgr layerMgr = modelDoc.GetLayerManager();
+            string layerPrevName = layerMgr.GetCurrentLayer();
 
             // The layer is only touched when UseLayer is set and a name is given. A missing layer
             // is created first, and it becomes current only when AddLayer returns 1. Otherwise the
@@ -431,16 +431,16 @@ namespace SurfaceFinishDrawing
             if (options.UseLayer && (options.SymbolLayer.Length > 0))
             {
                 // Check if layer exists first
-                ILayer templ2 = layer.GetLayer(options.SymbolLayer);
+                ILayer symbolLayer = layerMgr.GetLayer(options.SymbolLayer);
 
-                if (templ2 != null)
+                if (symbolLayer != null)
                 {
-                    layer.SetCurrentLayer(options.SymbolLayer);
+                    layerMgr.SetCurrentLayer(options.SymbolLayer);
                 }
                 else
                 {
-                    if (layer.AddLayer(options.SymbolLayer, StringTable.OT6dmPHBZC(4534), 0, 0, 1) == 1)
-                        layer.SetCurrentLayer(options.SymbolLayer);
+                    if (layerMgr.AddLayer(options.SymbolLayer, StringTable.OT6dmPHBZC(4534), 0, 0, 1) == 1)
+                        layerMgr.SetCurrentLayer(options.SymbolLayer);
                 }
             }
 
@@ -552,9 +552,9 @@ namespace SurfaceFinishDrawing
                         return false;
                     }
 
-                    // Despite its name, this holds an x position: the opening bracket x plus gap
-                    // plus 0.005.
-                    double YPos = openBracket.XPos + gap + 0.005;
+                    // The closing bracket's x position: the opening bracket x plus gap plus
+                    // 0.005.
+                    double closeBracketX = openBracket.XPos + gap + 0.005;
                     allInOneSet = false;
 
                     SFSymbol firstsfSymbol = symbols[0];
@@ -567,15 +567,15 @@ namespace SurfaceFinishDrawing
                             MessageBox.Show(StringTable.OT6dmPHBZC(15554), StringTable.OT6dmPHBZC(4534), MessageBoxButtons.OK, MessageBoxIcon.Information);
 
                         // 4.2 Reset pos further to the right and categorise the symbol
-                        double tempVar3 = 0.005;
+                        double bracketGap = 0.005;
                         if (useFirstSymbol)
                         {
                             // With a second symbol inside the brackets, the closing bracket goes
                             // 0.012 past that symbol's x instead of 0.005.
-                            tempVar3 = 0.012;
+                            bracketGap = 0.012;
                             // Note is: symbol + symbol + <>
                             firstsfSymbol.XPos = symbols[symbols.Count - 1].XPos + 0.005;
-                            YPos = firstsfSymbol.XPos;
+                            closeBracketX = firstsfSymbol.XPos;
                             noOfSFCharsInSet = 1;
 
                             // Now insert the original symbol
@@ -589,11 +589,11 @@ namespace SurfaceFinishDrawing
                             sfAnns.Add(firstAnn);
                         }
 
-                        YPos = YPos + tempVar3;
+                        closeBracketX = closeBracketX + bracketGap;
                     }
 
                     // Closing bracket parenthesis
-                    closeBracket.XPos = YPos;
+                    closeBracket.XPos = closeBracketX;
                     if (!InsertBracketNote(closeBracket, out bracketAnn2))
                     {
                         RestoreDrawingState(prefGroupSelection);
@@ -787,7 +787,7 @@ namespace SurfaceFinishDrawing
             {
                 // Restores the layer saved before insertion whenever UseLayer is set, even if the
                 // layer was not changed.
-                layer.SetCurrentLayer(layerPrevName);
+                layerMgr.SetCurrentLayer(layerPrevName);
             }
 
             // 4. Insert my SFSymbols into the drawing note
@@ -998,10 +998,10 @@ namespace SurfaceFinishDrawing
             // Apply the configured font to the symbol text
             if (!options.UseDocFormat)
             {
-                ITextFormat t3 = thisNote.GetTextFormat(0);
-                t3.TypeFaceName = options.TypeFaceName;
-                t3.CharHeight = options.CharHeight;
-                if (!(thisNote.SetTextFormat(0, false, t3)))
+                ITextFormat textFormat = thisNote.GetTextFormat(0);
+                textFormat.TypeFaceName = options.TypeFaceName;
+                textFormat.CharHeight = options.CharHeight;
+                if (!(thisNote.SetTextFormat(0, false, textFormat)))
                 {
                     return false;
                 }
