@@ -1364,8 +1364,7 @@ namespace DraveTra.QuaneRa.Kernel
                 if (currentSheet != null)
                 {
                     MathUtility swMathUtility = (MathUtility)swApp_.GetMathUtility();
-                    List<SketchBlockInstance> list = new List<SketchBlockInstance>();
-                    double num = setOptions_.CharHeight / 2;
+                    List<SketchBlockInstance> blockCopies = new List<SketchBlockInstance>();
                     Sheet activeSheet = (Sheet)drawingDoc.GetCurrentSheet();
                     double[] attributes = (double[])activeSheet.GetProperties2();
                     Format format = null;
@@ -1373,7 +1372,7 @@ namespace DraveTra.QuaneRa.Kernel
                     double sheetXPos = format.XPos;
                     double sheetYPos = format.YPos;
                     double[] vecBezugsges = new double[3] { 0.233, 0.09, 0 };
-                    double num2 = 0;
+                    double rowOffset = 0;
                     object views = currentSheet.GetViews();
                     // The per-sheet view list is replaced by the drawing-wide list. Each entry is
                     // an array whose first element is the sheet view, matched here by name.
@@ -1393,16 +1392,16 @@ namespace DraveTra.QuaneRa.Kernel
                                     {
                                         SketchBlockDefinition definition = item.Definition;
                                         // Each copied block is inserted further to the right by
-                                        // the accumulated offset num2, so the copies line up in a
+                                        // the accumulated offset rowOffset, so the copies line up in a
                                         // row starting at vecBezugsges.
-                                        double[] coord = new double[3] { vecBezugsges[0] + num2, vecBezugsges[1], vecBezugsges[2] };
+                                        double[] coord = new double[3] { vecBezugsges[0] + rowOffset, vecBezugsges[1], vecBezugsges[2] };
                                         MathPoint insertionPoint = swMathUtility.CreatePoint(coord);
                                         SketchBlockInstance sketchBlockInstance = model.SketchManager.InsertSketchBlockInstance(definition, insertionPoint, 1, 0);
                                         if (sketchBlockInstance != null)
                                         {
-                                            double num3 = 0; double num4 = 0;
+                                            double maxWidth = 0; double maxHeight = 0;
                                             double[] larger_XYs = new double[2];
-                                            double smaller_x = 0; double smaller_y = 0;
+                                            double noteWidth = 0; double noteHeight = 0;
                                             double x_temp_l = 10000; double y_temp_l = 10000;
                                             double x_temp_r = -10000; double y_temp_r = -10000;
                                             double[] xy_left_bottom = new double[] { x_temp_l, y_temp_l }; double[] xy_right_top = new double[] { x_temp_r, y_temp_r };
@@ -1418,20 +1417,20 @@ namespace DraveTra.QuaneRa.Kernel
                                             List<bool> atrributValid = new System.Collections.Generic.List<bool>();
                                             foreach (Note pTextBox in (System.Collections.IEnumerable)sketchBlockInstance.Definition.GetNotes())
                                             {
-                                                atrributValid.Add(getNoteBounds(pTextBox, sketchBlockInstance, ref larger_XYs, ref smaller_x, ref smaller_y, ref xy_left_bottom, ref xy_right_top));
-                                                num3 = Math.Max(num3, smaller_x); num4 = Math.Max(num4, smaller_y);
+                                                atrributValid.Add(getNoteBounds(pTextBox, sketchBlockInstance, ref larger_XYs, ref noteWidth, ref noteHeight, ref xy_left_bottom, ref xy_right_top));
+                                                maxWidth = Math.Max(maxWidth, noteWidth); maxHeight = Math.Max(maxHeight, noteHeight);
                                             }
-                                            list.Add(sketchBlockInstance);
+                                            blockCopies.Add(sketchBlockInstance);
                                             // Each copy advances the row by its widest note, but
                                             // by no less than 0.02. A copy with no measurable text
                                             // therefore still moves the row by 0.02.
-                                            if (num3 > 0.02)
+                                            if (maxWidth > 0.02)
                                             {
-                                                num2 += num3;
+                                                rowOffset += maxWidth;
                                             }
                                             else
                                             {
-                                                num2 += 0.02;
+                                                rowOffset += 0.02;
                                             }
                                         }
                                         // Kopie von jedem Symbol des aktuellen Blatts wird in die Zeichnung gegeben
@@ -1443,15 +1442,14 @@ namespace DraveTra.QuaneRa.Kernel
                     // Every copy made on this sheet is selected and merged into one block at
                     // vecBezugsges. The resulting feature receives the derived name so the next
                     // refresh can find and replace it.
-                    if (list.Count > 0)
+                    if (blockCopies.Count > 0)
                     {
                         model.ClearSelection2(true);
-                        foreach (SketchBlockInstance sketchBlockInstance2 in list)
+                        foreach (SketchBlockInstance sketchBlockInstance2 in blockCopies)
                         {
                             sketchBlockInstance2.Select(true, null);
                         }
-                        var pos_ = vecBezugsges;
-                        MathPoint position = swMathUtility.CreatePoint(pos_);
+                        MathPoint position = swMathUtility.CreatePoint(vecBezugsges);
                         Feature feature2 = model.SketchManager.MakeSketchBlockFromSelected(position).GetFeature();
                         if (feature2 != null)
                         {
