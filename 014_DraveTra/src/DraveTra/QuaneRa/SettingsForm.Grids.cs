@@ -12,7 +12,7 @@ namespace DraveTra.QuaneRa
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void PopulateIniFiles()
 		{
-			bool flag = false;
+			bool activeFileListed = false;
 			DirectoryInfo directoryInfo = new DirectoryInfo(dataPathTextBox.Text);
 			if (Directory.Exists(dataPathTextBox.Text))
 			{
@@ -34,14 +34,14 @@ namespace DraveTra.QuaneRa
 							if (addin.GetOptions().IniFilename.Contains(name))
 							{
 								iniFileCombo.SelectedIndex = index;
-								flag = true;
+								activeFileListed = true;
 							}
 						}
 					}
 				}
 				// If no listed file matches the active one, the first file is selected and the
 				// change is confirmed straight away, with null sender and event arguments.
-				if (iniFileCombo.Items.Count > 0 && !flag)
+				if (iniFileCombo.Items.Count > 0 && !activeFileListed)
 				{
 					iniFileCombo.SelectedIndex = 0;
 					ConfirmIniChange(null, null);
@@ -192,8 +192,8 @@ namespace DraveTra.QuaneRa
 		private int FindMaxNumber(DataGridView grid)
 		{
 			// Starting at 0 means an empty grid yields 0 and its first row is numbered 1.
-			int num = 0;
-			string text = "";
+			int maxNumber = 0;
+			string cellText = "";
 			// The last row is skipped because it is the grid's new-row placeholder, so an
 			// uncommitted row never raises the maximum.
 			for (int i = 0; i < grid.Rows.Count - 1; i++)
@@ -202,23 +202,23 @@ namespace DraveTra.QuaneRa
 				{
 					try
 					{
-						text = grid.Rows[i].Cells[0].Value.ToString();
+						cellText = grid.Rows[i].Cells[0].Value.ToString();
 					}
 					catch
 					{
-						text = "";
+						cellText = "";
 					}
 				}
 				else
 				{
-					text = "";
+					cellText = "";
 				}
-				if (text != null && text != "" && Convert.ToInt32(text) >= num)
+				if (cellText != null && cellText != "" && Convert.ToInt32(cellText) >= maxNumber)
 				{
-					num = Convert.ToInt32(text);
+					maxNumber = Convert.ToInt32(cellText);
 				}
 			}
-			return num;
+			return maxNumber;
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -268,30 +268,30 @@ namespace DraveTra.QuaneRa
 		{
 			// The first pass rewrites every non-empty value in column 1 with a period separator
 			// and leaves the new-row placeholder alone.
-			for (int num = grid.Rows.Count - 1; num >= 0; num--)
+			for (int row = grid.Rows.Count - 1; row >= 0; row--)
 			{
-				if (!grid.Rows[num].IsNewRow && grid.Rows[num].Cells[1].Value != null && !(grid.Rows[num].Cells[1].Value.ToString() == ""))
+				if (!grid.Rows[row].IsNewRow && grid.Rows[row].Cells[1].Value != null && !(grid.Rows[row].Cells[1].Value.ToString() == ""))
 				{
-					grid.Rows[num].Cells[1].Value = UsePeriodDecimalMark(grid.Rows[num].Cells[1].Value.ToString());
+					grid.Rows[row].Cells[1].Value = UsePeriodDecimalMark(grid.Rows[row].Cells[1].Value.ToString());
 				}
 			}
 			// This pass walks up from the bottom and clears the row numbers of trailing rows whose
 			// value is empty. It stops at the first row that has a value or whose number cell is
 			// colored BlueViolet, so rows above that one keep their numbers. With rows numbered 1,
 			// 2, 3 and only row 1 holding a value, rows 2 and 3 lose their numbers.
-			for (int num = grid.Rows.Count - 1; num >= 0; num--)
+			for (int row = grid.Rows.Count - 1; row >= 0; row--)
 			{
-				if (grid.Rows[num].Cells[0].Style.ForeColor == Color.BlueViolet)
+				if (grid.Rows[row].Cells[0].Style.ForeColor == Color.BlueViolet)
 				{
 					break;
 				}
-				if (grid.Rows[num].Cells[1].Value != null && grid.Rows[num].Cells[1].Value.ToString() != "")
+				if (grid.Rows[row].Cells[1].Value != null && grid.Rows[row].Cells[1].Value.ToString() != "")
 				{
 					break;
 				}
-				if (grid.Rows[num].Cells[0].Value != null && grid.Rows[num].Cells[0].Value.ToString() != "")
+				if (grid.Rows[row].Cells[0].Value != null && grid.Rows[row].Cells[0].Value.ToString() != "")
 				{
-					grid.Rows[num].Cells[0].Value = null;
+					grid.Rows[row].Cells[0].Value = null;
 				}
 			}
 		}
@@ -301,8 +301,8 @@ namespace DraveTra.QuaneRa
 		{
 			// The search starts at 1 and only the number is returned. With "proposal1" and
 			// "proposal2" present, the result is "3".
-			int num = 1;
-			bool flag = false;
+			int number = 1;
+			bool taken = false;
 			while (true)
 			{
 				for (int i = 0; i <= behaviourSymbolsGrid.Rows.Count - 1; i++)
@@ -311,9 +311,9 @@ namespace DraveTra.QuaneRa
 					{
 						// The match ignores case, so "Proposal2" also counts as taken. Empty cells
 						// throw here, and the empty catch skips them.
-						if (behaviourSymbolsGrid.Rows[i].Cells[0].Value.ToString().ToLower() == "proposal" + num)
+						if (behaviourSymbolsGrid.Rows[i].Cells[0].Value.ToString().ToLower() == "proposal" + number)
 						{
-							flag = true;
+							taken = true;
 							break;
 						}
 					}
@@ -321,14 +321,14 @@ namespace DraveTra.QuaneRa
 					{
 					}
 				}
-				if (!flag)
+				if (!taken)
 				{
 					break;
 				}
-				num++;
-				flag = false;
+				number++;
+				taken = false;
 			}
-			return num.ToString();
+			return number.ToString();
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
