@@ -341,17 +341,17 @@ namespace DraveTra.QuaneRa
             {
                 // Image suffix 1, 2 or 3 matches the symbol type; any other type returns early and
                 // leaves the images as they are.
-                int num = 0;
+                int typeNumber = 0;
                 switch (symbolType)
                 {
                     case swSFSymType_e.swSFBasic:
-                        num = 1;
+                        typeNumber = 1;
                         break;
                     case swSFSymType_e.swSFMachining_Req:
-                        num = 2;
+                        typeNumber = 2;
                         break;
                     case swSFSymType_e.swSFDont_Machine:
-                        num = 3;
+                        typeNumber = 3;
                         break;
                     default:
                         return;
@@ -365,13 +365,13 @@ namespace DraveTra.QuaneRa
                         this.SetRadioImage(StringTable.StringTable.Get(1620), this.radioDontMachine);
                         // The picture resource name is built from a shared prefix, the type number
                         // and a suffix that differs per standard.
-                        SetImage(StringTable.StringTable.Get(1708) + num.ToString() + StringTable.StringTable.Get(1760), this.pictureSymbol1302);
+                        SetImage(StringTable.StringTable.Get(1708) + typeNumber.ToString() + StringTable.StringTable.Get(1760), this.pictureSymbol1302);
                         break;
                     case SFSymbolStandard.Standard_21920_1:
                         this.SetRadioImage(StringTable.StringTable.Get(1772), this.radioBasic);
                         this.SetRadioImage(StringTable.StringTable.Get(1872), this.radioMachiningRequired);
                         this.SetRadioImage(StringTable.StringTable.Get(1972), this.radioDontMachine);
-                        SetImage(StringTable.StringTable.Get(1708) + num.ToString() + StringTable.StringTable.Get(2072), this.pictureSymbol21920);
+                        SetImage(StringTable.StringTable.Get(1708) + typeNumber.ToString() + StringTable.StringTable.Get(2072), this.pictureSymbol21920);
                         break;
                 }
             }
@@ -382,7 +382,7 @@ namespace DraveTra.QuaneRa
                 // Starts as "no match"; the first loop records a position in values, but the
                 // second loop overwrites it with the position in Items, so only an Items index
                 // reaches SelectedIndex.
-                int num = -1;
+                int selectedIndex = -1;
                 combo.Items.Clear();
                 // Items slot 0 is always the empty string, so every Items index is one higher than
                 // the matching values index. Example: values {"A","B"} with selected "B" gives
@@ -392,22 +392,22 @@ namespace DraveTra.QuaneRa
                 {
                     if (values[i] == selected)
                     {
-                        num = i;
+                        selectedIndex = i;
                     }
                 }
                 // If values holds duplicates, the last equal entry wins the selection.
                 for (int j = 0; j < values.Length; j++)
                 {
                     string value = values[j];
-                    int num2 = combo.Items.Add(value);
+                    int itemIndex = combo.Items.Add(value);
                     if (value == selected)
                     {
-                        num = num2;
+                        selectedIndex = itemIndex;
                     }
                 }
-                if (num != -1)
+                if (selectedIndex != -1)
                 {
-                    combo.SelectedIndex = num;
+                    combo.SelectedIndex = selectedIndex;
                 }
                 else if (!string.IsNullOrEmpty(selected))
                 {
