@@ -61,10 +61,9 @@ namespace DraveTra.QuaneRa
         {
             // Keys are copied first because removing entries while enumerating the Hashtable would
             // throw.
-            object[] array = new object[openModelViews.Count];
-            openModelViews.Keys.CopyTo(array, 0);
-            object[] array2 = array;
-            foreach (SolidWorks.Interop.sldworks.ModelView modelView in array2)
+            object[] modelViews = new object[openModelViews.Count];
+            openModelViews.Keys.CopyTo(modelViews, 0);
+            foreach (SolidWorks.Interop.sldworks.ModelView modelView in modelViews)
             {
                 ((DocView)openModelViews[modelView]).DetachEventHandlers();
                 openModelViews.Remove(modelView);
