@@ -60,9 +60,8 @@ namespace DraveTra.QuaneRa
                 {
                 SolidWorks.Interop.sldworks.ModelDoc2 model = (SolidWorks.Interop.sldworks.ModelDoc2)drawingDoc;
                 SolidWorks.Interop.sldworks.SelectionMgr selectionMgr = (SolidWorks.Interop.sldworks.SelectionMgr)model.SelectionManager;
-                // Acts only on a single selected item of type 35, which is then cast to a surface
-                // finish symbol.
-                if (selectionMgr.GetSelectedObjectCount2(-1) == 1 && selectionMgr.GetSelectedObjectType3(1, -1) == 35)
+                // Acts only on a single selected surface finish symbol.
+                if (selectionMgr.GetSelectedObjectCount2(-1) == 1 && selectionMgr.GetSelectedObjectType3(1, -1) == (int)SolidWorks.Interop.swconst.swSelectType_e.swSelSFSYMBOLS)
                 {
                     SolidWorks.Interop.sldworks.ISFSymbol symbol = (SolidWorks.Interop.sldworks.ISFSymbol)selectionMgr.GetSelectedObject6(1, -1);
                     string text = ((dynamic)symbol.GetAnnotation()).GetText();

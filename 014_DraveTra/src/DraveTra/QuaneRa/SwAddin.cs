@@ -693,9 +693,9 @@ namespace DraveTra.QuaneRa
             {
 
                 SelectionMgr swSelMgr = (SelectionMgr)modDoc.SelectionManager;
-                // Enabled only when exactly one object is selected and that object has the
-                // selection type 114.
-                if (swSelMgr.GetSelectedObjectCount() == 1 && swSelMgr.GetSelectedObjectType3(1, -1) == 114)
+                // Enabled only when exactly one object is selected and that object is a placed
+                // block (sketch block instance).
+                if (swSelMgr.GetSelectedObjectCount() == 1 && swSelMgr.GetSelectedObjectType3(1, -1) == (int)swSelectType_e.swSelSUBSKETCHINST)
                 {
                     return 1;
                 }

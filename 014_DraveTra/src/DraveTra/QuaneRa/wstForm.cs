@@ -459,10 +459,10 @@ namespace DraveTra.QuaneRa {
                 singleValueComboBox.Items.Clear();
                 singleValueComboBox.Items.AddRange(userAddin.GetOptions().Kantenangaben);
             }
-            // 114: a sketch block instance is selected
+            // A sketch block instance is selected
             if (((allowEdit == true)
                         && ((SelectionManger.GetSelectedObjectCount() == 1)
-                            && (SelectionManger.GetSelectedObjectType3(1, -1) == 114)))) {
+                            && (SelectionManger.GetSelectedObjectType3(1, -1) == (int)SolidWorks.Interop.swconst.swSelectType_e.swSelSUBSKETCHINST)))) {
                 // The edited instance is kept so that okButton_Click updates it instead of
                 // inserting a new block.
                 editedBlockInstance = (SketchBlockInstance)SelectionManger.GetSelectedObject6(1, -1);

@@ -1333,9 +1333,7 @@ namespace DraveTra.QuaneRa.Kernel
         public void RefreshWKSammelangabe(string sSheet = "")
         {
             IModelDoc2 model = (IModelDoc2)swApp_.ActiveDoc;
-            // Type 3 is compared directly here, where the other entry points compare against
-            // swDocDRAWING.
-            if (model == null || model.GetType() != 3)
+            if (model == null || model.GetType() != (int)swDocumentTypes_e.swDocDRAWING)
             {
                 return;
             }
