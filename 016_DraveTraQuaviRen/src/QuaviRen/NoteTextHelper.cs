@@ -286,9 +286,9 @@ namespace QuaviRen
 			}
 			else
 			{
-				// Type 15 is the only selection type accepted here. Any other selected object
+				// A note is the only selection type accepted here. Any other selected object
 				// gives false before GetSelectedObject6 is called.
-				bool notNote = selectionMgr.GetSelectedObjectType3(1, mark) != 15;
+				bool notNote = selectionMgr.GetSelectedObjectType3(1, mark) != (int)swSelectType_e.swSelNOTES;
 				if (notNote)
 				{
 					result = false;
