@@ -142,13 +142,13 @@ namespace ZalreDor
                     {
                         CustomPropertyManager customPropertyManager = null;
                         Feature feature = null;
-                        // GetType returns the document type: 1 is a part and 2 is an assembly; any
-                        // other type finds no feature, and nothing is merged.
-                        if (localModelDoc.GetType() == 1)
+                        // Any document type other than a part or an assembly finds no feature, and
+                        // nothing is merged.
+                        if (localModelDoc.GetType() == (int)swDocumentTypes_e.swDocPART)
                         {
                             feature = ((PartDoc)localModelDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());
                         }
-                        if (localModelDoc.GetType() == 2)
+                        if (localModelDoc.GetType() == (int)swDocumentTypes_e.swDocASSEMBLY)
                         {
                             feature = ((AssemblyDoc)localModelDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());
                         }
@@ -192,11 +192,11 @@ namespace ZalreDor
                 Feature feature = null;
                 if (comboBoxItem.SelectedItem != null)
                 {
-                    if (localModelDoc.GetType() == 1)
+                    if (localModelDoc.GetType() == (int)swDocumentTypes_e.swDocPART)
                     {
                         feature = ((PartDoc)localModelDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());
                     }
-                    if (localModelDoc.GetType() == 2)
+                    if (localModelDoc.GetType() == (int)swDocumentTypes_e.swDocASSEMBLY)
                     {
                         feature = ((AssemblyDoc)localModelDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());				
                     }
@@ -411,11 +411,11 @@ namespace ZalreDor
             Feature feature = null;
             if (comboBoxItem.SelectedItem != null)
             {
-                if (localModelDoc.GetType() == 1)
+                if (localModelDoc.GetType() == (int)swDocumentTypes_e.swDocPART)
                 {
                     feature = ((PartDoc)localModelDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());
                 }
-                if (localModelDoc.GetType() == 2)
+                if (localModelDoc.GetType() == (int)swDocumentTypes_e.swDocASSEMBLY)
                 {
                     feature = ((AssemblyDoc)localModelDoc).FeatureByName(comboBoxItem.SelectedItem.ToString());
                 }
