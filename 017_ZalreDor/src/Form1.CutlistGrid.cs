@@ -171,7 +171,7 @@ namespace ZalreDor
                 }
                 else
                 {
-                    swApp.SendMsgToUser2("Please open a valid Parts or Assembly configuration first.", 2, 2);
+                    swApp.SendMsgToUser2("Please open a valid Parts or Assembly configuration first.", (int)swMessageBoxIcon_e.swMbInformation, (int)swMessageBoxBtn_e.swMbOk);
                 }
             }
         }
