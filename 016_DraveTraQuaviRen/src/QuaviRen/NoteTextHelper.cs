@@ -124,11 +124,11 @@ namespace QuaviRen
 			}
 			else
 			{
-				// Owner is assigned straight to View or Sheet according to the numeric owner type.
-				// A type outside 0 to 2 gives false and an empty name.
+				// Owner is assigned straight to View or Sheet according to the owner type. Any
+				// type other than a view, sheet or template gives false and an empty name.
 				switch (annotation.OwnerType)
 				{
-				case 0:
+				case (int)swAnnotationOwner_e.swAnnotationOwner_DrawingView:
 				{
 					SolidWorks.Interop.sldworks.View view = annotation.Owner;
 					bool noView = view == null;
@@ -143,7 +143,7 @@ namespace QuaviRen
 					result = true;
 					break;
 				}
-				case 1:
+				case (int)swAnnotationOwner_e.swAnnotationOwner_DrawingSheet:
 				{
 					Sheet sheet = annotation.Owner;
 					bool noSheet = sheet == null;
@@ -156,7 +156,7 @@ namespace QuaviRen
 					result = true;
 					break;
 				}
-				case 2:
+				case (int)swAnnotationOwner_e.swAnnotationOwner_DrawingTemplate:
 				{
 					Sheet templateSheet = annotation.Owner;
 					bool noTemplateSheet = templateSheet == null;
