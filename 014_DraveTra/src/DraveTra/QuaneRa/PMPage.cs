@@ -572,9 +572,9 @@ namespace DraveTra.QuaneRa
             swSFLaySym_e eDirectionOfLay = swSFLaySym_e.swSFNone;
             // The index relies on the list order built in AddControls. Both must change together,
             // for example index 4 is parallel in both places.
-            int dummy = m_DirectionOfLay.CurrentSelection;
+            int layIndex = m_DirectionOfLay.CurrentSelection;
             // Any index outside 0 to 7, including -1 when nothing is selected, keeps swSFNone.
-            switch (dummy)
+            switch (layIndex)
             {
                 case 0:
                     eDirectionOfLay = swSFLaySym_e.swSFNone;
