@@ -13,58 +13,56 @@ namespace QuaneNo
 	public partial class PropertyControl : UserControl
 	{
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private bool UpdateCutListProperties(SwDMDocument22 swDocMgrDoc, string configurationName, string propertyToAdd, string mergeExpression, string matchProperty, bool bIsRegEx, ref bool bAppliedOne)
+		private bool UpdateCutListProperties(SwDMDocument22 swDocMgrDoc, string configurationName, string propertyToAdd, string mergeExpression, string itemPattern, bool bIsRegEx, ref bool bAppliedOne)
 		{
-			bool flag = false;
+			bool reported = false;
 			// Return value means the file was examined and reported on, not that a property was
 			// written. bAppliedOne is set only when a write succeeds.
 			if (swDocMgrDoc == null || fifthSection == null)
 			{
-				return flag;
+				return reported;
 			}
-			string[] propertyNames;
-			// Despite its name, matchProperty here is the cut-list item name or pattern. Returns
-			// false when the configuration cannot be opened or has no cut-list items.
-			if (!GetCutListItemNames(swDocMgrDoc, configurationName, matchProperty, out propertyNames))
+			string[] itemNames;
+			// Returns false when the configuration cannot be opened or has no cut-list items.
+			if (!GetCutListItemNames(swDocMgrDoc, configurationName, itemPattern, out itemNames))
 			{
-				return flag;
+				return reported;
 			}
-			StringCollection stringCollection = new StringCollection();
+			StringCollection matchedItems = new StringCollection();
 			// An exact name is added once, spelled as the caller gave it; FindCutListItem compares
 			// case-insensitively, so the spelling need not match.
 			if (!bIsRegEx)
 			{
-				if (ContainsIgnoreCase(propertyNames, matchProperty))
+				if (ContainsIgnoreCase(itemNames, itemPattern))
 				{
-					stringCollection.Add(matchProperty);
+					matchedItems.Add(itemPattern);
 				}
 			}
 			else
 			{
-				string[] array = propertyNames;
 				int i = 0;
-				while (i < array.Length)
+				while (i < itemNames.Length)
 				{
-					string text = array[i];
+					string name = itemNames[i];
 					// VB Like wildcards (*, ?, #, [..]) with text comparison, so "Plate*" also
 					// matches "PLATE 10". Every matching item is processed, not just the first.
-					if (LikeOperator.LikeString(text, matchProperty, CompareMethod.Text))
+					if (LikeOperator.LikeString(name, itemPattern, CompareMethod.Text))
 					{
-						stringCollection.Add(text);
+						matchedItems.Add(name);
 					}
 					i++;
 				}
 			}
-			flag = true;
-			StringEnumerator enumerator = stringCollection.GetEnumerator();
+			reported = true;
+			StringEnumerator enumerator = matchedItems.GetEnumerator();
 			while (enumerator.MoveNext())
 			{
-				string configurationName2 = enumerator.Current;
+				string itemName = enumerator.Current;
 				string[] names;
 				string[] values;
 				// Null when no item of that name exists in the resolved configuration, which skips
 				// it silently.
-				SwDMCutListItem catsCutListItem = FindCutListItem(swDocMgrDoc, configurationName, configurationName2, out names, out values);
+				SwDMCutListItem catsCutListItem = FindCutListItem(swDocMgrDoc, configurationName, itemName, out names, out values);
 				if (catsCutListItem == null)
 				{
 					continue;
@@ -72,8 +70,8 @@ namespace QuaneNo
 				// An item with no custom properties is reported and skipped, with nothing written.
 				if (names.GetLength(0) == 0)
 				{
-					flag = true;
-					string text2 = StringResources.StringTable.LookupString(49184) + configurationName2 + StringResources.StringTable.LookupString(50206);
+					reported = true;
+					string text2 = StringResources.StringTable.LookupString(49184) + itemName + StringResources.StringTable.LookupString(50206);
 					if (statusListBox != null)
 					{
 						statusListBox.Items.Add(text2);
@@ -88,16 +86,16 @@ namespace QuaneNo
 					string[] mergeNames = null;
 					string[] expressionParts = null;
 					bool bIsMergeExpression = false;
-					string text3 = "";
+					string pastedValue = "";
 					// A zero return means the merge expression named no properties. That is
 					// reported per item, and nothing is written.
-					if (AddMergeEntry.ExtractPropertyNames(mergeExpression, ref mergeNames, ref bIsMergeExpression, ref expressionParts, ref text3) == 0)
+					if (AddMergeEntry.ExtractPropertyNames(mergeExpression, ref mergeNames, ref bIsMergeExpression, ref expressionParts, ref pastedValue) == 0)
 					{
-						flag = true;
+						reported = true;
 						string text4 = string.Concat(new string[]
 						{
 							StringResources.StringTable.LookupString(50380),
-							configurationName2,
+							itemName,
 							StringResources.StringTable.LookupString(48068),
 							propertyToAdd,
 							StringResources.StringTable.LookupString(50434)
@@ -113,7 +111,7 @@ namespace QuaneNo
 					}
 					else if (bIsMergeExpression)
 					{
-						string text5 = "";
+						string mergedValue = "";
 						int j = 0;
 						// Concatenation mode: values are joined in expression order. The separator
 						// after a name is appended only when that property exists and is not the
@@ -125,22 +123,22 @@ namespace QuaneNo
 							{
 								SwDmCustomInfoType swDmCustomInfoType = SwDmCustomInfoType.swDmCustomInfoUnknown;
 								string value = "";
-								string text6 = ((SwDMCutListItem2)catsCutListItem).GetCustomPropertyValue2(mergeNames[j], out swDmCustomInfoType, out value);
-								text5 += text6;
+								string propertyValue = ((SwDMCutListItem2)catsCutListItem).GetCustomPropertyValue2(mergeNames[j], out swDmCustomInfoType, out value);
+								mergedValue += propertyValue;
 								if (j < mergeNames.Length - 1)
 								{
-									text5 += expressionParts[j];
+									mergedValue += expressionParts[j];
 								}
 							}
 							j++;
 						}
 						((SwDMCutListItem2)catsCutListItem).DeleteCustomProperty(propertyToAdd);
-						if (((SwDMCutListItem2)catsCutListItem).AddCustomProperty(propertyToAdd, SwDmCustomInfoType.swDmCustomInfoText, text5))
+						if (((SwDMCutListItem2)catsCutListItem).AddCustomProperty(propertyToAdd, SwDmCustomInfoType.swDmCustomInfoText, mergedValue))
 						{
 							string text7 = string.Concat(new string[]
 							{
 								StringResources.StringTable.LookupString(50380),
-								configurationName2,
+								itemName,
 								StringResources.StringTable.LookupString(48068),
 								propertyToAdd,
 								StringResources.StringTable.LookupString(50542)
@@ -153,7 +151,7 @@ namespace QuaneNo
 							{
 								LogWriter.LogWrite(LogFile, text7, true, true);
 							}
-							flag = true;
+							reported = true;
 							bAppliedOne = true;
 						}
 						else
@@ -161,7 +159,7 @@ namespace QuaneNo
 							string text8 = string.Concat(new string[]
 							{
 								StringResources.StringTable.LookupString(50380),
-								configurationName2,
+								itemName,
 								StringResources.StringTable.LookupString(48068),
 								propertyToAdd,
 								StringResources.StringTable.LookupString(50680)
@@ -199,7 +197,7 @@ namespace QuaneNo
 										string text9 = string.Concat(new string[]
 										{
 											StringResources.StringTable.LookupString(50380),
-											configurationName2,
+											itemName,
 											StringResources.StringTable.LookupString(48068),
 											propertyToAdd,
 											StringResources.StringTable.LookupString(48068),
@@ -214,7 +212,7 @@ namespace QuaneNo
 										{
 											LogWriter.LogWrite(LogFile, text9, true, true);
 										}
-										flag = true;
+										reported = true;
 										bAppliedOne = true;
 										break;
 									}
@@ -223,7 +221,7 @@ namespace QuaneNo
 									string text10 = string.Concat(new string[]
 									{
 										StringResources.StringTable.LookupString(50380),
-										configurationName2,
+										itemName,
 										StringResources.StringTable.LookupString(48068),
 										propertyToAdd,
 										StringResources.StringTable.LookupString(48068),
@@ -245,7 +243,7 @@ namespace QuaneNo
 					}
 				}
 			}
-			return flag;
+			return reported;
 		}
 
 		/// <summary>
@@ -593,41 +591,41 @@ namespace QuaneNo
 			{
 				return null;
 			}
-			string text;
+			string configName;
 			SwDMConfigurationMgr configurationManager = swDocMgrDoc.ConfigurationManager;
 			SwDMConfigurationMgr2 config_mgr = (SwDMConfigurationMgr2)configurationManager;
 			if (string.IsNullOrEmpty(configurationName))
 			{
-				text = configurationManager.GetActiveConfigurationName();
+				configName = configurationManager.GetActiveConfigurationName();
 			}
 			else
 			{
-				text = configurationName;
+				configName = configurationName;
 			}
 			SwDMConfigurationError swDMConfigurationError = SwDMConfigurationError.SwDMConfigurationError_None;
-			SwDMConfiguration16 swDMConfiguration = (SwDMConfiguration16)config_mgr.GetConfigurationByName2(text, out swDMConfigurationError);
+			SwDMConfiguration16 swDMConfiguration = (SwDMConfiguration16)config_mgr.GetConfigurationByName2(configName, out swDMConfigurationError);
 			// Only the error code is checked before the configuration is used.
 			if (swDMConfigurationError == SwDMConfigurationError.SwDMConfigurationError_None)
 			{
-				object[] array = swDMConfiguration.GetCutListItems();
-				if (array != null)
+				object[] cutListItems = swDMConfiguration.GetCutListItems();
+				if (cutListItems != null)
 				{
 					int i = 0;
-					while (i < array.GetLength(0))
+					while (i < cutListItems.GetLength(0))
 					{
-						if (((SwDMCutListItem)array[i]).Name.ToLower().Equals(itemName.ToLower()))
+						if (((SwDMCutListItem)cutListItems[i]).Name.ToLower().Equals(itemName.ToLower()))
 						{
-							names = (string[])((SwDMCutListItem)array[i]).GetCustomPropertyNames();
+							names = (string[])((SwDMCutListItem)cutListItems[i]).GetCustomPropertyNames();
 							values = new string[names.GetLength(0)];
 							int j = 0;
 							while (j < names.GetLength(0))
 							{
 								SwDmCustomInfoType type = SwDmCustomInfoType.swDmCustomInfoText;
 								string value = string.Empty;
-								values[j] = ((SwDMCutListItem2)array[i]).GetCustomPropertyValue2(names[j], out type, out value);
+								values[j] = ((SwDMCutListItem2)cutListItems[i]).GetCustomPropertyValue2(names[j], out type, out value);
 								j++;
 							}
-							return (SwDMCutListItem)array[i];
+							return (SwDMCutListItem)cutListItems[i];
 						}
 						i++;
 					}
@@ -641,37 +639,37 @@ namespace QuaneNo
 		/// Returns false when there are none, even though the array is then allocated empty.
 		/// </summary>
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private bool GetCutListItemNames(SwDMDocument22 swDocMgrDoc, string configurationName, string itemName, out string[] propertyNames)
+		private bool GetCutListItemNames(SwDMDocument22 swDocMgrDoc, string configurationName, string itemName, out string[] itemNames)
 		{
 			bool result = false;
-			propertyNames = null;
+			itemNames = null;
 			if (swDocMgrDoc == null)
 			{
 				return result;
 			}
-			string text;
+			string configName;
 			SwDMConfigurationMgr configurationManager = swDocMgrDoc.ConfigurationManager;
 			SwDMConfigurationMgr2 config_mgr = (SwDMConfigurationMgr2)configurationManager;
 			if (string.IsNullOrEmpty(configurationName))
 			{
-				text = configurationManager.GetActiveConfigurationName();
+				configName = configurationManager.GetActiveConfigurationName();
 			}
 			else
 			{
-				text = configurationName;
+				configName = configurationName;
 			}
 			SwDMConfigurationError swDMConfigurationError = SwDMConfigurationError.SwDMConfigurationError_None;
-			SwDMConfiguration16 swDMConfiguration = (SwDMConfiguration16)config_mgr.GetConfigurationByName2(text, out swDMConfigurationError);
+			SwDMConfiguration16 swDMConfiguration = (SwDMConfiguration16)config_mgr.GetConfigurationByName2(configName, out swDMConfigurationError);
 			if (swDMConfigurationError == SwDMConfigurationError.SwDMConfigurationError_None)
 			{
-				object[] array = swDMConfiguration.GetCutListItems();
-				if (array != null)
+				object[] cutListItems = swDMConfiguration.GetCutListItems();
+				if (cutListItems != null)
 				{
-					propertyNames = new string[array.GetLength(0)];
+					itemNames = new string[cutListItems.GetLength(0)];
 					int i = 0;
-					while (i < array.GetLength(0))
+					while (i < cutListItems.GetLength(0))
 					{
-						propertyNames[i] = ((SwDMCutListItem)array[i]).Name;
+						itemNames[i] = ((SwDMCutListItem)cutListItems[i]).Name;
 						result = true;
 						i++;
 					}
