@@ -254,27 +254,27 @@ namespace QuaneNo
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private bool UpdateDocumentProperty(SwDMDocument22 swDocMgrDoc, string configurationName, string propertyToAdd, string mergeExpression, ref bool bAppliedOne)
 		{
-			bool flag = false;
+			bool reported = false;
 			if (swDocMgrDoc == null || fifthSection == null)
 			{
-				return flag;
+				return reported;
 			}
-			string[] array;
-			string[] array2;
+			string[] propertyNames;
+			string[] propertyValues;
 			// False means there are no custom properties at the chosen level, or the configuration
 			// could not be found.
-			if (!GetAllPropertyNamesAndValues(swDocMgrDoc, configurationName, out array, out array2))
+			if (!GetAllPropertyNamesAndValues(swDocMgrDoc, configurationName, out propertyNames, out propertyValues))
 			{
-				return flag;
+				return reported;
 			}
 			string[] mergeNames = null;
 			string[] expressionParts = null;
-			bool flag2 = false;
+			bool bIsMergeExpression = false;
 			string pastedValue = "";
 			// Reports an empty property list and stops before the merge expression is parsed.
-			if (array.Count() == 0)
+			if (propertyNames.Count() == 0)
 			{
-				flag = true;
+				reported = true;
 				string text0 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(51096);
 				if (statusListBox != null)
 				{
@@ -284,11 +284,11 @@ namespace QuaneNo
 				{
 					LogWriter.LogWrite(LogFile, text0, true, true);
 				}
-				return flag;
+				return reported;
 			}
-			if (AddMergeEntry.ExtractPropertyNames(mergeExpression, ref mergeNames, ref flag2, ref expressionParts, ref pastedValue) == 0)
+			if (AddMergeEntry.ExtractPropertyNames(mergeExpression, ref mergeNames, ref bIsMergeExpression, ref expressionParts, ref pastedValue) == 0)
 			{
-				flag = true;
+				reported = true;
 				string text = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(50434);
 				if (statusListBox != null)
 				{
@@ -298,26 +298,27 @@ namespace QuaneNo
 				{
 					LogWriter.LogWrite(LogFile, text, true, true);
 				}
-				return flag;
+				return reported;
 			}
 
-			// flag2 selects concatenation; otherwise the first non-empty named property is copied.
-			if (flag2)
+			// bIsMergeExpression selects concatenation; otherwise the first non-empty named
+			// property is copied.
+			if (bIsMergeExpression)
 			{
-				string text2 = "";
-				int num = 0;
-				while (num < mergeNames.Length)
+				string mergedValue = "";
+				int i = 0;
+				while (i < mergeNames.Length)
 				{
-					if (ContainsIgnoreCase(array, mergeNames[num]))
+					if (ContainsIgnoreCase(propertyNames, mergeNames[i]))
 					{
 						if (string.IsNullOrEmpty(configurationName))
 						{
 							SwDmCustomInfoType type = SwDmCustomInfoType.swDmCustomInfoUnknown;
-							string str = swDocMgrDoc.GetCustomProperty(mergeNames[num], out type);
-							text2 += str;
-							if (num < mergeNames.Length - 1)
+							string propertyValue = swDocMgrDoc.GetCustomProperty(mergeNames[i], out type);
+							mergedValue += propertyValue;
+							if (i < mergeNames.Length - 1)
 							{
-								text2 += expressionParts[num];
+								mergedValue += expressionParts[i];
 							}
 						}
 						else
@@ -334,25 +335,25 @@ namespace QuaneNo
 								if (swDMConfiguration != null)
 								{
 									SwDmCustomInfoType type2 = SwDmCustomInfoType.swDmCustomInfoUnknown;
-									string str2 = swDMConfiguration.GetCustomProperty(mergeNames[num], out type2);
-									text2 += str2;
+									string propertyValue = swDMConfiguration.GetCustomProperty(mergeNames[i], out type2);
+									mergedValue += propertyValue;
 
-									if (num < mergeNames.Length - 1)
+									if (i < mergeNames.Length - 1)
 									{
-										text2 += expressionParts[num];
+										mergedValue += expressionParts[i];
 									}
 								}
 							}
 						}
 					}
-					num++;
+					i++;
 				}
 				// The merged value is always written as text, replacing any existing target at the
 				// same level it was read from.
 				if (string.IsNullOrEmpty(configurationName))
 				{
 					swDocMgrDoc.DeleteCustomProperty(propertyToAdd);
-					if (swDocMgrDoc.AddCustomProperty(propertyToAdd, SwDmCustomInfoType.swDmCustomInfoText, text2))
+					if (swDocMgrDoc.AddCustomProperty(propertyToAdd, SwDmCustomInfoType.swDmCustomInfoText, mergedValue))
 					{
 						string text3 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(50542);
 						if (statusListBox != null)
@@ -363,7 +364,7 @@ namespace QuaneNo
 						{
 							LogWriter.LogWrite(LogFile, text3, true, true);
 						}
-						flag = true;
+						reported = true;
 						bAppliedOne = true;
 					}
 					else
@@ -393,7 +394,7 @@ namespace QuaneNo
 							if (swDMConfiguration2 != null)
 							{
 								swDMConfiguration2.DeleteCustomProperty(propertyToAdd);
-								if (swDMConfiguration2.AddCustomProperty(propertyToAdd, SwDmCustomInfoType.swDmCustomInfoText, text2))
+								if (swDMConfiguration2.AddCustomProperty(propertyToAdd, SwDmCustomInfoType.swDmCustomInfoText, mergedValue))
 								{
 									string text5 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(50542);
 									if (statusListBox != null)
@@ -404,7 +405,7 @@ namespace QuaneNo
 									{
 										LogWriter.LogWrite(LogFile, text5, true, true);
 									}
-									flag = true;
+									reported = true;
 									bAppliedOne = true;
 								}
 								else
@@ -423,25 +424,25 @@ namespace QuaneNo
 						}
 					}
 				}
-				return flag;
+				return reported;
 			}
 			// Copy mode. The first non-empty match wins and the loop breaks; a failed add is
 			// reported and the next name is tried.
-			int num2 = 0;
-			while (num2 < mergeNames.Length)
+			int nameIndex = 0;
+			while (nameIndex < mergeNames.Length)
 			{
-				if (ContainsIgnoreCase(array, mergeNames[num2]))
+				if (ContainsIgnoreCase(propertyNames, mergeNames[nameIndex]))
 				{
 					if (string.IsNullOrEmpty(configurationName))
 					{
 						SwDmCustomInfoType type3 = SwDmCustomInfoType.swDmCustomInfoUnknown;
-						string text7 = swDocMgrDoc.GetCustomProperty(mergeNames[num2], out type3);
-						if (!string.IsNullOrEmpty(text7))
+						string copiedValue = swDocMgrDoc.GetCustomProperty(mergeNames[nameIndex], out type3);
+						if (!string.IsNullOrEmpty(copiedValue))
 						{
 							swDocMgrDoc.DeleteCustomProperty(propertyToAdd);
-							if (swDocMgrDoc.AddCustomProperty(propertyToAdd, type3, text7))
+							if (swDocMgrDoc.AddCustomProperty(propertyToAdd, type3, copiedValue))
 							{
-								string text8 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[num2] + StringResources.StringTable.LookupString(50776);
+								string text8 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[nameIndex] + StringResources.StringTable.LookupString(50776);
 								if (statusListBox != null)
 								{
 									statusListBox.Items.Add(text8);
@@ -450,11 +451,11 @@ namespace QuaneNo
 								{
 									LogWriter.LogWrite(LogFile, text8, true, true);
 								}
-								flag = true;
+								reported = true;
 								bAppliedOne = true;
 								break;
 							}
-							string text9 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[num2] + StringResources.StringTable.LookupString(50918);
+							string text9 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[nameIndex] + StringResources.StringTable.LookupString(50918);
 							if (statusListBox != null)
 							{
 								statusListBox.Items.Add(text9);
@@ -477,13 +478,13 @@ namespace QuaneNo
 								if (swDMConfiguration3 != null)
 								{
 									SwDmCustomInfoType type3 = SwDmCustomInfoType.swDmCustomInfoUnknown;
-									string text7 = swDMConfiguration3.GetCustomProperty(mergeNames[num2], out type3);
-									if (!string.IsNullOrEmpty(text7))
+									string copiedValue = swDMConfiguration3.GetCustomProperty(mergeNames[nameIndex], out type3);
+									if (!string.IsNullOrEmpty(copiedValue))
 									{
 										swDMConfiguration3.DeleteCustomProperty(propertyToAdd);
-										if (swDMConfiguration3.AddCustomProperty(propertyToAdd, type3, text7))
+										if (swDMConfiguration3.AddCustomProperty(propertyToAdd, type3, copiedValue))
 										{
-											string text10 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[num2] + StringResources.StringTable.LookupString(50776);
+											string text10 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[nameIndex] + StringResources.StringTable.LookupString(50776);
 											if (statusListBox != null)
 											{
 												statusListBox.Items.Add(text10);
@@ -492,11 +493,11 @@ namespace QuaneNo
 											{
 												LogWriter.LogWrite(LogFile, text10, true, true);
 											}
-											flag = true;
+											reported = true;
 											bAppliedOne = true;
 											break;
 										}
-										string text11 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[num2] + StringResources.StringTable.LookupString(50918);
+										string text11 = StringResources.StringTable.LookupString(51064) + propertyToAdd + StringResources.StringTable.LookupString(48068) + mergeNames[nameIndex] + StringResources.StringTable.LookupString(50918);
 										if (statusListBox != null)
 										{
 											statusListBox.Items.Add(text11);
@@ -511,9 +512,9 @@ namespace QuaneNo
 						}
 					}
 				}
-				num2++;
+				nameIndex++;
 			}
-			return flag;
+			return reported;
 		}
 
 		/// <summary>
@@ -524,7 +525,7 @@ namespace QuaneNo
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private bool GetAllPropertyNamesAndValues(SwDMDocument22 swDocMgrDoc, string configurationName, out string[] propertyNames, out string[] propertyValues)
 		{
-			bool flag = false;
+			bool result = false;
 			propertyNames = null;
 			propertyValues = null;
 			if (swDocMgrDoc != null)
@@ -533,15 +534,15 @@ namespace QuaneNo
 				{
 					if (swDocMgrDoc.GetCustomPropertyCount() > 0)
 					{
-						object lVal = null;
-						object obj = null;
-						object obj2 = null;
-						object rhs = null;
-						swDocMgrDoc.GetAllCustomPropertyNamesAndValues(out lVal, out obj, out obj2, out rhs);
-						propertyNames = (string[])lVal;
+						object names = null;
+						object types = null;
+						object linkedTo = null;
+						object values = null;
+						swDocMgrDoc.GetAllCustomPropertyNamesAndValues(out names, out types, out linkedTo, out values);
+						propertyNames = (string[])names;
 						// At file level the values come from the fourth out array.
-						propertyValues = (string[])rhs;
-						flag = true;
+						propertyValues = (string[])values;
+						result = true;
 					}
 				}
 				else
@@ -558,23 +559,23 @@ namespace QuaneNo
 							SwDMConfiguration swDMConfiguration = swDMConfigurationMgr.GetConfigurationByName(configurationName);
 							if (swDMConfiguration != null && swDMConfiguration.GetCustomPropertyCount() > 0)
 							{
-								object lVal2 = null;
-								object obj3 = null;
-								object obj4 = null;
-								object rhs2 = null;
-								((SwDMConfiguration4)swDMConfiguration).GetAllCustomPropertyNamesAndValues(out lVal2, out obj3, out obj4, out rhs2);
-								propertyNames = (string[])lVal2;
-								// At configuration level the values come from the third out array.
+								object names = null;
+								object types = null;
+								object linkedTo = null;
+								object values = null;
+								((SwDMConfiguration4)swDMConfiguration).GetAllCustomPropertyNamesAndValues(out names, out types, out linkedTo, out values);
+								propertyNames = (string[])names;
+								// At configuration level the values come from the third out array, linkedTo.
 								// The two calls return their arrays in different positions.
-								propertyValues = (string[])obj4;
-								flag = true;
+								propertyValues = (string[])linkedTo;
+								result = true;
 							}
 						}
 					}
 				}
 			}
 
-			return flag;
+			return result;
 		}
 
 		/// <summary>
