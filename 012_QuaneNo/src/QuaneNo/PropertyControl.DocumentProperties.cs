@@ -691,68 +691,68 @@ namespace QuaneNo
 			{
 				return result;
 			}
-			StringCollection stringCollection = new StringCollection();
-			StringCollection stringCollection2 = new StringCollection();
-			if (ExtractDelimitedMatches(StringResources.StringTable.LookupString(9888), StringResources.StringTable.LookupString(9888), value, 0, ref stringCollection) == 0)
+			StringCollection tokens = new StringCollection();
+			StringCollection replacements = new StringCollection();
+			if (ExtractDelimitedMatches(StringResources.StringTable.LookupString(9888), StringResources.StringTable.LookupString(9888), value, 0, ref tokens) == 0)
 			{
 				return result;
 			}
-			int num2 = 0;
-			StringEnumerator enumerator = stringCollection.GetEnumerator();
+			int searchStart = 0;
+			StringEnumerator enumerator = tokens.GetEnumerator();
 			while (enumerator.MoveNext())
 			{
-				string text = enumerator.Current;
-				// num2 carries the end of the previous match, so repeated identical tokens are
-				// checked at successive occurrences rather than always at the first one.
-				bool flag = IsPrecededBy(value, text, StringResources.StringTable.LookupString(51274), ref num2);
+				string token = enumerator.Current;
+				// searchStart carries the end of the previous match, so repeated identical tokens
+				// are checked at successive occurrences rather than always at the first one.
+				bool excluded = IsPrecededBy(value, token, StringResources.StringTable.LookupString(51274), ref searchStart);
 				// Tokens starting with the marker are built against the configuration, unless
 				// preceded by the exclusion string. Other tokens are built at item level with an
 				// empty configuration.
-				if (text.IndexOf(StringResources.StringTable.LookupString(9894), 0) == 0)
+				if (token.IndexOf(StringResources.StringTable.LookupString(9894), 0) == 0)
 				{
-					if (!flag)
+					if (!excluded)
 					{
-						string text3 = "";
-						BuildPropertyString(text, item, config, out text3, formula);
-						stringCollection2.Add(text3);
+						string built = "";
+						BuildPropertyString(token, item, config, out built, formula);
+						replacements.Add(built);
 					}
 					else
 					{
 						// An empty replacement keeps list positions aligned with stringCollection
 						// and leaves that token in the text.
-						stringCollection2.Add("");
+						replacements.Add("");
 					}
 				}
 				else
 				{
-					string text4 = "";
-					BuildPropertyString(text, item, "", out text4, formula);
-					stringCollection2.Add(text4);
+					string built = "";
+					BuildPropertyString(token, item, "", out built, formula);
+					replacements.Add(built);
 				}
 			}
 			// The search position restarts here. It moves past each inserted replacement, so text
 			// just inserted is never searched again. Replacing "$A$" with "X" at index 4 moves the
 			// search on to index 5.
-			num2 = 0;
-			int num3 = 0;
-			while (num3 < stringCollection.Count)
+			searchStart = 0;
+			int i = 0;
+			while (i < tokens.Count)
 			{
-				string text5 = stringCollection[num3];
-				string text6 = stringCollection2[num3];
-				int num4 = value.IndexOf(text5, num2);
-				if (num4 > -1)
+				string token = tokens[i];
+				string replacement = replacements[i];
+				int index = value.IndexOf(token, searchStart);
+				if (index > -1)
 				{
-					if (string.IsNullOrEmpty(text6))
+					if (string.IsNullOrEmpty(replacement))
 					{
-						num2 = num4 + text5.Length;
+						searchStart = index + token.Length;
 					}
 					else
 					{
-						value = value.Substring(0, num4) + text6 + value.Substring(num4 + text5.Length);
-						num2 = num4 + text6.Length;
+						value = value.Substring(0, index) + replacement + value.Substring(index + token.Length);
+						searchStart = index + replacement.Length;
 					}
 				}
-				num3++;
+				i++;
 			}
 			result = value;
 			return result;
@@ -780,16 +780,16 @@ namespace QuaneNo
 				return result;
 			}
 			int length = beforeString.Length;
-			int num2 = value.IndexOf(findValue, lastEnd);
-			if (num2 > -1)
+			int index = value.IndexOf(findValue, lastEnd);
+			if (index > -1)
 			{
-				if (num2 - length > -1 && value.Substring(num2 - length, length) == beforeString)
+				if (index - length > -1 && value.Substring(index - length, length) == beforeString)
 				{
 					result = true;
 				}
 				// lastEnd advances whether or not the prefix matched, so the caller's next search
 				// starts after this occurrence.
-				lastEnd = num2 + findValue.Length;
+				lastEnd = index + findValue.Length;
 			}
 			return result;
 		}
