@@ -249,7 +249,7 @@ namespace QuaneNo
         /// </summary>
         private sealed class ColumnProgressStep
         {
-            public int count;
+            public int percent;
             public ColumnFilterContext context;
 
             internal void UpdateStatusText()
@@ -261,7 +261,7 @@ namespace QuaneNo
                     global::StringResources.StringTable.LookupString(16522),
                     context.ColumnCount.ToString(),
                     global::StringResources.StringTable.LookupString(56036),
-                    count.ToString(),
+                    percent.ToString(),
                     global::StringResources.StringTable.LookupString(56050)
                 });
             }

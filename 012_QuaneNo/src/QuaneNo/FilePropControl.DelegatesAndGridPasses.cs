@@ -344,7 +344,7 @@ namespace QuaneNo
                         // step 3 of 12 columns gives 25. Convert.ToInt16 rounds to nearest and
                         // would throw if the grid has zero columns, but the loop body never runs
                         // in that case.
-                        f.count = Convert.ToInt16((double)f.context.ProgressStep / (double)f.context.ColumnCount * 100.0);
+                        f.percent = Convert.ToInt16((double)f.context.ProgressStep / (double)f.context.ColumnCount * 100.0);
                         // This runs on the BackgroundWorker thread, so the status label and the
                         // grid are only touched through Invoke, which blocks until the UI thread
                         // has run the delegate.
@@ -359,7 +359,7 @@ namespace QuaneNo
                             refreshAction = (f.context.RefreshAction = new Action(f.context.ApplyColumnRules));
                         }
                         grid.Invoke(refreshAction);
-                        this.ProgressForm.bw.ReportProgress(f.count);
+                        this.ProgressForm.bw.ReportProgress(f.percent);
                         // The step is advanced before the cancellation check, so a cancelled pass
                         // has already reported progress for the column it stopped on.
                         f.context.ProgressStep++;

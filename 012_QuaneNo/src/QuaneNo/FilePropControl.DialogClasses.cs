@@ -21,24 +21,23 @@ namespace QuaneNo
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal void ProcessFiles(object sender, DoWorkEventArgs e)
 			{
-				// PercentDone holds the total file count rather than a percentage, and Position is
-				// the 1-based index of the file being processed. The percentage is derived from
-				// these two values below.
-				ProgressContext2 progress = new ProgressContext2();
+				// FileCount holds the total file count, and Position is the 1-based index of the
+				// file being processed. The percentage is derived from these two values below.
+				FileProgress progress = new FileProgress();
 				progress.MenuHelper = this;
 				progress.Position = 1;
-				progress.PercentDone = Owner.FilterItems.Count();
+				progress.FileCount = Owner.FilterItems.Count();
 				foreach (ProjectDocument file in Owner.FilterItems)
 				{
 					try
 					{
 						ProgressUpdate update = new ProgressUpdate();
-						update.FormatState = progress;
+						update.Progress = progress;
 						// The percentage is the current position over the total file count, times
 						// 100. Position starts at 1, so with 4 files the updates are 25, 50, 75
 						// and 100. An empty FilterItems list never enters the loop, so this
 						// division never runs with a zero total.
-						update.ItemCount = Convert.ToInt16((double)update.FormatState.Position / (double)update.FormatState.PercentDone * 100.0);
+						update.Percent = Convert.ToInt16((double)update.Progress.Position / (double)update.Progress.FileCount * 100.0);
 						// DoWork runs on the background worker thread, so the status label is
 						// updated through Invoke on the control's UI thread.
 						ProgressForm.status.Invoke(new MethodInvoker(update.ShowStatus));
@@ -390,8 +389,8 @@ namespace QuaneNo
 						// tables have been handled for this file. An exception thrown earlier
 						// skips both, so later percentages trail the real position by one for each
 						// failed file.
-						ProgressForm.bw.ReportProgress(update.ItemCount);
-						update.FormatState.Position++;
+						ProgressForm.bw.ReportProgress(update.Percent);
+						update.Progress.Position++;
 						// Cancellation is checked only between files, so the current file always
 						// finishes. Returning here also skips adding the property columns below
 						// and leaves e.Result false.

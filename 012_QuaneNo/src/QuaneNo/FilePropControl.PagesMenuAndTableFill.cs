@@ -78,23 +78,23 @@ namespace QuaneNo
             }
         }
 
-        private sealed class ProgressContext2
+        private sealed class FileProgress
         {
             public int Position;
-            public double PercentDone;
+            public double FileCount;
             public PreviewTablesContext MenuHelper;
         }
 
         private sealed class ProgressUpdate
         {
-            public int ItemCount;
-            public ProgressContext2 FormatState;
+            public int Percent;
+            public FileProgress Progress;
 
             internal void ShowStatus()
             {
-                // Builds the status line from the position, the percentage and the item count, in
+                // Builds the status line from the position, the file count and the percentage, in
                 // that order.
-                FormatState.MenuHelper.ProgressForm.status.Text = StringResources.StringTable.LookupString(56222) + FormatState.Position.ToString() + StringResources.StringTable.LookupString(16522) + FormatState.PercentDone.ToString() + StringResources.StringTable.LookupString(56036) + ItemCount.ToString() + StringResources.StringTable.LookupString(56050);
+                Progress.MenuHelper.ProgressForm.status.Text = StringResources.StringTable.LookupString(56222) + Progress.Position.ToString() + StringResources.StringTable.LookupString(16522) + Progress.FileCount.ToString() + StringResources.StringTable.LookupString(56036) + Percent.ToString() + StringResources.StringTable.LookupString(56050);
             }
         }
 
