@@ -33,47 +33,47 @@ namespace QuaneNo
 
                 // These four reserved columns are styled the same way. They are frozen so they
                 // stay in view when the grid scrolls sideways.
-                if (Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.FilePathColumnIndex || Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.SecondReservedColumn ||
-                    Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.ConfigColumnIndex || Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.CutlistColumnIndex)
+                if (Context.Grid.Columns[ColumnIndex].Index == DocumentPropertyHelpers.FilePathColumnIndex || Context.Grid.Columns[ColumnIndex].Index == DocumentPropertyHelpers.SecondReservedColumn ||
+                    Context.Grid.Columns[ColumnIndex].Index == DocumentPropertyHelpers.ConfigColumnIndex || Context.Grid.Columns[ColumnIndex].Index == DocumentPropertyHelpers.CutlistColumnIndex)
                 {
                     // The first reserved column is always hidden. The config column is hidden only
                     // while sorting is enabled, and the cut-list column only while a filter is
                     // active.
-                    if (Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.FilePathColumnIndex ||
-                        (Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.ConfigColumnIndex && Context.IsSortEnabled) ||
-                        (Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.CutlistColumnIndex && Context.IsFilterActive))
+                    if (Context.Grid.Columns[ColumnIndex].Index == DocumentPropertyHelpers.FilePathColumnIndex ||
+                        (Context.Grid.Columns[ColumnIndex].Index == DocumentPropertyHelpers.ConfigColumnIndex && Context.IsSortEnabled) ||
+                        (Context.Grid.Columns[ColumnIndex].Index == DocumentPropertyHelpers.CutlistColumnIndex && Context.IsFilterActive))
                     {
-                        Context.Grid.Columns[ColumnIndex2].Visible = false;
+                        Context.Grid.Columns[ColumnIndex].Visible = false;
                     }
-                    Context.Grid.Columns[ColumnIndex2].Frozen = true;
-                    Context.Grid.Columns[ColumnIndex2].ReadOnly = true;
-                    Context.Grid.Columns[ColumnIndex2].Resizable = DataGridViewTriState.True;
+                    Context.Grid.Columns[ColumnIndex].Frozen = true;
+                    Context.Grid.Columns[ColumnIndex].ReadOnly = true;
+                    Context.Grid.Columns[ColumnIndex].Resizable = DataGridViewTriState.True;
 
-                    Context.Grid.Columns[ColumnIndex2].HeaderCell.Style.BackColor = Color.FromArgb(185, 18, 55);
-                    Context.Grid.Columns[ColumnIndex2].HeaderCell.Style.ForeColor = Color.White;
+                    Context.Grid.Columns[ColumnIndex].HeaderCell.Style.BackColor = Color.FromArgb(185, 18, 55);
+                    Context.Grid.Columns[ColumnIndex].HeaderCell.Style.ForeColor = Color.White;
 
-                    Context.Grid.Columns[ColumnIndex2].DefaultCellStyle.BackColor = DocumentPropertyHelpers.ArgbToColor(DocumentPropertyHelpers.SubtleBorderArgb);
+                    Context.Grid.Columns[ColumnIndex].DefaultCellStyle.BackColor = DocumentPropertyHelpers.ArgbToColor(DocumentPropertyHelpers.SubtleBorderArgb);
                 }
 
                 // The first and second reserved columns never get header buttons. Everything below
                 // skips them.
-                if (Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.FilePathColumnIndex &&
-                    Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.SecondReservedColumn)
+                if (Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.FilePathColumnIndex &&
+                    Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.SecondReservedColumn)
                 {
                     // The grid's Tag decides which property family this grid shows. Only one of
                     // the three blocks below can match, because the Tag is compared against three
                     // different looked-up strings. If Tag is null, ToString throws here.
                     if (Context.Grid.Tag.ToString() == COLUMN_SELECT &&
-                        Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.SecondReservedColumn && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ThirdReservedColumn &&
-                        Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.FilePathColumnIndex && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ConfigColumnIndex &&
-                        Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.CutlistColumnIndex)
+                        Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.SecondReservedColumn && Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.ThirdReservedColumn &&
+                        Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.FilePathColumnIndex && Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.ConfigColumnIndex &&
+                        Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.CutlistColumnIndex)
                     {
-                        // StartIndex counts the columns already made visible, and it goes up only
+                        // VisibleCount counts the columns already made visible, and it goes up only
                         // on the show branch. With a limit of 3, the fourth matching column and
                         // every column after it are hidden.
-                        if (StartIndex >= Context.Owner.settings.max_custom_properties_columns)
+                        if (VisibleCount >= Context.Owner.settings.max_custom_properties_columns)
                         {
-                            Context.Grid.Columns[ColumnIndex2].Visible = false;
+                            Context.Grid.Columns[ColumnIndex].Visible = false;
                         }
                         else
                         {
@@ -84,14 +84,14 @@ namespace QuaneNo
                                 !Context.Owner.customHeaders.Where(NameFilterOne ?? (NameFilterOne = MatchesCustomPropertyHeader))
                                 .Any())
                             {
-                                Context.Grid.Columns[ColumnIndex2].Visible = false;
+                                Context.Grid.Columns[ColumnIndex].Visible = false;
                             }
                             else
                             {
                                 // The counter must go up only here. Raising it for hidden columns
                                 // would use up the limit before any column is shown.
-                                Context.Grid.Columns[ColumnIndex2].Visible = true;
-                                StartIndex++;
+                                Context.Grid.Columns[ColumnIndex].Visible = true;
+                                VisibleCount++;
                             }
                         }
                         // This check runs after the limit step, so a name found in
@@ -99,20 +99,20 @@ namespace QuaneNo
                         // counted column still takes one of the limited slots.
                         if (Context.Owner.customDeletedProperties.Where(NameFilterTwo ?? (NameFilterTwo = MatchesSharedPropertyHeader)).Any())
                         {
-                            Context.Grid.Columns[ColumnIndex2].Visible = false;
+                            Context.Grid.Columns[ColumnIndex].Visible = false;
                         }
                     }
 
                     // This block follows the same rules as the custom block, using the config
                     // limit, configHeaders and configDeletedProperties.
                     if (Context.Grid.Tag.ToString() == COLUMN_REFER &&
-                        Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.SecondReservedColumn && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ThirdReservedColumn &&
-                        Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.FilePathColumnIndex && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ConfigColumnIndex &&
-                        Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.CutlistColumnIndex)
+                        Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.SecondReservedColumn && Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.ThirdReservedColumn &&
+                        Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.FilePathColumnIndex && Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.ConfigColumnIndex &&
+                        Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.CutlistColumnIndex)
                     {
-                        if (StartIndex >= Context.Owner.settings.max_config_properties_columns)
+                        if (VisibleCount >= Context.Owner.settings.max_config_properties_columns)
                         {
-                            Context.Grid.Columns[ColumnIndex2].Visible = false;
+                            Context.Grid.Columns[ColumnIndex].Visible = false;
                         }
                         else
                         {
@@ -120,30 +120,30 @@ namespace QuaneNo
                                 !Context.Owner.configHeaders.Where(NameFilterThree ?? (NameFilterThree = MatchesConfigPropertyHeader))
                                 .Any())
                             {
-                                Context.Grid.Columns[ColumnIndex2].Visible = false;
+                                Context.Grid.Columns[ColumnIndex].Visible = false;
                             }
                             else
                             {
-                                Context.Grid.Columns[ColumnIndex2].Visible = true;
-                                StartIndex++;
+                                Context.Grid.Columns[ColumnIndex].Visible = true;
+                                VisibleCount++;
                             }
                         }
                         if (Context.Owner.configDeletedProperties.Where(NameFilterFour ?? (NameFilterFour = MatchesPartPropertyHeader)).Any())
                         {
-                            Context.Grid.Columns[ColumnIndex2].Visible = false;
+                            Context.Grid.Columns[ColumnIndex].Visible = false;
                         }
                     }
 
                     // This block follows the same rules again, for cut-list columns, using the
                     // cut-list limit, cutlistHeaders and cutlistDeletedProperties.
                     if (Context.Grid.Tag.ToString() == COLUMN_BOM &&
-                        Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.SecondReservedColumn && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ThirdReservedColumn &&
-                        Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.FilePathColumnIndex && Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.ConfigColumnIndex &&
-                        Context.Grid.Columns[ColumnIndex2].Index != DocumentPropertyHelpers.CutlistColumnIndex)
+                        Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.SecondReservedColumn && Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.ThirdReservedColumn &&
+                        Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.FilePathColumnIndex && Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.ConfigColumnIndex &&
+                        Context.Grid.Columns[ColumnIndex].Index != DocumentPropertyHelpers.CutlistColumnIndex)
                     {
-                        if (StartIndex >= Context.Owner.settings.max_cutlist_properties_columns)
+                        if (VisibleCount >= Context.Owner.settings.max_cutlist_properties_columns)
                         {
-                            Context.Grid.Columns[ColumnIndex2].Visible = false;
+                            Context.Grid.Columns[ColumnIndex].Visible = false;
                         }
                         else
                         {
@@ -151,23 +151,23 @@ namespace QuaneNo
                                 !Context.Owner.cutlistHeaders.Where(NameFilterFive ?? (NameFilterFive = MatchesCutlistHeader))
                                 .Any())
                             {
-                                Context.Grid.Columns[ColumnIndex2].Visible = false;
+                                Context.Grid.Columns[ColumnIndex].Visible = false;
                             }
                             else
                             {
-                                Context.Grid.Columns[ColumnIndex2].Visible = true;
-                                StartIndex++;
+                                Context.Grid.Columns[ColumnIndex].Visible = true;
+                                VisibleCount++;
                             }
                         }
                         if (Context.Owner.cutlistDeletedProperties.Where(NameFilterSix ?? (NameFilterSix = MatchesColumnNameHeader)).Any())
                         {
-                            Context.Grid.Columns[ColumnIndex2].Visible = false;
+                            Context.Grid.Columns[ColumnIndex].Visible = false;
                         }
                     }
 
                     // Header buttons are added only to columns that ended up visible, so hidden
                     // columns never receive button cells.
-                    if (Context.Grid.Columns[ColumnIndex2].Visible)
+                    if (Context.Grid.Columns[ColumnIndex].Visible)
                     {
                         // Each column gets its own host. The click handlers then read that
                         // column's buttons and header cell, not shared state.
@@ -178,8 +178,8 @@ namespace QuaneNo
                         // The header cell is replaced below. The replacement has to copy the
                         // reserved header colours, or these columns would lose the styling set
                         // above.
-                        if (Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.ConfigColumnIndex ||
-                            Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.CutlistColumnIndex || Context.Grid.Columns[ColumnIndex2].Index == DocumentPropertyHelpers.ThirdReservedColumn)
+                        if (Context.Grid.Columns[ColumnIndex].Index == DocumentPropertyHelpers.ConfigColumnIndex ||
+                            Context.Grid.Columns[ColumnIndex].Index == DocumentPropertyHelpers.CutlistColumnIndex || Context.Grid.Columns[ColumnIndex].Index == DocumentPropertyHelpers.ThirdReservedColumn)
                         {
                             host.headerCell.Style.BackColor = Color.FromArgb(185, 18, 55);
                             host.headerCell.Style.ForeColor = Color.White;
@@ -187,14 +187,14 @@ namespace QuaneNo
 
                         // Both buttons store the column index when they are created. The click
                         // handlers use that stored index, not the sender.
-                        host.filterButton = new DataGridViewButtonsHeaderCell.HeaderButton(Context.Grid, Context.Grid.Columns[ColumnIndex2].Index,
+                        host.filterButton = new DataGridViewButtonsHeaderCell.HeaderButton(Context.Grid, Context.Grid.Columns[ColumnIndex].Index,
                                                                                            DataGridViewButtonsHeaderCell.HeaderButton
                                                                                        .HeaderButtonTypes_e.Filter);
                         host.filterButton.ToolTipText = global::StringResources.StringTable.LookupString(55926);
                         host.filterButton.ButtonClick += host.OnFilterButtonClick;
                         host.headerCell.buttons.Add(host.filterButton);
 
-                        host.sortButton = new DataGridViewButtonsHeaderCell.HeaderButton(Context.Grid, Context.Grid.Columns[ColumnIndex2].Index,
+                        host.sortButton = new DataGridViewButtonsHeaderCell.HeaderButton(Context.Grid, Context.Grid.Columns[ColumnIndex].Index,
                                                                                          DataGridViewButtonsHeaderCell.HeaderButton
                                                                                      .HeaderButtonTypes_e.Sort);
                         host.sortButton.ToolTipText = global::StringResources.StringTable.LookupString(55986);
@@ -203,7 +203,7 @@ namespace QuaneNo
 
                         // This assignment must come last. The cell is attached only after both
                         // buttons are in its list.
-                        Context.Grid.Columns[ColumnIndex2].HeaderCell = host.headerCell;
+                        Context.Grid.Columns[ColumnIndex].HeaderCell = host.headerCell;
                     }
                 }
             }
@@ -214,32 +214,32 @@ namespace QuaneNo
             /// </summary>
             internal bool MatchesCustomPropertyHeader(string c)
             {
-                return c.Equals(Context.Grid.Columns[ColumnIndex2].HeaderText, StringComparison.OrdinalIgnoreCase);
+                return c.Equals(Context.Grid.Columns[ColumnIndex].HeaderText, StringComparison.OrdinalIgnoreCase);
             }
 
             internal bool MatchesSharedPropertyHeader(string c)
             {
-                return c.Equals(Context.Grid.Columns[ColumnIndex2].HeaderText, StringComparison.OrdinalIgnoreCase);
+                return c.Equals(Context.Grid.Columns[ColumnIndex].HeaderText, StringComparison.OrdinalIgnoreCase);
             }
 
             internal bool MatchesConfigPropertyHeader(string c)
             {
-                return c.Equals(Context.Grid.Columns[ColumnIndex2].HeaderText, StringComparison.OrdinalIgnoreCase);
+                return c.Equals(Context.Grid.Columns[ColumnIndex].HeaderText, StringComparison.OrdinalIgnoreCase);
             }
 
             internal bool MatchesPartPropertyHeader(string c)
             {
-                return c.Equals(Context.Grid.Columns[ColumnIndex2].HeaderText, StringComparison.OrdinalIgnoreCase);
+                return c.Equals(Context.Grid.Columns[ColumnIndex].HeaderText, StringComparison.OrdinalIgnoreCase);
             }
 
             internal bool MatchesCutlistHeader(string c)
             {
-                return c.Equals(Context.Grid.Columns[ColumnIndex2].HeaderText, StringComparison.OrdinalIgnoreCase);
+                return c.Equals(Context.Grid.Columns[ColumnIndex].HeaderText, StringComparison.OrdinalIgnoreCase);
             }
 
             internal bool MatchesColumnNameHeader(string c)
             {
-                return c.Equals(Context.Grid.Columns[ColumnIndex2].HeaderText, StringComparison.OrdinalIgnoreCase);
+                return c.Equals(Context.Grid.Columns[ColumnIndex].HeaderText, StringComparison.OrdinalIgnoreCase);
             }
         }
 

@@ -331,10 +331,10 @@ namespace QuaneNo
                 columnFilterContext.Context = this;
                 columnFilterContext.ProgressStep = 1;
                 columnFilterContext.ColumnCount = this.Grid.Columns.Count;
-                columnFilterContext.StartIndex = 0;
-                for (columnFilterContext.ColumnIndex2 = 0;
-                     columnFilterContext.ColumnIndex2 < columnFilterContext.ColumnCount;
-                     columnFilterContext.ColumnIndex2++)
+                columnFilterContext.VisibleCount = 0;
+                for (columnFilterContext.ColumnIndex = 0;
+                     columnFilterContext.ColumnIndex < columnFilterContext.ColumnCount;
+                     columnFilterContext.ColumnIndex++)
                 {
                     try
                     {
@@ -380,7 +380,7 @@ namespace QuaneNo
                         // A failing column is recorded and the loop moves on, so one bad column
                         // does not abort the pass. Any exception from progress or cancellation in
                         // the same try is also swallowed into this list.
-                        this.ProgressForm.Errors.Add(ex.Message + StringResources.StringTable.LookupString(55914) + this.Grid.Columns[columnFilterContext.ColumnIndex2].HeaderText);
+                        this.ProgressForm.Errors.Add(ex.Message + StringResources.StringTable.LookupString(55914) + this.Grid.Columns[columnFilterContext.ColumnIndex].HeaderText);
                     }
                 }
                 // True is reached only when every column was visited without cancellation.
@@ -508,9 +508,9 @@ namespace QuaneNo
 
             public int ColumnCount;
 
-            public int StartIndex;
+            public int VisibleCount;
 
-            public int ColumnIndex2;
+            public int ColumnIndex;
 
             public FilterGridContext Context;
 
