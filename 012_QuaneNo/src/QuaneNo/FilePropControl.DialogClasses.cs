@@ -64,30 +64,30 @@ namespace QuaneNo
 							dataRow[StringTable.LookupString(13380)] = file.FilePath;
 							dataRow[StringTable.LookupString(13394)] = config_File_Icon;
 							string columnName = StringTable.LookupString(13414);
-							string str;
+							string versionPrefix;
 							// The version prefix is added only when auto-size is on and the file
 							// has a selected index. A SelectedIndex of -1 always gives an empty
 							// prefix.
 							if (!Owner.customAutoSize || file.SelectedIndex == -1)
 							{
-								str = "";
+								versionPrefix = "";
 							}
 							else
 							{
-								str = StringTable.LookupString(56594) + DraveTra.GetVersionYear(file.SelectedIndex) + StringTable.LookupString(56600);
+								versionPrefix = StringTable.LookupString(56594) + DraveTra.GetVersionYear(file.SelectedIndex) + StringTable.LookupString(56600);
 							}
-							string str2;
+							string shownPath;
 							if (!Owner.customWrapText)
 							{
-								str2 = file.FilePath;
+								shownPath = file.FilePath;
 							}
 							else
 							{
 								// Wrapped text shortens the path to a width of 50 using the lookup
 								// string as the marker. Otherwise the full path is shown.
-								str2 = DocumentPropertyHelpers.TruncatePathToWidth(file.FilePath, 50, StringTable.LookupString(56608));
+								shownPath = DocumentPropertyHelpers.TruncatePathToWidth(file.FilePath, 50, StringTable.LookupString(56608));
 							}
-							dataRow[columnName] = str + str2;
+							dataRow[columnName] = versionPrefix + shownPath;
 							dataRow[StringTable.LookupString(13426)] = "";
 							dataRow[StringTable.LookupString(13458)] = "";
 							// The two menu items give four filter modes. The first two add the row
@@ -99,16 +99,16 @@ namespace QuaneNo
 							{
 								if (file.PropertyValues.Count != 0)
 								{
-									bool flag = false;
-									foreach (cProperty cProperty in file.PropertyValues)
+									bool hasValue = false;
+									foreach (cProperty property in file.PropertyValues)
 									{
-										if (cProperty.RawValue != string.Empty)
+										if (property.RawValue != string.Empty)
 										{
-											flag = true;
+											hasValue = true;
 											break;
 										}
 									}
-									if (flag)
+									if (hasValue)
 									{
 										MainTable.Rows.Add(dataRow);
 									}
@@ -116,16 +116,16 @@ namespace QuaneNo
 							}
 							else if (Owner.listCutItem.Checked && !Owner.customSortItem.Checked)
 							{
-								bool flag2 = false;
-								foreach (cProperty cProperty2 in file.PropertyValues)
+								bool hasValue = false;
+								foreach (cProperty property in file.PropertyValues)
 								{
-									if (cProperty2.RawValue != string.Empty)
+									if (property.RawValue != string.Empty)
 									{
-										flag2 = true;
+										hasValue = true;
 										break;
 									}
 								}
-								if (flag2)
+								if (hasValue)
 								{
 									MainTable.Rows.Add(dataRow);
 								}
@@ -168,25 +168,25 @@ namespace QuaneNo
 								dataRow[StringTable.LookupString(13380)] = file.FilePath;
 								dataRow[StringTable.LookupString(13394)] = config_File_Icon;
 								string columnName2 = StringTable.LookupString(13414);
-								string str3;
+								string versionPrefix;
 								if (!Owner.configAutoSize || file.SelectedIndex == -1)
 								{
-									str3 = "";
+									versionPrefix = "";
 								}
 								else
 								{
-									str3 = StringTable.LookupString(56594) + DraveTra.GetVersionYear(file.SelectedIndex) + StringTable.LookupString(56600);
+									versionPrefix = StringTable.LookupString(56594) + DraveTra.GetVersionYear(file.SelectedIndex) + StringTable.LookupString(56600);
 								}
-								string str4;
+								string shownPath;
 								if (!Owner.configWrapText)
 								{
-									str4 = file.FilePath;
+									shownPath = file.FilePath;
 								}
 								else
 								{
-									str4 = DocumentPropertyHelpers.TruncatePathToWidth(file.FilePath, 50, StringTable.LookupString(56608));
+									shownPath = DocumentPropertyHelpers.TruncatePathToWidth(file.FilePath, 50, StringTable.LookupString(56608));
 								}
-								dataRow[columnName2] = str3 + str4;
+								dataRow[columnName2] = versionPrefix + shownPath;
 								dataRow[StringTable.LookupString(13426)] = nameFilter.Name;
 								dataRow[StringTable.LookupString(13458)] = "";
 								// These branches follow the same four-mode pattern as the custom
@@ -196,19 +196,19 @@ namespace QuaneNo
 								{
 									if (file.Configurations.Count != 0)
 									{
-										int num = file.ConfigNames.FindIndex(new Predicate<string>(nameFilter.NameEqualsFolded));
-										if (num != -1)
+										int configIndex = file.ConfigNames.FindIndex(new Predicate<string>(nameFilter.NameEqualsFolded));
+										if (configIndex != -1)
 										{
-											bool flag3 = false;
-											foreach (cProperty cProperty3 in file.Configurations[num].ConfigPropertyValues)
+											bool hasValue = false;
+											foreach (cProperty property in file.Configurations[configIndex].ConfigPropertyValues)
 											{
-												if (cProperty3.RawValue != string.Empty)
+												if (property.RawValue != string.Empty)
 												{
-													flag3 = true;
+													hasValue = true;
 													break;
 												}
 											}
-											if (flag3)
+											if (hasValue)
 											{
 												ValueTable.Rows.Add(dataRow);
 											}
@@ -217,19 +217,19 @@ namespace QuaneNo
 								}
 								else if (Owner.listSelectAllItem.Checked && !Owner.customFilterItem.Checked)
 								{
-									int num2 = file.ConfigNames.FindIndex(new Predicate<string>(nameFilter.NameEqualsRaw));
-									if (num2 != -1)
+									int configIndex = file.ConfigNames.FindIndex(new Predicate<string>(nameFilter.NameEqualsRaw));
+									if (configIndex != -1)
 									{
-										bool flag4 = false;
-										foreach (cProperty cProperty4 in file.Configurations[num2].ConfigPropertyValues)
+										bool hasValue = false;
+										foreach (cProperty property in file.Configurations[configIndex].ConfigPropertyValues)
 										{
-											if (cProperty4.RawValue != string.Empty)
+											if (property.RawValue != string.Empty)
 											{
-												flag4 = true;
+												hasValue = true;
 												break;
 											}
 										}
-										if (flag4)
+										if (hasValue)
 										{
 											ValueTable.Rows.Add(dataRow);
 										}
@@ -237,10 +237,10 @@ namespace QuaneNo
 								}
 								else if (!Owner.listSelectAllItem.Checked && Owner.customFilterItem.Checked)
 								{
-									int num3 = file.ConfigNames.FindIndex(new Predicate<string>(nameFilter.NameEqualsFoldedAlt));
+									int configIndex = file.ConfigNames.FindIndex(new Predicate<string>(nameFilter.NameEqualsFoldedAlt));
 									// This mode requires only that the named configuration exists
 									// and has at least one property, whatever its values.
-									if (num3 != -1 && file.Configurations[num3].ConfigPropertyValues.Count != 0)
+									if (configIndex != -1 && file.Configurations[configIndex].ConfigPropertyValues.Count != 0)
 									{
 										ValueTable.Rows.Add(dataRow);
 									}
@@ -287,25 +287,25 @@ namespace QuaneNo
 									dataRow[StringTable.LookupString(13380)] = file.FilePath;
 									dataRow[StringTable.LookupString(13394)] = config_File_Icon;
 									string columnName3 = StringTable.LookupString(13414);
-									string str5;
+									string versionPrefix;
 									if (!Owner.cutlistAutoSize || file.SelectedIndex == -1)
 									{
-										str5 = "";
+										versionPrefix = "";
 									}
 									else
 									{
-										str5 = StringTable.LookupString(56594) + DraveTra.GetVersionYear(file.SelectedIndex) + StringTable.LookupString(56600);
+										versionPrefix = StringTable.LookupString(56594) + DraveTra.GetVersionYear(file.SelectedIndex) + StringTable.LookupString(56600);
 									}
-									string str6;
+									string shownPath;
 									if (!Owner.cutlistWrapText)
 									{
-										str6 = file.FilePath;
+										shownPath = file.FilePath;
 									}
 									else
 									{
-										str6 = DocumentPropertyHelpers.TruncatePathToWidth(file.FilePath, 50, StringTable.LookupString(56608));
+										shownPath = DocumentPropertyHelpers.TruncatePathToWidth(file.FilePath, 50, StringTable.LookupString(56608));
 									}
-									dataRow[columnName3] = str5 + str6;
+									dataRow[columnName3] = versionPrefix + shownPath;
 									dataRow[StringTable.LookupString(13426)] = configFilter.Name;
 									dataRow[StringTable.LookupString(13458)] = itemFilter.Value;
 									if (Owner.cutlistGroupItem.Checked && Owner.cutlistFilterItem.Checked)
@@ -314,19 +314,19 @@ namespace QuaneNo
 										// cut-list values before it searches by item name.
 										if (cConfig.CutlistItemValues.Count != 0)
 										{
-											int num4 = cConfig.CutlistItemNames.FindIndex(new Predicate<string>(itemFilter.ValueEqualsFolded));
-											if (num4 != -1)
+											int itemIndex = cConfig.CutlistItemNames.FindIndex(new Predicate<string>(itemFilter.ValueEqualsFolded));
+											if (itemIndex != -1)
 											{
-												bool flag5 = false;
-												foreach (cProperty cProperty5 in cConfig.CutlistItemValues[num4].CutlistItemPropertyValues)
+												bool hasValue = false;
+												foreach (cProperty property in cConfig.CutlistItemValues[itemIndex].CutlistItemPropertyValues)
 												{
-													if (cProperty5.RawValue != string.Empty)
+													if (property.RawValue != string.Empty)
 													{
-														flag5 = true;
+														hasValue = true;
 														break;
 													}
 												}
-												if (flag5)
+												if (hasValue)
 												{
 													SummaryTable.Rows.Add(dataRow);
 												}
@@ -335,19 +335,19 @@ namespace QuaneNo
 									}
 									else if (Owner.cutlistGroupItem.Checked && !Owner.cutlistFilterItem.Checked)
 									{
-										int num5 = cConfig.CutlistItemNames.FindIndex(new Predicate<string>(itemFilter.ValueEqualsExact));
-										if (num5 != -1)
+										int itemIndex = cConfig.CutlistItemNames.FindIndex(new Predicate<string>(itemFilter.ValueEqualsExact));
+										if (itemIndex != -1)
 										{
-											bool flag6 = false;
-											foreach (cProperty cProperty6 in cConfig.CutlistItemValues[num5].CutlistItemPropertyValues)
+											bool hasValue = false;
+											foreach (cProperty property in cConfig.CutlistItemValues[itemIndex].CutlistItemPropertyValues)
 											{
-												if (cProperty6.RawValue != string.Empty)
+												if (property.RawValue != string.Empty)
 												{
-													flag6 = true;
+													hasValue = true;
 													break;
 												}
 											}
-											if (flag6)
+											if (hasValue)
 											{
 												SummaryTable.Rows.Add(dataRow);
 											}
@@ -355,10 +355,10 @@ namespace QuaneNo
 									}
 									else if (!Owner.cutlistGroupItem.Checked && Owner.cutlistFilterItem.Checked)
 									{
-										int num6 = cConfig.CutlistItemNames.FindIndex(new Predicate<string>(itemFilter.ValueEqualsFoldedAlt));
+										int itemIndex = cConfig.CutlistItemNames.FindIndex(new Predicate<string>(itemFilter.ValueEqualsFoldedAlt));
 										// This mode adds the row when the item exists and has any
 										// property, even an empty one.
-										if (num6 != -1 && cConfig.CutlistItemValues[num6].CutlistItemPropertyValues.Count != 0)
+										if (itemIndex != -1 && cConfig.CutlistItemValues[itemIndex].CutlistItemPropertyValues.Count != 0)
 										{
 											SummaryTable.Rows.Add(dataRow);
 										}
