@@ -29,15 +29,15 @@ namespace QuaneNo
         private static int FindWorksheetIndex(Workbook workbook, string sheetName)
         {
             sheetName = sheetName.ToLower();
-            var num = 1;
+            var index = 1;
             foreach (Worksheet worksheet in workbook.Worksheets)
             {
                 if (worksheet.Name.ToLower() == sheetName)
                 {
-                    return num;
+                    return index;
                 }
 
-                num++;
+                index++;
             }
 
             return 0;
@@ -64,36 +64,36 @@ namespace QuaneNo
         /// </summary>
         private bool ExportDataGrid(StreamWriter writer, DataGridView grid)
         {
-            var text = "txtUk7q4iK";
+            var separator = "txtUk7q4iK";
             var exportTextNonExistent = settings.Export_TextNonExistent;
             // The separator settings are checked in a fixed order: tabstop, semicolon, comma,
             // space, then others. The first one that is set wins. If none is set, the initial
             // value is kept.
             if (settings.Export_UseSeparatorTabstop)
             {
-                text = "txtUk7q4iK";
+                separator = "txtUk7q4iK";
             }
             else if (settings.Export_UseSeparatorSemicolon)
             {
-                text = ";";
+                separator = ";";
             }
             else if (settings.Export_UseSeparatorComma)
             {
-                text = ",";
+                separator = ",";
             }
             else if (settings.Export_UseSeparatorSpace)
             {
-                text = " ";
+                separator = " ";
             }
             else if (settings.Export_UseSeparatorOthers)
             {
-                text = settings.Export_TextOthers;
+                separator = settings.Export_TextOthers;
             }
 
             // Progress is based on the running sum of row heights against the total height of all
             // rows. For example, with 10 rows of 22 px (220 in all), the bar reads 66 * 100 / 220
-            // = 30 after the third row. A long keeps num * 100 from overflowing on tall grids.
-            var num = 0L;
+            // = 30 after the third row. A long keeps the sum * 100 from overflowing on tall grids.
+            var rowHeightSum = 0L;
             var f = new FormProgress
             {
                 Text = "sTQ72ACq9"
@@ -108,12 +108,12 @@ namespace QuaneNo
                 for (var i = 0; i < grid.Rows.Count; i++)
                 {
                     var dataGridViewRow = grid.Rows[i];
-                    num += dataGridViewRow.Height;
+                    rowHeightSum += dataGridViewRow.Height;
                     // BeginInvoke does not wait for the UI thread, so progress updates do not slow
-                    // the export loop. The closure reads num when it runs, not when it is queued.
+                    // the export loop. The closure reads the sum when it runs, not when it is queued.
                     base.BeginInvoke((MethodInvoker)delegate
                     {
-                        f.pbMain.Value = (int)(num * 100 / grid.Rows.GetRowsHeight(DataGridViewElementStates.None));
+                        f.pbMain.Value = (int)(rowHeightSum * 100 / grid.Rows.GetRowsHeight(DataGridViewElementStates.None));
                     });
                     // A row is skipped when no column survives the exclusion rules. The column
                     // exclusion below must stay identical to the one in CollectExportColumns, or
@@ -123,7 +123,7 @@ namespace QuaneNo
                         continue;
                     }
 
-                    var text2 = "";
+                    var line = "";
                     foreach (DataGridViewColumn column in grid.Columns)
                     {
                         // The columns excluded depend on grid.Tag. Each tag value drops a
@@ -160,45 +160,45 @@ namespace QuaneNo
                         if (column.Visible)
                         {
                             var dataGridViewCell = dataGridViewRow.Cells[column.Index];
-                            string text3;
+                            string piece;
                             // When the cell is empty and a replacement text is configured, the
                             // replacement is written instead. Every value gets the separator
                             // appended.
                             if (IfNull(dataGridViewCell.Value) && exportTextNonExistent != "")
                             {
-                                text3 = exportTextNonExistent + text;
+                                piece = exportTextNonExistent + separator;
                             }
                             else
                             {
-                                text3 = dataGridViewCell.Value.ToString() + text;
+                                piece = dataGridViewCell.Value.ToString() + separator;
                             }
 
                             // A piece ending in "$" gets an extra separator when the separator is
                             // the default one, and a space otherwise.
-                            if (text3.EndsWith("$"))
+                            if (piece.EndsWith("$"))
                             {
-                                if (text == "txtUk7q4iK")
+                                if (separator == "txtUk7q4iK")
                                 {
-                                    text3 += "txtUk7q4iK";
+                                    piece += "txtUk7q4iK";
                                 }
                                 else
                                 {
-                                    text3 += " ";
+                                    piece += " ";
                                 }
                             }
 
-                            text2 += text3;
+                            line += piece;
                         }
                     }
 
                     // Each line is forced to end in "\n". WriteLine then adds its own line
                     // terminator after it.
-                    if (text2.EndsWith(";") || !text2.EndsWith("\n"))
+                    if (line.EndsWith(";") || !line.EndsWith("\n"))
                     {
-                        text2 += "\n";
+                        line += "\n";
                     }
 
-                    writer.WriteLine(text2);
+                    writer.WriteLine(line);
                 }
             };
             f.ShowDialog(this);
@@ -264,20 +264,20 @@ namespace QuaneNo
 
                 var dataGridViewCell = dgvRow.Cells[column.Index];
                 string value;
-                string text;
+                string cellText;
                 if (dataGridViewCell.Value == DBNull.Value)
                 {
                     value = column.HeaderText;
-                    text = null;
+                    cellText = null;
                 }
                 else
                 {
                     value = column.HeaderText;
-                    text = dataGridViewCell.Value.ToString();
+                    cellText = dataGridViewCell.Value.ToString();
                 }
 
                 cols.Add(value);
-                values.Add(text);
+                values.Add(cellText);
             }
 
             return cols.Count;
@@ -312,7 +312,7 @@ namespace QuaneNo
             {
                 foreach (DataGridViewRow row in grid.Rows)
                 {
-                    var flag = false;
+                    var matched = false;
                     foreach (DataGridViewColumn column in grid.Columns)
                     {
                         if (column.Index == DocumentPropertyHelpers.SecondReservedColumn)
@@ -323,18 +323,17 @@ namespace QuaneNo
                         // Column.Index is mapped through GetColumnOrdinal before indexing the
                         // row's cells, so the cell index may differ from the column index.
                         var columnIndex = DocumentPropertyHelpers.GetColumnOrdinal(grid, column.Index);
-                        var array = filters;
-                        foreach (var text in array)
+                        foreach (var filter in filters)
                         {
-                            if (text != string.Empty && row.Cells[columnIndex].Value.ToString()!.ToLower().Contains(text.ToLower()) || text == string.Empty && row.Cells[columnIndex].Value.ToString()!.ToLower().Equals(text.ToLower()))
+                            if (filter != string.Empty && row.Cells[columnIndex].Value.ToString()!.ToLower().Contains(filter.ToLower()) || filter == string.Empty && row.Cells[columnIndex].Value.ToString()!.ToLower().Equals(filter.ToLower()))
                             {
-                                flag = true;
+                                matched = true;
                                 break;
                             }
                         }
                     }
 
-                    if (flag)
+                    if (matched)
                     {
                         row.Visible = true;
                     }
@@ -346,9 +345,9 @@ namespace QuaneNo
             }
             else
             {
-                foreach (DataGridViewRow row2 in grid.Rows)
+                foreach (DataGridViewRow row in grid.Rows)
                 {
-                    var flag2 = false;
+                    var matched = false;
                     foreach (DataGridViewColumn selectedColumn in grid.SelectedColumns)
                     {
                         if (selectedColumn.Index == DocumentPropertyHelpers.SecondReservedColumn)
@@ -356,25 +355,24 @@ namespace QuaneNo
                             continue;
                         }
 
-                        var columnIndex2 = DocumentPropertyHelpers.GetColumnOrdinal(grid, selectedColumn.Index);
-                        var array = filters;
-                        foreach (var text2 in array)
+                        var columnIndex = DocumentPropertyHelpers.GetColumnOrdinal(grid, selectedColumn.Index);
+                        foreach (var filter in filters)
                         {
-                            if (text2 != string.Empty && row2.Cells[columnIndex2].Value.ToString()!.ToLower().Contains(text2.ToLower()) || text2 == string.Empty && row2.Cells[columnIndex2].Value.ToString()!.ToLower().Equals(text2.ToLower()))
+                            if (filter != string.Empty && row.Cells[columnIndex].Value.ToString()!.ToLower().Contains(filter.ToLower()) || filter == string.Empty && row.Cells[columnIndex].Value.ToString()!.ToLower().Equals(filter.ToLower()))
                             {
-                                flag2 = true;
+                                matched = true;
                                 break;
                             }
                         }
                     }
 
-                    if (flag2)
+                    if (matched)
                     {
-                        row2.Visible = true;
+                        row.Visible = true;
                     }
                     else
                     {
-                        row2.Visible = false;
+                        row.Visible = false;
                     }
                 }
             }
@@ -391,7 +389,7 @@ namespace QuaneNo
             CommitGridEdit(grid);
             foreach (DataGridViewRow dataGridViewRow in grid.Rows)
             {
-                var list = new List<bool>();
+                var columnMatches = new List<bool>();
                 foreach (DataGridViewColumn dataGridViewColumn in grid.Columns)
                 {
                     if (dataGridViewColumn.Index == DocumentPropertyHelpers.SecondReservedColumn || dataGridViewColumn.Index == DocumentPropertyHelpers.FilePathColumnIndex)
@@ -399,7 +397,7 @@ namespace QuaneNo
                         continue;
                     }
 
-                    var array = new string[0];
+                    var tagValues = new string[0];
                     if (!HasColumnTag(dataGridViewColumn, "ghI7JA0V8"))
                     {
                         continue;
@@ -409,24 +407,24 @@ namespace QuaneNo
                     GetColumnTag(dataGridViewColumn, "ghI7JA0V8", out val);
                     if (val != null)
                     {
-                        array = (string[])val;
+                        tagValues = (string[])val;
                     }
 
                     var columnIndex = DocumentPropertyHelpers.GetColumnOrdinal(grid, dataGridViewColumn.Index);
-                    var flag = false;
-                    foreach (var text in array)
+                    var matched = false;
+                    foreach (var value in tagValues)
                     {
-                        if (text != string.Empty && dataGridViewRow.Cells[columnIndex].Value.ToString()!.ToLower().Equals(text.ToLower()) || text == string.Empty && dataGridViewRow.Cells[columnIndex].Value.ToString()!.ToLower().Equals(text.ToLower()))
+                        if (value != string.Empty && dataGridViewRow.Cells[columnIndex].Value.ToString()!.ToLower().Equals(value.ToLower()) || value == string.Empty && dataGridViewRow.Cells[columnIndex].Value.ToString()!.ToLower().Equals(value.ToLower()))
                         {
-                            flag = true;
+                            matched = true;
                             break;
                         }
                     }
 
-                    list.Add(flag);
+                    columnMatches.Add(matched);
                 }
 
-                if (list.Where((bool x) => x).Count() == list.Count)
+                if (columnMatches.Where((bool x) => x).Count() == columnMatches.Count)
                 {
                     dataGridViewRow.Visible = true;
                 }
