@@ -181,15 +181,14 @@ namespace QuaneNo
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static int FindRowByColumnValue(DataGridView grid, string columnName, string value)
 		{
-			int num = -1;
+			int rowIndex = -1;
 			bool allowUserToAddRows = grid.AllowUserToAddRows;
 			try
 			{
 				// The new-row placeholder is hidden during the search so it can never be returned
 				// as a match; the caller's setting is restored afterwards.
 				grid.AllowUserToAddRows = false;
-				bool flag = grid.Rows.Count > 0 && grid.Columns.Count > 0 && grid.Columns[columnName] != null;
-				if (flag)
+				if (grid.Rows.Count > 0 && grid.Columns.Count > 0 && grid.Columns[columnName] != null)
 				{
 					// Each cell value is cast to string, so a cell holding any other type throws
 					// and the method returns -1. Operators.CompareString treats a null cell and an
@@ -197,10 +196,9 @@ namespace QuaneNo
 					DataGridViewRow dataGridViewRow = (from DataGridViewRow x in grid.Rows
 						where Operators.CompareString((string)x.Cells[columnName].Value, value, TextCompare: false) == 0
 						select x).FirstOrDefault<DataGridViewRow>();
-					bool flag2 = dataGridViewRow != null;
-					if (flag2)
+					if (dataGridViewRow != null)
 					{
-						num = dataGridViewRow.Index;
+						rowIndex = dataGridViewRow.Index;
 					}
 				}
 			}
@@ -211,23 +209,22 @@ namespace QuaneNo
 				string message = ex.Message;
 			}
 			grid.AllowUserToAddRows = allowUserToAddRows;
-			return num;
+			return rowIndex;
 		}
 
 		/// <summary>
-		/// The result is always that of WriteToFirstEmptyRow, since num is set to -1 just before
-		/// the check.
+		/// The result is always that of WriteToFirstEmptyRow, since rowIndex is set to -1 just
+		/// before the check.
 		/// </summary>
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static int FindOrAddRow(DataGridView grid, string columnName, string value)
 		{
-			int num = -1;
-			bool flag = num == -1;
-			if (flag)
+			int rowIndex = -1;
+			if (rowIndex == -1)
 			{
-				num = WriteToFirstEmptyRow(grid, columnName, value);
+				rowIndex = WriteToFirstEmptyRow(grid, columnName, value);
 			}
-			return num;
+			return rowIndex;
 		}
 
 		/// <summary>
@@ -238,36 +235,36 @@ namespace QuaneNo
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static int WriteToFirstEmptyRow(DataGridView grid, string columnName, string value)
 		{
-			int num = -1;
-			int num2 = 0;
-			while (num2 < grid.Rows.Count)
+			int rowIndex = -1;
+			int row = 0;
+			while (row < grid.Rows.Count)
 			{
 				// A cell holding a non-string value makes this cast throw, and the exception is
 				// not caught here.
-				bool isEmpty = string.IsNullOrEmpty((string)grid.Rows[num2].Cells[columnName].Value);
+				bool isEmpty = string.IsNullOrEmpty((string)grid.Rows[row].Cells[columnName].Value);
 				if (isEmpty)
 				{
 					// The new-row placeholder cannot hold data, so a real row is added and written
 					// instead. Rows.Add places it just before the placeholder, so its index
 					// matches the placeholder's old one.
-					bool isNewRow = grid.Rows[num2].IsNewRow;
+					bool isNewRow = grid.Rows[row].IsNewRow;
 					if (isNewRow)
 					{
 						// Rows.Add throws if the grid is data-bound or has no columns.
-						num = grid.Rows.Add();
-						grid.Rows[num].Cells[columnName].Value = value;
+						rowIndex = grid.Rows.Add();
+						grid.Rows[rowIndex].Cells[columnName].Value = value;
 						break;
 					}
-					num = num2;
-					grid.Rows[num].Cells[columnName].Value = value;
+					rowIndex = row;
+					grid.Rows[rowIndex].Cells[columnName].Value = value;
 					break;
 				}
 				else
 				{
-					num2++;
+					row++;
 				}
 			}
-			return num;
+			return rowIndex;
 		}
 	}
 }
