@@ -99,14 +99,14 @@ namespace QuaneNo
         /// </summary>
         private void btn_add_Click(object sender, EventArgs e)
         {
-            string str;
-            if (this.CheckEntry(out str))
+            string message;
+            if (this.CheckEntry(out message))
             {
                 base.DialogResult = DialogResult.OK;
             }
             else
             {
-                MessageBox.Show(str, StringTable.LookupString(626), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                MessageBox.Show(message, StringTable.LookupString(626), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 base.DialogResult = DialogResult.None;
             }
         }
@@ -129,28 +129,27 @@ namespace QuaneNo
             string cutListName = string.Empty;
             string[] excludeList = null;
             this.GetData(out propertyName, out configName, out cutListName, out excludeList);
-            bool flag = string.IsNullOrEmpty(propertyName);
-            bool flag2 = string.IsNullOrEmpty(configName);
-            bool flag3 = string.IsNullOrEmpty(cutListName);
+            bool noPropertyName = string.IsNullOrEmpty(propertyName);
+            bool noConfigName = string.IsNullOrEmpty(configName);
+            bool noCutListName = string.IsNullOrEmpty(cutListName);
             // Set when the exclude list is null or has no items. GetData never returns null, so
             // this is set only by an empty list.
-            bool flag4 = ((excludeList != null) && (from X in excludeList select X).Count<string>() > 0) ? false : true;
+            bool noExcludes = ((excludeList != null) && (from X in excludeList select X).Count<string>() > 0) ? false : true;
             // With no property name, the entry stands or falls on the exclude list alone.
-            if (flag && (((this.PropertyType != PropertyType_e.Config) || flag2) || ((this.PropertyType != PropertyType_e.CutList) || flag3)))
+            if (noPropertyName && (((this.PropertyType != PropertyType_e.Config) || noConfigName) || ((this.PropertyType != PropertyType_e.CutList) || noCutListName)))
             {
-                if (flag4)
+                if (noExcludes)
                 {
                     errormessage = StringTable.LookupString(672);
                     return false;
                 }
                 // For Config and CutList entries, every exclude item must contain '='. For
                 // example, "a=b" passes and "ab" fails. Other types accept any non-empty list.
-                string[] strArray = excludeList;
                 if (this.PropertyType == PropertyType_e.Config)
                 {
-                    for (int i = 0; i < strArray.Length; i++)
+                    for (int i = 0; i < excludeList.Length; i++)
                     {
-                        if (strArray[i].IndexOf('=') == -1)
+                        if (excludeList[i].IndexOf('=') == -1)
                         {
                             errormessage = StringTable.LookupString(2912);
                             return false;
@@ -159,9 +158,9 @@ namespace QuaneNo
                 }
                 else if (this.PropertyType == PropertyType_e.CutList)
                 {
-                    for (int i = 0; i < strArray.Length; i++)
+                    for (int i = 0; i < excludeList.Length; i++)
                     {
-                        if (strArray[i].IndexOf('=') == -1)
+                        if (excludeList[i].IndexOf('=') == -1)
                         {
                             errormessage = StringTable.LookupString(2674);
                             return false;
@@ -170,14 +169,14 @@ namespace QuaneNo
                 }
                 return true;
             }
-            if (flag)
+            if (noPropertyName)
             {
                 // Index 0 is the property page, which is never removed, so it is always first.
                 this.MainTabControl.SelectedIndex = 0;
                 errormessage = StringTable.LookupString(740);
                 return false;
             }
-            if ((this.PropertyType == PropertyType_e.Config) && flag2)
+            if ((this.PropertyType == PropertyType_e.Config) && noConfigName)
             {
                 // The pages that were not removed shift down. For a Config entry, the config page
                 // ends up at index 1.
@@ -185,7 +184,7 @@ namespace QuaneNo
                 errormessage = StringTable.LookupString(830);
                 return false;
             }
-            if ((this.PropertyType == PropertyType_e.CutList) && flag3)
+            if ((this.PropertyType == PropertyType_e.CutList) && noCutListName)
             {
                 // For a CutList entry, the config page was removed, so index 1 is the cut-list
                 // page.
