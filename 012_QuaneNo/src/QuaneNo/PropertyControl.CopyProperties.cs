@@ -52,15 +52,14 @@ namespace QuaneNo
                 }
                 if (gotProps)
                 {
-                    string[] textToSearch = availableValues;
-                    foreach (string str in textToSearch)
+                    foreach (string name in availableValues)
                     {
                         // This is a VB Like match with Text comparison, so it ignores case and
                         // propertyName is the pattern. For example, "Desc*" matches "Description"
                         // and "DESCRIPTION".
-                        if (LikeOperator.LikeString(str, propertyName, CompareMethod.Text))
+                        if (LikeOperator.LikeString(name, propertyName, CompareMethod.Text))
                         {
-                            properties.Add(str);
+                            properties.Add(name);
                         }
                     }
                 }
@@ -373,10 +372,10 @@ namespace QuaneNo
             {
                 return success;
             }
-            StringCollection configs = new StringCollection();
+            StringCollection items = new StringCollection();
             if (!itemWildcard)
             {
-                configs.Add(itemName);
+                items.Add(itemName);
             }
             else
             {
@@ -387,18 +386,16 @@ namespace QuaneNo
                 {
                     return success;
                 }
-                string[] textToSearch = availableValues;
-                foreach (string str in textToSearch)
+                foreach (string name in availableValues)
                 {
-                    if (LikeOperator.LikeString(str, itemName, CompareMethod.Text))
+                    if (LikeOperator.LikeString(name, itemName, CompareMethod.Text))
                     {
-                        configs.Add(str);
+                        items.Add(name);
                     }
                 }
             }
             success = true;
-            // Despite its name, configName holds a cut-list item name throughout this loop.
-            foreach (string configName in configs)
+            foreach (string cutListItemName in items)
             {
                 StringCollection properties = new StringCollection();
                 if (!propertyWildcard)
@@ -411,14 +408,13 @@ namespace QuaneNo
                     string[] resolvedValues;
                     // If the item cannot be found, no property names are collected and the item is
                     // passed over without changing success.
-                    if (this.FindCutListItem(document, activeConfig, configName, out availableValues2, out resolvedValues) != null)
+                    if (this.FindCutListItem(document, activeConfig, cutListItemName, out availableValues2, out resolvedValues) != null)
                     {
-                        string[] textToSearch2 = availableValues2;
-                        foreach (string str2 in textToSearch2)
+                        foreach (string name in availableValues2)
                         {
-                            if (LikeOperator.LikeString(str2, propertyName, CompareMethod.Text))
+                            if (LikeOperator.LikeString(name, propertyName, CompareMethod.Text))
                             {
-                                properties.Add(str2);
+                                properties.Add(name);
                             }
                         }
                     }
@@ -432,12 +428,12 @@ namespace QuaneNo
                         // of the matching rows. For other types, finding the key alone skips it.
                         if (type == PropertyControl.PropertyType_e.Config)
                         {
-                            if (this.ContainsValueAtIndices(this.cutListSection, configName, itemWildcard, ref indexHolder))
+                            if (this.ContainsValueAtIndices(this.cutListSection, cutListItemName, itemWildcard, ref indexHolder))
                             {
                                 string output2 = string.Concat(new string[]
                                 {
                                     "Custom Property '",
-                                    configName,
+                                    cutListItemName,
                                     "' in Config '",
                                     prop,
                                     "' setting is 'None'. Hence skipping ..."
@@ -474,8 +470,8 @@ namespace QuaneNo
                     string[] resolvedValues2;
                     // The item is looked up again for each property. Nothing is written unless the
                     // item actually has the property, ignoring case.
-                    SwDMCutListItem cutListItemByConfigName = this.FindCutListItem(document, activeConfig, configName, out availableValues3, out resolvedValues2);
-                    if (cutListItemByConfigName != null && this.ContainsIgnoreCase(availableValues3, prop))
+                    SwDMCutListItem cutListItem = this.FindCutListItem(document, activeConfig, cutListItemName, out availableValues3, out resolvedValues2);
+                    if (cutListItem != null && this.ContainsIgnoreCase(availableValues3, prop))
                     {
                         SwDMConfigurationMgr configMgr = document.ConfigurationManager;
                         StringCollection activeConfigs = new StringCollection();
@@ -523,7 +519,7 @@ namespace QuaneNo
                                     string propValue = string.Empty;
                                     // The return value of GetCustomPropertyValue2 is what gets
                                     // stored. The value returned through propValue is not used.
-                                    string propResolvedValue = ((SwDMCutListItem2)cutListItemByConfigName).GetCustomPropertyValue2(prop, out propType, out propValue);
+                                    string propResolvedValue = ((SwDMCutListItem2)cutListItem).GetCustomPropertyValue2(prop, out propType, out propValue);
                                     deleted = document.AddCustomProperty(prop, propType, propResolvedValue);
                                 }
                             }
@@ -553,7 +549,7 @@ namespace QuaneNo
                                     {
                                         SwDmCustomInfoType propType2 = SwDmCustomInfoType.swDmCustomInfoText;
                                         string propValue2 = string.Empty;
-                                        string propResolvedValue2 = ((SwDMCutListItem2)cutListItemByConfigName).GetCustomPropertyValue2(prop, out propType2, out propValue2);
+                                        string propResolvedValue2 = ((SwDMCutListItem2)cutListItem).GetCustomPropertyValue2(prop, out propType2, out propValue2);
                                         deleted = swDMConfig.AddCustomProperty(prop, propType2, propResolvedValue2);
                                     }
                                 }
@@ -572,7 +568,7 @@ namespace QuaneNo
                                 string output5 = string.Concat(new string[]
                                 {
                                     "Custom Property '",
-                                    configName,
+                                    cutListItemName,
                                     "' in Cut List '",
                                     prop,
                                     "' is ",
@@ -601,7 +597,7 @@ namespace QuaneNo
                                 string output7 = string.Concat(new string[]
                                 {
                                     "Custom Property '",
-                                    configName,
+                                    cutListItemName,
                                     "' in Cut List '",
                                     prop,
                                     "' is not updated to '",
