@@ -100,7 +100,7 @@ namespace DraveTra.QuaviRen
                     // this table's rows that are not deleted, one after another.
                     this.xlWS.UsedRange.Clear();
                     DataRow[] rows = table.Rows.Cast<DataRow>().Where(r => r.RowState != DataRowState.Deleted).ToArray();
-                    int num = rows.Length;
+                    int rowCount = rows.Length;
                     int count = table.Columns.Count;
                     // Row 1 holds the column names. Column 0 of the table is skipped here and in
                     // the data rows, so table column k lands in sheet column k.
@@ -108,7 +108,7 @@ namespace DraveTra.QuaviRen
                     {
                         this.xlWS.Cells[1, i] = table.Columns[i].ColumnName.ToString();
                     }
-                    for (int j = 0; j < num; j++)
+                    for (int j = 0; j < rowCount; j++)
                     {
                         // A row whose column 1 is empty is not written. Its sheet row j + 2 still
                         // stays reserved, so it shows up as a blank line rather than closing the
@@ -165,16 +165,16 @@ namespace DraveTra.QuaviRen
                         {
                             for (int j = 0; j < (row.ItemArray.GetUpperBound(0) + 1); j++)
                             {
-                                int num4 = j + 1;
+                                int column = j + 1;
                                 // Empty values are written as "-", so every written row fills all
                                 // its columns.
                                 if (cQuaviRen.CnvrtString(row.ItemArray[j]) == "")
                                 {
-                                    this.xlWSLL.Cells[i + 1, num4] = "-";
+                                    this.xlWSLL.Cells[i + 1, column] = "-";
                                 }
                                 else
                                 {
-                                    this.xlWSLL.Cells[i + 1, num4] = cQuaviRen.CnvrtString(row.ItemArray[j]);
+                                    this.xlWSLL.Cells[i + 1, column] = cQuaviRen.CnvrtString(row.ItemArray[j]);
                                 }
                             }
                         }
@@ -252,16 +252,16 @@ namespace DraveTra.QuaviRen
         [MethodImpl(MethodImplOptions.NoInlining)]
         public List<string> ReturnSQLTableColumns(string sTable)
         {
-            List<string> list = new List<string>();
+            List<string> columns = new List<string>();
             string source = "";
-            string str2 = @"DSN=" + this.aPWT.getoptions.sDSN;
+            string connectionString = @"DSN=" + this.aPWT.getoptions.sDSN;
             if (!string.IsNullOrEmpty(this.aPWT.getoptions.sUserName))
             {
                 // Credentials are appended only when a user name is set. Otherwise the DSN's own
                 // authentication applies.
-                str2 = str2 + @";Uid=" + this.aPWT.getoptions.sUserName + @";Pwd=" + this.aPWT.getoptions.sPassword;
+                connectionString = connectionString + @";Uid=" + this.aPWT.getoptions.sUserName + @";Pwd=" + this.aPWT.getoptions.sPassword;
             }
-            OdbcConnection selectConnection = new OdbcConnection(str2);
+            OdbcConnection selectConnection = new OdbcConnection(connectionString);
             try
             {
                 selectConnection.Open();
@@ -272,14 +272,14 @@ namespace DraveTra.QuaviRen
                 // If the connection cannot be opened, the result is an empty list rather than an
                 // exception.
                 selectConnection.Close();
-                return list;
+                return columns;
             }
             if (selectConnection.State == ConnectionState.Open)
             {
                 string selectCommandText = "SELECT COLUMN_NAME FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = ? ORDER BY ORDINAL_POSITION";
                 // The adapter is built from the connection string, not from selectConnection, so
                 // Fill uses its own connection.
-                OdbcDataAdapter adapter = new OdbcDataAdapter(selectCommandText, str2);
+                OdbcDataAdapter adapter = new OdbcDataAdapter(selectCommandText, connectionString);
                 adapter.SelectCommand.Parameters.AddWithValue("@table", sTable ?? "");
                 try
                 {
@@ -287,15 +287,15 @@ namespace DraveTra.QuaviRen
                     adapter.Fill(dataTable);
                     foreach (DataRow row in dataTable.Rows)
                     {
-                        list.Add(row.ItemArray[0].ToString());
+                        columns.Add(row.ItemArray[0].ToString());
                     }
                 }
                 catch
                 {
-                    return list;
+                    return columns;
                 }
             }
-            return list;
+            return columns;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -316,39 +316,39 @@ namespace DraveTra.QuaviRen
             // Filtering works on a copy, so the caller's table and its row states are untouched
             // until ReturnTable is reassigned.
             DataView defaultView = new DataView(ReturnTable.Copy());
-            string str = ConvertText2Query(text, this.aPWT);
-            string str2 = "";
-            bool flag = cQuaviRen.CheckIfRelevant(str, this.aPWT.getoptions);
+            string query = ConvertText2Query(text, this.aPWT);
+            string rowFilter = "";
+            bool relevant = cQuaviRen.CheckIfRelevant(query, this.aPWT.getoptions);
             // When the text is not relevant under the current options, the method returns true and
             // ReturnTable stays as it was passed or loaded.
-            if (!flag)
+            if (!relevant)
             {
                 defaultView.Table.Rows.Clear();
                 return true;
             }
             // Only the table's language columns (the editor's group columns) go into the filter,
             // and the clauses are joined with ") OR (" inside one pair of parentheses.
-            foreach (string str3 in defaultView.Table.Columns.Cast<DataColumn>().Select(c => c.ColumnName).Where(c => c.StartsWith(DraveTra.QuaviRen.Properties.Resources.EditDB_GroupColumn_IdText)))
+            foreach (string column in defaultView.Table.Columns.Cast<DataColumn>().Select(c => c.ColumnName).Where(c => c.StartsWith(DraveTra.QuaviRen.Properties.Resources.EditDB_GroupColumn_IdText)))
             {
-                if (defaultView.Table.Columns.Contains(str3))
+                if (defaultView.Table.Columns.Contains(column))
                 {
-                    if (str2.Length > 0)
+                    if (rowFilter.Length > 0)
                     {
-                        str2 = str2 + ") OR (";
+                        rowFilter = rowFilter + ") OR (";
                     }
                     // Any '*' is removed, so the LIKE clause carries no wildcard and compares
                     // against the literal query text.
-                    if (str.IndexOf('*') > -1)
+                    if (query.IndexOf('*') > -1)
                     {
-                        str2 = str2 + "[" + str3 + "] LIKE '" + str.Replace("*", "") + "'";
+                        rowFilter = rowFilter + "[" + column + "] LIKE '" + query.Replace("*", "") + "'";
                     }
                     else
                     {
-                        str2 = str2 + "[" + str3 + "] LIKE '" + str + @"'";
+                        rowFilter = rowFilter + "[" + column + "] LIKE '" + query + @"'";
                     }
                 }
             }
-            defaultView.RowFilter = str2.Length > 0 ? "(" + str2 + ")" : str2;
+            defaultView.RowFilter = rowFilter.Length > 0 ? "(" + rowFilter + ")" : rowFilter;
             if (defaultView.Table != null)
             {
                 ReturnTable = defaultView.ToTable();
@@ -396,10 +396,10 @@ namespace DraveTra.QuaviRen
             // Rows are collected during the loop and removed afterwards, because a
             // DataRowCollection cannot be changed while it is enumerated.
             DataTable table = oDataView.ToTable();
-            ArrayList list = new ArrayList();
+            ArrayList unmatchedRows = new ArrayList();
             foreach (DataRow row in table.Rows)
             {
-                bool flag = false;
+                bool matched = false;
                 // Column 0 is never examined. When a source language is set, only the column whose
                 // caption equals it is checked.
                 for (int i = 1; i < table.Columns.Count; i++)
@@ -408,35 +408,35 @@ namespace DraveTra.QuaviRen
                     {
                         continue;
                     }
-                    string text2 = ConvertText2Query(cQuaviRen.CnvrtString(row.ItemArray[i].ToString()), this.aPWT);
-                    string[] strArray = text2.Split(new string[] { "*" }, StringSplitOptions.None);
+                    string storedText = ConvertText2Query(cQuaviRen.CnvrtString(row.ItemArray[i].ToString()), this.aPWT);
+                    string[] pieces = storedText.Split(new string[] { "*" }, StringSplitOptions.None);
                     // Only stored texts that contain at least one '*' take part. Rows without a
                     // placeholder column are removed.
-                    if (strArray.Length > 1)
+                    if (pieces.Length > 1)
                     {
-                        string[] strArray2 = null;
-                        flag = IsValidPlaceholder(text2, strArray, text, strArray.Count() - 1, out strArray2);
-                        if (flag)
+                        string[] values = null;
+                        matched = IsValidPlaceholder(storedText, pieces, text, pieces.Count() - 1, out values);
+                        if (matched)
                         {
                             // iColIndex and placeholderValues are set only for the first matching
                             // row. Later matches keep the row but do not overwrite these values.
                             if ((iColIndex == -1) && (placeholderValues == null))
                             {
                                 iColIndex = i;
-                                placeholderValues = strArray2;
+                                placeholderValues = values;
                             }
                             break;
                         }
                     }
                 }
-                if (!flag)
+                if (!matched)
                 {
-                    list.Add(row);
+                    unmatchedRows.Add(row);
                 }
             }
-            foreach (DataRow row2 in list)
+            foreach (DataRow row in unmatchedRows)
             {
-                table.Rows.Remove(row2);
+                table.Rows.Remove(row);
             }
             return table;
         }
@@ -451,60 +451,60 @@ namespace DraveTra.QuaviRen
             // parts. All four branches apply the same test to the remaining parts.
             if ((splitted[0].ToString() == string.Empty) && (splitted[splitted.Length - 1].ToString() == string.Empty))
             {
-                string[] strArray = new string[splitted.Length - 2];
-                int num = 0;
+                string[] literalParts = new string[splitted.Length - 2];
+                int partIndex = 0;
                 for (int i = 1; i < (splitted.Length - 1); i++)
                 {
-                    strArray[num] = splitted[i];
-                    num++;
+                    literalParts[partIndex] = splitted[i];
+                    partIndex++;
                 }
                 // A stored text made only of a single '*' leaves no literal part and never
                 // matches.
-                if (strArray.Length == 0)
+                if (literalParts.Length == 0)
                 {
                     return false;
                 }
-                bool[] flagArray = new bool[strArray.Length];
-                for (int j = 0; j < strArray.Length; j++)
+                bool[] found = new bool[literalParts.Length];
+                for (int j = 0; j < literalParts.Length; j++)
                 {
-                    if (text.Contains(strArray[j].ToString()))
+                    if (text.Contains(literalParts[j].ToString()))
                     {
-                        flagArray[j] = true;
+                        found[j] = true;
                     }
                     else
                     {
-                        flagArray[j] = false;
+                        found[j] = false;
                     }
                 }
                 // Every literal part has to occur somewhere in the searched text.
-                if (flagArray.Contains(false))
+                if (found.Contains(false))
                 {
                     return false;
                 }
                 // Cutting the searched text at the literal parts gives the values that stand in
                 // for each '*'. For example, with stored "*mm" and text "25mm", the parts are
                 // ["mm"] and the values are ["25"].
-                placeholderValues = text.Split(strArray, StringSplitOptions.RemoveEmptyEntries);
-                string str = sRowText;
+                placeholderValues = text.Split(literalParts, StringSplitOptions.RemoveEmptyEntries);
+                string rebuilt = sRowText;
                 // Values are put back into the stored text from left to right. More values than
                 // '*' marks means the text does not match.
-                foreach (string str2 in placeholderValues)
+                foreach (string value in placeholderValues)
                 {
-                    if (str.Contains("*"))
+                    if (rebuilt.Contains("*"))
                     {
-                        str = global::QuaviRen.NoteTextHelper.ReplaceFirst(str, "*", str2);
+                        rebuilt = global::QuaviRen.NoteTextHelper.ReplaceFirst(rebuilt, "*", value);
                         continue;
                     }
                     return false;
                 }
                 // Any '*' still unfilled is removed before the final comparison.
-                if (str.Contains("*"))
+                if (rebuilt.Contains("*"))
                 {
-                    str = str.Replace("*", "");
+                    rebuilt = rebuilt.Replace("*", "");
                 }
                 // The match holds only if the rebuilt text equals the searched text exactly. In
                 // the example above, "25mm" equals "25mm".
-                if (str == text)
+                if (rebuilt == text)
                 {
                     return true;
                 }
@@ -512,49 +512,49 @@ namespace DraveTra.QuaviRen
             }
             if (splitted[0].ToString() == string.Empty)
             {
-                string[] strArray3 = new string[splitted.Length - 1];
-                int num2 = 0;
+                string[] literalParts = new string[splitted.Length - 1];
+                int partIndex = 0;
                 for (int k = 1; k < splitted.Length; k++)
                 {
-                    strArray3[num2] = splitted[k];
-                    num2++;
+                    literalParts[partIndex] = splitted[k];
+                    partIndex++;
                 }
-                if (strArray3.Length == 0)
+                if (literalParts.Length == 0)
                 {
                     return false;
                 }
-                bool[] flagArray2 = new bool[strArray3.Length];
-                for (int m = 0; m < strArray3.Length; m++)
+                bool[] found = new bool[literalParts.Length];
+                for (int j = 0; j < literalParts.Length; j++)
                 {
-                    if (text.Contains(strArray3[m].ToString()))
+                    if (text.Contains(literalParts[j].ToString()))
                     {
-                        flagArray2[m] = true;
+                        found[j] = true;
                     }
                     else
                     {
-                        flagArray2[m] = false;
+                        found[j] = false;
                     }
                 }
-                if (flagArray2.Contains(false))
+                if (found.Contains(false))
                 {
                     return false;
                 }
-                placeholderValues = text.Split(strArray3, StringSplitOptions.RemoveEmptyEntries);
-                string str3 = sRowText;
-                foreach (string str4 in placeholderValues)
+                placeholderValues = text.Split(literalParts, StringSplitOptions.RemoveEmptyEntries);
+                string rebuilt = sRowText;
+                foreach (string value in placeholderValues)
                 {
-                    if (str3.Contains("*"))
+                    if (rebuilt.Contains("*"))
                     {
-                        str3 = global::QuaviRen.NoteTextHelper.ReplaceFirst(str3, "*", str4);
+                        rebuilt = global::QuaviRen.NoteTextHelper.ReplaceFirst(rebuilt, "*", value);
                         continue;
                     }
                     return false;
                 }
-                if (str3.Contains("*"))
+                if (rebuilt.Contains("*"))
                 {
-                    str3 = str3.Replace("*", "");
+                    rebuilt = rebuilt.Replace("*", "");
                 }
-                if (str3 == text)
+                if (rebuilt == text)
                 {
                     return true;
                 }
@@ -562,49 +562,49 @@ namespace DraveTra.QuaviRen
             }
             if (splitted[splitted.Length - 1].ToString() == string.Empty)
             {
-                string[] strArray5 = new string[splitted.Length - 1];
-                int num3 = 0;
+                string[] literalParts = new string[splitted.Length - 1];
+                int partIndex = 0;
                 for (int n = 0; n < (splitted.Length - 1); n++)
                 {
-                    strArray5[num3] = splitted[n];
-                    num3++;
+                    literalParts[partIndex] = splitted[n];
+                    partIndex++;
                 }
-                if (strArray5.Length == 0)
+                if (literalParts.Length == 0)
                 {
                     return false;
                 }
-                bool[] flagArray3 = new bool[strArray5.Length];
-                for (int num6 = 0; num6 < strArray5.Length; num6++)
+                bool[] found = new bool[literalParts.Length];
+                for (int j = 0; j < literalParts.Length; j++)
                 {
-                    if (text.Contains(strArray5[num6].ToString()))
+                    if (text.Contains(literalParts[j].ToString()))
                     {
-                        flagArray3[num6] = true;
+                        found[j] = true;
                     }
                     else
                     {
-                        flagArray3[num6] = false;
+                        found[j] = false;
                     }
                 }
-                if (flagArray3.Contains(false))
+                if (found.Contains(false))
                 {
                     return false;
                 }
-                placeholderValues = text.Split(strArray5, StringSplitOptions.RemoveEmptyEntries);
-                string str5 = sRowText;
-                foreach (string str6 in placeholderValues)
+                placeholderValues = text.Split(literalParts, StringSplitOptions.RemoveEmptyEntries);
+                string rebuilt = sRowText;
+                foreach (string value in placeholderValues)
                 {
-                    if (str5.Contains("*"))
+                    if (rebuilt.Contains("*"))
                     {
-                        str5 = global::QuaviRen.NoteTextHelper.ReplaceFirst(str5, "*", str6);
+                        rebuilt = global::QuaviRen.NoteTextHelper.ReplaceFirst(rebuilt, "*", value);
                         continue;
                     }
                     return false;
                 }
-                if (str5.Contains("*"))
+                if (rebuilt.Contains("*"))
                 {
-                    str5 = str5.Replace("*", "");
+                    rebuilt = rebuilt.Replace("*", "");
                 }
-                if (str5 == text)
+                if (rebuilt == text)
                 {
                     return true;
                 }
@@ -613,49 +613,49 @@ namespace DraveTra.QuaviRen
             // Neither end is a '*', so every piece is a literal. For example, with stored "L=*mm"
             // and text "L=40mm", the parts are ["L=", "mm"], the values are ["40"], and the
             // rebuilt text is "L=40mm".
-            string[] strArray7 = new string[splitted.Length - 1 + 1];
-            int num4 = 0;
-            for (int num7 = 0; num7 < (splitted.Length - 1 + 1); num7++)
+            string[] pieces = new string[splitted.Length - 1 + 1];
+            int pieceIndex = 0;
+            for (int i = 0; i < (splitted.Length - 1 + 1); i++)
             {
-                strArray7[num4] = splitted[num7];
-                num4++;
+                pieces[pieceIndex] = splitted[i];
+                pieceIndex++;
             }
-            if (strArray7.Length == 0)
+            if (pieces.Length == 0)
             {
                 return false;
             }
-            bool[] flagArray4 = new bool[strArray7.Length];
-            for (int num8 = 0; num8 < strArray7.Length; num8++)
+            bool[] piecesFound = new bool[pieces.Length];
+            for (int j = 0; j < pieces.Length; j++)
             {
-                if (text.Contains(strArray7[num8].ToString()))
+                if (text.Contains(pieces[j].ToString()))
                 {
-                    flagArray4[num8] = true;
+                    piecesFound[j] = true;
                 }
                 else
                 {
-                    flagArray4[num8] = false;
+                    piecesFound[j] = false;
                 }
             }
-            if (flagArray4.Contains(false))
+            if (piecesFound.Contains(false))
             {
                 return false;
             }
-            placeholderValues = text.Split(strArray7, StringSplitOptions.RemoveEmptyEntries);
-            string str7 = sRowText;
-            foreach (string str8 in placeholderValues)
+            placeholderValues = text.Split(pieces, StringSplitOptions.RemoveEmptyEntries);
+            string rebuiltText = sRowText;
+            foreach (string value in placeholderValues)
             {
-                if (str7.Contains("*"))
+                if (rebuiltText.Contains("*"))
                 {
-                    str7 = global::QuaviRen.NoteTextHelper.ReplaceFirst(str7, "*", str8);
+                    rebuiltText = global::QuaviRen.NoteTextHelper.ReplaceFirst(rebuiltText, "*", value);
                     continue;
                 }
                 return false;
             }
-            if (str7.Contains("*"))
+            if (rebuiltText.Contains("*"))
             {
-                str7 = str7.Replace("*", "");
+                rebuiltText = rebuiltText.Replace("*", "");
             }
-            if (str7 == text)
+            if (rebuiltText == text)
             {
                 return true;
             }
