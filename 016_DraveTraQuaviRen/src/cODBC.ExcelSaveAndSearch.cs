@@ -106,7 +106,7 @@ namespace DraveTra.QuaviRen
                     // the data rows, so table column k lands in sheet column k.
                     for (int i = 1; i < count; i++)
                     {
-                        this.xlWS.Cells[1, i] = table.Columns[i].ColumnName.ToString();
+                        this.xlWS.Cells[1, i] = table.Columns[i].ColumnName;
                     }
                     for (int j = 0; j < rowCount; j++)
                     {
@@ -449,7 +449,7 @@ namespace DraveTra.QuaviRen
             // splitted is the stored text cut at each '*'. An empty first or last piece means the
             // text starts or ends with '*', and those empty pieces are dropped from the literal
             // parts. All four branches apply the same test to the remaining parts.
-            if ((splitted[0].ToString() == string.Empty) && (splitted[splitted.Length - 1].ToString() == string.Empty))
+            if ((splitted[0] == string.Empty) && (splitted[splitted.Length - 1] == string.Empty))
             {
                 string[] literalParts = new string[splitted.Length - 2];
                 int partIndex = 0;
@@ -467,7 +467,7 @@ namespace DraveTra.QuaviRen
                 bool[] found = new bool[literalParts.Length];
                 for (int j = 0; j < literalParts.Length; j++)
                 {
-                    if (text.Contains(literalParts[j].ToString()))
+                    if (text.Contains(literalParts[j]))
                     {
                         found[j] = true;
                     }
@@ -510,7 +510,7 @@ namespace DraveTra.QuaviRen
                 }
                 return false;
             }
-            if (splitted[0].ToString() == string.Empty)
+            if (splitted[0] == string.Empty)
             {
                 string[] literalParts = new string[splitted.Length - 1];
                 int partIndex = 0;
@@ -526,7 +526,7 @@ namespace DraveTra.QuaviRen
                 bool[] found = new bool[literalParts.Length];
                 for (int j = 0; j < literalParts.Length; j++)
                 {
-                    if (text.Contains(literalParts[j].ToString()))
+                    if (text.Contains(literalParts[j]))
                     {
                         found[j] = true;
                     }
@@ -560,7 +560,7 @@ namespace DraveTra.QuaviRen
                 }
                 return false;
             }
-            if (splitted[splitted.Length - 1].ToString() == string.Empty)
+            if (splitted[splitted.Length - 1] == string.Empty)
             {
                 string[] literalParts = new string[splitted.Length - 1];
                 int partIndex = 0;
@@ -576,7 +576,7 @@ namespace DraveTra.QuaviRen
                 bool[] found = new bool[literalParts.Length];
                 for (int j = 0; j < literalParts.Length; j++)
                 {
-                    if (text.Contains(literalParts[j].ToString()))
+                    if (text.Contains(literalParts[j]))
                     {
                         found[j] = true;
                     }
@@ -627,7 +627,7 @@ namespace DraveTra.QuaviRen
             bool[] piecesFound = new bool[pieces.Length];
             for (int j = 0; j < pieces.Length; j++)
             {
-                if (text.Contains(pieces[j].ToString()))
+                if (text.Contains(pieces[j]))
                 {
                     piecesFound[j] = true;
                 }
