@@ -226,14 +226,14 @@ namespace DraveTra.QuaviRen
             // change set.
             if (dgvEntries.CurrentCell != null)
                 dgvEntries.EndEdit();
-            bool flag = false;
+            bool saved = false;
             // The save works on a copy. Changes are accepted on _allData only when RewriteTable
             // reports success; otherwise they are rejected, so a failed write leaves no pending
             // edits behind.
             var dataTable = _allData.Copy();
             var changes = dataTable?.GetChanges();
             if (_saveWithoutPrompt)
-                flag = _quaviRen.ODBC.RewriteTable(dataTable, _removedRows,
+                saved = _quaviRen.ODBC.RewriteTable(dataTable, _removedRows,
                     _allData.Copy().GetChanges(DataRowState.Added | DataRowState.Modified), true);
             else if (!_saveWithoutPrompt && (changes != null || _removedRows.Count != 0 ||
                                      _allData.Copy().GetChanges(DataRowState.Added | DataRowState.Modified) != null))
@@ -242,7 +242,7 @@ namespace DraveTra.QuaviRen
                     MessageBox.Show(Owner, Resources.EditDB_Error1_1, Resources.EditDB_Error1_2, MessageBoxButtons.YesNo,
                         MessageBoxIcon.Question);
                 if (messageBoxResult == DialogResult.Yes)
-                    flag = _quaviRen.ODBC.RewriteTable(dataTable, _removedRows,
+                    saved = _quaviRen.ODBC.RewriteTable(dataTable, _removedRows,
                         _allData.Copy().GetChanges(DataRowState.Added | DataRowState.Modified), true);
                 else
                 {
@@ -252,7 +252,7 @@ namespace DraveTra.QuaviRen
                     return false;
                 }
             }
-            if (flag)
+            if (saved)
                 _allData.AcceptChanges();
             else
                 _allData.RejectChanges();
@@ -330,7 +330,7 @@ namespace DraveTra.QuaviRen
                         // A text already present in the target column of any non-deleted row is
                         // not added again. The check also sees rows added earlier in the same
                         // import.
-                        var flag = false;
+                        var alreadyListed = false;
                         if (_allData.Rows.Count > 0)
                         {
                             var enumerable = _allData.AsEnumerable().Where(
@@ -338,7 +338,7 @@ namespace DraveTra.QuaviRen
                             foreach (var dataRow in enumerable)
                                 if (cQuaviRen.CnvrtString(dataRow.ItemArray[index_of_grpcolumn]) == text)
                                 {
-                                    flag = true;
+                                    alreadyListed = true;
                                     break;
                                 }
                         }
@@ -364,10 +364,10 @@ namespace DraveTra.QuaviRen
                         // Texts of one character or less, and texts that CheckIfRelevant rejects,
                         // are skipped.
                         if (text != "" && cQuaviRen.CheckIfRelevant(text, _quaviRen.getoptions) && text.Length > 1 &&
-                            !flag)
+                            !alreadyListed)
                         {
-                            var array = new object[dgvEntries.Columns.Count];
-                            for (var k = 0; k <= array.GetUpperBound(0); k++)
+                            var newRow = new object[dgvEntries.Columns.Count];
+                            for (var k = 0; k <= newRow.GetUpperBound(0); k++)
                                 if (k == 0)
                                 {
                                     // The new ID is one more than the highest ID among live rows,
@@ -378,13 +378,13 @@ namespace DraveTra.QuaviRen
                                             r.RowState != DataRowState.Deleted).Any())
                                         max_id = _allData.AsEnumerable().Where(r =>
                                             r.RowState != DataRowState.Deleted).Max(r => Convert.ToInt32(r[0].ToString()));
-                                    array[k] = max_id + 1;
+                                    newRow[k] = max_id + 1;
                                 }
                                 else
-                                    array[k] = "";
+                                    newRow[k] = "";
 
-                            array[index_of_grpcolumn] = text;
-                            _allData.Rows.Add(array);
+                            newRow[index_of_grpcolumn] = text;
+                            _allData.Rows.Add(newRow);
                         }
                     }
 
@@ -409,7 +409,7 @@ namespace DraveTra.QuaviRen
                             for (var i = 0; i < rowCount; i++)
                             {
                                 var text = tableAnnotation[i, j];
-                                var flag = false;
+                                var alreadyListed = false;
                                 if (_allData.Rows.Count > 0)
                                 {
                                     var enumerable = _allData.AsEnumerable().Where(
@@ -417,29 +417,29 @@ namespace DraveTra.QuaviRen
                                     foreach (var dataRow in enumerable)
                                         if (cQuaviRen.CnvrtString(dataRow.ItemArray[index_of_grpcolumn]) == text)
                                         {
-                                            flag = true;
+                                            alreadyListed = true;
                                             break;
                                         }
                                 }
 
-                                var rejection_flag2 = false;
+                                var rejection_flag = false;
                                 if (rdoByBlockExclude.Checked && annotation.OwnerType == 1)
-                                    rejection_flag2 = true;
+                                    rejection_flag = true;
                                 if (rdoByPartExclude.Checked && annotation.OwnerType == 2)
-                                    rejection_flag2 = true;
+                                    rejection_flag = true;
                                 if (rdoBySheetExclude.Checked && text.Contains("$SHEET("))
-                                    rejection_flag2 = true;
+                                    rejection_flag = true;
                                 if (rdoByLayer.Checked)
                                     if (annotation.Layer.ToLower() != cbLayers.Text.ToString().ToLower())
-                                        rejection_flag2 = true;
-                                if (rejection_flag2)
+                                        rejection_flag = true;
+                                if (rejection_flag)
                                     continue;
 
                                 if (text != "" && cQuaviRen.CheckIfRelevant(text, _quaviRen.getoptions) &&
-                                    text.Length > 1 && !flag)
+                                    text.Length > 1 && !alreadyListed)
                                 {
-                                    var array2 = new object[dgvEntries.Columns.Count];
-                                    for (var l = 0; l <= array2.GetUpperBound(0); l++)
+                                    var newRow = new object[dgvEntries.Columns.Count];
+                                    for (var l = 0; l <= newRow.GetUpperBound(0); l++)
                                         if (l == 0)
                                         {
                                             var max_id = -1;
@@ -447,13 +447,13 @@ namespace DraveTra.QuaviRen
                                                     row.RowState != DataRowState.Deleted).Any())
                                                 max_id = _allData.AsEnumerable().Where(row =>
                                                     row.RowState != DataRowState.Deleted).Max(row => Convert.ToInt32(row[0].ToString()));
-                                            array2[l] = max_id + 1;
+                                            newRow[l] = max_id + 1;
                                         }
                                         else
-                                            array2[l] = "";
+                                            newRow[l] = "";
 
-                                    array2[index_of_grpcolumn] = text;
-                                    _allData.Rows.Add(array2);
+                                    newRow[index_of_grpcolumn] = text;
+                                    _allData.Rows.Add(newRow);
                                 }
                             }
                         }
@@ -517,18 +517,18 @@ namespace DraveTra.QuaviRen
         private void BtnTranslate_Click(object sender, EventArgs e)
         {
             var index_of_grpcolumn = -1;
-            var num = -1;
+            var sourceColumnIndex = -1;
             if (dgvEntries.Columns.Count > 0 && _quaviRen.ODBC.ArrLNG_LayerLink.Count > 0)
             {
-                object[] array = null;
+                object[] sourceLink = null;
                 // The first language link entry whose third element is empty gives the source
                 // column name in its first element.
                 for (var j = 0; j < _quaviRen.ODBC.ArrLNG_LayerLink.Count; j++)
                 {
-                    var array2 = (object[])_quaviRen.ODBC.ArrLNG_LayerLink[j];
-                    if (array2 != null && array2[2].ToString() == "")
+                    var link = (object[])_quaviRen.ODBC.ArrLNG_LayerLink[j];
+                    if (link != null && link[2].ToString() == "")
                     {
-                        array = array2;
+                        sourceLink = link;
                         break;
                     }
                 }
@@ -541,21 +541,21 @@ namespace DraveTra.QuaviRen
                         if (selectedColumns[0].HeaderText == column.HeaderText) index_of_grpcolumn = column.Index;
                         // The source column matches either by its plain name or by the
                         // group-column prefix followed by that name.
-                        if (column.HeaderText == array[0].ToString() ||
+                        if (column.HeaderText == sourceLink[0].ToString() ||
                             column.HeaderText ==
-                            Resources.EditDB_GroupColumn_IdText + array[0])
-                            num = column.Index;
+                            Resources.EditDB_GroupColumn_IdText + sourceLink[0])
+                            sourceColumnIndex = column.Index;
                     }
                 }
             }
 
-            if (index_of_grpcolumn == -1 || num == -1)
+            if (index_of_grpcolumn == -1 || sourceColumnIndex == -1)
             {
                 MessageBox.Show(Resources.EditDB_FillError1);
                 return;
             }
 
-            if (index_of_grpcolumn == num)
+            if (index_of_grpcolumn == sourceColumnIndex)
             {
                 MessageBox.Show(Resources.EditDB_FillError2);
                 return;
@@ -571,7 +571,7 @@ namespace DraveTra.QuaviRen
             {
                 if (dataRow.ItemArray[index_of_grpcolumn] == null) continue;
                 if (!string.IsNullOrEmpty(dataRow.ItemArray[index_of_grpcolumn].ToString())) continue;
-                var textToReplace = (string)dataRow.ItemArray[num];
+                var textToReplace = (string)dataRow.ItemArray[sourceColumnIndex];
                 dataRow.SetField(index_of_grpcolumn, textToReplace);
             }
 
@@ -635,16 +635,16 @@ namespace DraveTra.QuaviRen
 
         private void DgvEntries_UserAddedRow(object sender, DataGridViewRowEventArgs e)
         {
-            var num = -1;
+            var maxId = -1;
             var enumerable = _allData.Rows.Cast<DataRow>().Where(
                 r => r.RowState != DataRowState.Deleted);
             if (enumerable.Any())
-                num = enumerable.Max(r => Convert.ToInt32(r[0].ToString()));
+                maxId = enumerable.Max(r => Convert.ToInt32(r[0].ToString()));
 
             _settingNewId = true;
             // The new row sits just above the placeholder row, hence Index - 1. The flag stops
             // CellValueChanged from ending the row edit while the ID is written.
-            dgvEntries.Rows[e.Row.Index - 1].Cells[0].Value = Convert.ToString(num + 1);
+            dgvEntries.Rows[e.Row.Index - 1].Cells[0].Value = Convert.ToString(maxId + 1);
             _settingNewId = false;
         }
 
@@ -691,10 +691,10 @@ namespace DraveTra.QuaviRen
             if (_currentPage > _pageCount) _currentPage = _pageCount;
             // Rows to skip for the current page. Example: page 3 at 50 rows per page skips 100
             // rows.
-            var num = _rowsPerPage * (_currentPage - 1);
+            var skip = _rowsPerPage * (_currentPage - 1);
             dataTable = (from r in _viewData.AsEnumerable().Where(
                     r => r.RowState != DataRowState.Deleted)
-                    .Skip(num).Take(_rowsPerPage)
+                    .Skip(skip).Take(_rowsPerPage)
                 select r).CopyToDataTable();
             return dataTable;
         }
@@ -702,7 +702,7 @@ namespace DraveTra.QuaviRen
         private void UpdatePager()
         {
             var buttonArray = new[] {btnPage1, btnPage2, btnPage3, btnPage4, btnPage5};
-            var num = 1;
+            var firstPage = 1;
             // An empty table gives a page count of zero, which is raised to one so the clamp below
             // never sets the current page to zero.
             if (_pageCount == 0) _pageCount = 1;
@@ -713,29 +713,29 @@ namespace DraveTra.QuaviRen
             // page 6 shows 4 to 8; page 10 shows 6 to 10 (pageCount - 4).
             if (_pageCount > 5 && _currentPage > 3)
             {
-                num = _currentPage - 2;
+                firstPage = _currentPage - 2;
             }
 
-            if (_pageCount > 5 && _currentPage > _pageCount - 2) num = _pageCount - 4;
-            for (var ic = num; ic < num + 5; ic++)
+            if (_pageCount > 5 && _currentPage > _pageCount - 2) firstPage = _pageCount - 4;
+            for (var ic = firstPage; ic < firstPage + 5; ic++)
                 if (ic > _pageCount)
                 {
-                    buttonArray[ic - num].Visible = false;
+                    buttonArray[ic - firstPage].Visible = false;
                 }
                 else
                 {
-                    buttonArray[ic - num].Visible = true;
+                    buttonArray[ic - firstPage].Visible = true;
                     // Page numbers below 10 get a leading zero, so page 7 shows as "07".
-                    buttonArray[ic - num].Text = ic < 10 ? "0" + ic : ic.ToString();
+                    buttonArray[ic - firstPage].Text = ic < 10 ? "0" + ic : ic.ToString();
                     if (ic == _currentPage)
                     {
-                        buttonArray[ic - num].BackColor = Color.LightBlue;
-                        buttonArray[ic - num].ForeColor = Color.White;
+                        buttonArray[ic - firstPage].BackColor = Color.LightBlue;
+                        buttonArray[ic - firstPage].ForeColor = Color.White;
                     }
                     else
                     {
-                        buttonArray[ic - num].BackColor = Color.White;
-                        buttonArray[ic - num].ForeColor = Color.Black;
+                        buttonArray[ic - firstPage].BackColor = Color.White;
+                        buttonArray[ic - firstPage].ForeColor = Color.Black;
                     }
                 }
 
