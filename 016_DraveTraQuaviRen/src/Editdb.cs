@@ -356,7 +356,7 @@ namespace DraveTra.QuaviRen
                         // entry chosen, only notes whose layer compares equal to an empty name
                         // pass.
                         if (rdoByLayer.Checked)
-                            if (annotation.Layer.ToLower() != cbLayers.Text.ToString().ToLower())
+                            if (annotation.Layer.ToLower() != cbLayers.Text.ToLower())
                                 rejection_flag = true;
                         if (rejection_flag)
                             continue;
@@ -430,7 +430,7 @@ namespace DraveTra.QuaviRen
                                 if (rdoBySheetExclude.Checked && text.Contains("$SHEET("))
                                     rejection_flag = true;
                                 if (rdoByLayer.Checked)
-                                    if (annotation.Layer.ToLower() != cbLayers.Text.ToString().ToLower())
+                                    if (annotation.Layer.ToLower() != cbLayers.Text.ToLower())
                                         rejection_flag = true;
                                 if (rejection_flag)
                                     continue;
@@ -741,22 +741,22 @@ namespace DraveTra.QuaviRen
 
             if (_currentPage == 1)
             {
-                var flag2 = btnPreviousPage.Enabled = btnFirstPage.Enabled = false;
+                btnPreviousPage.Enabled = btnFirstPage.Enabled = false;
             }
             else
             {
-                var flag2 = btnPreviousPage.Enabled = btnFirstPage.Enabled = true;
+                btnPreviousPage.Enabled = btnFirstPage.Enabled = true;
                 btnPreviousPage.ToolTipText = Resources.NavigatedPage + Convert.ToString(_currentPage - 1);
                 btnFirstPage.ToolTipText = Resources.NavigatedPage + Convert.ToString(1);
             }
 
             if (_currentPage == _pageCount)
             {
-                var flag2 = btnLastPage.Enabled = btnNextPage.Enabled = false;
+                btnLastPage.Enabled = btnNextPage.Enabled = false;
             }
             else
             {
-                var flag2 = btnLastPage.Enabled = btnNextPage.Enabled = true;
+                btnLastPage.Enabled = btnNextPage.Enabled = true;
                 btnNextPage.ToolTipText = Resources.NavigatedPage + Convert.ToString(_currentPage + 1);
                 btnLastPage.ToolTipText = Resources.NavigatedPage + Convert.ToString(_pageCount);
             }
