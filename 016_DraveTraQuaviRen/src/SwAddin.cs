@@ -746,21 +746,21 @@ namespace DraveTra.QuaviRen
                             Layer _swLayer = (Layer)swLayerMgr.GetLayer(row[1].ToString());
                             if (_swLayer == null)
                             {
-                                int tmp;
+                                int color;
                                 // Columns 3 to 5 of the link row are passed to AddLayer as its
                                 // three numeric layer properties. Any cell that does not parse as
                                 // an integer falls back to 0 instead of aborting the layer
                                 // creation.
-                                if (!int.TryParse(row[3].ToString(), out tmp))
-                                    tmp = 0;
-                                int tmp2;
-                                if (!int.TryParse(row[4].ToString(), out tmp2))
-                                    tmp2 = 0;
-                                int tmp3;
-                                if (!int.TryParse(row[5].ToString(), out tmp3))
-                                    tmp3 = 0;
+                                if (!int.TryParse(row[3].ToString(), out color))
+                                    color = 0;
+                                int style;
+                                if (!int.TryParse(row[4].ToString(), out style))
+                                    style = 0;
+                                int width;
+                                if (!int.TryParse(row[5].ToString(), out width))
+                                    width = 0;
 
-                                itemIndex = swLayerMgr.AddLayer(row[1].ToString(), "", tmp, tmp2, tmp3);
+                                itemIndex = swLayerMgr.AddLayer(row[1].ToString(), "", color, style, width);
                             }
                             layerIndex++;
                         }
