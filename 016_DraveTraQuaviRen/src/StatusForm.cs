@@ -16,20 +16,19 @@ namespace DraveTra.QuaviRen
 
         public void SetCurrentLanguage(string sLanguage)
         {
-            int num = 0;
+            int index = 0;
             // Every item is cast to string, so a non-string entry in the list throws
             // InvalidCastException.
             foreach (string item in this.listBoxLanguage.Items)
             {
                 // Comparison is exact and case-sensitive. The first matching item wins, and if
                 // nothing matches, the current selection stays as it was.
-                bool flag = item == sLanguage;
-                if (flag)
+                if (item == sLanguage)
                 {
-                    this.listBoxLanguage.SelectedIndex = num;
+                    this.listBoxLanguage.SelectedIndex = index;
                     break;
                 }
-                num++;
+                index++;
             }
         }
 
@@ -39,16 +38,15 @@ namespace DraveTra.QuaviRen
         /// </summary>
         public void SetCurrentFormat(string sFormat)
         {
-            int num = 0;
+            int index = 0;
             foreach (string item in this.listBoxOutputFormat.Items)
             {
-                bool flag = item == sFormat;
-                if (flag)
+                if (item == sFormat)
                 {
-                    this.listBoxOutputFormat.SelectedIndex = num;
+                    this.listBoxOutputFormat.SelectedIndex = index;
                     break;
                 }
-                num++;
+                index++;
             }
         }
 
@@ -56,8 +54,7 @@ namespace DraveTra.QuaviRen
         {
             // Only managed components are released, and only on an explicit Dispose, not from the
             // finalizer.
-            bool flag = disposing && this.components != null;
-            if (flag)
+            if (disposing && this.components != null)
             {
                 this.components.Dispose();
             }
