@@ -192,16 +192,16 @@ namespace DraveTra.QuaviRen
           this.quaviRen.SwModel.ClearSelection2(true);
           // This is the 1-based position of the main layer in the link list. If the main layer is
           // absent, it ends equal to the list count.
-          int num1 = 0;
+          int mainLayerPosition = 0;
           for (int index6 = 0; index6 < layerLinks.Count; ++index6)
           {
-            ++num1;
+            ++mainLayerPosition;
             object[] objArray = (object[]) layerLinks[index6];
             if (objArray[1].ToString() == this.quaviRen.getoptions.sLocalMainLayer)
               break;
           }
-          this.quaviRen.CurrentLinkLayer = num1;
-          this.quaviRen.ToggleLayers(num1, layerLinks);
+          this.quaviRen.CurrentLinkLayer = mainLayerPosition;
+          this.quaviRen.ToggleLayers(mainLayerPosition, layerLinks);
           SketchBlockDefinition definition1 = this.blockInstance.Definition;
           Feature feature = definition1.GetFeature();
           // The prefix is added only when the name lacks it, so repeated runs do not stack it.
