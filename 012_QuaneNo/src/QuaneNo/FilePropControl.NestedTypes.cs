@@ -87,7 +87,7 @@ namespace QuaneNo
                                     this.ToolTipText = item.ToolTipText;
                                     Type dgvType = owningGrid.GetType();
                                     FieldInfo dataGridViewCellToolTip = dgvType.GetField("dataGridViewCellToolTip", BindingFlags.Instance | BindingFlags.NonPublic);
-                                    var dataGridViewCellToolTip_Value = (object)dataGridViewCellToolTip.GetValue(owningGrid);
+                                    var dataGridViewCellToolTip_Value = dataGridViewCellToolTip.GetValue(owningGrid);
                                     // Setting ToolTipText alone does not refresh a tooltip that is
                                     // already showing. The grid's non-public ShowCellToolTips is
                                     // invoked through reflection to show the new text at once.
@@ -104,7 +104,7 @@ namespace QuaneNo
                         this.ToolTipText = "";
                         Type dgvType = owningGrid.GetType();
                         FieldInfo dataGridViewCellToolTip = dgvType.GetField("dataGridViewCellToolTip", BindingFlags.Instance | BindingFlags.NonPublic);
-                        var dataGridViewCellToolTip_Value = (object)dataGridViewCellToolTip.GetValue(owningGrid);
+                        var dataGridViewCellToolTip_Value = dataGridViewCellToolTip.GetValue(owningGrid);
                         typeof(DataGridView).GetMethod("ShowCellToolTips", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(owningGrid, new object[] { true, this.ToolTipText, e.ColumnIndex, e.RowIndex });
                     }
 
