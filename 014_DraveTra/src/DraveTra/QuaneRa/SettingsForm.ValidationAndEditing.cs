@@ -355,7 +355,7 @@ namespace DraveTra.QuaneRa
                 symbolFontTextBox.Text = pWFontDialog.fontListBox.SelectedItem == null ? pWFontDialog.fontListBox.Text : pWFontDialog.fontListBox.SelectedItem.ToString();
                 // The dialog's size text is divided by 1000 before it is stored, so a size of
                 // "3,5" is written back as "0,0035". The comma is restored as the decimal mark.
-                symbolCharHeightTextBox.Text = (Convert.ToDouble(pWFontDialog.tb_sizeMM.Text.ToString().Replace(",", ".")) / 1000).ToString().Replace(".", ",");
+                symbolCharHeightTextBox.Text = (Convert.ToDouble(pWFontDialog.tb_sizeMM.Text.Replace(",", ".")) / 1000).ToString().Replace(".", ",");
                 
 
             }
@@ -368,7 +368,7 @@ namespace DraveTra.QuaneRa
                 bracketFontTextBox.Text = pWFontDialog.fontListBox.SelectedItem == null ? pWFontDialog.fontListBox.Text : pWFontDialog.fontListBox.SelectedItem.ToString();
                 // This uses the same conversion as the primary font: the dialog size is divided by
                 // 1000 and written with a comma.
-                bracketCharHeightTextBox.Text = (Convert.ToDouble(pWFontDialog.tb_sizeMM.Text.ToString().Replace(",", ".")) / 1000).ToString().Replace(".", ",");
+                bracketCharHeightTextBox.Text = (Convert.ToDouble(pWFontDialog.tb_sizeMM.Text.Replace(",", ".")) / 1000).ToString().Replace(".", ",");
 
             }
         }
