@@ -89,118 +89,118 @@ namespace DraveTra.QuaviRen
         [MethodImpl(MethodImplOptions.NoInlining)]
         protected void AddControls()
         {
-            // In each AddControl call, c is the control type and has to agree with the cast on the
-            // result, or the cast fails. e is the alignment and f the enabled and visible options.
-            short c = -1;
-            short e = -1;
-            int f = -1;
+            // In each AddControl call, controlType has to agree with the cast on the result, or the
+            // cast fails.
+            short controlType = -1;
+            short alignment = -1;
+            int options = -1;
             
-            f = (int)swAddGroupBoxOptions_e.swGroupBoxOptions_Expanded + (int)swAddGroupBoxOptions_e.swGroupBoxOptions_Visible;
-            group1 = (PropertyManagerPageGroup)page.AddGroupBox(group1ID, Resources.PMPOptions_Group1, f);
+            options = (int)swAddGroupBoxOptions_e.swGroupBoxOptions_Expanded + (int)swAddGroupBoxOptions_e.swGroupBoxOptions_Visible;
+            group1 = (PropertyManagerPageGroup)page.AddGroupBox(group1ID, Resources.PMPOptions_Group1, options);
 
-            f = (int)swAddGroupBoxOptions_e.swGroupBoxOptions_Expanded + (int)swAddGroupBoxOptions_e.swGroupBoxOptions_Visible;
-            group2 = (PropertyManagerPageGroup)page.AddGroupBox(group2ID, Resources.PMPOptions_Group2, f);
+            options = (int)swAddGroupBoxOptions_e.swGroupBoxOptions_Expanded + (int)swAddGroupBoxOptions_e.swGroupBoxOptions_Visible;
+            group2 = (PropertyManagerPageGroup)page.AddGroupBox(group2ID, Resources.PMPOptions_Group2, options);
 
-            f = (int)swAddGroupBoxOptions_e.swGroupBoxOptions_Expanded + (int)swAddGroupBoxOptions_e.swGroupBoxOptions_Visible;
-            group3 = (PropertyManagerPageGroup)page.AddGroupBox(group3ID, Resources.PMPOptions_Group3, f);
+            options = (int)swAddGroupBoxOptions_e.swGroupBoxOptions_Expanded + (int)swAddGroupBoxOptions_e.swGroupBoxOptions_Visible;
+            group3 = (PropertyManagerPageGroup)page.AddGroupBox(group3ID, Resources.PMPOptions_Group3, options);
 
-            // Type 15 embeds a Windows Forms window. Its handle is set later in Show, not here.
-            c = 15;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g1_formatSettings = (PropertyManagerPageWindowFromHandle)group1.AddControl(g1_formatSettingsID, c, Resources.PMPOptions_FormatSettings, e, f, Resources.PMPOptions_FormatSettings);
+            // A window-from-handle control embeds a Windows Forms window. Its handle is set later
+            // in Show, not here.
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_WindowFromHandle;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g1_formatSettings = (PropertyManagerPageWindowFromHandle)group1.AddControl(g1_formatSettingsID, controlType, Resources.PMPOptions_FormatSettings, alignment, options, Resources.PMPOptions_FormatSettings);
 
-            c = 2;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g2_converttoblock_checkbox = (PropertyManagerPageCheckbox)group2.AddControl(g2_converttoblock_checkboxID, c, Resources.PMPOptions_Group2_converttoblock, e, f, Resources.PMPOptions_Group2_converttoblock_tip);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g2_converttoblock_checkbox = (PropertyManagerPageCheckbox)group2.AddControl(g2_converttoblock_checkboxID, controlType, Resources.PMPOptions_Group2_converttoblock, alignment, options, Resources.PMPOptions_Group2_converttoblock_tip);
 
-            c = 1;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g2_mainlayer_label = (PropertyManagerPageLabel)group2.AddControl(g2_mainlayer_layerID, c, Resources.PMPOptions_MainLayer_Text, e, f, Resources.PMPOptions_MainLayer_Text);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Label;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g2_mainlayer_label = (PropertyManagerPageLabel)group2.AddControl(g2_mainlayer_layerID, controlType, Resources.PMPOptions_MainLayer_Text, alignment, options, Resources.PMPOptions_MainLayer_Text);
 
-            c = 7;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g2_mainlayer_combobox = (PropertyManagerPageCombobox)group2.AddControl(g2_mainlayer_comboboxID, c, Resources.PMPOptions_Group2_mainlayer, e, f, Resources.PMPOptions_Group2_mainlayer);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Combobox;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g2_mainlayer_combobox = (PropertyManagerPageCombobox)group2.AddControl(g2_mainlayer_comboboxID, controlType, Resources.PMPOptions_Group2_mainlayer, alignment, options, Resources.PMPOptions_Group2_mainlayer);
 
-            c = 2;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g3_allowFont_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_allowFontID, c, Resources.PMPOptions_AllowFont, e, f, Resources.PMPOptions_AllowFontInfo);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g3_allowFont_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_allowFontID, controlType, Resources.PMPOptions_AllowFont, alignment, options, Resources.PMPOptions_AllowFontInfo);
 
-            c = 2;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g3_translateRows_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_translateRowsID, c, Resources.PMPOptions_TranslateRows, e, f, Resources.PMPOptions_TranslateRowsInfo);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g3_translateRows_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_translateRowsID, controlType, Resources.PMPOptions_TranslateRows, alignment, options, Resources.PMPOptions_TranslateRowsInfo);
 
-            c = 2;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g3_showmissingtranslations_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_showmissingtranslations_checkboxID, c, Resources.PMPOptions_ShowMissingTranslations, e, f, Resources.PMPOptions_ShowMissingTranslationsInfo);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g3_showmissingtranslations_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_showmissingtranslations_checkboxID, controlType, Resources.PMPOptions_ShowMissingTranslations, alignment, options, Resources.PMPOptions_ShowMissingTranslationsInfo);
 
-            c = 2;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g3_exportmissingtranslations_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_exportmissingtranslations_checkboxID, c, Resources.PMPOptions_ExportMissingTranslations, e, f, Resources.PMPOptions_ExportMissingTranslationsInfo);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g3_exportmissingtranslations_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_exportmissingtranslations_checkboxID, controlType, Resources.PMPOptions_ExportMissingTranslations, alignment, options, Resources.PMPOptions_ExportMissingTranslationsInfo);
 
-            c = 1;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g3_showmissingtranslations_label = (PropertyManagerPageLabel)group3.AddControl(g3_showmissingtranslations_labelID, c, Resources.PMPOptions_ShowMissingTranslationsLabel, e, f, Resources.PMPOptions_ShowMissingTranslationsLabel);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Label;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g3_showmissingtranslations_label = (PropertyManagerPageLabel)group3.AddControl(g3_showmissingtranslations_labelID, controlType, Resources.PMPOptions_ShowMissingTranslationsLabel, alignment, options, Resources.PMPOptions_ShowMissingTranslationsLabel);
 
-            c = 5;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g3_showmissingtranslations_textbox = (PropertyManagerPageTextbox)group3.AddControl(g3_showmissingtranslations_textboxID, c, "", e, f, Resources.PMPOptions_ShowMissingTranslationsLabel);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Textbox;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g3_showmissingtranslations_textbox = (PropertyManagerPageTextbox)group3.AddControl(g3_showmissingtranslations_textboxID, controlType, "", alignment, options, Resources.PMPOptions_ShowMissingTranslationsLabel);
 
-            c = 1;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g3_fp_label = (PropertyManagerPageLabel)group3.AddControl(g3_fp_layerID, c, Resources.PMPOptions_fp_Text, e, f, Resources.PMPOptions_fp_Text);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Label;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g3_fp_label = (PropertyManagerPageLabel)group3.AddControl(g3_fp_layerID, controlType, Resources.PMPOptions_fp_Text, alignment, options, Resources.PMPOptions_fp_Text);
 
-            c = 2;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g3_translateFP_Drawing_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_translateFileProperties_DrawingID, c, Resources.PMPOptions_TranslateFP_Drawing, e, f, Resources.PMPOptions_TranslateFPDrawingInfo);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g3_translateFP_Drawing_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_translateFileProperties_DrawingID, controlType, Resources.PMPOptions_TranslateFP_Drawing, alignment, options, Resources.PMPOptions_TranslateFPDrawingInfo);
 
-            c = 2;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g3_translateFP_Model_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_translateFileProperties_ModelID, c, Resources.PMPOptions_TranslateFP_Model, e, f, Resources.PMPOptions_TranslateFP_ModelInfo);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g3_translateFP_Model_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_translateFileProperties_ModelID, controlType, Resources.PMPOptions_TranslateFP_Model, alignment, options, Resources.PMPOptions_TranslateFP_ModelInfo);
 
-            // Custom and Config use alignment 2, so they sit indented below the Model box they
-            // depend on.
-            c = 2;
-            e = 2;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g3_translateFP_Custom_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_translateFileProperties_CustomID, c, Resources.PMPOptions_TranslateFP_Custom, e, f, Resources.PMPOptions_TranslateFP_CustomInfo);
+            // Custom and Config are indented, so they sit below the Model box they depend on.
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g3_translateFP_Custom_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_translateFileProperties_CustomID, controlType, Resources.PMPOptions_TranslateFP_Custom, alignment, options, Resources.PMPOptions_TranslateFP_CustomInfo);
 
-            c = 2;
-            e = 2;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g3_translateFP_Config_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_translateFileProperties_ConfigID, c, Resources.PMPOptions_TranslateFP_Config, e, f, Resources.PMPOptions_TranslateFP_ConfigInfo);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g3_translateFP_Config_checkbox = (PropertyManagerPageCheckbox)group3.AddControl(g3_translateFileProperties_ConfigID, controlType, Resources.PMPOptions_TranslateFP_Config, alignment, options, Resources.PMPOptions_TranslateFP_ConfigInfo);
 
-            c = 1;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g3_exportpath_label = (PropertyManagerPageLabel)group3.AddControl(g3_exportpath_labelID, c, Resources.PMPOptions_ExportPath, e, f, Resources.PMPOptions_ExportPath);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Label;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g3_exportpath_label = (PropertyManagerPageLabel)group3.AddControl(g3_exportpath_labelID, controlType, Resources.PMPOptions_ExportPath, alignment, options, Resources.PMPOptions_ExportPath);
 
-            c = 5;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g3_exportpath_textboxc = (PropertyManagerPageTextbox)group3.AddControl(g3_exportpath_textboxID, c, Resources.PMPOptions_ExportPath, e, f, Resources.PMPOptions_ExportPath);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Textbox;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g3_exportpath_textboxc = (PropertyManagerPageTextbox)group3.AddControl(g3_exportpath_textboxID, controlType, Resources.PMPOptions_ExportPath, alignment, options, Resources.PMPOptions_ExportPath);
 
-            c = 1;
-            e = 1;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g3_databasetype_label = (PropertyManagerPageLabel)group3.AddControl(g3_databasetype_labelID, c, Resources.PMPOptions_DatabaseType, e, f, Resources.PMPOptions_DatabaseType);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Label;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g3_databasetype_label = (PropertyManagerPageLabel)group3.AddControl(g3_databasetype_labelID, controlType, Resources.PMPOptions_DatabaseType, alignment, options, Resources.PMPOptions_DatabaseType);
 
-            c = 3;
-            e = 2;
-            f = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
-            g3_odbc_button = (PropertyManagerPageButton)group3.AddControl(g3_odbc_buttonID, c, Resources.PMPOptions_ODBC, e, f, Resources.PMPOptions_ODBC);
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Button;
+            alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
+            options = (int)swPropertyManagerPageControlOptions_e.swControlOptions_Enabled + (int)swPropertyManagerPageControlOptions_e.swControlOptions_Visible;
+            g3_odbc_button = (PropertyManagerPageButton)group3.AddControl(g3_odbc_buttonID, controlType, Resources.PMPOptions_ODBC, alignment, options, Resources.PMPOptions_ODBC);
             // AddControl can return null; only a created button is widened.
             if (g3_odbc_button != null)
             {
