@@ -92,7 +92,7 @@ namespace DraveTra.QuaviRen
                 alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
                 options = (int)(swAddControlOptions_e.swControlOptions_Visible | swAddControlOptions_e.swControlOptions_Enabled);
                 // The selection box uses the group caption as its label.
-                m_SelectionboxItem = (IPropertyManagerPageSelectionbox)m_groupMain.AddControl(NoteID, (short)controlType, Resources.PMPNoteGroup, alignment, options, "");
+                m_SelectionboxItem = (IPropertyManagerPageSelectionbox)m_groupMain.AddControl(NoteID, controlType, Resources.PMPNoteGroup, alignment, options, "");
 
                 if (m_SelectionboxItem != null)
                 {
@@ -120,11 +120,11 @@ namespace DraveTra.QuaviRen
                 controlType = (short)swPropertyManagerPageControlType_e.swControlType_Option;
                 alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
                 options = (int)(swAddControlOptions_e.swControlOptions_Visible | swAddControlOptions_e.swControlOptions_Enabled);
-                m_OptionDontTranslate = (IPropertyManagerPageOption)m_groupOptions.AddControl(OptionDontTranslateID, (short)controlType, Resources.PMPNoteDontTranslate, alignment, options, "");
+                m_OptionDontTranslate = (IPropertyManagerPageOption)m_groupOptions.AddControl(OptionDontTranslateID, controlType, Resources.PMPNoteDontTranslate, alignment, options, "");
                 controlType = (short)swPropertyManagerPageControlType_e.swControlType_Option;
                 alignment = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
                 options = (int)(swAddControlOptions_e.swControlOptions_Visible | swAddControlOptions_e.swControlOptions_Enabled);
-                m_OptionTranslate = (IPropertyManagerPageOption)m_groupOptions.AddControl(OptionTranslateID, (short)controlType, Resources.PMPNoteTranslate, alignment, options, "");
+                m_OptionTranslate = (IPropertyManagerPageOption)m_groupOptions.AddControl(OptionTranslateID, controlType, Resources.PMPNoteTranslate, alignment, options, "");
 
             }
 
