@@ -208,7 +208,7 @@ namespace DraveTra.QuaviRen
 
         protected void AddControls()
         {
-            short controlType_e = -1;
+            short controlType = -1;
             short leftAlign = -1;
             int options = -1;
             PropertyManagerPageControl pageControl;
@@ -244,13 +244,13 @@ namespace DraveTra.QuaviRen
 
             // Add an Label and 
             // set its properties
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Label;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Label;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pLabel1 = (IPropertyManagerPageLabel)m_pGroup_General.AddControl(
                 Label1ID,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_Label1,
                 leftAlign,
                 options,
@@ -258,7 +258,7 @@ namespace DraveTra.QuaviRen
 
             // Add a checkbox for the source language
             // and set its properties
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
@@ -267,7 +267,7 @@ namespace DraveTra.QuaviRen
             // 18, 19 and 21 in OnOptionCheck.
             m_pCheck_SourceLanguage = (IPropertyManagerPageCheckbox)m_pGroup_General.AddControl(
                 20,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_UseSourceLanguage,
                 leftAlign,
                 options,
@@ -275,13 +275,13 @@ namespace DraveTra.QuaviRen
 
             // Add a combobox for the source language
             // and set its properties
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Combobox;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Combobox;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pCombo_SourceLanguage = (IPropertyManagerPageCombobox)m_pGroup_General.AddControl(
                 SourceLanguageID,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_SourceLng,
                 leftAlign,
                 options,
@@ -294,13 +294,13 @@ namespace DraveTra.QuaviRen
             {
                 // Add a checkbox for the layer mode
                 // and set its properties
-                controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+                controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
                 leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
                 options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
                 m_pCheck_ASW_Layer = (IPropertyManagerPageCheckbox)m_pGroup_General.AddControl(
                     LayerID,
-                    controlType_e,
+                    controlType,
                     DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_OptOnlyLayer,
                     leftAlign,
                     options,
@@ -312,7 +312,7 @@ namespace DraveTra.QuaviRen
 
                 // Add a combobox for the layers
                 // and set its properties
-                controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Combobox;
+                controlType = (short)swPropertyManagerPageControlType_e.swControlType_Combobox;
                 leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
                 // The layer combobox is added visible but without the enabled flag;
                 // OnCheckboxCheck enables it together with the layer checkbox.
@@ -320,7 +320,7 @@ namespace DraveTra.QuaviRen
 
                 m_pCombo_ASW_Layer = (IPropertyManagerPageCombobox)m_pGroup_General.AddControl(
                     LayerComboID,
-                    controlType_e,
+                    controlType,
                     DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_OptLayer,
                     leftAlign,
                     options,
@@ -329,13 +329,13 @@ namespace DraveTra.QuaviRen
 
             // Add an Label and 
             // set its properties
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Label;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Label;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pLabel2 = (IPropertyManagerPageLabel)m_pGroup_General.AddControl(
                 Label2ID,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_Label2,
                 leftAlign,
                 options,
@@ -343,13 +343,13 @@ namespace DraveTra.QuaviRen
 
             // Add a combobox for the target language
             // and set its properties
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Combobox;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Combobox;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pCombo_TargetLanguage = (IPropertyManagerPageCombobox)m_pGroup_General.AddControl(
                 TargetLanguageID,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMP_TranslateDrawing_TargetLng,
                 leftAlign,
                 options,
@@ -357,13 +357,13 @@ namespace DraveTra.QuaviRen
 
             // Add an Label and 
             // set its properties
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Label;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Label;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
             options = (int)swAddControlOptions_e.swControlOptions_Enabled;
 
             m_pLabel3 = (IPropertyManagerPageLabel)m_pGroup_General.AddControl(
                 17,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_Label3,
                 leftAlign,
                 options,
@@ -381,14 +381,14 @@ namespace DraveTra.QuaviRen
                 options);
 
             // Add an radiobutton          
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Option;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Option;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
 
             m_pCheckboxControl_TranslateAllElements = (IPropertyManagerPageOption)m_pGroup_Items.AddControl(
                 OptionAllElementsID,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_OptAll,
                 leftAlign,
                 options,
@@ -401,14 +401,14 @@ namespace DraveTra.QuaviRen
             m_pCheckboxControl_TranslateAllElements.Style = (int)swPropMgrPageOptionStyle_e.swPropMgrPageOptionStyle_FirstInGroup;
 
             // Add an radiobutton                                                            
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Option;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Option;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
 
             m_pCheckboxControl_TranslateSelected = (IPropertyManagerPageOption)m_pGroup_Items.AddControl(
                 OptionSelectedElementsID,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_OptSel,
                 leftAlign,
                 options,
@@ -416,14 +416,14 @@ namespace DraveTra.QuaviRen
 
             // Add a selectionbox for selected elements
             // and set its properties
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Selectionbox;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Selectionbox;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
 
             m_pSelboxControl_SelectedElements = (IPropertyManagerPageSelectionbox)m_pGroup_Items
      .AddControl((int)DraveTra.QuaviRen.PMPTranslateDrawing.SelectedElementsID,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_Elements,
                 leftAlign,
                 options,
@@ -472,14 +472,14 @@ namespace DraveTra.QuaviRen
 
             // Add a checkbox for annotations
             // and set its properties
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pCheck_Annotation = (IPropertyManagerPageCheckbox)m_pGroup_ItemTypes.AddControl(
                 (int)DraveTra.QuaviRen.
             PMPTranslateDrawing.AnnotationID,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_SetAnno,
                 leftAlign,
                 options,
@@ -491,13 +491,13 @@ namespace DraveTra.QuaviRen
 
             // Add a checkbox for the sheet format
             // and set its properties
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pCheck_SheetFormat = (IPropertyManagerPageCheckbox)m_pGroup_ItemTypes.AddControl(
                 (int)DraveTra.QuaviRen.PMPTranslateDrawing.SheetFormatID,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_SetSheetFormat,
                 leftAlign,
                 options,
@@ -510,13 +510,13 @@ namespace DraveTra.QuaviRen
 
             // Add a checkbox for block definitions
             // and set its properties
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pCheck_Blocks = (IPropertyManagerPageCheckbox)m_pGroup_ItemTypes.AddControl(
                 BlockDefinitionID,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_SetBlockDef,
                 leftAlign,
                 options,
@@ -527,13 +527,13 @@ namespace DraveTra.QuaviRen
 
             // Add a checkbox for block attributes
             // and set its properties
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_DoubleIndent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pCheck_BlockAttributes = (IPropertyManagerPageCheckbox)m_pGroup_ItemTypes.AddControl(
                 BlockAttributesID,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_SetBlockAttr,
                 leftAlign,
                 options,
@@ -543,13 +543,13 @@ namespace DraveTra.QuaviRen
                 bmpHandler.CreateFileFromResourceBitmap("DraveTra.QuaviRen.ThisDocumentProperties.png", Assembly.GetAssembly(cQuaviRen.UserAddin.GetType())));
 
             // Add a checkbox for tables and set its properties
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pCheck_Tables = (IPropertyManagerPageCheckbox)m_pGroup_ItemTypes.AddControl(
                 27,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_SetTables,
                 leftAlign,
                 options,
@@ -558,13 +558,13 @@ namespace DraveTra.QuaviRen
                 bmpHandler.CreateFileFromResourceBitmap("DraveTra.QuaviRen.tabellen.png", Assembly.GetAssembly(cQuaviRen.UserAddin.GetType())),
                 bmpHandler.CreateFileFromResourceBitmap("DraveTra.QuaviRen.tabellen.png", Assembly.GetAssembly(cQuaviRen.UserAddin.GetType())));
 
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pCheck_Dimensions = (IPropertyManagerPageCheckbox)m_pGroup_ItemTypes.AddControl(
                 28,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_SetDimensions,
                 leftAlign,
                 options,
@@ -573,13 +573,13 @@ namespace DraveTra.QuaviRen
                 bmpHandler.CreateFileFromResourceBitmap("DraveTra.QuaviRen.bemassung.bmp", Assembly.GetAssembly(cQuaviRen.UserAddin.GetType())),
                 bmpHandler.CreateFileFromResourceBitmap("DraveTra.QuaviRen.bemassung.bmp", Assembly.GetAssembly(cQuaviRen.UserAddin.GetType())));
 
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pCheck_SurfaceSymbols = (IPropertyManagerPageCheckbox)m_pGroup_ItemTypes.AddControl(
                 29,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_SetSurfaceSymbols,
                 leftAlign,
                 options,
@@ -588,7 +588,7 @@ namespace DraveTra.QuaviRen
                 bmpHandler.CreateFileFromResourceBitmap("DraveTra.QuaviRen.oberfl.bmp", Assembly.GetAssembly(cQuaviRen.UserAddin.GetType())),
                 bmpHandler.CreateFileFromResourceBitmap("DraveTra.QuaviRen.oberfl.bmp", Assembly.GetAssembly(cQuaviRen.UserAddin.GetType())));
 
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Checkbox;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
@@ -596,7 +596,7 @@ namespace DraveTra.QuaviRen
             m_pCheck_FileProperties = (IPropertyManagerPageCheckbox)m_pGroup_ItemTypes.AddControl(
                            (int)DraveTra.QuaviRen.
             PMPTranslateDrawing.FileProperties_ID,
-                           controlType_e,
+                           controlType,
                            DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_SetFileProperties,
                            leftAlign,
                            options,
@@ -606,38 +606,38 @@ namespace DraveTra.QuaviRen
                 bmpHandler.CreateFileFromResourceBitmap("DraveTra.QuaviRen.ThisDocumentProperties.png", Assembly.GetAssembly(cQuaviRen.UserAddin.GetType())));
 
             // Add the radiobuttons for the sheets
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Option;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Option;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pCheckboxControl_TranslateAllSheets = (IPropertyManagerPageOption)m_pGroup_ItemTypes.AddControl(
                 18,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_OptAllSheets,
                 leftAlign,
                 options,
                 "");
             m_pCheckboxControl_TranslateAllSheets.Style = (int)swPropMgrPageOptionStyle_e.swPropMgrPageOptionStyle_FirstInGroup;
 
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Option;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Option;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pCheckboxControl_TranslateActiveSheets = (IPropertyManagerPageOption)m_pGroup_ItemTypes.AddControl(
                 19,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_OptActiveSheet,
                 leftAlign,
                 options,
                 "");
 
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Option;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Option;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pCheckboxControl_TranslateCopiedSheets = (IPropertyManagerPageOption)m_pGroup_ItemTypes.AddControl(
                 21,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_OptCopiedSheet,
                 leftAlign,
                 options,
@@ -664,13 +664,13 @@ namespace DraveTra.QuaviRen
 
             // Add a combobox for BomTables 
             // and set its properties
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Combobox;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Combobox;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pControl_ComboBomTables = (IPropertyManagerPageCombobox)m_pGroup_BomTables.AddControl(
                 23,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_BomTables_SelectTable,
                 leftAlign,
                 options,
@@ -690,14 +690,14 @@ namespace DraveTra.QuaviRen
 
             // Add a listbox for the columns of the BOM table
             // and set its properties
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Listbox;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Listbox;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
 
             m_pListbox_BomTables = (IPropertyManagerPageListbox)m_pGroup_BomTables.AddControl(
                 24,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_BomTables_SelectColumns,
                 leftAlign,
                 options,
@@ -730,13 +730,13 @@ namespace DraveTra.QuaviRen
 
             // Add a listbox for marked Tables 
             // and set its properties
-            controlType_e = (short)swPropertyManagerPageControlType_e.swControlType_Listbox;
+            controlType = (short)swPropertyManagerPageControlType_e.swControlType_Listbox;
             leftAlign = (short)swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge;
             options = ((int)swAddControlOptions_e.swControlOptions_Visible + (int)swAddControlOptions_e.swControlOptions_Enabled);
 
             m_pControl_ListboxMarkedTables = (IPropertyManagerPageListbox)m_pGroup_BomTables.AddControl(
                 32,
-                controlType_e,
+                controlType,
                 DraveTra.QuaviRen.Properties.Resources.PMPTranslateDrawing_LabelMarkedTables,
                 leftAlign,
                 options,
