@@ -247,7 +247,7 @@ namespace DraveTra.QuaneRa.Kernel
             }
 
             // Values 0, 1 and 2 map to 1992, 2002 and 21920-1. Any other value falls back to 1992.
-            int standard = modelDoc.Extension.GetUserPreferenceInteger(SurfaceFinishStandardPreference, 0);
+            int standard = modelDoc.Extension.GetUserPreferenceInteger(SurfaceFinishStandardPreference, (int)swUserPreferenceOption_e.swDetailingNoOptionSpecified);
             switch (standard)
             {
                 case 0:
