@@ -81,13 +81,13 @@ namespace DraveTra.QuaviRen
         public bool Init()
         {
             // setBackgroundColor4
-            var o = translate.DraveTraLib.GetSWXBackgroundColor();
+            var backgroundColor = translate.DraveTraLib.GetSWXBackgroundColor();
 
-            if (!(o == null))
+            if (!(backgroundColor == null))
             {
-                BackColor = (System.Drawing.Color)o;
+                BackColor = (System.Drawing.Color)backgroundColor;
 
-                dgvList.BackgroundColor = (System.Drawing.Color)o;
+                dgvList.BackgroundColor = (System.Drawing.Color)backgroundColor;
             }
 
             if (translate.ODBC.InitLanguage() == false)
@@ -381,9 +381,9 @@ namespace DraveTra.QuaviRen
 
             for (int i = 0; i <= translate.ODBC.ArrLNG_LayerLink.Count - 1; i++)
             {
-                var o = (object[])translate.ODBC.ArrLNG_LayerLink[i];
+                var link = (object[])translate.ODBC.ArrLNG_LayerLink[i];
 
-                if (o[0].ToString() == mainLanguage || o[0].ToString() == fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(4488) + mainLanguage)
+                if (link[0].ToString() == mainLanguage || link[0].ToString() == fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(4488) + mainLanguage)
                 {
                     layerLinked = true;
                 }
