@@ -542,26 +542,26 @@ namespace QuaneNo
         /// </summary>
         private void CheckExportReady(object sender, EventArgs e)
         {
-            var empty = string.Empty;
+            var message = string.Empty;
             if (MainDataGrid.Rows.Count == 0 && configGrid.Rows.Count == 0 && cutlistGrid.Rows.Count == 0)
             {
-                empty = "Select at least one tab to process.";
+                message = "Select at least one tab to process.";
             }
 
             if (MainPaneToggleMenuItem.Checked && ConfigPaneToggleMenuItem.Checked && CutlistToggleMenuItem.Checked)
             {
-                empty = "No comparing selected. Select at least one tab to compare.";
+                message = "No comparing selected. Select at least one tab to compare.";
             }
 
-            if (empty == "")
+            if (message == "")
             {
                 ExportToExcel(!MainPaneToggleMenuItem.Checked, !ConfigPaneToggleMenuItem.Checked, !CutlistToggleMenuItem.Checked);
                 return;
             }
 
             // The message box caption is built from the assembly's name and version.
-            var text = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name + " " + System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString();
-            MessageBox.Show(empty, text);
+            var caption = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name + " " + System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString();
+            MessageBox.Show(message, caption);
         }
 
         private void OnCheckExportClick(object sender, EventArgs e)
