@@ -387,13 +387,13 @@ namespace ZalreDor
                         {
                             var sPropName = names[j];
                             var sPropValue = "";
-                            var sPropValue2 = "";
+                            var sResolvedValue = "";
                             // Get4 is called with false so that cached values are read and nothing
                             // is rebuilt. The second out value is the evaluated (resolved) value,
                             // and that is the one shown in the grid.
-                            customProperties.Get4(sPropName, false, out sPropValue, out sPropValue2);
+                            customProperties.Get4(sPropName, false, out sPropValue, out sResolvedValue);
                             AddRowData(dataGridViewCustom, 0, sPropName);
-                            AddRowData(dataGridViewCustom, 1, sPropValue2);
+                            AddRowData(dataGridViewCustom, 1, sResolvedValue);
                         }
                     }
                     UpdateStatusText("");
