@@ -271,10 +271,10 @@ namespace QuaneNo
 						}
 						if (!Owner.CutlistToggleMenuItem.Checked)
 						{
-							foreach (string configurationName2 in file.ConfigNames)
+							foreach (string configurationName in file.ConfigNames)
 							{
 								ConfigNameFilter2 configFilter = new ConfigNameFilter2();
-								configFilter.Name = configurationName2;
+								configFilter.Name = configurationName;
 								// First throws if no configuration matches the name. The catch
 								// below then records the error, and any cut-list rows for this
 								// file from that point on are not added.
