@@ -24,25 +24,25 @@ namespace DraveTra.QuaneRa.Models
 			{
 				return 1;
 			}
-			IEnumerator<T> enumerator = x.GetEnumerator();
-			IEnumerator<T> enumerator2 = y.GetEnumerator();
+			IEnumerator<T> xItems = x.GetEnumerator();
+			IEnumerator<T> yItems = y.GetEnumerator();
 			// A shorter sequence that is a prefix of the longer one sorts first, so [1,2] comes
 			// before [1,2,3].
-			while (enumerator.MoveNext())
+			while (xItems.MoveNext())
 			{
-				if (!enumerator2.MoveNext())
+				if (!yItems.MoveNext())
 				{
 					return 1;
 				}
 				// Elements are compared as objects through the default comparer, so they must
 				// implement IComparable or this call throws.
-				int num = Comparer<object>.Default.Compare(enumerator.Current, enumerator2.Current);
-				if (num != 0)
+				int order = Comparer<object>.Default.Compare(xItems.Current, yItems.Current);
+				if (order != 0)
 				{
-					return num;
+					return order;
 				}
 			}
-			if (enumerator2.MoveNext())
+			if (yItems.MoveNext())
 			{
 				return -1;
 			}
