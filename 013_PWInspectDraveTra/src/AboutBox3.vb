@@ -1,5 +1,5 @@
 Imports PWInspect.DraveTra
-Namespace Global.OJrFRvgy0kG2jXqcGu
+Namespace PWInspect
     ''' <summary>
     ''' Controls and layout come from the designer half of this partial class.
     ''' </summary>

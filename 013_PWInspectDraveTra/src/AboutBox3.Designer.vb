@@ -1,7 +1,7 @@
 Imports PWInspect.DraveTra
 Imports OJrFRvgy0kG2jXqcGu.eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl
 
-Namespace Global.OJrFRvgy0kG2jXqcGu
+Namespace PWInspect
     <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
     Partial Class AboutBox3
         Inherits System.Windows.Forms.Form
