@@ -390,11 +390,11 @@ Namespace PWInspect
         Public Const DimPrefix As String = INSP_BLOCKNAME_PREFIX
         Public Const NoteNameSep As String = DESCRIPTION_MARK
         Public Const txtnonflat As String = Kernel.CAMdimXpert.REF_AS_CAPTION
-        Public Shared ReadOnly Property MSGTXTINVALIDINDEX As String = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.MSGTXTINVALIDINDEX
-        Public Shared ReadOnly Property TXTNOM As String = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.TXTNOM
-        Public Shared ReadOnly Property TXTTEXT As String = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.TXTTEXT
-        Public Shared ReadOnly Property TXTTEXT2 As String = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.TXTTEXT2
-        Public Shared ReadOnly Property TXTTOL As String = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.TXTTOL
-        Public Shared ReadOnly Property TXTTOL2 As String = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.TXTTOL2
+        Public Shared ReadOnly Property MSGTXTINVALIDINDEX As String = My.Resources.MSGTXTINVALIDINDEX
+        Public Shared ReadOnly Property TXTNOM As String = My.Resources.TXTNOM
+        Public Shared ReadOnly Property TXTTEXT As String = My.Resources.TXTTEXT
+        Public Shared ReadOnly Property TXTTEXT2 As String = My.Resources.TXTTEXT2
+        Public Shared ReadOnly Property TXTTOL As String = My.Resources.TXTTOL
+        Public Shared ReadOnly Property TXTTOL2 As String = My.Resources.TXTTOL2
     End Class
 End Namespace

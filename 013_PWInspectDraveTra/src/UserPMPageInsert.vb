@@ -145,7 +145,7 @@ Public Class UserPMPageInsert
 
 
         pmPage = swApp.CreatePropertyManagerPage(title + System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString + betaText, options, page, Errors)
-        pmPage.SetMessage3(vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.PMPINSERTCAPTION, 4, 1, "")
+        pmPage.SetMessage3(My.Resources.PMPINSERTCAPTION, 4, 1, "")
     End Sub
 
     Public Sub AddControls()
@@ -161,7 +161,7 @@ Public Class UserPMPageInsert
         ' start parameters
         controlID = groupID
 
-        pmGroup = pmPage.AddGroupBox(controlID, vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.PMPGROUP1INSERTCAPTION, CInt(options))
+        pmGroup = pmPage.AddGroupBox(controlID, My.Resources.PMPGROUP1INSERTCAPTION, CInt(options))
 
         ' view selection
 
@@ -171,7 +171,7 @@ Public Class UserPMPageInsert
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
 
 
-        pmpSelBoxDrawingViews = pmGroup.AddControl2(controlID, CShort(controlType), "", CShort(align), options, vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.PMPSELBOXDRAWINGVIEWSTIP)
+        pmpSelBoxDrawingViews = pmGroup.AddControl2(controlID, CShort(controlType), "", CShort(align), options, My.Resources.PMPSELBOXDRAWINGVIEWSTIP)
 
         If Not IsNothing(pmpSelBoxDrawingViews) Then
             ' These starting filters allow sheets. Show replaces them each time, based on the

@@ -105,7 +105,7 @@ ByVal displayDim As SolidWorks.Interop.sldworks.DisplayDimension) As Boolean
 				block.SetAttributeValue(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(16188), dimItem.GenTolClass)
 			Else
 				If m_oParent.Silent = False Then
-					SwApp.SendMsgToUser2(vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.MSGTXTINVALIDINDEX & indexText, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
+					SwApp.SendMsgToUser2(My.Resources.MSGTXTINVALIDINDEX & indexText, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
 				End If
 			End If
 		Else
@@ -251,9 +251,9 @@ ByVal tolFlag As Boolean)
 			' Schnittstelle für Dimensionsbezeichnungen fragen:
 			Dim dialog As New ps_dimtext
 			dialog.Text = title
-			dialog.Label1.Text = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.TXTNOM
-			dialog.Label2.Text = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.TXTTOL
-			dialog.Label3.Text = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.TXTTOL2
+			dialog.Label1.Text = My.Resources.TXTNOM
+			dialog.Label2.Text = My.Resources.TXTTOL
+			dialog.Label3.Text = My.Resources.TXTTOL2
 			dialog.TextBox1.Text = dimItem.Text
 			dialog.TextBox2.Text = dimItem.TolText
 			dialog.TextBox3.Text = dimItem.Tol2Text

@@ -378,7 +378,7 @@ Namespace PWInspect.Kernel
             End Sub
 
             Friend Sub UpdateStatus2()
-                Owner.ProgressForm.status2.Text = vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq.SBPANETEXTBEARBEITE & ViewName
+                Owner.ProgressForm.status2.Text = My.Resources.SBPANETEXTBEARBEITE & ViewName
             End Sub
         End Class
 

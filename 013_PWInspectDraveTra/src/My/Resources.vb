@@ -1,11 +1,11 @@
 Imports System
 
-Namespace Global.vICfpwJBQUSu40o11A
+Namespace My
     ''' <summary>
     ''' Resources the callers ask for that the generated class lacks; they are held under their
     ''' own names in the same resource file.
     ''' </summary>
-    Partial Friend Class UmdgB5S2FnpinCkQiq
+    Partial Friend Class Resources
         Friend Shared ReadOnly Property BetaPostfix() As String
             Get
                 Return ResourceManager.GetString("BetaPostfix", resourceCulture)
@@ -88,12 +88,5 @@ Namespace Global.vICfpwJBQUSu40o11A
         Friend Const PSFORM4 As String = "PspgMA32ti.PSFORM4.bmp"
         Friend Const PSFORM5 As String = "PspgMA32ti.PSFORM5.bmp"
         Friend Const PSFORM6 As String = "PspgMA32ti.PSFORM6.bmp"
-    End Class
-End Namespace
-
-Namespace My
-    ''' <summary>My.Resources is the add-in's one resource class.</summary>
-    Friend Class Resources
-        Inherits Global.vICfpwJBQUSu40o11A.UmdgB5S2FnpinCkQiq
     End Class
 End Namespace

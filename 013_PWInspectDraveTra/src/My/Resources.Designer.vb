@@ -4,14 +4,14 @@ Option Explicit On
 Imports PWInspect.DraveTra
 Imports System
 
-Namespace Global.vICfpwJBQUSu40o11A
+Namespace My
     
     '''<summary>
     '''  Eine stark typisierte Ressourcenklasse zum Suchen von lokalisierten Zeichenfolgen usw.
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
-    Friend Class UmdgB5S2FnpinCkQiq
+    Friend Class Resources
         
         Private Shared resourceMan As Global.System.Resources.ResourceManager
         
@@ -29,7 +29,7 @@ Namespace Global.vICfpwJBQUSu40o11A
         Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
-                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(0), GetType(UmdgB5S2FnpinCkQiq).Assembly)
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager(eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(0), GetType(Resources).Assembly)
                     resourceMan = temp
                 End If
                 Return resourceMan
