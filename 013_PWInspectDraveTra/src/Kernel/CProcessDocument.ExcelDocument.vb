@@ -4,9 +4,9 @@ Imports SolidWorks.Interop.swconst
 
 Namespace PWInspect.Kernel
 Partial Public Class CProcessDocument
-    Private pxUmUZMiX7 As SwAddin
-    Private FR1mMeWJGI As cQDAS
-    Private TEwmQf7gZg As Boolean               'zeigt an ob ein Datenübertrag (Bemaßung in Tabelle) durchgeführt wurde
+    Private m_StatusBarAddin As SwAddin
+    Private m_XmlExport As cQDAS
+    Private m_bDataTransferred As Boolean               'zeigt an ob ein Datenübertrag (Bemaßung in Tabelle) durchgeführt wurde
 
 
 #If OTHER_VARIANT Then
@@ -74,38 +74,38 @@ Private Sub StartExport()
 
         If rxGm5a1PSq().Excel Then
             excelDataSearch = CDlgOptionsFileformatDef.ResolveAll(w5YmbOeHSK(), rxGm5a1PSq().ExcelDataSearch, True)
-            qrCmF0pCJZ = New CExcelDocument(Me, rxGm5a1PSq().ExcelTemplate,
+            m_ExcelExport = New CExcelDocument(Me, rxGm5a1PSq().ExcelTemplate,
                                rxGm5a1PSq().SWDim, excelDataSearch, outputPath, exportOption,
                                rxGm5a1PSq().ExcelDialog, rxGm5a1PSq().ClearFields)
 
-            qrCmF0pCJZ.W3DWCa5lNU()
-            qrCmF0pCJZ.MxNW2snXqU(w5YmbOeHSK(), allSheetsSinglePlan, zRUmPEpVKa, Q6emnum2DN)
+            m_ExcelExport.W3DWCa5lNU()
+            m_ExcelExport.MxNW2snXqU(w5YmbOeHSK(), allSheetsSinglePlan, m_ExcelAnnotationIds, m_ExcelTestMethods)
         End If
 
         If rxGm5a1PSq().Access Then
             accessDataSearch = CDlgOptionsFileformatDef.ResolveAll(w5YmbOeHSK(), rxGm5a1PSq().AccessDataSearch, True)
-            eVVmBdfilr = New CProcessDocument.CWordDocument(Me, rxGm5a1PSq().AccessTemplate,
+            m_WordExport = New CProcessDocument.CWordDocument(Me, rxGm5a1PSq().AccessTemplate,
                                rxGm5a1PSq().SWDim, accessDataSearch, outputPath, exportOption,
                                rxGm5a1PSq().ExcelDialog, rxGm5a1PSq().ClearFields)
 
-            eVVmBdfilr.sb8WMdE4ii()
-            eVVmBdfilr.AMsWhd44Pw(w5YmbOeHSK(), allSheetsSinglePlan, uPEmrdN68a, xpnmz2qIoX)
+            m_WordExport.sb8WMdE4ii()
+            m_WordExport.AMsWhd44Pw(w5YmbOeHSK(), allSheetsSinglePlan, m_WordAnnotationIds, m_WordTestMethods)
         End If
 
         If rxGm5a1PSq().XML Then
             xmlDataSearch = CDlgOptionsFileformatDef.ResolveAll(w5YmbOeHSK(), rxGm5a1PSq().XMLDataSearch, True)
 
-            FR1mMeWJGI = New cQDAS(xmlDataSearch, outputPath)
+            m_XmlExport = New cQDAS(xmlDataSearch, outputPath)
         End If
 
-        TEwmQf7gZg = False
+        m_bDataTransferred = False
         doSelected = False
 
         ' With cs2tIW1bG5 set, the selected dimensions are used without asking. Otherwise the
-        ' dialog appears only when V3uTd3sN5h() is true and vRHmayl1l3 is False.
+        ' dialog appears only when V3uTd3sN5h() is true and m_bQuiet is False.
         If rxGm5a1PSq().cs2tIW1bG5 Then
             doSelected = True
-        ElseIf V3uTd3sN5h() And (TEwmQf7gZg = False) And (vRHmayl1l3 = False) Then
+        ElseIf V3uTd3sN5h() And (m_bDataTransferred = False) And (m_bQuiet = False) Then
             Dim dlgDoSelected As New DialogDoSelected
             If dlgDoSelected.ShowDialog = DialogResult.OK Then
                 doSelected = True
@@ -158,7 +158,7 @@ Private Sub StartExport()
         If rxGm5a1PSq().Excel Then
             If rxGm5a1PSq().cs2tIW1bG5 = False Then
                 Dim excelWindow As IntPtr
-                excelWindow = qrCmF0pCJZ.GetExcelWindow()
+                excelWindow = m_ExcelExport.GetExcelWindow()
                 ' FindWindow matches an Excel main window by its class name XLMAIN only. Zero
                 ' means none was found, and the focus is left unchanged.
                 If excelWindow <> IntPtr.Zero Then
@@ -177,17 +177,17 @@ Private Sub StartExport()
                 updatedCount = JExTjiOZDc(w5YmbOeHSK())
             End If
 
-            ' The warning appears only when vRHmayl1l3 is False and at least one item was counted.
-            If (vRHmayl1l3 = False) And (updatedCount > 0) Then
-                xJEm9HuqM4().SendMsgToUser2(ERRORUPDATEPROPINEXCEL & vbNewLine & qrCmF0pCJZ.ExportFileName, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
+            ' The warning appears only when m_bQuiet is False and at least one item was counted.
+            If (m_bQuiet = False) And (updatedCount > 0) Then
+                xJEm9HuqM4().SendMsgToUser2(ERRORUPDATEPROPINEXCEL & vbNewLine & m_ExcelExport.ExportFileName, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
             End If
 
             'Excel speichern
-            bExcelError = qrCmF0pCJZ.SaveWorkbook(ExcelPath_WBuffer)
+            bExcelError = m_ExcelExport.SaveWorkbook(ExcelPath_WBuffer)
 
             ' SaveWorkbook returns True on success, so this error box appears only after a failed
             ' save.
-            If (vRHmayl1l3 = False) AndAlso ((bExcelError = False) And (ExcelPath_WBuffer <> "")) Then
+            If (m_bQuiet = False) AndAlso ((bExcelError = False) And (ExcelPath_WBuffer <> "")) Then
                 xJEm9HuqM4().SendMsgToUser2(ERRORSAVEDOCUMENT & vbNewLine & ExcelPath_WBuffer, swMessageBoxIcon_e.swMbStop, swMessageBoxBtn_e.swMbOk)
             End If
 
@@ -196,7 +196,7 @@ Private Sub StartExport()
         If rxGm5a1PSq().Access Then
             If rxGm5a1PSq().cs2tIW1bG5 = False Then
                 Dim accessWindow As IntPtr
-                accessWindow = eVVmBdfilr.gLuWFVVP6S()
+                accessWindow = m_WordExport.gLuWFVVP6S()
                 If accessWindow <> IntPtr.Zero Then
                     CProcessDocument.CWordDocument.OaUW4Ziu8o(accessWindow)
                 End If
@@ -207,9 +207,9 @@ Private Sub StartExport()
 
             ' The Access save result reuses bExcelError, so the Excel result is no longer held
             ' after this line.
-            bExcelError = eVVmBdfilr.Fq9W83VUhV(AccessPath_WBuffer)
+            bExcelError = m_WordExport.Fq9W83VUhV(AccessPath_WBuffer)
 
-            If (vRHmayl1l3 = False) AndAlso ((bExcelError = False) And (AccessPath_WBuffer <> "")) Then
+            If (m_bQuiet = False) AndAlso ((bExcelError = False) And (AccessPath_WBuffer <> "")) Then
                 xJEm9HuqM4().SendMsgToUser2(ERRORSAVEDOCUMENT & vbNewLine & AccessPath_WBuffer, swMessageBoxIcon_e.swMbStop, swMessageBoxBtn_e.swMbOk)
             End If
 
@@ -222,25 +222,25 @@ Private Sub StartExport()
         PPPath_WBuffer = PPPath_WBuffer.Trim()
         PPPath_WBuffer = PPPath_WBuffer & " " & AccessPath_WBuffer
 
-        If IsNothing(pxUmUZMiX7) = False Then
-            pxUmUZMiX7.SBPane.Text = PPPath_WBuffer
+        If IsNothing(m_StatusBarAddin) = False Then
+            m_StatusBarAddin.SBPane.Text = PPPath_WBuffer
         End If
 
         'Objekte schließen
-        If IsNothing(qrCmF0pCJZ) = False Then
-            ' vRHmayl1l3 decides whether the workbook and Excel are closed without saving.
+        If IsNothing(m_ExcelExport) = False Then
+            ' m_bQuiet decides whether the workbook and Excel are closed without saving.
             ' Resetting the fields to Nothing means the next run creates new exporters.
-            qrCmF0pCJZ.CloseAll(vRHmayl1l3)
-            qrCmF0pCJZ = Nothing
+            m_ExcelExport.CloseAll(m_bQuiet)
+            m_ExcelExport = Nothing
         End If
 
-        If IsNothing(eVVmBdfilr) = False Then
-            eVVmBdfilr.rIfWKEdm6H(vRHmayl1l3)
-            eVVmBdfilr = Nothing
+        If IsNothing(m_WordExport) = False Then
+            m_WordExport.rIfWKEdm6H(m_bQuiet)
+            m_WordExport = Nothing
         End If
 
-        If IsNothing(FR1mMeWJGI) = False Then
-            FR1mMeWJGI = Nothing
+        If IsNothing(m_XmlExport) = False Then
+            m_XmlExport = Nothing
         End If
 
     End Sub

@@ -14,11 +14,11 @@ Partial Public Class CProcessDocument
 
 #Region " Eigenschaften "
 
-	Private eVVmBdfilr As CWordDocument
-	Private zRUmPEpVKa As Integer(,)
-	Private Q6emnum2DN As String(,)
-	Private uPEmrdN68a As Integer(,)
-	Private xpnmz2qIoX As String(,)
+	Private m_WordExport As CWordDocument
+	Private m_ExcelAnnotationIds As Integer(,)
+	Private m_ExcelTestMethods As String(,)
+	Private m_WordAnnotationIds As Integer(,)
+	Private m_WordTestMethods As String(,)
 
 #End Region
 
@@ -52,7 +52,7 @@ Partial Public Class CProcessDocument
 		Dim matchfound As String
 
 
-		WordDoc = eVVmBdfilr.WordDocument()		'get a variable pointing to the doc in memory for word
+		WordDoc = m_WordExport.WordDocument()		'get a variable pointing to the doc in memory for word
 		swModelDoc = ModelDoc				'get a variable to point to current sw doc
 		swCustPropMgr = swModelDoc.Extension.CustomPropertyManager("")			'get props for the current doc
 		objarray = swCustPropMgr.GetNames									'Belongs to SwCustPropMgr
@@ -330,10 +330,10 @@ Partial Public Class CProcessDocument
 		Dim sortedAnnotations As Dictionary(Of String, CAnnoData)
 
 		' Without a balloon style file, nothing is collected or changed. As everywhere in this
-		' function, user messages are shown only when vRHmayl1l3 is False.
+		' function, user messages are shown only when m_bQuiet is False.
 		bCorrectFileFound = cPruefsymbole.GetBalloonFilenameModel(m_OptionsModel.StyleFile, CType(m_OptionsModel.StyleType, BALLOONTYPE), StyleFile, StyleName, errMsg)
 		If (Not bCorrectFileFound) Then
-			If Not vRHmayl1l3 Then
+			If Not m_bQuiet Then
 				If Not String.IsNullOrEmpty(errMsg) Then
 					swApp.SendMsgToUser2(errMsg, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
 				Else
@@ -350,7 +350,7 @@ Partial Public Class CProcessDocument
 
 		mannos.CollectAnnotations(bLookOnlyInActSheet)
 		If mannos.Annotations.Count = 0 Then
-			If Not vRHmayl1l3 Then swApp.SendMsgToUser2("No annotation in active model. Nothing to do.", swMessageBoxIcon_e.swMbInformation, swMessageBoxBtn_e.swMbOk)
+			If Not m_bQuiet Then swApp.SendMsgToUser2("No annotation in active model. Nothing to do.", swMessageBoxIcon_e.swMbInformation, swMessageBoxBtn_e.swMbOk)
 			' True means nothing was processed.
 			Return True
 		End If
@@ -362,7 +362,7 @@ Partial Public Class CProcessDocument
 		If bDeleteOldBalloons Then
 			mannos.RemoveInvalidAnnotationsFromDict(False)
 			If mannos.Annotations.Count = 0 Then
-				If Not vRHmayl1l3 Then swApp.SendMsgToUser2("No annotation in active model. Nothing to do.", swMessageBoxIcon_e.swMbInformation, swMessageBoxBtn_e.swMbOk)
+				If Not m_bQuiet Then swApp.SendMsgToUser2("No annotation in active model. Nothing to do.", swMessageBoxIcon_e.swMbInformation, swMessageBoxBtn_e.swMbOk)
 				Return True
 			End If
 			mannos.SetIdValues()
@@ -371,7 +371,7 @@ Partial Public Class CProcessDocument
 		Else
 			mannos.RemoveInvalidAnnotationsFromDict(True)
 			If mannos.Annotations.Count = 0 Then
-				If Not vRHmayl1l3 Then swApp.SendMsgToUser2("Support list annotations are incorrect. Nothing to do.", swMessageBoxIcon_e.swMbInformation, swMessageBoxBtn_e.swMbOk)
+				If Not m_bQuiet Then swApp.SendMsgToUser2("Support list annotations are incorrect. Nothing to do.", swMessageBoxIcon_e.swMbInformation, swMessageBoxBtn_e.swMbOk)
 				Return True
 			End If
 			SetReferences(mannos.Annotations)
@@ -387,7 +387,7 @@ Partial Public Class CProcessDocument
 
 		' A failed MDS step only warns, and it stays silent when errMsg is empty.
 		If Not SortingWithMDS Then
-			If Not errMsg = String.Empty AndAlso Not vRHmayl1l3 Then swApp.SendMsgToUser2("Temporary data & error -> " & errMsg, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
+			If Not errMsg = String.Empty AndAlso Not m_bQuiet Then swApp.SendMsgToUser2("Temporary data & error -> " & errMsg, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
 		End If
 	End Function
 
@@ -416,13 +416,13 @@ Partial Public Class CProcessDocument
 	Private Sub SetReferences(d As Dictionary(Of String, CAnnoData))
 		If m_OptionsModel.ExportMDS Then
 			' Without loaded MDS arrays only the MDS step is skipped; the support-list step below still runs.
-			If Not IsNothing(zRUmPEpVKa) AndAlso Not IsNothing(Q6emnum2DN) Then
-				SetTestMethods(d, zRUmPEpVKa, Q6emnum2DN)
+			If Not IsNothing(m_ExcelAnnotationIds) AndAlso Not IsNothing(m_ExcelTestMethods) Then
+				SetTestMethods(d, m_ExcelAnnotationIds, m_ExcelTestMethods)
 			End If
 		End If
 
-		If m_OptionsModel.ExportSupportListReference AndAlso Not IsNothing(uPEmrdN68a) AndAlso Not IsNothing(xpnmz2qIoX) Then
-			SetTestMethods(d, uPEmrdN68a, xpnmz2qIoX)
+		If m_OptionsModel.ExportSupportListReference AndAlso Not IsNothing(m_WordAnnotationIds) AndAlso Not IsNothing(m_WordTestMethods) Then
+			SetTestMethods(d, m_WordAnnotationIds, m_WordTestMethods)
 		End If
 	End Sub
 	#End Region

@@ -15,8 +15,8 @@ Namespace PWInspect.Kernel
 Partial Public Class CProcessDocument
 
 #Region "Properties"
-    Private qrCmF0pCJZ As CExcelDocument
-    Private vRHmayl1l3 As Boolean
+    Private m_ExcelExport As CExcelDocument
+    Private m_bQuiet As Boolean
     Private dWk7AhsF6E As List(Of View)
 #End Region
 
@@ -32,8 +32,8 @@ Partial Public Class CProcessDocument
         Dim swModel As ModelDoc2
         Dim docPropMgr As CustomPropertyManager
         Dim docPropNames() As Object
-        Dim oExcelWorksheet As Excel.Worksheet = qrCmF0pCJZ.pWGWHgwXkb
-        Dim oExcelWorkbook As Excel.Workbook = qrCmF0pCJZ.EfkWtxvVHv
+        Dim oExcelWorksheet As Excel.Worksheet = m_ExcelExport.pWGWHgwXkb
+        Dim oExcelWorkbook As Excel.Workbook = m_ExcelExport.EfkWtxvVHv
         Dim modelPropNames() As Object = Nothing
         Dim configPropNames As Object = Nothing
         Dim refModel As ModelDoc2
@@ -191,7 +191,7 @@ Partial Public Class CProcessDocument
     End Function
 
     ''' <summary>
-    ''' When vRHmayl1l3 is set, no message is shown to the user; only the return value reports the
+    ''' When m_bQuiet is set, no message is shown to the user; only the return value reports the
     ''' outcome.
     ''' </summary>
     Private Function TauscheBemassungeninBalloons(ArrowWasMoved As Boolean, PlusMinusFlag As Integer, OnlyWithGenuineType1 As Boolean, OnlyWithGenuineType2 As Boolean) As Boolean
@@ -201,7 +201,7 @@ Partial Public Class CProcessDocument
         Dim oldBalloonType As Integer = rxGm5a1PSq().SolidWorksBalloonType
         'The default values of balloonfilename and arrowfilename will be returned by reference
         If Not cPruefsymbole.GetBalloonFilename(oldDocType, oldBalloonType, BalloonName, ArrowName, eErrorMessage) Then
-            If Not vRHmayl1l3 Then
+            If Not m_bQuiet Then
                 If Not String.IsNullOrEmpty(eErrorMessage) Then
                     xJEm9HuqM4().SendMsgToUser2(eErrorMessage, eMsg.iError, eMsgSymbol.iBmpError)
                 Else
@@ -218,7 +218,7 @@ Partial Public Class CProcessDocument
         ' A drawing with no suitable balloons returns True, so it counts as done rather than
         ' failed, and only a warning is shown.
         If mDrawingAnnotations.SymbolBlocks.Count = 0 Then
-            If Not vRHmayl1l3 Then
+            If Not m_bQuiet Then
                 xJEm9HuqM4().SendMsgToUser2("In der Zeichnung befinden sich keine Balloons, die das Hochstellen von Bemaßungen erlauben.", eMsg.iWarning, eMsgSymbol.iBmpError)
             End If
             Return True
@@ -227,13 +227,13 @@ Partial Public Class CProcessDocument
         ' Without a usable raster column (PosRasterCol below 1), sorting falls back to raster
         ' positions even when the option is off.
         If Not useRasterPosition Then
-            If qrCmF0pCJZ.wIBW3Qa0FR().PosRasterCol < 1 Then useRasterPosition = True
+            If m_ExcelExport.wIBW3Qa0FR().PosRasterCol < 1 Then useRasterPosition = True
         End If
         mDrawingAnnotations.SortSymbolBlocks(rxGm5a1PSq().NumberHorizontal, useRasterPosition)
         'Compare old and new size of symbol areas
         If Not Je0TOKv9Ld(mDrawingAnnotations.ColumnData, mDrawingAnnotations.ReferencedDocumentData, eErrorMessage) Then
             If Not (eErrorMessage = String.Empty) Then
-                If Not vRHmayl1l3 Then
+                If Not m_bQuiet Then
                     xJEm9HuqM4().SendMsgToUser2("Beim Vergleichen der Größe der Symbolbereiche in Balloons und Stückliste sind Fehler aufgetretenFehlermeldung: " & eErrorMessage, eMsg.iError, eMsgSymbol.iBmpError)
                 End If
             End If
@@ -250,8 +250,8 @@ Partial Public Class CProcessDocument
         Dim lCountNotFound As Integer = 0
         Dim docPropMgr As CustomPropertyManager
         Dim docPropNames() As Object
-        Dim oExcelWorksheet As Excel.Worksheet = qrCmF0pCJZ.pWGWHgwXkb()
-        Dim oExcelWorkbook As Excel.Workbook = qrCmF0pCJZ.EfkWtxvVHv()
+        Dim oExcelWorksheet As Excel.Worksheet = m_ExcelExport.pWGWHgwXkb()
+        Dim oExcelWorkbook As Excel.Workbook = m_ExcelExport.EfkWtxvVHv()
         docPropMgr = swModel.Extension.CustomPropertyManager("")
         docPropNames = docPropMgr.GetNames
         Dim SheetNames As Object = oExcelWorkbook.Names
