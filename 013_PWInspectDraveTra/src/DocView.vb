@@ -22,11 +22,11 @@ Namespace PWInspect
         End Function
         ''' <summary>
         ''' After every redraw with auto-align on, calls AlignPSAnnotation with Nothing instead of a
-        ''' specific note, and only for document type 6.
+        ''' specific note, and only for assemblies and drawings.
         ''' </summary>
         Public Function ModelView_GraphicsRenderPostNotify() As Integer
             If userAddin.AutoAlignAllSymbols = True Then
-                If Kernel.cPruefsymbole.IsValidDocumentType(userAddin.SwApp, CType(6, SolidWorks.Interop.swconst.swDocTemplateTypes_e)) = True Then
+                If Kernel.cPruefsymbole.IsValidDocumentType(userAddin.SwApp, SolidWorks.Interop.swconst.swDocTemplateTypes_e.swDocTemplateTypeASSEMBLY Or SolidWorks.Interop.swconst.swDocTemplateTypes_e.swDocTemplateTypeDRAWING) = True Then
                     userAddin.pruefsym.AlignPSAnnotation(Nothing)
                 End If
             End If

@@ -98,7 +98,7 @@ Public Class PMPageHandlerInsert
                 Next
             Else
                 ' Tell the user and set the cursor to the selection list after the ErrorBeep.
-                swApp.SendMsgToUser2("Bitte eine Zeichnungsansicht in der Liste auswählen!", 2, 2)
+                swApp.SendMsgToUser2("Bitte eine Zeichnungsansicht in der Liste auswählen!", swMessageBoxIcon_e.swMbInformation, swMessageBoxBtn_e.swMbOk)
                 ' Focus goes back to the selection box so the user can pick a view right away.
                 addin.getppageInsert.pmpSelBoxDrawingViews.SetSelectionFocus()
                 ' Raising an error out of OnClose makes SolidWorks keep the page open. bCheck

@@ -114,7 +114,7 @@ Partial Public Class CDrawingAnnotations
                                     swSBInst.SetAttributeValue(PARAM_X_INDEX, nSbIndex.ToString)
                                 Else
                                     If Not (m_oParent.Silent) Then
-                                        SwApp().SendMsgToUser2(MSGTXTINVALIDINDEX & sSbIndex, 1, 2)
+                                        SwApp().SendMsgToUser2(MSGTXTINVALIDINDEX & sSbIndex, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
                                     End If
                                 End If
                             End If    'kein anhaengen ole gewaehlt
@@ -273,7 +273,7 @@ Partial Public Class CDrawingAnnotations
                     End If
                 Else
                     If Not (m_oParent.Silent) Then
-                        SwApp().SendMsgToUser2(MSGTXTINVALIDINDEX & sSbIndex, 1, 2)
+                        SwApp().SendMsgToUser2(MSGTXTINVALIDINDEX & sSbIndex, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
                     End If
                 End If
             End If    'kein anhaengen ole gewaehlt

@@ -49,9 +49,9 @@ Namespace PWInspect.Kernel
             If IsNothing(oModelDoc) Then
                 Throw New System.Exception(edit_strings.s15470)
             End If
-            ' Only document type 3 passes. The assignment of the same object to a DrawingDoc field
+            ' Only a drawing passes. The assignment of the same object to a DrawingDoc field
             ' below relies on this check.
-            If oModelDoc.GetType <> 3 Then
+            If oModelDoc.GetType <> swDocumentTypes_e.swDocDRAWING Then
                 Throw New System.Exception(edit_strings.s15628)
             End If
             If IsNothing(oOptions) Then

@@ -322,9 +322,9 @@ Partial Public Class CProcessDocument
 
         Dim l_bIsAngularDimension As Boolean
 
-        ' A Type2 of 3 or a double-angular parameter is enough to count as angular. Either
+        ' An angular Type2 or a double-angular parameter is enough to count as angular. Either
         ' condition alone sets the flag.
-        If (l_swDimType = 3) _
+        If (l_swDimType = swDimensionType_e.swAngularDimension) _
             Or (l_swParam = swDimensionParamType_e.swDimensionParamTypeDoubleAngular) Then
             l_bIsAngularDimension = True
         Else

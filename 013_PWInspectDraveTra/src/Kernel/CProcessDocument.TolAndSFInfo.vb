@@ -45,7 +45,7 @@ Partial Public Class CProcessDocument
         SFItemx.TolType = ""
         Dim SFType As Integer = swsubSF.GetSymbol()
         Select Case SFType
-            Case 0, 1, 2
+            Case swSFSymType_e.swSFBasic, swSFSymType_e.swSFMachining_Req, swSFSymType_e.swSFDont_Machine
                 SFItemx.TolType = SFarray(SFType, 0)
                 SFItemx.Text = SFarray(SFType, langindex)
                 SFItemx.SFGERText = SFarray(SFType, 0)
@@ -62,7 +62,7 @@ Partial Public Class CProcessDocument
                     SFItemx.SFENText = SFItemx.SFENText + SFarray(10, 1)
                 End If
 
-            Case 7, 8
+            Case swSFSymType_e.swSFJIS_No_Machining, swSFSymType_e.swSFJIS_Basic
                 ' Text takes column 0 here whatever langindex is. The texture code from
                 ' GetSymbolSurfaceTexture is then used as a row of SFarray, so it must be a valid
                 ' row index.
@@ -72,7 +72,7 @@ Partial Public Class CProcessDocument
                 SFItemx.Text = SFItemx.Text + ";" + SFarray(l, langindex)
                 SFItemx.SFGERText = SFarray(SFType, 0) + ";" + SFarray(l, 0)
                 SFItemx.SFENText = SFarray(SFType, 1) + ";" + SFarray(l, 1)
-            Case 9
+            Case swSFSymType_e.swSFJIS_Machining_Req
                 SFItemx.Text = SFarray(SFType, langindex)
                 SFItemx.SFGERText = SFarray(SFType, 0)
                 SFItemx.SFENText = SFarray(SFType, 1)

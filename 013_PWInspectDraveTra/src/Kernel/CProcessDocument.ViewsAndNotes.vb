@@ -350,7 +350,7 @@ Partial Public Class CProcessDocument
         If vDimID = "" Then
             GetViewName = aView.GetName2
             If bQuiet = False Then
-                swApp().SendMsgToUser2(MSGPROBLEMNAMESECVIEW1 & GetViewName & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(17868) & MSGPROBLEMNAMESECVIEW2, 1, 2)
+                swApp().SendMsgToUser2(MSGPROBLEMNAMESECVIEW1 & GetViewName & eFrw0JOVbXQG4CL1bZ.InkbEalxueDEbNHBMl.scCoipmaqr(17868) & MSGPROBLEMNAMESECVIEW2, swMessageBoxIcon_e.swMbWarning, swMessageBoxBtn_e.swMbOk)
             End If
         Else
             ' Keeps the text after the last separator. For an ID of the form "A<sep>B" the result

@@ -310,9 +310,9 @@ Namespace PWInspect.Kernel
 							' Drops the end-of-cell marker so the stored text holds only the cell
 							' content.
 							range1.MoveEnd(Word.WdUnits.wdCharacter, -1)
-							' Only document type 3 is handled as a drawing. The DirectCast to
+							' Only a drawing document is handled as a drawing. The DirectCast to
 							' DrawingDoc depends on this check.
-							If (nType = 3) Then
+							If (nType = swconst.swDocumentTypes_e.swDocDRAWING) Then
 								CProcessDocument.StoreTestMethod(DirectCast(oModelDoc, DrawingDoc), bMerge, sOld, range1.Text)
 							End If
 							aOldPosition((j - Me.m_HeaderRowIndex), 0) = CInt(sOld)
@@ -345,7 +345,7 @@ Namespace PWInspect.Kernel
 						bCleared = True
 					Next
 				End If
-				If (nType = 3) Then
+				If (nType = swconst.swDocumentTypes_e.swDocDRAWING) Then
 					Dim drawing As DrawingDoc = DirectCast(oModelDoc, DrawingDoc)
 					iLastRow = Me.SearchLastRowIndex
 					Dim k As Integer = 1

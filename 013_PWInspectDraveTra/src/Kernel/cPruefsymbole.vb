@@ -1172,7 +1172,7 @@ Namespace PWInspect.Kernel
             ' is later appended after DESCRIPTION_MARK to form a qualified name.
             While (Not swView Is Nothing)
 
-                If swView.Type = 2 Then
+                If swView.Type = swDrawingViewTypes_e.swDrawingSectionView Then
                     sTemp = swView.GetUniqueName
                 Else
                     sTemp = swView.GetName2
@@ -1740,7 +1740,7 @@ Namespace PWInspect.Kernel
 
             While (Not swView Is Nothing)
 
-                If swView.Type = 2 Then
+                If swView.Type = swDrawingViewTypes_e.swDrawingSectionView Then
                     sTemp = swView.GetUniqueName
                 Else
                     sTemp = swView.GetName2
