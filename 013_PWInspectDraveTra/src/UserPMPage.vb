@@ -1051,10 +1051,10 @@ Public Class UserPMPage
     ''' </summary>
     Public Sub AddControls()
 
-        Dim nheight As Integer
-        Dim nWidth As Integer
-        Dim nZeroBasedLncolumn As Integer
-        Dim nLineNumber As Integer
+        Dim groupOptions As Integer
+        Dim options As Integer
+        Dim align As Integer
+        Dim controlType As Integer
         Dim swPPControl As SolidWorks.Interop.sldworks.PropertyManagerPageControl
 
         Dim myAssembly As Assembly
@@ -1066,76 +1066,76 @@ Public Class UserPMPage
         sBmpFile1 = myBitmapHandler.CreateFileFromResourceBitmap("DraveTraBullet.bmp", myAssembly)
 
         'Add groups
-        nheight = 12
-        ' AddGroupBox takes group options here, not a size. 12 is visible plus expanded (4 + 8),
+        groupOptions = 12
+        ' 12 is visible plus expanded (4 + 8),
         ' so only the sheet and element groups open expanded. 4 is visible only, so every later
         ' group starts collapsed.
-        m_GroupSheets = CType(m_pmpage.AddGroupBox(PMPGROUP0ID, VersionEA.PMPGROUP0CAPTION, nheight), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
+        m_GroupSheets = CType(m_pmpage.AddGroupBox(PMPGROUP0ID, VersionEA.PMPGROUP0CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
-        nheight = 12
-        m_GroupElements = CType(m_pmpage.AddGroupBox(PMPGROUP1ID, VersionEA.PMPGROUP1CAPTION, nheight), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
+        groupOptions = 12
+        m_GroupElements = CType(m_pmpage.AddGroupBox(PMPGROUP1ID, VersionEA.PMPGROUP1CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
-        nheight = 4
-        Me.m_GroupAsk = CType(m_pmpage.AddGroupBox(PMPGROUP2ID, VersionEA.PMPGROUP2CAPTION, nheight), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
+        groupOptions = 4
+        Me.m_GroupAsk = CType(m_pmpage.AddGroupBox(PMPGROUP2ID, VersionEA.PMPGROUP2CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
-        nheight = 4
-        Me.m_GroupGenTol = CType(m_pmpage.AddGroupBox(PMPGROUP3ID, VersionEA.PMPGROUP3CAPTION, nheight), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
+        groupOptions = 4
+        Me.m_GroupGenTol = CType(m_pmpage.AddGroupBox(PMPGROUP3ID, VersionEA.PMPGROUP3CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
         'export
-        nheight = 4
-        Me.m_GroupExport = CType(m_pmpage.AddGroupBox(PMPGROUP4ID, VersionEA.PMPGROUP4CAPTION, nheight), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
+        groupOptions = 4
+        Me.m_GroupExport = CType(m_pmpage.AddGroupBox(PMPGROUP4ID, VersionEA.PMPGROUP4CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
         'sort buttons
-        nheight = 4
-        Me.m_GroupSort = CType(m_pmpage.AddGroupBox(PMPGROUP5ID, VersionEA.PMPGROUP5CAPTION, nheight), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
+        groupOptions = 4
+        Me.m_GroupSort = CType(m_pmpage.AddGroupBox(PMPGROUP5ID, VersionEA.PMPGROUP5CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
-        nheight = 4
-        Me.m_GroupLayer = CType(m_pmpage.AddGroupBox(PMPGROUP6ID, VersionEA.PMPGROUP6CAPTION, nheight), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
+        groupOptions = 4
+        Me.m_GroupLayer = CType(m_pmpage.AddGroupBox(PMPGROUP6ID, VersionEA.PMPGROUP6CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
-        nheight = 4
-        Me.m_GroupBalloonForm = CType(m_pmpage.AddGroupBox(PMPGROUP7ID, VersionEA.PMPGROUP7CAPTION, nheight), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
+        groupOptions = 4
+        Me.m_GroupBalloonForm = CType(m_pmpage.AddGroupBox(PMPGROUP7ID, VersionEA.PMPGROUP7CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
-        nheight = 4
-        Me.m_GroupAlign = CType(m_pmpage.AddGroupBox(PMPGROUP8ID, VersionEA.PMPGROUP8CAPTION, nheight), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
+        groupOptions = 4
+        Me.m_GroupAlign = CType(m_pmpage.AddGroupBox(PMPGROUP8ID, VersionEA.PMPGROUP8CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
-        nheight = 4
-        Me.m_GroupOutputFolder = CType(m_pmpage.AddGroupBox(PMPGROUP9ID, VersionEA.PMPGROUP9CAPTION, nheight), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
+        groupOptions = 4
+        Me.m_GroupOutputFolder = CType(m_pmpage.AddGroupBox(PMPGROUP9ID, VersionEA.PMPGROUP9CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
         ' AddControl2 takes these arguments in order: control ID, control type, caption, left
         ' alignment, options, tooltip. Alignment 1 is the left edge, 2 an indent and 3 a double
         ' indent. Options are bit flags: 1 visible, 2 enabled, 4 small gap above. So 3 means
         ' visible and enabled, and 7 adds the gap.
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        Me.pmpCheckAllSheets = CType(m_GroupSheets.AddControl2(Me.pmpCheckAllSheetsID, CShort(nLineNumber), VersionEA.PMPCHECKALLSHEETSCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKALLSHEETSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        Me.pmpCheckAllSheets = CType(m_GroupSheets.AddControl2(Me.pmpCheckAllSheetsID, CShort(controlType), VersionEA.PMPCHECKALLSHEETSCAPTION, CShort(align), options, VersionEA.PMPCHECKALLSHEETSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
-        nZeroBasedLncolumn = 2
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
+        align = 2
+        options = 3
         ' Alignment 2 indents both plan options under the all-sheets checkbox.
-        Me.pmpOptAllSheetsSingleInspectionplan = CType(m_GroupSheets.AddControl2(Me.pmpOptAllSheetsSingleInspectionplanID, CShort(nLineNumber), VersionEA.PMPCHECKALLSHEETSSINGLEINSPECTIONPLANCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKALLSHEETSSINGLEINSPECTIONPLANTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
+        Me.pmpOptAllSheetsSingleInspectionplan = CType(m_GroupSheets.AddControl2(Me.pmpOptAllSheetsSingleInspectionplanID, CShort(controlType), VersionEA.PMPCHECKALLSHEETSSINGLEINSPECTIONPLANCAPTION, CShort(align), options, VersionEA.PMPCHECKALLSHEETSSINGLEINSPECTIONPLANTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
         If (Not IsNothing(pmpOptAllSheetsSingleInspectionplan)) Then
             ' Option style 1 starts a new radio group. Options added after it, up to the next
             ' option with style 1, behave as one mutually exclusive set.
             pmpOptAllSheetsSingleInspectionplan.Style = 1
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
-        nZeroBasedLncolumn = 2
-        nWidth = 3
-        Me.pmpOptAllSheetsSeveralInspectionplans = CType(m_GroupSheets.AddControl2(Me.pmpOptAllSheetsSeveralInspectionplansID, CShort(nLineNumber), VersionEA.PMPCHECKALLSHEETSSEVERALINSPECTIONPLANSCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKALLSHEETSSEVERALINSPECTIONPLANSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
+        align = 2
+        options = 3
+        Me.pmpOptAllSheetsSeveralInspectionplans = CType(m_GroupSheets.AddControl2(Me.pmpOptAllSheetsSeveralInspectionplansID, CShort(controlType), VersionEA.PMPCHECKALLSHEETSSEVERALINSPECTIONPLANSCAPTION, CShort(align), options, VersionEA.PMPCHECKALLSHEETSSEVERALINSPECTIONPLANSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 7
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 7
         ' Options 7 adds a small gap above this checkbox, setting it apart from the plan options.
-        Me.pmpOptFindElementsOnSheet = m_GroupSheets.AddControl2(Me.pmpOptFindElementsOnSheetID, nLineNumber, VersionEA.PMPOPTFINDELEMENTSONSHEET, nZeroBasedLncolumn, nWidth, VersionEA.PMPOPTFINDELEMENTSONSHEETTIP)
+        Me.pmpOptFindElementsOnSheet = m_GroupSheets.AddControl2(Me.pmpOptFindElementsOnSheetID, controlType, VersionEA.PMPOPTFINDELEMENTSONSHEET, align, options, VersionEA.PMPOPTFINDELEMENTSONSHEETTIP)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        Me.pmpCheckProcessViews = m_GroupSheets.AddControl2(Me.pmpCheckProcessViewsID, nLineNumber, VersionEA.PMPCHECKPROCESSVIEWS, nZeroBasedLncolumn, nWidth, VersionEA.PMPCHECKPROCESSVIEWSTIP)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        Me.pmpCheckProcessViews = m_GroupSheets.AddControl2(Me.pmpCheckProcessViewsID, controlType, VersionEA.PMPCHECKPROCESSVIEWS, align, options, VersionEA.PMPCHECKPROCESSVIEWSTIP)
 
 
         Dim sEditFormat As String
@@ -1156,22 +1156,22 @@ Public Class UserPMPage
         ' right after it and belongs to that row.
         AddElementControls(pmpCheckBem, pmpCheckBemID, VersionEA.PMPCHECKBEMCAPTION, VersionEA.PMPCHECKBEMTIP, pmpTextBoxDimFormat, Me.pmpTextBoxDimFormatID, "", VersionEA.PMPTEXTBEMTIP, pmpBButtonBemFormatEdit, Me.pmpBButtonBemFormateditID, "", VersionEA.PMPEDITBEMTIP, sEditFormat, Me.pmpBitmapBem, pmpBitmapBemID, "", "", sBmpFile1, 0, False)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 2
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 2
+        options = 3
         ' Indented under the dimension row. Show enables it only while dimensions are enabled.
-        pmpCheckInspection = CType(Me.m_GroupElements.AddControl2(pmpCheckInspectionID, nLineNumber, VersionEA.PMPCHECKINSPECTIONCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKINSPECTIONTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        pmpCheckInspection = CType(Me.m_GroupElements.AddControl2(pmpCheckInspectionID, controlType, VersionEA.PMPCHECKINSPECTIONCAPTION, CShort(align), options, VersionEA.PMPCHECKINSPECTIONTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
         ' Rows use slots 0, 6, 9, 15 and so on, so each later row sits 60 further along.
         AddElementControls(pmpCheckGTOL, pmpCheckGTOLID, VersionEA.PMPCHECKGTOLCAPTION, VersionEA.PMPCHECKGTOLTIP, pmpTextBoxGTOLFormat, Me.pmpTextBoxGTOLFormatID, "", VersionEA.PMPGTOLTEXTTIP, pmpBButtonGTOLFormatEdit, Me.pmpBButtonGTOLFormatEditID, "", VersionEA.PMPEDITGTOLTIP, sEditFormat, Me.pmpBitmapGTOL, pmpBitmapGTOLID, "", "", sBmpFile1, 6, True)
         AddElementControls(pmpCheckText, pmpCheckTextID, VersionEA.PMPCHECKTEXTCAPTION, VersionEA.PMPCHECKTEXTTIP, pmpTextBoxTextFormat, Me.pmpTextBoxTextFormatID, "", VersionEA.PMPTEXTTEXTTIP, pmpBButtonTextFormatEdit, Me.pmpBButtonTextFormatEditID, "", VersionEA.PMPEDITTEXTTIP, sEditFormat, Me.pmpBitmapText, pmpBitmapTextID, "", "", sBmpFile1, 9, False)
 
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 2
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 2
+        options = 3
         ' Indented under the text row. Show enables it only while text is enabled.
-        pmpCheckIgnoreDrivenNotes = CType(Me.m_GroupElements.AddControl2(pmpCheckIgnoreDrivenNotesID, nLineNumber, VersionEA.PMPCHECKIGNOREDRIVENNOTES, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKIGNOREDRIVENNOTESTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        pmpCheckIgnoreDrivenNotes = CType(Me.m_GroupElements.AddControl2(pmpCheckIgnoreDrivenNotesID, controlType, VersionEA.PMPCHECKIGNOREDRIVENNOTES, CShort(align), options, VersionEA.PMPCHECKIGNOREDRIVENNOTESTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
         AddElementControls(pmpCheckFinish, pmpCheckFinishID, VersionEA.PMPCHECKFINISHCAPTION, VersionEA.PMPCHECKFINISHTIP, pmpTextBoxFinishFormat, Me.pmpTextBoxFinishFormatID, "", VersionEA.PMPTEXTFINISHTIP, pmpBButtonFinishFormatEdit, Me.pmpBButtonFinishFormatEditID, "", VersionEA.PMPEDITFINISHTIP, sEditFormat, Me.pmpBitmapFinish, pmpBitmapFinishID, "", "", sBmpFile1, 15, True)
         AddElementControls(pmpCheckDatum, pmpCheckDatumID, VersionEA.PMPCHECKDATUMCAPTION, VersionEA.PMPCHECKDATUMTIP, pmpTextBoxDatumFormat, Me.pmpTextBoxDatumFormatID, "", VersionEA.PMPTEXTDATUMTIP, pmpBButtonDatumFormatEdit, Me.pmpBButtonDatumFormatEditID, "", VersionEA.PMPEDITDATUMTIP, sEditFormat, Me.pmpBitmapDatum, pmpBitmapDatumID, "", "", sBmpFile1, 18, True)
@@ -1181,307 +1181,307 @@ Public Class UserPMPage
         AddElementControls(pmpCheckBlock, pmpCheckBlockID, VersionEA.PMPCHECKBLOCKCAPTION, VersionEA.PMPCHECKBLOCKTIP, pmpTextBoxBlockFormat, Me.pmpTextBoxBlockFormatID, "", VersionEA.PMPTEXTBLOCKTIP, pmpBButtonBlockFormatEdit, Me.pmpBButtonBlockFormatEditID, "", VersionEA.PMPEDITBLOCKTIP, sEditFormat, Me.pmpBitmapBlock, pmpBitmapBlockID, "", "", sBmpFile1, 30, True)
         AddElementControls(pmpCheckHoletable, pmpCheckHoletableID, VersionEA.PMPCHECKHOLETABLECAPTION, VersionEA.PMPCHECKHOLETABLETIP, pmpTextBoxHoletableFormat, Me.pmpTextBoxHoletableFormatID, "", VersionEA.PMPTEXTHOLETABLESTIP, pmpBButtonHoletableFormatEdit, Me.pmpBButtonHoletableFormatEditID, "", VersionEA.PMPEDITHOLETABLETIP, sEditFormat, Me.pmpBitmapHoletable, pmpBitmapHoletableID, "", "", sBmpFile1, 33, False)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
         ' The ask checkboxes reuse the element captions and differ from them only in tooltip and
         ' ID.
-        pmpCheckBemAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckBemAskID, nLineNumber, VersionEA.PMPCHECKBEMCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKASKDIMTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpCheckGTOLAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckGTOLAskID, nLineNumber, VersionEA.PMPCHECKGTOLCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKASKGTOLTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpCheckTextAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckTextAskID, nLineNumber, VersionEA.PMPCHECKTEXTCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKASKTEXTTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpCheckFinishAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckFinishAskID, nLineNumber, VersionEA.PMPCHECKFINISHCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKASKSFTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpCheckDatumAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckDatumAskID, nLineNumber, VersionEA.PMPCHECKDATUMCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKASDATUMTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpCheckDatumTargetAsk = CType(Me.m_GroupAsk.AddControl2(Me.pmpCheckDatumTargetAskID, nLineNumber, VersionEA.PMPCHECKDATUMTARGETCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKASKDATUMTARGETTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpCheckWeldAsk = CType(Me.m_GroupAsk.AddControl2(Me.pmpCheckWeldAskID, nLineNumber, VersionEA.PMPCHECKWELDCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKASKWELDTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        pmpCheckBemAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckBemAskID, controlType, VersionEA.PMPCHECKBEMCAPTION, CShort(align), options, VersionEA.PMPCHECKASKDIMTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        pmpCheckGTOLAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckGTOLAskID, controlType, VersionEA.PMPCHECKGTOLCAPTION, CShort(align), options, VersionEA.PMPCHECKASKGTOLTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        pmpCheckTextAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckTextAskID, controlType, VersionEA.PMPCHECKTEXTCAPTION, CShort(align), options, VersionEA.PMPCHECKASKTEXTTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        pmpCheckFinishAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckFinishAskID, controlType, VersionEA.PMPCHECKFINISHCAPTION, CShort(align), options, VersionEA.PMPCHECKASKSFTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        pmpCheckDatumAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckDatumAskID, controlType, VersionEA.PMPCHECKDATUMCAPTION, CShort(align), options, VersionEA.PMPCHECKASDATUMTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        pmpCheckDatumTargetAsk = CType(Me.m_GroupAsk.AddControl2(Me.pmpCheckDatumTargetAskID, controlType, VersionEA.PMPCHECKDATUMTARGETCAPTION, CShort(align), options, VersionEA.PMPCHECKASKDATUMTARGETTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        pmpCheckWeldAsk = CType(Me.m_GroupAsk.AddControl2(Me.pmpCheckWeldAskID, controlType, VersionEA.PMPCHECKWELDCAPTION, CShort(align), options, VersionEA.PMPCHECKASKWELDTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpCheckOLEAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckOLEAskID, nLineNumber, VersionEA.PMPCHECKOLECAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKASKOLETIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpCheckBlockAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckBlockAskID, nLineNumber, VersionEA.PMPCHECKBLOCKCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKASKBLOCKTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpCheckHoletableAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckHoletableAskID, nLineNumber, VersionEA.PMPCHECKHOLETABLECAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKASKHOLETABLETIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        pmpCheckOLEAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckOLEAskID, controlType, VersionEA.PMPCHECKOLECAPTION, CShort(align), options, VersionEA.PMPCHECKASKOLETIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        pmpCheckBlockAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckBlockAskID, controlType, VersionEA.PMPCHECKBLOCKCAPTION, CShort(align), options, VersionEA.PMPCHECKASKBLOCKTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        pmpCheckHoletableAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckHoletableAskID, controlType, VersionEA.PMPCHECKHOLETABLECAPTION, CShort(align), options, VersionEA.PMPCHECKASKHOLETABLETIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpCheckUseGenTol = CType(m_GroupGenTol.AddControl2(pmpCheckUseGenTolID, nLineNumber, VersionEA.PMPCHECKUSEGENTOLCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKUSEGENTOLTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        pmpCheckUseGenTol = CType(m_GroupGenTol.AddControl2(pmpCheckUseGenTolID, controlType, VersionEA.PMPCHECKUSEGENTOLCAPTION, CShort(align), options, VersionEA.PMPCHECKUSEGENTOLTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
+        align = 1
+        options = 3
         ' Each tolerance type gets a label followed by two combos: the table, then its class.
-        Me.pmpLabelGenTolLin = CType(m_GroupGenTol.AddControl2(pmpLabelGenTolLinID, nLineNumber, VersionEA.PMPLABELGENTOLLIN, CShort(nZeroBasedLncolumn), nWidth, ""), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
+        Me.pmpLabelGenTolLin = CType(m_GroupGenTol.AddControl2(pmpLabelGenTolLinID, controlType, VersionEA.PMPLABELGENTOLLIN, CShort(align), options, ""), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
-        nZeroBasedLncolumn = 1
-        nWidth = 7
-        Me.pmpCBTolLin = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolLinID, CInt((nLineNumber)), VersionEA.PMPCBGENTOLLINCAPTION, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.PMPCBGENTOLLINTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
-        nZeroBasedLncolumn = 1
-        nWidth = 7
-        Me.pmpCBTolLinClass = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolLinClassID, CInt((nLineNumber)), VersionEA.PMPCBGENTOLLINCLASSCAPTION, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.PMPCBGENTOLLINTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        Me.pmpLabelGenTolRadChamfer = CType(m_GroupGenTol.AddControl2(pmpLabelGenTolRadChamferID, nLineNumber, VersionEA.PMPLABELGENTOLRADCHAMFER, CShort(nZeroBasedLncolumn), nWidth, ""), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
-        nZeroBasedLncolumn = 1
-        nWidth = 7
-        Me.pmpCBTolRadChamfer = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolRadChamferID, CInt((nLineNumber)), VersionEA.PMPCBGENTOLRADCHAMFERCAPTION, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.PMPCBGENTOLRADCHAMFERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
-        nZeroBasedLncolumn = 1
-        nWidth = 7
-        Me.pmpCBTolRadChamferClass = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolRadChamferClassID, CInt((nLineNumber)), VersionEA.PMPCBGENTOLRADCHAMFERCLASSCAPTION, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.PMPCBGENTOLRADCHAMFERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        Me.pmpLabelGenTolAngular = CType(m_GroupGenTol.AddControl2(pmpLabelGenTolAngularID, nLineNumber, VersionEA.PMPLABELGENTOLANGULAR, CShort(nZeroBasedLncolumn), nWidth, ""), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
-        nZeroBasedLncolumn = 1
-        nWidth = 7
-        Me.pmpCBTolAngular = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolAngularID, CInt((nLineNumber)), VersionEA.PMPCBGENTOLANGULARCAPTION, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.PMPCBGENTOLANGULARTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
-        nZeroBasedLncolumn = 1
-        nWidth = 7
-        Me.pmpCBTolAngularClass = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolAngularClassID, CInt((nLineNumber)), VersionEA.PMPCBGENTOLANGULARCLASSCAPTION, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.PMPCBGENTOLANGULARTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
+        align = 1
+        options = 7
+        Me.pmpCBTolLin = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolLinID, CInt((controlType)), VersionEA.PMPCBGENTOLLINCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLLINTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
+        align = 1
+        options = 7
+        Me.pmpCBTolLinClass = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolLinClassID, CInt((controlType)), VersionEA.PMPCBGENTOLLINCLASSCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLLINTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
+        align = 1
+        options = 3
+        Me.pmpLabelGenTolRadChamfer = CType(m_GroupGenTol.AddControl2(pmpLabelGenTolRadChamferID, controlType, VersionEA.PMPLABELGENTOLRADCHAMFER, CShort(align), options, ""), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
+        align = 1
+        options = 7
+        Me.pmpCBTolRadChamfer = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolRadChamferID, CInt((controlType)), VersionEA.PMPCBGENTOLRADCHAMFERCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLRADCHAMFERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
+        align = 1
+        options = 7
+        Me.pmpCBTolRadChamferClass = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolRadChamferClassID, CInt((controlType)), VersionEA.PMPCBGENTOLRADCHAMFERCLASSCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLRADCHAMFERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
+        align = 1
+        options = 3
+        Me.pmpLabelGenTolAngular = CType(m_GroupGenTol.AddControl2(pmpLabelGenTolAngularID, controlType, VersionEA.PMPLABELGENTOLANGULAR, CShort(align), options, ""), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
+        align = 1
+        options = 7
+        Me.pmpCBTolAngular = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolAngularID, CInt((controlType)), VersionEA.PMPCBGENTOLANGULARCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLANGULARTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
+        align = 1
+        options = 7
+        Me.pmpCBTolAngularClass = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolAngularClassID, CInt((controlType)), VersionEA.PMPCBGENTOLANGULARCLASSCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLANGULARTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
+        align = 1
+        options = 3
         ' Style 1 starts the POS column group. The raster option added next belongs to it.
-        pmpOptRowSortByPOSCol = CType(Me.m_GroupExport.AddControl2(Me.pmpOptRowSortByPOSColID, nLineNumber, VersionEA.PMPOptRowSortByPOSCol, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPOptRowSortByPOSColTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
+        pmpOptRowSortByPOSCol = CType(Me.m_GroupExport.AddControl2(Me.pmpOptRowSortByPOSColID, controlType, VersionEA.PMPOptRowSortByPOSCol, CShort(align), options, VersionEA.PMPOptRowSortByPOSColTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
         If (Not IsNothing(pmpOptRowSortByPOSCol)) Then
             pmpOptRowSortByPOSCol.Style = 1
         End If
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpOptRowSortByRasterPOSCol = CType(Me.m_GroupExport.AddControl2(pmpOptRowSortByRasterPOSColID, nLineNumber, VersionEA.PMPOptRowSortByRasterPOSCol, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPOptRowSortByRasterPOSColTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
+        align = 1
+        options = 3
+        pmpOptRowSortByRasterPOSCol = CType(Me.m_GroupExport.AddControl2(pmpOptRowSortByRasterPOSColID, controlType, VersionEA.PMPOptRowSortByRasterPOSCol, CShort(align), options, VersionEA.PMPOptRowSortByRasterPOSColTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Option) 'hier einrücken
-        nZeroBasedLncolumn = 2
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option) 'hier einrücken
+        align = 2
+        options = 3
         ' Needs style 1 of its own. Otherwise ascending and descending would join the POS column
         ' group, and choosing one would clear the other pair.
-        pmpOptRowSortAscending = CType(Me.m_GroupExport.AddControl2(pmpOptRowSortAscendingID, nLineNumber, VersionEA.PMPOptRowSortAscending, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPOptRowSortAscendingTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
+        pmpOptRowSortAscending = CType(Me.m_GroupExport.AddControl2(pmpOptRowSortAscendingID, controlType, VersionEA.PMPOptRowSortAscending, CShort(align), options, VersionEA.PMPOptRowSortAscendingTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
         If (Not IsNothing(pmpOptRowSortAscending)) Then
             pmpOptRowSortAscending.Style = 1
         End If
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Option) 'hier einrücken
-        nZeroBasedLncolumn = 2
-        nWidth = 3
-        pmpOptRowSortDescending = CType(Me.m_GroupExport.AddControl2(pmpOptRowSortDescendingID, nLineNumber, VersionEA.PMPOptRowSortDescending, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPOptRowSortDescendingTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option) 'hier einrücken
+        align = 2
+        options = 3
+        pmpOptRowSortDescending = CType(Me.m_GroupExport.AddControl2(pmpOptRowSortDescendingID, controlType, VersionEA.PMPOptRowSortDescending, CShort(align), options, VersionEA.PMPOptRowSortDescendingTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpCheckMaxExcelWordWindow = CType(Me.m_GroupExport.AddControl2(Me.pmpCheckMaxExcelWordWindowID, nLineNumber, VersionEA.PMPCHECKMAXEXCELWORDWINDOWCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKMAXEXCELWORDWINDOWTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        pmpCheckMaxExcelWordWindow = CType(Me.m_GroupExport.AddControl2(Me.pmpCheckMaxExcelWordWindowID, controlType, VersionEA.PMPCHECKMAXEXCELWORDWINDOWCAPTION, CShort(align), options, VersionEA.PMPCHECKMAXEXCELWORDWINDOWTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Bitmap)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Bitmap)
+        align = 1
+        options = 3
         ' Same bullet image as the element rows. A bitmap control that fails to create is skipped.
-        pmpBitmapXLS = CType(Me.m_GroupExport.AddControl(pmpBitmapXLSID, nLineNumber, "", nZeroBasedLncolumn, nWidth, ""), SolidWorks.Interop.sldworks.PropertyManagerPageBitmap)
+        pmpBitmapXLS = CType(Me.m_GroupExport.AddControl(pmpBitmapXLSID, controlType, "", align, options, ""), SolidWorks.Interop.sldworks.PropertyManagerPageBitmap)
         If Not (pmpBitmapXLS Is Nothing) Then
             m_bRet = pmpBitmapXLS.SetBitmapByName(sBmpFile1, "")
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpCheckUseXLS = CType(Me.m_GroupExport.AddControl2(pmpCheckUseXLSID, nLineNumber, VersionEA.PMPCHECKUSEXLSCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKUSEXLSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        pmpCheckUseXLS = CType(Me.m_GroupExport.AddControl2(pmpCheckUseXLSID, controlType, VersionEA.PMPCHECKUSEXLSCAPTION, CShort(align), options, VersionEA.PMPCHECKUSEXLSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpTextBoxPathXLS = CType(Me.m_GroupExport.AddControl2(pmpTextBoxPathXLSID, nLineNumber, "", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPTBXLSTEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
+        align = 1
+        options = 3
+        pmpTextBoxPathXLS = CType(Me.m_GroupExport.AddControl2(pmpTextBoxPathXLSID, controlType, "", CShort(align), options, VersionEA.PMPTBXLSTEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
-        nZeroBasedLncolumn = 2
-        nWidth = 3
-        pmpButtonPathXLStemplate = CType(Me.m_GroupExport.AddControl2(pmpButtonPathXLStemplateID, nLineNumber, VersionEA.PMPBTXLSTEMPLATECAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPBTXLSTEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
+        align = 2
+        options = 3
+        pmpButtonPathXLStemplate = CType(Me.m_GroupExport.AddControl2(pmpButtonPathXLStemplateID, controlType, VersionEA.PMPBTXLSTEMPLATECAPTION, CShort(align), options, VersionEA.PMPBTXLSTEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpTextBoxExcelExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(Me.pmpTextBoxExcelExportFilenameTemplateID, nLineNumber, "", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPTEXTBOXEXCELEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
+        align = 1
+        options = 3
+        pmpTextBoxExcelExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(Me.pmpTextBoxExcelExportFilenameTemplateID, controlType, "", CShort(align), options, VersionEA.PMPTEXTBOXEXCELEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
-        nZeroBasedLncolumn = 2
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
+        align = 2
+        options = 3
         ' The button caption comes from the QDAS caption text while the tooltip is the Excel one.
-        pmpButtonExcelExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(Me.pmpButtonExcelExportFilenameTemplateID, nLineNumber, VersionEA.PMPBUTTONQDASEXPORTFILENAMETEMPLATECAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPBUTTONEXCELEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
+        pmpButtonExcelExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(Me.pmpButtonExcelExportFilenameTemplateID, controlType, VersionEA.PMPBUTTONQDASEXPORTFILENAMETEMPLATECAPTION, CShort(align), options, VersionEA.PMPBUTTONEXCELEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
 
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Bitmap)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpBitmapWord = CType(Me.m_GroupExport.AddControl(pmpBitmapWordID, nLineNumber, "", nZeroBasedLncolumn, nWidth, ""), SolidWorks.Interop.sldworks.PropertyManagerPageBitmap)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Bitmap)
+        align = 1
+        options = 3
+        pmpBitmapWord = CType(Me.m_GroupExport.AddControl(pmpBitmapWordID, controlType, "", align, options, ""), SolidWorks.Interop.sldworks.PropertyManagerPageBitmap)
         If Not (pmpBitmapWord Is Nothing) Then
             m_bRet = pmpBitmapWord.SetBitmapByName(sBmpFile1, "")
         End If
 
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpCheckUseWord = CType(Me.m_GroupExport.AddControl2(pmpCheckUseWordID, nLineNumber, VersionEA.PMPCHECKUSWORDCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKUSWORDTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        pmpCheckUseWord = CType(Me.m_GroupExport.AddControl2(pmpCheckUseWordID, controlType, VersionEA.PMPCHECKUSWORDCAPTION, CShort(align), options, VersionEA.PMPCHECKUSWORDTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpTextBoxPathWord = CType(Me.m_GroupExport.AddControl2(pmpTextBoxPathWordID, nLineNumber, "", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPTBWORDPATHTIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
+        align = 1
+        options = 3
+        pmpTextBoxPathWord = CType(Me.m_GroupExport.AddControl2(pmpTextBoxPathWordID, controlType, "", CShort(align), options, VersionEA.PMPTBWORDPATHTIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
-        nZeroBasedLncolumn = 2
-        nWidth = 3
-        pmpButtonPathWordtemplate = CType(Me.m_GroupExport.AddControl2(pmpButtonPathWordtemplateID, nLineNumber, VersionEA.PMPBUTTONWORDPATHCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPBUTTONWORDPATHTIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
+        align = 2
+        options = 3
+        pmpButtonPathWordtemplate = CType(Me.m_GroupExport.AddControl2(pmpButtonPathWordtemplateID, controlType, VersionEA.PMPBUTTONWORDPATHCAPTION, CShort(align), options, VersionEA.PMPBUTTONWORDPATHTIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpTextBoxWordExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(Me.pmpTextBoxWordExportFilenameTemplateID, nLineNumber, "", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPTEXTBOXWORDEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
+        align = 1
+        options = 3
+        pmpTextBoxWordExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(Me.pmpTextBoxWordExportFilenameTemplateID, controlType, "", CShort(align), options, VersionEA.PMPTEXTBOXWORDEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
-        nZeroBasedLncolumn = 2
-        nWidth = 3
-        pmpButtonWordExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(Me.pmpButtonWordExportFilenameTemplateID, nLineNumber, VersionEA.PMPBUTTONQDASEXPORTFILENAMETEMPLATECAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPBUTTONWORDEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
+        align = 2
+        options = 3
+        pmpButtonWordExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(Me.pmpButtonWordExportFilenameTemplateID, controlType, VersionEA.PMPBUTTONQDASEXPORTFILENAMETEMPLATECAPTION, CShort(align), options, VersionEA.PMPBUTTONWORDEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
 
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Bitmap)
-        nZeroBasedLncolumn = 1
-        nWidth = 0
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Bitmap)
+        align = 1
+        options = 0
         ' Options 0 creates this bitmap and the QDAS controls below it neither visible nor
         ' enabled. Show still fills their text and sets Enabled from the QDAS export setting.
-        pmpBitmapQDAS = CType(Me.m_GroupExport.AddControl(pmpBitmapQDASID, nLineNumber, "", nZeroBasedLncolumn, nWidth, ""), SolidWorks.Interop.sldworks.PropertyManagerPageBitmap)
+        pmpBitmapQDAS = CType(Me.m_GroupExport.AddControl(pmpBitmapQDASID, controlType, "", align, options, ""), SolidWorks.Interop.sldworks.PropertyManagerPageBitmap)
         If Not (pmpBitmapQDAS Is Nothing) Then
             m_bRet = pmpBitmapQDAS.SetBitmapByName(sBmpFile1, "")
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 0
-        pmpCheckQDASExport = CType(Me.m_GroupExport.AddControl2(Me.pmpCheckQDASExportID, nLineNumber, VersionEA.PMPCHECKQDASEXPORTCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKQDASEXPORTTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 0
+        pmpCheckQDASExport = CType(Me.m_GroupExport.AddControl2(Me.pmpCheckQDASExportID, controlType, VersionEA.PMPCHECKQDASEXPORTCAPTION, CShort(align), options, VersionEA.PMPCHECKQDASEXPORTTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 0
-        pmpTextBoxQDASMapFile = CType(Me.m_GroupExport.AddControl2(Me.pmpTextBoxQDASMapFileID, nLineNumber, "", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPTEXTBOXQDASMAPFILETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
+        align = 1
+        options = 0
+        pmpTextBoxQDASMapFile = CType(Me.m_GroupExport.AddControl2(Me.pmpTextBoxQDASMapFileID, controlType, "", CShort(align), options, VersionEA.PMPTEXTBOXQDASMAPFILETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
-        nZeroBasedLncolumn = 2
-        nWidth = 0
-        pmpButtonQDASMapFile = CType(Me.m_GroupExport.AddControl2(Me.pmpButtonQDASMapFileID, nLineNumber, VersionEA.PMPBUTTONQDASMAPFILECAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPBUTTONQDASMAPFILETIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
+        align = 2
+        options = 0
+        pmpButtonQDASMapFile = CType(Me.m_GroupExport.AddControl2(Me.pmpButtonQDASMapFileID, controlType, VersionEA.PMPBUTTONQDASMAPFILECAPTION, CShort(align), options, VersionEA.PMPBUTTONQDASMAPFILETIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 0
-        pmpTextBoxQDASExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(pmpTextBoxQDASExportFilenameTemplateID, nLineNumber, "", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPTEXTBOXQDASEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
+        align = 1
+        options = 0
+        pmpTextBoxQDASExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(pmpTextBoxQDASExportFilenameTemplateID, controlType, "", CShort(align), options, VersionEA.PMPTEXTBOXQDASEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
 
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
-        nZeroBasedLncolumn = 2
-        nWidth = 0
-        pmpButtonQDASExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(pmpButtonQDASExportFilenameTemplateID, nLineNumber, VersionEA.PMPBUTTONQDASEXPORTFILENAMETEMPLATECAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPBUTTONQDASEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
+        align = 2
+        options = 0
+        pmpButtonQDASExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(pmpButtonQDASExportFilenameTemplateID, controlType, VersionEA.PMPBUTTONQDASEXPORTFILENAMETEMPLATECAPTION, CShort(align), options, VersionEA.PMPBUTTONQDASEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
 
         'sort buttons
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
-        nZeroBasedLncolumn = 2
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
+        align = 2
+        options = 3
         ' Style 1 keeps the three sort options apart from the option groups above. Each sort
         ' option shares its Left value with the bitmap button that shows the same sort mode.
-        pmpOptSortNo = CType(Me.m_GroupSort.AddControl2(pmpOptSortNoID, nLineNumber, VersionEA.PMPNOSORT, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPNOSORTTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
+        pmpOptSortNo = CType(Me.m_GroupSort.AddControl2(pmpOptSortNoID, controlType, VersionEA.PMPNOSORT, CShort(align), options, VersionEA.PMPNOSORTTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
         If Not (pmpOptSortNo Is Nothing) Then
             CType(pmpOptSortNo, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 45
             pmpOptSortNo.Style = 1
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_BitmapButton)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_BitmapButton)
+        align = 1
+        options = 3
         ' The bitmap button and the option for clockwise sort share Left 65. Row sort below uses
         ' 85 and keep-numbers 125 in the same way.
-        pmpBButtonSortClock = CType(Me.m_GroupSort.AddControl2(pmpBButtonSortClockID, nLineNumber, VersionEA.PMPSORTCLOCKWISE, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPSORTCLOCKWISETIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        pmpBButtonSortClock = CType(Me.m_GroupSort.AddControl2(pmpBButtonSortClockID, controlType, VersionEA.PMPSORTCLOCKWISE, CShort(align), options, VersionEA.PMPSORTCLOCKWISETIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonSortClock Is Nothing) Then
             m_bRet = pmpBButtonSortClock.SetBitmapsByName2(sSortClock, "")
             CType(pmpBButtonSortClock, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 65
         End If
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
-        nZeroBasedLncolumn = 2
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
+        align = 2
+        options = 3
 
-        pmpOptSortClock = CType(Me.m_GroupSort.AddControl2(Me.pmpOptSortClockID, CInt((nLineNumber)), VersionEA.PMPSORTCLOCKWISE, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.PMPSORTCLOCKWISETIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
+        pmpOptSortClock = CType(Me.m_GroupSort.AddControl2(Me.pmpOptSortClockID, CInt((controlType)), VersionEA.PMPSORTCLOCKWISE, CInt((align)), CInt((options)), VersionEA.PMPSORTCLOCKWISETIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
         If Not (pmpOptSortClock Is Nothing) Then
             CType(pmpOptSortClock, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 65
         End If
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_BitmapButton)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpBButtonSortRow = CType(Me.m_GroupSort.AddControl2(pmpBButtonSortRowID, nLineNumber, VersionEA.PMPSORTROWS, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPSORTROWSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_BitmapButton)
+        align = 1
+        options = 3
+        pmpBButtonSortRow = CType(Me.m_GroupSort.AddControl2(pmpBButtonSortRowID, controlType, VersionEA.PMPSORTROWS, CShort(align), options, VersionEA.PMPSORTROWSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonSortRow Is Nothing) Then
             m_bRet = pmpBButtonSortRow.SetBitmapsByName2(sSortRow, "")
             CType(pmpBButtonSortRow, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 85
         End If
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
-        nZeroBasedLncolumn = 2
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
+        align = 2
+        options = 3
 
-        pmpOptSortRow = CType(Me.m_GroupSort.AddControl2(pmpOptSortRowID, CInt((nLineNumber)), VersionEA.PMPSORTROWS, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.PMPSORTROWSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
+        pmpOptSortRow = CType(Me.m_GroupSort.AddControl2(pmpOptSortRowID, CInt((controlType)), VersionEA.PMPSORTROWS, CInt((align)), CInt((options)), VersionEA.PMPSORTROWSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
         If Not (pmpOptSortRow Is Nothing) Then
             CType(pmpOptSortRow, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 85
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_BitmapButton)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpBButtonCBKeepNr = CType(Me.m_GroupSort.AddControl2(pmpBButtonCBKeepNrID, nLineNumber, VersionEA.PMPKEEPNRCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPKEEPNRTIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_BitmapButton)
+        align = 1
+        options = 3
+        pmpBButtonCBKeepNr = CType(Me.m_GroupSort.AddControl2(pmpBButtonCBKeepNrID, controlType, VersionEA.PMPKEEPNRCAPTION, CShort(align), options, VersionEA.PMPKEEPNRTIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonCBKeepNr Is Nothing) Then
             m_bRet = pmpBButtonCBKeepNr.SetBitmapsByName2(sCBKeepNr, "")
             CType(pmpBButtonCBKeepNr, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 125
         End If
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 2
-        nWidth = 3
-        pmpCBKeepNr = CType(Me.m_GroupSort.AddControl2(pmpCBKeepNrID, CInt((nLineNumber)), VersionEA.PMPKEEPNRCAPTION, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.PMPKEEPNRTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 2
+        options = 3
+        pmpCBKeepNr = CType(Me.m_GroupSort.AddControl2(pmpCBKeepNrID, CInt((controlType)), VersionEA.PMPKEEPNRCAPTION, CInt((align)), CInt((options)), VersionEA.PMPKEEPNRTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
         If Not (pmpCBKeepNr Is Nothing) Then
             CType(pmpCBKeepNr, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 125
         End If
 
         'block scale
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        pmpBlockScaleLabel = CType(m_GroupLayer.AddControl2(pmpBlockScaleLabelID, nLineNumber, VersionEA.PMPBLOCKSCALELABEL, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPBLOCKSCALETIP), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
+        align = 1
+        options = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
+        pmpBlockScaleLabel = CType(m_GroupLayer.AddControl2(pmpBlockScaleLabelID, controlType, VersionEA.PMPBLOCKSCALELABEL, CShort(align), options, VersionEA.PMPBLOCKSCALETIP), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
 
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
+        align = 1
+        options = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
         ' The caption argument for a text box is its initial text. The width is then fixed at 20.
-        pmpBlockScaleFactor = CType(m_GroupLayer.AddControl2(pmpBlockScaleFactorID, nLineNumber, "BlockScaleControl", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPBLOCKSCALETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
+        pmpBlockScaleFactor = CType(m_GroupLayer.AddControl2(pmpBlockScaleFactorID, controlType, "BlockScaleControl", CShort(align), options, VersionEA.PMPBLOCKSCALETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
         If Not (pmpBlockScaleFactor Is Nothing) Then
             swPPControl = CType(pmpBlockScaleFactor, SolidWorks.Interop.sldworks.PropertyManagerPageControl)
             swPPControl.OptionsForResize = 1
@@ -1489,20 +1489,20 @@ Public Class UserPMPage
         End If
 
 
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        swPPControl = CType(m_GroupLayer.AddControl2(pmpLayerNameLabelID, nLineNumber, VersionEA.PMPLABELLAYERCAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPLABELLAYERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
+        align = 1
+        options = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
+        swPPControl = CType(m_GroupLayer.AddControl2(pmpLayerNameLabelID, controlType, VersionEA.PMPLABELLAYERCAPTION, CShort(align), options, VersionEA.PMPLABELLAYERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
         pmpLayerNameLabel = CType(swPPControl, SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
         If Not (swPPControl Is Nothing) Then
             ' Moved to Top 70 so the layer name sits below the block scale controls.
             swPPControl.Top = 70
         End If
 
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
-        pmpLayerNameCombo = CType(m_GroupLayer.AddControl2(pmpLayerNameComboID, nLineNumber, "", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPTBLAYERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
+        align = 1
+        options = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
+        pmpLayerNameCombo = CType(m_GroupLayer.AddControl2(pmpLayerNameComboID, controlType, "", CShort(align), options, VersionEA.PMPTBLAYERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
         If Not (pmpLayerNameCombo Is Nothing) Then
             ' Height 80 sets how far the layer list drops down.
             CType(pmpLayerNameCombo, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Height = 80
@@ -1512,12 +1512,12 @@ Public Class UserPMPage
         End If
 
 
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
+        align = 1
+        options = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
         ' The three colour fields sit side by side. Labels are at Left 2, 37 and 72 on Top 115.
         ' Number boxes are at Left 0, 35 and 70 on Top 125, all 28 wide.
-        swPPControl = CType(m_GroupLayer.AddControl2(pmpRColorID, nLineNumber, "Red", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPREDTIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
+        swPPControl = CType(m_GroupLayer.AddControl2(pmpRColorID, controlType, "Red", CShort(align), options, VersionEA.PMPREDTIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
         pmpRColorLabel = CType(swPPControl, SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
         If Not (swPPControl Is Nothing) Then
 
@@ -1527,10 +1527,10 @@ Public Class UserPMPage
             swPPControl.Width = 28
         End If
 
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Numberbox)
-        swPPControl = CType(m_GroupLayer.AddControl2(pmpRColorID, nLineNumber, "", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPREDTIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
+        align = 1
+        options = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Numberbox)
+        swPPControl = CType(m_GroupLayer.AddControl2(pmpRColorID, controlType, "", CShort(align), options, VersionEA.PMPREDTIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
         pmpRColor = CType(swPPControl, SolidWorks.Interop.sldworks.PropertyManagerPageNumberbox)
         If Not (swPPControl Is Nothing) Then
 
@@ -1545,10 +1545,10 @@ Public Class UserPMPage
             pmpRColor.SetRange2(1, 0, 255, True, 1, 5, 1)
         End If
 
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        swPPControl = CType(m_GroupLayer.AddControl2(pmpGColorID, nLineNumber, "Green", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPGREENTIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
+        align = 1
+        options = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
+        swPPControl = CType(m_GroupLayer.AddControl2(pmpGColorID, controlType, "Green", CShort(align), options, VersionEA.PMPGREENTIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
         pmpGColorLabel = CType(swPPControl, SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
         If Not (swPPControl Is Nothing) Then
 
@@ -1558,10 +1558,10 @@ Public Class UserPMPage
             swPPControl.Width = 28
         End If
 
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Numberbox)
-        swPPControl = CType(m_GroupLayer.AddControl2(pmpGColorID, nLineNumber, "", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPGREENTIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
+        align = 1
+        options = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Numberbox)
+        swPPControl = CType(m_GroupLayer.AddControl2(pmpGColorID, controlType, "", CShort(align), options, VersionEA.PMPGREENTIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
         pmpGColor = CType(swPPControl, SolidWorks.Interop.sldworks.PropertyManagerPageNumberbox)
         If Not (swPPControl Is Nothing) Then
 
@@ -1574,10 +1574,10 @@ Public Class UserPMPage
             pmpGColor.SetRange2(1, 0, 255, True, 1, 5, 1)
         End If
 
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        swPPControl = CType(m_GroupLayer.AddControl2(pmpBColorID, nLineNumber, "Blue", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPBLUETIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
+        align = 1
+        options = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
+        swPPControl = CType(m_GroupLayer.AddControl2(pmpBColorID, controlType, "Blue", CShort(align), options, VersionEA.PMPBLUETIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
         pmpBColorLabel = CType(swPPControl, SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
         If Not (swPPControl Is Nothing) Then
 
@@ -1587,10 +1587,10 @@ Public Class UserPMPage
             swPPControl.Width = 28
         End If
 
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Numberbox)
-        swPPControl = CType(m_GroupLayer.AddControl2(pmpBColorID, nLineNumber, "", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPBLUETIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
+        align = 1
+        options = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Numberbox)
+        swPPControl = CType(m_GroupLayer.AddControl2(pmpBColorID, controlType, "", CShort(align), options, VersionEA.PMPBLUETIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
         pmpBColor = CType(swPPControl, SolidWorks.Interop.sldworks.PropertyManagerPageNumberbox)
         If Not (swPPControl Is Nothing) Then
 
@@ -1623,52 +1623,52 @@ Public Class UserPMPage
         Dim sPSFormat6 As String
         sPSFormat6 = m_BmpHandlerForm6.CreateFileFromResourceBitmap("PspgMA32ti.form6.bmp", myAssembly)
 
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
+        align = 1
+        options = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
         ' The shape buttons form two rows of three, using alignments 1, 2 and 3. The first row has
         ' Left 60 and the second Left 80.
-        pmpBButtonPSForm1 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm1ID, nLineNumber, VersionEA.IDS_PMP_PSFORM1_CAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.IDS_PMP_PSFORM1_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        pmpBButtonPSForm1 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm1ID, controlType, VersionEA.IDS_PMP_PSFORM1_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSFORM1_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm1 Is Nothing) Then
             CType(pmpBButtonPSForm1, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 60
             m_bRet = pmpBButtonPSForm1.SetBitmapsByName2(sPSFormat1, "")
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        nZeroBasedLncolumn = 2
-        pmpBButtonPSForm2 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm2ID, CInt((nLineNumber)), VersionEA.IDS_PMP_PSFORM2_CAPTION, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.IDS_PMP_PSFORM2_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
+        align = 2
+        pmpBButtonPSForm2 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm2ID, CInt((controlType)), VersionEA.IDS_PMP_PSFORM2_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSFORM2_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm2 Is Nothing) Then
             CType(pmpBButtonPSForm2, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 60
             m_bRet = pmpBButtonPSForm2.SetBitmapsByName2(sPSFormat2, "")
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        nZeroBasedLncolumn = 3
-        pmpBButtonPSForm3 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm3ID, CInt((nLineNumber)), VersionEA.IDS_PMP_PSFORM3_CAPTION, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.IDS_PMP_PSFORM3_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
+        align = 3
+        pmpBButtonPSForm3 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm3ID, CInt((controlType)), VersionEA.IDS_PMP_PSFORM3_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSFORM3_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm3 Is Nothing) Then
             CType(pmpBButtonPSForm3, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 60
             m_bRet = pmpBButtonPSForm3.SetBitmapsByName2(sPSFormat3, "")
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        nZeroBasedLncolumn = 1
-        pmpBButtonPSForm4 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm4ID, CInt((nLineNumber)), VersionEA.IDS_PMP_PSFORM4_CAPTION, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.IDS_PMP_PSFORM4_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
+        align = 1
+        pmpBButtonPSForm4 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm4ID, CInt((controlType)), VersionEA.IDS_PMP_PSFORM4_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSFORM4_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm4 Is Nothing) Then
             CType(pmpBButtonPSForm4, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 80
             m_bRet = pmpBButtonPSForm4.SetBitmapsByName2(sPSFormat4, "")
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        nZeroBasedLncolumn = 2
-        pmpBButtonPSForm5 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm5ID, CInt((nLineNumber)), VersionEA.IDS_PMP_PSFORM5_CAPTION, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.IDS_PMP_PSFORM5_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
+        align = 2
+        pmpBButtonPSForm5 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm5ID, CInt((controlType)), VersionEA.IDS_PMP_PSFORM5_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSFORM5_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm5 Is Nothing) Then
             CType(pmpBButtonPSForm5, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 80
             m_bRet = pmpBButtonPSForm5.SetBitmapsByName2(sPSFormat5, "")
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        nZeroBasedLncolumn = 3
-        pmpBButtonPSForm6 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm6ID, CInt((nLineNumber)), VersionEA.IDS_PMP_PSFORM6_CAPTION, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.IDS_PMP_PSFORM6_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
+        align = 3
+        pmpBButtonPSForm6 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm6ID, CInt((controlType)), VersionEA.IDS_PMP_PSFORM6_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSFORM6_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm6 Is Nothing) Then
             CType(pmpBButtonPSForm6, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 80
             m_bRet = pmpBButtonPSForm6.SetBitmapsByName2(sPSFormat6, "")
@@ -1701,163 +1701,163 @@ Public Class UserPMPage
         Dim sPSAignAuto As String
         sPSAignAuto = m_BmpHandlerAlignAuto.CreateFileFromResourceBitmap("PspgMA32ti.AlignAuto.bmp", myAssembly)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
         ' Show enables this checkbox only on major version 2018 or later.
-        pmpCheckbShowBlocksInBrokenViews = CType(Me.m_GroupAlign.AddControl2(pmpCheckbShowBlocksInBrokenViewsID, nLineNumber, VersionEA.IDS_PMP_PMPCHECKBSHOWBLOCKSINBROKENVIEWS, CShort(nZeroBasedLncolumn), nWidth, VersionEA.IDS_PMP_BSHOWBLOCKSINBROKENVIEWS_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        pmpCheckbShowBlocksInBrokenViews = CType(Me.m_GroupAlign.AddControl2(pmpCheckbShowBlocksInBrokenViewsID, controlType, VersionEA.IDS_PMP_PMPCHECKBSHOWBLOCKSINBROKENVIEWS, CShort(align), options, VersionEA.IDS_PMP_BSHOWBLOCKSINBROKENVIEWS_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpCheckPSAlignRotate = CType(Me.m_GroupAlign.AddControl2(pmpCheckPSAlignRotateID, nLineNumber, VersionEA.IDS_PMP_PSROTATE_CAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.IDS_PMP_PSROTATE_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        pmpCheckPSAlignRotate = CType(Me.m_GroupAlign.AddControl2(pmpCheckPSAlignRotateID, controlType, VersionEA.IDS_PMP_PSROTATE_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSROTATE_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
+        align = 1
+        options = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
         ' The alignment buttons form a 3 x 3 grid with Left 60, 80 and 100 per row: upper left,
         ' upper, upper right; left, auto, right; lower left, lower, lower right.
-        pmpBButtonPSAlignUpperLeft = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignUpperLeftID, nLineNumber, VersionEA.IDS_PMP_PSUPPERLEFT_CAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.IDS_PMP_PSUPPERLEFT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        pmpBButtonPSAlignUpperLeft = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignUpperLeftID, controlType, VersionEA.IDS_PMP_PSUPPERLEFT_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSUPPERLEFT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignUpperLeft Is Nothing) Then
             CType(pmpBButtonPSAlignUpperLeft, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 60
             m_bRet = pmpBButtonPSAlignUpperLeft.SetBitmapsByName2(sPSAignul, "")
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        nZeroBasedLncolumn = 2
-        nWidth = 3
-        pmpBButtonPSAlignUpper = CType(Me.m_GroupAlign.AddControl2(Me.pmpBButtonPSAlignUpperID, nLineNumber, VersionEA.IDS_PMP_PSUPPER_CAPTION, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.IDS_PMP_PSUPPER_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
+        align = 2
+        options = 3
+        pmpBButtonPSAlignUpper = CType(Me.m_GroupAlign.AddControl2(Me.pmpBButtonPSAlignUpperID, controlType, VersionEA.IDS_PMP_PSUPPER_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSUPPER_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignUpper Is Nothing) Then
             CType(pmpBButtonPSAlignUpper, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 60
             m_bRet = pmpBButtonPSAlignUpper.SetBitmapsByName2(sPSAignU, "")
         End If
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        nZeroBasedLncolumn = 3
-        nWidth = 3
-        pmpBButtonPSAlignUpperRight = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignUpperRightID, nLineNumber, VersionEA.IDS_PMP_PSUPPERRIGHT_CAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.IDS_PMP_PSUPPERRIGHT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
+        align = 3
+        options = 3
+        pmpBButtonPSAlignUpperRight = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignUpperRightID, controlType, VersionEA.IDS_PMP_PSUPPERRIGHT_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSUPPERRIGHT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignUpperRight Is Nothing) Then
             CType(pmpBButtonPSAlignUpperRight, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 60
             m_bRet = pmpBButtonPSAlignUpperRight.SetBitmapsByName2(sPSAignur, "")
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpBButtonPSAlignLeft = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLeftID, nLineNumber, VersionEA.IDS_PMP_PSLEFT_CAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.IDS_PMP_PSLEFT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
+        align = 1
+        options = 3
+        pmpBButtonPSAlignLeft = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLeftID, controlType, VersionEA.IDS_PMP_PSLEFT_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSLEFT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignLeft Is Nothing) Then
             CType(pmpBButtonPSAlignLeft, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 80
             m_bRet = pmpBButtonPSAlignLeft.SetBitmapsByName2(sPSAignal, "")
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_BitmapButton)
-        nZeroBasedLncolumn = 2
-        nWidth = 1
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_BitmapButton)
+        align = 2
+        options = 1
         ' Auto is a plain bitmap button, not a checkable one, so Show never sets or clears a
         ' checked state on it.
-        pmpBButtonPSAlignAuto = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignAutoID, nLineNumber, VersionEA.IDS_PMP_PSAUTO_CAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.IDS_PMP_PSAUTO_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        pmpBButtonPSAlignAuto = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignAutoID, controlType, VersionEA.IDS_PMP_PSAUTO_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSAUTO_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignAuto Is Nothing) Then
             CType(pmpBButtonPSAlignAuto, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 80
             m_bRet = pmpBButtonPSAlignAuto.SetBitmapsByName2(sPSAignAuto, "")
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        nZeroBasedLncolumn = 3
-        nWidth = 3
-        pmpBButtonPSAlignRight = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignRightID, nLineNumber, VersionEA.IDS_PMP_PSRIGHT_CAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.IDS_PMP_PSRIGHT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
+        align = 3
+        options = 3
+        pmpBButtonPSAlignRight = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignRightID, controlType, VersionEA.IDS_PMP_PSRIGHT_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSRIGHT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignRight Is Nothing) Then
             CType(pmpBButtonPSAlignRight, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 80
             m_bRet = pmpBButtonPSAlignRight.SetBitmapsByName2(sPSAignr, "")
         End If
 
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        pmpBButtonPSAlignLowerLeft = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLowerLeftID, nLineNumber, VersionEA.IDS_PMP_PSLOWERLEFT_CAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.IDS_PMP_PSLOWERLEFT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        align = 1
+        options = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
+        pmpBButtonPSAlignLowerLeft = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLowerLeftID, controlType, VersionEA.IDS_PMP_PSLOWERLEFT_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSLOWERLEFT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignLowerLeft Is Nothing) Then
             CType(pmpBButtonPSAlignLowerLeft, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 100
             m_bRet = pmpBButtonPSAlignLowerLeft.SetBitmapsByName2(sPSAignll, "")
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        nZeroBasedLncolumn = 2
-        nWidth = 3
-        pmpBButtonPSAlignLower = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLowerID, CInt((nLineNumber)), VersionEA.IDS_PMP_PSLOWER_CAPTION, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.IDS_PMP_PSLOWER_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
+        align = 2
+        options = 3
+        pmpBButtonPSAlignLower = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLowerID, CInt((controlType)), VersionEA.IDS_PMP_PSLOWER_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSLOWER_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignLower Is Nothing) Then
             CType(pmpBButtonPSAlignLower, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 100
             m_bRet = pmpBButtonPSAlignLower.SetBitmapsByName2(sPSAignl, "")
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        nZeroBasedLncolumn = 3
-        nWidth = 3
-        pmpBButtonPSAlignLowerRight = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLowerRightID, CInt((nLineNumber)), VersionEA.IDS_PMP_PSLOWERRIGHT_CAPTION, CInt((nZeroBasedLncolumn)), CInt((nWidth)), VersionEA.IDS_PMP_PSLOWERRIGHT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
+        align = 3
+        options = 3
+        pmpBButtonPSAlignLowerRight = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLowerRightID, CInt((controlType)), VersionEA.IDS_PMP_PSLOWERRIGHT_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSLOWERRIGHT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignLowerRight Is Nothing) Then
             CType(pmpBButtonPSAlignLowerRight, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 100
             m_bRet = pmpBButtonPSAlignLowerRight.SetBitmapsByName2(sPSAignlr, "")
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpLabelPSOffset = CType(Me.m_GroupAlign.AddControl2(Me.pmpLabelPSOffsetID, nLineNumber, VersionEA.IDS_PMP_PSOFFSET_CAPTION, CShort(nZeroBasedLncolumn), nWidth, ""), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
+        align = 1
+        options = 3
+        pmpLabelPSOffset = CType(Me.m_GroupAlign.AddControl2(Me.pmpLabelPSOffsetID, controlType, VersionEA.IDS_PMP_PSOFFSET_CAPTION, CShort(align), options, ""), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
         If Not (pmpLabelPSOffset Is Nothing) Then
             CType(pmpLabelPSOffset, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 120
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpLabelPSXOffset = CType(Me.m_GroupAlign.AddControl2(Me.pmpLabelPSXOffsetID, nLineNumber, VersionEA.IDS_PMP_PSXOFFSET_CAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.IDS_PMP_PSXOFFSET_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
+        align = 1
+        options = 3
+        pmpLabelPSXOffset = CType(Me.m_GroupAlign.AddControl2(Me.pmpLabelPSXOffsetID, controlType, VersionEA.IDS_PMP_PSXOFFSET_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSXOFFSET_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
         If Not (pmpLabelPSXOffset Is Nothing) Then
             CType(pmpLabelPSXOffset, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 140
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        nZeroBasedLncolumn = 3
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
+        align = 3
+        options = 3
         ' The initial text uses the same "0.0000mm" form that Show writes from the stored offset.
-        pmpTextPSXOffset = CType(Me.m_GroupAlign.AddControl2(pmpTextPSXOffsetID, nLineNumber, "0.0000mm", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPTEXTPSXOFFSETTIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
+        pmpTextPSXOffset = CType(Me.m_GroupAlign.AddControl2(pmpTextPSXOffsetID, controlType, "0.0000mm", CShort(align), options, VersionEA.PMPTEXTPSXOFFSETTIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
         If Not (pmpTextPSXOffset Is Nothing) Then
             CType(pmpTextPSXOffset, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Width = 20
             CType(pmpTextPSXOffset, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 140
         End If
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpLabelPSYOffset = CType(Me.m_GroupAlign.AddControl2(pmpLabelPSYOffsetID, nLineNumber, VersionEA.IDS_PMP_PSYOFFSET_CAPTION, CShort(nZeroBasedLncolumn), nWidth, VersionEA.IDS_PMP_PSYOFFSET_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
+        align = 1
+        options = 3
+        pmpLabelPSYOffset = CType(Me.m_GroupAlign.AddControl2(pmpLabelPSYOffsetID, controlType, VersionEA.IDS_PMP_PSYOFFSET_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSYOFFSET_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
         If Not (pmpLabelPSYOffset Is Nothing) Then
             CType(pmpLabelPSYOffset, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 160
         End If
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        nZeroBasedLncolumn = 3
-        nWidth = 3
-        pmpTextPSYOffset = CType(Me.m_GroupAlign.AddControl2(pmpTextPSYOffsetID, nLineNumber, "0.0000mm", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPTEXTPSYOFFSETTIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
+        align = 3
+        options = 3
+        pmpTextPSYOffset = CType(Me.m_GroupAlign.AddControl2(pmpTextPSYOffsetID, controlType, "0.0000mm", CShort(align), options, VersionEA.PMPTEXTPSYOFFSETTIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
         If Not (pmpTextPSYOffset Is Nothing) Then
             CType(pmpTextPSYOffset, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Width = 20
             CType(pmpTextPSYOffset, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 160
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
         ' Show enables the label, text box and folder button below only while this checkbox is
         ' off.
-        pmpCheckUseDocumentOutputFolder = CType(Me.m_GroupOutputFolder.AddControl2(pmpCheckUseDocumentOutputFolderID, nLineNumber, VersionEA.PMPCHECKUSEDOCUMENTOUTPUTFOLDER, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPCHECKUSEDOCUMENTOUTPUTFOLDERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        pmpCheckUseDocumentOutputFolder = CType(Me.m_GroupOutputFolder.AddControl2(pmpCheckUseDocumentOutputFolderID, controlType, VersionEA.PMPCHECKUSEDOCUMENTOUTPUTFOLDER, CShort(align), options, VersionEA.PMPCHECKUSEDOCUMENTOUTPUTFOLDERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpLabelOutputFolder = CType(Me.m_GroupOutputFolder.AddControl2(pmpLabelOutputFolderID, nLineNumber, VersionEA.PMPLABELOUTPUTFOLDER, CShort(nZeroBasedLncolumn), nWidth, ""), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
+        align = 1
+        options = 3
+        pmpLabelOutputFolder = CType(Me.m_GroupOutputFolder.AddControl2(pmpLabelOutputFolderID, controlType, VersionEA.PMPLABELOUTPUTFOLDER, CShort(align), options, ""), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpTextOutputFolder = CType(Me.m_GroupOutputFolder.AddControl2(pmpTextOutputFolderID, nLineNumber, "", CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPTEXTOUTPUTFOLDERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
+        align = 1
+        options = 3
+        pmpTextOutputFolder = CType(Me.m_GroupOutputFolder.AddControl2(pmpTextOutputFolderID, controlType, "", CShort(align), options, VersionEA.PMPTEXTOUTPUTFOLDERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
-        nZeroBasedLncolumn = 2
-        nWidth = 3
-        pmpButtonOutputFolder = CType(Me.m_GroupOutputFolder.AddControl2(pmpButtonOutputFolderID, nLineNumber, VersionEA.PMPBUTTONOUTPUTFOLDER, CShort(nZeroBasedLncolumn), nWidth, VersionEA.PMPBUTTONOUTPUTFOLDERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
+        align = 2
+        options = 3
+        pmpButtonOutputFolder = CType(Me.m_GroupOutputFolder.AddControl2(pmpButtonOutputFolderID, controlType, VersionEA.PMPBUTTONOUTPUTFOLDER, CShort(align), options, VersionEA.PMPBUTTONOUTPUTFOLDERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
 
     End Sub
 
@@ -1869,14 +1869,14 @@ Public Class UserPMPage
     ''' the row. bSetLastSeparator is not read in this method.
     ''' </summary>
     Public Sub AddElementControls(ByRef pmpCheck As SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox, ByVal nCheckID As Integer, ByVal sCheckCaption As String, ByVal sCheckToolTip As String, ByRef pmpTextBox As SolidWorks.Interop.sldworks.PropertyManagerPageTextbox, ByVal nTextBoxID As Integer, ByVal sTextCaption As String, ByVal sTextToolTip As String, ByRef pmpBButton As SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton, ByVal nBButtonID As Integer, ByVal sBButtonCaption As String, ByVal sBButtonToolTip As String, ByVal sBButtonBMPPath As String, ByRef pmpBitmap As SolidWorks.Interop.sldworks.PropertyManagerPageBitmap, ByVal nBitmapID As Integer, ByVal sBitmapCaption As String, ByVal sBitmapToolTip As String, ByVal sBitmapBMPPath As String, ByVal nx As Integer, Optional bSetLastSeparator As Boolean = True)
-        Dim nLineNumber As Integer
-        Dim nZeroBasedLncolumn As Integer
-        Dim nWidth As Integer
+        Dim controlType As Integer
+        Dim align As Integer
+        Dim options As Integer
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpCheck = CType(Me.m_GroupElements.AddControl2(nCheckID, nLineNumber, sCheckCaption, CShort(nZeroBasedLncolumn), nWidth, sCheckToolTip), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
+        align = 1
+        options = 3
+        pmpCheck = CType(Me.m_GroupElements.AddControl2(nCheckID, controlType, sCheckCaption, CShort(align), options, sCheckToolTip), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
         If (Not IsNothing(pmpCheck)) Then
             ' Each step of nx moves a row by 20. nx = 6 puts the checkbox at 5 + 6 * 20 = 125, and
             ' the text box and button at 5 + 7 * 20 = 145. Callers pass nx in steps of 3 so rows
@@ -1885,10 +1885,10 @@ Public Class UserPMPage
             CType(pmpCheck, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Top = 0
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpTextBox = CType(Me.m_GroupElements.AddControl2(nTextBoxID, nLineNumber, sTextCaption, CShort(nZeroBasedLncolumn), nWidth, sTextToolTip), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
+        align = 1
+        options = 3
+        pmpTextBox = CType(Me.m_GroupElements.AddControl2(nTextBoxID, controlType, sTextCaption, CShort(align), options, sTextToolTip), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
         If (Not IsNothing(pmpTextBox)) Then
             ' The text box and the edit button share the same Left. The button's Top of 84 sets it
             ' apart from the text box at Top 0.
@@ -1897,10 +1897,10 @@ Public Class UserPMPage
             CType(pmpTextBox, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Width = 82
         End If
 
-        nLineNumber = CInt(swPropertyManagerPageControlType_e.swControlType_BitmapButton)
-        nZeroBasedLncolumn = 1
-        nWidth = 3
-        pmpBButton = CType(Me.m_GroupElements.AddControl2(nBButtonID, nLineNumber, sBButtonCaption, CShort(nZeroBasedLncolumn), nWidth, sBButtonToolTip), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        controlType = CInt(swPropertyManagerPageControlType_e.swControlType_BitmapButton)
+        align = 1
+        options = 3
+        pmpBButton = CType(Me.m_GroupElements.AddControl2(nBButtonID, controlType, sBButtonCaption, CShort(align), options, sBButtonToolTip), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If (Not IsNothing(pmpBButton)) Then
             ' The same edit bitmap file is passed for every element row. Only the button's ID and
             ' tooltip differ.
