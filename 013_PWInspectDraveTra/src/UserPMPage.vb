@@ -1075,30 +1075,30 @@ Public Class UserPMPage
         groupOptions = 12
         m_GroupElements = CType(m_pmpage.AddGroupBox(PMPGROUP1ID, VersionEA.PMPGROUP1CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
-        groupOptions = 4
+        groupOptions = swAddGroupBoxOptions_e.swGroupBoxOptions_Visible
         Me.m_GroupAsk = CType(m_pmpage.AddGroupBox(PMPGROUP2ID, VersionEA.PMPGROUP2CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
-        groupOptions = 4
+        groupOptions = swAddGroupBoxOptions_e.swGroupBoxOptions_Visible
         Me.m_GroupGenTol = CType(m_pmpage.AddGroupBox(PMPGROUP3ID, VersionEA.PMPGROUP3CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
         'export
-        groupOptions = 4
+        groupOptions = swAddGroupBoxOptions_e.swGroupBoxOptions_Visible
         Me.m_GroupExport = CType(m_pmpage.AddGroupBox(PMPGROUP4ID, VersionEA.PMPGROUP4CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
         'sort buttons
-        groupOptions = 4
+        groupOptions = swAddGroupBoxOptions_e.swGroupBoxOptions_Visible
         Me.m_GroupSort = CType(m_pmpage.AddGroupBox(PMPGROUP5ID, VersionEA.PMPGROUP5CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
-        groupOptions = 4
+        groupOptions = swAddGroupBoxOptions_e.swGroupBoxOptions_Visible
         Me.m_GroupLayer = CType(m_pmpage.AddGroupBox(PMPGROUP6ID, VersionEA.PMPGROUP6CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
-        groupOptions = 4
+        groupOptions = swAddGroupBoxOptions_e.swGroupBoxOptions_Visible
         Me.m_GroupBalloonForm = CType(m_pmpage.AddGroupBox(PMPGROUP7ID, VersionEA.PMPGROUP7CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
-        groupOptions = 4
+        groupOptions = swAddGroupBoxOptions_e.swGroupBoxOptions_Visible
         Me.m_GroupAlign = CType(m_pmpage.AddGroupBox(PMPGROUP8ID, VersionEA.PMPGROUP8CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
-        groupOptions = 4
+        groupOptions = swAddGroupBoxOptions_e.swGroupBoxOptions_Visible
         Me.m_GroupOutputFolder = CType(m_pmpage.AddGroupBox(PMPGROUP9ID, VersionEA.PMPGROUP9CAPTION, groupOptions), SolidWorks.Interop.sldworks.PropertyManagerPageGroup)
 
         ' AddControl2 takes these arguments in order: control ID, control type, caption, left
@@ -1106,12 +1106,12 @@ Public Class UserPMPage
         ' indent. Options are bit flags: 1 visible, 2 enabled, 4 small gap above. So 3 means
         ' visible and enabled, and 7 adds the gap.
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         Me.pmpCheckAllSheets = CType(m_GroupSheets.AddControl2(Me.pmpCheckAllSheetsID, CShort(controlType), VersionEA.PMPCHECKALLSHEETSCAPTION, CShort(align), options, VersionEA.PMPCHECKALLSHEETSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
         ' Alignment 2 indents both plan options under the all-sheets checkbox.
         Me.pmpOptAllSheetsSingleInspectionplan = CType(m_GroupSheets.AddControl2(Me.pmpOptAllSheetsSingleInspectionplanID, CShort(controlType), VersionEA.PMPCHECKALLSHEETSSINGLEINSPECTIONPLANCAPTION, CShort(align), options, VersionEA.PMPCHECKALLSHEETSSINGLEINSPECTIONPLANTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
@@ -1122,18 +1122,18 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
         Me.pmpOptAllSheetsSeveralInspectionplans = CType(m_GroupSheets.AddControl2(Me.pmpOptAllSheetsSeveralInspectionplansID, CShort(controlType), VersionEA.PMPCHECKALLSHEETSSEVERALINSPECTIONPLANSCAPTION, CShort(align), options, VersionEA.PMPCHECKALLSHEETSSEVERALINSPECTIONPLANSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 7
         ' Options 7 adds a small gap above this checkbox, setting it apart from the plan options.
         Me.pmpOptFindElementsOnSheet = m_GroupSheets.AddControl2(Me.pmpOptFindElementsOnSheetID, controlType, VersionEA.PMPOPTFINDELEMENTSONSHEET, align, options, VersionEA.PMPOPTFINDELEMENTSONSHEETTIP)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         Me.pmpCheckProcessViews = m_GroupSheets.AddControl2(Me.pmpCheckProcessViewsID, controlType, VersionEA.PMPCHECKPROCESSVIEWS, align, options, VersionEA.PMPCHECKPROCESSVIEWSTIP)
 
@@ -1157,7 +1157,7 @@ Public Class UserPMPage
         AddElementControls(pmpCheckBem, pmpCheckBemID, VersionEA.PMPCHECKBEMCAPTION, VersionEA.PMPCHECKBEMTIP, pmpTextBoxDimFormat, Me.pmpTextBoxDimFormatID, "", VersionEA.PMPTEXTBEMTIP, pmpBButtonBemFormatEdit, Me.pmpBButtonBemFormateditID, "", VersionEA.PMPEDITBEMTIP, sEditFormat, Me.pmpBitmapBem, pmpBitmapBemID, "", "", sBmpFile1, 0, False)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
         ' Indented under the dimension row. Show enables it only while dimensions are enabled.
         pmpCheckInspection = CType(Me.m_GroupElements.AddControl2(pmpCheckInspectionID, controlType, VersionEA.PMPCHECKINSPECTIONCAPTION, CShort(align), options, VersionEA.PMPCHECKINSPECTIONTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
@@ -1168,7 +1168,7 @@ Public Class UserPMPage
 
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
         ' Indented under the text row. Show enables it only while text is enabled.
         pmpCheckIgnoreDrivenNotes = CType(Me.m_GroupElements.AddControl2(pmpCheckIgnoreDrivenNotesID, controlType, VersionEA.PMPCHECKIGNOREDRIVENNOTES, CShort(align), options, VersionEA.PMPCHECKIGNOREDRIVENNOTESTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
@@ -1182,95 +1182,95 @@ Public Class UserPMPage
         AddElementControls(pmpCheckHoletable, pmpCheckHoletableID, VersionEA.PMPCHECKHOLETABLECAPTION, VersionEA.PMPCHECKHOLETABLETIP, pmpTextBoxHoletableFormat, Me.pmpTextBoxHoletableFormatID, "", VersionEA.PMPTEXTHOLETABLESTIP, pmpBButtonHoletableFormatEdit, Me.pmpBButtonHoletableFormatEditID, "", VersionEA.PMPEDITHOLETABLETIP, sEditFormat, Me.pmpBitmapHoletable, pmpBitmapHoletableID, "", "", sBmpFile1, 33, False)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         ' The ask checkboxes reuse the element captions and differ from them only in tooltip and
         ' ID.
         pmpCheckBemAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckBemAskID, controlType, VersionEA.PMPCHECKBEMCAPTION, CShort(align), options, VersionEA.PMPCHECKASKDIMTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpCheckGTOLAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckGTOLAskID, controlType, VersionEA.PMPCHECKGTOLCAPTION, CShort(align), options, VersionEA.PMPCHECKASKGTOLTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpCheckTextAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckTextAskID, controlType, VersionEA.PMPCHECKTEXTCAPTION, CShort(align), options, VersionEA.PMPCHECKASKTEXTTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpCheckFinishAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckFinishAskID, controlType, VersionEA.PMPCHECKFINISHCAPTION, CShort(align), options, VersionEA.PMPCHECKASKSFTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpCheckDatumAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckDatumAskID, controlType, VersionEA.PMPCHECKDATUMCAPTION, CShort(align), options, VersionEA.PMPCHECKASDATUMTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpCheckDatumTargetAsk = CType(Me.m_GroupAsk.AddControl2(Me.pmpCheckDatumTargetAskID, controlType, VersionEA.PMPCHECKDATUMTARGETCAPTION, CShort(align), options, VersionEA.PMPCHECKASKDATUMTARGETTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpCheckWeldAsk = CType(Me.m_GroupAsk.AddControl2(Me.pmpCheckWeldAskID, controlType, VersionEA.PMPCHECKWELDCAPTION, CShort(align), options, VersionEA.PMPCHECKASKWELDTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpCheckOLEAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckOLEAskID, controlType, VersionEA.PMPCHECKOLECAPTION, CShort(align), options, VersionEA.PMPCHECKASKOLETIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpCheckBlockAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckBlockAskID, controlType, VersionEA.PMPCHECKBLOCKCAPTION, CShort(align), options, VersionEA.PMPCHECKASKBLOCKTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpCheckHoletableAsk = CType(Me.m_GroupAsk.AddControl2(pmpCheckHoletableAskID, controlType, VersionEA.PMPCHECKHOLETABLECAPTION, CShort(align), options, VersionEA.PMPCHECKASKHOLETABLETIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpCheckUseGenTol = CType(m_GroupGenTol.AddControl2(pmpCheckUseGenTolID, controlType, VersionEA.PMPCHECKUSEGENTOLCAPTION, CShort(align), options, VersionEA.PMPCHECKUSEGENTOLTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         ' Each tolerance type gets a label followed by two combos: the table, then its class.
         Me.pmpLabelGenTolLin = CType(m_GroupGenTol.AddControl2(pmpLabelGenTolLinID, controlType, VersionEA.PMPLABELGENTOLLIN, CShort(align), options, ""), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 7
         Me.pmpCBTolLin = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolLinID, CInt((controlType)), VersionEA.PMPCBGENTOLLINCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLLINTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 7
         Me.pmpCBTolLinClass = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolLinClassID, CInt((controlType)), VersionEA.PMPCBGENTOLLINCLASSCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLLINTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         Me.pmpLabelGenTolRadChamfer = CType(m_GroupGenTol.AddControl2(pmpLabelGenTolRadChamferID, controlType, VersionEA.PMPLABELGENTOLRADCHAMFER, CShort(align), options, ""), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 7
         Me.pmpCBTolRadChamfer = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolRadChamferID, CInt((controlType)), VersionEA.PMPCBGENTOLRADCHAMFERCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLRADCHAMFERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 7
         Me.pmpCBTolRadChamferClass = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolRadChamferClassID, CInt((controlType)), VersionEA.PMPCBGENTOLRADCHAMFERCLASSCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLRADCHAMFERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         Me.pmpLabelGenTolAngular = CType(m_GroupGenTol.AddControl2(pmpLabelGenTolAngularID, controlType, VersionEA.PMPLABELGENTOLANGULAR, CShort(align), options, ""), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 7
         Me.pmpCBTolAngular = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolAngularID, CInt((controlType)), VersionEA.PMPCBGENTOLANGULARCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLANGULARTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 7
         Me.pmpCBTolAngularClass = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolAngularClassID, CInt((controlType)), VersionEA.PMPCBGENTOLANGULARCLASSCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLANGULARTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         ' Style 1 starts the POS column group. The raster option added next belongs to it.
         pmpOptRowSortByPOSCol = CType(Me.m_GroupExport.AddControl2(Me.pmpOptRowSortByPOSColID, controlType, VersionEA.PMPOptRowSortByPOSCol, CShort(align), options, VersionEA.PMPOptRowSortByPOSColTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
@@ -1278,12 +1278,12 @@ Public Class UserPMPage
             pmpOptRowSortByPOSCol.Style = 1
         End If
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpOptRowSortByRasterPOSCol = CType(Me.m_GroupExport.AddControl2(pmpOptRowSortByRasterPOSColID, controlType, VersionEA.PMPOptRowSortByRasterPOSCol, CShort(align), options, VersionEA.PMPOptRowSortByRasterPOSColTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option) 'hier einrücken
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
         ' Needs style 1 of its own. Otherwise ascending and descending would join the POS column
         ' group, and choosing one would clear the other pair.
@@ -1292,17 +1292,17 @@ Public Class UserPMPage
             pmpOptRowSortAscending.Style = 1
         End If
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option) 'hier einrücken
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
         pmpOptRowSortDescending = CType(Me.m_GroupExport.AddControl2(pmpOptRowSortDescendingID, controlType, VersionEA.PMPOptRowSortDescending, CShort(align), options, VersionEA.PMPOptRowSortDescendingTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpCheckMaxExcelWordWindow = CType(Me.m_GroupExport.AddControl2(Me.pmpCheckMaxExcelWordWindowID, controlType, VersionEA.PMPCHECKMAXEXCELWORDWINDOWCAPTION, CShort(align), options, VersionEA.PMPCHECKMAXEXCELWORDWINDOWTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Bitmap)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         ' Same bullet image as the element rows. A bitmap control that fails to create is skipped.
         pmpBitmapXLS = CType(Me.m_GroupExport.AddControl(pmpBitmapXLSID, controlType, "", align, options, ""), SolidWorks.Interop.sldworks.PropertyManagerPageBitmap)
@@ -1311,34 +1311,34 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpCheckUseXLS = CType(Me.m_GroupExport.AddControl2(pmpCheckUseXLSID, controlType, VersionEA.PMPCHECKUSEXLSCAPTION, CShort(align), options, VersionEA.PMPCHECKUSEXLSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpTextBoxPathXLS = CType(Me.m_GroupExport.AddControl2(pmpTextBoxPathXLSID, controlType, "", CShort(align), options, VersionEA.PMPTBXLSTEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
         pmpButtonPathXLStemplate = CType(Me.m_GroupExport.AddControl2(pmpButtonPathXLStemplateID, controlType, VersionEA.PMPBTXLSTEMPLATECAPTION, CShort(align), options, VersionEA.PMPBTXLSTEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpTextBoxExcelExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(Me.pmpTextBoxExcelExportFilenameTemplateID, controlType, "", CShort(align), options, VersionEA.PMPTEXTBOXEXCELEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
         ' The button caption comes from the QDAS caption text while the tooltip is the Excel one.
         pmpButtonExcelExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(Me.pmpButtonExcelExportFilenameTemplateID, controlType, VersionEA.PMPBUTTONQDASEXPORTFILENAMETEMPLATECAPTION, CShort(align), options, VersionEA.PMPBUTTONEXCELEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
 
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Bitmap)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpBitmapWord = CType(Me.m_GroupExport.AddControl(pmpBitmapWordID, controlType, "", align, options, ""), SolidWorks.Interop.sldworks.PropertyManagerPageBitmap)
         If Not (pmpBitmapWord Is Nothing) Then
@@ -1347,33 +1347,33 @@ Public Class UserPMPage
 
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpCheckUseWord = CType(Me.m_GroupExport.AddControl2(pmpCheckUseWordID, controlType, VersionEA.PMPCHECKUSWORDCAPTION, CShort(align), options, VersionEA.PMPCHECKUSWORDTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpTextBoxPathWord = CType(Me.m_GroupExport.AddControl2(pmpTextBoxPathWordID, controlType, "", CShort(align), options, VersionEA.PMPTBWORDPATHTIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
         pmpButtonPathWordtemplate = CType(Me.m_GroupExport.AddControl2(pmpButtonPathWordtemplateID, controlType, VersionEA.PMPBUTTONWORDPATHCAPTION, CShort(align), options, VersionEA.PMPBUTTONWORDPATHTIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpTextBoxWordExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(Me.pmpTextBoxWordExportFilenameTemplateID, controlType, "", CShort(align), options, VersionEA.PMPTEXTBOXWORDEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
         pmpButtonWordExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(Me.pmpButtonWordExportFilenameTemplateID, controlType, VersionEA.PMPBUTTONQDASEXPORTFILENAMETEMPLATECAPTION, CShort(align), options, VersionEA.PMPBUTTONWORDEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
 
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Bitmap)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 0
         ' Options 0 creates this bitmap and the QDAS controls below it neither visible nor
         ' enabled. Show still fills their text and sets Enabled from the QDAS export setting.
@@ -1383,34 +1383,34 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 0
         pmpCheckQDASExport = CType(Me.m_GroupExport.AddControl2(Me.pmpCheckQDASExportID, controlType, VersionEA.PMPCHECKQDASEXPORTCAPTION, CShort(align), options, VersionEA.PMPCHECKQDASEXPORTTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 0
         pmpTextBoxQDASMapFile = CType(Me.m_GroupExport.AddControl2(Me.pmpTextBoxQDASMapFileID, controlType, "", CShort(align), options, VersionEA.PMPTEXTBOXQDASMAPFILETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 0
         pmpButtonQDASMapFile = CType(Me.m_GroupExport.AddControl2(Me.pmpButtonQDASMapFileID, controlType, VersionEA.PMPBUTTONQDASMAPFILECAPTION, CShort(align), options, VersionEA.PMPBUTTONQDASMAPFILETIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 0
         pmpTextBoxQDASExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(pmpTextBoxQDASExportFilenameTemplateID, controlType, "", CShort(align), options, VersionEA.PMPTEXTBOXQDASEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
 
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 0
         pmpButtonQDASExportFilenameTemplate = CType(Me.m_GroupExport.AddControl2(pmpButtonQDASExportFilenameTemplateID, controlType, VersionEA.PMPBUTTONQDASEXPORTFILENAMETEMPLATECAPTION, CShort(align), options, VersionEA.PMPBUTTONQDASEXPORTFILENAMETEMPLATETIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
 
         'sort buttons
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
         ' Style 1 keeps the three sort options apart from the option groups above. Each sort
         ' option shares its Left value with the bitmap button that shows the same sort mode.
@@ -1421,7 +1421,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_BitmapButton)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         ' The bitmap button and the option for clockwise sort share Left 65. Row sort below uses
         ' 85 and keep-numbers 125 in the same way.
@@ -1431,7 +1431,7 @@ Public Class UserPMPage
             CType(pmpBButtonSortClock, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 65
         End If
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
 
         pmpOptSortClock = CType(Me.m_GroupSort.AddControl2(Me.pmpOptSortClockID, CInt((controlType)), VersionEA.PMPSORTCLOCKWISE, CInt((align)), CInt((options)), VersionEA.PMPSORTCLOCKWISETIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
@@ -1439,7 +1439,7 @@ Public Class UserPMPage
             CType(pmpOptSortClock, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 65
         End If
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_BitmapButton)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpBButtonSortRow = CType(Me.m_GroupSort.AddControl2(pmpBButtonSortRowID, controlType, VersionEA.PMPSORTROWS, CShort(align), options, VersionEA.PMPSORTROWSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonSortRow Is Nothing) Then
@@ -1447,7 +1447,7 @@ Public Class UserPMPage
             CType(pmpBButtonSortRow, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 85
         End If
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
 
         pmpOptSortRow = CType(Me.m_GroupSort.AddControl2(pmpOptSortRowID, CInt((controlType)), VersionEA.PMPSORTROWS, CInt((align)), CInt((options)), VersionEA.PMPSORTROWSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
@@ -1456,7 +1456,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_BitmapButton)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpBButtonCBKeepNr = CType(Me.m_GroupSort.AddControl2(pmpBButtonCBKeepNrID, controlType, VersionEA.PMPKEEPNRCAPTION, CShort(align), options, VersionEA.PMPKEEPNRTIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonCBKeepNr Is Nothing) Then
@@ -1464,7 +1464,7 @@ Public Class UserPMPage
             CType(pmpBButtonCBKeepNr, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 125
         End If
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
         pmpCBKeepNr = CType(Me.m_GroupSort.AddControl2(pmpCBKeepNrID, CInt((controlType)), VersionEA.PMPKEEPNRCAPTION, CInt((align)), CInt((options)), VersionEA.PMPKEEPNRTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
         If Not (pmpCBKeepNr Is Nothing) Then
@@ -1472,12 +1472,12 @@ Public Class UserPMPage
         End If
 
         'block scale
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
         pmpBlockScaleLabel = CType(m_GroupLayer.AddControl2(pmpBlockScaleLabelID, controlType, VersionEA.PMPBLOCKSCALELABEL, CShort(align), options, VersionEA.PMPBLOCKSCALETIP), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
 
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
         ' The caption argument for a text box is its initial text. The width is then fixed at 20.
@@ -1489,7 +1489,7 @@ Public Class UserPMPage
         End If
 
 
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
         swPPControl = CType(m_GroupLayer.AddControl2(pmpLayerNameLabelID, controlType, VersionEA.PMPLABELLAYERCAPTION, CShort(align), options, VersionEA.PMPLABELLAYERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
@@ -1499,7 +1499,7 @@ Public Class UserPMPage
             swPPControl.Top = 70
         End If
 
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
         pmpLayerNameCombo = CType(m_GroupLayer.AddControl2(pmpLayerNameComboID, controlType, "", CShort(align), options, VersionEA.PMPTBLAYERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
@@ -1512,7 +1512,7 @@ Public Class UserPMPage
         End If
 
 
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
         ' The three colour fields sit side by side. Labels are at Left 2, 37 and 72 on Top 115.
@@ -1527,7 +1527,7 @@ Public Class UserPMPage
             swPPControl.Width = 28
         End If
 
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Numberbox)
         swPPControl = CType(m_GroupLayer.AddControl2(pmpRColorID, controlType, "", CShort(align), options, VersionEA.PMPREDTIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
@@ -1545,7 +1545,7 @@ Public Class UserPMPage
             pmpRColor.SetRange2(1, 0, 255, True, 1, 5, 1)
         End If
 
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
         swPPControl = CType(m_GroupLayer.AddControl2(pmpGColorID, controlType, "Green", CShort(align), options, VersionEA.PMPGREENTIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
@@ -1558,7 +1558,7 @@ Public Class UserPMPage
             swPPControl.Width = 28
         End If
 
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Numberbox)
         swPPControl = CType(m_GroupLayer.AddControl2(pmpGColorID, controlType, "", CShort(align), options, VersionEA.PMPGREENTIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
@@ -1574,7 +1574,7 @@ Public Class UserPMPage
             pmpGColor.SetRange2(1, 0, 255, True, 1, 5, 1)
         End If
 
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
         swPPControl = CType(m_GroupLayer.AddControl2(pmpBColorID, controlType, "Blue", CShort(align), options, VersionEA.PMPBLUETIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
@@ -1587,7 +1587,7 @@ Public Class UserPMPage
             swPPControl.Width = 28
         End If
 
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Numberbox)
         swPPControl = CType(m_GroupLayer.AddControl2(pmpBColorID, controlType, "", CShort(align), options, VersionEA.PMPBLUETIP), SolidWorks.Interop.sldworks.PropertyManagerPageControl)
@@ -1623,7 +1623,7 @@ Public Class UserPMPage
         Dim sPSFormat6 As String
         sPSFormat6 = m_BmpHandlerForm6.CreateFileFromResourceBitmap("PspgMA32ti.form6.bmp", myAssembly)
 
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
         ' The shape buttons form two rows of three, using alignments 1, 2 and 3. The first row has
@@ -1635,7 +1635,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         pmpBButtonPSForm2 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm2ID, CInt((controlType)), VersionEA.IDS_PMP_PSFORM2_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSFORM2_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm2 Is Nothing) Then
             CType(pmpBButtonPSForm2, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 60
@@ -1643,7 +1643,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        align = 3
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_DoubleIndent
         pmpBButtonPSForm3 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm3ID, CInt((controlType)), VersionEA.IDS_PMP_PSFORM3_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSFORM3_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm3 Is Nothing) Then
             CType(pmpBButtonPSForm3, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 60
@@ -1651,7 +1651,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         pmpBButtonPSForm4 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm4ID, CInt((controlType)), VersionEA.IDS_PMP_PSFORM4_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSFORM4_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm4 Is Nothing) Then
             CType(pmpBButtonPSForm4, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 80
@@ -1659,7 +1659,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         pmpBButtonPSForm5 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm5ID, CInt((controlType)), VersionEA.IDS_PMP_PSFORM5_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSFORM5_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm5 Is Nothing) Then
             CType(pmpBButtonPSForm5, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 80
@@ -1667,7 +1667,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        align = 3
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_DoubleIndent
         pmpBButtonPSForm6 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm6ID, CInt((controlType)), VersionEA.IDS_PMP_PSFORM6_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSFORM6_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm6 Is Nothing) Then
             CType(pmpBButtonPSForm6, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 80
@@ -1702,17 +1702,17 @@ Public Class UserPMPage
         sPSAignAuto = m_BmpHandlerAlignAuto.CreateFileFromResourceBitmap("PspgMA32ti.AlignAuto.bmp", myAssembly)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         ' Show enables this checkbox only on major version 2018 or later.
         pmpCheckbShowBlocksInBrokenViews = CType(Me.m_GroupAlign.AddControl2(pmpCheckbShowBlocksInBrokenViewsID, controlType, VersionEA.IDS_PMP_PMPCHECKBSHOWBLOCKSINBROKENVIEWS, CShort(align), options, VersionEA.IDS_PMP_BSHOWBLOCKSINBROKENVIEWS_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpCheckPSAlignRotate = CType(Me.m_GroupAlign.AddControl2(pmpCheckPSAlignRotateID, controlType, VersionEA.IDS_PMP_PSROTATE_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSROTATE_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
         ' The alignment buttons form a 3 x 3 grid with Left 60, 80 and 100 per row: upper left,
@@ -1724,7 +1724,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
         pmpBButtonPSAlignUpper = CType(Me.m_GroupAlign.AddControl2(Me.pmpBButtonPSAlignUpperID, controlType, VersionEA.IDS_PMP_PSUPPER_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSUPPER_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignUpper Is Nothing) Then
@@ -1732,7 +1732,7 @@ Public Class UserPMPage
             m_bRet = pmpBButtonPSAlignUpper.SetBitmapsByName2(sPSAignU, "")
         End If
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        align = 3
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_DoubleIndent
         options = 3
         pmpBButtonPSAlignUpperRight = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignUpperRightID, controlType, VersionEA.IDS_PMP_PSUPPERRIGHT_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSUPPERRIGHT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignUpperRight Is Nothing) Then
@@ -1741,7 +1741,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpBButtonPSAlignLeft = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLeftID, controlType, VersionEA.IDS_PMP_PSLEFT_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSLEFT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignLeft Is Nothing) Then
@@ -1750,8 +1750,8 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_BitmapButton)
-        align = 2
-        options = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
+        options = swAddControlOptions_e.swControlOptions_Visible
         ' Auto is a plain bitmap button, not a checkable one, so Show never sets or clears a
         ' checked state on it.
         pmpBButtonPSAlignAuto = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignAutoID, controlType, VersionEA.IDS_PMP_PSAUTO_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSAUTO_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
@@ -1761,7 +1761,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        align = 3
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_DoubleIndent
         options = 3
         pmpBButtonPSAlignRight = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignRightID, controlType, VersionEA.IDS_PMP_PSRIGHT_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSRIGHT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignRight Is Nothing) Then
@@ -1769,7 +1769,7 @@ Public Class UserPMPage
             m_bRet = pmpBButtonPSAlignRight.SetBitmapsByName2(sPSAignr, "")
         End If
 
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
         pmpBButtonPSAlignLowerLeft = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLowerLeftID, controlType, VersionEA.IDS_PMP_PSLOWERLEFT_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSLOWERLEFT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
@@ -1779,7 +1779,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
         pmpBButtonPSAlignLower = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLowerID, CInt((controlType)), VersionEA.IDS_PMP_PSLOWER_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSLOWER_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignLower Is Nothing) Then
@@ -1788,7 +1788,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
-        align = 3
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_DoubleIndent
         options = 3
         pmpBButtonPSAlignLowerRight = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLowerRightID, CInt((controlType)), VersionEA.IDS_PMP_PSLOWERRIGHT_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSLOWERRIGHT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignLowerRight Is Nothing) Then
@@ -1797,7 +1797,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpLabelPSOffset = CType(Me.m_GroupAlign.AddControl2(Me.pmpLabelPSOffsetID, controlType, VersionEA.IDS_PMP_PSOFFSET_CAPTION, CShort(align), options, ""), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
         If Not (pmpLabelPSOffset Is Nothing) Then
@@ -1805,7 +1805,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpLabelPSXOffset = CType(Me.m_GroupAlign.AddControl2(Me.pmpLabelPSXOffsetID, controlType, VersionEA.IDS_PMP_PSXOFFSET_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSXOFFSET_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
         If Not (pmpLabelPSXOffset Is Nothing) Then
@@ -1813,7 +1813,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        align = 3
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_DoubleIndent
         options = 3
         ' The initial text uses the same "0.0000mm" form that Show writes from the stored offset.
         pmpTextPSXOffset = CType(Me.m_GroupAlign.AddControl2(pmpTextPSXOffsetID, controlType, "0.0000mm", CShort(align), options, VersionEA.PMPTEXTPSXOFFSETTIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
@@ -1822,14 +1822,14 @@ Public Class UserPMPage
             CType(pmpTextPSXOffset, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 140
         End If
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpLabelPSYOffset = CType(Me.m_GroupAlign.AddControl2(pmpLabelPSYOffsetID, controlType, VersionEA.IDS_PMP_PSYOFFSET_CAPTION, CShort(align), options, VersionEA.IDS_PMP_PSYOFFSET_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
         If Not (pmpLabelPSYOffset Is Nothing) Then
             CType(pmpLabelPSYOffset, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 160
         End If
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        align = 3
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_DoubleIndent
         options = 3
         pmpTextPSYOffset = CType(Me.m_GroupAlign.AddControl2(pmpTextPSYOffsetID, controlType, "0.0000mm", CShort(align), options, VersionEA.PMPTEXTPSYOFFSETTIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
         If Not (pmpTextPSYOffset Is Nothing) Then
@@ -1838,24 +1838,24 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         ' Show enables the label, text box and folder button below only while this checkbox is
         ' off.
         pmpCheckUseDocumentOutputFolder = CType(Me.m_GroupOutputFolder.AddControl2(pmpCheckUseDocumentOutputFolderID, controlType, VersionEA.PMPCHECKUSEDOCUMENTOUTPUTFOLDER, CShort(align), options, VersionEA.PMPCHECKUSEDOCUMENTOUTPUTFOLDERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpLabelOutputFolder = CType(Me.m_GroupOutputFolder.AddControl2(pmpLabelOutputFolderID, controlType, VersionEA.PMPLABELOUTPUTFOLDER, CShort(align), options, ""), SolidWorks.Interop.sldworks.PropertyManagerPageLabel)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpTextOutputFolder = CType(Me.m_GroupOutputFolder.AddControl2(pmpTextOutputFolderID, controlType, "", CShort(align), options, VersionEA.PMPTEXTOUTPUTFOLDERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Button)
-        align = 2
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
         pmpButtonOutputFolder = CType(Me.m_GroupOutputFolder.AddControl2(pmpButtonOutputFolderID, controlType, VersionEA.PMPBUTTONOUTPUTFOLDER, CShort(align), options, VersionEA.PMPBUTTONOUTPUTFOLDERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageButton)
 
@@ -1874,7 +1874,7 @@ Public Class UserPMPage
         Dim options As Integer
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpCheck = CType(Me.m_GroupElements.AddControl2(nCheckID, controlType, sCheckCaption, CShort(align), options, sCheckToolTip), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
         If (Not IsNothing(pmpCheck)) Then
@@ -1886,7 +1886,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Textbox)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpTextBox = CType(Me.m_GroupElements.AddControl2(nTextBoxID, controlType, sTextCaption, CShort(align), options, sTextToolTip), SolidWorks.Interop.sldworks.PropertyManagerPageTextbox)
         If (Not IsNothing(pmpTextBox)) Then
@@ -1898,7 +1898,7 @@ Public Class UserPMPage
         End If
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_BitmapButton)
-        align = 1
+        align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
         pmpBButton = CType(Me.m_GroupElements.AddControl2(nBButtonID, controlType, sBButtonCaption, CShort(align), options, sBButtonToolTip), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If (Not IsNothing(pmpBButton)) Then
