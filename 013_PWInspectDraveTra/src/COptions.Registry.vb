@@ -101,14 +101,14 @@ Namespace PWInspect
             If key IsNot Nothing Then
                 key.SetValue(REG_XOFFSET_MULTIPLIER, OptAlignXOffset.ToString(Globalization.CultureInfo.InvariantCulture), RegistryValueKind.String)
                 key.SetValue(REG_YOFFSET_MULTIPLIER, OptAlignYOffset.ToString(Globalization.CultureInfo.InvariantCulture), RegistryValueKind.String)
-                key.SetValue(REG_PSALIGN, CInt(OptPSAlign).ToString(), RegistryValueKind.String)
+                key.SetValue(REG_PSALIGN, OptPSAlign.ToString(), RegistryValueKind.String)
                 key.SetValue(REG_PSROTATE, If(OptPSRotate, "True", CON_FALSE), RegistryValueKind.String)
                 key.SetValue(REG_VIEWSHOWBLOCKSINBROKENVIEWS, If(OptShowBlocksInBrokenViews, "True", CON_FALSE), RegistryValueKind.String)
                 key.Close()
             End If
             key = Registry.CurrentUser.CreateSubKey(CMN_REG & "\Dimension\OutputScope")
             If key IsNot Nothing Then
-                key.SetValue(REG_OPT_ALLSHEETS, CInt(OptAllSheets), RegistryValueKind.DWord)
+                key.SetValue(REG_OPT_ALLSHEETS, OptAllSheets, RegistryValueKind.DWord)
                 key.SetValue(REG_OPT_ALLVIEWS, If(OptFindElementsOnSheet, 1, 0), RegistryValueKind.DWord)
                 key.SetValue(REG_OPT_SELECTEDELEMETS, If(OptProcessViews, 1, 0), RegistryValueKind.DWord)
                 key.Close()

@@ -404,7 +404,7 @@ Public Class UserPMPage
         ' method runs.
         m_swx.bActivePageOptions = True
 
-        Dim Options As COptions = CType(m_swx.pruefsym.GetOptions, COptions)
+        Dim Options As COptions = m_swx.pruefsym.GetOptions
         ' Settings are read again before filling, so the controls show the stored values rather
         ' than any left in the object from an earlier session.
         Options.readsettings("")
@@ -1239,11 +1239,11 @@ Public Class UserPMPage
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 7
-        Me.pmpCBTolLin = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolLinID, CInt((controlType)), VersionEA.PMPCBGENTOLLINCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLLINTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
+        Me.pmpCBTolLin = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolLinID, controlType, VersionEA.PMPCBGENTOLLINCAPTION, align, options, VersionEA.PMPCBGENTOLLINTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 7
-        Me.pmpCBTolLinClass = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolLinClassID, CInt((controlType)), VersionEA.PMPCBGENTOLLINCLASSCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLLINTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
+        Me.pmpCBTolLinClass = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolLinClassID, controlType, VersionEA.PMPCBGENTOLLINCLASSCAPTION, align, options, VersionEA.PMPCBGENTOLLINTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
@@ -1251,11 +1251,11 @@ Public Class UserPMPage
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 7
-        Me.pmpCBTolRadChamfer = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolRadChamferID, CInt((controlType)), VersionEA.PMPCBGENTOLRADCHAMFERCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLRADCHAMFERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
+        Me.pmpCBTolRadChamfer = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolRadChamferID, controlType, VersionEA.PMPCBGENTOLRADCHAMFERCAPTION, align, options, VersionEA.PMPCBGENTOLRADCHAMFERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 7
-        Me.pmpCBTolRadChamferClass = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolRadChamferClassID, CInt((controlType)), VersionEA.PMPCBGENTOLRADCHAMFERCLASSCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLRADCHAMFERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
+        Me.pmpCBTolRadChamferClass = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolRadChamferClassID, controlType, VersionEA.PMPCBGENTOLRADCHAMFERCLASSCAPTION, align, options, VersionEA.PMPCBGENTOLRADCHAMFERTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Label)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 3
@@ -1263,11 +1263,11 @@ Public Class UserPMPage
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 7
-        Me.pmpCBTolAngular = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolAngularID, CInt((controlType)), VersionEA.PMPCBGENTOLANGULARCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLANGULARTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
+        Me.pmpCBTolAngular = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolAngularID, controlType, VersionEA.PMPCBGENTOLANGULARCAPTION, align, options, VersionEA.PMPCBGENTOLANGULARTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Combobox)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
         options = 7
-        Me.pmpCBTolAngularClass = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolAngularClassID, CInt((controlType)), VersionEA.PMPCBGENTOLANGULARCLASSCAPTION, CInt((align)), CInt((options)), VersionEA.PMPCBGENTOLANGULARTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
+        Me.pmpCBTolAngularClass = CType(m_GroupGenTol.AddControl2(Me.pmpCBTolAngularClassID, controlType, VersionEA.PMPCBGENTOLANGULARCLASSCAPTION, align, options, VersionEA.PMPCBGENTOLANGULARTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCombobox)
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Option)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
@@ -1434,7 +1434,7 @@ Public Class UserPMPage
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
 
-        pmpOptSortClock = CType(Me.m_GroupSort.AddControl2(Me.pmpOptSortClockID, CInt((controlType)), VersionEA.PMPSORTCLOCKWISE, CInt((align)), CInt((options)), VersionEA.PMPSORTCLOCKWISETIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
+        pmpOptSortClock = CType(Me.m_GroupSort.AddControl2(Me.pmpOptSortClockID, controlType, VersionEA.PMPSORTCLOCKWISE, align, options, VersionEA.PMPSORTCLOCKWISETIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
         If Not (pmpOptSortClock Is Nothing) Then
             CType(pmpOptSortClock, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 65
         End If
@@ -1450,7 +1450,7 @@ Public Class UserPMPage
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
 
-        pmpOptSortRow = CType(Me.m_GroupSort.AddControl2(pmpOptSortRowID, CInt((controlType)), VersionEA.PMPSORTROWS, CInt((align)), CInt((options)), VersionEA.PMPSORTROWSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
+        pmpOptSortRow = CType(Me.m_GroupSort.AddControl2(pmpOptSortRowID, controlType, VersionEA.PMPSORTROWS, align, options, VersionEA.PMPSORTROWSTIP), SolidWorks.Interop.sldworks.PropertyManagerPageOption)
         If Not (pmpOptSortRow Is Nothing) Then
             CType(pmpOptSortRow, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 85
         End If
@@ -1466,7 +1466,7 @@ Public Class UserPMPage
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_Checkbox)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
-        pmpCBKeepNr = CType(Me.m_GroupSort.AddControl2(pmpCBKeepNrID, CInt((controlType)), VersionEA.PMPKEEPNRCAPTION, CInt((align)), CInt((options)), VersionEA.PMPKEEPNRTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
+        pmpCBKeepNr = CType(Me.m_GroupSort.AddControl2(pmpCBKeepNrID, controlType, VersionEA.PMPKEEPNRCAPTION, align, options, VersionEA.PMPKEEPNRTIP), SolidWorks.Interop.sldworks.PropertyManagerPageCheckbox)
         If Not (pmpCBKeepNr Is Nothing) Then
             CType(pmpCBKeepNr, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 125
         End If
@@ -1636,7 +1636,7 @@ Public Class UserPMPage
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
-        pmpBButtonPSForm2 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm2ID, CInt((controlType)), VersionEA.IDS_PMP_PSFORM2_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSFORM2_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        pmpBButtonPSForm2 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm2ID, controlType, VersionEA.IDS_PMP_PSFORM2_CAPTION, align, options, VersionEA.IDS_PMP_PSFORM2_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm2 Is Nothing) Then
             CType(pmpBButtonPSForm2, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 60
             m_bRet = pmpBButtonPSForm2.SetBitmapsByName2(sPSFormat2, "")
@@ -1644,7 +1644,7 @@ Public Class UserPMPage
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_DoubleIndent
-        pmpBButtonPSForm3 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm3ID, CInt((controlType)), VersionEA.IDS_PMP_PSFORM3_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSFORM3_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        pmpBButtonPSForm3 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm3ID, controlType, VersionEA.IDS_PMP_PSFORM3_CAPTION, align, options, VersionEA.IDS_PMP_PSFORM3_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm3 Is Nothing) Then
             CType(pmpBButtonPSForm3, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 60
             m_bRet = pmpBButtonPSForm3.SetBitmapsByName2(sPSFormat3, "")
@@ -1652,7 +1652,7 @@ Public Class UserPMPage
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_LeftEdge
-        pmpBButtonPSForm4 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm4ID, CInt((controlType)), VersionEA.IDS_PMP_PSFORM4_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSFORM4_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        pmpBButtonPSForm4 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm4ID, controlType, VersionEA.IDS_PMP_PSFORM4_CAPTION, align, options, VersionEA.IDS_PMP_PSFORM4_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm4 Is Nothing) Then
             CType(pmpBButtonPSForm4, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 80
             m_bRet = pmpBButtonPSForm4.SetBitmapsByName2(sPSFormat4, "")
@@ -1660,7 +1660,7 @@ Public Class UserPMPage
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
-        pmpBButtonPSForm5 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm5ID, CInt((controlType)), VersionEA.IDS_PMP_PSFORM5_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSFORM5_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        pmpBButtonPSForm5 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm5ID, controlType, VersionEA.IDS_PMP_PSFORM5_CAPTION, align, options, VersionEA.IDS_PMP_PSFORM5_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm5 Is Nothing) Then
             CType(pmpBButtonPSForm5, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 80
             m_bRet = pmpBButtonPSForm5.SetBitmapsByName2(sPSFormat5, "")
@@ -1668,7 +1668,7 @@ Public Class UserPMPage
 
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_DoubleIndent
-        pmpBButtonPSForm6 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm6ID, CInt((controlType)), VersionEA.IDS_PMP_PSFORM6_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSFORM6_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        pmpBButtonPSForm6 = CType(Me.m_GroupBalloonForm.AddControl2(pmpBButtonPSForm6ID, controlType, VersionEA.IDS_PMP_PSFORM6_CAPTION, align, options, VersionEA.IDS_PMP_PSFORM6_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSForm6 Is Nothing) Then
             CType(pmpBButtonPSForm6, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 80
             m_bRet = pmpBButtonPSForm6.SetBitmapsByName2(sPSFormat6, "")
@@ -1726,7 +1726,7 @@ Public Class UserPMPage
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
-        pmpBButtonPSAlignUpper = CType(Me.m_GroupAlign.AddControl2(Me.pmpBButtonPSAlignUpperID, controlType, VersionEA.IDS_PMP_PSUPPER_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSUPPER_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        pmpBButtonPSAlignUpper = CType(Me.m_GroupAlign.AddControl2(Me.pmpBButtonPSAlignUpperID, controlType, VersionEA.IDS_PMP_PSUPPER_CAPTION, align, options, VersionEA.IDS_PMP_PSUPPER_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignUpper Is Nothing) Then
             CType(pmpBButtonPSAlignUpper, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 60
             m_bRet = pmpBButtonPSAlignUpper.SetBitmapsByName2(sPSAignU, "")
@@ -1781,7 +1781,7 @@ Public Class UserPMPage
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_Indent
         options = 3
-        pmpBButtonPSAlignLower = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLowerID, CInt((controlType)), VersionEA.IDS_PMP_PSLOWER_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSLOWER_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        pmpBButtonPSAlignLower = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLowerID, controlType, VersionEA.IDS_PMP_PSLOWER_CAPTION, align, options, VersionEA.IDS_PMP_PSLOWER_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignLower Is Nothing) Then
             CType(pmpBButtonPSAlignLower, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 100
             m_bRet = pmpBButtonPSAlignLower.SetBitmapsByName2(sPSAignl, "")
@@ -1790,7 +1790,7 @@ Public Class UserPMPage
         controlType = CInt(swPropertyManagerPageControlType_e.swControlType_CheckableBitmapButton)
         align = swPropertyManagerPageControlLeftAlign_e.swControlAlign_DoubleIndent
         options = 3
-        pmpBButtonPSAlignLowerRight = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLowerRightID, CInt((controlType)), VersionEA.IDS_PMP_PSLOWERRIGHT_CAPTION, CInt((align)), CInt((options)), VersionEA.IDS_PMP_PSLOWERRIGHT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
+        pmpBButtonPSAlignLowerRight = CType(Me.m_GroupAlign.AddControl2(pmpBButtonPSAlignLowerRightID, controlType, VersionEA.IDS_PMP_PSLOWERRIGHT_CAPTION, align, options, VersionEA.IDS_PMP_PSLOWERRIGHT_TIP), SolidWorks.Interop.sldworks.PropertyManagerPageBitmapButton)
         If Not (pmpBButtonPSAlignLowerRight Is Nothing) Then
             CType(pmpBButtonPSAlignLowerRight, SolidWorks.Interop.sldworks.PropertyManagerPageControl).Left = 100
             m_bRet = pmpBButtonPSAlignLowerRight.SetBitmapsByName2(sPSAignlr, "")

@@ -161,7 +161,7 @@ Public Class UserPMPageInsert
         ' start parameters
         controlID = groupID
 
-        pmGroup = pmPage.AddGroupBox(controlID, My.Resources.PMPGROUP1INSERTCAPTION, CInt(options))
+        pmGroup = pmPage.AddGroupBox(controlID, My.Resources.PMPGROUP1INSERTCAPTION, options)
 
         ' view selection
 

@@ -300,7 +300,7 @@ Public Class UserPMPageSearchModel
 
             ' Each control ID used below must stay distinct within the page. Show compares
             ' incoming IDs against pmpListboxPSID and pmpListboxInvalidPSID.
-            m_GroupSearch = CType(m_UserPMPage.AddGroupBox(GroupId, "Symbole suchen", CInt(swAddGroupBoxOptions_e.swGroupBoxOptions_Visible + swAddGroupBoxOptions_e.swGroupBoxOptions_Expanded)), PropertyManagerPageGroup)
+            m_GroupSearch = CType(m_UserPMPage.AddGroupBox(GroupId, "Symbole suchen", swAddGroupBoxOptions_e.swGroupBoxOptions_Visible + swAddGroupBoxOptions_e.swGroupBoxOptions_Expanded), PropertyManagerPageGroup)
 
             Dim controlOptions As Integer
 
