@@ -367,8 +367,7 @@ Public Class UserPMPage
 
 
     Public Function getgentolclasses(ByVal sGenTolname As String) As Array
-        Dim ret_arr As Array = New String(0) {}
-        Return ret_arr
+        Return New String(0) {}
     End Function
 
     ''' <summary>

@@ -66,9 +66,7 @@ Public Class CGeneralTolTables
     End Property
     'Получение таблицы допусков
     Private Function getGenTol(ByVal nameGenTol As Integer) As CGeneralTol
-        Dim aGenTol As CGeneralTol = GenTols.Item(nameGenTol)
-
-        Return aGenTol
+        Return GenTols.Item(nameGenTol)
 
     End Function
 

@@ -271,8 +271,7 @@ Private Sub StartExport()
 
         Public ReadOnly Property ExportFileName As String
             Get
-                Dim fileName As String = targetFileName
-                Return fileName
+                Return targetFileName
             End Get
         End Property
 
