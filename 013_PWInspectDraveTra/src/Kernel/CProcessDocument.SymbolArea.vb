@@ -17,7 +17,7 @@ Partial Public Class CProcessDocument
 #Region "Properties"
     Private m_ExcelExport As CExcelDocument
     Private m_bQuiet As Boolean
-    Private dWk7AhsF6E As List(Of View)
+    Private m_ViewsToProcess As List(Of View)
 #End Region
 
 #Region "Methods"
@@ -214,7 +214,7 @@ Partial Public Class CProcessDocument
         Dim mDrawingAnnotations As New CDrawingAnnotations(Me, xJEm9HuqM4(), w5YmbOeHSK(), lBalloonFlag, BalloonName, ArrowName, CType(rxGm5a1PSq(), COptions), ArrowWasMoved, PlusMinusFlag)
         mDrawingAnnotations.GetSelectedObjectNames()
         mDrawingAnnotations.CollectSymbolBlocks()
-        mDrawingAnnotations.CollectAllObjectData(OnlyWithGenuineType1, OnlyWithGenuineType2, dWk7AhsF6E)
+        mDrawingAnnotations.CollectAllObjectData(OnlyWithGenuineType1, OnlyWithGenuineType2, m_ViewsToProcess)
         ' A drawing with no suitable balloons returns True, so it counts as done rather than
         ' failed, and only a warning is shown.
         If mDrawingAnnotations.SymbolBlocks.Count = 0 Then
