@@ -154,7 +154,7 @@ Public Class CGeneralTolTables
 
         Select Case dimtype
 
-            Case 1, 2
+            Case swDimensionType_e.swOrdinateDimension, swDimensionType_e.swLinearDimension
                 ' With OptTableonly False, the configured defaults always overwrite the item's
                 ' table and class. With True, a table or class already stored on the item is kept
                 ' and only empty ones are filled. The item is changed in both cases.
@@ -172,9 +172,9 @@ Public Class CGeneralTolTables
                     sTTclass = odimitemx.GenTolClass
                 End If
 
-            Case 0
+            Case swDimensionType_e.swDimensionTypeUnknown
 
-            Case 3
+            Case swDimensionType_e.swAngularDimension
                 If odimitemx.GenTol = "" Or (OptTableonly = False) Then
                     sTT = _gentolAngular
                     odimitemx.GenTol = sTT
@@ -203,7 +203,7 @@ Public Class CGeneralTolTables
                     gettolvalue = ""
                     Exit Function
                 End If
-            Case 4
+            Case swDimensionType_e.swArcLengthDimension
                 If odimitemx.GenTol = "" Or (OptTableonly = False) Then
                     sTT = _gentolLin
                     odimitemx.GenTol = sTT
@@ -229,7 +229,7 @@ Public Class CGeneralTolTables
                 Else
                     sTTclass = odimitemx.GenTolClass
                 End If
-            Case 5, 6
+            Case swDimensionType_e.swRadialDimension, swDimensionType_e.swDiameterDimension
                 Dim dohlDiam As Double
                 'Для чамфера всегда вычисляем допуск на глубину
                 Dim circTols As Boolean = True
