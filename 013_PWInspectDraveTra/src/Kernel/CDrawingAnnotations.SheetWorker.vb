@@ -119,9 +119,9 @@ Namespace PWInspect.Kernel
                         End If
                         Succeeded = Annotations.DrawingDocument().ActivateView(viewName)
                         ' The current AutoSolve value is always saved, but it is changed and
-                        ' restored only when OptBalloonType is 0.
+                        ' restored only when OptBalloonType is BALLOONTYPE.DEFAULT.
                         Dim blAutoSolve As Boolean = Annotations.ModelDocument().SketchManager.AutoSolve
-                        If Annotations.Options().OptBalloonType = 0 Then
+                        If Annotations.Options().OptBalloonType = BALLOONTYPE.DEFAULT Then
                             ' Die Positionen werden so bercksichtigt, da diese bei autosolve = True vom System angepasst werden
                             ' und dann auch stimmen !!!
                             ' (Aufgezeichnet, bitte nicht ndern !!!)
@@ -291,7 +291,7 @@ Namespace PWInspect.Kernel
                         End Try
                         ' This restore sits after the Try, so an exception in the annotation pass
                         ' still restores AutoSolve.
-                        If Annotations.Options().OptBalloonType = 0 Then
+                        If Annotations.Options().OptBalloonType = BALLOONTYPE.DEFAULT Then
                             Annotations.ModelDocument().SketchManager.AutoSolve = blAutoSolve
                         End If
                         ' The selection changed during the pass, so the view is selected again by
