@@ -1156,7 +1156,7 @@ Namespace PWInspect.Kernel
             Dim swView As SolidWorks.Interop.sldworks.View
 
             GetItemPos = Nothing
-            nItemType = 0
+            nItemType = ITEMTYPE.UNKNOWN
 
             swModel = DirectCast(swApp.ActiveDoc, SolidWorks.Interop.sldworks.ModelDoc2)
             If swModel Is Nothing Then
@@ -1195,7 +1195,7 @@ Namespace PWInspect.Kernel
                 ' Check annotation dimension
                 If (swModel.Extension.SelectByID2(sItemName, SELECT_OPTION_DIM, 0.1, 0.1, 0, False, -1, Nothing, 1)) = True Then
                     GetItemPos = swSelMgr.GetSelectedObject6(1, -1)
-                    nItemType = 1
+                    nItemType = ITEMTYPE.DIMENSION
                     Exit For
                 End If
 
@@ -1203,7 +1203,7 @@ Namespace PWInspect.Kernel
                 sTemp = sItemName & DESCRIPTION_MARK & collViews(nCount)
                 If (swModel.Extension.SelectByID2(sTemp, SELECT_OPTION_DIM, 0.1, 0.1, 0, False, -1, Nothing, 1)) = True Then
                     GetItemPos = swSelMgr.GetSelectedObject6(1, -1)
-                    nItemType = 1
+                    nItemType = ITEMTYPE.DIMENSION
                     Exit For
                 End If
 
@@ -1211,61 +1211,61 @@ Namespace PWInspect.Kernel
                 ' Check annotation note GTOL
                 If (swModel.Extension.SelectByID2(sItemName, SELECT_OPTION_GTOL, 0.1, 0.1, 0, False, -1, Nothing, 1)) = True Then
                     GetItemPos = swSelMgr.GetSelectedObject6(1, -1)
-                    nItemType = 2
+                    nItemType = ITEMTYPE.GTOL
 
                     Exit For
                 End If
                 If (swModel.Extension.SelectByID2(sTemp, SELECT_OPTION_GTOL, 0.1, 0.1, 0, False, -1, Nothing, 1)) = True Then
                     GetItemPos = swSelMgr.GetSelectedObject6(1, -1)
-                    nItemType = 2
+                    nItemType = ITEMTYPE.GTOL
                     Exit For
                 End If
 
                 ' Check annotation note NORMAL
                 If (swModel.Extension.SelectByID2(sItemName, SELECT_OPTION_TEXT, 0.1, 0.1, 0, False, -1, Nothing, 1)) = True Then
                     GetItemPos = swSelMgr.GetSelectedObject6(1, -1)
-                    nItemType = 3
+                    nItemType = ITEMTYPE.TEXT
                     Exit For
                 End If
                 If (swModel.Extension.SelectByID2(sTemp, SELECT_OPTION_TEXT, 0.1, 0.1, 0, False, -1, Nothing, 1)) = True Then
                     GetItemPos = swSelMgr.GetSelectedObject6(1, -1)
-                    nItemType = 3
+                    nItemType = ITEMTYPE.TEXT
                     Exit For
                 End If
 
                 ' Check annotation SYMBOL: Ballons (Note) TYPE 1
                 If (swModel.Extension.SelectByID2(sItemName, SELECT_OPTION_SYMBOLTYPE1, 0.1, 0.1, 0, False, -1, Nothing, 1)) = True Then
                     GetItemPos = swSelMgr.GetSelectedObject6(1, -1)
-                    nItemType = 4
+                    nItemType = ITEMTYPE.SF
                     Exit For
                 End If
                 If (swModel.Extension.SelectByID2(sTemp, SELECT_OPTION_SYMBOLTYPE1, 0.1, 0.1, 0, False, -1, Nothing, 1)) = True Then
                     GetItemPos = swSelMgr.GetSelectedObject6(1, -1)
-                    nItemType = 4
+                    nItemType = ITEMTYPE.SF
                     Exit For
                 End If
 
                 ' Check annotation SYMBOL: DATUM
                 If (swModel.Extension.SelectByID2(sItemName, SELECT_OPTION_DATUM, 0.1, 0.1, 0, False, -1, Nothing, 1)) = True Then
                     GetItemPos = swSelMgr.GetSelectedObject6(1, -1)
-                    nItemType = 5
+                    nItemType = ITEMTYPE.DATUM
                     Exit For
                 End If
                 If (swModel.Extension.SelectByID2(sTemp, SELECT_OPTION_DATUM, 0.1, 0.1, 0, False, -1, Nothing, 1)) = True Then
                     GetItemPos = swSelMgr.GetSelectedObject6(1, -1)
-                    nItemType = 5
+                    nItemType = ITEMTYPE.DATUM
                     Exit For
                 End If
 
                 ' Check annotation SYMBOL: DATUM target
                 If (swModel.Extension.SelectByID2(sItemName, SELECT_OPTION_DATUMTARGET, 0.1, 0.1, 0, False, -1, Nothing, 1)) = True Then
                     GetItemPos = swSelMgr.GetSelectedObject6(1, -1)
-                    nItemType = 9
+                    nItemType = ITEMTYPE.DATUMTARGET
                     Exit For
                 End If
                 If (swModel.Extension.SelectByID2(sTemp, SELECT_OPTION_DATUMTARGET, 0.1, 0.1, 0, False, -1, Nothing, 1)) = True Then
                     GetItemPos = swSelMgr.GetSelectedObject6(1, -1)
-                    nItemType = 9
+                    nItemType = ITEMTYPE.DATUMTARGET
                     Exit For
                 End If
 
@@ -1284,19 +1284,19 @@ Namespace PWInspect.Kernel
                 ' Check annotation note PS_B
                 If (swModel.Extension.SelectByID2(sItemName, SELECT_OPTION_BLK, 0.1, 0.1, 0, False, -1, Nothing, 1)) = True Then
                     GetItemPos = swSelMgr.GetSelectedObject6(1, -1)
-                    nItemType = 6
+                    nItemType = ITEMTYPE.BLOCK
                     Exit For
                 End If
                 If (swModel.Extension.SelectByID2(sTemp, SELECT_OPTION_BLK, 0.1, 0.1, 0, False, -1, Nothing, 1)) = True Then
                     GetItemPos = swSelMgr.GetSelectedObject6(1, -1)
-                    nItemType = 6
+                    nItemType = ITEMTYPE.BLOCK
                     Exit For
                 End If
             Next nCount
             ' If no selection succeeds, the active view's display dimensions are searched instead.
             ' The first one whose full name starts sItemName is returned as the DisplayDimension
             ' itself, with type 1.
-            If (IsNothing(GetItemPos)) Or (nItemType = 0) Then
+            If (IsNothing(GetItemPos)) Or (nItemType = ITEMTYPE.UNKNOWN) Then
                 'nothing found
                 Dim collDimensions As Object
                 collDimensions = CType(swModel.ActiveView, SolidWorks.Interop.sldworks.View).GetDisplayDimensions
@@ -1308,7 +1308,7 @@ Namespace PWInspect.Kernel
                         If sItemName.IndexOf(strText) = 0 Then
                             ' found
                             GetItemPos = displayDimensions
-                            nItemType = 1
+                            nItemType = ITEMTYPE.DIMENSION
                             Exit Function
                         End If
 
