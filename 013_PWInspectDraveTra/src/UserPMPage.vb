@@ -965,12 +965,12 @@ Public Class UserPMPage
         ' these two cases. 0, or any other value, still checks Single but leaves both options
         ' disabled. A value such as 3 therefore shows the checkbox checked with both options
         ' greyed out.
-        If (Options.OptAllSheets = 1) Then
+        If (Options.OptAllSheets = ALLSHEETSTYPE.ALL_SHEETS_SINGLE_INSPECTIONPLAN) Then
             Me.pmpOptAllSheetsSingleInspectionplan.Checked = True
             pmpOptAllSheetsSingleInspectionplan.Enabled = True
             pmpOptAllSheetsSeveralInspectionplans.Enabled = True
         Else
-            If (Options.OptAllSheets = 2) Then
+            If (Options.OptAllSheets = ALLSHEETSTYPE.ALL_SHEETS_SEVERAL_INSPECTIONPLANS) Then
                 Me.pmpOptAllSheetsSeveralInspectionplans.Checked = True
                 pmpOptAllSheetsSingleInspectionplan.Enabled = True
                 pmpOptAllSheetsSeveralInspectionplans.Enabled = True

@@ -387,7 +387,7 @@ Namespace PWInspect.Kernel
 
                 Dim vViews As Object = m_oDrawingDoc.GetViews
 
-                If m_oOptions.OptAllSheets = 1 Then
+                If m_oOptions.OptAllSheets = ALLSHEETSTYPE.ALL_SHEETS_SINGLE_INSPECTIONPLAN Then
                     nStartSheet = 0
                     ' In each sheet's array from GetViews, element 0 is the sheet itself. Starting
                     ' at view 1 therefore skips marks placed directly on the sheet, unless the
@@ -437,7 +437,7 @@ Namespace PWInspect.Kernel
                                         Dim swMathPoint As MathPoint = swSketchBlock.InstancePosition
                                         Dim lSheetIndex As Integer
 
-                                        If m_oOptions.OptAllSheets = 1 Then
+                                        If m_oOptions.OptAllSheets = ALLSHEETSTYPE.ALL_SHEETS_SINGLE_INSPECTIONPLAN Then
                                             lSheetIndex = i2
                                         Else
                                             lSheetIndex = 0
@@ -486,7 +486,7 @@ Namespace PWInspect.Kernel
 
                 ' A sort order outside 0 to 2 falls back to 1.
                 If nSortOrder < 0 Or nSortOrder > 2 Then
-                    nSortOrder = 1
+                    nSortOrder = TypeSortOrder.SortZyk
                 End If
 
                 Dim p3 As CColumnData = RenumberPositions(m_oDrawingDoc, vInspectionData, m_ColumnData, nSortOrder)
