@@ -41,13 +41,13 @@ Public Class Host
         Assert.True(Addin.ConnectToSW(App, 1))
     End Sub
 
-    ''' <summary>Modal dialogs are handed to the given action (default: OK, as SwHost --ok).</summary>
+    ''' <summary>Modal dialogs are handed to the given action (default: OK, as SwHost --ok); the progress window is left to its work, as SwHost leaves it.</summary>
     Public Sub OnDialog(action As Action(Of Form))
         dialogAction = action
     End Sub
 
     Private Sub AnswerDialogs(sender As Object, e As EventArgs)
-        For Each form As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+        For Each form As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso Not TypeOf f Is DraveTraLibrary.FormProgress).ToList()
             If dialogAction IsNot Nothing Then
                 dialogAction(form)
             ElseIf form.AcceptButton IsNot Nothing Then
