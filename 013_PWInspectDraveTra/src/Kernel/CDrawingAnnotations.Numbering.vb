@@ -255,7 +255,7 @@ Partial Public Class CDrawingAnnotations
             Dim newColumnData As CColumnData = columnData.Clone()
             Dim iNewPos As Integer
             Select Case sortMode
-                Case 1
+                Case TypeSortOrder.SortZyk
                     For iSheet = 0 To UBound(values, 1)
                         For iView = 0 To UBound(values, 2)
                             ' Plain bubble sort within one sheet and view. With a single point per
@@ -287,7 +287,7 @@ Partial Public Class CDrawingAnnotations
                             Next
                         Next
                     Next
-                Case 2
+                Case TypeSortOrder.SortRow
                     For iSheet = 0 To UBound(values, 1)
                         For iView = 0 To UBound(values, 2)
                             iLast = UBound(values, 3) - 1
