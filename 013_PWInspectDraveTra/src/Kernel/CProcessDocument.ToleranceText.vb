@@ -21,9 +21,9 @@ Namespace PWInspect.Kernel
                 Dim dimType As swDimensionType_e = GetCalloutDimensionType(CType(callout.VariableType, swCalloutVariable_e))
                 Dim toleranceType As Integer = callout.ToleranceType
                 Dim isZeroTol As Boolean = False
-                ' For tolerance types 0, 1, 5 and 6 the callout limits are never read, and both
+                ' For no, basic, MIN and MAX tolerances the callout limits are never read, and both
                 ' limits stay zero.
-                If toleranceType <> 0 And toleranceType <> 1 And toleranceType <> 5 And toleranceType <> 6 Then
+                If toleranceType <> swTolType_e.swTolNONE And toleranceType <> swTolType_e.swTolBASIC And toleranceType <> swTolType_e.swTolMIN And toleranceType <> swTolType_e.swTolMAX Then
                     tolText = ""
                     minTol = callout.ToleranceMin
                     maxTol = callout.ToleranceMax
