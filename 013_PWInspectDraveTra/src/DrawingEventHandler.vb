@@ -165,7 +165,7 @@ Namespace PWInspect
         ''' </summary>
         Private Function ChildExists(swSketchBlockInst As SolidWorks.Interop.sldworks.SketchBlockInstance) As Boolean
             Dim bDelete As Boolean = False
-            Dim blockname As String = CStr(userAddin.pruefsym.GetSecondVDABlockname(swSketchBlockInst))
+            Dim blockname As String = userAddin.pruefsym.GetSecondVDABlockname(swSketchBlockInst)
             If blockname <> "" Then
                 bDelete = iDocument.Extension.SelectByID2(blockname, "", 0, 0, 0, True, 0, Nothing, 0)
                 If bDelete = False Then
