@@ -75,50 +75,12 @@ Public Class PlusPaket
                 item.Properties.Add(New PropertyData With {.Name = "Material", .Value = "old"})
                 Dim frame As New DocumentData With {.Type = 1}
                 frame.Features.Add(New FeatureData With {.Name = "Structural Member1", .Type = "WeldMemberFeat"})
+                ' An item whose body has no parent part keeps its own properties.
+                Dim plate As New FeatureData With {.Name = "Cut-List-Item2", .Type = "CutListFolder"}
+                plate.Bodies.Add("Plate-1")
+                plate.Properties.Add(New PropertyData With {.Name = "Material", .Value = "own"})
                 Dim bodies As New FeatureData With {.Name = "Cut list", .Type = "SolidBodyFolder"}
-                bodies.SubFeatures.Add(item)
-                frame.Features.Add(bodies)
-                frame.Features.Add(New FeatureData With {.Name = "Skeleton-1", .Type = "PartFolder", .Reference = skeletonPath, .ReferenceConfiguration = "L500"})
-                Dim weldment = host.Open("Frame.sldprt", frame)
-                host.OnDialog(Sub(form)
-                                  If TypeOf form Is Form_MainUpdateCutList Then Host.Invoke(form, "Run_Click", form, EventArgs.Empty)
-                              End Sub)
-                Assert.Equal(0, New Class_UpdateCutList().main(host.App, host.Pane))
-                Dim updated = weldment.Data.Features(1).SubFeatures(0).Properties
-                Assert.Equal({"Material=S235", "Length=500"}, updated.Select(Function(p) p.Name & "=" & p.Value))
-            Finally
-                Using regKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\DraveTra\DataPath", True)
-                    regKey.DeleteValue(Key, False)
-                End Using
-            End Try
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub UpdateCutListLeavesAnItemWithoutParentAsItIsAndClosesTheParent()
-        Using host As New Host(NoFiles)
-            Const Key As String = "C:\ProgramData\CAMWorks"
-            Dim controlFolder As String = Path.Combine(host.Folder, "control")
-            Directory.CreateDirectory(controlFolder)
-            File.WriteAllText(Path.Combine(controlFolder, "005 Weld Statement Update Cutlist VR-2021.ini"), "[Configuration]" & vbLf & "Option=2")
-            Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\DraveTra\DataPath", Key, controlFolder)
-            Try
-                Dim skeleton As New DocumentData With {.Type = 1, .ActiveConfiguration = "L500"}
-                Dim long500 As New ConfigurationData With {.Name = "L500"}
-                long500.Properties.Add(New PropertyData With {.Name = "Material", .Value = "S235"})
-                skeleton.Configurations.Add(long500)
-                Dim skeletonPath As String = Path.Combine(host.Folder, "Skeleton.sldprt")
-                host.Open("Skeleton.sldprt", skeleton)
-                host.App.CloseDoc(skeletonPath)
-                Dim bodies As New FeatureData With {.Name = "Cut list", .Type = "SolidBodyFolder"}
-                For Each body In {"Skeleton-1", "Plate-1"}
-                    Dim item As New FeatureData With {.Name = "Item " & body, .Type = "CutListFolder"}
-                    item.Bodies.Add(body)
-                    item.Properties.Add(New PropertyData With {.Name = "Material", .Value = "own"})
-                    bodies.SubFeatures.Add(item)
-                Next
-                Dim frame As New DocumentData With {.Type = 1}
-                frame.Features.Add(New FeatureData With {.Name = "Structural Member1", .Type = "WeldMemberFeat"})
+                bodies.SubFeatures.AddRange({item, plate})
                 frame.Features.Add(bodies)
                 frame.Features.Add(New FeatureData With {.Name = "Skeleton-1", .Type = "PartFolder", .Reference = skeletonPath, .ReferenceConfiguration = "L500"})
                 frame.Features.Add(New FeatureData With {.Name = "Plate-1", .Type = "PartFolder"})
@@ -127,7 +89,10 @@ Public Class PlusPaket
                                   If TypeOf form Is Form_MainUpdateCutList Then Host.Invoke(form, "Run_Click", form, EventArgs.Empty)
                               End Sub)
                 Assert.Equal(0, New Class_UpdateCutList().main(host.App, host.Pane))
-                Assert.Equal({"S235", "own"}, weldment.Data.Features(1).SubFeatures.Select(Function(i) i.Properties.Single().Value))
+                Dim updated = weldment.Data.Features(1).SubFeatures(0).Properties
+                Assert.Equal({"Material=S235", "Length=500"}, updated.Select(Function(p) p.Name & "=" & p.Value))
+                Assert.Equal("own", weldment.Data.Features(1).SubFeatures(1).Properties.Single().Value)
+                ' The parent part, opened hidden for its properties, is closed again.
                 Assert.Equal({weldment}, host.App.Documents)
             Finally
                 Using regKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\DraveTra\DataPath", True)
