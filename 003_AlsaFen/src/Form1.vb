@@ -986,7 +986,7 @@ Partial Public Class Form1
 
                     If oFile IsNot Nothing Then
                         Dim dlg As New formConfigureFile(Me, swApp, oFile)
-                        dlg.ShowDialog()
+                        If Not dlg.IsDisposed Then dlg.ShowDialog()
 
                         ' categories reloading
                         Call ReloadWorkFolders()

@@ -111,6 +111,17 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub ConfigureOpensNoDialogForAConfiguredIniFile()
+        Using host As New Host(MacroFiles, "<CFile Name=""Export"" FullPath=""{work}/Export.ini""/>")
+            File.WriteAllText(Path.Combine(host.WorkFolder, "Export.ini"), "[Main]")
+            Dim opened As Boolean = False
+            host.OnDialog(Sub(form) opened = True)
+            host.ClickCell(Form1.ID_CELL_CONFIG, "Export.ini")
+            Assert.False(opened)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DocumentationLinkedToAMacroOpensFromItsHelpButton()
         Using host As New Host(MacroFiles)
             host.OnDialog(Sub(form)
