@@ -210,7 +210,7 @@ Partial Public Class PMPageHandler
         ElseIf _switchVal = 12 Then
             swAddin.ppage.group3.Expanded = True
             Dim list As New ArrayList()
-            list = Nothing
+            list.AddRange(swAddin.oCT.dictObjCol.Values)
             ' While bIgnoreSelection is True, OnSelectionboxListChanged returns at once, so
             ' reselecting items here does not trigger ColRefresh or origin picks. It is cleared
             ' after the Try, so an exception swallowed in the loop still leaves the flag reset.

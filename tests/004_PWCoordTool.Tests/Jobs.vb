@@ -170,6 +170,22 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub ReselectButtonSelectsTheCollectedItemsAgain()
+        Using host As New Host()
+            Dim document = host.Open(Part())
+            host.Addin.ShowCT()
+            Dim page = host.App.Pages.First(Function(p) p.Shown)
+            Dim selection = CType(document.SelectionManager, SwSelectionMgr)
+            For Each vertex In document.Data.Vertices
+                page.Control(2).Pick(selection, New SwVertex(document, vertex), 3)
+            Next
+            document.ClearSelection2(True)
+            CType(page.Handler, SolidWorks.Interop.swpublished.PropertyManagerPage2Handler8).OnButtonPress(12)
+            Assert.Equal(2, selection.GetSelectedObjectCount2(16))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UnlicensedTakesAtMostTenCoordinates()
         Using host As New Host()
             Dim part As New DocumentData With {.Type = 1}
