@@ -31,6 +31,20 @@ namespace QuaneNo.Tests
                 Assert.Equal("Painted", Program.Read(a).Properties.Single(p => p.Name == "Finish").Value);
             }
         }
+
+        [Fact]
+        public void AConfigurationImportSkipsARowHoldingOnlyAPath()
+        {
+            using (Program program = GridTests.Loaded("A"))
+            {
+                string a = Path.Combine(program.Folder, "A.sldprt");
+                string import = Path.Combine(program.Folder, "import.txt");
+                File.WriteAllText(import, "File\tConfiguration\tPartNo\n" + a + "\n" + a + "\tLong\tX-9\n");
+                program.FileAnswers.Enqueue(import);
+                program.Click("OnConfigLoadClicked");
+                Assert.Equal("X-9", GridTests.Row(program.Get<DataGridView>("configGrid"), a, "Long").Cells["PartNo"].Value);
+            }
+        }
     
 
         [Fact]

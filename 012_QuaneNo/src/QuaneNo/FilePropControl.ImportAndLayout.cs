@@ -108,11 +108,10 @@ namespace QuaneNo
                 // are matched to documents by this path in any letter case, and the path must exist
                 // on disk (as written, for case-sensitive file systems) for the row to be used.
                 string reference = Regex.Replace(cells[0], QuoteMark, "");
-                // When withConfigColumn is set, every data row must have at least two cells, and
-                // when withCutlistColumn is set at least three. This is read before the header-count
-                // check.
-                string configName = withConfigColumn ? cells[1] : string.Empty;
-                string cutlistItemName = withCutlistColumn ? cells[2] : string.Empty;
+                // This is read before the header-count check, so a row too short for the key
+                // columns (e.g. a path alone) gets empty names here instead of failing the load.
+                string configName = withConfigColumn && cells.Length > 1 ? cells[1] : string.Empty;
+                string cutlistItemName = withCutlistColumn && cells.Length > 2 ? cells[2] : string.Empty;
 
                 // A row is imported only if its cell count equals the header count. This keeps the
                 // ColumnHeaders[j] lookup below in range for every j.
