@@ -72,6 +72,8 @@ namespace QuaneNo.Tests
                 Assert.Contains(lines, l => l.Split(';').Contains("Steel A"));
                 Assert.Contains(lines, l => l.Contains("n.a.;Steel B;"));
                 Assert.True(File.Exists(Path.Combine(program.Folder, "export" + cExport._configuration_string + ".txt")));
+                // the exported grids take edits again
+                Assert.True(main.Enabled);
             }
         }
 

@@ -102,7 +102,7 @@ namespace QuaneNo
             {
                 // The worker thread must not touch the control directly, so the change is
                 // marshalled to the UI thread and the user cannot edit the grid while it is being
-                // read.
+                // read; it is enabled again once the dialog has closed.
                 grid.Invoke((MethodInvoker)delegate { grid.Enabled = false; });
 
                 for (var i = 0; i < grid.Rows.Count; i++)
@@ -202,6 +202,7 @@ namespace QuaneNo
                 }
             };
             f.ShowDialog(this);
+            grid.Enabled = true;
             f = null;
             return true;
         }
