@@ -45,6 +45,37 @@ namespace QuaneNo.Tests
         }
 
         [Fact]
+        public void ACancelledSearchGoesOnWithTheFilesFoundWhenTheUserSaysYes()
+        {
+            using (Program program = new Program())
+            {
+                string a = program.Part("A");
+                ListBox list = program.Get<ListBox>("fileListBox");
+                // Many patterns, so that the search still runs when its Cancel is pressed.
+                for (int i = 0; i < 50; i++)
+                    list.Items.Add(Path.Combine(program.Folder, "*.sldprt"));
+                EventHandler cancel = (sender, e) =>
+                {
+                    foreach (DraveTraLibrary.FormProgress progress in Application.OpenForms.OfType<DraveTraLibrary.FormProgress>().Where(f => f.bw.IsBusy).ToList())
+                        Program.Get<Button>(progress, "btnCancel").PerformClick();
+                };
+                Application.Idle += cancel;
+                object[] args = { null };
+                try
+                {
+                    program.Call("GetFiles", args);
+                }
+                finally
+                {
+                    Application.Idle -= cancel;
+                }
+                // "Continue anyway?" answered Yes (the first button): the files found go on.
+                Assert.Contains("continue anyway", program.Messages.Last());
+                Assert.Equal(new[] { a }, (System.Collections.Generic.List<string>)args[0]);
+            }
+        }
+
+        [Fact]
         public void TheTypedPathsAddButtonLiesInsideItsGroup()
         {
             using (Program program = new Program())

@@ -65,11 +65,11 @@ namespace QuaneNo
             bool suppressMessage = false;
             file_list = ScanFilesWithProgress(sel_files, autoSaveCheck.Checked, allowEditCheck.Checked, out suppressMessage);
 
-            // The flag is set when some files failed to load; answering Yes clears the list and
-            // returns 0, so only No continues with the files that did load.
+            // The flag is set when some files failed to load; answering No clears the list and
+            // returns 0, so only Yes continues with the files that did load.
             if (suppressMessage == true)
             {
-                if (MessageBox.Show(this, "Data from some of the selected files could not be loaded. Do you want to continue anyway?", "Load Properties from files", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) == DialogResult.Yes)
+                if (MessageBox.Show(this, "Data from some of the selected files could not be loaded. Do you want to continue anyway?", "Load Properties from files", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) == DialogResult.No)
                 {
                     file_list.Clear();
                     return 0;
