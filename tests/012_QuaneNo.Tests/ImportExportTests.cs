@@ -33,6 +33,20 @@ namespace QuaneNo.Tests
         }
 
         [Fact]
+        public void ImportsACellHoldingALoneInchMark()
+        {
+            using (Program program = GridTests.Loaded("A"))
+            {
+                string a = Path.Combine(program.Folder, "A.sldprt");
+                string import = Path.Combine(program.Folder, "import.txt");
+                File.WriteAllText(import, "File\tThickness\n" + a + "\t\"\n");
+                program.FileAnswers.Enqueue(import);
+                program.Click("OnMainLoadClicked");
+                Assert.Equal("\"", GridTests.Row(program.Get<DataGridView>("MainDataGrid"), a).Cells["Thickness"].Value);
+            }
+        }
+
+        [Fact]
         public void AConfigurationImportSkipsARowHoldingOnlyAPath()
         {
             using (Program program = GridTests.Loaded("A"))

@@ -136,10 +136,9 @@ namespace QuaneNo
                     {
                         string cell = cells[j];
                         // A value wrapped in double quotes has exactly one quote removed from each
-                        // end. Example: "\"a\"b\"" becomes "a\"b". A lone single-quote cell also
-                        // matches both tests, and removing a quote from each end of a
-                        // one-character string fails.
-                        if (cell.StartsWith(QuoteMark) && cell.EndsWith(QuoteMark))
+                        // end. Example: "\"a\"b\"" becomes "a\"b". A cell holding a lone quote
+                        // (e.g. an inch mark) is kept as it is.
+                        if (cell.Length > QuoteMark.Length && cell.StartsWith(QuoteMark) && cell.EndsWith(QuoteMark))
                         {
                             cell = cell.Substring(QuoteMark.Length, cell.Length - 2 * QuoteMark.Length);
                         }
