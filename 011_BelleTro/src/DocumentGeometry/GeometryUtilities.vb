@@ -180,7 +180,8 @@ Namespace DocumentGeometry
 
         ''' <summary>
         ''' With system units the API values are kept as they are. Otherwise each value is converted
-        ''' from the document's mass-property units to meters and kilograms.
+        ''' from the document's mass-property units to meters and kilograms; the principal axes are
+        ''' unit direction vectors and stay as they are.
         ''' </summary>
         Public Function GetMassProperties(
             ByVal Model As SolidWorks.Interop.sldworks.ModelDoc2
@@ -237,9 +238,6 @@ Namespace DocumentGeometry
                 st = ut * ut
                 '
                 r.CenterOfMass(0) *= ut : r.CenterOfMass(1) *= ut : r.CenterOfMass(2) *= ut
-                r.FirstAxis(0) *= ut : r.FirstAxis(1) *= ut : r.FirstAxis(2) *= ut
-                r.SecondAxis(0) *= ut : r.SecondAxis(1) *= ut : r.SecondAxis(2) *= ut
-                r.ThirdAxis(0) *= ut : r.ThirdAxis(1) *= ut : r.ThirdAxis(2) *= ut
                 '
                 r.SurfaceArea *= st
                 '
