@@ -31,6 +31,34 @@ namespace QuaneNo.Tests
                 Assert.Equal("Painted", Program.Read(a).Properties.Single(p => p.Name == "Finish").Value);
             }
         }
+
+        [Fact]
+        public void ImportsACellHoldingALoneInchMark()
+        {
+            using (Program program = GridTests.Loaded("A"))
+            {
+                string a = Path.Combine(program.Folder, "A.sldprt");
+                string import = Path.Combine(program.Folder, "import.txt");
+                File.WriteAllText(import, "File\tThickness\n" + a + "\t\"\n");
+                program.FileAnswers.Enqueue(import);
+                program.Click("OnMainLoadClicked");
+                Assert.Equal("\"", GridTests.Row(program.Get<DataGridView>("MainDataGrid"), a).Cells["Thickness"].Value);
+            }
+        }
+
+        [Fact]
+        public void AConfigurationImportSkipsARowHoldingOnlyAPath()
+        {
+            using (Program program = GridTests.Loaded("A"))
+            {
+                string a = Path.Combine(program.Folder, "A.sldprt");
+                string import = Path.Combine(program.Folder, "import.txt");
+                File.WriteAllText(import, "File\tConfiguration\tPartNo\n" + a + "\n" + a + "\tLong\tX-9\n");
+                program.FileAnswers.Enqueue(import);
+                program.Click("OnConfigLoadClicked");
+                Assert.Equal("X-9", GridTests.Row(program.Get<DataGridView>("configGrid"), a, "Long").Cells["PartNo"].Value);
+            }
+        }
     
 
         [Fact]
@@ -58,6 +86,8 @@ namespace QuaneNo.Tests
                 Assert.Contains(lines, l => l.Split(';').Contains("Steel A"));
                 Assert.Contains(lines, l => l.Contains("n.a.;Steel B;"));
                 Assert.True(File.Exists(Path.Combine(program.Folder, "export" + cExport._configuration_string + ".txt")));
+                // the exported grids take edits again
+                Assert.True(main.Enabled);
             }
         }
 
