@@ -244,7 +244,7 @@ Partial Public Class SettingsPMPage
         ' swDocumentTypes_e value, not Object.GetType. Only assemblies have their lightweight
         ' components resolved before the page opens. The False argument asks for no warning to the
         ' user.
-        If swModelDoc.GetType = swDocumentTypes_e.swDocASSEMBLY Then
+        If swModelDoc IsNot Nothing AndAlso swModelDoc.GetType = swDocumentTypes_e.swDocASSEMBLY Then
             Dim asmDoc As AssemblyDoc
             asmDoc = swModelDoc
             ' The returned status is not read.

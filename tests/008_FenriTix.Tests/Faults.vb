@@ -43,6 +43,14 @@ Public Class Faults
     End Sub
 
     <Fact>
+    Public Sub SettingsPageOpensWithNoDocumentOpen()
+        Using host As New Host()
+            host.Addin.ShowPMPSettings()
+            Assert.Single(host.App.Pages.Where(Function(p) p.Shown))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EachFileTypeOfTheSettingsPageIsWritten()
         Using host As New Host()
             host.Open("Bracket.sldprt", Host.Part("Default"))
