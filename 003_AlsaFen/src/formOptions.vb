@@ -185,6 +185,7 @@ Public Class formOptions
                                 wfUser.Path = .Cells(3).Value
                                 wfUser.UseSubDirectory = (If(CBool(.Cells(2).Value), True, False))
                                 wfUser.Active = (If(CBool(.Cells(0).Value), True, False))
+                                wfUser.HiddenDirectories = CWorkFolder.ToArrayList(CType(.Cells(4).Value, String))
                                 xNodeSettings.AppendChild(wfUser.ToNode(xDocumentSettings))
                             End With
                         Next

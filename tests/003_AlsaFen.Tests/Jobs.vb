@@ -212,6 +212,33 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub OptionsWriteTheHiddenSubFolderIntoANewSettingsFile()
+        Using host As New Host(MacroFiles)
+            File.Delete(host.SettingsFile)
+            host.OnDialog(Sub(form)
+                              Dim subState = TryCast(form, formWorkFolderSubState)
+                              If subState IsNot Nothing Then
+                                  subState.lb_folders_visible.SelectedItem = "sub"
+                                  subState.btn_hide.PerformClick()
+                                  subState.btn_save.PerformClick()
+                                  Return
+                              End If
+                              Dim options = CType(form, formOptions)
+                              options.tb_workfolderName.Text = "Makros"
+                              options.tb_workFolder.Text = host.WorkFolder
+                              options.btn_add.PerformClick()
+                              options.dgv_workfolders.Rows(0).Cells(2).Value = True
+                              Host.Invoke(options, "dgv_workfolders_CellContentClick", options.dgv_workfolders, New DataGridViewCellEventArgs(2, 0))
+                              options.dgv_workfolders.Rows(0).Selected = True
+                              options.btnShowHide.PerformClick()
+                              options.btn_save.PerformClick()
+                          End Sub)
+            Host.Invoke(host.Pane, "button_settings_Click", host.Pane.button_settings, EventArgs.Empty)
+            Assert.Equal({"sub"}, host.Pane.dictWorkFolders("Makros").HiddenDirectories.Cast(Of String)().ToArray())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DocumentEventsRunTheMacrosConfiguredForThem()
         Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main", "PART.OpenPost PART.SavePost DRAWING.ClosePre"))
             Dim run As String = Path.Combine(host.WorkFolder, "Export.swp") & "|Module1|main"
