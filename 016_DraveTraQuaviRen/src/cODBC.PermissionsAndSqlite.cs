@@ -489,8 +489,8 @@ namespace DraveTra.QuaviRen
                                             dbc.ExecuteNonQuery();
                                         }
 
-                                        // This resets the entry's group through DSTR_ID rather
-                                        // than deleting the row itself.
+                                        // This resets the entry's group through DSTR_ID, then
+                                        // the row itself is deleted.
                                         if (DictTranslateGroups.Count > 0)
                                         {
                                             // reset translate group values
@@ -499,6 +499,10 @@ namespace DraveTra.QuaviRen
                                             AddParameter(dbc, "@id", drdel[0, DataRowVersion.Original]);
                                             dbc.ExecuteNonQuery();
                                         }
+                                        dbc = cn.CreateCommand();
+                                        dbc.CommandText = "DELETE FROM " + aPWT.getoptions.TABLE_Translate_Data + " WHERE DSTR_ID = @id";
+                                        AddParameter(dbc, "@id", drdel[0, DataRowVersion.Original]);
+                                        dbc.ExecuteNonQuery();
                                     }
 
                                 }

@@ -33,7 +33,7 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
-        public void TheEditorShowsTheSqliteDatabaseAndSavesAnEditedText()
+        public void TheEditorShowsTheSqliteDatabaseAndSavesAnEditedTextAndADeletedRow()
         {
             using (var host = new Host("SQLite", SqliteDatabase))
             {
@@ -62,8 +62,9 @@ namespace QuaviRen.Tests
                 Assert.True(host.Addin.QuaviRen.ODBC.OpenAll(out System.Data.DataTable table, true));
                 table.Rows[1]["DSTR_SAID_EN"] = "Earth";
                 table.Rows.Add(3, "Sky", 0, 0, "Himmel", "Sky");
+                table.Rows[0].Delete();
                 Assert.True(host.Addin.QuaviRen.ODBC.RewriteTable(table, new System.Collections.Generic.Dictionary<int, System.Data.DataRow>(), table.GetChanges(System.Data.DataRowState.Added | System.Data.DataRowState.Modified)));
-                Assert.Equal("Hello,Earth,Sky", Execute(host, "SELECT group_concat(DSTR_SAID_EN) FROM TABLE_Translate_Data"));
+                Assert.Equal("Earth,Sky", Execute(host, "SELECT group_concat(DSTR_SAID_EN) FROM TABLE_Translate_Data"));
             }
         }
 
