@@ -364,11 +364,11 @@ namespace DraveTra.QuaviRen
                             gridPage4B.Enabled = true;
 
                             // When group-data has a "Client" marker, the groups grid is filled
-                            // from a join on KeyField grouped by BlockType. Otherwise it lists
-                            // Name from the groups table alone.
+                            // from a join on KeyField grouped by Name, with each Name's lowest
+                            // BlockType. Otherwise it lists Name from the groups table alone.
                             if (_groupsDataMarkers.Contains("Client"))
                             {
-                                command = new OdbcCommand("select B.BlockType , Min(B.BlockType) AS [BlockType] FROM " + this._quaviRen.getoptions.TABLE_Translate_Groups + " A, " + this._quaviRen.getoptions.TABLE_Translate_GroupsData + " B WHERE A.KeyField = B.KeyField GROUP BY B.BlockType", conn);
+                                command = new OdbcCommand("select A.Name , Min(B.BlockType) AS [BlockType] FROM " + this._quaviRen.getoptions.TABLE_Translate_Groups + " A, " + this._quaviRen.getoptions.TABLE_Translate_GroupsData + " B WHERE A.KeyField = B.KeyField GROUP BY A.Name", conn);
                                 reader = command.ExecuteReader();
                                 table = new DataTable();
                                 table.Load(reader);

@@ -330,6 +330,36 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void TheWizardListsTheOdbcGroupsWithTheirBlockType()
+        {
+            // the groups and group-data tables: a marker row ("", "Client") holding the one Setting, then the groups and their blocks
+            using (var host = new Host("ODBC", h =>
+            {
+                OdbcDatabase(h);
+                using (var connection = new System.Data.Odbc.OdbcConnection("DSN=QuaviRenTest"))
+                {
+                    connection.Open();
+                    foreach (string sql in new[] { "DROP TABLE IF EXISTS [TABLE_Translate_LayerLink]", "CREATE TABLE [TABLE_Translate_LayerLink] ([KeyField] INT, [Kind] VARCHAR(10), [Marker] VARCHAR(10))",
+                        "DROP TABLE IF EXISTS [TABLE_TRANSLATE_TABLELINKS]", "CREATE TABLE [TABLE_TRANSLATE_TABLELINKS] ([KeyField] INT, [Kind] VARCHAR(10), [Marker] VARCHAR(10), [Setting] VARCHAR(10), [Name] VARCHAR(20))",
+                        "INSERT INTO [TABLE_TRANSLATE_TABLELINKS] VALUES (NULL, '', 'Client', '1', NULL), (1, 'Group', '', NULL, 'Mechanics'), (2, 'Group', '', NULL, 'Electrics')",
+                        "DROP TABLE IF EXISTS [TABLE_TRANSLATE_TABLE_GROUPS]", "CREATE TABLE [TABLE_TRANSLATE_TABLE_GROUPS] ([KeyField] INT, [Kind] VARCHAR(10), [Marker] VARCHAR(10), [Setting] VARCHAR(10), [BlockType] INT)",
+                        "INSERT INTO [TABLE_TRANSLATE_TABLE_GROUPS] VALUES (NULL, '', 'Client', '1', NULL), (1, 'Data', '', NULL, 5), (1, 'Data', '', NULL, 3), (2, 'Data', '', NULL, 4)" })
+                        new System.Data.Odbc.OdbcCommand(sql, connection).ExecuteNonQuery();
+                }
+            }))
+            using (var wizard = new formSetupWizard(host.Addin.QuaviRen))
+            {
+                wizard.Show();
+                // the DSN and login of the wizard's server step
+                foreach (var value in new[] { ("_selectedDSNName", "QuaviRenTest"), ("_userName", "quaviren"), ("_password", "quaviren") })
+                    typeof(formSetupWizard).GetField(value.Item1, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).SetValue(wizard, value.Item2);
+                typeof(formSetupWizard).GetMethod("ButtonTablesClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(wizard, new object[] { null, System.EventArgs.Empty });
+                var grid = Field<System.Windows.Forms.DataGridView>(wizard, "gridPage4B");
+                Assert.Equal(new[] { "Electrics 4", "Mechanics 3" }, grid.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells[0].Value + " " + r.Cells[1].Value).OrderBy(t => t));
+            }
+        }
+
+        [Fact]
         public void AnotherProgramAsksForTheLanguages()
         {
             using (var host = new Host("ODBC", OdbcDatabase))
