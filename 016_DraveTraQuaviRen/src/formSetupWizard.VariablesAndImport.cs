@@ -417,7 +417,7 @@ namespace DraveTra.QuaviRen
                         ExecuteSqliteNonQuery(
                             "UPDATE [variableFormat] SET [TranslateValue] = '\"'||[fav_prd_code]||'\"' WHERE varName = 'expression' " + selectOut + ";",
                             out bool updateVarFormatTable);
-                        ExecuteSqliteNonQuery("DROP TABLE IF EXISTS [variable];", out bool dropVarTable);
+                        ExecuteSqliteNonQuery("ALTER TABLE [variable] DROP COLUMN [" + e.Row.Cells[0].Value.ToString().Replace("]", "]]") + "];", out bool dropVarTable);
                         ExecuteSqliteNonQuery("DELETE from [variable] WHERE varName = 'expression';",
                             out bool deleteVarTable);
 
