@@ -1,6 +1,11 @@
 Imports System.Windows.Forms
 Imports Microsoft.Win32
+Imports PWInspect.DraveTra.GeneralToleranceTables
 Imports PWInspect.DraveTra.PWInspect
+Imports PWInspect.DraveTra.PWInspect.Kernel
+Imports SolidWorks.Interop.Impl
+Imports SolidWorks.Interop.Impl.Data
+Imports SolidWorks.Interop.swconst
 
 ''' <summary>Faults seen in the add-in's own code and mended.</summary>
 <Collection("registry")>
@@ -38,6 +43,22 @@ Public Class Seen
             Dim page = host.App.Pages.Single(Function(p) p.Shown)
             Assert.Equal(5, page.Groups.Single(Function(g) g.Caption = "PMPGROUP5CAPTION").Id)
             Assert.Single(page.Groups, Function(g) g.Id = 6)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChamferDimensionIsReadByItsLengthAndTheLengthsTolerance()
+        Using host As New Host()
+            Dim drawing = Host.Drawing()
+            Dim view = drawing.Sheets(0).Views(0)
+            view.Dimensions(0) = New DimensionData With {.Name = "D1@Chamfer1", .DimensionType = swDimensionType_e.swChamferDimension, .Value = 0.001, .ToleranceType = 2, .ToleranceMin = -0.0001, .ToleranceMax = 0.0001,
+                .SecondDimension = New DimensionData With {.Name = "D2@Chamfer1", .DimensionType = swDimensionType_e.swAngularDimension, .Value = Math.PI / 4, .ToleranceType = 2, .ToleranceMin = -0.01, .ToleranceMax = 0.01}}
+            Dim document = host.Open(drawing)
+            view = document.Data.Sheets(0).Views(0)
+            Dim process As New CProcessDocument(host.App, document, host.Addin, True, host.Addin.pruefsym.GetOptions, host.Addin.pruefsym.GetGeneralTolTables, False)
+            Dim item As New CDimItem("")
+            process.GetTolInfo("Document0.slddrw", "Sheet1", "Drawing View1", document, New SwDisplayDimension(document, view, view.Dimensions(0)), item, False)
+            Assert.Equal({"mm", "1", "-0.1", "0.1"}, {item.Unit, item.DimNom, item.MinTol.ToString("0.###", Globalization.CultureInfo.InvariantCulture), item.MaxTol.ToString("0.###", Globalization.CultureInfo.InvariantCulture)})
         End Using
     End Sub
 

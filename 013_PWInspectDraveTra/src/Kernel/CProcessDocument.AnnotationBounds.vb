@@ -312,9 +312,9 @@ Partial Public Class CProcessDocument
         'get dimension type and check if it is an angular dimension
         Dim l_swDimType As Integer = swDispDim.Type2
         Dim l_swPrimaryTolPrecision As Integer = swDispDim.GetPrimaryTolPrecision2()
-        ' Only the first dimension returned by GetDimension2(1) is checked for the double-angular
+        ' Only the first dimension returned by GetDimension2(0) is checked for the double-angular
         ' parameter type.
-        Dim l_swParam As swDimensionParamType_e = swDispDim.GetDimension2(1).GetType()
+        Dim l_swParam As swDimensionParamType_e = swDispDim.GetDimension2(0).GetType()
 
         nNomPrec = swDispDim.GetPrimaryPrecision2()
         ' The document's angular unit setting is reported for every dimension, angular or not.

@@ -143,7 +143,7 @@ Partial Public Class CProcessDocument
 		' Tolerance values come back in meters or radians. Angular dimensions are turned into
 		' degrees rounded to prec, and all others into millimetres; for example 0.0001 m gives
 		' 0.1.
-		Dim DimT As DimensionTolerance = swdim.GetDimension2(1).Tolerance
+		Dim DimT As DimensionTolerance = swdim.GetDimension2(0).Tolerance
 		Dim ttype As swTolType_e = CType(DimT.Type, swTolType_e)
 		Dim matchoriges As Boolean = False
 

@@ -165,7 +165,7 @@ Partial Public Class CProcessDocument
         ' prefix;value;suffix text further down.
         GeneralTol = swdispdim.GetOverride
         TolText = ""
-        Dim swDim As Dimension = swdispdim.GetDimension2(1)
+        Dim swDim As Dimension = swdispdim.GetDimension2(0)
 
         DimType = swdispdim.Type2
         lowertol = 0                    ' initialize

@@ -100,8 +100,26 @@ namespace SolidWorks.Interop.Impl
             return (int)swSetValueReturnStatus_e.swSetValue_Successful;
         }
 
-        public new int GetType() => Data.DimensionType;
-        public bool GetSystemChamferValues(ref double Length, ref double Angle) { throw new System.NotImplementedException(); }
-        public double GetValue2(string ConfigName) { throw new System.NotImplementedException(); }
+        /// <summary>swDimensionParamType_e: an angular dimension's value is an angle, any
+        /// other's a length.</summary>
+        public new int GetType() => Data.DimensionType == (int)swDimensionType_e.swAngularDimension
+            ? (int)swDimensionParamType_e.swDimensionParamTypeDoubleAngular
+            : (int)swDimensionParamType_e.swDimensionParamTypeDoubleLinear;
+
+        /// <summary>A chamfer's length (its value) and angle (its second dimension's value), in
+        /// metres and radians; false for any other dimension.</summary>
+        public bool GetSystemChamferValues(ref double Length, ref double Angle)
+        {
+            if (Data.DimensionType != (int)swDimensionType_e.swChamferDimension || Data.SecondDimension == null)
+                return false;
+            Length = GetSystemValue2("");
+            Angle = Data.SecondDimension.Value;
+            return true;
+        }
+
+        /// <summary>The value in the named configuration in the document's units (the stand-in's
+        /// documents are metric): degrees for an angle, millimetres for a length.</summary>
+        public double GetValue2(string ConfigName) =>
+            GetSystemValue2(ConfigName) * (GetType() == (int)swDimensionParamType_e.swDimensionParamTypeDoubleAngular ? 180 / System.Math.PI : 1000);
     }
 }

@@ -3,6 +3,7 @@
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
@@ -117,10 +118,17 @@ namespace SolidWorks.Interop.Impl
 
         private string TextPart(int part) => Data.Texts.FirstOrDefault(t => t.Name == part.ToString())?.Value ?? "";
         public bool ShowDimensionValue { get; set; } = true;
-        public Dimension GetDimension2(int Index) => (Dimension)GetDimension();
+        /// <summary>Index 0 the first, 1 the second dimension of a chamfer; other display
+        /// dimensions hold one, and Index is ignored.</summary>
+        public Dimension GetDimension2(int Index) =>
+            Index == 1 && Data.DimensionType == (int)swDimensionType_e.swChamferDimension
+                ? (Data.SecondDimension == null ? null : new SwDimension(document, Data.SecondDimension, feature?.Name))
+                : (Dimension)GetDimension();
         public object GetDisplayData() { throw new System.NotImplementedException(); }
-        public bool GetOverride() { throw new System.NotImplementedException(); }
-        public int GetPrimaryTolPrecision2() { throw new System.NotImplementedException(); }
+        /// <summary>The stand-in keeps no overridden value text.</summary>
+        public bool GetOverride() => false;
+        /// <summary>The tolerance is shown at the dimension's own (stored) precision.</summary>
+        public int GetPrimaryTolPrecision2() => Data.Precision;
         public bool Inspection { get; set; }
         public bool IsReferenceDim() { throw new System.NotImplementedException(); }
     }

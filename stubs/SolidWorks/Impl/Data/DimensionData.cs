@@ -27,6 +27,9 @@ namespace SolidWorks.Interop.Impl.Data
         public int Precision { get; set; } = 2;
         public string Prefix { get; set; } = "";
         public bool ReadOnly { get; set; }
+        /// <summary>A chamfer's second dimension (its angle or second distance), the display
+        /// dimension's GetDimension2(1); the chamfer's own fields are its first.</summary>
+        public DimensionData SecondDimension { get; set; }
         public string ShaftFit { get; set; } = "";
         /// <summary>The texts beside the value by swDimensionTextParts_e (2 suffix, 3 callout
         /// above, 4 callout below) and the lower text (0).</summary>
