@@ -296,7 +296,7 @@ Partial Public Class CProcessDocument
                         ' advances either way.
                         For iXLSRow As Integer = m_StartRow To iMaxXLSRow
                             Dim oCell As Excel.Range = xlSheet.Cells(iXLSRow, officeOptionValues.PosCol)
-                            IPartNumber = oCell.Value.ToString.Trim
+                            IPartNumber = Trim(oCell.Value)
                             If IPartNumber <> Nothing Then
                                 If CProcessDocument.UpdatePositionNumber(swDraw, bOption, IPartNumber, iNewIndex) Then
                                     oCell.Value = iNewIndex
