@@ -75,7 +75,7 @@ Private Sub StartExport()
         If rxGm5a1PSq().Excel Then
             excelDataSearch = CDlgOptionsFileformatDef.ResolveAll(w5YmbOeHSK(), rxGm5a1PSq().ExcelDataSearch, True)
             m_ExcelExport = New CExcelDocument(Me, rxGm5a1PSq().ExcelTemplate,
-                               rxGm5a1PSq().SWDim, excelDataSearch, outputPath, exportOption,
+                               rxGm5a1PSq().SWDim, excelDataSearch, System.IO.Path.Combine(outputPath, System.IO.Path.GetFileNameWithoutExtension(drawingPath)), exportOption,
                                rxGm5a1PSq().ExcelDialog, rxGm5a1PSq().ClearFields)
 
             m_ExcelExport.W3DWCa5lNU()
@@ -85,7 +85,7 @@ Private Sub StartExport()
         If rxGm5a1PSq().Access Then
             accessDataSearch = CDlgOptionsFileformatDef.ResolveAll(w5YmbOeHSK(), rxGm5a1PSq().AccessDataSearch, True)
             m_WordExport = New CProcessDocument.CWordDocument(Me, rxGm5a1PSq().AccessTemplate,
-                               rxGm5a1PSq().SWDim, accessDataSearch, outputPath, exportOption,
+                               rxGm5a1PSq().SWDim, accessDataSearch, System.IO.Path.Combine(outputPath, System.IO.Path.GetFileNameWithoutExtension(drawingPath)), exportOption,
                                rxGm5a1PSq().ExcelDialog, rxGm5a1PSq().ClearFields)
 
             m_WordExport.sb8WMdE4ii()
