@@ -1139,6 +1139,9 @@ Namespace PWInspect
                             If o Is Nothing Then
                                 Continue For
                             End If
+                        Else
+                            ' So does a block without an item key: no position is computed for it.
+                            Continue For
                         End If
 
 

@@ -223,17 +223,20 @@ Public Class Jobs
     End Sub
 
     <Fact>
-    Public Sub AlignAllMovesABalloonToItsNote()
+    Public Sub AlignAllMovesABalloonToItsNoteAndLeavesOneWithoutItemKey()
         Using host As New Host()
             InsertNotesOnly(host)
             Dim drawing = Host.Drawing()
             drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
             PlaceBlock(drawing, "PS_B_Circle-1", Cnames.Index, "1", RANDOMNRPROP, "DetailItem1")
+            PlaceBlock(drawing, "PS_B_Circle-2", Cnames.Index, "2", RANDOMNRPROP, "")
+            drawing.Sheets(0).Views(0).BlockInstances(1).X = 0.05
             Dim document = host.Open(drawing)
-            Dim block = document.Data.Sheets(0).Views(0).BlockInstances(0)
+            Dim blocks = document.Data.Sheets(0).Views(0).BlockInstances
             host.Addin.alignallps()
             Assert.DoesNotContain(host.App.Messages, Function(m) m = "MSGTXTACTIVATEVIEW")
-            Assert.NotEqual(0.0, block.X)
+            Assert.NotEqual(0.0, blocks(0).X)
+            Assert.Equal(0.05, blocks(1).X)
         End Using
     End Sub
 
