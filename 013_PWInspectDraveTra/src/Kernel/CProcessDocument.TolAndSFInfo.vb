@@ -151,9 +151,10 @@ Partial Public Class CProcessDocument
         IsBasic = False
 
 
-        ' GetText(1) is the prefix and GetText(2) is the suffix of the display dimension.
-        TempPrefix = swdispdim.GetText(1)
-        TempSuffix = swdispdim.GetText(2)
+        ' GetText(2) is the prefix and GetText(3) is the suffix of the display dimension
+        ' (swDimensionTextParts_e; 1 is the whole text, which GetText does not take).
+        TempPrefix = swdispdim.GetText(2)
+        TempSuffix = swdispdim.GetText(3)
 
         ' These defaults of 3 decimals and unit type 0 stay in force on the hole callout path,
         ' where GetDimPrecisions is not called.

@@ -60,7 +60,7 @@ namespace SolidWorks.Interop.Impl
 
         public void SetText(int WhichText, string Text)
         {
-            if (WhichText == 1)
+            if (WhichText == 2)
             {
                 Data.Prefix = Text;
                 document.Dirty = true;
@@ -99,8 +99,8 @@ namespace SolidWorks.Interop.Impl
 
         public int GetPrimaryPrecision2() => Data.Precision;
 
-        /// <summary>The prefix (1, swDimensionTextPrefix) and the other stored text parts.</summary>
-        public string GetText(int WhichText) => WhichText == 1 ? Data.Prefix : TextPart(WhichText);
+        /// <summary>The prefix (2, swDimensionTextPrefix) and the other stored text parts.</summary>
+        public string GetText(int WhichText) => WhichText == 2 ? Data.Prefix : TextPart(WhichText);
 
         /// <summary>The precision is the dimension's own (stored), not the document's.</summary>
         public bool GetUseDocPrecision() => false;

@@ -3,10 +3,10 @@ namespace SolidWorks.Interop.swconst
 {
     public enum swDimensionTextParts_e
     {
-        swDimensionTextAll = 0,
-        swDimensionTextPrefix = 1,
-        swDimensionTextSuffix = 2,
-        swDimensionTextCalloutAbove = 3,
-        swDimensionTextCalloutBelow = 4,
+        swDimensionTextAll = 1,
+        swDimensionTextPrefix = 2,
+        swDimensionTextSuffix = 3,
+        swDimensionTextCalloutAbove = 4,
+        swDimensionTextCalloutBelow = 5,
     }
 }

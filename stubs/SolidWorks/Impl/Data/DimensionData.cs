@@ -31,8 +31,8 @@ namespace SolidWorks.Interop.Impl.Data
         /// dimension's GetDimension2(1); the chamfer's own fields are its first.</summary>
         public DimensionData SecondDimension { get; set; }
         public string ShaftFit { get; set; } = "";
-        /// <summary>The texts beside the value by swDimensionTextParts_e (2 suffix, 3 callout
-        /// above, 4 callout below) and the lower text (0).</summary>
+        /// <summary>The texts beside the value by swDimensionTextParts_e (3 suffix, 4 callout
+        /// above, 5 callout below) and the lower text (0).</summary>
         [XmlElement("Text")]
         public List<PropertyData> Texts { get; set; } = new List<PropertyData>();
         public double ToleranceMax { get; set; }
