@@ -371,8 +371,9 @@ namespace DraveTra.QuaviRen
 			{
 				selection = 2;
 			}
-			// The choices are stored in useOptions so LoadOptions can restore them on a later run.
-			useOptions = new object[] { selection, chkUseDocTextFormat.Checked, customTextFormat };
+			// The choices are stored in useOptions so LoadOptions can restore them on a later run;
+			// the fourth entry is carried over as Save does.
+			useOptions = new object[] { selection, chkUseDocTextFormat.Checked, customTextFormat, useOptions?[3] };
 			InsertCustomNotes();
 		}
 		
@@ -395,7 +396,7 @@ namespace DraveTra.QuaviRen
 				selection = 2;
 			}
 			// Save also carries over the fourth entry of the previous options unchanged.
-			useOptions = new object[] { selection, chkUseDocTextFormat.Checked, customTextFormat, useOptions[3] };
+			useOptions = new object[] { selection, chkUseDocTextFormat.Checked, customTextFormat, useOptions?[3] };
 			InsertCustomNotes();
 		}
 	}

@@ -60,6 +60,38 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void AddOnASelectedBlockSavesAfterLoadAskedForTheFirstText()
+        {
+            using (var host = new Host())
+            {
+                DocumentData document = Host.Drawing();
+                document.BlockDefinitions.Add(new BlockData { Name = "Block1", Notes = { new NoteData { Text = "Hallo", Layer = "DE" }, new NoteData { Text = "Hello", Layer = "EN" } } });
+                document.Sheets[0].BlockInstances.Add(new BlockInstanceData { Block = "Block1", Name = "Block1-1" });
+                SwDocument drawing = host.Open(document);
+                drawing.Extension.SelectByID2("Block1-1", "SUBSKETCHINST", 0, 0, 0, false, 0, null, 0);
+                // Load with an empty first text only asks for it; Add then saves the block's texts.
+                host.Answer = form =>
+                {
+                    if (!(form is LayerCustomNotes) || !form.Visible)
+                        return false;
+                    var grid = form.Controls.Find("advCustNotesDataGridView", true).OfType<System.Windows.Forms.DataGridView>().Single();
+                    void Click(string button) => ((System.Windows.Forms.Button)form.Controls.Find(button, true).Single()).PerformClick();
+                    grid.Rows[0].Cells[1].Value = "";
+                    form.BeginInvoke((System.Action)(() =>
+                    {
+                        Click("btnLoad");
+                        grid.Rows[0].Cells[1].Value = "Servus";
+                        Click("btnAdd");
+                    }));
+                    host.Answer = null;
+                    return true;
+                };
+                host.Addin.ShowAdd();
+                Assert.Equal(new[] { "DE:Servus", "EN:Hello" }, drawing.Data.BlockDefinitions.Single().Notes.Select(n => n.Layer + ":" + n.Text));
+            }
+        }
+
+        [Fact]
         public void TranslateAndExportWritesEachLanguageUnderTheDocumentsName()
         {
             using (var host = new Host("ODBC", OdbcDatabase))
