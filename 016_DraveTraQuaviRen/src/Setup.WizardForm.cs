@@ -110,7 +110,7 @@ namespace DraveTra.QuaviRen
                             cmd.ExecuteNonQuery();
                             cmd = new OdbcCommand
                                 ("SELECT COUNT(*) FROM " + _quaviRen.getoptions.TABLE_Translate_LayerLink +
-                                 " WHERE numProperty=0 And strValue=0", conn);
+                                 " WHERE numProperty=0 And strGroup=0", conn);
                             count = Convert.ToInt32(cmd.ExecuteScalar());
                             if(count == 1)
                             {
