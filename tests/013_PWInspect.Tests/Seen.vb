@@ -63,6 +63,21 @@ Public Class Seen
     End Sub
 
     <Fact>
+    Public Sub ADimensionsPrefixAndSuffixEnterItsText()
+        Using host As New Host()
+            Dim drawing = Host.Drawing()
+            Dim view = drawing.Sheets(0).Views(0)
+            view.Dimensions(0) = New DimensionData With {.Name = "D1@Sketch1", .DimensionType = swDimensionType_e.swLinearDimension, .Value = 0.012, .Prefix = "4x", .Texts = New List(Of PropertyData) From {New PropertyData With {.Name = "3", .Value = "deep"}}}
+            Dim document = host.Open(drawing)
+            view = document.Data.Sheets(0).Views(0)
+            Dim process As New CProcessDocument(host.App, document, host.Addin, True, host.Addin.pruefsym.GetOptions, host.Addin.pruefsym.GetGeneralTolTables, False)
+            Dim item As New CDimItem("")
+            process.GetTolInfo("Document0.slddrw", "Sheet1", "Drawing View1", document, New SwDisplayDimension(document, view, view.Dimensions(0)), item, False)
+            Assert.Equal("4x;12;deep", item.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GtolModifyingSymbolsResolveToTheirNames()
         Dim item As New CGTOLItem("")
         Assert.Equal("0.1{BEREICHSMODIFIKATOR_ZKZ}{Text:0000}", item.ResolveModifyingSymbols("0.1{Text:0085}{Text:0000}"))
