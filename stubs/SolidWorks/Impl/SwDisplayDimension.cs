@@ -3,6 +3,7 @@
 using System.Linq;
 using SolidWorks.Interop.Impl.Data;
 using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
 
 namespace SolidWorks.Interop.Impl
 {
@@ -59,7 +60,7 @@ namespace SolidWorks.Interop.Impl
 
         public void SetText(int WhichText, string Text)
         {
-            if (WhichText == 1)
+            if (WhichText == 2)
             {
                 Data.Prefix = Text;
                 document.Dirty = true;
@@ -98,8 +99,8 @@ namespace SolidWorks.Interop.Impl
 
         public int GetPrimaryPrecision2() => Data.Precision;
 
-        /// <summary>The prefix (1, swDimensionTextPrefix) and the other stored text parts.</summary>
-        public string GetText(int WhichText) => WhichText == 1 ? Data.Prefix : TextPart(WhichText);
+        /// <summary>The prefix (2, swDimensionTextPrefix) and the other stored text parts.</summary>
+        public string GetText(int WhichText) => WhichText == 2 ? Data.Prefix : TextPart(WhichText);
 
         /// <summary>The precision is the dimension's own (stored), not the document's.</summary>
         public bool GetUseDocPrecision() => false;
@@ -117,10 +118,17 @@ namespace SolidWorks.Interop.Impl
 
         private string TextPart(int part) => Data.Texts.FirstOrDefault(t => t.Name == part.ToString())?.Value ?? "";
         public bool ShowDimensionValue { get; set; } = true;
-        public Dimension GetDimension2(int Index) => (Dimension)GetDimension();
+        /// <summary>Index 0 the first, 1 the second dimension of a chamfer; other display
+        /// dimensions hold one, and Index is ignored.</summary>
+        public Dimension GetDimension2(int Index) =>
+            Index == 1 && Data.DimensionType == (int)swDimensionType_e.swChamferDimension
+                ? (Data.SecondDimension == null ? null : new SwDimension(document, Data.SecondDimension, feature?.Name))
+                : (Dimension)GetDimension();
         public object GetDisplayData() { throw new System.NotImplementedException(); }
-        public bool GetOverride() { throw new System.NotImplementedException(); }
-        public int GetPrimaryTolPrecision2() { throw new System.NotImplementedException(); }
+        /// <summary>The stand-in keeps no overridden value text.</summary>
+        public bool GetOverride() => false;
+        /// <summary>The tolerance is shown at the dimension's own (stored) precision.</summary>
+        public int GetPrimaryTolPrecision2() => Data.Precision;
         public bool Inspection { get; set; }
         public bool IsReferenceDim() { throw new System.NotImplementedException(); }
     }

@@ -27,9 +27,12 @@ namespace SolidWorks.Interop.Impl.Data
         public int Precision { get; set; } = 2;
         public string Prefix { get; set; } = "";
         public bool ReadOnly { get; set; }
+        /// <summary>A chamfer's second dimension (its angle or second distance), the display
+        /// dimension's GetDimension2(1); the chamfer's own fields are its first.</summary>
+        public DimensionData SecondDimension { get; set; }
         public string ShaftFit { get; set; } = "";
-        /// <summary>The texts beside the value by swDimensionTextParts_e (2 suffix, 3 callout
-        /// above, 4 callout below) and the lower text (0).</summary>
+        /// <summary>The texts beside the value by swDimensionTextParts_e (3 suffix, 4 callout
+        /// above, 5 callout below) and the lower text (0).</summary>
         [XmlElement("Text")]
         public List<PropertyData> Texts { get; set; } = new List<PropertyData>();
         public double ToleranceMax { get; set; }
