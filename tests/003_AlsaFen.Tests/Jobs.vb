@@ -169,19 +169,23 @@ Public Class Jobs
         End Using
     End Sub
 
+    ''' <summary>Hides the sub-folder "sub" in the work folder's sub-folder dialog; False for another form.</summary>
+    Private Shared Function HideSubFolder(form As Form) As Boolean
+        Dim subState = TryCast(form, formWorkFolderSubState)
+        If subState Is Nothing Then Return False
+        subState.lb_folders_visible.SelectedItem = "sub"
+        subState.btn_hide.PerformClick()
+        subState.btn_save.PerformClick()
+        Return True
+    End Function
+
     <Fact>
     Public Sub OptionsAddAnActiveWorkFolderAndHideASubFolder()
         Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main"))
             Dim second As String = Path.Combine(host.Folder, "Vorlagen")
             Directory.CreateDirectory(second)
             host.OnDialog(Sub(form)
-                              Dim subState = TryCast(form, formWorkFolderSubState)
-                              If subState IsNot Nothing Then
-                                  subState.lb_folders_visible.SelectedItem = "sub"
-                                  subState.btn_hide.PerformClick()
-                                  subState.btn_save.PerformClick()
-                                  Return
-                              End If
+                              If HideSubFolder(form) Then Return
                               Dim options = TryCast(form, formOptions)
                               If options Is Nothing Then
                                   form.Close()
@@ -216,13 +220,7 @@ Public Class Jobs
         Using host As New Host(MacroFiles)
             File.Delete(host.SettingsFile)
             host.OnDialog(Sub(form)
-                              Dim subState = TryCast(form, formWorkFolderSubState)
-                              If subState IsNot Nothing Then
-                                  subState.lb_folders_visible.SelectedItem = "sub"
-                                  subState.btn_hide.PerformClick()
-                                  subState.btn_save.PerformClick()
-                                  Return
-                              End If
+                              If HideSubFolder(form) Then Return
                               Dim options = CType(form, formOptions)
                               options.tb_workfolderName.Text = "Makros"
                               options.tb_workFolder.Text = host.WorkFolder

@@ -46,35 +46,31 @@ Public Class Seen
         End Using
     End Sub
 
-    <Fact>
-    Public Sub ChamferDimensionIsReadByItsLengthAndTheLengthsTolerance()
+    ''' <summary>GetTolInfo's item for a drawing whose view holds the given dimension.</summary>
+    Private Shared Function TolInfo(dimension As DimensionData) As CDimItem
         Using host As New Host()
             Dim drawing = Host.Drawing()
-            Dim view = drawing.Sheets(0).Views(0)
-            view.Dimensions(0) = New DimensionData With {.Name = "D1@Chamfer1", .DimensionType = swDimensionType_e.swChamferDimension, .Value = 0.001, .ToleranceType = 2, .ToleranceMin = -0.0001, .ToleranceMax = 0.0001,
-                .SecondDimension = New DimensionData With {.Name = "D2@Chamfer1", .DimensionType = swDimensionType_e.swAngularDimension, .Value = Math.PI / 4, .ToleranceType = 2, .ToleranceMin = -0.01, .ToleranceMax = 0.01}}
+            drawing.Sheets(0).Views(0).Dimensions(0) = dimension
             Dim document = host.Open(drawing)
-            view = document.Data.Sheets(0).Views(0)
+            Dim view = document.Data.Sheets(0).Views(0)
             Dim process As New CProcessDocument(host.App, document, host.Addin, True, host.Addin.pruefsym.GetOptions, host.Addin.pruefsym.GetGeneralTolTables, False)
             Dim item As New CDimItem("")
             process.GetTolInfo("Document0.slddrw", "Sheet1", "Drawing View1", document, New SwDisplayDimension(document, view, view.Dimensions(0)), item, False)
-            Assert.Equal({"mm", "1", "-0.1", "0.1"}, {item.Unit, item.DimNom, item.MinTol.ToString("0.###", Globalization.CultureInfo.InvariantCulture), item.MaxTol.ToString("0.###", Globalization.CultureInfo.InvariantCulture)})
+            Return item
         End Using
+    End Function
+
+    <Fact>
+    Public Sub ChamferDimensionIsReadByItsLengthAndTheLengthsTolerance()
+        Dim item = TolInfo(New DimensionData With {.Name = "D1@Chamfer1", .DimensionType = swDimensionType_e.swChamferDimension, .Value = 0.001, .ToleranceType = 2, .ToleranceMin = -0.0001, .ToleranceMax = 0.0001,
+            .SecondDimension = New DimensionData With {.Name = "D2@Chamfer1", .DimensionType = swDimensionType_e.swAngularDimension, .Value = Math.PI / 4, .ToleranceType = 2, .ToleranceMin = -0.01, .ToleranceMax = 0.01}})
+        Assert.Equal({"mm", "1", "-0.1", "0.1"}, {item.Unit, item.DimNom, item.MinTol.ToString("0.###", Globalization.CultureInfo.InvariantCulture), item.MaxTol.ToString("0.###", Globalization.CultureInfo.InvariantCulture)})
     End Sub
 
     <Fact>
     Public Sub ADimensionsPrefixAndSuffixEnterItsText()
-        Using host As New Host()
-            Dim drawing = Host.Drawing()
-            Dim view = drawing.Sheets(0).Views(0)
-            view.Dimensions(0) = New DimensionData With {.Name = "D1@Sketch1", .DimensionType = swDimensionType_e.swLinearDimension, .Value = 0.012, .Prefix = "4x", .Texts = New List(Of PropertyData) From {New PropertyData With {.Name = "3", .Value = "deep"}}}
-            Dim document = host.Open(drawing)
-            view = document.Data.Sheets(0).Views(0)
-            Dim process As New CProcessDocument(host.App, document, host.Addin, True, host.Addin.pruefsym.GetOptions, host.Addin.pruefsym.GetGeneralTolTables, False)
-            Dim item As New CDimItem("")
-            process.GetTolInfo("Document0.slddrw", "Sheet1", "Drawing View1", document, New SwDisplayDimension(document, view, view.Dimensions(0)), item, False)
-            Assert.Equal("4x;12;deep", item.Text)
-        End Using
+        Dim item = TolInfo(New DimensionData With {.Name = "D1@Sketch1", .DimensionType = swDimensionType_e.swLinearDimension, .Value = 0.012, .Prefix = "4x", .Texts = New List(Of PropertyData) From {New PropertyData With {.Name = "3", .Value = "deep"}}})
+        Assert.Equal("4x;12;deep", item.Text)
     End Sub
 
     <Fact>
