@@ -24,5 +24,18 @@ namespace QuaneRa.Tests
                 Assert.False(((IQuaneRa)new icQuaneRa(null)).RemoveSymbols(false));
             }
         }
+
+        [Fact]
+        public void AnotherProgramsMissingIniFailsTheCreateAndPlacesNoNote()
+        {
+            using (var host = new Host())
+            {
+                SwDocument document = host.Open(Host.Drawing((1, "6.3"), (1, "1.6")));
+                IQuaneRa surfaceFinish = new icQuaneRa(host.App, true);
+                // the add-in's own INI was read at its start; the path given names no file
+                Assert.False(surfaceFinish.CreateSymbols(System.IO.Path.Combine(host.Folder, "Other.ini"), false));
+                Assert.Empty(document.Data.Sheets[0].SFSymbols);
+            }
+        }
     }
 }

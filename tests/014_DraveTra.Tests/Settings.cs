@@ -101,6 +101,37 @@ namespace QuaneRa.Tests
         }
     
         [Fact]
+        public void ChoosingAnIniTheReaderRefusesLeavesThatFileAsItWas()
+        {
+            using (var host = new Host())
+            {
+                host.Open(Host.Drawing());
+                // a key given twice: the INI reader refuses the file
+                string other = Path.Combine(host.Folder, "Other.ini"), text = "[Base]\r\nSortMethod=1\r\nSortMethod=2\r\n";
+                File.WriteAllText(other, text);
+                bool chosen = false;
+                host.OnDialog(form =>
+                {
+                    if (form is SettingsForm && !chosen)
+                    {
+                        chosen = true;
+                        form.BeginInvoke(new System.Action(() =>
+                        {
+                            ComboBox combo = Field<ComboBox>(form, "iniFileCombo");
+                            combo.SelectedIndex = combo.Items.IndexOf("Other.ini");
+                            form.Close();
+                        }));
+                    }
+                    else if (!(form is SettingsForm))
+                        form.AcceptButton.PerformClick();
+                });
+                host.Addin.Settings();
+                Assert.True(chosen);
+                Assert.Equal(text, File.ReadAllText(other));
+            }
+        }
+
+        [Fact]
         public void TheMainSymbolEditedFromTheSettingsIsSavedToTheIni()
         {
             using (var host = new Host())

@@ -186,8 +186,8 @@ namespace DraveTra.QuaneRa
             try
             {
                 // Reads windows-1252 first and falls back to UTF-16 (Encoding.Unicode) only if
-                // that read throws. iniData is assigned only on a successful read, so after two
-                // failures it keeps any earlier content.
+                // that read throws. iniData is assigned only on a successful read; after two
+                // failures the read returns false.
                 encoding = Encoding.GetEncoding("windows-1252");
                 iniData = parser.ReadFile(INIFilepath, encoding);
             }
@@ -198,9 +198,8 @@ namespace DraveTra.QuaneRa
                     encoding = Encoding.Unicode;
                     iniData = parser.ReadFile(INIFilepath, encoding);
                 }
-                catch { }
+                catch { return false; }
             }
-            // False here only when no read has ever succeeded on this instance.
             if (iniData == null) { return false; }
             MB_UseDocFormat = GetIniBool("Base", "UseDocFormat", 0);
             int iOption;
@@ -427,12 +426,12 @@ namespace DraveTra.QuaneRa
             regKey.SetValue("showIso21920Hint", Convert.ToInt16(RVal.showIso21920Hint));
         }
 
-        public void Reload(string INIFilename, IModelDoc2 oModelDoc)
+        public bool Reload(string INIFilename, IModelDoc2 oModelDoc)
         {
             // readsettings splits a non-empty path again and overwrites IniFilename with the
             // file-name part, so a full path passed here does not stay in IniFilename.
             MsIniFilename = INIFilename;
-            readsettings(oModelDoc, INIFilename);
+            return readsettings(oModelDoc, INIFilename);
         }
 
         public bool SetModelDependendOptions(IModelDoc2 oModelDoc)

@@ -18,10 +18,10 @@ namespace DraveTra.QuaneRa
         /// </summary>
         private bool LoadSettings(bool writeFileAlso)
         {
-            // Fills the settings dialog from the options INI file. Returns false, after a warning,
-            // when the file is missing, cannot be inspected or is read-only; the controls are then
-            // left unfilled. With writeFileAlso set, PopulateIniFiles runs first, so the reload
-            // below reads whatever it produced.
+            // Fills the settings dialog from the options INI file. Returns false when the file is
+            // missing, cannot be inspected or is read-only (after a warning) or when the reload
+            // cannot read its settings; the controls are then left unfilled. With writeFileAlso
+            // set, PopulateIniFiles runs first, so the reload below reads whatever it produced.
             string datapath = "";
 
             string ppath = "";
@@ -36,7 +36,7 @@ namespace DraveTra.QuaneRa
 
             // Reload happens before the existence check, so it also runs for a missing file; the
             // warning and the false result come only afterwards.
-            addin.GetOptions().Reload(System.IO.Path.Combine(addin.GetOptions().DataPath, addin.GetOptions().IniFilename), null);
+            bool read = addin.GetOptions().Reload(System.IO.Path.Combine(addin.GetOptions().DataPath, addin.GetOptions().IniFilename), null);
             System.IO.FileInfo td;
             try
             {
@@ -62,6 +62,8 @@ namespace DraveTra.QuaneRa
                 System.Windows.Forms.MessageBox.Show(string.Format(PWLocalizer.GetStringById("E_QUANERA_06"), datapath), "DraveTra", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning);
                 return false;
             }
+            if (!read)
+                return false;
 
             this.disableGroupsBox.Checked = addin.GetOptions().UseDocFormat;
 

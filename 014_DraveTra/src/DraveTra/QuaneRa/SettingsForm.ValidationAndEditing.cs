@@ -285,10 +285,9 @@ namespace DraveTra.QuaneRa
                     // start uses them.
                     Option.SaveRegValues(addin.GetOptions().IniFilename, addin.GetOptions().ShowWstHelp ? "True" : "False");
                     // LoadSettings runs before SaveAndReloadOptions, so the options are rebuilt from
-                    // the settings of the newly chosen file.
-                    LoadSettings(false);
-
-                    SaveAndReloadOptions(null, null);
+                    // the settings of the newly chosen file; a file it cannot load is not saved over.
+                    if (LoadSettings(false))
+                        SaveAndReloadOptions(null, null);
 
                 }
                 else
