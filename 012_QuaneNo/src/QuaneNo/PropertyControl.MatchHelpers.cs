@@ -22,15 +22,17 @@ namespace QuaneNo
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] private bool ContainsIgnoreCase(string[] items, string value) { if (items == null) { return false; } if (items.GetLength(0) == 0) { return false; } string lowered = value.ToLower(); string[] list = items; int index = 0; for (; index < list.Length; index = index + 1) { if (list[index].ToLower() == lowered) { return true; } } return false; }
         /// <summary>
-        /// With useWildcard, name is the Like pattern tested against each key, compared as text so
-        /// case is ignored; otherwise keys must equal name case-insensitively. Indices are appended
-        /// to the caller's list, so the count returned includes any entries it already held.
+        /// With useWildcard, each key is a Like pattern that name (a document's property name) is
+        /// tested against, compared as text so case is ignored; otherwise keys must equal name
+        /// case-insensitively. Indices are appended to the caller's list, so the count returned
+        /// includes any entries it already held.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] private int FindKeyIndices(cINISection section, string name, bool useWildcard, ref System.Collections.Generic.List<int> indices) { if (section == null) { return 0; } if (section.GetKeysExclude().GetLength(0) == 0) { return 0; } if (indices == null) { return 0; } if (string.IsNullOrEmpty(name)) { return 0; } string[] keys = section.GetKeysExclude(); int index = 0; for (; index < keys.GetLength(0); index = index + 1) { if (!useWildcard) { if (name.ToLower() == keys[index].ToLower()) { indices.Add(index); } } else if (Microsoft.VisualBasic.CompilerServices.LikeOperator.LikeString(name, keys[index], Microsoft.VisualBasic.CompareMethod.Text)) { indices.Add(index); } } return indices.Count; }
         /// <summary>
         /// Returns false whenever propertyType is AllConfigs. With matchValues, values are read at
         /// each key index, so the values array is expected to be at least as long as the keys
-        /// array. With useWildcard, name is the Like pattern.
+        /// array. With useWildcard, the keys (or values) are the Like patterns and name, a
+        /// configuration or cut-list item name, is tested against them.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] private bool HasMatchingEntry(cINISection section, string name, bool useWildcard, bool matchValues) { if (section == null) { return false; } if (matchValues && section.GetValuesExclude().GetLength(0) == 0) { return false; } if (string.IsNullOrEmpty(name) || propertyType == PropertyControl.PropertyType_e.AllConfigs) { return false; } string[] keys = section.GetKeysExclude(); string[] values = section.GetValuesExclude(); int index = 0; for (; index < keys.GetLength(0); index = index + 1) { if (!useWildcard) { if (matchValues) { if (!(name.ToLower() == values[index].ToLower())) { continue; } return true; } if (!(name.ToLower() == keys[index].ToLower())) { continue; } return true; } if (matchValues) { if (!Microsoft.VisualBasic.CompilerServices.LikeOperator.LikeString(name, values[index], Microsoft.VisualBasic.CompareMethod.Text)) { continue; } return true; } if (Microsoft.VisualBasic.CompilerServices.LikeOperator.LikeString(name, keys[index], Microsoft.VisualBasic.CompareMethod.Text)) { return true; } } return false; }
         /// <summary>
