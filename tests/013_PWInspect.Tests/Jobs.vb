@@ -133,6 +133,23 @@ Public Class Jobs
         End Using
     End Sub
 
+    ''' <summary>Unlicensed, the sixth of six dimensions (inspection only: counted, none inserted) ends the pass; the default balloon's AutoSolve is restored.</summary>
+    <Fact>
+    Public Sub InsertStoppedAtTheLimitRestoresAutoSolve()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Main", "Dim", 1)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Main", "InspectionOnly", 1)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Balloon", "BalloonType", 0)
+            host.Addin.pruefsym.GetOptions.readsettings()
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Dimensions.AddRange(Enumerable.Range(2, 5).Select(Function(i) New DimensionData With {.Name = "D" & i & "@Sketch1", .Value = 0.01}))
+            Dim document = host.Open(drawing)
+            host.Addin.insertps()
+            Assert.False(document.SketchManager.AutoSolve)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub InsertPlacesABalloonAtANoteWithADollarBeforeABar()
         Using host As New Host()

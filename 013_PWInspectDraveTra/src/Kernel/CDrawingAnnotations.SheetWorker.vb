@@ -161,7 +161,7 @@ Namespace PWInspect.Kernel
                                             ' counted but never processed: with a limit of 5, the
                                             ' sixth item ends the loop after five were handed on.
                                             ' This Exit For leaves only the dimension loop, and
-                                            ' the check after the loop leaves the view loop.
+                                            ' the check after the loop leaves this view's pass.
                                             If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit For
                                             ' Dimensions dropped by the inspection-only filter
                                             ' were already counted, so they still use up the
@@ -173,9 +173,10 @@ Namespace PWInspect.Kernel
                                     End If
                                 Next
                             End If
-                            ' Exit For here leaves the loop over views. The sheet loop then stops
-                            ' at its own limit check.
-                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            ' Exit Try here leaves this view's pass; the check after AutoSolve is
+                            ' restored and the view broken again leaves the loop over views, and the
+                            ' sheet loop then stops at its own limit check.
+                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit Try
                             If Annotations.Options().OptSurfaceFinish AndAlso swView.GetSFSymbolCount() > 0 Then
                                 Dim sfSymbols As Object = swView.GetSFSymbols()
                                 For Each sfSym As SFSymbol In sfSymbols
@@ -190,7 +191,7 @@ Namespace PWInspect.Kernel
                                     End If
                                 Next
                             End If
-                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit Try
                             If Annotations.Options().OptGTOL AndAlso swView.GetGTolCount() > 0 Then
                                 Dim gtols As Object = swView.GetGTols()
                                 For Each gtolObj As Gtol In gtols
@@ -203,7 +204,7 @@ Namespace PWInspect.Kernel
                                     End If
                                 Next
                             End If
-                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit Try
                             If Annotations.Options().OptDatum AndAlso swView.GetDatumTagCount() > 0 Then
                                 Dim datumTags As Object = swView.GetDatumTags()
                                 For Each datumTagObj As DatumTag In datumTags
@@ -215,7 +216,7 @@ Namespace PWInspect.Kernel
                                 Next
                             End If
 
-                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit Try
                             If Annotations.Options().OptDatumTarget AndAlso swView.GetDatumTargetSymCount() > 0 Then
                                 Dim targetSyms As Object = swView.GetDatumTargetSyms()
                                 For Each targetSym As DatumTargetSym In targetSyms
@@ -226,7 +227,7 @@ Namespace PWInspect.Kernel
                                     End If
                                 Next
                             End If
-                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit Try
                             If Annotations.Options().OptWeld AndAlso swView.GetWeldSymbolCount() > 0 Then
                                 Dim weldSymbols As Object = swView.GetWeldSymbols()
                                 For Each weldSym As WeldSymbol In weldSymbols
@@ -237,7 +238,7 @@ Namespace PWInspect.Kernel
                                     End If
                                 Next
                             End If
-                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit Try
                             ' Die Sketchblcke sind an und fr sich aus der Analyse ausgeschlossen
                             ' wohl aber mssen selbige behandelt werden, wenn sie einen Text beinhalten.
 
@@ -259,7 +260,7 @@ Namespace PWInspect.Kernel
                                     Next
                                 End If
                             End If
-                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then swView = Nothing : Exit For
+                            If Annotations.SymbolCounterLimit() > -1 And annotationCount > Annotations.SymbolCounterLimit() Then Exit Try
                             If Annotations.Options().OptText Or Annotations.Options().OptHoletable Then
                                 For noteIndex As Integer = 0 To noteCount - 1
                                     ' Clearing first makes the note the only selection, so index 1

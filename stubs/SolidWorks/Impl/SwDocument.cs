@@ -39,6 +39,7 @@ namespace SolidWorks.Interop.Impl
         private DDrawingDocEvents_UserSelectionPostNotifyEventHandler drawingUserSelectionPost;
         private readonly SwModelView modelView = new SwModelView();
         private readonly SwSelectionMgr selectionManager;
+        private readonly SwSketchManager sketchManager;
 
         public SwDocument(SwApplication application, string path, DocumentData data)
         {
@@ -46,6 +47,7 @@ namespace SolidWorks.Interop.Impl
             PathName = path;
             Data = data;
             selectionManager = new SwSelectionMgr(this);
+            sketchManager = new SwSketchManager(this);
         }
 
         event DAssemblyDocEvents_ActiveConfigChangePostNotifyEventHandler DAssemblyDocEvents_Event.ActiveConfigChangePostNotify { add { assemblyActiveConfigChange += value; } remove { assemblyActiveConfigChange -= value; } }
@@ -289,7 +291,7 @@ namespace SolidWorks.Interop.Impl
 
         public object SelectionManager => selectionManager;
 
-        public SketchManager SketchManager => new SwSketchManager(this);
+        public SketchManager SketchManager => sketchManager;
 
         /// <summary>The named view last shown (ShowNamedView2).</summary>
         public string ShownView { get; private set; }
