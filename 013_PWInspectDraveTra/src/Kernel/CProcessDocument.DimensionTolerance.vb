@@ -90,11 +90,12 @@ Partial Public Class CProcessDocument
         'Integer part
         values = sInput.Split("°"c)
         ' Only the text before the first degree sign is read as degrees. Without a degree sign,
-        ' degrees stay 0. For example "1°" gives "1".
+        ' degrees stay 0. For example "1°" gives "1". The text after that sign is read on, so
+        ' "0°30'" gives "0.5".
         If Not (values Is Nothing) Then
             If Not values(0) = sInput Then
                 dDegrees = CDbl(CStr(values(0).Replace("°", "")))
-                sText = sInput.Replace(CStr(values(0)), "")
+                sText = sInput.Substring(CStr(values(0)).Length + 1)
             End If
         End If
 
