@@ -221,6 +221,21 @@ Public Class Jobs
         End Using
     End Sub
 
+    <Fact>
+    Public Sub InsertWritesTheExcelPlanFromTheCellATemplateNameRefersTo()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Export", "UseXLS", 1)
+            host.Addin.pruefsym.GetOptions.readsettings()
+            File.WriteAllLines(Path.Combine(host.Folder, "PWInspect.xlt"), {"[Sheet1]", "[:Names]", "Start" & vbTab & "Sheet1!$D$4"})
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            host.Open(drawing)
+            host.Addin.insertps()
+            Assert.Equal("1" & vbTab & vbTab & "Deburr", File.ReadAllLines(Path.Combine(host.Folder, "Document0_Document0_Inspection.xls"))(4))
+        End Using
+    End Sub
+
     ''' <summary>SwHost as the README starts it; the progress window stays up over the 3000 views
     ''' for SwHost's dialog timer to find it before the insert reaches the note in the last one.</summary>
     <Fact>

@@ -24,8 +24,8 @@ Partial Public Class CProcessDocument
                 'Check if there is any defined name
                 For index As Integer = 1 To oNames.Count
                     Dim bGlitched As String = oNames(index).RefersToRange.Address
-                    If bGlitched = "=$D$4:$D$4" Or bGlitched = "=D4" Then
-                        I = xlSheet.Range(oNames(index).RefersToRange.ToString())
+                    If bGlitched = "$D$4" Or bGlitched = "=$D$4:$D$4" Or bGlitched = "=D4" Then
+                        I = xlSheet.Range(oNames(index).RefersToRange.Address)
                         If Not IsNothing(I) Then
                             SearchHeaderRowIndex = I.Column
                             Exit Function
