@@ -74,6 +74,12 @@ Public Class Seen
     End Sub
 
     <Fact>
+    Public Sub ADiameterDimensionsValueIsMarkedAsADiameter()
+        Dim item = TolInfo(New DimensionData With {.Name = "D1@Sketch1", .DimensionType = swDimensionType_e.swDiameterDimension, .Diametric = True, .Value = 0.025})
+        Assert.Equal(";Ø25;", item.Text)
+    End Sub
+
+    <Fact>
     Public Sub GtolModifyingSymbolsResolveToTheirNames()
         Dim item As New CGTOLItem("")
         Assert.Equal("0.1{BEREICHSMODIFIKATOR_ZKZ}{Text:0000}", item.ResolveModifyingSymbols("0.1{Text:0085}{Text:0000}"))

@@ -257,7 +257,7 @@ Partial Public Class CProcessDocument
                         Else
                             If swdispdim.Diametric Then
                                 DimItemX.K2009 = DraveTra.GeneralToleranceTables.DimItemType.Durchmesser
-                                TolText = "R" + Replace(dimvalue, s_Dcu, s_DCd)
+                                TolText = "Ø" + Replace(dimvalue, s_Dcu, s_DCd)
                             Else
                                 DimItemX.K2009 = DraveTra.GeneralToleranceTables.DimItemType.Radius
                                 ' "SW" is added only when the dimension has no prefix of its own.
