@@ -990,18 +990,21 @@ Namespace PWInspect
                     swoNotesInView = swView.GetNotes
                     Dim swSelDataPNo As SelectData = swSelMgr.CreateSelectData()
                     Dim swAnnotationInView As Annotation
-                    For Each swNoteInView As Note In swoNotesInView
-                        swAnnotationInView = swNoteInView.GetAnnotation()
-                        If cPruefsymbole.FindTableEntry(swNoteInView.GetText(), holeTables) <> "" Then
-                            swSelDataPNo = swSelMgr.CreateSelectData()
-                            swSelDataPNo.View = swView
-                            If Not swAnnotationInView Is Nothing Then
-                                ' Append mode keeps earlier matches selected. The select data
-                                ' carries the view the note belongs to.
-                                swAnnotationInView.Select3(True, swSelDataPNo)
+                    ' A view without notes gives Nothing.
+                    If Not IsNothing(swoNotesInView) Then
+                        For Each swNoteInView As Note In swoNotesInView
+                            swAnnotationInView = swNoteInView.GetAnnotation()
+                            If cPruefsymbole.FindTableEntry(swNoteInView.GetText(), holeTables) <> "" Then
+                                swSelDataPNo = swSelMgr.CreateSelectData()
+                                swSelDataPNo.View = swView
+                                If Not swAnnotationInView Is Nothing Then
+                                    ' Append mode keeps earlier matches selected. The select data
+                                    ' carries the view the note belongs to.
+                                    swAnnotationInView.Select3(True, swSelDataPNo)
+                                End If
                             End If
-                        End If
-                    Next
+                        Next
+                    End If
                     swView = swView.GetNextView()
                 End While
             End If

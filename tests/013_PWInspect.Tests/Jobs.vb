@@ -176,6 +176,14 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub HoleTableContextInsertGoesOverAViewWithoutNotes()
+        Using host As New Host()
+            host.Open(Host.Drawing())
+            Assert.Equal(0, host.Addin.RMB_addsymbol_HoleTable())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InsertOnSelectionPlacesOneBalloonAtThePickedNote()
         Using host As New Host()
             InsertNotesOnly(host)
