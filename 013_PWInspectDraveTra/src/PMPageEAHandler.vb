@@ -203,14 +203,15 @@ Public Class PMPageEAHandler
                 If id = page.pmpEACBGenTolID Then
                     Dim Show As Boolean
                     'get current selection (important for editing leftover selection dots)
-                    Dim lastTolSelection As Short = page.pmpEACBTolGENTOL.CurrentSelection
+                    Dim lastTolSelection As Short = page.pmpEACBTolGENTOLCLASS.CurrentSelection
 
                     Dim Tol As GeneralToleranceTables.CGeneralTol = Nothing
                     For Each gtol As GeneralToleranceTables.CGeneralTol In GenTols
-                        ' Table names carry a trailing colon that the combo entries lack, and the
-                        ' match ignores case. Every combo entry must have a matching table,
-                        ' because the code below reads Tol without a check.
-                        If (gtol.TolName.ToUpper() = page.pmpEACBTolGENTOL(page.pmpEACBTolGENTOL.CurrentSelection).ToUpper() & ":") Then
+                        ' The combo entries are table names cut before their last separator, so
+                        ' the table is the first whose name starts with the entry, ignoring case,
+                        ' as the page's Show finds it. Every combo entry must have a matching
+                        ' table, because the code below reads Tol without a check.
+                        If gtol.TolName.ToUpper().IndexOf(page.pmpEACBTolGENTOL(page.pmpEACBTolGENTOL.CurrentSelection).ToUpper()) = 0 Then
                             Tol = gtol
                             Exit For
                         End If

@@ -89,6 +89,22 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub EditPageKeepsTheChosenClassWhenAnotherTableIsChosen()
+        Using host As New Host()
+            Dim document = host.Open(DrawingWithBalloons())
+            Call New SwSketchBlockInstance(document, document.Data.Sheets(0).Views(0), document.Data.Sheets(0).Views(0).BlockInstances(0)).Select(False, 0)
+            host.Addin.RMB_EditPSsymbol()
+            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            page.Control(257).AddItems({"ISO2768ANG", "ISO2768DIM", "ISO2768RAD"})
+            page.Control(257).Choose(2)
+            page.Control(258).Choose(1)
+            page.Control(257).Choose(0)
+            Assert.Equal({"f", "m"}, page.Control(258).Items)
+            Assert.Equal(1, CInt(page.Control(258).CurrentSelection))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SearchListsValidAndInvalidBalloonsAndDeletesTheInvalidOnes()
         Using host As New Host()
             Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\SearchView", "SearchOnCurrentSheet", 1)
