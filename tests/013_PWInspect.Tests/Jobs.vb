@@ -260,6 +260,20 @@ Public Class Jobs
         End Using
     End Sub
 
+    <Fact>
+    Public Sub InsertReportsAFailureWhileReadingTheBalloonsForNumbering()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Dim drawing = Host.Drawing()
+            PlaceBlock(drawing, "PS_B_Circle-1", "PSNAME", "PS_D1@Sketch1", "SW-SymbolType", "INSP")
+            PlaceBlock(drawing, "PS_B_Circle-2", "SW-SymbolType", "INSP")
+            host.Open(drawing)
+            host.Addin.KeepNrOption()
+            host.Addin.insertps()
+            Assert.Contains(host.App.Messages, Function(m) m.StartsWith("MSGPRUEFPLAN") AndAlso m <> "MSGPRUEFPLANMSGPROCESSED")
+        End Using
+    End Sub
+
     ''' <summary>SwHost as the README starts it; the progress window stays up over the 3000 views
     ''' for SwHost's dialog timer to find it before the insert reaches the note in the last one.</summary>
     <Fact>

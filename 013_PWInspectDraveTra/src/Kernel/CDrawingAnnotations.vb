@@ -403,8 +403,8 @@ Namespace PWInspect.Kernel
                     Exit Sub
                 End If
 
-                ' An exception anywhere in the loops ends the filling. Slots already written are
-                ' kept and go on to CalculateAngles.
+                ' An exception anywhere in the loops ends the filling and is passed on to the
+                ' caller, so no partly filled matrix goes on to CalculateAngles.
                 Try
                     Dim i2 As Integer
                     For i2 = nStartSheet To nEndSheet
@@ -474,7 +474,7 @@ Namespace PWInspect.Kernel
                     Next
 
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 '*****************************************************
                 '* fill data in column data
