@@ -152,13 +152,16 @@ namespace DraveTra.QuaviRen
         }
         private void dgv_KeyPress(object sender, KeyPressEventArgs e)
         {
-            if (e.KeyChar == Convert.ToChar(Keys.Delete))
+            // The Delete key gives no character; its character is DEL (127), whereas the key code
+            // 46 cast to char is the full stop.
+            if (e.KeyChar == (char)127)
             {
                 DataGridViewSelectedRowCollection r = dgv.SelectedRows;
                 if (r.Count > 0)
                 {
                     foreach (DataGridViewRow row in r)
                     {
+                        FailedTranslations.RemoveAt(row.Index);
                         dgv.Rows.RemoveAt(row.Index);
                     }
 

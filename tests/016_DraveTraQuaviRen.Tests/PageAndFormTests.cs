@@ -111,6 +111,26 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void AFullStopTypedInTheFailedTranslationsKeepsTheirRows()
+        {
+            using (var host = new Host())
+            {
+                var failed = new System.Collections.ArrayList { new object[] { "Hallo", null, "" }, new object[] { "Welt", null, "" } };
+                using (var form = new FormFailedTranslations(host.Addin.QuaviRen, failed))
+                {
+                    form.Show();
+                    var grid = (DataGridView)form.Controls.Find("dgv", true).Single();
+                    grid.Rows[0].Selected = true;
+                    foreach (char typed in new[] { '.', (char)127 })
+                        form.GetType().GetMethod("dgv_KeyPress", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(form, new object[] { grid, new KeyPressEventArgs(typed) });
+                    // the Delete character took the selected row and its entry, the full stop nothing
+                    Assert.Equal(1, grid.RowCount);
+                    Assert.Equal(new[] { "Welt" }, failed.Cast<object[]>().Select(f => f[0].ToString()));
+                }
+            }
+        }
+
+        [Fact]
         public void TheReportFieldsOpenWithAnEmailField()
         {
             using (var host = new Host())
