@@ -114,6 +114,27 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void AnEpsExportWithoutFolderAndFileGoesUnderTheExportPath()
+        {
+            using (var host = new Host("ODBC", OdbcDatabase))
+            {
+                string output = System.IO.Path.Combine(host.Folder, "out"), style = Host.Options + @"\Style", converter = System.IO.Path.Combine(host.Folder, "pdftops");
+                // the converter's stand-in: "-eps <pdf> <eps>"
+                System.IO.File.WriteAllText(converter, "#!/bin/sh\ncp \"$2\" \"$3\"\n");
+                System.Diagnostics.Process.Start("chmod", "+x " + converter).WaitForExit();
+                foreach (var value in new[] { ("EPS", "1"), ("EPSPath", ""), ("EPSFilename", "") })
+                    Microsoft.Win32.Registry.SetValue(style, value.Item1, value.Item2);
+                Microsoft.Win32.Registry.SetValue(Host.Options + @"\DB", "Exportpath", output);
+                host.Addin.QuaviRen.getoptions.sEPSPath = converter;
+                host.Open(Host.Drawing());
+                try { host.Addin.TranslateAndExport(); }
+                finally { Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"Software\CV.ConfigurationTranslate\Style"); Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"Software\CV.ConfigurationTranslate\DB"); }
+                Assert.Equal(new[] { "DE_Drawing0.eps", "EN_Drawing0.eps" },
+                    System.IO.Directory.GetFiles(System.IO.Path.Combine(output, "EPS", "Drawing0")).Select(System.IO.Path.GetFileName).OrderBy(f => f));
+            }
+        }
+
+        [Fact]
         public void TheEditorShowsTheDatabaseAndWritesItBackOnClosing()
         {
             using (var host = new Host())

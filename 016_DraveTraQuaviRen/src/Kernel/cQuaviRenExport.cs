@@ -602,9 +602,9 @@ namespace DraveTra.QuaviRen.Kernel
             file = Language + Properties.Resources.Export_PathDelimeter + lpath;
             if (mQuaviRen.getoptions.EPSfile != string.Empty) file = mQuaviRen.getoptions.EPSfile;
             if (Path.GetExtension(file) == string.Empty) file = file + ".eps";
-            // The final EPS path is built from the configured EPS folder and file name, with the
-            // same placeholders replaced as for the temporary file.
-            string retfilepath = Path.Combine(mQuaviRen.getoptions.EPSpath, mQuaviRen.getoptions.EPSfile);
+            // The final EPS path is built from the same folder and file name as the temporary
+            // file (the configured ones, else the defaults), with the same placeholders replaced.
+            string retfilepath = Path.Combine(filepath, file);
 
             retfilepath = retfilepath.Replace(Properties.Resources.Export_ReplaceFormat, Properties.Resources.Export_Format_EPS);
             retfilepath = retfilepath.Replace(Properties.Resources.Export_ReplaceDocument, lpath);
@@ -723,9 +723,9 @@ namespace DraveTra.QuaviRen.Kernel
             string exeArgs = null;
 
             file = Language + Properties.Resources.Export_PathDelimeter + lpath;
-            if (mQuaviRen.getoptions.EPSfile != string.Empty) file = mQuaviRen.getoptions.EPSfile;
+            if (mQuaviRen.getoptions.LeafletEPSfile != string.Empty) file = mQuaviRen.getoptions.LeafletEPSfile;
             if (Path.GetExtension(file) == string.Empty) file = file + ".eps";
-            string retfilepath = Path.Combine(mQuaviRen.getoptions.LeafletEPSpath, mQuaviRen.getoptions.LeafletEPSfile);
+            string retfilepath = Path.Combine(filepath, file);
             retfilepath = retfilepath.Replace(Properties.Resources.Export_ReplaceFormat, Properties.Resources.Export_Format_EPS);
             retfilepath = retfilepath.Replace(Properties.Resources.Export_ReplaceDocument, lpath);
             retfilepath = retfilepath.Replace(Properties.Resources.Export_ReplaceLanguage, Language);
