@@ -347,12 +347,13 @@ namespace DraveTra.QuaviRen
 		private bool SelectObject(SelectionMgr selectionManager, string text, out int index)
 		{
 			// Selection indices are 1-based, so the scan runs from 1 up to and including the
-			// count; with no match it returns false.
+			// count; with no match it returns false. Selected objects other than notes are passed
+			// over.
 			index = 1;
 			for (; index <= selectionManager.GetSelectedObjectCount(); index++)
 			{
-				Note note = (Note)selectionManager.GetSelectedObject6(index, -1);
-				if (note.PropertyLinkedText == text)
+				Note note = selectionManager.GetSelectedObject6(index, -1) as Note;
+				if (note != null && note.PropertyLinkedText == text)
 					return true;
 			}
 			return false;

@@ -92,6 +92,26 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void TheNoteDialogFindsItsNoteAmongOtherSelectedObjects()
+        {
+            using (var host = new Host())
+            {
+                DocumentData document = Host.Drawing(new NoteData { Name = "Note1", Text = "Welt" });
+                document.BlockDefinitions.Add(new BlockData { Name = "Block1", Notes = { new NoteData { Text = "Hallo", Layer = "DE" } } });
+                document.Sheets[0].BlockInstances.Add(new BlockInstanceData { Block = "Block1", Name = "Block1-1" });
+                SwDocument drawing = host.Open(document);
+                drawing.Extension.SelectByID2("Block1-1", "SUBSKETCHINST", 0, 0, 0, false, 0, null, 0);
+                drawing.Extension.SelectByID2("Note1@Sheet1", "NOTE", 0, 0, 0, true, 0, null, 0);
+                using (var dialog = new LayerCustomNotes(host.Addin.QuaviRen, "Welt", new object[] { 1, true, null, 0 }))
+                {
+                    dialog.Init();
+                    var grid = dialog.Controls.Find("advCustNotesDataGridView", true).OfType<System.Windows.Forms.DataGridView>().Single();
+                    Assert.Equal("Welt", grid.Rows[0].Cells[1].Value);
+                }
+            }
+        }
+
+        [Fact]
         public void TranslateAndExportWritesEachLanguageUnderTheDocumentsName()
         {
             using (var host = new Host("ODBC", OdbcDatabase))
