@@ -325,7 +325,8 @@ namespace DraveTra.QuaviRen
         // A rebuild is skipped for view-only documents.
         if (!this.quaviRen.SwModel.IsOpenedViewOnly())
           this.quaviRen.SwModel.EditRebuild3();
-        this.quaviRen.SwModel.SketchManager.AddToDB = true;
+        // Adding straight to the database was turned on only for making the block.
+        this.quaviRen.SwModel.SketchManager.AddToDB = false;
         // The close reason is recorded before Close so that closing handlers can tell an API close
         // from a user close.
         this.closingState = LayerCustomNotes.ClosingState.API;

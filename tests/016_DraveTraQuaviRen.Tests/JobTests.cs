@@ -60,6 +60,23 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void AddingNotesLeavesAddingStraightToTheDatabaseOff()
+        {
+            using (var host = new Host())
+            {
+                SwDocument drawing = host.Open(Host.Drawing());
+                using (var dialog = new LayerCustomNotes(host.Addin.QuaviRen, "", new object[] { 1, true, null, 0 }))
+                {
+                    dialog.Init();
+                    dialog.Controls.Find("advCustNotesDataGridView", true).OfType<System.Windows.Forms.DataGridView>().Single().Rows[0].Cells[1].Value = "Hallo";
+                    dialog.Save();
+                }
+                Assert.Single(drawing.Data.BlockDefinitions);
+                Assert.False(drawing.SketchManager.AddToDB);
+            }
+        }
+
+        [Fact]
         public void AddOnASelectedBlockSavesAfterLoadAskedForTheFirstText()
         {
             using (var host = new Host())

@@ -20,9 +20,9 @@ namespace SolidWorks.Interop.Impl
 
         public object ActiveSketch => document.GetActiveSketch2();
 
-        /// <summary>Whether sketch entities are added straight to the database (no snapping);
-        /// the stand-in does not snap either way.</summary>
-        public bool AddToDB { get; set; }
+        /// <summary>Whether sketch entities are added straight to the database (no snapping), a
+        /// setting of the document (ModelDoc2.SetAddToDB); the stand-in does not snap either way.</summary>
+        public bool AddToDB { get => document.AddToDB; set => document.SetAddToDB(value); }
 
         private SwSketchBlockDefinition AddDefinition(BlockData block, string name)
         {
