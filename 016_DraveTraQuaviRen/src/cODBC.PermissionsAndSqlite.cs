@@ -539,11 +539,10 @@ namespace DraveTra.QuaviRen
                                         string strInstSQL = "INSERT INTO " + aPWT.getoptions.TABLE_Translate_Data + " (";
                                         for (int iC = 0; iC < myDataTable.Columns.Count; iC++)
                                         {
-                                            // A column with an empty caption is still named in the
-                                            // column list as an empty quoted identifier, but its
-                                            // value is skipped. A missing captioned column is
-                                            // added as TEXT before the insert so the INSERT can
-                                            // name it.
+                                            // A column with an empty caption is left out of the
+                                            // column list, and its value is skipped. A missing
+                                            // captioned column is added as TEXT before the insert
+                                            // so the INSERT can name it.
                                             if (myDataTable.Columns[iC].Caption != string.Empty)
                                             {
                                                 if (!dbColumns.Contains(myDataTable.Columns[iC].Caption))
@@ -554,14 +553,18 @@ namespace DraveTra.QuaviRen
                                                 }
                                             }
                                             else
+                                            {
                                                 ignoreIndices.Add(iC);
+                                                continue;
+                                            }
                                             // Separators are placed by position against the last
-                                            // column, so skipping the last value leaves a trailing
-                                            // comma that the check below removes.
+                                            // column, so skipping the last column leaves a trailing
+                                            // comma that is trimmed here and, for the values, by
+                                            // the check below.
                                             string apnd = iC != myDataTable.Columns.Count - 1 ? "," : "";
                                             strInstSQL = strInstSQL + QuoteIdentifier(myDataTable.Columns[iC].Caption) + apnd;
                                         }
-                                        strInstSQL += string.Format(") VALUES (");
+                                        strInstSQL = strInstSQL.TrimEnd(',') + string.Format(") VALUES (");
                                         DbCommand insertCmd = cn.CreateCommand();
                                         for (int iC = 0; iC < myDataTable.Columns.Count; iC++)
                                         {
@@ -594,17 +597,19 @@ namespace DraveTra.QuaviRen
                                         string strUpdSQL = "UPDATE " + aPWT.getoptions.TABLE_Translate_Data + " SET ";
                                         dbc = cn.CreateCommand();
                                         // Column 0 is the key and is used only in the WHERE
-                                        // clause; every other column is written back whether or
-                                        // not it changed.
+                                        // clause; every other column with a caption is written
+                                        // back whether or not it changed.
                                         for (int iC = 1; iC < myDataTableUpd.Columns.Count; iC++)
                                         {
+                                            if (myDataTableUpd.Columns[iC].Caption == string.Empty)
+                                                continue;
                                             string apnd = iC != myDataTableUpd.Columns.Count - 1 ? "," : "";
 
                                             string paramName = "@p" + iC.ToString();
                                             AddParameter(dbc, paramName, dbuRow[iC].ToString());
                                             strUpdSQL = strUpdSQL + QuoteIdentifier(myDataTableUpd.Columns[iC].Caption) + "=" + paramName + apnd;
                                         }
-                                        strUpdSQL = strUpdSQL + " WHERE " + QuoteIdentifier(myDataTableUpd.Columns[0].Caption) + "=@key";
+                                        strUpdSQL = strUpdSQL.TrimEnd(',') + " WHERE " + QuoteIdentifier(myDataTableUpd.Columns[0].Caption) + "=@key";
                                         AddParameter(dbc, "@key", dbuRow[0].ToString());
                                         dbc.CommandText = strUpdSQL;
                                         dbc.ExecuteNonQuery();

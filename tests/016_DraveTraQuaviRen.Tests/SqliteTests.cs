@@ -69,6 +69,21 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void AColumnWithoutCaptionStaysOutOfTheSavedRows()
+        {
+            using (var host = new Host("SQLite", SqliteDatabase))
+            {
+                host.Open(Host.Drawing());
+                Assert.True(host.Addin.QuaviRen.ODBC.OpenAll(out System.Data.DataTable table, true));
+                table.Columns.Add("Remark").Caption = "";
+                table.Rows[1]["DSTR_SAID_EN"] = "Earth";
+                table.Rows.Add(3, "Sky", 0, 0, "Himmel", "Sky", "new");
+                Assert.True(host.Addin.QuaviRen.ODBC.RewriteTable(table, new System.Collections.Generic.Dictionary<int, System.Data.DataRow>(), table.GetChanges(System.Data.DataRowState.Added)));
+                Assert.Equal("Hello,Earth,Sky", Execute(host, "SELECT group_concat(DSTR_SAID_EN) FROM TABLE_Translate_Data"));
+            }
+        }
+
+        [Fact]
         public void TheEditorSavesATextEditedInItsGridAndItsSearchFilters()
         {
             // a search text counts when it holds a word (the options' "relevant words" pattern)
