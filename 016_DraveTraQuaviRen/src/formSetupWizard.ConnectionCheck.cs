@@ -441,9 +441,9 @@ namespace DraveTra.QuaviRen
                 string DB = _WorkingDBName;
                 string Authentication = "Windows Authentication";
                 bool connectionPooling = false;
-                // The driver path comes from the machine-wide ODBCINST.INI key. If that key cannot
-                // be opened, nothing is written to the registry.
-                Microsoft.Win32.RegistryKey key2 = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\ODBC\\ODBCINST.INI");
+                // The driver path comes from the driver's own key under the machine-wide
+                // ODBCINST.INI key. If that key cannot be opened, nothing is written to the registry.
+                Microsoft.Win32.RegistryKey key2 = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\ODBC\\ODBCINST.INI\\" + driverName);
                 if(key2 == null)
                 {
                     System.Windows.Forms.MessageBox.Show("ODBC Does not exist");

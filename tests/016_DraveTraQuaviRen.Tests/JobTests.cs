@@ -450,6 +450,31 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void TheWizardsUserDsnTakesTheDriverPathFromTheDriversKey()
+        {
+            // the driver's path sits under its own key, as an installed driver keeps it
+            const string driver = @"SOFTWARE\ODBC\ODBCINST.INI\ODBC Driver";
+            using (var host = new Host())
+            using (var wizard = new formSetupWizard(host.Addin.QuaviRen))
+            {
+                try
+                {
+                    Microsoft.Win32.Registry.LocalMachine.CreateSubKey(driver).SetValue("Driver", "/usr/lib/libmaodbc.so");
+                    var servers = Field<System.Windows.Forms.ComboBox>(wizard, "comboBoxPage3");
+                    servers.SelectedIndex = servers.Items.Add("127.0.0.1");
+                    host.Addin.QuaviRen.getoptions.sDSN = "QuaviRenWizard";
+                    typeof(formSetupWizard).GetMethod("btnAddUser_Click_1", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(wizard, null);
+                    Assert.Equal("/usr/lib/libmaodbc.so", Microsoft.Win32.Registry.GetValue(@"HKEY_CURRENT_USER\SOFTWARE\ODBC\ODBC.INI\QuaviRenWizard", "Driver", null));
+                }
+                finally
+                {
+                    Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(driver, false);
+                    Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"SOFTWARE\ODBC", false);
+                }
+            }
+        }
+
+        [Fact]
         public void AnotherProgramAsksForTheLanguages()
         {
             using (var host = new Host("ODBC", OdbcDatabase))
