@@ -276,6 +276,8 @@ namespace DraveTra.QuaviRen
             }
             if (selectConnection.State == ConnectionState.Open)
             {
+                // The opened connection only checks that the DSN answers; it is closed here.
+                selectConnection.Close();
                 string selectCommandText = "SELECT COLUMN_NAME FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = ? ORDER BY ORDINAL_POSITION";
                 // The adapter is built from the connection string, not from selectConnection, so
                 // Fill uses its own connection.

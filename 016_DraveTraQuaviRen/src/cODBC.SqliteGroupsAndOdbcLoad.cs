@@ -203,7 +203,8 @@ namespace DraveTra.QuaviRen
                     sConnectionString += fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(10834) + aPWT.getoptions.sUserName + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(10848) + aPWT.getoptions.sPassword;
                 }
 
-                OdbcConnection connection = new OdbcConnection(sConnectionString);
+                // Disposed (closed) when the try block is left, on every return too.
+                using OdbcConnection connection = new OdbcConnection(sConnectionString);
 
                 try
                 {

@@ -486,6 +486,21 @@ namespace QuaviRen.Tests
         }
     
         [Fact]
+        public void AskingForTheOdbcTablesColumnsLeavesNoConnectionOpen()
+        {
+            using (var host = new Host("ODBC", OdbcDatabase))
+            using (var connection = new System.Data.Odbc.OdbcConnection("DSN=QuaviRenTest"))
+            {
+                connection.Open();
+                var count = new System.Data.Odbc.OdbcCommand("SELECT COUNT(*) FROM information_schema.PROCESSLIST WHERE USER = 'quaviren'", connection);
+                long before = System.Convert.ToInt64(count.ExecuteScalar());
+                for (int i = 0; i < 3; i++)
+                    Assert.Equal(new[] { "ID", "TextDE", "TextEN" }, host.Addin.QuaviRen.ODBC.ReturnTableColumns("TABLE_Translate_Data"));
+                Assert.Equal(before, System.Convert.ToInt64(count.ExecuteScalar()));
+            }
+        }
+
+        [Fact]
         public void EditedTextsAreSavedToTheOdbcDatabaseAsTyped()
         {
             using (var host = new Host("ODBC", OdbcDatabase))
