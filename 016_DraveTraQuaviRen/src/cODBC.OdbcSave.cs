@@ -316,9 +316,10 @@ namespace DraveTra.QuaviRen
 				}
 				catch (Exception ex)
 				{
-					// Errors are only logged. Execution then continues, and LELFR_Options is
-					// rebuilt from DB_Data even if some writes failed.
+					// A failed write is logged and leaves LELFR_Options as it was (the finally
+					// block still closes the connection).
 					aPWT.Log(ex.Message, true, true);
+					return;
 				}
 				finally
 				{
@@ -328,8 +329,8 @@ namespace DraveTra.QuaviRen
 				}
 			}
 
-			// The in-memory options are replaced with whatever DB_Data holds, one ItemArray per
-			// row, whether or not the database writes succeeded.
+			// The in-memory options are replaced with what DB_Data holds, one ItemArray per row,
+			// once the database writes succeeded.
 			LELFR_Options.Clear();
 			foreach (DataRow Row in DB_Data)
 				LELFR_Options.Add(Row.ItemArray);

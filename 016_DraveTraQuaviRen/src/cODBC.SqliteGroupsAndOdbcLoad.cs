@@ -68,7 +68,12 @@ namespace DraveTra.QuaviRen
                         conSqlite.Dispose();
                     }
                 }
-                catch { }
+                catch (Exception ex)
+                {
+                    // A failed save is logged and leaves the in-memory layer links as they were.
+                    aPWT.Log(ex.Message, true, true);
+                    return;
+                }
                 finally
                 {
                     GC.Collect();
