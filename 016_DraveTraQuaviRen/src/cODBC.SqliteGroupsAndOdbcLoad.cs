@@ -68,7 +68,12 @@ namespace DraveTra.QuaviRen
                         conSqlite.Dispose();
                     }
                 }
-                catch { }
+                catch (Exception ex)
+                {
+                    // A failed save is logged and leaves the in-memory layer links as they were.
+                    aPWT.Log(ex.Message, true, true);
+                    return;
+                }
                 finally
                 {
                     GC.Collect();
@@ -203,7 +208,8 @@ namespace DraveTra.QuaviRen
                     sConnectionString += fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(10834) + aPWT.getoptions.sUserName + fsHxYJ9bNao1FEpHl3Z.CvYjRQ9UpcbjFEOEJKs.GHrHpH9O2M(10848) + aPWT.getoptions.sPassword;
                 }
 
-                OdbcConnection connection = new OdbcConnection(sConnectionString);
+                // Disposed (closed) when the try block is left, on every return too.
+                using OdbcConnection connection = new OdbcConnection(sConnectionString);
 
                 try
                 {

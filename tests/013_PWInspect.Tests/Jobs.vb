@@ -89,6 +89,22 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub EditPageKeepsTheChosenClassWhenAnotherTableIsChosen()
+        Using host As New Host()
+            Dim document = host.Open(DrawingWithBalloons())
+            Call New SwSketchBlockInstance(document, document.Data.Sheets(0).Views(0), document.Data.Sheets(0).Views(0).BlockInstances(0)).Select(False, 0)
+            host.Addin.RMB_EditPSsymbol()
+            Dim page = host.App.Pages.Single(Function(p) p.Shown)
+            page.Control(257).AddItems({"ISO2768ANG", "ISO2768DIM", "ISO2768RAD"})
+            page.Control(257).Choose(2)
+            page.Control(258).Choose(1)
+            page.Control(257).Choose(0)
+            Assert.Equal({"f", "m"}, page.Control(258).Items)
+            Assert.Equal(1, CInt(page.Control(258).CurrentSelection))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SearchListsValidAndInvalidBalloonsAndDeletesTheInvalidOnes()
         Using host As New Host()
             Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\SearchView", "SearchOnCurrentSheet", 1)
@@ -133,6 +149,23 @@ Public Class Jobs
         End Using
     End Sub
 
+    ''' <summary>Unlicensed, the sixth of six dimensions (inspection only: counted, none inserted) ends the pass; the default balloon's AutoSolve is restored.</summary>
+    <Fact>
+    Public Sub InsertStoppedAtTheLimitRestoresAutoSolve()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Main", "Dim", 1)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Main", "InspectionOnly", 1)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Balloon", "BalloonType", 0)
+            host.Addin.pruefsym.GetOptions.readsettings()
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Dimensions.AddRange(Enumerable.Range(2, 5).Select(Function(i) New DimensionData With {.Name = "D" & i & "@Sketch1", .Value = 0.01}))
+            Dim document = host.Open(drawing)
+            host.Addin.insertps()
+            Assert.False(document.SketchManager.AutoSolve)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub InsertPlacesABalloonAtANoteWithADollarBeforeABar()
         Using host As New Host()
@@ -155,6 +188,14 @@ Public Class Jobs
             document.Extension.SelectByID2("DetailItem1@Drawing View1", "NOTE", 0, 0, 0, False, 0, Nothing, 0)
             host.Addin.RMB_addsymbol()
             Assert.Equal({"PS_B_Hexagon-1"}, document.Data.Sheets(0).Views(0).BlockInstances.Select(Function(b) b.Name))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HoleTableContextInsertGoesOverAViewWithoutNotes()
+        Using host As New Host()
+            host.Open(Host.Drawing())
+            Assert.Equal(0, host.Addin.RMB_addsymbol_HoleTable())
         End Using
     End Sub
 
@@ -201,6 +242,35 @@ Public Class Jobs
             host.Open(drawing)
             host.Addin.insertps()
             Assert.Contains("1" & vbTab & vbTab & "Deburr", File.ReadAllLines(Path.Combine(host.Folder, "Document0_Document0_Inspection.xls")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InsertWritesTheExcelPlanFromTheCellATemplateNameRefersTo()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Export", "UseXLS", 1)
+            host.Addin.pruefsym.GetOptions.readsettings()
+            File.WriteAllLines(Path.Combine(host.Folder, "PWInspect.xlt"), {"[Sheet1]", "[:Names]", "Start" & vbTab & "Sheet1!$D$4"})
+            Dim drawing = Host.Drawing()
+            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+            host.Open(drawing)
+            host.Addin.insertps()
+            Assert.Equal("1" & vbTab & vbTab & "Deburr", File.ReadAllLines(Path.Combine(host.Folder, "Document0_Document0_Inspection.xls"))(4))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InsertReportsAFailureWhileReadingTheBalloonsForNumbering()
+        Using host As New Host()
+            InsertNotesOnly(host)
+            Dim drawing = Host.Drawing()
+            PlaceBlock(drawing, "PS_B_Circle-1", "PSNAME", "PS_D1@Sketch1", "SW-SymbolType", "INSP")
+            PlaceBlock(drawing, "PS_B_Circle-2", "SW-SymbolType", "INSP")
+            host.Open(drawing)
+            host.Addin.KeepNrOption()
+            host.Addin.insertps()
+            Assert.Contains(host.App.Messages, Function(m) m.StartsWith("MSGPRUEFPLAN") AndAlso m <> "MSGPRUEFPLANMSGPROCESSED")
         End Using
     End Sub
 

@@ -60,6 +60,23 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void AddingNotesLeavesAddingStraightToTheDatabaseOff()
+        {
+            using (var host = new Host())
+            {
+                SwDocument drawing = host.Open(Host.Drawing());
+                using (var dialog = new LayerCustomNotes(host.Addin.QuaviRen, "", new object[] { 1, true, null, 0 }))
+                {
+                    dialog.Init();
+                    dialog.Controls.Find("advCustNotesDataGridView", true).OfType<System.Windows.Forms.DataGridView>().Single().Rows[0].Cells[1].Value = "Hallo";
+                    dialog.Save();
+                }
+                Assert.Single(drawing.Data.BlockDefinitions);
+                Assert.False(drawing.SketchManager.AddToDB);
+            }
+        }
+
+        [Fact]
         public void AddOnASelectedBlockSavesAfterLoadAskedForTheFirstText()
         {
             using (var host = new Host())
@@ -92,6 +109,26 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void TheNoteDialogFindsItsNoteAmongOtherSelectedObjects()
+        {
+            using (var host = new Host())
+            {
+                DocumentData document = Host.Drawing(new NoteData { Name = "Note1", Text = "Welt" });
+                document.BlockDefinitions.Add(new BlockData { Name = "Block1", Notes = { new NoteData { Text = "Hallo", Layer = "DE" } } });
+                document.Sheets[0].BlockInstances.Add(new BlockInstanceData { Block = "Block1", Name = "Block1-1" });
+                SwDocument drawing = host.Open(document);
+                drawing.Extension.SelectByID2("Block1-1", "SUBSKETCHINST", 0, 0, 0, false, 0, null, 0);
+                drawing.Extension.SelectByID2("Note1@Sheet1", "NOTE", 0, 0, 0, true, 0, null, 0);
+                using (var dialog = new LayerCustomNotes(host.Addin.QuaviRen, "Welt", new object[] { 1, true, null, 0 }))
+                {
+                    dialog.Init();
+                    var grid = dialog.Controls.Find("advCustNotesDataGridView", true).OfType<System.Windows.Forms.DataGridView>().Single();
+                    Assert.Equal("Welt", grid.Rows[0].Cells[1].Value);
+                }
+            }
+        }
+
+        [Fact]
         public void TranslateAndExportWritesEachLanguageUnderTheDocumentsName()
         {
             using (var host = new Host("ODBC", OdbcDatabase))
@@ -110,6 +147,27 @@ namespace QuaviRen.Tests
                     System.IO.Directory.GetFiles(output).Select(System.IO.Path.GetFileName).OrderBy(f => f));
                 // each language goes on from the drawing, not from an export of it
                 Assert.Equal(System.IO.Path.Combine(host.Folder, "Drawing0.slddrw"), ((SwDocument)host.App.ActiveDoc).PathName);
+            }
+        }
+
+        [Fact]
+        public void AnEpsExportWithoutFolderAndFileGoesUnderTheExportPath()
+        {
+            using (var host = new Host("ODBC", OdbcDatabase))
+            {
+                string output = System.IO.Path.Combine(host.Folder, "out"), style = Host.Options + @"\Style", converter = System.IO.Path.Combine(host.Folder, "pdftops");
+                // the converter's stand-in: "-eps <pdf> <eps>"
+                System.IO.File.WriteAllText(converter, "#!/bin/sh\ncp \"$2\" \"$3\"\n");
+                System.Diagnostics.Process.Start("chmod", "+x " + converter).WaitForExit();
+                foreach (var value in new[] { ("EPS", "1"), ("EPSPath", ""), ("EPSFilename", "") })
+                    Microsoft.Win32.Registry.SetValue(style, value.Item1, value.Item2);
+                Microsoft.Win32.Registry.SetValue(Host.Options + @"\DB", "Exportpath", output);
+                host.Addin.QuaviRen.getoptions.sEPSPath = converter;
+                host.Open(Host.Drawing());
+                try { host.Addin.TranslateAndExport(); }
+                finally { Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"Software\CV.ConfigurationTranslate\Style"); Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"Software\CV.ConfigurationTranslate\DB"); }
+                Assert.Equal(new[] { "DE_Drawing0.eps", "EN_Drawing0.eps" },
+                    System.IO.Directory.GetFiles(System.IO.Path.Combine(output, "EPS", "Drawing0")).Select(System.IO.Path.GetFileName).OrderBy(f => f));
             }
         }
 
@@ -392,6 +450,31 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void TheWizardsUserDsnTakesTheDriverPathFromTheDriversKey()
+        {
+            // the driver's path sits under its own key, as an installed driver keeps it
+            const string driver = @"SOFTWARE\ODBC\ODBCINST.INI\ODBC Driver";
+            using (var host = new Host())
+            using (var wizard = new formSetupWizard(host.Addin.QuaviRen))
+            {
+                try
+                {
+                    Microsoft.Win32.Registry.LocalMachine.CreateSubKey(driver).SetValue("Driver", "/usr/lib/libmaodbc.so");
+                    var servers = Field<System.Windows.Forms.ComboBox>(wizard, "comboBoxPage3");
+                    servers.SelectedIndex = servers.Items.Add("127.0.0.1");
+                    host.Addin.QuaviRen.getoptions.sDSN = "QuaviRenWizard";
+                    typeof(formSetupWizard).GetMethod("btnAddUser_Click_1", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(wizard, null);
+                    Assert.Equal("/usr/lib/libmaodbc.so", Microsoft.Win32.Registry.GetValue(@"HKEY_CURRENT_USER\SOFTWARE\ODBC\ODBC.INI\QuaviRenWizard", "Driver", null));
+                }
+                finally
+                {
+                    Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(driver, false);
+                    Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"SOFTWARE\ODBC", false);
+                }
+            }
+        }
+
+        [Fact]
         public void AnotherProgramAsksForTheLanguages()
         {
             using (var host = new Host("ODBC", OdbcDatabase))
@@ -402,6 +485,21 @@ namespace QuaviRen.Tests
             }
         }
     
+        [Fact]
+        public void AskingForTheOdbcTablesColumnsLeavesNoConnectionOpen()
+        {
+            using (var host = new Host("ODBC", OdbcDatabase))
+            using (var connection = new System.Data.Odbc.OdbcConnection("DSN=QuaviRenTest"))
+            {
+                connection.Open();
+                var count = new System.Data.Odbc.OdbcCommand("SELECT COUNT(*) FROM information_schema.PROCESSLIST WHERE USER = 'quaviren'", connection);
+                long before = System.Convert.ToInt64(count.ExecuteScalar());
+                for (int i = 0; i < 3; i++)
+                    Assert.Equal(new[] { "ID", "TextDE", "TextEN" }, host.Addin.QuaviRen.ODBC.ReturnTableColumns("TABLE_Translate_Data"));
+                Assert.Equal(before, System.Convert.ToInt64(count.ExecuteScalar()));
+            }
+        }
+
         [Fact]
         public void EditedTextsAreSavedToTheOdbcDatabaseAsTyped()
         {
