@@ -233,32 +233,30 @@ Public Class Jobs
     <Fact>
     Public Sub InsertWritesTheExcelPlanOfATemplateWithAPrintArea()
         Using host As New Host()
-            InsertNotesOnly(host)
-            Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Export", "UseXLS", 1)
-            host.Addin.pruefsym.GetOptions.readsettings()
-            File.WriteAllLines(Path.Combine(host.Folder, "PWInspect.xlt"), {"[Sheet1]", "[:Names]", "Print_Area" & vbTab & "Sheet1!$A$1:$E$20"})
-            Dim drawing = Host.Drawing()
-            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
-            host.Open(drawing)
-            host.Addin.insertps()
-            Assert.Contains("1" & vbTab & vbTab & "Deburr", File.ReadAllLines(Path.Combine(host.Folder, "Document0_Document0_Inspection.xls")))
+            Assert.Contains("1" & vbTab & vbTab & "Deburr", InsertIntoExcelTemplate(host, "Print_Area" & vbTab & "Sheet1!$A$1:$E$20"))
         End Using
     End Sub
 
     <Fact>
     Public Sub InsertWritesTheExcelPlanFromTheCellATemplateNameRefersTo()
         Using host As New Host()
-            InsertNotesOnly(host)
-            Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Export", "UseXLS", 1)
-            host.Addin.pruefsym.GetOptions.readsettings()
-            File.WriteAllLines(Path.Combine(host.Folder, "PWInspect.xlt"), {"[Sheet1]", "[:Names]", "Start" & vbTab & "Sheet1!$D$4"})
-            Dim drawing = Host.Drawing()
-            drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
-            host.Open(drawing)
-            host.Addin.insertps()
-            Assert.Equal("1" & vbTab & vbTab & "Deburr", File.ReadAllLines(Path.Combine(host.Folder, "Document0_Document0_Inspection.xls"))(4))
+            Assert.Equal("1" & vbTab & vbTab & "Deburr", InsertIntoExcelTemplate(host, "Start" & vbTab & "Sheet1!$D$4")(4))
         End Using
     End Sub
+
+    ''' <summary>Inserts one note's balloon into an Excel plan whose template holds the one name given,
+    ''' and returns the plan's lines.</summary>
+    Private Shared Function InsertIntoExcelTemplate(host As Host, name As String) As String()
+        InsertNotesOnly(host)
+        Registry.SetValue("HKEY_CURRENT_USER\" & Host.OptionsKey & "\Dimension\Export", "UseXLS", 1)
+        host.Addin.pruefsym.GetOptions.readsettings()
+        File.WriteAllLines(Path.Combine(host.Folder, "PWInspect.xlt"), {"[Sheet1]", "[:Names]", name})
+        Dim drawing = Host.Drawing()
+        drawing.Sheets(0).Views(0).Notes.Add(New NoteData With {.Name = "DetailItem1", .Text = "Deburr", .X = 0.2, .Y = 0.1})
+        host.Open(drawing)
+        host.Addin.insertps()
+        Return File.ReadAllLines(Path.Combine(host.Folder, "Document0_Document0_Inspection.xls"))
+    End Function
 
     <Fact>
     Public Sub InsertReportsAFailureWhileReadingTheBalloonsForNumbering()
