@@ -295,7 +295,7 @@ Partial Public Class SwAddin
 		RemoveTaskPaneView()
 		Dim bmHandler As New BitmapHandler()
 		Dim ThisAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetAssembly(MyBase.GetType())
-		Dim btnImages As String() = New String(6) {}
+		Dim btnImages As String() = New String(5) {}
 		' The images run from lowest to highest dpi, and the selection below relies on that
 		' index order.
 		btnImages(0) = bmHandler.CreateFileFromResourceBitmap("AlsaFen.btnLaden_048dpi_Magenta.bmp", ThisAssembly)

@@ -42,6 +42,16 @@ Public Class Jobs
         End Using
     End Sub
     <Fact>
+    Public Sub ThePaneIsCreatedWithItsSixImages()
+        Using host As New Host(MacroFiles)
+            ' the stand-in reports 2023: the whole list goes to CreateTaskpaneView3
+            Dim images = CType(host.App.TaskpaneViews.Single().Images, String())
+            Assert.Equal(6, images.Length)
+            Assert.All(images, Sub(image) Assert.True(File.Exists(image)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RunStartsTheMacroAfterTheDemoCountdown()
         Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main"))
             host.OnDialog(AddressOf Host.WaitOutDemo)
