@@ -270,7 +270,7 @@ Public Class formOptions
                                 If xExcludeDirs IsNot Nothing Then
                                     Dim xTextNode As XmlNode = xExcludeDirs.SelectSingleNode(CONSTXMLINNERTEXTNODE)
                                     If xTextNode IsNot Nothing Then
-                                        xTextNode.InnerXml = hiddendirs
+                                        xTextNode.InnerText = hiddendirs
                                     End If
                                 End If
 

@@ -179,11 +179,11 @@ Public Class Jobs
         End Using
     End Sub
 
-    ''' <summary>Hides the sub-folder "sub" in the work folder's sub-folder dialog; False for another form.</summary>
-    Private Shared Function HideSubFolder(form As Form) As Boolean
+    ''' <summary>Hides the sub-folder (by default "sub") in the work folder's sub-folder dialog; False for another form.</summary>
+    Private Shared Function HideSubFolder(form As Form, Optional name As String = "sub") As Boolean
         Dim subState = TryCast(form, formWorkFolderSubState)
         If subState Is Nothing Then Return False
-        subState.lb_folders_visible.SelectedItem = "sub"
+        subState.lb_folders_visible.SelectedItem = name
         subState.btn_hide.PerformClick()
         subState.btn_save.PerformClick()
         Return True
@@ -222,6 +222,23 @@ Public Class Jobs
             ' the configured entry stays; the hidden sub-folder's macro leaves the grid
             Assert.Single(folders("Makros").dictFiles)
             Assert.DoesNotContain(host.Pane.dgv_work.Rows.Cast(Of DataGridViewRow)(), Function(r) CStr(r.Cells(Form1.ID_CELL_NAME).Value) = "Check")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OptionsKeepAHiddenSubFolderWhoseNameHoldsAnAmpersand()
+        Using host As New Host(MacroFiles)
+            Directory.CreateDirectory(Path.Combine(host.WorkFolder, "R&D"))
+            host.OnDialog(Sub(form)
+                              If HideSubFolder(form, "R&D") Then Return
+                              Dim options = TryCast(form, formOptions)
+                              If options Is Nothing Then Return
+                              options.dgv_workfolders.Rows(0).Selected = True
+                              options.btnShowHide.PerformClick()
+                              options.btn_save.PerformClick()
+                          End Sub)
+            Host.Invoke(host.Pane, "button_settings_Click", host.Pane.button_settings, EventArgs.Empty)
+            Assert.Contains("R&D", host.Pane.dictWorkFolders("Makros").HiddenDirectories.Cast(Of String)())
         End Using
     End Sub
 
