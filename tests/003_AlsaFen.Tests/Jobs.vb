@@ -154,6 +154,19 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub ABrokenSettingsFileLoadsNoFolder()
+        Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main"))
+            File.WriteAllText(host.SettingsFile, File.ReadAllText(host.SettingsFile).Replace("</AlsaFenSettings>", "<Folder Name=""Vorlagen"" Path=""" & host.Folder & """><ChildNodes/></Folder></AlsaFenSettings>"))
+            host.Pane.ReloadWorkFolders()
+            ' a stray end tag after the root: the file no longer parses, the combo keeps its folders
+            File.AppendAllText(host.SettingsFile, "</AlsaFenSettings>")
+            host.Pane.ReloadWorkFolders()
+            Assert.Empty(host.Pane.dictWorkFolders)
+            Assert.Equal(2, host.Pane.cb_workfolders.Items.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub IniButtonEditsTheIniFileBesideTheMacro()
         Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main"))
             Dim ini As String = Path.Combine(host.WorkFolder, "Export.ini")

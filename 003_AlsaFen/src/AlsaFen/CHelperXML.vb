@@ -22,8 +22,7 @@ Public Module CHelperXML
             doc.Load(fs)
         Catch ex As Exception
             ' The document is rebuilt only for a parse failure at line 1, position 1, as a
-            ' blank file gives. Any other exception is caught and ignored, and doc is left as it
-            ' was.
+            ' blank file gives. Any other exception is passed on to the caller.
             If TypeOf ex Is XmlException AndAlso DirectCast(ex, XmlException).LineNumber = 1 AndAlso DirectCast(ex, XmlException).LinePosition = 1 Then
                 doc = New XmlDocument()
                 Dim xmlnode As XmlNode = doc.CreateXmlDeclaration("1.0", "UTF-8", String.Empty)
@@ -32,6 +31,8 @@ Public Module CHelperXML
                 doc.AppendChild(root)
                 ' Writes the declaration and the empty "data" root to the path of fs.
                 doc.Save(fs.Name)
+            Else
+                Throw
             End If
         End Try
     End Sub
