@@ -328,9 +328,10 @@ Partial Public Class Form1
             dgvGrouper = Nothing
         End If
 
-        Dim wFolder As CWorkFolder = dictWorkFolders(CStr(cb_workfolders.Items(cb_workfolders.SelectedIndex)))
+        Dim wFolder As CWorkFolder = Nothing
+        dictWorkFolders.TryGetValue(CStr(cb_workfolders.Items(cb_workfolders.SelectedIndex)), wFolder)
 
-        If wFolder.Name = cb_workfolders.Text Then
+        If wFolder IsNot Nothing AndAlso wFolder.Name = cb_workfolders.Text Then
 
             tb_workfolderPath.Text = wFolder.Path
             dgv_work.Columns.Clear()
@@ -978,7 +979,9 @@ Partial Public Class Form1
                     dictWorkFolders.TryGetValue(CStr(cb_workfolders.Items(cb_workfolders.SelectedIndex)), wFolder)
 
                     Dim oFile As CFile = Nothing
-                    If wFolder.dictFiles.ContainsKey(CStr(vgrid.Rows(e.RowIndex).Cells(ID_CELL_PATH).Value)) Then
+                    If wFolder Is Nothing Then
+                        ' A failed reload left the folder out of dictWorkFolders: nothing to edit.
+                    ElseIf wFolder.dictFiles.ContainsKey(CStr(vgrid.Rows(e.RowIndex).Cells(ID_CELL_PATH).Value)) Then
                         wFolder.dictFiles.TryGetValue(CStr(vgrid.Rows(e.RowIndex).Cells(ID_CELL_PATH).Value), oFile)
                     Else
                         dictWorkFolderFiles.TryGetValue(CStr(vgrid.Rows(e.RowIndex).Cells(ID_CELL_PATH).Value), oFile)

@@ -154,7 +154,7 @@ Public Class Jobs
     End Sub
 
     <Fact>
-    Public Sub ABrokenSettingsFileLoadsNoFolder()
+    Public Sub ABrokenSettingsFileLoadsNoFolderAndThePaneStillAnswers()
         Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main"))
             File.WriteAllText(host.SettingsFile, File.ReadAllText(host.SettingsFile).Replace("</AlsaFenSettings>", "<Folder Name=""Vorlagen"" Path=""" & host.Folder & """><ChildNodes/></Folder></AlsaFenSettings>"))
             host.Pane.ReloadWorkFolders()
@@ -163,6 +163,12 @@ Public Class Jobs
             host.Pane.ReloadWorkFolders()
             Assert.Empty(host.Pane.dictWorkFolders)
             Assert.Equal(2, host.Pane.cb_workfolders.Items.Count)
+            ' the configure button opens nothing and choosing the other folder throws nothing
+            Dim opened As Boolean = False
+            host.OnDialog(Sub(form) opened = True)
+            host.ClickCell(Form1.ID_CELL_CONFIG, "Export.swp")
+            Assert.False(opened)
+            host.Pane.cb_workfolders.SelectedIndex = 1
         End Using
     End Sub
 
