@@ -105,8 +105,8 @@ Partial Public Class CProcessDocument
 
         If Not (values Is Nothing) Then
             If Not values(0) = sText Then
-                dSeconds = CDbl(CStr(values(0).Replace("-", ""))) / 360
-                sText = sText.Replace(CStr(values(0)), "")
+                dSeconds = CDbl(CStr(values(0).Replace("-", ""))) / 3600
+                sText = sText.Substring(CStr(values(0)).Length + 1)
             End If
         End If
 
