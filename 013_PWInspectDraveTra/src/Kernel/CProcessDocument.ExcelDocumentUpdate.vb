@@ -295,7 +295,7 @@ Partial Public Class CProcessDocument
                         ' is overwritten only when CProcessDocument.UpdatePositionNumber reports a match, but the counter
                         ' advances either way.
                         For iXLSRow As Integer = m_StartRow To iMaxXLSRow
-                            Dim oCell As Excel.Range = xlSheet.Cells(iXLSRow, officeOptionValues.PosCol)
+                            Dim oCell As Excel.Range = xlSheet.Cells(iXLSRow, If(officeOptionValues.PosCol > 0, officeOptionValues.PosCol, 1))
                             IPartNumber = Trim(oCell.Value)
                             If IPartNumber <> Nothing Then
                                 If CProcessDocument.UpdatePositionNumber(swDraw, bOption, IPartNumber, iNewIndex) Then
