@@ -16,13 +16,18 @@ Public Class Load
         Return GetType(SwAddin).GetMethod(name, BindingFlags.Public Or BindingFlags.Instance, Nothing, Type.EmptyTypes, Nothing) IsNot Nothing
     End Function
 
+    ''' <summary>An enable method answers the host with the command's state, an Integer.</summary>
+    Private Shared Function IsEnable(name As String) As Boolean
+        Return IsCallback(name) AndAlso GetType(SwAddin).GetMethod(name, Type.EmptyTypes).ReturnType Is GetType(Integer)
+    End Function
+
     <Fact>
     Public Sub ConnectRegistersCommandsMenusAndContextMenusWithCallbacksThatExist()
         Using host As New Host()
             Dim manager = CType(host.App.GetCommandManager(1), SwCommandManager)
             Dim group = manager.Groups.Values.Single()
             Assert.Equal(11, group.Items.Count)
-            Assert.All(group.Items, Sub(item) Assert.True(IsCallback(item.callback) And IsCallback(item.enable), item.callback & "/" & item.enable))
+            Assert.All(group.Items, Sub(item) Assert.True(IsCallback(item.callback) And IsEnable(item.enable), item.callback & "/" & item.enable))
             Assert.Equal(11, group.Items.Select(Function(item) item.callback).Distinct().Count())
             Assert.Equal(4, manager.Tabs.Count)
             Dim popups = host.App.MenuItems.Where(Function(m) m.StartsWith(CInt(swDocumentTypes_e.swDocDRAWING) & "|1|popup ")).ToList()
