@@ -564,13 +564,13 @@ namespace DraveTra.QuaviRen
             if (!dgvEntries.Columns[index_of_grpcolumn].HeaderText
                     .StartsWith(Resources.EditDB_GroupColumn_IdText))
                 return;
-            // Only target cells that are empty strings are filled. Null or DBNull cells are kept,
-            // because DBNull.ToString() is empty but the null check comes first. The cast to
-            // string throws if the source cell is DBNull.
+            // Only empty target cells (empty strings or DBNull, whose ToString() is empty) are
+            // filled. A row whose source cell is DBNull has no text to copy and is passed over.
             foreach (DataRow dataRow in _allData.Rows)
             {
                 if (dataRow.ItemArray[index_of_grpcolumn] == null) continue;
                 if (!string.IsNullOrEmpty(dataRow.ItemArray[index_of_grpcolumn].ToString())) continue;
+                if (dataRow.IsNull(sourceColumnIndex)) continue;
                 var textToReplace = (string)dataRow.ItemArray[sourceColumnIndex];
                 dataRow.SetField(index_of_grpcolumn, textToReplace);
             }

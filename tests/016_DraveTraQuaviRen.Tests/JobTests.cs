@@ -346,6 +346,27 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
+        public void FillingALanguageColumnPassesOverRowsWithoutTheSourceText()
+        {
+            using (var host = new Host(setup: h => System.IO.File.WriteAllText(System.IO.Path.Combine(h.Folder, "XLIFF_Demo.xlsx"), Host.Workbook.Replace("Hallo\tHello\nWelt\tWorld", "Hallo\nWelt\nGut"))))
+            {
+                var filled = new System.Collections.Generic.List<string>();
+                InEditor(host, (editor, grid) =>
+                {
+                    // the source language as a database link names it (third field empty), and a text missing (NULL) in it
+                    host.Addin.QuaviRen.ODBC.ArrLNG_LayerLink = new ArrayList { new object[] { "DSTR_SAID_DE", "DE", "", 0, 0, 0 } };
+                    var data = Field<System.Data.DataTable>(editor, "_allData");
+                    data.Rows[1]["DSTR_SAID_DE"] = System.DBNull.Value;
+                    typeof(System.Windows.Forms.DataGridView).GetMethod("OnColumnHeaderMouseClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                        .Invoke(grid, new object[] { new System.Windows.Forms.DataGridViewCellMouseEventArgs(grid.Columns["DSTR_SAID_EN"].Index, -1, 0, 0, new System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, 0, 0, 0)) });
+                    Field<System.Windows.Forms.Button>(editor, "btnTranslate").PerformClick();
+                    filled.AddRange(data.Select().Select(r => r["DSTR_SAID_EN"].ToString()));
+                });
+                Assert.Equal(new[] { "Hallo", "", "Gut" }, filled);
+            }
+        }
+
+        [Fact]
         public void AfterAPageChangeAColumnHeaderClickSelectsTheColumn()
         {
             using (var host = new Host())
