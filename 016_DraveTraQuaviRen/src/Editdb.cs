@@ -540,10 +540,11 @@ namespace DraveTra.QuaviRen
                     {
                         if (selectedColumns[0].HeaderText == column.HeaderText) index_of_grpcolumn = column.Index;
                         // The source column matches either by its plain name or by the
-                        // group-column prefix followed by that name.
-                        if (column.HeaderText == sourceLink[0].ToString() ||
+                        // group-column prefix followed by that name. Without such a link (the
+                        // Excel links hold the main-layer flag there) none matches.
+                        if (sourceLink != null && (column.HeaderText == sourceLink[0].ToString() ||
                             column.HeaderText ==
-                            Resources.EditDB_GroupColumn_IdText + sourceLink[0])
+                            Resources.EditDB_GroupColumn_IdText + sourceLink[0]))
                             sourceColumnIndex = column.Index;
                     }
                 }

@@ -353,16 +353,19 @@ namespace QuaviRen.Tests
                 var filled = new System.Collections.Generic.List<string>();
                 InEditor(host, (editor, grid) =>
                 {
-                    // the source language as a database link names it (third field empty), and a text missing (NULL) in it
-                    host.Addin.QuaviRen.ODBC.ArrLNG_LayerLink = new ArrayList { new object[] { "DSTR_SAID_DE", "DE", "", 0, 0, 0 } };
                     var data = Field<System.Data.DataTable>(editor, "_allData");
                     data.Rows[1]["DSTR_SAID_DE"] = System.DBNull.Value;
                     typeof(System.Windows.Forms.DataGridView).GetMethod("OnColumnHeaderMouseClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
                         .Invoke(grid, new object[] { new System.Windows.Forms.DataGridViewCellMouseEventArgs(grid.Columns["DSTR_SAID_EN"].Index, -1, 0, 0, new System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, 0, 0, 0)) });
+                    // the workbook's links name no source language (their third field is the main-layer flag): a message, nothing filled
                     Field<System.Windows.Forms.Button>(editor, "btnTranslate").PerformClick();
-                    filled.AddRange(data.Select().Select(r => r["DSTR_SAID_EN"].ToString()));
+                    filled.Add(string.Join(",", data.Select().Select(r => r["DSTR_SAID_EN"].ToString())));
+                    // the source language as a database link names it (third field empty), and a text missing (NULL) in it
+                    host.Addin.QuaviRen.ODBC.ArrLNG_LayerLink = new ArrayList { new object[] { "DSTR_SAID_DE", "DE", "", 0, 0, 0 } };
+                    Field<System.Windows.Forms.Button>(editor, "btnTranslate").PerformClick();
+                    filled.Add(string.Join(",", data.Select().Select(r => r["DSTR_SAID_EN"].ToString())));
                 });
-                Assert.Equal(new[] { "Hallo", "", "Gut" }, filled);
+                Assert.Equal(new[] { ",,", "Hallo,,Gut" }, filled);
             }
         }
 
