@@ -421,6 +421,7 @@ namespace DraveTra.QuaviRen
             {
                 if (dgv.SelectedRows.Count > 0)
                 {
+                    FailedTranslations.RemoveAt(dgv.SelectedRows[0].Index);
                     dgv.Rows.Remove(dgv.SelectedRows[0]);
                     e.Handled = true;
                 }

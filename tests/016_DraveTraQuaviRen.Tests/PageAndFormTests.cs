@@ -111,11 +111,11 @@ namespace QuaviRen.Tests
         }
 
         [Fact]
-        public void AFullStopTypedInTheFailedTranslationsKeepsTheirRows()
+        public void OnlyTheDeleteKeyTakesFailedTranslationsRowsAndTheirEntries()
         {
             using (var host = new Host())
             {
-                var failed = new System.Collections.ArrayList { new object[] { "Hallo", null, "" }, new object[] { "Welt", null, "" } };
+                var failed = new System.Collections.ArrayList { new object[] { "Hallo", null, "" }, new object[] { "Welt", null, "" }, new object[] { "Gut", null, "" } };
                 using (var form = new FormFailedTranslations(host.Addin.QuaviRen, failed))
                 {
                     form.Show();
@@ -123,9 +123,12 @@ namespace QuaviRen.Tests
                     grid.Rows[0].Selected = true;
                     foreach (char typed in new[] { '.', (char)127 })
                         form.GetType().GetMethod("dgv_KeyPress", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(form, new object[] { grid, new KeyPressEventArgs(typed) });
-                    // the Delete character took the selected row and its entry, the full stop nothing
+                    // the key-up handler for the Delete key
+                    grid.Rows[0].Selected = true;
+                    form.GetType().GetMethod("dgv_UserKeyUp", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(form, new object[] { grid, new KeyEventArgs(Keys.Delete) });
+                    // the Delete character and the Delete key each took the selected row and its entry, the full stop nothing
                     Assert.Equal(1, grid.RowCount);
-                    Assert.Equal(new[] { "Welt" }, failed.Cast<object[]>().Select(f => f[0].ToString()));
+                    Assert.Equal(new[] { "Gut" }, failed.Cast<object[]>().Select(f => f[0].ToString()));
                 }
             }
         }
