@@ -150,16 +150,18 @@ namespace QuaviRen.Tests
             }
         }
 
-        [Fact]
-        public void AnEpsExportWithoutFolderAndFileGoesUnderTheExportPath()
+        [Theory]
+        [InlineData("EPS")]
+        [InlineData("LeafletEPS")]
+        public void AnEpsExportWithoutFolderAndFileGoesUnderTheExportPath(string format)
         {
             using (var host = new Host("ODBC", OdbcDatabase))
             {
                 string output = System.IO.Path.Combine(host.Folder, "out"), style = Host.Options + @"\Style", converter = System.IO.Path.Combine(host.Folder, "pdftops");
-                // the converter's stand-in: "-eps <pdf> <eps>"
-                System.IO.File.WriteAllText(converter, "#!/bin/sh\ncp \"$2\" \"$3\"\n");
+                // the converter's stand-in: "[-level3] -eps <pdf> <eps>"
+                System.IO.File.WriteAllText(converter, "#!/bin/sh\nshift $(($# - 2))\ncp \"$1\" \"$2\"\n");
                 System.Diagnostics.Process.Start("chmod", "+x " + converter).WaitForExit();
-                foreach (var value in new[] { ("EPS", "1"), ("EPSPath", ""), ("EPSFilename", "") })
+                foreach (var value in new[] { (format, "1"), (format + "Path", ""), (format + "Filename", "") })
                     Microsoft.Win32.Registry.SetValue(style, value.Item1, value.Item2);
                 Microsoft.Win32.Registry.SetValue(Host.Options + @"\DB", "Exportpath", output);
                 host.Addin.QuaviRen.getoptions.sEPSPath = converter;
