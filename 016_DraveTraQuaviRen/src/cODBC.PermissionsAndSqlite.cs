@@ -159,7 +159,7 @@ namespace DraveTra.QuaviRen
                     {
                         if (cn.State == ConnectionState.Open)
                         {
-                            string strSelectSQL = "SELECT DSTR_ShowInTranslate, DSTR_AllowBatchRename FROM " + aPWT.getoptions.TABLE_Translate_Groups + ";";
+                            string strSelectSQL = "SELECT * FROM " + aPWT.getoptions.TABLE_Translate_Groups + ";";
                             DataTable myDataTable1 = null;
                             DataTable schema = new DataTable();
 

@@ -13,7 +13,8 @@ namespace QuaviRen.Tests
         /// tables under the options' default names.</summary>
         private static void SqliteDatabase(Host host)
         {
-            Execute(host, "CREATE TABLE TABLE_TRANSLATE_TABLELINKS (DSTR_ShowInTranslate INTEGER, DSTR_AllowBatchRename INTEGER)",
+            // the groups table (no groups) as the wizard's SQLite page creates it (formSetupWizard.Tables.cs)
+            Execute(host, "CREATE TABLE TABLE_TRANSLATE_TABLELINKS ([ID] INTEGER PRIMARY KEY, [Name] TEXT NOT NULL UNIQUE)",
                 "CREATE TABLE TABLE_Translate_LayerLink (DSTR_LinkID INTEGER, DSTR_LinkedLayerName TEXT, DSTR_LinkCounter INTEGER)",
                 "CREATE TABLE TABLE_Translate_Data (DSTR_ID INTEGER, DSTR_AutoCAD_Name TEXT, DSTR_TD_LayerID INTEGER, DSTR_AllowBatchRename INTEGER, DSTR_SAID_DE TEXT, DSTR_SAID_EN TEXT)",
                 "INSERT INTO TABLE_Translate_Data VALUES (1, 'Greeting', 0, 0, 'Hallo', 'Hello')",
@@ -66,6 +67,14 @@ namespace QuaviRen.Tests
                 Assert.True(host.Addin.QuaviRen.ODBC.RewriteTable(table, new System.Collections.Generic.Dictionary<int, System.Data.DataRow>(), table.GetChanges(System.Data.DataRowState.Added | System.Data.DataRowState.Modified)));
                 Assert.Equal("Earth,Sky", Execute(host, "SELECT group_concat(DSTR_SAID_EN) FROM TABLE_Translate_Data"));
             }
+        }
+
+        [Fact]
+        public void EachSqliteGroupIsKeptUnderItsId()
+        {
+            using (var host = new Host("SQLite", h => { SqliteDatabase(h); Execute(h, "INSERT INTO TABLE_TRANSLATE_TABLELINKS VALUES (1, 'Mechanics'), (2, 'Electrics'), (3, 'Hydraulics')"); }))
+                Assert.Equal(new[] { "1 Mechanics", "2 Electrics", "3 Hydraulics" },
+                    host.Addin.QuaviRen.ODBC.DictTranslateGroups.OrderBy(g => g.Key).Select(g => g.Key + " " + g.Value[1]));
         }
 
         [Fact]
