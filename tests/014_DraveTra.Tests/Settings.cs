@@ -79,6 +79,41 @@ namespace QuaneRa.Tests
         }
 
         [Fact]
+        public void ANewEdgeSpecificationRowCanBeEditedBesideTheNamedOnes()
+        {
+            using (var host = new Host())
+            {
+                host.Open(Host.Drawing());
+                bool started = false, editing = false;
+                System.Exception error = null;
+                host.OnDialog(form =>
+                {
+                    if (form is SettingsForm && !started)
+                    {
+                        started = true;
+                        form.BeginInvoke(new System.Action(() =>
+                        {
+                            // the shipped INI's one edge specification is named "Kantenbruch"
+                            DataGridView grid = Field<DataGridView>(form, "edgeSpecificationsGrid");
+                            error = Record.Exception(() =>
+                            {
+                                grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells[1];
+                                grid.BeginEdit(false);
+                            });
+                            editing = grid.IsCurrentCellInEditMode;
+                            form.Close();
+                        }));
+                    }
+                    else if (!(form is SettingsForm))
+                        form.Close();
+                });
+                host.Addin.Settings();
+                Assert.Null(error);
+                Assert.True(editing);
+            }
+        }
+
+        [Fact]
         public void CancelLeavesTheIniAsItWas()
         {
             using (var host = new Host())

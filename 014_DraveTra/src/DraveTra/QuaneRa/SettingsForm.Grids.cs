@@ -193,6 +193,7 @@ namespace DraveTra.QuaneRa
 		{
 			// Starting at 0 means an empty grid yields 0 and its first row is numbered 1.
 			int maxNumber = 0;
+			int number;
 			string cellText = "";
 			// The last row is skipped because it is the grid's new-row placeholder, so an
 			// uncommitted row never raises the maximum.
@@ -213,9 +214,10 @@ namespace DraveTra.QuaneRa
 				{
 					cellText = "";
 				}
-				if (cellText != null && cellText != "" && Convert.ToInt32(cellText) >= maxNumber)
+				// A name that is no whole number (an INI key name such as Kantenbruch) is skipped.
+				if (cellText != null && cellText != "" && int.TryParse(cellText, out number) && number >= maxNumber)
 				{
-					maxNumber = Convert.ToInt32(cellText);
+					maxNumber = number;
 				}
 			}
 			return maxNumber;
