@@ -241,6 +241,13 @@ Public Class Jobs
                 Assert.Equal("#1384", workbook(3).Split(ControlChars.Tab)(0))
                 Assert.StartsWith("1" & vbTab & "0.12" & vbTab & "0.34" & vbTab & "0.56", workbook(4))
                 Assert.Equal({"1", "0.12", "0.34", "0.56"}, document.Data.Tables.Single().Rows(1).Cells.Take(4))
+                ' The workbook is held open elsewhere, so saving the next pick fails: Excel is quit all the same.
+                Dim running = Microsoft.Office.Interop.Excel.ApplicationClass.Running.Count
+                Using File.Open(Path.Combine(host.Folder, "Part_Part.xlsx"), FileMode.Open, FileAccess.Read, FileShare.Read)
+                    PickOnCoordinatePage(host, document, "Vertex2")
+                End Using
+                Assert.Contains(host.App.Messages, Function(m) m.Contains("Part_Part.xlsx"))
+                Assert.Equal(running, Microsoft.Office.Interop.Excel.ApplicationClass.Running.Count)
             Finally
                 File.Delete(template)
             End Try

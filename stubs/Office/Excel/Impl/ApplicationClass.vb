@@ -59,6 +59,10 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public Property Interactive As Boolean = True Implements Application.Interactive
 
+        Public Sub New()
+            Running.Add(Me)
+        End Sub
+
         ' A new active workbook ("Book1", "Book2", ... unless named) with the given number of sheets.
         Friend Function NewWorkbook(sheets As Integer, Optional name As String = "") As WorkbookClass
             If name = "" Then
@@ -79,7 +83,11 @@ Namespace Microsoft.Office.Interop.Excel
         Public Sub Quit() Implements Application.Quit
             WorkbookList.Clear()
             ActiveWorkbookObject = Nothing
+            Running.Remove(Me)
         End Sub
+
+        ' The Excel programs made and not yet quit, as the processes running on a machine.
+        Public Shared ReadOnly Property Running As New List(Of ApplicationClass)
 
         Public Property ScreenUpdating As Boolean = True Implements Application.ScreenUpdating
 
