@@ -59,7 +59,31 @@ namespace QuaneNo.Tests
                 Assert.Equal("X-9", GridTests.Row(program.Get<DataGridView>("configGrid"), a, "Long").Cells["PartNo"].Value);
             }
         }
-    
+
+        [Fact]
+        public void AnImportNamingAConfigurationOrCutListItemThePartLacksLoadsTheOthersWithoutAnError()
+        {
+            using (Program program = GridTests.Loaded("A", "B"))
+            {
+                string a = Path.Combine(program.Folder, "A.sldprt");
+                string b = Path.Combine(program.Folder, "B.sldprt");
+                string import = Path.Combine(program.Folder, "import.txt");
+                int shown = program.Messages.Count;
+                File.WriteAllText(import, "File\tConfiguration\tPartNo\n" + a + "\tMissing\tX-9\n" + b + "\tLong\tB-9\n");
+                program.FileAnswers.Enqueue(import);
+                program.Click("OnConfigLoadClicked");
+                Assert.Equal("B-9", GridTests.Row(program.Get<DataGridView>("configGrid"), b, "Long").Cells["PartNo"].Value);
+                Assert.Equal(shown, program.Messages.Count);
+
+                File.WriteAllText(import, "File\tConfiguration\tItem\tLENGTH\n" + a + "\tDefault\tCut-List-Item9\t5\n" + a + "\tDefault\tCut-List-Item1\t200\n");
+                program.FileAnswers.Enqueue(import);
+                program.Click("OnCutlistLoadClicked");
+                DataGridView cutlist = program.Get<DataGridView>("cutlistGrid");
+                Assert.Equal("200", GridTests.Row(cutlist, a, "Default").Cells["LENGTH"].Value);
+                Assert.Equal("100", GridTests.Row(cutlist, a, "Long").Cells["LENGTH"].Value);
+                Assert.Equal(shown, program.Messages.Count);
+            }
+        }
 
         [Fact]
         public void ExportsTheGridsAsSemicolonDelimitedText()

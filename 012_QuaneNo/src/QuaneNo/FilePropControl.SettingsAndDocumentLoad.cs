@@ -203,11 +203,12 @@ namespace QuaneNo
                     {
                         cConfig configuration = null;
                         // configuration stays null when the document has no configuration of that
-                        // name. The config branches below then do nothing for it.
+                        // name. The config branches below then do nothing for it, and its name is
+                        // not added, so names and configurations stay paired.
                         if (document.Configurations.Where(item => item.Name.Equals(configName)).Any())
                             configuration = document.Configurations.Where(item => item.Name.Equals(configName)).First();
                                 
-                        if (config && !document.ConfigNames.Where(name => name.Equals(configName)).Any())
+                        if (config && configuration != null && !document.ConfigNames.Where(name => name.Equals(configName)).Any())
                             document.ConfigNames.Add(configName);
 
 
@@ -215,11 +216,13 @@ namespace QuaneNo
                         {
                             cCutlistItem cutlistItem = null;
 
-                            // First match by display name. This comparison is case-sensitive.
+                            // First match by display name. This comparison is case-sensitive. An
+                            // item the configuration lacks stays null and its name is not added, so
+                            // names and items stay paired.
                             if (configuration!=null && configuration.CutlistItemValues.Where(item => item.Name.Equals(itemName)).Any())
                                 cutlistItem = configuration.CutlistItemValues.Where(item => item.Name.Equals(itemName)).First();
 
-                            if ((config & cutlist) && configuration!=null && (!configuration.CutlistItemNames.Where(name => name.Equals(itemName)).Any()))
+                            if ((config & cutlist) && configuration!=null && cutlistItem!=null && (!configuration.CutlistItemNames.Where(name => name.Equals(itemName)).Any()))
                                 configuration.CutlistItemNames.Add(itemName);
 
                             // Each entry's items are the property's name and value.
