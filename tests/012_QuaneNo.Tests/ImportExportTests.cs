@@ -133,6 +133,7 @@ namespace QuaneNo.Tests
                     form.BeginInvoke(new Action(Program.Get<Button>(form, "button_ok").PerformClick));
                     return true;
                 };
+                int running = Microsoft.Office.Interop.Excel.ApplicationClass.Running.Count;
                 program.Click("OnCheckExportMenuClick");
 
                 // One workbook (the default), a sheet for each grid, in the stand-in's text form.
@@ -141,6 +142,19 @@ namespace QuaneNo.Tests
                 Assert.Contains(lines, l => l.Split('\t').Contains("Steel A"));
                 Assert.Contains("[" + cExport._configuration_string + "]", lines);
                 Assert.Equal("Properties exported!", program.Messages.Last());
+
+                // With the workbook file held open elsewhere the save fails, and Excel is quit all the
+                // same (the sheet's name is dropped from the name chosen, so no overwrite is asked).
+                export = Path.Combine(program.Folder, "export" + cExport._files_string + ".xlsx");
+                using (File.Open(Path.Combine(program.Folder, "export.xlsx"), FileMode.Open, FileAccess.Read, FileShare.None))
+                    program.Click("OnCheckExportMenuClick");
+                Assert.StartsWith("Exported with message", program.Messages.Last());
+                Assert.Equal(running, Microsoft.Office.Interop.Excel.ApplicationClass.Running.Count);
+                // The same when the template cannot be opened.
+                using (File.Open(template, FileMode.Open, FileAccess.Read, FileShare.None))
+                    program.Click("OnCheckExportMenuClick");
+                Assert.StartsWith("Exported with message", program.Messages.Last());
+                Assert.Equal(running, Microsoft.Office.Interop.Excel.ApplicationClass.Running.Count);
             }
         }
     }

@@ -380,12 +380,13 @@ namespace QuaneNo
         private bool ImportTextIntoWorkbook(bool c, string text_filnavn_temp, string filename, string documentPath, out string message)
         {
             message = "";
+            Excel.Application excelApplication = null;
+            Excel.Workbook wBook = null;
             try
             {
                 // Excel is started through COM by its ProgID; a null result ends the import with
                 // no message set.
-                Excel.Application excelApplication = (Excel.Application)Microsoft.VisualBasic.Interaction.CreateObject("Excel.Application");
-                Excel.Workbook wBook = null;
+                excelApplication = (Excel.Application)Microsoft.VisualBasic.Interaction.CreateObject("Excel.Application");
                 Excel.Worksheet wSheet = null;
 
                 if (excelApplication == null) { return false; }
@@ -396,6 +397,7 @@ namespace QuaneNo
                 }
                 catch (Exception ex)
                 {
+                    excelApplication.Quit();
                     message = "Error opening the document: " + ex.Message;
                     return false;
                 }
@@ -545,8 +547,10 @@ namespace QuaneNo
             }
             catch (Exception ex)
             {
-                // Any Excel failure after opening leaves the process and workbook unreleased,
-                // since the cleanup above is skipped.
+                // Any Excel failure after opening skips the cleanup above, so the workbook still
+                // open is closed unsaved and Excel quit and released here.
+                if (wBook != null) { wBook.Close(false, Type.Missing, Type.Missing); if (System.Runtime.InteropServices.Marshal.IsComObject(wBook)) System.Runtime.InteropServices.Marshal.ReleaseComObject(wBook); }
+                if (excelApplication != null) { excelApplication.Quit(); if (System.Runtime.InteropServices.Marshal.IsComObject(excelApplication)) System.Runtime.InteropServices.Marshal.ReleaseComObject(excelApplication); }
                 message = "Error opening the document: " + ex.Message;
                 return false;
             }
