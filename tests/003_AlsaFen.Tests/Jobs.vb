@@ -42,6 +42,16 @@ Public Class Jobs
         End Using
     End Sub
     <Fact>
+    Public Sub ThePaneIsCreatedWithItsSixImages()
+        Using host As New Host(MacroFiles)
+            ' the stand-in reports 2023: the whole list goes to CreateTaskpaneView3
+            Dim images = CType(host.App.TaskpaneViews.Single().Images, String())
+            Assert.Equal(6, images.Length)
+            Assert.All(images, Sub(image) Assert.True(File.Exists(image)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RunStartsTheMacroAfterTheDemoCountdown()
         Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main"))
             host.OnDialog(AddressOf Host.WaitOutDemo)
@@ -144,6 +154,25 @@ Public Class Jobs
     End Sub
 
     <Fact>
+    Public Sub ABrokenSettingsFileLoadsNoFolderAndThePaneStillAnswers()
+        Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main"))
+            File.WriteAllText(host.SettingsFile, File.ReadAllText(host.SettingsFile).Replace("</AlsaFenSettings>", "<Folder Name=""Vorlagen"" Path=""" & host.Folder & """><ChildNodes/></Folder></AlsaFenSettings>"))
+            host.Pane.ReloadWorkFolders()
+            ' a stray end tag after the root: the file no longer parses, the combo keeps its folders
+            File.AppendAllText(host.SettingsFile, "</AlsaFenSettings>")
+            host.Pane.ReloadWorkFolders()
+            Assert.Empty(host.Pane.dictWorkFolders)
+            Assert.Equal(2, host.Pane.cb_workfolders.Items.Count)
+            ' the configure button opens nothing and choosing the other folder throws nothing
+            Dim opened As Boolean = False
+            host.OnDialog(Sub(form) opened = True)
+            host.ClickCell(Form1.ID_CELL_CONFIG, "Export.swp")
+            Assert.False(opened)
+            host.Pane.cb_workfolders.SelectedIndex = 1
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub IniButtonEditsTheIniFileBesideTheMacro()
         Using host As New Host(MacroFiles, SwpEntry("Export", "Module1.main"))
             Dim ini As String = Path.Combine(host.WorkFolder, "Export.ini")
@@ -169,11 +198,11 @@ Public Class Jobs
         End Using
     End Sub
 
-    ''' <summary>Hides the sub-folder "sub" in the work folder's sub-folder dialog; False for another form.</summary>
-    Private Shared Function HideSubFolder(form As Form) As Boolean
+    ''' <summary>Hides the sub-folder (by default "sub") in the work folder's sub-folder dialog; False for another form.</summary>
+    Private Shared Function HideSubFolder(form As Form, Optional name As String = "sub") As Boolean
         Dim subState = TryCast(form, formWorkFolderSubState)
         If subState Is Nothing Then Return False
-        subState.lb_folders_visible.SelectedItem = "sub"
+        subState.lb_folders_visible.SelectedItem = name
         subState.btn_hide.PerformClick()
         subState.btn_save.PerformClick()
         Return True
@@ -212,6 +241,23 @@ Public Class Jobs
             ' the configured entry stays; the hidden sub-folder's macro leaves the grid
             Assert.Single(folders("Makros").dictFiles)
             Assert.DoesNotContain(host.Pane.dgv_work.Rows.Cast(Of DataGridViewRow)(), Function(r) CStr(r.Cells(Form1.ID_CELL_NAME).Value) = "Check")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OptionsKeepAHiddenSubFolderWhoseNameHoldsAnAmpersand()
+        Using host As New Host(MacroFiles)
+            Directory.CreateDirectory(Path.Combine(host.WorkFolder, "R&D"))
+            host.OnDialog(Sub(form)
+                              If HideSubFolder(form, "R&D") Then Return
+                              Dim options = TryCast(form, formOptions)
+                              If options Is Nothing Then Return
+                              options.dgv_workfolders.Rows(0).Selected = True
+                              options.btnShowHide.PerformClick()
+                              options.btn_save.PerformClick()
+                          End Sub)
+            Host.Invoke(host.Pane, "button_settings_Click", host.Pane.button_settings, EventArgs.Empty)
+            Assert.Contains("R&D", host.Pane.dictWorkFolders("Makros").HiddenDirectories.Cast(Of String)())
         End Using
     End Sub
 

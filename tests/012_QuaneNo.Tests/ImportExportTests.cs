@@ -59,7 +59,31 @@ namespace QuaneNo.Tests
                 Assert.Equal("X-9", GridTests.Row(program.Get<DataGridView>("configGrid"), a, "Long").Cells["PartNo"].Value);
             }
         }
-    
+
+        [Fact]
+        public void AnImportNamingAConfigurationOrCutListItemThePartLacksLoadsTheOthersWithoutAnError()
+        {
+            using (Program program = GridTests.Loaded("A", "B"))
+            {
+                string a = Path.Combine(program.Folder, "A.sldprt");
+                string b = Path.Combine(program.Folder, "B.sldprt");
+                string import = Path.Combine(program.Folder, "import.txt");
+                int shown = program.Messages.Count;
+                File.WriteAllText(import, "File\tConfiguration\tPartNo\n" + a + "\tMissing\tX-9\n" + b + "\tLong\tB-9\n");
+                program.FileAnswers.Enqueue(import);
+                program.Click("OnConfigLoadClicked");
+                Assert.Equal("B-9", GridTests.Row(program.Get<DataGridView>("configGrid"), b, "Long").Cells["PartNo"].Value);
+                Assert.Equal(shown, program.Messages.Count);
+
+                File.WriteAllText(import, "File\tConfiguration\tItem\tLENGTH\n" + a + "\tDefault\tCut-List-Item9\t5\n" + a + "\tDefault\tCut-List-Item1\t200\n");
+                program.FileAnswers.Enqueue(import);
+                program.Click("OnCutlistLoadClicked");
+                DataGridView cutlist = program.Get<DataGridView>("cutlistGrid");
+                Assert.Equal("200", GridTests.Row(cutlist, a, "Default").Cells["LENGTH"].Value);
+                Assert.Equal("100", GridTests.Row(cutlist, a, "Long").Cells["LENGTH"].Value);
+                Assert.Equal(shown, program.Messages.Count);
+            }
+        }
 
         [Fact]
         public void ExportsTheGridsAsSemicolonDelimitedText()
@@ -109,6 +133,7 @@ namespace QuaneNo.Tests
                     form.BeginInvoke(new Action(Program.Get<Button>(form, "button_ok").PerformClick));
                     return true;
                 };
+                int running = Microsoft.Office.Interop.Excel.ApplicationClass.Running.Count;
                 program.Click("OnCheckExportMenuClick");
 
                 // One workbook (the default), a sheet for each grid, in the stand-in's text form.
@@ -117,6 +142,19 @@ namespace QuaneNo.Tests
                 Assert.Contains(lines, l => l.Split('\t').Contains("Steel A"));
                 Assert.Contains("[" + cExport._configuration_string + "]", lines);
                 Assert.Equal("Properties exported!", program.Messages.Last());
+
+                // With the workbook file held open elsewhere the save fails, and Excel is quit all the
+                // same (the sheet's name is dropped from the name chosen, so no overwrite is asked).
+                export = Path.Combine(program.Folder, "export" + cExport._files_string + ".xlsx");
+                using (File.Open(Path.Combine(program.Folder, "export.xlsx"), FileMode.Open, FileAccess.Read, FileShare.None))
+                    program.Click("OnCheckExportMenuClick");
+                Assert.StartsWith("Exported with message", program.Messages.Last());
+                Assert.Equal(running, Microsoft.Office.Interop.Excel.ApplicationClass.Running.Count);
+                // The same when the template cannot be opened.
+                using (File.Open(template, FileMode.Open, FileAccess.Read, FileShare.None))
+                    program.Click("OnCheckExportMenuClick");
+                Assert.StartsWith("Exported with message", program.Messages.Last());
+                Assert.Equal(running, Microsoft.Office.Interop.Excel.ApplicationClass.Running.Count);
             }
         }
     }

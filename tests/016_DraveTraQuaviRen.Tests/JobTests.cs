@@ -150,16 +150,18 @@ namespace QuaviRen.Tests
             }
         }
 
-        [Fact]
-        public void AnEpsExportWithoutFolderAndFileGoesUnderTheExportPath()
+        [Theory]
+        [InlineData("EPS")]
+        [InlineData("LeafletEPS")]
+        public void AnEpsExportWithoutFolderAndFileGoesUnderTheExportPath(string format)
         {
             using (var host = new Host("ODBC", OdbcDatabase))
             {
                 string output = System.IO.Path.Combine(host.Folder, "out"), style = Host.Options + @"\Style", converter = System.IO.Path.Combine(host.Folder, "pdftops");
-                // the converter's stand-in: "-eps <pdf> <eps>"
-                System.IO.File.WriteAllText(converter, "#!/bin/sh\ncp \"$2\" \"$3\"\n");
+                // the converter's stand-in: "[-level3] -eps <pdf> <eps>"
+                System.IO.File.WriteAllText(converter, "#!/bin/sh\nshift $(($# - 2))\ncp \"$1\" \"$2\"\n");
                 System.Diagnostics.Process.Start("chmod", "+x " + converter).WaitForExit();
-                foreach (var value in new[] { ("EPS", "1"), ("EPSPath", ""), ("EPSFilename", "") })
+                foreach (var value in new[] { (format, "1"), (format + "Path", ""), (format + "Filename", "") })
                     Microsoft.Win32.Registry.SetValue(style, value.Item1, value.Item2);
                 Microsoft.Win32.Registry.SetValue(Host.Options + @"\DB", "Exportpath", output);
                 host.Addin.QuaviRen.getoptions.sEPSPath = converter;
@@ -342,6 +344,30 @@ namespace QuaviRen.Tests
                 }
                 finally { Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(@"Software\CV.ConfigurationTranslate\FONTFORMAT"); }
                 Assert.Equal(new[] { "Hallo" }, kept);
+            }
+        }
+
+        [Fact]
+        public void FillingALanguageColumnPassesOverRowsWithoutTheSourceText()
+        {
+            using (var host = new Host(setup: h => System.IO.File.WriteAllText(System.IO.Path.Combine(h.Folder, "XLIFF_Demo.xlsx"), Host.Workbook.Replace("Hallo\tHello\nWelt\tWorld", "Hallo\nWelt\nGut"))))
+            {
+                var filled = new System.Collections.Generic.List<string>();
+                InEditor(host, (editor, grid) =>
+                {
+                    var data = Field<System.Data.DataTable>(editor, "_allData");
+                    data.Rows[1]["DSTR_SAID_DE"] = System.DBNull.Value;
+                    typeof(System.Windows.Forms.DataGridView).GetMethod("OnColumnHeaderMouseClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                        .Invoke(grid, new object[] { new System.Windows.Forms.DataGridViewCellMouseEventArgs(grid.Columns["DSTR_SAID_EN"].Index, -1, 0, 0, new System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, 0, 0, 0)) });
+                    // the workbook's links name no source language (their third field is the main-layer flag): a message, nothing filled
+                    Field<System.Windows.Forms.Button>(editor, "btnTranslate").PerformClick();
+                    filled.Add(string.Join(",", data.Select().Select(r => r["DSTR_SAID_EN"].ToString())));
+                    // the source language as a database link names it (third field empty), and a text missing (NULL) in it
+                    host.Addin.QuaviRen.ODBC.ArrLNG_LayerLink = new ArrayList { new object[] { "DSTR_SAID_DE", "DE", "", 0, 0, 0 } };
+                    Field<System.Windows.Forms.Button>(editor, "btnTranslate").PerformClick();
+                    filled.Add(string.Join(",", data.Select().Select(r => r["DSTR_SAID_EN"].ToString())));
+                });
+                Assert.Equal(new[] { ",,", "Hallo,,Gut" }, filled);
             }
         }
 
