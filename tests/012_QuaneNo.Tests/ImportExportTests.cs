@@ -74,7 +74,14 @@ namespace QuaneNo.Tests
                 program.Click("OnConfigLoadClicked");
                 Assert.Equal("B-9", GridTests.Row(program.Get<DataGridView>("configGrid"), b, "Long").Cells["PartNo"].Value);
                 Assert.Equal(shown, program.Messages.Count);
-
+            }
+            // one import a program: under Mono a second file dialog leaves a folder behind that a
+            // later test's dialog starts in, and with no Desktop folder that dialog waits on a message
+            using (Program program = GridTests.Loaded("A"))
+            {
+                string a = Path.Combine(program.Folder, "A.sldprt");
+                string import = Path.Combine(program.Folder, "import.txt");
+                int shown = program.Messages.Count;
                 File.WriteAllText(import, "File\tConfiguration\tItem\tLENGTH\n" + a + "\tDefault\tCut-List-Item9\t5\n" + a + "\tDefault\tCut-List-Item1\t200\n");
                 program.FileAnswers.Enqueue(import);
                 program.Click("OnCutlistLoadClicked");
