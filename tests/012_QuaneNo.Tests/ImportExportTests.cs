@@ -63,33 +63,34 @@ namespace QuaneNo.Tests
         [Fact]
         public void AnImportNamingAConfigurationOrCutListItemThePartLacksLoadsTheOthersWithoutAnError()
         {
-            using (Program program = GridTests.Loaded("A", "B"))
+            using (Program program = Imported("OnConfigLoadClicked", (a, b) => "File\tConfiguration\tPartNo\n" + a + "\tMissing\tX-9\n" + b + "\tLong\tB-9\n"))
             {
-                string a = Path.Combine(program.Folder, "A.sldprt");
-                string b = Path.Combine(program.Folder, "B.sldprt");
-                string import = Path.Combine(program.Folder, "import.txt");
-                int shown = program.Messages.Count;
-                File.WriteAllText(import, "File\tConfiguration\tPartNo\n" + a + "\tMissing\tX-9\n" + b + "\tLong\tB-9\n");
-                program.FileAnswers.Enqueue(import);
-                program.Click("OnConfigLoadClicked");
-                Assert.Equal("B-9", GridTests.Row(program.Get<DataGridView>("configGrid"), b, "Long").Cells["PartNo"].Value);
-                Assert.Equal(shown, program.Messages.Count);
+                // only the start's licence message
+                Assert.Single(program.Messages);
+                Assert.Equal("B-9", GridTests.Row(program.Get<DataGridView>("configGrid"), Path.Combine(program.Folder, "B.sldprt"), "Long").Cells["PartNo"].Value);
             }
             // one import a program: under Mono a second file dialog leaves a folder behind that a
             // later test's dialog starts in, and with no Desktop folder that dialog waits on a message
-            using (Program program = GridTests.Loaded("A"))
+            using (Program program = Imported("OnCutlistLoadClicked", (a, b) => "File\tConfiguration\tItem\tLENGTH\n" + a + "\tDefault\tCut-List-Item9\t5\n" + a + "\tDefault\tCut-List-Item1\t200\n"))
             {
                 string a = Path.Combine(program.Folder, "A.sldprt");
-                string import = Path.Combine(program.Folder, "import.txt");
-                int shown = program.Messages.Count;
-                File.WriteAllText(import, "File\tConfiguration\tItem\tLENGTH\n" + a + "\tDefault\tCut-List-Item9\t5\n" + a + "\tDefault\tCut-List-Item1\t200\n");
-                program.FileAnswers.Enqueue(import);
-                program.Click("OnCutlistLoadClicked");
                 DataGridView cutlist = program.Get<DataGridView>("cutlistGrid");
+                Assert.Single(program.Messages);
                 Assert.Equal("200", GridTests.Row(cutlist, a, "Default").Cells["LENGTH"].Value);
                 Assert.Equal("100", GridTests.Row(cutlist, a, "Long").Cells["LENGTH"].Value);
-                Assert.Equal(shown, program.Messages.Count);
             }
+        }
+
+        /// <summary>A program with A and B loaded that has imported the text made from their paths
+        /// through the given menu handler.</summary>
+        private static Program Imported(string handler, Func<string, string, string> text)
+        {
+            Program program = GridTests.Loaded("A", "B");
+            string import = Path.Combine(program.Folder, "import.txt");
+            File.WriteAllText(import, text(Path.Combine(program.Folder, "A.sldprt"), Path.Combine(program.Folder, "B.sldprt")));
+            program.FileAnswers.Enqueue(import);
+            program.Click(handler);
+            return program;
         }
 
         [Fact]
